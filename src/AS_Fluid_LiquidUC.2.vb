@@ -1,0 +1,4 @@
+Partial Friend Class AS_Fluid_LiquidUC
+    Inherits UserControl
+
+End Class

@@ -1,0 +1,55 @@
+Partial Class AS_SSLSolidsSlurryDefUC
+    Inherits System.Windows.Forms.UserControl
+
+    Public WithEvents CHK_SolidBulkModulusOverride As System.Windows.Forms.CheckBox
+    Public WithEvents CMB_SolidBulkModulusUnits As CodeBase.AFTUnitComboBox
+    Public WithEvents TXT_SolidBulkModulus As System.Windows.Forms.TextBox
+    Public WithEvents LBL_SolidBulkModulus As System.Windows.Forms.Label
+    Public WithEvents CMB_SlurryBulkModulusUnits As CodeBase.AFTUnitComboBox
+    Public WithEvents TXT_PureFluidBulkModulus As System.Windows.Forms.TextBox
+    Public WithEvents TXT_SlurryBulkModulus As System.Windows.Forms.TextBox
+    Public WithEvents LBL_SlurryBulkModulus As System.Windows.Forms.Label
+    Public WithEvents TXT_SlurryBulkModulusAdv As System.Windows.Forms.TextBox
+    Public WithEvents BTN_SetAsDefault As System.Windows.Forms.Button
+    Public WithEvents BTN_UserDefault As System.Windows.Forms.Button
+    Public WithEvents OPT_Database_RefProp As System.Windows.Forms.RadioButton
+    Public WithEvents TXT_SlurryThermCondAdv As System.Windows.Forms.TextBox
+    Public WithEvents TXT_SlurrySpecificHeatAdv As System.Windows.Forms.TextBox
+    Friend WithEvents CHK_ATKFImproved As System.Windows.Forms.CheckBox
+    Friend WithEvents BTN_SameAsParent As CodeBase.AFTButtonSplit
+    Friend WithEvents PNL_Fluid As System.Windows.Forms.Panel
+    Friend WithEvents PNL_HiddenControls As System.Windows.Forms.Panel
+    Friend WithEvents PNL_SlurryModes As System.Windows.Forms.Panel
+    Friend WithEvents PNL_Buttons As System.Windows.Forms.Panel
+    Friend WithEvents PNL_CurrentFluids As System.Windows.Forms.Panel
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents LBL_BlueTextFiller As System.Windows.Forms.Label
+    Friend WithEvents LBL_4CMUndefinedFiller As System.Windows.Forms.Label
+    Public WithEvents CHK_UseMeshData As System.Windows.Forms.CheckBox
+    Public WithEvents FRM_MeshData As System.Windows.Forms.GroupBox
+    Public WithEvents TXT_CheckPct As System.Windows.Forms.TextBox
+    Public WithEvents GRD_MeshData As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Public WithEvents CMB_SolidD100Units As CodeBase.AFTUnitComboBox
+    Public WithEvents CHK_SolidD100Override As System.Windows.Forms.CheckBox
+    Public WithEvents TXT_SolidD100 As System.Windows.Forms.TextBox
+    Public WithEvents LBL_SolidD100 As System.Windows.Forms.Label
+    Friend WithEvents LBL_SizeMeshType As System.Windows.Forms.Label
+    Public WithEvents CMB_SizeMeshType As CodeBase.AFTComboBox
+    Friend WithEvents FRM_WaspSettings As System.Windows.Forms.GroupBox
+    Public WithEvents CMB_WaspGradientMethod As CodeBase.AFTComboBox
+    Public WithEvents CMB_WaspSedimentationModel As CodeBase.AFTComboBox
+    Friend WithEvents FRM_WaspApparentSlurry As CodeBase.AFTCheckedGroupBox
+    Friend WithEvents PNL_Wasp_HanksModel As System.Windows.Forms.Panel
+    Public WithEvents BTN_WaspHanks_CalculateYieldStress As System.Windows.Forms.Button
+    Friend WithEvents CHK_Wasp_UseHanks As System.Windows.Forms.CheckBox
+    Public WithEvents CMB_WaspHanks_YieldStress_Units As CodeBase.AFTUnitComboBox
+    Public WithEvents TXT_WaspHanks_YieldStress As System.Windows.Forms.TextBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Public WithEvents CMB_WaspApparentSlurry_ConstantViscUnits As CodeBase.AFTUnitComboBox
+    Public WithEvents TXT_WaspApparentSlurry_ConstantVisc As System.Windows.Forms.TextBox
+    Public WithEvents CMB_WaspApparentSlurry_Model As CodeBase.AFTComboBox
+    Friend WithEvents OPT_WaspApparentSlurry_ApplyViscModel As System.Windows.Forms.RadioButton
+    Friend WithEvents OPT_WaspApparentSlurry_UserSpecifiedVisc As System.Windows.Forms.RadioButton
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,4 @@
+Partial Class AppConfigWizard_Form
+    Inherits System.Windows.Forms.Form
+
+End Class

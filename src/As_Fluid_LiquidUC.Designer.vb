@@ -1,0 +1,87 @@
+Partial Class AS_Fluid_LiquidUC
+    Inherits System.Windows.Forms.UserControl
+
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Public Sub New()
+        MyBase.New()
+
+        ' This call is required by the Windows Form Designer.
+        Me.InitializeComponent()
+
+        'initialize listview column sorter
+        Me.lvwColumnSorter = New CodeBase.CommonSort.ListViewColumnSorter
+
+        'Add the listview column sorter to the listview used to display the fluids
+        LVW_AvailableFluids.ListViewItemSorter = Me.lvwColumnSorter
+
+        'Add any initialization after the InitializeComponent() call.
+        Me.ForeColor = System.Drawing.SystemColors.WindowText
+
+    End Sub
+
+    'Will be used to note that we are editing with the control of the global class
+    'It prevents the dialog being blocked if they select OK when values are invalid
+    Public GlobalEdit As Boolean = False
+    Public ShowChangePipeFluidDialog As Boolean = False
+    Public ChangingProperties As Boolean = False
+
+    'UserControl overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal Disposing As Boolean)
+        If Disposing Then
+            If Not gq Then gq = True
+
+            If Not components Is Nothing Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(Disposing)
+    End Sub
+
+    Public WithEvents BTN_EditSolidDB As System.Windows.Forms.Button
+    Public WithEvents OPT_SlurryType_Basic As System.Windows.Forms.RadioButton
+    Public WithEvents OPT_SlurryType_Advanced As System.Windows.Forms.RadioButton
+    Public WithEvents BTN_OK As System.Windows.Forms.Button
+    Public WithEvents BTN_Cancel As System.Windows.Forms.Button
+    Public WithEvents BTN_Help As System.Windows.Forms.Button
+    Public WithEvents BTN_EditFluids As System.Windows.Forms.Button
+    Public WithEvents OPT_Database_ASMESteam As System.Windows.Forms.RadioButton
+    Public WithEvents BTN_Search As System.Windows.Forms.Button
+    Public WithEvents OPT_Phase_Gas As System.Windows.Forms.RadioButton
+    Public WithEvents OPT_Phase_Liquid As System.Windows.Forms.RadioButton
+    Public WithEvents FRM_ChempakPhase As System.Windows.Forms.GroupBox
+    Public WithEvents CHK_ViscosityOverrideAdv As System.Windows.Forms.CheckBox
+    Public WithEvents TXT_SlurryVaporPressureAdv As System.Windows.Forms.TextBox
+    Public WithEvents TXT_SlurryDensityAdv As System.Windows.Forms.TextBox
+    Public WithEvents TXT_SlurryViscosityAdv As System.Windows.Forms.TextBox
+    Public WithEvents OPT_PropertyVariation_HTMultFluid As System.Windows.Forms.RadioButton
+    Public WithEvents TXT_ThermalConductivity As System.Windows.Forms.TextBox
+    Public WithEvents CMB_ThermalConductivityUnits As AFT.AFTUnitComboBox
+    Public WithEvents TXT_SpecificHeat As System.Windows.Forms.TextBox
+    Public WithEvents CMB_SpecificHeatUnits As AFT.AFTUnitComboBox
+    Public WithEvents BTN_Calculate As System.Windows.Forms.Button
+    Public WithEvents CMB_TemperatureUnits As AFT.AFTUnitComboBox
+    Public WithEvents CMB_DensityUnits As AFT.AFTUnitComboBox
+    Public WithEvents CMB_ViscosityUnits As AFT.AFTUnitComboBox
+    Public WithEvents TXT_Viscosity As System.Windows.Forms.TextBox
+    Public WithEvents TXT_Density As System.Windows.Forms.TextBox
+    Public WithEvents TXT_VaporPressure As System.Windows.Forms.TextBox
+    Public WithEvents CMB_VaporPressureUnits As AFT.AFTUnitComboBox
+    Public WithEvents TXT_Temperature As System.Windows.Forms.TextBox
+    Public WithEvents OPT_PropertyVariation_Constant As System.Windows.Forms.RadioButton
+    Public WithEvents OPT_PropertyVariation_HT As System.Windows.Forms.RadioButton
+    Public WithEvents OPT_PropertyVariation_Variable As System.Windows.Forms.RadioButton
+    Public WithEvents CHK_ConstantDensity As System.Windows.Forms.CheckBox
+    Public WithEvents TXT_Pressure As System.Windows.Forms.TextBox
+    Public WithEvents CMB_PressureUnits As AFT.AFTUnitComboBox
+    Public WithEvents TXT_BulkModulus As System.Windows.Forms.TextBox
+    Public WithEvents CMB_BulkModulusUnits As AFT.AFTUnitComboBox
+    Public WithEvents LBL_SlurryHeaderAdv As System.Windows.Forms.Label
+    Public WithEvents LBL_PureFluidHeaderAdv As System.Windows.Forms.Label
+    Public WithEvents LBL_ThermalConductivity As System.Windows.Forms.Label
+    Public WithEvents LBL_SpecificHeat As System.Windows.Forms.Label
+    Public WithEvents LBL_TempRange As System.Windows.Forms.Label
+    Public WithEvents LBL_Temperature As System.Windows.Forms.Label
+    Public WithEvents LBL_Viscosity As System.Windows.Forms.Label
+    Public WithEvents LBL_Density As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,57 @@
+Partial Class CurveFit_Form
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents OPT_TermVelParam_ShapeFactorK As System.Windows.Forms.RadioButton
+    Public WithEvents FRM_TermVelParam As System.Windows.Forms.GroupBox
+    Public WithEvents OPT_BEP_UserSpecified As System.Windows.Forms.RadioButton
+    Public WithEvents OPT_BEP_Calculate As System.Windows.Forms.RadioButton
+    Public WithEvents TXT_BEP As System.Windows.Forms.TextBox
+    Public WithEvents LBL_BEPUnits As System.Windows.Forms.Label
+    Public WithEvents FRM_BEP As System.Windows.Forms.GroupBox
+    Public WithEvents TXT_RunoutFlowRate As System.Windows.Forms.TextBox
+    Public WithEvents LBL_RunOutUnits As System.Windows.Forms.Label
+    Public WithEvents FRM_Runout As System.Windows.Forms.GroupBox
+    Public WithEvents TXT_NPSHVarSpeed As System.Windows.Forms.TextBox
+    Public WithEvents LBL_NPSH As System.Windows.Forms.Label
+    Public WithEvents LBL_Affinity As System.Windows.Forms.Label
+    Public WithEvents FRM_NPSH As System.Windows.Forms.GroupBox
+    Public WithEvents TXT_PoissonRatio As System.Windows.Forms.TextBox
+    Public WithEvents FRM_PoissonRatio As System.Windows.Forms.GroupBox
+    Public WithEvents _FRM_TabFolder_1 As System.Windows.Forms.Panel
+    Public WithEvents TAB_ConfigData As AFTTabPage
+    Public WithEvents TXT_RefEnthalpy As System.Windows.Forms.TextBox
+    Public WithEvents TXT_RefTemp As System.Windows.Forms.TextBox
+    Public WithEvents BTN_EnthalpyInfo As System.Windows.Forms.Button
+    Public WithEvents GRD_PressEnthalpy As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Public WithEvents LBL_RefEnthUnits As System.Windows.Forms.Label
+    Public WithEvents LBL_RefEnthalpy As System.Windows.Forms.Label
+    Public WithEvents LBL_RefTemp As System.Windows.Forms.Label
+    Public WithEvents LBL_EnthPress As System.Windows.Forms.Label
+    Public WithEvents LBL_PressEnthUnits As System.Windows.Forms.Label
+    Public WithEvents LBL_RefTempUnits As System.Windows.Forms.Label
+    Public WithEvents FRM_Enthalpy As System.Windows.Forms.GroupBox
+    Public WithEvents TXT_MaterialDensity As System.Windows.Forms.TextBox
+    Public WithEvents BTN_DensityConversion As System.Windows.Forms.Button
+    Public WithEvents FRM_PipeDensity As System.Windows.Forms.GroupBox
+    Public WithEvents BTN_DensityInfo As System.Windows.Forms.Button
+    Public WithEvents GRD_PressDensity As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Public WithEvents LBL_PressDensityUnits As System.Windows.Forms.Label
+    Public WithEvents FRM_DensityPressures As System.Windows.Forms.GroupBox
+    Public WithEvents BTN_FluidConstantsInfo As System.Windows.Forms.Button
+    Public WithEvents GRD_FluidConstants As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Public WithEvents FRM_Constants As System.Windows.Forms.GroupBox
+    Public WithEvents _FRM_TabFolder_2 As System.Windows.Forms.Panel
+    Public WithEvents TAB_EnthalpyData As AFTTabPage
+    Public WithEvents TAB_Graph_0 As AFTTabPage
+    Public WithEvents TAB_Graph_1 As AFTTabPage
+    Public WithEvents TAB_Graph_2 As AFTTabPage
+    Public WithEvents TAB_Graph_3 As AFTTabPage
+    Public WithEvents TAB_Graph_4 As AFTTabPage
+    Public WithEvents TAB_Data As AFTTab
+    Public WithEvents BTN_OK As System.Windows.Forms.Button
+    Public WithEvents BTN_Cancel As System.Windows.Forms.Button
+    Public WithEvents BTN_Help As System.Windows.Forms.Button
+    Public WithEvents BTN_Create As System.Windows.Forms.Button
+    Public WithEvents BTN_Delete As System.Windows.Forms.Button
+    Public WithEvents TVW_PumpConfigs As System.Windows.Forms.TreeView
+End Class

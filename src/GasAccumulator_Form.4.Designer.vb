@@ -1,0 +1,54 @@
+Partial Class GasAccumulator_Form
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents OPT_KnownGasPressure As System.Windows.Forms.RadioButton
+    Public WithEvents FRM_CalcFromPrecharge As GroupBox
+    Public WithEvents TXT_RefGasVolume As TextBox
+    Public WithEvents CMB_RefGasVolumeUnits As AFTUnitComboBox
+    Public WithEvents LBL_RefGasVolume As Label
+    Public WithEvents TXT_RefGasTemperature As TextBox
+    Public WithEvents CMB_RefGasTemperatureUnits As AFTUnitComboBox
+    Public WithEvents LBL_RefGasTemperature As Label
+    Public WithEvents TXT_RefGasPressure As TextBox
+    Public WithEvents CMB_RefGasPressureUnits As AFTUnitComboBox
+    Public WithEvents LBL_RefGasPressure As Label
+    Public WithEvents OPT_NonIsothermal As RadioButton
+    Public WithEvents OPT_RefIsothermal As RadioButton
+    Public WithEvents FRM_LiquidTemperature As GroupBox
+    Public WithEvents OPT_LiquidTemperatureType_SystemProperties As RadioButton
+    Public WithEvents OPT_LiquidTemperatureType_UserSpecified As RadioButton
+    Public WithEvents CMB_LiquidTemperatureUnits As AFTUnitComboBox
+    Public WithEvents TXT_LiquidTemperature As TextBox
+    Public WithEvents OPT_CalcFromPrecharge As RadioButton
+    Public WithEvents TXT_KnownInitialPressure As TextBox
+    Public WithEvents CMB_KnownInitialPressureUnits As AFTUnitComboBox
+    Public WithEvents BTN_Help_Precharge As Button
+    Public WithEvents CMB_MaxMinGasVolumeUnits As AFTUnitComboBox
+    Public WithEvents FRM_VariableGeometry As GroupBox
+    Friend WithEvents LBL_VariableGeometryVolumeUnits As Label
+    Public WithEvents CMB_VariableGeometryVolumeUnits As AFTUnitComboBox
+    Public WithEvents GRD_VariableGeometry As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Friend WithEvents FRM_VariableTankDiagram As Panel
+    Friend WithEvents LBL_TankDiagramBottom As Label
+    Friend WithEvents Label1 As Label
+    Friend WithEvents LBL_TankLevel As Label
+    Friend WithEvents LBL_VariableGeometryHeightUnits As Label
+    Public WithEvents CMB_VariableGeometryHeightUnits As AFTUnitComboBox
+    Public WithEvents BTN_Help_GasInitialPressure As Button
+    Friend WithEvents FRM_TankGeometry As AFTCheckedGroupBox
+    Public WithEvents LBL_CapType As Label
+    Public WithEvents LBL_TankType As Label
+    Public WithEvents CMB_CapType As AFTUnitComboBox
+    Public WithEvents CMB_TankType As AFTUnitComboBox
+    Public WithEvents BTN_VariableTankDetails As Button
+    Public WithEvents LBL_CalculateGeometry As System.Windows.Forms.Label
+    Public WithEvents OPT_Diameter As System.Windows.Forms.RadioButton
+    Public WithEvents OPT_HeightOrLength As System.Windows.Forms.RadioButton
+    Public WithEvents OPT_Volume As System.Windows.Forms.RadioButton
+    Public WithEvents LBL_TankDiameter As System.Windows.Forms.Label
+    Public WithEvents LBL_TankVolume As System.Windows.Forms.Label
+    Public WithEvents CMB_TankDiameterUnits As CodeBase.AFTUnitComboBox
+    Public WithEvents TXT_TankDiameter As System.Windows.Forms.TextBox
+    Public WithEvents CMB_TankVolumeUnits As CodeBase.AFTUnitComboBox
+    Public WithEvents TXT_TankVolume As System.Windows.Forms.TextBox
+End Class

@@ -1,0 +1,50 @@
+Partial Class HomogeneousScaleUp_Form
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TAB_Data As System.Windows.Forms.TabControl
+    Friend WithEvents TAB_RawData As System.Windows.Forms.TabPage
+    Friend WithEvents TAB_Graph As System.Windows.Forms.TabPage
+    Friend WithEvents FRM_BaseMaterial As System.Windows.Forms.GroupBox
+    Friend WithEvents TXT_InnerDiameter As System.Windows.Forms.TextBox
+    Friend WithEvents LBL_PipeID As System.Windows.Forms.Label
+    Friend WithEvents LBL_Type As System.Windows.Forms.Label
+    Friend WithEvents LBL_Size As System.Windows.Forms.Label
+    Friend WithEvents LBL_Material As System.Windows.Forms.Label
+    Public WithEvents GRD_Data As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Public WithEvents BTN_AllLaminar As System.Windows.Forms.Button
+    Friend WithEvents CHK_Turbulent As System.Windows.Forms.CheckBox
+    Friend WithEvents BTN_Graph As System.Windows.Forms.Button
+    Public WithEvents BTN_Help As System.Windows.Forms.Button
+    Public WithEvents BTN_Cancel As System.Windows.Forms.Button
+    Public WithEvents BTN_OK As System.Windows.Forms.Button
+    Friend WithEvents FRM_ScaleupPlots As System.Windows.Forms.GroupBox
+    Friend WithEvents FRM_CrossPlotCorrelation As System.Windows.Forms.GroupBox
+    Friend WithEvents FRM_GraphParameters As System.Windows.Forms.GroupBox
+    Friend WithEvents OPT_GraphParameter_Other As System.Windows.Forms.RadioButton
+    Friend WithEvents OPT_GraphParameter_Tau As System.Windows.Forms.RadioButton
+    Friend WithEvents OPT_GraphParameter_Jm As System.Windows.Forms.RadioButton
+    Friend WithEvents LBL_SlurryPressureParameter As System.Windows.Forms.Label
+    Friend WithEvents LBL_SlurryFlowParameter As System.Windows.Forms.Label
+    Friend WithEvents TXT_GraphID As System.Windows.Forms.TextBox
+    Friend WithEvents LBL_GraphPipeID As System.Windows.Forms.Label
+    Friend WithEvents LBL_GraphPipeType As System.Windows.Forms.Label
+    Friend WithEvents LBL_GraphPipeSize As System.Windows.Forms.Label
+    Friend WithEvents LBL_GraphPipeMaterial As System.Windows.Forms.Label
+    Friend WithEvents OPT_PlotScaleUp_Single As System.Windows.Forms.RadioButton
+    Friend WithEvents OPT_PlotScaleUp_Multiple As System.Windows.Forms.RadioButton
+    Friend WithEvents CHK_ScaleupPlots As System.Windows.Forms.CheckBox
+    Friend WithEvents OPT_CrossPlotCorrelation_Bingham As System.Windows.Forms.RadioButton
+    Friend WithEvents OPT_CrossPlotCorrelation_Power As System.Windows.Forms.RadioButton
+    Friend WithEvents CHK_CrossPlotCorrelation As System.Windows.Forms.CheckBox
+    Friend WithEvents OPT_GraphType_Log As System.Windows.Forms.RadioButton
+    Friend WithEvents OPT_GraphType_Linear As System.Windows.Forms.RadioButton
+    Friend WithEvents GRA_Curve As CodeBase.AFTGraph
+    Friend WithEvents BTN_CustomGraph As System.Windows.Forms.Button
+    Friend WithEvents BTN_PrintGraph As System.Windows.Forms.Button
+    Friend WithEvents BTN_CopyXYData As System.Windows.Forms.Button
+    Friend WithEvents LBL_GraphTransitionNote As System.Windows.Forms.Label
+    Friend WithEvents BTN_UpdateGraph As System.Windows.Forms.Button
+    Friend WithEvents LBL_DensityWarning As System.Windows.Forms.Label
+    Friend WithEvents CMB_InnerDiameterUnits As CodeBase.AFTUnitComboBox
+    Friend WithEvents CMB_Type As CodeBase.AFTComboBox
+End Class

@@ -1,0 +1,56 @@
+Partial Class Pump_Form
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TIM_AnimDiag As System.Windows.Forms.Timer
+    Friend WithEvents LBL_PAT As System.Windows.Forms.Label
+    Public WithEvents OPT_Category_PAT As System.Windows.Forms.RadioButton
+    Friend WithEvents CMB_InertRotUnits As CodeBase.RENVEVIAUnitComboBox
+    Friend WithEvents BTN_Help_PumpBehavior As System.Windows.Forms.Button
+    Friend WithEvents OPT_FixedCond_Periodic_Simple As System.Windows.Forms.RadioButton
+    Friend WithEvents OPT_FixedCond_Fixed As System.Windows.Forms.RadioButton
+    Friend WithEvents LBL_FixedCond_NomFlow As System.Windows.Forms.Label
+    Friend WithEvents LBL_FixedCond_NumHeads As System.Windows.Forms.Label
+    Friend WithEvents LBL_FixedCond_PeriodicRPM As System.Windows.Forms.Label
+    Friend WithEvents TXT_FixedCond_NomFlow As System.Windows.Forms.TextBox
+    Friend WithEvents TXT_FixedCond_NumHeads As System.Windows.Forms.TextBox
+    Friend WithEvents TXT_FixedCond_PeriodicRPM As System.Windows.Forms.TextBox
+    Friend WithEvents PNL_FixedCond_PeriodicControls As System.Windows.Forms.Panel
+    Friend WithEvents CMB_FixedCond_NomFlowSlurry As CodeBase.RENVEVIAComboBox
+    Friend WithEvents CMB_FixedCond_NomFlowUnits As CodeBase.RENVEVIAUnitComboBox
+    Friend WithEvents FRM_PeriodicGraph As System.Windows.Forms.GroupBox
+    Friend WithEvents GRA_Periodic As CodeBase.RENVEVIAGraph
+    Friend WithEvents TRK_4QOP As CodeBase.RENVEVIATrackBar
+    Friend WithEvents TXT_4QOP_OP As System.Windows.Forms.TextBox
+    Public WithEvents BTN_Help_TransData As System.Windows.Forms.Button
+    Public WithEvents LBL_Status_ConsolData As System.Windows.Forms.Label
+    Friend WithEvents PNL_PumpDataSpace As System.Windows.Forms.Panel
+    Friend WithEvents TXT_PumpData As System.Windows.Forms.RichTextBox
+    Friend WithEvents LBL_4QOP_Sample As System.Windows.Forms.Label
+    Friend WithEvents CMB_NumHeads As System.Windows.Forms.ComboBox
+    Friend WithEvents LBL_MCDisableInfo As System.Windows.Forms.Label
+    Public WithEvents BTN_CopySet As System.Windows.Forms.Button
+    Public WithEvents BTN_CopyImage As System.Windows.Forms.Button
+    Friend WithEvents LBL_EstDisableInfo As System.Windows.Forms.Label
+    Friend WithEvents TT_PmpfrmImages As CodeBase.RENVEVIAToolTip
+    Friend WithEvents LBL_4QDataSet As System.Windows.Forms.Label
+    Friend WithEvents LBL_4QDisableInfo As System.Windows.Forms.Label
+    Friend WithEvents IMG_DiagramReference As System.Windows.Forms.PictureBox
+    Friend WithEvents FRM_Trans_StartupGridOptions As System.Windows.Forms.GroupBox
+    Friend WithEvents TXT_Trans_StartupSpeedSyncRPM As System.Windows.Forms.TextBox
+    Friend WithEvents LBL_Trans_StartupSpeedSync As System.Windows.Forms.Label
+    Friend WithEvents OPT_Trans_StartupSpeedSyncMotor As System.Windows.Forms.RadioButton
+    Friend WithEvents OPT_Trans_StartupSpeedRatedPump As System.Windows.Forms.RadioButton
+    Friend WithEvents OPT_Trans_StartupSpeedShaft As System.Windows.Forms.RadioButton
+    Friend WithEvents LBL_Trans_StartupSpeedRPM As System.Windows.Forms.Label
+    Friend WithEvents LBL_wInertDisableInfo As System.Windows.Forms.Label
+    Friend WithEvents LBL_Visc_RatedRPM As System.Windows.Forms.Label
+    Friend WithEvents LBL_FixedCond_PeriodicRPMUnits As System.Windows.Forms.Label
+    Friend WithEvents LBL_Trans_Startup_RatedSpeed As System.Windows.Forms.Label
+    Friend WithEvents OPT_FixedCond_Periodic_Detailed As System.Windows.Forms.RadioButton
+    Public WithEvents CMB_RodLengthUnits As CodeBase.RENVEVIAUnitComboBox
+    Public WithEvents TXT_RodLength As System.Windows.Forms.TextBox
+    Public WithEvents LBL_RodLength As Label
+    Public WithEvents CMB_StrokeUnits As RENVEVIAUnitComboBox
+    Public WithEvents TXT_Stroke As TextBox
+    Public WithEvents LBL_Stroke As Label
+End Class

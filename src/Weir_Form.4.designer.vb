@@ -1,0 +1,57 @@
+Partial Class Weir_Form
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TAB_TransientData_SecondTransient As AFTTabPage
+    Friend WithEvents TAB_Event As AFTTab
+    Friend WithEvents TAB_Event_FirstEvent As AFTTabPage
+    Friend WithEvents TAB_Event_SecondEvent As AFTTabPage
+    Public WithEvents CMB_UpstreamBottomElevation As AFTUnitComboBox
+    Public WithEvents TXT_UpstreamBottomElevation As System.Windows.Forms.TextBox
+    Public WithEvents LBL_UpstreamBottomElevation As System.Windows.Forms.Label
+    Public WithEvents CMB_ChannelWidthUnits As AFTUnitComboBox
+    Public WithEvents TXT_ChannelWidth As System.Windows.Forms.TextBox
+    Public WithEvents LBL_ChannelWidth As System.Windows.Forms.Label
+    Public WithEvents CMB_NotchWidthUnits As AFTUnitComboBox
+    Public WithEvents TXT_NotchWidth As System.Windows.Forms.TextBox
+    Public WithEvents LBL_NotchWidth As System.Windows.Forms.Label
+    Public WithEvents LBL_WeirType As System.Windows.Forms.Label
+    Public WithEvents CMB_WeirType As AFTComboBox
+    Public WithEvents LBL_NumContractEx As System.Windows.Forms.Label
+    Public WithEvents CMB_NumContractions As AFTComboBox
+    Public WithEvents LBL_NumContractions As System.Windows.Forms.Label
+    Public WithEvents FRM_DownstreamArea As System.Windows.Forms.GroupBox
+    Public WithEvents OPT_DownstreamArea_Infinite As System.Windows.Forms.RadioButton
+    Public WithEvents OPT_DownstreamArea_Constant As System.Windows.Forms.RadioButton
+    Public WithEvents OPT_DownstreamArea_Variable As System.Windows.Forms.RadioButton
+    Public WithEvents CMB_DownstreamAreaUnits As AFTUnitComboBox
+    Public WithEvents TXT_DownstreamArea As System.Windows.Forms.TextBox
+    Public WithEvents GRD_DownstreamArea As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+    Friend WithEvents FRM_UpstreamDef As System.Windows.Forms.GroupBox
+    Public WithEvents CMB_DownstreamBottomElevation As AFTUnitComboBox
+    Public WithEvents TXT_DownstreamBottomElevation As System.Windows.Forms.TextBox
+    Public WithEvents LBL_DownstreamBottomElevation As System.Windows.Forms.Label
+    Friend WithEvents FRM_DownstreamDef As System.Windows.Forms.GroupBox
+    Public WithEvents FRM_Pipes As System.Windows.Forms.GroupBox
+    Public WithEvents LBL_UpstreamPipe As System.Windows.Forms.Label
+    Public WithEvents LBL_DownstreamPipe As System.Windows.Forms.Label
+    Public WithEvents LBL_ConnectedPipe_Upstream As System.Windows.Forms.Label
+    Public WithEvents LBL_ConnectedPipe_Downstream As System.Windows.Forms.Label
+    Public WithEvents FRM_Elevation As System.Windows.Forms.GroupBox
+    Public WithEvents CHK_ElevationSame As System.Windows.Forms.CheckBox
+    Public WithEvents TXT_ElevationOut As System.Windows.Forms.TextBox
+    Public WithEvents CMB_ElevationUnits As AFTUnitComboBox
+    Public WithEvents TXT_Elevation As System.Windows.Forms.TextBox
+    Public WithEvents LBL_ElevationOut As System.Windows.Forms.Label
+    Public WithEvents LBL_ElevationIn As System.Windows.Forms.Label
+    Public WithEvents CMB_NotchElevation As AFTUnitComboBox
+    Public WithEvents TXT_NotchElevation As System.Windows.Forms.TextBox
+    Public WithEvents LBL_NotchElevation As System.Windows.Forms.Label
+    Friend WithEvents IML_WeirTypes As System.Windows.Forms.ImageList
+    Public WithEvents BTN_Help As System.Windows.Forms.Button
+    Public WithEvents CMB_InitialTemperatureUnits As AFTUnitComboBox
+    Public WithEvents TXT_InitialTemperature As System.Windows.Forms.TextBox
+    Public WithEvents LBL_InitialTemperature As System.Windows.Forms.Label
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mChangeMaxDataPoints As System.Windows.Forms.ToolStripMenuItem
+End Class
