@@ -281,6 +281,5 @@ Partial Class AS_SectioningUC
     End Function
 
 
-    Private Property NumLumpPipes As Integer
 
 End Class

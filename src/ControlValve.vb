@@ -86,9 +86,6 @@ Partial Friend Class ControlValve
     Public SolverFailureState As Integer ' Instructs the solver how to handle a control setpoint 'failure' when the control beleives demands are larger than fully open valve's capacity
     Public FailureActionInletSolver As Integer 'the solver's inlet failure action (used for Recall solve only).
     Public FailureActionOutletSolver As Integer 'the solvers outlet failure action (used for Recall solve only).
-    Public ToRatePercent() As Single '(0) is not used; dimensioned from 1 to NumberofRateDataPoints
-    Public MaxUserOpeningRate() As Single '(0) is not used; dimensioned from 1 to NumberofRateDataPoints
-    Public MaxUserClosingRate() As Single '(0) is not used; dimensioned from 1 to NumberofRateDataPoints
     Public NumberofRateDataPoints As Integer
     Public ApplyOpeningRate As Boolean
     Public ApplyClosingRate As Boolean

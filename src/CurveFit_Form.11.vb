@@ -5,7 +5,6 @@ Partial Friend Class CurveFit_Form
 
 #Region "Special Property Procedures"
 
-    Private Property PumpConfigDataStatus() As ConfigStatus
 #End Region
 
     Private Sub BTN_Delete_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_Delete.Click

@@ -14,7 +14,6 @@ Imports AFT.RSL.CommonDialogUI
 Partial Friend Class CurveFit_Form
     Inherits System.Windows.Forms.Form
 
-    Private Property PumpConfigDataStatus As ConfigStatus
 
     ''' <summary>
     ''' Sets up the dialog for one fitting model from the caller's data and constants. NSLType 0, 1

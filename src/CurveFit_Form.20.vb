@@ -17,54 +17,6 @@ Partial Friend Class CurveFit_Form
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' This is the form's working data set. Each Show call replaces it with a new RawDataSet filled
-    ''' from the source data.
-    ''' </summary>
-    Friend RawDataObj As RawDataSet
-
-    Private mvarCurrentConfig As Integer
-    Friend HelpContextID As HelpSource.HelpEnum
-    Private mvarMaxGraphX As Single
-    Private LoadFlag As Boolean
-
-    Private Const NonPumpJctWidth As Integer = 650
-
-    Private NumDataCols As Integer
-    Private ColDataType() As colDataTypeEnum
-    Private ColEditType() As colEditTypeEnum
-    Private ColUnitFamily() As Integer
-    Private ColUnits() As String
-    Private ColDependantType() As colDependantTypeEnum
-    Private ColYRawDataIndex() As Integer
-    Private ColPropertyObjIndex() As Integer
-    Private ColCurveFitConstants() As CurveFitConstStruct
-
-    Private NumDataCharts As Integer
-    Private DataChartDefinition() As DataChartStruct
-
-    ''' <summary>
-    ''' This is the number of header rows above the data. A grid row is this offset plus the 1-based
-    ''' data point index.
-    ''' </summary>
-    Private FirstDataRowOffset As Integer
-
-    Private mvarConfigType As pumpconfigtype
-    Private mvarFormUsageType As formusageEnum
-    Private FlowType As Integer       'this value is related to the prkPARAMKEY_TYPE  constants in UnitsParameter.bas
-    Private PressureType As Integer
-    Private JctIsSpray As Boolean
-
-    Public WithEvents OPT_ConfigurationMethod_Simple As System.Windows.Forms.RadioButton
-    Public WithEvents LST_CurveFitType As AFTListBox
-    Public WithEvents GRD_Data As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
-    Friend WithEvents TXT_MaxX_0 As System.Windows.Forms.TextBox
-    Public WithEvents CMB_UserRefDensityUnits As AFTUnitComboBox
-    Friend WithEvents TXT_UserRefDensity As System.Windows.Forms.TextBox
-    Friend WithEvents OPT_UserSpecified As System.Windows.Forms.RadioButton
-    Friend WithEvents OPT_NoDensityCorrection As System.Windows.Forms.RadioButton
-    Friend WithEvents OPT_WaterSTP As System.Windows.Forms.RadioButton
-
-    ''' <summary>
     ''' Sets up a three column grid (point count, flow, loss or variable K), loads the junction's
     ''' raw data, units, reference density and curve fit, then draws the graph.
     ''' SourceForm.cTempRawDataObj is created on the first call and reused by later calls.

@@ -24,7 +24,6 @@ Partial Friend Class CurveFit_Form
     Public WithEvents LBL_MinTempUnits As System.Windows.Forms.Label
     Public WithEvents LBL_MaxTempUnits As System.Windows.Forms.Label
 
-    Private Property PumpConfigDataStatus As ConfigStatus
 
 
     Friend Sub ShowPipeMaterialData(ByRef SourceForm As System.Windows.Forms.Form, Optional ByRef SourceMaterialObj As PipeMaterial = Nothing)

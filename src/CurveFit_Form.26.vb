@@ -23,7 +23,6 @@ Partial Class CurveFit_Form
     Public WithEvents CMB_SolidBulkModUnits As AFTUnitComboBox
     Public WithEvents LBL_SolidBulkMod As System.Windows.Forms.Label
 
-    Private Property PumpConfigDataStatus As CurveFit_Form.ConfigStatus
 
 
     ''' <summary>

@@ -55,16 +55,6 @@ Partial Friend Class Fluid
 	Private mvarEnthalpyConstant(,) As Single
 	Private mvarDensityTableConstant(,) As Single
 
-	Friend WriteOnly Property DensityConstant(ByVal Index As Integer) As Single
-		Set(ByVal Value As Single)
-			' In EXE_Mode a failing statement is skipped and execution continues. A Get that fails
-			' returns 0, and a Set that fails leaves the array unchanged.
-			If EXE_Mode Then On Error Resume Next
-			If Index >= 0 And Index < NumDensityCurveFitConstants Then
-				mvarDensityConstant(Index) = Value
-			End If
-		End Set
-	End Property
 
 	Friend Property BulkModulusConstant(ByVal Index As Integer) As Single
 		Get

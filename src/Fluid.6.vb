@@ -469,7 +469,11 @@ Partial Friend Class Fluid
 	End Property
 	
 	'****************************************************************************************************************
-	Friend ReadOnly Property CurveFitType(ByVal PropertyType As fluidPropertyTypeEnum) As Integer
+	''' <summary>
+	''' A PropertyType not listed here is ignored and nothing is stored. Density and DensityTable
+	''' keep separate fields.
+	''' </summary>
+	Friend Property CurveFitType(ByVal PropertyType As fluidPropertyTypeEnum) As Integer
 		Get
 			
 			Select Case PropertyType
@@ -495,6 +499,30 @@ Partial Friend Class Fluid
 					CurveFitType = mvarYieldStressCurveFitType
 			End Select
 		End Get
+		Set(ByVal Value As Integer)
+			Select Case PropertyType
+				Case fluidPropertyTypeEnum.fluidPropertyBulkModulus
+					mvarBulkModulusCurveFitType = Value
+				Case fluidPropertyTypeEnum.fluidPropertyConductivity
+					mvarThermalConductivityCurveFitType = Value
+				Case fluidPropertyTypeEnum.fluidPropertyDensity
+					mvarDensityCurveFitType = Value
+				Case fluidPropertyTypeEnum.fluidPropertyDensityTable
+					mvarDensityTableCurveFitType = Value
+				Case fluidPropertyTypeEnum.fluidPropertyEnthalpy
+					mvarEnthalpyCurveFitType = Value
+				Case fluidPropertyTypeEnum.fluidPropertyRigidityCoef
+					mvarRigidityCoefCurveFitType = Value
+				Case fluidPropertyTypeEnum.fluidPropertySpecificHeat
+					mvarSpecificHeatCurveFitType = Value
+				Case fluidPropertyTypeEnum.fluidPropertyVaporPressure
+					mvarVaporPressureCurveFitType = Value
+				Case fluidPropertyTypeEnum.fluidPropertyViscosity
+					mvarViscosityCurveFitType = Value
+				Case fluidPropertyTypeEnum.fluidPropertyYieldStress
+					mvarYieldStressCurveFitType = Value
+			End Select
+		End Set
 	End Property
 	
 

@@ -23,36 +23,6 @@ Partial Friend Class Fluid
 	
 #Region " Property Procedures "
 
-	''' <summary>
-	''' A PropertyType not listed here is ignored and nothing is stored. Density and DensityTable
-	''' keep separate fields.
-	''' </summary>
-	Friend WriteOnly Property CurveFitType(ByVal PropertyType As fluidPropertyTypeEnum) As Integer
-		Set(ByVal Value As Integer)
-			Select Case PropertyType
-				Case fluidPropertyTypeEnum.fluidPropertyBulkModulus
-					mvarBulkModulusCurveFitType = Value
-				Case fluidPropertyTypeEnum.fluidPropertyConductivity
-					mvarThermalConductivityCurveFitType = Value
-				Case fluidPropertyTypeEnum.fluidPropertyDensity
-					mvarDensityCurveFitType = Value
-				Case fluidPropertyTypeEnum.fluidPropertyDensityTable
-					mvarDensityTableCurveFitType = Value
-				Case fluidPropertyTypeEnum.fluidPropertyEnthalpy
-					mvarEnthalpyCurveFitType = Value
-				Case fluidPropertyTypeEnum.fluidPropertyRigidityCoef
-					mvarRigidityCoefCurveFitType = Value
-				Case fluidPropertyTypeEnum.fluidPropertySpecificHeat
-					mvarSpecificHeatCurveFitType = Value
-				Case fluidPropertyTypeEnum.fluidPropertyVaporPressure
-					mvarVaporPressureCurveFitType = Value
-				Case fluidPropertyTypeEnum.fluidPropertyViscosity
-					mvarViscosityCurveFitType = Value
-				Case fluidPropertyTypeEnum.fluidPropertyYieldStress
-					mvarYieldStressCurveFitType = Value
-			End Select
-		End Set
-	End Property
 
 #End Region
 

@@ -7,204 +7,20 @@ Imports System.Math
 
 Partial Friend Class Fluid
 
-    Friend DBSourceNum As Integer
-
     Friend Duplicate As Boolean 'this flag serves to identify the instance as one loaded
     'from database; it distinguishes loaded instances from runtime instances
     'loaded during optimization. it is used to prevent multiple loading of
     'duplicate instances from the database. by definition, loaded instances
     'are Duplicates. run time instances are not.
 
-    Friend FluidReadOnly As Boolean
-
-    Friend FluidType As Integer '1 = Pure Fluid, 2 = Stream Calc, 5 = bayer
-
-    Friend IndependentVariableType As Integer '1 = pressure, 2 = temp
-
-    Friend TemperatureUnits As String
-    Friend DensityUnits As String
-    Friend ViscosityUnits As String
-    Friend VaporPressureUnits As String
-    Friend SpecificHeatUnits As String
-    Friend ThermalConductivityUnits As String
-    Friend RigidityCoefUnits As String
-    Friend YieldStressUnits As String
-    Friend BulkModulusUnits As String
-    Friend DensityTableUnits As String
-
-    Friend MaxTemp As Single
-    Friend MinTemp As Single
-
-    Private mvarDensityConstant() As Single
-    Private mvarViscosityConstant() As Single
-    Private mvarVaporPressureConstant() As Single
-    Private mvarSpecificHeatConstant() As Single
-    Private mvarThermalConductivityConstant() As Single
-    Private mvarRigidityCoefConstant() As Single
-    Private mvarYieldStressConstant() As Single
-    Private mvarBulkModulusConstant() As Single
-
-    Private mvarDensityCurveFitType As Integer
-    Private mvarViscosityCurveFitType As Integer
-    Private mvarVaporPressureCurveFitType As Integer
-    Private mvarSpecificHeatCurveFitType As Integer
-    Private mvarThermalConductivityCurveFitType As Integer
-    Private mvarEnthalpyCurveFitType As Integer
-    Private mvarRigidityCoefCurveFitType As Integer
-    Private mvarYieldStressCurveFitType As Integer
-    Private mvarBulkModulusCurveFitType As Integer
-    Private mvarDensityTableCurveFitType As Integer
-
-    'GetPhysicalPropertyConstantCount devolves to these values
-    Private mvarNumDensityCurveFitConstants As Integer
-    Private mvarNumViscosityCurveFitConstants As Integer
-    Private mvarNumVaporPressureCurveFitConstants As Integer
-    Private mvarNumSpecificHeatCurveFitConstants As Integer
-    Private mvarNumThermalConductivityCurveFitConstants As Integer
-    Private mvarNumPressure_DensityCurves As Integer
-    Private mvarNumPressure_EnthalpyCurves As Integer
-    Private mvarNumEnthalpyCurveFitConstants As Integer
-    Private mvarNumDensityTableCurveFitConstants As Integer
-    Private mvarNumRigidityCoefCurveFitConstants As Integer
-    Private mvarNumYieldStressCurveFitConstants As Integer
-    Private mvarNumBulkModulusCurveFitConstants As Integer
-
-    Friend DensityEquation As String
-    Friend ViscosityEquation As String
-    Friend VaporPressureEquation As String
-    Friend SpecificHeatEquation As String
-    Friend ThermalConductivityEquation As String
-
-    Friend FileName As String
-
-    Friend RefTemp As Single
-    Friend RefEnthalpy As Single
-    Friend RefEnthalpyUnits As String
-
-    Friend EnthalpyUnits As String
-    Friend Pressure_EnthalpyUnits As String
-
-    Friend Pressure_DensityUnits As String
-
-    Private mvarEnthalpyConstant(,) As Single
-    Private mvarDensityTableConstant(,) As Single
-
     'FLUID DATA --PGM generated data
-    Friend MolecularWeight As Single
-    Friend Z As Single
     Friend TC As Single
-    Friend TcUnits As String
     Friend PC As Single
-    Friend PcUnits As String
-    Friend AcentricFactor As Single
-    Friend StateModel_NOTUSED As Integer
-    Friend EnthalpyModel_NOTUSED As Integer
 
-    'FLUID DATA -- data in VB that corresponds to database CP_Fluids table
-    Friend CPFluid_IR As Long
-    Friend FluidName As String
-    Friend FluidNameAlias As String
-    Friend CPMixtureNumber As Integer 'number in mixture file where mixture is defined
-
-    Private mvarCPNumFluidsInMixture As Integer 'CP mixtures may contain up to 3 substances(fluids)
-    Private mvarCPMixture() As Fluid_Mod.CCPMixture 'each substance is repr. by a substanceID; fraction; phase
-
-    Private mvarNumRawDataSets As Integer
-    Private mvarRawDataSet As RawDataSet
-
-
-    'VERSION MANAGEMENT
-    Friend FluidVersion As Integer '0 = earliest version; 1 = adds Z, TC, PC, acentric factor & model types
-    Private StmCalcDataVersion As Integer
-    Private CPDataVersion As Integer
-    Private RPDataVersion As Integer
-
-
-    'CONTROL DATA -- level/container specific control parameters
-    Friend PressurePointForData As Single 'pressure for which p.vs.(T, h) data are displayed
-    Friend PressurePointForDataUnits As String
-
-    Friend BayerLiquorUnits As String
-    Friend BayerTA As Single
-    Friend BayerTC As Single
-    Friend BayerA As Single
-    Friend BayerCl As Single
-    Friend BayerSO4 As Single
-    Friend BayerTOC As Single
-
-    'SOLIDS
-    Friend NumSolidsAdded As Integer 'number of solid species added
-    Private mvarFluidSolid As Solid 'solid in level (fluid without solids is a pure fluid)
-    Friend FluidSolidSource As GlobalDeclarations.solidsourceEnum 'solids in container(PSD or discrete)
-    Friend SolidConcentrationType As conctypeEnum
-    Friend SolidConcentration As Single
-    Friend SolidConcentrationUnits As String
-    Friend OverrideViscosity As Integer
-    Friend NewViscosity As Single
-    Friend NewViscosityUnits As String
-    Friend OverrideSolidDensity As Integer
-    Friend NewSolidDensityValue As Single
-    Friend NewSolidDensityUnits As String
-    Friend OverrideD50 As Integer
-    Friend NewD50Value As Single
-    Friend NewD50Units As String
-    Friend OverrideD85 As Integer
-    Friend NewD85Value As Single
-    Friend NewD85Units As String
-    Friend OverrideD100 As Integer
-    Friend NewD100Value As Single
-    Friend NewD100Units As String
-    Friend OverrideSolidBulkModulus As Integer
-    Friend NewSolidBulkModulusValue As Single
-    Friend NewSolidBulkModulusUnits As String
-    Friend OverrideVoVs As Integer
-    Friend NewVoVsValue As Single
-    Friend OverrideMExponent As Integer
-    Friend NewMExponentValue As Single
-
-    Friend VsmValue As Single
-    Friend VsmUnits As String
-    Friend Mu_s As Single 'mu sub s value
-
-    Friend BedCb As Single
-    Friend BedCbUnits As String
-    Friend Cd50 As Single
-    Friend Cd85 As Single
-    Friend SolidMassFraction As Single
-    Friend SolidVolFraction As Single
-    Friend DensityPureFluid As Single
-    Friend DensitySolids As Single
-    Friend DensityMixture As Single
-    Friend ViscosityPureFluid As Single
-    Friend Vt50 As Single
-    Friend Vt85 As Single
-    Friend w50 As Single 'mass fraction of particles .50 diameter and smaller
-    Friend w85 As Single 'mass fraction of particles .85 diameter and smaller
     Friend maxParticleDiameter_micrometers As Single
-    Friend SedimentationVelocityModel As Fluid_Mod.WaspSedimentationVelocityModel
-    Friend GradientCalcModel As Fluid_Mod.WaspGradientCalcMethod
-    Friend ApplyApparentViscosity As Boolean
-    Friend ApparentViscosityModel As Fluid_Mod.WaspViscType
-    Friend ConstantApparentViscosity As Single
-    Friend ConstantApparentViscosityUnits As String
-    Friend ApplyHanksFriction As Boolean
-    Friend ApparentYieldStress As Single
-    Friend ApparentYieldStressUnits As String
-    Friend ApparentYieldStress_Pa As Single
-    Friend ApparentViscosity_Pa_s As Single
-
-    Friend RefPropComposition() As Double
 
     'model data structures
-    Friend NSLScaleDataUsed As Integer
-    Friend NSLScaleData As RawDataSet
-    Friend NSLScaleMaterial As String 'Default, Ductile Iron, Iron Body Steel, Stainless Steel, Titanium
-    Friend NSLScaleSize As String 'Small, Medium, Large
-    Friend NSLScaleMaterialType As String 'units by which material data are specified (PSI or USC)
-    Private mvarNSLScaleID As Single
-    Private mvarNSLScaleIDUnits As String
     Private mvarNSLScaleIDFeet As Single
-
 
     Friend Function GetSolidEffect(ByVal LocalPropertyType As GlobalDeclarations.fluidPropertyTypeEnum, ByVal NoSolidPropertyValue As Double, ByVal LocalPropertyUnits As String, ByVal FluidTemperature As Double, ByVal FluidTemperatureUnits As String) As Double
 
@@ -684,7 +500,7 @@ Partial Friend Class Fluid
         End Get
     End Property
 
-    Friend ReadOnly Property DensityConstant(ByVal Index As Integer) As Single
+    Friend Property DensityConstant(ByVal Index As Integer) As Single
         'DESCRIPTION: Density constant at index position---density polynomial is a function of temp
         Get
             If EXE_Mode Then On Error Resume Next
@@ -694,6 +510,14 @@ Partial Friend Class Fluid
                 DensityConstant = 0
             End If
         End Get
+		Set(ByVal Value As Single)
+			' In EXE_Mode a failing statement is skipped and execution continues. A Get that fails
+			' returns 0, and a Set that fails leaves the array unchanged.
+			If EXE_Mode Then On Error Resume Next
+			If Index >= 0 And Index < NumDensityCurveFitConstants Then
+				mvarDensityConstant(Index) = Value
+			End If
+		End Set
     End Property
 
 End Class

@@ -3,10 +3,6 @@ Option Explicit On
 
 Partial Friend Class Fluid
 	
-    ' only for fluid analysis
-    Friend TC As Single
-    Friend PC As Single
-	
     ''' <summary>
     ''' Fields carry no names, so their order is the format; adding, removing or reordering any
     ''' Append shifts every later field for whatever reads this line back.

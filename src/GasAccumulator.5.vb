@@ -13,7 +13,6 @@ Partial Friend Class GasAccumulator
     'Supported Object Operations
     'Variable to hold the unique character used by Impulse to specify this junction type
 
-    Public Property TransientSpecialCondition As Integer
 
 
     'mvarMaxNumPipes 1 - based: only 2

@@ -38,7 +38,6 @@ Partial Friend Class GraphData_Form
     Public WithEvents cmb_ProfileY2Units As CodeBase.AFTUnitComboBox
     Public WithEvents lbl_ForcesTimes As System.Windows.Forms.Label
 
-    Private Property DirtySet As Boolean
 
 #Region "SELECT CHECKED LIST"
     Private Sub BTN_SelectListTransientXTS_All_Click(sender As Object, e As EventArgs)

@@ -40,7 +40,6 @@ Partial Friend Class GraphData_Form
     Inherits System.Windows.Forms.Form
 
 
-    Friend Property DataGraphSet As Graph_Cls
 
 
     ''' <summary>

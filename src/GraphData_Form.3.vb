@@ -25,7 +25,6 @@ Partial Friend Class GraphData_Form
 
     Public WithEvents cmb_TransientJunctionsParameterY2 As RENVEVIAComboBox
 
-    Friend Property GraphDataLoaded() As Boolean
 
     Public Property FormUsageType() As formusageEnum
         Get
@@ -46,9 +45,7 @@ Partial Friend Class GraphData_Form
 
 #End Region
 
-    Friend Property DataGraphSet As Graph_Cls
 
-    Private Property DirtySet As Boolean
 
     Friend Sub ClearExistingScenariosList()
         ScenarioIDXsExisting.Clear()

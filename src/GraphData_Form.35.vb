@@ -46,7 +46,6 @@ Partial Friend Class GraphData_Form
         formusageAll = 11           ' used to add all descriptions
     End Enum
 
-    Public Property FormUsageType As formusageEnum
 
     ''' <summary>
     ''' Builds the profile instruction: one flow path per group name, a time range per selected

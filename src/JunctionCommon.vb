@@ -610,7 +610,6 @@ ErrSection:
 
     Public ZeroCostIfOptIsInitial As Integer
 
-    Private mvarNumberOfPipes As Integer 'This is an unsigned version
 
 #Region "JctType Properties"
 

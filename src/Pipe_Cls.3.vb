@@ -96,7 +96,6 @@ Partial Friend Class Pipe_Cls
     End Property
 #End Region
 
-    Friend Property VRObject As RENVEVIAView_Pipe
 
     Friend ReadOnly Property GoPipe() As RENVEVIAView_Pipe
         Get
@@ -104,7 +103,6 @@ Partial Friend Class Pipe_Cls
         End Get
     End Property
 
-    Friend Property NoSnap As Boolean
 
 #Region "Node Coordinates"
     ''' <summary>
@@ -248,11 +246,6 @@ Partial Friend Class Pipe_Cls
 
 
 #Region "Heat Trace Pipe Components/Pass Thermal Properties"
-    Friend Property TraceType() As GlobalDeclarations.TraceTypeEnum
-    Friend Property PowerPerLen() As Single
-    Friend Property PowerPerLenUnits() As String
-    Friend Property NumTurnsPerLen() As Single
-    Friend Property NumTurnsPerLenUnits() As String
 #End Region
 
 #Region "Design Alerts"
@@ -275,13 +268,6 @@ Partial Friend Class Pipe_Cls
     End Property
 #End Region
 
-    Friend Property WSLabelDefaultLocation() As Boolean
-    Friend Property WSLabelColor() As Color
-    Friend Property WSLabelFont() As Font
-    Friend Property WSLabelFontItalic() As Integer
-    Friend Property WSLabelFontBold() As Integer
-    Friend Property WSLabelFontSize() As Single
-    Friend Property WSLabelFontname() As String
 
     Friend Property LabelText() As String
         Get
@@ -769,7 +755,7 @@ Partial Friend Class Pipe_Cls
     ''' Returns 0 if the amounts array is not allocated or Index is outside
     ''' 0..mvarNumCostTypeAmounts.
     ''' </summary>
-    Friend ReadOnly Property CostTypeAmount(ByVal Index As Integer) As Double
+    Friend Property CostTypeAmount(ByVal Index As Integer) As Double
         Get
             If EXE_Mode Then On Error Resume Next
             If mvarCostTypeAmount Is Nothing Then
@@ -779,6 +765,29 @@ Partial Friend Class Pipe_Cls
                 CostTypeAmount = mvarCostTypeAmount(Index)
             End If
         End Get
+        Set(ByVal Value As Double)
+            ' In EXE_Mode any runtime error in this setter is skipped and execution resumes at the
+            ' next statement, so a bad index or array state never reaches the caller as an
+            ' exception.
+            If EXE_Mode Then On Error Resume Next
+
+            ' Slot 0 is reserved for the total, so only indices 1 through mvarNumCostTypeAmounts
+            ' are stored. An out-of-range index is ignored, but the total below is still rebuilt.
+            If Index > 0 And Index <= mvarNumCostTypeAmounts Then
+                mvarCostTypeAmount(Index) = Value
+            End If
+            'Recalculate CostTypeAmount(0)
+            mvarCostTypeAmount(0) = 0.0#
+            ' Slot 0 is rebuilt from scratch on every set, so it always matches the current
+            ' entries. Only entries above the GetSpecialOutputFlags(0, True) threshold count. For
+            ' example, entries 5, a flagged value and 7 give a total of 12.
+            For i As Integer = 1 To mvarNumCostTypeAmounts
+                If mvarCostTypeAmount(i) > GetSpecialOutputFlags(0, True) Then
+                    mvarCostTypeAmount(0) =
+                        mvarCostTypeAmount(0) + mvarCostTypeAmount(i)
+                End If
+            Next
+        End Set
     End Property
 #End Region
     Friend Property PipeLossString() As String

@@ -16,31 +16,6 @@ Partial Friend Class Pipe_Cls
     'called by tsp-> Simulation_Menu
     'calls-> GetSpecialOutputFlags
     '****************************************************************
-    Friend WriteOnly Property CostTypeAmount(ByVal Index As Integer) As Double
-        Set(ByVal Value As Double)
-            ' In EXE_Mode any runtime error in this setter is skipped and execution resumes at the
-            ' next statement, so a bad index or array state never reaches the caller as an
-            ' exception.
-            If EXE_Mode Then On Error Resume Next
-
-            ' Slot 0 is reserved for the total, so only indices 1 through mvarNumCostTypeAmounts
-            ' are stored. An out-of-range index is ignored, but the total below is still rebuilt.
-            If Index > 0 And Index <= mvarNumCostTypeAmounts Then
-                mvarCostTypeAmount(Index) = Value
-            End If
-            'Recalculate CostTypeAmount(0)
-            mvarCostTypeAmount(0) = 0.0#
-            ' Slot 0 is rebuilt from scratch on every set, so it always matches the current
-            ' entries. Only entries above the GetSpecialOutputFlags(0, True) threshold count. For
-            ' example, entries 5, a flagged value and 7 give a total of 12.
-            For i As Integer = 1 To mvarNumCostTypeAmounts
-                If mvarCostTypeAmount(i) > GetSpecialOutputFlags(0, True) Then
-                    mvarCostTypeAmount(0) =
-                        mvarCostTypeAmount(0) + mvarCostTypeAmount(i)
-                End If
-            Next
-        End Set
-    End Property
 
     Friend Property AddLossCostTypeAmount(Index As Integer) As Double
         Get
@@ -1618,7 +1593,11 @@ Partial Friend Class Pipe_Cls
         End Set
     End Property
 
-    Friend ReadOnly Property YActual(Index As Integer) As Single
+    ''' <summary>
+    ''' Valid indices run from 1 to PointsCount. Writes outside that range are ignored with no
+    ''' error.
+    ''' </summary>
+    Friend Property YActual(Index As Integer) As Single
         Get
             'Return workspace Pipe of the vertices
             '       relative to the model base datum.
@@ -1636,6 +1615,14 @@ Partial Friend Class Pipe_Cls
             End If
 
         End Get
+        Set(ByVal Value As Single)
+            ' When EXE_Mode is set, a runtime error here is skipped instead of raised. Otherwise
+            ' it propagates to the caller.
+            If EXE_Mode Then On Error Resume Next
+            If Index > 0 And Index <= CType(mGoPipe.RealLink, Northwoods.Go.GoStroke).PointsCount Then
+                mvarYactual(Index) = Value
+            End If
+        End Set
     End Property
 
 End Class

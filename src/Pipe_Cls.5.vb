@@ -4,20 +4,6 @@ Option Explicit On
 Imports System.Collections.Generic
 Partial Friend Class Pipe_Cls
 
-    ''' <summary>
-    ''' Valid indices run from 1 to PointsCount. Writes outside that range are ignored with no
-    ''' error.
-    ''' </summary>
-    Friend WriteOnly Property YActual(ByVal Index As Integer) As Single
-        Set(ByVal Value As Single)
-            ' When EXE_Mode is set, a runtime error here is skipped instead of raised. Otherwise
-            ' it propagates to the caller.
-            If EXE_Mode Then On Error Resume Next
-            If Index > 0 And Index <= CType(mGoPipe.RealLink, Northwoods.Go.GoStroke).PointsCount Then
-                mvarYactual(Index) = Value
-            End If
-        End Set
-    End Property
 
     ''' <summary>
     ''' Out of range indices read as 0, which cannot be told apart from a stored zero.

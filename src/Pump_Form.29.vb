@@ -8,7 +8,6 @@ Partial Friend Class Pump_Form
     Implements iSpecWinCurveData
     Implements iCommonJunctionTransientform
 
-    Public Property FormUsage As specwinUsageEnum Implements iSpecWinCurveData.FormUsage
 
     Public WithEvents BTN_UpdateGraph_Pump As System.Windows.Forms.Button
     Public WithEvents TAB_Curve_EfficiencyGraph As AFTTabPage

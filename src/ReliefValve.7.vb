@@ -5,7 +5,6 @@ Imports System.Collections.Generic
 Imports C1.Win.C1FlexGrid
 
 Partial Class ReliefValve
-    Public Property ID As Single
     ''' <summary>
     ''' Writes the heading cells for one parameter into the grid's current row. GridCol is advanced
     ''' in place by however many columns that parameter needs, so the caller must pass back the

@@ -211,8 +211,6 @@ Partial Module SolveMod
     Friend SolverFailed As Integer
     Friend UserStopGA As Boolean
 
-    Friend NumSolverLegObjs As Integer
-    Friend SolverLegObj() As SolverLegObject
 
     Private NumLegsBeingChecked As Integer
     Private LegsBeingChecked() As Integer

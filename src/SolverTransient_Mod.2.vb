@@ -5,19 +5,6 @@ Imports System.Math
 
 Partial Module SolverTransient_Mod
 
-    Dim ModelCavitation As Boolean
-    Dim ActiveCavitationModel As cavitationModelEnum
-    Dim EventsExist As Boolean
-    Dim TransientStartTimeSeconds As Single
-    Dim TransientStopTimeSeconds As Single
-    ''' <summary>
-    ''' DeltaTime is the solution step. It equals DeltaTimeSingleStep on a single grid and twice it
-    ''' on a staggered grid.
-    ''' </summary>
-    Dim DeltaTime As Single
-    Dim DeltaTimeSingleStep As Single
-    Friend CurrentStep As Long
-    Friend CurrentTime As Single
 
 #If VBC_VER >= 16.0 Then
 

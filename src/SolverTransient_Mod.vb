@@ -31,6 +31,10 @@ Partial Module SolverTransient_Mod
 
     Private TransientStopTimeSeconds As Single
 
+    ''' <summary>
+    ''' DeltaTime is the solution step. It equals DeltaTimeSingleStep on a single grid and twice it
+    ''' on a staggered grid.
+    ''' </summary>
     Private DeltaTime As Single
 
     Private DeltaTimeSingleStep As Single 'Single-Step technique
@@ -64,9 +68,7 @@ Partial Module SolverTransient_Mod
     Friend ConnectorLinks As New List(Of ConnectorLink)
 
 
-    Private Property PipeAndSections As PipeAndSectionTable
 
-    Private Property UseThreads As Boolean
 
 
     Friend StaticPressureOfAllSectionsAcrossAllTime As New List(Of List(Of List(Of Single)))

@@ -5,15 +5,6 @@ Partial Friend Class Tank
 #End Region
 
 #Region "Enums"
-    Public Enum FiniteTankGuessStage
-
-        Guess
-
-        Guess_dP
-
-        Guess_dT
-
-    End Enum
 #End Region
 
 #Region "Methods"

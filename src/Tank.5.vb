@@ -5,7 +5,6 @@ Imports VB = Microsoft.VisualBasic
 
 Partial Friend Class Tank
 	
-    Public Property TransientSpecialCondition As Integer
 	
 	
 	''' <summary>

@@ -76,12 +76,6 @@ Partial Friend Class Tank
     Public InitialTankVolume_Units As String
     Public InitialTankVolumeSolver As Single 'Liquid Volume in Finite Volume Tank at time = 0, computed from DDElevationOld or DDParam
     Public FiniteTankHeat_Units As String
-    Public Enum FiniteTankThermodynamicType
-        NotSet
-        T
-        PT
-        TUsat
-    End Enum
     Public FiniteTankThermodynamics As FiniteTankThermodynamicType
     Public KnownInitialConditions As Boolean 'If false, run steady state at beginning of transient dialog box
     Public UseHighAccuracyTransientMethod As Boolean 'Flag for high accuracy volume solver for finite tanks

@@ -21,7 +21,6 @@ Partial Friend Class Tank_Form
 	Public WithEvents TXT_EventValue_FirstEvent As TextBox
 	Public WithEvents TXT_EventValue_SecondEvent As TextBox
 
-	Public Property FormUsage As specwinUsageEnum
 
 
 #Region "Common Form Control Events"

@@ -244,7 +244,6 @@ Partial Friend Class Workspace_Form
     Private Sub tb_ZoomFit_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tb_ZoomFit.ItemClick
         FORMMenus.DoZoom("Fit", DiagramWS)
     End Sub
-    Friend Property tb_ZoomGlobalTrackEnable As Boolean
     Private Sub tb_ZoomGlobalTrack_ValueChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles tb_ZoomGlobalTrack.EditValueChanged
         ' The diagram zooms only while tb_ZoomGlobalTrackEnable is set, but the step size is
         ' recalculated either way.

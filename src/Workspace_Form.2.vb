@@ -52,7 +52,7 @@ Partial Friend Class Workspace_Form
 
 #Region "Variables"
 
-    Friend Property BackgroundPicture As RENVEVIAView_BackgroundImage = New RENVEVIAView_BackgroundImage
+    Friend Property BackgroundPicture As AFTView_BackgroundImage = New AFTView_BackgroundImage
 
     ''' <summary>
     ''' The VB upper bound is 29, so this holds 30 toolbox items indexed 0 to 29.

@@ -13,7 +13,6 @@ Partial Class Workspace_Form
 
 #End Region
 
-    Friend Property BackgroundPicture As AFTView_BackgroundImage
 
     Friend Property SaveLastViewFlag() As Boolean
         Get

@@ -242,14 +242,7 @@ Partial Class Workspace_Form
         ResizingToolbox = False
     End Sub
 
-    Friend Enum ShowLockStateEnum
-        None
-        LeftColumn
-        RightColumn
-        All
-    End Enum
 
-    Friend Property ShowLockState() As ShowLockStateEnum
 
     Sub Form_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' While the solution progress window is visible, every key is swallowed and nothing below
@@ -402,7 +395,6 @@ Partial Class Workspace_Form
 
     End Sub
 
-    Friend Property ToolboxInitialized() As Boolean
 
     ''' <summary>
     ''' Slot n holds the image for junction type n (1 to 29). Types not valid for this application

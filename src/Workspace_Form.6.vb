@@ -13,7 +13,6 @@ Partial Friend Class Workspace_Form
 	' For dragging off the toolbar
 
 	Friend Property FirstDrag As Boolean
-	Friend Property ISOPointIndex As Integer
 
 
 	Friend Sub LBL_Objects_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) 'wksp
