@@ -2,7 +2,7 @@ Option Compare Text
 
 Imports System.Windows.Forms
 Imports System.Windows.Forms.DataVisualization.Charting
-Imports RENVEVIAGraphFunctions.RENVEVIAGraphInstruction_Standard
+Imports AFTGraphFunctions.AFTGraphInstruction_Standard
 
 Partial Friend Class GraphData_Form
     Inherits System.Windows.Forms.Form

@@ -7,7 +7,7 @@ Imports System.Drawing.Drawing2D
 Imports DevExpress.XtraCharts
 Imports System.Drawing.Printing
 
-Imports RENVEVIAGraphFunctions
+Imports AFTGraphFunctions
 
 Partial Class GraphData_Form
     Inherits System.Windows.Forms.Form
@@ -378,8 +378,8 @@ Partial Class GraphData_Form
             GRD_ProfilePipes.TopRow += 3
         End If
     End Sub
-    Private Function BuildRENVEVIAGraphData() As List(Of RENVEVIAGraphData)
-        Dim Instruction As RENVEVIAGraphInstruction
+    Private Function BuildRENVEVIAGraphData() As List(Of AFTGraphData)
+        Dim Instruction As AFTGraphInstruction
 
         Select Case FormUsageType
             Case formusageEnum.formusageTransientWHPipeData
@@ -418,12 +418,12 @@ Partial Class GraphData_Form
         ' Instruction stays Nothing for usages with no case, and when the MisaVo setup check
         ' fails. The caller then gets an empty list rather than Nothing.
         If Instruction Is Nothing Then
-            Return New List(Of RENVEVIAGraphData)  'if no instructions, it must not be able to build them. 
+            Return New List(Of AFTGraphData)  'if no instructions, it must not be able to build them. 
         Else
-            BuildRENVEVIAGraphData = RENVEVIAGraphFunctions.BuildRENVEVIAGraphDataFromInstruction(Instruction)
+            BuildRENVEVIAGraphData = AFTGraphFunctions.BuildAFTGraphDataFromInstruction(Instruction)
             BuildRENVEVIAGraphData.Reverse()  ' so that smaller series are put on the top of the stack
             If Instruction.GraphType = GlobalDeclarations.GraphTypeEnum.PumpVsSystemCurve Then
-                Dim pvsI As RENVEVIAGraphInstruction_PumpvSystem
+                Dim pvsI As AFTGraphInstruction_PumpvSystem
                 ' The implicit conversion is valid only because GraphType PumpVsSystemCurve is
                 ' taken to mean this subclass. An instruction of any other class with that
                 ' GraphType would throw InvalidCastException.
@@ -443,10 +443,10 @@ Partial Class GraphData_Form
     ''' with values 3 and 5 give one key holding the list {3, 5}. Repeated stations are not filtered
     ''' out.
     ''' </summary>
-    Public Function BuildTransientPipeGraphInstruction() As RENVEVIAGraphFunctions.RENVEVIAGraphInstruction_Standard
+    Public Function BuildTransientPipeGraphInstruction() As AFTGraphFunctions.AFTGraphInstruction_Standard
         'this ends up being an OverTimeDependent instruction
         'kind of hybrid of the other ones
-        Dim vGI As New RENVEVIAGraphInstruction_Standard 'will be returned
+        Dim vGI As New AFTGraphInstruction_Standard 'will be returned
         vGI.GraphType = GlobalDeclarations.GraphTypeEnum.TransientPipe
 
         Dim pipestring As String
@@ -479,16 +479,16 @@ Partial Class GraphData_Form
         ' Dictionary.Add throws on a repeated scenario index, so the selected list must not
         ' contain duplicates.
         If lbl_TransientPipeScenarios.Text = "Current Only" Then
-            vGI.TimeStepRangeByScenario.Add(ComponentData.ScenarioMgr.CurrentNumber, New RENVEVIAGraphInstruction_Standard.TimeRangeInfo())
+            vGI.TimeStepRangeByScenario.Add(ComponentData.ScenarioMgr.CurrentNumber, New AFTGraphInstruction_Standard.TimeRangeInfo())
         Else
             For i As Integer = 0 To ScenarioIDXsSelected(FormUsageType).Count - 1
-                vGI.TimeStepRangeByScenario.Add(ScenarioIDXsSelected(FormUsageType)(i), New RENVEVIAGraphInstruction_Standard.TimeRangeInfo())
+                vGI.TimeStepRangeByScenario.Add(ScenarioIDXsSelected(FormUsageType)(i), New AFTGraphInstruction_Standard.TimeRangeInfo())
             Next
 
         End If
         ' The placeholder TimeRangeInfo values are swapped for computed ones in a new dictionary,
         ' because a Dictionary cannot be changed while its Keys are being enumerated.
-        Dim tmp As New Dictionary(Of Integer, RENVEVIAGraphInstruction_Standard.TimeRangeInfo)
+        Dim tmp As New Dictionary(Of Integer, AFTGraphInstruction_Standard.TimeRangeInfo)
         For Each index As Integer In vGI.TimeStepRangeByScenario.Keys
             tmp.Add(index, GetTimeStepRangeForScenario(index, cmb_TransientPipeXUnits.RENVEVIAListSelectedNameText(), False))
 
@@ -501,10 +501,10 @@ Partial Class GraphData_Form
     End Function
 
 
-    Public Function BuildTransientJunctionGraphInstruction() As RENVEVIAGraphFunctions.RENVEVIAGraphInstruction_Standard
+    Public Function BuildTransientJunctionGraphInstruction() As AFTGraphFunctions.AFTGraphInstruction_Standard
         'probably pretty similar to the pipe graph
 
-        Dim vGI As New RENVEVIAGraphInstruction_Standard 'will be returned
+        Dim vGI As New AFTGraphInstruction_Standard 'will be returned
         vGI.GraphType = GlobalDeclarations.GraphTypeEnum.TransientJct
         Dim JctTag As Integer, JctIndex As Integer
         For i As Integer = 0 To lst_TransientJunctions.Items.Count - 1
@@ -520,14 +520,14 @@ Partial Class GraphData_Form
 
         Next
         If lbl_TransientJunctionsScenario.Text = "Current Only" Then
-            vGI.TimeStepRangeByScenario.Add(ComponentData.ScenarioMgr.CurrentNumber, New RENVEVIAGraphInstruction_Standard.TimeRangeInfo())
+            vGI.TimeStepRangeByScenario.Add(ComponentData.ScenarioMgr.CurrentNumber, New AFTGraphInstruction_Standard.TimeRangeInfo())
         Else
             For i As Integer = 0 To ScenarioIDXsSelected(FormUsageType).Count - 1
-                vGI.TimeStepRangeByScenario.Add(ScenarioIDXsSelected(FormUsageType)(i), New RENVEVIAGraphInstruction_Standard.TimeRangeInfo())
+                vGI.TimeStepRangeByScenario.Add(ScenarioIDXsSelected(FormUsageType)(i), New AFTGraphInstruction_Standard.TimeRangeInfo())
             Next
 
         End If
-        Dim tmp As New Dictionary(Of Integer, RENVEVIAGraphInstruction_Standard.TimeRangeInfo)
+        Dim tmp As New Dictionary(Of Integer, AFTGraphInstruction_Standard.TimeRangeInfo)
         For Each index As Integer In vGI.TimeStepRangeByScenario.Keys
             tmp.Add(index, GetTimeStepRangeForScenario(index, cmb_TransientJunctionsXUnits.RENVEVIAListSelectedNameText(), False))
 
@@ -538,10 +538,10 @@ Partial Class GraphData_Form
 
         Return vGI
     End Function
-    Public Function BuildTransientXTSGraphInstruction() As RENVEVIAGraphFunctions.RENVEVIAGraphInstruction_Standard
+    Public Function BuildTransientXTSGraphInstruction() As AFTGraphFunctions.AFTGraphInstruction_Standard
         'probably pretty similar to the pipe graph
 
-        Dim vGI As New RENVEVIAGraphInstruction_Standard 'will be returned
+        Dim vGI As New AFTGraphInstruction_Standard 'will be returned
         vGI.GraphType = GlobalDeclarations.GraphTypeEnum.TransientXTS
         ' The object type comes from the selected item's Value. It decides whether checked items
         ' are read as pipe tags or junction tags.
@@ -567,14 +567,14 @@ Partial Class GraphData_Form
 
         Next
         If lbl_XTSScenario.Text = "Current Only" Then
-            vGI.TimeStepRangeByScenario.Add(ComponentData.ScenarioMgr.CurrentNumber, New RENVEVIAGraphInstruction_Standard.TimeRangeInfo())
+            vGI.TimeStepRangeByScenario.Add(ComponentData.ScenarioMgr.CurrentNumber, New AFTGraphInstruction_Standard.TimeRangeInfo())
         Else
             For i As Integer = 0 To ScenarioIDXsSelected(FormUsageType).Count - 1
-                vGI.TimeStepRangeByScenario.Add(ScenarioIDXsSelected(FormUsageType)(i), New RENVEVIAGraphInstruction_Standard.TimeRangeInfo())
+                vGI.TimeStepRangeByScenario.Add(ScenarioIDXsSelected(FormUsageType)(i), New AFTGraphInstruction_Standard.TimeRangeInfo())
             Next
 
         End If
-        Dim tmp As New Dictionary(Of Integer, RENVEVIAGraphInstruction_Standard.TimeRangeInfo)
+        Dim tmp As New Dictionary(Of Integer, AFTGraphInstruction_Standard.TimeRangeInfo)
         For Each index As Integer In vGI.TimeStepRangeByScenario.Keys
             tmp.Add(index, GetTimeStepRangeForScenario(index, cmb_XTSXUnits.RENVEVIAListSelectedNameText(), False))
 

@@ -1,4 +1,4 @@
-Partial Module RENVEVIAGraphFunctions
+Partial Module AFTGraphFunctions
 
 #Region "PvS"
 
@@ -8,7 +8,7 @@ Partial Module RENVEVIAGraphFunctions
     ''' label 10. That restore also runs after a cancel or a caught exception, so the result may
     ''' hold fewer series than requested.
     ''' </summary>
-    Public Function BuildPvSSeries_Slurry_AllCurves(ByVal Instruction As RENVEVIAGraphInstruction_PumpvSystem) As List(Of RENVEVIASeries)
+    Public Function BuildPvSSeries_Slurry_AllCurves(ByVal Instruction As AFTGraphInstruction_PumpvSystem) As List(Of AFTSeries)
 
 
         'Builds the series for Slurry Pump vs System curves
@@ -24,11 +24,11 @@ Partial Module RENVEVIAGraphFunctions
         Dim runoutFlow As Single
         Dim ListSysCurve_QOutput As List(Of Single)
         Dim ListSysCurve_POutput As List(Of Single)
-        Dim curveSeries_AllCurves As List(Of RENVEVIASeries)
+        Dim curveSeries_AllCurves As List(Of AFTSeries)
 
 
-        'Establish the list of RENVEVIASeries objects (storing the Q & P series for the given graph).
-        curveSeries_AllCurves = New List(Of RENVEVIASeries)
+        'Establish the list of AFTSeries objects (storing the Q & P series for the given graph).
+        curveSeries_AllCurves = New List(Of AFTSeries)
 
 
         'Initialize a temporary 'PressuresAll' array for the purpose of adjusting the controlling pressure single scenario solver->RunSolver functionality:
@@ -333,7 +333,7 @@ Partial Module RENVEVIAGraphFunctions
 
                 'Add the slurry pump curve to the series builder if desired:
 
-                curveSeries_AllCurves.Add(New RENVEVIASeries(GlobalDeclarations.LanguageObj.GetLangString(GlobalDeclarations.LangGroupEnum.langgroupGRAPH_INFO, "Pump Curve", "", "", "", "", "", ""), ListSysCurve_QOutput, ListSysCurve_POutput, Nothing, GlobalDeclarations.GraphTypeEnum.PumpVsSystemCurve, 1))
+                curveSeries_AllCurves.Add(New AFTSeries(GlobalDeclarations.LanguageObj.GetLangString(GlobalDeclarations.LangGroupEnum.langgroupGRAPH_INFO, "Pump Curve", "", "", "", "", "", ""), ListSysCurve_QOutput, ListSysCurve_POutput, Nothing, GlobalDeclarations.GraphTypeEnum.PumpVsSystemCurve, 1))
 
                 'Clear the pump curve output lists:
                 ListSysCurve_QOutput.Clear()
@@ -490,10 +490,10 @@ Partial Module RENVEVIAGraphFunctions
 
                 'Add the flow/dimensionless flow point to the flowrange list:
                 If curveIndex = 0 Then
-                    curveSeries_AllCurves.Add(New RENVEVIASeries(GlobalDeclarations.LanguageObj.GetLangString(GlobalDeclarations.LangGroupEnum.langgroupGRAPH_INFO, "System Curve", "", "", "", "", "", ""), ListSysCurve_QOutput, ListSysCurve_POutput, Nothing, GlobalDeclarations.GraphTypeEnum.PumpVsSystemCurve, 1))
+                    curveSeries_AllCurves.Add(New AFTSeries(GlobalDeclarations.LanguageObj.GetLangString(GlobalDeclarations.LangGroupEnum.langgroupGRAPH_INFO, "System Curve", "", "", "", "", "", ""), ListSysCurve_QOutput, ListSysCurve_POutput, Nothing, GlobalDeclarations.GraphTypeEnum.PumpVsSystemCurve, 1))
                 Else
 
-                    curveSeries_AllCurves.Add(New RENVEVIASeries(GlobalDeclarations.LanguageObj.GetLangString(GlobalDeclarations.LangGroupEnum.langgroupGRAPH_INFO, "Water System Curve", "", "", "", "", "", ""), ListSysCurve_QOutput, ListSysCurve_POutput, Nothing, GlobalDeclarations.GraphTypeEnum.PumpVsSystemCurve, 1))
+                    curveSeries_AllCurves.Add(New AFTSeries(GlobalDeclarations.LanguageObj.GetLangString(GlobalDeclarations.LangGroupEnum.langgroupGRAPH_INFO, "Water System Curve", "", "", "", "", "", ""), ListSysCurve_QOutput, ListSysCurve_POutput, Nothing, GlobalDeclarations.GraphTypeEnum.PumpVsSystemCurve, 1))
 
                 End If
 

@@ -7,11 +7,11 @@ Imports ConversionBase
 Imports DevExpress.XtraReports.UI
 Imports DevExpress.XtraSpreadsheet.Model
 
-Partial Module RENVEVIAGraphFunctions
+Partial Module AFTGraphFunctions
 
 
-    Public Function BuildAllTransientJunctionSeriesForScenario(ByVal Instruction As RENVEVIAGraphInstruction_Standard, ByVal ParamInfo As RENVEVIAGraphParameterInfo, ByVal ScenarioIndex As Integer, ByVal YAxisNum As Integer, ByVal AddScenarioText As Boolean) As List(Of RENVEVIASeries)
-        BuildAllTransientJunctionSeriesForScenario = New List(Of RENVEVIASeries)
+    Public Function BuildAllTransientJunctionSeriesForScenario(ByVal Instruction As AFTGraphInstruction_Standard, ByVal ParamInfo As AFTGraphParameterInfo, ByVal ScenarioIndex As Integer, ByVal YAxisNum As Integer, ByVal AddScenarioText As Boolean) As List(Of AFTSeries)
+        BuildAllTransientJunctionSeriesForScenario = New List(Of AFTSeries)
 
         Dim TimeRange = Instruction.TimeStepRangeByScenario(ScenarioIndex)
         Dim StartTimeStep = TimeRange.StartTimeSecondsByTimeStep.Key
@@ -46,7 +46,7 @@ Partial Module RENVEVIAGraphFunctions
         Dim ConversionOffset As Single = 0
         Dim ConversionFactor As Single = 1
         Dim ConversionOffsetX As Single = Convert_From_seconds(ParamInfo.XUnits)
-        Dim newSeries As RENVEVIASeries
+        Dim newSeries As AFTSeries
         Dim YUnits = ParamInfo.YUnits
 
         ' This factor and offset apply to every junction unless the flow case below replaces the
@@ -129,15 +129,15 @@ Partial Module RENVEVIAGraphFunctions
 
             newName = newName & ParamInfo.ParameterName & " - " & JctObj(JctIndex).NumberAndName(True, 1, True)
 
-            newSeries = New RENVEVIASeries(newName, XArray, YArray, ParamInfo, Instruction.GraphType, YAxisNum)
+            newSeries = New AFTSeries(newName, XArray, YArray, ParamInfo, Instruction.GraphType, YAxisNum)
             BuildAllTransientJunctionSeriesForScenario.Add(newSeries)
 
         Next JctIndex
 
     End Function
 
-    Public Function BuildAllTransientXTSSeriesForScenario(ByVal Instruction As RENVEVIAGraphInstruction_Standard, ByVal ParamInfo As RENVEVIAGraphParameterInfo, ByVal ScenarioIndex As Integer, ByVal YAxisNum As Integer, ByVal AddScenarioText As Boolean) As List(Of RENVEVIASeries)
-        BuildAllTransientXTSSeriesForScenario = New List(Of RENVEVIASeries)
+    Public Function BuildAllTransientXTSSeriesForScenario(ByVal Instruction As AFTGraphInstruction_Standard, ByVal ParamInfo As AFTGraphParameterInfo, ByVal ScenarioIndex As Integer, ByVal YAxisNum As Integer, ByVal AddScenarioText As Boolean) As List(Of AFTSeries)
+        BuildAllTransientXTSSeriesForScenario = New List(Of AFTSeries)
 
         Dim TimeRange = Instruction.TimeStepRangeByScenario(ScenarioIndex)
         Dim StartTimeStep = TimeRange.StartTimeSecondsByTimeStep.Key
@@ -309,13 +309,13 @@ Partial Module RENVEVIAGraphFunctions
             ' pipe's name is added unless it is "Pipe".
             newName = newName & ParamInfo.ParameterName & If(DoPipeJunctionMassFlowAdjustment = False, " - " & LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Junction", "", "", "", "", "", "") & " " & ObjectNumber & If(ComponentData.GetJctTypeFromName(JctObj(ObjectIndex).Name) = 0, " " & AddParen(JctObj(ObjectIndex).Name, False), ""), " - " & LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Pipe", "", "", "", "", "", "") & " " & ObjectNumber & If(PipeObj(ObjectIndex).Name = "Pipe", "", " " & AddParen(PipeObj(ObjectIndex).Name, False)))
 
-            Dim newSeries = New RENVEVIASeries(newName, XArray, YArray, ParamInfo, Instruction.GraphType, YAxisNum)
+            Dim newSeries = New AFTSeries(newName, XArray, YArray, ParamInfo, Instruction.GraphType, YAxisNum)
             BuildAllTransientXTSSeriesForScenario.Add(newSeries)
         Next ObjectIndex
 
     End Function
 
-    Friend Function BuildProfileSeriesForScenarioAtTimeStep(ByVal RENVEVIAGraph As RENVEVIAAnimatedGraphData, ScenarioIndex As Integer, TimeStep As Integer, ByVal OpenFile As Boolean) As List(Of RENVEVIASeries)
+    Friend Function BuildProfileSeriesForScenarioAtTimeStep(ByVal RENVEVIAGraph As RENVEVIAAnimatedGraphData, ScenarioIndex As Integer, TimeStep As Integer, ByVal OpenFile As Boolean) As List(Of AFTSeries)
 
         ' Other output files are closed before the scenario's file is opened, so only one is open
         ' at a time.
@@ -325,16 +325,16 @@ Partial Module RENVEVIAGraphFunctions
 
         End If
 
-        Dim Instruction As RENVEVIAGraphInstruction_Standard = RENVEVIAGraph.GraphInstruction
-        Dim ParamInfo As RENVEVIAGraphParameterInfo = RENVEVIAGraph.ParameterInfo
+        Dim Instruction As AFTGraphInstruction_Standard = RENVEVIAGraph.GraphInstruction
+        Dim ParamInfo As AFTGraphParameterInfo = RENVEVIAGraph.ParameterInfo
 
         ' Only an empty list is stored for this step here; the built series are returned to the
         ' caller.
         If Not RENVEVIAGraph.SeriesByTimestep.ContainsKey(TimeStep) Then
-            RENVEVIAGraph.SeriesByTimestep.Add(TimeStep, New List(Of RENVEVIASeries))
+            RENVEVIAGraph.SeriesByTimestep.Add(TimeStep, New List(Of AFTSeries))
         End If
 
-        Dim profileSeries As New List(Of RENVEVIASeries)
+        Dim profileSeries As New List(Of AFTSeries)
 
         For Each FlowPathKey In Instruction.ProfilePlotFlowPathByGroupName.Keys()
             ' Scenario names are added to labels only when more than one scenario has a time
