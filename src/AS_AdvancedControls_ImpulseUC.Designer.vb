@@ -29,7 +29,7 @@ Partial Class AS_AdvancedControls_ImpulseUC
         Me.BTN_SetAsDefault = New System.Windows.Forms.Button()
         Me.LBL_Description = New System.Windows.Forms.Label()
         Me.BTN_Defaults = New System.Windows.Forms.Button()
-        Me.GRD_AdvancedParams = New CodeBase.RENVEVIAGrid()
+        Me.GRD_AdvancedParams = New CodeBase.AFTGrid()
         CType(Me.GRD_AdvancedParams, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -166,7 +166,7 @@ Partial Class AS_AdvancedControls_ImpulseUC
     End Sub
 
     Public WithEvents LBL_AdvParams As Label
-    Public WithEvents GRD_AdvancedParams As RENVEVIAGrid
+    Public WithEvents GRD_AdvancedParams As AFTGrid
     Public WithEvents BTN_UserDefault As Button
     Public WithEvents LBL_NumericalInfo As Label
     Public WithEvents BTN_SetAsDefault As Button

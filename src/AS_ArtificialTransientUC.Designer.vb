@@ -23,7 +23,7 @@ Partial Class AS_ArtificialTransientUC
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.FRM_ArtificialTransient = New System.Windows.Forms.GroupBox()
-        Me.CMB_TransientFlowCriteriaUnits = New RENVEVIAUnitComboBox()
+        Me.CMB_TransientFlowCriteriaUnits = New AFTUnitComboBox()
         Me.TXT_TransientFlowCriteria = New System.Windows.Forms.TextBox()
         Me.TXT_TransientCriteria = New System.Windows.Forms.TextBox()
         Me.CHK_StopOnArtificalTransient = New System.Windows.Forms.CheckBox()
@@ -140,7 +140,7 @@ Partial Class AS_ArtificialTransientUC
 
     End Sub
     Public WithEvents FRM_ArtificialTransient As System.Windows.Forms.GroupBox
-    Public WithEvents CMB_TransientFlowCriteriaUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_TransientFlowCriteriaUnits As AFTUnitComboBox
     Public WithEvents TXT_TransientFlowCriteria As System.Windows.Forms.TextBox
     Public WithEvents TXT_TransientCriteria As System.Windows.Forms.TextBox
     Public WithEvents CHK_StopOnArtificalTransient As System.Windows.Forms.CheckBox

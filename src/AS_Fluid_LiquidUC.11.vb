@@ -54,7 +54,7 @@ Partial Friend Class AS_Fluid_LiquidUC
 
                     ' A concentration type missing from the list gives -1, and the current
                     ' selection is then left unchanged.
-                    ii = CMB_SlurryConcType.RENVEVIAListGetIndex(.SolidConcentrationType)
+                    ii = CMB_SlurryConcType.AFTListGetIndex(.SolidConcentrationType)
                     If ii > -1 Then CMB_SlurryConcType.SelectedIndex = ii
                     If (.SolidConcentration > 0.0!) Then TXT_SolidAmount.Text = ToSTR(.SolidConcentration)
                     If (.SolidConcentrationType = Fluid.conctypeEnum.conctypeSolidsRatio) Then
@@ -154,7 +154,7 @@ Partial Friend Class AS_Fluid_LiquidUC
 
 
                     'Solids concentration
-                    ii = CMB_SlurryConcType.RENVEVIAListGetIndex(.SolidConcentrationType)
+                    ii = CMB_SlurryConcType.AFTListGetIndex(.SolidConcentrationType)
                     If ii > -1 Then CMB_SlurryConcType.SelectedIndex = ii
                     If (.SolidConcentration > 0.0!) Then TXT_SolidAmount.Text = ToSTR(.SolidConcentration)
                     If (.SolidConcentrationType = Fluid.conctypeEnum.conctypeSolidsRatio) Then
@@ -220,7 +220,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                     'Show mesh data
                     If (.FluidSolid.MeshType <> -1) Then
                         CHK_UseMeshData.Checked = True
-                        CMB_SizeMeshType.SelectedIndex = CMB_SizeMeshType.RENVEVIAListGetIndex(.FluidSolid.MeshType)
+                        CMB_SizeMeshType.SelectedIndex = CMB_SizeMeshType.AFTListGetIndex(.FluidSolid.MeshType)
                         ' The grid is set up before rows are written. Rows start at 1, matching
                         ' the mesh point numbering.
                         SetupMeshSizeGrid(True)
@@ -315,7 +315,7 @@ Partial Friend Class AS_Fluid_LiquidUC
 
                         Case Else
                             CHK_UseMeshData.Checked = True
-                            CMB_SizeMeshType.SelectedIndex = CMB_SizeMeshType.RENVEVIAListGetIndex(TempSolid.MeshType)
+                            CMB_SizeMeshType.SelectedIndex = CMB_SizeMeshType.AFTListGetIndex(TempSolid.MeshType)
                             SetupMeshSizeGrid(True)
                             With TempSolid
                                 For TempMesh = 1 To .NumMeshPoints
@@ -449,7 +449,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                     End If
 
                     'Solids concentration
-                    ii = CMB_SlurryConcType.RENVEVIAListGetIndex(.SolidConcentrationType)
+                    ii = CMB_SlurryConcType.AFTListGetIndex(.SolidConcentrationType)
                     If ii > -1 Then CMB_SlurryConcType.SelectedIndex = ii
                     If (.SolidConcentration > 0.0!) Then TXT_SolidAmount.Text = ToSTR(.SolidConcentration)
                     If (.SolidConcentrationType = Fluid.conctypeEnum.conctypeSolidsRatio) Then

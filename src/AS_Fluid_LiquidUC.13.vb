@@ -53,7 +53,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                 ' Mu_s is zeroed first so that a blank box, or a model that does not use it, never
                 ' carries over an earlier value.
                 .Mu_s = 0
-                If OPT_SlurryCalcMethod_Minimal.Checked Or CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.RENVEVIAListGetIndex(viscModelConsts.viscDiaoDurand) Then
+                If OPT_SlurryCalcMethod_Minimal.Checked Or CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.AFTListGetIndex(viscModelConsts.viscDiaoDurand) Then
                     If Len(TXT_Mus.Text) > 0 Then
                         .Mu_s = CSingle(TXT_Mus.Text)
                     End If
@@ -63,7 +63,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                 ' text and the condition holds.
                 .BedCb = 0
                 .BedCbUnits = "None"
-                If Not OPT_SlurryCalcMethod_Minimal.Checked Or CMB_SlurryModel.SelectedIndex <> CMB_SlurryModel.RENVEVIAListGetIndex(viscModelConsts.viscAusilio1998) Then
+                If Not OPT_SlurryCalcMethod_Minimal.Checked Or CMB_SlurryModel.SelectedIndex <> CMB_SlurryModel.AFTListGetIndex(viscModelConsts.viscAusilio1998) Then
                     If Len(TXT_BedCb.Text) > 0 Then
                         .BedCb = CSingle(TXT_BedCb.Text)
                         .BedCbUnits = CMB_BedCbUnits.Text
@@ -280,7 +280,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                 .FluidSolid.d100 = 0
                 .FluidSolid.OverrideD100 = 0
 
-                If CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.RENVEVIAListGetIndex(viscModelConsts.viscDiaoDurand) Then
+                If CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.AFTListGetIndex(viscModelConsts.viscDiaoDurand) Then
                     If Len(TXT_SolidD100.Text) > 0 Then
                         .FluidSolid.d100 = CSingle(TXT_SolidD100.Text)
                         .FluidSolid.d100Units = CMB_SolidD100Units.Text
@@ -291,7 +291,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                 If Not String.IsNullOrEmpty(GRD_MeshData.get_TextMatrix(1, 1)) Then
                     Select Case CMB_SizeMeshType.SelectedIndex
 
-                        Case CMB_SizeMeshType.RENVEVIAListGetIndex(0) 'Sieve Mesh
+                        Case CMB_SizeMeshType.AFTListGetIndex(0) 'Sieve Mesh
 
                             .FluidSolid.MeshType = 0
                             Dim MaxRowIndex As Integer
@@ -307,12 +307,12 @@ Partial Friend Class AS_Fluid_LiquidUC
 
                             'Send MaxRowIndex even if it is zero. SetupMeshData will treat zero as no data
                             .FluidSolid.SetupMeshData(MaxRowIndex)
-                        Case CMB_SizeMeshType.RENVEVIAListGetIndex(1)
+                        Case CMB_SizeMeshType.AFTListGetIndex(1)
                             .FluidSolid.MeshType = 1
                             ' This mesh type passes every grid row below row 0, filled or not.
                             ' Rows left blank end up as -99 and -1 in the loop below.
                             .FluidSolid.SetupMeshData(GRD_MeshData.Rows - 1)
-                        Case CMB_SizeMeshType.RENVEVIAListGetIndex(2)
+                        Case CMB_SizeMeshType.AFTListGetIndex(2)
 
                             'Fix for Nguyen-Boyd solid where min size 0 is allowed and not treated as Null. Only a 100% pass or less is considered valid entry in 2nd column
                             .FluidSolid.MeshType = 2
@@ -591,7 +591,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                 .FluidSolid.d100 = 0
                 .FluidSolid.OverrideD100 = 0
 
-                If CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.RENVEVIAListGetIndex(viscModelConsts.viscDiaoDurand) Then
+                If CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.AFTListGetIndex(viscModelConsts.viscDiaoDurand) Then
                     If Len(TXT_SolidD100.Text) > 0 Then
                         .FluidSolid.d100 = CSingle(TXT_SolidD100.Text)
                         .FluidSolid.d100Units = CMB_SolidD100Units.Text
@@ -602,7 +602,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                 If Len(GRD_MeshData.get_TextMatrix(1, 1)) > 0 Then
                     Select Case CMB_SizeMeshType.SelectedIndex
 
-                        Case CMB_SizeMeshType.RENVEVIAListGetIndex(0) 'Sieve Mesh
+                        Case CMB_SizeMeshType.AFTListGetIndex(0) 'Sieve Mesh
                             .FluidSolid.MeshType = 0
                             Dim MaxRowIndex As Integer
                             MaxRowIndex = 0
@@ -613,10 +613,10 @@ Partial Friend Class AS_Fluid_LiquidUC
                             Next
                             'Send MaxRowIndex even if it is zero. SetupMeshData will treat zero as no data
                             .FluidSolid.SetupMeshData(MaxRowIndex)
-                        Case CMB_SizeMeshType.RENVEVIAListGetIndex(1) 'SizeDist Mesh
+                        Case CMB_SizeMeshType.AFTListGetIndex(1) 'SizeDist Mesh
                             .FluidSolid.MeshType = 1
                             .FluidSolid.SetupMeshData(GRD_MeshData.Rows - 1)
-                        Case CMB_SizeMeshType.RENVEVIAListGetIndex(2) 'Nguyen-Boyd Mesh
+                        Case CMB_SizeMeshType.AFTListGetIndex(2) 'Nguyen-Boyd Mesh
                             'Fix for Nguyen-Boyd solid where min size 0 is allowed and not treated as Null. Only a 100% pass or less is considered valid entry in 2nd column
                             .FluidSolid.MeshType = 2
                             Dim MaxRowIndex As Integer

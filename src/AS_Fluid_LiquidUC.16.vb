@@ -367,9 +367,9 @@ Partial Class AS_Fluid_LiquidUC
                 ' liquid values were converted only for display.
                 CalcDensity = CurrentFluidObj.GetSolidEffect(fluidPropertyTypeEnum.fluidPropertyDensity, CalcDensity, "lbm/ft3", DegreesR, "deg. R")
                 CalcViscosity = CurrentFluidObj.GetSolidEffect(fluidPropertyTypeEnum.fluidPropertyViscosity, CalcViscosity, "lbm/s-ft", DegreesR, "deg. R")
-                ' Only the slurry model entry matched by RENVEVIAListGetIndex(9) gets the fines
+                ' Only the slurry model entry matched by AFTListGetIndex(9) gets the fines
                 ' viscosity effect, on top of the solids effect.
-                If CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.RENVEVIAListGetIndex(9) Then CalcViscosity = Get4CMFinesViscosityEffect(CalcViscosity)
+                If CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.AFTListGetIndex(9) Then CalcViscosity = Get4CMFinesViscosityEffect(CalcViscosity)
                 TXT_SlurryDensityAdv.Text = ToSTR(CalcDensity * Convert_From_lbm_ft3(CMB_DensityUnits.Text))
                 TXT_SlurryViscosityAdv.Text = ToSTR(CalcViscosity * Convert_From_lbm_p_sec_ft(CMB_ViscosityUnits.Text))
                 ' Solids do not alter vapor pressure; the liquid value is copied.
@@ -400,11 +400,11 @@ Partial Class AS_Fluid_LiquidUC
         CalcPressureVal = CSingle(TXT_Pressure.Text, False, False)
         ' These calls use the selected list names, while the vapor pressure and bulk modulus
         ' conversions below use the combo text.
-        TemperatureUnitsText = CMB_TemperatureUnits.RENVEVIAListSelectedNameText()
-        PressureUnitsText = CMB_PressureUnits.RENVEVIAListSelectedNameText()
-        DensityUnitsText = CMB_DensityUnits.RENVEVIAListSelectedNameText()
-        ViscosityUnitsText = CMB_ViscosityUnits.RENVEVIAListSelectedNameText()
-        VaporPressureUnitsText = CMB_VaporPressureUnits.RENVEVIAListSelectedNameText()
+        TemperatureUnitsText = CMB_TemperatureUnits.AFTListSelectedNameText()
+        PressureUnitsText = CMB_PressureUnits.AFTListSelectedNameText()
+        DensityUnitsText = CMB_DensityUnits.AFTListSelectedNameText()
+        ViscosityUnitsText = CMB_ViscosityUnits.AFTListSelectedNameText()
+        VaporPressureUnitsText = CMB_VaporPressureUnits.AFTListSelectedNameText()
         DegreesR = ConvertTemperature(CalcTemperatureVal, TemperatureUnitsText, "deg. R")
         PsiA = ConvertPressure(CalcPressureVal, PressureUnitsText, "psia", -1)
         WinForms.Cursor.Current = WinForms.Cursors.WaitCursor
@@ -455,7 +455,7 @@ Partial Class AS_Fluid_LiquidUC
                 ' unit names go to GetSolidEffect.
                 CalcDensity = CurrentFluidObj.GetSolidEffect(fluidPropertyTypeEnum.fluidPropertyDensity, CalcDensity, DensityUnitsText, DegreesR, "deg. R")
                 CalcViscosity = CurrentFluidObj.GetSolidEffect(fluidPropertyTypeEnum.fluidPropertyViscosity, CalcViscosity, ViscosityUnitsText, DegreesR, "deg. R")
-                If CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.RENVEVIAListGetIndex(9) Then CalcViscosity = Get4CMFinesViscosityEffect(CalcViscosity)
+                If CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.AFTListGetIndex(9) Then CalcViscosity = Get4CMFinesViscosityEffect(CalcViscosity)
                 TXT_SlurryDensityAdv.Text = ToSTR(CalcDensity)
                 TXT_SlurryViscosityAdv.Text = ToSTR(CalcViscosity)
                 TXT_SlurryVaporPressureAdv.Text = TXT_VaporPressure.Text

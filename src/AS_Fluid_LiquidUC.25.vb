@@ -477,7 +477,7 @@ Partial Friend Class AS_Fluid_LiquidUC
             Dim StrDisplayUnit As String = GetCustomDisplayUnit(22, "Percent")
             With CMB_TemperatureUnits
                 .BindStart()
-                .RENVEVIAListAdd(StrDisplayUnit, "Percent", -1)
+                .AFTListAdd(StrDisplayUnit, "Percent", -1)
                 .BindEnd()
                 .SelectedIndex = 0
             End With

@@ -136,7 +136,7 @@ Partial Friend Class AS_Fluid_LiquidUC
 		'================================================================================================
 		' Apply Mesh Data Correction If Applicable
 		'================================================================================================
-		If CMB_SlurryModel.SelectedIndex <> CMB_SlurryModel.RENVEVIAListGetIndex(9) Then
+		If CMB_SlurryModel.SelectedIndex <> CMB_SlurryModel.AFTListGetIndex(9) Then
 			Get4CMFinesViscosityEffect = Viscosity_lbm_p_sec_ft
 			Exit Function
 		End If

@@ -4,7 +4,7 @@ Partial Friend Class AS_Fluid_LiquidUC
     Inherits System.Windows.Forms.UserControl
 
     Public WithEvents FRM_MeshData As GroupBox
-    Public WithEvents CMB_SizeMeshType As RENVEVIAComboBox
+    Public WithEvents CMB_SizeMeshType As AFTComboBox
     Public WithEvents TXT_CheckPct As TextBox
     Public WithEvents GRD_MeshData As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
 

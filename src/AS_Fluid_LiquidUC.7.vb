@@ -164,8 +164,8 @@ Partial Class AS_Fluid_LiquidUC
                 ' Mesh data is switched on only for the types at list positions 0 and 1. Any other
                 ' type turns it off. The mesh type combo is disabled in both branches, so it
                 ' cannot be changed here.
-                If Me.CMB_SizeMeshType.SelectedIndex = Me.CMB_SizeMeshType.RENVEVIAListGetIndex(1) _
-                    Or Me.CMB_SizeMeshType.SelectedIndex = Me.CMB_SizeMeshType.RENVEVIAListGetIndex(0) Then
+                If Me.CMB_SizeMeshType.SelectedIndex = Me.CMB_SizeMeshType.AFTListGetIndex(1) _
+                    Or Me.CMB_SizeMeshType.SelectedIndex = Me.CMB_SizeMeshType.AFTListGetIndex(0) Then
                     Me.CMB_SizeMeshType.Enabled = False
                     Me.CHK_UseMeshData.Enabled = True
                     Me.CHK_UseMeshData.Checked = True

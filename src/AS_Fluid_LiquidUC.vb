@@ -24,18 +24,18 @@ Partial Friend Class AS_Fluid_LiquidUC
     Public ToolTip1 As System.Windows.Forms.ToolTip
     Public WithEvents OPT_Database_RENVEVIAStandard As System.Windows.Forms.RadioButton
     Public WithEvents CHK_SlurryViscosityOverride As System.Windows.Forms.CheckBox
-    Public WithEvents CMB_SlurryDensityUnits As RENVEVIAUnitComboBox
-    Public WithEvents CMB_SlurryViscosityUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SlurryDensityUnits As AFTUnitComboBox
+    Public WithEvents CMB_SlurryViscosityUnits As AFTUnitComboBox
     Public WithEvents TXT_PureFluidViscosity As System.Windows.Forms.TextBox
     Public WithEvents TXT_PureFluidDensity As System.Windows.Forms.TextBox
     Public WithEvents TXT_PureFluidVP As System.Windows.Forms.TextBox
-    Public WithEvents CMB_SlurryVPUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SlurryVPUnits As AFTUnitComboBox
     Public WithEvents TXT_SlurryViscosity As System.Windows.Forms.TextBox
     Public WithEvents TXT_SlurryDensity As System.Windows.Forms.TextBox
     Public WithEvents TXT_SlurryVP As System.Windows.Forms.TextBox
     Public WithEvents BTN_CalcSlurryProps As System.Windows.Forms.Button
-    Public WithEvents CMB_SlurryConcType As RENVEVIAComboBox
-    Public WithEvents CMB_SolidConcentrationUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SlurryConcType As AFTComboBox
+    Public WithEvents CMB_SolidConcentrationUnits As AFTUnitComboBox
     Public WithEvents TXT_SolidAmount As System.Windows.Forms.TextBox
     Public WithEvents LBL_Mus As System.Windows.Forms.Label
     Public WithEvents LBL_SlurryViscModel As System.Windows.Forms.Label
@@ -59,16 +59,16 @@ Partial Friend Class AS_Fluid_LiquidUC
     Public WithEvents OPT_SolidMCalc_User As System.Windows.Forms.RadioButton
     Public WithEvents OPT_SolidMCalc_Calculated As System.Windows.Forms.RadioButton
     Public WithEvents FRM_MExponent As System.Windows.Forms.GroupBox
-    Public WithEvents CMB_SolidD85Units As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SolidD85Units As AFTUnitComboBox
     Public WithEvents CHK_SolidD85Override As System.Windows.Forms.CheckBox
     Public WithEvents CHK_SolidD50Override As System.Windows.Forms.CheckBox
     Public WithEvents CHK_SolidDensityOverride As System.Windows.Forms.CheckBox
     Public WithEvents TXT_SolidD85 As System.Windows.Forms.TextBox
-    Public WithEvents CMB_SolidD50Units As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SolidD50Units As AFTUnitComboBox
     Public WithEvents TXT_SolidD50 As System.Windows.Forms.TextBox
-    Public WithEvents CMB_SolidDensityUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SolidDensityUnits As AFTUnitComboBox
     Public WithEvents TXT_SolidDensity As System.Windows.Forms.TextBox
-    Public WithEvents CMB_SolidName As RENVEVIAComboBox
+    Public WithEvents CMB_SolidName As AFTComboBox
     Public WithEvents OPT_SolidSource_User As System.Windows.Forms.RadioButton
     Public WithEvents OPT_SolidSource_Database As System.Windows.Forms.RadioButton
     Public WithEvents OPT_SolidSource_NoSolids As System.Windows.Forms.RadioButton
@@ -77,7 +77,7 @@ Partial Friend Class AS_Fluid_LiquidUC
     Public WithEvents LBL_SolidD85 As System.Windows.Forms.Label
     Public WithEvents LBL_SolidDensity As System.Windows.Forms.Label
     Public WithEvents FRM_SolidProps As System.Windows.Forms.GroupBox
-    Public WithEvents CMB_SimpleTemperatureUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SimpleTemperatureUnits As AFTUnitComboBox
     Public WithEvents TXT_SimpleTemperature As System.Windows.Forms.TextBox
     Public WithEvents LBL_SimpleTempRange As System.Windows.Forms.Label
     Public WithEvents cmData As ContextMenuStrip
@@ -91,7 +91,7 @@ Partial Friend Class AS_Fluid_LiquidUC
     Public WithEvents BTN_NSLConstantCalculation As Button
     Public WithEvents OPT_NSLConstantCalculation_Rheological As RadioButton
     Public WithEvents OPT_NSLConstantCalculation_User As RadioButton
-    Public WithEvents CMB_VSMCalcMethod As RENVEVIAComboBox
+    Public WithEvents CMB_VSMCalcMethod As AFTComboBox
     Public WithEvents ToolStripSeparator1 As ToolStripSeparator
     Public WithEvents FRM_Nonnewtonian As Panel
     Public WithEvents LBL_PlasticViscosity As Label
@@ -109,16 +109,16 @@ Partial Friend Class AS_Fluid_LiquidUC
     Public WithEvents TXT_ATKFWarning As RichTextBox
     Public WithEvents TXT_NewtonianOnlyWarning As TextBox
     Public WithEvents FRM_NonNewtonianJctsApply As GroupBox
-    Public WithEvents LST_NonNewtonianJctApply As RENVEVIACheckedListBox
+    Public WithEvents LST_NonNewtonianJctApply As AFTCheckedListBox
     Public WithEvents BTN_NonNewtonianJctsAll As Button
     Public WithEvents BTN_NonNewtonianAppDefault As Button
     Public WithEvents BTN_NonNewtonianJctsNone As Button
     Public WithEvents CHK_ATKFInTurbulent As CheckBox
     Public WithEvents CHK_SolidBulkModulusOverride As CheckBox
-    Public WithEvents CMB_SolidBulkModulusUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SolidBulkModulusUnits As AFTUnitComboBox
     Public WithEvents TXT_SolidBulkModulus As TextBox
     Public WithEvents LBL_SolidBulkModulus As Label
-    Public WithEvents CMB_SlurryBulkModulusUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SlurryBulkModulusUnits As AFTUnitComboBox
     Public WithEvents TXT_PureFluidBulkModulus As TextBox
     Public WithEvents TXT_SlurryBulkModulus As TextBox
     Public WithEvents LBL_SlurryBulkModulus As Label
@@ -129,20 +129,20 @@ Partial Friend Class AS_Fluid_LiquidUC
     Public WithEvents TXT_SlurryThermCondAdv As TextBox
     Public WithEvents TXT_SlurrySpecificHeatAdv As TextBox
     Public WithEvents CHK_ATKFImproved As CheckBox
-    Public WithEvents BTN_SameAsParent As RENVEVIAButtonSplit
+    Public WithEvents BTN_SameAsParent As AFTButtonSplit
     Public WithEvents PNL_Fluid As Panel
     Public WithEvents PNL_HiddenControls As Panel
     Public WithEvents PNL_SlurryModes As Panel
     Public WithEvents PNL_Buttons As Panel
     Public WithEvents PNL_CurrentFluids As Panel
-    Public WithEvents CMB_ViscModelUnits_HB As RENVEVIAUnitComboBox
+    Public WithEvents CMB_ViscModelUnits_HB As AFTUnitComboBox
     Public WithEvents TXT_ViscModelValue_HB As TextBox
     Public WithEvents LBL_ViscModelValue_HB As Label
     Public WithEvents Label3 As Label
     Public WithEvents Label6 As Label
     Public WithEvents LBL_SSLNoUserSpecifiedReason As Label
     Public WithEvents OPT_Database_UserLib As RadioButton
-    Public WithEvents CMB_SolidD100Units As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SolidD100Units As AFTUnitComboBox
     Public WithEvents CHK_SolidD100Override As CheckBox
     Public WithEvents TXT_SolidD100 As TextBox
     Public WithEvents LBL_SolidD100 As Label

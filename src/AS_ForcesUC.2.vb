@@ -4,13 +4,13 @@ Option Explicit On
 Partial Public Class AS_ForcesUC
     Inherits System.Windows.Forms.UserControl
 
-    Public WithEvents CMB_ExitAreaUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_ExitAreaUnits As AFTUnitComboBox
     Public WithEvents BTN_SetToEndLength As System.Windows.Forms.Button
     Public WithEvents BTN_MoveForceSet_Up As System.Windows.Forms.Button
     Public WithEvents BTN_MoveForceSet_Down As System.Windows.Forms.Button
-    Public WithEvents CMB_LengthUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_LengthUnits As AFTUnitComboBox
     Public WithEvents FRM_PointForceAmbientPressure As System.Windows.Forms.GroupBox
-    Public WithEvents CMB_AmbientPressureUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_AmbientPressureUnits As AFTUnitComboBox
     Public WithEvents OPT_AmbientPressure_User As System.Windows.Forms.RadioButton
     Public WithEvents OPT_AmbientPressure_Atmospheric As System.Windows.Forms.RadioButton
     Public WithEvents LBL_AmbientPressureUnits As System.Windows.Forms.Label
@@ -24,7 +24,7 @@ Partial Public Class AS_ForcesUC
     Public WithEvents BTN_SelectGridPair_Invert As System.Windows.Forms.Button
     Public WithEvents BTN_SelectGridPair_None As System.Windows.Forms.Button
     Public WithEvents BTN_SelectGridPair_All As System.Windows.Forms.Button
-    Public WithEvents GRD_ForcePairs As RENVEVIAGrid
+    Public WithEvents GRD_ForcePairs As AFTGrid
     Public WithEvents LBL_ForceSetCount As System.Windows.Forms.Label
     Public WithEvents LBL_Reorder As System.Windows.Forms.Label
     Public WithEvents LBL_LengthUnits As System.Windows.Forms.Label

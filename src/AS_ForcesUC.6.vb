@@ -10,7 +10,7 @@ Partial Public Class AS_ForcesUC
     ''' </summary>
     Private Sub BTN_MoveForceSet_Down_Click(sender As Object, e As EventArgs) Handles BTN_MoveForceSet_Down.Click
 
-        Dim GridForcePairs As RENVEVIAGrid = GRD_ForcePairs
+        Dim GridForcePairs As AFTGrid = GRD_ForcePairs
         Dim lTag As Integer
         Dim sType As String
         Dim sDescription As String

@@ -156,10 +156,10 @@ Partial Friend Class AS_HeatTransferUC
     Private Sub CMB_BulkModulusUnits_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs) Handles CMB_BulkModulusUnits.SelectedIndexChanged
         Dim value As Single
         Dim oldunits As String
-        Dim cbo As RENVEVIAUnitComboBox
+        Dim cbo As AFTUnitComboBox
         Dim Temp As String
 
-        cbo = CType(CMB_BulkModulusUnits, RENVEVIAUnitComboBox)
+        cbo = CType(CMB_BulkModulusUnits, AFTUnitComboBox)
 
         ' There is no conversion when no fluid type is set, the box is empty, nothing is selected,
         ' or Tag is not a known unit; Tag is still updated below.
@@ -210,9 +210,9 @@ Partial Friend Class AS_HeatTransferUC
                     units = GetCustomDisplayUnit(8, "gram/liter")
                     With CMB_SolidConcentrationUnits
                         .BindStart()
-                        .RENVEVIAListAdd(units, "gram/liter", 0)
+                        .AFTListAdd(units, "gram/liter", 0)
                         .BindEnd()
-                        .RENVEVIAListSetSelectedItem("gram/liter", True)
+                        .AFTListSetSelectedItem("gram/liter", True)
                     End With
 
                 Case Fluid.conctypeEnum.conctypeVolFraction, Fluid.conctypeEnum.conctypeMassFraction
@@ -236,9 +236,9 @@ Partial Friend Class AS_HeatTransferUC
     Private Sub CMB_SlurryDensityUnits_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs) Handles CMB_SlurryDensityUnits.SelectedIndexChanged
         Dim value As Single
         Dim oldunits As String
-        Dim cbo As RENVEVIAUnitComboBox
+        Dim cbo As AFTUnitComboBox
 
-        cbo = CType(CMB_SlurryDensityUnits, RENVEVIAUnitComboBox)
+        cbo = CType(CMB_SlurryDensityUnits, AFTUnitComboBox)
 
         ' ANALYSIS TYPE
         If FormDisplayMode = formmodeEnum.formmodeSimpleSlurry Then
@@ -269,9 +269,9 @@ Partial Friend Class AS_HeatTransferUC
     Private Sub CMB_SlurryViscosityUnits_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs) Handles CMB_SlurryViscosityUnits.SelectedIndexChanged
         Dim value As Single
         Dim oldunits As String
-        Dim cbo As RENVEVIAUnitComboBox
+        Dim cbo As AFTUnitComboBox
 
-        cbo = CType(CMB_SlurryViscosityUnits, RENVEVIAUnitComboBox)
+        cbo = CType(CMB_SlurryViscosityUnits, AFTUnitComboBox)
 
         ' ANALYSIS TYPE
         If FormDisplayMode = formmodeEnum.formmodeSimpleSlurry Then
@@ -296,9 +296,9 @@ Partial Friend Class AS_HeatTransferUC
     Private Sub CMB_SlurryVPUnits_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs) Handles CMB_SlurryVPUnits.SelectedIndexChanged
         Dim value As Single
         Dim oldunits As String
-        Dim cbo As RENVEVIAUnitComboBox
+        Dim cbo As AFTUnitComboBox
 
-        cbo = CType(CMB_SlurryVPUnits, RENVEVIAUnitComboBox)
+        cbo = CType(CMB_SlurryVPUnits, AFTUnitComboBox)
 
         ' ANALYSIS TYPE
         If FormDisplayMode = formmodeEnum.formmodeSimpleSlurry Then
@@ -356,9 +356,9 @@ Partial Friend Class AS_HeatTransferUC
     Private Sub CMB_SpecificHeatUnits_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs) Handles CMB_SpecificHeatUnits.SelectedIndexChanged
         Dim value As Single
         Dim oldunits As String
-        Dim cbo As RENVEVIAUnitComboBox
+        Dim cbo As AFTUnitComboBox
 
-        cbo = CType(CMB_SpecificHeatUnits, RENVEVIAUnitComboBox)
+        cbo = CType(CMB_SpecificHeatUnits, AFTUnitComboBox)
 
         If GetFluidTypeFromForm() > 0 And TXT_SpecificHeat.Text <> "" And cbo.SelectedIndex >= 0 And UnitsExist((cbo.Tag)) Then
             oldunits = cbo.Tag
@@ -390,9 +390,9 @@ Partial Friend Class AS_HeatTransferUC
     Private Sub CMB_ThermalConductivityUnits_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs) Handles CMB_ThermalConductivityUnits.SelectedIndexChanged
         Dim value As Single
         Dim oldunits As String
-        Dim cbo As RENVEVIAUnitComboBox
+        Dim cbo As AFTUnitComboBox
 
-        cbo = CType(CMB_ThermalConductivityUnits, RENVEVIAUnitComboBox)
+        cbo = CType(CMB_ThermalConductivityUnits, AFTUnitComboBox)
 
         ' Basic Fluid Property
         If GetFluidTypeFromForm() > 0 And TXT_ThermalConductivity.Text <> "" And cbo.SelectedIndex >= 0 And UnitsExist((cbo.Tag)) Then

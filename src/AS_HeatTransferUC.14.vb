@@ -47,7 +47,7 @@ Partial Friend Class AS_HeatTransferUC
 
     With CMB_ViscModel
       If .SelectedItem Is Nothing Then
-        .SelectedItem = .RENVEVIAList(0)
+        .SelectedItem = .AFTList(0)
       End If
       ' The cases below key on the item's value, not its list position. 0, 5 and 7 share the
       ' Newtonian layout, 1 and 2 are pulp stock, 3 is power law, 4 is Bingham, 6 is scaled data

@@ -110,7 +110,7 @@ Partial Friend Class AS_HeatTransferUC
             ' that entry is selected, so no other model can be picked.
             With CMB_ViscModel
                 .BindStart()
-                .RENVEVIAListAdd(ComponentData.SystemData.ViscosityData.GetViscText(4), 4)
+                .AFTListAdd(ComponentData.SystemData.ViscosityData.GetViscText(4), 4)
                 .BindEnd()
                 .SelectedIndex = 0
             End With

@@ -47,9 +47,9 @@ Partial Class AS_HeatTransferUC
     Public WithEvents LBL_ProjectFluids As System.Windows.Forms.Label
     Public WithEvents LBL_Alias As System.Windows.Forms.Label
     Public WithEvents _FRM_TabFolder_0 As System.Windows.Forms.Panel
-    Public WithEvents SSTab_FluidData As RENVEVIATabPage
+    Public WithEvents SSTab_FluidData As AFTTabPage
     Public WithEvents TXT_VsmValue As System.Windows.Forms.TextBox
-    Public WithEvents CMB_VsmUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_VsmUnits As AFTUnitComboBox
     Public WithEvents FRM_VsmCalc As System.Windows.Forms.GroupBox
     Public WithEvents OPT_SlurryCalcMethod_Minimal As System.Windows.Forms.RadioButton
     Public WithEvents OPT_SlurryCalcMethod_Simplified As System.Windows.Forms.RadioButton
@@ -57,7 +57,7 @@ Partial Class AS_HeatTransferUC
     Public WithEvents FRM_CalcMethod As System.Windows.Forms.GroupBox
     Public WithEvents TXT_Mus As System.Windows.Forms.TextBox
 
-    Public WithEvents CMB_SlurryModel As RENVEVIAComboBox
+    Public WithEvents CMB_SlurryModel As AFTComboBox
     Public WithEvents TXT_SlurryAlias As System.Windows.Forms.TextBox
     Public WithEvents BTN_SlurryResetAlias As System.Windows.Forms.Button
     Public WithEvents CHK_SlurryViscosityOverride As System.Windows.Forms.CheckBox

@@ -27,10 +27,10 @@ Partial Friend Class AS_HeatTransferUC
 #Region " Controls "
 
     Public WithEvents CHK_SolidBulkModulusOverride As System.Windows.Forms.CheckBox
-    Public WithEvents CMB_SolidBulkModulusUnits As AFT.AFTUnitComboBox
+    Public WithEvents CMB_SolidBulkModulusUnits As AFTUnitComboBox
     Public WithEvents TXT_SolidBulkModulus As System.Windows.Forms.TextBox
     Public WithEvents LBL_SolidBulkModulus As System.Windows.Forms.Label
-    Public WithEvents CMB_SlurryBulkModulusUnits As AFT.AFTUnitComboBox
+    Public WithEvents CMB_SlurryBulkModulusUnits As AFTUnitComboBox
     Public WithEvents TXT_PureFluidBulkModulus As System.Windows.Forms.TextBox
     Public WithEvents TXT_SlurryBulkModulus As System.Windows.Forms.TextBox
     Public WithEvents LBL_SlurryBulkModulus As System.Windows.Forms.Label

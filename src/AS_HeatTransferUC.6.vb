@@ -166,7 +166,7 @@ Partial Class AS_HeatTransferUC
     ' Each combo gets exactly one entry, so SelectedIndex 0 always selects it.
     With CMB_SolidDensityUnits
       .BindStart()
-      .RENVEVIAListAdd(DisplayUnit, "kg/m3", GetUnitIndex(8, "kg/m3")) '8 = Density
+      .AFTListAdd(DisplayUnit, "kg/m3", GetUnitIndex(8, "kg/m3")) '8 = Density
       .BindEnd()
       .SelectedIndex = 0
     End With
@@ -174,7 +174,7 @@ Partial Class AS_HeatTransferUC
     DisplayUnit = GetCustomDisplayUnit(10, "mm")
     With CMB_SolidD50Units
       .BindStart()
-      .RENVEVIAListAdd(DisplayUnit, "mm", GetUnitIndex(10, "mm")) '10 = Length
+      .AFTListAdd(DisplayUnit, "mm", GetUnitIndex(10, "mm")) '10 = Length
       .BindEnd()
       .SelectedIndex = 0
     End With
@@ -182,7 +182,7 @@ Partial Class AS_HeatTransferUC
     ' D85 reuses the D50 display unit, since both sizes share one unit.
     With CMB_SolidD85Units
       .BindStart()
-      .RENVEVIAListAdd(DisplayUnit, "mm", GetUnitIndex(10, "mm")) '10 = Length
+      .AFTListAdd(DisplayUnit, "mm", GetUnitIndex(10, "mm")) '10 = Length
       .BindEnd()
       .SelectedIndex = 0
     End With

@@ -30,7 +30,7 @@ Partial Class AS_LaminarNewtonianCorrectionsUC
         Me.FRM_NonNewtonianJctsApply = New System.Windows.Forms.GroupBox()
         Me.BTN_NonNewtonianJctsNone = New System.Windows.Forms.Button()
         Me.BTN_NonNewtonianJctsAll = New System.Windows.Forms.Button()
-        Me.LST_NonNewtonianJctApply = New RENVEVIACheckedListBox()
+        Me.LST_NonNewtonianJctApply = New AFTCheckedListBox()
         Me.FRM_KNonNewtonian = New System.Windows.Forms.GroupBox()
         Me.CHK_NonNewtonianCorrectionToLosses_JctPolynomial = New System.Windows.Forms.CheckBox()
         Me.CHK_NonNewtonianCorrectionToLosses_JctSpecial = New System.Windows.Forms.CheckBox()
@@ -344,7 +344,7 @@ Partial Class AS_LaminarNewtonianCorrectionsUC
     Friend WithEvents FRM_NonNewtonianJctsApply As System.Windows.Forms.GroupBox
     Friend WithEvents BTN_NonNewtonianJctsNone As System.Windows.Forms.Button
     Friend WithEvents BTN_NonNewtonianJctsAll As System.Windows.Forms.Button
-    Friend WithEvents LST_NonNewtonianJctApply As RENVEVIACheckedListBox
+    Friend WithEvents LST_NonNewtonianJctApply As AFTCheckedListBox
     Public WithEvents FRM_KNonNewtonian As System.Windows.Forms.GroupBox
     Public WithEvents CHK_NonNewtonianCorrectionToLosses_JctPolynomial As System.Windows.Forms.CheckBox
     Public WithEvents CHK_NonNewtonianCorrectionToLosses_JctSpecial As System.Windows.Forms.CheckBox

@@ -124,10 +124,10 @@ Public Class AS_LaminarNewtonianCorrectionsUC
                             ' No points, can't apply non-newtonian effects - can't affect them.
 
                         Case JctTypeEnum.jctPipeEntranceMitered ' These have low losses but can impact system loss and jct loss coefficients.
-                            .RENVEVIAListAdd(JunctionTypeText(JctType) & " (non-controlling)", JctType)
+                            .AFTListAdd(JunctionTypeText(JctType) & " (non-controlling)", JctType)
 
                         Case Else
-                            .RENVEVIAListAdd(JunctionTypeText(JctType), JctType)
+                            .AFTListAdd(JunctionTypeText(JctType), JctType)
 
                     End Select
                 End If

@@ -110,12 +110,12 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
         Temperature = CSng(CommonNumbers.CSingle(TXT_Temperature.Text))
         Pressure = CSng(CommonNumbers.CSingle(TXT_Pressure.Text))
 
-        TempUnits = CMB_TemperatureUnits.RENVEVIAListSelectedNameText
-        PresUnits = CMB_PressureUnits.RENVEVIAListSelectedNameText
+        TempUnits = CMB_TemperatureUnits.AFTListSelectedNameText
+        PresUnits = CMB_PressureUnits.AFTListSelectedNameText
 
-        DensUnits = CMB_DensityUnits.RENVEVIAListSelectedNameText
-        ViscUnits = CMB_ViscosityUnits.RENVEVIAListSelectedNameText
-        VaporPresUnits = CMB_VaporPressureUnits.RENVEVIAListSelectedNameText
+        DensUnits = CMB_DensityUnits.AFTListSelectedNameText
+        ViscUnits = CMB_ViscosityUnits.AFTListSelectedNameText
+        VaporPresUnits = CMB_VaporPressureUnits.AFTListSelectedNameText
 
         ' The property database is called in deg. R and psia. For example, 60 deg. F becomes
         ' 519.67 deg. R.

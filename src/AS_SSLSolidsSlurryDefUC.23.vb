@@ -398,7 +398,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
             WorkingString = GetCustomDisplayUnit(22, "Percent")
             With CMB_TemperatureUnits
                 .BindStart()
-                .RENVEVIAListAdd(WorkingString, "Percent", -1)
+                .AFTListAdd(WorkingString, "Percent", -1)
                 .BindEnd()
                 .SelectedIndex = 0
             End With

@@ -5,9 +5,9 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 
     Public WithEvents CHK_SlurryViscosityOverride As CheckBox
 
-    Public WithEvents CMB_SlurryDensityUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SlurryDensityUnits As AFTUnitComboBox
 
-    Public WithEvents CMB_SlurryViscosityUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SlurryViscosityUnits As AFTUnitComboBox
 
     Public WithEvents TXT_PureFluidViscosity As TextBox
 
@@ -15,7 +15,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 
     Public WithEvents TXT_PureFluidVP As TextBox
 
-    Public WithEvents CMB_SlurryVPUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SlurryVPUnits As AFTUnitComboBox
 
     Public WithEvents TXT_SlurryViscosity As TextBox
 
@@ -25,9 +25,9 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 
     Public WithEvents BTN_CalcSlurryProps As Button
 
-    Public WithEvents CMB_SlurryConcType As RENVEVIAComboBox
+    Public WithEvents CMB_SlurryConcType As AFTComboBox
 
-    Public WithEvents CMB_SolidConcentrationUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SolidConcentrationUnits As AFTUnitComboBox
 
     Public WithEvents TXT_SolidAmount As TextBox
 
@@ -75,7 +75,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 
     Public WithEvents FRM_MExponent As GroupBox
 
-    Public WithEvents CMB_SolidD85Units As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SolidD85Units As AFTUnitComboBox
 
     Public WithEvents CHK_SolidD85Override As CheckBox
 
@@ -85,15 +85,15 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 
     Public WithEvents TXT_SolidD85 As TextBox
 
-    Public WithEvents CMB_SolidD50Units As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SolidD50Units As AFTUnitComboBox
 
     Public WithEvents TXT_SolidD50 As TextBox
 
-    Public WithEvents CMB_SolidDensityUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SolidDensityUnits As AFTUnitComboBox
 
     Public WithEvents TXT_SolidDensity As TextBox
 
-    Public WithEvents CMB_SolidName As RENVEVIAComboBox
+    Public WithEvents CMB_SolidName As AFTComboBox
 
     Public WithEvents OPT_SolidSource_User As RadioButton
 

@@ -4,7 +4,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
     Public WithEvents LBL_SolidD85 As System.Windows.Forms.Label
     Public WithEvents LBL_SolidDensity As System.Windows.Forms.Label
     Public WithEvents FRM_SolidProps As System.Windows.Forms.GroupBox
-    Public WithEvents CMB_SimpleTemperatureUnits As CodeBase.RENVEVIAUnitComboBox
+    Public WithEvents CMB_SimpleTemperatureUnits As CodeBase.AFTUnitComboBox
     Public WithEvents TXT_SimpleTemperature As System.Windows.Forms.TextBox
     Public WithEvents LBL_SimpleTempRange As System.Windows.Forms.Label
     Public WithEvents LBL_SimpleFluidWater As System.Windows.Forms.Label
@@ -12,13 +12,13 @@ Partial Class AS_SSLSolidsSlurryDefUC
     Public WithEvents Label14 As System.Windows.Forms.Label
     Public WithEvents FRM_FluidProps As System.Windows.Forms.GroupBox
     Public WithEvents _FRM_TabFolder_1 As System.Windows.Forms.Panel
-    Public WithEvents SSTab_SlurryData As CodeBase.RENVEVIATabPage
-    Public WithEvents CMB_ViscModel As CodeBase.RENVEVIAComboBox
+    Public WithEvents SSTab_SlurryData As CodeBase.AFTTabPage
+    Public WithEvents CMB_ViscModel As CodeBase.AFTComboBox
     Public WithEvents TXT_Correction As System.Windows.Forms.TextBox
     Public WithEvents OPT_CorrectionFactor_User As System.Windows.Forms.RadioButton
     Public WithEvents OPT_CorrectionFactor_Automatic As System.Windows.Forms.RadioButton
     Public WithEvents FRM_Correction As System.Windows.Forms.GroupBox
-    Public WithEvents CMB_PulpModel As CodeBase.RENVEVIAComboBox
+    Public WithEvents CMB_PulpModel As CodeBase.AFTComboBox
     Public WithEvents TXT_Dryness As System.Windows.Forms.TextBox
     Public WithEvents Label2 As System.Windows.Forms.Label
     Public WithEvents LBL_Dryness As System.Windows.Forms.Label
@@ -27,10 +27,10 @@ Partial Class AS_SSLSolidsSlurryDefUC
     Public WithEvents IMG_Bingham As System.Windows.Forms.PictureBox
     Public WithEvents Label1 As System.Windows.Forms.Label
     Public WithEvents _FRM_TabFolder_2 As System.Windows.Forms.Panel
-    Public WithEvents SSTab_ViscosityModel As CodeBase.RENVEVIATabPage
+    Public WithEvents SSTab_ViscosityModel As CodeBase.AFTTabPage
     Public WithEvents BTN_VariableG As System.Windows.Forms.Button
     Public WithEvents TXT_AmbientPressure As System.Windows.Forms.TextBox
-    Public WithEvents CMB_AmbientPressureUnits As CodeBase.RENVEVIAUnitComboBox
+    Public WithEvents CMB_AmbientPressureUnits As CodeBase.AFTUnitComboBox
     Public WithEvents TXT_Gravity As System.Windows.Forms.TextBox
     Public WithEvents LBL_AmbientPressure As System.Windows.Forms.Label
     Public WithEvents LBL_Gravity As System.Windows.Forms.Label
@@ -41,7 +41,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
     Public WithEvents Label4 As System.Windows.Forms.Label
     Public WithEvents FRM_Transition As System.Windows.Forms.GroupBox
     Public WithEvents _FRM_TabFolder_3 As System.Windows.Forms.Panel
-    Public WithEvents SSTab_SystemData As CodeBase.RENVEVIATabPage
-    Public WithEvents SSTab As CodeBase.RENVEVIATab
+    Public WithEvents SSTab_SystemData As CodeBase.AFTTabPage
+    Public WithEvents SSTab As CodeBase.AFTTab
     Public WithEvents LBL_ReadOnly As System.Windows.Forms.Label
 End Class

@@ -96,7 +96,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
                     ' -1 means no mesh type is selected; setting SelectedIndex here raises the
                     ' combo's SelectedIndexChanged event.
                     If Me.CMB_SizeMeshType.SelectedIndex = -1 Then
-                        Me.CMB_SizeMeshType.SelectedIndex = Me.CMB_SizeMeshType.RENVEVIAListGetIndex(0)
+                        Me.CMB_SizeMeshType.SelectedIndex = Me.CMB_SizeMeshType.AFTListGetIndex(0)
                     End If
                     EnableGrid(Me.GRD_MeshData, True, False)
                 Else

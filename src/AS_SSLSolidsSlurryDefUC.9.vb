@@ -15,7 +15,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
         DisplayBayerDensityUnit = GetCustomDisplayUnit(8, "kg/m3")
         With CMB_SolidDensityUnits
             .BindStart()
-            .RENVEVIAListAdd(DisplayBayerDensityUnit, "kg/m3", GetUnitIndex(8, "kg/m3"))
+            .AFTListAdd(DisplayBayerDensityUnit, "kg/m3", GetUnitIndex(8, "kg/m3"))
             .BindEnd()
             .SelectedIndex = 0
         End With
@@ -24,14 +24,14 @@ Partial Class AS_SSLSolidsSlurryDefUC
         DisplayBayerD50Unit = GetCustomDisplayUnit(10, "mm")
         With CMB_SolidD50Units
             .BindStart()
-            .RENVEVIAListAdd(DisplayBayerD50Unit, "mm", GetUnitIndex(10, "mm"))
+            .AFTListAdd(DisplayBayerD50Unit, "mm", GetUnitIndex(10, "mm"))
             .BindEnd()
             .SelectedIndex = 0
         End With
 
         With CMB_SolidD85Units
             .BindStart()
-            .RENVEVIAListAdd(DisplayBayerD50Unit, "mm", GetUnitIndex(10, "mm"))
+            .AFTListAdd(DisplayBayerD50Unit, "mm", GetUnitIndex(10, "mm"))
             .BindEnd()
             .SelectedIndex = 0
         End With
@@ -231,7 +231,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
                 Else
                     ' The mesh type must be selected before SetupMeshSizeGrid, because the grid
                     ' layout is chosen from the current selection.
-                    CMB_SizeMeshType.SelectedIndex = CMB_SizeMeshType.RENVEVIAListGetIndex(SelectedSolid.MeshType)
+                    CMB_SizeMeshType.SelectedIndex = CMB_SizeMeshType.AFTListGetIndex(SelectedSolid.MeshType)
                     SetupMeshSizeGrid()
                     For I As Integer = 1 To SelectedSolid.NumMeshPoints
                         If SelectedSolid.MeshPct(I) >= 0 Then
@@ -254,7 +254,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
         With GRD_MeshData
             .Clear()
 
-            If CMB_SizeMeshType.SelectedValue = CMB_SizeMeshType.RENVEVIAListGetIndex(1) Then 'Tyler
+            If CMB_SizeMeshType.SelectedValue = CMB_SizeMeshType.AFTListGetIndex(1) Then 'Tyler
 
                 ' Resetting to one row keeps only the header, and each AddItem then appends a row.
                 ' The tab splits the mesh label into column 0 and the size into column 1, leaving
@@ -285,7 +285,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
                 GRD_MeshData.AutoSizeCol(2)
                 .FixedAlignment(2) = C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter
 
-            ElseIf CMB_SizeMeshType.SelectedIndex = CMB_SizeMeshType.RENVEVIAListGetIndex(0) Then  'Bayer
+            ElseIf CMB_SizeMeshType.SelectedIndex = CMB_SizeMeshType.AFTListGetIndex(0) Then  'Bayer
 
                 .Cols = 3
                 SetGridMaxRows(GRD_MeshData, 1)
@@ -311,7 +311,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
                 .FixedAlignment(2) = C1.Win.C1FlexGrid.Classic.AlignmentSettings.flexAlignCenterCenter
 
 
-            ElseIf CMB_SizeMeshType.SelectedIndex = CMB_SizeMeshType.RENVEVIAListGetIndex(2) Then  'Custom
+            ElseIf CMB_SizeMeshType.SelectedIndex = CMB_SizeMeshType.AFTListGetIndex(2) Then  'Custom
 
                 .Cols = 3
                 SetGridMaxRows(GRD_MeshData, 1)

@@ -12,7 +12,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
     Public ToolTip1 As System.Windows.Forms.ToolTip
 
     Friend WithEvents LBL_WaspSizeDist As System.Windows.Forms.Label
-    Friend WithEvents BTN_EditGrid As RENVEVIAButtonSplit
+    Friend WithEvents BTN_EditGrid As AFTButtonSplit
     Friend WithEvents mEditGrid As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents mPaste As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mClear As System.Windows.Forms.ToolStripMenuItem

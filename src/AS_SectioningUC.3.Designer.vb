@@ -22,15 +22,15 @@ Partial Class AS_SectioningUC
     Public WithEvents LBL_SearchRange As Label
     Friend WithEvents TIM_ButtonFlash As Timer
     Friend WithEvents LBL_SectionsInControllingPipe As Label
-    Public WithEvents CMB_MaxSections As RENVEVIAComboBox
+    Public WithEvents CMB_MaxSections As AFTComboBox
     Public WithEvents LBL_MaxSections As Label
     Friend WithEvents CHK_ShowDetailedSearchOpt As CheckBox
     Public WithEvents BTN_ShowSectionDetails As Button
     Public WithEvents BTN_MaxPFATimeStepHelp As Global.System.Windows.Forms.Button
     Public WithEvents LBL_MaxPFATimeStep As Global.System.Windows.Forms.Label
 
-    Friend WithEvents FRM_AdvSettings As RENVEVIAPanelXpand
-    Friend WithEvents FRM_PFASettings As RENVEVIAPanelXpand
+    Friend WithEvents FRM_AdvSettings As AFTPanelXpand
+    Friend WithEvents FRM_PFASettings As AFTPanelXpand
     Public WithEvents LBL_BlockSizeValue As Global.System.Windows.Forms.Label
     Public WithEvents LBL_BlockSize As Global.System.Windows.Forms.Label
     Public WithEvents LBL_PFAJunctionValue As Global.System.Windows.Forms.Label
@@ -50,7 +50,7 @@ Partial Class AS_SectioningUC
     Public WithEvents LBL_FileSizeText As Label
     Public WithEvents LBL_RunTimeValue As Label
     Public WithEvents LBL_RunTimeText As Label
-    Friend WithEvents FRM_OutputFileSettings As RENVEVIAPanelXpand
+    Friend WithEvents FRM_OutputFileSettings As AFTPanelXpand
     Public WithEvents FRM_Output As Global.System.Windows.Forms.GroupBox
     Public WithEvents OPT_OutFileFrequency_Selected As Global.System.Windows.Forms.RadioButton
     Public WithEvents OPT_OutFileFrequency_Every As Global.System.Windows.Forms.RadioButton

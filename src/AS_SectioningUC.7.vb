@@ -109,7 +109,7 @@ Partial Class AS_SectioningUC
         UpdateSimulationTimeLabels()
         ' This must be set after the update pass, because the conversion reads PreviousTimeUnits
         ' as the units the text was typed in.
-        SimulationDuration_UC1.PreviousTimeUnits = SimulationDuration_UC1.CMB_TimeUnits.RENVEVIAListSelectedNameText
+        SimulationDuration_UC1.PreviousTimeUnits = SimulationDuration_UC1.CMB_TimeUnits.AFTListSelectedNameText
         StopTimeUnitsChanged = False
 
     End Sub

@@ -33,7 +33,7 @@ Partial Class AS_TransientFrictionUC
         Me.FRM_FileSize = New System.Windows.Forms.GroupBox()
         Me.LBL_OutputFileSizeHeader = New System.Windows.Forms.Label()
         Me.LBL_OutputFileSize = New System.Windows.Forms.Label()
-        Me.CMB_TransientFrictionVariableType = New RENVEVIAComboBox()
+        Me.CMB_TransientFrictionVariableType = New AFTComboBox()
         Me.FRM_TransientFrictionModel.SuspendLayout()
         Me.FRM_RunTime.SuspendLayout()
         Me.FRM_FileSize.SuspendLayout()
@@ -210,7 +210,7 @@ Partial Class AS_TransientFrictionUC
     Public WithEvents FRM_TransientFrictionModel As System.Windows.Forms.GroupBox
     Friend WithEvents LBL_TransientFrictionWarning2 As System.Windows.Forms.Label
     Friend WithEvents LBL_TransientFrictionWarning1 As System.Windows.Forms.Label
-    Friend WithEvents CMB_TransientFrictionVariableType As RENVEVIAComboBox
+    Friend WithEvents CMB_TransientFrictionVariableType As AFTComboBox
     Friend WithEvents OPT_TransientFrictionVariable As System.Windows.Forms.RadioButton
     Friend WithEvents OPT_TransientFrictionConstant As System.Windows.Forms.RadioButton
     Public WithEvents FRM_RunTime As System.Windows.Forms.GroupBox

@@ -39,15 +39,15 @@ Partial Public Class AS_TransientFrictionUC
             ' Item values must equal transientFrictionModelEnum values. The stored model is
             ' selected by value below, and TransferData stores SelectedValue straight back as the
             ' model.
-            .RENVEVIAListAdd("Simple", -1)
+            .AFTListAdd("Simple", -1)
             ' The Brunone option is offered only when slurry access is not the settling module.
             If FORMMDI.SlurryModulesAccess <> GlobalDeclarations.slurrymodulesAccessEnum.slurrymodulesSettling Then
-                .RENVEVIAListAdd("Advanced - Unsteady Brunone", 1)
+                .AFTListAdd("Advanced - Unsteady Brunone", 1)
             End If
             .BindEnd()
             ' Selecting the first item by default means SelectedValue is never empty when Time
             ' Varying is chosen without a stored model.
-            .SelectedItem = .RENVEVIAList(0)
+            .SelectedItem = .AFTList(0)
         End With
         ' Setting Checked or the selection during load raises TransientFrictionModelChanged. This
         ' flag stops those calls from asking the setup window for a file size estimate.
@@ -62,7 +62,7 @@ Partial Public Class AS_TransientFrictionUC
                     TransientFrictionModelChanged(OPT_TransientFrictionConstant, Nothing)
                 Case GlobalDeclarations.transientFrictionModelEnum.TV_Simple, GlobalDeclarations.transientFrictionModelEnum.TV_Brunone
                     OPT_TransientFrictionVariable.Checked = True
-                    CMB_TransientFrictionVariableType.RENVEVIAListSetSelectedItem(.TransientFrictionModel, True)
+                    CMB_TransientFrictionVariableType.AFTListSetSelectedItem(.TransientFrictionModel, True)
             End Select
         End With
         Loadflag = False
@@ -98,7 +98,7 @@ Partial Public Class AS_TransientFrictionUC
         If eventSender Is OPT_TransientFrictionConstant Then
             ' Resetting to the -1 item means switching back to Time Varying starts from the first
             ' list item.
-            CMB_TransientFrictionVariableType.RENVEVIAListSetSelectedItem(-1, True)
+            CMB_TransientFrictionVariableType.AFTListSetSelectedItem(-1, True)
             CMB_TransientFrictionVariableType.Enabled = False
         Else
             CMB_TransientFrictionVariableType.Enabled = True

@@ -7,10 +7,10 @@ Partial Friend Class AS_ViscosityModelUC
 
     Public WithEvents CHK_SolidBulkModulusOverride As System.Windows.Forms.CheckBox
 
-    Public WithEvents CMB_SolidBulkModulusUnits As CodeBase.RENVEVIAUnitComboBox
+    Public WithEvents CMB_SolidBulkModulusUnits As CodeBase.AFTUnitComboBox
     Public WithEvents TXT_SolidBulkModulus As System.Windows.Forms.TextBox
     Public WithEvents LBL_SolidBulkModulus As System.Windows.Forms.Label
-    Public WithEvents CMB_SlurryBulkModulusUnits As CodeBase.RENVEVIAUnitComboBox
+    Public WithEvents CMB_SlurryBulkModulusUnits As CodeBase.AFTUnitComboBox
     Public WithEvents TXT_PureFluidBulkModulus As System.Windows.Forms.TextBox
     Public WithEvents TXT_SlurryBulkModulus As System.Windows.Forms.TextBox
     Public WithEvents LBL_SlurryBulkModulus As System.Windows.Forms.Label
@@ -20,7 +20,7 @@ Partial Friend Class AS_ViscosityModelUC
     Public WithEvents OPT_Database_RefProp As System.Windows.Forms.RadioButton
     Public WithEvents TXT_SlurryThermCondAdv As System.Windows.Forms.TextBox
     Public WithEvents TXT_SlurrySpecificHeatAdv As System.Windows.Forms.TextBox
-    Public WithEvents CMB_ViscModelUnits_HB As CodeBase.RENVEVIAUnitComboBox
+    Public WithEvents CMB_ViscModelUnits_HB As CodeBase.AFTUnitComboBox
     Public WithEvents TXT_ViscModelValue_HB As System.Windows.Forms.TextBox
     Public WithEvents LBL_ViscModelValue_HB As System.Windows.Forms.Label
     Public WithEvents BTN_ViscosityModelInfo As System.Windows.Forms.Button
@@ -29,7 +29,7 @@ Partial Friend Class AS_ViscosityModelUC
     Public WithEvents IMG_PowerLawGraph As System.Windows.Forms.PictureBox
     Public WithEvents IMG_BinghamGraph As System.Windows.Forms.PictureBox
     Public WithEvents IMG_HerschelBulkleyGraph As System.Windows.Forms.PictureBox
-    Public WithEvents GRA_Curve_0 As CodeBase.RENVEVIAGraph
+    Public WithEvents GRA_Curve_0 As CodeBase.AFTGraph
 
     ''' <summary>
     ''' This runs on Disposed, not on closing. Any error while disposing child controls is swallowed

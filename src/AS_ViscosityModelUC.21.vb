@@ -11,7 +11,7 @@ Partial Friend Class AS_ViscosityModelUC
 
     Private Sub OPT_Database_Unspecified_CheckedChanged(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles OPT_Database_Unspecified.CheckedChanged
         Dim ReturnValue As DialogResult
-        Dim myCBO As RENVEVIAComboBox
+        Dim myCBO As AFTComboBox
         Dim myTextBox As TextBox
         Dim l_DensityUnits, l_ViscUnits, l_BulkModulusUnits, l_PressureUnits As String
         Dim l_Temp As Boolean
@@ -317,7 +317,7 @@ Partial Friend Class AS_ViscosityModelUC
         End If
 
         'Limit viscosity models to valid ones
-        If CMB_ViscModel.RENVEVIAList.Count > 1 Then
+        If CMB_ViscModel.AFTList.Count > 1 Then
             Load_ViscModel_Text(CMB_ViscModel, True)
         End If
 
@@ -345,7 +345,7 @@ Partial Friend Class AS_ViscosityModelUC
             SetHTOption()
         End If
         'Limit viscosity models to valid ones
-        If CMB_ViscModel.RENVEVIAList.Count <= 1 Then
+        If CMB_ViscModel.AFTList.Count <= 1 Then
             Load_ViscModel_Text(CMB_ViscModel, False)
         End If
 
@@ -397,9 +397,9 @@ Partial Friend Class AS_ViscosityModelUC
         DoNotChangeSelection = True
 
         'Limit viscosity models to valid ones
-        lViscModel = CMB_ViscModel.RENVEVIAListSelectedValue
+        lViscModel = CMB_ViscModel.AFTListSelectedValue
         Load_ViscModel_Text(CMB_ViscModel, False)
-        CMB_ViscModel.RENVEVIAListSetSelectedItem(lViscModel)
+        CMB_ViscModel.AFTListSetSelectedItem(lViscModel)
 
         DoNotChangeSelection = False
 
@@ -494,9 +494,9 @@ Partial Friend Class AS_ViscosityModelUC
         DoNotChangeSelection = True
 
         'Limit viscosity models to valid ones
-        lViscModel = CMB_ViscModel.RENVEVIAListSelectedValue
+        lViscModel = CMB_ViscModel.AFTListSelectedValue
         Load_ViscModel_Text(CMB_ViscModel, False)
-        CMB_ViscModel.RENVEVIAListSetSelectedItem(lViscModel)
+        CMB_ViscModel.AFTListSetSelectedItem(lViscModel)
 
         DoNotChangeSelection = False
         If mvarFormUsageType = FormUsageTypeEnum.formPipingSystem And CMB_ViscModel.SelectedItem.Value <> viscModelConsts.viscNewtonian And CMB_ViscModel.SelectedItem.Value <> viscModelConsts.viscWilsonAddieClift And CMB_ViscModel.SelectedItem.Value <> viscModelConsts.viscSRC2Layer Then
@@ -558,13 +558,13 @@ Partial Friend Class AS_ViscosityModelUC
             OPT_Database_RENVEVIAStandard.Checked = True
         End If
 
-        lItem = CMB_ViscModel.RENVEVIAListSelectedValue
+        lItem = CMB_ViscModel.AFTListSelectedValue
         Load_ViscModel_Text(CMB_ViscModel, False)
 
         ' While LoadFlag is set, the reloaded list is left without the previous model selected
         ' again.
         If LoadFlag = False Then
-            CMB_ViscModel.SelectedIndex = CMB_ViscModel.RENVEVIAListGetIndex(lItem)
+            CMB_ViscModel.SelectedIndex = CMB_ViscModel.AFTListGetIndex(lItem)
         End If
 
         ArrangeForm()

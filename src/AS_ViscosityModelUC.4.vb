@@ -76,7 +76,7 @@ Partial Class AS_ViscosityModelUC
                 EnableTextBox(TXT_SlurryViscosityAdv, False, True, False)
                 EnableControlsInContainer(Nothing, FRM_VsmCalc, False, False, True)
                 ' With no solids the slurry model is forced to None, whatever was chosen before.
-                CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.RENVEVIAListGetIndex(MODELS.Slurry.SlurryModelEnum.None)
+                CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.AFTListGetIndex(MODELS.Slurry.SlurryModelEnum.None)
             Case solidsourceEnum.solidsourceUser
                 CMB_SolidName.Enabled = False
                 LBL_SolidProps.Enabled = True
@@ -209,8 +209,8 @@ Partial Class AS_ViscosityModelUC
                 ' When solids are present and the model is still None, PolydisperseRoot becomes
                 ' the default. This is skipped while LoadFlag is set, so a loaded model selection
                 ' is left unchanged.
-                If CMB_SlurryModel.RENVEVIAListSelectedValue = MODELS.Slurry.SlurryModelEnum.None And Not LoadFlag Then
-                    CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.RENVEVIAListGetIndex(MODELS.Slurry.SlurryModelEnum.PolydisperseRoot)
+                If CMB_SlurryModel.AFTListSelectedValue = MODELS.Slurry.SlurryModelEnum.None And Not LoadFlag Then
+                    CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.AFTListGetIndex(MODELS.Slurry.SlurryModelEnum.PolydisperseRoot)
                 End If
             Case solidsourceEnum.solidsourceDatabase
                 CMB_SolidName.Enabled = True
@@ -330,8 +330,8 @@ Partial Class AS_ViscosityModelUC
                 EnableTextBox(TXT_SlurryBulkModulusAdv, False, False, False)
                 EnableControlsInContainer(Nothing, FRM_VsmCalc, True, False, False)
                 CMB_VSMCalcMethod_SelectedIndexChanged(CMB_VSMCalcMethod, New EventArgs)
-                If CMB_SlurryModel.RENVEVIAListSelectedValue = MODELS.Slurry.SlurryModelEnum.None And Not LoadFlag Then
-                    CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.RENVEVIAListGetIndex(MODELS.Slurry.SlurryModelEnum.PolydisperseRoot)
+                If CMB_SlurryModel.AFTListSelectedValue = MODELS.Slurry.SlurryModelEnum.None And Not LoadFlag Then
+                    CMB_SlurryModel.SelectedIndex = CMB_SlurryModel.AFTListGetIndex(MODELS.Slurry.SlurryModelEnum.PolydisperseRoot)
                 End If
                 ' With a solid name already present, the name handler is re-run to refill the
                 ' solid fields. An empty name skips this, so the fields keep their current text.

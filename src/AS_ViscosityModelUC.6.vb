@@ -166,7 +166,7 @@ Partial Friend Class AS_ViscosityModelUC
 		LocalSourceUnits = Units_Mod.GetCustomDisplayUnit(UnitTypeEnum.UnitsW, "kg/m3")
 		With CMB_SolidDensityUnits
 			.BindStart()
-			.RENVEVIAListAdd(LocalSourceUnits, "kg/m3", Units_Mod.GetUnitIndex(UnitTypeEnum.UnitsW, "kg/m3"))
+			.AFTListAdd(LocalSourceUnits, "kg/m3", Units_Mod.GetUnitIndex(UnitTypeEnum.UnitsW, "kg/m3"))
 			.BindEnd()
 			.SelectedIndex = 0
 		End With 'CMB_SolidDensityUnits
@@ -174,7 +174,7 @@ Partial Friend Class AS_ViscosityModelUC
 		LocalSourceUnits = Units_Mod.GetCustomDisplayUnit(UnitTypeEnum.UnitsD, "mm")
 		With CMB_SolidD50Units
 			.BindStart()
-			.RENVEVIAListAdd(LocalSourceUnits, "mm", Units_Mod.GetUnitIndex(UnitTypeEnum.UnitsD, "mm"))
+			.AFTListAdd(LocalSourceUnits, "mm", Units_Mod.GetUnitIndex(UnitTypeEnum.UnitsD, "mm"))
 			.BindEnd()
 			.SelectedIndex = 0
 		End With 'CMB_SolidD50Units
@@ -182,7 +182,7 @@ Partial Friend Class AS_ViscosityModelUC
 		' Reuses the mm display unit from D50, so D50 and D85 always share units.
 		With CMB_SolidD85Units
 			.BindStart()
-            .RENVEVIAListAdd(LocalSourceUnits, "mm", Units_Mod.GetUnitIndex(UnitTypeEnum.UnitsD, "mm"))
+            .AFTListAdd(LocalSourceUnits, "mm", Units_Mod.GetUnitIndex(UnitTypeEnum.UnitsD, "mm"))
             .BindEnd()
 			.SelectedIndex = 0
 		End With 'CMB_SolidD85Units

@@ -93,7 +93,7 @@ Partial Class AS_ViscosityModelUC
                             LocalSlurryMRawDataUsed = 0
                         End If
                     End With
-                    FluidIndex = CMB_SlurryConcType.RENVEVIAListGetIndex(.SolidConcentrationType)
+                    FluidIndex = CMB_SlurryConcType.AFTListGetIndex(.SolidConcentrationType)
                     If FluidIndex > -1 Then
                         CMB_SlurryConcType.SelectedIndex = FluidIndex
                     End If
@@ -306,7 +306,7 @@ Partial Class AS_ViscosityModelUC
                             ChangeTextBoxEditing(True, TXT_SlurryViscosityAdv)
                         End If
                     End If
-                    FluidIndex = CMB_SlurryConcType.RENVEVIAListGetIndex(.SolidConcentrationType)
+                    FluidIndex = CMB_SlurryConcType.AFTListGetIndex(.SolidConcentrationType)
                     If FluidIndex > -1 Then
                         CMB_SlurryConcType.SelectedIndex = FluidIndex
                     End If

@@ -198,9 +198,9 @@ Partial Friend Class AS_ViscosityModelUC
 
                     With CMB_SolidConcentrationUnits
                         .BindStart()
-                        .RENVEVIAListAdd(UnitString, "gram/liter", 0)
+                        .AFTListAdd(UnitString, "gram/liter", 0)
                         .BindEnd()
-                        .RENVEVIAListSetSelectedItem("gram/liter", True)
+                        .AFTListSetSelectedItem("gram/liter", True)
                     End With
 
                 Case Fluid.conctypeEnum.conctypeMassFraction, Fluid.conctypeEnum.conctypeVolFraction

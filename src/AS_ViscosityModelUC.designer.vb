@@ -46,26 +46,26 @@ Partial Class AS_ViscosityModelUC
     Public WithEvents TXT_SlurryViscosityAdv As System.Windows.Forms.TextBox
     Public WithEvents OPT_PropertyVariation_HTMultFluid As System.Windows.Forms.RadioButton
     Public WithEvents TXT_ThermalConductivity As System.Windows.Forms.TextBox
-    Public WithEvents CMB_ThermalConductivityUnits As AFT.AFTUnitComboBox
+    Public WithEvents CMB_ThermalConductivityUnits As AFTUnitComboBox
     Public WithEvents TXT_SpecificHeat As System.Windows.Forms.TextBox
-    Public WithEvents CMB_SpecificHeatUnits As AFT.AFTUnitComboBox
+    Public WithEvents CMB_SpecificHeatUnits As AFTUnitComboBox
     Public WithEvents BTN_Calculate As System.Windows.Forms.Button
-    Public WithEvents CMB_TemperatureUnits As AFT.AFTUnitComboBox
-    Public WithEvents CMB_DensityUnits As AFT.AFTUnitComboBox
-    Public WithEvents CMB_ViscosityUnits As AFT.AFTUnitComboBox
+    Public WithEvents CMB_TemperatureUnits As AFTUnitComboBox
+    Public WithEvents CMB_DensityUnits As AFTUnitComboBox
+    Public WithEvents CMB_ViscosityUnits As AFTUnitComboBox
     Public WithEvents TXT_Viscosity As System.Windows.Forms.TextBox
     Public WithEvents TXT_Density As System.Windows.Forms.TextBox
     Public WithEvents TXT_VaporPressure As System.Windows.Forms.TextBox
-    Public WithEvents CMB_VaporPressureUnits As AFT.AFTUnitComboBox
+    Public WithEvents CMB_VaporPressureUnits As AFTUnitComboBox
     Public WithEvents TXT_Temperature As System.Windows.Forms.TextBox
     Public WithEvents OPT_PropertyVariation_Constant As System.Windows.Forms.RadioButton
     Public WithEvents OPT_PropertyVariation_HT As System.Windows.Forms.RadioButton
     Public WithEvents OPT_PropertyVariation_Variable As System.Windows.Forms.RadioButton
     Public WithEvents CHK_ConstantDensity As System.Windows.Forms.CheckBox
     Public WithEvents TXT_Pressure As System.Windows.Forms.TextBox
-    Public WithEvents CMB_PressureUnits As AFT.AFTUnitComboBox
+    Public WithEvents CMB_PressureUnits As AFTUnitComboBox
     Public WithEvents TXT_BulkModulus As System.Windows.Forms.TextBox
-    Public WithEvents CMB_BulkModulusUnits As AFT.AFTUnitComboBox
+    Public WithEvents CMB_BulkModulusUnits As AFTUnitComboBox
     Public WithEvents LBL_SlurryHeaderAdv As System.Windows.Forms.Label
     Public WithEvents LBL_PureFluidHeaderAdv As System.Windows.Forms.Label
     Public WithEvents LBL_ThermalConductivity As System.Windows.Forms.Label

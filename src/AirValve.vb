@@ -1324,14 +1324,14 @@ Friend Class AirValve
         JctTypeMDParamIsSelected = (MDParamIndex(iMDParam) > 0)
 
     End Function
-    Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As RENVEVIACheckedListBox)
+    Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As AFTCheckedListBox)
 
         ' Selects items in a given list box based upon the parameters in the branch type
 
         With LocalList
             ' Each list item's Value is a parameter code.
-            For i As Integer = 0 To .RENVEVIAList.Count - 1
-                .SetItemChecked(i, JctTypeMDParamIsSelected(LocalList.RENVEVIAList(i).Value))
+            For i As Integer = 0 To .AFTList.Count - 1
+                .SetItemChecked(i, JctTypeMDParamIsSelected(LocalList.AFTList(i).Value))
             Next
         End With
 

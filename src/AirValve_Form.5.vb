@@ -243,7 +243,7 @@ Partial Friend Class AirValve_Form
         ' The parent entry is added at the top of the list only when a parent array index above 0
         ' is found.
         If ParentArrayIndex > 0 Then
-            Me.CMB_SameAs.RENVEVIAList.Insert(0, New RENVEVIAListItem With {.Name = "Parent Junction Data", .Value = ParentArrayIndex})
+            Me.CMB_SameAs.AFTList.Insert(0, New AFTListItem With {.Name = "Parent Junction Data", .Value = ParentArrayIndex})
         End If
 
         Load_AirValveData()

@@ -219,7 +219,7 @@ Partial Friend Class AirValve_Form
         With LST_Undefined
             ' Any selection is cleared at once, so the list is display-only. The count check
             ' avoids setting an index on an empty list.
-            If .RENVEVIAList.Count > 0 Then .SelectedIndex = -1
+            If .AFTList.Count > 0 Then .SelectedIndex = -1
         End With
     End Sub
 
@@ -305,7 +305,7 @@ Partial Friend Class AirValve_Form
 		' ItemCheck fires before the check state changes, so the new state must be read from
 		' e.NewValue, not from the list.
 		If e.Index < 0 Then Exit Sub
-		setID = CType(LST_DesignAlerts.Items(e.Index), RENVEVIAListItem).Value
+		setID = CType(LST_DesignAlerts.Items(e.Index), AFTListItem).Value
 		EnableFlag = CBool(e.NewValue)
 		daIdx = DesignAlertMgr.GetDAIndexFromSetID(setID)
 		' Only alerts found in the manager are recorded on the junction.

@@ -22,15 +22,15 @@ Partial Class ApplySuggestedPumpData_Form
     Public WithEvents CHK_Model As CheckBox
     Public WithEvents BTN_SelectAll_PumpsForDB As Button
     Public WithEvents BTN_None_PumpsForDB As Button
-    Public WithEvents LST_SuggestedPumpsForDatabase As RENVEVIACheckedListBox
-    Public WithEvents CMB_Database As RENVEVIAComboBox
+    Public WithEvents LST_SuggestedPumpsForDatabase As AFTCheckedListBox
+    Public WithEvents CMB_Database As AFTComboBox
     Public WithEvents LBL_SuggestForDB As Label
     Public WithEvents LBL_SelectDatabase As Label
     Public WithEvents FRM_Database As GroupBox
     Public WithEvents BTN_SelectAll_PumpsInModel As Button
     Public WithEvents BTN_None_PumpsInModel As Button
-    Public WithEvents LST_SuggestedPumps As RENVEVIAListBox
-    Public WithEvents LST_PumpsInModel As RENVEVIACheckedListBox
+    Public WithEvents LST_SuggestedPumps As AFTListBox
+    Public WithEvents LST_PumpsInModel As AFTCheckedListBox
     Public WithEvents LBL_ChangePump As Label
     Public WithEvents LBL_JctsInModel As Label
     Public WithEvents LBL_SuggestedPumps As Label
@@ -50,15 +50,15 @@ Partial Class ApplySuggestedPumpData_Form
         Me.FRM_Database = New System.Windows.Forms.GroupBox()
         Me.BTN_SelectAll_PumpsForDB = New System.Windows.Forms.Button()
         Me.BTN_None_PumpsForDB = New System.Windows.Forms.Button()
-        Me.LST_SuggestedPumpsForDatabase = New CodeBase.RENVEVIACheckedListBox()
-        Me.CMB_Database = New CodeBase.RENVEVIAComboBox()
+        Me.LST_SuggestedPumpsForDatabase = New CodeBase.AFTCheckedListBox()
+        Me.CMB_Database = New CodeBase.AFTComboBox()
         Me.LBL_SuggestForDB = New System.Windows.Forms.Label()
         Me.LBL_SelectDatabase = New System.Windows.Forms.Label()
         Me.FRM_Model = New System.Windows.Forms.GroupBox()
         Me.BTN_SelectAll_PumpsInModel = New System.Windows.Forms.Button()
         Me.BTN_None_PumpsInModel = New System.Windows.Forms.Button()
-        Me.LST_SuggestedPumps = New CodeBase.RENVEVIAListBox()
-        Me.LST_PumpsInModel = New CodeBase.RENVEVIACheckedListBox()
+        Me.LST_SuggestedPumps = New CodeBase.AFTListBox()
+        Me.LST_PumpsInModel = New CodeBase.AFTCheckedListBox()
         Me.LBL_ChangePump = New System.Windows.Forms.Label()
         Me.LBL_JctsInModel = New System.Windows.Forms.Label()
         Me.LBL_SuggestedPumps = New System.Windows.Forms.Label()

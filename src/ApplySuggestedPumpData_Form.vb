@@ -53,9 +53,9 @@ Friend Class ApplySuggestedPumpData_Form
         If CHK_Model.CheckState = System.Windows.Forms.CheckState.Checked Then
             EnableControlsInContainer(Me, FRM_Model, True, False, True)
             BTN_Apply.Enabled = True
-            ' The first suggested pump is selected only when RENVEVIAList has at least one entry.
+            ' The first suggested pump is selected only when AFTList has at least one entry.
             ' With an empty list nothing is selected.
-            If LST_SuggestedPumps.RENVEVIAList.Count >= 1 Then LST_SuggestedPumps.SelectedIndex = 0
+            If LST_SuggestedPumps.AFTList.Count >= 1 Then LST_SuggestedPumps.SelectedIndex = 0
         Else
             EnableControlsInContainer(Me, FRM_Model, False, False, True)
         End If

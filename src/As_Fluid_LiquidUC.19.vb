@@ -22,7 +22,7 @@ Partial Class AS_Fluid_LiquidUC
 
         With CMB_ViscModel
             ' With nothing selected, the first listed model is used, so MType always gets a value.
-            If (.SelectedItem Is Nothing) Then .SelectedItem = .RENVEVIAList(0)
+            If (.SelectedItem Is Nothing) Then .SelectedItem = .AFTList(0)
             MType = CMB_ViscModel.SelectedItem.value
         End With
 

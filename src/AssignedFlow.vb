@@ -2142,11 +2142,11 @@ Friend Class AssignedFlow
     '
     ' ****************************************************
     '
-    Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As RENVEVIACheckedListBox)
+    Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As AFTCheckedListBox)
         With LocalList
             ' Each item is ticked when its Value is in the current parameter list.
-            For i As Integer = 0 To .RENVEVIAList.Count - 1
-                .SetItemChecked(i, JctTypeMDParamIsSelected(LocalList.RENVEVIAList(i).Value))
+            For i As Integer = 0 To .AFTList.Count - 1
+                .SetItemChecked(i, JctTypeMDParamIsSelected(LocalList.AFTList(i).Value))
             Next
         End With
     End Sub

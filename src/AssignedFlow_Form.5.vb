@@ -4,18 +4,18 @@ Partial Friend Class AssignedFlow_Form
     Implements iCommonJunctionTransientform
 
     Public WithEvents GRD_TransientData_SecondTransient As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
-    Public WithEvents TAB_TransientData_SecondTransient As RENVEVIATabPage
-    Public WithEvents TAB_TransientData As RENVEVIATab
-    Public WithEvents CMB_EventParameter_FirstEvent As RENVEVIAComboBox
+    Public WithEvents TAB_TransientData_SecondTransient As AFTTabPage
+    Public WithEvents TAB_TransientData As AFTTab
+    Public WithEvents CMB_EventParameter_FirstEvent As AFTComboBox
     Public WithEvents LBL_EventParameter_FirstEvent As System.Windows.Forms.Label
     Public WithEvents FRM_EventTab_FirstEvent As System.Windows.Forms.Panel
-    Public WithEvents TAB_Event_FirstEvent As RENVEVIATabPage
-    Public WithEvents CMB_EventParameter_SecondEvent As RENVEVIAComboBox
+    Public WithEvents TAB_Event_FirstEvent As AFTTabPage
+    Public WithEvents CMB_EventParameter_SecondEvent As AFTComboBox
     Public WithEvents LBL_EventParameter_SecondEvent As System.Windows.Forms.Label
     Public WithEvents FRM_EventTab_SecondEvent As System.Windows.Forms.Panel
-    Public WithEvents TAB_Event_SecondEvent As RENVEVIATabPage
-    Public WithEvents TAB_Event As RENVEVIATab
-    Public WithEvents LST_DesignAlerts As RENVEVIACheckedListBox
+    Public WithEvents TAB_Event_SecondEvent As AFTTabPage
+    Public WithEvents TAB_Event As AFTTab
+    Public WithEvents LST_DesignAlerts As AFTCheckedListBox
 
     Private Sub OPT_Location_Inflow_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles OPT_Location_Inflow.CheckedChanged
 
@@ -439,7 +439,7 @@ AfterTypeChecks:
 
         ' No item is involved when the index is negative.
         If e.Index < 0 Then Exit Sub
-        SetID = CType(LST_DesignAlerts.Items(e.Index), RENVEVIAListItem).Value
+        SetID = CType(LST_DesignAlerts.Items(e.Index), AFTListItem).Value
 
         ' ItemCheck fires before the item's state changes, so NewValue is the only reliable source
         ' for the pending state.

@@ -35,9 +35,9 @@ Partial Class AssignedFlow_Form
 		End If
 		MyBase.Dispose(Disposing)
 	End Sub
-	Public WithEvents CMB_SameAs As RENVEVIAComboBox
+	Public WithEvents CMB_SameAs As AFTComboBox
 	Public WithEvents BTN_Jump As System.Windows.Forms.Button
-    Public WithEvents CMB_Name As RENVEVIAComboBox
+    Public WithEvents CMB_Name As AFTComboBox
 	Public WithEvents LBL_UpstreamPipe As System.Windows.Forms.Label
 	Public WithEvents LBL_DownstreamPipe As System.Windows.Forms.Label
 	Public WithEvents LBL_ConnectedPipe_Upstream As System.Windows.Forms.Label
@@ -47,18 +47,18 @@ Partial Class AssignedFlow_Form
 	Public WithEvents BTN_Cancel As System.Windows.Forms.Button
 	Public WithEvents BTN_Help As System.Windows.Forms.Button
 	Public WithEvents TXT_JctNumber As System.Windows.Forms.TextBox
-	Public WithEvents CMB_CustomList As RENVEVIAComboBox
-	Public WithEvents CMB_ElevationUnits As RENVEVIAUnitComboBox
+	Public WithEvents CMB_CustomList As AFTComboBox
+	Public WithEvents CMB_ElevationUnits As AFTUnitComboBox
 	Public WithEvents TXT_Elevation As System.Windows.Forms.TextBox
 	Public WithEvents FRM_Elevation As System.Windows.Forms.GroupBox
-	Public WithEvents CMB_FlowTypeSlurry As RENVEVIAComboBox
-	Public WithEvents CMB_Fluid As RENVEVIAComboBox
-	Public WithEvents CMB_TemperatureUnits As RENVEVIAUnitComboBox
+	Public WithEvents CMB_FlowTypeSlurry As AFTComboBox
+	Public WithEvents CMB_Fluid As AFTComboBox
+	Public WithEvents CMB_TemperatureUnits As AFTUnitComboBox
 	Public WithEvents TXT_Temperature As System.Windows.Forms.TextBox
 	Public WithEvents LBL_Temperature As System.Windows.Forms.Label
 	Public WithEvents LBL_Static As System.Windows.Forms.Label
 	Public WithEvents TXT_Flow As System.Windows.Forms.TextBox
-	Public WithEvents CMB_FlowUnits As RENVEVIAUnitComboBox
+	Public WithEvents CMB_FlowUnits As AFTUnitComboBox
 	Public WithEvents OPT_Flow_Mass As System.Windows.Forms.RadioButton
 	Public WithEvents OPT_Flow_Volumetric As System.Windows.Forms.RadioButton
 	Public WithEvents LBL_Fluid As System.Windows.Forms.Label
@@ -68,14 +68,14 @@ Partial Class AssignedFlow_Form
 	Public WithEvents OPT_Location_Outflow As System.Windows.Forms.RadioButton
 	Public WithEvents FRM_Type As System.Windows.Forms.GroupBox
     Public WithEvents _FRM_TabFolder_0 As System.Windows.Forms.Panel
-    Public WithEvents TAB_FlowModel As RENVEVIATabPage
+    Public WithEvents TAB_FlowModel As AFTTabPage
 	Public WithEvents OPT_AbsoluteTransient_Relative As System.Windows.Forms.RadioButton
 	Public WithEvents OPT_AbsoluteTransient_Absolute As System.Windows.Forms.RadioButton
 	Public WithEvents CHK_RepeatTransient_FirstTransient As System.Windows.Forms.CheckBox
 	Public WithEvents BTN_ShowGraph_FirstTransient As System.Windows.Forms.Button
 	Public WithEvents GRD_TransientData_FirstTransient As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
 	Public WithEvents FRM_TransientTab_FirstTransient As System.Windows.Forms.Panel
-	Public WithEvents TAB_TransientData_FirstTransient As RENVEVIATabPage
+	Public WithEvents TAB_TransientData_FirstTransient As AFTTabPage
 	Public WithEvents BTN_ShowGraph_SecondTransient As System.Windows.Forms.Button
     Public WithEvents CHK_RepeatTransient_SecondTransient As System.Windows.Forms.CheckBox
 #End Region

@@ -27,7 +27,7 @@ Friend Class PrintFormatProps
     ''' Defaults must be registered before SetUpGroup runs, because SetUpGroup only visits entries
     ''' already in the dictionaries.
     ''' </summary>
-    Friend Sub Setup(ByVal tbGeneral As RENVEVIATab, ByVal tbPipe As RENVEVIATab, ByVal tbJunction As RENVEVIATab, ByVal tbSpecial As RENVEVIATab, ByVal input As Boolean)
+    Friend Sub Setup(ByVal tbGeneral As AFTTab, ByVal tbPipe As AFTTab, ByVal tbJunction As AFTTab, ByVal tbSpecial As AFTTab, ByVal input As Boolean)
 
         If input Then
             Set_DefaultSelection_Input()
@@ -45,7 +45,7 @@ Friend Class PrintFormatProps
     ''' Show is recomputed from scratch on each call, so an entry whose page has disappeared is
     ''' hidden again.
     ''' </summary>
-    Friend Sub SetUpGroup(ByVal tab As RENVEVIATab, ByVal d As Dictionary(Of String, PrintInfo), ByVal defdisplay As Dictionary(Of String, Boolean))
+    Friend Sub SetUpGroup(ByVal tab As AFTTab, ByVal d As Dictionary(Of String, PrintInfo), ByVal defdisplay As Dictionary(Of String, Boolean))
         For Each pi In d.Values
             pi.Show = False
             ' Page-based entries match the page Name with underscores turned into spaces and then
@@ -53,7 +53,7 @@ Friend Class PrintFormatProps
             ' while the tab control is visible.
             If pi.ShowBasedOnTab Then
                 If tab.Visible Then
-                    For Each tb As RENVEVIATabPage In tab.TabPages
+                    For Each tb As AFTTabPage In tab.TabPages
                         If pi.Text = tb.Name.Replace("_", " ").Trim Then
                             pi.Show = True
                             pi.TabPage = tb
@@ -83,7 +83,7 @@ Friend Class PrintFormatProps
                 Else
                     ' Entries not based on a page match the visible page Text instead of its Name,
                     ' and the tab's visibility is not checked here.
-                    For Each tb As RENVEVIATabPage In tab.TabPages
+                    For Each tb As AFTTabPage In tab.TabPages
                         If tb.Text = pi.Text Then
                             pi.Show = True
                             pi.TabPage = tb
@@ -132,7 +132,7 @@ Friend Class PrintFormatProps
         ' The exit only skips the junction-page loop, because the fixed entries above are already
         ' registered.
         If FORMInput Is Nothing Then Exit Sub
-        For Each tb As RENVEVIATabPage In FORMInput.TAB_MDJunctions.TabPages
+        For Each tb As AFTTabPage In FORMInput.TAB_MDJunctions.TabPages
             ' One entry per junction input page. The key is the page name and the text is that
             ' name with spaces, so SetUpGroup's name match finds it again.
             Set_DefaultSelection(Junction, tb.Name, New PrintInfo(tb.Name.Replace("_", " "), True, True, True, Nothing))
@@ -213,7 +213,7 @@ Friend Class PrintFormatProps
         isn = 8
         Dim jlen As Integer = 29 + isn
         If FORMOutput Is Nothing Then Exit Sub
-        For Each tb As RENVEVIATabPage In FORMOutput.TAB_JunctionOutput.TabPages
+        For Each tb As AFTTabPage In FORMOutput.TAB_JunctionOutput.TabPages
             Set_DefaultSelection(Junction, tb.Name, New PrintInfo(tb.Name.Replace("_", " "), True, False, False, Nothing))
         Next
     End Sub

@@ -211,7 +211,7 @@ Partial Friend Class CaesarIIForceFileForm
         '*** time units ***
         LoadUnitsInCombo(Me.CMB_TimeUnits, 24)
         OK = Change_ComboBox_ListIndex(Me.CMB_TimeUnits, ComponentData.ParameterData.PreferredUnits(24), False, False, False)
-        LBL_TimeStepSizeHeader.Text = "Time Step Size (" & CMB_TimeUnits.RENVEVIAListSelectedNameDisplayText() & "):"
+        LBL_TimeStepSizeHeader.Text = "Time Step Size (" & CMB_TimeUnits.AFTListSelectedNameDisplayText() & "):"
         LBL_TimeStepSize.Text = FormatStandard(ComponentData.SectioningData.TimeStep * Convert_From_seconds(CMB_TimeUnits.Text), True)
 
         LBL_TransientControlFrequency.Text = "Transient Output Frequency:" & vbNewLine & "(From Transient Control)"
@@ -230,14 +230,14 @@ Partial Friend Class CaesarIIForceFileForm
             ' AutoPIPE gets exactly one force unit, lbf, and one time unit, seconds.
             Case "AutoPIPE" & Convert.ToChar(174)
                 CMB_OutputForceUnits.BindStart()
-                CMB_OutputForceUnits.RENVEVIAListAdd(GetCustomDisplayUnit(36, "lbf"), "lbf", 1)
+                CMB_OutputForceUnits.AFTListAdd(GetCustomDisplayUnit(36, "lbf"), "lbf", 1)
                 CMB_OutputForceUnits.BindEnd()
-                CMB_OutputForceUnits.SelectedItem = CMB_OutputForceUnits.RENVEVIAList(0)
+                CMB_OutputForceUnits.SelectedItem = CMB_OutputForceUnits.AFTList(0)
 
                 CMB_OutputTimeUnits.BindStart()
-                CMB_OutputTimeUnits.RENVEVIAListAdd(GetCustomDisplayUnit(24, "seconds"), "seconds", 1)
+                CMB_OutputTimeUnits.AFTListAdd(GetCustomDisplayUnit(24, "seconds"), "seconds", 1)
                 CMB_OutputTimeUnits.BindEnd()
-                CMB_OutputTimeUnits.SelectedItem = CMB_OutputTimeUnits.RENVEVIAList(0)
+                CMB_OutputTimeUnits.SelectedItem = CMB_OutputTimeUnits.AFTList(0)
 
             Case "CAESAR II" & Convert.ToChar(174), "TRIFLEX" & Convert.ToChar(174), "ROHR2" & Convert.ToChar(174)
                 ' The other programs get the full unit lists, starting from the preferred force
@@ -328,13 +328,13 @@ Partial Friend Class CaesarIIForceFileForm
         If ComponentData.TransientControl.CavitationModel > 0 AndAlso ForceSetManager.NumberofForceSets > 0 AndAlso MessageManager.GetAllMessages(MessageMgr.messageTypeEnum.PipeUnreliableForceCalcs).Count > 0 Then
             With LST_ForceWarnings
                 ' The WARNINGS header is added only if the list is still empty.
-                If .RENVEVIAList.Count = 0 Then
-                    .RENVEVIAListAdd("WARNINGS", -1)
+                If .AFTList.Count = 0 Then
+                    .AFTListAdd("WARNINGS", -1)
                 End If
-                .RENVEVIAListAdd("", -1)
-                .RENVEVIAListAdd("Pipe force calculations are not reliable", -1)
-                .RENVEVIAListAdd("when cavitation occurs during the simulation", -1)
-                .RENVEVIAListAdd("as occurred in this simulation", -1)
+                .AFTListAdd("", -1)
+                .AFTListAdd("Pipe force calculations are not reliable", -1)
+                .AFTListAdd("when cavitation occurs during the simulation", -1)
+                .AFTListAdd("as occurred in this simulation", -1)
                 .Visible = True
                 CMD_ForceWarningHelp.Visible = True
             End With

@@ -70,9 +70,9 @@ Partial Friend Class CaesarIIForceFileForm
                 .Enabled = False
                 With LST_ForceWarnings
                     ' A blank line separates these messages from any warnings already in the list.
-                    If .RENVEVIAList.Count > 0 Then .RENVEVIAListAdd("", -1)
-                    .RENVEVIAListAdd("No Force Set Data is currently available.", -1)
-                    .RENVEVIAListAdd("Enter Force Set data in the Transient Control window.", -1)
+                    If .AFTList.Count > 0 Then .AFTListAdd("", -1)
+                    .AFTListAdd("No Force Set Data is currently available.", -1)
+                    .AFTListAdd("Enter Force Set data in the Transient Control window.", -1)
                     .Visible = True
                     CMD_ForceWarningHelp.Visible = True
                 End With
@@ -80,10 +80,10 @@ Partial Friend Class CaesarIIForceFileForm
                     With LST_ForceWarnings
                         ' The WARNINGS heading is added only when the list is still empty, so
                         ' earlier entries never get a second heading.
-                        If .RENVEVIAList.Count = 0 Then .RENVEVIAListAdd("WARNINGS", -1)
-                        .RENVEVIAListAdd("", -1)
-                        .RENVEVIAListAdd("Transient Forces are calculated assuming a constant density.", -1)
-                        .RENVEVIAListAdd("This may not be a valid assumption for variable density models.", -1)
+                        If .AFTList.Count = 0 Then .AFTListAdd("WARNINGS", -1)
+                        .AFTListAdd("", -1)
+                        .AFTListAdd("Transient Forces are calculated assuming a constant density.", -1)
+                        .AFTListAdd("This may not be a valid assumption for variable density models.", -1)
                         .Visible = True
                         CMD_ForceWarningHelp.Visible = True
                     End With
@@ -91,10 +91,10 @@ Partial Friend Class CaesarIIForceFileForm
             Else
                 If ComponentData.SystemData.VariableProperties = 1 Then
                     With LST_ForceWarnings
-                        If .RENVEVIAList.Count = 0 Then .RENVEVIAListAdd("WARNINGS", -1)
-                        .RENVEVIAListAdd("", -1)
-                        .RENVEVIAListAdd("Transient Forces are calculated assuming a constant density.", -1)
-                        .RENVEVIAListAdd("This may not be a valid assumption for variable density models.", -1)
+                        If .AFTList.Count = 0 Then .AFTListAdd("WARNINGS", -1)
+                        .AFTListAdd("", -1)
+                        .AFTListAdd("Transient Forces are calculated assuming a constant density.", -1)
+                        .AFTListAdd("This may not be a valid assumption for variable density models.", -1)
                         .Visible = True
                         CMD_ForceWarningHelp.Visible = True
                     End With

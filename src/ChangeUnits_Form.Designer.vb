@@ -19,7 +19,7 @@ Partial Class ChangeUnits_Form
 	Private components As System.ComponentModel.IContainer
 	Public ToolTip1 As System.Windows.Forms.ToolTip
 	Public WithEvents BTN_UsePreferred As System.Windows.Forms.Button
-	Public WithEvents LST_Units As RENVEVIAListBox
+	Public WithEvents LST_Units As AFTListBox
 	Public WithEvents BTN_Cancel As System.Windows.Forms.Button
 	Public WithEvents BTN_OK As System.Windows.Forms.Button
 	Public WithEvents LBL_Description As System.Windows.Forms.Label
@@ -35,7 +35,7 @@ Partial Class ChangeUnits_Form
         Me.BTN_OK = New System.Windows.Forms.Button()
         Me.LBL_Description = New System.Windows.Forms.Label()
         Me.LBL_Grid = New System.Windows.Forms.Label()
-        Me.LST_Units = New CodeBase.RENVEVIAListBox()
+        Me.LST_Units = New CodeBase.AFTListBox()
         Me.SuspendLayout()
         '
         'BTN_UsePreferred

@@ -1206,13 +1206,13 @@ Friend Class ChangeUnits_Form
                 SizingUnitFamily = UnitFamily(22)
 
                 For k As Integer = 1 To UnitFamily(22).NumUnits
-                    LST_Units.RENVEVIAListAdd(SizingUnitFamily.UnitType(k).AlternateUnit, k)
+                    LST_Units.AFTListAdd(SizingUnitFamily.UnitType(k).AlternateUnit, k)
                 Next k
 
             ElseIf ObjType = 0 Then
                 SizingUnitFamily = UnitFamily(35)
                 For k As Integer = 1 To UnitFamily(35).NumUnits
-                    LST_Units.RENVEVIAListAdd(SizingUnitFamily.UnitType(k).AlternateUnit, k)
+                    LST_Units.AFTListAdd(SizingUnitFamily.UnitType(k).AlternateUnit, k)
                 Next k
 
             End If

@@ -222,7 +222,7 @@ Partial Public Class CheckValveForceBalance_Form
             ' appended and carries its index in the torque family.
             For Index = 1 To UnitFamily(UnitFamilies.TORQUE).NumUnits
                 If .UnitType(Index).Status = UnitsTypeEnum.UnitUsed Then
-                    Me.CMB_SpringConstantUnits.RENVEVIAListAdd(.UnitType(Index).AlternateUnit & "/deg", _
+                    Me.CMB_SpringConstantUnits.AFTListAdd(.UnitType(Index).AlternateUnit & "/deg", _
                                                       .UnitType(Index).Name & "/deg", Index)
                 End If
             Next Index
@@ -233,19 +233,19 @@ Partial Public Class CheckValveForceBalance_Form
         Index = -1
         ' The spring unit is chosen by fallback: first the preferred torque unit per degree, then
         ' the unit-system entry, then the first entry. An empty list leaves nothing selected.
-        Index = Me.CMB_SpringConstantUnits.RENVEVIAListGetIndex(ComponentData.ParameterData.PreferredUnits(UnitFamilies.TORQUE) & "/deg")
+        Index = Me.CMB_SpringConstantUnits.AFTListGetIndex(ComponentData.ParameterData.PreferredUnits(UnitFamilies.TORQUE) & "/deg")
 
         If Not Index < 0 Then
-            Me.CMB_SpringConstantUnits.SelectedItem = Me.CMB_SpringConstantUnits.RENVEVIAList.Item(Index)
+            Me.CMB_SpringConstantUnits.SelectedItem = Me.CMB_SpringConstantUnits.AFTList.Item(Index)
         Else
 
-            Index = Me.CMB_SpringConstantUnits.RENVEVIAListGetIndex(UnitFamily(UnitFamilies.TORQUE).Item(ComponentData.ParameterData.UnitSystem))
+            Index = Me.CMB_SpringConstantUnits.AFTListGetIndex(UnitFamily(UnitFamilies.TORQUE).Item(ComponentData.ParameterData.UnitSystem))
             If Not Index < 0 Then
-                Me.CMB_SpringConstantUnits.SelectedItem = Me.CMB_SpringConstantUnits.RENVEVIAList.Item(Index)
+                Me.CMB_SpringConstantUnits.SelectedItem = Me.CMB_SpringConstantUnits.AFTList.Item(Index)
             Else
                 'Last choice.
-                If (Me.CMB_SpringConstantUnits.RENVEVIAList.Count > 0) Then
-                    Me.CMB_SpringConstantUnits.SelectedItem = Me.CMB_SpringConstantUnits.RENVEVIAList.Item(0)
+                If (Me.CMB_SpringConstantUnits.AFTList.Count > 0) Then
+                    Me.CMB_SpringConstantUnits.SelectedItem = Me.CMB_SpringConstantUnits.AFTList.Item(0)
                 End If
             End If
         End If
@@ -434,14 +434,14 @@ Partial Public Class CheckValveForceBalance_Form
     End Sub
 
     Private Sub GRP_ValveOrientation_CheckedChanged()
-        If GRP_ValveOrientation.RENVEVIACheckBox.Checked Then
+        If GRP_ValveOrientation.AFTCheckBox.Checked Then
             GRP_ValveOrientation.Height = 100
             OPT_ValveOrientation_Horizontal.Visible = True
-            GRP_ValveOrientation.RENVEVIAText = "Custom Orientation"
+            GRP_ValveOrientation.AFTText = "Custom Orientation"
         Else
             GRP_ValveOrientation.Height = 24
             OPT_ValveOrientation_Horizontal.Visible = False
-            GRP_ValveOrientation.RENVEVIAText = "Custom Orientation (Horizontal Default)"
+            GRP_ValveOrientation.AFTText = "Custom Orientation (Horizontal Default)"
         End If
         UpdateValvePicture()
         ' Toggling the group in either direction resets the orientation to Horizontal and disables

@@ -37,7 +37,7 @@ Partial Public Class CheckValveForceBalance_Form
     Public WithEvents OPT_SwingCheck As System.Windows.Forms.RadioButton
     Public WithEvents TXT_DiskInertia As System.Windows.Forms.TextBox
     Public WithEvents LBL_DiskInertia As System.Windows.Forms.Label
-    Friend WithEvents GRP_ValveOrientation As RENVEVIACheckedGroupBox
+    Friend WithEvents GRP_ValveOrientation As AFTCheckedGroupBox
     Public WithEvents TXT_FluidMass_User As System.Windows.Forms.TextBox
     Public WithEvents OPT_FluidMass_User As System.Windows.Forms.RadioButton
     Friend WithEvents CHK_SwingIncludeSpring As System.Windows.Forms.CheckBox
@@ -326,7 +326,7 @@ Partial Public Class CheckValveForceBalance_Form
         End If
 
         'Check user specified orientation angle
-        If GRP_ValveOrientation.RENVEVIAChecked AndAlso OPT_ValveOrientation_SpecifyAngle.Checked AndAlso CMB_ValveOrientationAngle.Text.Length > 0 Then
+        If GRP_ValveOrientation.AFTChecked AndAlso OPT_ValveOrientation_SpecifyAngle.Checked AndAlso CMB_ValveOrientationAngle.Text.Length > 0 Then
             ' The orientation angle is read from the combo box text and must lie in 0 to 90
             ' inclusive. It is checked only when the orientation group is enabled and the
             ' user-specified option is chosen.

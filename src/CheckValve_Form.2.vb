@@ -50,7 +50,7 @@ Partial Class CheckValve_Form
 
     Public WithEvents TIM_ButtonFlash As System.Windows.Forms.Timer
     Public WithEvents TXT_Elevation As System.Windows.Forms.TextBox
-    Public WithEvents CMB_ElevationUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_ElevationUnits As AFTUnitComboBox
     Public WithEvents TXT_ElevationOut As System.Windows.Forms.TextBox
     Public WithEvents CHK_ElevationSame As System.Windows.Forms.CheckBox
     Public WithEvents LBL_ElevationIn As System.Windows.Forms.Label
@@ -61,24 +61,24 @@ Partial Class CheckValve_Form
     Public WithEvents LBL_DownstreamPipe As System.Windows.Forms.Label
     Public WithEvents LBL_UpstreamPipe As System.Windows.Forms.Label
     Public WithEvents FRM_Pipes As System.Windows.Forms.GroupBox
-    Public WithEvents CMB_SameAs As RENVEVIAComboBox
+    Public WithEvents CMB_SameAs As AFTComboBox
     Public WithEvents BTN_Jump As System.Windows.Forms.Button
-    Public WithEvents CMB_Name As RENVEVIAComboBox
+    Public WithEvents CMB_Name As AFTComboBox
     Public WithEvents BTN_OK As System.Windows.Forms.Button
     Public WithEvents BTN_Cancel As System.Windows.Forms.Button
     Public WithEvents BTN_Help As System.Windows.Forms.Button
     Public WithEvents TXT_JctNumber As System.Windows.Forms.TextBox
-    Public WithEvents CMB_CustomList As RENVEVIAComboBox
+    Public WithEvents CMB_CustomList As AFTComboBox
     Public WithEvents TXT_CloseVelocity As System.Windows.Forms.TextBox
-    Public WithEvents CMB_CloseVelocityUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_CloseVelocityUnits As AFTUnitComboBox
     Public WithEvents FRM_CloseVelocity As System.Windows.Forms.GroupBox
-    Public WithEvents CMB_RestrictedAreaUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_RestrictedAreaUnits As AFTUnitComboBox
     Public WithEvents TXT_RestrictedArea As System.Windows.Forms.TextBox
     Public WithEvents FRM_RestrictedArea As System.Windows.Forms.GroupBox
     Public WithEvents TXT_FD As System.Windows.Forms.TextBox
     Public WithEvents TXT_FL As System.Windows.Forms.TextBox
     Public WithEvents TXT_xt As System.Windows.Forms.TextBox
-    Public WithEvents CMB_IDUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_IDUnits As AFTUnitComboBox
     Public WithEvents TXT_ID As System.Windows.Forms.TextBox
     Public WithEvents BTN_IDInfo As System.Windows.Forms.Button
     Public WithEvents BTN_FDInfo As System.Windows.Forms.Button
@@ -86,13 +86,13 @@ Partial Class CheckValve_Form
     Public WithEvents BTN_CVGuide As System.Windows.Forms.Button
     Public WithEvents OPT_DeltaPressureType_Head As System.Windows.Forms.RadioButton
     Public WithEvents OPT_DeltaPressureType_Pressure As System.Windows.Forms.RadioButton
-    Public WithEvents CMB_DeltaPressureUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_DeltaPressureUnits As AFTUnitComboBox
     Public WithEvents TXT_DeltaPressure As System.Windows.Forms.TextBox
     Public WithEvents LBL_DeltaPressure As System.Windows.Forms.Label
     Public WithEvents FRM_DeltaPressure As System.Windows.Forms.GroupBox
-    Public WithEvents CMB_BaseAreaType As RENVEVIAComboBox
+    Public WithEvents CMB_BaseAreaType As AFTComboBox
     Public WithEvents TXT_UserBaseArea As System.Windows.Forms.TextBox
-    Public WithEvents CMB_UserBaseAreaUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_UserBaseAreaUnits As AFTUnitComboBox
     Public WithEvents FRM_BaseAreaType As System.Windows.Forms.GroupBox
     Public WithEvents TXT_Loss As System.Windows.Forms.TextBox
     Public WithEvents BTN_CVInfo As System.Windows.Forms.Button

@@ -6,19 +6,19 @@ Partial Class CheckValve_Form
     Friend WithEvents mClear As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mImport As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mCopy As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents GRA_Curve As CodeBase.RENVEVIAGraph
+    Friend WithEvents GRA_Curve As CodeBase.AFTGraph
     Friend WithEvents TXT_BaseArea As System.Windows.Forms.TextBox
     Public WithEvents OPT_Loss_KvConstant As System.Windows.Forms.RadioButton
     Friend WithEvents CHK_AllowReopen As System.Windows.Forms.CheckBox
     Friend WithEvents mAddTime As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents TAB_DesignAlerts As CodeBase.RENVEVIATabPage
+    Friend WithEvents TAB_DesignAlerts As CodeBase.AFTTabPage
     Public WithEvents _FRM_DesignAlerts As System.Windows.Forms.Panel
     Public WithEvents Label3 As System.Windows.Forms.Label
     Public WithEvents BTN_DAInvert As System.Windows.Forms.Button
     Public WithEvents BTN_DAAll As System.Windows.Forms.Button
     Public WithEvents BTN_DANone As System.Windows.Forms.Button
     Public WithEvents BTN_DAManager As System.Windows.Forms.Button
-    Public WithEvents LST_DesignAlerts As RENVEVIACheckedListBox
+    Public WithEvents LST_DesignAlerts As AFTCheckedListBox
     Friend WithEvents mCvVsTime As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents OPT_ForceBalance As System.Windows.Forms.RadioButton
     Public WithEvents OPT_UserSpecFluidVel As System.Windows.Forms.RadioButton
@@ -28,7 +28,7 @@ Partial Class CheckValve_Form
     Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents mChangeMaxDataPoints As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FRM_LossValues As System.Windows.Forms.Panel
-    Friend WithEvents TAB_InertiaModel As RENVEVIATabPage
+    Friend WithEvents TAB_InertiaModel As AFTTabPage
     Public WithEvents FRM_ValveCvData As GroupBox
     Public WithEvents BTN_ShowCVThetaGraph As Button
     Public WithEvents GRD_CvVsTheta As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
@@ -42,22 +42,22 @@ Partial Class CheckValve_Form
     Friend WithEvents CMB_ValveOrientationAngle As ComboBox
     Friend WithEvents PIC_ValveOrientationAngle As PictureBox
     Public WithEvents LBL_ValveOrientationAngle As Label
-    Public WithEvents CMB_ValveClosedTorqueUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_ValveClosedTorqueUnits As AFTUnitComboBox
     Friend WithEvents PIC_CheckValveDiagram As PictureBox
     Public WithEvents TXT_FullyClosedAngle As TextBox
-    Public WithEvents CMB_SpringConstantUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SpringConstantUnits As AFTUnitComboBox
     Public WithEvents LBL_FullyClosedAngle As Label
     Public WithEvents LBL_SpringConstant As Label
     Public WithEvents TXT_FullyOpenAngle As TextBox
     Public WithEvents TXT_SpringConstant As TextBox
     Public WithEvents TXT_ValveClosedTorque As TextBox
     Public WithEvents LBL_ValveClosedTorque As Label
-    Public WithEvents CMB_DiskInertiaUnits As RENVEVIAUnitComboBox
-    Public WithEvents CMB_DiskAreaUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_DiskInertiaUnits As AFTUnitComboBox
+    Public WithEvents CMB_DiskAreaUnits As AFTUnitComboBox
     Public WithEvents LBL_DiskInertia As Label
-    Public WithEvents CMB_LengthToCGUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_LengthToCGUnits As AFTUnitComboBox
     Public WithEvents TXT_DiskInertia As TextBox
-    Public WithEvents CMB_DiskWeightUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_DiskWeightUnits As AFTUnitComboBox
     Public WithEvents TXT_DiskArea As TextBox
     Public WithEvents LBL_DiskArea As Label
     Public WithEvents TXT_DiskWeight As TextBox

@@ -179,10 +179,10 @@ Partial Friend Class CheckValve_Form
         If String.IsNullOrEmpty(Text) Then
             Exit Sub
         ElseIf Text = "Parent Junction Data" And CMB_SameAs.SelectedIndex = 0 Then
-            OtherJctIndex = CMB_SameAs.RENVEVIAListSelectedValue
+            OtherJctIndex = CMB_SameAs.AFTListSelectedValue
             Call CopyOtherJct(OtherJctIndex, 0, True)
         Else
-            OtherJctIndex = CMB_SameAs.RENVEVIAListSelectedValue
+            OtherJctIndex = CMB_SameAs.AFTListSelectedValue
             OtherJctTag = JctObj(OtherJctIndex).Number
 
             If OtherJctIndex = CurrentJctIndex Then Exit Sub
@@ -420,7 +420,7 @@ Partial Friend Class CheckValve_Form
         ' The size check applies only to dimensional performance data together with the estimated
         ' fluid velocity option.
         If Me.OPT_PerfData_Dim.Checked = True AndAlso Me.OPT_EstimateFluidVel.Checked Then
-            Dim ValveTypeName As String = Me.CMB_DynPerformance.RENVEVIAListSelectedNameText
+            Dim ValveTypeName As String = Me.CMB_DynPerformance.AFTListSelectedNameText
             ' Option Compare Text makes these Select Case matches ignore case, but the list names
             ' must otherwise match exactly. Any other name counts as dimensionless and is never
             ' size-checked.

@@ -49,7 +49,7 @@ Partial Class CheckpointForm
         Me.LBL_ReferenceInfo = New DevExpress.XtraEditors.LabelControl()
         Me.LayoutControlItem12 = New DevExpress.XtraLayout.LayoutControlItem()
         Me.EmptySpaceItem3 = New DevExpress.XtraLayout.EmptySpaceItem()
-        Me.CMB_TimeUnits = New CodeBase.RENVEVIAUnitComboBox()
+        Me.CMB_TimeUnits = New CodeBase.AFTUnitComboBox()
         Me.LayoutControlItem4 = New DevExpress.XtraLayout.LayoutControlItem()
         CType(Me.LayoutControl1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.LayoutControl1.SuspendLayout()
@@ -432,7 +432,7 @@ Partial Class CheckpointForm
     Friend WithEvents LayoutControl1 As DevExpress.XtraLayout.LayoutControl
     Friend WithEvents LBL_CheckpointFileName As DevExpress.XtraEditors.LabelControl
     Friend WithEvents LBL_OutputFileName As DevExpress.XtraEditors.LabelControl
-    Public WithEvents CMB_TimeUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_TimeUnits As AFTUnitComboBox
     Public WithEvents TXT_StopTime As TextBox
     Friend WithEvents LBL_StopAt As DevExpress.XtraEditors.LabelControl
     Friend WithEvents LST_Checkpoints As ListBox

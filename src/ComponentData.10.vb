@@ -336,7 +336,7 @@ Partial Module ComponentData
     ''' Units are tried in order: InputUnits, then PreferredUnits(0), then PreferredUnits(6). The
     ''' first entry found in the list is selected.
     ''' </summary>
-    Public Sub SetListIndexToUnits(ByRef ListBox As RENVEVIAComboBox, ByRef InputUnits As String)
+    Public Sub SetListIndexToUnits(ByRef ListBox As AFTComboBox, ByRef InputUnits As String)
         'use for converting ComboBoxes that contain units
         If CommonControls.Change_ComboBox_ListIndex(ListBox, InputUnits, False, False, False) Then
             ' Do nothing
@@ -347,7 +347,7 @@ Partial Module ComponentData
         End If
     End Sub
 
-    Public Sub SetListIndexToUnits(ByRef ListBox As RENVEVIAUnitComboBox, ByRef InputUnits As String)
+    Public Sub SetListIndexToUnits(ByRef ListBox As AFTUnitComboBox, ByRef InputUnits As String)
         'use for converting ComboBoxes that contain units
         If CommonControls.Change_ComboBox_ListIndex(ListBox, InputUnits, False, False, False) Then
             ' Do nothing

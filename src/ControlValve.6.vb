@@ -246,12 +246,12 @@ Partial Friend Class ControlValve
         JctTypeMDParamIsSelected = (MDParamIndex(iMDParam) > 0)
     End Function
 
-    Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As RENVEVIACheckedListBox)
+    Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As AFTCheckedListBox)
         With LocalList
-            For i As Integer = 0 To .RENVEVIAList.Count - 1
+            For i As Integer = 0 To .AFTList.Count - 1
                 ' The check box state follows the stored selection. The list is 0-based, and each
                 ' item's Value is the parameter code looked up in the 1-based array.
-                .SetItemChecked(i, JctTypeMDParamIsSelected(LocalList.RENVEVIAList.Item(i).Value))
+                .SetItemChecked(i, JctTypeMDParamIsSelected(LocalList.AFTList.Item(i).Value))
             Next
         End With
     End Sub

@@ -49,7 +49,7 @@ Partial Class CreateForceSet_Form
         Me.TXT_ReadOnly = New System.Windows.Forms.TextBox()
         Me.CHK_IncludeAppendedText = New System.Windows.Forms.CheckBox()
         Me.LBL_ExampleHeader = New System.Windows.Forms.Label()
-        Me.RENVEVIA_ToolTip = New RENVEVIAToolTip()
+        Me.RENVEVIA_ToolTip = New AFTToolTip()
         Me.OPT_UseJctNames = New System.Windows.Forms.RadioButton()
         Me.SeparatorControl2 = New DevExpress.XtraEditors.SeparatorControl()
         Me.BTN_Help = New System.Windows.Forms.Button()
@@ -530,7 +530,7 @@ Partial Class CreateForceSet_Form
     Friend WithEvents TXT_ReadOnly As System.Windows.Forms.TextBox
     Friend WithEvents CHK_IncludeAppendedText As System.Windows.Forms.CheckBox
     Friend WithEvents LBL_ExampleHeader As System.Windows.Forms.Label
-    Friend WithEvents RENVEVIA_ToolTip As RENVEVIAToolTip
+    Friend WithEvents RENVEVIA_ToolTip As AFTToolTip
     Friend WithEvents SeparatorControl2 As DevExpress.XtraEditors.SeparatorControl
     Friend WithEvents BTN_Help As System.Windows.Forms.Button
     Friend WithEvents FRM_ForceSetName As System.Windows.Forms.GroupBox

@@ -6,7 +6,7 @@ Imports C1.Win.C1FlexGrid.Classic
 Partial Friend Class CurveFit_Form
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents CMB_UserRefDensityUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_UserRefDensityUnits As AFTUnitComboBox
 
     Friend Sub XferJctDataFromForm(ByRef SourceForm As Junction_Mod.iSpecWinCurveData)
 
@@ -134,7 +134,7 @@ Partial Friend Class CurveFit_Form
                             ElseIf (ColYRawDataIndex(YIndex) = 0) And (ColDependantType(YIndex) = colDependantTypeEnum.colIndependantX) Then
                                 ' Only selection 0 converts the grid unit. Selections 1 and 2
                                 ' store a fixed "Percent".
-                                Select Case CMB_FluidPropertyIndependentVariable.RENVEVIAListSelectedValue()
+                                Select Case CMB_FluidPropertyIndependentVariable.AFTListSelectedValue()
                                     Case 0
                                         .XUnits = GetRENVEVIAInternalUnit(7, GRD_Data.Cell(CellPropertySettings.flexcpText, 2, YIndex))
                                     Case 1

@@ -1,7 +1,7 @@
 Partial Friend Class CurveFit_Form
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents CMB_MaterialDensityUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_MaterialDensityUnits As AFTUnitComboBox
 
 #Region "Special Property Procedures"
 

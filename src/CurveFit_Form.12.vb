@@ -96,7 +96,7 @@ Partial Friend Class CurveFit_Form
         ReDim ColDone(GRD_Data.Cols - 1)
 
         'For each parameter selected, fit data of degree indicated by combo box.
-        For Each itmLstBox As RENVEVIAListItem In LST_CurveFitComponents.CheckedItems
+        For Each itmLstBox As AFTListItem In LST_CurveFitComponents.CheckedItems
 
             'Output parameter to be fit to stream
             ListNdx = itmLstBox.Value

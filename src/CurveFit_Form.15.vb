@@ -581,7 +581,7 @@ Partial Friend Class CurveFit_Form
                     ' back the tab the user was on and returns. The rows are only transferred on a
                     ' later accept, once the fit has moved the status off statusEditing. The graph
                     ' is not suppressed here, unlike the other usage types.
-                    Dim OriginalTab As AFT.AFTTabPage = TAB_Data.SelectedTab
+                    Dim OriginalTab As AFTTabPage = TAB_Data.SelectedTab
                     BTN_PerformCurveFit_Click(BTN_PerformCurveFit, New System.EventArgs())
                     TAB_Data.SelectedTab = OriginalTab
                     Exit Sub

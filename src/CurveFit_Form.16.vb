@@ -325,17 +325,17 @@ ErrorHandler:
                 ElseIf ColDataType(2) = colDataTypeEnum.colDataTypeCvVariable Then
                     ' These branches read the selected list item, so an item must be selected
                     ' before this runs.
-                    With CType(LST_CurveFitType.SelectedItem, RENVEVIAListItem)
+                    With CType(LST_CurveFitType.SelectedItem, AFTListItem)
                         ' Cv and Kv pass fixed codes in place of FlowType and shift PressureType
                         ' to the first argument.
                         Call LoadEqnImage(PressureType, 4, .Value, CInteger(CMB_CurveOrder.Text, False), False, Me.IMG_Equation)
                     End With
                 ElseIf ColDataType(2) = colDataTypeEnum.colDataTypeKvVariable Then
-                    With CType(LST_CurveFitType.SelectedItem, RENVEVIAListItem)
+                    With CType(LST_CurveFitType.SelectedItem, AFTListItem)
                         Call LoadEqnImage(PressureType, 5, .Value, CInteger(CMB_CurveOrder.Text, False), False, Me.IMG_Equation)
                     End With
                 Else
-                    With CType(LST_CurveFitType.SelectedItem, RENVEVIAListItem)
+                    With CType(LST_CurveFitType.SelectedItem, AFTListItem)
                         Call LoadEqnImage(FlowType, PressureType, .Value, CInteger(CMB_CurveOrder.Text, False), False, Me.IMG_Equation)
                     End With
                 End If

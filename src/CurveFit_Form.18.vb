@@ -475,14 +475,14 @@ Partial Friend Class CurveFit_Form
                     ' passes the check. List positions 0 and 1 line up with units 3 and 4 only
                     ' when both are added.
                     For CurrentUnits As Integer = 3 To 4
-                        If .UnitType(CurrentUnits).Status = RENVEVIA.Unit.UnitStatus.NotInDemo Then CMB_RefInletTemperatureUnits.RENVEVIAListAdd(.UnitType(CurrentUnits).AlternateUnit, .UnitType(CurrentUnits).Name, CurrentUnits)
+                        If .UnitType(CurrentUnits).Status = RENVEVIA.Unit.UnitStatus.NotInDemo Then CMB_RefInletTemperatureUnits.AFTListAdd(.UnitType(CurrentUnits).AlternateUnit, .UnitType(CurrentUnits).Name, CurrentUnits)
                     Next
                 End With
                 CMB_RefInletTemperatureUnits.BindEnd()
                 If Units_Mod.IsMetricDefaultUnits() Then
-                    CMB_RefInletTemperatureUnits.SelectedItem = CMB_RefInletTemperatureUnits.RENVEVIAList(0)
+                    CMB_RefInletTemperatureUnits.SelectedItem = CMB_RefInletTemperatureUnits.AFTList(0)
                 Else
-                    CMB_RefInletTemperatureUnits.SelectedItem = CMB_RefInletTemperatureUnits.RENVEVIAList(1)
+                    CMB_RefInletTemperatureUnits.SelectedItem = CMB_RefInletTemperatureUnits.AFTList(1)
                 End If
             Else
                 Call Units_Mod.Load_Pressure_Units(Me.CMB_RefInletPressureUnits)
@@ -503,8 +503,8 @@ Partial Friend Class CurveFit_Form
                         OPT_UserSpecifiedInletConditions.Checked = True
                         TXT_RefInletPressure.Text = FormJctObj.SpecificJunctionType.RefInletStaticPressure
                         TXT_RefInletTemperature.Text = FormJctObj.SpecificJunctionType.RefInletStaticTemperature
-                        Me.CMB_RefInletPressureUnits.RENVEVIAListSetSelectedItem(FormJctObj.SpecificJunctionType.RefInletStaticPressureUnits)
-                        Me.CMB_RefInletTemperatureUnits.RENVEVIAListSetSelectedItem(FormJctObj.SpecificJunctionType.RefInletStaticTemperatureUnits)
+                        Me.CMB_RefInletPressureUnits.AFTListSetSelectedItem(FormJctObj.SpecificJunctionType.RefInletStaticPressureUnits)
+                        Me.CMB_RefInletTemperatureUnits.AFTListSetSelectedItem(FormJctObj.SpecificJunctionType.RefInletStaticTemperatureUnits)
                 End Select
             ElseIf PressureType = pressuretypeEnum.pressurecompressionratio Then
 
@@ -518,7 +518,7 @@ Partial Friend Class CurveFit_Form
                 ' and combos keep what the unit loaders left.
                 If UnitsExist(.RefInletPressureUnits) Then
                     TXT_RefInletPressure.Text = .RefInletPressure
-                    CMB_RefInletPressureUnits.RENVEVIAListSetSelectedItem(.RefInletPressureUnits, True)
+                    CMB_RefInletPressureUnits.AFTListSetSelectedItem(.RefInletPressureUnits, True)
                 End If
 
                 LBL_RefInletTemperature.Text = "Inlet Stagnation Temperature"
@@ -530,7 +530,7 @@ Partial Friend Class CurveFit_Form
 
                 If UnitsExist(.RefInletTemperatureUnits) Then
                     TXT_RefInletTemperature.Text = .RefInletTemperature
-                    CMB_RefInletTemperatureUnits.RENVEVIAListSetSelectedItem(.RefInletTemperatureUnits, True)
+                    CMB_RefInletTemperatureUnits.AFTListSetSelectedItem(.RefInletTemperatureUnits, True)
                 End If
             Else
                 'PAT case always uses density correction option but NONE option is not shown
@@ -547,7 +547,7 @@ Partial Friend Class CurveFit_Form
                         Case refdensityEnum.UserSpecified
                             OPT_UserSpecified.Checked = True
                             TXT_UserRefDensity.Text = FormJctObj.SpecificJunctionType.RefDensityUserValue
-                            CMB_UserRefDensityUnits.RENVEVIAListSetSelectedItem(FormJctObj.SpecificJunctionType.RefDensityUserUnits)
+                            CMB_UserRefDensityUnits.AFTListSetSelectedItem(FormJctObj.SpecificJunctionType.RefDensityUserUnits)
                     End Select
                 End If
             End If

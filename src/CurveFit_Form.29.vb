@@ -173,9 +173,9 @@ Partial Friend Class CurveFit_Form
     Private Sub CMB_MeshDataType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CMB_MeshDataType.SelectedIndexChanged
 
         ' List positions 0 and 1 both mean a specification. They are mapped through
-        ' RENVEVIAListGetIndex rather than compared as raw SelectedIndex values.
-        If CMB_MeshDataType.SelectedIndex = CMB_MeshDataType.RENVEVIAListGetIndex(0) Or
-            CMB_MeshDataType.SelectedIndex = CMB_MeshDataType.RENVEVIAListGetIndex(1) Then     'using specification
+        ' AFTListGetIndex rather than compared as raw SelectedIndex values.
+        If CMB_MeshDataType.SelectedIndex = CMB_MeshDataType.AFTListGetIndex(0) Or
+            CMB_MeshDataType.SelectedIndex = CMB_MeshDataType.AFTListGetIndex(1) Then     'using specification
 
             LBL_D50.Enabled = True
             LBL_D85.Enabled = True
@@ -188,7 +188,7 @@ Partial Friend Class CurveFit_Form
             Call EnableTextBox(TXT_D100, False, False, False)
             CMB_D50_Units.Enabled = True
 
-        ElseIf CMB_MeshDataType.SelectedIndex = CMB_MeshDataType.RENVEVIAListGetIndex(2) Then     'using size range table
+        ElseIf CMB_MeshDataType.SelectedIndex = CMB_MeshDataType.AFTListGetIndex(2) Then     'using size range table
             LBL_D50.Enabled = False
             LBL_D85.Enabled = False
             LBL_MaxParticleDiameter.Enabled = False

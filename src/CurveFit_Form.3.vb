@@ -559,7 +559,7 @@ Partial Friend Class CurveFit_Form
 						Tmp.Units(PropNum) = "None"
 					End If
 					If UnitsExist(Tmp.Units(PropNum)) Then
-						Tmp.CurveFitType(PropNum) = LST_CurveFitType.RENVEVIAList(LST_CurveFitType.SelectedIndex).Value
+						Tmp.CurveFitType(PropNum) = LST_CurveFitType.AFTList(LST_CurveFitType.SelectedIndex).Value
 						Select Case Tmp.CurveFitType(PropNum)
 							Case curvefittypeEnum.Polynomial
 								Tmp.NumCurveFitConsts(PropNum) = ColCurveFitConstants(GridCol).NumConstants
@@ -624,7 +624,7 @@ Partial Friend Class CurveFit_Form
 			Tmp.MeshType = MeshTypeEnum.NoMeshData
 			Tmp.SetupMeshData(0)
 		Else
-			If CMB_MeshDataType.SelectedIndex = CMB_MeshDataType.RENVEVIAListGetIndex(DiameterReference.Mass) Then
+			If CMB_MeshDataType.SelectedIndex = CMB_MeshDataType.AFTListGetIndex(DiameterReference.Mass) Then
 				Tmp.MeshType = MeshTypeEnum.MassBased
 				Dim MeshPoints As Integer = 0
 				' MeshPoints becomes the last row whose size cell is filled, so blank rows before
@@ -636,7 +636,7 @@ Partial Friend Class CurveFit_Form
 					End If
 				Next
 				Tmp.SetupMeshData(MeshPoints)
-			ElseIf CMB_MeshDataType.SelectedIndex = CMB_MeshDataType.RENVEVIAListGetIndex(DiameterReference.Sieve) Then
+			ElseIf CMB_MeshDataType.SelectedIndex = CMB_MeshDataType.AFTListGetIndex(DiameterReference.Sieve) Then
 				Tmp.MeshType = MeshTypeEnum.MeshBased
 				Dim MeshPoints As Integer = 0
 				For K = 1 To GRD_MeshData.Rows - 1

@@ -22,7 +22,7 @@ Partial Class CurveFit_Form
         MyBase.Dispose(Disposing)
     End Sub
     Public WithEvents TIM_ButtonFlash As System.Windows.Forms.Timer
-    Public WithEvents CMB_FluidPropertyIndependentVariable As CodeBase.RENVEVIAComboBox
+    Public WithEvents CMB_FluidPropertyIndependentVariable As CodeBase.AFTComboBox
     Public WithEvents TXT_MaxTemp As System.Windows.Forms.TextBox
     Public WithEvents TXT_MinTemp As System.Windows.Forms.TextBox
     Public WithEvents LBL_MaxTemp As System.Windows.Forms.Label
@@ -37,8 +37,8 @@ Partial Class CurveFit_Form
     Public WithEvents BTN_Select_None As System.Windows.Forms.Button
     Public WithEvents BTN_Select_All As System.Windows.Forms.Button
     Public WithEvents BTN_Select_Invert As System.Windows.Forms.Button
-    Public WithEvents LST_CurveFitComponents As CodeBase.RENVEVIACheckedListBox
-    Public WithEvents LST_CurveFitType As CodeBase.RENVEVIAListBox
+    Public WithEvents LST_CurveFitComponents As CodeBase.AFTCheckedListBox
+    Public WithEvents LST_CurveFitType As CodeBase.AFTListBox
     Public WithEvents BTN_PerformCurveFit As System.Windows.Forms.Button
     Public WithEvents LBL_CurveOrder As System.Windows.Forms.Label
     Public WithEvents LBL_CurveFitType As System.Windows.Forms.Label
@@ -49,7 +49,7 @@ Partial Class CurveFit_Form
     Public WithEvents IMG_Equation As System.Windows.Forms.PictureBox
     Public WithEvents LBL_RawData As System.Windows.Forms.Label
     Public WithEvents _FRM_TabFolder_0 As System.Windows.Forms.Panel
-    Public WithEvents TAB_PumpData As RENVEVIATabPage
+    Public WithEvents TAB_PumpData As AFTTabPage
     Public WithEvents TXT_D50 As System.Windows.Forms.TextBox
     Public WithEvents TXT_D85 As System.Windows.Forms.TextBox
     Public WithEvents CHK_UseMeshData As System.Windows.Forms.CheckBox

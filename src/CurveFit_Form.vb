@@ -12,8 +12,8 @@ Partial Friend Class CurveFit_Form
     Friend WithEvents PNL_SolidProps As System.Windows.Forms.Panel
     Friend WithEvents PNL_PumpConfigType As System.Windows.Forms.Panel
     Friend WithEvents PNL_CurveData As System.Windows.Forms.Panel
-    Friend WithEvents CMB_PressEnthUnits As RENVEVIAUnitComboBox
-    Friend WithEvents CMB_PressDensityUnits As RENVEVIAUnitComboBox
+    Friend WithEvents CMB_PressEnthUnits As AFTUnitComboBox
+    Friend WithEvents CMB_PressDensityUnits As AFTUnitComboBox
     Friend WithEvents PNL_OKCancelHelp As System.Windows.Forms.Panel
     Friend WithEvents PNL_Graph_0_Controls As System.Windows.Forms.Panel
     Friend WithEvents BTN_CustomGraph_0 As System.Windows.Forms.Button
@@ -68,14 +68,14 @@ Partial Friend Class CurveFit_Form
     Friend WithEvents PNL_RefDensity As System.Windows.Forms.Panel
     Friend WithEvents FRM_ReferenceDensity As System.Windows.Forms.GroupBox
     Friend WithEvents BTN_RefDesnityInfo As System.Windows.Forms.Button
-    Friend WithEvents TAB_Graph_5 As RENVEVIATabPage
+    Friend WithEvents TAB_Graph_5 As AFTTabPage
     Friend WithEvents PNL_Graph_5_Controls As System.Windows.Forms.Panel
     Friend WithEvents BTN_CustomGraph_5 As System.Windows.Forms.Button
     Friend WithEvents BTN_PrintGraph_5 As System.Windows.Forms.Button
     Friend WithEvents BTN_UpdateGraph_5 As System.Windows.Forms.Button
     Friend WithEvents TXT_MaxX_5 As System.Windows.Forms.TextBox
     Friend WithEvents LBL_MaxX_5 As System.Windows.Forms.Label
-    Friend WithEvents GRA_Curve_5 As RENVEVIAGraph
+    Friend WithEvents GRA_Curve_5 As AFTGraph
     Friend WithEvents OPT_PORUserSpec As System.Windows.Forms.RadioButton
     Friend WithEvents OPT_PORHIStandard As System.Windows.Forms.RadioButton
     Friend WithEvents FRM_POR As System.Windows.Forms.GroupBox
@@ -108,9 +108,9 @@ Partial Friend Class CurveFit_Form
     ''' These split buttons are WithEvents like the standard buttons, so Handles clauses bind to
     ''' them the same way.
     ''' </summary>
-    Friend WithEvents BTN_EditGrid As RENVEVIAButtonSplit
-    Friend WithEvents BTN_EditDensityPressures As RENVEVIAButtonSplit
-    Friend WithEvents BTN_EditEnthalpyPressures As RENVEVIAButtonSplit
+    Friend WithEvents BTN_EditGrid As AFTButtonSplit
+    Friend WithEvents BTN_EditDensityPressures As AFTButtonSplit
+    Friend WithEvents BTN_EditEnthalpyPressures As AFTButtonSplit
     Friend WithEvents PNL_CompressionRatioReference As System.Windows.Forms.Panel
     Friend WithEvents OPT_ISOConditions As System.Windows.Forms.RadioButton
     Friend WithEvents TXT_RefInletTemperature As System.Windows.Forms.TextBox

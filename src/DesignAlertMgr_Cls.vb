@@ -696,9 +696,9 @@ Friend Class DesignAlertMgr_Cls
     ''' stay valid if sets are reordered. Label example: "High Flow (3 parameters)"; with one
     ''' parameter, its display string replaces the count.
     ''' </summary>
-    Friend Sub FillDesignAlertCheckedList(ByRef LocalCheckedList As RENVEVIACheckedListBox, ByRef ObjType As Integer, Optional ByVal ShowCommonJctItemsAlso As Boolean = False)
+    Friend Sub FillDesignAlertCheckedList(ByRef LocalCheckedList As AFTCheckedListBox, ByRef ObjType As Integer, Optional ByVal ShowCommonJctItemsAlso As Boolean = False)
 
-        Dim NewItem As RENVEVIAListItem
+        Dim NewItem As AFTListItem
         Dim NewItemString As String
         Dim ii As Integer
 
@@ -706,7 +706,7 @@ Friend Class DesignAlertMgr_Cls
 
         For ii = 1 To NumDesignAlertSets
             If ObjType = -2 Or ObjType = DesignAlertSet(ii).DASetObjType Or (ShowCommonJctItemsAlso And DesignAlertSet(ii).DASetObjType = ComponentData.objtypesEnum.objtypeJct) Then
-                NewItem = New RENVEVIAListItem
+                NewItem = New AFTListItem
                 NewItemString = DesignAlertSet(ii).DASetName
                 If DesignAlertSet(ii).NumDesignAlertParams = 1 Then
                     NewItemString = NewItemString & " (" & DesignAlertSet(ii).DesignAlertParam(1).GetDisplayString() & ")"
@@ -715,7 +715,7 @@ Friend Class DesignAlertMgr_Cls
                 End If
                 NewItem.Name = NewItemString
                 NewItem.Value = DesignAlertSet(ii).DASetID
-                LocalCheckedList.RENVEVIAList.Add(NewItem)
+                LocalCheckedList.AFTList.Add(NewItem)
             End If
         Next ii
 

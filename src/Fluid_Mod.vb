@@ -50,13 +50,13 @@ Friend Module Fluid_Mod
     ''' Every enum member is listed, so a new member needs its own case in the text function or it
     ''' is added with no text.
     ''' </summary>
-    Public Sub Load_WaspSedimentationType_Text(ByRef LocalCombo As RENVEVIAComboBox)
+    Public Sub Load_WaspSedimentationType_Text(ByRef LocalCombo As AFTComboBox)
 
         With LocalCombo
             .BindStart()
 
             For Each Item As WaspSedimentationVelocityModel In [Enum].GetValues(GetType(WaspSedimentationVelocityModel))
-                .RENVEVIAListAdd(WaspSedimentationTypeText(Item), CInt(Item))
+                .AFTListAdd(WaspSedimentationTypeText(Item), CInt(Item))
             Next
 
             .BindEnd()
@@ -74,13 +74,13 @@ Friend Module Fluid_Mod
                 Return "Fei Xiangjun"
         End Select
     End Function
-    Public Sub Load_WaspGradientCalcType_Text(ByRef LocalCombo As RENVEVIAComboBox)
+    Public Sub Load_WaspGradientCalcType_Text(ByRef LocalCombo As AFTComboBox)
 
         With LocalCombo
             .BindStart()
 
             For Each Item As WaspGradientCalcMethod In [Enum].GetValues(GetType(WaspGradientCalcMethod))
-                .RENVEVIAListAdd(WaspGradientCalcTypeText(Item), CInt(Item))
+                .AFTListAdd(WaspGradientCalcTypeText(Item), CInt(Item))
             Next
 
             .BindEnd()
@@ -98,13 +98,13 @@ Friend Module Fluid_Mod
                 Return "Thomas (1965)"
         End Select
     End Function
-    Public Sub Load_WaspViscosityType_Text(ByRef LocalCombo As RENVEVIAComboBox)
+    Public Sub Load_WaspViscosityType_Text(ByRef LocalCombo As AFTComboBox)
 
         With LocalCombo
             .BindStart()
 
             For Each Item As WaspViscType In [Enum].GetValues(GetType(WaspViscType))
-                .RENVEVIAListAdd(WaspViscosityTypeText(Item), CInt(Item))
+                .AFTListAdd(WaspViscosityTypeText(Item), CInt(Item))
             Next
 
             .BindEnd()
@@ -1640,7 +1640,7 @@ Friend Module Fluid_Mod
                 'CHECK FIRST IN FLUID NAME
                 If ToUpperRENVEVIA(.Items(i).Text).IndexOf(SearchString) >= 0 Then
                     NumMatches = NumMatches + 1
-                    Call FormChempak.RENVEVIAListAdd(.Items(i).Text, SysPropGetIR(CStr(.Items(i).Tag)))
+                    Call FormChempak.AFTListAdd(.Items(i).Text, SysPropGetIR(CStr(.Items(i).Tag)))
 
                     'THEN CHECK OTHER FIELDS
                 Else
@@ -1651,7 +1651,7 @@ Friend Module Fluid_Mod
                     For j = 1 To CInt(.Columns.Count - 1)
                         If ToUpperRENVEVIA(.Items(i).SubItems(j).Text).IndexOf(ToUpperRENVEVIA(SearchString)) >= 0 Then
                             NumMatches = NumMatches + 1
-                            Call FormChempak.RENVEVIAListAdd(.Items(i).SubItems(j).Text & " (" & .Items(i).Text & ")", SysPropGetIR(CStr(.Items(i).Tag)))
+                            Call FormChempak.AFTListAdd(.Items(i).SubItems(j).Text & " (" & .Items(i).Text & ")", SysPropGetIR(CStr(.Items(i).Tag)))
                         End If
                     Next
 

@@ -625,26 +625,26 @@ Friend Class ForceSetManager_Cls
                 .Text = "Force Set Problems"
 
                 .LST_Info.BindStart()
-                .LST_Info.RENVEVIAListAdd("Inconsistencies in the Force Set data have been identified and some force sets will NOT be calculated.")
+                .LST_Info.AFTListAdd("Inconsistencies in the Force Set data have been identified and some force sets will NOT be calculated.")
                 If NumberLengthNodesWithErrors > 0 Then
-                    .LST_Info.RENVEVIAListAdd("")
-                    .LST_Info.RENVEVIAListAdd("The following Force Sets have invalid pipe lengths defined:")
+                    .LST_Info.AFTListAdd("")
+                    .LST_Info.AFTListAdd("The following Force Sets have invalid pipe lengths defined:")
                     .ShowDataWithArray(0, 0, NodeNamesLengthNodesWithErrors, NumberLengthNodesWithErrors, False, False)
                 End If
                 If NumInvalidPathNodes > 0 Then
-                    .LST_Info.RENVEVIAListAdd("")
-                    .LST_Info.RENVEVIAListAdd("The following Force Sets are defined with a start and end pipe that are not connected by a valid path:")
+                    .LST_Info.AFTListAdd("")
+                    .LST_Info.AFTListAdd("The following Force Sets are defined with a start and end pipe that are not connected by a valid path:")
                     .ShowDataWithArray(0, 0, NodeNamesPathProblemSets, NumInvalidPathNodes, False, False)
                 End If
                 If NumberNonDesignPipeSets > 0 Then
-                    .LST_Info.RENVEVIAListAdd("")
-                    .LST_Info.RENVEVIAListAdd("The following Force Sets are defined with duplicate Start/End stations:")
+                    .LST_Info.AFTListAdd("")
+                    .LST_Info.AFTListAdd("The following Force Sets are defined with duplicate Start/End stations:")
                     .ShowDataWithArray(0, 0, NodeNamesDuplicateNodeSets, NumberNonDesignPipeSets, False, False)
                 End If
                 If ShowNotExistErrors Then
                     If NodeNumberNonExist > 0 Then
-                        .LST_Info.RENVEVIAListAdd("")
-                        .LST_Info.RENVEVIAListAdd("The following Force Sets may not be applied because they are defined with pipes that do not exist in this scenario:")
+                        .LST_Info.AFTListAdd("")
+                        .LST_Info.AFTListAdd("The following Force Sets may not be applied because they are defined with pipes that do not exist in this scenario:")
                         .ShowDataWithArray(0, 0, NodeNamesNonExist, NodeNumberNonExist, False, False)
                     End If
                 End If
@@ -2322,7 +2322,7 @@ Friend Class ForceSetManager_Cls
 
     End Function
 
-    Friend Sub SetForceGridAlignment(ByRef LocalGrid As RENVEVIAGrid)
+    Friend Sub SetForceGridAlignment(ByRef LocalGrid As AFTGrid)
 
         Dim i As Integer
 
@@ -2346,7 +2346,7 @@ Friend Class ForceSetManager_Cls
     ''' IsTagOKToUse are skipped, so grid row numbers can differ from set indices. RowData holds
     ''' ForceSetID, negated when a pipe is missing.
     ''' </summary>
-    Friend Sub FillForceSetGrid(ByRef LocalGrid As RENVEVIAGrid, ByVal MakeGridReadOnly As Boolean, ShowApplyCol As Boolean, ByVal LocalLengthUnits As String, ByVal PointForceAmbientPressureType As Integer, ByVal AmbientPressureUnits As String, ByVal ExitAreaUnits As String)
+    Friend Sub FillForceSetGrid(ByRef LocalGrid As AFTGrid, ByVal MakeGridReadOnly As Boolean, ShowApplyCol As Boolean, ByVal LocalLengthUnits As String, ByVal PointForceAmbientPressureType As Integer, ByVal AmbientPressureUnits As String, ByVal ExitAreaUnits As String)
 
         LocalGrid.Cols = grdForceSetColEnum.grdForceSetColMax + 1
         SetupGridForceSets(LocalGrid, LocalLengthUnits, PointForceAmbientPressureType, AmbientPressureUnits, ExitAreaUnits)
@@ -2504,10 +2504,10 @@ Friend Class ForceSetManager_Cls
     ''' <summary>
     ''' Header row only. Cols = 17 must equal grdForceSetColMax + 1.
     ''' </summary>
-    Private Sub SetupGridForceSets(ByRef LocalGrid As RENVEVIAGrid, ByVal LocalLengthUnits As String, ByVal PointForceAmbientPressureType As Integer, ByVal AmbientPressureUnits As String, ByVal ExitAreaUnits As String)
+    Private Sub SetupGridForceSets(ByRef LocalGrid As AFTGrid, ByVal LocalLengthUnits As String, ByVal PointForceAmbientPressureType As Integer, ByVal AmbientPressureUnits As String, ByVal ExitAreaUnits As String)
 
         'Sets up the header row of the force set grid
-        LocalGrid.InitRENVEVIAGrid(FORMWorkspace.Name, True)
+        LocalGrid.InitAFTGrid(FORMWorkspace.Name, True)
 
         With LocalGrid
             .Clear()
@@ -2553,7 +2553,7 @@ Friend Class ForceSetManager_Cls
     ''' Colours depend on the type text. A negative RowData greys the row from Apply through the Z
     ''' coordinate column. The fixed colour marks columns the type does not use.
     ''' </summary>
-    Private Sub SetForceSetGridColors(ByRef LocalGrid As RENVEVIAGrid, ByRef Row As Integer)
+    Private Sub SetForceSetGridColors(ByRef LocalGrid As AFTGrid, ByRef Row As Integer)
 
         Dim RGBWhite As System.Drawing.Color = System.Drawing.ColorTranslator.FromOle(RGB(1, 1, 1))
 
@@ -2635,7 +2635,7 @@ Friend Class ForceSetManager_Cls
 
     End Sub
 
-    Friend Sub SizeForcePairGrid(ByRef LocalGrid As RENVEVIAGrid, ByVal PointForceAmbientPressureType As Integer)
+    Friend Sub SizeForcePairGrid(ByRef LocalGrid As AFTGrid, ByVal PointForceAmbientPressureType As Integer)
 
         LocalGrid.AutoSizeCol(grdForceSetColEnum.grdForceSetColForceSetType, 20)
         LocalGrid.AutoSizeCol(grdForceSetColEnum.grdForceSetColForceSetName)
@@ -2659,7 +2659,7 @@ Friend Class ForceSetManager_Cls
 
     End Sub
 
-    Friend Sub LoadForceSetsIntoList(ByRef LST_ForceSets As RENVEVIACheckedListBox)
+    Friend Sub LoadForceSetsIntoList(ByRef LST_ForceSets As AFTCheckedListBox)
 
         If EXE_Mode Then On Error Resume Next
 
@@ -2670,7 +2670,7 @@ Friend Class ForceSetManager_Cls
             .BindStart()
             For LocalForceSetIndex = 1 To NumberofForceSets
                 ' Item data is the set index, valid only until a set is removed.
-                .RENVEVIAListAdd(mvarForceSetObj(LocalForceSetIndex).ForceSetName, LocalForceSetIndex)
+                .AFTListAdd(mvarForceSetObj(LocalForceSetIndex).ForceSetName, LocalForceSetIndex)
             Next
             .BindEnd()
             .Visible = True
@@ -2678,11 +2678,11 @@ Friend Class ForceSetManager_Cls
         LST_ForceSets.SelectedIndex = -1
     End Sub
 
-    Friend Sub LoadForceSetsIntoCombo(ByRef Combo As RENVEVIAComboBox)
+    Friend Sub LoadForceSetsIntoCombo(ByRef Combo As AFTComboBox)
 
         Combo.BindStart()
         For LocalForceSetIndex As Integer = 1 To NumberofForceSets
-            Combo.RENVEVIAListAdd(mvarForceSetObj(LocalForceSetIndex).ForceSetName, LocalForceSetIndex)
+            Combo.AFTListAdd(mvarForceSetObj(LocalForceSetIndex).ForceSetName, LocalForceSetIndex)
         Next
         Combo.BindEnd()
 

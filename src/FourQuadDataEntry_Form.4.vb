@@ -334,7 +334,7 @@ Partial Public Class FourQuadDataEntry_Form
 
     End Sub
 
-    Private Sub PNL_4QData_PanelContracted(ByVal p As AFT.AFTPanelXpand)
+    Private Sub PNL_4QData_PanelContracted(ByVal p As AFTPanelXpand)
         ' loadFlag suppresses redraws while the form is being set up.
         If loadFlag = True Then Exit Sub
         ' Commits any cell still being edited so DrawAndTransfer4QGraph reads the latest value.
@@ -357,7 +357,7 @@ Partial Public Class FourQuadDataEntry_Form
             Place4QOPTrackbar(TAB_Curve.SelectedIndex)
         End If
     End Sub
-    Private Sub PNL_4QData_PanelExpanded(ByVal p As AFT.AFTPanelXpand)
+    Private Sub PNL_4QData_PanelExpanded(ByVal p As AFTPanelXpand)
         If loadFlag = True Then Exit Sub
         FLY_4QData.ShowPopup() 'use the flyoutpanel to show the console
         PNL_4QData.Caption = "Hide Four Quadrant Data"

@@ -371,14 +371,14 @@ Partial Friend Class GasAccumulator
         JctTypeMDParamIsSelected = MDParamIndex(iMDParam) > 0
     End Function
 
-    Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As CodeBase.RENVEVIACheckedListBox)
+    Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As CodeBase.AFTCheckedListBox)
         Dim z As Integer
 
         With LocalList
-            For z = 0 To .RENVEVIAList.Count - 1
-                ' Boxes are checked by position: the item at z in RENVEVIAList is taken to be box
+            For z = 0 To .AFTList.Count - 1
+                ' Boxes are checked by position: the item at z in AFTList is taken to be box
                 ' item z. Its Value is looked up as a parameter code.
-                .SetItemChecked(z, JctTypeMDParamIsSelected(LocalList.RENVEVIAList.Item(z).Value))
+                .SetItemChecked(z, JctTypeMDParamIsSelected(LocalList.AFTList.Item(z).Value))
             Next
         End With
     End Sub

@@ -21,7 +21,7 @@ Partial Friend Class GasAccumulator_Form
 		If EXE_Mode Then On Error Resume Next
 		
 		'Change visibility based on tank type
-		Select Case CMB_TankType.RENVEVIAListSelectedValue
+		Select Case CMB_TankType.AFTListSelectedValue
 			' There is no Case Else. Any other selected value leaves every control as it was, but
 			' the image is still redrawn below.
 			Case 1 'Simple tank
@@ -153,7 +153,7 @@ Partial Friend Class GasAccumulator_Form
 	End Sub
 	
 	Private Sub FRM_ShortPipe_CheckedChanged() Handles FRM_ShortPipe.CheckedChanged
-		If FRM_ShortPipe.RENVEVIAChecked Then
+		If FRM_ShortPipe.AFTChecked Then
 			BTN_Help_ShortConnectorPipe.Visible = True
 			
 			'Change the form height
@@ -186,7 +186,7 @@ Partial Friend Class GasAccumulator_Form
 	End Sub
 	
 	Private Sub FRM_FlowRestrictor_CheckedChanged() Handles FRM_FlowRestrictor.CheckedChanged
-		If FRM_FlowRestrictor.RENVEVIAChecked Then
+		If FRM_FlowRestrictor.AFTChecked Then
 			FRM_FlowRestrictor.Height = 118
 			TXT_Cd_In.Focus()
 		Else
@@ -205,7 +205,7 @@ Partial Friend Class GasAccumulator_Form
 	End Sub
 	
 	Private Sub FRM_MaxMinGasVolume_CheckedChanged() Handles FRM_MaxMinGasVolume.CheckedChanged
-		If FRM_MaxMinGasVolume.RENVEVIAChecked Then
+		If FRM_MaxMinGasVolume.AFTChecked Then
 			FRM_MaxMinGasVolume.Height = 74
 			TXT_MaxGasVolume.Visible = True
 			CMB_MaxMinGasVolumeUnits.Visible = True
@@ -338,7 +338,7 @@ Partial Friend Class GasAccumulator_Form
 	
 	'UPGRADE_WARNING: Event FRM_FlowRestrictor.MouseEnter may fire when form is initialized. Click for more: 'ms-help://MS.VSCC.v140/dv_commoner/local/redirect.htm?keyword="88B12AE1-6DE0-48A0-86F1-60C0686C026A"'
 	Private Sub FRM_FlowRestrictor_MouseEnter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles FRM_FlowRestrictor.MouseEnter, CMB_FlowAreaUnits.MouseEnter, TXT_FlowArea.MouseEnter, TXT_Cd_In.MouseEnter, TXT_Cd_Out.MouseEnter, LBL_FlowArea.MouseEnter, LBL_Cd_In.MouseEnter, LBL_Cd_Out.MouseEnter
-		If FRM_FlowRestrictor.RENVEVIAChecked Then
+		If FRM_FlowRestrictor.AFTChecked Then
 			' The highlight appears only while the restrictor is checked. Leaving the frame
 			' restores the plain image in either state.
 			IMG_Orifice.Image = My.Resources.Resources.SurgeTank_Orifice_Highlight
@@ -354,7 +354,7 @@ Partial Friend Class GasAccumulator_Form
 	End Sub
 	
 	Private Sub FRM_ShortPipe_Frame(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles FRM_ShortPipe.MouseEnter, CHK_SpecifyPipeElevChange.MouseEnter, TXT_ElevChange.MouseEnter, CMB_ElevChangeUnits.MouseEnter, TXT_FrictionFactor.MouseEnter, LBL_ElevChange.MouseEnter, LBL_FrictionFactor.MouseEnter
-		If FRM_ShortPipe.RENVEVIAChecked Then
+		If FRM_ShortPipe.AFTChecked Then
 			IMG_DetailView.Image = My.Resources.Resources.SurgeTank_DetailView_WithConnectorPipe_Highlight
 		Else
 			
@@ -362,7 +362,7 @@ Partial Friend Class GasAccumulator_Form
 	End Sub
 	
 	Private Sub Hover_ShortPipe_Length(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TXT_Length.MouseEnter, CMB_LengthUnits.MouseEnter, LBL_Length.MouseEnter
-		If FRM_ShortPipe.RENVEVIAChecked Then
+		If FRM_ShortPipe.AFTChecked Then
 			IMG_DetailView.Image = My.Resources.Resources.SurgeTank_DetailView_WithConnectorPipe_Highlight_Vertical
 		Else
 			
@@ -370,7 +370,7 @@ Partial Friend Class GasAccumulator_Form
 	End Sub
 	
 	Private Sub Hover_ShortPipe_Diameter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CMB_PipeDiameterUnits.MouseEnter, TXT_PipeDiameter.MouseEnter, LBL_PipeDiameter.MouseEnter
-		If FRM_ShortPipe.RENVEVIAChecked Then
+		If FRM_ShortPipe.AFTChecked Then
 			IMG_DetailView.Image = My.Resources.Resources.SurgeTank_DetailView_WithConnectorPipe_Highlight_Horizontal
 		Else
 			
@@ -384,7 +384,7 @@ Partial Friend Class GasAccumulator_Form
 		' holds only while that control is the frame's parent.
 		Dim RelativeMousePosition As Point = _FRM_TabFolder_0.PointToClient(Cursor.Position)
 		If Not FRM_ShortPipe.Bounds.Contains(RelativeMousePosition) Then
-			If FRM_ShortPipe.RENVEVIAChecked Then
+			If FRM_ShortPipe.AFTChecked Then
 				IMG_DetailView.Image = My.Resources.Resources.SurgeTank_DetailView_WithConnectorPipe
 			Else
 				IMG_DetailView.Image = My.Resources.Resources.SurgeTank_DetailView_NoConnectorPipe
@@ -465,18 +465,18 @@ Partial Friend Class GasAccumulator_Form
 	Private Sub UpdateTankImage()
 		' The detail view is shown when either the pipe or the restrictor is checked; the orifice
 		' image is shown only with the restrictor.
-		If FRM_ShortPipe.RENVEVIAChecked Then
+		If FRM_ShortPipe.AFTChecked Then
 			IMG_DetailView.Image = My.Resources.Resources.SurgeTank_DetailView_WithConnectorPipe
 			IMG_DetailView.Visible = True
 			
-			If FRM_FlowRestrictor.RENVEVIAChecked Then
+			If FRM_FlowRestrictor.AFTChecked Then
 				IMG_Orifice.Visible = True
 				
 			Else
 				IMG_Orifice.Visible = False
 			End If
 		Else
-			If FRM_FlowRestrictor.RENVEVIAChecked Then
+			If FRM_FlowRestrictor.AFTChecked Then
 				IMG_DetailView.Image = My.Resources.Resources.SurgeTank_DetailView_NoConnectorPipe
 				IMG_Orifice.Visible = True
 				IMG_DetailView.Visible = True
@@ -486,7 +486,7 @@ Partial Friend Class GasAccumulator_Form
 			End If
 		End If
 		
-		Select Case CMB_TankType.RENVEVIAListSelectedValue
+		Select Case CMB_TankType.AFTListSelectedValue
 			Case 1
 				' Each redraw copies the resource into a new Bitmap and draws on the copy. This
 				' runs on every mouse enter and leave of the dimension fields.
@@ -495,17 +495,17 @@ Partial Friend Class GasAccumulator_Form
 				' The connector pipe takes precedence: when both the pipe and the restrictor are
 				' checked, only the pipe overlay and its leader lines are drawn. The coordinates
 				' are pixels of the resource bitmap and must change with the artwork.
-				If FRM_ShortPipe.RENVEVIAChecked Then
+				If FRM_ShortPipe.AFTChecked Then
 					SimpleTankGraphics.DrawImage(My.Resources.Resources.GasAccumulatorVerticalConnectorPipe, New Point(0, 0))
 					SimpleTankGraphics.DrawLine(New Pen(New SolidBrush(Color.Black)), New Point(275, 291), New Point(358, 120))
 					SimpleTankGraphics.DrawLine(New Pen(New SolidBrush(Color.Black)), New Point(275, 352), New Point(358, 376))
-				ElseIf FRM_FlowRestrictor.RENVEVIAChecked Then
+				ElseIf FRM_FlowRestrictor.AFTChecked Then
 					SimpleTankGraphics.DrawEllipse(New Pen(New SolidBrush(Color.Black)), New Rectangle(New Point(246, 290), New Size(50, 50)))
 					SimpleTankGraphics.DrawLine(New Pen(New SolidBrush(Color.Black)), New Point(272, 289), New Point(358, 120))
 					SimpleTankGraphics.DrawLine(New Pen(New SolidBrush(Color.Black)), New Point(272, 340), New Point(358, 315))
 				End If
-				If FRM_TankGeometry.RENVEVIAChecked Then SimpleTankGraphics.DrawImage(My.Resources.Resources.GasAccumulatorVerticalArrows, New Point(0, 0))
-				If FRM_TankGeometry.RENVEVIAChecked Then
+				If FRM_TankGeometry.AFTChecked Then SimpleTankGraphics.DrawImage(My.Resources.Resources.GasAccumulatorVerticalArrows, New Point(0, 0))
+				If FRM_TankGeometry.AFTChecked Then
 					' Only one overlay is drawn, with priority length, then diameter, then volume,
 					' if more than one flag is set.
 					If HighlightLength Then
@@ -520,18 +520,18 @@ Partial Friend Class GasAccumulator_Form
 			Case 2
 				Dim HorizontalTankImage As New Bitmap(My.Resources.Resources.GasAccumulatorHorizontalTank)
 				Dim HorizontalTankGraphics As Graphics = Graphics.FromImage(HorizontalTankImage)
-				If FRM_ShortPipe.RENVEVIAChecked Then
+				If FRM_ShortPipe.AFTChecked Then
 					HorizontalTankGraphics.DrawImage(My.Resources.Resources.GasAccumulatorHorizontalConnectorPipe, New Point(0, 0))
 					' A point above the bitmap (y = -16) is clipped, so the leader line runs off
 					' the top edge.
 					HorizontalTankGraphics.DrawLine(New Pen(New SolidBrush(Color.Black)), New Point(281, 176), New Point(491, -16))
 					HorizontalTankGraphics.DrawLine(New Pen(New SolidBrush(Color.Black)), New Point(281, 237), New Point(491, 250))
-				ElseIf FRM_FlowRestrictor.RENVEVIAChecked Then
+				ElseIf FRM_FlowRestrictor.AFTChecked Then
 					HorizontalTankGraphics.DrawEllipse(New Pen(New SolidBrush(Color.Black)), New Rectangle(New Point(260, 175), New Size(48, 48)))
 					HorizontalTankGraphics.DrawLine(New Pen(New SolidBrush(Color.Black)), New Point(281, 176), New Point(491, -16))
 					HorizontalTankGraphics.DrawLine(New Pen(New SolidBrush(Color.Black)), New Point(283, 224), New Point(491, 160))
 				End If
-				If FRM_TankGeometry.RENVEVIAChecked Then
+				If FRM_TankGeometry.AFTChecked Then
 					' The tank lies flat here, so length uses the horizontal arrow and diameter
 					' the vertical one, the reverse of the vertical tank.
 					If HighlightLength Then
@@ -548,11 +548,11 @@ Partial Friend Class GasAccumulator_Form
 			Case 3
 				Dim VariableTankImage As New Bitmap(My.Resources.Resources.GasAccumulatorVariableTank)
 				Dim VariableTankGraphics As Graphics = Graphics.FromImage(VariableTankImage)
-				If FRM_ShortPipe.RENVEVIAChecked Then
+				If FRM_ShortPipe.AFTChecked Then
 					VariableTankGraphics.DrawImage(My.Resources.Resources.GasAccumulatorVariableConnectorPipe, New Point(0, 0))
 					VariableTankGraphics.DrawLine(New Pen(New SolidBrush(Color.Black)), New Point(275, 291), New Point(358, 120))
 					VariableTankGraphics.DrawLine(New Pen(New SolidBrush(Color.Black)), New Point(275, 352), New Point(358, 376))
-				ElseIf FRM_FlowRestrictor.RENVEVIAChecked Then
+				ElseIf FRM_FlowRestrictor.AFTChecked Then
 					VariableTankGraphics.DrawEllipse(New Pen(New SolidBrush(Color.Black)), New Rectangle(New Point(246, 290), New Size(50, 50)))
 					VariableTankGraphics.DrawLine(New Pen(New SolidBrush(Color.Black)), New Point(272, 289), New Point(358, 120))
 					VariableTankGraphics.DrawLine(New Pen(New SolidBrush(Color.Black)), New Point(272, 340), New Point(358, 315))
@@ -565,7 +565,7 @@ Partial Friend Class GasAccumulator_Form
 	
 	
 	Private Sub FRM_TankGeometry_CheckedChanged() Handles FRM_TankGeometry.CheckedChanged
-		If FRM_TankGeometry.RENVEVIAChecked Then
+		If FRM_TankGeometry.AFTChecked Then
 			FRM_TankGeometry.Height = 230
 			LBL_TankType.Visible = True
 			BTN_Help_TankGeometry.Visible = True

@@ -21,7 +21,7 @@ Partial Class GasAccumulator_Form
 
         ' The cap type is read once and used by every branch, so changing it alters the derived
         ' value as well.
-        capType = CMB_CapType.RENVEVIAListSelectedValue
+        capType = CMB_CapType.AFTListSelectedValue
 
         ' Exactly one option decides which dimension is derived. The first checked option wins,
         ' and if none is checked nothing changes.

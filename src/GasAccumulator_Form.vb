@@ -15,7 +15,7 @@ Partial Friend Class GasAccumulator_Form
     ''' </summary>
     Public TT_CalculateGeometryOptions As System.Windows.Forms.ToolTip
     Friend WithEvents IMG_VariableTankAreaDiagram As System.Windows.Forms.PictureBox
-    Friend WithEvents BTN_EditAreaGrid As RENVEVIAButtonSplit
+    Friend WithEvents BTN_EditAreaGrid As AFTButtonSplit
     ''' <summary>
     ''' The menu items below are WithEvents too, so their click handlers follow whichever item
     ''' objects these fields hold.

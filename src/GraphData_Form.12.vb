@@ -12,20 +12,20 @@ Partial Friend Class GraphData_Form
 	'Form Kind (Transient|SS;Whatif|Saved...)
 	'Vaiables used to keep track of changes in GRaph Title and called Property Page
 	
-    Public WithEvents cmb_XTSYUnits As RENVEVIAUnitComboBox
-    Public WithEvents chklst_XTSObjects As RENVEVIACheckedListBox
-    Public WithEvents chklst_SolutionsParameters As RENVEVIACheckedListBox
-    Public WithEvents cmb_XTSTypes As RENVEVIAComboBox
-    Public WithEvents cmb_XTSParameterY As RENVEVIAComboBox
-    Public WithEvents cmb_XTSParameterY2 As RENVEVIAComboBox
-    Public WithEvents cmb_XTSY2Units As RENVEVIAUnitComboBox
+    Public WithEvents cmb_XTSYUnits As AFTUnitComboBox
+    Public WithEvents chklst_XTSObjects As AFTCheckedListBox
+    Public WithEvents chklst_SolutionsParameters As AFTCheckedListBox
+    Public WithEvents cmb_XTSTypes As AFTComboBox
+    Public WithEvents cmb_XTSParameterY As AFTComboBox
+    Public WithEvents cmb_XTSParameterY2 As AFTComboBox
+    Public WithEvents cmb_XTSY2Units As AFTUnitComboBox
 
 
     Private Sub Load_ListBoxes()
 
         ' The list is cleared first so that changing either filter combo does not leave duplicate
         ' entries.
-        chklst_SolutionsParameters.RENVEVIAList.Clear()
+        chklst_SolutionsParameters.AFTList.Clear()
 
         Dim DisplayMin As Boolean
         ' Values with DisplayStatus 0 are listed only for Transient. Values above 0 are always
@@ -48,7 +48,7 @@ Partial Friend Class GraphData_Form
                             Select Case I
                                 Case 56, 57, 114 'skip-- status not available for output in GRaph Output? 
                                 Case Else
-                                    chklst_SolutionsParameters.RENVEVIAListAdd(.OutputCtrlName, I)
+                                    chklst_SolutionsParameters.AFTListAdd(.OutputCtrlName, I)
                             End Select
                         End If
                     End With
@@ -62,7 +62,7 @@ Partial Friend Class GraphData_Form
                             Select Case I
                                 Case 31, 32, 40 'skip-- status not available for output in GRaph Output? 
                                 Case Else
-                                    chklst_SolutionsParameters.RENVEVIAListAdd(.OutputCtrlName, I)
+                                    chklst_SolutionsParameters.AFTListAdd(.OutputCtrlName, I)
                             End Select
                         End If
                     End With
@@ -87,8 +87,8 @@ Partial Friend Class GraphData_Form
     End Sub
 
     Private Sub cmb_XTSParameterY_SelectedIndexChanged(Sender As Object, eventArgs As EventArgs)
-        Dim UnitsCBO As RENVEVIAUnitComboBox
-        Dim YCombo As RENVEVIAComboBox
+        Dim UnitsCBO As AFTUnitComboBox
+        Dim YCombo As AFTComboBox
         If Sender Is cmb_XTSParameterY Then
             YCombo = cmb_XTSParameterY
             UnitsCBO = cmb_XTSYUnits
@@ -113,7 +113,7 @@ Partial Friend Class GraphData_Form
             If .SelectedIndex < 0 Then Exit Sub
             ' With no parameter chosen, the units combo is rebound and the handler stops before
             ' DirtySet and ValidateMe.
-            If .RENVEVIAListSelectedValue = -1 Then
+            If .AFTListSelectedValue = -1 Then
                 UnitsCBO.BindStart()
                 UnitsCBO.BindEnd()
                 Exit Sub
@@ -153,7 +153,7 @@ Partial Friend Class GraphData_Form
     End Sub
 	Private Sub LST_TransientXTSTypes_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs)
     End Sub
-    Public Sub LoadXTSParameters(cmb As RENVEVIAComboBox)
+    Public Sub LoadXTSParameters(cmb As AFTComboBox)
 
         Dim UnitType As Integer
         Dim DefaultParam As Integer = -1
@@ -167,7 +167,7 @@ Partial Friend Class GraphData_Form
         ' every node starts with.
         With tvw_XTSParameters
             .ParametersClear()
-            For Each itm As RENVEVIAListItem In cmb.Items
+            For Each itm As AFTListItem In cmb.Items
                 Select Case ObjType
                     Case objtypesEnum.objtypePipeTransient
                         Param = PipeTransOutputParams(itm.Value)
@@ -318,7 +318,7 @@ Partial Friend Class GraphData_Form
 	''' <summary>
 	''' Selects every item in the list.
 	''' </summary>
-	Private Sub SelectAll(ByRef List1 As RENVEVIAListBox)
+	Private Sub SelectAll(ByRef List1 As AFTListBox)
 		Dim I As Integer
 		With List1
 			For I = 0 To .Items.Count - 1
@@ -365,7 +365,7 @@ Partial Friend Class GraphData_Form
     ''' The result is 1-based and index 0 is unused. ReDim(NumPipes) gives NumPipes + 1 elements,
     ''' e.g. 3 selected pipes give indices 0..3.
     ''' </summary>
-    Private Sub GetPipeArrayFromList(ByRef List1 As RENVEVIAListBox, ByRef SelectedPipeTags As Integer(), ByRef NumPipes As Integer)
+    Private Sub GetPipeArrayFromList(ByRef List1 As AFTListBox, ByRef SelectedPipeTags As Integer(), ByRef NumPipes As Integer)
         Dim I, J As Integer
         With List1
             NumPipes = .SelectedItems.Count
@@ -387,7 +387,7 @@ Partial Friend Class GraphData_Form
     ''' Only fully checked items count, and Indeterminate items are skipped. The array is grown one
     ''' slot at a time, stays 1-based, and holds the raw item values without going through PipeObj.
     ''' </summary>
-    Private Sub GetPipeArrayFromList(ByRef List1 As RENVEVIACheckedListBox, ByRef SelectedPipeTags As Integer(), ByRef NumPipes As Integer)
+    Private Sub GetPipeArrayFromList(ByRef List1 As AFTCheckedListBox, ByRef SelectedPipeTags As Integer(), ByRef NumPipes As Integer)
         Dim K As Integer = 1
         NumPipes = List1.CheckedItems.Count
         For I As Integer = 0 To List1.Items.Count - 1
@@ -405,7 +405,7 @@ Partial Friend Class GraphData_Form
     ''' This overload adds to whatever SelectedPipeTags already holds. It does not clear the list
     ''' first.
     ''' </summary>
-    Private Sub GetPipeListFromList(ByRef List1 As RENVEVIACheckedListBox, ByRef SelectedPipeTags As List(Of Integer))
+    Private Sub GetPipeListFromList(ByRef List1 As AFTCheckedListBox, ByRef SelectedPipeTags As List(Of Integer))
 
         For I As Integer = 0 To List1.Items.Count - 1
             If List1.GetItemCheckState(I) = CheckState.Indeterminate Or List1.GetItemCheckState(I) = CheckState.Unchecked Then Continue For
@@ -417,7 +417,7 @@ Partial Friend Class GraphData_Form
     ''' Clears the list first, then adds pipe numbers looked up through PipeObj from the selected
     ''' object indices.
     ''' </summary>
-    Private Sub GetPipeListFromList(ByRef List1 As RENVEVIAListBox, ByRef SelectedPipeTags As List(Of Integer))
+    Private Sub GetPipeListFromList(ByRef List1 As AFTListBox, ByRef SelectedPipeTags As List(Of Integer))
         Dim I, J As Integer
         SelectedPipeTags.Clear()
         With List1

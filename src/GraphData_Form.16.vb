@@ -8,14 +8,14 @@ Partial Class GraphData_Form
 
     Public WithEvents chk_ProfileDesignAlerts As System.Windows.Forms.CheckBox
     Public WithEvents chk_GradelineSteadyState As System.Windows.Forms.CheckBox
-    Public WithEvents chklst_GradelineParameters As RENVEVIAControls.RENVEVIACheckedListBox
+    Public WithEvents chklst_GradelineParameters As AFTCheckedListBox
     Public WithEvents opt_StartStoptimeForce_AllTimes As System.Windows.Forms.RadioButton
     Public WithEvents pnl_PvSPumpsDDLeft As System.Windows.Forms.Panel
-    Public WithEvents chklst_GradelinePipes As RENVEVIAControls.RENVEVIACheckedListBox
+    Public WithEvents chklst_GradelinePipes As AFTCheckedListBox
     Public WithEvents chk_ProfileSteadyState As System.Windows.Forms.CheckBox
     Public WithEvents chk_GradelineDesignAlerts As System.Windows.Forms.CheckBox
     Public WithEvents chk_SystemValveStateChanges As System.Windows.Forms.CheckBox
-    Public WithEvents cmb_SystemDataPoints As RENVEVIAControls.RENVEVIAComboBox
+    Public WithEvents cmb_SystemDataPoints As AFTComboBox
     Public WithEvents chk_GradelineMin As System.Windows.Forms.CheckBox
     Public WithEvents chk_GradelineMax As System.Windows.Forms.CheckBox
     Public WithEvents lbl_PFAFlowUnits As System.Windows.Forms.Label
@@ -58,9 +58,9 @@ Partial Class GraphData_Form
             .BindStart()
             ' Item data is the parameter index, not the list position: position 0 holds parameter
             ' 0, position 1 holds parameter 3 and position 2 holds parameter 1.
-            .RENVEVIAListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(0).Description, "", "", "", "", "", ""), 0)
-            .RENVEVIAListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(3).Description, "", "", "", "", "", ""), 3)
-            .RENVEVIAListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(1).Description, "", "", "", "", "", ""), 1)
+            .AFTListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(0).Description, "", "", "", "", "", ""), 0)
+            .AFTListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(3).Description, "", "", "", "", "", ""), 3)
+            .AFTListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(1).Description, "", "", "", "", "", ""), 1)
 
             .BindEnd()
 
@@ -79,7 +79,7 @@ Partial Class GraphData_Form
             Else
                 ' When NumCVsThatControl is 0 this loop runs zero times and the list stays empty.
                 For i = 1 To NumCVsThatControl
-                    .RENVEVIAListAdd(CVData(i).ListString, CVData(i).Number)
+                    .AFTListAdd(CVData(i).ListString, CVData(i).Number)
                 Next
             End If
             .BindEnd()
@@ -87,7 +87,7 @@ Partial Class GraphData_Form
             ' Items are checked only after BindEnd, so each one is looked up by its display
             ' string. Every controlling valve starts checked.
             For i = 1 To NumCVsThatControl
-                .SetItemChecked(.RENVEVIAListGetIndex(CVData(i).ListString), True)
+                .SetItemChecked(.AFTListGetIndex(CVData(i).ListString), True)
             Next
             ' This clears the highlight so that no valve appears selected while all of them are
             ' checked.
@@ -103,12 +103,12 @@ Partial Class GraphData_Form
         LoadDataPointCombo(cmb_PvSDataPoints)
         ' Selects the entry whose text is "30". The system data point combo below gets the same
         ' default.
-        cmb_PvSDataPoints.RENVEVIAListSetSelectedItem("30", True)
+        cmb_PvSDataPoints.AFTListSetSelectedItem("30", True)
 
         'Setup system based combos
         Load_SystemJctsIntoList()
         LoadDataPointCombo(cmb_SystemDataPoints)
-        cmb_SystemDataPoints.RENVEVIAListSetSelectedItem("30", True)
+        cmb_SystemDataPoints.AFTListSetSelectedItem("30", True)
 
         'See if we should hide the pump page in the graph data user interface
         If NumPumpsWithFlow = 0 Then
@@ -142,7 +142,7 @@ Partial Class GraphData_Form
         lbl_PvSShowCompositeEfficiencyCurve.Visible = False
         chk_PvSShowCompositeEfficiencyCurve.Visible = False
         tvw_PVSMultiPump.Visible = True
-        tl_PVSTop.RENVEVIAHeightAdjust = 1
+        tl_PVSTop.AFTHeightAdjust = 1
 
         'Set transient controls for profile(s)
         'Animation Options
@@ -260,11 +260,11 @@ Partial Class GraphData_Form
         'Setup ProfileAnimationTimeUnits
         LoadUnitsInCombo(cmb_ProfileAnimationTimeUnits, 24)
         ' The default is the transient control's time unit, selected from units family 24.
-        cmb_ProfileAnimationTimeUnits.RENVEVIAListSetSelectedItem(TransientControl.TimeUnits, True)
+        cmb_ProfileAnimationTimeUnits.AFTListSetSelectedItem(TransientControl.TimeUnits, True)
 
         'Setup GradelineAnimationTimeUnits
         LoadUnitsInCombo(cmb_GradelineAnimationTimeUnits, 24)
-        cmb_GradelineAnimationTimeUnits.RENVEVIAListSetSelectedItem(TransientControl.TimeUnits, True)
+        cmb_GradelineAnimationTimeUnits.AFTListSetSelectedItem(TransientControl.TimeUnits, True)
 
         ' The PFA tab is hidden by default and shown again below only when PFA access is set to
         ' Use.
@@ -308,7 +308,7 @@ Partial Class GraphData_Form
                 'Setup Pressure Units
                 LoadUnitsInCombo(cmb_PFAPressureUnits, 12)
                 ' The default pressure unit is the preferred unit for family 12.
-                cmb_PFAPressureUnits.RENVEVIAListSetSelectedItem(ParameterData.PreferredUnits(12), True)
+                cmb_PFAPressureUnits.AFTListSetSelectedItem(ParameterData.PreferredUnits(12), True)
 
                 'Setup Flow Units
                 If IsUnitsInFamily(4, PFAParameters.PFAPulseMagnitudeUnits) Then
@@ -320,7 +320,7 @@ Partial Class GraphData_Form
                 End If
 
                 'Add None to the combo list
-                cmb_PFAFlowUnits.RENVEVIAList.Insert(0, New RENVEVIAListPairItem("None", "None", -1))
+                cmb_PFAFlowUnits.AFTList.Insert(0, New AFTListPairItem("None", "None", -1))
                 ' Index 0 is always the None item that was just inserted, with value -1. If the
                 ' pulse magnitude units belong to neither family 4 nor family 5, None is the only
                 ' entry.

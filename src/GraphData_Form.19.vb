@@ -262,7 +262,7 @@ Partial Friend Class GraphData_Form
 
                 For Each Scenario In ScenarioIDXsExisting
 
-                    For Each Item As RENVEVIAListItem In lst_TransientPipeSections.Items
+                    For Each Item As AFTListItem In lst_TransientPipeSections.Items
 
                         PipeIndx = -1
 
@@ -289,7 +289,7 @@ Partial Friend Class GraphData_Form
                             SectionStr = ", Sta. " + Item.Name.Substring(Item.Name.IndexOf(Chr(9)) + 1)
                         End If
 
-                        Graphics.NumSetTitles(ColIndex) = PipeTransOutputParams.Item(cmb_TransientPipeParameters.RENVEVIAListSelectedValue).HeaderNoUnits _
+                        Graphics.NumSetTitles(ColIndex) = PipeTransOutputParams.Item(cmb_TransientPipeParameters.AFTListSelectedValue).HeaderNoUnits _
                             & " - P" & PipeIndx & " " & SectionStr
 
                         ' The scenario prefix is added only when more than one scenario is
@@ -338,9 +338,9 @@ Partial Friend Class GraphData_Form
                     End If
 
                     ' A selected value above -1 means a second pipe parameter was chosen.
-                    If cmb_TransientPipeParametersY2.RENVEVIAListSelectedValue > -1 Then
+                    If cmb_TransientPipeParametersY2.AFTListSelectedValue > -1 Then
 
-                        For Each Item As RENVEVIAListItem In lst_TransientPipeSections.Items
+                        For Each Item As AFTListItem In lst_TransientPipeSections.Items
 
                             PipeIndx = -1
 
@@ -358,7 +358,7 @@ Partial Friend Class GraphData_Form
                                 SectionStr = ", Sta. " + Item.Name.Substring(Item.Name.IndexOf(Chr(9)) + 2)
                             End If
 
-                            Graphics.NumSetTitles(ColIndex) = PipeTransOutputParams.Item(cmb_TransientPipeParametersY2.RENVEVIAListSelectedValue).HeaderNoUnits _
+                            Graphics.NumSetTitles(ColIndex) = PipeTransOutputParams.Item(cmb_TransientPipeParametersY2.AFTListSelectedValue).HeaderNoUnits _
                                 & " - P" & PipeIndx & " " & SectionStr
 
                             If (ScenarioIDXsExisting.Count > 1) Then
@@ -399,7 +399,7 @@ Partial Friend Class GraphData_Form
 
                 With cmb_TransientPipeParameters
                     If .SelectedIndex > -1 Then
-                        ParameterCaption = PipeTransOutputParams.Item(cmb_TransientPipeParameters.RENVEVIAListSelectedValue).OutputCtrlName
+                        ParameterCaption = PipeTransOutputParams.Item(cmb_TransientPipeParameters.AFTListSelectedValue).OutputCtrlName
                     End If
                 End With
 
@@ -407,9 +407,9 @@ Partial Friend Class GraphData_Form
 
                 ' The second parameter is named in the graph title only when it differs from the
                 ' first, so one parameter shown on both axes is listed once.
-                If cmb_TransientPipeParametersY2.RENVEVIAListSelectedValue > -1 And cmb_TransientPipeParametersY2.RENVEVIAListSelectedValue <> cmb_TransientPipeParameters.RENVEVIAListSelectedValue Then
+                If cmb_TransientPipeParametersY2.AFTListSelectedValue > -1 And cmb_TransientPipeParametersY2.AFTListSelectedValue <> cmb_TransientPipeParameters.AFTListSelectedValue Then
 
-                    TempGraphTitle = TempGraphTitle & ", " & LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, PipeTransOutputParams.Item(cmb_TransientPipeParametersY2.RENVEVIAListSelectedValue).OutputCtrlName)
+                    TempGraphTitle = TempGraphTitle & ", " & LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, PipeTransOutputParams.Item(cmb_TransientPipeParametersY2.AFTListSelectedValue).OutputCtrlName)
 
                 End If
 
@@ -417,53 +417,53 @@ Partial Friend Class GraphData_Form
 
                 TempBottomTitle = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Time")
 
-                If (UnitsExist(cmb_TransientPipeXUnits.RENVEVIAListSelectedNameText)) Then
-                    TempBottomTitle = TempBottomTitle & " " & AddParen(cmb_TransientPipeXUnits.RENVEVIAListSelectedNameDisplayText())
+                If (UnitsExist(cmb_TransientPipeXUnits.AFTListSelectedNameText)) Then
+                    TempBottomTitle = TempBottomTitle & " " & AddParen(cmb_TransientPipeXUnits.AFTListSelectedNameDisplayText())
                 End If
 
                 TempLeftTitle = ParameterCaption
 
                 If (UnitsExist(cmb_TransientPipeYUnits.Text)) Then
-                    TempLeftTitle = TempLeftTitle & " " & AddParen(cmb_TransientPipeYUnits.RENVEVIAListSelectedNameDisplayText())
+                    TempLeftTitle = TempLeftTitle & " " & AddParen(cmb_TransientPipeYUnits.AFTListSelectedNameDisplayText())
                 End If
 
                 With cmb_TransientPipeParametersY2
-                    If cmb_TransientPipeParametersY2.RENVEVIAListSelectedValue > -1 Then
-                        ParameterCaption = PipeTransOutputParams.Item(cmb_TransientPipeParametersY2.RENVEVIAListSelectedValue).OutputCtrlName
+                    If cmb_TransientPipeParametersY2.AFTListSelectedValue > -1 Then
+                        ParameterCaption = PipeTransOutputParams.Item(cmb_TransientPipeParametersY2.AFTListSelectedValue).OutputCtrlName
                     End If
                 End With
 
                 TempRightTitle = ParameterCaption
 
                 If (UnitsExist(cmb_TransientPipeYUnitsY2.Text)) Then
-                    TempRightTitle = TempRightTitle & " " & AddParen(cmb_TransientPipeYUnitsY2.RENVEVIAListSelectedNameDisplayText())
+                    TempRightTitle = TempRightTitle & " " & AddParen(cmb_TransientPipeYUnitsY2.AFTListSelectedNameDisplayText())
                 End If
 
                 ' When the two axes show a gradeline or elevation pair, the left axis label names
                 ' both quantities and uses the Y1 units. The right title is not changed.
                 If (TempLeftTitle.Contains("EGL") And TempRightTitle.Contains("HGL")) Then
 
-                    TempLeftTitle = "EGL/HGL " & AddParen(cmb_TransientPipeYUnits.RENVEVIAListSelectedNameDisplayText())
+                    TempLeftTitle = "EGL/HGL " & AddParen(cmb_TransientPipeYUnits.AFTListSelectedNameDisplayText())
 
                 ElseIf (TempLeftTitle.Contains("EGL") And TempRightTitle.Contains("Elevation")) Then
 
-                    TempLeftTitle = "EGL/Elevation " & AddParen(cmb_TransientPipeYUnits.RENVEVIAListSelectedNameDisplayText())
+                    TempLeftTitle = "EGL/Elevation " & AddParen(cmb_TransientPipeYUnits.AFTListSelectedNameDisplayText())
 
                 ElseIf (TempLeftTitle.Contains("HGL") And TempRightTitle.Contains("EGL")) Then
 
-                    TempLeftTitle = "HGL/EGL " & AddParen(cmb_TransientPipeYUnits.RENVEVIAListSelectedNameDisplayText())
+                    TempLeftTitle = "HGL/EGL " & AddParen(cmb_TransientPipeYUnits.AFTListSelectedNameDisplayText())
 
                 ElseIf (TempLeftTitle.Contains("HGL") And TempRightTitle.Contains("Elevation")) Then
 
-                    TempLeftTitle = "HGL/Elevation " & AddParen(cmb_TransientPipeYUnits.RENVEVIAListSelectedNameDisplayText())
+                    TempLeftTitle = "HGL/Elevation " & AddParen(cmb_TransientPipeYUnits.AFTListSelectedNameDisplayText())
 
                 ElseIf (TempLeftTitle.Contains("Elevation") And TempRightTitle.Contains("EGL")) Then
 
-                    TempLeftTitle = "Elevation/EGL " & AddParen(cmb_TransientPipeYUnits.RENVEVIAListSelectedNameDisplayText())
+                    TempLeftTitle = "Elevation/EGL " & AddParen(cmb_TransientPipeYUnits.AFTListSelectedNameDisplayText())
 
                 ElseIf (TempLeftTitle.Contains("Elevation") And TempRightTitle.Contains("HGL")) Then
 
-                    TempLeftTitle = "Elevation/HGL " & AddParen(cmb_TransientPipeYUnits.RENVEVIAListSelectedNameDisplayText())
+                    TempLeftTitle = "Elevation/HGL " & AddParen(cmb_TransientPipeYUnits.AFTListSelectedNameDisplayText())
 
                 End If
 
@@ -476,7 +476,7 @@ Partial Friend Class GraphData_Form
                 ColIndex = 1
 
                 For Each Scenario In ScenarioIDXsExisting
-                    For Each Itm As RENVEVIAListItem In lst_TransientJunctions.Items
+                    For Each Itm As AFTListItem In lst_TransientJunctions.Items
 
                         ' The list item value is the junction tag. It is converted to an array
                         ' index before the junction's name is read.
@@ -484,7 +484,7 @@ Partial Friend Class GraphData_Form
 
                         JctIndx = JctIndexFromTag(JctNum)
 
-                        Graphics.NumSetTitles(ColIndex) = cmb_TransientJunctionsParameter.RENVEVIAListSelectedNameText & " - " & JctObj(JctIndx).NumberAndName(True, 1, True)
+                        Graphics.NumSetTitles(ColIndex) = cmb_TransientJunctionsParameter.AFTListSelectedNameText & " - " & JctObj(JctIndx).NumberAndName(True, 1, True)
 
                         ' The scenario prefix is added only when more than one scenario is
                         ' compared, so single-scenario titles stay short.
@@ -515,13 +515,13 @@ Partial Friend Class GraphData_Form
                     ' Selected index 0 counts as no second junction parameter.
                     If cmb_TransientJunctionsParameterY2.SelectedIndex > 0 Then
 
-                        For Each Itm As RENVEVIAListItem In lst_TransientJunctions.Items
+                        For Each Itm As AFTListItem In lst_TransientJunctions.Items
 
                             JctNum = Itm.Value
 
                             JctIndx = JctIndexFromTag(JctNum)
 
-                            Graphics.NumSetTitles(ColIndex) = cmb_TransientJunctionsParameterY2.RENVEVIAListSelectedNameText & " - " & JctObj(JctIndx).NumberAndName(True, 1, True)
+                            Graphics.NumSetTitles(ColIndex) = cmb_TransientJunctionsParameterY2.AFTListSelectedNameText & " - " & JctObj(JctIndx).NumberAndName(True, 1, True)
 
                             If (ScenarioIDXsExisting.Count > 1) Then
                                 Graphics.NumSetTitles(ColIndex) = ScenarioMgr.Scenario(Scenario).Name & " - " & Graphics.NumSetTitles(ColIndex)
@@ -531,11 +531,11 @@ Partial Friend Class GraphData_Form
                         Next Itm
 
                         With cmb_TransientJunctionsParameterY2
-                            ParameterCaption = JctTransGraphOutputParams.Item(cmb_TransientJunctionsParameterY2.RENVEVIAListSelectedValue).OutputCtrlName
+                            ParameterCaption = JctTransGraphOutputParams.Item(cmb_TransientJunctionsParameterY2.AFTListSelectedValue).OutputCtrlName
                         End With
 
                         If UnitsExist(cmb_TransientJunctionsY2Units.Text) Then
-                            TempRightTitle = ParameterCaption & " " & AddParen(cmb_TransientJunctionsY2Units.RENVEVIAListSelectedNameDisplayText())
+                            TempRightTitle = ParameterCaption & " " & AddParen(cmb_TransientJunctionsY2Units.AFTListSelectedNameDisplayText())
                         Else
                             TempRightTitle = ParameterCaption
                         End If
@@ -554,21 +554,21 @@ Partial Friend Class GraphData_Form
                 Next Scenario
 
                 With cmb_TransientJunctionsParameter
-                    ParameterCaption = JctTransGraphOutputParams.Item(cmb_TransientJunctionsParameter.RENVEVIAListSelectedValue).OutputCtrlName
+                    ParameterCaption = JctTransGraphOutputParams.Item(cmb_TransientJunctionsParameter.AFTListSelectedValue).OutputCtrlName
                 End With
 
                 TempGraphTitle = ParameterCaption & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "vs.") & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Time")
 
                 TempBottomTitle = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Time")
 
-                If (UnitsExist(cmb_TransientJunctionsXUnits.RENVEVIAListSelectedNameText)) Then
-                    TempBottomTitle = TempBottomTitle & " " & AddParen((cmb_TransientJunctionsXUnits.RENVEVIAListSelectedNameDisplayText))
+                If (UnitsExist(cmb_TransientJunctionsXUnits.AFTListSelectedNameText)) Then
+                    TempBottomTitle = TempBottomTitle & " " & AddParen((cmb_TransientJunctionsXUnits.AFTListSelectedNameDisplayText))
                 End If
 
                 TempLeftTitle = ParameterCaption
 
                 If (UnitsExist(cmb_TransientJunctionsYUnits.Text)) Then
-                    TempLeftTitle = TempLeftTitle & " " & AddParen(cmb_TransientJunctionsYUnits.RENVEVIAListSelectedNameDisplayText())
+                    TempLeftTitle = TempLeftTitle & " " & AddParen(cmb_TransientJunctionsYUnits.AFTListSelectedNameDisplayText())
                 End If
 
             Case formusageEnum.formusageGraphProfile  ' COMMAND BUTTON PROFILES 
@@ -585,7 +585,7 @@ Partial Friend Class GraphData_Form
 
                 NumYAxes = 1
 
-                If (cmb_ProfileParametersY2.RENVEVIAListSelectedValue > -1) Then
+                If (cmb_ProfileParametersY2.AFTListSelectedValue > -1) Then
                     NumYAxes = 2
                 End If
 
@@ -630,10 +630,10 @@ Partial Friend Class GraphData_Form
 
                             If (YAxis = 1) Then
 
-                                ParameterCaption = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, CStr(cmb_ProfileParameters.RENVEVIAListSelectedNameText))
+                                ParameterCaption = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, CStr(cmb_ProfileParameters.AFTListSelectedNameText))
                             Else
 
-                                ParameterCaption = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, CStr(cmb_ProfileParametersY2.RENVEVIAListSelectedNameText))
+                                ParameterCaption = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, CStr(cmb_ProfileParametersY2.AFTListSelectedNameText))
                             End If
                         End If
 
@@ -922,7 +922,7 @@ Partial Friend Class GraphData_Form
                         ElseIf cmb_XTSTypes.Items.Item(cmb_XTSTypes.SelectedIndex).Value = objtypesEnum.objtypePipeTransient Then
                             JctNum = PipeIndexFromTag(JctNum)
                             title = PipeObj(JctNum).NumberAndName(False, 1, True)
-                            Graphics.NumSetTitles(ColInCharts) = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, cmb_XTSParameterY.RENVEVIAListSelectedNameText) & " - " &
+                            Graphics.NumSetTitles(ColInCharts) = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, cmb_XTSParameterY.AFTListSelectedNameText) & " - " &
                                 (LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Pipe")) + " " + title
 
                             If (ScenarioIDXsExisting.Count > 1) Then
@@ -934,7 +934,7 @@ Partial Friend Class GraphData_Form
 
                             title = JctObj(JctNum).NumberAndName(False, 1, True)
 
-                            Graphics.NumSetTitles(ColInCharts) = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, cmb_XTSParameterY.RENVEVIAListSelectedNameText) & " - " &
+                            Graphics.NumSetTitles(ColInCharts) = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, cmb_XTSParameterY.AFTListSelectedNameText) & " - " &
                                 (LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Junction")) + " " + title
 
                             If (ScenarioIDXsExisting.Count > 1) Then
@@ -978,7 +978,7 @@ Partial Friend Class GraphData_Form
                                 ElseIf cmb_XTSTypes.Items.Item(cmb_XTSTypes.SelectedIndex).Value = objtypesEnum.objtypePipeTransient Then
                                     JctNum = PipeIndexFromTag(JctNum)
                                     title = PipeObj(JctNum).NumberAndName(False, 1, True)
-                                    Graphics.NumSetTitles(ColInCharts) = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, cmb_XTSParameterY2.RENVEVIAListSelectedNameText) & " - " &
+                                    Graphics.NumSetTitles(ColInCharts) = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, cmb_XTSParameterY2.AFTListSelectedNameText) & " - " &
                                         (LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Pipe")) + " " + title
 
                                     If (ScenarioIDXsExisting.Count > 1) Then
@@ -987,7 +987,7 @@ Partial Friend Class GraphData_Form
                                 Else
                                     JctNum = JctIndexFromTag(JctNum)
                                     title = JctObj(JctNum).NumberAndName(False, 1, True)
-                                    Graphics.NumSetTitles(ColInCharts) = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, cmb_XTSParameterY2.RENVEVIAListSelectedNameText) & " - " &
+                                    Graphics.NumSetTitles(ColInCharts) = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, cmb_XTSParameterY2.AFTListSelectedNameText) & " - " &
                                         (LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Junction")) + " " + title
 
                                     If (ScenarioIDXsExisting.Count > 1) Then
@@ -1056,19 +1056,19 @@ Partial Friend Class GraphData_Form
                 TempGraphTitle = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, ParameterCaption) & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "vs.") & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Time")
                 TempBottomTitle = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Time")
                 If (UnitsExist(cmb_XUnits_Forces.Text)) Then
-                    TempBottomTitle = TempBottomTitle & " " & AddParen(cmb_XUnits_Forces.RENVEVIAListSelectedNameDisplayText())
+                    TempBottomTitle = TempBottomTitle & " " & AddParen(cmb_XUnits_Forces.AFTListSelectedNameDisplayText())
                 End If
 
                 TempLeftTitle = ParameterCaption
                 If (UnitsExist(cmb_YUnits_Forces.Text)) Then
-                    TempLeftTitle = TempLeftTitle & " " & AddParen(cmb_YUnits_Forces.RENVEVIAListSelectedNameDisplayText())
+                    TempLeftTitle = TempLeftTitle & " " & AddParen(cmb_YUnits_Forces.AFTListSelectedNameDisplayText())
                 End If
 
                 TempRightTitle = ParameterCaption
-                If (cmb_YUnits_ForcesY2.RENVEVIAListSelectedValue = -1) Then
+                If (cmb_YUnits_ForcesY2.AFTListSelectedValue = -1) Then
                 Else
                     If (UnitsExist(cmb_YUnits_ForcesY2.Text)) Then
-                        TempRightTitle = TempRightTitle & " " & AddParen(cmb_YUnits_ForcesY2.RENVEVIAListSelectedNameDisplayText())
+                        TempRightTitle = TempRightTitle & " " & AddParen(cmb_YUnits_ForcesY2.AFTListSelectedNameDisplayText())
                         numyunits = 2
                     End If
                 End If

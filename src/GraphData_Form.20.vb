@@ -121,7 +121,7 @@ Partial Friend Class GraphData_Form
         Dim HeAndHL As Dictionary(Of Integer, String)
 
         With cmb_ProfileParameters
-            .RENVEVIAList.Clear()
+            .AFTList.Clear()
 
             tvw_ProfileParameters.ParametersClear()
             tvw_ProfileParameters.RENVEVIADefaultParameter = 6
@@ -129,7 +129,7 @@ Partial Friend Class GraphData_Form
             For ParamCount = 0 To NumPipeProfileParameters - 1
                 grp = LangGroupEnum.langgroupGRAPH_INFO
                 s = LanguageObj.GetLangString(grp, PipeProfileParameters(ParamCount).Description)
-                .RENVEVIAListAdd(s, ParamCount)
+                .AFTListAdd(s, ParamCount)
                 dt = PipeOutputParams(PipeProfileParameters(ParamCount).InletPipeOutputType).UnitType
                 ' The multi-graph list stores each parameter's unit type with its name. The unit
                 ' type is looked up through the inlet pipe output type.
@@ -138,15 +138,15 @@ Partial Friend Class GraphData_Form
 
         End With
 
-        Dim CBO As RENVEVIAComboBox = cmb_ProfileParametersY2
+        Dim CBO As AFTComboBox = cmb_ProfileParametersY2
         With CBO
-            .RENVEVIAList.Clear()
+            .AFTList.Clear()
             ' The "(none)" entry carries -1 so that the second Y axis can be left empty. Parameter
             ' entries use indexes from 0 up.
-            .RENVEVIAListAdd("(none)", -1)
+            .AFTListAdd("(none)", -1)
             For ParamCount = 0 To NumPipeProfileParameters - 1
                 grp = LangGroupEnum.langgroupGRAPH_INFO
-                .RENVEVIAListAdd(LanguageObj.GetLangString(grp, PipeProfileParameters(ParamCount).Description), ParamCount)
+                .AFTListAdd(LanguageObj.GetLangString(grp, PipeProfileParameters(ParamCount).Description), ParamCount)
             Next
         End With
 

@@ -108,7 +108,7 @@ Partial Friend Class GraphData_Form
         ' always passes.
         PipeEnum = EGLPrm
 
-        FORMGraph.GraphGrTransObj.SetupGraph(PipeEnum, cmb_GradelineXUnits.RENVEVIAListSelectedNameText, cmb_GradelineYUnits.RENVEVIAListSelectedNameText, False)
+        FORMGraph.GraphGrTransObj.SetupGraph(PipeEnum, cmb_GradelineXUnits.AFTListSelectedNameText, cmb_GradelineYUnits.AFTListSelectedNameText, False)
 
         NumPlots = 0
 
@@ -122,7 +122,7 @@ Partial Friend Class GraphData_Form
                 ' NumStaticPlots ends as 0 or 1, depending on Elevation.
                 NumPts = NumPlots
                 FORMGraph.GraphGrTransObj.NumStaticPlots = NumPlots
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevPrm) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevPrm) Then
                     FORMGraph.GraphGrTransObj.NumStaticPlots += 1
                 End If
 
@@ -132,13 +132,13 @@ Partial Friend Class GraphData_Form
                 If chk_GradelineMax.Checked Or chk_GradelineMin.Checked Then
 
                     NumPts = NumPlots
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                         NumPts += 2
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLPrm) Then
                         NumPts += 2
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevPrm) Then
                         NumPts += 1
                     End If
 
@@ -161,17 +161,17 @@ Partial Friend Class GraphData_Form
 
                     ' The slot order (EGL pair, HGL pair, Elevation) must match the count above,
                     ' or slots beyond NumPts would be written.
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                         plot = plot + 2
                         FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot - 1) = EGLPrm
                         FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot) = EGLPrm
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLPrm) Then
                         plot = plot + 2
                         FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot - 1) = HGLPrm
                         FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot) = HGLPrm
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevPrm) Then
                         plot = plot + 1
                         FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot) = ElevPrm
                     End If
@@ -180,13 +180,13 @@ Partial Friend Class GraphData_Form
 
                     ' One slot per checked parameter when neither Max nor Min is checked.
                     NumPts = NumPlots
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                         NumPts = NumPts + 1
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLPrm) Then
                         NumPts = NumPts + 1
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevPrm) Then
                         NumPts = NumPts + 1
                     End If
                     FORMGraph.GraphGrTransObj.NumGradelinePlots = NumPts
@@ -203,15 +203,15 @@ Partial Friend Class GraphData_Form
                     End If
                     plot = 0
 
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                         plot = plot + 1
                         FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot) = EGLPrm
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLPrm) Then
                         plot = plot + 1
                         FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot) = HGLPrm
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevPrm) Then
                         plot = plot + 1
                         FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot) = ElevPrm
                     End If
@@ -229,19 +229,19 @@ Partial Friend Class GraphData_Form
                 NumPts = 0
                 ' Group mode gets one static elevation profile per selected group.
                 FORMGraph.GraphGrTransObj.NumStaticPlots = 0
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevPrm) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevPrm) Then
                     FORMGraph.GraphGrTransObj.NumStaticPlots = NumberOfSelectedItemsInGrid(GRD_GradelinePipes, 0)
                 End If
 
                 If chk_GradelineMax.Checked And chk_GradelineMin.Checked Then
 
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                         NumPts = NumPts + 2
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLPrm) Then
                         NumPts = NumPts + 2
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevPrm) Then
                         NumPts = NumPts + 1
                     End If
                     ' The per-group slot count is multiplied by the number of selected groups.
@@ -258,21 +258,21 @@ Partial Friend Class GraphData_Form
 
                             FORMGraph.GraphGrTransObj.GradelineGroups.Add(raterow)
 
-                            If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLPrm) Then
+                            If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                                 plot = plot + 2
                                 FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(plot - 1) = raterow
                                 FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(plot) = raterow
                                 FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot - 1) = EGLPrm
                                 FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot) = EGLPrm
                             End If
-                            If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLPrm) Then
+                            If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLPrm) Then
                                 plot = plot + 2
                                 FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(plot - 1) = raterow
                                 FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(plot) = raterow
                                 FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot - 1) = HGLPrm
                                 FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot) = HGLPrm
                             End If
-                            If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevPrm) Then
+                            If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevPrm) Then
                                 plot = plot + 1
                                 FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(plot) = raterow
                                 FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot) = ElevPrm
@@ -285,13 +285,13 @@ Partial Friend Class GraphData_Form
                 Else
 
                     NumPts = 0
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                         NumPts = NumPts + 1
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLPrm) Then
                         NumPts = NumPts + 1
                     End If
-                    If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevPrm) Then
+                    If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevPrm) Then
                         NumPts = NumPts + 1
                     End If
                     ' Same layout as above with one slot per parameter. Example: EGL, HGL and
@@ -305,17 +305,17 @@ Partial Friend Class GraphData_Form
 
                             FORMGraph.GraphGrTransObj.GradelineGroups.Add(raterow)
 
-                            If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLPrm) Then
+                            If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                                 plot = plot + 1
                                 FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(plot) = raterow
                                 FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot) = EGLPrm
                             End If
-                            If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLPrm) Then
+                            If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLPrm) Then
                                 plot = plot + 1
                                 FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(plot) = raterow
                                 FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot) = HGLPrm
                             End If
-                            If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevPrm) Then
+                            If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevPrm) Then
                                 plot = plot + 1
                                 FORMGraph.GraphGrTransObj.GradelineFlowPathIndexForPlot(plot) = raterow
                                 FORMGraph.GraphGrTransObj.GradelineParameterForPlot(plot) = ElevPrm
@@ -360,64 +360,64 @@ Partial Friend Class GraphData_Form
             ' chosen.
             .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.None)
             ' Elevation on its own already gives a count of 2, so it passes the check below.
-            If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(ElevPrm) Then
+            If chklst_GradelineParameters.AFTListItemDataIsChecked(ElevPrm) Then
                 .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.Elevation)
             End If
             ' Animation series come from either the output file or the solver, chosen by the two
             ' option buttons.
             If OPT_GradelineAnimateOutput.Checked Then
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLPrm) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.EGLAnimateOutfile)
                 End If
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLPrm) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLPrm) Then
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.HGLAnimateOutfile)
                 End If
             End If
             If OPT_GradelineAnimateSolver.Checked Then
                 InitializeAnimation()
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLPrm) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.EGLAnimateSolver)
                 End If
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLPrm) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLPrm) Then
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.HGLAnimateSolver)
                 End If
             End If
 
             If chk_GradelineMax.Checked And chk_GradelineMin.Checked Then
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLPrm) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.EGLMax)
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.EGLMin)
                 End If
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLPrm) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLPrm) Then
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.HGLMax)
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.HGLMin)
                 End If
             End If
 
             If chk_GradelineMax.Checked Then
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLPrm) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.EGLMax)
                 End If
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLPrm) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLPrm) Then
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.HGLMax)
                 End If
             End If
 
             If chk_GradelineMin.Checked Then
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLPrm) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.EGLMin)
                 End If
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLPrm) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLPrm) Then
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.HGLMin)
                 End If
             End If
 
             ' Steady-state lines are added only for EGL and HGL, never for Elevation.
             If chk_GradelineSteadyState.Checked Then
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(EGLPrm) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.EGLSteadyState)
                 End If
-                If chklst_GradelineParameters.RENVEVIAListItemDataIsChecked(HGLPrm) Then
+                If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLPrm) Then
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.HGLSteadyState)
                 End If
             End If
@@ -479,17 +479,17 @@ ExitRoutine:
         cmb_XTSTypes.BindStart()
 
         With cmb_XTSTypes
-            .RENVEVIAList.Clear()
-            .RENVEVIAListAdd("Pipes", transGraphChartType.transchartPipe)
-            .RENVEVIAListAdd("Junctions (General)", transGraphChartType.transchartJunction)
-            If NumberOfComponentTypes(componenttype.pumpenum) > 0 Then .RENVEVIAListAdd("Pumps", transGraphChartType.transchartPump)
+            .AFTList.Clear()
+            .AFTListAdd("Pipes", transGraphChartType.transchartPipe)
+            .AFTListAdd("Junctions (General)", transGraphChartType.transchartJunction)
+            If NumberOfComponentTypes(componenttype.pumpenum) > 0 Then .AFTListAdd("Pumps", transGraphChartType.transchartPump)
             ' Valves is offered when any of the five valve-like component types is present,
             ' checked by their combined count.
             If NumberOfComponentTypes(componenttype.reliefenum) + NumberOfComponentTypes(componenttype.controlenum) + NumberOfComponentTypes(componenttype.cvbckflenum) + NumberOfComponentTypes(componenttype.crbreakerenum) + _
-               NumberOfComponentTypes(componenttype.tankintakeenum) > 0 Then .RENVEVIAListAdd("Valves", transGraphChartType.transchartValve)
-            If NumberOfComponentTypes(componenttype.hrtexchgrenum) > 0 Then .RENVEVIAListAdd("Heat Exchangers", transGraphChartType.transchartHeatExchanger)
-            If NumberOfComponentTypes(componenttype.reservoirenum) > 0 Then .RENVEVIAListAdd("Reservoir", transGraphChartType.transchartSimpleReservoirNodes)
-            .SelectedIndex = cmb_XTSTypes.RENVEVIAListGetIndex(transGraphChartType.transchartPipe)
+               NumberOfComponentTypes(componenttype.tankintakeenum) > 0 Then .AFTListAdd("Valves", transGraphChartType.transchartValve)
+            If NumberOfComponentTypes(componenttype.hrtexchgrenum) > 0 Then .AFTListAdd("Heat Exchangers", transGraphChartType.transchartHeatExchanger)
+            If NumberOfComponentTypes(componenttype.reservoirenum) > 0 Then .AFTListAdd("Reservoir", transGraphChartType.transchartSimpleReservoirNodes)
+            .SelectedIndex = cmb_XTSTypes.AFTListGetIndex(transGraphChartType.transchartPipe)
         End With
 
         cmb_XTSTypes.BindEnd()

@@ -125,7 +125,7 @@ Partial Friend Class GraphData_Form
                 Dim trueJct(Me.chklst_PvSMultiplePumps.CheckedItems.Count) As Integer
                 D = 0
                 With Me.chklst_PvSMultiplePumps
-                    For Each it As RENVEVIAListItem In .CheckedItems
+                    For Each it As AFTListItem In .CheckedItems
                         trueJct(D) = JctIndexFromTag(it.Value)
                         ' A single checked pump counts as identical only if it has a head-flow
                         ' curve and a current configuration other than 0.
@@ -211,7 +211,7 @@ Partial Friend Class GraphData_Form
                     EfficiencyCurveExists = False
                     ' Pumps without a head-flow curve or a current configuration are skipped. The
                     ' result becomes True as soon as one checked pump has efficiency data.
-                    For Each it As RENVEVIAListItem In Me.chklst_PvSMultiplePumps.CheckedItems
+                    For Each it As AFTListItem In Me.chklst_PvSMultiplePumps.CheckedItems
                         Dim trueJct As Integer = JctIndexFromTag(it.Value)
                         If JctObj(trueJct).JPump.PumpType <> PumpConfigRepresentationType.HeadFlow Or JctObj(trueJct).JPump.CurrentConfig = 0 Then
                             Continue For

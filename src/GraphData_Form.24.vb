@@ -93,7 +93,7 @@ Partial Friend Class GraphData_Form
                             ' The list is searched by the pipe's Number, not by its index. It
                             ' returns -1 when the pipe is no longer listed, and that selection is
                             ' dropped.
-                            j = chklst_ProfilePipes.RENVEVIAListGetIndex(PipeObj(i).Number)
+                            j = chklst_ProfilePipes.AFTListGetIndex(PipeObj(i).Number)
                             If j >= 0 Then
                                 .SetItemChecked(j, True)
                             End If
@@ -190,7 +190,7 @@ Partial Friend Class GraphData_Form
                     With chklst_ProfilePipes
                         For i = 1 To MaxPipeIndex
                             If PipeList(i) = True Then
-                                j = chklst_ProfilePipes.RENVEVIAListGetIndex(PipeObj(i).Number)
+                                j = chklst_ProfilePipes.AFTListGetIndex(PipeObj(i).Number)
                                 If j >= 0 Then
                                     .SetItemChecked(j, True)
                                 End If
@@ -292,7 +292,7 @@ Partial Friend Class GraphData_Form
                         If PipeList(i) = True Then
                             ' This restore looks up the list by pipe index i. The output branch
                             ' looks up by PipeObj(i).Number.
-                            j = chklst_ProfilePipes.RENVEVIAListGetIndex(i)
+                            j = chklst_ProfilePipes.AFTListGetIndex(i)
                             If j >= 0 Then
                                 .SetItemChecked(j, True)
                             End If
@@ -372,7 +372,7 @@ Partial Friend Class GraphData_Form
                 With chklst_ProfilePipes
                     For i = 1 To MaxPipeIndex
                         If PipeList(i) = True Then
-                            j = chklst_ProfilePipes.RENVEVIAListGetIndex(i)
+                            j = chklst_ProfilePipes.AFTListGetIndex(i)
                             If j >= 0 Then
                                 .SetItemChecked(j, True)
                             End If
@@ -455,7 +455,7 @@ Partial Friend Class GraphData_Form
                 With chklst_ProfilePipes
                     For i = 1 To MaxPipeIndex
                         If PipeList(i) = True Then
-                            j = chklst_ProfilePipes.RENVEVIAListGetIndex(i)
+                            j = chklst_ProfilePipes.AFTListGetIndex(i)
                             If j >= 0 Then
                                 .SetItemChecked(j, True)
                             End If
@@ -548,7 +548,7 @@ Partial Friend Class GraphData_Form
             With chklst_ProfilePipes
                 For i = 1 To MaxPipeIndex
                     If PipeList(i) = True Then
-                        j = chklst_ProfilePipes.RENVEVIAListGetIndex(i)
+                        j = chklst_ProfilePipes.AFTListGetIndex(i)
                         If j >= 0 Then
                             .SetItemChecked(j, True)
                         End If

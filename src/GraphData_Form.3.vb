@@ -17,13 +17,13 @@ Partial Friend Class GraphData_Form
 
     Public WithEvents btn_TransientJunctionsRemoveJunction As System.Windows.Forms.Button
 
-    Public WithEvents lst_TransientJunctions As RENVEVIAListBox
+    Public WithEvents lst_TransientJunctions As AFTListBox
 
-    Public WithEvents lst_TransientJunctionsSelect As RENVEVIAListBox
+    Public WithEvents lst_TransientJunctionsSelect As AFTListBox
 
-    Public WithEvents cmb_TransientJunctionsParameter As RENVEVIAComboBox
+    Public WithEvents cmb_TransientJunctionsParameter As AFTComboBox
 
-    Public WithEvents cmb_TransientJunctionsParameterY2 As RENVEVIAComboBox
+    Public WithEvents cmb_TransientJunctionsParameterY2 As AFTComboBox
 
     Friend Property GraphDataLoaded() As Boolean
 
@@ -67,18 +67,18 @@ Partial Friend Class GraphData_Form
         ' A junction already in the list is only selected, and nothing below runs: no re-add, no
         ' parameter reset, no validation.
         If CommonControls.ItemIsInList(lst_TransientJunctions, displayName) Then
-            lst_TransientJunctions.RENVEVIAListSetSelectedItem(displayName, True) 'get current junction
+            lst_TransientJunctions.AFTListSetSelectedItem(displayName, True) 'get current junction
         Else
             ' A list of another junction type, or an empty one, is cleared, and the parameter tree
             ' is rebuilt further down.
             If ListHasDifferentJctType(lst_TransientJunctions, BtnJctSelected, False) Or lst_TransientJunctions.Items.Count = 0 Then
-                lst_TransientJunctions.RENVEVIAList.Clear()
+                lst_TransientJunctions.AFTList.Clear()
                 DirtyGraphTitle = True
 
             ElseIf JctObj(BtnJctSelected).JctType = JctTyp.WhitewaterDFPI AndAlso ListHasDifferentJctType(lst_TransientJunctions, BtnJctSelected, True) Then
                 ' For WhitewaterDFPI junctions a second check, with the flag set to True, can also
                 ' force the reset.
-                lst_TransientJunctions.RENVEVIAList.Clear()
+                lst_TransientJunctions.AFTList.Clear()
                 DirtyGraphTitle = True
             Else
                 listHasJuncType = True
@@ -100,7 +100,7 @@ Partial Friend Class GraphData_Form
                 tvw_TransientJunctionParameters.ResizeTree()
             End If
 
-            lst_TransientJunctions.RENVEVIAListAdd(displayName, JctObj(BtnJctSelected).Number)  'add the current junction to the list
+            lst_TransientJunctions.AFTListAdd(displayName, JctObj(BtnJctSelected).Number)  'add the current junction to the list
 
             ' Read back by the type comparison on the next add.
             lst_TransientJunctions.Tag = JctObj(BtnJctSelected).JctType
@@ -113,8 +113,8 @@ Partial Friend Class GraphData_Form
 
             'Store Transparameter and transient parameterY2 values
 
-            Dim ParamTransient As Integer = cmb_TransientJunctionsParameter.RENVEVIAListSelectedValue
-            Dim ParamTransientY2 As Integer = cmb_TransientJunctionsParameterY2.RENVEVIAListSelectedValue
+            Dim ParamTransient As Integer = cmb_TransientJunctionsParameter.AFTListSelectedValue
+            Dim ParamTransientY2 As Integer = cmb_TransientJunctionsParameterY2.AFTListSelectedValue
 
             'Store any parameters set on the tree node
             Dim currParams As New List(Of GraphMultiParms)
@@ -136,8 +136,8 @@ Partial Friend Class GraphData_Form
 
             'Reset Transparameter and transient parameterY2 values to last settings
             If listHasJuncType Then
-                cmb_TransientJunctionsParameter.RENVEVIAListSetSelectedItem(ParamTransient, True)
-                cmb_TransientJunctionsParameterY2.RENVEVIAListSetSelectedItem(ParamTransientY2, True)
+                cmb_TransientJunctionsParameter.AFTListSetSelectedItem(ParamTransient, True)
+                cmb_TransientJunctionsParameterY2.AFTListSetSelectedItem(ParamTransientY2, True)
 
                 'Reapply any parameter values
                 For i As Integer = 0 To tvw_TransientJunctionParameters.tvw_Params.Nodes.Count - 1

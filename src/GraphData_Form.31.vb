@@ -111,7 +111,7 @@ Partial Friend Class GraphData_Form
         Call RENVEVIAHelp(HelpEnum.Select_Graph_Data_Window).OpenHelpFile()
     End Sub
     ''' <summary> Loads Output Units Combo with Allowable Engineering Units for each type of Output and selects applicable default units </summary>
-    Sub LoadPipeTransientGraphComboBox(ByRef Combo As RENVEVIAUnitComboBox, ByVal Index As Integer, ByVal Units As String)
+    Sub LoadPipeTransientGraphComboBox(ByRef Combo As AFTUnitComboBox, ByVal Index As Integer, ByVal Units As String)
         Try
             ' A unit type of -1 means the output has no units, so the combo is left untouched.
             If ComponentData.PipeTransOutputParams(Index).UnitType = -1 Then Exit Sub
@@ -130,7 +130,7 @@ Partial Friend Class GraphData_Form
         End Try
     End Sub
     ''' <summary> Loads Output Units Combo with Allowable Engineering Units for each type of Output and selects applicable default units </summary>
-    Friend Sub LoadJctTransientComboBox(ByRef Combo As RENVEVIAUnitComboBox, ByVal Index As Integer, ByVal Units As String)
+    Friend Sub LoadJctTransientComboBox(ByRef Combo As AFTUnitComboBox, ByVal Index As Integer, ByVal Units As String)
         ' Errors are suppressed only in EXE mode. Interactively they pass to the caller.
         If EXE_Mode = True Then On Error Resume Next
         Dim ctl As OutputParameter

@@ -490,12 +490,12 @@ Partial Class GraphData_Form
         ' because a Dictionary cannot be changed while its Keys are being enumerated.
         Dim tmp As New Dictionary(Of Integer, RENVEVIAGraphInstruction_Standard.TimeRangeInfo)
         For Each index As Integer In vGI.TimeStepRangeByScenario.Keys
-            tmp.Add(index, GetTimeStepRangeForScenario(index, cmb_TransientPipeXUnits.RENVEVIAListSelectedNameText(), False))
+            tmp.Add(index, GetTimeStepRangeForScenario(index, cmb_TransientPipeXUnits.AFTListSelectedNameText(), False))
 
         Next
         vGI.TimeStepRangeByScenario = tmp
 
-        tvw_TransientPipeParameters.AddParametersToGraphInstruction(vGI, cmb_TransientPipeXUnits.RENVEVIAListSelectedNameText(), 24)
+        tvw_TransientPipeParameters.AddParametersToGraphInstruction(vGI, cmb_TransientPipeXUnits.AFTListSelectedNameText(), 24)
 
         Return vGI
     End Function
@@ -529,12 +529,12 @@ Partial Class GraphData_Form
         End If
         Dim tmp As New Dictionary(Of Integer, RENVEVIAGraphInstruction_Standard.TimeRangeInfo)
         For Each index As Integer In vGI.TimeStepRangeByScenario.Keys
-            tmp.Add(index, GetTimeStepRangeForScenario(index, cmb_TransientJunctionsXUnits.RENVEVIAListSelectedNameText(), False))
+            tmp.Add(index, GetTimeStepRangeForScenario(index, cmb_TransientJunctionsXUnits.AFTListSelectedNameText(), False))
 
         Next
         vGI.TimeStepRangeByScenario = tmp
 
-        tvw_TransientJunctionParameters.AddParametersToGraphInstruction(vGI, cmb_TransientJunctionsXUnits.RENVEVIAListSelectedNameText(), 24)
+        tvw_TransientJunctionParameters.AddParametersToGraphInstruction(vGI, cmb_TransientJunctionsXUnits.AFTListSelectedNameText(), 24)
 
         Return vGI
     End Function
@@ -576,7 +576,7 @@ Partial Class GraphData_Form
         End If
         Dim tmp As New Dictionary(Of Integer, RENVEVIAGraphInstruction_Standard.TimeRangeInfo)
         For Each index As Integer In vGI.TimeStepRangeByScenario.Keys
-            tmp.Add(index, GetTimeStepRangeForScenario(index, cmb_XTSXUnits.RENVEVIAListSelectedNameText(), False))
+            tmp.Add(index, GetTimeStepRangeForScenario(index, cmb_XTSXUnits.AFTListSelectedNameText(), False))
 
         Next
         vGI.TimeStepRangeByScenario = tmp
@@ -584,7 +584,7 @@ Partial Class GraphData_Form
         ' This runs before AddParametersToGraphInstruction, so the parameter tree reflects the
         ' current Y selection at the moment it is read.
         cmb_XTSParameterY_SelectedIndexChanged(cmb_XTSParameterY, Nothing)  'update the list
-        tvw_XTSParameters.AddParametersToGraphInstruction(vGI, cmb_XTSXUnits.RENVEVIAListSelectedNameText(), 24)
+        tvw_XTSParameters.AddParametersToGraphInstruction(vGI, cmb_XTSXUnits.AFTListSelectedNameText(), 24)
 
         Return vGI
     End Function

@@ -51,7 +51,7 @@ Partial Friend Class GraphData_Form
                     End With
                     ' "(none)" carries -1 so the second axis can be left empty; rows with a -1
                     ' index get no units further down.
-                    Me.cmb_TransientPipeParametersY2.RENVEVIAListAdd("(none)", -1)
+                    Me.cmb_TransientPipeParametersY2.AFTListAdd("(none)", -1)
 
                     ' Indices 1 through 53 are read; entry 0 of PipeTransOutputParams is never
                     ' listed.
@@ -75,8 +75,8 @@ Partial Friend Class GraphData_Form
                                 ' The value stored is the table index n, not the list position, so
                                 ' skipped parameters do not shift the indices the selection
                                 ' handlers receive.
-                                Me.cmb_TransientPipeParameters.RENVEVIAListAdd(ParamName, n)
-                                Me.cmb_TransientPipeParametersY2.RENVEVIAListAdd(ParamName, n)
+                                Me.cmb_TransientPipeParameters.AFTListAdd(ParamName, n)
+                                Me.cmb_TransientPipeParametersY2.AFTListAdd(ParamName, n)
                             End If
                         End With
                     Next n
@@ -203,14 +203,14 @@ Partial Friend Class GraphData_Form
                             If .SelectedIndex >= 0 Then
                                 PrevList = cmb_TransientJunctionsParameter.Items(.SelectedIndex).name
                             End If
-                            .RENVEVIAList.Clear()
+                            .AFTList.Clear()
                             ' Junction parameters run from index 1 to 102 in
                             ' JctTransGraphOutputParams, and each is kept only if
                             ' IsJctTransWHParamOKForJunction accepts it for the first junction.
                             For n = 1 To 102
                                 'Filter what shows up in the Junction Transient Parameters Combobox
                                 If IsJctTransWHParamOKForJunction(PrevItem, n) Then
-                                    Me.cmb_TransientJunctionsParameter.RENVEVIAListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupJCT_TRANS_INFO, ComponentData.JctTransGraphOutputParams(n).OutputCtrlName, "", "", "", "", "", ""), n)
+                                    Me.cmb_TransientJunctionsParameter.AFTListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupJCT_TRANS_INFO, ComponentData.JctTransGraphOutputParams(n).OutputCtrlName, "", "", "", "", "", ""), n)
                                 End If
                             Next n
 
@@ -225,14 +225,14 @@ Partial Friend Class GraphData_Form
                             If .SelectedIndex >= 0 Then
                                 PrevList = cmb_TransientJunctionsParameterY2.Items(.SelectedIndex).name
                             End If
-                            .RENVEVIAList.Clear()
+                            .AFTList.Clear()
                             ' Y2 must be cleared and given "(none)" again on each rebuild, since
                             ' the list is rebuilt from scratch every time.
-                            .RENVEVIAListAdd("(none)", -1)
+                            .AFTListAdd("(none)", -1)
                             For n = 1 To 102
                                 'Filter what shows up in the Junction Transient Parameters Combobox
                                 If IsJctTransWHParamOKForJunction(PrevItem, n) Then
-                                    Me.cmb_TransientJunctionsParameterY2.RENVEVIAListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupJCT_TRANS_INFO, ComponentData.JctTransGraphOutputParams(n).OutputCtrlName, "", "", "", "", "", ""), n)
+                                    Me.cmb_TransientJunctionsParameterY2.AFTListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupJCT_TRANS_INFO, ComponentData.JctTransGraphOutputParams(n).OutputCtrlName, "", "", "", "", "", ""), n)
                                 End If
                             Next n
 
@@ -350,7 +350,7 @@ Partial Friend Class GraphData_Form
                 With Me.cmb_ProfileParameters
                     ' Unlike the Y2 combo, the primary axis has no "(none)" entry, so a parameter
                     ' is always selected.
-                    .RENVEVIAList.Clear()
+                    .AFTList.Clear()
                     'No sense in having the none option.
                     For n = 1 To 53
                         ParamItem = ComponentData.PipeTransOutputParams(n)
@@ -367,14 +367,14 @@ Partial Friend Class GraphData_Form
                         And ParamItem.SpecialOptions = 2) _
                         Or (Workspace_Mod.IsSettlingSlurryMode() And ParamItem.SpecialOptions = 7) Then
                             ParamName = LanguageObj.GetLangString(LangGroupEnum.langgroupPIPE_TRANS_INFO, ParamItem.OutputCtrlName, "", "", "", "", "", "")
-                            .RENVEVIAListAdd(ParamName, n)
+                            .AFTListAdd(ParamName, n)
                         End If
                     Next n
                 End With
 
                 With Me.cmb_ProfileParametersY2
-                    .RENVEVIAList.Clear()
-                    .RENVEVIAListAdd("(none)", -1)
+                    .AFTList.Clear()
+                    .AFTListAdd("(none)", -1)
                     For n = 1 To 53
                         ParamItem = ComponentData.PipeTransOutputParams(n)
                         If ParamItem.SpecialOptions = 0 _
@@ -386,11 +386,11 @@ Partial Friend Class GraphData_Form
                         And ParamItem.SpecialOptions = 2) _
                         Or (Workspace_Mod.IsSettlingSlurryMode() And ParamItem.SpecialOptions = 7) Then
                             ParamName = LanguageObj.GetLangString(LangGroupEnum.langgroupPIPE_TRANS_INFO, ParamItem.OutputCtrlName, "", "", "", "", "", "")
-                            .RENVEVIAListAdd(ParamName, n)
+                            .AFTListAdd(ParamName, n)
                         End If
                     Next n
                     ' The second axis starts with no parameter selected.
-                    .RENVEVIAListSetSelectedItem(-1, True)
+                    .AFTListSetSelectedItem(-1, True)
                 End With
 
                 'Set up the Y-axis
@@ -412,7 +412,7 @@ Partial Friend Class GraphData_Form
                     Next n
                     ' Must stay equal to the default set on tvw_ProfileParameters below, so the
                     ' combo and the tree start on the same parameter.
-                    cmb_ProfileParameters.RENVEVIAListSetSelectedItem(2, True)
+                    cmb_ProfileParameters.AFTListSetSelectedItem(2, True)
                 End With
 
                 'Load the parameter names into the treeview
@@ -497,13 +497,13 @@ Partial Friend Class GraphData_Form
                 'The STR with value of 0 is distance in 10.0
 
                 With Me.cmb_ProfileParameters
-                    .RENVEVIAList.Clear()
-                    .RENVEVIAListAdd("(none)", -1)
+                    .AFTList.Clear()
+                    .AFTListAdd("(none)", -1)
                     ' Standard profile entries are 0-based indices into
                     ' Graphics.PipeProfileParameters and are all listed without filtering. The
                     ' transient entries instead run from 1 to 53 in PipeTransOutputParams.
                     For n = 0 To Graphics.PipeProfileParameters.Length - 1
-                        .RENVEVIAListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(n).Description, "", "", "", "", "", ""), n)
+                        .AFTListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(n).Description, "", "", "", "", "", ""), n)
                     Next n
                 End With
 
@@ -511,15 +511,15 @@ Partial Friend Class GraphData_Form
                 'Bind such that the Y-axis starts at no Y-axis
 
                 With Me.cmb_ProfileParametersY2
-                    .RENVEVIAList.Clear()
-                    .RENVEVIAListAdd("(none)", -1)
+                    .AFTList.Clear()
+                    .AFTListAdd("(none)", -1)
                     For n = 0 To Graphics.PipeProfileParameters.Length - 1
-                        Me.cmb_ProfileParametersY2.RENVEVIAListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(n).Description, "", "", "", "", "", ""), n)
+                        Me.cmb_ProfileParametersY2.AFTListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(n).Description, "", "", "", "", "", ""), n)
                     Next n
                 End With
                 ' The standard profile default is entry 6, which must match
                 ' RENVEVIADefaultParameter set on the tree.
-                Me.cmb_ProfileParameters.RENVEVIAListSetSelectedItem(6, True)
+                Me.cmb_ProfileParameters.AFTListSetSelectedItem(6, True)
 
                 '---------------------------------------------
                 'Load the parameter names into the treeview
@@ -585,33 +585,33 @@ Partial Friend Class GraphData_Form
 
         If LoadType = formusageEnum.formusageAll Or LoadType = formusageEnum.formusageGraphGradeline Then
             With Me.chklst_GradelineParameters
-                .RENVEVIAList.Clear()
+                .AFTList.Clear()
                 ' Without transient data, the standard gradeline entries are listed even in a
                 ' transient analysis.
                 If FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeTransientWH And TransientDataExists Then
 
                     'Add the two main pressures to the list
                     ParamName = LanguageObj.GetLangString(LangGroupEnum.langgroupPIPE_TRANS_INFO, ComponentData.PipeTransOutputParams(3).OutputCtrlName, "", "", "", "", "", "")
-                    .RENVEVIAListAdd(ParamName, 3)
+                    .AFTListAdd(ParamName, 3)
 
                     ParamName = LanguageObj.GetLangString(LangGroupEnum.langgroupPIPE_TRANS_INFO, ComponentData.PipeTransOutputParams(4).OutputCtrlName, "", "", "", "", "", "")
-                    .RENVEVIAListAdd(ParamName, 4)
+                    .AFTListAdd(ParamName, 4)
 
                     ' The label for this entry comes from PipeProfileParameters(1), but its value
                     ' is 15, an index into the transient output table. Label and value must be
                     ' changed together.
                     ParamName = LanguageObj.GetLangString(LangGroupEnum.langgroupPIPE_TRANS_INFO, Graphics.PipeProfileParameters(1).Description, "", "", "", "", "", "")
-                    .RENVEVIAListAdd(ParamName, 15)
+                    .AFTListAdd(ParamName, 15)
 
                 Else
 
-                    .RENVEVIAList.Clear()
+                    .AFTList.Clear()
                     ' Entries are added in the order 0, 3, 1. The values are profile indices, so
                     ' display order and index order differ on purpose of this list and must not be
                     ' sorted by value.
-                    .RENVEVIAListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(0).Description, "", "", "", "", "", ""), 0)
-                    .RENVEVIAListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(3).Description, "", "", "", "", "", ""), 3)
-                    .RENVEVIAListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(1).Description, "", "", "", "", "", ""), 1)
+                    .AFTListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(0).Description, "", "", "", "", "", ""), 0)
+                    .AFTListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(3).Description, "", "", "", "", "", ""), 3)
+                    .AFTListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(1).Description, "", "", "", "", "", ""), 1)
 
                 End If
             End With

@@ -50,7 +50,7 @@ Partial Friend Class GraphData_Form
     Public WithEvents chk_ForcesComponentsFriction As CheckBox
     Public WithEvents Button1 As Button
     Public WithEvents tvw_PFAPipeStationSelect As TreeView
-    Public WithEvents lst_PFAPipeStationSelected As RENVEVIAListBox
+    Public WithEvents lst_PFAPipeStationSelected As AFTListBox
 
 #End Region
 
@@ -64,7 +64,7 @@ Partial Friend Class GraphData_Form
         SortedObjects(objtypesEnum.objtypeJct, sortsetEnum.sortsetAll, MaxJctIndex, SortJcts, 0)
         'Sorts the junction array into increasing number
 
-        lst_TransientJunctionsSelect.RENVEVIAList.Clear()
+        lst_TransientJunctionsSelect.AFTList.Clear()
         With lst_TransientJunctionsSelect
             ' The sorted array is read from 1 to MaxJctIndex, so it is treated as one-based.
             For i = 1 To MaxJctIndex
@@ -72,15 +72,15 @@ Partial Friend Class GraphData_Form
                 ' Only junctions flagged for transient output are listed. The list value is the
                 ' junction Number, not its array index.
                 If JctObj(JctNum).TransientOutput Then
-                    .RENVEVIAListAdd(JctObj(JctNum).NumberAndName(True, 1, False), CInt(JctObj(JctNum).Number))
+                    .AFTListAdd(JctObj(JctNum).NumberAndName(True, 1, False), CInt(JctObj(JctNum).Number))
                 End If
             Next i
             ' The placeholder rows carry value -1 and are not junctions. Add is disabled so they
             ' can never be picked.
             If .Items.Count = 0 Then
-                .RENVEVIAListAdd("No junction data saved.", -1)
-                .RENVEVIAListAdd("  (See Pipe Sectioning and", -1)
-                .RENVEVIAListAdd("   Output in Analysis Setup)")
+                .AFTListAdd("No junction data saved.", -1)
+                .AFTListAdd("  (See Pipe Sectioning and", -1)
+                .AFTListAdd("   Output in Analysis Setup)")
                 btn_TransientJunctionsAddJunction.Enabled = False
             End If
         End With
@@ -284,7 +284,7 @@ Partial Friend Class GraphData_Form
 
     End Sub
 
-    Public Sub AddNode(ByVal node As TreeNode, ByVal list As RENVEVIAListBox)
+    Public Sub AddNode(ByVal node As TreeNode, ByVal list As AFTListBox)
 
         If node Is Nothing Then
             Exit Sub
@@ -338,10 +338,10 @@ Partial Friend Class GraphData_Form
         ' when a row is actually added.
         If (ItemIsInList(list, AddText)) Then
         Else
-            list.RENVEVIAListAdd(AddText, Sectionum)
+            list.AFTListAdd(AddText, Sectionum)
             DirtyLegend = True
         End If
-        list.RENVEVIAListSetSelectedItem(AddText, True)
+        list.AFTListSetSelectedItem(AddText, True)
         DirtySet = True
     End Sub
 
@@ -355,14 +355,14 @@ Partial Friend Class GraphData_Form
 
 
     Private Sub BTN_ClearJunctions_Click(eventSender As Object, eventArgs As EventArgs)
-        lst_TransientJunctions.RENVEVIAList.Clear()
+        lst_TransientJunctions.AFTList.Clear()
         btn_TransientJunctionsRemoveJunction.Enabled = False
         DirtySet = True
         ValidateMe()
     End Sub
 
     Private Sub BTN_ClearPipes_Click(eventSender As Object, eventArgs As EventArgs) Handles btn_TransientPipeSelectClearPipes.Click
-        lst_TransientPipeSections.RENVEVIAList.Clear()
+        lst_TransientPipeSections.AFTList.Clear()
         btn_TransientPipeSelectRemovePipe.Enabled = False
         DirtySet = True
         ValidateMe()
@@ -385,7 +385,7 @@ Partial Friend Class GraphData_Form
     ''' Index 0 to 3 map to preset ListSelect codes, and 3 maps to code 3 for junction lists and
     ''' code 2 for the others. Index 4 opens the custom picker.
     ''' </summary>
-    Private Sub SelectList(ByRef Index As Integer, ByRef List1 As RENVEVIACheckedListBox, Optional ByRef IsJctListBox As Boolean = False)
+    Private Sub SelectList(ByRef Index As Integer, ByRef List1 As AFTCheckedListBox, Optional ByRef IsJctListBox As Boolean = False)
 
 
         ' With IsUSListBox False, list rows are looked up by the object's Number, never by its
@@ -418,9 +418,9 @@ Partial Friend Class GraphData_Form
                         For JctCount = 0 To .LST_ShowJcts.Items.Count - 1
                             Jnum = CInt(.LST_ShowJcts.Items(JctCount).Value)
                             If IsUSListBox Then
-                                PointerU = List1.RENVEVIAListGetIndex(Jnum)
+                                PointerU = List1.AFTListGetIndex(Jnum)
                             Else
-                                PointerU = List1.RENVEVIAListGetIndex(JctObj(Jnum).Number)
+                                PointerU = List1.AFTListGetIndex(JctObj(Jnum).Number)
                             End If
                             ' GetSelected returns -1 or an out-of-range index for objects missing
                             ' from List1. Those objects are skipped here and again on OK.
@@ -441,9 +441,9 @@ Partial Friend Class GraphData_Form
                             For JctCount = 0 To .LST_ShowJcts.Items.Count - 1
                                 Jnum = CInt(.LST_ShowJcts.Items(JctCount).Value)
                                 If IsUSListBox Then
-                                    PointerU = List1.RENVEVIAListGetIndex(Jnum)
+                                    PointerU = List1.AFTListGetIndex(Jnum)
                                 Else
-                                    PointerU = List1.RENVEVIAListGetIndex(JctObj(Jnum).Number)
+                                    PointerU = List1.AFTListGetIndex(JctObj(Jnum).Number)
                                 End If
                                 If (PointerU >= 0 And PointerU <= List1.Items.Count - 1) Then 'Select it
                                     If (.LST_ShowJcts.GetItemChecked(JctCount)) Then
@@ -464,9 +464,9 @@ Partial Friend Class GraphData_Form
                         For PipeCount = 0 To .LST_ShowPipes.Items.Count - 1
                             Pnum = CInt(.LST_ShowPipes.Items(PipeCount).Value)
                             If IsUSListBox Then
-                                PointerU = List1.RENVEVIAListGetIndex(Pnum)
+                                PointerU = List1.AFTListGetIndex(Pnum)
                             Else
-                                PointerU = List1.RENVEVIAListGetIndex(PipeObj(Pnum).Number)
+                                PointerU = List1.AFTListGetIndex(PipeObj(Pnum).Number)
                             End If
                             If (PointerU >= 0 And PointerU <= List1.Items.Count - 1) Then 'Select it if it is available in list
                                 ' Pipe lists are driven by their check marks, not by row
@@ -485,9 +485,9 @@ Partial Friend Class GraphData_Form
                             For PipeCount = 0 To .LST_ShowPipes.Items.Count - 1
                                 Pnum = CInt(.LST_ShowPipes.Items(PipeCount).Value)
                                 If IsUSListBox Then
-                                    PointerU = List1.RENVEVIAListGetIndex(Pnum)
+                                    PointerU = List1.AFTListGetIndex(Pnum)
                                 Else
-                                    PointerU = List1.RENVEVIAListGetIndex(PipeObj(Pnum).Number)
+                                    PointerU = List1.AFTListGetIndex(PipeObj(Pnum).Number)
                                 End If
                                 If (PointerU >= 0 And PointerU <= List1.Items.Count - 1) Then 'Select it
                                     If (.LST_ShowPipes.GetItemChecked(PipeCount)) Then
@@ -541,7 +541,7 @@ Partial Friend Class GraphData_Form
     Private Sub BTN_RemoveJunction_Click(eventSender As Object, eventArgs As EventArgs)
         With lst_TransientJunctions
             If (.SelectedIndex >= 0) Then
-                .RENVEVIAList.Remove(.SelectedItem)
+                .AFTList.Remove(.SelectedItem)
                 DirtyLegend = True
             End If
             ' The button is disabled only when nothing is left selected after the removal.
@@ -554,7 +554,7 @@ Partial Friend Class GraphData_Form
     Private Sub BTN_RemovePipe_Click(eventSender As Object, eventArgs As EventArgs) Handles btn_TransientPipeSelectRemovePipe.Click
         With lst_TransientPipeSections
             If (.SelectedIndex >= 0) Then
-                .RENVEVIAList.Remove(.SelectedItem)
+                .AFTList.Remove(.SelectedItem)
                 DirtyLegend = True
             End If
             If .SelectedIndex < 0 Then btn_TransientPipeSelectRemovePipe.Enabled = False

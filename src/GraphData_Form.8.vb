@@ -35,7 +35,7 @@ Partial Friend Class GraphData_Form
     ''' is only ever set to True, so the caller must clear it beforehand. With exactly one item
     ''' selected, nothing changes.
     ''' </summary>
-    Private Sub ChkParamConsistency(ByRef Changed As Boolean, ByRef List1 As RENVEVIAListBox)
+    Private Sub ChkParamConsistency(ByRef Changed As Boolean, ByRef List1 As AFTListBox)
         'The following routine ensures parameter consistency
 
         Dim BaseUnit As Integer
@@ -133,7 +133,7 @@ SkipThisItemProfileProperty:
     ''' This is the checked-list form of the rule above, and it unchecks items instead of
     ''' deselecting them. Changed is again only ever set to True.
     ''' </summary>
-    Private Sub ChkParamConsistency(ByRef Changed As Boolean, ByRef List1 As RENVEVIACheckedListBox)
+    Private Sub ChkParamConsistency(ByRef Changed As Boolean, ByRef List1 As AFTCheckedListBox)
         'The following routine ensures parameter consistency
 
         Dim BaseUnit As Integer

@@ -10,12 +10,12 @@ Imports System.IO
 Partial Friend Class GraphData_Form
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents lst_ForceWarnings As RENVEVIAListBox
+    Public WithEvents lst_ForceWarnings As AFTListBox
     Public WithEvents btn_ForcesWarningHelp As System.Windows.Forms.Button
     Public WithEvents GRD_ForcesGraphData As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
     Public WithEvents GRD_ProfilePipes As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
     Public WithEvents GRD_GradelinePipes As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
-    Public WithEvents chklst_Forces As RENVEVIACheckedListBox
+    Public WithEvents chklst_Forces As AFTCheckedListBox
 
     ''' <summary>
     ''' Rebuilds the profile grid and the profile flow paths from the workspace groups. Grid row 0
@@ -426,11 +426,11 @@ Partial Friend Class GraphData_Form
 
                         With lst_ForceWarnings
                             If .Items.Count = 0 Then
-                                .RENVEVIAListAdd("WARNINGS")
+                                .AFTListAdd("WARNINGS")
                             End If
-                            .RENVEVIAListAdd("")
-                            .RENVEVIAListAdd("Transient Forces are calculated assuming a constant density.")
-                            .RENVEVIAListAdd("This may not be a valid assumption for variable density models.")
+                            .AFTListAdd("")
+                            .AFTListAdd("Transient Forces are calculated assuming a constant density.")
+                            .AFTListAdd("This may not be a valid assumption for variable density models.")
                             .Visible = True
                             btn_ForcesWarningHelp.Visible = True
                             pnl_ForcesWarnings.Visible = True
@@ -454,7 +454,7 @@ Partial Friend Class GraphData_Form
                         .RowData(index) = ForceSetManager(i).ForceSetID
 
                         With ForceSetManager(i)
-                            chklst_Forces.RENVEVIAListAdd(.ForceSetName, .ForceSetID)
+                            chklst_Forces.AFTListAdd(.ForceSetName, .ForceSetID)
 
                             ' These locals carry over between loop passes. Grade pressure sets
                             ' fill in no To pipe values, and only grade pressure reads the ambient
@@ -585,10 +585,10 @@ Partial Friend Class GraphData_Form
                     With lst_ForceWarnings
                         ' A blank line separates this note from any earlier entries.
                         If .Items.Count > 0 Then
-                            .RENVEVIAListAdd("")
+                            .AFTListAdd("")
                         End If
-                        .RENVEVIAListAdd("No Force Set Data is currently available.")
-                        .RENVEVIAListAdd("Enter Force Set data in the Transient Control window.")
+                        .AFTListAdd("No Force Set Data is currently available.")
+                        .AFTListAdd("Enter Force Set data in the Transient Control window.")
                         .Visible = True
                         btn_ForcesWarningHelp.Visible = True
                         pnl_ForcesWarnings.Visible = True
@@ -597,11 +597,11 @@ Partial Friend Class GraphData_Form
 
                     With lst_ForceWarnings
                         If .Items.Count = 0 Then
-                            .RENVEVIAListAdd("WARNINGS")
+                            .AFTListAdd("WARNINGS")
                         End If
-                        .RENVEVIAListAdd("")
-                        .RENVEVIAListAdd("Transient Forces are calculated assuming a constant density.")
-                        .RENVEVIAListAdd("This may not be a valid assumption for variable density models.")
+                        .AFTListAdd("")
+                        .AFTListAdd("Transient Forces are calculated assuming a constant density.")
+                        .AFTListAdd("This may not be a valid assumption for variable density models.")
                         .Visible = True
                         btn_ForcesWarningHelp.Visible = True
                         pnl_ForcesWarnings.Visible = True

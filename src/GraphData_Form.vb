@@ -51,8 +51,8 @@ Partial Friend Class GraphData_Form
     Friend WithEvents lbl_XTSXUnits As System.Windows.Forms.Label
     Friend WithEvents tab_XTS As DevExpress.XtraTab.XtraTabPage
     Friend WithEvents chk_SlurryShowWaterCurve As System.Windows.Forms.CheckBox
-    Friend WithEvents cmb_SlurryPressureParameter As RENVEVIAComboBox
-    Friend WithEvents cmb_SlurryDataPoints As RENVEVIAComboBox
+    Friend WithEvents cmb_SlurryPressureParameter As AFTComboBox
+    Friend WithEvents cmb_SlurryDataPoints As AFTComboBox
     Friend WithEvents lbl_SlurryStartSystemCurve As System.Windows.Forms.Label
     Friend WithEvents lbl_SlurryOperatingPointHeader As System.Windows.Forms.Label
     Friend WithEvents lbl_SlurryVsmHeader As System.Windows.Forms.Label
@@ -81,8 +81,8 @@ Partial Friend Class GraphData_Form
     Friend WithEvents pnl_PvSPumpsDDRight As System.Windows.Forms.Panel
     Friend WithEvents pnl_PVSPumpsListCommands As System.Windows.Forms.Panel
     Friend WithEvents cmb_PvSGenerationMethod As System.Windows.Forms.ComboBox
-    Friend WithEvents btn_Apply As RENVEVIAButtonSplit
-    Friend WithEvents lbl_ProfileParameter As RENVEVIATableLayoutLabelWithButton
+    Friend WithEvents btn_Apply As AFTButtonSplit
+    Friend WithEvents lbl_ProfileParameter As AFTTableLayoutLabelWithButton
     Friend WithEvents lbl_ProfilePipes As System.Windows.Forms.Label
     Friend WithEvents lbl_ProfilePathType As System.Windows.Forms.Label
     Friend WithEvents pnl_ProfilePipesDDRight As System.Windows.Forms.Panel
@@ -130,11 +130,11 @@ Partial Friend Class GraphData_Form
     Friend WithEvents cmb_SystemFlowType As System.Windows.Forms.ComboBox
     Friend WithEvents cmb_SystemPressureType As System.Windows.Forms.ComboBox
     Friend WithEvents cmb_SystemSearchMethod As System.Windows.Forms.ComboBox
-    Friend WithEvents cmb_SystemJunctions As RENVEVIAComboBox
+    Friend WithEvents cmb_SystemJunctions As AFTComboBox
     Friend WithEvents lbl_SlurryDataPoints As System.Windows.Forms.Label
     Friend WithEvents lbl_SlurryPumpCurve As System.Windows.Forms.Label
     Friend WithEvents lbl_SlurryWaterSystemCurve As System.Windows.Forms.Label
-    Friend WithEvents lbl_XTSParameters As RENVEVIATableLayoutLabelWithButton
+    Friend WithEvents lbl_XTSParameters As AFTTableLayoutLabelWithButton
     Friend WithEvents lbl_XTSTypes As System.Windows.Forms.Label
     Friend WithEvents pnl_XTSObjectsRight As System.Windows.Forms.Panel
     Friend WithEvents pnl_XTSObjectsCommands As System.Windows.Forms.Panel
@@ -152,13 +152,13 @@ Partial Friend Class GraphData_Form
     Friend WithEvents pnl_PVSControlValves As System.Windows.Forms.Panel
     Friend WithEvents pnl_Apply As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents lbl_Error As System.Windows.Forms.Label
-    Friend WithEvents tl_Profile As RENVEVIATableLayout
-    Friend WithEvents tl_Gradeline As RENVEVIATableLayout
-    Friend WithEvents tl_PvS As RENVEVIATableLayout
-    Friend WithEvents tl_XTS As RENVEVIATableLayout
-    Friend WithEvents tl_System As RENVEVIATableLayout
-    Friend WithEvents tl_Slurry As RENVEVIATableLayout
-    Friend WithEvents tl_Solutions As RENVEVIATableLayout
+    Friend WithEvents tl_Profile As AFTTableLayout
+    Friend WithEvents tl_Gradeline As AFTTableLayout
+    Friend WithEvents tl_PvS As AFTTableLayout
+    Friend WithEvents tl_XTS As AFTTableLayout
+    Friend WithEvents tl_System As AFTTableLayout
+    Friend WithEvents tl_Slurry As AFTTableLayout
+    Friend WithEvents tl_Solutions As AFTTableLayout
     Friend WithEvents pnl_PVS As System.Windows.Forms.Panel
     Friend WithEvents pnl_SystemCurve As System.Windows.Forms.Panel
     Friend WithEvents pnl_Profile As System.Windows.Forms.Panel
@@ -168,9 +168,9 @@ Partial Friend Class GraphData_Form
     Friend WithEvents pnl_Slurry As System.Windows.Forms.Panel
     Friend WithEvents Panel5 As System.Windows.Forms.Panel
     Friend WithEvents pnl_TransientPipe As System.Windows.Forms.Panel
-    Friend WithEvents tl_TransientPipe As RENVEVIATableLayout
+    Friend WithEvents tl_TransientPipe As AFTTableLayout
     Friend WithEvents lbl_TransientPipeDesignAlerts As System.Windows.Forms.Label
-    Friend WithEvents lbl_TransientPipeParameterY1 As RENVEVIATableLayoutLabelWithButton
+    Friend WithEvents lbl_TransientPipeParameterY1 As AFTTableLayoutLabelWithButton
     Friend WithEvents pnl_TransientPipeSelect As System.Windows.Forms.Panel
     Friend WithEvents pnl_TransientPipeSelectBtns As System.Windows.Forms.Panel
     Friend WithEvents lbl_TransientPipeSelect As System.Windows.Forms.Label
@@ -179,16 +179,16 @@ Partial Friend Class GraphData_Form
     Friend WithEvents lbl_TransientPipeTimeFrame As System.Windows.Forms.Label
     Friend WithEvents pnl_TransientPipeTimes As System.Windows.Forms.Panel
     Friend WithEvents pnl_TransientJunction As System.Windows.Forms.Panel
-    Friend WithEvents tl_TransientJunctions As RENVEVIATableLayout
+    Friend WithEvents tl_TransientJunctions As AFTTableLayout
     Friend WithEvents lbl_TransientJunctionsDesignAlerts As System.Windows.Forms.Label
-    Friend WithEvents lbl_TransientJunctionsParameterY1 As RENVEVIATableLayoutLabelWithButton
+    Friend WithEvents lbl_TransientJunctionsParameterY1 As AFTTableLayoutLabelWithButton
     Friend WithEvents lbl_TransientJunctionsTimeFrame As System.Windows.Forms.Label
     Friend WithEvents pnl_TransientJunctionsSelect As System.Windows.Forms.Panel
     Friend WithEvents pnl_TransientJunctionsBtns As System.Windows.Forms.Panel
     Friend WithEvents pnl_TransientJunctionsSelected As System.Windows.Forms.Panel
     Friend WithEvents pnl_TransientJunctionsTimeAuto As System.Windows.Forms.Panel
     Friend WithEvents pnl_ForcesAll As System.Windows.Forms.Panel
-    Friend WithEvents tl_Forces As RENVEVIATableLayout
+    Friend WithEvents tl_Forces As AFTTableLayout
     Friend WithEvents lbl_ForcesTimeFrame As System.Windows.Forms.Label
     Friend WithEvents Panel28 As System.Windows.Forms.Panel
     Friend WithEvents pnl_ForceSelected As System.Windows.Forms.Panel
@@ -208,10 +208,10 @@ Partial Friend Class GraphData_Form
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Friend WithEvents pnl_TransientPipeY1 As System.Windows.Forms.Panel
     Friend WithEvents pnl_TransientPipeY2 As System.Windows.Forms.Panel
-    Friend WithEvents RenveviaTableLayout1 As RENVEVIATableLayout
+    Friend WithEvents RenveviaTableLayout1 As AFTTableLayout
     Friend WithEvents pnl_TransientJctY2 As System.Windows.Forms.Panel
     Friend WithEvents pnl_TransientJctY1 As System.Windows.Forms.Panel
-    Friend WithEvents tl_TransientJctTop As RENVEVIATableLayout
+    Friend WithEvents tl_TransientJctTop As AFTTableLayout
     Friend WithEvents Panel11 As System.Windows.Forms.Panel
     Friend WithEvents lbl_TransientJunctions As System.Windows.Forms.Label
     Friend WithEvents lbl_TransientJunctionsSelect As System.Windows.Forms.Label
@@ -226,13 +226,13 @@ Partial Friend Class GraphData_Form
     Friend WithEvents Opt_ProfileAnimateOutput As System.Windows.Forms.RadioButton
     Friend WithEvents opt_ProfileAnimateNone As System.Windows.Forms.RadioButton
     Friend WithEvents lbl_ProfileAnimationTimeUnits As System.Windows.Forms.Label
-    Friend WithEvents cmb_ProfileAnimationTimeUnits As RENVEVIAUnitComboBox
+    Friend WithEvents cmb_ProfileAnimationTimeUnits As AFTUnitComboBox
     Friend WithEvents pnl_GradelineAnimate As System.Windows.Forms.Panel
     Friend WithEvents OPT_GradelineAnimateSolver As System.Windows.Forms.RadioButton
     Friend WithEvents OPT_GradelineAnimateOutput As System.Windows.Forms.RadioButton
     Friend WithEvents OPT_GradelineAnimateNone As System.Windows.Forms.RadioButton
     Friend WithEvents pnl_GradelineMaxMin As System.Windows.Forms.Panel
-    Friend WithEvents cmb_GradelineAnimationTimeUnits As RENVEVIAUnitComboBox
+    Friend WithEvents cmb_GradelineAnimationTimeUnits As AFTUnitComboBox
     Friend WithEvents lbl_GradelineAnimationTimeUnits As System.Windows.Forms.Label
     Friend WithEvents lbl_TransientPipeSelectPipeStationsHeader As System.Windows.Forms.Label
     Friend WithEvents tl_TransientPipeTimes As System.Windows.Forms.TableLayoutPanel
@@ -265,7 +265,7 @@ Partial Friend Class GraphData_Form
     Friend WithEvents lbl_Stacked As System.Windows.Forms.Label
     Friend WithEvents tab_PFA As DevExpress.XtraTab.XtraTabPage
     Friend WithEvents Panel9 As System.Windows.Forms.Panel
-    Friend WithEvents RenveviaTableLayout4 As RENVEVIATableLayout
+    Friend WithEvents RenveviaTableLayout4 As AFTTableLayout
     Friend WithEvents lbl_PFAPipeStationSelect As System.Windows.Forms.Label
     Friend WithEvents pnl_PFAPipeStationSelected As System.Windows.Forms.Panel
     Friend WithEvents lbl_PFAPipeStationSelectedStationHeader As System.Windows.Forms.Label
@@ -290,7 +290,7 @@ Partial Friend Class GraphData_Form
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents lbl_PvSShowCompositePumpCurves As System.Windows.Forms.Label
     Friend WithEvents tvw_PVSMultiPump As GraphDataMultiPump_Form
-    Friend WithEvents tl_PVSTop As RENVEVIATableLayout
+    Friend WithEvents tl_PVSTop As AFTTableLayout
     Friend WithEvents pnl_PvSXUnits As System.Windows.Forms.Panel
     Friend WithEvents cmb_PVSFlowType As System.Windows.Forms.ComboBox
     Friend WithEvents pnl_PvSYUnits As System.Windows.Forms.Panel
@@ -301,29 +301,29 @@ Partial Friend Class GraphData_Form
     Friend WithEvents lbl_PVSCurveType As System.Windows.Forms.Label
     Friend WithEvents lbl_PVSPORAOR As System.Windows.Forms.Label
     Friend WithEvents pnl_PVSPORAORChecks As System.Windows.Forms.Panel
-    Friend WithEvents btn_ProfileScenario As RENVEVIAButtonSplit
+    Friend WithEvents btn_ProfileScenario As AFTButtonSplit
     Friend WithEvents pnl_TransientPipeScenarios As System.Windows.Forms.Panel
     Friend WithEvents pnl_TransientPipeScenario As System.Windows.Forms.Panel
     Friend WithEvents lbl_TransientPipeScenarios As System.Windows.Forms.Label
     Friend WithEvents lbl_ProfileScenario As System.Windows.Forms.Label
     Friend WithEvents pnl_TransientJunctionsScenarios As System.Windows.Forms.Panel
-    Friend WithEvents btn_TransientJunctionsScenario As RENVEVIAButtonSplit
+    Friend WithEvents btn_TransientJunctionsScenario As AFTButtonSplit
     Friend WithEvents pnl_TransientJctScenario As System.Windows.Forms.Panel
     Friend WithEvents lbl_TransientJunctionsScenario As System.Windows.Forms.Label
     Friend WithEvents pnl_ForcesScenarios As System.Windows.Forms.Panel
-    Friend WithEvents btn_ForcesScenario As RENVEVIAButtonSplit
+    Friend WithEvents btn_ForcesScenario As AFTButtonSplit
     Friend WithEvents pnl_ForcesScenario As System.Windows.Forms.Panel
     Friend WithEvents lbl_ForcesScenario As System.Windows.Forms.Label
     Friend WithEvents pnl_ProfileScenarios As System.Windows.Forms.Panel
     Friend WithEvents pnl_ProfileScenario As System.Windows.Forms.Panel
     Friend WithEvents lbl_SlurryError As System.Windows.Forms.Label
     Friend WithEvents tl_SlurryRange As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents btn_TransientPipeScenarios As RENVEVIAButtonSplit
+    Friend WithEvents btn_TransientPipeScenarios As AFTButtonSplit
     Friend WithEvents mnuMultiScenario As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents mSelectScenario As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mCurrentScenarioOnly As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents pnl_XTSScenarios As System.Windows.Forms.Panel
-    Friend WithEvents btn_XTSScenario As RENVEVIAButtonSplit
+    Friend WithEvents btn_XTSScenario As AFTButtonSplit
     Friend WithEvents pnl_XTSScenario As System.Windows.Forms.Panel
     Friend WithEvents lbl_XTSScenario As System.Windows.Forms.Label
 

@@ -18,19 +18,19 @@ Partial Class IntegrationQuery_Form
 	'Required by the Windows Form Designer
 	Private components As System.ComponentModel.IContainer
 	Public ToolTip1 As System.Windows.Forms.ToolTip
-	Public WithEvents CMB_ResultsUnits As RENVEVIAUnitComboBox
+	Public WithEvents CMB_ResultsUnits As AFTUnitComboBox
     Public WithEvents TXT_Results As System.Windows.Forms.TextBox
     Public WithEvents BTN_Integrate As System.Windows.Forms.Button
     Public WithEvents OPT_StartStopTime_AllTimes As System.Windows.Forms.RadioButton
     Public WithEvents OPT_StartStopTime_UserSpecified As System.Windows.Forms.RadioButton
-    Public WithEvents CMB_TimeUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_TimeUnits As AFTUnitComboBox
     Public WithEvents TXT_StartTime As System.Windows.Forms.TextBox
     Public WithEvents TXT_StopTime As System.Windows.Forms.TextBox
     Public WithEvents LBL_StartTime As System.Windows.Forms.Label
     Public WithEvents LBL_StopTime As System.Windows.Forms.Label
     Public WithEvents FRM_StartStopTime As System.Windows.Forms.GroupBox
     Public WithEvents FRM_TimeFrame As System.Windows.Forms.GroupBox
-    Public WithEvents LST_ParametersTransientPipeData As RENVEVIAListBox
+    Public WithEvents LST_ParametersTransientPipeData As AFTListBox
     Public WithEvents BTN_Close As System.Windows.Forms.Button
     Public WithEvents TVW_PipeSections As System.Windows.Forms.TreeView
     Public WithEvents LBL_Results As System.Windows.Forms.Label
@@ -48,7 +48,7 @@ Partial Class IntegrationQuery_Form
         Me.OPT_StartStopTime_AllTimes = New System.Windows.Forms.RadioButton()
         Me.OPT_StartStopTime_UserSpecified = New System.Windows.Forms.RadioButton()
         Me.FRM_StartStopTime = New System.Windows.Forms.GroupBox()
-        Me.CMB_TimeUnits = New RENVEVIAUnitComboBox()
+        Me.CMB_TimeUnits = New AFTUnitComboBox()
         Me.TXT_StartTime = New System.Windows.Forms.TextBox()
         Me.TXT_StopTime = New System.Windows.Forms.TextBox()
         Me.LBL_StartTime = New System.Windows.Forms.Label()
@@ -58,8 +58,8 @@ Partial Class IntegrationQuery_Form
         Me.LBL_Results = New System.Windows.Forms.Label()
         Me.LBL_ParametersSelectedPipeSolutions = New System.Windows.Forms.Label()
         Me.LBL_PipeSectionHeader = New System.Windows.Forms.Label()
-        Me.CMB_ResultsUnits = New RENVEVIAUnitComboBox()
-        Me.LST_ParametersTransientPipeData = New RENVEVIAListBox()
+        Me.CMB_ResultsUnits = New AFTUnitComboBox()
+        Me.LST_ParametersTransientPipeData = New AFTListBox()
         Me.FRM_TimeFrame.SuspendLayout()
         Me.FRM_StartStopTime.SuspendLayout()
         Me.SuspendLayout()

@@ -115,7 +115,7 @@ Friend Class IntegrationQuery_Form
         LoadPipeSectionsIntoTree()
 
         'Set up the available time units
-        Dim ctrl_CMB_TimeUnits As RENVEVIAUnitComboBox = CMB_TimeUnits
+        Dim ctrl_CMB_TimeUnits As AFTUnitComboBox = CMB_TimeUnits
         ' 24 is the same unit type used to convert the default start and stop times.
         LoadUnitsInCombo(ctrl_CMB_TimeUnits, 24)
         CMB_TimeUnits = ctrl_CMB_TimeUnits
@@ -129,16 +129,16 @@ Friend Class IntegrationQuery_Form
         ' With a cavitation model the list offers parameters 6, 7, 9 and 10. Otherwise it offers 5
         ' and 8.
         With LST_ParametersTransientPipeData
-            .RENVEVIAList.Clear()
+            .AFTList.Clear()
             'setup analysis solution parameters that apply to the selected element
             If TransientControl.CavitationModel > 0 Then
-                .RENVEVIAListAdd(PipeTransOutputParams(6).OutputCtrlName, 6)
-                .RENVEVIAListAdd(PipeTransOutputParams(7).OutputCtrlName, 7)
-                .RENVEVIAListAdd(PipeTransOutputParams(9).OutputCtrlName, 9)
-                .RENVEVIAListAdd(PipeTransOutputParams(10).OutputCtrlName, 10)
+                .AFTListAdd(PipeTransOutputParams(6).OutputCtrlName, 6)
+                .AFTListAdd(PipeTransOutputParams(7).OutputCtrlName, 7)
+                .AFTListAdd(PipeTransOutputParams(9).OutputCtrlName, 9)
+                .AFTListAdd(PipeTransOutputParams(10).OutputCtrlName, 10)
             Else
-                .RENVEVIAListAdd(PipeTransOutputParams(5).OutputCtrlName, 5)
-                .RENVEVIAListAdd(PipeTransOutputParams(8).OutputCtrlName, 8)
+                .AFTListAdd(PipeTransOutputParams(5).OutputCtrlName, 5)
+                .AFTListAdd(PipeTransOutputParams(8).OutputCtrlName, 8)
             End If
             ' The list is Sorted, so index 0 is the first name alphabetically, not necessarily the
             ' first one added.
@@ -258,7 +258,7 @@ Friend Class IntegrationQuery_Form
 	Private Sub LST_ParametersTransientPipeData_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles LST_ParametersTransientPipeData.SelectedIndexChanged
 		' A shown total belongs to the previous parameter and units, so it is cleared.
 		TXT_Results.Text = ""
-        Select Case LST_ParametersTransientPipeData.RENVEVIAList.Item(LST_ParametersTransientPipeData.SelectedIndex).Value
+        Select Case LST_ParametersTransientPipeData.AFTList.Item(LST_ParametersTransientPipeData.SelectedIndex).Value
             Case 5
                 ' The results combo is reloaded with unit type 28 for mass parameters and 2 for
                 ' volumetric ones.
@@ -280,7 +280,7 @@ Friend Class IntegrationQuery_Form
                 IntegrationUnitType = 2
                 IntegrationParameterType = transFilePipeEnum.transFilePipeVolFlowDownIntegrated
         End Select
-        Dim ctrl_CMB_ResultsUnits As RENVEVIAUnitComboBox = CMB_ResultsUnits
+        Dim ctrl_CMB_ResultsUnits As AFTUnitComboBox = CMB_ResultsUnits
         LoadUnitsInCombo(ctrl_CMB_ResultsUnits, IntegrationUnitType)
         CMB_ResultsUnits = ctrl_CMB_ResultsUnits
 	End Sub

@@ -638,12 +638,12 @@ Friend Class LiquidAccumulator
 
     End Function
 
-    Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As RENVEVIACheckedListBox)
+    Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As AFTCheckedListBox)
 
         With LocalList
-            For iListItems As Integer = 0 To .RENVEVIAList.Count - 1
+            For iListItems As Integer = 0 To .AFTList.Count - 1
 
-                .SetItemChecked(iListItems, JctTypeMDParamIsSelected(.RENVEVIAList(iListItems).Value))
+                .SetItemChecked(iListItems, JctTypeMDParamIsSelected(.AFTList(iListItems).Value))
 
             Next
         End With

@@ -44,8 +44,8 @@ Partial Class PFAPanel_UC
         Me.lbl_UserSpecifiedSpeedRPM = New System.Windows.Forms.Label()
         Me.lbl_UserSpecifiedSpeed = New System.Windows.Forms.Label()
         Me.txt_UserSpecifiedSpeed = New System.Windows.Forms.TextBox()
-        Me.RenveviaPanel1 = New CodeBase.RENVEVIAPanel()
-        Me.GRD_ExcitePumpFreq = New CodeBase.RENVEVIAGrid()
+        Me.RenveviaPanel1 = New CodeBase.AFTPanel()
+        Me.GRD_ExcitePumpFreq = New CodeBase.AFTGrid()
         Me.CM_ExciteGridMenu.SuspendLayout()
         CType(Me.grpPFA, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.grpPFA.SuspendLayout()
@@ -247,7 +247,7 @@ Partial Class PFAPanel_UC
         Me.RenveviaPanel1.Caption = ""
         Me.RenveviaPanel1.Controls.Add(Me.GRD_ExcitePumpFreq)
         Me.RenveviaPanel1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.RenveviaPanel1.FrameStyle = CodeBase.RENVEVIAPanel.FrameStyleEnum.PictureFrame
+        Me.RenveviaPanel1.FrameStyle = CodeBase.AFTPanel.FrameStyleEnum.PictureFrame
         Me.RenveviaPanel1.GradientAngle = 90.0!
         Me.RenveviaPanel1.GradientButtonHoverDark = System.Drawing.Color.White
         Me.RenveviaPanel1.GradientButtonHoverLight = System.Drawing.Color.White
@@ -314,13 +314,13 @@ Partial Class PFAPanel_UC
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents GRD_ExcitePumpFreq As CodeBase.RENVEVIAGrid
+    Friend WithEvents GRD_ExcitePumpFreq As CodeBase.AFTGrid
     Friend WithEvents LBL_ExcitationFreqs As System.Windows.Forms.Label
     Friend WithEvents BTN_CreatePumpSpeedScenarios As System.Windows.Forms.Button
     Friend WithEvents FRM_CreatePumpSpeedScenariosBTN As System.Windows.Forms.Panel
     Public WithEvents BTN_PFAInstructions As System.Windows.Forms.Button
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
-    Friend WithEvents RenveviaPanel1 As CodeBase.RENVEVIAPanel
+    Friend WithEvents RenveviaPanel1 As CodeBase.AFTPanel
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Friend WithEvents LBL_MinPumpSpeed As System.Windows.Forms.Label

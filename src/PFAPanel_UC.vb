@@ -181,7 +181,7 @@ Public Class PFAPanel_UC
 
         With FORMMDI.PulsationMgrControl1.GRD_ExcitePumpFreq
             ' set grid properties
-            .InitRENVEVIAGrid(FORMMDI.ToString, True)
+            .InitAFTGrid(FORMMDI.ToString, True)
             .Rows = 2
             .FixedRows = 2
             ' Column 0 holds the frequency, so the column count is the harmonic count plus one.
@@ -272,7 +272,7 @@ Public Class PFAPanel_UC
     ''' <summary>
     ''' Centres the data cells, then gives all harmonic columns the width of the widest data cell.
     ''' </summary>
-    Private Sub ResizeGrids(ByRef GridToSize As RENVEVIAGrid)
+    Private Sub ResizeGrids(ByRef GridToSize As AFTGrid)
         Dim LRow As Integer
         Dim LColTmp As Integer
         Dim LCol As Integer

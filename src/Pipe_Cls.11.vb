@@ -623,7 +623,7 @@ Partial Friend Class Pipe_Cls
         End If
 
     End Function
-    Friend Sub ShowSpecWindowStatus(ByRef LocalListBox As RENVEVIAListBox)
+    Friend Sub ShowSpecWindowStatus(ByRef LocalListBox As AFTListBox)
 
         ' Show the specification window status for the specification window list box for
         ' the object
@@ -673,11 +673,11 @@ Partial Friend Class Pipe_Cls
             .BindStart()
             If UndefinedPartsCount = 0 Then
                 'Don't number marquees
-                .RENVEVIAListAdd("   " & UndefinedStuff(0).Trim(), -1)
+                .AFTListAdd("   " & UndefinedStuff(0).Trim(), -1)
             Else
                 For ItemCount = 1 To UndefinedPartsCount
                     'Number marquees
-                    .RENVEVIAListAdd(Format(ItemCount, " #0") & ")   " & UndefinedStuff(ItemCount).Trim(), -1)
+                    .AFTListAdd(Format(ItemCount, " #0") & ")   " & UndefinedStuff(ItemCount).Trim(), -1)
                 Next
             End If
             .BindEnd()

@@ -176,7 +176,7 @@ Partial Friend Class Pipe_Cls
       Return sDict
    End Function
 
-   Friend Sub FillMDSelection(ByRef LocalList As RENVEVIACheckedListBox)
+   Friend Sub FillMDSelection(ByRef LocalList As AFTCheckedListBox)
       If EXE_Mode Then On Error Resume Next
       Dim i As Integer
       With LocalList
@@ -189,13 +189,13 @@ Partial Friend Class Pipe_Cls
          Dim nVal As Integer
          For Each nVal In sDict.Keys
             sVal = sDict.Item(nVal)
-            .RENVEVIAListAdd(sVal, nVal)
+            .AFTListAdd(sVal, nVal)
          Next
          .BindEnd()
       End With
       With LocalList
-         For i = 0 To .RENVEVIAList.Count - 1
-            Dim oItem As RENVEVIAListItem = LocalList.RENVEVIAList.Item(i)
+         For i = 0 To .AFTList.Count - 1
+            Dim oItem As AFTListItem = LocalList.AFTList.Item(i)
             ' An item is checked only when its ID has a positive index in this pipe's parameter
             ' list.
             Dim nIndex As Integer = Me.MDParamIndex(oItem.Value)

@@ -317,7 +317,7 @@ Partial Friend Class Pump_Form
         With CMB_EventParameter_FirstEvent
             If Not (.SelectedIndex < 0) Then
 
-                Dim Parameter As GlobalDeclarations.eventEnum = CMB_EventParameter_FirstEvent.RENVEVIAListSelectedValue
+                Dim Parameter As GlobalDeclarations.eventEnum = CMB_EventParameter_FirstEvent.AFTListSelectedValue
                 LoadFieldsforEvent(Parameter, FRM_EventTab_FirstEvent, Me, 0)
 
                 ' During loading, every event panel in the frame is cut by 36 pixels.
@@ -355,7 +355,7 @@ Partial Friend Class Pump_Form
         With CMB_EventParameter_SecondEvent
             If Not (.SelectedIndex < 0) Then
 
-                Dim Parameter As GlobalDeclarations.eventEnum = CMB_EventParameter_SecondEvent.RENVEVIAListSelectedValue
+                Dim Parameter As GlobalDeclarations.eventEnum = CMB_EventParameter_SecondEvent.AFTListSelectedValue
                 LoadFieldsforEvent(Parameter, FRM_EventTab_SecondEvent, Me, 1)
 
                 ' During loading, every event panel in the frame is cut by 36 pixels.
@@ -408,7 +408,7 @@ Partial Friend Class Pump_Form
 
         With CMB_PumpConfig_Impeller
 
-            Index = .RENVEVIAListSelectedValue
+            Index = .AFTListSelectedValue
             ' A list value of 0 or less selects no config, and the current one is kept.
             If Index > 0 Then
 
@@ -456,7 +456,7 @@ Partial Friend Class Pump_Form
         ' loads a config; an empty list leaves the current config unchanged.
         LoadConfigCombos(1)
 
-        If CMB_PumpConfig_Impeller.RENVEVIAList.Count > 0 Then
+        If CMB_PumpConfig_Impeller.AFTList.Count > 0 Then
             CMB_PumpConfig_Impeller.SelectedIndex = 0
         End If
 
@@ -673,7 +673,7 @@ Partial Friend Class Pump_Form
                 'Set the combos and boxes
                 With CMB_MaxEffFlowRateUnits
                     .BindStart()
-                    .RENVEVIAListAdd(DefaultUnit, NewUnitAbbreviation, -1)
+                    .AFTListAdd(DefaultUnit, NewUnitAbbreviation, -1)
                     .BindEnd()
                     .SelectedIndex = 0
                 End With
@@ -797,7 +797,7 @@ Partial Friend Class Pump_Form
         Else
             ' Only the interstage bleed case with the upstream junction selected blocks the check
             ' valve; other bleed cases leave it available.
-            If FRM_InterstageBleedFlow.RENVEVIAChecked = True Then
+            If FRM_InterstageBleedFlow.AFTChecked = True Then
                 If OPT_UpstreamJct.Checked = True Then
                     Disable = True
                     LBL_CheckValveNotAvaiable.Text = "Only available at the interstage bleed discharge"
@@ -808,7 +808,7 @@ Partial Friend Class Pump_Form
         ' The frame is unchecked as well as disabled, so the check-valve setting is cleared, not
         ' just hidden. The collapsed height is 45 and the open height 114.
         If Disable Then
-            FRM_CloseVelocity.RENVEVIAChecked = False
+            FRM_CloseVelocity.AFTChecked = False
             FRM_CloseVelocity.Enabled = False
             LBL_CloseVelocity.Visible = False
             TXT_CloseVelocity.Visible = False

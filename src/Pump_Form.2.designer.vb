@@ -4,7 +4,7 @@ Partial Class Pump_Form
     Friend WithEvents TIM_AnimDiag As System.Windows.Forms.Timer
     Friend WithEvents LBL_PAT As System.Windows.Forms.Label
     Public WithEvents OPT_Category_PAT As System.Windows.Forms.RadioButton
-    Friend WithEvents CMB_InertRotUnits As CodeBase.RENVEVIAUnitComboBox
+    Friend WithEvents CMB_InertRotUnits As CodeBase.AFTUnitComboBox
     Friend WithEvents BTN_Help_PumpBehavior As System.Windows.Forms.Button
     Friend WithEvents OPT_FixedCond_Periodic_Simple As System.Windows.Forms.RadioButton
     Friend WithEvents OPT_FixedCond_Fixed As System.Windows.Forms.RadioButton
@@ -15,11 +15,11 @@ Partial Class Pump_Form
     Friend WithEvents TXT_FixedCond_NumHeads As System.Windows.Forms.TextBox
     Friend WithEvents TXT_FixedCond_PeriodicRPM As System.Windows.Forms.TextBox
     Friend WithEvents PNL_FixedCond_PeriodicControls As System.Windows.Forms.Panel
-    Friend WithEvents CMB_FixedCond_NomFlowSlurry As CodeBase.RENVEVIAComboBox
-    Friend WithEvents CMB_FixedCond_NomFlowUnits As CodeBase.RENVEVIAUnitComboBox
+    Friend WithEvents CMB_FixedCond_NomFlowSlurry As CodeBase.AFTComboBox
+    Friend WithEvents CMB_FixedCond_NomFlowUnits As CodeBase.AFTUnitComboBox
     Friend WithEvents FRM_PeriodicGraph As System.Windows.Forms.GroupBox
-    Friend WithEvents GRA_Periodic As CodeBase.RENVEVIAGraph
-    Friend WithEvents TRK_4QOP As CodeBase.RENVEVIATrackBar
+    Friend WithEvents GRA_Periodic As CodeBase.AFTGraph
+    Friend WithEvents TRK_4QOP As CodeBase.AFTTrackBar
     Friend WithEvents TXT_4QOP_OP As System.Windows.Forms.TextBox
     Public WithEvents BTN_Help_TransData As System.Windows.Forms.Button
     Public WithEvents LBL_Status_ConsolData As System.Windows.Forms.Label
@@ -31,7 +31,7 @@ Partial Class Pump_Form
     Public WithEvents BTN_CopySet As System.Windows.Forms.Button
     Public WithEvents BTN_CopyImage As System.Windows.Forms.Button
     Friend WithEvents LBL_EstDisableInfo As System.Windows.Forms.Label
-    Friend WithEvents TT_PmpfrmImages As CodeBase.RENVEVIAToolTip
+    Friend WithEvents TT_PmpfrmImages As CodeBase.AFTToolTip
     Friend WithEvents LBL_4QDataSet As System.Windows.Forms.Label
     Friend WithEvents LBL_4QDisableInfo As System.Windows.Forms.Label
     Friend WithEvents IMG_DiagramReference As System.Windows.Forms.PictureBox
@@ -47,10 +47,10 @@ Partial Class Pump_Form
     Friend WithEvents LBL_FixedCond_PeriodicRPMUnits As System.Windows.Forms.Label
     Friend WithEvents LBL_Trans_Startup_RatedSpeed As System.Windows.Forms.Label
     Friend WithEvents OPT_FixedCond_Periodic_Detailed As System.Windows.Forms.RadioButton
-    Public WithEvents CMB_RodLengthUnits As CodeBase.RENVEVIAUnitComboBox
+    Public WithEvents CMB_RodLengthUnits As CodeBase.AFTUnitComboBox
     Public WithEvents TXT_RodLength As System.Windows.Forms.TextBox
     Public WithEvents LBL_RodLength As Label
-    Public WithEvents CMB_StrokeUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_StrokeUnits As AFTUnitComboBox
     Public WithEvents TXT_Stroke As TextBox
     Public WithEvents LBL_Stroke As Label
 End Class

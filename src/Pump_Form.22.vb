@@ -185,7 +185,7 @@ Partial Friend Class Pump_Form
         ' A negative index does not refer to a list item, so there is nothing to update.
         If e.Index < 0 Then Exit Sub
 
-        changeitem = CType(LST_DesignAlerts.Items(e.Index), RENVEVIAListItem).Value
+        changeitem = CType(LST_DesignAlerts.Items(e.Index), AFTListItem).Value
         ' ItemCheck fires before the item's check state changes, so the new state comes from
         ' e.NewValue and not from the list. Any state other than Unchecked (0), including
         ' Indeterminate, counts as in use.
@@ -308,7 +308,7 @@ Partial Friend Class Pump_Form
                 FRM_DeratingMethod.Enabled = False
                 ' The derating method is selected by its display text, so this string must match
                 ' the list entry exactly.
-                CMB_DeratingMethod.RENVEVIAListSetSelectedItem("None - Do Not De-Rate", True)
+                CMB_DeratingMethod.AFTListSetSelectedItem("None - Do Not De-Rate", True)
             End If
             Exit Sub
         End If
@@ -410,7 +410,7 @@ Partial Friend Class Pump_Form
             .BindStart()
             ' This adds nine entries, each with its index (0 to 8) as its value.
             For ind = 0 To 8
-                .RENVEVIAListAdd(Get_PDAccHead_C_Text(ind), ind)
+                .AFTListAdd(Get_PDAccHead_C_Text(ind), ind)
             Next ind
             .BindEnd()
         End With
@@ -423,7 +423,7 @@ Partial Friend Class Pump_Form
             .BindStart()
             ' This adds three entries, each with its index (0 to 2) as its value.
             For ind = 0 To 2
-                .RENVEVIAListAdd(Get_PDAccHead_K_Text(ind), ind)
+                .AFTListAdd(Get_PDAccHead_K_Text(ind), ind)
             Next ind
             .BindEnd()
         End With
@@ -443,7 +443,7 @@ Partial Friend Class Pump_Form
         OPT_Stagnation_Stagnation.Checked = True
         LoadCMB_AccHead_C()
         LoadCMB_AccHead_K()
-        FRM_InterstageBleedFlow.RENVEVIAChecked = False
+        FRM_InterstageBleedFlow.AFTChecked = False
 
         FRM_PumpSizing.Text = "Positive Displacement Pump"
 
@@ -486,7 +486,7 @@ Partial Friend Class Pump_Form
         FRM_AssignedFlowPressure.Width = 335
 
         FRM_PumpDiagram.Visible = False
-        FRM_ImpellerRatio.RENVEVIAChecked = False
+        FRM_ImpellerRatio.AFTChecked = False
         FRM_ImpellerRatio.Visible = False
 
         If LoadFlag = False Then
@@ -510,21 +510,21 @@ Partial Friend Class Pump_Form
     Private Sub FRM_CloseVelocity_CheckedChanged()
         ' When the frame is enabled, empty fields are filled with "0" so a number is always
         ' present to read.
-        If FRM_CloseVelocity.RENVEVIACheckBox.Checked = True And String.IsNullOrEmpty(TXT_CloseVelocity.Text) Then
+        If FRM_CloseVelocity.AFTCheckBox.Checked = True And String.IsNullOrEmpty(TXT_CloseVelocity.Text) Then
             TXT_CloseVelocity.Text = "0"
         End If
-        If FRM_CloseVelocity.RENVEVIACheckBox.Checked = True And String.IsNullOrEmpty(TXT_DeltaPressure.Text) Then
+        If FRM_CloseVelocity.AFTCheckBox.Checked = True And String.IsNullOrEmpty(TXT_DeltaPressure.Text) Then
             TXT_DeltaPressure.Text = "0"
         End If
 
-        If FRM_CloseVelocity.RENVEVIACheckBox.Checked = True Then
+        If FRM_CloseVelocity.AFTCheckBox.Checked = True Then
             FRM_CloseVelocity.Height = 114
         Else
             FRM_CloseVelocity.Height = 24
         End If
         ' The deadhead image is shown when the frame is unchecked or the close velocity is a
         ' negative number. Empty or non-numeric text shows the normal MC image.
-        If FRM_CloseVelocity.RENVEVIAChecked = True Then
+        If FRM_CloseVelocity.AFTChecked = True Then
             If IsNumeric(TXT_CloseVelocity.Text) Then
                 If CDbl(TXT_CloseVelocity.Text) >= 0 Then
                     TT_PmpfrmImages.SetToolTipImage(OPT_HydroModel_MC, My.Resources.pmpfrm_graphMC)
@@ -546,7 +546,7 @@ Partial Friend Class Pump_Form
         ' Errors are skipped line by line only in EXE_Mode. Otherwise they propagate to the
         ' caller.
         If EXE_Mode = True Then On Error Resume Next
-        If (FRM_SubmergedPump.RENVEVIACheckBox.CheckState = CheckState.Checked) Then
+        If (FRM_SubmergedPump.AFTCheckBox.CheckState = CheckState.Checked) Then
             ' Defaults come from ParameterData only on user changes; while loading, the saved
             ' choice is kept. Depth input is enabled only for SurfacePump.
             If LoadFlag = False Then
@@ -593,7 +593,7 @@ Partial Friend Class Pump_Form
             OPT_ControlType_SuctionPressure.Enabled = True
         End If
 
-        If FRM_SubmergedPump.RENVEVIACheckBox.Checked Then
+        If FRM_SubmergedPump.AFTCheckBox.Checked Then
             FRM_SubmergedPump.Height = 100
             OPT_SubmergedPressureType_Head.Visible = True
             OPT_SubmergedPressureType_Pressure.Visible = True
@@ -639,7 +639,7 @@ Partial Friend Class Pump_Form
         End With
     End Sub
 
-    Private Sub LoadMultistagePumpList(ByRef LocalCombo As RENVEVIAComboBox, Optional ByVal ConnectedPumpNumber As Integer = -1)
+    Private Sub LoadMultistagePumpList(ByRef LocalCombo As AFTComboBox, Optional ByVal ConnectedPumpNumber As Integer = -1)
         Dim ind As Integer
         Dim ComputedName As String
 
@@ -653,18 +653,18 @@ Partial Friend Class Pump_Form
             .BindStart()
             ' The placeholder has value -1 and sits at index 0, so SelectedIndex 0 means no pump
             ' is chosen.
-            .RENVEVIAListAdd(ComputedName, -1)
+            .AFTListAdd(ComputedName, -1)
 
             For ind = 1 To NumberOfComponentTypes(17)
                 ' The pump being edited is left out, so it cannot be picked as its own suction or
                 ' discharge.
-                If FormJctObj.Number <> JctPump(ind).Number Then .RENVEVIAListAdd(JctPump(ind).NumberAndName(True, 1, True), JctPump(ind).Number)
+                If FormJctObj.Number <> JctPump(ind).Number Then .AFTListAdd(JctPump(ind).NumberAndName(True, 1, True), JctPump(ind).Number)
             Next ind
 
             .BindEnd()
             ' A value of 0 or less, including the default -1, selects the placeholder.
             If ConnectedPumpNumber > 0 Then
-                .RENVEVIAListSetSelectedItem(ConnectedPumpNumber, True)
+                .AFTListSetSelectedItem(ConnectedPumpNumber, True)
             Else
                 .SelectedIndex = 0
             End If
@@ -705,7 +705,7 @@ Partial Friend Class Pump_Form
         CHK_PreventBackRotation.Checked = False
         CHK_PreventBackRotation.Enabled = False
 
-        FRM_CloseVelocity.RENVEVIAChecked = False
+        FRM_CloseVelocity.AFTChecked = False
         FRM_CloseVelocity.Enabled = False
 
 

@@ -6,14 +6,14 @@ Partial Class Pump_Form
     Implements iSpecWinCurveData
     Implements iCommonJunctionTransientform
 
-    Public WithEvents TAB_TransientData As RENVEVIATab
+    Public WithEvents TAB_TransientData As AFTTab
     Public WithEvents LBL_TorqueUnits As Label
     Public WithEvents FRM_TransientData As GroupBox
     Public WithEvents OPT_StartTransient_DualSequential As System.Windows.Forms.RadioButton
     Public WithEvents OPT_StartTransient_Single As System.Windows.Forms.RadioButton
     Public WithEvents OPT_StartTransient_Time As System.Windows.Forms.RadioButton
     Public WithEvents OPT_StartTransient_DualCyclic As System.Windows.Forms.RadioButton
-    Public WithEvents TAB_Event As RENVEVIATab
+    Public WithEvents TAB_Event As AFTTab
     Public WithEvents FRM_Event As GroupBox
     Public WithEvents FRM_ApplyTransient As GroupBox
 
@@ -546,7 +546,7 @@ Partial Class Pump_Form
 
             If animDurRotShowHide <> 0 Then animDurRotShowHide -= 1
 
-            If FRM_SubmergedPump.RENVEVIAChecked Or hoverTank Then
+            If FRM_SubmergedPump.AFTChecked Or hoverTank Then
                 If animStepRotTranslate > 28 Then
                     animStepRotTranslate = 0
                 Else

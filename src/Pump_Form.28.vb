@@ -362,14 +362,14 @@ Partial Friend Class Pump_Form
         ' set UI based on flags obtained
         temp4QData.CopyMeFrom(FormJctObj.JPump.FourQuadData)
         If temp4QData.NumDataPoints > 0 Then
-            CMB_FourQuadDataSource.SelectedIndex = CMB_FourQuadDataSource.RENVEVIAListGetIndex(FormJctObj.JPump.FourQuadSource)
+            CMB_FourQuadDataSource.SelectedIndex = CMB_FourQuadDataSource.AFTListGetIndex(FormJctObj.JPump.FourQuadSource)
             LBL_4QDataSet.Visible = True
             ' Source 0 has no named entry in the combo box, so a fixed label is shown instead of
             ' the list text.
             If FormJctObj.JPump.FourQuadSource = 0 Then
                 LBL_4QDataSet.Text = "Ns = User Specified"
             Else
-                LBL_4QDataSet.Text = CMB_FourQuadDataSource.RENVEVIAListSelectedNameText
+                LBL_4QDataSet.Text = CMB_FourQuadDataSource.AFTListSelectedNameText
             End If
 
         Else

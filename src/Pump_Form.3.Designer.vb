@@ -2,7 +2,7 @@ Partial Class Pump_Form
     Inherits System.Windows.Forms.Form
     Implements Junction_Mod.iCommonJunctionForm, Junction_Mod.iSpecWinCurveData, Junction_Mod.iCommonJunctionTransientform
 
-    Public WithEvents CMB_BoreUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_BoreUnits As AFTUnitComboBox
     Public WithEvents TXT_Bore As System.Windows.Forms.TextBox
     Public WithEvents LBL_Bore As System.Windows.Forms.Label
     Friend WithEvents BTN_Category_PAT_Temp As System.Windows.Forms.Button
@@ -13,9 +13,9 @@ Partial Class Pump_Form
     Public WithEvents LBL_MaxAxis_Pump As System.Windows.Forms.Label
     Public WithEvents LBL_MaxAxis_NPSHR As System.Windows.Forms.Label
     Public WithEvents LBL_MaxAxis_Efficiency As System.Windows.Forms.Label
-    Friend WithEvents BTN_EditLossGrid As RENVEVIAButtonSplit
-    Friend WithEvents BTN_EditTransGrid_FirstTransient As RENVEVIAButtonSplit
-    Friend WithEvents BTN_EditTransGrid_SecondTransient As RENVEVIAButtonSplit
+    Friend WithEvents BTN_EditLossGrid As AFTButtonSplit
+    Friend WithEvents BTN_EditTransGrid_FirstTransient As AFTButtonSplit
+    Friend WithEvents BTN_EditTransGrid_SecondTransient As AFTButtonSplit
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents OPT_HydroModel_4Q_UserSelected As System.Windows.Forms.RadioButton
     Friend WithEvents OPT_HydroModel_4Q_Automatic As System.Windows.Forms.RadioButton
@@ -29,23 +29,23 @@ Partial Class Pump_Form
     Friend WithEvents TXT_PAT_RatedTurbineSpeed As System.Windows.Forms.TextBox
     Public WithEvents OPT_SubmergedPressureType_Surface As System.Windows.Forms.RadioButton
     Public WithEvents TXT_SubmergedDepth As System.Windows.Forms.TextBox
-    Public WithEvents CMB_SubmergedDepthUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_SubmergedDepthUnits As AFTUnitComboBox
     Public WithEvents LBL_SubmergedDepth As System.Windows.Forms.Label
-    Friend WithEvents RenveviaPanel1 As RENVEVIAPanel
+    Friend WithEvents RenveviaPanel1 As AFTPanel
     Public WithEvents OPT_Type_CompressorMap As System.Windows.Forms.RadioButton
     Public WithEvents FRM_PDCompressorType As System.Windows.Forms.GroupBox
     Public WithEvents OPT_FixedFlowRate As System.Windows.Forms.RadioButton
     Public WithEvents OPT_ReciprocatingCompressor As System.Windows.Forms.RadioButton
-    Public WithEvents CMB_CylinderClearanceUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_CylinderClearanceUnits As AFTUnitComboBox
     Public WithEvents LBL_CylinderClearance As System.Windows.Forms.Label
     Public WithEvents TXT_CylinderClearance As System.Windows.Forms.TextBox
     Friend WithEvents FRM_SuctionValveTiming As System.Windows.Forms.GroupBox
     Friend WithEvents FRM_DischargeValveTiming As System.Windows.Forms.GroupBox
     Friend WithEvents LBL_LayersInfoHelp As System.Windows.Forms.LinkLabel
-    Public WithEvents CMB_CrankEndClearanceUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_CrankEndClearanceUnits As AFTUnitComboBox
     Public WithEvents LBL_CrankEndClearance As System.Windows.Forms.Label
     Public WithEvents TXT_CrankEndClearance As System.Windows.Forms.TextBox
-    Public WithEvents CMB_RecipRodDiameterUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_RecipRodDiameterUnits As AFTUnitComboBox
     Public WithEvents TXT_RecipRodDiameter As System.Windows.Forms.TextBox
     Public WithEvents LBL_RecipRodDiameter As System.Windows.Forms.Label
     Public WithEvents OPT_RecipSingleActing As System.Windows.Forms.RadioButton

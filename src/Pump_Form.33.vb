@@ -76,7 +76,7 @@ Partial Friend Class Pump_Form
   End Sub
   Private Sub EventOperatorUndefinedCheck()
     ' Transient models 0 and 7 skip the check, leaving any icon as it was.
-    If (CMB_TransientModel.RENVEVIAListSelectedValue() = 0 Or CMB_TransientModel.RENVEVIAListSelectedValue() = 7) Then Exit Sub
+    If (CMB_TransientModel.AFTListSelectedValue() = 0 Or CMB_TransientModel.AFTListSelectedValue() = 7) Then Exit Sub
     ' An index of -1 means nothing is selected. This happens when the stored operator is the one
     ' removed from the list, so the field is flagged instead of being shown blank.
     If CMB_EventOperator_FirstEvent.SelectedIndex = -1 Then
@@ -90,7 +90,7 @@ Partial Friend Class Pump_Form
       Graphics.HideControlUndefinedIcon(Me.TXT_EventValue_SecondEvent)
     End If
   End Sub
-  Public WithEvents CMB_EventOperator_FirstEvent As RENVEVIAComboBox
+  Public WithEvents CMB_EventOperator_FirstEvent As AFTComboBox
 
   Public WithEvents TXT_EventValue_FirstEvent As System.Windows.Forms.TextBox
 
@@ -101,8 +101,8 @@ Partial Friend Class Pump_Form
     ' Item 2 is removed only while it is still the operator whose name and value match operator 2.
     ' After one removal the test fails, so the removal happens only once. The list must hold at
     ' least three items.
-    If CMB_EventOperator_FirstEvent.RENVEVIAList(2).Name = GetOperatorText(2) And CMB_EventOperator_FirstEvent.RENVEVIAList(2).Value = 2 Then
-      CMB_EventOperator_FirstEvent.RENVEVIAList.Remove(CMB_EventOperator_FirstEvent.RENVEVIAList(2))
+    If CMB_EventOperator_FirstEvent.AFTList(2).Name = GetOperatorText(2) And CMB_EventOperator_FirstEvent.AFTList(2).Value = 2 Then
+      CMB_EventOperator_FirstEvent.AFTList.Remove(CMB_EventOperator_FirstEvent.AFTList(2))
       ' Removing item 2 shifts later items up by one. Decrementing keeps the same operator
       ' selected.
       If CMB_EventOperator_FirstEvent.SelectedIndex > 2 Then
@@ -118,8 +118,8 @@ EndOfSub:
   Private Sub CMB_EventOperator_SecondEvent_SelectedIndexChanged(sender As Object, e As EventArgs)
     If LoadFlag Then Exit Sub
     If CMB_EventOperator_SecondEvent.SelectedIndex = 2 Then GoTo EndOfSub
-    If CMB_EventOperator_SecondEvent.RENVEVIAList(2).Name = GetOperatorText(2) And CMB_EventOperator_SecondEvent.RENVEVIAList(2).Value = 2 Then
-      CMB_EventOperator_SecondEvent.RENVEVIAList.Remove(CMB_EventOperator_SecondEvent.RENVEVIAList(2))
+    If CMB_EventOperator_SecondEvent.AFTList(2).Name = GetOperatorText(2) And CMB_EventOperator_SecondEvent.AFTList(2).Value = 2 Then
+      CMB_EventOperator_SecondEvent.AFTList.Remove(CMB_EventOperator_SecondEvent.AFTList(2))
       If CMB_EventOperator_SecondEvent.SelectedIndex > 2 Then
         CMB_EventOperator_SecondEvent.SelectedIndex -= 1
       End If

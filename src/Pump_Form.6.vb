@@ -48,35 +48,35 @@ Partial Friend Class Pump_Form
 
                                 ElseIf OPT_Speed_Variable.Checked Then
                                     If OPT_ControlType_DischargeHead.Checked Then
-                                        .set_TextMatrix(0, 2, "Disch. Head" & vbCrLf & "(" & CMB_ControlSetpointUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                        .set_TextMatrix(0, 2, "Disch. Head" & vbCrLf & "(" & CMB_ControlSetpointUnits.AFTListSelectedNameDisplayText & ")")
 
                                     ElseIf OPT_ControlType_DischargePressure.Checked Then
 
-                                        .set_TextMatrix(0, 2, "Disch. Pressure" & vbCrLf & "(" & CMB_ControlSetpointUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                        .set_TextMatrix(0, 2, "Disch. Pressure" & vbCrLf & "(" & CMB_ControlSetpointUnits.AFTListSelectedNameDisplayText & ")")
 
                                     ElseIf OPT_ControlType_VolumetricFlow.Checked Then
-                                        .set_TextMatrix(0, 2, "Vol. Flow" & vbCrLf & "(" & CMB_ControlSetpointUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                        .set_TextMatrix(0, 2, "Vol. Flow" & vbCrLf & "(" & CMB_ControlSetpointUnits.AFTListSelectedNameDisplayText & ")")
 
                                     ElseIf OPT_ControlType_MassFlow.Checked Then
-                                        .set_TextMatrix(0, 2, "Mass Flow" & vbCrLf & "(" & CMB_ControlSetpointUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                        .set_TextMatrix(0, 2, "Mass Flow" & vbCrLf & "(" & CMB_ControlSetpointUnits.AFTListSelectedNameDisplayText & ")")
 
                                     ElseIf OPT_ControlType_SuctionHead.Checked Then
-                                        .set_TextMatrix(0, 2, "Suction Head" & vbCrLf & "(" & CMB_ControlSetpointUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                        .set_TextMatrix(0, 2, "Suction Head" & vbCrLf & "(" & CMB_ControlSetpointUnits.AFTListSelectedNameDisplayText & ")")
                                     ElseIf OPT_ControlType_SuctionPressure.Checked Then
-                                        .set_TextMatrix(0, 2, "Suction Pressure" & vbCrLf & "(" & CMB_ControlSetpointUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                        .set_TextMatrix(0, 2, "Suction Pressure" & vbCrLf & "(" & CMB_ControlSetpointUnits.AFTListSelectedNameDisplayText & ")")
                                     End If
                                 End If
 
                             Else
 
                                 If OPT_Type_VolumetricFlowFixed.Checked Then
-                                    .set_TextMatrix(0, 2, "Vol. Flow" & vbCrLf & "(" & CMB_FlowPressureUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                    .set_TextMatrix(0, 2, "Vol. Flow" & vbCrLf & "(" & CMB_FlowPressureUnits.AFTListSelectedNameDisplayText & ")")
                                 ElseIf OPT_Type_MassFlowFixed.Checked Then
-                                    .set_TextMatrix(0, 2, "Mass Flow" & vbCrLf & "(" & CMB_FlowPressureUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                    .set_TextMatrix(0, 2, "Mass Flow" & vbCrLf & "(" & CMB_FlowPressureUnits.AFTListSelectedNameDisplayText & ")")
                                 ElseIf OPT_Type_HeadRiseFixed.Checked Then
-                                    .set_TextMatrix(0, 2, "Head Rise" & vbCrLf & "(" & CMB_FlowPressureUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                    .set_TextMatrix(0, 2, "Head Rise" & vbCrLf & "(" & CMB_FlowPressureUnits.AFTListSelectedNameDisplayText & ")")
                                 ElseIf OPT_Type_PressureRiseFixed.Checked Then
-                                    .set_TextMatrix(0, 2, "Pressure Rise" & vbCrLf & "(" & CMB_FlowPressureUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                    .set_TextMatrix(0, 2, "Pressure Rise" & vbCrLf & "(" & CMB_FlowPressureUnits.AFTListSelectedNameDisplayText & ")")
                                 ElseIf OPT_Type_FixedCompressionRatio.Checked Then
                                 End If
 
@@ -170,17 +170,17 @@ Partial Friend Class Pump_Form
                                     Case 1
                                         Select Case GetOption(FRM_Control)
                                             Case 3
-                                                .set_TextMatrix(0, 2, "Disch. Head" & vbCrLf & "(" & CMB_ControlSetpointUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                                .set_TextMatrix(0, 2, "Disch. Head" & vbCrLf & "(" & CMB_ControlSetpointUnits.AFTListSelectedNameDisplayText & ")")
                                             Case 4
-                                                .set_TextMatrix(0, 2, "Disch. Pressure" & vbCrLf & "(" & CMB_ControlSetpointUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                                .set_TextMatrix(0, 2, "Disch. Pressure" & vbCrLf & "(" & CMB_ControlSetpointUnits.AFTListSelectedNameDisplayText & ")")
                                             Case 1
-                                                .set_TextMatrix(0, 2, "Vol. Flow" & vbCrLf & "(" & CMB_ControlSetpointUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                                .set_TextMatrix(0, 2, "Vol. Flow" & vbCrLf & "(" & CMB_ControlSetpointUnits.AFTListSelectedNameDisplayText & ")")
                                             Case 2
-                                                .set_TextMatrix(0, 2, "Mass Flow" & vbCrLf & "(" & CMB_ControlSetpointUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                                .set_TextMatrix(0, 2, "Mass Flow" & vbCrLf & "(" & CMB_ControlSetpointUnits.AFTListSelectedNameDisplayText & ")")
                                             Case 5
-                                                .set_TextMatrix(0, 2, "Suction Head" & vbCrLf & "(" & CMB_ControlSetpointUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                                .set_TextMatrix(0, 2, "Suction Head" & vbCrLf & "(" & CMB_ControlSetpointUnits.AFTListSelectedNameDisplayText & ")")
                                             Case 6
-                                                .set_TextMatrix(0, 2, "Suction Pressure" & vbCrLf & "(" & CMB_ControlSetpointUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                                .set_TextMatrix(0, 2, "Suction Pressure" & vbCrLf & "(" & CMB_ControlSetpointUnits.AFTListSelectedNameDisplayText & ")")
 
                                         End Select
                                 End Select
@@ -190,9 +190,9 @@ Partial Friend Class Pump_Form
                                     .set_TextMatrix(0, 2, "Pump Speed" & vbCrLf & "(rpm)")
                                 Else
                                     If OPT_Type_VolumetricFlowFixed.Checked Then
-                                        .set_TextMatrix(0, 2, "Vol. Flow" & vbCrLf & "(" & CMB_FlowPressureUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                        .set_TextMatrix(0, 2, "Vol. Flow" & vbCrLf & "(" & CMB_FlowPressureUnits.AFTListSelectedNameDisplayText & ")")
                                     ElseIf OPT_Type_MassFlowFixed.Checked Then
-                                        .set_TextMatrix(0, 2, "Mass Flow" & vbCrLf & "(" & CMB_FlowPressureUnits.RENVEVIAListSelectedNameDisplayText & ")")
+                                        .set_TextMatrix(0, 2, "Mass Flow" & vbCrLf & "(" & CMB_FlowPressureUnits.AFTListSelectedNameDisplayText & ")")
                                     End If
 
                                 End If
@@ -279,15 +279,15 @@ Partial Friend Class Pump_Form
 
 
                             .set_TextMatrix(0, 1, "Shaft Speed" & vbCrLf & "(rpm)")
-                            .set_TextMatrix(0, 2, "Motor or Driver" & vbCrLf & "Torque " & AddParen(CMB_TorqueUnits.RENVEVIAListSelectedNameDisplayText, False))
+                            .set_TextMatrix(0, 2, "Motor or Driver" & vbCrLf & "Torque " & AddParen(CMB_TorqueUnits.AFTListSelectedNameDisplayText, False))
                         ElseIf OPT_Trans_StartupSpeedRatedPump.Checked Then
                             .set_TextMatrix(0, 1, "Pump Speed" & vbCrLf & "(" & Units_Mod.GetCustomDisplayUnit(22, "Percent") & ")")
-                            .set_TextMatrix(0, 2, "Motor or Driver" & vbCrLf & "Torque " & AddParen(CMB_TorqueUnits.RENVEVIAListSelectedNameDisplayText, False))
+                            .set_TextMatrix(0, 2, "Motor or Driver" & vbCrLf & "Torque " & AddParen(CMB_TorqueUnits.AFTListSelectedNameDisplayText, False))
 
 
                         ElseIf OPT_Trans_StartupSpeedSyncMotor.Checked Then
                             .set_TextMatrix(0, 1, "Motor Speed" & vbCrLf & "(" & Units_Mod.GetCustomDisplayUnit(22, "Percent") & ")")
-                            .set_TextMatrix(0, 2, "Motor or Driver" & vbCrLf & "Torque " & AddParen(CMB_TorqueUnits.RENVEVIAListSelectedNameDisplayText, False))
+                            .set_TextMatrix(0, 2, "Motor or Driver" & vbCrLf & "Torque " & AddParen(CMB_TorqueUnits.AFTListSelectedNameDisplayText, False))
 
 
                         End If
@@ -322,15 +322,15 @@ Partial Friend Class Pump_Form
 
 
                         .set_TextMatrix(0, 1, "Shaft Speed" & vbCrLf & "(rpm)")
-                        .set_TextMatrix(0, 2, "Motor or Driver" & vbCrLf & "Torque " & AddParen(CMB_TorqueUnits.RENVEVIAListSelectedNameDisplayText, False))
+                        .set_TextMatrix(0, 2, "Motor or Driver" & vbCrLf & "Torque " & AddParen(CMB_TorqueUnits.AFTListSelectedNameDisplayText, False))
                     ElseIf OPT_Trans_StartupSpeedRatedPump.Checked Then
                         .set_TextMatrix(0, 1, "Pump Speed" & vbCrLf & "(" & Units_Mod.GetCustomDisplayUnit(22, "Percent") & ")")
-                        .set_TextMatrix(0, 2, "Motor or Driver" & vbCrLf & "Torque " & AddParen(CMB_TorqueUnits.RENVEVIAListSelectedNameDisplayText, False))
+                        .set_TextMatrix(0, 2, "Motor or Driver" & vbCrLf & "Torque " & AddParen(CMB_TorqueUnits.AFTListSelectedNameDisplayText, False))
 
 
                     ElseIf OPT_Trans_StartupSpeedSyncMotor.Checked Then
                         .set_TextMatrix(0, 1, "Motor Speed" & vbCrLf & "(" & Units_Mod.GetCustomDisplayUnit(22, "Percent") & ")")
-                        .set_TextMatrix(0, 2, "Motor or Driver" & vbCrLf & "Torque " & AddParen(CMB_TorqueUnits.RENVEVIAListSelectedNameDisplayText, False))
+                        .set_TextMatrix(0, 2, "Motor or Driver" & vbCrLf & "Torque " & AddParen(CMB_TorqueUnits.AFTListSelectedNameDisplayText, False))
 
 
                     End If

@@ -12,7 +12,7 @@ Partial Friend Class Pump_Form
 
     Public WithEvents OPT_BEPFlow_UserSpecified As System.Windows.Forms.RadioButton
     Public WithEvents OPT_BEPFlow_Calculated As System.Windows.Forms.RadioButton
-    Public WithEvents CMB_MaxEffFlowRateUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_MaxEffFlowRateUnits As AFTUnitComboBox
     Public WithEvents FRM_BEPFlow As System.Windows.Forms.GroupBox
     Public WithEvents OPT_HeadCorrection_AssumeFlowAtBEP As System.Windows.Forms.RadioButton
     Public WithEvents OPT_HeadCorrection_BaseCorrectionOnBEP As System.Windows.Forms.RadioButton
@@ -20,8 +20,8 @@ Partial Friend Class Pump_Form
     Public WithEvents TXT_RatedPumpSpeedRPM As System.Windows.Forms.TextBox
     Public WithEvents LBL_RatedPumpSpeedRPM As System.Windows.Forms.Label
     Public WithEvents CHK_ViscosityCorrection As System.Windows.Forms.CheckBox
-    Public WithEvents CMB_SameAs As RENVEVIAComboBox
-    Public WithEvents CMB_CustomList As RENVEVIAComboBox
+    Public WithEvents CMB_SameAs As AFTComboBox
+    Public WithEvents CMB_CustomList As AFTComboBox
     Public WithEvents OPT_Type_Sizing As System.Windows.Forms.RadioButton
 
     Private Sub CHK_ViscosityCorrection_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CHK_ViscosityCorrection.CheckStateChanged
@@ -180,12 +180,12 @@ Partial Friend Class Pump_Form
         ' Only the "Parent Junction Data" entry at list index 0 copies from the parent, with tag
         ' 0. Other entries pass the junction Number as the tag.
         CopyOtherData = (Combotext = "Parent Junction Data")
-        If CopyOtherData And CMB_SameAs.RENVEVIAListGetIndex(CMB_SameAs.SelectedItem.value) = 0 Then
-            OtherJctIndex = CMB_SameAs.RENVEVIAListSelectedValue
+        If CopyOtherData And CMB_SameAs.AFTListGetIndex(CMB_SameAs.SelectedItem.value) = 0 Then
+            OtherJctIndex = CMB_SameAs.AFTListSelectedValue
             OtherJctTag = 0
             CopyOtherJct(OtherJctIndex, OtherJctTag, True)
         Else
-            OtherJctIndex = CMB_SameAs.RENVEVIAListSelectedValue
+            OtherJctIndex = CMB_SameAs.AFTListSelectedValue
             OtherJctTag = GlobalDeclarations.JctObj(OtherJctIndex).Number
             If OtherJctIndex = CurrentJctIndex Then Exit Sub 'Copying from self is not allowed
             CopyOtherJct(OtherJctIndex, OtherJctTag, False)

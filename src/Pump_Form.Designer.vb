@@ -2,7 +2,7 @@ Partial Class Pump_Form
     Inherits System.Windows.Forms.Form
 
     Public WithEvents OPT_UpstreamJct As System.Windows.Forms.RadioButton
-    Public WithEvents CMB_SelectDownstreamJct As RENVEVIAComboBox
+    Public WithEvents CMB_SelectDownstreamJct As AFTComboBox
     Public WithEvents BTN_JumpToDischarge As System.Windows.Forms.Button
     Public WithEvents BTN_Help_TakeoffFlow As System.Windows.Forms.Button
     Friend WithEvents PIC_MultiStagePump As System.Windows.Forms.PictureBox
@@ -14,7 +14,7 @@ Partial Class Pump_Form
     Friend WithEvents LBL_ImpellerNotAvailable As System.Windows.Forms.Label
     Friend WithEvents LBL_CheckValveNotAvaiable As System.Windows.Forms.Label
     Public WithEvents BTN_PDAccHead_Help As System.Windows.Forms.Button
-    Public WithEvents CMB_AccHead_FluidType As RENVEVIAComboBox
+    Public WithEvents CMB_AccHead_FluidType As AFTComboBox
     Public WithEvents TXT_AccHead_SpeedRPM As System.Windows.Forms.TextBox
     Public WithEvents LBL_AccHead_PDSpeed As System.Windows.Forms.Label
     Public WithEvents LBL_AccHead_K As System.Windows.Forms.Label

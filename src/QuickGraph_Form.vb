@@ -82,7 +82,7 @@ Friend Class QuickGraph_Form
     Private Sub BTN_Copy_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_Copy.Click
 
         Dim ms As MemoryStream = New MemoryStream()
-        Dim Tmp As RENVEVIAGraph = TabControl1.SelectedTabPage.Controls(0)
+        Dim Tmp As AFTGraph = TabControl1.SelectedTabPage.Controls(0)
         ' The chart goes through an in-memory BMP and is then read back as a Bitmap for the
         ' clipboard.
         Tmp.ExportToImage(ms, ImageFormat.Bmp)
@@ -162,7 +162,7 @@ Friend Class QuickGraph_Form
         Next
 
         'Send the curve fit data to the graph and set it up to look like we want.
-        Dim GRA_Graph As RENVEVIAGraph = TabControl1.SelectedTab.Controls(0)
+        Dim GRA_Graph As AFTGraph = TabControl1.SelectedTab.Controls(0)
         ' Clearing first keeps a second call from stacking a new curve on the old one.
         GRA_Graph.Series.Clear()
         GRA_Graph.Series.Add(Curve)
@@ -355,7 +355,7 @@ Friend Class QuickGraph_Form
         YAxis = Non_vbCrLf_String(YAxis)
 
         'Send the curve fit data to the graph and set it up to look like we want.
-        Dim GRA_Graph As RENVEVIAGraph = TabControl1.TabPages(0).Controls(0)
+        Dim GRA_Graph As AFTGraph = TabControl1.TabPages(0).Controls(0)
 
         ' Here the default style is applied before the series is added, with True rather than
         ' False.

@@ -315,7 +315,7 @@ Partial Module RENVEVIAGraphFunctions
 
     End Function
 
-    Friend Function BuildProfileSeriesForScenarioAtTimeStep(ByVal RENVEVIAGraph As RENVEVIAAnimatedGraphData, ScenarioIndex As Integer, TimeStep As Integer, ByVal OpenFile As Boolean) As List(Of RENVEVIASeries)
+    Friend Function BuildProfileSeriesForScenarioAtTimeStep(ByVal AFTGraph As RENVEVIAAnimatedGraphData, ScenarioIndex As Integer, TimeStep As Integer, ByVal OpenFile As Boolean) As List(Of RENVEVIASeries)
 
         ' Other output files are closed before the scenario's file is opened, so only one is open
         ' at a time.
@@ -325,13 +325,13 @@ Partial Module RENVEVIAGraphFunctions
 
         End If
 
-        Dim Instruction As RENVEVIAGraphInstruction_Standard = RENVEVIAGraph.GraphInstruction
-        Dim ParamInfo As RENVEVIAGraphParameterInfo = RENVEVIAGraph.ParameterInfo
+        Dim Instruction As RENVEVIAGraphInstruction_Standard = AFTGraph.GraphInstruction
+        Dim ParamInfo As RENVEVIAGraphParameterInfo = AFTGraph.ParameterInfo
 
         ' Only an empty list is stored for this step here; the built series are returned to the
         ' caller.
-        If Not RENVEVIAGraph.SeriesByTimestep.ContainsKey(TimeStep) Then
-            RENVEVIAGraph.SeriesByTimestep.Add(TimeStep, New List(Of RENVEVIASeries))
+        If Not AFTGraph.SeriesByTimestep.ContainsKey(TimeStep) Then
+            AFTGraph.SeriesByTimestep.Add(TimeStep, New List(Of RENVEVIASeries))
         End If
 
         Dim profileSeries As New List(Of RENVEVIASeries)

@@ -339,11 +339,11 @@ Partial Class ReliefValve
     ''' ticking the ones that are. Each item's Value must hold the parameter ID used in the
     ''' selection.
     ''' </summary>
-    Friend Sub SelectJctTypeMDParamsInListBox(LocalList As RENVEVIACheckedListBox)
+    Friend Sub SelectJctTypeMDParamsInListBox(LocalList As AFTCheckedListBox)
         With LocalList
             Dim i As Integer
-            For i = 0 To .RENVEVIAList.Count - 1
-                .SetItemChecked(i, JctTypeMDParamIsSelected(LocalList.RENVEVIAList(i).Value))
+            For i = 0 To .AFTList.Count - 1
+                .SetItemChecked(i, JctTypeMDParamIsSelected(LocalList.AFTList(i).Value))
             Next
         End With
     End Sub

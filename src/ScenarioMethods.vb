@@ -54,7 +54,7 @@ Partial Friend Class Scenario
 	''' parent in the list. FillStyle 0 shows the full path and any other value shows the name. The
 	''' item value is the manager index.
 	''' </summary>
-	Friend Sub LoadScenarioIntoList(ByRef LocalList As RENVEVIAListBox, ByRef FillStyle As Integer)
+	Friend Sub LoadScenarioIntoList(ByRef LocalList As AFTListBox, ByRef FillStyle As Integer)
 
 		Dim Index As Integer
 
@@ -64,9 +64,9 @@ Partial Friend Class Scenario
 		With LocalList
 			'Insert this Scenario
 			If FillStyle = 0 Then
-				.RENVEVIAListAdd(FullPath, ScenarioMgr.GetScenarioIndex(FullPath))
+				.AFTListAdd(FullPath, ScenarioMgr.GetScenarioIndex(FullPath))
 			Else
-				.RENVEVIAListAdd(Name, ScenarioMgr.GetScenarioIndex(FullPath))
+				.AFTListAdd(Name, ScenarioMgr.GetScenarioIndex(FullPath))
 			End If
 		End With
 
@@ -82,7 +82,7 @@ Partial Friend Class Scenario
 	''' <summary>
 	''' Same walk as the plain list box overload, for a checked list box.
 	''' </summary>
-	Friend Sub LoadScenarioIntoList(ByRef LocalList As RENVEVIACheckedListBox, ByRef FillStyle As Integer)
+	Friend Sub LoadScenarioIntoList(ByRef LocalList As AFTCheckedListBox, ByRef FillStyle As Integer)
 
 		Dim Index As Integer
 
@@ -92,9 +92,9 @@ Partial Friend Class Scenario
 		With LocalList
 			'Insert this Scenario
 			If FillStyle = 0 Then
-				.RENVEVIAListAdd(FullPath, ScenarioMgr.GetScenarioIndex(FullPath))
+				.AFTListAdd(FullPath, ScenarioMgr.GetScenarioIndex(FullPath))
 			Else
-				.RENVEVIAListAdd(Name, ScenarioMgr.GetScenarioIndex(FullPath))
+				.AFTListAdd(Name, ScenarioMgr.GetScenarioIndex(FullPath))
 			End If
 		End With
 

@@ -25,7 +25,7 @@ Partial Class SimulationDuration_UC
         Me.FRM_SimulationTime = New System.Windows.Forms.GroupBox()
         Me.TXT_StartTime = New System.Windows.Forms.TextBox()
         Me.TXT_StopTime = New System.Windows.Forms.TextBox()
-        Me.CMB_TimeUnits = New CodeBase.RENVEVIAUnitComboBox()
+        Me.CMB_TimeUnits = New CodeBase.AFTUnitComboBox()
         Me.LBL_StartTime = New System.Windows.Forms.Label()
         Me.LBL_EndTime = New System.Windows.Forms.Label()
         Me.LBL_TimeStepSizeHeader = New System.Windows.Forms.Label()
@@ -196,7 +196,7 @@ Partial Class SimulationDuration_UC
     Public WithEvents FRM_SimulationTime As System.Windows.Forms.GroupBox
     Public WithEvents TXT_StartTime As System.Windows.Forms.TextBox
     Public WithEvents TXT_StopTime As System.Windows.Forms.TextBox
-    Public WithEvents CMB_TimeUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_TimeUnits As AFTUnitComboBox
     Public WithEvents LBL_StartTime As System.Windows.Forms.Label
     Public WithEvents LBL_EndTime As System.Windows.Forms.Label
     Public WithEvents LBL_TimeStepSizeHeader As System.Windows.Forms.Label

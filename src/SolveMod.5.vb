@@ -618,13 +618,13 @@ Partial Module SolveMod
     End Sub
 
     Friend Sub DispGenOptInfo(ByRef List1 As Windows.Forms.ListBox)
-        If TypeOf List1 Is RENVEVIAListBox Then
+        If TypeOf List1 Is AFTListBox Then
             List1.DataSource = Nothing
         End If
     End Sub
 
     Friend Sub DispGenCostInfo(ByRef List1 As Windows.Forms.ListBox)
-        If TypeOf List1 Is RENVEVIAListBox Then
+        If TypeOf List1 Is AFTListBox Then
             List1.DataSource = Nothing
         End If
     End Sub

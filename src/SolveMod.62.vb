@@ -50,12 +50,12 @@ Partial Module SolveMod
             FORMOutput.SetUpDesignAlertsTree()
 
 
-            Dim outputGeneralOutputTab As RENVEVIATab = FORMOutput.TAB_GeneralOutput
+            Dim outputGeneralOutputTab As AFTTab = FORMOutput.TAB_GeneralOutput
             ' The four pages are recreated on every call, in the order General, Warnings, Design
             ' Alerts, Applied Standards.
             outputGeneralOutputTab.TabPages.Clear()
 
-            Dim tabPageGeneral As New RENVEVIATabPage
+            Dim tabPageGeneral As New AFTTabPage
             With tabPageGeneral
                 .Name = "General"
                 .Text = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "General", "", "", "", "", "", "")
@@ -68,7 +68,7 @@ Partial Module SolveMod
             FORMOutput.LST_GeneralOutput.Dock = DockStyle.Fill
             outputGeneralOutputTab.TabPages.Add(tabPageGeneral)
 
-            Dim tabPageWarnings As New RENVEVIATabPage
+            Dim tabPageWarnings As New AFTTabPage
             With tabPageWarnings
                 .Name = "Warnings"
                 .Text = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Warnings", "", "", "", "", "", "")
@@ -79,7 +79,7 @@ Partial Module SolveMod
             FORMOutput.TREE_Warnings.Dock = DockStyle.Fill
             outputGeneralOutputTab.TabPages.Add(tabPageWarnings)
 
-            Dim tabPageDesignAlerts As New RENVEVIATabPage
+            Dim tabPageDesignAlerts As New AFTTabPage
             With tabPageDesignAlerts
                 .Name = "Design Alerts"
                 .Text = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Design Alerts", "", "", "", "", "", "")
@@ -90,7 +90,7 @@ Partial Module SolveMod
             FORMOutput.TREE_DesignAlerts.Dock = DockStyle.Fill
             outputGeneralOutputTab.TabPages.Add(tabPageDesignAlerts)
 
-            Dim tabPageStandards As New RENVEVIATabPage
+            Dim tabPageStandards As New AFTTabPage
             With tabPageStandards
                 ' RemoveTabFromTabStrip finds this page by this Name, so both strings must stay
                 ' the same.

@@ -32,7 +32,7 @@ Partial Friend Module SolveMod
         Dim TextStr As String
         Dim IsMultiScen As Boolean
         Dim IsMultiDsp As Boolean
-        Dim TabPage As RENVEVIATabPage
+        Dim TabPage As AFTTabPage
         Dim CurMaxJctType As Integer
         Dim col As Integer
         Dim PipeCnt As Integer
@@ -134,7 +134,7 @@ Partial Friend Module SolveMod
                     .TabPages.Clear()
 
                     'Add Junction table for all junctions & first table
-                    TabPage = New RENVEVIATabPage
+                    TabPage = New AFTTabPage
                     With TabPage
                         .Name = "All_Junction_Table"
                         .Text = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "All Junctions", "", "", "", "", "", "")
@@ -145,12 +145,12 @@ Partial Friend Module SolveMod
                         .Controls.Add(FORMOutput.GRDLST_JunctionOutput(0)) 'add to the tab 1 set of contains grid, chart, legend, area for points
                         .BackColor = System.Drawing.SystemColors.Control
                     End With
-                    FORMOutput.GRDLST_JunctionOutput(0).InitRENVEVIAGrid(FORMOutput.Name, True)
+                    FORMOutput.GRDLST_JunctionOutput(0).InitAFTGrid(FORMOutput.Name, True)
                     FORMOutput.GRDLST_JunctionOutput(0).Dock = Windows.Forms.DockStyle.Fill
                     .TabPages.Add(TabPage) 'add to the tab apges collection.
 
                     'Add junction loss table...
-                    TabPage = New RENVEVIATabPage
+                    TabPage = New AFTTabPage
                     With TabPage
                         .Name = "Multiple_Loss_Table"
                         .Text = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Multiple Losses", "", "", "", "", "", "")
@@ -164,7 +164,7 @@ Partial Friend Module SolveMod
 
                     For j = 1 To 29
                         If IsJctTypeValidForApp(SortIndex(j)) Then
-                            TabPage = New RENVEVIATabPage
+                            TabPage = New AFTTabPage
                             If Output_Mod.IsAtleastOneShown(SortIndex(j), 3) Then
 
                                 TempStr = JctTypeText(j) & "_Table"
@@ -179,7 +179,7 @@ Partial Friend Module SolveMod
                                     .Controls.Add(FORMOutput.GRDLST_JunctionOutput(SortIndex(j))) 'add to the tab 1 set of contains grid, chart, legend, area for points
                                     .BackColor = System.Drawing.SystemColors.Control
                                 End With
-                                FORMOutput.GRDLST_JunctionOutput(SortIndex(j)).InitRENVEVIAGrid(FORMOutput.Name, True)
+                                FORMOutput.GRDLST_JunctionOutput(SortIndex(j)).InitAFTGrid(FORMOutput.Name, True)
                                 FORMOutput.GRDLST_JunctionOutput(SortIndex(j)).Dock = Windows.Forms.DockStyle.Fill
                                 .TabPages.Add(TabPage) 'add to the tab apges collection.
 

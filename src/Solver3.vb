@@ -81,7 +81,7 @@ Partial Module Solver3
             .Visible = False
             .Tag = FORMOutput.GridTagPipeTransient
             .Dock = System.Windows.Forms.DockStyle.Fill
-            .InitRENVEVIAGrid(FORMOutput.Name, True)
+            .InitAFTGrid(FORMOutput.Name, True)
             .OutlineBar = OutlineBarSettings.flexOutlineBarSimple
             If NumGridOutputLineCols = 1 Then
                 .Enabled = False
@@ -100,7 +100,7 @@ Partial Module Solver3
         End With
 
         With FORMOutput.TAB_PipeOutput
-            Dim tP As New RENVEVIATabPage()
+            Dim tP As New AFTTabPage()
             With tP
                 .Name = "Pipe_Transient_Results"
                 .Text = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Transient", "", "", "", "", "", "")

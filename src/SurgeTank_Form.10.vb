@@ -84,7 +84,7 @@ Partial Friend Class SurgeTank_Form
 		If e.Index < 0 Then Exit Sub
 
 		'Get set ID from list
-		Dim SetID As Integer = CType(LST_DesignAlerts.Items(e.Index), RENVEVIAListItem).Value
+		Dim SetID As Integer = CType(LST_DesignAlerts.Items(e.Index), AFTListItem).Value
 
 		'First check if item is being checked or unchecked, then take appropriate action
 		Dim CheckState As Boolean = CBool(e.NewValue)
@@ -135,7 +135,7 @@ Partial Friend Class SurgeTank_Form
 	Private Sub FRM_DippingTube_MouseEnter(sender As Object, e As EventArgs) Handles FRM_DippingTube.MouseEnter, TXT_Polytropic.MouseEnter, LBL_Polytropic.MouseEnter
 		' The dipping tube highlight applies only while that option is checked. The picture is
 		' chosen by tank area type, and if neither area option is checked nothing is shown.
-		If Not FRM_DippingTube.RENVEVIAChecked Then Exit Sub
+		If Not FRM_DippingTube.AFTChecked Then Exit Sub
 		If OPT_TankArea_Constant.Checked = True Then
 			IMG_ConstantAreaDippingTube_Highlight.Visible = True
 		ElseIf OPT_TankArea_Variable.Checked = True Then
@@ -155,7 +155,7 @@ Partial Friend Class SurgeTank_Form
 																							CMB_FlowAreaUnits.MouseEnter, LBL_Cd_Out.MouseEnter, LBL_Cd_In.MouseEnter, LBL_FlowArea.MouseEnter
 		' The orifice highlight appears only while the flow restrictor is enabled. Leaving the
 		' frame always restores the plain image.
-		If FRM_FlowRestrictor.RENVEVIACheckBox.Checked Then IMG_Orifice.Image = My.Resources.SurgeTank_Orifice_Highlight
+		If FRM_FlowRestrictor.AFTCheckBox.Checked Then IMG_Orifice.Image = My.Resources.SurgeTank_Orifice_Highlight
 	End Sub
 
 	Private Sub FRM_FlowRestrictor_MouseLeave(sender As Object, e As EventArgs) Handles FRM_FlowRestrictor.MouseLeave
@@ -164,7 +164,7 @@ Partial Friend Class SurgeTank_Form
 
 	Private Sub FRM_CheckValve_MouseEnter(sender As Object, e As EventArgs) Handles FRM_CheckValve.MouseEnter, FRM_InitialCheckValveState.MouseEnter, FRM_CheckValveLoss.MouseEnter, FRM_DeltaPressureType.MouseEnter
 		' The check valve highlight appears only while the valve is enabled.
-		If FRM_CheckValve.RENVEVIAChecked Then IMG_CheckValve.Image = My.Resources.SurgeTank_CheckValve_Highlight_New
+		If FRM_CheckValve.AFTChecked Then IMG_CheckValve.Image = My.Resources.SurgeTank_CheckValve_Highlight_New
 	End Sub
 
 	Private Sub FRM_CheckValve_MouseLeave(sender As Object, e As EventArgs) Handles FRM_CheckValve.MouseLeave
@@ -173,7 +173,7 @@ Partial Friend Class SurgeTank_Form
 
 	Private Sub FRM_ShortPipe_MouseEnter(sender As Object, e As EventArgs) Handles FRM_ShortPipe.MouseEnter, TXT_FrictionFactor.MouseEnter, CMB_LengthUnits.MouseEnter, TXT_Length.MouseEnter, TXT_PipeDiameter.MouseEnter, CMB_PipeDiameterUnits.MouseEnter, CMB_ElevChangeUnits.MouseEnter, TXT_ElevChange.MouseEnter,
 																							LBL_FrictionFactor.MouseEnter, LBL_Length.MouseEnter, LBL_PipeDiameter.MouseEnter, LBL_ElevChange.MouseEnter, CHK_SpecifyPipeElevChange.MouseEnter
-		If FRM_ShortPipe.RENVEVIAChecked Then IMG_DetailView.Image = My.Resources.SurgeTank_DetailView_WithConnectorPipe_Highlight
+		If FRM_ShortPipe.AFTChecked Then IMG_DetailView.Image = My.Resources.SurgeTank_DetailView_WithConnectorPipe_Highlight
 	End Sub
 
 	Private Sub FRM_ShortPipe_MouseLeave(sender As Object, e As EventArgs) Handles FRM_ShortPipe.MouseLeave
@@ -358,7 +358,7 @@ Partial Friend Class SurgeTank_Form
 	Private Sub FRM_CheckValve_CheckedChanged() Handles FRM_CheckValve.CheckedChanged
 		AlignCheckboxFrames()
 
-		If FRM_CheckValve.RENVEVIACheckBox.CheckState = CheckState.Checked Then
+		If FRM_CheckValve.AFTCheckBox.CheckState = CheckState.Checked Then
 			' Setting either option raises its CheckedChanged handler, which enables
 			' TXT_CheckValveCv only for the Cv loss type.
 			OPT_ChkValveLossType_Cv.Checked = True
@@ -388,7 +388,7 @@ Partial Friend Class SurgeTank_Form
 		'so it now displays over new group box
 		If HighlightOn Then ToggleHighlightTwice()
 
-		If FRM_FlowRestrictor.RENVEVIACheckBox.CheckState = CheckState.Checked Then
+		If FRM_FlowRestrictor.AFTCheckBox.CheckState = CheckState.Checked Then
 			'Update input focus if flow control orifice input is visible & enabled
 			With TXT_Cd_In
 				' Focus goes to the first restrictor input only when it can accept input.
@@ -409,7 +409,7 @@ Partial Friend Class SurgeTank_Form
 		'so it now displays over new group box
 		If HighlightOn Then ToggleHighlightTwice()
 
-		If FRM_ShortPipe.RENVEVIACheckBox.CheckState = CheckState.Checked Then
+		If FRM_ShortPipe.AFTCheckBox.CheckState = CheckState.Checked Then
 			'Update input focus if pipe diameter input is visible & enabled
 			With TXT_PipeDiameter
 				If .Visible And .Enabled Then .Focus()
@@ -425,7 +425,7 @@ Partial Friend Class SurgeTank_Form
 
 	Private Sub FRM_DippingTube_CheckedChanged() Handles FRM_DippingTube.CheckedChanged
 
-		If FRM_DippingTube.RENVEVIAChecked = True Then
+		If FRM_DippingTube.AFTChecked = True Then
 			IMG_ConstantAreaDippingTube_Highlight.Visible = OPT_TankArea_Constant.Checked
 			IMG_VariableAreaDippingTube_Highlight.Visible = OPT_TankArea_Variable.Checked
 		Else
@@ -488,8 +488,8 @@ Partial Friend Class SurgeTank_Form
 			' is gone the next pass finds another operator there and leaves the list alone. The
 			' removal lasts for the life of this combo box, and choosing position 2 itself keeps
 			' it.
-			If CMB_EventOperator_FirstEvent.RENVEVIAList(2).Name = GetOperatorText(OperatorEnum.EqualTo) And CMB_EventOperator_FirstEvent.RENVEVIAList(2).Value = OperatorEnum.EqualTo Then
-				CMB_EventOperator_FirstEvent.RENVEVIAList.Remove(CMB_EventOperator_FirstEvent.RENVEVIAList(2))
+			If CMB_EventOperator_FirstEvent.AFTList(2).Name = GetOperatorText(OperatorEnum.EqualTo) And CMB_EventOperator_FirstEvent.AFTList(2).Value = OperatorEnum.EqualTo Then
+				CMB_EventOperator_FirstEvent.AFTList.Remove(CMB_EventOperator_FirstEvent.AFTList(2))
 				' Operators after position 2 move down one place on removal, so a selection past 2
 				' is stepped down by one to follow them.
 				If CMB_EventOperator_FirstEvent.SelectedIndex > 2 Then
@@ -507,8 +507,8 @@ Partial Friend Class SurgeTank_Form
 		If CMB_EventOperator_SecondEvent.SelectedIndex <> 2 Then
 			' Same one-way Equal To removal as the first event, applied to the second event's
 			' list.
-			If CMB_EventOperator_SecondEvent.RENVEVIAList(2).Name = GetOperatorText(OperatorEnum.EqualTo) And CMB_EventOperator_SecondEvent.RENVEVIAList(2).Value = OperatorEnum.EqualTo Then
-				CMB_EventOperator_SecondEvent.RENVEVIAList.Remove(CMB_EventOperator_SecondEvent.RENVEVIAList(2))
+			If CMB_EventOperator_SecondEvent.AFTList(2).Name = GetOperatorText(OperatorEnum.EqualTo) And CMB_EventOperator_SecondEvent.AFTList(2).Value = OperatorEnum.EqualTo Then
+				CMB_EventOperator_SecondEvent.AFTList.Remove(CMB_EventOperator_SecondEvent.AFTList(2))
 				If CMB_EventOperator_SecondEvent.SelectedIndex > 2 Then
 					CMB_EventOperator_SecondEvent.SelectedIndex -= 1
 				End If
@@ -530,7 +530,7 @@ Partial Friend Class SurgeTank_Form
 	Private Sub OneWayCheckValveConfigChanged()
 
 		'Update starting liquid height, based on checkvalve selection
-		If FRM_CheckValve.RENVEVIAChecked AndAlso OPT_InitialCheckValveState_Closed.Checked Then
+		If FRM_CheckValve.AFTChecked AndAlso OPT_InitialCheckValveState_Closed.Checked Then
 			'One-way check valves are only compatiable with a known flow rate of zero
 			OPT_LiquidHeightKnown_PossibleFlow.Enabled = False
 			OPT_LiquidHeightUnknown.Enabled = False

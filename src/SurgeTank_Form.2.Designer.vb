@@ -4,12 +4,12 @@ Partial Class SurgeTank_Form
     Public WithEvents LBL_FlowArea As System.Windows.Forms.Label
     Public WithEvents LBL_TankHeight As System.Windows.Forms.Label
     Public WithEvents LBL_SurfacePressure As System.Windows.Forms.Label
-    Friend WithEvents TAB_Pipes As AFT.AFTTabPage
+    Friend WithEvents TAB_Pipes As AFTTabPage
     Public WithEvents _FRM_TabFolder_1 As System.Windows.Forms.Panel
     Public WithEvents BTN_MakePipesSame As System.Windows.Forms.Button
-    Public WithEvents CMB_ElevDeltaUnits As AFT.AFTUnitComboBox
+    Public WithEvents CMB_ElevDeltaUnits As AFTUnitComboBox
     Public WithEvents GRD_PipeData As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
-    Friend WithEvents TAB_Transient As AFT.AFTTabPage
+    Friend WithEvents TAB_Transient As AFTTabPage
     Public WithEvents _FRM_TabFolder_2 As System.Windows.Forms.Panel
     Public WithEvents FRM_TransientData As System.Windows.Forms.GroupBox
     Public WithEvents OPT_AbsoluteTransient_Absolute As System.Windows.Forms.RadioButton
@@ -28,23 +28,23 @@ Partial Class SurgeTank_Form
     Public WithEvents OPT_StartTransient_Single As System.Windows.Forms.RadioButton
     Public WithEvents OPT_StartTransient_DualSequential As System.Windows.Forms.RadioButton
     Public WithEvents FRM_EventTab_FirstEvent As System.Windows.Forms.Panel
-    Public WithEvents CMB_EventParameter_FirstEvent As AFT.AFTComboBox
-    Public WithEvents CMB_EventValueUnits_FirstEvent As AFT.AFTUnitComboBox
+    Public WithEvents CMB_EventParameter_FirstEvent As AFTComboBox
+    Public WithEvents CMB_EventValueUnits_FirstEvent As AFTUnitComboBox
     Public WithEvents TXT_EventValue_FirstEvent As System.Windows.Forms.TextBox
-    Public WithEvents CMB_EventFirstLocation_FirstEvent As AFT.AFTComboBox
-    Public WithEvents CMB_EventFirstObject_FirstEvent As AFT.AFTComboBox
-    Public WithEvents CMB_EventSecondLocation_FirstEvent As AFT.AFTComboBox
-    Public WithEvents CMB_EventSecondObject_FirstEvent As AFT.AFTComboBox
-    Public WithEvents CMB_EventOperator_FirstEvent As AFT.AFTComboBox
+    Public WithEvents CMB_EventFirstLocation_FirstEvent As AFTComboBox
+    Public WithEvents CMB_EventFirstObject_FirstEvent As AFTComboBox
+    Public WithEvents CMB_EventSecondLocation_FirstEvent As AFTComboBox
+    Public WithEvents CMB_EventSecondObject_FirstEvent As AFTComboBox
+    Public WithEvents CMB_EventOperator_FirstEvent As AFTComboBox
     Public WithEvents LBL_EventParameter_FirstEvent As System.Windows.Forms.Label
     Public WithEvents LBL_EventValue_FirstEvent As System.Windows.Forms.Label
     Public WithEvents LBL_EventFirstObject_FirstEvent As System.Windows.Forms.Label
     Public WithEvents LBL_EventSecondObject_FirstEvent As System.Windows.Forms.Label
     Public WithEvents LBL_Operator_FirstEvent As System.Windows.Forms.Label
     Public WithEvents FRM_EventTab_SecondEvent As System.Windows.Forms.Panel
-    Public WithEvents CMB_EventOperator_SecondEvent As AFT.AFTComboBox
-    Public WithEvents CMB_EventSecondObject_SecondEvent As AFT.AFTComboBox
-    Public WithEvents CMB_EventSecondLocation_SecondEvent As AFT.AFTComboBox
-    Public WithEvents CMB_EventFirstObject_SecondEvent As AFT.AFTComboBox
-    Public WithEvents CMB_EventFirstLocation_SecondEvent As AFT.AFTComboBox
+    Public WithEvents CMB_EventOperator_SecondEvent As AFTComboBox
+    Public WithEvents CMB_EventSecondObject_SecondEvent As AFTComboBox
+    Public WithEvents CMB_EventSecondLocation_SecondEvent As AFTComboBox
+    Public WithEvents CMB_EventFirstObject_SecondEvent As AFTComboBox
+    Public WithEvents CMB_EventFirstLocation_SecondEvent As AFTComboBox
 End Class

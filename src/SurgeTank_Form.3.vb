@@ -12,7 +12,7 @@ Partial Class SurgeTank_Form
     Public WithEvents BTN_DAAll As System.Windows.Forms.Button
     Public WithEvents BTN_DANone As System.Windows.Forms.Button
     Public WithEvents BTN_DAManager As System.Windows.Forms.Button
-    Public WithEvents LST_DesignAlerts As CodeBase.RENVEVIACheckedListBox
+    Public WithEvents LST_DesignAlerts As CodeBase.AFTCheckedListBox
     Public WithEvents LBL_JctElevation As System.Windows.Forms.Label
     Public WithEvents LBL_InitialLiquidHeight As System.Windows.Forms.Label
     Public WithEvents CHK_SpecifyPipeElevChange As System.Windows.Forms.CheckBox
@@ -28,7 +28,7 @@ Partial Class SurgeTank_Form
     Public WithEvents BTN_LiquidHeightKnown_FlowZero_Info As System.Windows.Forms.Button
     Public WithEvents BTN_LiquidHeightUnknown_Info As System.Windows.Forms.Button
     Public WithEvents BTN_VariableTankDetails As System.Windows.Forms.Button
-    Public WithEvents CMB_TankVolumeUnits As CodeBase.RENVEVIAUnitComboBox
+    Public WithEvents CMB_TankVolumeUnits As CodeBase.AFTUnitComboBox
 
     ''' <summary>
     ''' This method only forwards to SetupFormBeforeLoad, so any change to the setup belongs in that

@@ -61,7 +61,7 @@ Partial Friend Class SurgeTank_Form
             'Load the delta elevation and valve check value
             If UnitsExist(.ElevationDeltaUnits) = False Then .ElevationDeltaUnits = FormJctObj.ElevationUnits
             EX = Change_ComboBox_ListIndex(CMB_ElevDeltaUnits, .ElevationDeltaUnits, False, False, False)
-            FRM_CheckValve.RENVEVIACheckBox.CheckState = System.Windows.Forms.CheckState.Checked 'Always checked
+            FRM_CheckValve.AFTCheckBox.CheckState = System.Windows.Forms.CheckState.Checked 'Always checked
             'Load the delta pressure
             ClearOptions(FRM_DeltaPressureType)
             ' The option frame was cleared first, so a type other than 0 or 1 leaves neither
@@ -72,7 +72,7 @@ Partial Friend Class SurgeTank_Form
                 Case 1
                     OPT_DeltaPressureType_Pressure.Checked = True
             End Select
-            SetCheckBox(FRM_CheckValve.RENVEVIACheckBox, .OneWaySurgeTank)
+            SetCheckBox(FRM_CheckValve.AFTCheckBox, .OneWaySurgeTank)
             'Load the check value Cv
             If .CheckValveCv > 0! Then
                 OPT_ChkValveLossType_Cv.Checked = True
@@ -112,7 +112,7 @@ Partial Friend Class SurgeTank_Form
 
             'Load the flow restrictor data
             If .FlowRestrictor = False Then Call FRM_FlowRestrictor_CheckedChanged()
-            SetCheckBox(FRM_FlowRestrictor.RENVEVIACheckBox, .FlowRestrictor)
+            SetCheckBox(FRM_FlowRestrictor.AFTCheckBox, .FlowRestrictor)
             If .FlowRestrictor Then
                 If .Cd_In > 0! Then TXT_Cd_In.Text = .Cd_In
                 If .Cd_Out > 0! Then TXT_Cd_Out.Text = .Cd_Out
@@ -122,7 +122,7 @@ Partial Friend Class SurgeTank_Form
 
             'Load the short pipe data
             If .ConnectorPipe = False Then Call FRM_ShortPipe_CheckedChanged()
-            SetCheckBox(FRM_ShortPipe.RENVEVIACheckBox, .ConnectorPipe)
+            SetCheckBox(FRM_ShortPipe.AFTCheckBox, .ConnectorPipe)
             If .ConnectorPipe Then
                 ' A zero friction factor is still shown, unlike the other optional values, which
                 ' must be above zero.
@@ -180,7 +180,7 @@ Partial Friend Class SurgeTank_Form
             'Load the dipping tube data
             TXT_DippingTubeHeight.Text = ""
             TXT_Polytropic.Text = ""
-            SetCheckBox(FRM_DippingTube.RENVEVIACheckBox, CBool(.DippingTubeUsed <> 0))
+            SetCheckBox(FRM_DippingTube.AFTCheckBox, CBool(.DippingTubeUsed <> 0))
             ' Any nonzero value counts as a dipping tube in use. Otherwise every control in the
             ' frame is disabled.
             If .DippingTubeUsed <> 0 Then
@@ -275,13 +275,13 @@ Partial Friend Class SurgeTank_Form
                             ' A negative parameter means no event is stored, and the event
                             ' controls are left as they are.
                             If .EventParameter(CI) >= 0 Then
-                                LI = CMB_EventParameter_FirstEvent.RENVEVIAListGetIndex(.EventParameter(CI))
+                                LI = CMB_EventParameter_FirstEvent.AFTListGetIndex(.EventParameter(CI))
                                 If LI >= 0 Then CMB_EventParameter_FirstEvent.SelectedIndex = LI
                                 ' When the parameter resolves to the first list entry, the stored
                                 ' operator field is passed to the event tab's control as its
                                 ' multi-condition ID rather than used as an operator.
                                 If LI = 0 Then DirectCast(FRM_EventTab_FirstEvent.Tag, TransEventMultiCondition_UC).EventMultiConditionCurrentID = CStr(.EventOperator(CI))
-                                LI = CMB_EventOperator_FirstEvent.RENVEVIAListGetIndex(.EventOperator(CI))
+                                LI = CMB_EventOperator_FirstEvent.AFTListGetIndex(.EventOperator(CI))
                                 ' For any parameter other than 8, 9 and 10, an operator of 2 or
                                 ' one missing from the list clears the operator combo and marks
                                 ' the event value undefined.
@@ -293,13 +293,13 @@ Partial Friend Class SurgeTank_Form
                                     CMB_EventOperator_FirstEvent.SelectedIndex = LI
                                 End If
                                 If Change_ComboBox_ListIndex(CMB_EventValueUnits_FirstEvent, .EventValueUnits(CI), False, False, False) = True Then TXT_EventValue_FirstEvent.Text = .EventValue(CI)
-                                LI = CMB_EventFirstLocation_FirstEvent.RENVEVIAListGetIndex(.EventFirstLocation(CI))
+                                LI = CMB_EventFirstLocation_FirstEvent.AFTListGetIndex(.EventFirstLocation(CI))
                                 If LI >= 0 Then CMB_EventFirstLocation_FirstEvent.SelectedIndex = LI
-                                LI = CMB_EventFirstObject_FirstEvent.RENVEVIAListGetIndex(.EventFirstObject(CI))
+                                LI = CMB_EventFirstObject_FirstEvent.AFTListGetIndex(.EventFirstObject(CI))
                                 If LI >= 0 Then CMB_EventFirstObject_FirstEvent.SelectedIndex = LI
-                                LI = CMB_EventSecondLocation_FirstEvent.RENVEVIAListGetIndex(.EventSecondLocation(CI))
+                                LI = CMB_EventSecondLocation_FirstEvent.AFTListGetIndex(.EventSecondLocation(CI))
                                 If LI >= 0 Then CMB_EventSecondLocation_FirstEvent.SelectedIndex = LI
-                                LI = CMB_EventSecondObject_FirstEvent.RENVEVIAListGetIndex(.EventSecondObject(CI))
+                                LI = CMB_EventSecondObject_FirstEvent.AFTListGetIndex(.EventSecondObject(CI))
                                 If LI >= 0 Then CMB_EventSecondObject_FirstEvent.SelectedIndex = LI
                             End If
                         End If
@@ -307,13 +307,13 @@ Partial Friend Class SurgeTank_Form
                         If .AbsoluteTime >= 2 Then
                             LoadEventsinCombo(CMB_EventParameter_SecondEvent)
                             If .EventParameter(CI) >= 0 Then
-                                LI = CMB_EventParameter_SecondEvent.RENVEVIAListGetIndex(.EventParameter(CI))
+                                LI = CMB_EventParameter_SecondEvent.AFTListGetIndex(.EventParameter(CI))
                                 If LI >= 0 Then CMB_EventParameter_SecondEvent.SelectedIndex = LI
                                 ' When the parameter resolves to the first list entry, the stored
                                 ' operator field is passed to the event tab's control as its
                                 ' multi-condition ID rather than used as an operator.
                                 If LI = 0 Then DirectCast(FRM_EventTab_SecondEvent.Tag, TransEventMultiCondition_UC).EventMultiConditionCurrentID = CStr(.EventOperator(CI))
-                                LI = CMB_EventOperator_SecondEvent.RENVEVIAListGetIndex(.EventOperator(CI))
+                                LI = CMB_EventOperator_SecondEvent.AFTListGetIndex(.EventOperator(CI))
                                 ' For any parameter other than 8, 9 and 10, an operator of 2 or
                                 ' one missing from the list clears the operator combo and marks
                                 ' the event value undefined.
@@ -325,13 +325,13 @@ Partial Friend Class SurgeTank_Form
                                     CMB_EventOperator_SecondEvent.SelectedIndex = LI
                                 End If
                                 If Change_ComboBox_ListIndex(CMB_EventValueUnits_SecondEvent, .EventValueUnits(CI), False, False, False) = True Then TXT_EventValue_SecondEvent.Text = .EventValue(CI)
-                                LI = CMB_EventFirstLocation_SecondEvent.RENVEVIAListGetIndex(.EventFirstLocation(CI))
+                                LI = CMB_EventFirstLocation_SecondEvent.AFTListGetIndex(.EventFirstLocation(CI))
                                 If LI >= 0 Then CMB_EventFirstLocation_SecondEvent.SelectedIndex = LI
-                                LI = CMB_EventFirstObject_SecondEvent.RENVEVIAListGetIndex(.EventFirstObject(CI))
+                                LI = CMB_EventFirstObject_SecondEvent.AFTListGetIndex(.EventFirstObject(CI))
                                 If LI >= 0 Then CMB_EventFirstObject_SecondEvent.SelectedIndex = LI
-                                LI = CMB_EventSecondLocation_SecondEvent.RENVEVIAListGetIndex(.EventSecondLocation(CI))
+                                LI = CMB_EventSecondLocation_SecondEvent.AFTListGetIndex(.EventSecondLocation(CI))
                                 If LI >= 0 Then CMB_EventSecondLocation_SecondEvent.SelectedIndex = LI
-                                LI = CMB_EventSecondObject_SecondEvent.RENVEVIAListGetIndex(.EventSecondObject(CI))
+                                LI = CMB_EventSecondObject_SecondEvent.AFTListGetIndex(.EventSecondObject(CI))
                                 If LI >= 0 Then CMB_EventSecondObject_SecondEvent.SelectedIndex = LI
                             End If
                         End If

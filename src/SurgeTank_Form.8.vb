@@ -100,7 +100,7 @@ Partial Friend Class SurgeTank_Form
         ' it from being chosen automatically.
         Dim ArrayIdx As Integer = ComponentData.ScenarioMgr.FindParentArrayIndex(1, JctObj(CurrentJctIndex).Number)
         If ArrayIdx > 0 Then
-            CMB_SameAs.RENVEVIAListInsert(0, "Parent Junction Data", ArrayIdx)
+            CMB_SameAs.AFTListInsert(0, "Parent Junction Data", ArrayIdx)
             CMB_SameAs.SelectedIndex = -1
         End If
 
@@ -259,7 +259,7 @@ Partial Friend Class SurgeTank_Form
             End If
 
             ' CBool of a CheckState treats Indeterminate as checked as well as Checked.
-            .FlowRestrictor = CBool(FRM_FlowRestrictor.RENVEVIACheckBox.CheckState)
+            .FlowRestrictor = CBool(FRM_FlowRestrictor.AFTCheckBox.CheckState)
             If .FlowRestrictor Then
                 ' An empty Cd or flow area leaves the previously stored value in place rather than
                 ' zeroing it.
@@ -278,7 +278,7 @@ Partial Friend Class SurgeTank_Form
                 .FlowAreaUnits = "None"
             End If
 
-            .ConnectorPipe = CBool(FRM_ShortPipe.RENVEVIACheckBox.CheckState)
+            .ConnectorPipe = CBool(FRM_ShortPipe.AFTCheckBox.CheckState)
             If .ConnectorPipe Then
                 If Not String.IsNullOrEmpty(TXT_FrictionFactor.Text) Then .FrictionFactor = CSingle(TXT_FrictionFactor.Text)
                 If Not String.IsNullOrEmpty(TXT_PipeDiameter.Text) Then
@@ -325,7 +325,7 @@ Partial Friend Class SurgeTank_Form
                 .ElevChangeUnits = "None"
             End If
 
-            .OneWaySurgeTank = CBool(IsCheckBoxChecked(FRM_CheckValve.RENVEVIACheckBox))
+            .OneWaySurgeTank = CBool(IsCheckBoxChecked(FRM_CheckValve.AFTCheckBox))
             If .OneWaySurgeTank Then
                 ' A Cv of zero or below is stored as -1, the same value used when there is no
                 ' check valve.
@@ -412,7 +412,7 @@ Partial Friend Class SurgeTank_Form
             End If
 
             ''Dipping Tubes
-            .DippingTubeUsed = CBool(FRM_DippingTube.RENVEVIACheckBox.CheckState)
+            .DippingTubeUsed = CBool(FRM_DippingTube.AFTCheckBox.CheckState)
             If .DippingTubeUsed Then
                 .DippingTubeBottom = CSingle(TXT_DippingTubeHeight.Text)
                 .DippingTubeBottomUnits = CMB_DippingTubeHeightUnits.Text
@@ -465,7 +465,7 @@ Partial Friend Class SurgeTank_Form
                         ' and 2 or more also saves the second. With 0, the event fields keep
                         ' whatever the junction already held.
                         If .AbsoluteTime >= 1 Then
-                            .EventParameter(iTransient) = CMB_EventParameter_FirstEvent.RENVEVIAListSelectedValue
+                            .EventParameter(iTransient) = CMB_EventParameter_FirstEvent.AFTListSelectedValue
 
                             ' For event parameter 31 the operator field holds the number after the
                             ' first character of the multi-condition ID. Units are fixed to "sec"
@@ -480,7 +480,7 @@ Partial Friend Class SurgeTank_Form
                                 .EventSecondObject(iTransient) = -1
 
                             Else
-                                .EventOperator(iTransient) = CMB_EventOperator_FirstEvent.RENVEVIAListSelectedValue
+                                .EventOperator(iTransient) = CMB_EventOperator_FirstEvent.AFTListSelectedValue
 
                                 If Not String.IsNullOrEmpty(TXT_EventValue_FirstEvent.Text) Then
                                     .EventValue(iTransient) = CSingle(TXT_EventValue_FirstEvent.Text)
@@ -493,15 +493,15 @@ Partial Friend Class SurgeTank_Form
 
                                 ' Each location or object is written only when its combo has a
                                 ' selection. Otherwise the earlier value stays.
-                                If CMB_EventFirstLocation_FirstEvent.SelectedIndex >= 0 Then .EventFirstLocation(iTransient) = CMB_EventFirstLocation_FirstEvent.RENVEVIAListSelectedValue
-                                If CMB_EventFirstObject_FirstEvent.SelectedIndex >= 0 Then .EventFirstObject(iTransient) = CMB_EventFirstObject_FirstEvent.RENVEVIAListSelectedValue
-                                If CMB_EventSecondLocation_FirstEvent.SelectedIndex >= 0 Then .EventSecondLocation(iTransient) = CMB_EventSecondLocation_FirstEvent.RENVEVIAListSelectedValue
-                                If CMB_EventSecondObject_FirstEvent.SelectedIndex >= 0 Then .EventSecondObject(iTransient) = CMB_EventSecondObject_FirstEvent.RENVEVIAListSelectedValue
+                                If CMB_EventFirstLocation_FirstEvent.SelectedIndex >= 0 Then .EventFirstLocation(iTransient) = CMB_EventFirstLocation_FirstEvent.AFTListSelectedValue
+                                If CMB_EventFirstObject_FirstEvent.SelectedIndex >= 0 Then .EventFirstObject(iTransient) = CMB_EventFirstObject_FirstEvent.AFTListSelectedValue
+                                If CMB_EventSecondLocation_FirstEvent.SelectedIndex >= 0 Then .EventSecondLocation(iTransient) = CMB_EventSecondLocation_FirstEvent.AFTListSelectedValue
+                                If CMB_EventSecondObject_FirstEvent.SelectedIndex >= 0 Then .EventSecondObject(iTransient) = CMB_EventSecondObject_FirstEvent.AFTListSelectedValue
                             End If
                         End If
                     Case 1
                         If .AbsoluteTime >= 2 Then
-                            .EventParameter(iTransient) = CMB_EventParameter_SecondEvent.RENVEVIAListSelectedValue
+                            .EventParameter(iTransient) = CMB_EventParameter_SecondEvent.AFTListSelectedValue
 
                             If .EventParameter(iTransient) = 31 Then
                                 .EventOperator(iTransient) = CInteger(CStr(CType(FRM_EventTab_SecondEvent.Tag, TransEventMultiCondition_UC).EventMultiConditionCurrentID.Substring(1)))
@@ -512,7 +512,7 @@ Partial Friend Class SurgeTank_Form
                                 .EventSecondObject(iTransient) = -1
 
                             Else
-                                .EventOperator(iTransient) = CMB_EventOperator_SecondEvent.RENVEVIAListSelectedValue
+                                .EventOperator(iTransient) = CMB_EventOperator_SecondEvent.AFTListSelectedValue
 
                                 If Not String.IsNullOrEmpty(TXT_EventValue_SecondEvent.Text) Then
                                     .EventValue(iTransient) = CSingle(TXT_EventValue_SecondEvent.Text)
@@ -523,10 +523,10 @@ Partial Friend Class SurgeTank_Form
                                     .EventValueUnits(iTransient) = "None"
                                 End If
 
-                                If CMB_EventFirstLocation_SecondEvent.SelectedIndex >= 0 Then .EventFirstLocation(iTransient) = CMB_EventFirstLocation_SecondEvent.RENVEVIAListSelectedValue
-                                If CMB_EventFirstObject_SecondEvent.SelectedIndex >= 0 Then .EventFirstObject(iTransient) = CMB_EventFirstObject_SecondEvent.RENVEVIAListSelectedValue
-                                If CMB_EventSecondLocation_SecondEvent.SelectedIndex >= 0 Then .EventSecondLocation(iTransient) = CMB_EventSecondLocation_SecondEvent.RENVEVIAListSelectedValue
-                                If CMB_EventSecondObject_SecondEvent.SelectedIndex >= 0 Then .EventSecondObject(iTransient) = CMB_EventSecondObject_SecondEvent.RENVEVIAListSelectedValue
+                                If CMB_EventFirstLocation_SecondEvent.SelectedIndex >= 0 Then .EventFirstLocation(iTransient) = CMB_EventFirstLocation_SecondEvent.AFTListSelectedValue
+                                If CMB_EventFirstObject_SecondEvent.SelectedIndex >= 0 Then .EventFirstObject(iTransient) = CMB_EventFirstObject_SecondEvent.AFTListSelectedValue
+                                If CMB_EventSecondLocation_SecondEvent.SelectedIndex >= 0 Then .EventSecondLocation(iTransient) = CMB_EventSecondLocation_SecondEvent.AFTListSelectedValue
+                                If CMB_EventSecondObject_SecondEvent.SelectedIndex >= 0 Then .EventSecondObject(iTransient) = CMB_EventSecondObject_SecondEvent.AFTListSelectedValue
 
 
                             End If

@@ -21,7 +21,7 @@ Partial Friend Class SurgeTank_Form
     ''' it. Its events can only be wired with AddHandler.
     ''' </summary>
     Public ToolTip1 As System.Windows.Forms.ToolTip
-    Friend WithEvents TAB_DesignAlerts As CodeBase.RENVEVIATabPage
+    Friend WithEvents TAB_DesignAlerts As CodeBase.AFTTabPage
     Friend WithEvents IMG_SurgeTankUpper As System.Windows.Forms.PictureBox
     Friend WithEvents IMG_TankLower As System.Windows.Forms.PictureBox
     Friend WithEvents IMG_SurfacePressureLeader As System.Windows.Forms.PictureBox
@@ -51,9 +51,9 @@ Partial Friend Class SurgeTank_Form
     Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
     Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
     Friend WithEvents mChangeMaxDataPoints As ToolStripMenuItem
-    Friend WithEvents BTN_EditAreaGrid As RENVEVIAButtonSplit
-    Friend WithEvents BTN_EditTransGrid_FirstTransient As RENVEVIAButtonSplit
-    Friend WithEvents BTN_EditTransGrid_SecondTransient As RENVEVIAButtonSplit
+    Friend WithEvents BTN_EditAreaGrid As AFTButtonSplit
+    Friend WithEvents BTN_EditTransGrid_FirstTransient As AFTButtonSplit
+    Friend WithEvents BTN_EditTransGrid_SecondTransient As AFTButtonSplit
     Friend WithEvents LBL_LayersInfoHelp As LinkLabel
 #End Region
 

@@ -655,12 +655,12 @@ Partial Friend Class Tank
 	''' Each list item is checked by matching its Value against the stored IDs, so the list order
 	''' need not match the selection order.
 	''' </summary>
-	Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As RENVEVIACheckedListBox)
+	Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As AFTCheckedListBox)
 		
 		With LocalList
 			Dim iList As Integer
-			For iList = 0 To .RENVEVIAList.Count - 1
-				.SetItemChecked(iList, JctTypeMDParamIsSelected(LocalList.RENVEVIAList.Item(iList).Value))
+			For iList = 0 To .AFTList.Count - 1
+				.SetItemChecked(iList, JctTypeMDParamIsSelected(LocalList.AFTList.Item(iList).Value))
 			Next iList
 		End With
 		

@@ -11,11 +11,11 @@ Partial Friend Class Tank_Form
 	Implements iCommonJunctionForm
     Implements iCommonJunctionTransientform
 
-    Public WithEvents CMB_InitialVolumeUnits As RENVEVIAUnitComboBox
-    Public WithEvents CMB_HeatUnits As RENVEVIAUnitComboBox
+    Public WithEvents CMB_InitialVolumeUnits As AFTUnitComboBox
+    Public WithEvents CMB_HeatUnits As AFTUnitComboBox
     Public WithEvents FRM_TransientAccuracy As GroupBox
     Public WithEvents BTN_TransAccInfo As Button
-    Public WithEvents CMB_Known_Initially As RENVEVIAUnitComboBox
+    Public WithEvents CMB_Known_Initially As AFTUnitComboBox
 	
 	''' <summary>
 	''' DisposeControls runs on every close. Any exception it raises is swallowed so the close still
@@ -81,12 +81,12 @@ Partial Friend Class Tank_Form
             JumpToJctIndex = value
         End Set
     End Property
-    ReadOnly Property cCMB_CustomList() As RENVEVIAComboBox Implements iCommonJunctionForm.cCMB_CustomList
+    ReadOnly Property cCMB_CustomList() As AFTComboBox Implements iCommonJunctionForm.cCMB_CustomList
         Get
             cCMB_CustomList = CMB_CustomList
         End Get
     End Property
-    ReadOnly Property cCMB_Name() As RENVEVIAComboBox Implements iCommonJunctionForm.cCMB_Name
+    ReadOnly Property cCMB_Name() As AFTComboBox Implements iCommonJunctionForm.cCMB_Name
         Get
             cCMB_Name = CMB_Name
         End Get
@@ -148,12 +148,12 @@ Partial Friend Class Tank_Form
             cCHK_ElevationSame = New CheckBox
         End Get
     End Property
-    ReadOnly Property cCMB_ElevationUnits() As RENVEVIAUnitComboBox Implements iCommonJunctionForm.cCMB_ElevationUnits
+    ReadOnly Property cCMB_ElevationUnits() As AFTUnitComboBox Implements iCommonJunctionForm.cCMB_ElevationUnits
         Get
             cCMB_ElevationUnits = CMB_ElevationUnits
         End Get
     End Property
-    ReadOnly Property cCMB_IconSize() As RENVEVIAComboBox Implements iCommonJunctionForm.cCMB_IconSize
+    ReadOnly Property cCMB_IconSize() As AFTComboBox Implements iCommonJunctionForm.cCMB_IconSize
         Get
             cCMB_IconSize = CMB_IconSize
         End Get
@@ -162,14 +162,14 @@ Partial Friend Class Tank_Form
     ''' Like the other members that return New, this gives a fresh control on every read. Values
     ''' written to it are not kept and do not reach the tank's data.
     ''' </summary>
-    ReadOnly Property cCMB_InitialPressureUnits() As RENVEVIAUnitComboBox Implements iCommonJunctionForm.cCMB_InitialPressureUnits
+    ReadOnly Property cCMB_InitialPressureUnits() As AFTUnitComboBox Implements iCommonJunctionForm.cCMB_InitialPressureUnits
         Get
-            cCMB_InitialPressureUnits = New RENVEVIAUnitComboBox
+            cCMB_InitialPressureUnits = New AFTUnitComboBox
         End Get
     End Property
-    ReadOnly Property cCMB_InitialTemperatureUnits() As RENVEVIAUnitComboBox Implements iCommonJunctionForm.cCMB_InitialTemperatureUnits
+    ReadOnly Property cCMB_InitialTemperatureUnits() As AFTUnitComboBox Implements iCommonJunctionForm.cCMB_InitialTemperatureUnits
         Get
-            cCMB_InitialTemperatureUnits = New RENVEVIAUnitComboBox
+            cCMB_InitialTemperatureUnits = New AFTUnitComboBox
         End Get
     End Property
     ReadOnly Property cFormJCTObj() As JunctionCommon Implements iCommonJunctionForm.cFormJCTObj
@@ -201,7 +201,7 @@ Partial Friend Class Tank_Form
     ''' Both interfaces receive TAB_Notes as their specs page, so anything shared code does to the
     ''' specs tab lands on the notes tab.
     ''' </summary>
-    ReadOnly Property cTab_Specs() As RENVEVIATabPage Implements iCommonJunctionForm.cTab_Specs, iCommonJunctionTransientform.cTab_Specs
+    ReadOnly Property cTab_Specs() As AFTTabPage Implements iCommonJunctionForm.cTab_Specs, iCommonJunctionTransientform.cTab_Specs
         Get
             cTab_Specs = TAB_Notes
         End Get
@@ -295,9 +295,9 @@ Partial Friend Class Tank_Form
     ''' None of the base-area, connected-pipe, loss and constants members below has a counterpart on
     ''' this form. Each read builds a new instance.
     ''' </summary>
-    ReadOnly Property cCMB_BaseAreaType() As RENVEVIAComboBox Implements iCommonJunctionForm.cCMB_BaseAreaType
+    ReadOnly Property cCMB_BaseAreaType() As AFTComboBox Implements iCommonJunctionForm.cCMB_BaseAreaType
         Get
-            cCMB_BaseAreaType = New RENVEVIAComboBox
+            cCMB_BaseAreaType = New AFTComboBox
         End Get
     End Property
     Public ReadOnly Property cTXT_UserBaseArea() As System.Windows.Forms.TextBox Implements iCommonJunctionForm.cTXT_UserBaseArea
@@ -305,9 +305,9 @@ Partial Friend Class Tank_Form
             cTXT_UserBaseArea = New TextBox()
         End Get
     End Property
-    Public ReadOnly Property cCMB_UserBaseAreaUnits() As RENVEVIAUnitComboBox Implements iCommonJunctionForm.cCMB_UserBaseAreaUnits
+    Public ReadOnly Property cCMB_UserBaseAreaUnits() As AFTUnitComboBox Implements iCommonJunctionForm.cCMB_UserBaseAreaUnits
         Get
-            cCMB_UserBaseAreaUnits = New RENVEVIAUnitComboBox
+            cCMB_UserBaseAreaUnits = New AFTUnitComboBox
         End Get
     End Property
     Public ReadOnly Property cTXT_BaseArea() As System.Windows.Forms.TextBox Implements iCommonJunctionForm.cTXT_BaseArea
@@ -345,7 +345,7 @@ Partial Friend Class Tank_Form
     ''' Members from here on belong to iCommonJunctionTransientform. Those that return form fields
     ''' hand back the live controls, so changes made by transient code show on the form.
     ''' </summary>
-    ReadOnly Property cCMB_TransientModel() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_TransientModel
+    ReadOnly Property cCMB_TransientModel() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_TransientModel
         Get
             cCMB_TransientModel = CMB_TransientModel
         End Get
@@ -391,7 +391,7 @@ Partial Friend Class Tank_Form
         End Get
     End Property
 
-    ReadOnly Property cTAB_Event_FirstEvent() As RENVEVIATabPage Implements iCommonJunctionTransientform.cTAB_Event_FirstEvent
+    ReadOnly Property cTAB_Event_FirstEvent() As AFTTabPage Implements iCommonJunctionTransientform.cTAB_Event_FirstEvent
         Get
             cTAB_Event_FirstEvent = TAB_Event_FirstEvent
         End Get
@@ -433,13 +433,13 @@ Partial Friend Class Tank_Form
         End Get
     End Property
 
-    ReadOnly Property cCMB_EventParameter_FirstEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventParameter_FirstEvent
+    ReadOnly Property cCMB_EventParameter_FirstEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventParameter_FirstEvent
         Get
             cCMB_EventParameter_FirstEvent = CMB_EventParameter_FirstEvent
 
         End Get
     End Property
-    ReadOnly Property cCMB_EventOperator_FirstEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventOperator_FirstEvent
+    ReadOnly Property cCMB_EventOperator_FirstEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventOperator_FirstEvent
         Get
             cCMB_EventOperator_FirstEvent = CMB_EventOperator_FirstEvent
 
@@ -451,38 +451,38 @@ Partial Friend Class Tank_Form
 
         End Get
     End Property
-    ReadOnly Property cCMB_EventValueUnits_FirstEvent() As RENVEVIAUnitComboBox Implements iCommonJunctionTransientform.cCMB_EventValueUnits_FirstEvent
+    ReadOnly Property cCMB_EventValueUnits_FirstEvent() As AFTUnitComboBox Implements iCommonJunctionTransientform.cCMB_EventValueUnits_FirstEvent
         Get
             cCMB_EventValueUnits_FirstEvent = CMB_EventValueUnits_FirstEvent
 
         End Get
     End Property
-    ReadOnly Property cCMB_EventFirstObject_FirstEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstObject_FirstEvent
+    ReadOnly Property cCMB_EventFirstObject_FirstEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstObject_FirstEvent
         Get
             cCMB_EventFirstObject_FirstEvent = CMB_EventFirstObject_FirstEvent
 
         End Get
     End Property
-    ReadOnly Property cCMB_EventFirstLocation_FirstEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstLocation_FirstEvent
+    ReadOnly Property cCMB_EventFirstLocation_FirstEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstLocation_FirstEvent
         Get
             cCMB_EventFirstLocation_FirstEvent = CMB_EventFirstLocation_FirstEvent
 
         End Get
     End Property
-    ReadOnly Property cCMB_EventSecondObject_FirstEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondObject_FirstEvent
+    ReadOnly Property cCMB_EventSecondObject_FirstEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondObject_FirstEvent
         Get
             cCMB_EventSecondObject_FirstEvent = CMB_EventSecondObject_FirstEvent
 
         End Get
     End Property
-    ReadOnly Property cCMB_EventSecondLocation_FirstEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondLocation_FirstEvent
+    ReadOnly Property cCMB_EventSecondLocation_FirstEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondLocation_FirstEvent
         Get
             cCMB_EventSecondLocation_FirstEvent = CMB_EventSecondLocation_FirstEvent
 
         End Get
     End Property
 
-    ReadOnly Property cTAB_Event_SecondEvent() As RENVEVIATabPage Implements iCommonJunctionTransientform.cTAB_Event_SecondEvent
+    ReadOnly Property cTAB_Event_SecondEvent() As AFTTabPage Implements iCommonJunctionTransientform.cTAB_Event_SecondEvent
         Get
             cTAB_Event_SecondEvent = TAB_Event_SecondEvent
         End Get
@@ -523,13 +523,13 @@ Partial Friend Class Tank_Form
         End Get
     End Property
 
-    ReadOnly Property cCMB_EventParameter_SecondEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventParameter_SecondEvent
+    ReadOnly Property cCMB_EventParameter_SecondEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventParameter_SecondEvent
         Get
             cCMB_EventParameter_SecondEvent = CMB_EventParameter_SecondEvent
 
         End Get
     End Property
-    ReadOnly Property cCMB_EventOperator_SecondEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventOperator_SecondEvent
+    ReadOnly Property cCMB_EventOperator_SecondEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventOperator_SecondEvent
         Get
             cCMB_EventOperator_SecondEvent = CMB_EventOperator_SecondEvent
 
@@ -541,31 +541,31 @@ Partial Friend Class Tank_Form
 
         End Get
     End Property
-    ReadOnly Property cCMB_EventValueUnits_SecondEvent() As RENVEVIAUnitComboBox Implements iCommonJunctionTransientform.cCMB_EventValueUnits_SecondEvent
+    ReadOnly Property cCMB_EventValueUnits_SecondEvent() As AFTUnitComboBox Implements iCommonJunctionTransientform.cCMB_EventValueUnits_SecondEvent
         Get
             cCMB_EventValueUnits_SecondEvent = CMB_EventValueUnits_SecondEvent
 
         End Get
     End Property
-    ReadOnly Property cCMB_EventFirstObject_SecondEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstObject_SecondEvent
+    ReadOnly Property cCMB_EventFirstObject_SecondEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstObject_SecondEvent
         Get
             cCMB_EventFirstObject_SecondEvent = CMB_EventFirstObject_SecondEvent
 
         End Get
     End Property
-    ReadOnly Property cCMB_EventFirstLocation_SecondEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstLocation_SecondEvent
+    ReadOnly Property cCMB_EventFirstLocation_SecondEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstLocation_SecondEvent
         Get
             cCMB_EventFirstLocation_SecondEvent = CMB_EventFirstLocation_SecondEvent
 
         End Get
     End Property
-    ReadOnly Property cCMB_EventSecondObject_SecondEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondObject_SecondEvent
+    ReadOnly Property cCMB_EventSecondObject_SecondEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondObject_SecondEvent
         Get
             cCMB_EventSecondObject_SecondEvent = CMB_EventSecondObject_SecondEvent
 
         End Get
     End Property
-    ReadOnly Property cCMB_EventSecondLocation_SecondEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondLocation_SecondEvent
+    ReadOnly Property cCMB_EventSecondLocation_SecondEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondLocation_SecondEvent
         Get
             cCMB_EventSecondLocation_SecondEvent = CMB_EventSecondLocation_SecondEvent
         End Get
@@ -581,7 +581,7 @@ Partial Friend Class Tank_Form
             cOPT_AbsoluteTransient_Relative = OPT_AbsoluteTransient_Relative
         End Get
     End Property
-    ReadOnly Property cTAB_TransientData_FirstTransient() As RENVEVIATabPage Implements iCommonJunctionTransientform.cTAB_TransientData_FirstTransient
+    ReadOnly Property cTAB_TransientData_FirstTransient() As AFTTabPage Implements iCommonJunctionTransientform.cTAB_TransientData_FirstTransient
         Get
             cTAB_TransientData_FirstTransient = TAB_TransientData_FirstTransient
 
@@ -617,7 +617,7 @@ Partial Friend Class Tank_Form
         End Get
     End Property
 
-    ReadOnly Property cTAB_TransientData_SecondTransient() As RENVEVIATabPage Implements iCommonJunctionTransientform.cTAB_TransientData_SecondTransient
+    ReadOnly Property cTAB_TransientData_SecondTransient() As AFTTabPage Implements iCommonJunctionTransientform.cTAB_TransientData_SecondTransient
         Get
             cTAB_TransientData_SecondTransient = TAB_TransientData_SecondTransient
 
@@ -668,9 +668,9 @@ Partial Friend Class Tank_Form
             Return New RadioButton
         End Get
     End Property
-    ReadOnly Property cTAB_FailureTransientData_ClosingTransient() As RENVEVIATabPage Implements iCommonJunctionTransientform.cTAB_FailureTransientData_ClosingTransient
+    ReadOnly Property cTAB_FailureTransientData_ClosingTransient() As AFTTabPage Implements iCommonJunctionTransientform.cTAB_FailureTransientData_ClosingTransient
         Get
-            Return New RENVEVIATabPage
+            Return New AFTTabPage
         End Get
     End Property
     ReadOnly Property cFRM_FailureTransientTab_ClosingTransient() As Panel Implements iCommonJunctionTransientform.cFRM_FailureTransientTab_ClosingTransient
@@ -694,9 +694,9 @@ Partial Friend Class Tank_Form
         End Get
     End Property
 
-    ReadOnly Property cTAB_FailureTransientData_OpeningTransient() As RENVEVIATabPage Implements iCommonJunctionTransientform.cTAB_FailureTransientData_OpeningTransient
+    ReadOnly Property cTAB_FailureTransientData_OpeningTransient() As AFTTabPage Implements iCommonJunctionTransientform.cTAB_FailureTransientData_OpeningTransient
         Get
-            Return New RENVEVIATabPage
+            Return New AFTTabPage
         End Get
     End Property
     ReadOnly Property cFRM_FailureTransientTab_OpeningTransient() As Panel Implements iCommonJunctionTransientform.cFRM_FailureTransientTab_OpeningTransient
@@ -727,7 +727,7 @@ Partial Friend Class Tank_Form
     ''' is not read.
     ''' </summary>
     Private Sub CheckTransientOnTab()
-        Dim CurrentTab As RENVEVIATabPage
+        Dim CurrentTab As AFTTabPage
         Dim DataChecker As RawDataSet
         Dim hasData As Boolean
         CurrentTab = TAB_Transient

@@ -12,7 +12,7 @@ Partial Friend Class Tank_Form
 	Friend RENVEVIAComboBoxesInitialized As Boolean
 	Friend RENVEVIAListBoxesInitialized As Boolean
 
-	Public WithEvents CMB_IconSize As RENVEVIAComboBox
+	Public WithEvents CMB_IconSize As AFTComboBox
 	Public WithEvents CHK_DefaultIconSize As CheckBox
 	Public WithEvents LBL_IconSize As Label
 	Public WithEvents OPT_StartTransient_DualSequential As RadioButton

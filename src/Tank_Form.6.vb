@@ -104,7 +104,7 @@ Partial Friend Class Tank_Form
             '''''''check for XTS version of Fluid
             If (Not XTSEnabled) And (.TankType <> InfiniteReservoir) And GetAppNumber("") <> 9 Then
                 OPT_ReservoirModel_InfiniteReservoir.Checked = True
-                CMB_Known_Initially.SelectedItem = CMB_Known_Initially.RENVEVIAList(CMB_Known_Initially.RENVEVIAListGetIndex(0))
+                CMB_Known_Initially.SelectedItem = CMB_Known_Initially.AFTList(CMB_Known_Initially.AFTListGetIndex(0))
                 SetControlStatesForKnownInitial()
             Else
                 Select Case .TankType
@@ -126,7 +126,7 @@ Partial Friend Class Tank_Form
             End Select
 
             ' The saved KnownParametersInitially is shown only when XTS is enabled.
-            If XTSEnabled Then CMB_Known_Initially.SelectedItem = CMB_Known_Initially.RENVEVIAList(CMB_Known_Initially.RENVEVIAListGetIndex(.KnownParametersInitially))
+            If XTSEnabled Then CMB_Known_Initially.SelectedItem = CMB_Known_Initially.AFTList(CMB_Known_Initially.AFTListGetIndex(.KnownParametersInitially))
 
             '******************************************************************
             OK = Change_ComboBox_ListIndex(CMB_LiquidElevationUnits, .LiquidElevationUnits)
@@ -380,12 +380,12 @@ Partial Friend Class Tank_Form
                 .BindStart()
                 ' The shown order differs from the stored codes. ImageSize 0 means 100%, and 5
                 ' selects "150%".
-                .RENVEVIAListAdd("200%", 4)
-                .RENVEVIAListAdd("150%", 5)
-                .RENVEVIAListAdd("100%", 0)
-                .RENVEVIAListAdd("75%", 1)
-                .RENVEVIAListAdd("50%", 2)
-                .RENVEVIAListAdd("25%", 3)
+                .AFTListAdd("200%", 4)
+                .AFTListAdd("150%", 5)
+                .AFTListAdd("100%", 0)
+                .AFTListAdd("75%", 1)
+                .AFTListAdd("50%", 2)
+                .AFTListAdd("25%", 3)
                 .BindEnd()
             End With
 
@@ -396,7 +396,7 @@ Partial Friend Class Tank_Form
                 CHK_DefaultIconSize.Checked = False
                 LBL_IconSize.Enabled = True
                 CMB_IconSize.Enabled = True
-                CMB_IconSize.SelectedIndex = CMB_IconSize.RENVEVIAListGetIndex(CInt(.ImageSize))
+                CMB_IconSize.SelectedIndex = CMB_IconSize.AFTListGetIndex(CInt(.ImageSize))
             End If
 
 
@@ -412,7 +412,7 @@ Partial Friend Class Tank_Form
             'Setup combo and set to the current transient model
             If CMB_TransientModel.Items.Count <> 0 Then
                 Dim TransientModelIndex As Integer
-                TransientModelIndex = CMB_TransientModel.RENVEVIAListGetIndex(.JTank.TransientModel)
+                TransientModelIndex = CMB_TransientModel.AFTListGetIndex(.JTank.TransientModel)
                 If TransientModelIndex >= 0 Then
                     CMB_TransientModel.SelectedIndex = TransientModelIndex
                 Else
@@ -508,7 +508,7 @@ Partial Friend Class Tank_Form
                         If .JTank.AbsoluteTime >= 1 Then
                             LoadEventsinCombo(CMB_EventParameter_FirstEvent)
                             If .JTank.EventParameter(I2) >= 0 Then
-                                I = CMB_EventParameter_FirstEvent.RENVEVIAListGetIndex(.JTank.EventParameter(I2))
+                                I = CMB_EventParameter_FirstEvent.AFTListGetIndex(.JTank.EventParameter(I2))
                                 If I >= 0 Then CMB_EventParameter_FirstEvent.SelectedIndex = I
 
                                 ' List index 0 of the parameter combo is the multi-condition
@@ -520,7 +520,7 @@ Partial Friend Class Tank_Form
                                 End If
 
                                 'need to allow user to select an operator
-                                I = CMB_EventOperator_FirstEvent.RENVEVIAListGetIndex(.JTank.EventOperator(I2))
+                                I = CMB_EventOperator_FirstEvent.AFTListGetIndex(.JTank.EventOperator(I2))
                                 Select Case .JTank.EventParameter(I2)
                                     ' Parameters 8, 9 and 10 take the saved operator as it is. For
                                     ' any other parameter, operator 2 or an operator missing from
@@ -538,13 +538,13 @@ Partial Friend Class Tank_Form
 
                                 ' The event value is shown only when its units match the list.
                                 If Change_ComboBox_ListIndex(CMB_EventValueUnits_FirstEvent, .JTank.EventValueUnits(I2)) Then TXT_EventValue_FirstEvent.Text = ToSTR(.JTank.EventValue(I2))
-                                I = CMB_EventFirstLocation_FirstEvent.RENVEVIAListGetIndex(.JTank.EventFirstLocation(I2))
+                                I = CMB_EventFirstLocation_FirstEvent.AFTListGetIndex(.JTank.EventFirstLocation(I2))
                                 If Not I < 0 Then CMB_EventFirstLocation_FirstEvent.SelectedIndex = I
-                                I = CMB_EventFirstObject_FirstEvent.RENVEVIAListGetIndex(.JTank.EventFirstObject(I2))
+                                I = CMB_EventFirstObject_FirstEvent.AFTListGetIndex(.JTank.EventFirstObject(I2))
                                 If Not I < 0 Then CMB_EventFirstObject_FirstEvent.SelectedIndex = I
-                                I = CMB_EventSecondLocation_FirstEvent.RENVEVIAListGetIndex(.JTank.EventSecondLocation(I2))
+                                I = CMB_EventSecondLocation_FirstEvent.AFTListGetIndex(.JTank.EventSecondLocation(I2))
                                 If Not I < 0 Then CMB_EventSecondLocation_FirstEvent.SelectedIndex = I
-                                I = CMB_EventSecondObject_FirstEvent.RENVEVIAListGetIndex(.JTank.EventSecondObject(I2))
+                                I = CMB_EventSecondObject_FirstEvent.AFTListGetIndex(.JTank.EventSecondObject(I2))
                                 If Not I < 0 Then CMB_EventSecondObject_FirstEvent.SelectedIndex = I
                             End If
                         End If
@@ -553,7 +553,7 @@ Partial Friend Class Tank_Form
 
                             LoadEventsinCombo(CMB_EventParameter_SecondEvent)
                             If .JTank.EventParameter(I2) >= 0 Then
-                                I = CMB_EventParameter_SecondEvent.RENVEVIAListGetIndex(.JTank.EventParameter(I2))
+                                I = CMB_EventParameter_SecondEvent.AFTListGetIndex(.JTank.EventParameter(I2))
                                 If Not I < 0 Then CMB_EventParameter_SecondEvent.SelectedIndex = I
 
                                 If I = 0 Then
@@ -561,7 +561,7 @@ Partial Friend Class Tank_Form
                                     DirectCast(FRM_EventTab_SecondEvent.Tag, TransEventMultiCondition_UC).EventMultiConditionCurrentID = "M" & Format(.JTank.EventOperator(I2), "000")
                                 End If
 
-                                I = CMB_EventOperator_SecondEvent.RENVEVIAListGetIndex(.JTank.EventOperator(I2))
+                                I = CMB_EventOperator_SecondEvent.AFTListGetIndex(.JTank.EventOperator(I2))
                                 Select Case .JTank.EventParameter(I2)
                                     Case 8, 10, 9
                                         If Not I < 0 Then CMB_EventOperator_SecondEvent.SelectedIndex = I
@@ -574,13 +574,13 @@ Partial Friend Class Tank_Form
                                 End Select
 
                                 If Change_ComboBox_ListIndex(CMB_EventValueUnits_SecondEvent, .JTank.EventValueUnits(I2)) Then TXT_EventValue_SecondEvent.Text = ToSTR(.JTank.EventValue(I2))
-                                I = CMB_EventFirstLocation_SecondEvent.RENVEVIAListGetIndex(.JTank.EventFirstLocation(I2))
+                                I = CMB_EventFirstLocation_SecondEvent.AFTListGetIndex(.JTank.EventFirstLocation(I2))
                                 If Not I < 0 Then CMB_EventFirstLocation_SecondEvent.SelectedIndex = I
-                                I = CMB_EventFirstObject_SecondEvent.RENVEVIAListGetIndex(.JTank.EventFirstObject(I2))
+                                I = CMB_EventFirstObject_SecondEvent.AFTListGetIndex(.JTank.EventFirstObject(I2))
                                 If Not I < 0 Then CMB_EventFirstObject_SecondEvent.SelectedIndex = I
-                                I = CMB_EventSecondLocation_SecondEvent.RENVEVIAListGetIndex(.JTank.EventSecondLocation(I2))
+                                I = CMB_EventSecondLocation_SecondEvent.AFTListGetIndex(.JTank.EventSecondLocation(I2))
                                 If Not I < 0 Then CMB_EventSecondLocation_SecondEvent.SelectedIndex = I
-                                I = CMB_EventSecondObject_SecondEvent.RENVEVIAListGetIndex(.JTank.EventSecondObject(I2))
+                                I = CMB_EventSecondObject_SecondEvent.AFTListGetIndex(.JTank.EventSecondObject(I2))
                                 If Not I < 0 Then CMB_EventSecondObject_SecondEvent.SelectedIndex = I
                             End If
                         End If

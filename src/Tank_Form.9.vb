@@ -175,7 +175,7 @@ Partial Friend Class Tank_Form
         mJctTank = FormJctObj.JTank
 
         'Clear all the transient data before transferring the current data
-        If OPT_ReservoirModel_FiniteClosed.Checked And String.IsNullOrEmpty(TXT_MaxPressure.Text) And CMB_TransientModel.RENVEVIAListSelectedValue = 3 And GridHasData(GRD_TransientData_FirstTransient, 1, 2, -1, False) Then
+        If OPT_ReservoirModel_FiniteClosed.Checked And String.IsNullOrEmpty(TXT_MaxPressure.Text) And CMB_TransientModel.AFTListSelectedValue = 3 And GridHasData(GRD_TransientData_FirstTransient, 1, 2, -1, False) Then
             mJctTank.ClearAllTransientData(0, False, 1)
             mJctTank.ClearAllTransientData(1, False, 1)
             mJctTank.TransientModel = 0
@@ -186,7 +186,7 @@ Partial Friend Class Tank_Form
         Else
             ' When nothing is selected in the model combo, model 0 is stored.
             If CMB_TransientModel.SelectedIndex >= 0 Then
-                mJctTank.TransientModel = CMB_TransientModel.RENVEVIAListSelectedValue
+                mJctTank.TransientModel = CMB_TransientModel.AFTListSelectedValue
             Else
                 mJctTank.TransientModel = 0
             End If
@@ -236,9 +236,9 @@ Partial Friend Class Tank_Form
                 If OPT_ReservoirModel_InfiniteReservoir.Checked Then
                     ' For an infinite reservoir, model 1 varies the liquid elevation and model 2
                     ' the surface pressure.
-                    If CMB_TransientModel.RENVEVIAListSelectedValue = 1 Then
+                    If CMB_TransientModel.AFTListSelectedValue = 1 Then
                         mUnitsString = CMB_LiquidElevationUnits.Text
-                    ElseIf CMB_TransientModel.RENVEVIAListSelectedValue = 2 Then
+                    ElseIf CMB_TransientModel.AFTListSelectedValue = 2 Then
                         mUnitsString = CMB_SurfacePressureUnits.Text
                     End If
                 ElseIf OPT_ReservoirModel_FiniteOpen.Checked Then
@@ -262,7 +262,7 @@ Partial Friend Class Tank_Form
                         ' the second only for the dual modes. Reordering the enum changes which
                         ' events are saved.
                         If mJctTank.AbsoluteTime >= AbsoluteTimeEnum.AbsoluteTimeSingle Then
-                            mJctTank.EventParameter(mI) = CMB_EventParameter_FirstEvent.RENVEVIAListSelectedValue
+                            mJctTank.EventParameter(mI) = CMB_EventParameter_FirstEvent.AFTListSelectedValue
                             If mJctTank.EventParameter(mI) = EventEnum.EventMultiCondition Then
                                 ' For a multi-condition event, the operator field holds the number
                                 ' after the first character of the condition ID. For example,
@@ -275,7 +275,7 @@ Partial Friend Class Tank_Form
                                 mJctTank.EventSecondLocation(mI) = -1
                                 mJctTank.EventSecondObject(mI) = -1
                             Else
-                                mJctTank.EventOperator(mI) = CMB_EventOperator_FirstEvent.RENVEVIAListSelectedValue
+                                mJctTank.EventOperator(mI) = CMB_EventOperator_FirstEvent.AFTListSelectedValue
                                 ' An empty value is stored as 0 with units "None".
                                 If Not String.IsNullOrEmpty(TXT_EventValue_FirstEvent.Text) Then
                                     mJctTank.EventValue(mI) = CommonNumbers.CSingle(TXT_EventValue_FirstEvent.Text, False, False)
@@ -288,22 +288,22 @@ Partial Friend Class Tank_Form
                                 ' A location or object combo with no selection leaves the tank's
                                 ' existing value in place.
                                 If CMB_EventFirstLocation_FirstEvent.SelectedIndex >= 0 Then
-                                    mJctTank.EventFirstLocation(mI) = CMB_EventFirstLocation_FirstEvent.RENVEVIAListSelectedValue
+                                    mJctTank.EventFirstLocation(mI) = CMB_EventFirstLocation_FirstEvent.AFTListSelectedValue
                                 End If
                                 If CMB_EventFirstObject_FirstEvent.SelectedIndex >= 0 Then
-                                    mJctTank.EventFirstObject(mI) = CMB_EventFirstObject_FirstEvent.RENVEVIAListSelectedValue
+                                    mJctTank.EventFirstObject(mI) = CMB_EventFirstObject_FirstEvent.AFTListSelectedValue
                                 End If
                                 If CMB_EventSecondLocation_FirstEvent.SelectedIndex >= 0 Then
-                                    mJctTank.EventSecondLocation(mI) = CMB_EventSecondLocation_FirstEvent.RENVEVIAListSelectedValue
+                                    mJctTank.EventSecondLocation(mI) = CMB_EventSecondLocation_FirstEvent.AFTListSelectedValue
                                 End If
                                 If CMB_EventSecondObject_FirstEvent.SelectedIndex >= 0 Then
-                                    mJctTank.EventSecondObject(mI) = CMB_EventSecondObject_FirstEvent.RENVEVIAListSelectedValue
+                                    mJctTank.EventSecondObject(mI) = CMB_EventSecondObject_FirstEvent.AFTListSelectedValue
                                 End If
                             End If
                         End If
                     Case 1
                         If mJctTank.AbsoluteTime >= AbsoluteTimeEnum.AbsoluteTimeDualCyclic Then
-                            mJctTank.EventParameter(mI) = CMB_EventParameter_SecondEvent.RENVEVIAListSelectedValue
+                            mJctTank.EventParameter(mI) = CMB_EventParameter_SecondEvent.AFTListSelectedValue
                             If mJctTank.EventParameter(mI) = EventEnum.EventMultiCondition Then
                                 mJctTank.EventOperator(mI) = CommonNumbers.CInteger((CType(FRM_EventTab_SecondEvent.Tag, TransEventMultiCondition_UC)).EventMultiConditionCurrentID.Substring(1), False)
                                 mJctTank.EventValueUnits(mI) = "sec"
@@ -312,7 +312,7 @@ Partial Friend Class Tank_Form
                                 mJctTank.EventSecondLocation(mI) = -1
                                 mJctTank.EventSecondObject(mI) = -1
                             Else
-                                mJctTank.EventOperator(mI) = CMB_EventOperator_SecondEvent.RENVEVIAListSelectedValue
+                                mJctTank.EventOperator(mI) = CMB_EventOperator_SecondEvent.AFTListSelectedValue
                                 If Not String.IsNullOrEmpty(TXT_EventValue_SecondEvent.Text) Then
                                     mJctTank.EventValue(mI) = CommonNumbers.CSingle(TXT_EventValue_SecondEvent.Text, False, False)
                                     mJctTank.EventValueUnits(mI) = CMB_EventValueUnits_SecondEvent.Text.Trim()
@@ -322,16 +322,16 @@ Partial Friend Class Tank_Form
                                 End If
 
                                 If CMB_EventFirstLocation_SecondEvent.SelectedIndex >= 0 Then
-                                    mJctTank.EventFirstLocation(mI) = CMB_EventFirstLocation_SecondEvent.RENVEVIAListSelectedValue
+                                    mJctTank.EventFirstLocation(mI) = CMB_EventFirstLocation_SecondEvent.AFTListSelectedValue
                                 End If
                                 If CMB_EventFirstObject_SecondEvent.SelectedIndex >= 0 Then
-                                    mJctTank.EventFirstObject(mI) = CMB_EventFirstObject_SecondEvent.RENVEVIAListSelectedValue
+                                    mJctTank.EventFirstObject(mI) = CMB_EventFirstObject_SecondEvent.AFTListSelectedValue
                                 End If
                                 If CMB_EventSecondLocation_SecondEvent.SelectedIndex >= 0 Then
-                                    mJctTank.EventSecondLocation(mI) = CMB_EventSecondLocation_SecondEvent.RENVEVIAListSelectedValue
+                                    mJctTank.EventSecondLocation(mI) = CMB_EventSecondLocation_SecondEvent.AFTListSelectedValue
                                 End If
                                 If CMB_EventSecondObject_SecondEvent.SelectedIndex >= 0 Then
-                                    mJctTank.EventSecondObject(mI) = CMB_EventSecondObject_SecondEvent.RENVEVIAListSelectedValue
+                                    mJctTank.EventSecondObject(mI) = CMB_EventSecondObject_SecondEvent.AFTListSelectedValue
                                 End If
                             End If
                         End If
@@ -492,7 +492,7 @@ Partial Friend Class Tank_Form
         ' Fields are loaded only for a real selection. A SelectedIndex of -1 during list changes
         ' is ignored.
         If CMB_EventParameter_FirstEvent.SelectedIndex >= 0 Then
-            LoadFieldsforEvent(CMB_EventParameter_FirstEvent.RENVEVIAListSelectedValue, FRM_EventTab_FirstEvent, Me, 0)
+            LoadFieldsforEvent(CMB_EventParameter_FirstEvent.AFTListSelectedValue, FRM_EventTab_FirstEvent, Me, 0)
         End If
 
     End Sub
@@ -501,7 +501,7 @@ Partial Friend Class Tank_Form
         ' Fields are loaded only for a real selection. A SelectedIndex of -1 during list changes
         ' is ignored.
         If CMB_EventParameter_SecondEvent.SelectedIndex >= 0 Then
-            LoadFieldsforEvent(CMB_EventParameter_SecondEvent.RENVEVIAListSelectedValue, FRM_EventTab_SecondEvent, Me, 1)
+            LoadFieldsforEvent(CMB_EventParameter_SecondEvent.AFTListSelectedValue, FRM_EventTab_SecondEvent, Me, 1)
         End If
 
     End Sub

@@ -42,13 +42,13 @@ Partial Friend Class Turbine_Form
 		End Set
 	End Property
 
-	Public ReadOnly Property cCMB_CustomList() As RENVEVIAComboBox Implements iCommonJunctionForm.cCMB_CustomList
+	Public ReadOnly Property cCMB_CustomList() As AFTComboBox Implements iCommonJunctionForm.cCMB_CustomList
 		Get
 			Return CMB_CustomList
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_Name() As RENVEVIAComboBox Implements iCommonJunctionForm.cCMB_Name
+	Public ReadOnly Property cCMB_Name() As AFTComboBox Implements iCommonJunctionForm.cCMB_Name
 		Get
 			Return CMB_Name
 		End Get
@@ -111,25 +111,25 @@ Partial Friend Class Turbine_Form
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_ElevationUnits() As RENVEVIAUnitComboBox Implements iCommonJunctionForm.cCMB_ElevationUnits
+	Public ReadOnly Property cCMB_ElevationUnits() As AFTUnitComboBox Implements iCommonJunctionForm.cCMB_ElevationUnits
 		Get
 			Return CMB_ElevationUnits
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_IconSize() As RENVEVIAComboBox Implements iCommonJunctionForm.cCMB_IconSize
+	Public ReadOnly Property cCMB_IconSize() As AFTComboBox Implements iCommonJunctionForm.cCMB_IconSize
 		Get
 			Return CMB_IconSize
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_InitialPressureUnits() As RENVEVIAUnitComboBox Implements iCommonJunctionForm.cCMB_InitialPressureUnits
+	Public ReadOnly Property cCMB_InitialPressureUnits() As AFTUnitComboBox Implements iCommonJunctionForm.cCMB_InitialPressureUnits
 		Get
 			Return CMB_InitialPressureUnits
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_InitialTemperatureUnits() As RENVEVIAUnitComboBox Implements iCommonJunctionForm.cCMB_InitialTemperatureUnits
+	Public ReadOnly Property cCMB_InitialTemperatureUnits() As AFTUnitComboBox Implements iCommonJunctionForm.cCMB_InitialTemperatureUnits
 		Get
 			Return CMB_InitialTemperatureUnits
 		End Get
@@ -165,7 +165,7 @@ Partial Friend Class Turbine_Form
 		End Get
 	End Property
 
-	Public ReadOnly Property cTab_Specs() As RENVEVIATabPage Implements iCommonJunctionForm.cTab_Specs
+	Public ReadOnly Property cTab_Specs() As AFTTabPage Implements iCommonJunctionForm.cTab_Specs
 		Get
 			' The interface asks for a specs tab, but this form hands back TAB_Notes, so shared
 			' code that works on the specs tab acts on the notes tab here.
@@ -270,9 +270,9 @@ Partial Friend Class Turbine_Form
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_BaseAreaType() As RENVEVIAComboBox Implements iCommonJunctionForm.cCMB_BaseAreaType
+	Public ReadOnly Property cCMB_BaseAreaType() As AFTComboBox Implements iCommonJunctionForm.cCMB_BaseAreaType
 		Get
-			Return New RENVEVIAComboBox
+			Return New AFTComboBox
 		End Get
 	End Property
 
@@ -282,9 +282,9 @@ Partial Friend Class Turbine_Form
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_UserBaseAreaUnits() As RENVEVIAUnitComboBox Implements iCommonJunctionForm.cCMB_UserBaseAreaUnits
+	Public ReadOnly Property cCMB_UserBaseAreaUnits() As AFTUnitComboBox Implements iCommonJunctionForm.cCMB_UserBaseAreaUnits
 		Get
-			Return New RENVEVIAUnitComboBox
+			Return New AFTUnitComboBox
 		End Get
 	End Property
 
@@ -324,9 +324,9 @@ Partial Friend Class Turbine_Form
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_TransientModel() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_TransientModel
+	Public ReadOnly Property cCMB_TransientModel() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_TransientModel
 		Get
-			Return New RENVEVIAComboBox
+			Return New AFTComboBox
 		End Get
 	End Property
 
@@ -372,7 +372,7 @@ Partial Friend Class Turbine_Form
 		End Get
 	End Property
 
-	Public ReadOnly Property cTAB_Event_FirstEvent() As RENVEVIATabPage Implements iCommonJunctionTransientform.cTAB_Event_FirstEvent
+	Public ReadOnly Property cTAB_Event_FirstEvent() As AFTTabPage Implements iCommonJunctionTransientform.cTAB_Event_FirstEvent
 		Get
 			Return TAB_Event_FirstEvent
 		End Get
@@ -414,13 +414,13 @@ Partial Friend Class Turbine_Form
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_EventParameter_FirstEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventParameter_FirstEvent
+	Public ReadOnly Property cCMB_EventParameter_FirstEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventParameter_FirstEvent
 		Get
 			Return CMB_EventParameter_FirstEvent
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_EventOperator_FirstEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventOperator_FirstEvent
+	Public ReadOnly Property cCMB_EventOperator_FirstEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventOperator_FirstEvent
 		Get
 			Return CMB_EventOperator_FirstEvent
 		End Get
@@ -432,37 +432,37 @@ Partial Friend Class Turbine_Form
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_EventValueUnits_FirstEvent() As RENVEVIAUnitComboBox Implements iCommonJunctionTransientform.cCMB_EventValueUnits_FirstEvent
+	Public ReadOnly Property cCMB_EventValueUnits_FirstEvent() As AFTUnitComboBox Implements iCommonJunctionTransientform.cCMB_EventValueUnits_FirstEvent
 		Get
 			Return CMB_EventValueUnits_FirstEvent
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_EventFirstObject_FirstEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstObject_FirstEvent
+	Public ReadOnly Property cCMB_EventFirstObject_FirstEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstObject_FirstEvent
 		Get
 			Return CMB_EventFirstObject_FirstEvent
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_EventFirstLocation_FirstEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstLocation_FirstEvent
+	Public ReadOnly Property cCMB_EventFirstLocation_FirstEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstLocation_FirstEvent
 		Get
 			Return CMB_EventFirstLocation_FirstEvent
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_EventSecondObject_FirstEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondObject_FirstEvent
+	Public ReadOnly Property cCMB_EventSecondObject_FirstEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondObject_FirstEvent
 		Get
 			Return CMB_EventSecondObject_FirstEvent
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_EventSecondLocation_FirstEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondLocation_FirstEvent
+	Public ReadOnly Property cCMB_EventSecondLocation_FirstEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondLocation_FirstEvent
 		Get
 			Return CMB_EventSecondLocation_FirstEvent
 		End Get
 	End Property
 
-	Public ReadOnly Property cTAB_Event_SecondEvent() As RENVEVIATabPage Implements iCommonJunctionTransientform.cTAB_Event_SecondEvent
+	Public ReadOnly Property cTAB_Event_SecondEvent() As AFTTabPage Implements iCommonJunctionTransientform.cTAB_Event_SecondEvent
 		Get
 			Return TAB_Event_SecondEvent
 		End Get
@@ -504,13 +504,13 @@ Partial Friend Class Turbine_Form
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_EventParameter_SecondEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventParameter_SecondEvent
+	Public ReadOnly Property cCMB_EventParameter_SecondEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventParameter_SecondEvent
 		Get
 			Return CMB_EventParameter_SecondEvent
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_EventOperator_SecondEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventOperator_SecondEvent
+	Public ReadOnly Property cCMB_EventOperator_SecondEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventOperator_SecondEvent
 		Get
 			Return CMB_EventOperator_SecondEvent
 		End Get
@@ -522,31 +522,31 @@ Partial Friend Class Turbine_Form
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_EventValueUnits_SecondEvent() As RENVEVIAUnitComboBox Implements iCommonJunctionTransientform.cCMB_EventValueUnits_SecondEvent
+	Public ReadOnly Property cCMB_EventValueUnits_SecondEvent() As AFTUnitComboBox Implements iCommonJunctionTransientform.cCMB_EventValueUnits_SecondEvent
 		Get
 			Return CMB_EventValueUnits_SecondEvent
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_EventFirstObject_SecondEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstObject_SecondEvent
+	Public ReadOnly Property cCMB_EventFirstObject_SecondEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstObject_SecondEvent
 		Get
 			Return CMB_EventFirstObject_SecondEvent
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_EventFirstLocation_SecondEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstLocation_SecondEvent
+	Public ReadOnly Property cCMB_EventFirstLocation_SecondEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventFirstLocation_SecondEvent
 		Get
 			Return CMB_EventFirstLocation_SecondEvent
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_EventSecondObject_SecondEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondObject_SecondEvent
+	Public ReadOnly Property cCMB_EventSecondObject_SecondEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondObject_SecondEvent
 		Get
 			Return CMB_EventSecondObject_SecondEvent
 		End Get
 	End Property
 
-	Public ReadOnly Property cCMB_EventSecondLocation_SecondEvent() As RENVEVIAComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondLocation_SecondEvent
+	Public ReadOnly Property cCMB_EventSecondLocation_SecondEvent() As AFTComboBox Implements iCommonJunctionTransientform.cCMB_EventSecondLocation_SecondEvent
 		Get
 			Return CMB_EventSecondLocation_SecondEvent
 		End Get
@@ -564,7 +564,7 @@ Partial Friend Class Turbine_Form
 		End Get
 	End Property
 
-	Public ReadOnly Property cTAB_TransientData_FirstTransient() As RENVEVIATabPage Implements iCommonJunctionTransientform.cTAB_TransientData_FirstTransient
+	Public ReadOnly Property cTAB_TransientData_FirstTransient() As AFTTabPage Implements iCommonJunctionTransientform.cTAB_TransientData_FirstTransient
 		Get
 			Return TAB_TransientData_FirstTransient
 		End Get
@@ -600,7 +600,7 @@ Partial Friend Class Turbine_Form
 		End Get
 	End Property
 
-	Public ReadOnly Property cTAB_TransientData_SecondTransient() As RENVEVIATabPage Implements iCommonJunctionTransientform.cTAB_TransientData_SecondTransient
+	Public ReadOnly Property cTAB_TransientData_SecondTransient() As AFTTabPage Implements iCommonJunctionTransientform.cTAB_TransientData_SecondTransient
 		Get
 			Return TAB_TransientData_SecondTransient
 		End Get
@@ -651,9 +651,9 @@ Partial Friend Class Turbine_Form
 		End Get
 	End Property
 
-	Public ReadOnly Property cTAB_FailureTransientData_ClosingTransient() As RENVEVIATabPage Implements iCommonJunctionTransientform.cTAB_FailureTransientData_ClosingTransient
+	Public ReadOnly Property cTAB_FailureTransientData_ClosingTransient() As AFTTabPage Implements iCommonJunctionTransientform.cTAB_FailureTransientData_ClosingTransient
 		Get
-			Return New RENVEVIATabPage
+			Return New AFTTabPage
 		End Get
 	End Property
 
@@ -681,9 +681,9 @@ Partial Friend Class Turbine_Form
 		End Get
 	End Property
 
-	Public ReadOnly Property cTAB_FailureTransientData_OpeningTransient() As RENVEVIATabPage Implements iCommonJunctionTransientform.cTAB_FailureTransientData_OpeningTransient
+	Public ReadOnly Property cTAB_FailureTransientData_OpeningTransient() As AFTTabPage Implements iCommonJunctionTransientform.cTAB_FailureTransientData_OpeningTransient
 		Get
-			Return New RENVEVIATabPage
+			Return New AFTTabPage
 		End Get
 	End Property
 

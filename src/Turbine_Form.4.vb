@@ -300,11 +300,11 @@ Partial Friend Class Turbine_Form
         ' The parent entry counts only at index 0; a junction whose list text happens to match is
         ' copied as a normal junction.
         If CMB_SameAs.Text = "Parent Junction Data" And CMB_SameAs.SelectedIndex = 0 Then
-            OtherJctIndex = CMB_SameAs.RENVEVIAListSelectedValue
+            OtherJctIndex = CMB_SameAs.AFTListSelectedValue
             OtherJctTag = 0
             CopyParentData = True
         Else
-            OtherJctIndex = CMB_SameAs.RENVEVIAListSelectedValue
+            OtherJctIndex = CMB_SameAs.AFTListSelectedValue
             OtherJctTag = JctObj(OtherJctIndex).Number
             ' Copying from the junction being edited is ignored.
             If OtherJctIndex = CurrentJctIndex Then Exit Sub 'can't copy from ourself

@@ -39,7 +39,7 @@ Partial Friend Class Turbine_Form
       Select Case i
         Case 0
           If jct.AbsoluteTime >= 1 Then
-            jct.EventParameter(i) = CMB_EventParameter_FirstEvent.RENVEVIAListSelectedValue()
+            jct.EventParameter(i) = CMB_EventParameter_FirstEvent.AFTListSelectedValue()
             ' For parameter 31 the operator slot holds the numeric ID from the multi-condition
             ' control on the event tab, with the ID's first character dropped. The tab's Tag must
             ' hold that control. Locations and objects are set to fixed values rather than read
@@ -52,7 +52,7 @@ Partial Friend Class Turbine_Form
               jct.EventSecondLocation(i) = -1
               jct.EventSecondObject(i) = -1
             Else
-              jct.EventOperator(i) = CMB_EventOperator_FirstEvent.RENVEVIAListSelectedValue
+              jct.EventOperator(i) = CMB_EventOperator_FirstEvent.AFTListSelectedValue
               ' An empty value box stores 0 with units "None" instead of being parsed.
               If String.IsNullOrEmpty(TXT_EventValue_FirstEvent.Text) = False Then
                 jct.EventValue(i) = CommonNumbers.CSingle(TXT_EventValue_FirstEvent.Text, False, False)
@@ -63,15 +63,15 @@ Partial Friend Class Turbine_Form
               End If
               ' A combo with no selection leaves the junction's stored location or object
               ' unchanged.
-              If CMB_EventFirstLocation_FirstEvent.SelectedIndex >= 0 Then jct.EventFirstLocation(i) = CMB_EventFirstLocation_FirstEvent.RENVEVIAListSelectedValue
-              If CMB_EventFirstObject_FirstEvent.SelectedIndex >= 0 Then jct.EventFirstObject(i) = CMB_EventFirstObject_FirstEvent.RENVEVIAListSelectedValue
-              If CMB_EventSecondLocation_FirstEvent.SelectedIndex >= 0 Then jct.EventSecondLocation(i) = CMB_EventSecondLocation_FirstEvent.RENVEVIAListSelectedValue
-              If CMB_EventSecondObject_FirstEvent.SelectedIndex >= 0 Then jct.EventSecondObject(i) = CMB_EventSecondObject_FirstEvent.RENVEVIAListSelectedValue
+              If CMB_EventFirstLocation_FirstEvent.SelectedIndex >= 0 Then jct.EventFirstLocation(i) = CMB_EventFirstLocation_FirstEvent.AFTListSelectedValue
+              If CMB_EventFirstObject_FirstEvent.SelectedIndex >= 0 Then jct.EventFirstObject(i) = CMB_EventFirstObject_FirstEvent.AFTListSelectedValue
+              If CMB_EventSecondLocation_FirstEvent.SelectedIndex >= 0 Then jct.EventSecondLocation(i) = CMB_EventSecondLocation_FirstEvent.AFTListSelectedValue
+              If CMB_EventSecondObject_FirstEvent.SelectedIndex >= 0 Then jct.EventSecondObject(i) = CMB_EventSecondObject_FirstEvent.AFTListSelectedValue
             End If
           End If
         Case 1
           If jct.AbsoluteTime >= 2 Then
-            jct.EventParameter(i) = CMB_EventParameter_SecondEvent.RENVEVIAListSelectedValue()
+            jct.EventParameter(i) = CMB_EventParameter_SecondEvent.AFTListSelectedValue()
             If jct.EventParameter(i) = 31 Then
               jct.EventOperator(i) = CInteger(CType(FRM_EventTab_SecondEvent.Tag, TransEventMultiCondition_UC).EventMultiConditionCurrentID.Substring(1), False)
               jct.EventValueUnits(i) = "sec"
@@ -80,7 +80,7 @@ Partial Friend Class Turbine_Form
               jct.EventSecondLocation(i) = -1
               jct.EventSecondObject(i) = -1
             Else
-              jct.EventOperator(i) = CMB_EventOperator_SecondEvent.RENVEVIAListSelectedValue
+              jct.EventOperator(i) = CMB_EventOperator_SecondEvent.AFTListSelectedValue
               If String.IsNullOrEmpty(TXT_EventValue_SecondEvent.Text) = False Then
                 jct.EventValue(i) = CommonNumbers.CSingle(TXT_EventValue_SecondEvent.Text, False, False)
                 jct.EventValueUnits(i) = Trim(CMB_EventValueUnits_SecondEvent.Text)
@@ -90,10 +90,10 @@ Partial Friend Class Turbine_Form
               End If
               ' A combo with no selection leaves the junction's stored location or object
               ' unchanged.
-              If CMB_EventFirstLocation_SecondEvent.SelectedIndex >= 0 Then jct.EventFirstLocation(i) = CMB_EventFirstLocation_SecondEvent.RENVEVIAListSelectedValue
-              If CMB_EventFirstObject_SecondEvent.SelectedIndex >= 0 Then jct.EventFirstObject(i) = CMB_EventFirstObject_SecondEvent.RENVEVIAListSelectedValue
-              If CMB_EventSecondLocation_SecondEvent.SelectedIndex >= 0 Then jct.EventSecondLocation(i) = CMB_EventSecondLocation_SecondEvent.RENVEVIAListSelectedValue
-              If CMB_EventSecondObject_SecondEvent.SelectedIndex >= 0 Then jct.EventSecondObject(i) = CMB_EventSecondObject_SecondEvent.RENVEVIAListSelectedValue
+              If CMB_EventFirstLocation_SecondEvent.SelectedIndex >= 0 Then jct.EventFirstLocation(i) = CMB_EventFirstLocation_SecondEvent.AFTListSelectedValue
+              If CMB_EventFirstObject_SecondEvent.SelectedIndex >= 0 Then jct.EventFirstObject(i) = CMB_EventFirstObject_SecondEvent.AFTListSelectedValue
+              If CMB_EventSecondLocation_SecondEvent.SelectedIndex >= 0 Then jct.EventSecondLocation(i) = CMB_EventSecondLocation_SecondEvent.AFTListSelectedValue
+              If CMB_EventSecondObject_SecondEvent.SelectedIndex >= 0 Then jct.EventSecondObject(i) = CMB_EventSecondObject_SecondEvent.AFTListSelectedValue
             End If
           End If
       End Select
@@ -296,7 +296,7 @@ SkipGlobalEdit:
       ' With no selection, for example while the combo is being cleared or reloaded, the event
       ' fields are not loaded. The last argument is the event index: 0 first, 1 second.
       If .SelectedIndex < 0 Then GoTo cleanup
-      LoadFieldsforEvent(CMB_EventParameter_FirstEvent.RENVEVIAListSelectedValue, FRM_EventTab_FirstEvent, Me, 0)
+      LoadFieldsforEvent(CMB_EventParameter_FirstEvent.AFTListSelectedValue, FRM_EventTab_FirstEvent, Me, 0)
 cleanup:
     End With
   End Sub
@@ -304,7 +304,7 @@ cleanup:
     With CMB_EventParameter_SecondEvent
       If .SelectedIndex < 0 Then GoTo cleanup
       ' The last argument is the event index: 1 for the second event.
-      LoadFieldsforEvent(CMB_EventParameter_SecondEvent.RENVEVIAListSelectedValue, FRM_EventTab_SecondEvent, Me, 1)
+      LoadFieldsforEvent(CMB_EventParameter_SecondEvent.AFTListSelectedValue, FRM_EventTab_SecondEvent, Me, 1)
 cleanup:
     End With
   End Sub

@@ -1,30 +1,30 @@
 Partial Class Turbine_Form
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents CMB_EventParameter_SecondEvent As CodeBase.RENVEVIAComboBox
+    Public WithEvents CMB_EventParameter_SecondEvent As CodeBase.AFTComboBox
     Public WithEvents LBL_Operator_SecondEvent As System.Windows.Forms.Label
     Public WithEvents LBL_EventSecondObject_SecondEvent As System.Windows.Forms.Label
     Public WithEvents LBL_EventFirstObject_SecondEvent As System.Windows.Forms.Label
     Public WithEvents LBL_EventValue_SecondEvent As System.Windows.Forms.Label
     Public WithEvents LBL_EventParameter_SecondEvent As System.Windows.Forms.Label
     Public WithEvents FRM_EventTab_SecondEvent As System.Windows.Forms.Panel
-    Public WithEvents TAB_Event_SecondEvent As CodeBase.RENVEVIATabPage
-    Public WithEvents TAB_Event As CodeBase.RENVEVIATab
+    Public WithEvents TAB_Event_SecondEvent As CodeBase.AFTTabPage
+    Public WithEvents TAB_Event As CodeBase.AFTTab
     Public WithEvents FRM_Event As System.Windows.Forms.GroupBox
     Public WithEvents BTN_ShowGraph_FirstTransient As System.Windows.Forms.Button
     Public WithEvents CHK_RepeatTransient_FirstTransient As System.Windows.Forms.CheckBox
     Public WithEvents GRD_TransientData_FirstTransient As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
     Public WithEvents FRM_TransientTab_FirstTransient As System.Windows.Forms.Panel
-    Public WithEvents TAB_TransientData_FirstTransient As CodeBase.RENVEVIATabPage
+    Public WithEvents TAB_TransientData_FirstTransient As CodeBase.AFTTabPage
     Public WithEvents CHK_RepeatTransient_SecondTransient As System.Windows.Forms.CheckBox
     Public WithEvents BTN_ShowGraph_SecondTransient As System.Windows.Forms.Button
     Public WithEvents GRD_TransientData_SecondTransient As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
     Public WithEvents FRM_TransientTab_SecondTransient As System.Windows.Forms.Panel
-    Public WithEvents TAB_TransientData_SecondTransient As CodeBase.RENVEVIATabPage
-    Public WithEvents TAB_TransientData As CodeBase.RENVEVIATab
+    Public WithEvents TAB_TransientData_SecondTransient As CodeBase.AFTTabPage
+    Public WithEvents TAB_TransientData As CodeBase.AFTTab
     Public WithEvents FRM_TransientData As System.Windows.Forms.GroupBox
     Public WithEvents _FRM_TabFolder_1 As System.Windows.Forms.Panel
-    Public WithEvents TAB_Transient As CodeBase.RENVEVIATabPage
+    Public WithEvents TAB_Transient As CodeBase.AFTTabPage
     Public WithEvents OPT_SpecialCondition_Closed As System.Windows.Forms.RadioButton
     Public WithEvents OPT_SpecialCondition_None As System.Windows.Forms.RadioButton
     Public WithEvents FRM_SpecialCondition As System.Windows.Forms.GroupBox
@@ -32,10 +32,10 @@ Partial Class Turbine_Form
     Public WithEvents CHK_DisplayNumber As System.Windows.Forms.CheckBox
     Public WithEvents FRM_Display As System.Windows.Forms.GroupBox
     Public WithEvents TXT_InitialPressure As System.Windows.Forms.TextBox
-    Public WithEvents CMB_InitialPressureUnits As CodeBase.RENVEVIAUnitComboBox
+    Public WithEvents CMB_InitialPressureUnits As CodeBase.AFTUnitComboBox
     Public WithEvents OPT_InitialPressure_Pressure As System.Windows.Forms.RadioButton
     Public WithEvents OPT_InitialPressure_Head As System.Windows.Forms.RadioButton
-    Public WithEvents CMB_InitialTemperatureUnits As CodeBase.RENVEVIAUnitComboBox
+    Public WithEvents CMB_InitialTemperatureUnits As CodeBase.AFTUnitComboBox
     Public WithEvents TXT_InitialTemperature As System.Windows.Forms.TextBox
     Public WithEvents LBL_InitialPressure As System.Windows.Forms.Label
     Public WithEvents LBL_InitialTemperature As System.Windows.Forms.Label
@@ -44,12 +44,12 @@ Partial Class Turbine_Form
     Public WithEvents LBL_DesignFactorJct As System.Windows.Forms.Label
     Public WithEvents FRM_Design As System.Windows.Forms.GroupBox
     Public WithEvents CHK_DefaultIconSize As System.Windows.Forms.CheckBox
-    Public WithEvents CMB_IconSize As CodeBase.RENVEVIAComboBox
+    Public WithEvents CMB_IconSize As CodeBase.AFTComboBox
     Public WithEvents BTN_ChangeIcon As System.Windows.Forms.Button
     Public WithEvents LBL_IconSize As System.Windows.Forms.Label
     Public WithEvents IMG_Icon As System.Windows.Forms.PictureBox
     Public WithEvents FRM_Icon As System.Windows.Forms.GroupBox
     Public WithEvents _FRM_TabFolder_2 As System.Windows.Forms.Panel
-    Public WithEvents TAB_Optional As CodeBase.RENVEVIATabPage
+    Public WithEvents TAB_Optional As CodeBase.AFTTabPage
     Public WithEvents BTN_Constraints As System.Windows.Forms.Button
 End Class

@@ -25,9 +25,9 @@ Partial Class Turbine_Form
     ''' AddHandler is the only way to attach one.
     ''' </summary>
     Public ToolTip1 As System.Windows.Forms.ToolTip
-    Friend WithEvents RENVEVIATabPage1 As CodeBase.RENVEVIATab
-    Friend WithEvents BTN_EditFourQuadData_FhTab As RENVEVIAButtonSplit
-    Friend WithEvents BTN_EditFourQuadData_FbTab As RENVEVIAButtonSplit
+    Friend WithEvents RENVEVIATabPage1 As CodeBase.AFTTab
+    Friend WithEvents BTN_EditFourQuadData_FhTab As AFTButtonSplit
+    Friend WithEvents BTN_EditFourQuadData_FbTab As AFTButtonSplit
     Friend WithEvents LBL_LayersInfoHelp As LinkLabel
 
 #Region "Form Declarations"

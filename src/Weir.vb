@@ -2037,11 +2037,11 @@ Friend Class Weir
         ' A parameter counts as selected when it has a position in the model data list.
         Return MDParamIndex(iMDParam) > 0
     End Function
-    Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As RENVEVIACheckedListBox)
+    Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As AFTCheckedListBox)
         With LocalList
             Dim i As Integer
-            For i = 0 To .RENVEVIAList.Count - 1
-                .SetItemChecked(i, JctTypeMDParamIsSelected(LocalList.RENVEVIAList(i).Value))
+            For i = 0 To .AFTList.Count - 1
+                .SetItemChecked(i, JctTypeMDParamIsSelected(LocalList.AFTList(i).Value))
             Next
         End With
     End Sub

@@ -39,7 +39,7 @@ Partial Friend Class Weir_Form
             ' Load Basic Data 
 
             'Weir Type
-            CMB_WeirType.RENVEVIAListSetSelectedItem(.WeirType, True)
+            CMB_WeirType.AFTListSetSelectedItem(.WeirType, True)
 
             'Validated TextBox Control "TXT_SurfacePressure"
             'Associated Dropdown "CMB_SurfacePressureUnits"
@@ -76,7 +76,7 @@ Partial Friend Class Weir_Form
             End If
 
             'Standalone Dropdown "CMB_NumContractions"
-            CMB_NumContractions.RENVEVIAListSetSelectedItem(.NumContractions, True)
+            CMB_NumContractions.AFTListSetSelectedItem(.NumContractions, True)
 
             'Validated TextBox Control "TXT_UpstreamBottomElevation"
             'Associated Dropdown "CMB_UpstreamBottomElevation"
@@ -262,7 +262,7 @@ Partial Friend Class Weir_Form
                             ' A negative parameter means no event is defined, so every event combo
                             ' keeps its current selection.
                             If .EventParameter(I) >= 0 Then
-                                J = CMB_EventParameter_FirstEvent.RENVEVIAListGetIndex _
+                                J = CMB_EventParameter_FirstEvent.AFTListGetIndex _
                                     (.EventParameter(I))
                                 If J >= 0 Then CMB_EventParameter_FirstEvent.SelectedIndex = J
                                 ' Index 0 of the parameter list takes a multi-condition ID built
@@ -271,23 +271,23 @@ Partial Friend Class Weir_Form
                                 If J = 0 Then
                                     CType(FRM_EventTab_FirstEvent.Tag, TransEventMultiCondition_UC).EventMultiConditionCurrentID = "M" & Format(.EventOperator(I), "000")
                                 End If
-                                J = CMB_EventOperator_FirstEvent.RENVEVIAListGetIndex _
+                                J = CMB_EventOperator_FirstEvent.AFTListGetIndex _
                                     (.EventOperator(I))
                                 If J >= 0 Then CMB_EventOperator_FirstEvent.SelectedIndex = J
                                 MatchFound = Change_ComboBox_ListIndex(CMB_EventValueUnits_FirstEvent, _
                                                                         .EventValueUnits(I), False, False, False)
                                 If MatchFound Then _
                                     TXT_EventValue_FirstEvent.Text = .EventValue(I)
-                                J = CMB_EventFirstLocation_FirstEvent.RENVEVIAListGetIndex _
+                                J = CMB_EventFirstLocation_FirstEvent.AFTListGetIndex _
                                     (.EventFirstLocation(I))
                                 If J >= 0 Then CMB_EventFirstLocation_FirstEvent.SelectedIndex = J
-                                J = CMB_EventFirstObject_FirstEvent.RENVEVIAListGetIndex _
+                                J = CMB_EventFirstObject_FirstEvent.AFTListGetIndex _
                                     (.EventFirstObject(I))
                                 If J >= 0 Then CMB_EventFirstObject_FirstEvent.SelectedIndex = J
-                                J = CMB_EventSecondLocation_FirstEvent.RENVEVIAListGetIndex _
+                                J = CMB_EventSecondLocation_FirstEvent.AFTListGetIndex _
                                     (.EventSecondLocation(I))
                                 If J >= 0 Then CMB_EventSecondLocation_FirstEvent.SelectedIndex = J
-                                J = CMB_EventSecondObject_FirstEvent.RENVEVIAListGetIndex _
+                                J = CMB_EventSecondObject_FirstEvent.AFTListGetIndex _
                                     (.EventSecondObject(I))
                                 If J >= 0 Then CMB_EventSecondObject_FirstEvent.SelectedIndex = J
                             End If
@@ -296,29 +296,29 @@ Partial Friend Class Weir_Form
                         If .AbsoluteTime >= 2 Then
                             Call LoadEventsinCombo(CMB_EventParameter_SecondEvent)
                             If .EventParameter(I) >= 0 Then
-                                J = CMB_EventParameter_SecondEvent.RENVEVIAListGetIndex _
+                                J = CMB_EventParameter_SecondEvent.AFTListGetIndex _
                                     (.EventParameter(I))
                                 If J >= 0 Then CMB_EventParameter_SecondEvent.SelectedIndex = J
                                 If J = 0 Then
                                     CType(FRM_EventTab_SecondEvent.Tag, TransEventMultiCondition_UC).EventMultiConditionCurrentID = "M" & Format(.EventOperator(I), "000")
                                 End If
-                                J = CMB_EventOperator_SecondEvent.RENVEVIAListGetIndex _
+                                J = CMB_EventOperator_SecondEvent.AFTListGetIndex _
                                     (.EventOperator(I))
                                 If J >= 0 Then CMB_EventOperator_SecondEvent.SelectedIndex = J
                                 MatchFound = Change_ComboBox_ListIndex(CMB_EventValueUnits_SecondEvent, _
                                                                        .EventValueUnits(I), False, False, False)
                                 If MatchFound Then _
                                     TXT_EventValue_SecondEvent.Text = .EventValue(I)
-                                J = CMB_EventFirstLocation_SecondEvent.RENVEVIAListGetIndex _
+                                J = CMB_EventFirstLocation_SecondEvent.AFTListGetIndex _
                                     (.EventFirstLocation(I))
                                 If J >= 0 Then CMB_EventFirstLocation_SecondEvent.SelectedIndex = J
-                                J = CMB_EventFirstObject_SecondEvent.RENVEVIAListGetIndex _
+                                J = CMB_EventFirstObject_SecondEvent.AFTListGetIndex _
                                     (.EventFirstObject(I))
                                 If J >= 0 Then CMB_EventFirstObject_SecondEvent.SelectedIndex = J
-                                J = CMB_EventSecondLocation_SecondEvent.RENVEVIAListGetIndex _
+                                J = CMB_EventSecondLocation_SecondEvent.AFTListGetIndex _
                                     (.EventSecondLocation(I))
                                 If J >= 0 Then CMB_EventSecondLocation_SecondEvent.SelectedIndex = J
-                                J = CMB_EventSecondObject_SecondEvent.RENVEVIAListGetIndex _
+                                J = CMB_EventSecondObject_SecondEvent.AFTListGetIndex _
                                     (.EventSecondObject(I))
                                 If J >= 0 Then CMB_EventSecondObject_SecondEvent.SelectedIndex = J
                             End If
@@ -483,7 +483,7 @@ ErrorHandler:
 
             ' The parent entry goes at the top of the list, but nothing is selected, so no data is
             ' copied until the user picks it.
-            CMB_SameAs.RENVEVIAListInsert(0, "Parent Junction Data", ParentJctIndex)
+            CMB_SameAs.AFTListInsert(0, "Parent Junction Data", ParentJctIndex)
             CMB_SameAs.SelectedIndex = -1
 
         End If

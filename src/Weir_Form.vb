@@ -16,10 +16,10 @@ Partial Friend Class Weir_Form
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
     Public ToolTip1 As System.Windows.Forms.ToolTip
-    Friend WithEvents BTN_EditDownstreamAreaGrid As RENVEVIAButtonSplit
-    Friend WithEvents BTN_EditUpstreamAreaGrid As RENVEVIAButtonSplit
-    Friend WithEvents BTN_EditTransGrid_FirstTransient As RENVEVIAButtonSplit
-    Friend WithEvents BTN_EditTransGrid_SecondTransient As RENVEVIAButtonSplit
+    Friend WithEvents BTN_EditDownstreamAreaGrid As AFTButtonSplit
+    Friend WithEvents BTN_EditUpstreamAreaGrid As AFTButtonSplit
+    Friend WithEvents BTN_EditTransGrid_FirstTransient As AFTButtonSplit
+    Friend WithEvents BTN_EditTransGrid_SecondTransient As AFTButtonSplit
     Friend WithEvents LBL_LayersInfoHelp As System.Windows.Forms.LinkLabel
 
     ''' <summary>

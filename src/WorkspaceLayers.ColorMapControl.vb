@@ -10,10 +10,10 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
     Inherits System.Windows.Forms.UserControl
 
     Public WithEvents CHK_Absolute As System.Windows.Forms.CheckBox
-    Public WithEvents CMB_Units As RENVEVIAUnitComboBox
-    Public WithEvents CMB_Parameter As RENVEVIAComboBox
+    Public WithEvents CMB_Units As AFTUnitComboBox
+    Public WithEvents CMB_Parameter As AFTComboBox
     Public WithEvents GRD_ColorMap As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
-    Public WithEvents CMB_NumberOfConditions As RENVEVIAComboBox
+    Public WithEvents CMB_NumberOfConditions As AFTComboBox
     Public WithEvents LabelColorMapMaxValue As Label
     Public WithEvents LabelColorMapMinValue As Label
 
@@ -78,10 +78,10 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
             Return
         End If
         Dim OutParam As OutputParameter
-        Dim SelectedParameterName As String = CMB_Parameter.RENVEVIAListSelectedNameText
+        Dim SelectedParameterName As String = CMB_Parameter.AFTListSelectedNameText
         ' The lookup throws if the display name was never added to GroupEnumByParameterName.
         Dim SelectedParaGroup As ComponentData.OutputParamGroupEnum = GroupEnumByParameterName(SelectedParameterName)
-        Dim SelectedParaID As Integer = CMB_Parameter.RENVEVIAListSelectedValue
+        Dim SelectedParaID As Integer = CMB_Parameter.AFTListSelectedValue
         If SelectedParaGroup = ComponentData.OutputParamGroupEnum.paramGroupPipe Then
             If XTSEnabled AndAlso FORMMDI.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeTransientXTS Then
                 ' Transient parameter tables are indexed by the absolute value of the selected ID.
@@ -112,7 +112,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
             End If
             CMB_Units.Enabled = True
         Else
-            CMB_Units.RENVEVIAList.Clear()
+            CMB_Units.AFTList.Clear()
             CMB_Units.Enabled = False
         End If
         LoadFlag = savecolumnsloadflag
@@ -153,7 +153,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
         If Not LoadFlag Then
             LocalColorMapInfo.Group = SelectedParaGroup
             LocalColorMapInfo.ParamID = SelectedParaID
-            LocalColorMapInfo.Units = CMB_Units.RENVEVIAListSelectedNameText
+            LocalColorMapInfo.Units = CMB_Units.AFTListSelectedNameText
             LocalColorMapInfo.RefreshMaxMinValues()
             LabelColorMapMaxValue.Text = LocalColorMapInfo.Max
             LabelColorMapMinValue.Text = LocalColorMapInfo.Min
@@ -171,7 +171,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
             SetColorMapGridHeading()
 
             If Not LoadFlag Then
-                LocalColorMapInfo.Units = CMB_Units.RENVEVIAListSelectedNameText
+                LocalColorMapInfo.Units = CMB_Units.AFTListSelectedNameText
                 LocalColorMapInfo.RefreshMaxMinValues()
                 LabelColorMapMaxValue.Text = LocalColorMapInfo.Max
                 LabelColorMapMinValue.Text = LocalColorMapInfo.Min
@@ -211,16 +211,16 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
         ' more than one group. Units are matched on the internal name.
         If LocalColorMapInfo.ColorMap.Count > 0 Then
             'There is data in the current color map. Load it up.
-            For i As Integer = 0 To CMB_Parameter.RENVEVIAList.Count - 1
-                If GroupEnumByParameterName(CMB_Parameter.RENVEVIAList(i).Name) = LocalColorMapInfo.Group AndAlso
-                    CMB_Parameter.RENVEVIAList(i).Value = LocalColorMapInfo.ParamID Then
-                    CMB_Parameter.SelectedItem = CMB_Parameter.RENVEVIAList(i)
+            For i As Integer = 0 To CMB_Parameter.AFTList.Count - 1
+                If GroupEnumByParameterName(CMB_Parameter.AFTList(i).Name) = LocalColorMapInfo.Group AndAlso
+                    CMB_Parameter.AFTList(i).Value = LocalColorMapInfo.ParamID Then
+                    CMB_Parameter.SelectedItem = CMB_Parameter.AFTList(i)
                     Exit For
                 End If
             Next i
-            For i As Integer = 0 To CMB_Units.RENVEVIAList.Count - 1
-                If CMB_Units.RENVEVIAList(i).InternalName = LocalColorMapInfo.Units Then
-                    CMB_Units.SelectedItem = CMB_Units.RENVEVIAList(i)
+            For i As Integer = 0 To CMB_Units.AFTList.Count - 1
+                If CMB_Units.AFTList(i).InternalName = LocalColorMapInfo.Units Then
+                    CMB_Units.SelectedItem = CMB_Units.AFTList(i)
                     Exit For
                 End If
             Next i
@@ -231,15 +231,15 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
             If LocalColorMapInfo.AutoChooseParameter Then
                 'Set a default based on the UserPreference
                 If ComponentData.OutputData.IsThereOutput = 0 Then 'Simulated output, so keep it input based
-                    CMB_Parameter.RENVEVIAListSetSelectedItem(102, True)
+                    CMB_Parameter.AFTListSetSelectedItem(102, True)
                 Else
-                    CMB_Parameter.RENVEVIAListSetSelectedItem(14, True)
+                    CMB_Parameter.AFTListSetSelectedItem(14, True)
                 End If
                 ' Cleared so the default parameter is picked only on the first load of this layer.
                 LocalColorMapInfo.AutoChooseParameter = False
             Else
                 'Single layer settings to use - like the AddMapToAnimation='AnimCreate->EditColorMap' Case of LayerIO
-                CMB_Parameter.RENVEVIAListSetSelectedItem(LocalColorMapInfo.ParamID, True)
+                CMB_Parameter.AFTListSetSelectedItem(LocalColorMapInfo.ParamID, True)
             End If
         End If
         If LocalColorMapInfo.ColorOption = Graphics.ColorMapInfo.ColorOptions.Pipes Then

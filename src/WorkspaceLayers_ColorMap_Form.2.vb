@@ -129,14 +129,14 @@ Partial Class WorkspaceLayers_ColorMap_Form
         CMB_NumberOfConditions.BindStart()
         ' Offers 2 to 10 conditions; each item's value equals its text, so "4" carries 4.
         For i As Integer = 2 To 10
-            CMB_NumberOfConditions.RENVEVIAListAdd(CStr(i), i)
+            CMB_NumberOfConditions.AFTListAdd(CStr(i), i)
         Next
         CMB_NumberOfConditions.BindEnd()
 
         LoadColorMap()
 
         ' Min and max text is only updated once a unit is selected.
-        If Not CMB_Units.RENVEVIAListSelectedNameText = "" Then
+        If Not CMB_Units.AFTListSelectedNameText = "" Then
             UpdateMinMaxText()
         End If
 

@@ -189,7 +189,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
         CMB_Parameter.SelectedIndex = -1
         ' Any failure while selecting item 0 is ignored, for example when no entries were added.
         Try
-            CMB_Parameter.RENVEVIAListSetSelectedItem(0, True)
+            CMB_Parameter.AFTListSetSelectedItem(0, True)
         Catch ex As Exception
 
         End Try
@@ -241,7 +241,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
 
 		If (GetAppNumber("") <> 9) And (GetAppNumber("") <> 20) Then
 
-			CMB_Parameter.RENVEVIAListAdd(PipeOutputParams(OutputConst).OutputCtrlName, OutputConst)
+			CMB_Parameter.AFTListAdd(PipeOutputParams(OutputConst).OutputCtrlName, OutputConst)
 			' Dictionary.Add throws on a key that is already present. Under On Error Resume Next
 			' the combo entry stays and the first group for that name is kept.
 			GroupEnumByParameterName.Add(PipeOutputParams(OutputConst).OutputCtrlName, GroupEnum)
@@ -250,13 +250,13 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
 			With CMB_Parameter
 				If GroupEnum = ComponentData.OutputParamGroupEnum.paramGroupPipe Then
 
-					.RENVEVIAListAdd(PipeOutputParams(OutputConst).OutputCtrlName, OutputConst)
+					.AFTListAdd(PipeOutputParams(OutputConst).OutputCtrlName, OutputConst)
 					GroupEnumByParameterName.Add(PipeOutputParams(OutputConst).OutputCtrlName, GroupEnum)
 				Else
-					.RENVEVIAListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Max") & " " & PipeTransOutputParams(OutputConst).OutputCtrlName, OutputConst)
+					.AFTListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Max") & " " & PipeTransOutputParams(OutputConst).OutputCtrlName, OutputConst)
 					' The Min entry carries the negated constant, so parameter 3 gives values 3
 					' (Max) and -3 (Min). ParamID can therefore be negative.
-					.RENVEVIAListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Min") & " " & PipeTransOutputParams(OutputConst).OutputCtrlName, -OutputConst)
+					.AFTListAdd(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Min") & " " & PipeTransOutputParams(OutputConst).OutputCtrlName, -OutputConst)
 					GroupEnumByParameterName.Add(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Max") & " " & PipeTransOutputParams(OutputConst).OutputCtrlName, GroupEnum)
 					GroupEnumByParameterName.Add(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Min") & " " & PipeTransOutputParams(OutputConst).OutputCtrlName, GroupEnum)
 				End If
@@ -401,10 +401,10 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
 		If CDbl(CMB_NumberOfConditions.Text) < 1 Then Exit Sub
 
 		' For a Min entry this value is negative.
-		LocalColorMapInfo.ParamID = CMB_Parameter.RENVEVIAListSelectedValue()
-		LocalColorMapInfo.Units = CMB_Units.RENVEVIAListSelectedNameText()
+		LocalColorMapInfo.ParamID = CMB_Parameter.AFTListSelectedValue()
+		LocalColorMapInfo.Units = CMB_Units.AFTListSelectedNameText()
 		' Item throws when the selected text is not a key, for example when nothing is selected.
-		LocalColorMapInfo.Group = GroupEnumByParameterName.Item(CMB_Parameter.RENVEVIAListSelectedNameText())
+		LocalColorMapInfo.Group = GroupEnumByParameterName.Item(CMB_Parameter.AFTListSelectedNameText())
 
 		' In an XTS transient analysis the map is always built from the transient group, whatever
 		' the entry's own group.

@@ -286,10 +286,10 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
         LBL_PipeSizeValue.Text = ToSTR(TB_PipeThickness.Value)
         ' The label shows the slider value times ten as a percent, so 10 shows "100%".
         LBL_JctSizeValue.Text = ToSTR(TB_JCTSize.Value * 10) & "%"
-        CMB_AnimParameter.RENVEVIAListSetSelectedItem(LocalColorMapInfo.AnimSettings.AnimParameter, True)
+        CMB_AnimParameter.AFTListSetSelectedItem(LocalColorMapInfo.AnimSettings.AnimParameter, True)
         ' Must follow the parameter selection, because the unit list depends on the selected
         ' parameter's unit type.
-        LoadUnitsInCombo(CMB_ParameterUnits, ComponentData.PipeTransOutputParams(CMB_AnimParameter.RENVEVIAListSelectedValue).UnitType)
+        LoadUnitsInCombo(CMB_ParameterUnits, ComponentData.PipeTransOutputParams(CMB_AnimParameter.AFTListSelectedValue).UnitType)
         ' With auto scale on, the GetScaleValues call below recomputes the limits from the file
         ' rather than from the reset settings.
         CHK_AutoScale.Checked = True

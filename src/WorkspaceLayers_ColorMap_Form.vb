@@ -28,7 +28,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
     Friend WithEvents ToolStripSeparator1 As Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolStripSeparator2 As Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolStripSeparator3 As Windows.Forms.ToolStripSeparator
-    Friend WithEvents TAB_ColorMap As RENVEVIATabPage
+    Friend WithEvents TAB_ColorMap As AFTTabPage
     Friend WithEvents _FRM_TabFolder_3 As System.Windows.Forms.Panel
     Friend WithEvents GrpBoxAutoColorMap As System.Windows.Forms.GroupBox
     ''' <summary>
@@ -38,12 +38,12 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
     Friend WithEvents LBL_Prameter As System.Windows.Forms.Label
     Friend WithEvents LBL_Units As System.Windows.Forms.Label
     Friend WithEvents FRM_MapOptions As System.Windows.Forms.GroupBox
-    Friend WithEvents TAB_ShowSelected As RENVEVIATabPage
+    Friend WithEvents TAB_ShowSelected As AFTTabPage
     Friend WithEvents _FRM_TabFolder_2 As System.Windows.Forms.Panel
     Friend WithEvents FRA_ShowJcts As System.Windows.Forms.GroupBox
     Friend WithEvents FRA_ShowPipes As System.Windows.Forms.GroupBox
     Friend WithEvents LBL_InOutDescription_ShowSelected As System.Windows.Forms.Label
-    Friend WithEvents TAB_GeneralDisplay As RENVEVIATabPage
+    Friend WithEvents TAB_GeneralDisplay As AFTTabPage
     Friend WithEvents _FRM_TabFolder_1 As System.Windows.Forms.Panel
     Friend WithEvents FRM_TextOptions As System.Windows.Forms.GroupBox
     Friend WithEvents FRM_Font As System.Windows.Forms.GroupBox
@@ -59,7 +59,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
     Friend WithEvents FRM_NumberFormat As System.Windows.Forms.GroupBox
     Friend WithEvents LBL_Digits As System.Windows.Forms.Label
     Friend WithEvents LBL_InOutDescription_GeneralDisplay As System.Windows.Forms.Label
-    Friend WithEvents TAB_DisplayParameters As RENVEVIATabPage
+    Friend WithEvents TAB_DisplayParameters As AFTTabPage
     Friend WithEvents _FRM_TabFolder_0 As System.Windows.Forms.Panel
     Friend WithEvents LabelNumberofConditions As System.Windows.Forms.Label
     Friend WithEvents BTN_GenerateColorMap As Windows.Forms.Button
@@ -94,9 +94,9 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
     Friend WithEvents LBL_Value9 As Windows.Forms.Label
     Friend WithEvents LBL_Value8 As Windows.Forms.Label
     Friend WithEvents lbl_ParameterUnits As Windows.Forms.Label
-    Friend WithEvents CMB_AnimParameter As RENVEVIAComboBox
+    Friend WithEvents CMB_AnimParameter As AFTComboBox
     Friend WithEvents LBL_Parameter As System.Windows.Forms.Label
-    Friend WithEvents CMB_ParameterUnits As RENVEVIAUnitComboBox
+    Friend WithEvents CMB_ParameterUnits As AFTUnitComboBox
     Friend WithEvents FRM_Data As Windows.Forms.GroupBox
     Friend WithEvents OPT_DataType_Minimum As Windows.Forms.RadioButton
     Friend WithEvents OPT_DataType_Maximum As Windows.Forms.RadioButton

@@ -201,7 +201,7 @@ Partial Friend Class WorkspaceLayers_DisplayText_Form
          If FormWasCancelled(Optfrm) Then Exit Sub
 
          For Each o As Integer In .LST_Units.CheckedIndices
-            Dim x As RENVEVIAListItem = .LST_Units.Items(o)
+            Dim x As AFTListItem = .LST_Units.Items(o)
 
             'this is the ID of the unit family
             Dim customfamily As Integer = x.Value

@@ -19,7 +19,7 @@ Partial Class WorkspaceLayers_DisplayText_Form
     Public WithEvents BTN_MoveParameter_Down As System.Windows.Forms.Button
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents Panel2 As System.Windows.Forms.Panel
-    Friend WithEvents btn_Defaults As RENVEVIAButtonSplit
+    Friend WithEvents btn_Defaults As AFTButtonSplit
     Friend WithEvents mDefaults As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents m_SaveAsUser As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents m_SetToUser As System.Windows.Forms.ToolStripMenuItem

@@ -94,7 +94,7 @@ Partial Friend Class Workspace_Form
 
     Dim FullAnimPlayed As Boolean = False
 
-    Dim PipeAnimationRecorder As New RENVEVIAScreenRecorder
+    Dim PipeAnimationRecorder As New AFTScreenRecorder
 
     ''' <summary>
     ''' This starts empty and holds at most one name per PaperKind.

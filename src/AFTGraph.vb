@@ -1,0 +1,1 @@
+Public Class AFTGraph : Inherits DevExpress.XtraCharts.ChartControl : End Class
