@@ -1,3 +1,84 @@
-Public Class AFTBarItem : End Class
-Public Class AFTBarButtonItem : End Class
-Public Class AFTBarSubItem : End Class
+Imports DevExpress.XtraBars
+
+'############################################################################################################
+' The main window's menu and tool bar items, on the DevExpress bar items: shown or hidden, a
+' dividing line before them (Delimiter), a value for the handler (UserData), and for the sub
+' menus the items they drop (CommandLinks).
+'############################################################################################################
+
+Public Class AFTBarItem
+    Inherits BarButtonItem
+    Public Property UserData As Object
+    Public Property Visible As Boolean
+        Get
+            Return Visibility <> BarItemVisibility.Never
+        End Get
+        Set(ByVal value As Boolean)
+            Visibility = If(value, BarItemVisibility.Always, BarItemVisibility.Never)
+        End Set
+    End Property
+    Public Property Delimiter As Boolean
+        Get
+            Return Links.Count > 0 AndAlso Links(0).BeginGroup
+        End Get
+        Set(ByVal value As Boolean)
+            For Each l As BarItemLink In Links
+                l.BeginGroup = value
+            Next
+        End Set
+    End Property
+End Class
+
+Public Class AFTBarButtonItem
+    Inherits AFTBarItem
+    Public Property Text As String
+        Get
+            Return Caption
+        End Get
+        Set(ByVal value As String)
+            Caption = value
+        End Set
+    End Property
+    Public Property ImageIndex As Integer
+        Get
+            Return ImageOptions.ImageIndex
+        End Get
+        Set(ByVal value As Integer)
+            ImageOptions.ImageIndex = value
+        End Set
+    End Property
+End Class
+
+Public Class AFTBarSubItem
+    Inherits BarSubItem
+    Public Class Commands
+        Private ReadOnly Owner As BarSubItem
+        Friend Sub New(ByVal Owner As BarSubItem)
+            Me.Owner = Owner
+        End Sub
+        Public Sub Add(ByVal Item As BarItem)
+            Owner.AddItem(Item)
+        End Sub
+    End Class
+    Public ReadOnly Property CommandLinks As Commands
+    Public Property UserData As Object
+    Public Sub New()
+        CommandLinks = New Commands(Me)
+    End Sub
+    Public Property Text As String
+        Get
+            Return Caption
+        End Get
+        Set(ByVal value As String)
+            Caption = value
+        End Set
+    End Property
+    Public Property ImageIndex As Integer
+        Get
+            Return ImageOptions.ImageIndex
+        End Get
+        Set(ByVal value As Integer)
+            ImageOptions.ImageIndex = value
+        End Set
+    End Property
+End Class
