@@ -166,6 +166,14 @@ Namespace Northwoods.Go
             End Get
         End Property
 
+        ''' <summary>The first view showing this object's document, if any.</summary>
+        Public ReadOnly Property View As GoView
+            Get
+                Dim doc = Document
+                Return If(doc Is Nothing, Nothing, doc.Views.FirstOrDefault())
+            End Get
+        End Property
+
         ''' <summary>The part of this object that shows the selection handles.</summary>
         Public Overridable ReadOnly Property SelectionObject As GoObject
             Get
@@ -384,6 +392,31 @@ Namespace Northwoods.Go
     ''' <summary>A group that stands for one node of a graph.</summary>
     Public Class GoNode
         Inherits GoGroup
+
+        Private Iterator Function Ports(g As GoGroup) As IEnumerable(Of GoPort)
+            For Each c In g
+                If TypeOf c Is GoPort Then Yield CType(c, GoPort)
+                If TypeOf c Is GoGroup Then
+                    For Each p In Ports(CType(c, GoGroup))
+                        Yield p
+                    Next
+                End If
+            Next
+        End Function
+
+        ''' <summary>The links coming into this node's ports.</summary>
+        Public ReadOnly Property SourceLinks As List(Of IGoLink)
+            Get
+                Return Ports(Me).SelectMany(Function(p) p.SourceLinks).Distinct().ToList()
+            End Get
+        End Property
+
+        ''' <summary>The links going out of this node's ports.</summary>
+        Public ReadOnly Property DestinationLinks As List(Of IGoLink)
+            Get
+                Return Ports(Me).SelectMany(Function(p) p.DestinationLinks).Distinct().ToList()
+            End Get
+        End Property
     End Class
 
     ''' <summary>A link between two ports: the port it comes from and the port it goes to.</summary>
@@ -398,21 +431,55 @@ Namespace Northwoods.Go
     Public Class GoPort
         Inherits GoShape
 
-        Friend myLinks As New List(Of IGoLink)
+        Private myLinks As New List(Of IGoLink)
 
         ''' <summary>The link comes into this port (this becomes its ToPort).</summary>
         Public Sub AddSourceLink(l As IGoLink)
-            l.ToPort = Me
+            If Not myLinks.Contains(l) Then myLinks.Add(l)
+            If l.ToPort IsNot Me Then l.ToPort = Me
         End Sub
 
         ''' <summary>The link goes out of this port (this becomes its FromPort).</summary>
         Public Sub AddDestinationLink(l As IGoLink)
-            l.FromPort = Me
+            If Not myLinks.Contains(l) Then myLinks.Add(l)
+            If l.FromPort IsNot Me Then l.FromPort = Me
         End Sub
 
+        ''' <summary>Disconnects the link from this port at whichever end uses it.</summary>
+        Public Sub RemoveLink(l As IGoLink)
+            myLinks.Remove(l)
+            If l.FromPort Is Me Then l.FromPort = Nothing
+            If l.ToPort Is Me Then l.ToPort = Nothing
+        End Sub
+
+        Public Function ContainsLink(l As IGoLink) As Boolean
+            Return myLinks.Contains(l)
+        End Function
+
+        ''' <summary>The links whose ToPort is this port.</summary>
+        Public ReadOnly Property SourceLinks As List(Of IGoLink)
+            Get
+                Return myLinks.Where(Function(l) l.ToPort Is Me).ToList()
+            End Get
+        End Property
+
+        ''' <summary>The links whose FromPort is this port.</summary>
+        Public ReadOnly Property DestinationLinks As List(Of IGoLink)
+            Get
+                Return myLinks.Where(Function(l) l.FromPort Is Me).ToList()
+            End Get
+        End Property
+
+        ' Links being dragged along with this port's node move whole instead.
         Protected Overrides Sub OnBoundsChanged(old As RectangleF)
             Dim b = Bounds
+            Dim doc = Document
             For Each l In myLinks.ToArray()
+                Dim top = TryCast(l, GoObject)
+                While top IsNot Nothing AndAlso top.Parent IsNot Nothing
+                    top = top.Parent
+                End While
+                If doc IsNot Nothing AndAlso top IsNot Nothing AndAlso doc.Moving.Contains(top) Then Continue For
                 l.OnPortMoved(Me, b.X + b.Width / 2 - (old.X + old.Width / 2), b.Y + b.Height / 2 - (old.Y + old.Height / 2))
             Next
         End Sub

@@ -225,9 +225,11 @@ Namespace Northwoods.Go
                 Return myFromPort
             End Get
             Set(value As GoPort)
-                If myFromPort IsNot Nothing Then myFromPort.myLinks.Remove(Me)
+                Dim old = myFromPort
+                If old Is value Then Return
                 myFromPort = value
-                If value IsNot Nothing AndAlso Not value.myLinks.Contains(Me) Then value.myLinks.Add(Me)
+                If old IsNot Nothing AndAlso old IsNot myToPort Then old.RemoveLink(Me)
+                If value IsNot Nothing Then value.AddDestinationLink(Me)
             End Set
         End Property
 
@@ -236,9 +238,11 @@ Namespace Northwoods.Go
                 Return myToPort
             End Get
             Set(value As GoPort)
-                If myToPort IsNot Nothing Then myToPort.myLinks.Remove(Me)
+                Dim old = myToPort
+                If old Is value Then Return
                 myToPort = value
-                If value IsNot Nothing AndAlso Not value.myLinks.Contains(Me) Then value.myLinks.Add(Me)
+                If old IsNot Nothing AndAlso old IsNot myFromPort Then old.RemoveLink(Me)
+                If value IsNot Nothing Then value.AddSourceLink(Me)
             End Set
         End Property
 
