@@ -501,6 +501,12 @@ Namespace Northwoods.Go
             End Get
         End Property
 
+        Friend ReadOnly Property Undoing As Boolean
+            Get
+                Return myUndoing
+            End Get
+        End Property
+
         Friend Sub Record(obj As GoObject)
             If myCurrent Is Nothing OrElse myUndoing OrElse myCurrent.ContainsKey(obj) Then Return
             myCurrent(obj) = obj.SaveState()

@@ -2,6 +2,7 @@
 ' objects a GoDocument holds and a GoView draws. Bounds are in document coordinates.
 Imports System.Collections.Generic
 Imports System.Drawing
+Imports System.Reflection
 Imports System.Windows.Forms
 
 Namespace Northwoods.Go
@@ -231,8 +232,22 @@ Namespace Northwoods.Go
             Return Nothing
         End Function
 
+        ''' <summary>A detached copy, children included; fields of derived classes that refer to
+        ''' copied objects refer to their copies.</summary>
         Public Function Copy() As GoObject
-            Return CopyObject(New Dictionary(Of GoObject, GoObject))
+            Dim env As New Dictionary(Of GoObject, GoObject)
+            Dim c = CopyObject(env)
+            For Each copied In env.Values.ToArray()
+                Dim t = copied.GetType()
+                While t.Assembly IsNot GetType(GoObject).Assembly
+                    For Each fi In t.GetFields(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
+                        Dim v = TryCast(fi.GetValue(copied), GoObject), mapped As GoObject = Nothing
+                        If v IsNot Nothing AndAlso env.TryGetValue(v, mapped) Then fi.SetValue(copied, mapped)
+                    Next
+                    t = t.BaseType
+                End While
+            Next
+            Return c
         End Function
 
         ''' <summary>A detached copy; env maps each copied object to its copy, so overrides can
@@ -474,6 +489,7 @@ Namespace Northwoods.Go
         Protected Overrides Sub OnBoundsChanged(old As RectangleF)
             Dim b = Bounds
             Dim doc = Document
+            If doc IsNot Nothing AndAlso doc.UndoManager.Undoing Then Return
             For Each l In myLinks.ToArray()
                 Dim top = TryCast(l, GoObject)
                 While top IsNot Nothing AndAlso top.Parent IsNot Nothing
