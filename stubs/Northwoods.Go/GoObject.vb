@@ -16,6 +16,8 @@ Namespace Northwoods.Go
         Public Property Selectable As Boolean = True
         Public Property Movable As Boolean = True
         Public Property Resizable As Boolean = True
+        ''' <summary>Dragging this object moves its ParentNode instead.</summary>
+        Public Property DragsNode As Boolean
 
         Public Overridable Property Bounds As RectangleF
             Get
@@ -217,6 +219,14 @@ Namespace Northwoods.Go
             End While
             Return Nothing
         End Function
+
+        ''' <summary>The object the dragging tool moves when this one is dragged.</summary>
+        Public ReadOnly Property DraggingObject As GoObject
+            Get
+                Dim n = If(DragsNode, ParentNode, Nothing)
+                Return If(n, Me)
+            End Get
+        End Property
 
         ''' <summary>Called by the dragging tool for each moved object.</summary>
         Public Overridable Sub DoMove(view As GoView, origLoc As PointF, newLoc As PointF)

@@ -177,16 +177,17 @@ Namespace Northwoods.Go
         Public Overrides Function CanStart() As Boolean
             If Not View.AllowMove OrElse FirstInput.Buttons <> MouseButtons.Left Then Return False
             Dim obj = View.PickObject(True, False, FirstInput.DocPoint, True)
-            Return obj IsNot Nothing AndAlso obj.CanMove()
+            Return obj IsNot Nothing AndAlso obj.DraggingObject.CanMove()
         End Function
 
         Public Overrides Sub Start()
             Dim obj = View.PickObject(True, False, FirstInput.DocPoint, True)
             If obj IsNot Nothing AndAlso Not Selection.Contains(obj) Then DoSelect(FirstInput)
-            CurrentObject = obj
+            CurrentObject = If(obj Is Nothing, Nothing, obj.DraggingObject)
             myLast = FirstInput.DocPoint
             ' Only the outermost selected movable objects move; their parts go with them.
-            myMoved = Selection.CopyArray().Where(Function(o) o.CanMove() AndAlso o.Document Is View.Document AndAlso Not HasSelectedParent(o)).ToList()
+            myMoved = Selection.CopyArray().Select(Function(o) o.DraggingObject).Distinct().
+                Where(Function(o) o.CanMove() AndAlso o.Document Is View.Document AndAlso Not HasSelectedParent(o)).ToList()
             View.Document.Moving.UnionWith(myMoved)
         End Sub
 
