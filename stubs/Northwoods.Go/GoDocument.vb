@@ -118,18 +118,6 @@ Namespace Northwoods.Go
             myView = view
         End Sub
 
-        Public ReadOnly Property View As GoView
-            Get
-                Return myView
-            End Get
-        End Property
-
-        Public ReadOnly Property Primary As GoObject
-            Get
-                Return First
-            End Get
-        End Property
-
         Public Overrides Sub Add(obj As GoObject)
             If obj Is Nothing OrElse Contains(obj) Then Return
             MyBase.Add(obj)
@@ -141,10 +129,7 @@ Namespace Northwoods.Go
 
         Public Overrides Function Remove(obj As GoObject) As Boolean
             If Not MyBase.Remove(obj) Then Return False
-            If myView IsNot Nothing Then
-                myView.RaiseObjectLostSelection(New GoSelectionEventArgs(obj))
-                myView.Invalidate()
-            End If
+            If myView IsNot Nothing Then myView.Invalidate()
             Return True
         End Function
 
@@ -165,7 +150,6 @@ Namespace Northwoods.Go
     Public Class GoLayer
         Inherits GoCollection
         Private ReadOnly myDocument As GoDocument
-        Public Property Identifier As Object
         Public Property AllowSelect As Boolean = True
         Public Property AllowMove As Boolean = True
         Private myVisible As Boolean = True
@@ -255,28 +239,11 @@ Namespace Northwoods.Go
             End Get
         End Property
 
-        Public ReadOnly Property Top As GoLayer
-            Get
-                Return Layers(Layers.Count - 1)
-            End Get
-        End Property
-
         Public Function CreateNewLayerAfter(dest As GoLayer) As GoLayer
             Dim l As New GoLayer(myDocument)
             Dim i = If(dest Is Nothing, -1, Layers.IndexOf(dest))
             Layers.Insert(If(i < 0, Layers.Count, i + 1), l)
             Return l
-        End Function
-
-        Public Function CreateNewLayerBefore(dest As GoLayer) As GoLayer
-            Dim l As New GoLayer(myDocument)
-            Dim i = If(dest Is Nothing, -1, Layers.IndexOf(dest))
-            Layers.Insert(If(i < 0, 0, i), l)
-            Return l
-        End Function
-
-        Public Function Find(identifier As Object) As GoLayer
-            Return Layers.FirstOrDefault(Function(l) Object.Equals(l.Identifier, identifier))
         End Function
 
         Public Function GetEnumerator() As IEnumerator(Of GoLayer) Implements IEnumerable(Of GoLayer).GetEnumerator
@@ -431,20 +398,6 @@ Namespace Northwoods.Go
             Return Nothing
         End Function
 
-        Public Function PickObjects(p As PointF, selectableOnly As Boolean, coll As GoCollection, max As Integer) As GoCollection
-            If coll Is Nothing Then coll = New GoCollection
-            For li = myLayers.Layers.Count - 1 To 0 Step -1
-                Dim l = myLayers.Layers(li)
-                If Not l.Visible Then Continue For
-                For i = l.Items.Count - 1 To 0 Step -1
-                    If coll.Count >= max Then Return coll
-                    Dim found = l.Items(i).Pick(p, selectableOnly)
-                    If found IsNot Nothing Then coll.Add(found)
-                Next
-            Next
-            Return coll
-        End Function
-
         ''' <summary>The top-level objects inside (Contained) or touching (IntersectsBounds) rect.</summary>
         Public Function PickObjectsInRectangle(rect As RectangleF, pickstyle As GoPickInRectangleStyle, coll As GoCollection, max As Integer) As GoCollection
             If coll Is Nothing Then coll = New GoCollection
@@ -494,12 +447,6 @@ Namespace Northwoods.Go
             myCurrent = Nothing
             myDone.Clear()
         End Sub
-
-        Public ReadOnly Property CanUndo As Boolean
-            Get
-                Return myDone.Count > 0
-            End Get
-        End Property
 
         Friend ReadOnly Property Undoing As Boolean
             Get

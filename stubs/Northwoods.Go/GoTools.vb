@@ -86,26 +86,14 @@ Namespace Northwoods.Go
         End Sub
 
         ''' <summary>Raises the view's click event for the object at the input point (the
-        ''' innermost one) or for the background.</summary>
+        ''' innermost one).</summary>
         Public Overridable Sub DoClick(evt As GoInputEventArgs)
             Dim obj = myView.PickObject(True, False, evt.DocPoint, False)
-            If obj Is Nothing Then
-                If evt.IsContextButton Then
-                    myView.RaiseBackgroundContextClicked(evt)
-                ElseIf evt.DoubleClick Then
-                    myView.RaiseBackgroundDoubleClicked(evt)
-                Else
-                    myView.RaiseBackgroundSingleClicked(evt)
-                End If
+            If obj Is Nothing OrElse evt.IsContextButton Then Return
+            If evt.DoubleClick Then
+                myView.RaiseObjectDoubleClicked(New GoObjectEventArgs(obj, evt))
             Else
-                Dim e As New GoObjectEventArgs(obj, evt)
-                If evt.IsContextButton Then
-                    myView.RaiseObjectContextClicked(e)
-                ElseIf evt.DoubleClick Then
-                    myView.RaiseObjectDoubleClicked(e)
-                Else
-                    myView.RaiseObjectSingleClicked(e)
-                End If
+                myView.RaiseObjectSingleClicked(New GoObjectEventArgs(obj, evt))
             End If
         End Sub
     End Class

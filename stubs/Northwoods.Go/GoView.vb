@@ -174,12 +174,7 @@ Namespace Northwoods.Go
 
         Public Event ObjectSingleClicked(sender As Object, e As GoObjectEventArgs)
         Public Event ObjectDoubleClicked(sender As Object, e As GoObjectEventArgs)
-        Public Event ObjectContextClicked(sender As Object, e As GoObjectEventArgs)
-        Public Event BackgroundSingleClicked(sender As Object, e As GoInputEventArgs)
-        Public Event BackgroundDoubleClicked(sender As Object, e As GoInputEventArgs)
-        Public Event BackgroundContextClicked(sender As Object, e As GoInputEventArgs)
         Public Event ObjectGotSelection(sender As Object, e As GoSelectionEventArgs)
-        Public Event ObjectLostSelection(sender As Object, e As GoSelectionEventArgs)
         Public Event SelectionFinished(sender As Object, e As EventArgs)
         Public Event SelectionMoved(sender As Object, e As EventArgs)
 
@@ -252,12 +247,6 @@ Namespace Northwoods.Go
             End Get
         End Property
 
-        Public ReadOnly Property DocumentSize As SizeF
-            Get
-                Return myDocument.Bounds.Size
-            End Get
-        End Property
-
         Public ReadOnly Property PrintDocumentSize As SizeF
             Get
                 Return PrintBounds().Size
@@ -283,14 +272,6 @@ Namespace Northwoods.Go
             Return New RectangleF(p.X, p.Y, r.Width / myDocScale, r.Height / myDocScale)
         End Function
 
-        Public Function ConvertDocToView(p As PointF) As Point
-            Return New Point(CInt(Math.Round((p.X - myDocPosition.X) * myDocScale)), CInt(Math.Round((p.Y - myDocPosition.Y) * myDocScale)))
-        End Function
-
-        Public Function ConvertDocToView(r As RectangleF) As Rectangle
-            Return New Rectangle(ConvertDocToView(r.Location), New Size(CInt(Math.Round(r.Width * myDocScale)), CInt(Math.Round(r.Height * myDocScale))))
-        End Function
-
         ''' <summary>Scrolls by dx, dy lines of 16 pixels.</summary>
         Public Sub ScrollLine(dx As Single, dy As Single)
             DocPosition = New PointF(myDocPosition.X + dx * 16 / myDocScale, myDocPosition.Y + dy * 16 / myDocScale)
@@ -299,11 +280,6 @@ Namespace Northwoods.Go
         Public Function PickObject(doc As Boolean, vw As Boolean, p As PointF, selectableOnly As Boolean) As GoObject
             If Not doc OrElse (selectableOnly AndAlso Not AllowSelect) Then Return Nothing
             Return myDocument.PickObject(p, selectableOnly)
-        End Function
-
-        Public Function PickObjects(doc As Boolean, vw As Boolean, p As PointF, selectableOnly As Boolean, coll As GoCollection, max As Integer) As GoCollection
-            If Not doc Then Return If(coll, New GoCollection)
-            Return myDocument.PickObjects(p, selectableOnly, coll, max)
         End Function
 
         Public Function PickObjectsInRectangle(doc As Boolean, vw As Boolean, rect As RectangleF, pickstyle As GoPickInRectangleStyle, coll As GoCollection, max As Integer) As GoCollection
@@ -417,28 +393,8 @@ Namespace Northwoods.Go
             RaiseEvent ObjectDoubleClicked(Me, e)
         End Sub
 
-        Public Overridable Sub RaiseObjectContextClicked(e As GoObjectEventArgs)
-            RaiseEvent ObjectContextClicked(Me, e)
-        End Sub
-
-        Public Overridable Sub RaiseBackgroundSingleClicked(e As GoInputEventArgs)
-            RaiseEvent BackgroundSingleClicked(Me, e)
-        End Sub
-
-        Public Overridable Sub RaiseBackgroundDoubleClicked(e As GoInputEventArgs)
-            RaiseEvent BackgroundDoubleClicked(Me, e)
-        End Sub
-
-        Public Overridable Sub RaiseBackgroundContextClicked(e As GoInputEventArgs)
-            RaiseEvent BackgroundContextClicked(Me, e)
-        End Sub
-
         Public Overridable Sub RaiseObjectGotSelection(e As GoSelectionEventArgs)
             RaiseEvent ObjectGotSelection(Me, e)
-        End Sub
-
-        Public Overridable Sub RaiseObjectLostSelection(e As GoSelectionEventArgs)
-            RaiseEvent ObjectLostSelection(Me, e)
         End Sub
 
         Public Overridable Sub RaiseSelectionFinished(e As EventArgs)
