@@ -130,7 +130,7 @@ Partial Friend Class ExcelExportManager
                         ' always true on this path.
                         ExcelApp = CType(System.Runtime.InteropServices.Marshal.GetActiveObject("Excel.Application"), Microsoft.Office.Interop.Excel.Application)
                     Catch
-                        ExcelApp = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("00024500-0000-0000-C000-000000000046"))), Microsoft.Office.Interop.Excel.Application)
+                        ExcelApp = CType(CreateObject("Excel.Application"), Microsoft.Office.Interop.Excel.Application)
                         IsNewInstanceOfExcel = True
                     End Try
                     progressBarForm.UpdateProgressBar(1)
@@ -157,7 +157,7 @@ Partial Friend Class ExcelExportManager
                             ExcelApp = CType(System.Runtime.InteropServices.Marshal.GetActiveObject("Excel.Application"), Microsoft.Office.Interop.Excel.Application)
                         End If
                     Catch
-                        ExcelApp = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("00024500-0000-0000-C000-000000000046"))), Microsoft.Office.Interop.Excel.Application)
+                        ExcelApp = CType(CreateObject("Excel.Application"), Microsoft.Office.Interop.Excel.Application)
                         IsNewInstanceOfExcel = True
                     End Try
                     progressBarForm.UpdateProgressBar(1)
@@ -343,7 +343,7 @@ BatchModePastMsgBox:
                             AddError("There is not an instance of Excel that " & GlobalDeclarations.AFTAppName & " can attach to.")
                         End If
                         If UserResponse = DialogResult.Yes Then
-                            ExcelApp = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("00024500-0000-0000-C000-000000000046"))), Microsoft.Office.Interop.Excel.Application)
+                            ExcelApp = CType(CreateObject("Excel.Application"), Microsoft.Office.Interop.Excel.Application)
                             IsNewInstanceOfExcel = True
                         Else
                             Throw New WorkbookNotFoundException

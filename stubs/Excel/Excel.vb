@@ -1,7 +1,7 @@
 ' Stands in for Excel automation (Microsoft.Office.Interop.Excel): Excel itself is a host program
 ' and is not rebuilt. This plain stand-in holds workbooks, worksheets and cells in memory, reads
-' and writes them as real .xlsx files through ClosedXML, and carries the ProgId and CLSID the
-' program asks for when it starts or attaches to Excel.
+' and writes them as real .xlsx files through ClosedXML, and carries the ProgId the program's
+' CreateObject("Excel.Application") asks for.
 Imports System.IO
 Imports System.Runtime.InteropServices
 Imports ClosedXML.Excel
@@ -14,7 +14,7 @@ Namespace Microsoft.Office.Interop.Excel
         xlNormal = -4143
     End Enum
 
-    <ProgId("Excel.Application"), Guid("00024500-0000-0000-C000-000000000046"), ComVisible(True)>
+    <ProgId("Excel.Application")>
     Public Class Application
         Public ReadOnly Property Workbooks As Workbooks
         Public ReadOnly Property ActiveWindow As Window
