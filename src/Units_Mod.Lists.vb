@@ -132,8 +132,25 @@ Partial Friend Module Units_Mod
     Friend Sub Load_Viscosity_Units(ByVal Combo As Object)
         LoadUnitsInCombo(Combo, 19)
     End Sub
-    Friend Sub Load_Percent_Units(ByVal Combo As Object)
-        LoadUnitsInCombo(Combo, 22)
+    ''' <summary>Fraction units; with PercentOnly the list holds Percent alone.</summary>
+    Friend Sub Load_Percent_Units(ByVal Combo As Object, Optional ByVal PercentOnly As Boolean = False)
+        LoadUnitsInCombo(Combo, If(PercentOnly, -1, 22))
+        If PercentOnly Then
+            AddUnitItem(Combo, UnitFamily(22), UnitFamily(22).Find("Percent"))
+            Combo.SelectedIndex = 0
+        End If
+    End Sub
+    Friend Sub Load_Enthalpy_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, 21)
+    End Sub
+    Friend Sub Load_SEC_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, 21)
+    End Sub
+    Friend Sub Load_HeatRate_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, 25)
+    End Sub
+    Friend Sub Load_HeadGradient_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, 30)
     End Sub
     Friend Sub Load_Time_Units(ByVal Combo As Object)
         LoadUnitsInCombo(Combo, 24)
@@ -167,19 +184,11 @@ Partial Friend Module Units_Mod
 
     ''' <summary>The control may be one of the program's unit combo or list boxes (RENVEVIA.../AFT... list methods) or a plain ComboBox/ListBox.</summary>
     Friend Sub LoadUnitsInCombo(ByVal Combo As Object, ByVal Family As Integer)
-        Dim Kind As String = If(HasMember(Combo, "RENVEVIAListAdd"), "RENVEVIA", If(HasMember(Combo, "AFTListAdd"), "AFT", ""))
-        Select Case Kind
-            Case "RENVEVIA" : Combo.RENVEVIAList.Clear()
-            Case "AFT" : Combo.AFTList.Clear()
-        End Select
+        If HasMember(Combo, "RENVEVIAList") Then Combo.RENVEVIAList.Clear()
+        If HasMember(Combo, "AFTList") Then Combo.AFTList.Clear()
         Combo.Items.Clear()
         For Each I As Integer In ShownUnits(Family)
-            Dim U As UnitType_Cls = UnitFamily(Family).UnitType(I)
-            Select Case Kind
-                Case "RENVEVIA" : Combo.RENVEVIAListAdd(U.AlternateUnit, U.Name, I)
-                Case "AFT" : Combo.AFTListAdd(U.AlternateUnit, U.Name, I)
-                Case Else : Combo.Items.Add(U.AlternateUnit)
-            End Select
+            AddUnitItem(Combo, UnitFamily(Family), I)
         Next
         Dim Preferred As String = ""
         GetPreferredUnit(Family, Preferred)
@@ -205,6 +214,17 @@ Partial Friend Module Units_Mod
         Next
         Return D
     End Function
+
+    Private Sub AddUnitItem(ByVal Combo As Object, ByVal Fam As UnitFamily_Cls, ByVal I As Integer)
+        Dim U As UnitType_Cls = Fam.UnitType(I)
+        If HasMember(Combo, "RENVEVIAListAdd") Then
+            Combo.RENVEVIAListAdd(U.AlternateUnit, U.Name, I)
+        ElseIf HasMember(Combo, "AFTListAdd") Then
+            Combo.AFTListAdd(U.AlternateUnit, U.Name, I)
+        Else
+            Combo.Items.Add(U.AlternateUnit)
+        End If
+    End Sub
 
     Private Function HasMember(ByVal Obj As Object, ByVal Name As String) As Boolean
         Return Obj IsNot Nothing AndAlso Obj.GetType().GetMember(Name).Length > 0

@@ -12,6 +12,7 @@ Partial Friend Module Units_Mod
         unitsystemBoth = 0
         unitsystemEnglish = 1
         unitsystemSI = 2
+        UnitsMixedSIWater = 3
     End Enum
 
     Friend Enum unitcommonlevelEnum
@@ -201,6 +202,10 @@ Partial Friend Module Units_Mod
         Return U.AlternateUnit
     End Function
 
+    Friend Function GetUnitFamilyName(ByVal Family As Integer) As String
+        Return If(Family >= 0 AndAlso Family < UnitFamily.Length, UnitFamily(Family).Name, "")
+    End Function
+
     Friend Function GetCustomDisplayUnit(ByVal Units As String) As String
         Return GetCustomDisplayUnit(-1, Units)
     End Function
@@ -304,7 +309,7 @@ Partial Friend Module Units_Mod
     ''' Converts a pressure. An empty unit means psia. Gauge units are taken against PAmbient in
     ''' psia (the system ambient pressure when negative); a pressure difference only scales.
     ''' </summary>
-    Friend Function ConvertPressure(ByVal Value As Single, ByVal FromUnits As String, Optional ByVal ToUnits As String = "", Optional ByVal PAmbient As Single = -1.0!) As Single
+    Friend Function ConvertPressure(ByVal Value As Single, Optional ByVal FromUnits As String = "", Optional ByVal ToUnits As String = "", Optional ByVal PAmbient As Single = -1.0!) As Single
         Dim UFrom As UnitType_Cls = FindUnit(6, If(String.IsNullOrEmpty(FromUnits), "psia", FromUnits))
         Dim UTo As UnitType_Cls = FindUnit(6, If(String.IsNullOrEmpty(ToUnits), "psia", ToUnits))
         If UFrom Is Nothing OrElse UTo Is Nothing Then Return Value
@@ -317,7 +322,7 @@ Partial Friend Module Units_Mod
     End Function
 
     ''' <summary>Converts a temperature level. An empty unit means deg. R.</summary>
-    Friend Function ConvertTemperature(ByVal Value As Single, ByVal FromUnits As String, Optional ByVal ToUnits As String = "") As Single
+    Friend Function ConvertTemperature(ByVal Value As Single, Optional ByVal FromUnits As String = "", Optional ByVal ToUnits As String = "") As Single
         Dim UFrom As UnitType_Cls = FindUnit(7, If(String.IsNullOrEmpty(FromUnits), "deg. R", FromUnits))
         Dim UTo As UnitType_Cls = FindUnit(7, If(String.IsNullOrEmpty(ToUnits), "deg. R", ToUnits))
         If UFrom Is Nothing OrElse UTo Is Nothing Then Return Value
