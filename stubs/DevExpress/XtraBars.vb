@@ -393,6 +393,9 @@ Namespace DevExpress.XtraBars
             UpdateStripItem()
             Return StripItem
         End Function
+        Public Sub Refresh()
+            UpdateStripItem()
+        End Sub
         Friend Sub UpdateStripItem()
             If StripItem Is Nothing Then Return
             Dim it = Item

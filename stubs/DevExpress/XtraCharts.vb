@@ -13,6 +13,9 @@ Namespace DevExpress.XtraCharts
     Public Enum MarkerKind
         Square = 0 : Diamond = 1 : Triangle = 2 : InvertedTriangle = 3 : Circle = 4 : Plus = 5 : Cross = 6 : Star = 7 : Pentagon = 8 : Hexagon = 9 : ThinCross = 10
     End Enum
+    Public Enum ShapeKind
+        Rectangle = 0 : RoundedRectangle = 1 : Ellipse = 2
+    End Enum
     Public Enum AnnotationConnectorStyle
         None = 0 : Line = 1 : Arrow = 2 : Tail = 3 : NotchedArrow = 4
     End Enum
@@ -77,12 +80,26 @@ Namespace DevExpress.XtraCharts
         Public Property Values As Double()
         Public Property Color As Color = Color.Empty
         Public Property Tag As Object
+        Public Property IsEmpty As Boolean
+        Public ReadOnly Property Annotations As New SeriesPointAnnotations(Me)
         Public Sub New(argument As Object, ParamArray values As Double())
             Me.Argument = Convert.ToString(argument)
             Dim d As Double
             If Double.TryParse(Me.Argument, d) Then NumericalArgument = d
             Me.Values = values
         End Sub
+    End Class
+    Public Class SeriesPointAnnotations
+        Inherits List(Of Annotation)
+        Private ReadOnly Point As SeriesPoint
+        Friend Sub New(p As SeriesPoint)
+            Point = p
+        End Sub
+        Public Function AddTextAnnotation(name As String, text As String) As TextAnnotation
+            Dim a As New TextAnnotation With {.Name = name, .Text = text, .AnchorPoint = New SeriesPointAnchorPoint With {.SeriesPoint = Point}}
+            Add(a)
+            Return a
+        End Function
     End Class
     Public Class SeriesPointCollection
         Inherits System.Collections.ObjectModel.Collection(Of SeriesPoint)
@@ -278,6 +295,10 @@ Namespace DevExpress.XtraCharts
         Public ReadOnly Property AxisXCoordinate As New AxisCoordinate
         Public ReadOnly Property AxisYCoordinate As New AxisCoordinate
     End Class
+    Public Class SeriesPointAnchorPoint
+        Inherits AnnotationAnchorPoint
+        Public Property SeriesPoint As SeriesPoint
+    End Class
     Public Class AnnotationShapePosition
     End Class
     Public Class RelativePosition
@@ -297,6 +318,15 @@ Namespace DevExpress.XtraCharts
         Public Property Text As String = ""
         Public Property Font As Font = New Font("Tahoma", 8)
         Public Property TextColor As Color = Color.Black
+        Public Property ShapeKind As ShapeKind
+        Public Property EnableAntialiasing As DefaultBoolean = DefaultBoolean.Default
+        Public Property Padding As New Padding(0)
+        Public ReadOnly Property Border As New AnnotationBorder
+    End Class
+    Public Class AnnotationBorder
+        Public Property Visibility As DefaultBoolean = DefaultBoolean.Default
+        Public Property Thickness As Integer = 1
+        Public Property Color As Color = Color.Black
     End Class
 
     Public Class AxisScaleChangedEventArgs
@@ -487,13 +517,28 @@ Namespace DevExpress.XtraCharts
                     End If
                 End Using
             Next
-            For Each an In AnnotationRepository.OfType(Of TextAnnotation)().Where(Function(a) a.Visible)
-                Dim ap = TryCast(an.AnchorPoint, PaneAnchorPoint), rp = TryCast(an.ShapePosition, RelativePosition)
-                If ap Is Nothing OrElse ap.AxisXCoordinate.AxisValue Is Nothing Then Continue For
-                Dim q = d.ToPixel(Convert.ToDouble(ap.AxisXCoordinate.AxisValue), Convert.ToDouble(ap.AxisYCoordinate.AxisValue), ap.AxisYCoordinate.Axis)
+            Dim onPoints = shown.SelectMany(Function(s) s.Points.SelectMany(Function(q) q.Annotations).Select(Function(a) Tuple.Create(a, s.View.AxisY)))
+            For Each t In AnnotationRepository.Select(Function(a) Tuple.Create(a, CType(Nothing, Axis2D))).Concat(onPoints)
+                Dim an = TryCast(t.Item1, TextAnnotation)
+                If an Is Nothing OrElse Not an.Visible Then Continue For
+                Dim ap = TryCast(an.AnchorPoint, PaneAnchorPoint), sp = TryCast(an.AnchorPoint, SeriesPointAnchorPoint), rp = TryCast(an.ShapePosition, RelativePosition)
+                Dim q As PointF
+                If sp IsNot Nothing AndAlso sp.SeriesPoint IsNot Nothing AndAlso sp.SeriesPoint.Values.Length > 0 Then
+                    q = d.ToPixel(sp.SeriesPoint.NumericalArgument, sp.SeriesPoint.Values(0), t.Item2)
+                ElseIf ap IsNot Nothing AndAlso ap.AxisXCoordinate.AxisValue IsNot Nothing Then
+                    q = d.ToPixel(Convert.ToDouble(ap.AxisXCoordinate.AxisValue), Convert.ToDouble(ap.AxisYCoordinate.AxisValue), ap.AxisYCoordinate.Axis)
+                Else
+                    Continue For
+                End If
                 Dim ang = If(rp Is Nothing, 0, rp.Angle * Math.PI / 180), len = If(rp Is Nothing, 0, rp.ConnectorLength)
-                Using b As New SolidBrush(an.TextColor)
-                    g.DrawString(an.Text, an.Font, b, CSng(q.X + len * Math.Cos(ang)), CSng(q.Y - len * Math.Sin(ang)))
+                Dim at As New PointF(CSng(q.X + len * Math.Cos(ang)), CSng(q.Y - len * Math.Sin(ang)))
+                Dim sz = g.MeasureString(an.Text, an.Font)
+                Using b As New SolidBrush(an.TextColor), pen As New Pen(an.Border.Color, an.Border.Thickness)
+                    If an.ConnectorStyle <> AnnotationConnectorStyle.None Then g.DrawLine(pen, q, at)
+                    Dim box As New RectangleF(at.X - sz.Width / 2 - an.Padding.Left, at.Y - sz.Height / 2 - an.Padding.Top, sz.Width + an.Padding.Horizontal, sz.Height + an.Padding.Vertical)
+                    g.FillRectangle(Brushes.White, box)
+                    If an.Border.Visibility = DefaultBoolean.True Then If an.ShapeKind = ShapeKind.Ellipse Then g.DrawEllipse(pen, box) Else g.DrawRectangle(pen, box.X, box.Y, box.Width, box.Height)
+                    g.DrawString(an.Text, an.Font, b, box.X + an.Padding.Left, box.Y + an.Padding.Top)
                 End Using
             Next
             g.Clip = clip

@@ -175,6 +175,26 @@ Namespace DevExpress.XtraEditors
     End Class
     Public Class PopupContainerControl
         Inherits Panel
+        Public Property OwnerEdit As PopupBaseEdit
+    End Class
+    ' A text box whose button drops down a popup control.
+    Public Class PopupBaseEdit
+        Inherits TextBox
+        Private Drop As ToolStripDropDown
+        Friend PopupControl As Control
+        Public Sub ShowPopup()
+            If PopupControl Is Nothing Then Return
+            Drop = New ToolStripDropDown
+            Drop.Items.Add(New ToolStripControlHost(PopupControl))
+            PopupControl.Visible = True
+            Drop.Show(Me, New Point(0, Height))
+        End Sub
+        Public Sub ClosePopup()
+            If Drop IsNot Nothing Then Drop.Close()
+        End Sub
+        Protected Overrides Sub OnClick(e As EventArgs)
+            MyBase.OnClick(e) : ShowPopup()
+        End Sub
     End Class
     Public Class TextBoxMaskBox
         Inherits TextBox
@@ -383,14 +403,8 @@ Namespace DevExpress.XtraEditors.Repository
         Inherits RepositoryItemTextEdit
         Public Property PopupControl As PopupContainerControl
         Public Overrides Function CreateEditor() As Control
-            Dim b As New Button With {.Text = "▼", .FlatStyle = FlatStyle.Flat}
-            AddHandler b.Click, Sub()
-                                    If PopupControl Is Nothing Then Return
-                                    Dim d As New ToolStripDropDown
-                                    d.Items.Add(New ToolStripControlHost(PopupControl))
-                                    PopupControl.Visible = True
-                                    d.Show(b, New Point(0, b.Height))
-                                End Sub
+            Dim b As New PopupBaseEdit With {.ReadOnly = True, .PopupControl = PopupControl}
+            If PopupControl IsNot Nothing Then PopupControl.OwnerEdit = b
             Return Track(b)
         End Function
     End Class
