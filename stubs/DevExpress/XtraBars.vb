@@ -143,6 +143,10 @@ Namespace DevExpress.XtraBars
         Friend Sub FillStrip(items As ToolStripItemCollection)
             For Each l In ItemLinks
                 If l.BeginGroup AndAlso items.Count > 0 Then items.Add(New ToolStripSeparator)
+                If TypeOf l.Item Is BarEditItem AndAlso l.Item.PaintStyle <> BarItemPaintStyle.Standard AndAlso l.Item.Caption <> "" Then
+                    l.CaptionLabel = New ToolStripLabel(l.Item.Caption)
+                    items.Add(l.CaptionLabel)
+                End If
                 items.Add(l.CreateStripItem())
             Next
         End Sub
@@ -186,7 +190,7 @@ Namespace DevExpress.XtraBars
     Public Class BarItem
         Inherits Component
         Friend Manager As BarManager
-        Friend ReadOnly Links As New List(Of BarItemLink)
+        Public ReadOnly Property Links As New BarItemLinkCollection
         Private _caption As String = "", _enabled As Boolean = True, _vis As BarItemVisibility
         Public Property Name As String = ""
         Public Property Id As Integer
@@ -250,6 +254,16 @@ Namespace DevExpress.XtraBars
     End Class
     Public Class BarButtonItem
         Inherits BarItem
+        Public Property DropDownControl As PopupMenu
+        Friend Overrides Function CreateStripItem(link As BarItemLink) As ToolStripItem
+            If DropDownControl Is Nothing Then Return New ToolStripButton
+            Dim d As New ToolStripSplitButton
+            AddHandler d.DropDownOpening, Sub()
+                                              d.DropDownItems.Clear()
+                                              DropDownControl.FillStrip(d.DropDownItems)
+                                          End Sub
+            Return d
+        End Function
         Friend Overrides Function CreateLink() As BarItemLink
             Dim l As New BarButtonItemLink(Me)
             Links.Add(l)
@@ -363,9 +377,20 @@ Namespace DevExpress.XtraBars
         End Function
     End Class
 
+    ' A context menu made of bar item links.
+    Public Class PopupMenu
+        Inherits BarLinksHolder
+        Public Property Manager As BarManager
+        Public Sub ShowPopup(screenPoint As Point)
+            Dim m As New ContextMenuStrip
+            FillStrip(m.Items)
+            m.Show(screenPoint)
+        End Sub
+    End Class
+
     Public Class BarItemLink
         Public ReadOnly Property Item As BarItem
-        Friend StripItem As ToolStripItem
+        Friend StripItem As ToolStripItem, CaptionLabel As ToolStripLabel
         Friend Editor As Control
         Friend Width As Integer
         Private _visible As Boolean = True
@@ -401,6 +426,7 @@ Namespace DevExpress.XtraBars
             Dim it = Item
             StripItem.Visible = _visible AndAlso it.Visibility <> BarItemVisibility.Never AndAlso it.Visibility <> BarItemVisibility.OnlyInCustomizing
             StripItem.Enabled = it.Enabled
+            If CaptionLabel IsNot Nothing Then CaptionLabel.Visible = StripItem.Visible : CaptionLabel.Text = it.Caption : CaptionLabel.Alignment = StripItem.Alignment
             If Not TypeOf StripItem Is ToolStripControlHost Then
                 StripItem.Text = System.Text.RegularExpressions.Regex.Replace(it.Caption, "<[^>]*>", "")
                 StripItem.Image = it.Image()
