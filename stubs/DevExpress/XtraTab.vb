@@ -217,8 +217,8 @@ Namespace DevExpress.XtraNavBar
             Next
             Return l
         End Function
-        Public Function CalcHitInfo(pt As Point) As ViewInfo.NavBarHitInfo
-            Dim h As New ViewInfo.NavBarHitInfo
+        Public Function CalcHitInfo(pt As Point) As NavBarHitInfo
+            Dim h As New NavBarHitInfo
             For Each t In CaptionRects()
                 If t.Item2.Contains(pt) Then h.Group = t.Item1 : h.HitTest = NavBarHitTest.GroupCaption
                 If t.Item1.Expanded AndAlso pt.Y >= t.Item2.Bottom AndAlso pt.Y < t.Item2.Bottom + t.Item1.GroupClientHeight Then h.Group = t.Item1 : h.HitTest = NavBarHitTest.GroupClient
@@ -266,15 +266,12 @@ Namespace DevExpress.XtraNavBar
             End Set
         End Property
     End Class
-    Public Class NavBarGroupControlContainer
-        Inherits Panel
-        Public ReadOnly Property Appearance As New AppearanceObject
-    End Class
-End Namespace
-
-Namespace DevExpress.XtraNavBar.ViewInfo
     Public Class NavBarHitInfo
         Public Property HitTest As NavBarHitTest
         Public Property Group As NavBarGroup
+    End Class
+    Public Class NavBarGroupControlContainer
+        Inherits Panel
+        Public ReadOnly Property Appearance As New AppearanceObject
     End Class
 End Namespace
