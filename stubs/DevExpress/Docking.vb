@@ -11,10 +11,15 @@ Namespace DevExpress.XtraBars.Navigation
     End Enum
     Public Class AccordionElementCollection
         Inherits List(Of AccordionControlElement)
-        Friend ReadOnly Owner As AccordionControlElement, Control As AccordionControl
-        Friend Sub New(control As AccordionControl, owner As AccordionControlElement)
-            Me.Control = control : Me.Owner = owner
+        Private ReadOnly Owner As AccordionControlElement, Root As AccordionControl
+        Friend Sub New(root As AccordionControl, owner As AccordionControlElement)
+            Me.Root = root : Me.Owner = owner
         End Sub
+        Private ReadOnly Property Control As AccordionControl
+            Get
+                Return If(Owner Is Nothing, Root, Owner.Control)
+            End Get
+        End Property
         Public Shadows Sub Add(e As AccordionControlElement)
             e.OwnerElement = Owner : e.Control = Control
             MyBase.Add(e) : Control?.Relayout()
@@ -80,7 +85,18 @@ Namespace DevExpress.XtraBars.Navigation
         Inherits Component
         Private _elements As AccordionElementCollection
         Private _visible As Boolean = True, _expanded As Boolean, _text As String = "", _image As Image
-        Friend Control As AccordionControl
+        Private _control As AccordionControl
+        Friend Property Control As AccordionControl
+            Get
+                Return _control
+            End Get
+            Set(v As AccordionControl)
+                _control = v
+                For Each c In Elements
+                    c.Control = v
+                Next
+            End Set
+        End Property
         Public Property OwnerElement As AccordionControlElement
         Public Property Name As String = ""
         Public Property Tag As Object
@@ -90,7 +106,7 @@ Namespace DevExpress.XtraBars.Navigation
         Public Event Click As EventHandler
         Public ReadOnly Property Elements As AccordionElementCollection
             Get
-                If _elements Is Nothing Then _elements = New AccordionElementCollection(Control, Me)
+                If _elements Is Nothing Then _elements = New AccordionElementCollection(Nothing, Me)
                 Return _elements
             End Get
         End Property
