@@ -1155,13 +1155,12 @@ Namespace C1.Win.C1FlexGrid
             MyBase.OnPaint(e)
         End Sub
 
+        ''' <summary>Highlighted: the selected block, and rows picked one by one, less the cursor cell.</summary>
         Private Function InSelection(r As Integer, c As Integer) As Boolean
-            If r < mFixedRows OrElse c < mFixedCols OrElse HighLight = HighLightEnum.Never Then Return False
+            If r < mFixedRows OrElse c < mFixedCols OrElse HighLight = HighLightEnum.Never OrElse (r = mRow AndAlso c = mCol) Then Return False
             If HighLight = HighLightEnum.WithFocus AndAlso Not ContainsFocus Then Return False
-            If RowList(r).Selected AndAlso (mRow <> mRowSel OrElse mCol <> mColSel OrElse Not (r = mRow AndAlso c >= Math.Min(mCol, mColSel) AndAlso c <= Math.Max(mCol, mColSel))) Then
-                Return Not (r = mRow AndAlso c = mCol)
-            End If
-            Return False
+            Dim inRows = r >= Math.Min(mRow, mRowSel) AndAlso r <= Math.Max(mRow, mRowSel)
+            Return (inRows AndAlso c >= Math.Min(mCol, mColSel) AndAlso c <= Math.Max(mCol, mColSel)) OrElse (RowList(r).Selected AndAlso Not inRows)
         End Function
 
         Private Sub DrawCell(g As Graphics, r As Integer, c As Integer, rc As Rectangle)
