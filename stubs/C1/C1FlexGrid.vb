@@ -495,8 +495,7 @@ Namespace C1.Win.C1FlexGrid
 #Region "Cells"
         Friend Function GetCell(r As Integer, c As Integer, Optional create As Boolean = True) As CellData
             If r < 0 OrElse r >= Rows OrElse c < 0 OrElse c >= Cols Then
-                If create Then Throw New ArgumentOutOfRangeException(NameOf(r), "Cell (" & r & ", " & c & ") is outside the grid.")
-                Return Nothing
+                Throw New IndexOutOfRangeException("Cell (" & r & ", " & c & ") is outside the grid.")
             End If
             Dim cells = RowList(r).Cells
             If c >= cells.Count Then
@@ -519,7 +518,6 @@ Namespace C1.Win.C1FlexGrid
 
         Public Property TextMatrix(row As Integer, col As Integer) As String
             Get
-                GetCell(row, col, True)
                 Return CellText(row, col)
             End Get
             Set(value As String)
@@ -530,7 +528,7 @@ Namespace C1.Win.C1FlexGrid
         ''' <summary>The cell's value; Nothing for an empty cell.</summary>
         Default Public Property Item(row As Integer, col As Integer) As Object
             Get
-                Return GetCell(row, col).Value
+                Return GetCell(row, col, False)?.Value
             End Get
             Set(value As Object)
                 SetText(row, col, value)
@@ -543,7 +541,7 @@ Namespace C1.Win.C1FlexGrid
             Get
                 If row1 < 0 Then row1 = mRow
                 If col1 < 0 Then col1 = mCol
-                Dim cd = GetCell(row1, col1)
+                Dim cd = If(GetCell(row1, col1, False), New CellData)
                 Select Case setting
                     Case CellPropertySettings.flexcpText : Return CellText(row1, col1)
                     Case CellPropertySettings.flexcpData : Return cd.Data
@@ -591,7 +589,7 @@ Namespace C1.Win.C1FlexGrid
         End Function
 
         Public Function GetCellCheck(row As Integer, col As Integer) As CheckEnum
-            Return CType(GetCell(row, col).Check, CheckEnum)
+            Return CType(If(GetCell(row, col, False)?.Check, 0), CheckEnum)
         End Function
 
         Public Sub SetCellCheck(row As Integer, col As Integer, value As CheckEnum)
@@ -1231,7 +1229,7 @@ Namespace C1.Win.C1FlexGrid
                 ElseIf e.Button = MouseButtons.Left OrElse Not RowList(hit.Row).Selected Then
                     SetSel(hit.Row, hit.Column, hit.Row, hit.Column)
                 End If
-                If e.Button = MouseButtons.Left AndAlso mRow = hit.Row AndAlso mCol = hit.Column AndAlso mEditable = EditableSettings.flexEDKbdMouse Then
+                If e.Button = MouseButtons.Left AndAlso mRow = hit.Row AndAlso mCol = hit.Column AndAlso MouseEdits Then
                     Dim cd = GetCell(hit.Row, hit.Column, False)
                     If (cd IsNot Nothing AndAlso cd.Check > 0) OrElse wasCurrent Then StartEditing(hit.Row, hit.Column)
                 End If
@@ -1276,7 +1274,7 @@ Namespace C1.Win.C1FlexGrid
 
         Protected Overrides Sub OnDoubleClick(e As EventArgs)
             MyBase.OnDoubleClick(e)
-            If mEditor Is Nothing AndAlso mEditable = EditableSettings.flexEDKbdMouse Then StartEditing()
+            If mEditor Is Nothing AndAlso MouseEdits Then StartEditing()
         End Sub
 
         ''' <summary>Scrolls three rows a notch, unless a handler of MouseWheel scrolled already.</summary>
@@ -1402,6 +1400,13 @@ Namespace C1.Win.C1FlexGrid
             Set(value As Integer)
                 If mEditor Is EditList Then EditList.SelectedIndex = value
             End Set
+        End Property
+
+        ''' <summary>Editing by mouse: any editable setting but keyboard-only (1); VB6 code sets True (-1).</summary>
+        Private ReadOnly Property MouseEdits As Boolean
+            Get
+                Return mEditable <> EditableSettings.flexEDNone AndAlso CInt(mEditable) <> 1
+            End Get
         End Property
 
         Private Function CanEdit(r As Integer, c As Integer) As Boolean
