@@ -238,7 +238,7 @@ Namespace C1.Win.C1FlexGrid
             Rows = 50 : Cols = 10
         End Sub
 
-#Region "Designer and appearance settings with no effect here"
+#Region "Settings (TreeColor to DrawMode, AutoResize, GridLines and the Allow...Selection pair are kept, not used)"
         Public Property GridColor As Color = SystemColors.ControlDark
         Public Property GridColorFixed As Color = SystemColors.ControlDark
         Public Property BackColorFixed As Color = SystemColors.Control
@@ -608,6 +608,7 @@ Namespace C1.Win.C1FlexGrid
         ''' <summary>The tab- and line-separated text of the selection; setting it fills the selection.</summary>
         Public Property Clip As String
             Get
+                If mRow < 0 OrElse mCol < 0 Then Return ""
                 Dim sb As New Text.StringBuilder
                 For r = Math.Min(mRow, mRowSel) To Math.Max(mRow, mRowSel)
                     If sb.Length > 0 Then sb.Append(vbCr)
@@ -619,6 +620,7 @@ Namespace C1.Win.C1FlexGrid
                 Return sb.ToString
             End Get
             Set(value As String)
+                If mRow < 0 OrElse mCol < 0 Then Return
                 Dim lines = If(value, "").Replace(vbCrLf, vbCr).Replace(vbLf, vbCr).TrimEnd(ControlChars.Cr).Split(ControlChars.Cr)
                 Dim r0 = Math.Min(mRow, mRowSel), c0 = Math.Min(mCol, mColSel)
                 For i = 0 To Math.Min(lines.Length, Math.Max(mRow, mRowSel) - r0 + 1) - 1
