@@ -57,7 +57,7 @@ Public Class AFTBarSubItem
             Me.Owner = Owner
         End Sub
         Public Sub Add(ByVal Item As BarItem)
-            Owner.AddItem(Item)
+            Owner.LinksPersistInfo.Add(New LinkPersistInfo(Item))
         End Sub
     End Class
     Public ReadOnly Property CommandLinks As Commands

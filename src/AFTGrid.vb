@@ -54,7 +54,7 @@ Public Class AFTGrid
         Invalidate()
     End Sub
     Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
-        Dim h As HitTestInfo = HitTest(e.X, e.Y)
+        Dim h As HitTestInfo = HitTest(e.Location)
         MouseDownRow = h.Row
         MouseDownCol = h.Column
         MyBase.OnMouseDown(e)
