@@ -18,18 +18,18 @@ Partial Module ComponentData
         If JctIndex > UBound(JctObj) Then Exit Sub
         If JctObj(JctIndex) Is Nothing Then Exit Sub
         Dim JctType, JctTypeIndex, CreatedJunctions0, PipeIndex, PipeElem As Integer
-        Dim GoObj As RENVEVIAView_Junction = JctObj(JctIndex).GoJunction
+        Dim GoObj As AFTView_Junction = JctObj(JctIndex).GoJunction
         ' Any exception while detaching from the diagram is ignored, so the array removal below
         ' still runs.
         Try
             If RemoveGoJunction = True Then
                 ' Only this node's end of each pipe is cleared; the pipe itself is not removed
                 ' from the document here.
-                For Each tLink As RENVEVIAView_Pipe In GoObj.DestinationLinks
+                For Each tLink As AFTView_Pipe In GoObj.DestinationLinks
                     GoObj.Port.RemoveLink(tLink)
                     tLink.FromPort = Nothing
                 Next
-                For Each tLink As RENVEVIAView_Pipe In GoObj.SourceLinks
+                For Each tLink As AFTView_Pipe In GoObj.SourceLinks
                     GoObj.Port.RemoveLink(tLink)
                     tLink.ToPort = Nothing
                 Next
@@ -37,7 +37,7 @@ Partial Module ComponentData
                 If GoObj.Document IsNot Nothing Then
                     ' The label is a separate document object and is removed before the node. The
                     ' Document check skips both when the node is not in a document.
-                    GoObj.Document.Remove(GoObj.RENVEVIALabel)
+                    GoObj.Document.Remove(GoObj.AFTLabel)
                     GoObj.Document.Remove(GoObj)
                 End If
                 ' The image is disposed whether or not the node was in a document.
@@ -504,7 +504,7 @@ Partial Module ComponentData
             For JctCnt = 1 To MaxJctIndex
                 If JctObj(JctCnt).GoJunction IsNot Nothing Then
                     If JctObj(JctCnt).GoJunction.Document IsNot Nothing Then
-                        JctObj(JctCnt).GoJunction.Document.Remove(JctObj(JctCnt).GoJunction.RENVEVIALabel)
+                        JctObj(JctCnt).GoJunction.Document.Remove(JctObj(JctCnt).GoJunction.AFTLabel)
                         JctObj(JctCnt).GoJunction.Document.Remove(JctObj(JctCnt).GoJunction)
                     End If
                     JctObj(JctCnt).GoJunction.Image.Image.Dispose()

@@ -494,7 +494,7 @@ Partial Module Dialog_Mod
         ' model marked as changed.
         ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
         If Not ErrorTrap Then On Error GoTo 0
-        FORMWorkspace.DiagramWS.RENVEVIAClear()
+        FORMWorkspace.DiagramWS.AFTClear()
 
         ' The recovery choice is made before OpenBuildFile. Per the prompt, Yes renames the
         ' current file and opens the recovery file, and No deletes the recovery file.

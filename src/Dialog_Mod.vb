@@ -53,7 +53,7 @@ Partial Friend Module Dialog_Mod
     Friend Sub SaveOutputPDFFile(ByVal FileName As String)
         'Saves PDF - used in Tables and Model Debugging 
         Dim PrintDialog As New Print_Form
-        Dim PrintDoc As New RENVEVIADiagram
+        Dim PrintDoc As New AFTDiagram
         Dim PrintVar As New PrintFormatProps
         Dim LocalFont As Single
 
@@ -61,8 +61,8 @@ Partial Friend Module Dialog_Mod
         LocalFont = 10.0#
         FORMOutput.SetupPrintFormatting()
 
-        PrintDoc.RENVEVIACustomPagePrinting = True
-        PrintDoc.RENVEVIACustomPrintSectionNewPage = PrintVar.PrintSectionNewPage
+        PrintDoc.AFTCustomPagePrinting = True
+        PrintDoc.AFTCustomPrintSectionNewPage = PrintVar.PrintSectionNewPage
         If PrintVar.PrintModelDataExtra Then
             Dim PrintVarInput As New PrintFormatProps
             PrintVarInput = FORMInput.PrintFormat
@@ -79,13 +79,13 @@ Partial Friend Module Dialog_Mod
         PrintDoc.Document.Add(aGoText)
         ' Slot 3 of PrintPageConfigs holds the settings used here. It is stored back afterwards,
         ' so this file name and PDF export persist for the next use.
-        PrintDoc.RENVEVIAPageConfiguration = Printer_Mod.PrintPageConfigs(3).Clone
-        PrintDoc.RENVEVIAPageConfiguration.Filename = FileName
-        PrintDoc.RENVEVIAPageConfiguration.ExportAs = ExportEnum.pdf 'Change to enumerateion which represent the type to be exported as
+        PrintDoc.AFTPageConfiguration = Printer_Mod.PrintPageConfigs(3).Clone
+        PrintDoc.AFTPageConfiguration.Filename = FileName
+        PrintDoc.AFTPageConfiguration.ExportAs = ExportEnum.pdf 'Change to enumerateion which represent the type to be exported as
         PrintDoc.Print()
         PrintDialog.Dispose()
         PrintDoc.Dispose()
-        Printer_Mod.PrintPageConfigs(3) = PrintDoc.RENVEVIAPageConfiguration.Clone
+        Printer_Mod.PrintPageConfigs(3) = PrintDoc.AFTPageConfiguration.Clone
     End Sub
 
 #End Region

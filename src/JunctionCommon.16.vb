@@ -70,7 +70,7 @@ Partial Class JunctionCommon
 
         If ExistingLabel Then
 
-            GoJunction.RENVEVIALabel.SCLabelColor = ComponentData.WorkspacePref.ClosedJctColor
+            GoJunction.AFTLabel.SCLabelColor = ComponentData.WorkspacePref.ClosedJctColor
 			
 			'"X" selected from Closed Notation list of WS Options/Preferences
 			'mvarspecialcondition is set in solution procedures, not here
@@ -79,36 +79,36 @@ Partial Class JunctionCommon
                 ' This value must be set first because the transient, goal seek and flow symbols
                 ' below are appended to it.
                 If mvarSpecialCondition > 0 Then
-                    GoJunction.RENVEVIALabel.SCLabelText = ComponentData.WorkspacePref.ClosedJctSymbol.ToString.Trim
+                    GoJunction.AFTLabel.SCLabelText = ComponentData.WorkspacePref.ClosedJctSymbol.ToString.Trim
                 Else
-                    GoJunction.RENVEVIALabel.SCLabelText = " "
+                    GoJunction.AFTLabel.SCLabelText = " "
                 End If
             Else
-                GoJunction.RENVEVIALabel.SCLabelText = " " 'this is where use closed symbols is turned off when that global is turned off
+                GoJunction.AFTLabel.SCLabelText = " " 'this is where use closed symbols is turned off when that global is turned off
             End If
 
 			'Put a "T" next to each junction that has transient data, based on preferences
 			If (GlobalDeclarations.FORMMDI.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeTransientXTS Or GlobalDeclarations.FORMMDI.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH) And TransientDataExists() Then
                 If TransientSpecialCondition = 1 Then '0=none, 1="T" symbol, 2=inf pipe symbol
-                    GoJunction.RENVEVIALabel.SCLabelText = GoJunction.RENVEVIALabel.SCLabelText & ComponentData.WorkspacePref.TransientSpecialConditionSymbol.ToString.Trim
+                    GoJunction.AFTLabel.SCLabelText = GoJunction.AFTLabel.SCLabelText & ComponentData.WorkspacePref.TransientSpecialConditionSymbol.ToString.Trim
                 Else
-                    GoJunction.RENVEVIALabel.SCLabelText = GoJunction.RENVEVIALabel.SCLabelText & ComponentData.WorkspacePref.TransientExistsSymbol.ToString.Trim
+                    GoJunction.AFTLabel.SCLabelText = GoJunction.AFTLabel.SCLabelText & ComponentData.WorkspacePref.TransientExistsSymbol.ToString.Trim
                 End If
             End If
 			
 			'Put a "G" next to each junction that has been selected as a Goal Seek variable
             If ComponentData.WorkspacePref.GSCVariable <> " " And IsGSCVariable And GlobalDeclarations.FORMMDI.gscAccess = GlobalDeclarations.gscAccessEnum.gscAccessUse Then
-                GoJunction.RENVEVIALabel.SCLabelText = GoJunction.RENVEVIALabel.SCLabelText & ComponentData.WorkspacePref.GSCVariable.ToString.Trim
+                GoJunction.AFTLabel.SCLabelText = GoJunction.AFTLabel.SCLabelText & ComponentData.WorkspacePref.GSCVariable.ToString.Trim
             End If
 
 			'Put a "C" next to each junction that has been selected as a Goal Seek Goal
             If ComponentData.WorkspacePref.GSCGoal <> " " And IsGSCGoal And GlobalDeclarations.FORMMDI.gscAccess = GlobalDeclarations.gscAccessEnum.gscAccessUse Then
-                GoJunction.RENVEVIALabel.SCLabelText = GoJunction.RENVEVIALabel.SCLabelText & ComponentData.WorkspacePref.GSCGoal.ToString.Trim
+                GoJunction.AFTLabel.SCLabelText = GoJunction.AFTLabel.SCLabelText & ComponentData.WorkspacePref.GSCGoal.ToString.Trim
             End If
 
             ' The infinite pipe symbol is used only for the WH transient type, not XTS.
             If GlobalDeclarations.FORMMDI.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH And TransientSpecialCondition = 2 Then
-				GoJunction.RENVEVIALabel.SCLabelText = GoJunction.RENVEVIALabel.SCLabelText & ComponentData.WorkspacePref.InfinitePipeSpecialConditionSymbol.ToString.Trim
+				GoJunction.AFTLabel.SCLabelText = GoJunction.AFTLabel.SCLabelText & ComponentData.WorkspacePref.InfinitePipeSpecialConditionSymbol.ToString.Trim
 			End If
 
 			'append an arrow indicating an inflow or an outflow
@@ -116,28 +116,28 @@ Partial Class JunctionCommon
                 ' mvarInternalType is declared as Object, so BoundaryFlow is resolved at run time;
                 ' zero flow adds no arrow.
                 If mvarInternalType.BoundaryFlow > 0 Then
-                    GoJunction.RENVEVIALabel.SCLabelText &= ComponentData.WorkspacePref.InflowSymbol
+                    GoJunction.AFTLabel.SCLabelText &= ComponentData.WorkspacePref.InflowSymbol
                 ElseIf mvarInternalType.BoundaryFlow < 0 Then
-                    GoJunction.RENVEVIALabel.SCLabelText &= ComponentData.WorkspacePref.OutflowSymbol
+                    GoJunction.AFTLabel.SCLabelText &= ComponentData.WorkspacePref.OutflowSymbol
                 End If
             End If
         Else
-            GoJunction.RENVEVIALabel.SCLabelText = " " 'Set closed label symbol to blank.
+            GoJunction.AFTLabel.SCLabelText = " " 'Set closed label symbol to blank.
         End If
 
         ' LabelX and LabelY are offsets from the icon's top-left corner.
-        GoJunction.RENVEVIALabel.Left = LabelX + GoJunction.Image.Left
-		GoJunction.RENVEVIALabel.Top = LabelY + GoJunction.Image.Top
+        GoJunction.AFTLabel.Left = LabelX + GoJunction.Image.Left
+		GoJunction.AFTLabel.Top = LabelY + GoJunction.Image.Top
 		
 		If FORMMenus.tb_View_ShowObjectStatus.Pressed And Not Defined Then
-            GoJunction.RENVEVIALabel.TextColor = ComponentData.WorkspacePref.UndefinedColor
+            GoJunction.AFTLabel.TextColor = ComponentData.WorkspacePref.UndefinedColor
         Else
-            GoJunction.RENVEVIALabel.TextColor = ComponentData.WorkspacePref.JctLabelColor
+            GoJunction.AFTLabel.TextColor = ComponentData.WorkspacePref.JctLabelColor
         End If
         If WSLabelFont Is Nothing Then
-            GoJunction.RENVEVIALabel.Font = ComponentData.WorkspacePref.WkspFont
+            GoJunction.AFTLabel.Font = ComponentData.WorkspacePref.WkspFont
         Else
-            GoJunction.RENVEVIALabel.Font = WSLabelFont
+            GoJunction.AFTLabel.Font = WSLabelFont
         End If
 		
 		' Realignment is skipped when the label has a stored location or the caller wants text
@@ -145,24 +145,24 @@ Partial Class JunctionCommon
 		If WSLabelDefaultLocation And UpdateLocation Then
 			Select Case ComponentData.WorkspacePref.JctLabelLoc
 				Case 0
-                    GoJunction.RENVEVIAAlignLabel(RENVEVIADiagramAlign.TopCenter)
+                    GoJunction.AFTAlignLabel(AFTDiagramAlign.TopCenter)
 				Case 1
-                    GoJunction.RENVEVIAAlignLabel(RENVEVIADiagramAlign.TopRight)
+                    GoJunction.AFTAlignLabel(AFTDiagramAlign.TopRight)
 				Case 2
-                    GoJunction.RENVEVIAAlignLabel(RENVEVIADiagramAlign.Right)
+                    GoJunction.AFTAlignLabel(AFTDiagramAlign.Right)
 				Case 3
-                    GoJunction.RENVEVIAAlignLabel(RENVEVIADiagramAlign.BottomRight)
+                    GoJunction.AFTAlignLabel(AFTDiagramAlign.BottomRight)
 				Case 4
-                    GoJunction.RENVEVIAAlignLabel(RENVEVIADiagramAlign.BottomCenter)
+                    GoJunction.AFTAlignLabel(AFTDiagramAlign.BottomCenter)
 				Case 5
-                    GoJunction.RENVEVIAAlignLabel(RENVEVIADiagramAlign.BottomLeft)
+                    GoJunction.AFTAlignLabel(AFTDiagramAlign.BottomLeft)
 				Case 6
-                    GoJunction.RENVEVIAAlignLabel(RENVEVIADiagramAlign.Left)
+                    GoJunction.AFTAlignLabel(AFTDiagramAlign.Left)
 				Case 7
-                    GoJunction.RENVEVIAAlignLabel(RENVEVIADiagramAlign.TopLeft)
+                    GoJunction.AFTAlignLabel(AFTDiagramAlign.TopLeft)
 			End Select			
 		End If
-        GoJunction.RENVEVIALabel.InvalidateViews()
+        GoJunction.AFTLabel.InvalidateViews()
     End Sub
 
     Public Sub UpdateJctImageSize()
@@ -489,7 +489,7 @@ Partial Class JunctionCommon
         Dim PipeCnt As Integer
         Dim PipeIndex As Integer
         Dim JctRadius As Single
-        Dim ThisPipe As RENVEVIAView_Pipe
+        Dim ThisPipe As AFTView_Pipe
 
         JctRadius = GoJunction.Image.Width / 2
 
@@ -549,13 +549,13 @@ Partial Class JunctionCommon
         objColl = FORMWorkspace.DiagramWS.PickObjectsInRectangle(True, True, GoJunction.Image.Bounds, GoPickInRectangleStyle.AnyContained, Nothing, 100)
 
         For Each obj In objColl
-            If TypeOf obj Is RENVEVIAView_Pipe Then
-                ThisPipe = CType(obj, RENVEVIAView_Pipe)
-                PipeIndex = ThisPipe.RENVEVIAPipe.PipeIndex
+            If TypeOf obj Is AFTView_Pipe Then
+                ThisPipe = CType(obj, AFTView_Pipe)
+                PipeIndex = ThisPipe.AFTPipe.PipeIndex
                 ' A view pipe without a stored index is looked up by its number; if neither gives
                 ' an index, the pipe is ignored.
                 If PipeIndex = 0 Then
-                    PipeIndex = PipeIndexFromTag(ThisPipe.RENVEVIAPipe.Number)
+                    PipeIndex = PipeIndexFromTag(ThisPipe.AFTPipe.Number)
                 End If
                 If PipeIndex = 0 Then
                     Continue For
@@ -617,10 +617,10 @@ LinkPipes:
                 ' ContainsLink prevents a second link when this runs again for a pipe already
                 ' linked.
                 If Not GoJunction.Port.ContainsLink(ThisPipe) Then GoJunction.Port.AddDestinationLink(ThisPipe)
-                ThisPipe.RENVEVIASnapToGrid(FORMWorkspace.DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
+                ThisPipe.AFTSnapToGrid(FORMWorkspace.DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
             ElseIf PipeGroup > 0 Then
                 If Not GoJunction.Port.ContainsLink(ThisPipe) Then GoJunction.Port.AddSourceLink(ThisPipe)
-                ThisPipe.RENVEVIASnapToGrid(FORMWorkspace.DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
+                ThisPipe.AFTSnapToGrid(FORMWorkspace.DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
             End If
         Next Loop1
     End Function

@@ -4,7 +4,7 @@ Option Explicit On
 Partial Friend Class Pipe_Cls
 
 
-    Private mGoPipe As New RENVEVIAView_Pipe("")
+    Private mGoPipe As New AFTView_Pipe("")
 
     '-----------------------
     'other options may be used in converter

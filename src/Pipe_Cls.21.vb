@@ -9,7 +9,7 @@ Partial Friend Class Pipe_Cls
     'Pipe object variables
     Friend Sub UpdateLabel(Optional ByRef UpdateLocation As Boolean = True)
         'Routine to place the pipe data in the label
-        Dim pipelabel As RENVEVIADiagramLabel
+        Dim pipelabel As AFTDiagramLabel
         Dim sinAng As Single
         Dim cosAng As Single
         Dim pipelen As Single
@@ -38,7 +38,7 @@ Partial Friend Class Pipe_Cls
         Dim PointTextSelectedLocation As Integer
         Dim ColorMapEvalString As String
 
-        pipelabel = GoPipe.RENVEVIALabel
+        pipelabel = GoPipe.AFTLabel
 
         LabelPad = 4 ' label pad is 4 twips on each side of diagram
 
@@ -156,7 +156,7 @@ Partial Friend Class Pipe_Cls
             ' The text is assigned before Width and Height are read below, so placement uses the
             ' size of the new text.
             pipelabel.Text = LabelStr
-            GoPipe.RENVEVIALabel = pipelabel
+            GoPipe.AFTLabel = pipelabel
 
             'use new code to place the label really accurately
             If WSLabelDefaultLocation Then
@@ -245,7 +245,7 @@ Partial Friend Class Pipe_Cls
             End If
 
             pipelabel.Text = LabelStr
-            GoPipe.RENVEVIALabel = pipelabel
+            GoPipe.AFTLabel = pipelabel
 
             'use new code to place the label really accurately
             If WSLabelDefaultLocation Then
@@ -323,7 +323,7 @@ Partial Friend Class Pipe_Cls
                 LabelStr &= GetSizeSchedText(True, ShowID, ShowArea)
             End If
             pipelabel.Text = LabelStr
-            GoPipe.RENVEVIALabel = pipelabel
+            GoPipe.AFTLabel = pipelabel
 
             'use new code to place the label really accurately
             If WSLabelDefaultLocation Then
@@ -377,7 +377,7 @@ Partial Friend Class Pipe_Cls
                 LabelStr &= GetSizeSchedText(True, ShowID, ShowArea)
             End If
             pipelabel.Text = LabelStr
-            GoPipe.RENVEVIALabel = pipelabel
+            GoPipe.AFTLabel = pipelabel
 
             'use new code to place the label really accurately
             If WSLabelDefaultLocation Then
@@ -486,7 +486,7 @@ Partial Friend Class Pipe_Cls
                 ' A symbol equal to a single space is not appended. The GSC symbols also need
                 ' use-level GSC access.
                 If WorkspacePref.GSCVariable <> " " And IsGSCVariable And FORMMDI.gscAccess = gscAccessEnum.gscAccessUse Then
-                    GoPipe.RENVEVIALabel.SCLabelText &= WorkspacePref.GSCVariable.ToString.Trim
+                    GoPipe.AFTLabel.SCLabelText &= WorkspacePref.GSCVariable.ToString.Trim
                 End If
                 If WorkspacePref.GSCGoal <> " " And IsGSCGoal And FORMMDI.gscAccess = gscAccessEnum.gscAccessUse Then
                     GoPipe.Label.SCLabelText &= WorkspacePref.GSCGoal.ToString.Trim
@@ -502,7 +502,7 @@ Partial Friend Class Pipe_Cls
                 End If
             End If
         Else
-            GoPipe.RENVEVIALabel.SCLabelText = ""
+            GoPipe.AFTLabel.SCLabelText = ""
         End If
 
         ' Views are redrawn so the new text, colour and position show at once.
@@ -568,9 +568,9 @@ Partial Friend Class Pipe_Cls
                 pickEnumUp = PickedObjects.GetEnumerator
                 While pickEnumUp.MoveNext
                     JctShape = pickEnumUp.Current
-                    If TypeOf JctShape Is RENVEVIAView_Junction Then
-                        If CType(JctShape, RENVEVIAView_Junction).Image.Bounds.Contains(PointStart) Then
-                            UpJctTagClicked = CType(JctShape, RENVEVIAView_Junction).RENVEVIAJunction.Number
+                    If TypeOf JctShape Is AFTView_Junction Then
+                        If CType(JctShape, AFTView_Junction).Image.Bounds.Contains(PointStart) Then
+                            UpJctTagClicked = CType(JctShape, AFTView_Junction).AFTJunction.Number
                             Exit While
                         End If
                     End If
@@ -675,9 +675,9 @@ Partial Friend Class Pipe_Cls
                 pickEnumDown = PickedObjects.GetEnumerator
                 While pickEnumDown.MoveNext
                     JctShape = pickEnumDown.Current
-                    If TypeOf JctShape Is RENVEVIAView_Junction Then
-                        If CType(JctShape, RENVEVIAView_Junction).Image.Bounds.Contains(PointEnd) Then
-                            DownJctTagClicked = CType(JctShape, RENVEVIAView_Junction).RENVEVIAJunction.Number
+                    If TypeOf JctShape Is AFTView_Junction Then
+                        If CType(JctShape, AFTView_Junction).Image.Bounds.Contains(PointEnd) Then
+                            DownJctTagClicked = CType(JctShape, AFTView_Junction).AFTJunction.Number
                             Exit While
                         End If
                     End If

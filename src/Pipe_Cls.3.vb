@@ -97,7 +97,7 @@ Partial Friend Class Pipe_Cls
 #End Region
 
 
-    Friend ReadOnly Property GoPipe() As RENVEVIAView_Pipe
+    Friend ReadOnly Property GoPipe() As AFTView_Pipe
         Get
             Return mGoPipe
         End Get
@@ -182,7 +182,7 @@ Partial Friend Class Pipe_Cls
 
             CType(mGoPipe.RealLink, Northwoods.Go.GoObject).Movable = Not Value
             CType(mGoPipe.RealLink, Northwoods.Go.GoObject).Resizable = Not Value
-            CType(mGoPipe.RENVEVIALabel, Northwoods.Go.GoObject).Movable = Not Value
+            CType(mGoPipe.AFTLabel, Northwoods.Go.GoObject).Movable = Not Value
         End Set
     End Property
 
@@ -201,14 +201,14 @@ Partial Friend Class Pipe_Cls
     Friend Property LabelX() As Single
             Get
                 Try
-                    Return CType(GoPipe.RENVEVIALabel, Northwoods.Go.GoObject).Left
+                    Return CType(GoPipe.AFTLabel, Northwoods.Go.GoObject).Left
                 Catch ex As Exception
                     Return 0
                 End Try
             End Get
             Set(ByVal Value As Single)
                 Try
-                    CType(GoPipe.RENVEVIALabel, Northwoods.Go.GoObject).Left = Value
+                    CType(GoPipe.AFTLabel, Northwoods.Go.GoObject).Left = Value
                 Catch ex As Exception
                 End Try
             End Set
@@ -219,10 +219,10 @@ Partial Friend Class Pipe_Cls
     ''' </summary>
     Friend Property LabelY() As Single
         Get
-            Return CType(GoPipe.RENVEVIALabel, Northwoods.Go.GoObject).Top
+            Return CType(GoPipe.AFTLabel, Northwoods.Go.GoObject).Top
         End Get
         Set(ByVal Value As Single)
-            CType(GoPipe.RENVEVIALabel, Northwoods.Go.GoObject).Top = Value
+            CType(GoPipe.AFTLabel, Northwoods.Go.GoObject).Top = Value
         End Set
     End Property
 
@@ -271,10 +271,10 @@ Partial Friend Class Pipe_Cls
 
     Friend Property LabelText() As String
         Get
-            Return mGoPipe.RENVEVIALabel.Text
+            Return mGoPipe.AFTLabel.Text
         End Get
         Set(ByVal Value As String)
-            mGoPipe.RENVEVIALabel.Text = Value
+            mGoPipe.AFTLabel.Text = Value
         End Set
     End Property
 

@@ -113,8 +113,8 @@ Partial Friend Class Scenario
                 JctObj(NewJctIndex).Number = NewJctNum
                 LoadAndSetupJctIcon(NewJctIndex, FORMWorkspace.DiagramWS, True, 0, 0)
                 SetupObjectLabel(JctObj(NewJctIndex).GoJunction)
-                JctObj(NewJctIndex).GoJunction.RENVEVIALabel.Text = JctObj(NewJctIndex).LabelText
-                JctObj(NewJctIndex).GoJunction.RENVEVIAAlignLabel(RENVEVIADiagramAlign.TopCenter)
+                JctObj(NewJctIndex).GoJunction.AFTLabel.Text = JctObj(NewJctIndex).LabelText
+                JctObj(NewJctIndex).GoJunction.AFTAlignLabel(AFTDiagramAlign.TopCenter)
                 JctObj(NewJctIndex).UpdateJctLabel(True)
                 ' The old junction is morphed into a freshly created junction with a new number.
                 FORMWorkspace.MorphJunction(JctObj(OldJctIndex), JctObj(NewJctIndex))

@@ -376,7 +376,7 @@ Partial Friend Class VisualReport_Form
 
     End Sub
 
-    Private Sub vw_DragDrop1(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub vw_DragDrop1(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles DiagramVR.DragDrop
 
         ' The selection is cleared before the text locations are stored.
         DiagramVR.Selection.Clear()
@@ -384,11 +384,11 @@ Partial Friend Class VisualReport_Form
         StoreTextLocations()
     End Sub
 
-    Private Sub vw_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub vw_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles DiagramVR.DragOver
 
     End Sub
 
-    Private Sub vw_MouseUp1(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub vw_MouseUp1(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DiagramVR.MouseUp
 
         ' The middle button only restores the default tool; the rest of the mouse-up handling is
         ' skipped.
@@ -512,7 +512,7 @@ Partial Friend Class VisualReport_Form
 
     End Sub
 
-    Private Sub vw_ObjectGotSelection(ByVal sender As Object, ByVal e As Northwoods.Go.GoSelectionEventArgs)
+    Private Sub vw_ObjectGotSelection(ByVal sender As Object, ByVal e As Northwoods.Go.GoSelectionEventArgs) Handles DiagramVR.ObjectGotSelection
 
         Select Case True
             ' Only text, annotations, annotation lines and legends may stay selected. Anything

@@ -10,7 +10,7 @@ Imports System.Windows
 Partial Friend Class VisualReport_Form
     Inherits System.Windows.Forms.Form
 
-    Private Sub DiagramVR_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub DiagramVR_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DiagramVR.MouseDown
 
         ' Stored for the drag-direction test in MouseMove.
         StartPoint = DiagramVR.LastInput.DocPoint
@@ -26,7 +26,7 @@ Partial Friend Class VisualReport_Form
 
             ' A middle press hands the drag to the pan tool, and MouseMove ignores middle-button
             ' moves.
-            DiagramVR.Tool = New RENVEVIAPan(DiagramVR)
+            DiagramVR.Tool = New AFTPan(DiagramVR)
 
         Else
 
@@ -40,7 +40,7 @@ Partial Friend Class VisualReport_Form
                         ' rubber-band selecting.
                         DiagramVR.AllowSelect = False
 
-                        GoCurrentAnnotation = New RENVEVIAView_Annotation
+                        GoCurrentAnnotation = New AFTView_Annotation
                         GoCurrentAnnotation.Position = DiagramVR.LastInput.DocPoint
                         ' Starts at 1x1 and is grown by MouseMove while the button is held.
                         GoCurrentAnnotation.Size = New SizeF(1, 1)
@@ -57,11 +57,11 @@ Partial Friend Class VisualReport_Form
 
                         ' The first Case whose type test matches wins.
                         Select Case True
-                            Case TypeOf goo Is RENVEVIADiagramLabel, TypeOf goo Is RENVEVIADiagramPipeRealLink
+                            Case TypeOf goo Is AFTDiagramLabel, TypeOf goo Is AFTDiagramPipeRealLink
 
                                 goparent = goo.Parent
 
-                                If TypeOf goo Is RENVEVIADiagramLabel Then
+                                If TypeOf goo Is AFTDiagramLabel Then
 
                                     ' The label is selected and moved by zero distance. Any
                                     ' exception is swallowed so the click still completes.
@@ -73,12 +73,12 @@ Partial Friend Class VisualReport_Form
 
                                 End If
 
-                            Case TypeOf goo Is RENVEVIADiagramImage, TypeOf goo Is RENVEVIAView_Pipe, TypeOf goo Is RENVEVIAView_Annotation, TypeOf goo Is RENVEVIADiagramAnnotationLine
+                            Case TypeOf goo Is AFTDiagramImage, TypeOf goo Is AFTView_Pipe, TypeOf goo Is AFTView_Annotation, TypeOf goo Is AFTDiagramAnnotationLine
                                 goparent = goo
 
-                            Case TypeOf goo Is RENVEVIAView_Junction
+                            Case TypeOf goo Is AFTView_Junction
                                 ' A junction is selected through its image.
-                                goparent = CType(goo, RENVEVIAView_Junction).Image
+                                goparent = CType(goo, AFTView_Junction).Image
 
                             Case Else
                                 ' Other objects are only redrawn; goparent stays Nothing, so
@@ -144,7 +144,7 @@ Partial Friend Class VisualReport_Form
 
     End Sub
 
-    Private Sub DiagramVR_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DiagramVR_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles DiagramVR.MouseHover
         SetCursor()
     End Sub
     Public Sub SetCursor()
@@ -154,7 +154,7 @@ Partial Friend Class VisualReport_Form
         End If
     End Sub
 
-    Private Sub DiagramVR_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DiagramVR_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles DiagramVR.MouseLeave
 
         SetCursor()
 
@@ -166,13 +166,13 @@ Partial Friend Class VisualReport_Form
 
     End Sub
 
-    Private Sub DiagramVR_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DiagramVR_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles DiagramVR.MouseEnter
 
         SetCursor()
 
     End Sub
 
-    Private Sub DiagramVR_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub DiagramVR_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DiagramVR.MouseMove
 
         ' Middle-button moves belong to the pan tool.
         If e.Button = MouseButtons.Middle Then Exit Sub
@@ -224,7 +224,7 @@ Partial Friend Class VisualReport_Form
     End Sub
 
 
-    Private Sub DiagramVR_ObjectDoubleClicked(ByVal sender As Object, ByVal e As GoObjectEventArgs)
+    Private Sub DiagramVR_ObjectDoubleClicked(ByVal sender As Object, ByVal e As GoObjectEventArgs) Handles DiagramVR.ObjectDoubleClicked
 
         StoreTextLocations()
 
@@ -269,7 +269,7 @@ Partial Friend Class VisualReport_Form
             .VRLegendY = PIC_Legend.Top
         End With
     End Sub
-    Private Sub DiagramVR_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub DiagramVR_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DiagramVR.MouseWheel
 
         If DisableMouseWheel Then Exit Sub
         ' Wheel turns made while any button is held are ignored.
@@ -373,8 +373,8 @@ Partial Friend Class VisualReport_Form
     '--- This is for the animation display property forms.
     '---
     Friend Property PipeAnimationControl As VisualReportPipeAnimation_UC
-    Friend Property PipeAnimationColorMapAnnotation As RENVEVIAAnimationColorMapAnnotation
-    Friend Property PipeAnimationTimeAnnotation As RENVEVIAView_Annotation
+    Friend Property PipeAnimationColorMapAnnotation As AFTAnimationColorMapAnnotation
+    Friend Property PipeAnimationTimeAnnotation As AFTView_Annotation
     Friend Property PipeAnimationColors As Color()
     Friend Property PipeAnimationInitialValues As Single()
 
@@ -383,7 +383,7 @@ Partial Friend Class VisualReport_Form
         ' Location and size are set only when the legend is created, so a user's move survives
         ' hide and show.
         If PipeAnimationColorMapAnnotation Is Nothing Then
-            PipeAnimationColorMapAnnotation = New RENVEVIAAnimationColorMapAnnotation
+            PipeAnimationColorMapAnnotation = New AFTAnimationColorMapAnnotation
             With PipeAnimationColorMapAnnotation
                 .Location = New PointF(512, 12)
                 .Movable = True
@@ -419,21 +419,21 @@ Partial Friend Class VisualReport_Form
 
         ' Created once; the caption text is set only here.
         If PipeAnimationTimeAnnotation Is Nothing Then
-            PipeAnimationTimeAnnotation = New RENVEVIAAnimationTimeAnnotation
-            PipeAnimationTimeAnnotation.RENVEVIAAnnotation = New Annotation(PipeAnimationTimeAnnotation)
+            PipeAnimationTimeAnnotation = New AFTAnimationTimeAnnotation
+            PipeAnimationTimeAnnotation.AFTAnnotation = New Annotation(PipeAnimationTimeAnnotation)
 
             With PipeAnimationTimeAnnotation
                 .Location = New PointF(752, 12)
                 .Movable = True
                 .Size = New SizeF(225, 32)
                 .Resizable = False
-                .RENVEVIAAnnotation.TextFont = VisualOutput.LegendFont
-                .RENVEVIAAnnotation.Text = "Time (" & GetCustomDisplayUnit(UnitsTypeEnum.unitMapScaleFactor, "seconds") & "):"
+                .AFTAnnotation.TextFont = VisualOutput.LegendFont
+                .AFTAnnotation.Text = "Time (" & GetCustomDisplayUnit(UnitsTypeEnum.unitMapScaleFactor, "seconds") & "):"
             End With
 
         End If
         ' The font is reapplied on every show so legend font changes take effect.
-        PipeAnimationTimeAnnotation.RENVEVIAAnnotation.TextFont = VisualOutput.LegendFont
+        PipeAnimationTimeAnnotation.AFTAnnotation.TextFont = VisualOutput.LegendFont
         DiagramVR.Document.Add(PipeAnimationTimeAnnotation)
         PipeAnimationTimeAnnotation.Visible = True
         If VisualOutput.VRBackColor.IsEmpty Then
@@ -611,7 +611,7 @@ Partial Friend Class VisualReport_Form
                 If PipeAnimationTimeAnnotation IsNot Nothing Then
                     ' The label shows the time converted to the transient time units.
                     Tback = ConvertValue(TransObjTypeEnum.TransObjTypePipe, PipeAnimationCurrentTime, TransientControl.TimeUnits, TransientControl.TimeStepUnits, -1)
-                    PipeAnimationTimeAnnotation.RENVEVIAAnnotation.Text = "Time (" & GetCustomDisplayUnit(UnitsTypeEnum.unitMapScaleFactor, TransientControl.TimeUnits.Trim) & "): " & Format(Tback, "0.00")
+                    PipeAnimationTimeAnnotation.AFTAnnotation.Text = "Time (" & GetCustomDisplayUnit(UnitsTypeEnum.unitMapScaleFactor, TransientControl.TimeUnits.Trim) & "): " & Format(Tback, "0.00")
                 End If
                 DiagramVR.Invalidate()
                 If PipeAnimationMode = AnimationModeEnum.AnimationModePlay Then

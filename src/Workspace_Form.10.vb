@@ -632,7 +632,7 @@ Partial Friend Class Workspace_Form
 
 #End Region
 
-    Friend Sub vw_ObjectSingleClicked(sender As Object, e As GoObjectEventArgs)
+    Friend Sub vw_ObjectSingleClicked(sender As Object, e As GoObjectEventArgs) Handles DiagramWS.ObjectSingleClicked
 
         ' A click on a diagram image counts as a click on the junction that owns it. Only the
         ' matching current object is replaced, and the others keep their earlier values.

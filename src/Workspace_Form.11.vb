@@ -16,34 +16,34 @@ Partial Class Workspace_Form
                 iter.MoveNext()
                 Select Case True
 
-                    Case TypeOf iter.Current Is RENVEVIAView_Junction
+                    Case TypeOf iter.Current Is AFTView_Junction
                         ' do nothing
 
-                    Case TypeOf iter.Current Is RENVEVIADiagramImage
+                    Case TypeOf iter.Current Is AFTDiagramImage
                         ' do nothing
 
-                    Case TypeOf iter.Current Is RENVEVIAView_Pipe
-                        CType(iter.Current, RENVEVIAView_Pipe).RENVEVIASnapToGrid(DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
+                    Case TypeOf iter.Current Is AFTView_Pipe
+                        CType(iter.Current, AFTView_Pipe).AFTSnapToGrid(DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
 
-                    Case TypeOf iter.Current Is RENVEVIADiagramLabel
+                    Case TypeOf iter.Current Is AFTDiagramLabel
                         ' Labels are taken out of the selection, not moved or edited.
                         NewSelection.Add(iter.Current)
 
-                    Case TypeOf iter.Current Is RENVEVIAView_Annotation
-                        Dim ViewAnnotation As RENVEVIAView_Annotation = CType(iter.Current, RENVEVIAView_Annotation)
+                    Case TypeOf iter.Current Is AFTView_Annotation
+                        Dim ViewAnnotation As AFTView_Annotation = CType(iter.Current, AFTView_Annotation)
 
-                        If ViewAnnotation.RENVEVIAAnnotation.VRObject Is Nothing Then
+                        If ViewAnnotation.AFTAnnotation.VRObject Is Nothing Then
                         Else
-                            ViewAnnotation.RENVEVIAAnnotation.VRObject.Location = ViewAnnotation.Location
-                            ViewAnnotation.RENVEVIAAnnotation.VRObject.Size = ViewAnnotation.Size
+                            ViewAnnotation.AFTAnnotation.VRObject.Location = ViewAnnotation.Location
+                            ViewAnnotation.AFTAnnotation.VRObject.Size = ViewAnnotation.Size
 
                             ' update the line
-                            ViewAnnotation.RENVEVIAAnnotation.VRObject.Line.Size = ViewAnnotation.Line.Size
+                            ViewAnnotation.AFTAnnotation.VRObject.Line.Size = ViewAnnotation.Line.Size
 
                             ' Both end points of the view's line are copied across, not only its
                             ' size.
-                            CType(ViewAnnotation.RENVEVIAAnnotation.VRObject.Line, Northwoods.Go.GoStroke).SetPoints(New PointF() {CType(ViewAnnotation.Line, Northwoods.Go.GoStroke).GetPoint(0), CType(ViewAnnotation.Line, Northwoods.Go.GoStroke).GetPoint(1)})
-                            ViewAnnotation.RENVEVIAAnnotation.VRObject.Line.lockedalign = ViewAnnotation.Line.lockedalign
+                            CType(ViewAnnotation.AFTAnnotation.VRObject.Line, Northwoods.Go.GoStroke).SetPoints(New PointF() {CType(ViewAnnotation.Line, Northwoods.Go.GoStroke).GetPoint(0), CType(ViewAnnotation.Line, Northwoods.Go.GoStroke).GetPoint(1)})
+                            ViewAnnotation.AFTAnnotation.VRObject.Line.lockedalign = ViewAnnotation.Line.lockedalign
                         End If
 
                         ' A note that is not selectable is dropped from the selection together
@@ -54,25 +54,25 @@ Partial Class Workspace_Form
                             NewSelection.Add(ViewAnnotation.Line)
                         End If
 
-                    Case TypeOf iter.Current Is RENVEVIADiagramAnnotationLine
+                    Case TypeOf iter.Current Is AFTDiagramAnnotationLine
                         ' this occurs when we move the associated Annotation
 
-                        Dim ViewAnnotation As RENVEVIAView_Annotation = CType(iter.Current, RENVEVIADiagramAnnotationLine).parentAnnotation
+                        Dim ViewAnnotation As AFTView_Annotation = CType(iter.Current, AFTDiagramAnnotationLine).parentAnnotation
 
                         ' A line whose parent note has no VRObject is skipped, leaving nothing to
                         ' sync.
-                        If ViewAnnotation.RENVEVIAAnnotation.VRObject Is Nothing Then
+                        If ViewAnnotation.AFTAnnotation.VRObject Is Nothing Then
                             Continue For
                         End If
 
                         ' Unlike the note case, only the line's Location and Size are copied here,
                         ' not its end points.
-                        ViewAnnotation.RENVEVIAAnnotation.VRObject.Location = ViewAnnotation.Location
-                        ViewAnnotation.RENVEVIAAnnotation.VRObject.Size = ViewAnnotation.Size
+                        ViewAnnotation.AFTAnnotation.VRObject.Location = ViewAnnotation.Location
+                        ViewAnnotation.AFTAnnotation.VRObject.Size = ViewAnnotation.Size
 
                         ' update the line
-                        ViewAnnotation.RENVEVIAAnnotation.VRObject.Line.Location = ViewAnnotation.Line.Location
-                        ViewAnnotation.RENVEVIAAnnotation.VRObject.Line.Size = ViewAnnotation.Line.Size
+                        ViewAnnotation.AFTAnnotation.VRObject.Line.Location = ViewAnnotation.Line.Location
+                        ViewAnnotation.AFTAnnotation.VRObject.Line.Size = ViewAnnotation.Line.Size
 
                 End Select
 
@@ -82,7 +82,7 @@ Partial Class Workspace_Form
                 DiagramWS.Selection.Remove(item)
             Next
 
-            DiagramWS.RENVEVIARemoveSelectionHandles()
+            DiagramWS.AFTRemoveSelectionHandles()
 
             If UpdateSelections Then
                 SelectionArraysUpdate(DiagramWS, 0)
@@ -98,7 +98,7 @@ Partial Class Workspace_Form
 
     End Sub
 
-    Friend Sub vw_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Friend Sub vw_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles DiagramWS.KeyDown
         ' In prepaste mode every key is ignored, including Ctrl+A and the arrow nudges.
         If WorkspaceMode() = workspaceModeEnum.workspaceModePrepaste Then Exit Sub
 
@@ -129,14 +129,14 @@ Partial Class Workspace_Form
                         WorkspacePref.SnapToGrid = -1
                         SetShowGrid(True, True)
                         SetSnapToState(-1)
-                        If DiagramWS.RENVEVIAPipeDrawStyle = RENVEVIADiagram.RENVEVIAPipeDrawStyleEnum.Isometric Then
-                            DiagramWS.RENVEVIAPipeDrawStyle = RENVEVIADiagram.RENVEVIAPipeDrawStyleEnum.line
+                        If DiagramWS.AFTPipeDrawStyle = AFTDiagram.AFTPipeDrawStyleEnum.Isometric Then
+                            DiagramWS.AFTPipeDrawStyle = AFTDiagram.AFTPipeDrawStyleEnum.line
                             WorkspacePref.PipeDrawMode = PipeDrawModeEnum.Line
-                        ElseIf DiagramWS.RENVEVIAPipeDrawStyle = RENVEVIADiagram.RENVEVIAPipeDrawStyleEnum.Orthogonal Then
-                            DiagramWS.RENVEVIAPipeDrawStyle = RENVEVIADiagram.RENVEVIAPipeDrawStyleEnum.Isometric
+                        ElseIf DiagramWS.AFTPipeDrawStyle = AFTDiagram.AFTPipeDrawStyleEnum.Orthogonal Then
+                            DiagramWS.AFTPipeDrawStyle = AFTDiagram.AFTPipeDrawStyleEnum.Isometric
                             WorkspacePref.PipeDrawMode = PipeDrawModeEnum.Isometric
-                        ElseIf DiagramWS.RENVEVIAPipeDrawStyle = RENVEVIADiagram.RENVEVIAPipeDrawStyleEnum.line Then
-                            DiagramWS.RENVEVIAPipeDrawStyle = RENVEVIADiagram.RENVEVIAPipeDrawStyleEnum.Orthogonal
+                        ElseIf DiagramWS.AFTPipeDrawStyle = AFTDiagram.AFTPipeDrawStyleEnum.line Then
+                            DiagramWS.AFTPipeDrawStyle = AFTDiagram.AFTPipeDrawStyleEnum.Orthogonal
                             WorkspacePref.PipeDrawMode = PipeDrawModeEnum.Orthogonal
                         End If
                         UpdateViewSettings(WorkspacePref, DiagramWS, Nothing, True)
@@ -177,11 +177,11 @@ Partial Class Workspace_Form
                         xip = 1
                 End Select
 
-                Dim ViewAnnotation As RENVEVIAView_Annotation
+                Dim ViewAnnotation As AFTView_Annotation
                 For Each item As Northwoods.Go.GoObject In DiagramWS.Selection
 
-                    If TypeOf item Is RENVEVIAView_Annotation Then
-                        ViewAnnotation = CType(item, RENVEVIAView_Annotation)
+                    If TypeOf item Is AFTView_Annotation Then
+                        ViewAnnotation = CType(item, AFTView_Annotation)
 
                         ' A note is left in place if its position or either end of its line would
                         ' go below zero. For example, a note at X = 0 stays put on a Left press,
@@ -215,10 +215,10 @@ Partial Class Workspace_Form
         End If
     End Sub
 
-    Friend Sub vw_SelectionFinished(sender As Object, e As System.EventArgs)
+    Friend Sub vw_SelectionFinished(sender As Object, e As System.EventArgs) Handles DiagramWS.SelectionFinished
     End Sub
 
-    Friend Sub vw_SelectionMoved(sender As Object, e As System.EventArgs)
+    Friend Sub vw_SelectionMoved(sender As Object, e As System.EventArgs) Handles DiagramWS.SelectionMoved
         ' Closes the undo transaction for the drag under the name "Move Selection". The print area
         ' is then recomputed for the new layout.
         DiagramWS.FinishTransaction("Move Selection")
@@ -364,7 +364,7 @@ Partial Class Workspace_Form
     Friend Sub ClearWorkspaceToolStripMenuItem_Click(sender As Object, e As EventArgs)
         ' The new-file command runs first, then the diagram is cleared.
         CodeBase.FORMMDI.MNU_FileNew()
-        DiagramWS.RENVEVIAClear()
+        DiagramWS.AFTClear()
     End Sub
 
     Friend Sub mnu_AlternateIconsToolStripMenuItem()

@@ -171,7 +171,7 @@ Partial Friend Class Workspace_Form
             ISOPointIndex += direction
         End If
     End Sub
-    Private Sub DiagramWS_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub DiagramWS_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DiagramWS.MouseWheel
 
         If DisableMouseWheel Then Exit Sub
 

@@ -154,7 +154,7 @@ Partial Class Workspace_Form
         FORMMDI.BTN_AlertText_Click(sender, e)
     End Sub
 
-    Private Sub DiagramWS_MouseLeave(sender As Object, e As EventArgs)
+    Private Sub DiagramWS_MouseLeave(sender As Object, e As EventArgs) Handles DiagramWS.MouseLeave
         If FormMagnifier Is Nothing Then
             Exit Sub
         Else
@@ -252,9 +252,9 @@ Partial Class Workspace_Form
     Private Sub LoopThroughWorkspacePipes()
         Dim doc As Northwoods.Go.GoLayerCollectionObjectEnumerator = DiagramWS.Document.GetEnumerator()
         While doc.MoveNext()
-            If TypeOf doc.Current() Is RENVEVIAView_Pipe Then
-                Dim newPipe As RENVEVIAView_Pipe = CType(CType(doc.Current(), GoObject).Copy(), RENVEVIAView_Pipe)
-                Dim linkColor As Color = CType(doc.Current(), RENVEVIAView_Pipe).RENVEVIAPipe.WkspLinkPipeColor
+            If TypeOf doc.Current() Is AFTView_Pipe Then
+                Dim newPipe As AFTView_Pipe = CType(CType(doc.Current(), GoObject).Copy(), AFTView_Pipe)
+                Dim linkColor As Color = CType(doc.Current(), AFTView_Pipe).AFTPipe.WkspLinkPipeColor
                 ' Set default color for all pipes that don't have color maps
                 Dim VRColorMapOptions As Integer = 1 'VR color mapping is option set bit 1
                 ' Default colours apply when bit 1 of the option set is clear, or when the current

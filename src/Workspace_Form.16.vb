@@ -166,7 +166,7 @@ Partial Friend Class Workspace_Form
         LoadPrinterPageSettings()
     End Sub
 
-    Private Sub DiagramWS_Click(sender As Object, e As EventArgs)
+    Private Sub DiagramWS_Click(sender As Object, e As EventArgs) Handles DiagramWS.Click
 
     End Sub
 

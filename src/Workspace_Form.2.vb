@@ -78,7 +78,7 @@ Partial Friend Class Workspace_Form
 
     Friend Property ISOPointIndex As Integer = -1 'used to determine if we are adding a point to an isolation tool (which will set it to the threshold value). -1 if we are not.
 
-    Dim TempJunctions As List(Of RENVEVIAView_Junction) = New List(Of RENVEVIAView_Junction)
+    Dim TempJunctions As List(Of AFTView_Junction) = New List(Of AFTView_Junction)
 
     ''' <summary>
     ''' This starts at form construction time, not at the first pan.

@@ -14,7 +14,7 @@ Partial Friend Class Workspace_Form
 
     'Renamed and modified to have the shape of frmMagniferSize
     ' for Journal entry change it proc name is what is used.
-    Friend Sub MagnifierSize(ByVal SizeLevel As RENVEVIAView_Magnifier_Form.MagnifierSizeEnum)
+    Friend Sub MagnifierSize(ByVal SizeLevel As AFTView_Magnifier_Form.MagnifierSizeEnum)
 
         ' All three checks are cleared first so only the chosen size stays checked; a value
         ' outside the three leaves none checked and the magnifier size unchanged.
@@ -22,14 +22,14 @@ Partial Friend Class Workspace_Form
         FORMMDI.tb_Workspace_Magnifier_EyeSizeMedium.Checked = False
         FORMMDI.tb_Workspace_Magnifier_EyeSizeSmall.Checked = False
         Select Case SizeLevel
-            Case RENVEVIAView_Magnifier_Form.MagnifierSizeEnum.Large
-                FormMagnifier.MagnifierSize = RENVEVIAView_Magnifier_Form.MagnifierSizeEnum.Large
+            Case AFTView_Magnifier_Form.MagnifierSizeEnum.Large
+                FormMagnifier.MagnifierSize = AFTView_Magnifier_Form.MagnifierSizeEnum.Large
                 FORMMDI.tb_Workspace_Magnifier_EyeSizeLarge.Checked = True
-            Case RENVEVIAView_Magnifier_Form.MagnifierSizeEnum.Medium
-                FormMagnifier.MagnifierSize = RENVEVIAView_Magnifier_Form.MagnifierSizeEnum.Medium
+            Case AFTView_Magnifier_Form.MagnifierSizeEnum.Medium
+                FormMagnifier.MagnifierSize = AFTView_Magnifier_Form.MagnifierSizeEnum.Medium
                 FORMMDI.tb_Workspace_Magnifier_EyeSizeMedium.Checked = True
-            Case RENVEVIAView_Magnifier_Form.MagnifierSizeEnum.Small
-                FormMagnifier.MagnifierSize = RENVEVIAView_Magnifier_Form.MagnifierSizeEnum.Small
+            Case AFTView_Magnifier_Form.MagnifierSizeEnum.Small
+                FormMagnifier.MagnifierSize = AFTView_Magnifier_Form.MagnifierSizeEnum.Small
                 FORMMDI.tb_Workspace_Magnifier_EyeSizeSmall.Checked = True
         End Select
 
@@ -55,8 +55,8 @@ Partial Friend Class Workspace_Form
 
     End Sub
 
-    Friend Sub IMG_Junction_DoubleClick(ByVal GoJct As RENVEVIAView_Junction)
-        Dim jct As JunctionCommon = GoJct.RENVEVIAJunction
+    Friend Sub IMG_Junction_DoubleClick(ByVal GoJct As AFTView_Junction)
+        Dim jct As JunctionCommon = GoJct.AFTJunction
         Dim imgIndex As Integer = jct.ImageIndex
 
         ' No specification window opens during the renumber wizard.

@@ -122,7 +122,7 @@ Partial Friend Class Workspace_Form
 		WorkspaceDoubleClickFlag = False
 	End Sub
 
-	Friend Sub vw_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) 'wksp
+	Friend Sub vw_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles DiagramWS.MouseEnter 'wksp
 
 		Call setcursor()
 
@@ -152,7 +152,7 @@ Partial Friend Class Workspace_Form
 				Exit Sub
 			End If
 			' A pre-paste object counts as being on the selection
-			If TypeOf renveViaDiagram_PickObject Is RENVEVIAView_PrePaste Then
+			If TypeOf renveViaDiagram_PickObject Is AFTView_PrePaste Then
 				cursoronselection = True
 			Else
 				If DiagramWS.Selection.Contains(renveViaDiagram_PickObject) Then
@@ -166,7 +166,7 @@ Partial Friend Class Workspace_Form
 		' While the button is down, the relink, resize and rubber-band tools get a cross, and pan
 		' mode shows the closed hand instead of the open one.
 		If mousedown = True Then
-			If TypeOf DiagramWS.Tool Is GoToolRelinking Or TypeOf DiagramWS.Tool Is GoToolResizing Or TypeOf DiagramWS.Tool Is RENVEVIARubberBandingTool Then
+			If TypeOf DiagramWS.Tool Is GoToolRelinking Or TypeOf DiagramWS.Tool Is GoToolResizing Or TypeOf DiagramWS.Tool Is AFTRubberBandingTool Then
 				DiagramWS.Cursor = Cursors.Cross
 				DiagramWS.DefaultCursor = Cursors.Cross
 			Else
@@ -250,19 +250,19 @@ Partial Friend Class Workspace_Form
 		' Search gathered list for junctions, pipes and labels of either pipes or junction images
 		For Each renveViaViewObject As GoObject In PickColl
 			' If several pipes pass the intersection test, the last one in the collection is kept.
-			If TypeOf renveViaViewObject Is RENVEVIAView_Pipe Then
+			If TypeOf renveViaViewObject Is AFTView_Pipe Then
 				' Should only ever pick up one pipe in the rectangle if it intersects the mouse actual point
-				Dim pipis As RENVEVIAView_Pipe = DirectCast(renveViaViewObject, RENVEVIAView_Pipe)
+				Dim pipis As AFTView_Pipe = DirectCast(renveViaViewObject, AFTView_Pipe)
 				If pipis.PipeIntersectsRectangle(myrect) Then
 					pipobject = renveViaViewObject
 				End If
 
-			ElseIf TypeOf renveViaViewObject Is RENVEVIAView_Junction Or TypeOf renveViaViewObject Is RENVEVIADiagramImage Then
+			ElseIf TypeOf renveViaViewObject Is AFTView_Junction Or TypeOf renveViaViewObject Is AFTDiagramImage Then
 				jctobject = renveViaViewObject
-			ElseIf TypeOf renveViaViewObject Is RENVEVIADiagramLabel Then
+			ElseIf TypeOf renveViaViewObject Is AFTDiagramLabel Then
 				' A label stands for its parent object, so clicking a label picks the pipe or
 				' junction it belongs to.
-				lblobject = DirectCast(renveViaViewObject, RENVEVIADiagramLabel).ParentObj
+				lblobject = DirectCast(renveViaViewObject, AFTDiagramLabel).ParentObj
 			End If
 		Next
 		' Find out if label or object has priority and use the object initially selected by the mouse
@@ -294,13 +294,13 @@ Partial Friend Class Workspace_Form
 
 			' Only an object that matches the renumber mode is added, so a pipe is never selected
 			' while junctions are renumbered, and the reverse.
-			If TypeOf lblobject Is RENVEVIAView_Junction Then
+			If TypeOf lblobject Is AFTView_Junction Then
 				If renumberjcts Then
 					DiagramRenumber.Selection.Add(lblobject)
 				End If
 			Else
 				If Not renumberjcts Then
-					DirectCast(lblobject, RENVEVIAView_Pipe).PenWidth = DirectCast(lblobject, RENVEVIAView_Pipe).Pen.Width
+					DirectCast(lblobject, AFTView_Pipe).PenWidth = DirectCast(lblobject, AFTView_Pipe).Pen.Width
 					DiagramRenumber.Selection.Add(lblobject)
 				End If
 			End If
@@ -321,17 +321,17 @@ Partial Friend Class Workspace_Form
 
 	End Sub
 
-	Friend Sub vw_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) 'wksp
+	Friend Sub vw_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles DiagramWS.MouseHover 'wksp
 		Call setcursor()
 	End Sub
 
-	Friend Sub vw_ObjectDoubleClicked(ByVal sender As Object, ByVal e As Northwoods.Go.GoObjectEventArgs) 'wksp
+	Friend Sub vw_ObjectDoubleClicked(ByVal sender As Object, ByVal e As Northwoods.Go.GoObjectEventArgs) Handles DiagramWS.ObjectDoubleClicked 'wksp
 		Dim PipeTag As Integer
 		Dim JctTag As Integer
-		Dim ThisPipe As RENVEVIAView_Pipe
-		Dim ThisImage As RENVEVIAView_Junction
-		Dim ThisAnnotation As RENVEVIAView_Annotation
-		Dim ThisLegend As GoRENVEVIALegend
+		Dim ThisPipe As AFTView_Pipe
+		Dim ThisImage As AFTView_Junction
+		Dim ThisAnnotation As AFTView_Annotation
+		Dim ThisLegend As GoAFTLegend
 		Dim ThisColorFeedbackBar As Northwoods.Go.GoNode
 		Dim bSectionSwitch As Boolean
 
@@ -340,31 +340,31 @@ Partial Friend Class Workspace_Form
 		' Select Case on True runs the first Case whose TypeOf test is true, so the order of the
 		' cases sets which type wins.
 		Select Case bSectionSwitch
-			Case TypeOf e.GoObject.ParentNode Is RENVEVIAView_Junction, TypeOf e.GoObject.ParentNode Is RENVEVIADiagramLabel
-				If TypeOf e.GoObject.ParentNode Is RENVEVIADiagramLabel Then
-					ThisImage = DirectCast(DirectCast(e.GoObject, RENVEVIADiagramLabel).ParentObj, RENVEVIAView_Junction)
+			Case TypeOf e.GoObject.ParentNode Is AFTView_Junction, TypeOf e.GoObject.ParentNode Is AFTDiagramLabel
+				If TypeOf e.GoObject.ParentNode Is AFTDiagramLabel Then
+					ThisImage = DirectCast(DirectCast(e.GoObject, AFTDiagramLabel).ParentObj, AFTView_Junction)
 				Else
-					ThisImage = DirectCast(e.GoObject.ParentNode, RENVEVIAView_Junction)
+					ThisImage = DirectCast(e.GoObject.ParentNode, AFTView_Junction)
 				End If
-				JctTag = ThisImage.RENVEVIAJunction.JctIndex
+				JctTag = ThisImage.AFTJunction.JctIndex
 
-			Case TypeOf e.GoObject.ParentNode Is RENVEVIADiagramImage
+			Case TypeOf e.GoObject.ParentNode Is AFTDiagramImage
 
-				ThisImage = DirectCast(e.GoObject.ParentNode, RENVEVIAView_Junction)
-				JctTag = ThisImage.RENVEVIAJunction.JctIndex
+				ThisImage = DirectCast(e.GoObject.ParentNode, AFTView_Junction)
+				JctTag = ThisImage.AFTJunction.JctIndex
 
-			Case TypeOf e.GoObject.ParentNode Is RENVEVIAView_Pipe
-				ThisPipe = DirectCast(e.GoObject.ParentNode, RENVEVIAView_Pipe)
-				PipeTag = ThisPipe.RENVEVIAPipe.PipeIndex
+			Case TypeOf e.GoObject.ParentNode Is AFTView_Pipe
+				ThisPipe = DirectCast(e.GoObject.ParentNode, AFTView_Pipe)
+				PipeTag = ThisPipe.AFTPipe.PipeIndex
 
-			Case TypeOf e.GoObject.ParentNode Is RENVEVIAView_Annotation
-				ThisAnnotation = DirectCast(e.GoObject.ParentNode, RENVEVIAView_Annotation)
+			Case TypeOf e.GoObject.ParentNode Is AFTView_Annotation
+				ThisAnnotation = DirectCast(e.GoObject.ParentNode, AFTView_Annotation)
 
 
-			Case TypeOf e.GoObject.ParentNode Is GoRENVEVIALegend
-				ThisLegend = DirectCast(e.GoObject.ParentNode, GoRENVEVIALegend)
+			Case TypeOf e.GoObject.ParentNode Is GoAFTLegend
+				ThisLegend = DirectCast(e.GoObject.ParentNode, GoAFTLegend)
 
-			Case TypeOf e.GoObject.ParentNode Is Graphics.RENVEVIAAnimationScaleAnnotation Or TypeOf e.GoObject.ParentNode Is Graphics.RENVEVIAAnimationTimestepAnnotation
+			Case TypeOf e.GoObject.ParentNode Is Graphics.AFTAnimationScaleAnnotation Or TypeOf e.GoObject.ParentNode Is Graphics.AFTAnimationTimestepAnnotation
 				ThisColorFeedbackBar = DirectCast(e.GoObject.ParentNode, Northwoods.Go.GoNode)
 
 			Case Else
@@ -409,7 +409,7 @@ Partial Friend Class Workspace_Form
 
 	End Sub
 
-	Friend Sub vw_DragDrop(ByVal source As Object, ByVal e As DragEventArgs)
+	Friend Sub vw_DragDrop(ByVal source As Object, ByVal e As DragEventArgs) Handles DiagramWS.DragDrop
 
 		Dim KeyboardMode As CtrlKeyDownEnum
 
@@ -467,11 +467,11 @@ Partial Friend Class Workspace_Form
 			Dim SelEnum As GoCollectionEnumerator = DiagramWS.Selection.GetEnumerator
 			SelEnum.MoveNext()
 			SelObj = SelEnum.Current
-			If TypeOf SelObj Is RENVEVIADiagramLabel Then
-				If TypeOf SelObj Is RENVEVIAView_Junction Then
-					DirectCast(SelObj.Parent, RENVEVIAView_Junction).RENVEVIAPipe.WSLabelDefaultLocation = False
-				ElseIf TypeOf SelObj Is RENVEVIAView_Pipe Then
-					DirectCast(SelObj.Parent, RENVEVIAView_Pipe).RENVEVIAJunction.WSLabelDefaultLocation = False
+			If TypeOf SelObj Is AFTDiagramLabel Then
+				If TypeOf SelObj Is AFTView_Junction Then
+					DirectCast(SelObj.Parent, AFTView_Junction).AFTJunction.WSLabelDefaultLocation = False
+				ElseIf TypeOf SelObj Is AFTView_Pipe Then
+					DirectCast(SelObj.Parent, AFTView_Pipe).AFTPipe.WSLabelDefaultLocation = False
 				End If
 
 
@@ -506,7 +506,7 @@ Partial Friend Class Workspace_Form
 
 	End Sub
 
-	Friend Sub vw_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+	Friend Sub vw_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles DiagramWS.DragOver
 		' A drop is only raised when the effect is not None, so Copy is always allowed here.
 		e.Effect = DragDropEffects.Copy
 	End Sub
@@ -517,11 +517,11 @@ Partial Friend Class Workspace_Form
 		If GoCurrentJunction Is Nothing Then
 			If GoCurrentPipe Is Nothing Then
 			Else
-				Call globalToolTipShow(GoCurrentPipe.RENVEVIAPipe(), DiagramWS, PopUpConstants.popupSelectData, True) 'Show popup object properties
+				Call globalToolTipShow(GoCurrentPipe.AFTPipe(), DiagramWS, PopUpConstants.popupSelectData, True) 'Show popup object properties
 				ToolTipPropertiesShown = True
 			End If
 		Else
-			Call globalToolTipShow(GoCurrentJunction.RENVEVIAJunction(), DiagramWS, PopUpConstants.popupSelectData, True)
+			Call globalToolTipShow(GoCurrentJunction.AFTJunction(), DiagramWS, PopUpConstants.popupSelectData, True)
 			ToolTipPropertiesShown = True
 		End If
 		' Stopping after one tick shows the tip once per hold of the right button.

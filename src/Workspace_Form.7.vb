@@ -11,7 +11,7 @@ Partial Friend Class Workspace_Form
 #End Region
 
 #Region "Form Activation & General"
-    Friend Sub vw_MouseDown(eventSender As System.Object, e As System.Windows.Forms.MouseEventArgs)
+    Friend Sub vw_MouseDown(eventSender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles DiagramWS.MouseDown
         ISOPointIndex = -1
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Select Case WorkspaceMode
@@ -332,7 +332,7 @@ donerightmousedown:
     End Sub
 
 
-    Friend Sub vw_MouseMove(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Friend Sub vw_MouseMove(ByVal eventSender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DiagramWS.MouseMove
         ' While placing junctions, nothing stays selected during mouse movement.
         If WorkspaceMode = workspaceModeEnum.workspaceModeDrawMultipleJunctions Then
             DiagramWS.Selection.Clear()

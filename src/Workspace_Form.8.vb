@@ -16,19 +16,19 @@ Partial Friend Class Workspace_Form
     ''' a finished move is committed first; then the left or right button work runs for the current
     ''' mode.
     ''' </summary>
-    Friend Sub vw_MouseUp(ByVal eventSender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Friend Sub vw_MouseUp(ByVal eventSender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DiagramWS.MouseUp
         Dim JunctionIndex As Integer
         Dim Junct As JunctionCommon
         Dim Pipe As Pipe_Cls
         ISOPointIndex = -1
 
-        DiagramWS.RENVEVIAMouseDownRENVEVIADiagramPipeRealLinks.Clear()
+        DiagramWS.AFTMouseDownAFTDiagramPipeRealLinks.Clear()
 
         Dim OkDocInvalid As Boolean = True
         Dim MoveChangeFlag As Boolean = False
-        Dim GoText As GoRENVEVIAText
+        Dim GoText As GoAFTText
         Dim GoAnnotation As Annotation
-        Dim GoLegend As GoRENVEVIALegend
+        Dim GoLegend As GoAFTLegend
 
         ' In prepaste mode the only possible selection is the pre-paste object. Anything else
         ' clicked is dropped, and no other release handling runs.
@@ -55,7 +55,7 @@ Partial Friend Class Workspace_Form
         ' TempJunctions not having been created yet.
         Try
             For Each TempJct In TempJunctions
-                TempJct.RENVEVIAPaintSelected = False
+                TempJct.AFTPaintSelected = False
             Next
         Catch ex As Exception
         End Try
@@ -70,8 +70,8 @@ Partial Friend Class Workspace_Form
             WorkspaceComparer.BuildDiagramRepresentation(False)
 
             SelectionMoved = False
-            If DiagramWS.Selection.Count = 1 And TypeOf DiagramWS.Selection.First Is RENVEVIADiagramLabel Then
-                SelectedObjs.EndLabelMovement(DirectCast(DiagramWS.Selection.First, RENVEVIADiagramLabel).Location)
+            If DiagramWS.Selection.Count = 1 And TypeOf DiagramWS.Selection.First Is AFTDiagramLabel Then
+                SelectedObjs.EndLabelMovement(DirectCast(DiagramWS.Selection.First, AFTDiagramLabel).Location)
             Else
 
                 Dim ContainsAnnotationLine As Boolean = False
@@ -79,21 +79,21 @@ Partial Friend Class Workspace_Form
                 ' real model component calls ModelChangeEffect once and ends the loop, so overlay
                 ' items after it in the enumeration are not stored.
                 For Each obj In DiagramWS.Selection
-                    If TypeOf obj Is RENVEVIAView_Annotation _
-                        Or TypeOf obj Is RENVEVIADiagramAnnotationLine Then
+                    If TypeOf obj Is AFTView_Annotation _
+                        Or TypeOf obj Is AFTDiagramAnnotationLine Then
                         ContainsAnnotationLine = True
-                    ElseIf TypeOf obj Is GoRENVEVIAText Then
+                    ElseIf TypeOf obj Is GoAFTText Then
                         GlobalLayerSettings.TitleLocation = obj.Location
-                    ElseIf TypeOf obj Is GoRENVEVIALegend Then
+                    ElseIf TypeOf obj Is GoAFTLegend Then
                         If obj Is LBL_Legend Then
                             GlobalLayerSettings.LegendLocation = obj.Location
                         ElseIf obj Is LBL_ColorMapLegend Then
                             GlobalLayerSettings.ColorMapLegendLocation = obj.Location
                         End If
-                    ElseIf TypeOf obj Is RENVEVIAAnimationScaleAnnotation Then
+                    ElseIf TypeOf obj Is AFTAnimationScaleAnnotation Then
                         ' The animation scale shares the color-map legend's location setting.
                         GlobalLayerSettings.ColorMapLegendLocation = obj.Location
-                    ElseIf TypeOf obj Is RENVEVIAAnimationTimestepAnnotation Then
+                    ElseIf TypeOf obj Is AFTAnimationTimestepAnnotation Then
                         GlobalLayerSettings.AnimationTimeLabelLocation = obj.Location
                     Else
 
@@ -142,7 +142,7 @@ Partial Friend Class Workspace_Form
                 Select Case True
                     ' A dragged icon stands for its parent junction, so the parent is the one
                     ' moved and snapped.
-                    Case TypeOf enumGO.Current Is RENVEVIADiagramImage
+                    Case TypeOf enumGO.Current Is AFTDiagramImage
 
                         ' A dropped junction is first moved off any junction it landed on, and
                         ' only then snapped to the grid.
@@ -150,27 +150,27 @@ Partial Friend Class Workspace_Form
 
                             MoveJunctionOffAJunction(enumGO.Current.Parent(), DiagramWS, False)
 
-                            CType(enumGO.Current.Parent, RENVEVIAView_Junction).RENVEVIASnapToGrid(DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
+                            CType(enumGO.Current.Parent, AFTView_Junction).AFTSnapToGrid(DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
                         End If
 
-                        Dim tmpJct As JunctionCommon = CType(enumGO.Current.Parent, RENVEVIAView_Junction).RENVEVIAJunction
+                        Dim tmpJct As JunctionCommon = CType(enumGO.Current.Parent, AFTView_Junction).AFTJunction
                         JctChangeEffect(tmpJct.JctIndex, False)
 
-                    Case TypeOf enumGO.Current Is RENVEVIAView_Junction
+                    Case TypeOf enumGO.Current Is AFTView_Junction
 
                         If ComponentData.WorkspacePref.SnapToGrid Then
 
                             MoveJunctionOffAJunction(enumGO.Current, DiagramWS, False)
 
-                            CType(enumGO.Current, RENVEVIAView_Junction).RENVEVIASnapToGrid(DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
+                            CType(enumGO.Current, AFTView_Junction).AFTSnapToGrid(DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
                         End If
 
-                        Dim tmpJct As JunctionCommon = CType(enumGO.Current, RENVEVIAView_Junction).RENVEVIAJunction
+                        Dim tmpJct As JunctionCommon = CType(enumGO.Current, AFTView_Junction).AFTJunction
                         JctChangeEffect(tmpJct.JctIndex, False)
 
-                    Case TypeOf enumGO.Current Is RENVEVIAView_Pipe
-                        Dim GoPipe As RENVEVIAView_Pipe = enumGO.Current
-                        PipeChangeEffect(GoPipe.RENVEVIAPipe.PipeIndex, False)
+                    Case TypeOf enumGO.Current Is AFTView_Pipe
+                        Dim GoPipe As AFTView_Pipe = enumGO.Current
+                        PipeChangeEffect(GoPipe.AFTPipe.PipeIndex, False)
                 End Select
 
             Next
@@ -179,7 +179,7 @@ Partial Friend Class Workspace_Form
 
             If DiagramWS.Selection.Count > 0 Then
                 ' Moving a label alone does not change the model status.
-                If TypeOf DiagramWS.Selection.First Is RENVEVIADiagramLabel Then
+                If TypeOf DiagramWS.Selection.First Is AFTDiagramLabel Then
                 Else
                     SetModelStatus(False, False, True)
                     ModelChangeEffect(-1, False, False)
@@ -230,7 +230,7 @@ Partial Friend Class Workspace_Form
                 DiagramWS.AllowMove = True
 
                 If DiagramWS.Selection.Count = 0 Then
-                    DiagramWS.Selection.AddRange(DiagramWS.RENVEVIALastSelection)
+                    DiagramWS.Selection.AddRange(DiagramWS.AFTLastSelection)
                 End If
             End If
 
@@ -306,13 +306,13 @@ Partial Friend Class Workspace_Form
 
                     Case WorkspaceModeEnum.workspaceModeDrawSinglePipe, WorkspaceModeEnum.workspaceModeDrawMultiplePipe
 
-                        If DiagramWS.RENVEVIAPipeDrawStyle = RENVEVIADiagram.RENVEVIAPipeDrawStyleEnum.Isometric Then
-                            GoCurrentPipe.RENVEVIASnapToGrid(DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
+                        If DiagramWS.AFTPipeDrawStyle = AFTDiagram.AFTPipeDrawStyleEnum.Isometric Then
+                            GoCurrentPipe.AFTSnapToGrid(DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
                         End If
 
-                        PipeChangeEffect(GoCurrentPipe.RENVEVIAPipe.PipeIndex, True)
+                        PipeChangeEffect(GoCurrentPipe.AFTPipe.PipeIndex, True)
 
-                        GoCurrentPipe.RENVEVIAPipe.UpdateLabel(True)
+                        GoCurrentPipe.AFTPipe.UpdateLabel(True)
                         UpdateObjectLabel(GoCurrentPipe)
 
                         DiagramWS.Selection.Clear()
@@ -332,7 +332,7 @@ Partial Friend Class Workspace_Form
                             Call SwitchAndDelPipe(PipeIndex, 0, True)
 
                         Else
-                            UndoRedoManager.AddAction_WorkspaceAdd(UndoRedoMgr.actionObjTypeEnum.actionObjTypePipe, PipeObj(GoCurrentPipe.RENVEVIAPipe.PipeIndex).Number, UndoRedoMgr.ActionSetTypeEnum.actionSetWkspcAdd)
+                            UndoRedoManager.AddAction_WorkspaceAdd(UndoRedoMgr.actionObjTypeEnum.actionObjTypePipe, PipeObj(GoCurrentPipe.AFTPipe.PipeIndex).Number, UndoRedoMgr.ActionSetTypeEnum.actionSetWkspcAdd)
 
                             ' Each drawn pipe closes its own undo set.
                             UndoRedoManager.FinalizeUndoSet(False)
@@ -389,13 +389,13 @@ Partial Friend Class Workspace_Form
                     Dim gocoll As GoCollectionEnumerator = DiagramWS.Selection.GetEnumerator()
                     gocoll.MoveNext()
 
-                    If TypeOf gocoll.Current Is RENVEVIADiagramLabel Then
+                    If TypeOf gocoll.Current Is AFTDiagramLabel Then
 
-                        If TypeOf gocoll.Current.Parent Is RENVEVIAView_Pipe Then
-                            PipeChangeEffect(DirectCast(gocoll.Current.Parent, RENVEVIAView_Pipe).RENVEVIAPipe.PipeIndex, True)
+                        If TypeOf gocoll.Current.Parent Is AFTView_Pipe Then
+                            PipeChangeEffect(DirectCast(gocoll.Current.Parent, AFTView_Pipe).AFTPipe.PipeIndex, True)
 
-                        ElseIf TypeOf gocoll.Current.Parent Is RENVEVIAView_Junction Then
-                            Dim jct As JunctionCommon = DirectCast(gocoll.Current.Parent, RENVEVIAView_Junction).RENVEVIAJunction
+                        ElseIf TypeOf gocoll.Current.Parent Is AFTView_Junction Then
+                            Dim jct As JunctionCommon = DirectCast(gocoll.Current.Parent, AFTView_Junction).AFTJunction
                             JctChangeEffect(jct.JctIndex, True)
 
                         End If
@@ -449,14 +449,14 @@ Partial Friend Class Workspace_Form
                 End If
 
             End If
-            ' Every pipe's RealLink must be an RENVEVIADiagramPipeRealLink. Its preferred snap
+            ' Every pipe's RealLink must be an AFTDiagramPipeRealLink. Its preferred snap
             ' point is reset to -1 after each release.
             For Each GoPipe In PipeObj
                 If GoPipe Is Nothing Then Continue For
-                Dim WsPipe As RENVEVIAView_Pipe = GoPipe.GoPipe
+                Dim WsPipe As AFTView_Pipe = GoPipe.GoPipe
 
                 If WsPipe Is Nothing Then Continue For
-                DirectCast(WsPipe.RealLink, RENVEVIADiagramPipeRealLink).SnapPreferredPointIndex = -1
+                DirectCast(WsPipe.RealLink, AFTDiagramPipeRealLink).SnapPreferredPointIndex = -1
 
 
             Next
@@ -502,16 +502,16 @@ Partial Friend Class Workspace_Form
             enumGO.MoveNext()
 
             Select Case True
-                Case TypeOf enumGO.Current Is RENVEVIAView_Pipe
-                    Dim GoPipe As RENVEVIAView_Pipe = enumGO.Current
+                Case TypeOf enumGO.Current Is AFTView_Pipe
+                    Dim GoPipe As AFTView_Pipe = enumGO.Current
 
                     ' Clearing output is suppressed only for this one call.
                     SuppressClearOutput = True
-                    PipeChangeEffect(GoPipe.RENVEVIAPipe.PipeIndex, False)
+                    PipeChangeEffect(GoPipe.AFTPipe.PipeIndex, False)
                     SuppressClearOutput = False
                     Dim MouseDownPt As PointF = StartPoint
                     Dim MouseUpPt As PointF = DiagramWS.LastInput.DocPoint
-                    Dim SelRect As RectangleF = RENVEVIADiagram.RENVEVIAGetRectangleFrom2Points(MouseDownPt, MouseUpPt)
+                    Dim SelRect As RectangleF = AFTDiagram.AFTGetRectangleFrom2Points(MouseDownPt, MouseUpPt)
 
                     ' A rectangle under 5 units on either side counts as a click and keeps the
                     ' pipe. For example, a press at (10,10) and a release at (12,40) give a width
@@ -521,12 +521,12 @@ Partial Friend Class Workspace_Form
                     End If
 
                     Select Case DiagramWS.SelectInRectangleStyle
-                        Case RENVEVIADiagram.SelectInRectangleStyleEnum.Intersects
+                        Case AFTDiagram.SelectInRectangleStyleEnum.Intersects
                             If GoPipe.PipeIntersectsRectangle(SelRect) Then
                             Else
                                 Removal.Add(GoPipe)
                             End If
-                        Case RENVEVIADiagram.SelectInRectangleStyleEnum.IsInside
+                        Case AFTDiagram.SelectInRectangleStyleEnum.IsInside
                             If GoPipe.PipeIsInRectangle(SelRect) Then
                             Else
                                 Removal.Add(GoPipe)

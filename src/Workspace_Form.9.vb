@@ -124,8 +124,8 @@ Partial Friend Class Workspace_Form
 
         Call LoadAndSetupJctIcon(JctIndex, Me.DiagramWS, True, 0, ctrlkeydown)
         Call SetupObjectLabel(JctObj(JctIndex).GoJunction)
-        JctObj(JctIndex).GoJunction.RENVEVIALabel.Text = JctObj(JctIndex).LabelText
-        JctObj(JctIndex).GoJunction.RENVEVIAAlignLabel(RENVEVIADiagramAlign.TopCenter)
+        JctObj(JctIndex).GoJunction.AFTLabel.Text = JctObj(JctIndex).LabelText
+        JctObj(JctIndex).GoJunction.AFTAlignLabel(AFTDiagramAlign.TopCenter)
         JctObj(JctIndex).UpdateJctLabel(True)
 
         Dim AutoConnectedFlag As Boolean = False
@@ -142,7 +142,7 @@ Partial Friend Class Workspace_Form
             ' Snapping happens only when the grid style is After. Snapping can land the junction
             ' on another one, so it is then moved off.
             If DiagramWS.GridSnapDrag = GoViewSnapStyle.After Then
-                JctObj(JctIndex).GoJunction.RENVEVIASnapToGrid(DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
+                JctObj(JctIndex).GoJunction.AFTSnapToGrid(DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
                 'Move junctions off any junctions that are on top of each other now
                 MoveJunctionOffAJunction(JctObj(JctIndex).GoJunction, DiagramWS, False)
             End If
@@ -160,7 +160,7 @@ Partial Friend Class Workspace_Form
             ApplyPipeAndJunctionLayers()
 
             If DiagramWS.GridSnapDrag = GoViewSnapStyle.After Then
-                JctObj(JctIndex).GoJunction.RENVEVIASnapToGrid(DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
+                JctObj(JctIndex).GoJunction.AFTSnapToGrid(DiagramWS, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
             End If
         Else
             ' Only a drop with neither Shift nor Ctrl records the workspace-add undo action here.
@@ -309,7 +309,7 @@ Partial Friend Class Workspace_Form
                                       ByRef vertIndex As Integer, ByRef splitpoint As PointF, ByRef UseVertex As Boolean) _
         As Boolean
 
-        Dim PipeRENVEVIA As RENVEVIAView_Pipe
+        Dim PipeRENVEVIA As AFTView_Pipe
         Dim PointSt, pointend As System.Drawing.PointF
         'Find the center of the junction ellipse
         Dim jctBounds As System.Drawing.RectangleF = JctObj(JctIndex).GoJunction.Image.Bounds
@@ -319,8 +319,8 @@ Partial Friend Class Workspace_Form
                                                                  Nothing, 10)
 
         For Each o As GoObject In v
-            If TypeOf o Is RENVEVIAView_Pipe Then
-                PipeRENVEVIA = CType(o, RENVEVIAView_Pipe)
+            If TypeOf o Is AFTView_Pipe Then
+                PipeRENVEVIA = CType(o, AFTView_Pipe)
                 ' Each pass tests the segment from point vertIndex to vertIndex + 1. Because
                 ' vertIndex is ByRef, it goes back to the caller as the split vertex.
                 For vertIndex = 0 To PipeRENVEVIA.RealLink.PointsCount - 2
@@ -328,7 +328,7 @@ Partial Friend Class Workspace_Form
                     pointend = PipeRENVEVIA.RealLink.GetPoint(vertIndex + 1)
 
                     If jctBounds.Contains(PointSt) Then
-                        PipeIndex = PipeRENVEVIA.RENVEVIAPipe.PipeIndex
+                        PipeIndex = PipeRENVEVIA.AFTPipe.PipeIndex
                         splitpoint = PointSt
                         UseVertex = True
                         ' Landing on the first point of a pipe is an endpoint, not a split. It
@@ -338,7 +338,7 @@ Partial Friend Class Workspace_Form
                         End If
                         Return True ' If junction will be dropped on intermediate segment of pipe above code will be executed
                     ElseIf jctBounds.Contains(pointend) Then
-                        PipeIndex = PipeRENVEVIA.RENVEVIAPipe.PipeIndex
+                        PipeIndex = PipeRENVEVIA.AFTPipe.PipeIndex
                         ' The vertex hit is the segment's end point, so the index moves to it.
                         vertIndex = vertIndex + 1
                         splitpoint = pointend
@@ -349,7 +349,7 @@ Partial Friend Class Workspace_Form
                         End If
                         Return True
                     ElseIf SegemntIntersectsRectangle(PointSt, pointend, jctBounds) Then
-                        PipeIndex = PipeRENVEVIA.RENVEVIAPipe.PipeIndex
+                        PipeIndex = PipeRENVEVIA.AFTPipe.PipeIndex
                         ' If the junction crosses the middle of a segment, the pipe splits at the
                         ' junction centre, and vertIndex stays at the segment start.
                         splitpoint = JctObj(JctIndex).GoJunction.Image.Center
@@ -364,8 +364,8 @@ Partial Friend Class Workspace_Form
     ''' <summary>
     ''' Returns the first other junction under the dropped one, or Nothing if there is none.
     ''' </summary>
-    Private Function JctDroppedOnJct(ByVal jct As RENVEVIAView_Junction) As JunctionCommon
-        Dim JctRENVEVIA As RENVEVIAView_Junction
+    Private Function JctDroppedOnJct(ByVal jct As AFTView_Junction) As JunctionCommon
+        Dim JctRENVEVIA As AFTView_Junction
         'Find the center of the junction ellipse
         Dim jctBounds As System.Drawing.RectangleF = jct.Image.Bounds
         Dim objtmp As GoObject
@@ -374,18 +374,18 @@ Partial Friend Class Workspace_Form
                                                                  CType(2, GoPickInRectangleStyle),
                                                                  Nothing, 10)
         For Each o As GoObject In v
-            If TypeOf o Is RENVEVIADiagramImage Or TypeOf o Is RENVEVIAView_Junction Then
+            If TypeOf o Is AFTDiagramImage Or TypeOf o Is AFTView_Junction Then
                 ' A pick can return a junction's image child, so the code goes up to the parent
                 ' junction.
-                If TypeOf o Is RENVEVIADiagramImage Then
-                    objtmp = CType(o, RENVEVIADiagramImage).Parent
-                    JctRENVEVIA = CType(objtmp, RENVEVIAView_Junction)
+                If TypeOf o Is AFTDiagramImage Then
+                    objtmp = CType(o, AFTDiagramImage).Parent
+                    JctRENVEVIA = CType(objtmp, AFTView_Junction)
                 Else
-                    JctRENVEVIA = CType(o, RENVEVIAView_Junction)
+                    JctRENVEVIA = CType(o, AFTView_Junction)
                 End If
                 'Find first junction that intersects with
-                If JctRENVEVIA.RENVEVIAJunction IsNot jct.RENVEVIAJunction Then
-                    Return JctRENVEVIA.RENVEVIAJunction
+                If JctRENVEVIA.AFTJunction IsNot jct.AFTJunction Then
+                    Return JctRENVEVIA.AFTJunction
                 End If
             End If
         Next

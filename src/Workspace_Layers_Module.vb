@@ -45,11 +45,11 @@ Partial Module Workspace_Layers_Module
     Private SkipImpUnits As Boolean
     Private SkipUncommonUnits As Boolean
 
-    Friend WithEvents LBL_Title As New GoRENVEVIAText
-    Friend WithEvents LBL_Legend As New GoRENVEVIALegend
-    Friend WithEvents LBL_ColorMapLegend As New GoRENVEVIALegend
-    Friend WithEvents LBL_AnimationLegend As New Graphics.RENVEVIAAnimationScaleAnnotation
-    Friend WithEvents lbl_AnimationTimeLegend As New Graphics.RENVEVIAAnimationTimestepAnnotation
+    Friend WithEvents LBL_Title As New GoAFTText
+    Friend WithEvents LBL_Legend As New GoAFTLegend
+    Friend WithEvents LBL_ColorMapLegend As New GoAFTLegend
+    Friend WithEvents LBL_AnimationLegend As New Graphics.AFTAnimationScaleAnnotation
+    Friend WithEvents lbl_AnimationTimeLegend As New Graphics.AFTAnimationTimestepAnnotation
 
     Friend ColorMapInfoByLayer As New Dictionary(Of Integer, Graphics.ColorMapInfo)
     Friend LayerSnapshotList As New List(Of LayerSnapshot)

@@ -140,12 +140,12 @@ Namespace Northwoods.Go
             End Get
         End Property
 
-        ''' <summary>The closest node among this object and its parents.</summary>
-        Public ReadOnly Property ParentNode As GoNode
+        ''' <summary>The closest node among this object and its parents, else the top-level object.</summary>
+        Public ReadOnly Property ParentNode As GoObject
             Get
                 Dim obj As GoObject = Me
                 While obj IsNot Nothing
-                    If TypeOf obj Is GoNode Then Return obj
+                    If TypeOf obj Is GoNode OrElse obj.myParent Is Nothing Then Return obj
                     obj = obj.myParent
                 End While
                 Return Nothing
