@@ -68,8 +68,9 @@ Friend Class AFTView_Junction
         Selectable = False
         myImage = New AFTDiagramImage With {.Bounds = New RectangleF(0, 0, 32, 32)}
         myPort = New GoPort With {.Selectable = False, .Pen = Nothing, .Bounds = myImage.Bounds}
-        Add(myImage)
+        ' The icon goes on top of the port, so a click finds the icon.
         Add(myPort)
+        Add(myImage)
         myLabel = New AFTDiagramLabel With {.ParentObj = Me}
     End Sub
 
