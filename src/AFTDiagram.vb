@@ -268,11 +268,6 @@ Partial Friend Class AFTPageConfig
     End Function
 End Class
 
-''' <summary>What a printout is written as when it goes to a file.</summary>
-Friend Enum ExportEnum
-    pdf = 1
-End Enum
-
 ''' <summary>The workspace snap-to-grid preference (ComponentData.WorkspacePref.SnapToGrid).</summary>
 Friend Enum GoSDPreference
     Disabled = 0
