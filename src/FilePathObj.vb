@@ -68,6 +68,11 @@ Friend Class FilePathObj
 
 End Class
 
+''' <summary>The PathObj slots the solver reads by name.</summary>
+Friend Enum ePath
+    ChempakLibrary = 9
+End Enum
+
 Partial Module GlobalDeclarations
     ''' <summary>The program's file locations, set up by FileIO_Mod.SetupGlobalPaths.</summary>
     Friend PathObj() As FilePathObj
