@@ -23,14 +23,15 @@ Friend Class Annotation
         Triangle
     End Enum
 
+    Private mvarText As String = ""
+    Private mvarTextFont As Font
+
     Friend Property ID As Integer
-    Friend Property Text As String = ""
-    Friend Property TextFont As Font
     Friend Property OwnerForm As Integer = 1
     ''' <summary>The scenario the annotation was made in; it shows there and in its child scenarios.</summary>
     Friend Property ScenarioName As String = ""
     Friend Property Selected As Boolean
-    Friend Property Locked As Boolean
+    Public Property Locked As Boolean
     Friend Property LineClicked As Boolean
     ''' <summary>Selecting the annotation on the Workspace edits it in the properties tab (else in a dialog).</summary>
     Friend Property WorkspaceAllowSelect As Boolean = True
@@ -42,7 +43,33 @@ Friend Class Annotation
         If View IsNot Nothing Then View.AFTAnnotation = Me
     End Sub
 
-    Friend Property Shape As AnnotationShapeEnum
+    ''' <summary>The text; the properties that are Public are the ones the annotation property editor shows.</summary>
+    Public Property Text As String
+        Get
+            Return mvarText
+        End Get
+        Set(ByVal value As String)
+            mvarText = value
+            Repaint()
+        End Set
+    End Property
+
+    Public Property TextFont As Font
+        Get
+            Return mvarTextFont
+        End Get
+        Set(ByVal value As Font)
+            mvarTextFont = value
+            Repaint()
+        End Set
+    End Property
+
+    Private Sub Repaint()
+        If GoAnnotation IsNot Nothing Then GoAnnotation.InvalidateViews()
+        If VRObject IsNot Nothing Then VRObject.InvalidateViews()
+    End Sub
+
+    Public Property Shape As AnnotationShapeEnum
         Get
             Return GoAnnotation.BorderShape
         End Get
@@ -52,7 +79,7 @@ Friend Class Annotation
     End Property
 
     ''' <summary>Whether the leader line shows.</summary>
-    Friend Property LineShow As Boolean
+    Public Property LineShow As Boolean
         Get
             Return GoAnnotation.Line.Visible
         End Get
