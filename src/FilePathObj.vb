@@ -72,8 +72,3 @@ End Class
 Friend Enum ePath
     ChempakLibrary = 9
 End Enum
-
-Partial Module GlobalDeclarations
-    ''' <summary>The program's file locations, set up by FileIO_Mod.SetupGlobalPaths.</summary>
-    Friend PathObj() As FilePathObj
-End Module

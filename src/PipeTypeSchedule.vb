@@ -56,30 +56,3 @@ Friend Class PipeTypeSchedule
         End Get
     End Property
 End Class
-
-''' <summary>One size of a pipe material in the pipe material library, with its types (numbered from 1).</summary>
-Friend Class PipeSize
-    Friend Property Name As String = ""
-    Private ReadOnly Types As New List(Of PipeTypeSchedule)
-
-    Friend ReadOnly Property NumTypes As Integer
-        Get
-            Return Types.Count
-        End Get
-    End Property
-
-    Friend ReadOnly Property PipeType(ByVal Index As Integer) As PipeTypeSchedule
-        Get
-            Return Types(Index - 1)
-        End Get
-    End Property
-
-    Friend Sub AddPipeType(ByVal NewType As PipeTypeSchedule)
-        Types.Add(NewType)
-    End Sub
-
-    ''' <summary>The number of the type named TypeName, or 0.</summary>
-    Friend Function GetTypeIndex(ByVal TypeName As String) As Integer
-        Return Types.FindIndex(Function(T) String.Equals(T.Name, TypeName, StringComparison.OrdinalIgnoreCase)) + 1
-    End Function
-End Class

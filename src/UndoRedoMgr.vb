@@ -84,6 +84,14 @@ Friend Class UndoRedoMgr
         End If
     End Sub
 
+    Friend Function CanUndo(ByVal Archetype As actionListArchetypeEnum) As Boolean
+        Return UndoSets.Count > 0 OrElse (OpenSet IsNot Nothing AndAlso Replaying = 0)
+    End Function
+
+    Friend Function CanRedo(ByVal Archetype As actionListArchetypeEnum) As Boolean
+        Return RedoSets.Count > 0
+    End Function
+
     ''' <summary>Drops the last undo set without undoing it, so its edit stays.</summary>
     Friend Sub RemoveTopUndoActionSet(ByVal Archetype As actionListArchetypeEnum)
         FinalizeUndoSet(True)
@@ -128,7 +136,3 @@ Friend Class UndoRedoMgr
     End Sub
 
 End Class
-
-Partial Module GlobalDeclarations
-    Friend UndoRedoManager As New UndoRedoMgr
-End Module
