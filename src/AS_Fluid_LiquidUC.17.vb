@@ -132,7 +132,7 @@ Partial Class AS_Fluid_LiquidUC
 
     Private Sub BTN_Help_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_Help.Click
 
-        RENVEVIAHelp(HelpContextID).OpenHelpFile()
+        AFTHelp(HelpContextID).OpenHelpFile()
 
     End Sub
 

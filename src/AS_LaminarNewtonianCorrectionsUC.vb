@@ -169,7 +169,7 @@ Public Class AS_LaminarNewtonianCorrectionsUC
     End Function
 
     Private Sub BTN_ATKFInfo_Click(sender As Object, e As EventArgs) Handles BTN_ATKFInfo.Click
-        RENVEVIAHelp(HelpEnum.System_Properties_ATKF_Info).OpenHelpFile()
+        AFTHelp(HelpEnum.System_Properties_ATKF_Info).OpenHelpFile()
     End Sub
 
     Private Sub BTN_NonNewtonianJctsAll_Click(sender As Object, e As EventArgs) Handles BTN_NonNewtonianJctsAll.Click

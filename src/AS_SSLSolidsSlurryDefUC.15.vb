@@ -282,7 +282,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 
     End Sub
     Private Sub BTN_Help_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles BTN_Help.Click
-        Call HelpSource.RENVEVIAHelp(HelpContextID).OpenHelpFile()
+        Call HelpSource.AFTHelp(HelpContextID).OpenHelpFile()
     End Sub
     Private Sub BTN_OK_Click(eventSender As System.Object, eventArgs As System.EventArgs) Handles BTN_OK.Click
 

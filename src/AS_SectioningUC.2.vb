@@ -125,9 +125,9 @@ Partial Class AS_SectioningUC
 
     Private Sub BTN_Help_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_Help.Click
         If FORMMDI.pfaAccess = pfaAccessEnum.pfaAccessUse Then
-            RENVEVIAHelp(HelpEnum.PFA_Section_Pipes).OpenHelpFile()
+            AFTHelp(HelpEnum.PFA_Section_Pipes).OpenHelpFile()
         Else
-            RENVEVIAHelp(HelpEnum.Section_Pipes).OpenHelpFile()
+            AFTHelp(HelpEnum.Section_Pipes).OpenHelpFile()
         End If
     End Sub
 

@@ -322,7 +322,7 @@ Partial Friend Class AirValve_Form
 
 	Private Sub LBL_LayersInfoHelp_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LBL_LayersInfoHelp.LinkClicked
 
-		Call HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Home).OpenHelpFile()
+		Call HelpSource.AFTHelp(HelpSource.HelpEnum.Home).OpenHelpFile()
 
 	End Sub
 

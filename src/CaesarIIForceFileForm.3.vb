@@ -114,12 +114,12 @@ Partial Friend Class CaesarIIForceFileForm
     End Sub
 	
 	Private Sub BTN_Help_Click(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles BTN_Help.Click
-        HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Exporting_Force_Data).OpenHelpFile()
+        HelpSource.AFTHelp(HelpSource.HelpEnum.Exporting_Force_Data).OpenHelpFile()
     End Sub
 	
 	
 	Private Sub BTN_IncludeFriction_Click(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles BTN_IncludeFriction.Click
-        HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Including_Friction_And_Momentum).OpenHelpFile()
+        HelpSource.AFTHelp(HelpSource.HelpEnum.Including_Friction_And_Momentum).OpenHelpFile()
     End Sub
 
     Private Sub CHK_Friction_CheckStateChanged(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles CHK_Friction.CheckStateChanged
@@ -357,7 +357,7 @@ Partial Friend Class CaesarIIForceFileForm
 
     Private Sub CMD_ForceWarningHelp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CMD_ForceWarningHelp.Click
 
-        HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.WarningsAboutForceCalculations).OpenHelpFile()
+        HelpSource.AFTHelp(HelpSource.HelpEnum.WarningsAboutForceCalculations).OpenHelpFile()
 
     End Sub
 

@@ -141,7 +141,7 @@ Partial Friend Class CheckValve_Form
         ' "What is this?" is a help entry, not a custom type. The list is reloaded under LoadFlag
         ' so that the reload's own SelectedIndexChanged is ignored.
         If LoadFlag = False And CMB_CustomList.Text = "What is this?" Then
-            HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Adding_Custom_Junction_Data_to_the_Component_Database).OpenHelpFile()
+            HelpSource.AFTHelp(HelpSource.HelpEnum.Adding_Custom_Junction_Data_to_the_Component_Database).OpenHelpFile()
             LoadFlag = True
             Call LoadCustomData(Me.CMB_CustomList, 5)
             LoadFlag = False

@@ -769,7 +769,7 @@ Public Class CreateForceSet_Form
 
 
         ' load the appropriate help file
-        RENVEVIAHelp(HelpEnum.Defining_Force_Sets).OpenHelpFile()
+        AFTHelp(HelpEnum.Defining_Force_Sets).OpenHelpFile()
 
         ' keep the form from closing
         e.Cancel = True
@@ -849,7 +849,7 @@ Public Class CreateForceSet_Form
     ''' <param name="e">The event argument</param>
     Private Sub BTN_Help_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BTN_Help.Click
 
-        RENVEVIAHelp(HelpEnum.Defining_Force_Sets).OpenHelpFile()
+        AFTHelp(HelpEnum.Defining_Force_Sets).OpenHelpFile()
 
     End Sub
 

@@ -135,7 +135,7 @@ Partial Friend Class CurveFit_Form
     End Sub
 
     Private Sub BTN_Help_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_Help.Click
-        HelpSource.RENVEVIAHelp(HelpContextID).OpenHelpFile()
+        HelpSource.AFTHelp(HelpContextID).OpenHelpFile()
     End Sub
 
     Private Sub ImportFile()

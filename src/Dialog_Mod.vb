@@ -343,7 +343,7 @@ Partial Friend Module Dialog_Mod
 #Region "Local Help"
 	Private Sub OnFileOPen_HelpClick(ByVal sender As Object, ByVal e As System.EventArgs)
 		'' Opens the Help Document for the Open menu
-		HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Open_Menu).OpenHelpFile()
+		HelpSource.AFTHelp(HelpSource.HelpEnum.Open_Menu).OpenHelpFile()
 	End Sub
 	Friend Sub Get_Help(ByVal HelpTopic As Integer)
 
@@ -364,33 +364,33 @@ Partial Friend Module Dialog_Mod
 		'Only Checking once
 		Select Case UnitsType
 			Case Is = unitsystemEnum.unitsystemEnglish
-				HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Examples_Overview).OpenHelpFile()
+				HelpSource.AFTHelp(HelpSource.HelpEnum.Examples_Overview).OpenHelpFile()
 			Case Is = unitsystemEnum.unitsystemSI
 
 
                 Dim CompatInfo As String = ""
 
                 If GetAppNumber(CompatInfo) = 1 Then
-                    HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Examples_Overview_Metric).URL = "https://docs.vendor.example/fathom13metric/Examples/Content/Overview.html"
+                    HelpSource.AFTHelp(HelpSource.HelpEnum.Examples_Overview_Metric).URL = "https://docs.vendor.example/fathom13metric/Examples/Content/Overview.html"
                 Else
                     ' CompatInfo is passed back in as "" for every GetAppNumber call.
                     CompatInfo = ""
                     If GetAppNumber(CompatInfo) = 6 Then
-                        HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Examples_Overview_Metric).URL = "https://docs.vendor.example/arrow10metric/Examples/Overview.html"
+                        HelpSource.AFTHelp(HelpSource.HelpEnum.Examples_Overview_Metric).URL = "https://docs.vendor.example/arrow10metric/Examples/Overview.html"
                     Else
                         CompatInfo = ""
                         If GetAppNumber(CompatInfo) = 9 Then
-                            HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Examples_Overview_Metric).URL = "https://docs.vendor.example/impulse10metric/Examples/Overview.html"
+                            HelpSource.AFTHelp(HelpSource.HelpEnum.Examples_Overview_Metric).URL = "https://docs.vendor.example/impulse10metric/Examples/Overview.html"
                         Else
                             CompatInfo = ""
-                            If GetAppNumber(CompatInfo) = 20 Then HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Examples_Overview_Metric).URL = "https://docs.vendor.example/xstream3metric/Examples/Examples-Overview.htm"
+                            If GetAppNumber(CompatInfo) = 20 Then HelpSource.AFTHelp(HelpSource.HelpEnum.Examples_Overview_Metric).URL = "https://docs.vendor.example/xstream3metric/Examples/Examples-Overview.htm"
                         End If
                     End If
                 End If
 
                 ' For an app number not listed above, the metric entry opens with whatever URL it
                 ' already holds.
-                HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Examples_Overview_Metric).OpenHelpFile()
+                HelpSource.AFTHelp(HelpSource.HelpEnum.Examples_Overview_Metric).OpenHelpFile()
 
         End Select
 

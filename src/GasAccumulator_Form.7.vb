@@ -227,7 +227,7 @@ Partial Class GasAccumulator_Form
     End Sub
 
     Private Sub LBL_LayersInfoHelp_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LBL_LayersInfoHelp.LinkClicked
-        HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Home).OpenHelpFile()
+        HelpSource.AFTHelp(HelpSource.HelpEnum.Home).OpenHelpFile()
     End Sub
 
 End Class

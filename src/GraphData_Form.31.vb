@@ -108,7 +108,7 @@ Partial Friend Class GraphData_Form
     End Sub
 
     Private Sub btnHelp_Click(sender As Object, e As EventArgs)
-        Call RENVEVIAHelp(HelpEnum.Select_Graph_Data_Window).OpenHelpFile()
+        Call AFTHelp(HelpEnum.Select_Graph_Data_Window).OpenHelpFile()
     End Sub
     ''' <summary> Loads Output Units Combo with Allowable Engineering Units for each type of Output and selects applicable default units </summary>
     Sub LoadPipeTransientGraphComboBox(ByRef Combo As AFTUnitComboBox, ByVal Index As Integer, ByVal Units As String)

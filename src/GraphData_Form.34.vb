@@ -334,11 +334,11 @@ Partial Class GraphData_Form
         End Select
     End Sub
     Private Sub btn_ForcesComponentsIncludeFrictionHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Including_Friction_And_Momentum).OpenHelpFile()
+        HelpSource.AFTHelp(HelpSource.HelpEnum.Including_Friction_And_Momentum).OpenHelpFile()
     End Sub
     Private Sub btn_ForcesWarningHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.WarningsAboutForceCalculations).OpenHelpFile()
+        HelpSource.AFTHelp(HelpSource.HelpEnum.WarningsAboutForceCalculations).OpenHelpFile()
     End Sub
     Private Sub tab_Forces_VisibleChanged(sender As Object, e As EventArgs)
 

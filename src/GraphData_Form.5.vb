@@ -508,7 +508,7 @@ Partial Friend Class GraphData_Form
 
 
     Private Sub BTN_IncludeFriction_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
-        RENVEVIAHelp(HelpEnum.Including_Friction_And_Momentum).OpenHelpFile()
+        AFTHelp(HelpEnum.Including_Friction_And_Momentum).OpenHelpFile()
     End Sub
 
     Private Sub BTN_Info_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
@@ -584,7 +584,7 @@ Partial Friend Class GraphData_Form
 
 
     Private Sub BTN_PumpSystemCurveGenerationHelp_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
-        RENVEVIAHelp(HelpEnum.Pump_vs_System_Curve_Methods).OpenHelpFile()
+        AFTHelp(HelpEnum.Pump_vs_System_Curve_Methods).OpenHelpFile()
     End Sub
 
     Private Sub BTN_SelectAllPumpSystemControlValves_Click(eventSender As Object, eventArgs As EventArgs) Handles btn_PvSSelectAllControlValves.Click

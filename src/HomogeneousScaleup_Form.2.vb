@@ -305,7 +305,7 @@ Partial Class HomogeneousScaleUp_Form
         UpdateGraph()
     End Sub
     Private Sub BTN_Help_Click(sender As Object, e As EventArgs) Handles BTN_Help.Click
-        RENVEVIAHelp(HelpEnum.Homogeneous_Scale_Up).OpenHelpFile()
+        AFTHelp(HelpEnum.Homogeneous_Scale_Up).OpenHelpFile()
     End Sub
 #End Region
 

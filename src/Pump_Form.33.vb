@@ -215,7 +215,7 @@ EndOfSub:
   Private Sub TXT_DischargeValveClosingAngle_TextChanged(sender As Object, e As EventArgs) Handles TXT_DischargeValveClosingAngle.TextChanged
   End Sub
   Private Sub LBL_LayersInfoHelp_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LBL_LayersInfoHelp.LinkClicked
-    HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Layers_SettingsMoved).OpenHelpFile()
+    HelpSource.AFTHelp(HelpSource.HelpEnum.Layers_SettingsMoved).OpenHelpFile()
   End Sub
 
   Private Sub BTN_Help_RecipSuctionTiming_Click_1(sender As Object, e As EventArgs) Handles BTN_Help_RecipSuctionTiming.Click
@@ -241,7 +241,7 @@ EndOfSub:
     ShowMessage(msg, MessageBoxButtons.OK, MessageBoxIcon.Information, Me, HelpSource.HelpEnum.ReciprocatingCompressor)
   End Sub
   Private Sub BTN_Help_RecipCompressorConfig_Click(sender As Object, e As EventArgs) Handles BTN_Help_RecipCompressorConfig.Click
-    HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.ReciprocatingCompressor).OpenHelpFile()
+    HelpSource.AFTHelp(HelpSource.HelpEnum.ReciprocatingCompressor).OpenHelpFile()
   End Sub
   Private Sub BTN_Help_4CMEfficiencyDerating_Click(sender As Object, e As EventArgs) Handles BTN_Help_4CMEfficiencyDerating.Click
     ShowMessage("The 4-Component Slurry Model Pump De-Rating applies a head de-rating factor using weighted contributions from only the pseudohomogeneous, heterogeneous, and fully stratified 4-Component flow regimes according to ANSI/HI Standard 12.1-12.6-2016. Following this de-rating method, the corresponding efficiency de-rating factor is assumed to be equivalent to the calculated head de-rating factor. " + vbCrLf + vbCrLf + _

@@ -128,7 +128,7 @@ Partial Friend Class Pump_Form
         ' The help entry reopens help and reloads the list. LoadFlag is held True during the
         ' reload so the reloaded selection does not re-enter this handler.
         If Not LoadFlag And CMB_CustomList.Text = "What is this?" Then
-            HelpSource.RENVEVIAHelp(HelpSource.HelpEnum.Adding_Custom_Junction_Data_to_the_Component_Database).OpenHelpFile()
+            HelpSource.AFTHelp(HelpSource.HelpEnum.Adding_Custom_Junction_Data_to_the_Component_Database).OpenHelpFile()
             LoadFlag = True
             Junction_Mod.LoadCustomData(CMB_CustomList, PumpJct)
             LoadFlag = False

@@ -519,7 +519,7 @@ Partial Friend Class SurgeTank_Form
 
 	Private Sub LBL_LayersInfoHelp_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LBL_LayersInfoHelp.LinkClicked
 		'Open help (using click event)
-		RENVEVIAHelp(HelpEnum.Home).OpenHelpFile()
+		AFTHelp(HelpEnum.Home).OpenHelpFile()
 	End Sub
 
 	''' <summary>

@@ -990,7 +990,7 @@ ErrHandler:
     ''' Opens the help topic for the turbine specifications window.
     ''' </summary>
     Private Sub BTN_Help_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_Help.Click
-        RENVEVIAHelp(HelpEnum.Turbine_Specifications_Window).OpenHelpFile()
+        AFTHelp(HelpEnum.Turbine_Specifications_Window).OpenHelpFile()
     End Sub
 
 End Class

@@ -249,7 +249,7 @@ Partial Friend Class Turbine_Form
         ' "What is this?" opens help and then reloads the list under LoadFlag, so the reload does
         ' not re-enter this handler.
         If Not LoadFlag And CMB_CustomList.Text = "What is this?" Then
-            RENVEVIAHelp(HelpEnum.Adding_Custom_Junction_Data_to_the_Component_Database).OpenHelpFile()
+            AFTHelp(HelpEnum.Adding_Custom_Junction_Data_to_the_Component_Database).OpenHelpFile()
             LoadFlag = True
             LoadCustomData(CMB_CustomList, 5)
             LoadFlag = False
