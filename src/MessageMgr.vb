@@ -565,10 +565,9 @@ ZeroLengthConnectorHadCavitation|W|Zero-length connectors cavitated:
 
     ''' <summary>Records that junction JctIndex (an index into JctObj) did ShortMessage at Time (s).</summary>
     Friend Sub AddEvent(ByVal JctIndex As Integer, ByVal Time As Single, ByVal ShortMessage As String)
-        With JctObj(JctIndex)
-            Events.Add(New EventItem With {.JctNumber = .Number, .Time = Time, .Text = LangText("xxxx Junction yyyy " & ShortMessage & " at Time: zzzz seconds",
-                LangGroupEnum.langgroupEVENT_MESSAGES, JunctionTypeText(.JctType), .NumberAndName(False, 1, True), CStr(Time))})
-        End With
+        Dim Jct = JctObj(JctIndex)
+        Events.Add(New EventItem With {.JctNumber = Jct.Number, .Time = Time, .Text = LangText("xxxx Junction yyyy " & ShortMessage & " at Time: zzzz seconds",
+            LangGroupEnum.langgroupEVENT_MESSAGES, JunctionTypeText(Jct.JctType), Jct.NumberAndName(False, 1, True), CStr(Time))})
     End Sub
 
     ''' <summary>Replaces the events with the last archive set of event texts and their junction numbers.</summary>
@@ -606,7 +605,7 @@ ZeroLengthConnectorHadCavitation|W|Zero-length connectors cavitated:
 
     Private Shared Function LangText(ByVal Key As String, Optional ByVal Group As LangGroupEnum = LangGroupEnum.langgroupGENERAL,
                                      Optional ByVal P1 As String = "", Optional ByVal P2 As String = "", Optional ByVal P3 As String = "") As String
-        If LanguageObj Is Nothing Then Return New Language(languageNames.English, True, "").GetLangString(Group, Key, P1, P2, P3)
+        If LanguageObj Is Nothing Then Return Key.Replace("xxxx", P1).Replace("yyyy", P2).Replace("zzzz", P3)
         Return LanguageObj.GetLangString(Group, Key, P1, P2, P3)
     End Function
 
