@@ -43,12 +43,12 @@ Partial Friend Class AirValve_Form
 
     ' Public Method SetupFormBeforeLoad
 
-    Public Sub cSetupFormBeforeLoad() Implements iCommonJunctionForm.SetupFormBeforeLoad
+    Public Sub cSetupFormBeforeLoad() Implements iCommonJunctionForm.cSetupFormBeforeLoad
         Me.SetupFormBeforeLoad()
     End Sub
 
     ' Public Property JumpToPipeIndex
-    Public Property cJumpToPipeIndex() As Integer Implements iCommonJunctionForm.JumpToPipeIndex
+    Public Property cJumpToPipeIndex() As Integer Implements iCommonJunctionForm.cJumpToPipeIndex
         Get
             cJumpToPipeIndex = JumpToPipeIndex
         End Get
@@ -58,7 +58,7 @@ Partial Friend Class AirValve_Form
     End Property
 
     ' Public Property JumpToJctIndex
-    Public Property cJumpToJctIndex() As Integer Implements iCommonJunctionForm.JumpToJctIndex
+    Public Property cJumpToJctIndex() As Integer Implements iCommonJunctionForm.cJumpToJctIndex
         Get
             cJumpToJctIndex = JumpToJctIndex
         End Get
@@ -82,7 +82,7 @@ Partial Friend Class AirValve_Form
     End Property
 
     ' Public Property CurrentJctIndex
-    Public Property cCurrentJctIndex() As Integer Implements iCommonJunctionForm.CurrentJctIndex
+    Public Property cCurrentJctIndex() As Integer Implements iCommonJunctionForm.cCurrentJctIndex
         Get
             cCurrentJctIndex = CurrentJctIndex
         End Get
@@ -92,7 +92,7 @@ Partial Friend Class AirValve_Form
     End Property
 
     ' Public Property FormUsage
-    Public Property cFormUsage() As GlobalDeclarations.specwinUsageEnum Implements iCommonJunctionForm.FormUsage
+    Public Property cFormUsage() As GlobalDeclarations.specwinUsageEnum Implements iCommonJunctionForm.cFormUsage
         Get
             cFormUsage = FormUsage
         End Get
@@ -103,7 +103,7 @@ Partial Friend Class AirValve_Form
     End Property
 
 
-    Public Property cRawDataFileName() As String Implements iCommonJunctionForm.RawDataFileName
+    Public Property cRawDataFileName() As String Implements iCommonJunctionForm.cRawDataFileName
         Get
             ' Always reads as an empty string, and the setter discards the value it is given.
             cRawDataFileName = "" 'not used

@@ -80,7 +80,7 @@ Partial Friend Class AirValve_Form
     End Function
 
 
-    Public Sub cShowCustomJctEdit(ByRef CustomIndex As Integer)
+    Public Sub cShowCustomJctEdit(ByRef CustomIndex As Integer) Implements iCommonJunctionForm.cShowCustomJctEdit
         If EXE_Mode Then
             On Error Resume Next
         End If

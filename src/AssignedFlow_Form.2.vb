@@ -772,7 +772,7 @@ Partial Friend Class AssignedFlow_Form
 
 #End Region
 
-    Public Sub cShowCustomJctEdit(ByRef CustomIndex As Integer)
+    Public Sub cShowCustomJctEdit(ByRef CustomIndex As Integer) Implements iCommonJunctionForm.cShowCustomJctEdit
 
         If EXE_Mode Then On Error Resume Next
 

@@ -418,7 +418,7 @@ Partial Class CheckValve_Form
         End Get
     End Property
 
-    Public ReadOnly Property cGRD_LossMultiplier As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic Implements iSpecWinCurveData.cGRD_LossMultiplier
+    Public ReadOnly Property cGRD_LossMultiplier As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
         Get
             Return GRD_LossMultiplier
         End Get
@@ -428,7 +428,7 @@ Partial Class CheckValve_Form
     ''' As with the upstream pipe label, assigning here swaps only the held reference and does not
     ''' touch what is displayed.
     ''' </summary>
-    Public Property cCMB_MultiplierDiameterUnits As AFTUnitComboBox Implements iSpecWinCurveData.cCMB_MultiplierDiameterUnits
+    Public Property cCMB_MultiplierDiameterUnits As AFTUnitComboBox
         Get
             Return CMB_MultiplierDiameterUnits
         End Get
@@ -441,7 +441,7 @@ Partial Class CheckValve_Form
     ''' Assigning here replaces only the stored reference; the label shown on the form does not
     ''' change.
     ''' </summary>
-    Public Property cLBL_OptionalColor As Label Implements iSpecWinCurveData.cLBL_OptionalColor
+    Public Property cLBL_OptionalColor As Label
         Get
             Return LBL_OptionalColor
         End Get

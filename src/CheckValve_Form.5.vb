@@ -172,7 +172,7 @@ Partial Friend Class CheckValve_Form
 	''' The setter only ever hides the status tab. Setting a different usage later does not show it
 	''' again.
 	''' </summary>
-	Public Property FormUsage() As GlobalDeclarations.specwinUsageEnum Implements iCommonJunctionForm.FormUsage 
+	Public Property FormUsage() As GlobalDeclarations.specwinUsageEnum Implements iSpecWin.FormUsage 
        Get
            Return mvarFormUsage
        End Get

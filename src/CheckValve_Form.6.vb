@@ -127,7 +127,7 @@ Partial Friend Class CheckValve_Form
 #End Region 'FormToJctData
 #Region " JctDataToForm "
 
-	Public Sub cShowCustomJctEdit(ByRef CustomIndex As Integer)
+	Public Sub cShowCustomJctEdit(ByRef CustomIndex As Integer) Implements iCommonJunctionForm.cShowCustomJctEdit
 		If EXE_Mode = True Then On Error Resume Next
 
 		LoadDataFromCustomObj(CustomIndex)

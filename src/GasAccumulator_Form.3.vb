@@ -406,7 +406,7 @@ Partial Friend Class GasAccumulator_Form
 
     End Sub
 
-	Public Sub SetupFormBeforeLoad() Implements iCommonJunctionForm.SetupFormBeforeLoad
+	Public Sub SetupFormBeforeLoad()
 
 		Cancelled = False
 		JumpToJctIndex = 0

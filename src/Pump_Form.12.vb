@@ -18,7 +18,7 @@ Partial Friend Class Pump_Form
     Public WithEvents TAB_Specs As CodeBase.AFTTab
 
 
-    Public Sub SetupFormBeforeLoad() Implements Junction_Mod.iCommonJunctionForm.SetupFormBeforeLoad
+    Public Sub SetupFormBeforeLoad()
         Me.ForeColor = System.Drawing.SystemColors.WindowText
         Cancelled = False
         JumpToJctIndex = 0

@@ -416,7 +416,7 @@ Partial Friend Class Pump_Form
     'Changed to this in 3/2019
     'This replaces a lot of the code in the Imp and ImpHort forms
     'regarding raw data display.  
-    Public Property cTempRawDataObj() As RawDataSet Implements iCommonJunctionForm.cTempRawDataObj
+    Public Property cTempRawDataObj() As RawDataSet Implements iSpecWinCurveData.cTempRawDataObj
         Get
             ' Reads always give Nothing and the setter ignores its argument, so this form never
             ' holds a raw data set. Callers of cTempRawDataObj must handle a Nothing result.
@@ -430,7 +430,7 @@ Partial Friend Class Pump_Form
     'Not used in this form
     '   Group Box.  Used to display the mathematical
     'model associated with the minor loss coefficient.
-    Public ReadOnly Property cFRM_LossModel() As GroupBox Implements iCommonJunctionForm.cFRM_LossModel
+    Public ReadOnly Property cFRM_LossModel() As GroupBox Implements iSpecWinCurveData.cFRM_LossModel
         Get
             ' The group box is a new, detached one on every read, while cIMG_Equation below
             ' returns this form's own IMG_Equation. Shared code that uses both gets a real image
@@ -441,7 +441,7 @@ Partial Friend Class Pump_Form
     'Not used in this form
     '   Imagebox.  Used to display the mathematical
     'model associated with the minor loss coefficient.
-    Public ReadOnly Property cIMG_Equation() As PictureBox Implements iCommonJunctionForm.cIMG_Equation
+    Public ReadOnly Property cIMG_Equation() As PictureBox Implements iSpecWinCurveData.cIMG_Equation
         Get
             ' This returns the form's real control, unlike the loss-model frame above.
             Return IMG_Equation
@@ -449,7 +449,7 @@ Partial Friend Class Pump_Form
     End Property
     '   Textbox.  Contains value (may be zero) for 
     'maximum value for loss-only curve calc
-    Public ReadOnly Property cTXT_MaxAxisValue() As TextBox Implements iCommonJunctionForm.cTXT_MaxAxisValue
+    Public ReadOnly Property cTXT_MaxAxisValue() As TextBox Implements iSpecWinCurveData.cTXT_MaxAxisValue
         Get
             ' Each read makes a new TextBox, so a maximum axis value written through this property
             ' is not kept. A later read sees only a fresh control's defaults.

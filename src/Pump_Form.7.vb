@@ -144,7 +144,7 @@ Partial Friend Class Pump_Form
     ''' This copies the transient choices from the screen into the pump. When loading a custom item,
     ''' inertia and non-PAT rated speed are kept from the pump rather than read from the text boxes.
     ''' </summary>
-    Private Sub TransferTransientData(Optional ByVal LoadingCustomJct As Boolean = False) Implements iCommonJunctionTransientform.TransferTransientData
+    Private Sub TransferTransientData(Optional ByVal LoadingCustomJct As Boolean = False)
         'Implemented the grids and new transient menu selections.  Going forward, we'll need to re-engineer.
         Dim DataIndex As Integer, i As Integer
 

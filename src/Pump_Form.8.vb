@@ -48,7 +48,7 @@ Partial Friend Class Pump_Form
     ByRef RawDataString As String,
     ByRef TempObjIndex As Integer,
     ByRef ConfigDataIndex As Integer
-    ) Implements Junction_Mod.iCommonJunctionForm.GetRawDataString
+    )
 
         ' In EXE_Mode any failing statement is skipped and execution goes on, so outputs may be
         ' left as they were.
@@ -424,7 +424,7 @@ SkipVariableDensity:
         End If
 
     End Sub
-    Public Sub PositionForm(ByRef FormPositionLeft As Single, ByRef FormPositionTop As Single) Implements Junction_Mod.iCommonJunctionForm.PositionForm
+    Public Sub PositionForm(ByRef FormPositionLeft As Single, ByRef FormPositionTop As Single)
 
         ' A negative coordinate means no stored position, so the form is centred.
         If FormPositionLeft < 0 Or FormPositionTop < 0 Then

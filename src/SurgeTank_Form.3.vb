@@ -34,7 +34,7 @@ Partial Class SurgeTank_Form
     ''' This method only forwards to SetupFormBeforeLoad, so any change to the setup belongs in that
     ''' method. Callers that hold the form use this public name to run the setup.
     ''' </summary>
-    Public Sub cSetupFormBeforeLoad()
+    Public Sub cSetupFormBeforeLoad() Implements iCommonJunctionForm.cSetupFormBeforeLoad
         SetupFormBeforeLoad()
     End Sub
 End Class

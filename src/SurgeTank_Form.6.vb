@@ -161,7 +161,7 @@ Partial Friend Class SurgeTank_Form
     End Sub
 
 
-    Public Sub SetupFormBeforeLoad() Implements iCommonJunctionForm.SetupFormBeforeLoad
+    Public Sub SetupFormBeforeLoad()
 
         Cancelled = False
         JumpToJctIndex = 0

@@ -73,7 +73,7 @@ Partial Friend Class Tank_Form
     ''' One property serves both interfaces, so junction and transient code always see the same
     ''' jump-to junction index.
     ''' </summary>
-    Public Property cJumpToJctIndex() As Integer Implements iCommonJunctionForm.cJumpToJctIndex, iCommonJunctionTransientform.cJumpToJctIndex
+    Public Property cJumpToJctIndex() As Integer Implements iCommonJunctionForm.cJumpToJctIndex
         Get
             cJumpToJctIndex = JumpToJctIndex
         End Get
@@ -201,7 +201,7 @@ Partial Friend Class Tank_Form
     ''' Both interfaces receive TAB_Notes as their specs page, so anything shared code does to the
     ''' specs tab lands on the notes tab.
     ''' </summary>
-    ReadOnly Property cTab_Specs() As AFTTabPage Implements iCommonJunctionForm.cTab_Specs, iCommonJunctionTransientform.cTab_Specs
+    ReadOnly Property cTab_Specs() As AFTTabPage Implements iCommonJunctionForm.cTab_Specs
         Get
             cTab_Specs = TAB_Notes
         End Get

@@ -228,7 +228,7 @@ Partial Friend Class Turbine_Form
     End Function
 #End Region
 #Region "Jct specific procedures"
-    Public Sub cShowCustomJctEdit(ByRef CustomIndex As Integer)
+    Public Sub cShowCustomJctEdit(ByRef CustomIndex As Integer) Implements iCommonJunctionForm.cShowCustomJctEdit
         If EXE_Mode Then
             On Error Resume Next
         End If

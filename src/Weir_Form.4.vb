@@ -552,7 +552,7 @@ Partial Friend Class Weir_Form
 
 	'This routine is called any time the data for an upstream or downstream connected pipe changes.  It
 	'should reload the label for the pipe number, or the word 'none' as necessary
-   Private Sub SetConnectedPipeLabels() Implements Junction_Mod.iCommonJunctionForm.SetConnectedPipeLabels
+   Private Sub SetConnectedPipeLabels()
 		If EXE_Mode Then On Error Resume Next
       SetPipeLabels(Me, True)
 

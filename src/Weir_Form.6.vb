@@ -23,7 +23,7 @@ Partial Friend Class Weir_Form
 
 #Region "Interface Implementations "
 
-    Private Sub Transfer_Weir_Data(ChangeTag As Boolean) Implements iCommonJunctionTransientform.Transfer_Tag_Data
+    Private Sub Transfer_Weir_Data(ChangeTag As Boolean)
         ' When EXE_Mode is set, a failing statement is skipped and the next one runs. The model
         ' can then be left with some fields updated and others still holding their earlier values.
         If EXE_Mode Then On Error Resume Next

@@ -1,0 +1,5 @@
+Option Strict Off
+Option Explicit On
+
+Friend Class AreaChange
+End Class

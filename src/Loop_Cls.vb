@@ -1,0 +1,5 @@
+Option Strict Off
+Option Explicit On
+
+Friend Class Loop_Cls
+End Class

@@ -1,0 +1,5 @@
+Option Strict Off
+Option Explicit On
+
+Friend Class Screen_Cls
+End Class
