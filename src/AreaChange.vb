@@ -1,5 +1,23 @@
 Option Strict Off
 Option Explicit On
 
+''' <summary>
+''' A sudden or gradual area change between two pipes: a K (user or from the geometry) based on
+''' the smaller pipe's area.
+''' </summary>
 Friend Class AreaChange
+    Inherits JunctionTypeBase
+
+    Public AreaChangeType As Integer
+    Public Angle As Single
+
+    Public Sub New()
+        MyBase.New("Area Change", 1, 2)
+        JctHasRestrictedArea = True
+    End Sub
+
+    Protected Overrides Function PropertiesOK(ByVal Parent As JunctionCommon) As Boolean
+        Return AddPropDef("Loss Coefficient", LossValueUser >= 0 Or AreaChangeType > 0)
+    End Function
+
 End Class

@@ -1,5 +1,22 @@
 Option Strict Off
 Option Explicit On
 
+''' <summary>
+''' A screen or perforated plate: a K from the user or from its open area ratio.
+''' </summary>
 Friend Class Screen_Cls
+    Inherits JunctionTypeBase
+
+    Public ScreenType As Integer
+    Public OpenAreaRatio As Single
+
+    Public Sub New()
+        MyBase.New("Screen", 1, 2)
+        JctHasRestrictedArea = True
+    End Sub
+
+    Protected Overrides Function PropertiesOK(ByVal Parent As JunctionCommon) As Boolean
+        Return AddPropDef("Loss", LossValueUser >= 0 Or (OpenAreaRatio > 0 And OpenAreaRatio <= 1))
+    End Function
+
 End Class

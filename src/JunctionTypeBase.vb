@@ -1,0 +1,483 @@
+Option Strict Off
+Option Explicit On
+Imports System.Reflection
+
+''' <summary>
+''' What the simpler junction types (valve, orifice, spray, bend, branch, dead end ...) share: the
+''' type's identity and capabilities, its model data (MD) parameter list, the defined-property
+''' list, the loss model data and the file and copy members JunctionCommon calls on its internal
+''' type object. Each type adds its own data as public fields, which the file and copy members
+''' handle in the order they are declared.
+''' </summary>
+Friend MustInherit Class JunctionTypeBase
+
+    'Loss model: constant K (0), discharge coefficient (1), variable curve (2), evolving (3)
+    Friend Enum LossTypeEnum
+        cgConstant = 0
+        cgModified = 1
+        cgVariable = 2
+        cgEvolvingClarks = 3
+    End Enum
+
+    'Curve fit of a variable loss: polynomial (1), interpolated (2), user constants (-2)
+    Friend Enum FitTypeEnum
+        ftUserSpecified = -2
+        ftPolynomial = 1
+        ftInterpolated = 2
+    End Enum
+
+    'identity and capabilities
+    Public JctTypeName As String
+    Public JctTypeVerNum As Integer
+    Public ParentJctIndex As Integer
+    Public NumJctTypePipes As Integer
+    Public NumJctTypePopUpLines As Integer
+    Public JctHasPipeValues As Boolean
+    Public JctHasRestrictedArea As Boolean
+    Public JctHasConstraints As Boolean
+    Public JctHasEvents As Boolean
+    Public JctHasCostData As Boolean
+    Public JctSupportsSpecialCondition As Boolean
+    Public JctSupportsTransientData As Boolean
+    Public JctSupportsTransientDataInOutfile As Boolean
+    Public NumConstraints As Integer
+    Public OptimizeFlag As Integer
+
+    'loss model data
+    Public LossType As Integer
+    Public LossValueUser As Single = -1
+    Public LossValueUser2 As Single
+    Public LossValueUser3 As Single
+    Public FlowType As Integer
+    Public FlowUnits As String = ""
+    Public PressureType As Integer
+    Public PressureUnits As String = ""
+    Public CurveFitType As Integer
+    Public NumCurveFitConsts As Integer
+    Public MaxGraphX As Single
+    Public LossMultipliers As String = ""
+    Public LossMultiplierValue As Single = 1
+    Public BaseAreaType As Integer
+    Public BaseAreaValue As Single
+    Public BaseAreaUnits As String = ""
+    Public RestrictedArea As Single
+    Public RestrictedAreaUnits As String = ""
+    Public SteadyCV As Single
+    Private mvarCurveFitConstant(5) As Single
+
+    'MD parameters, 1-based
+    Private mvarNumMDParameters As Integer
+    Private mvarMDParameters(1) As Integer
+    Private mvarMDStore() As Integer
+    'defined-property list, 1-based
+    Private mvarNumPropDefs As Integer
+    Private mvarPropDefString(10) As String
+    Private mvarPropDefStatus(10) As Integer
+    Private mvarDataOrigin(10) As String
+
+    Protected Sub New(ByVal TypeName As String, ByVal VerNum As Integer, ByVal NumPipes As Integer)
+        JctTypeName = TypeName
+        JctTypeVerNum = VerNum
+        NumJctTypePipes = NumPipes
+    End Sub
+
+#Region "Loss data"
+
+    Public Property CurveFitConstant(ByVal Index As Integer) As Single
+        Get
+            If Index < 0 Or Index > UBound(mvarCurveFitConstant) Then Return 0
+            Return mvarCurveFitConstant(Index)
+        End Get
+        Set(ByVal Value As Single)
+            If Index > UBound(mvarCurveFitConstant) Then ReDim Preserve mvarCurveFitConstant(Index)
+            mvarCurveFitConstant(Index) = Value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The loss value as entered (diaInput) or scaled by the junction's design factor for the
+    ''' solver; a K grows with it, a Cv or Cd shrinks with its square root.
+    ''' </summary>
+    Public ReadOnly Property LossValue(ByVal DiaChange As diaChangeEnum) As Single
+        Get
+            Return ScaledLoss(LossValueUser, DiaChange)
+        End Get
+    End Property
+
+    Public ReadOnly Property LossValue2(ByVal DiaChange As diaChangeEnum) As Single
+        Get
+            Return ScaledLoss(LossValueUser2, DiaChange)
+        End Get
+    End Property
+
+    Public ReadOnly Property LossValue3(ByVal DiaChange As diaChangeEnum) As Single
+        Get
+            Return ScaledLoss(LossValueUser3, DiaChange)
+        End Get
+    End Property
+
+    Protected Overridable ReadOnly Property LossIsCoefficient() As Boolean
+        Get
+            Return LossType = LossTypeEnum.cgModified
+        End Get
+    End Property
+
+    Private Function ScaledLoss(ByVal Value As Single, ByVal DiaChange As diaChangeEnum) As Single
+        If DiaChange = diaChangeEnum.diaInput Or ParentJctIndex < 1 Or Value < 0 Then Return Value
+        Dim Factor As Single = JctObj(ParentJctIndex).DesignFactor
+        If Factor <= 0 Then Return Value
+        Return If(LossIsCoefficient, Value / CSng(Math.Sqrt(Factor)), Value * Factor)
+    End Function
+
+    ''' <summary>
+    ''' The area the loss is based on, in square feet; 0 when none is given.
+    ''' </summary>
+    Public ReadOnly Property BaseAreaSqFt() As Single
+        Get
+            If UnitsExist(BaseAreaUnits) Then Return BaseAreaValue * Convert_To_Feet_Squared(BaseAreaUnits)
+            If UnitsExist(RestrictedAreaUnits) Then Return RestrictedArea * Convert_To_Feet_Squared(RestrictedAreaUnits)
+            Return 0
+        End Get
+    End Property
+
+#End Region
+
+#Region "MD parameters"
+
+    Public ReadOnly Property NumMDParams() As Integer
+        Get
+            Return mvarNumMDParameters
+        End Get
+    End Property
+
+    Public ReadOnly Property MDParam(ByVal Index As Integer) As Integer
+        Get
+            If Index > 0 And Index <= mvarNumMDParameters Then Return mvarMDParameters(Index)
+            Return 0
+        End Get
+    End Property
+
+    'The type's own MD parameter IDs and names, in list order
+    Protected Overridable ReadOnly Property MDItems() As Dictionary(Of Integer, String)
+        Get
+            Return New Dictionary(Of Integer, String)
+        End Get
+    End Property
+
+    Public Sub SetMDDefaults(ByRef CommonArray() As Integer, ByRef NumBefore As Integer, ByRef NumAfter As Integer)
+        ClearAllJctTypeMDParams()
+        For I As Integer = 1 To NumBefore
+            SetJctTypeMDParam(CommonArray(I), True)
+        Next
+        For Each ID As Integer In MDItems.Keys
+            SetJctTypeMDParam(ID, True)
+        Next
+        For I As Integer = 1 To NumAfter
+            SetJctTypeMDParam(CommonArray(NumBefore + I), True)
+        Next
+    End Sub
+
+    Public Sub ClearAllJctTypeMDParams()
+        mvarNumMDParameters = 0
+        ReDim mvarMDParameters(1)
+    End Sub
+
+    Public Sub MakeTempJctTypeMDSettings()
+        ReDim mvarMDStore(mvarNumMDParameters)
+        Array.Copy(mvarMDParameters, mvarMDStore, mvarNumMDParameters + 1)
+    End Sub
+
+    Public Sub ResetJctTypeMDToTempSettings(Optional ByRef ClearTempOnly As Boolean = False)
+        If Not ClearTempOnly AndAlso mvarMDStore IsNot Nothing Then
+            ClearAllJctTypeMDParams()
+            For I As Integer = 1 To UBound(mvarMDStore)
+                SetJctTypeMDParam(mvarMDStore(I), True)
+            Next
+        End If
+        mvarMDStore = Nothing
+    End Sub
+
+    Public Sub SetJctTypeMDParam(ByRef Param As Integer, ByRef Selected As Boolean)
+        Dim Index As Integer = MDParamIndex(Param)
+        If Selected And Index = 0 Then
+            mvarNumMDParameters += 1
+            ReDim Preserve mvarMDParameters(mvarNumMDParameters)
+            mvarMDParameters(mvarNumMDParameters) = Param
+        ElseIf Not Selected And Index > 0 Then
+            For I As Integer = Index + 1 To mvarNumMDParameters
+                mvarMDParameters(I - 1) = mvarMDParameters(I)
+            Next
+            mvarNumMDParameters -= 1
+            ReDim Preserve mvarMDParameters(Math.Max(mvarNumMDParameters, 1))
+        End If
+    End Sub
+
+    Public Function MDParamIndex(ByRef Param As Integer) As Integer
+        For I As Integer = 1 To mvarNumMDParameters
+            If mvarMDParameters(I) = Param Then Return I
+        Next
+        Return 0
+    End Function
+
+    Public Function ConvertI4MDParam(ByVal OldI4Param As Integer) As Integer
+        Return OldI4Param
+    End Function
+
+    Friend Sub GetJctTypeMDParamDictionary(ByRef LocalDictionary As Dictionary(Of Integer, String))
+        For Each Item As KeyValuePair(Of Integer, String) In MDItems
+            LocalDictionary.Add(Item.Key, Item.Value)
+        Next
+    End Sub
+
+    Friend Function JctTypeMDParamIsSelected(ByVal iMDParam As Integer) As Boolean
+        Return MDParamIndex(iMDParam) > 0
+    End Function
+
+    Friend Sub SelectJctTypeMDParamsInListBox(ByVal LocalList As AFTCheckedListBox)
+        For I As Integer = 0 To LocalList.AFTList.Count - 1
+            LocalList.SetItemChecked(I, JctTypeMDParamIsSelected(LocalList.AFTList(I).Value))
+        Next
+    End Sub
+
+    Public Sub LoadJctTypeMDHeader(ByRef LocalGrid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, ByRef GridCol As Integer, ByRef ParamNum As Integer)
+        Dim Name As String = ""
+        If MDItems.TryGetValue(MDParam(ParamNum), Name) Then
+            LocalGrid.TextMatrix(0, GridCol) = Name
+            GridCol += 1
+        End If
+    End Sub
+
+    Public Sub FillJctTypeMDGrid(ByRef ParentObj As JunctionCommon, ByRef ParamNum As Integer, ByRef ClipSB As System.Text.StringBuilder)
+        If MDItems.ContainsKey(MDParam(ParamNum)) Then ClipSB.Append(vbTab).Append(GetMDParameterValue(ParentObj, MDParam(ParamNum)))
+    End Sub
+
+    'The text of one of the type's MD parameters
+    Public Overridable Function GetMDParameterValue(ByVal ParentJct As JunctionCommon, ByVal ModelDataID As Integer) As String
+        Return ""
+    End Function
+
+    Public Function GetCustomHeader() As String
+        Return "[" & JctTypeName & " List]"
+    End Function
+
+#End Region
+
+#Region "Defined properties"
+
+    'Adds one line to the defined-property list
+    Protected Function AddPropDef(ByVal Text As String, ByVal Defined As Boolean) As Boolean
+        mvarNumPropDefs += 1
+        If mvarNumPropDefs > UBound(mvarPropDefString) Then
+            ReDim Preserve mvarPropDefString(mvarNumPropDefs + 5)
+            ReDim Preserve mvarPropDefStatus(mvarNumPropDefs + 5)
+        End If
+        mvarPropDefString(mvarNumPropDefs) = Text
+        mvarPropDefStatus(mvarNumPropDefs) = If(Defined, 1, 0)
+        Return Defined
+    End Function
+
+    ''' <summary>
+    ''' Walks the defined-property list as JunctionCommon asks: -2 resets it, -1 counts the entries
+    ''' with ReturnStatus, 0 or a line number returns the next entry after it.
+    ''' </summary>
+    Public Sub GetPropertyDefinedString(ByRef PrevLineNumber As Integer, ByRef ReturnStatus As Integer, ByRef DefinitionOnly As Boolean, ByRef DefinedString As String)
+        If PrevLineNumber = -2 Then
+            mvarNumPropDefs = 0
+            Exit Sub
+        End If
+        Dim First As Integer = If(PrevLineNumber < 0, 1, PrevLineNumber + 1)
+        Dim Count As Integer = 0
+        DefinedString = ""
+        For I As Integer = First To mvarNumPropDefs
+            If mvarPropDefStatus(I) = ReturnStatus Or ReturnStatus = 2 Then
+                If PrevLineNumber < 0 Then
+                    Count += 1
+                Else
+                    DefinedString = mvarPropDefString(I) & If(DefinitionOnly, "", If(mvarPropDefStatus(I) = 0, " = Undefined", " = Defined"))
+                    PrevLineNumber = I
+                    Exit Sub
+                End If
+            End If
+        Next
+        PrevLineNumber = If(PrevLineNumber < 0, Count, 0)
+    End Sub
+
+    Public Function JctConnectionsOK(ByRef Parent As JunctionCommon) As Boolean
+        Dim Dummy As String = ""
+        GetPropertyDefinedString(-2, 0, False, Dummy)
+        Return AddPropDef("Connected Pipes", NumJctTypePipes = 0 OrElse Parent.NumberOfPipes <= NumJctTypePipes)
+    End Function
+
+    Public Function JctPropertiesOK(ByRef Parent As JunctionCommon, ByRef AllowExtendedResults As Boolean) As Boolean
+        Return PropertiesOK(Parent)
+    End Function
+
+    'The type's own data checks, each added with AddPropDef
+    Protected Overridable Function PropertiesOK(ByVal Parent As JunctionCommon) As Boolean
+        Return True
+    End Function
+
+#End Region
+
+#Region "File, copy and solver"
+
+    'The public fields of the type, base fields first, each in declaration order
+    Private Function DataFields() As List(Of FieldInfo)
+        Dim Fields As New List(Of FieldInfo)
+        Dim T As Type = Me.GetType()
+        Do While T IsNot GetType(Object)
+            Fields.InsertRange(0, T.GetFields(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.DeclaredOnly).OrderBy(Function(F) F.MetadataToken))
+            T = T.BaseType
+        Loop
+        Return Fields
+    End Function
+
+    ''' <summary>
+    ''' The type's data for the model file: each public field in order, comma separated.
+    ''' </summary>
+    Public Function BuildJctTypeData(Optional ByRef CustomJctDataOnly As Boolean = False) As String
+        Dim SB As New System.Text.StringBuilder
+        For Each F As FieldInfo In DataFields()
+            Dim V As Object = F.GetValue(Me)
+            If SB.Length > 0 Then SB.Append(",")
+            Select Case True
+                Case TypeOf V Is String : SB.Append(AddFluidComma(CStr(V), False))
+                Case TypeOf V Is Single, TypeOf V Is Double : SB.Append(CDecimalWrite(CDbl(V)))
+                Case TypeOf V Is Boolean : SB.Append(If(CBool(V), "1", "0"))
+                Case Else : SB.Append(ToSTR(CInt(V)))
+            End Select
+        Next
+        For I As Integer = 0 To NumCurveFitConsts - 1
+            SB.Append(",").Append(CDecimalWrite(CDbl(CurveFitConstant(I))))
+        Next
+        Return SB.ToString()
+    End Function
+
+    ''' <summary>
+    ''' Reads back what BuildJctTypeData wrote, field by field.
+    ''' </summary>
+    Public Sub ParseJctTypeData(ByRef DataString As String, ByRef IPos As Integer, ByRef SepType As Integer, ByRef CustomJctDataOnly As Boolean, ByRef DataStringVersion As Integer, ByRef ErrFlag As Integer, Optional ByRef OrigFileAppNum As GlobalDeclarations.appNumbers = GlobalDeclarations.appNumbers.appNumberCurrent, Optional ByRef ConvertFromVer As Single = 0.0)
+        For Each F As FieldInfo In DataFields()
+            Select Case F.FieldType
+                Case GetType(String)
+                    Dim S As String = ""
+                    ModelFileRead_Mod.GetStringData(DataString, IPos, SepType, S, ErrFlag, True)
+                    F.SetValue(Me, AddFluidComma(S, True))
+                Case GetType(Single), GetType(Double)
+                    Dim S As Single
+                    ModelFileRead_Mod.GetSingleData(DataString, IPos, SepType, S, ErrFlag)
+                    F.SetValue(Me, Convert.ChangeType(S, F.FieldType))
+                Case Else
+                    Dim I As Integer
+                    ModelFileRead_Mod.GetIntegerData(DataString, IPos, SepType, I, ErrFlag)
+                    F.SetValue(Me, If(F.FieldType Is GetType(Boolean), CObj(I <> 0), Convert.ChangeType(I, [Enum].GetUnderlyingType(If(F.FieldType.IsEnum, F.FieldType, GetType(Integer))))))
+            End Select
+        Next
+        For I As Integer = 0 To NumCurveFitConsts - 1
+            Dim S As Single
+            ModelFileRead_Mod.GetSingleData(DataString, IPos, SepType, S, ErrFlag)
+            CurveFitConstant(I) = S
+        Next
+    End Sub
+
+    'Copies every field (public data and private state) from another object of the same type
+    Protected Sub CopyFieldsFrom(ByVal Other As JunctionTypeBase)
+        If Other Is Nothing OrElse Other.GetType() IsNot Me.GetType() Then Exit Sub
+        Dim T As Type = Me.GetType()
+        Do While T IsNot GetType(Object)
+            For Each F As FieldInfo In T.GetFields(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
+                Dim V As Object = F.GetValue(Other)
+                If TypeOf V Is Array Then V = DirectCast(V, Array).Clone()
+                F.SetValue(Me, V)
+            Next
+            T = T.BaseType
+        Loop
+    End Sub
+
+    'The object of this type that another junction holds
+    Private Function SameTypeIn(ByVal Jct As JunctionCommon) As JunctionTypeBase
+        For Each P As PropertyInfo In GetType(JunctionCommon).GetProperties()
+            If P.PropertyType Is Me.GetType() AndAlso P.GetIndexParameters().Length = 0 Then Return TryCast(P.GetValue(Jct), JunctionTypeBase)
+        Next
+        Return Nothing
+    End Function
+
+    Public Sub CopyJctTypeFrom(ByRef OtherJct As JunctionCommon)
+        Dim Parent As Integer = ParentJctIndex
+        CopyFieldsFrom(SameTypeIn(OtherJct))
+        ParentJctIndex = Parent
+    End Sub
+
+    Public Sub CopyMeFrom(ByVal Other As JunctionTypeBase)
+        CopyFieldsFrom(Other)
+    End Sub
+
+    Public Sub SetDataOrigin(ByRef SlotNumber As Integer, ByRef ScenarioName As String)
+        If SlotNumber >= 0 And SlotNumber <= UBound(mvarDataOrigin) Then mvarDataOrigin(SlotNumber) = ScenarioName
+    End Sub
+
+    Public Sub InitializeJctType(ByRef JctName As String, ByRef MaxNumPipes As Integer, ByRef SpcCond As Integer)
+        JctName = JctTypeName
+        MaxNumPipes = If(NumJctTypePipes > 0, NumJctTypePipes, 25)
+    End Sub
+
+    Public Function FillJctTypePopUp(ByVal TypeFlag As Integer, ByRef Parent As JunctionCommon) As String()
+        Dim Lines As New List(Of String)
+        For Each Item As KeyValuePair(Of Integer, String) In MDItems
+            Lines.Add(Item.Value & "= " & GetMDParameterValue(Parent, Item.Key))
+        Next
+        NumJctTypePopUpLines = Lines.Count
+        Return Lines.ToArray()
+    End Function
+
+    Public Function FillJctTypeGrid(ByRef GEGrid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, ByRef Parent As JunctionCommon) As Boolean
+        CommonControls.AddCheckBoxGridHeaderSection(GEGrid, JctTypeName & " Model", 0, 0, False, False)
+        For Each Item As KeyValuePair(Of Integer, String) In MDItems
+            CommonControls.AddCheckBoxGridRow(GEGrid, Item.Value, GetMDParameterValue(Parent, Item.Key), 0, Item.Key, "", False, "")
+        Next
+        Parent.FillEditGridJctCommon(GEGrid, Parent, False)
+        Return True
+    End Function
+
+    'Copies the rows ticked in the global edit grid; the whole type data goes with any tick
+    Public Function CopyJctTypeDataFromGrid(ByRef SourceJct As JunctionCommon, ByRef GEGrid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic) As Boolean
+        For I As Integer = 0 To GEGrid.Rows - 1
+            If MDItems.ContainsKey(CInt(Val(GEGrid.RowData(I)))) AndAlso GEGrid.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpChecked, I, 1) = C1.Win.C1FlexGrid.Classic.CellCheckedSettings.flexChecked Then
+                Dim Parent As Integer = ParentJctIndex
+                CopyFieldsFrom(SameTypeIn(SourceJct))
+                ParentJctIndex = Parent
+                Exit For
+            End If
+        Next
+        Return False
+    End Function
+
+    Public Overridable Sub SetupInitialSolverData(ByRef SolverType As GlobalDeclarations.analysisTypeEnum)
+    End Sub
+
+    Public Overridable Sub SetupTransientData(Optional ByRef ClearMessagesFlag As Boolean = True)
+    End Sub
+
+    Public Sub TransferMDSettings()
+    End Sub
+
+    Public Sub ShiftPipeValues(ByRef RemovedPipe As Integer)
+    End Sub
+
+    Public Sub UpdateRawDataRefs(ByRef OldName As String, ByRef NewName As String)
+    End Sub
+
+    Public Overridable ReadOnly Property TransientExists() As Boolean
+        Get
+            Return False
+        End Get
+    End Property
+
+    'Changes one of the type's parameters from the change-parameters window; none by default
+    Public Overridable Function ChangeJctSpecificParams(ByRef PrameterID As ComponentData.ChangeParamsEnum, ByRef ChangeCode As ComponentData.ChangeCodeEnum, ByRef NewSingleParam As Single, ByRef NewIntParam As Integer, ByRef NewStringParam As String) As Boolean
+        Return False
+    End Function
+
+#End Region
+
+End Class
