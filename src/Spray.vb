@@ -33,6 +33,7 @@ Friend Class Spray
     Friend SpargerHolesSolver As Integer
     Friend SteadyCdA As Single
     Friend LastCdA As Single
+    Friend SteadyKFire As Single
 
     Public Sub New()
         MyBase.New("Spray Discharge", 1, 1)

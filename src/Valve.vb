@@ -31,6 +31,9 @@ Friend Class Valve
     Friend EquivLengthSolver As Single
     Friend LastCv As Single
     Friend LastKv As Single
+    Friend SteadyK As Single
+    Friend SteadyKv As Single
+    Friend CrackPressureDPSolver As Single
     Friend ValveState As Integer
     Friend OutputVolFlowAcc As Single
     Friend OutputMassFlowAcc As Single
