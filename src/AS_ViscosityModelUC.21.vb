@@ -589,7 +589,7 @@ Partial Friend Class AS_ViscosityModelUC
         ' With the Detailed method and a user M, D85 is turned off and its override is unchecked.
         If OPT_SlurryCalcMethod_Detailed.Checked = True Then
             LBL_SolidD85.Enabled = False
-            EnableTextBox(TXT_SolidD85, AlwaysDisabled:=True)
+            EnableTextBox(TXT_SolidD85, False, AlwaysDisabled:=True)
             CMB_SolidD85Units.Enabled = False
             CHK_SolidD85Override.Enabled = False
             CHK_SolidD85Override.CheckState = CheckState.Unchecked

@@ -108,7 +108,7 @@ Partial Friend Class Pump_Form
 
             ' The speed frame must be enabled before its options can be cleared and Fixed
             ' checked.
-            EnableControlsInContainer(Me, FRM_Speed, ShowValue:=True, EnableValue:=True, UncheckValue:=True)
+            EnableControlsInContainer(Me, FRM_Speed, AlwaysEnabled:=True, Enabled:=True, AlwaysDisabled:=True)
             LBL_Speed.Enabled = True
 
             CommonControls.ClearOptions(FRM_Speed)
@@ -134,9 +134,9 @@ Partial Friend Class Pump_Form
 
             ' The speed frame is then locked with Fixed still selected. Variable speed and
             ' control are also disabled below, so a compressor map always runs at fixed speed.
-            EnableControlsInContainer(Me, FRM_Speed, ShowValue:=True, EnableValue:=False, UncheckValue:=True)
+            EnableControlsInContainer(Me, FRM_Speed, AlwaysEnabled:=True, Enabled:=False, AlwaysDisabled:=True)
 
-            EnableControlsInContainer(Me, FRM_Stagnation, ShowValue:=True, EnableValue:=True, UncheckValue:=True)
+            EnableControlsInContainer(Me, FRM_Stagnation, AlwaysEnabled:=True, Enabled:=True, AlwaysDisabled:=True)
             SetStagnationEnabled()
 
             OPT_Speed_Variable.Enabled = False
@@ -212,8 +212,8 @@ Partial Friend Class Pump_Form
         End If
         'Subroutine runs on Click & Code Change
 
-        EnableTextBox(TXT_ImpellerRatio, UncheckValue:=False, ShowValue:=True, EnableValue:=True)
-        EnableTextBox(TXT_ImpellerTrim, UncheckValue:=True, ShowValue:=True, EnableValue:=False)
+        EnableTextBox(TXT_ImpellerRatio, AlwaysDisabled:=False, AlwaysEnabled:=True, Enabled:=True)
+        EnableTextBox(TXT_ImpellerTrim, AlwaysDisabled:=True, AlwaysEnabled:=True, Enabled:=False)
         Me.LBL_ImpellerTrimUnits.Enabled = True
 
         If String.IsNullOrEmpty(TXT_ImpellerTrim.Text) Then
@@ -240,14 +240,14 @@ Partial Friend Class Pump_Form
         End If
         'Subroutine runs on Click & Code Change
 
-        EnableTextBox(TXT_ImpellerRatio, UncheckValue:=True, ShowValue:=True, EnableValue:=False)
+        EnableTextBox(TXT_ImpellerRatio, AlwaysDisabled:=True, AlwaysEnabled:=True, Enabled:=False)
         ' Defaults the ratio to 100 only on user changes, so an empty saved value stays empty
         ' while loading.
         If String.IsNullOrEmpty(TXT_ImpellerRatio.Text) And Not LoadFlag Then
             TXT_ImpellerRatio.Text = "100"
         End If
 
-        EnableTextBox(TXT_ImpellerTrim, UncheckValue:=False, ShowValue:=True, EnableValue:=True)
+        EnableTextBox(TXT_ImpellerTrim, AlwaysDisabled:=False, AlwaysEnabled:=True, Enabled:=True)
 
         Me.LBL_ImpellerTrimUnits.Enabled = False
 
@@ -324,7 +324,7 @@ Partial Friend Class Pump_Form
 
             EnableControlsInContainer(Me, FRM_BEPFlow, False, False, True)
             LBL_RatedPumpSpeedRPM.Enabled = True
-            EnableTextBox(TXT_RatedPumpSpeedRPM, UncheckValue:=True, ShowValue:=False, EnableValue:=False)
+            EnableTextBox(TXT_RatedPumpSpeedRPM, AlwaysDisabled:=True, AlwaysEnabled:=False, Enabled:=False)
 
             ToggleHighlightTwice()
         End If
@@ -346,7 +346,7 @@ Partial Friend Class Pump_Form
                 End If
 
                 LBL_RatedPumpSpeedRPM.Enabled = True
-                EnableTextBox(TXT_RatedPumpSpeedRPM, UncheckValue:=True, ShowValue:=False, EnableValue:=False)
+                EnableTextBox(TXT_RatedPumpSpeedRPM, AlwaysDisabled:=True, AlwaysEnabled:=False, Enabled:=False)
 
                 ' While saved viscosity data is loading, the stored maximum-efficiency type is
                 ' restored instead of choosing a default.
@@ -373,7 +373,7 @@ Partial Friend Class Pump_Form
                     End Select
                 Else
 
-                    EnableControlsInContainer(Me, FRM_BEPFlow, ShowValue:=True, EnableValue:=False, UncheckValue:=True)
+                    EnableControlsInContainer(Me, FRM_BEPFlow, AlwaysEnabled:=True, Enabled:=False, AlwaysDisabled:=True)
 
                     ' A calculated BEP flow is offered only for General Centrifugal pumps with
                     ' efficiency data, and only when the viscosity option index is not 9.
@@ -435,9 +435,9 @@ Partial Friend Class Pump_Form
                     ' Setting Checked to its current value raises no event, so this does not
                     ' re-enter the handler.
                     OPT_HeadCorrection_WarmanDerating.Checked = True
-                    EnableControlsInContainer(Me, FRM_BEPFlow, ShowValue:=False, EnableValue:=False, UncheckValue:=True)
+                    EnableControlsInContainer(Me, FRM_BEPFlow, AlwaysEnabled:=False, Enabled:=False, AlwaysDisabled:=True)
                     LBL_RatedPumpSpeedRPM.Enabled = False
-                    EnableTextBox(TXT_RatedPumpSpeedRPM, UncheckValue:=False, ShowValue:=True, EnableValue:=True)
+                    EnableTextBox(TXT_RatedPumpSpeedRPM, AlwaysDisabled:=False, AlwaysEnabled:=True, Enabled:=True)
 
 
                 End If
@@ -451,12 +451,12 @@ Partial Friend Class Pump_Form
 
         'Control Changes for both OPT_EffDerating_EffSameAsHead.Click
         'and CMB_DeratingMethod.Click
-        EnableTextBox(TXT_EffDerating, UncheckValue:=False, ShowValue:=True, EnableValue:=True)
+        EnableTextBox(TXT_EffDerating, AlwaysDisabled:=False, AlwaysEnabled:=True, Enabled:=True)
         ToggleHighlightTwice()
     End Sub
     Private Sub OPT_EffDerating_UserSpecified_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        EnableTextBox(TXT_EffDerating, UncheckValue:=True, ShowValue:=False, EnableValue:=False)
+        EnableTextBox(TXT_EffDerating, AlwaysDisabled:=True, AlwaysEnabled:=False, Enabled:=False)
 
         With Me.TXT_EffDerating
             If .Visible And .Enabled Then .Focus()
@@ -495,7 +495,7 @@ Partial Friend Class Pump_Form
             'Make some additional changes on top of the control sets
             LBL_DeratePercentFines.Enabled = True
             LBL_DeratePercentFinesUnits.Enabled = True
-            EnableTextBox(TXT_DeratePercentFines, UncheckValue:=True, ShowValue:=False, EnableValue:=False)
+            EnableTextBox(TXT_DeratePercentFines, AlwaysDisabled:=True, AlwaysEnabled:=False, Enabled:=False)
             ' Hydraulic Institute uses the fines percentage, defaulting to 0.
             TXT_DeratePercentFines.Text = "0"
 
@@ -531,12 +531,12 @@ Partial Friend Class Pump_Form
             EnableControlsInContainer(Me, FRM_DeratingData, True, True, False)
             ' 4CM Hydraulic Institute does not use user factors, and the fines field is grayed
             ' here.
-            EnableControlsInContainer(Me, FRM_UserDeratingFactors, ShowValue:=False, EnableValue:=False, UncheckValue:=True)
+            EnableControlsInContainer(Me, FRM_UserDeratingFactors, AlwaysEnabled:=False, Enabled:=False, AlwaysDisabled:=True)
 
             'Make some additional changes on top of the control sets
             LBL_DeratePercentFines.Enabled = False
             LBL_DeratePercentFinesUnits.Enabled = False
-            EnableTextBox(TXT_DeratePercentFines, UncheckValue:=False, ShowValue:=True, EnableValue:=True)
+            EnableTextBox(TXT_DeratePercentFines, AlwaysDisabled:=False, AlwaysEnabled:=True, Enabled:=True)
 
             '(GFR27699) Users may always select from Derating Impeller Type list. Remove previous
             '           code used to selectively block access to Model List subsetting.
@@ -554,18 +554,18 @@ Partial Friend Class Pump_Form
 
             ' Efficiency derating is enabled without resetting the current choice, and the 4CM
             ' note and help are shown.
-            EnableControlsInContainer(Me, FRM_EffDerating, ShowValue:=True, EnableValue:=True, UncheckValue:=False)
+            EnableControlsInContainer(Me, FRM_EffDerating, AlwaysEnabled:=True, Enabled:=True, AlwaysDisabled:=False)
             LBL_4CMViscosityCorrectionNote.Visible = True
             BTN_Help_4CMEfficiencyDerating.Visible = True
 
         ElseIf cmbD = SlurryDerateMethodEnum.SlurryDerateMethodWarman Then
             ' Warman uses the same impeller link rules as the Hydraulic Institute methods, but
             ' the fines field is grayed.
-            EnableControlsInContainer(Me, FRM_DeratingData, ShowValue:=True, EnableValue:=True, UncheckValue:=False)
-            EnableControlsInContainer(Me, FRM_UserDeratingFactors, ShowValue:=False, EnableValue:=False, UncheckValue:=True)
+            EnableControlsInContainer(Me, FRM_DeratingData, AlwaysEnabled:=True, Enabled:=True, AlwaysDisabled:=False)
+            EnableControlsInContainer(Me, FRM_UserDeratingFactors, AlwaysEnabled:=False, Enabled:=False, AlwaysDisabled:=True)
             LBL_DeratePercentFines.Enabled = False ' grayed out as per the requirement
             LBL_DeratePercentFinesUnits.Enabled = False
-            EnableTextBox(TXT_DeratePercentFines, UncheckValue:=False, ShowValue:=True, EnableValue:=True)
+            EnableTextBox(TXT_DeratePercentFines, AlwaysDisabled:=False, AlwaysEnabled:=True, Enabled:=True)
 
             '(GFR27699) Users may always select from Derating Impeller Type list. Remove previous
             '           code used to selectively block access to Model List subsetting.
@@ -581,7 +581,7 @@ Partial Friend Class Pump_Form
             End If
 
 
-            EnableControlsInContainer(Me, FRM_EffDerating, ShowValue:=True, EnableValue:=True, UncheckValue:=False)
+            EnableControlsInContainer(Me, FRM_EffDerating, AlwaysEnabled:=True, Enabled:=True, AlwaysDisabled:=False)
             OPT_EffDerating_EffSameAsHead.Checked = True
             OPT_EffDerating_EffSameAsHead_CheckedChanged(OPT_EffDerating_EffSameAsHead, New System.EventArgs())
             LBL_4CMViscosityCorrectionNote.Visible = False
@@ -601,7 +601,7 @@ Partial Friend Class Pump_Form
     End Sub
 
     Private Sub UpdateLinkedSlurryDeratingFields()
-        EnableTextBox(TXT_DerateImpellerSize, UncheckValue:=False, ShowValue:=False, EnableValue:=True)
+        EnableTextBox(TXT_DerateImpellerSize, AlwaysDisabled:=False, AlwaysEnabled:=False, Enabled:=True)
         ' The impeller size is linked only when a configuration exists with a positive
         ' diameter. Otherwise the box is blanked and marked undefined.
         If Me.FormJctObj.JPump.PumpConfig(FormJctObj.JPump.CurrentConfig) IsNot Nothing AndAlso _
@@ -629,7 +629,7 @@ Partial Friend Class Pump_Form
     Private Sub OPT_DeratingImpellerLink_Specify_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If OPT_DeratingImpellerLink_Specify.Checked Then
             LBL_DerateImpellerSize.Enabled = True
-            EnableTextBox(TXT_DerateImpellerSize, UncheckValue:=True, ShowValue:=False, EnableValue:=False)
+            EnableTextBox(TXT_DerateImpellerSize, AlwaysDisabled:=True, AlwaysEnabled:=False, Enabled:=False)
 
             ' In Specify mode the user picks units, and the undefined icon from linked mode is
             ' removed.
