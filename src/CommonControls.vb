@@ -261,6 +261,9 @@ Friend Module CommonControls
     Friend Function SetTabStopsInRENVEVIAListBox(ByVal List As ListBox, ByVal TabStops() As Integer) As Integer
         Return SetTabStopsInAFTListBox(List, TabStops)
     End Function
+    Friend Function SetTabStopsInListBox(ByVal List As ListBox, ByVal TabStops() As Integer) As Integer
+        Return SetTabStopsInAFTListBox(List, TabStops)
+    End Function
 
     ' Readies the window's lists: items put in by the designer as plain text become list items
     ' whose value is their place.
