@@ -227,6 +227,18 @@ Partial Friend Module CommonControls
         Grid.TextMatrix(Row, Col) = b.ToString
     End Sub
 
+    ' The magnitude check of every filled cell of column Col below the headings; the message names
+    ' the value as LongName (Name when that is empty).
+    Friend Sub CheckGridParameterMagnitude(ByVal Grid As C1FlexGridClassic, ByVal Col As Integer, ByVal Name As String, ByVal LongName As String, ByVal MinValue As Double, ByVal MinType As magnitudeValueTypeEnum, ByVal MaxValue As Double, ByVal MaxType As magnitudeValueTypeEnum, ByRef ErrorFlag As Boolean)
+        For r As Integer = Grid.FixedRows To Grid.Rows - 1
+            Dim s As String = Grid.TextMatrix(r, Col).Trim
+            If s = "" Then Continue For
+            Dim failed As Boolean
+            CheckParameterMagnitudeAsValue(s, If(LongName = "", Name, LongName), MinValue, MinType, MaxValue, MaxType, True, "", failed)
+            If failed Then ErrorFlag = True : Exit Sub
+        Next
+    End Sub
+
     ' An integer kept in a cell's data (0 when there is none).
     Friend Function GetGridCellDataInteger(ByVal Grid As C1FlexGridClassic, ByVal Row As Integer, ByVal Col As Integer) As Integer
         Dim d As Object = Grid.Cell(CellPropertySettings.flexcpData, Row, Col)
