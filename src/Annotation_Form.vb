@@ -1,0 +1,3 @@
+Friend Class Annotation_Form
+    Inherits System.Windows.Forms.Form
+End Class

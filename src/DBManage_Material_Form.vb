@@ -1,0 +1,3 @@
+Friend Class DBManage_Material_Form
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Friend Class EventPanel_UC
+    Inherits System.Windows.Forms.UserControl
+End Class

@@ -1,0 +1,3 @@
+Friend Class LibraryMgr_Form
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Friend Class PipeSplit_Form
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Friend Class UndefinedObjects_UC
+    Inherits System.Windows.Forms.UserControl
+End Class
