@@ -1,3 +1,14 @@
+''' <summary>
+''' The pipe fittings and losses window. Pipe_Mod sets the tab order of its tabs (TAB_Losses)
+''' from the kind of loss being edited.
+''' </summary>
 Friend Class PipeFittingLoss_Form
     Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TAB_Losses As New System.Windows.Forms.TabControl With {.Dock = System.Windows.Forms.DockStyle.Fill}
+
+    Friend Sub New()
+        Text = "Pipe Fittings & Losses"
+        Controls.Add(TAB_Losses)
+    End Sub
 End Class
