@@ -146,7 +146,7 @@ Partial Class Workspace_Form
 #End Region
 
     ' Workspace Toolbox button clicks
-    Private Sub RenveviaLabelPoweredBy1_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles RenveviaLabelPoweredBy1.ItemClick
+    Private Sub RenveviaLabelPoweredBy1_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles AftLabelPoweredBy1.ItemClick
         Process.Start("https://products.example/PSIM")
     End Sub
 

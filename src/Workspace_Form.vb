@@ -159,7 +159,7 @@ Partial Friend Class Workspace_Form
     ''' thread. Calling RunWorkerAsync while IsBusy is True throws InvalidOperationException.
     ''' CancelAsync only sets CancellationPending, which DoWork has to poll itself.
     ''' </summary>
-    Friend WithEvents WSAnimationWorker As ComponentModel.BackgroundWorker
+    Friend WithEvents WSAnimationWorker As System.ComponentModel.BackgroundWorker
     Friend WithEvents mShapeTriangle As ToolStripMenuItem
     Friend WithEvents tb_PrinterPageSetup As DevExpress.XtraBars.BarEditItem
     Friend WithEvents RepositoryItemPopupContainerEdit1 As DevExpress.XtraEditors.Repository.RepositoryItemPopupContainerEdit
