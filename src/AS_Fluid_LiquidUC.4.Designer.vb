@@ -237,6 +237,7 @@ Partial Class AS_Fluid_LiquidUC
         Me.LBL_BulkModulus = New System.Windows.Forms.Label
         Me.LBL_Optional_BulkModulus = New System.Windows.Forms.Label
         Me.OPT_Database_AFTStandard = New System.Windows.Forms.RadioButton
+        Me.OPT_Database_RENVEVIAStandard = Me.OPT_Database_AFTStandard ' one button, known by both names
         Me.OPT_Database_Unspecified = New System.Windows.Forms.RadioButton
         Me.BTN_Add = New System.Windows.Forms.Button
         Me.OPT_Database_Chempak = New System.Windows.Forms.RadioButton

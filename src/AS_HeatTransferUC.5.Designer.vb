@@ -62,6 +62,7 @@ Partial Friend Class AS_HeatTransferUC
         Me.LBL_BulkModulus = New System.Windows.Forms.Label()
         Me.LBL_Optional_BulkModulus = New System.Windows.Forms.Label()
         Me.OPT_Database_RENVEVIAStandard = New System.Windows.Forms.RadioButton()
+        Me.OPT_Database_AFTStandard = Me.OPT_Database_RENVEVIAStandard ' one button, known by both names
         Me.OPT_Database_Unspecified = New System.Windows.Forms.RadioButton()
         Me.BTN_Add = New System.Windows.Forms.Button()
         Me.OPT_Database_Chempak = New System.Windows.Forms.RadioButton()

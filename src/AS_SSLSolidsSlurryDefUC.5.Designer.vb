@@ -82,6 +82,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
         Me.LBL_Alias = New System.Windows.Forms.Label()
         Me.LBL_AvailableFluids = New System.Windows.Forms.Label()
         Me.OPT_Database_RENVEVIAStandard = New System.Windows.Forms.RadioButton()
+        Me.OPT_Database_AFTStandard = Me.OPT_Database_RENVEVIAStandard ' one button, known by both names
         Me.LBL_Looking = New System.Windows.Forms.Label()
         Me.BTN_Add = New System.Windows.Forms.Button()
         Me.OPT_Database_BayerLiquor = New System.Windows.Forms.RadioButton()
