@@ -16,13 +16,13 @@ Partial Friend Class AssignedFlow_Form
 
 #Region "Form Level Declarations"
 
-    Public ReadOnly Property cBTN_EditFailureTransGrid_OpeningTransient As Button
+    Public ReadOnly Property cBTN_EditFailureTransGrid_OpeningTransient As Button Implements iCommonJunctionTransientform.cBTN_EditFailureTransGrid_OpeningTransient
         Get
             Return New Button
         End Get
     End Property
 
-    Public ReadOnly Property cBTN_ShowFailureGraph_OpeningTransient As Button
+    Public ReadOnly Property cBTN_ShowFailureGraph_OpeningTransient As Button Implements iCommonJunctionTransientform.cBTN_ShowFailureGraph_OpeningTransient
         Get
             Return New Button
         End Get

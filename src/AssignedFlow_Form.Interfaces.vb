@@ -257,11 +257,6 @@ Partial Friend Class AssignedFlow_Form
             Return New Button
         End Get
     End Property
-    Public ReadOnly Property cBTN_EditFailureTransGrid_OpeningTransient() As Button Implements iCommonJunctionTransientform.cBTN_EditFailureTransGrid_OpeningTransient
-        Get
-            Return New Button
-        End Get
-    End Property
     Public ReadOnly Property cBTN_EditTransGrid_FirstTransient() As Button Implements iCommonJunctionTransientform.cBTN_EditTransGrid_FirstTransient
         Get
             Return BTN_EditTransGrid_FirstTransient
@@ -273,11 +268,6 @@ Partial Friend Class AssignedFlow_Form
         End Get
     End Property
     Public ReadOnly Property cBTN_ShowFailureGraph_ClosingTransient() As Button Implements iCommonJunctionTransientform.cBTN_ShowFailureGraph_ClosingTransient
-        Get
-            Return New Button
-        End Get
-    End Property
-    Public ReadOnly Property cBTN_ShowFailureGraph_OpeningTransient() As Button Implements iCommonJunctionTransientform.cBTN_ShowFailureGraph_OpeningTransient
         Get
             Return New Button
         End Get
