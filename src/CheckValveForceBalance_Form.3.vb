@@ -442,12 +442,12 @@ Partial Public Class CheckValveForceBalance_Form
         ' base bitmap it provides.
         Call SetValveBitmaps()
 
-        Dim g As Graphics
+        Dim g As System.Drawing.Graphics
 
         If CHK_SwingEnableCounterweight.Checked Then
-            g = Graphics.FromImage(DiagBaseCW)
+            g = System.Drawing.Graphics.FromImage(DiagBaseCW)
         Else
-            g = Graphics.FromImage(DiagBase)
+            g = System.Drawing.Graphics.FromImage(DiagBase)
         End If
 
         ' Option Strict Off turns CheckState into a Boolean here. Unchecked is False, while both

@@ -491,7 +491,7 @@ Partial Friend Class GasAccumulator_Form
 				' Each redraw copies the resource into a new Bitmap and draws on the copy. This
 				' runs on every mouse enter and leave of the dimension fields.
 				Dim SimpleTankImage As New Bitmap(My.Resources.Resources.GasAccumulatorSimpleTank)
-				Dim SimpleTankGraphics As Graphics = Graphics.FromImage(SimpleTankImage)
+				Dim SimpleTankGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(SimpleTankImage)
 				' The connector pipe takes precedence: when both the pipe and the restrictor are
 				' checked, only the pipe overlay and its leader lines are drawn. The coordinates
 				' are pixels of the resource bitmap and must change with the artwork.
@@ -519,7 +519,7 @@ Partial Friend Class GasAccumulator_Form
 				IMG_TankSimple.Image = SimpleTankImage
 			Case 2
 				Dim HorizontalTankImage As New Bitmap(My.Resources.Resources.GasAccumulatorHorizontalTank)
-				Dim HorizontalTankGraphics As Graphics = Graphics.FromImage(HorizontalTankImage)
+				Dim HorizontalTankGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(HorizontalTankImage)
 				If FRM_ShortPipe.AFTChecked Then
 					HorizontalTankGraphics.DrawImage(My.Resources.Resources.GasAccumulatorHorizontalConnectorPipe, New Point(0, 0))
 					' A point above the bitmap (y = -16) is clipped, so the leader line runs off
@@ -547,7 +547,7 @@ Partial Friend Class GasAccumulator_Form
 			' or restrictor drawing.
 			Case 3
 				Dim VariableTankImage As New Bitmap(My.Resources.Resources.GasAccumulatorVariableTank)
-				Dim VariableTankGraphics As Graphics = Graphics.FromImage(VariableTankImage)
+				Dim VariableTankGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(VariableTankImage)
 				If FRM_ShortPipe.AFTChecked Then
 					VariableTankGraphics.DrawImage(My.Resources.Resources.GasAccumulatorVariableConnectorPipe, New Point(0, 0))
 					VariableTankGraphics.DrawLine(New Pen(New SolidBrush(Color.Black)), New Point(275, 291), New Point(358, 120))

@@ -15,12 +15,12 @@ Partial Class Pump_Form
         'Create new base Image
         Dim baseImage As New Bitmap(My.Resources.pmpfrm_diagramBlank_306x123)
         'Create graphing object for base image 
-        Dim g As Graphics = Graphics.FromImage(baseImage)
+        Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(baseImage)
 
         ' The arrows are drawn onto a copy, so the shared reference bitmap stays unmarked between
         ' redraws.
         Dim refImage As New Bitmap(CType(reference, Image))
-        Dim gref As Graphics = Graphics.FromImage(refImage)
+        Dim gref As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(refImage)
 
         ' RotateFlip changes the bitmap in place, so the flip is undone further down. Without the
         ' second flip, each redraw would toggle the orientation of refUpperSubIn.
@@ -42,7 +42,7 @@ Partial Class Pump_Form
         'Draw 4 Q Graph
         If Not OPT_HydroModel_MC.Checked And Not OPT_Category_PAT.Checked Then
             Dim pump4QGraph As New Bitmap(CType(My.Resources.pmpfrm_graph4Q, Image))
-            Dim gGraph As Graphics = Graphics.FromImage(pump4QGraph)
+            Dim gGraph As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(pump4QGraph)
 
             'Default Quadrant Box Sizes
 
@@ -154,7 +154,7 @@ Partial Class Pump_Form
                 ' The impeller and its cover are drawn only when the pump is neither submerged nor
                 ' being previewed as submerged.
                 If hoverTank = False And FRM_SubmergedPump.AFTChecked = False Then
-                    Dim gBackInfo As Graphics = Graphics.FromImage(baseImage)
+                    Dim gBackInfo As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(baseImage)
                     DrawPumpDiagramComponent(gBackInfo, pumpDiagramItem.pumpDiagramImpeller, boolSubmerged, False)
                     DrawPumpDiagramComponent(g, pumpDiagramItem.pumpDiagramImpellerCover, boolSubmerged, False)
                 End If
@@ -203,14 +203,14 @@ Partial Class Pump_Form
 
         'Draw the PAT selection
         If OPT_Category_PAT.Checked Then
-            Dim gBackInfo As Graphics = Graphics.FromImage(baseImage)
+            Dim gBackInfo As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(baseImage)
             DrawPumpDiagramComponent(gBackInfo, pumpDiagramItem.pumpDiagramImpeller, False, False)
             DrawPumpDiagramComponent(g, pumpDiagramItem.pumpDiagramImpellerCover, False, False)
             DrawPumpDiagramComponent(g, pumpDiagramItem.pumpDiagramFlowBack, False, False)
             DrawPumpDiagramComponent(g, pumpDiagramItem.pumpDiagramRotBack, False, False)
         End If
         'Draw the front cover of the pump
-        Dim gg As Graphics = Graphics.FromImage(baseImage)
+        Dim gg As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(baseImage)
         If boolSubmerged Or hoverTank Then
             gg.DrawImage(SubCover, 0, 0)
         Else

@@ -16,7 +16,7 @@ Partial Friend Class Pump_Form
     ''' Draws one diagram item onto g. Submerged selects the submerged layout, and Fade applies the
     ''' current animation alpha. Without Fade, items are drawn at alpha 255.
     ''' </summary>
-    Private Sub DrawPumpDiagramComponent(ByVal g As Graphics, ByVal component As pumpDiagramItem, ByVal Submerged As Boolean, ByVal Fade As Boolean)
+    Private Sub DrawPumpDiagramComponent(ByVal g As System.Drawing.Graphics, ByVal component As pumpDiagramItem, ByVal Submerged As Boolean, ByVal Fade As Boolean)
         'This function will appropriately draw the designated component to the graphics object (g)
         Dim vertices(2) As Point 'temporary poit array
         Dim Alpha As Integer 'used for fading animation
