@@ -1,0 +1,181 @@
+' Enumerations the program reaches through ComponentData; where a member is compared with a number
+' or kept in model and INI files it carries that number.
+
+Partial Module ComponentData
+
+    Friend Enum BulkModulusMethodENUM
+        ModuliSpecified = 0
+    End Enum
+
+    Friend Enum ComponentTypeEnum
+        JctManifold = 0
+        JctPD_Pump = 1
+        JctPump = 2
+        JctReliefValve = 3
+        JctSprinklerType = 4
+        JctTank = 5
+        JctWeirType = 6
+        Pump = 7
+        tankType = 8
+    End Enum
+
+    Friend Enum CompTypes
+        iCompType_AirValve = 0
+        iCompType_ControlValve = 1
+        iCompType_GasAccumulator = 2
+        iCompType_Pump = 3
+        iCompType_Reservoir = 4
+        iCompType_SurgeTank = 5
+    End Enum
+
+    Friend Enum eCompModelConstants
+        FittingAndLossesFavoritesHeader = 0
+        GraphPDFParametersHeader = 1
+        PipeParametersHeader = 2
+        UnitsHeader = 3
+        VisualPrefsHeader = 4
+        WorkspacePrefHeader = 5
+    End Enum
+
+    Friend Enum eScenarioType
+        PFA = 0
+        Pulsation_PSI = 1
+    End Enum
+
+    Friend Enum fluidType
+        ftypeIdealGas = 0
+        ftypeLiquidWater = 1
+        MIXTURE = 2
+        SLURRY = 3
+        stmcalcTypeBayer = 4
+        stmcalcTypeStandard = 5
+        UserMix = 6
+    End Enum
+
+    Friend Enum IODefinedID
+        propertyUndefined = 0
+    End Enum
+
+    Friend Enum JctTypesEnum
+        JctType_HeatExch = 0
+        JctType_Pump = 1
+        JctType_Tank = 2
+        JctType_ValveCRV = 3
+        JctType_ValveFCV = 4
+        JctType_ValvePSV = 5
+        JctType_ValveTCV = 6
+        JctType_ValveTHCV = 7
+    End Enum
+
+    Friend Enum LossTypeEnum
+        baffle_plate_equal_area = 0
+        baffle_plate_equal_diameter = 1
+        Constant_Cv = 2
+        constant_K = 3
+        constant_Kv = 4
+        hazen_williams = 5
+        ltRLVCrackPresCdaUserData = 6
+        ltRLVCrackPresCvUserData = 7
+        ltRLVCrackPresKvUserData = 8
+        ltRLVFullCdaUserData = 9
+        ltRLVFullUserData = 10
+        ltRLVSimpleCdaUserData = 11
+        ltRLVSimpleUserData = 12
+        Variable_Cv = 13
+        variable_K = 14
+    End Enum
+
+    Friend Enum OptimizeFlagEnum
+        ofOptimizeNotApplicable = 0
+        OptFlagFailed = 1
+        OptFlagNotOptimized = 2
+        OptFlagOptimized = 3
+        OptimizeFlagAll = 4
+        OptimizeFlagCostOnly = 5
+        OptimizeFlagNoOptimize = 6
+    End Enum
+
+    Friend Enum OptimizeLevel
+        none = 0
+        flow = 1
+        notApplicable = 2
+        pressure = 3
+    End Enum
+
+    Friend Enum OutputTabIndexEnum
+        iOutputTab_TransMaxMin = 0
+    End Enum
+
+    Friend Enum OverlayColorMapEnum
+        Forces = 0
+        StaticData = 1
+        TransientData = 2
+    End Enum
+
+    Friend Enum PressureTypeLocal
+        SurfacePump = 0
+        WellHead = 1
+    End Enum
+
+    Friend Enum PropertiesEnum
+        jctCostSizeLibrary = 0
+        jctOptFlag = 1
+        jctSpecialCondition = 2
+        jctturbinelistAbsoluteTime = 3
+        jctturbinelistFirstEvent = 4
+        jctturbinelistFirstTransientData = 5
+        jctturbinelistFourQuadData = 6
+        jctturbinelistInitialOpenPct = 7
+        jctturbinelistInitialSpeed = 8
+        jctturbinelistPctValues = 9
+        jctturbinelistRatedFlow = 10
+        jctturbinelistRatedHead = 11
+        jctturbinelistRatedSpeed = 12
+        jctturbinelistRatedTorque = 13
+        jctturbinelistRepeatTransient = 14
+        jctturbinelistRotatingInertia = 15
+        jctturbinelistSecondEvent = 16
+        jctturbinelistSecondTransientData = 17
+        jctturbinelistTransientSpecialCondition = 18
+        PropertiesConstant = 19
+    End Enum
+
+    Friend Enum PropertyTypeEnum
+        ptArea = 0
+        ptPressure = 1
+        ptTemperature = 2
+    End Enum
+
+    Friend Enum ReadOnlyEnum
+        notReadOnly = 0
+    End Enum
+
+    Friend Enum ReliefValveTypeEnum
+        DiffPressureactivated = 0
+        Internal_Relief_Valve = 1
+        rvDownStream = 2
+    End Enum
+
+    Friend Enum RLVClosingTypeEnum
+        rlvctLIFT = 0
+        rlvctREGULATED = 1
+    End Enum
+
+    Friend Enum RLVValveTypeEnum
+        rlvBalancedBellows = 0
+    End Enum
+
+    Friend Enum VariablePropertiesEnum
+        EntireSystem = 0
+        formUsageHT = 1
+        formUsageHTMultFluids = 2
+        Single_Fluid = 3
+        varfluidactive = 4
+        Variable = 5
+    End Enum
+
+    Friend Enum VariablePropertyEnum
+        vpConstantProperties = 0
+    End Enum
+
+End Module

@@ -1,0 +1,4697 @@
+' Enumerations the program reaches through GlobalDeclarations; where a member is compared with a number
+' or kept in model and INI files it carries that number.
+
+Partial Module GlobalDeclarations
+
+    Friend Enum absolutetimeEnum
+        AbsoluteTimeDualCyclic = 0
+        AbsoluteTimeDualSequential = 1
+        AbsoluteTimeSingle = 2
+        AbsoluteTimeTime = 3
+        StartTime = 4
+    End Enum
+
+    Friend Enum AESEnum
+        Slurry_Durand_4_comp_Model = 0
+        Slurry_Durand_WaspDurand_tplus_Model = 1
+    End Enum
+
+    Friend Enum aesMethodEnum
+        aesTBNeutralyBuoyantSlurryMethod = 0
+    End Enum
+
+    Friend Enum AFTCurveFitTypeEnum
+        Interpolated = 0
+        Polynomial = 1
+    End Enum
+
+    Friend Enum aftCylindricalGeomEnum
+        SquareTask = 0
+        TallTask = 1
+        WideTask = 2
+    End Enum
+
+    Friend Enum aftOptimizeRetType
+        CostInSizing = 0
+        CostReportOnly = 1
+        DependentCase = 2
+        Sized = 3
+    End Enum
+
+    Friend Enum AFTRepeatedGridColorEnum
+        DisplayGridColorOff = 0
+    End Enum
+
+    Friend Enum aftRestraintTypeEnum
+        BuriedPipeWavespeedIncrease = 0
+        RockConstrainedBuriedPipe = 1
+        RockConstrainedExposedPipe = 2
+        SoilConstrainedBuriedPipe = 3
+    End Enum
+
+    Friend Enum aftSpecialConditionEnum
+        None = 0
+        Closed = 1
+        Open = 2
+    End Enum
+
+    Friend Enum aftTrueFalseDefaultEnum
+        aftDefault = 0
+        aftFalse = 1
+    End Enum
+
+    Friend Enum aftVRShowEnum
+        Data_Block = 0
+        Number = 1
+    End Enum
+
+    Friend Enum AirValveEnum
+        airInletValve = 0
+        airIntermediateValve = 1
+        gasAccumulatorValve = 2
+    End Enum
+
+    Friend Enum AlignObjectsEnum
+        Bottoms = 0
+        Centers = 1
+        Lefts = 2
+        Middles = 3
+        Rights = 4
+        Tops = 5
+    End Enum
+
+    Friend Enum AllowDraggingEnum
+        Columns = 0
+    End Enum
+
+    Friend Enum AllowMergingEnum
+        None = 0
+    End Enum
+
+    Friend Enum AllowResizingEnum
+        None = 0
+    End Enum
+
+    Friend Enum AllowSortingEnum
+        None = 0
+    End Enum
+
+    Friend Enum alternateLossMethodEnum
+        alternateLossMethodNone = 0
+        alternateLossMethodEquivLength_English = 1
+        alternateLossMethodEquivLength_Metric = 2
+    End Enum
+
+    Friend Enum AmbientPressureVariationEnum
+        ConstantPressure = 0
+        SubZeroDensity = 1
+        UseTable = 2
+    End Enum
+
+    Friend Enum analysisTypeEnum
+        analysisTypeSteady = 0
+        analysisTypeSteadyMOC = 1
+        analysisTypeTransientWH = 2
+        analysisTypeTransientXTS = 3
+    End Enum
+
+    Friend Enum AnimationModeEnum
+        AnimationModeNotUsed = 0
+        AnimationModeInitialize = 1
+        AnimationModePause = 2
+        AnimationModePlay = 3
+        AnimationModeStop = 4
+        AnimationModeTerminate = 5
+    End Enum
+
+    Friend Enum APPID
+        HYDROGRADE = 0
+        LIQT_FE = 1
+    End Enum
+
+    Friend Enum applicationTypeEnum
+        appTypeArrow = 0
+        appTypeFathom = 1
+        appTypeImpulse = 2
+        appTypeXStream = 3
+    End Enum
+
+    Friend Enum AppNumberEnum
+        DormeFen = 0
+    End Enum
+
+    Friend Enum appNumbers
+        appNumberNone = 0
+        appNumberArrow = 1
+        appNumberCurrent = 2
+        appNumberFathom = 3
+        appNumberImpulse = 4
+        appNumberMercury = 5
+        appNumberPSIM = 6
+        appNumberTitan = 7
+        appNumberXStream = 8
+        impHammer = 9
+        impTransient = 10
+    End Enum
+
+    Friend Enum AppType
+        pnetCodeValve = 0
+        pnetPipenet = 1
+    End Enum
+
+    Friend Enum aps_ans_sizingmodeEnum
+        aps_ans_sizingmodeNone = 0
+        aps_ans_sizingmodeUnavailable = 1
+        aps_ans_sizingmodeNetwork = 2
+    End Enum
+
+    Friend Enum APVEnum
+        ConstantPressure = 0
+        SubZeroDensity = 1
+        UseTable = 2
+    End Enum
+
+    Friend Enum AreaChangeEnum
+        Contraction = 0
+        Expansion = 1
+    End Enum
+
+    Friend Enum AThetaType
+        trad = 0
+    End Enum
+
+    Friend Enum backupEnum
+        backupJunctions = 0
+        backupPipes = 1
+        backupPipesAndJunctions = 2
+    End Enum
+
+    Friend Enum BalanceDetailEnum
+        BalDtlOn = 0
+    End Enum
+
+    Friend Enum BalanceEnums
+        BalancePressureAndConcentration = 0
+        BalancePressureAndEnergy = 1
+    End Enum
+
+    Friend Enum basearealocationEnum
+        Downstream = 0
+        DOWNSTREAM_REDUCED_AREA = 1
+        Upstream = 2
+        UPSTREAM_REDUCED_AREA = 3
+        userarea = 4
+        UserDiameter = 5
+    End Enum
+
+    Friend Enum BaseAreaTypeEnum
+        baseareaDownstream = 0
+        baseareaDownstreamReduced = 1
+        baseareaUpstream = 2
+        baseareaUpstreamReduced = 3
+        baseareaUserArea = 4
+        baseareaUserDiameter = 5
+    End Enum
+
+    Friend Enum BaseJunctionType
+        None = 0
+        JunctTypeENUM = 1
+        SpecialConditions = 2
+        TransientSpecialConditions = 3
+        Failed_Closed = 4
+        Failed_Open = 5
+        SuddeOpen = 6
+        IgnoreData = 7
+        ControlValve = 8
+    End Enum
+
+    Friend Enum basLosstypeEnums
+        basLossTypeK = 0
+        basLosstypeK45 = 1
+        basLossTypeK90 = 2
+        basLosstypeKV = 3
+        basLossTypeMinorRes = 4
+        basLossTypeRD = 5
+        basLosstypeSPLIT = 6
+        basLosstypeVariableCV = 7
+        basLossTypeVariableK = 8
+        basLosstypeVariableKv = 9
+    End Enum
+
+    Friend Enum BatchRunTypeEnum
+        AutomaticVariation = 0
+        ProjectFileList = 1
+        SelectedScenarios = 2
+    End Enum
+
+    Friend Enum BCEnums
+        Pump = 0
+        MINIMUM_SPEED_KEY = 1
+        PIPING_GROUP_KEY = 2
+        POR_SETTINGS_KEY = 3
+        AOR_SETTINGS_KEY = 4
+    End Enum
+
+    Friend Enum BooleanEnum
+        No = 0
+    End Enum
+
+    Friend Enum cavitationModelEnum
+        cavitationModelNone = 0
+        cavitationModelDGCM = 1
+        cavitationModelDVCM = 2
+        None = 0
+    End Enum
+
+    Friend Enum CavitationModelType
+        CavitationModelNone = 0
+    End Enum
+
+    Friend Enum CavitationModelUsedEnum
+        cavNone = 0
+    End Enum
+
+    Friend Enum CavitationTypeEnum
+        cavitationRAVINOKKE = 0
+        cavitationWYLIE = 1
+    End Enum
+
+    Friend Enum CBoolEnum
+        cBoolTrue = 0
+    End Enum
+
+    Friend Enum CheckEnum
+        Checked = 0
+        TSChecked = 1
+        TSGrayed = 2
+        TSUnchecked = 3
+        Unchecked = 4
+    End Enum
+
+    Friend Enum ChecklistEnum
+        analysisActive = 0
+        analysisDefineFluid = 1
+        checkListFrictionFactorWarnings = 2
+        checkListSectionPipes = 3
+        checkListTransientControl = 4
+        checkListValvePositions = 5
+        checkListOptimizationControl = 6
+        checkListDefinePipesJcts = 7
+        checkListSystemProperties = 8
+        checkListSolutionControl = 9
+        checkListGSCSettings = 10
+        checkListCostSettings = 11
+        checkListPFAParameters = 12
+    End Enum
+
+    Friend Enum checkvalveCurveFitType
+        RawDataInterpolation = 0
+        UseDefinedCurveValues = 1
+        UseNewCurveValues = 2
+    End Enum
+
+    Friend Enum checkvalvedynperfDataSource
+        BBall = 0
+        BDualDisc = 1
+        BResilientHinge = 2
+        BResilientHingeWithSpring = 3
+        BSilent = 4
+        BSwing = 5
+        BTiltedDisc = 6
+        TMovingBall = 7
+        TNozzleStrong = 8
+        TNozzleWeak = 9
+        TSplitDiscStrong = 10
+        TSplitDiscWeak = 11
+        TSwing = 12
+    End Enum
+
+    Friend Enum checkvalveFluidMassType
+        None = 0
+        Calculated = 1
+        User = 2
+    End Enum
+
+    Friend Enum checkvalveLossType
+        Cvfactor = 0
+        Ffactor = 1
+        KvFactor = 2
+        LossCoeff = 3
+    End Enum
+
+    Friend Enum checkvalvePerformanceDataType
+        Dimensional = 0
+        NonDimensional = 1
+        UserDefined = 2
+    End Enum
+
+    Friend Enum checkvalvetransientEnum
+        none = 0
+        Ignore = 1
+    End Enum
+
+    Friend Enum chemErrorEnum
+        HighPressure = 0
+        HighTemp = 1
+        LowPressure = 2
+        LowTemp = 3
+    End Enum
+
+    Friend Enum ChempakStatusEnum
+        chempakAvailable = 0
+        ChempakDirModeStart = 1
+    End Enum
+
+    Friend Enum CJOutputEnum
+        pIn = 0
+        pOut = 1
+    End Enum
+
+    Friend Enum CLegTypeEnum
+        leg_VariableVoidage = 0
+    End Enum
+
+    Friend Enum CollectionIDEnum
+        collPipes = 0
+    End Enum
+
+    Friend Enum ColUnitsEnum
+        colVelocityOrVelocitySquared = 0
+        colViscosity = 1
+    End Enum
+
+    Friend Enum CommonUnitTypes
+        unitPercentFull = 0
+    End Enum
+
+    Friend Enum ComparisonType
+        ctNone = 0
+    End Enum
+
+    Friend Enum ComplexityEnum
+        Complexity_Intermediate = 0
+    End Enum
+
+    Friend Enum ComplexityLevelEnum
+        ComplexityLevel_New = 0
+    End Enum
+
+    Friend Enum CompNameEnum
+        COMPPUMP = 0
+    End Enum
+
+    Friend Enum ComponentClass
+        compType = 0
+        CompPump = 1
+        CompCheckValve = 2
+        CompReliefValve = 3
+        CompControlValve = 4
+        CompSprayDischarge = 5
+        CompReservoir = 6
+        CompSurgeTank = 7
+        CompGasAccumulator = 8
+    End Enum
+
+    Friend Enum ComponentEnum
+        JctAreaChange = 0
+        JctBend = 1
+        JctBranch = 2
+        JctCheckValve = 3
+        JctControlValve = 4
+        JctDeadEnd = 5
+        JctGenComp = 6
+        JctHex = 7
+        JctJetPump = 8
+        JctOrifice = 9
+        JctPumpSuction = 10
+        JctReliefValve = 11
+        JctReservoir = 12
+        JctScreen = 13
+        JctSprayDischarge = 14
+        JctTeeWye = 15
+        JctThreeWayValve = 16
+        JctValve = 17
+        JctVenturi = 18
+        NO = 19
+    End Enum
+
+    Friend Enum componenttype
+        controlenum = 0
+        crbreakerenum = 1
+        cvbckflenum = 2
+        hrtexchgrenum = 3
+        Pump = 4
+        pumpenum = 5
+        reliefenum = 6
+        reservoirenum = 7
+        tankintakeenum = 8
+        VolBal = 9
+    End Enum
+
+    Friend Enum ComponentTypeIndexEnum
+        iJPump = 0
+    End Enum
+
+    Friend Enum CompressorMapTypeEnum
+        TYPE_CORRECTED = 0
+        TYPE_NONDIMENSIONAL = 1
+    End Enum
+
+    Friend Enum CompType
+        cJPump = 0
+    End Enum
+
+    Friend Enum CompTypeEnum
+        comptypeJet = 0
+        comptypePRV = 1
+        comptypePump = 2
+        comptypeSpray = 3
+        comptypeThreeWayValve = 4
+        comptypeValve = 5
+        comptypeValveCrit = 6
+        comptypeXsection = 7
+    End Enum
+
+    Friend Enum ComputationType
+        None = 0
+    End Enum
+
+    Friend Enum conctypeEnum
+        conctypeGramsPerLiter = 0
+        conctypeMassFraction = 1
+        conctypeSolidsRatio = 2
+        conctypeVolFraction = 3
+    End Enum
+
+    Friend Enum CondSourceTypeEnum
+        User_Specified = 0
+    End Enum
+
+    Friend Enum ConstantDensityUsedEnum
+        densityConstant = 0
+    End Enum
+
+    Friend Enum constantEnum
+        Constant = 0
+        Variable = 1
+    End Enum
+
+    Friend Enum ConstsUsedEnum
+        RawDataTable = 0
+    End Enum
+
+    Friend Enum controlPressureTypeEnum
+        utcControlPresStatic = 0
+    End Enum
+
+    Friend Enum ControlTypeEnum
+        ControlNotSet = 0
+        fixedFlowDownstream = 1
+        fixedFlowFromTable = 2
+        fixedPressureDownstream = 3
+        fixedPressureFromTable = 4
+        fixedPressureUpstream = 5
+        fixedPressureUpstreamFromTable = 6
+    End Enum
+
+    Friend Enum ControlValveEnum
+        FCV = 0
+        PRV = 1
+        PSV = 2
+    End Enum
+
+    Friend Enum ControlValveTypeEnum
+        DIRECTIONALFLOW = 0
+    End Enum
+
+    Friend Enum CopEnum
+        copyFromTempJct = 0
+        copyToOriginalOrder = 1
+        copyToParallelJct = 2
+    End Enum
+
+    Friend Enum CopyBranchEnum
+        CopyNodeAndBranchData = 0
+    End Enum
+
+    Friend Enum CopyMeFromEnum
+        formtoglobal = 0
+    End Enum
+
+    Friend Enum copyproStateEnum
+        copyproStateUnknown = 0
+        copyproStateCheckedOut = 1
+        copyproStateNotValid = 2
+        copyproStateRequested = 3
+    End Enum
+
+    Friend Enum CorrectionEnum
+        NoCorrection = 0
+    End Enum
+
+    Friend Enum costcalcmodeEnum
+        costcalcFullCost = 0
+    End Enum
+
+    Friend Enum CostTypeEnum
+        CostTypeConstruction = 0
+    End Enum
+
+    Friend Enum cUnitTypes
+        unitAreaNamesPerInch2 = 0
+        unitLengths = 1
+    End Enum
+
+    Friend Enum CurveFittingType
+        Affinity = 0
+    End Enum
+
+    Friend Enum CurveFitTypeEnum
+        cftRawData = 0
+        curvefittypeNormalCurveFit = 1
+        curvefittypeRawDataFileID = 2
+        exponentialCooperCurveFit = 3
+        exponentialCurveFit = 4
+        functionCurveFit = 5
+        INTERPOLATION = 6
+        Polynomial = 7
+        polynomialCurveFit = 8
+        xyCurveFit = 9
+    End Enum
+
+    Friend Enum curvefittypeEnums
+        curvefittypeConstant = 0
+        curvefittypePolynomial = 1
+        curvefittypePolynomialFluid = 2
+        curvefittypeSpecialValve = 3
+        curvefittypeVariableK = 4
+        curvefittypeXYInterpolation = 5
+    End Enum
+
+    Friend Enum CurveFitTypes
+        RawCurveData = 0
+    End Enum
+
+    Friend Enum CustomDataType
+        CustomJunctionType = 0
+    End Enum
+
+    Friend Enum cvclassEnum
+        cvclassFCV = 0
+        cvclassPDV = 1
+        cvclassPRV = 2
+        cvclassPSV = 3
+    End Enum
+
+    Friend Enum CVEnums
+        jctFCV = 0
+        jctPDCV = 1
+        jctPRV = 2
+        jctPSV = 3
+    End Enum
+
+    Friend Enum CVFailedCause
+        CVFailedInletAddPressureNeeded = 0
+        CVFailedInletBacklowAddPressureNeeded = 1
+        CVFailedInletBacklowPressureDrops = 2
+        CVFailedOutletAddPressureNeeded = 3
+        CVFailedOutletBackflowAddPressureNeeded = 4
+        CVFailedOutletBackflowPressureDrops = 5
+    End Enum
+
+    Friend Enum CVFailureActionEnums
+        CVFailureAction_Open = 0
+    End Enum
+
+    Friend Enum cvFromToTypeEnum
+        cvFromToTypeKnownPressureFromTo = 0
+        cvFromToTypeKnownPressureToFrom = 1
+    End Enum
+
+    Friend Enum CVOptimizeEnums
+        CVOptimize_CostNoSize = 0
+        CVOptimize_CostSize = 1
+        CVOptimize_Sized = 2
+    End Enum
+
+    Friend Enum cvoverrideFunctionEnum
+        cvoverrideFunctionNone = 0
+        cvoverrideFunctionHighFlow = 1
+        cvoverrideFunctionHighOutletPressure = 2
+        cvoverrideFunctionLowInletPressure = 3
+    End Enum
+
+    Friend Enum cvoverrideStateEnum
+        cvoverrideStateNormal = 0
+        cvoverrideStateOverrideActive = 1
+    End Enum
+
+    Friend Enum cvStagStaticType
+        cvStagStaticTypeStagnation = 0
+        cvStagStaticTypeStatic = 1
+    End Enum
+
+    Friend Enum cvStateEnum
+        cvStateClosingTowardsControl = 0
+        cvStateClosingTowardsFailure = 1
+        cvStateControlling = 2
+        cvStateCvTrasnsientAfterControl = 3
+        cvStateFailedClosed = 4
+        cvStateFailedClosedPermanent = 5
+        cvStateFailedOpen = 6
+        cvStateFailedOpenPermanent = 7
+        cvStateOff = 8
+        cvStateOpeningTowardsControl = 9
+        cvStateOpeningTowardsFailure = 10
+        cvStateOverrideControl = 11
+    End Enum
+
+    Friend Enum CVTypeEnum
+        SimpleGenVolCtrlValve = 0
+    End Enum
+
+    Friend Enum cvvalveEnums
+        FCVtype = 0
+        PDCVtype = 1
+        PRVtype = 2
+        PSVtype = 3
+    End Enum
+
+    Friend Enum CVvsPctEnums
+        CVvsPct_Table = 0
+        CVvsPct_Value = 1
+    End Enum
+
+    Friend Enum DatabaseEnum
+        AFTStandard_Database = 0
+        ASMESteam_Database = 1
+        BayerLiquor_Database = 2
+    End Enum
+
+    Friend Enum datasourceEnum
+        datasourceParent = 0
+        datasourceScenario = 1
+    End Enum
+
+    Friend Enum DataSourceType
+        datasourceSpecWinGrid = 0
+    End Enum
+
+    Friend Enum DataTypeEnum
+        AspenData = 0
+        DoubleData = 1
+        Quadratic_0 = 2
+        Quadratic_1 = 3
+        Segment = 4
+        SingleData = 5
+        Spectrum = 6
+        SteamTables = 7
+        User_Specified = 8
+        WaterInterpolation = 9
+    End Enum
+
+    Friend Enum DataUnitsEnum
+        uFlow = 0
+        uPressure = 1
+        uTime = 2
+    End Enum
+
+    Friend Enum DELTAPRESTypeEnum
+        PCT = 0
+    End Enum
+
+    Friend Enum DemoEnum
+        LIMITED_VERSION = 0
+        STUDENT_VERSION = 1
+    End Enum
+
+    Friend Enum DemoTypeEnum
+        ChempakLimited = 0
+        ChempakLimitedCalc = 1
+        demoChempak = 2
+        demoChempakWOpt = 3
+        demoTypeWithAnnotation = 4
+        modifiedDemo = 5
+        modifiedFullDemo = 6
+        NotDemo = 7
+    End Enum
+
+    Friend Enum DemoTypes
+        Option3_6_13 = 0
+        Options1_3_6_13 = 1
+    End Enum
+
+    Friend Enum DensityTypeEnum
+        VariableConstituent = 0
+    End Enum
+
+    Friend Enum DesignAlertMsgEnum
+        DesignAlertUserSpecified = 0
+    End Enum
+
+    Friend Enum DesignAltype
+        ObjectData = 0
+    End Enum
+
+    Friend Enum DesignPumpCodeEnum
+        API_610 = 0
+        HI_9_6_3_a = 1
+        HI_9_6_3_b = 2
+        HI_9_6_3_c = 3
+        HI_9_6_3_d = 4
+        Unspecified = 5
+        UserSpecified = 6
+    End Enum
+
+    Friend Enum diaChangeEnum
+        diaANSSized = 0
+        diaANSSizedReduced = 1
+        diaInput = 2
+        diaInputReduced = 3
+        diaSolver = 4
+        diaSolverReduced = 5
+    End Enum
+
+    Friend Enum diaFluidType
+        Standard_Fluid = 0
+    End Enum
+
+    Friend Enum diaShowOnWorkspaceEnum
+        NotShown = 0
+        Shown = 1
+    End Enum
+
+    Friend Enum DimensionEnum
+        dimLength = 0
+    End Enum
+
+    Friend Enum DirectConnectEnum
+        Teewye = 0
+    End Enum
+
+    Friend Enum DoneStatusEnum
+        Done = 0
+        NotDone = 1
+    End Enum
+
+    Friend Enum DualGraphType
+        MultiplePumps = 0
+        MultiplePumpsShutoffSpecifiedSpeed = 1
+        SinglePump = 2
+    End Enum
+
+    Friend Enum DynamicPropertyEnum
+        BulkModulus = 0
+        Density = 1
+        Viscosity = 2
+    End Enum
+
+    Friend Enum eBaseAreaTypes
+        DownstreamPipeArea = 0
+        DownstreamPipeReducedArea = 1
+        UpstreamPipeArea = 2
+        UpstreamPipeReducedArea = 3
+        UserSpecifiedArea = 4
+        UserSpecifiedDiameter = 5
+    End Enum
+
+    Friend Enum eClosingProfileTypes
+        eclInstant = 0
+        eclNever = 1
+        eclPressure = 2
+        eclTime = 3
+    End Enum
+
+    Friend Enum eComponentType
+        cieAirtValve = 0
+        cieAreaChange = 1
+        cieBranch = 2
+        cieCheckVlv = 3
+        cieControlVlv = 4
+        cieDeadEnd = 5
+        cieElbow = 6
+        cieFlowJct = 7
+        cieGasAccumulator = 8
+        cieGenComp = 9
+        cieLiquidAccumulator = 10
+        cieOrifice = 11
+        ciePressureJct = 12
+        ciePump = 13
+        cieReliefVlv = 14
+        cieScreen = 15
+        cieSpray = 16
+        cieSurgeTank = 17
+        cieTank = 18
+        cieTeeWye = 19
+        cieThreeWayValve = 20
+        cieTurbine = 21
+        cieValve = 22
+        cieVenturi = 23
+        cieVolumeBal = 24
+        cieWeir = 25
+        ControlValve = 26
+        pump = 27
+        relief = 28
+    End Enum
+
+    Friend Enum eControlValveTransientType
+        eTransientControl = 0
+    End Enum
+
+    Friend Enum eCurveFitTypes
+        PolynomialFit = 0
+        PowerFit = 1
+        XYinterpolated = 2
+    End Enum
+
+    Friend Enum editEnum
+        EditNone = 0
+        EditCopy = 1
+        EditGO = 2
+    End Enum
+
+    Friend Enum EEventTypes
+        NoEvent = 0
+    End Enum
+
+    Friend Enum eExpIndependentVariableType
+        Composition = 0
+        Concentration = 1
+    End Enum
+
+    Friend Enum eFileType
+        TransientOutputFile = 0
+    End Enum
+
+    Friend Enum eFlowType
+        Volumetric = 0
+    End Enum
+
+    Friend Enum EFlowTypeEnum
+        MassFlowRate = 0
+        VolumetricFlowRate = 1
+    End Enum
+
+    Friend Enum eFluidType
+        NotSet = 0
+        BayerLiquor = 1
+        CEA = 2
+        ChemPak = 3
+        Exp = 4
+        ft100Percent = 5
+        ftBayer = 6
+        ftLiquid = 7
+        ftREFPROPDLL = 8
+        ftRefPropPT = 9
+        ftSteam = 10
+        ftSteam_PT = 11
+        kBayerLiquorFluid = 12
+        NonComp = 13
+        RefProp = 14
+        Standard = 15
+        Steam = 16
+    End Enum
+
+    Friend Enum eForceSetTypes
+        Difference = 0
+        DifferenceFreeFlow = 1
+        Point = 2
+    End Enum
+
+    Friend Enum eFormType
+        Input = 0
+        Output = 1
+    End Enum
+
+    Friend Enum eInOutTypes
+        Input = 0
+        Output = 1
+    End Enum
+
+    Friend Enum eJunctionType
+        TrialString = 0
+    End Enum
+
+    Friend Enum eJunctionTypes
+        ControlValve = 0
+    End Enum
+
+    Friend Enum eJuncType
+        eTankJunc = 0
+    End Enum
+
+    Friend Enum ElbowType
+        Darby = 0
+        FromTable = 1
+    End Enum
+
+    Friend Enum eLossTypes
+        AGA = 0
+        CdA = 1
+        ConstantCkV = 2
+        ConstantCv = 3
+        ConstantCvOverride = 4
+        ConstantK = 5
+        ConstantKv = 6
+        GPA = 7
+        VariableCv = 8
+        VariableCvOverride = 9
+    End Enum
+
+    Friend Enum EMaxEffType
+        UserDefinedFlowRate = 0
+        UserDefinedHydraulicPowerAndFlowRate = 1
+    End Enum
+
+    Friend Enum enamForceSetAmbientPressureType
+        AmbientAtmSpecific = 0
+        AmbientForceSetSpecific = 1
+    End Enum
+
+    Friend Enum enumDynPumpBndryType
+        Steady = 0
+    End Enum
+
+    Friend Enum enumForceSetNodeType
+        NodeTypeDifference = 0
+        NodeTypeDifferenceExit = 1
+        NodeTypeDifferenceExitMulti = 2
+        NodeTypeDifferenceMulti = 3
+        NodeTypePoint = 4
+    End Enum
+
+    Friend Enum enumGSCVariableTypes
+        gscThickness3 = 0
+    End Enum
+
+    Friend Enum enumJctType
+        typNONE = 0
+    End Enum
+
+    Friend Enum enumJunctionType
+        PUMP = 0
+    End Enum
+
+    Friend Enum enumPumpCategory
+        PumpVariablePressureFlow = 0
+    End Enum
+
+    Friend Enum enumStartTransientType
+        StartTransientAtTime = 0
+        StartTransientOnConditionDualCyclic = 1
+        StartTransientOnConditionDualSequential = 2
+        StartTransientOnConditionSingle = 3
+    End Enum
+
+    Friend Enum enumTransDataType
+        AbsoluteTransData_SurfacePressure = 0
+        RelativeTransData_SurfacePressurePct = 1
+    End Enum
+
+    Friend Enum enumUnitsType
+        Area = 0
+    End Enum
+
+    Friend Enum enumUseAreaDataType
+        DefinePipeArea = 0
+        DefineVolumeData = 1
+    End Enum
+
+    Friend Enum eOpeningProfileTypes
+        eopInstant = 0
+        eopPressure = 1
+        eopTime = 2
+    End Enum
+
+    Friend Enum eParameterType
+        Temperature = 0
+    End Enum
+
+    Friend Enum ePipeFluidType
+        CompressibleGas = 0
+        Incompressible_Basic = 1
+        Pure_Fluid = 2
+        Slurries = 3
+        Solids_Entry_Liquid_Exit = 4
+    End Enum
+
+    Friend Enum ePrimaryUnitsFamily
+        Pressure = 0
+    End Enum
+
+    Friend Enum ePumpEffDeratingType
+        DeratingSameAsHead = 0
+    End Enum
+
+    Friend Enum ePumpMaxEfficiencyType
+        FROM_HI_ESTIMATE = 0
+    End Enum
+
+    Friend Enum ePumpSlurryDeratingType
+        Settling = 0
+    End Enum
+
+    Friend Enum ePumpType
+        CentrifugalPump = 0
+    End Enum
+
+    Friend Enum ePumpViscosityDeratingType
+        None = 0
+        HIViscosityCorrection = 1
+    End Enum
+
+    Friend Enum equivLengthFittingTypeEnum
+        equivLengthFittingTypeElbow = 0
+        equivLengthFittingTypeTee = 1
+        equivLengthFittingTypeUserAdded = 2
+        equivLengthFittingTypeValve = 3
+    End Enum
+
+    Friend Enum eReliefValveType
+        InlineExit = 0
+        ValveAtExit = 1
+        ValveInternal = 2
+    End Enum
+
+    Friend Enum eScnType
+        Design = 0
+    End Enum
+
+    Friend Enum eUnitsType
+        Flow = 0
+        VelocityPipe = 1
+    End Enum
+
+    Friend Enum eUnitType
+        utArea = 0
+        utDeltaPressure = 1
+        utGageOrPressure = 2
+        utLength = 3
+        utMassFlow = 4
+        utVolumeFlow = 5
+        utXSectDimension = 6
+    End Enum
+
+    Friend Enum eValveType
+        FCV = 0
+        PDCV = 1
+        PRV = 2
+        PSV = 3
+    End Enum
+
+    Friend Enum eVariableDataTypes
+        Polynomial = 0
+        VariableBasedOnSetpoints = 1
+    End Enum
+
+    Friend Enum eventEnum
+        eventCheckValve = 0
+        eventControlValve = 1
+        eventEGL = 2
+        eventGasAccumulatorLiquidHeight = 3
+        eventHGL = 4
+        eventJctDiffEGL = 5
+        eventJctDiffHGL = 6
+        eventJctDiffPress = 7
+        eventJctDiffStagPress = 8
+        eventMassFlow = 9
+        eventMultiCondition = 10
+        eventPipeDiffEGL = 11
+        eventPipeDiffHGL = 12
+        eventPipeDiffPress = 13
+        eventPipeDiffStagPress = 14
+        eventPumpSpeed = 15
+        eventReliefValve = 16
+        eventReservoirGradeline = 17
+        eventReservoirLiquidHeight = 18
+        eventReservoirLiquidVolume = 19
+        eventReservoirSurfacePressure = 20
+        eventSprayOutflow = 21
+        eventStagPressure = 22
+        eventStaticPressure = 23
+        eventSurgeTankGradeline = 24
+        eventSurgeTankLiquidHeight = 25
+        eventTime = 26
+        eventTimeDiff = 27
+        eventValveCv = 28
+        eventValveKv = 29
+        eventValvePercentOpen = 30
+        eventVelocity = 31
+        eventVolFlow = 32
+        EvMultiCondition = 33
+    End Enum
+
+    Friend Enum eventNumberEnumType
+        FirstEvent = 0
+        SecondEvent = 1
+    End Enum
+
+    Friend Enum EventParamTypeEnum
+        DAStatus_Type = 0
+        DesignAlert_Type = 1
+        PumpStatus_Type = 2
+    End Enum
+
+    Friend Enum EventStartEnum
+        StartTime = 0
+    End Enum
+
+    Friend Enum ExeNameEnum
+        Impulse = 0
+    End Enum
+
+    Friend Enum ExitTypeEnum
+        Pressure = 0
+    End Enum
+
+    Friend Enum ExportEnum
+        pdf = 0
+    End Enum
+
+    Friend Enum FailureTypeEnum
+        FailureTypeClosed = 0
+        FailureTypeOpen = 1
+    End Enum
+
+    Friend Enum FittingsEnum
+        CheckValve = 0
+        Contraction = 1
+        elbow = 2
+        GenComp = 3
+        Orifice = 4
+        valve = 5
+    End Enum
+
+    Friend Enum flowENUM
+        flowMass = 0
+        flowVolumetric = 1
+    End Enum
+
+    Friend Enum FlowRateType
+        Mass = 0
+        Normal = 1
+    End Enum
+
+    Friend Enum FlowType
+        VolumeFlow = 0
+    End Enum
+
+    Friend Enum FlowType_ENUM
+        Volume = 0
+    End Enum
+
+    Friend Enum FlowTypeEnum
+        AbsFlow = 0
+        CorrectedMassFlow = 1
+        FlowAnd = 2
+        flowcorrected = 3
+        flownondimensional = 4
+        FlowOr = 5
+        flowvolume = 6
+        Mass = 7
+        MASS_MODE = 8
+        MassCorrected = 9
+        MassFlow = 10
+        MassFlowRate = 11
+        MassNonDimensional = 12
+        MF = 13
+        NonDimensionalMassFlow = 14
+        RelFlow = 15
+        Reynolds = 16
+        TYPE_8VD = 17
+        TYPE_MASSFLOW = 18
+        TYPE_VELOCITY = 19
+        TYPE_VOLFLOW = 20
+        Velocity = 21
+        VF = 22
+        Volumetric = 23
+        VOLUMETRIC_MODE = 24
+        VolumetricFlowRate = 25
+    End Enum
+
+    Friend Enum fltPropertyDatabaseEnum
+        fltUnknownDatabase = 0
+        fltUserDefinedDatabase = 1
+    End Enum
+
+    Friend Enum FluidGroupTypeEnum
+        ChempakFluid = 0
+    End Enum
+
+    Friend Enum FluidIndVarEnum
+        fluidIndVarQuality = 0
+    End Enum
+
+    Friend Enum fluidLibraryTypeEnum
+        fluidLibraryAFT = 0
+        fluidLibraryASMESteam = 1
+        fluidLibraryBayer = 2
+        fluidLibraryChempak = 3
+        fluidLibraryChempakMixture = 4
+        fluidLibraryRefProp = 5
+        fluidLibraryRefPropMixture = 6
+    End Enum
+
+    Friend Enum FluidPropertiesEnum
+        constant = 0
+    End Enum
+
+    Friend Enum FluidPropertiesType
+        fptPUndefined = 0
+        fptCustomPVariable = 1
+        fptLibraryPVariable = 2
+        fptPVariable = 3
+        fptPVConstant = 4
+    End Enum
+
+    Friend Enum fluidPropertyTypeEnum
+        fluidPropertyBulkModulus = 0
+        fluidPropertyConductivity = 1
+        fluidPropertyDensity = 2
+        fluidPropertyDensityTable = 3
+        fluidPropertyEnthalpy = 4
+        fluidPropertyRigidityCoef = 5
+        fluidPropertySpecHeat = 6
+        fluidPropertySpecificHeat = 7
+        fluidPropertyThermCond = 8
+        fluidPropertyVaporPressure = 9
+        fluidPropertyViscosity = 10
+        fluidPropertyYieldStress = 11
+        fpBulkModOfElasticity = 12
+        fpDensity = 13
+        fpDynamicViscosity = 14
+        fpRigidityCoef = 15
+        fpSpecificHeat = 16
+        fpThermalConductivity = 17
+        fpVaporPressure = 18
+        fpYieldPoint = 19
+    End Enum
+
+    Friend Enum FluidSourceType
+        GasFluid = 0
+    End Enum
+
+    Friend Enum FluidTypes
+        Bayer = 0
+        ExternalGas = 1
+        Mixture = 2
+        Simple = 3
+    End Enum
+
+    Friend Enum FluidVariableEnum
+        Constant = 0
+    End Enum
+
+    Friend Enum fluidVariablePropertiesEnum
+        fluidVariablePropertiesConstant = 0
+        fluidVariablePropertiesHeatTransfer = 1
+        fluidVariablePropertiesHeatTransferMultiFluid = 2
+        fluidVariablePropertiesVariable = 3
+    End Enum
+
+    Friend Enum flwTypeEnum
+        flwMassFlow = 0
+        flwVolumeFlow = 1
+    End Enum
+
+    Friend Enum ForceSetTypeEnum
+        ConstantForce = 0
+        FORCE_SET_TYPE_BOTTOM_MASS_FLOW = 1
+        FORCE_SET_TYPE_INLET_FLOW = 2
+        FORCE_SET_TYPE_OUTLET_FLOW = 3
+    End Enum
+
+    Friend Enum ForceSumOutputEnum
+        forcesumoutputAvgForce = 0
+        forcesumoutputForceSetName = 1
+        forcesumoutputFromNode = 2
+        forcesumoutputFromNodeStation = 3
+        forcesumoutputMaxAbsForce = 4
+        forcesumoutputMaxAbsForceTime = 5
+        forcesumoutputMaxNegativeForce = 6
+        forcesumoutputMaxNegativeForceTime = 7
+        forcesumoutputMaxPositiveForce = 8
+        forcesumoutputMaxPositiveForceTime = 9
+        forcesumoutputRMS = 10
+        forcesumoutputToNode = 11
+        forcesumoutputToNodeStation = 12
+    End Enum
+
+    Friend Enum FormEnum
+        formSystem = 0
+    End Enum
+
+    Friend Enum FORMMDIbutEnum
+        modelStateButAllDefined = 0
+        modelStateButFluids = 1
+    End Enum
+
+    Friend Enum formmodeEnum
+        formmodeAdvancedSlurry = 0
+        formmodeNormal = 1
+        formmodeSimpleSlurry = 2
+    End Enum
+
+    Friend Enum FormsPresentEnum
+        frmProjectFluids = 0
+        frmSystemData = 1
+        frmTransientControl = 2
+    End Enum
+
+    Friend Enum FormStyleEnum
+        None = 0
+        FTForm = 1
+        IPV = 2
+    End Enum
+
+    Friend Enum FormUsageEnum
+        FlowsheetSlurryUsage = 0
+        formUsageConditions = 1
+        formusageFluidDefinitionSystem = 2
+        formUsageTreeSystem = 3
+    End Enum
+
+    Friend Enum FormUsageTypeEnum
+        EditSolidFromPVTool = 0
+        formPipingSystem = 1
+        formUsageTypeGlobals = 2
+        formUsageTypeSinglePipe = 3
+        FormUsageTypeSystem = 4
+    End Enum
+
+    Friend Enum FormUsageTypes
+        iDatabase = 0
+        iDataViewing = 1
+    End Enum
+
+    Friend Enum formUseEnum
+        formReadInFile = 0
+        formReadInFromEditingPipe = 1
+        formSystemSetup = 2
+    End Enum
+
+    Friend Enum FourQuadAngleIncrementEnum
+        NotSet = 0
+    End Enum
+
+    Friend Enum FourQuadSourceEnum
+        NotSet = 0
+    End Enum
+
+    Friend Enum FourQuadTransformationTypeEnum
+        fqtBEP = 0
+        fqtCustom = 1
+        fqtSSOP = 2
+    End Enum
+
+    Friend Enum FracType
+        pFracMass = 0
+        pFracMole = 1
+    End Enum
+
+    Friend Enum geDialogFieldID
+        geJctDesignLimits = 0
+        geJctNotes = 1
+    End Enum
+
+    Friend Enum geJctListEnum
+        InitialPressure_list = 0
+    End Enum
+
+    Friend Enum gendebugEnum
+        gendebugNone = 0
+        gendebugCPLoad = 1
+        gendebugFileRedirect = 2
+        gendebugInterCancel = 3
+        gendebugMatLib = 4
+        gendebugModelRun = 5
+        gendebugSpecWinClose = 6
+        gendebugStatup = 7
+        gendebugTees = 8
+    End Enum
+
+    Friend Enum GeometryEnum
+        geoAnnular = 0
+        geoCylindrical = 1
+        geoHelicalCoil = 2
+        geoOpenChannel = 3
+        geoRectangular = 4
+    End Enum
+
+    Friend Enum GetPropertyStatusEnum
+        propUndefined = 0
+        propDefinedAll = 1
+    End Enum
+
+    Friend Enum GraphOptionsEnum
+        ProfileSteadyPipe = 0
+        ProfileTransientPipe = 1
+        TransientAirValve = 2
+        TransientCheckValve = 3
+        TransientCommonJct = 4
+        TransientControlValve = 5
+        TransientGasAccu = 6
+        TransientLiquidAccu = 7
+        TransientPipe = 8
+        TransientPump = 9
+        TransientReliefValve = 10
+        TransientReservoir = 11
+        TransientSpray = 12
+        TransientSurgeTank = 13
+        TransientTurbine = 14
+        TransientValve = 15
+        TransientWeir = 16
+    End Enum
+
+    Friend Enum GraphProfileEnum
+        GraphProfileEGL = 0
+        GraphProfileElevation = 1
+        GraphProfileFrictionFactor = 2
+        GraphProfileHGL = 3
+        GraphProfileMassFlowrate = 4
+        GraphProfilePressureStagnation = 5
+        GraphProfilePressureStatic = 6
+        GraphProfileResidenceTime = 7
+        GraphProfileReynoldsNumber = 8
+        GraphProfileTemperature = 9
+        GraphProfileTemperatureInnerSurf = 10
+        GraphProfileTemperatureOuterSurf = 11
+        GraphProfileTemperatureWall = 12
+        GraphProfileVelocity = 13
+        GraphProfileVolumetricFlowrate = 14
+    End Enum
+
+    Friend Enum GraphTypeEnum
+        Forces = 0
+        Profile = 1
+        PumpVsSystemCurve = 2
+        SlurrySystemCurve = 3
+        TransientJct = 4
+        TransientPipe = 5
+        TransientXTS = 6
+    End Enum
+
+    Friend Enum GridDataType
+        gridDataTypeFlowParameter = 0
+        gridDataTypeFlowUnits = 1
+        gridDataTypePowerParameter = 2
+        gridDataTypePowerUnits = 3
+        gridDataTypePressureParameter = 4
+        gridDataTypePressureUnits = 5
+    End Enum
+
+    Friend Enum grouptypeEnum
+        grouptypeMaxCostPumpInstall = 0
+        grouptypeMaxCostPumpMaint = 1
+        grouptypeMaxCostPumpMaterial = 2
+    End Enum
+
+    Friend Enum gscAccessEnum
+        gscAccessUse = 0
+        gscAccessIgnore = 1
+    End Enum
+
+    Friend Enum GSCEnum
+        Flow = 0
+        Head = 1
+        Power = 2
+        Speed = 3
+    End Enum
+
+    Friend Enum GTypeEnum
+        IVModel = 0
+        NoCavVapor = 1
+    End Enum
+
+    Friend Enum HighlightOnEnum
+        DesignAlertOn = 0
+    End Enum
+
+    Friend Enum HITrueFalse
+        HITrue = 0
+    End Enum
+
+    Friend Enum HRGap_Insulation
+        gapInsulationIndex = 0
+    End Enum
+
+    Friend Enum HT
+        Adiabatic = 0
+        BuriedPipe = 1
+        Convection = 2
+        Convection_HeatFlux = 3
+        Convection_HeatTrace = 4
+        ConvectionReverse = 5
+        FixedHeatRate = 6
+        HeatFlux = 7
+        HeatFluxConvection = 8
+        HeatFluxWithConvection = 9
+        HeatFluxWithConvectionOverall = 10
+        Isothermal = 11
+    End Enum
+
+    Friend Enum HTPropertyVariationEnum
+        propertyVariationConstant = 0
+        propertyVariationVariable = 1
+    End Enum
+
+    Friend Enum ImageListEnum
+        FilterIcon = 0
+        WarningIcon = 1
+    End Enum
+
+    Friend Enum ImpellerDerateLinkEnum
+        Above = 0
+    End Enum
+
+    Friend Enum ImpellerSizeRatioEnum
+        None = 0
+        ImpellerRatio = 1
+        ImpellerSize = 2
+    End Enum
+
+    Friend Enum ImpellerVariation
+        ImpellerVariationFixed = 0
+        ImpellerVariationRatio = 1
+        ImpellerVariationSize = 2
+    End Enum
+
+    Friend Enum imptypeEnum
+        ImpDia = 0
+    End Enum
+
+    Friend Enum IndependentPropertyVariableEnum
+        IndepVarTemperature = 0
+    End Enum
+
+    Friend Enum independentVariableEnum
+        ivTemperature = 0
+    End Enum
+
+    Friend Enum indvartype
+        h_p = 0
+    End Enum
+
+    Friend Enum InitialPressTypeEnum
+        pressuretype = 0
+    End Enum
+
+    Friend Enum InputTypePipeEnum
+        PIPE_FLOW_RATE = 0
+        PIPE_FLUID_LABEL = 1
+        PIPE_HEAT_TRANSFER = 2
+        PIPE_LABEL = 3
+        PIPE_LAM_CORR = 4
+        PIPE_MAT_TYPE = 5
+        PIPE_MATERIAL = 6
+        PIPE_NODES = 7
+        PIPE_OPT_MAT_TYPE = 8
+        PIPE_OPT_SIZE = 9
+        PIPE_ROUGH = 10
+        PIPE_SIZE = 11
+        PIPE_STATUS = 12
+    End Enum
+
+    Friend Enum InternalReportFileType
+        repAtBuilt = 0
+        reportLeastDistance = 1
+        reportMediumDistance = 2
+    End Enum
+
+    Friend Enum InterpolationAccuracyEnum
+        fltheatTransferInterpHighAccuracy = 0
+        fltheatTransferInterpStandardAccuracy = 1
+        High = 2
+        Standard = 3
+    End Enum
+
+    Friend Enum JctConditionEnum
+        NoneSolver = 0
+        BranchRelief = 1
+    End Enum
+
+    Friend Enum JctDAParamEnum
+        JctDADownstreamEGLOut = 0
+        JctDADownstreamHGLOut = 1
+        JctDADownstreamPStag = 2
+        JctDADownstreamPStatic = 3
+        JctDADPTotal = 4
+        JctDAUpstreamEGLIn = 5
+        JctDAUpstreamHGLIn = 6
+        JctDAUpstreamPStag = 7
+        JctDAUpstreamPStatic = 8
+    End Enum
+
+    Friend Enum JctDAPumpParamEnum
+        JctDAPumpDH = 0
+        JctDAPumpDownstreamPStagSI = 1
+        JctDAPumpDownstreamPStaticSI = 2
+        JctDAPumpDP = 3
+        JctDAPumpQMass = 4
+        JctDAPumpQVol = 5
+        JctDAPumpSpeed = 6
+        JctDAPumpUpstreamPStagSI = 7
+        JctDAPumpUpstreamPStaticSI = 8
+    End Enum
+
+    Friend Enum JctDatColEnum
+        colJctStatusCode = 0
+    End Enum
+
+    Friend Enum JctDAValveParamEnum
+        JctDADownstreamPStatic = 0
+        JctDAValveCv = 1
+        JctDAValveDH = 2
+        JctDAValveDP = 3
+        JctDAValveK = 4
+        JctDAValveKv = 5
+        JctDAValvePctOpen = 6
+        JctDAValveQMass = 7
+        JctDAValveQVol = 8
+        JctDAValveUpstreamPStatic = 9
+    End Enum
+
+    Friend Enum JctGSCParamEnum
+        JctElevation = 0
+        JctPressure = 1
+        JctTemperature = 2
+    End Enum
+
+    Friend Enum JctModelStatusEnum
+        JctStatusSolutionIterative = 0
+    End Enum
+
+    Friend Enum JctOutNumEnum
+        jctoutArtHead = 0
+        jctoutArtPressure = 1
+        jctoutCavOutput = 2
+        jctoutForce = 3
+        jctoutLoss = 4
+    End Enum
+
+    Friend Enum jctPipeEnum
+        jctPipeLargerDia = 0
+    End Enum
+
+    Friend Enum JctPumpCategoryEnum
+        PumpStation = 0
+        PumpSystemDrive = 1
+    End Enum
+
+    Friend Enum JctSpecConditionEnum
+        Condition2 = 0
+        CondOpen = 1
+    End Enum
+
+    Friend Enum jctSpecialEnum
+        jctActive = 0
+        jctBackPressureRG = 1
+        jctFixedFlow = 2
+    End Enum
+
+    Friend Enum jctstatusEnum
+        CLOSED_ = 0
+        jctstatusAdequate = 1
+        jctstatusAlwaysControl = 2
+        jctstatusClosed = 3
+        jctstatusClosing = 4
+        jctstatusInadequate = 5
+        jctstatusOpen = 6
+        jctstatusOpening = 7
+        jctstatusRunoutPDF = 8
+    End Enum
+
+    Friend Enum JctTransientOutputEnum
+        JctNoOutput = 0
+    End Enum
+
+    Friend Enum JctType
+        PDCV = 0
+        Pump = 1
+        Tank = 2
+    End Enum
+
+    Friend Enum JctTypeEnum
+        jctNone = 0
+        ccontrolvalve = 1
+        ClosedAllPipesIn = 2
+        ClosedbySysCurveJct = 3
+        ControlValve = 4
+        CVn = 5
+        CVRV = 6
+        CVs = 7
+        CVsw = 8
+        Elbow = 9
+        gvalve = 10
+        Impeller = 11
+        jctAirValve = 12
+        jctAreaChange = 13
+        Jctassignedflow = 14
+        JctBoundary = 15
+        jctBranch = 16
+        jctCapacity = 17
+        jctCheckValve = 18
+        JctCheckVlv = 19
+        JctCntlVlv = 20
+        jctComboTeeWye = 21
+        jctComboTeeWyeSpecial = 22
+        jctControlValve = 23
+        jctCTRLVALVE = 24
+        jctDeadEnd = 25
+        jctElbow = 26
+        jctENTRANCEHEADLOSS = 27
+        jctExpander = 28
+        jctFCV = 29
+        jctFlowKnown = 30
+        jctGasAccumulator = 31
+        jctGenComp = 32
+        jctGENERALHEADLOSS = 33
+        jctGENERALLOSS = 34
+        jctHeatExchanger = 35
+        jctHX = 36
+        jctINFLOWCONTROLSTRUCTURE = 37
+        jctJETPUMP = 38
+        jctLiqAccumulator = 39
+        JctManVlv = 40
+        jctMultiWye = 41
+        jctNode = 42
+        jctNOFRICTIONLOSS = 43
+        jctOrifice = 44
+        jctOther = 45
+        jctPCV = 46
+        JctPipe = 47
+        jctPipeEntranceBorda = 48
+        jctPipeEntranceMitered = 49
+        JctPresKnown = 50
+        jctPressureKnown = 51
+        jctPressureVessel = 52
+        JctPRVBurstDisk = 53
+        jctPump = 54
+        jctPumpIndex = 55
+        jctReducer = 56
+        jctReliefValve = 57
+        jctRISERBLOWOFFVALVE = 58
+        jctScreen = 59
+        jctSpray = 60
+        jctStartValve = 61
+        jctSUCTAP = 62
+        jctSurgeTank = 63
+        jctTank = 64
+        jctTCV = 65
+        jctTee = 66
+        jctTeeWye = 67
+        jctTreeValve = 68
+        JctTurbine = 69
+        jctTypeAccumTank = 70
+        jcttypeActuator = 71
+        jcttypeBranchFlow = 72
+        jctTypeCheckValve = 73
+        jcttypeConstGageCounterPress = 74
+        jcttypeConstPressure = 75
+        jcttypeCV = 76
+        jcttypeFLO = 77
+        jctTypeFlowKnown = 78
+        jcttypeGCVRef = 79
+        jctTypeHeatExchangerPTM = 80
+        jctTypeInfiniteRadiusBendAdjust = 81
+        jcttypeJetpump = 82
+        jctTypePolynomial = 83
+        JctTypePresKnown = 84
+        JctTypePressureValveH = 85
+        jcttypePump = 86
+        jctTypePumpCrv = 87
+        jcttypeReliefValve = 88
+        JctTypeReservoir = 89
+        jctTypeSimple = 90
+        jcttypeSpray = 91
+        jctTypeSurgeTank = 92
+        JctTypeTank = 93
+        jcttypeValve = 94
+        jcttypeVesselBurst = 95
+        jctTypeVolCompensatingChokeOrifice = 96
+        JctValve = 97
+        jctVALVERECIRCPUMP = 98
+        jctVenturi = 99
+        jctVolBalance = 100
+        jctWeir = 101
+        jctWye = 102
+        jTPump = 103
+        lassignedflow = 104
+        lassignedhead = 105
+        lblankjunction = 106
+        lcheckvalve = 107
+        lcriticaldepth = 108
+        levelvessel = 109
+        lfreesurface = 110
+        lgasaccumulator = 111
+        lgasmassbc = 112
+        lgasvolbc = 113
+        lhglassigned = 114
+        liftingelev = 115
+        lookupelev = 116
+        lorifice = 117
+        lpump = 118
+        lreliefvalve = 119
+        lreservoir = 120
+        lsurgetankhgl = 121
+        ltwophaseboundary = 122
+        lvalve = 123
+        MassFluxRateJct = 124
+        MFRn = 125
+        numJctTypes = 126
+        OpenBranch = 127
+        pipejunction = 128
+        PresKnown = 129
+        PressureReference = 130
+        PressureReferenceAsControlValve = 131
+        Pump = 132
+        regulator = 133
+        tankjct = 134
+        TankNormal = 135
+        Turbine = 136
+        TVALVE = 137
+        TwoPipeCVs = 138
+        Valve = 139
+    End Enum
+
+    Friend Enum JDataTypeEnum
+        jdatatypeBlank = 0
+    End Enum
+
+    Friend Enum Junction_Type
+        PUMP = 0
+    End Enum
+
+    Friend Enum JunctionEnum
+        ExternalFlow = 0
+        ExternalPressure = 1
+        FCV = 2
+        GasAccumulator = 3
+        Pump = 4
+        PumpJct = 5
+        ReliefValve = 6
+        SurgeTank = 7
+        Tank = 8
+        Weir = 9
+    End Enum
+
+    Friend Enum JunctionEnums
+        junctionTURBINE = 0
+    End Enum
+
+    Friend Enum JunctionKindEnum
+        PipeAngle = 0
+    End Enum
+
+    Friend Enum JunctionLocalType
+        AIRVALVE = 0
+        CHECKVALVE = 1
+        CONTROLVALVE = 2
+        PUMP = 3
+    End Enum
+
+    Friend Enum JunctionLossType
+        Kv = 0
+    End Enum
+
+    Friend Enum JunctionModelEnum
+        JctCheckValve = 0
+        JctReliefValve = 1
+    End Enum
+
+    Friend Enum JunctionObjectTypes
+        TankJctObj = 0
+    End Enum
+
+    Friend Enum JunctionParamEnum
+        jprvBackPress = 0
+        jprvBaseArea = 1
+        jprvBleedType = 2
+        jprvCdAFlowArea = 3
+        jprvConstraintList = 4
+        jprvConstraintOptions = 5
+        jprvCostFlag = 6
+        jprvCrackPress = 7
+        jprvCurveFitCoeffs = 8
+        jprvCvKvUserXtInfo = 9
+        jprvDarcyFrictionFactor = 10
+        jprvDarcyFrictionFactorList = 11
+        jprvDensityCorrection = 12
+        jprvExitTemperature = 13
+        jprvFanningFrictionFactor = 14
+        jprvFlowPressUnits = 15
+        jprvIsValveBalanced = 16
+        jprvLossType = 17
+        jprvLossValue = 18
+        jprvPercentLossOption = 19
+        jprvPipeAreaOption = 20
+        jprvRate = 21
+        jprvRemoteSensing = 22
+        jprvSetPressClosing = 23
+        jprvSetPressOpening = 24
+        jprvTransientParam = 25
+        jprvTransientRFBL = 26
+        jprvTransientRTBL = 27
+        jprvValveBlowPress = 28
+        jprvValveGeometry = 29
+        jprvValveIDFlowArea = 30
+        jprvValveOverPress = 31
+        jprvValveType = 32
+        jprvVariableDataType = 33
+    End Enum
+
+    Friend Enum JunctionSubType
+        TanksTransJunction = 0
+    End Enum
+
+    Friend Enum junctionType
+        TeeTwoInOneOutDividing = 0
+        AirtValve = 1
+        AreaChange = 2
+        ATeeBullheadCombining = 3
+        ATeeBullheadDividing = 4
+        BallVA = 5
+        Branch = 6
+        CheckValve = 7
+        CoefficientOfDrag = 8
+        ControlValve = 9
+        DeadEnd = 10
+        Elbow = 11
+        FLangId = 12
+        FlowKnown = 13
+        FThetaPhiRadius = 14
+        GasAcc = 15
+        GasAccumulator = 16
+        GateVA = 17
+        GateValve = 18
+        GenComp = 19
+        Heat_Exchanger = 20
+        HRMBDCVLV_POS = 21
+        HXJCT_MULTIPLEPIPEHT = 22
+        jctCONTROLVALVE = 23
+        jctPump = 24
+        jctSurgeTank = 25
+        jctypeCHECKVALVE = 26
+        jctypePUMPSTATION = 27
+        jctypeSURGETANK = 28
+        LiquidAcc = 29
+        Orifice = 30
+        Pressure = 31
+        PRValve = 32
+        Pump = 33
+        PumpDischargeHead = 34
+        PumpDschge = 35
+        PumpJct = 36
+        ReliefValve = 37
+        ResistanceRatioFixed = 38
+        Screen = 39
+        Spray = 40
+        SurgeD = 41
+        Tank = 42
+        TANKTJCT = 43
+        Tee = 44
+        TeeWye = 45
+        Turbine = 46
+        Valve = 47
+        VarSpdPump = 48
+        Venturi = 49
+        VolBal = 50
+        Weir = 51
+    End Enum
+
+    Friend Enum JunctionTypeEnum
+        AIR_VALVE = 0
+        AREA_CHANGE = 1
+        BRANCH = 2
+        CHECK_VALVE = 3
+        CONTROL_VALVE = 4
+        CONTROL_VALVE_TYPE = 5
+        DCV_Junc = 6
+        DEAD_END = 7
+        ELBOW = 8
+        FixedHeadPumpPwr = 9
+        FLOW_KNOWN = 10
+        FlowMeter = 11
+        GAS_ACCUMULATOR = 12
+        GENCOMP = 13
+        HEAT_EXCH = 14
+        HEAT_EXCHANGER = 15
+        HXsJunc = 16
+        jAccum = 17
+        jCheckValve = 18
+        jctoption = 19
+        JctType_SVBR = 20
+        JctTypeBranchCentrifugalPump = 21
+        JctTypeBranchCheckValve = 22
+        JctTypeBranchControlValve = 23
+        JctTypeBranchReliefValve = 24
+        JctTypeBranchValve = 25
+        JET_PUMP = 26
+        jOrifice = 27
+        jPump = 28
+        jReliefValve = 29
+        jSingleLine = 30
+        jSpecial = 31
+        jSurgeTank = 32
+        jTank = 33
+        jTee = 34
+        jTypePump = 35
+        jTypeReliefValve = 36
+        jtypisGasAccumulator = 37
+        JUNCTION_LAST = 38
+        jValve = 39
+        LIQUID_ACCUMULATOR = 40
+        ORIFICE = 41
+        PRESSURE_KNOWN = 42
+        PRV_Junc = 43
+        PUMP = 44
+        PumpJunc = 45
+        RELIEF_VALVE = 46
+        RELIEF_VALVE_TYPE = 47
+        SCREEN_LOSS = 48
+        SEPARATOR_JCT = 49
+        SPRAY = 50
+        SURGE_TANK = 51
+        TANK = 52
+        TANK_TYPE = 53
+        TankJunc = 54
+        TankOrReservoir = 55
+        TC_Junc = 56
+        Tee = 57
+        TEE_AND_WYE = 58
+        THREE_WAY_VALVE = 59
+        TM_Junc = 60
+        TranslatingCheckValve = 61
+        TURBINE = 62
+        UserValve = 63
+        VALVE = 64
+        VENTURI = 65
+        VOLUME_BALANCE = 66
+        WEIR = 67
+    End Enum
+
+    Friend Enum JunctionTypes
+        PUMP_JUNCTION = 0
+    End Enum
+
+    Friend Enum LangEnum
+        English = 0
+    End Enum
+
+    Friend Enum LangGroupEnum
+        langgroupEVENT_MESSAGES = 0
+        langgroupEXCEL_INFO = 1
+        langgroupGENERAL = 2
+        langgroupGRAPH_INFO = 3
+        langgroupHEX_INFO = 4
+        langgroupJCT_STATUS = 5
+        langgroupJCT_TRANS_INFO = 6
+        langgroupJCT_TYPE = 7
+        langgroupMENUS = 8
+        langgroupOVERALL_VALUES = 9
+        langgroupPIPE_SPECS = 10
+        langgroupPIPE_TRANS_INFO = 11
+        langgroupPUMP_INFO = 12
+        langgroupRIGHTS_MANAGEMENT = 13
+        langgroupSOLUTION_INFO = 14
+        langgroupSPECIAL_VALVE_INFO = 15
+        langgroupSTARTUP_CONTROL = 16
+        langgroupSYSTEM_CHECKS = 17
+        langgroupSYSTEM_PROPERTIES = 18
+        langgroupTANK_INFO = 19
+        langgroupVALVE_INFO = 20
+    End Enum
+
+    Friend Enum languageNames
+        UserSpecified = 0
+    End Enum
+
+    Friend Enum LayerCatEnum
+        laycatPrimary = 0
+    End Enum
+
+    Friend Enum LayerFillTypeEnum
+        FillTypeColorMap = 0
+    End Enum
+
+    Friend Enum LayerObjectTypeEnum
+        Annotation = 0
+        Jct = 1
+        Pipe = 2
+    End Enum
+
+    Friend Enum LegTypeEnum
+        Pressurized_Pipe = 0
+        Pump_Valve = 1
+    End Enum
+
+    Friend Enum LibEnum_PropertyValidityEnum
+        cPropDefBad = 0
+        cPropDefOK = 1
+    End Enum
+
+    Friend Enum LibEnum_SubmergedPumpEnum
+        NotSet = 0
+    End Enum
+
+    Friend Enum LiqLevelEnum
+        LiqLevelAll = 0
+        LiqLevelHydro = 1
+        LiqLevelInitial = 2
+    End Enum
+
+    Friend Enum ListSelectEnum
+        ListSelectAll = 0
+        ListSelectWorkspacePipes = 1
+    End Enum
+
+    Friend Enum LocationChoiceEnum
+        Pipe = 0
+    End Enum
+
+    Friend Enum logfileTypeEnum
+        logfileApp = 0
+        logfileChempak = 1
+        logfileGSC = 2
+        logfilePFA = 3
+        logfileSSL = 4
+        logfileXTS = 5
+    End Enum
+
+    Friend Enum LookupListEnum
+        LookupList_RefProp = 0
+        LookupList_RENVEVIAStandard = 1
+    End Enum
+
+    Friend Enum lossModelEnum
+        lossModelCD = 0
+        lossModelCV = 1
+        lossModelCvPolynomial = 2
+        lossModelK = 3
+        lossModelKV = 4
+        lossModelKv_metric = 5
+        lossModelKVariable = 6
+        lossModelPolynomial = 7
+        lossModelSpecific = 8
+        lossModelXTCompressible = 9
+        lossModelXTIncompressible = 10
+    End Enum
+
+    Friend Enum LossTypes
+        CoefficientCv = 0
+        CoefficientKv = 1
+        K_Factor = 2
+        K_Variable = 3
+        ResistanceCurve = 4
+    End Enum
+
+    Friend Enum magnitudeValueTypeEnum
+        none = 0
+        AndEqualTo = 1
+        equalOrBigger = 2
+        Exclusive = 3
+        ge = 4
+        Greater = 5
+        Greater_NotEqualTo = 6
+        GreaterOrEqualTo = 7
+        GreaterThan = 8
+        GreaterThanEqualTo = 9
+        GreaterThanOrEqualTo = 10
+        GreaterThanValue = 11
+        gt = 12
+        GTvalue = 13
+        Less = 14
+        LessOrEqualTo = 15
+        LessThanEqualTo = 16
+        LessThanOrEqualTo = 17
+        magnitudeExclusive = 18
+        magnitudeInclusive = 19
+        magnitudeNoLimit = 20
+        magnitudeNotChecked = 21
+        magValueGreaterThan = 22
+        magValueGreaterThanOrEqualTo = 23
+        magValueLessThan = 24
+        magvaluepositivelargerorequaltozero = 25
+        magvaluepositivelargerthanzero = 26
+        mvtMin = 27
+        NoBound = 28
+        NoCheck = 29
+        NoLimit = 30
+        NonNegative = 31
+        Novalue = 32
+        Positive = 33
+        POSITIVE_NOT_ZERO = 34
+        specifiedOrBetter = 35
+        StrictlyGreaterThan = 36
+        StrictlyLessThan = 37
+        StrictPositive = 38
+        TextBoxMAX_OFF = 39
+        TextBoxMAX_ON = 40
+        TextBoxMIN_OFF = 41
+        TextBoxMIN_ON = 42
+        TextBoxMIN_ZERO = 43
+        type_blank = 44
+        type_greaterThan_or_equal_to = 45
+        TypicallyGreaterThanOrEqualTo = 46
+        UNCHECKED = 47
+        valuetypeDontCheck = 48
+        valuetypePositive = 49
+        Zero = 50
+        ZERO_OR_POSITIVE = 51
+    End Enum
+
+    Friend Enum MaterialFractionTypeEnum
+        MassFraction = 0
+        MoleFraction = 1
+    End Enum
+
+    Friend Enum MaxEfficiencyEnum
+        meDataSpecified = 0
+        meRatedSpeed_NonIteratedRatedSpeedVCorr = 1
+    End Enum
+
+    Friend Enum MaxEfficiencyMethodEnum
+        WarmanMethod = 0
+        ZeroPointOrAllFlow = 1
+    End Enum
+
+    Friend Enum MaxMinEnum
+        MaxFlag = 0
+        MaxForceFlag = 1
+        MaxMinAverage = 2
+        MaxOverTime = 3
+        maxWHValue = 4
+        MinFlag = 5
+        MinOverTime = 6
+        minWHValue = 7
+    End Enum
+
+    Friend Enum MenuAreaEnum
+        Menu_Output = 0
+    End Enum
+
+    Friend Enum MenuIndexEnum
+        Component = 0
+        Elbow = 1
+        Insulation = 2
+        Resistance = 3
+        Tee = 4
+        VAF = 5
+        Valve = 6
+    End Enum
+
+    Friend Enum MeshTypeEnum
+        meshTypeUndefined = 0
+        MassBased = 1
+        MeshBased = 2
+        meshGranulometric = 3
+        meshTylerPredefined = 4
+        meshTypeGranulometricSpreadDist = 5
+        meshTypePreDefinedMesh = 6
+        meshTypeUserSpecifiedMesh = 7
+        meshUserSpecified = 8
+        mtASTM = 9
+        mtTyler = 10
+        mtUS = 11
+        NoMeshData = 12
+        Tyler = 13
+        UserDefined = 14
+    End Enum
+
+    Friend Enum MetadataEnum
+        AmbientFluidName = 0
+        AmbientFluidVelocity = 1
+        AmbientTemperature = 2
+        AverageTemperature = 3
+        BuriedPipePercentWavespeedIncreased = 4
+        Char_Stock = 5
+        Charge_Capacity = 6
+        Constraints = 7
+        CritInterval = 8
+        DatabaseKey = 9
+        Defined = 10
+        Delta_T = 11
+        Design_Alert_List = 12
+        Design_Factor = 13
+        Design_Factor_HT = 14
+        Design_Factor_Loss = 15
+        Diameter = 16
+        DurationdegCxHr = 17
+        EquivLenUnit = 18
+        FlowQuantity = 19
+        Fluid_BulkModulus = 20
+        Fluid_Density = 21
+        Fluid_Name = 22
+        Fluid_Pressure = 23
+        Fluid_Temperature = 24
+        Fluid_Viscosity = 25
+        Geometry = 26
+        Heat_Removed_or_Added = 27
+        Heat_Transfer = 28
+        HeatPumpEfficiency = 29
+        HeatTraceType = 30
+        HFWithConvection_or_U = 31
+        HT_Num_Turns_PerLen = 32
+        HT_Power_PerLen = 33
+        ID = 34
+        IDUnitsOnly = 35
+        Impedance = 36
+        Initial_Flow = 37
+        InsideFilmCoeff = 38
+        IsJctConnector = 39
+        IsOptimized = 40
+        Jct_Connectors = 41
+        Losses = 42
+        Material = 43
+        Material_Type = 44
+        ModulusElasticity = 45
+        Nominal_Duty = 46
+        NonCylinder_Dim1 = 47
+        NonCylinder_Dim2 = 48
+        NonCylinder_Flow_Area = 49
+        NonCylinder_Hydraulic_Diam = 50
+        NonCylinder_Wetted_Perimeter = 51
+        NumLenSegments = 52
+        NumParallelPipes = 53
+        Optimization = 54
+        OutsideFilmCoeff = 55
+        PartialFullPct = 56
+        PipeSizeDesignation = 57
+        PoissonRatio = 58
+        Pump_Motor = 59
+        ReferencePressure = 60
+        RestraintType = 61
+        RestraintValue = 62
+        RockSoilRigidity = 63
+        Roughness_Spec = 64
+        ScalingFactor = 65
+        Show_In_Output = 66
+        Show_On_VR = 67
+        ShowEquivalentLengths = 68
+        ShowNameNumberCutbacks = 69
+        ShowOnWorkspace = 70
+        Size = 71
+        Special_Condition = 72
+        Speed = 73
+        Square = 74
+        Tall = 75
+        Tall_Flow_Area = 76
+        Tall_Height = 77
+        Tall_Hydraulic_Diam = 78
+        Tall_Wetted_Perimeter = 79
+        ThermalExpCoeff = 80
+        Trace_Flux = 81
+        TSMax = 82
+        TSMin = 83
+        UseAmbientFluid = 84
+        V_P = 85
+        Variable_Speed_Drive = 86
+        Viscosity_Data = 87
+        Viscosity_Model = 88
+        Viscosity_NewtLaminar = 89
+        WallThickness = 90
+        Wavespeed = 91
+        WavespeedSource = 92
+        Wide = 93
+        Wide_Flow_Area = 94
+        Wide_Height = 95
+        Wide_Hydraulic_Diam = 96
+        Wide_Wetted_Perimeter = 97
+        ZeroCostIfOptIsInitial = 98
+        Tag = 99
+        Length = 100
+    End Enum
+
+    Friend Enum MinorLossTypeEnum
+        LWC = 0
+    End Enum
+
+    Friend Enum modeComponentType_Enum
+        mCompPump = 0
+        mCompWeir = 1
+    End Enum
+
+    Friend Enum ModelLoadErrorEnum
+        FluidsHaveBeenUpdated = 0
+        FluidUpdateInBaseScenario = 1
+        NoErrors = 2
+    End Enum
+
+    Friend Enum ModelOptionType
+        ViscModelOption = 0
+    End Enum
+
+    Friend Enum ModelSaveFlagEnum
+        modelCancelChangeMade = 0
+        modelDummyFlagForUserCancel = 1
+        modelIsSaved = 2
+        modelNotSavedDoNotEraseOutput = 3
+        modelNotSavedEraseOutputRequired = 4
+        modelNotSavedWithFullBuildOutputCheckStarted = 5
+        PreCheckEqualsFalse = 6
+    End Enum
+
+    Friend Enum modelStatusEnum
+        modelGasVolumeOutOfBounds = 0
+        modelPumpIsDecoupled = 1
+        modelStatusFullyClosed = 2
+        modelStatusNoFlow = 3
+    End Enum
+
+    Friend Enum modJunctionTypeEnum
+        SurgeTank = 0
+        TANK = 1
+    End Enum
+
+    Friend Enum ModuleEnum
+        ModuleANS = 0
+        ModuleAPS = 1
+        ModuleGSC = 2
+        ModulePFA = 3
+        ModuleSSL = 4
+        ModuleXTS = 5
+    End Enum
+
+    Friend Enum modUnitType
+        custom_Unit_status_enum = 0
+    End Enum
+
+    Friend Enum MsgBox_ButtonsEnum
+        OK_Button = 0
+    End Enum
+
+    Friend Enum MsgBox_IconsEnum
+        Critical_Icon = 0
+    End Enum
+
+    Friend Enum MultiScenDispEnum
+        multiscendispSEPARATE = 0
+    End Enum
+
+    Friend Enum MultiScenDisplayEnum
+        Controller = 0
+        CurrentOnly = 1
+        DisplayScenario = 2
+        ScenInColumns = 3
+        [Single] = 4
+    End Enum
+
+    Friend Enum MultiScenErrorEnum
+        multiscenerrorNone = 0
+        multiscenerrorNoError = 1
+        multiscenerrorNoOutputFile = 2
+        multiscenerrorXTSDeltaTime = 3
+        multiscenerrorXTSFrequency = 4
+        multiscenerrorXTSStartTime = 5
+        multiscenerrorXTSSteps = 6
+    End Enum
+
+    Friend Enum myJunctionType
+        jctCV = 0
+        jctRelief = 1
+        jctSpray = 2
+        jctTank = 3
+    End Enum
+
+    Friend Enum NFPAmodeEnum
+        NFPAmodeUnavailable = 0
+    End Enum
+
+    Friend Enum NPSHCurveFitTypeEnum
+        npshByCoefficientsOnly = 0
+        npshByRawDataSet = 1
+    End Enum
+
+    Friend Enum ObjectType
+        idPipe = 0
+        JctObj = 1
+        PipeObj = 2
+        Pump = 3
+        Valve = 4
+    End Enum
+
+    Friend Enum ObjItemTypeEnum
+        ObjtypeForceSummary = 0
+        ObjTypeSTLStructure = 1
+        ObjTypeStructLib = 2
+    End Enum
+
+    Friend Enum ObjSelectEnum
+        ObjSelectAll = 0
+    End Enum
+
+    Friend Enum operatorEnum
+        EqualTo = 0
+        operatorEqualTo = 1
+        operatorStateClosed = 2
+    End Enum
+
+    Friend Enum optimizecodeEnum
+        OPTCOST = 0
+        OPTSIZED = 1
+        OPTSIZEDBEST = 2
+    End Enum
+
+    Friend Enum optimizeEnum
+        NotSet = 0
+        optimizeFlow = 1
+        optimizeLink = 2
+    End Enum
+
+    Friend Enum OptimizeFlagType
+        pump_cost = 0
+        pump_cost_optimize = 1
+        pump_sized = 2
+    End Enum
+
+    Friend Enum OptimizeTypeEnum
+        Opt = 0
+    End Enum
+
+    Friend Enum OptionOffOn_Enum
+        on_TW = 0
+    End Enum
+
+    Friend Enum OptionOnOff_Enum
+        on_TW = 0
+    End Enum
+
+    Friend Enum optlevelEnum
+        optlevelNone = 0
+        optlevelCostReportOnly = 1
+        optlevelDependentDesignCase = 2
+        optlevelDiscrete = 3
+        optlvlNone = 0
+    End Enum
+
+    Friend Enum optobjCostTypeEnum
+        optobjCostTypeNone = 0
+        optobjCostTypeDowntime = 1
+        optobjCostTypeFlowVolume = 2
+        optobjCostTypeInnerSurface = 3
+        optobjCostTypeInstallation = 4
+        optobjCostTypeMaintenance = 5
+        optobjCostTypeMaterial = 6
+        optobjCostTypeOperation = 7
+        optobjCostTypeOther = 8
+        optobjCostTypePipeFluidWeight = 9
+        optobjCostTypePipeWeight = 10
+    End Enum
+
+    Friend Enum OutParamObjType
+        CompTypeJunction = 0
+        CompTypePipe = 1
+        CompTypePump = 2
+        CompTypeReport = 3
+        CompTypeSlurry = 4
+        CompTypeTank = 5
+        CompTypeValve = 6
+    End Enum
+
+    Friend Enum OutputDisplayStatusEnum
+        DisplayParamAlways = 0
+        DisplayParamNever = 1
+    End Enum
+
+    Friend Enum OutputFlagsEnum
+        NUMERIC_1PARAM_ONLY = 0
+    End Enum
+
+    Friend Enum OutputGroupEnum
+        Density = 0
+        Flow_Gradeline = 1
+        FluidModel = 2
+        HeatTransfer = 3
+        LossCoeff = 4
+        Other = 5
+        Sizing = 6
+        Temperatures = 7
+        Viscosity = 8
+        VolumeEnergy = 9
+    End Enum
+
+    Friend Enum OutputPageEnum
+        PAGE_VALVE_SUMMARY = 0
+    End Enum
+
+    Friend Enum OutputParameterSpecialConditionsEnum
+        paramoAvgHasDown = 0
+        paramoIntegChk = 1
+        paramoIntegContNoChk = 2
+        paramoIntegNoChk = 3
+        paramoNeverArchive = 4
+        paramoSlurryOnly = 5
+    End Enum
+
+    Friend Enum OutputStatusEnum
+        AccHeadCalcError = 0
+    End Enum
+
+    Friend Enum OutputTypes
+        PlotAllStations = 0
+    End Enum
+
+    Friend Enum OutputWrapHeaderEnum
+        outputwrapheaderNO = 0
+    End Enum
+
+    Friend Enum p_h_inputsEnum
+        KnownPressureAndLiqLevel = 0
+    End Enum
+
+    Friend Enum ParamEnum
+        TimeUnits = 0
+    End Enum
+
+    Friend Enum parameterDataEnum
+        CheckValveLoss = 0
+    End Enum
+
+    Friend Enum ParameterEnum
+        Angleminsdegrees = 0
+        ParamWavespeed = 1
+        Pressure = 2
+        SimTime = 3
+        timeinddataoutput = 4
+        TransientTime = 5
+        VelocityInd = 6
+    End Enum
+
+    Friend Enum parameterEnumType
+        BooleanMultiCondition = 0
+        Speed = 1
+    End Enum
+
+    Friend Enum ParameterKeyEnum
+        Time = 0
+    End Enum
+
+    Friend Enum ParameterListEnum
+        ColebrookEvent = 0
+        ColebrookSecondValEvent = 1
+        DemandEvent = 2
+        DiameterEvent = 3
+        DuctAspectRatioEvent = 4
+        ElasticityEvent = 5
+        HazenWillEvent = 6
+        LeakDiameterEvent = 7
+        LeakKEvent = 8
+        LossCoeffEvent = 9
+        PressureEvent = 10
+        PulseWavePeriodEvent = 11
+        RoughnessEvent = 12
+        SpeedEvent = 13
+        SpeedPumpQNEvent = 14
+        TimeDelayEvent = 15
+        VarCdEvent = 16
+    End Enum
+
+    Friend Enum ParameterUnitCategoryEnum
+        PUC_TEMPERATURE = 0
+    End Enum
+
+    Friend Enum ParameterUnitEnums
+        unitsCvNoDimensions = 0
+        unitsDimensionlessKCoefficient = 1
+    End Enum
+
+    Friend Enum ParamsEnum
+        PIPE_DeflectionFromStraightPct = 0
+        PIPE_PRESS_AVG_SOLIDS_STEADY = 1
+        PIPE_PRESS_BOTTOM_FILTERCAKE_STEADY = 2
+        PIPE_PRESS_SOLIDS_N_SIDE_OF_FILTER_CAKE_STEADY = 3
+        PIPE_PRESS_SOLIDS_OF_FILTER_CAKE_STEADY = 4
+        PIPE_PRESS_SOLIDS_S_SIDE_OF_FILTER_CAKE_STEADY = 5
+        PIPE_Pressure_End = 6
+        PIPE_Pressure_Start = 7
+        PIPE_TotNeutronAbsorpWtPerUnitLen = 8
+    End Enum
+
+    Friend Enum paramValEnum
+        paramValAnimateOutfile = 0
+        paramValAnimateSolver = 1
+        paramValDesignAlertMax = 2
+        paramValDesignAlertMin = 3
+        paramValMax = 4
+        paramValMin = 5
+        paramValSteadyState = 6
+        paramValTime = 7
+    End Enum
+
+    Friend Enum paramValGradelineEnum
+        None = 0
+        EGLAnimateOutfile = 1
+        EGLAnimateSolver = 2
+        EGLMax = 3
+        EGLMin = 4
+        EGLSteadyState = 5
+        Elevation = 6
+        HGLAnimateOutfile = 7
+        HGLAnimateSolver = 8
+        HGLMax = 9
+        HGLMin = 10
+        HGLSteadyState = 11
+    End Enum
+
+    Friend Enum PartialPipeStatusEnum
+        AllButFirstRemoved_CavitationNowAtStart = 0
+        AllButLastAdded_CavitationInMiddle = 1
+        AllButLastRemoved_CavitationNowAtEnd = 2
+        PipeDrained = 3
+        PipeFull = 4
+    End Enum
+
+    Friend Enum PartialStatusEnum
+        PartialClosing = 0
+    End Enum
+
+    Friend Enum ParticlePropertyEnum
+        pcNotUsed1 = 0
+        pcBulkModulus = 1
+        pcDensity = 2
+        pcSpecificHeat = 3
+        pcThermalConductivity = 4
+        pcNotUsed2 = 0
+        pcNotUsed3 = 0
+    End Enum
+
+    Friend Enum PctDependenceEnum
+        ConstantPercent = 0
+        UserEntered = 1
+    End Enum
+
+    Friend Enum PctDepEnum
+        OFF = 0
+        [ON] = 1
+    End Enum
+
+    Friend Enum PDFlowrateEnum
+        AverageFlowRatePlungerPump = 0
+        SteadyFlowRate = 1
+    End Enum
+
+    Friend Enum PDFlowrateTypeEnum
+        PeriodicDetailed = 0
+        PeriodicSimple = 1
+        Steady = 2
+    End Enum
+
+    Friend Enum PercentDependentValuesEnum
+        PctDependentCurrentVelocity = 0
+        PctDependentFinalVelocity = 1
+    End Enum
+
+    Friend Enum pfaAccessEnum
+        pfaAccessUnavailable = 0
+        pfaAccessUse = 1
+        pfaAccessIgnore = 2
+    End Enum
+
+    Friend Enum PFAFilterTypeEnum
+        PFAChebyshev1stKind = 0
+    End Enum
+
+    Friend Enum PFAPulseMagnitudeTypeEnum
+        PFAPulseMagnitudeTypeAuto = 0
+        PFAPulseMagnitudeTypeUser = 1
+    End Enum
+
+    Friend Enum PHHeatTypeEnum
+        PHHeatTypeNone = 0
+    End Enum
+
+    Friend Enum PhysicalPropertyTypeEnum
+        Constant = 0
+    End Enum
+
+    Friend Enum PipeDatColEnum
+        colPipeStatusCode = 0
+    End Enum
+
+    Friend Enum PipeEndEnum
+        peDownStream = 0
+        peUpStream = 1
+    End Enum
+
+    Friend Enum PipeEndType
+        PipeDownStream = 0
+        PipeUpStream = 1
+    End Enum
+
+    Friend Enum pipeExtConvectionEnum
+        ForcedConvection = 0
+        FreeConvectionHoriz = 1
+        FreeConvectionVert = 2
+    End Enum
+
+    Friend Enum PipeGeomEnum
+        Annulus = 0
+        Cylinder = 1
+        Rectangular_Duct = 2
+        User_Specified_Generic = 3
+    End Enum
+
+    Friend Enum PipeGeometryEnum
+        Annulus = 0
+        Coil = 1
+        Cylinder = 2
+        Duct = 3
+        HalfFullTrapezoid = 4
+    End Enum
+
+    Friend Enum PipeGridComboListEnum
+        pgclUndefinedEquipmentList = 0
+    End Enum
+
+    Friend Enum PipeInternalParameters
+        PIPE_INTERNAL_MDOT = 0
+        PIPE_INTERNAL_X = 1
+    End Enum
+
+    Friend Enum pipeMaterialPropertyEnum
+        pipeMaterialPropertyBulkModulus = 0
+        pipeMaterialPropertyPoissonRatio = 1
+    End Enum
+
+    Friend Enum PipeOptLevelEnum
+        pplOptCostInSize = 0
+        pplOptCostOnly = 1
+        pplOptSized = 2
+    End Enum
+
+    Friend Enum pipeorientationEnum
+        pipeorientationAngled = 0
+        pipeorientationHorizontal = 1
+        pipeorientationMixed = 2
+        pipeorientationVertical = 3
+    End Enum
+
+    Friend Enum PipePropertiesEnum
+        Density = 0
+        ElastModulus = 1
+        PoissonRatio = 2
+        SpecificHeat = 3
+        ThermalConduc = 4
+    End Enum
+
+    Friend Enum PipeScreenEnum
+        PIPE_STATUS = 0
+    End Enum
+
+    Friend Enum pipestatusEnum
+        FullyOpen = 0
+        OPEN1 = 1
+        UserOpen = 2
+    End Enum
+
+    Friend Enum PipeTransientOutputTypeEnum
+        PipeOutputNone = 0
+    End Enum
+
+    Friend Enum pipeTransOutFileEnum
+        pipeTransOutFileAll = 0
+        pipeTransOutFileInOut = 1
+        pipeTransOutFileUser = 2
+    End Enum
+
+    Friend Enum PopUpConstants
+        popupAllData = 0
+        popupSelectData = 1
+    End Enum
+
+    Friend Enum PositiveDisplacementFlowrateEnum
+        NotSet = 0
+    End Enum
+
+    Friend Enum PositiveDisplacementType
+        FlowrateAverage = 0
+        FlowrateDetailed = 1
+        FlowrateFixed = 2
+    End Enum
+
+    Friend Enum PowerTypeEnum
+        DEVELOPED_MODE = 0
+        Efficiency = 1
+        EFFICIENCY_MODE = 2
+        Power = 3
+        TYPE_EFFIC = 4
+    End Enum
+
+    Friend Enum PresenterOptionEnum
+        wavespeed = 0
+    End Enum
+
+    Friend Enum PressArrangeEnum
+        AllSidesMissing = 0
+        BothSidesReference = 1
+        DownstreamReference = 2
+        UpstreamReference = 3
+    End Enum
+
+    Friend Enum PressTypeEnum
+        HR = 0
+        PR = 1
+        pressTypeAbs = 2
+        pressTypeGage = 3
+        RS = 4
+    End Enum
+
+    Friend Enum PressureAmbientLocationEnum
+        inJunction = 0
+        inPipe = 1
+        UseElevation = 2
+        UsePipeIndex = 3
+    End Enum
+
+    Friend Enum PressureCommon
+        pMinimum = 0
+    End Enum
+
+    Friend Enum PressureDropLossTypeEnum
+        FunctionOfLocalValveOpeningPercent = 0
+    End Enum
+
+    Friend Enum PressureEnum
+        PressureType_Gauge = 0
+    End Enum
+
+    Friend Enum PressureOrHeadType
+        Head = 0
+        Pressure = 1
+    End Enum
+
+    Friend Enum PressureType
+        PRESSURE_TYPE_GA = 0
+    End Enum
+
+    Friend Enum PressureTypeEnum
+        AbsPressure = 0
+        Head = 1
+        HEAD_MODE = 2
+        pressTypeInlet = 3
+        pressTypeOutlet = 4
+        PRESSURE_MODE = 5
+        PressureAnd = 6
+        pressurecompressionratio = 7
+        pressurecompressionratioISO = 8
+        PressureDifferential = 9
+        pressuredynamic = 10
+        PressureOr = 11
+        PressureType_OnlyStag = 12
+        PressureType_Stagnation_Available_Static_Available = 13
+        PressureType_Static_Only = 14
+        ptypeHead = 15
+        ptypePressure = 16
+        RelPressure = 17
+        SinglePhaseCompressionRatio = 18
+        SinglePhasePressure = 19
+        SinglePhaseStagnationRatio = 20
+        TotalPressure = 21
+        TYPE_HGL = 22
+        TYPE_JM = 23
+        TYPE_PRESSURE = 24
+        TYPE_PRESSURE_GRADIENT = 25
+        TYPE_SHEARSTRESS_TAU = 26
+    End Enum
+
+    Friend Enum PrimaryWindowEnum
+        GRAPH_RESULTS_WINDOW = 0
+        MODEL_DATA_WINDOW = 1
+        OUTPUT_WINDOW = 2
+        OutputWindow = 3
+        SIZING_WINDOW = 4
+        SurgeWindow = 5
+        VISUAL_REPORT_WINDOW = 6
+        WORKSPACE_WINDOW = 7
+    End Enum
+
+    Friend Enum ProductTypeEnum
+        ImprovedPLUS = 0
+    End Enum
+
+    Friend Enum ProjectDBSectionEnum
+        VisReportSection = 0
+    End Enum
+
+    Friend Enum ProjectFluidType
+        HighSolver_Chempak = 0
+        LowSolver_Chempak = 1
+    End Enum
+
+    Friend Enum PropertyDefinitionTypeEnum
+        ClosedSystem = 0
+        OpenSystemMaxWork = 1
+        PipeData = 2
+        PressureDrop = 3
+    End Enum
+
+    Friend Enum PropertyIndexEnum
+        Wavespeed = 0
+    End Enum
+
+    Friend Enum PropStateEnum
+        CalcedState = 0
+    End Enum
+
+    Friend Enum protectmodeEnum
+        protectmodeELicense = 0
+        protectmodeNoProtection = 1
+        protectmodeUSBKey = 2
+    End Enum
+
+    Friend Enum PulseTypeEnum
+        PulseTypeTrans = 0
+    End Enum
+
+    Friend Enum PumpAboveBelowSetpointEnum
+        Above = 0
+        Always = 1
+        Below = 2
+    End Enum
+
+    Friend Enum PumpAngleRefEnum
+        PumpAngleGlobalFromNegXAxis = 0
+        PumpAngleGlobalFromPosXAxis = 1
+    End Enum
+
+    Friend Enum PumpCategories
+        PumpCategoryNONE = 0
+        PumpCategoryCompressorMap = 1
+        PumpCategoryGeneralCentrifugal = 2
+    End Enum
+
+    Friend Enum PumpCategoryEnum
+        CENTRIFUGAL = 0
+        CENTRIFUGALBLEED = 1
+        FunctionOfSpeed = 2
+        pgPumpAsTurbine = 3
+        PositiveDisp = 4
+        pumpAsTurbine = 5
+        PumpCategoryDrum = 6
+        pumpcategoryPumpAsTurbine = 7
+        pumpCentrifugal = 8
+        pumpVariableSpeed = 9
+        Turbine = 10
+    End Enum
+
+    Friend Enum PumpCategoryType
+        AxialFan = 0
+        Centrifugal = 1
+        CentrifugalFan = 2
+        CentrifugalInterstageBleed = 3
+        MultiStageAxial = 4
+        PositiveDisplacement = 5
+        StagnationCurveContinuous = 6
+    End Enum
+
+    Friend Enum PumpCatEnum
+        CompressorMap = 0
+        PumpCategoryPD = 1
+    End Enum
+
+    Friend Enum PumpCateogryEnum
+        PUMP_AS_TURBINE = 0
+    End Enum
+
+    Friend Enum pumpCompStagType
+        StagPress = 0
+    End Enum
+
+    Friend Enum PumpConfigRepresentationType
+        HeadFlow = 0
+    End Enum
+
+    Friend Enum PumpControlEnum
+        ControlNotSet = 0
+    End Enum
+
+    Friend Enum PumpControlExceededEnum
+        NotSet = 0
+    End Enum
+
+    Friend Enum PumpControlPressureEnum
+        PumpControlPressureStagnation = 0
+    End Enum
+
+    Friend Enum PumpControlType
+        cntrlTypeDischargeHead = 0
+        cntrlTypeDischargePressure = 1
+        cntrlTypeMassFlow = 2
+        cntrlTypeSpeed = 3
+        cntrlTypeSuctionHead = 4
+        cntrlTypeSuctionPressure = 5
+        cntrlTypeVolumeFlow = 6
+        Constant_Speed = 7
+    End Enum
+
+    Friend Enum PumpCtrlEnum
+        FlowDirUncontrolledUnknownPressNotSet = 0
+    End Enum
+
+    Friend Enum PumpCtrlIfExceededEnum
+        MaxControlExceeded = 0
+        MinControlExceeded = 1
+        NotExceeded = 2
+    End Enum
+
+    Friend Enum PumpCtrlStagnationStaticEnum
+        Stagnation = 0
+    End Enum
+
+    Friend Enum PumpCtrlTypeEnum
+        CTPCSpeed = 0
+        DischargeVelocityHead = 1
+        NoControl = 2
+        PumpCtrlTypeHeadDischarge = 3
+        PumpCtrlTypeHeadSuction = 4
+        PumpCtrlTypeMassFlow = 5
+        PumpCtrlTypePressureDischarge = 6
+        PumpCtrlTypePressureSuction = 7
+        PumpCtrlTypeVolFlow = 8
+        SuctionVelocityHead = 9
+        VariableSpeed = 10
+    End Enum
+
+    Friend Enum PumpCurveFitTypeEnum
+        FiveETAsConstants = 0
+        RawData = 1
+    End Enum
+
+    Friend Enum PumpCurveTypeEnum
+        curvefitLinear = 0
+        curvefitPoly = 1
+    End Enum
+
+    Friend Enum PumpEquationEnum
+        PumpCurveFit = 0
+        PumpXYData = 1
+    End Enum
+
+    Friend Enum PumpExtCurveFittingType
+        PUMP_CONST = 0
+        PUMP_XY_INTERPOLATE = 1
+    End Enum
+
+    Friend Enum PumpFlowTypeEnum
+        density = 0
+        MassFlowRate = 1
+        pftVolumetric = 2
+        VolumeFlowRate = 3
+    End Enum
+
+    Friend Enum PumpFourQuadAngletype
+        alphaVersusV = 0
+    End Enum
+
+    Friend Enum PumpHeatPercentageType
+        HeatValue = 0
+        IdealEfficiency = 1
+        Inefficiency = 2
+    End Enum
+
+    Friend Enum PumpImpellerVariationTypeEnum
+        SeriesOfRatios = 0
+    End Enum
+
+    Friend Enum PumpLinkEnum
+        NotSet = 0
+    End Enum
+
+    Friend Enum PumpMaxEfficiencyTypes
+        MaxEfficiencyByCurve = 0
+        NoMaxEfficiency = 1
+        NotYetSet = 2
+        UserMaxEfficiencyByFlow = 3
+    End Enum
+
+    Friend Enum PumpModelCategoryEnum
+        FromVFD = 0
+        SimplePositiveDisplacement = 1
+        SpeedControlled = 2
+        Turbine = 3
+    End Enum
+
+    Friend Enum PumpOperationEnum
+        NotSet = 0
+        PumpOperationNormal = 1
+        PumpOperationStartup = 2
+        PumpOperationTripped = 3
+    End Enum
+
+    Friend Enum pumpPowerTypeENUM
+        pumpPowerTypeEfficiency = 0
+        pumpPowerTypePower = 1
+    End Enum
+
+    Friend Enum PumpPressureTypeEnum
+        CompressionRatio = 0
+        HeadRise = 1
+        PressureRise = 2
+        StaticPressure = 3
+    End Enum
+
+    Friend Enum PumpRunoutFlowEnum
+        VolumeFlowRate = 0
+    End Enum
+
+    Friend Enum PumpSlurryDeratingType
+        NoDerating = 0
+    End Enum
+
+    Friend Enum PumpSlurryEffDeratingType
+        SameAsHead = 0
+    End Enum
+
+    Friend Enum pumpSpecialConditionEnum
+        NoSpecialCondition = 0
+        PumpTransientSpecialCondition = 1
+    End Enum
+
+    Friend Enum PumpStateEnum
+        Off = 0
+    End Enum
+
+    Friend Enum pumpsumOutputEnum
+        eSolvedFlow = 0
+        eSolvedMassFlow = 1
+        FlowRate = 2
+        MassFlowRate = 3
+        P_Flow = 4
+        P_FracModDes = 5
+        P_Head = 6
+        pumpsumAORLower = 7
+        pumpsumAORUpper = 8
+        pumpsumBEP = 9
+        pumpsumCE = 10
+        pumpsumCH = 11
+        pumpsumCQ = 12
+        pumpsumDH = 13
+        pumpsumDP = 14
+        pumpsumEnergyCost = 15
+        pumpsumIdealPower = 16
+        pumpsumIdealPowerAcc = 17
+        pumpsumImpellerInfo = 18
+        pumpsumMassFlow = 19
+        pumpsumMassFlowAcc = 20
+        pumpsumModel = 21
+        pumpsumMotorEff = 22
+        pumpsumMotorPower = 23
+        pumpsumMotorPowerAcc = 24
+        pumpsumName = 25
+        pumpsumNPSHA = 26
+        pumpsumNPSHMarginAbsolute = 27
+        pumpsumNPSHMarginRatio = 28
+        pumpsumNPSHR = 29
+        pumpsumNumPumps = 30
+        pumpsumOverallEff = 31
+        pumpsumOverallPower = 32
+        pumpsumOverallPowerAcc = 33
+        pumpsumPctBEP = 34
+        pumpsumPDAccHead = 35
+        pumpsumPORLower = 36
+        pumpsumPORUpper = 37
+        pumpsumPStagIn = 38
+        pumpsumPStagOut = 39
+        pumpsumPStaticIn = 40
+        pumpsumPStaticOut = 41
+        pumpsumPumpEff = 42
+        pumpsumRFd = 43
+        pumpsumRFq = 44
+        pumpsumRFr = 45
+        pumpsumRFt = 46
+        pumpsumRhoInlet = 47
+        pumpsumShaftPower = 48
+        pumpsumShaftPowerAcc = 49
+        pumpsumSpeed = 50
+        pumpsumSpeedRPM = 51
+        pumpsumSteadyCurveType = 52
+        pumpsumVFDEff = 53
+        pumpsumVolumeFlow = 54
+        pumpsumVolumeFlowAcc = 55
+    End Enum
+
+    Friend Enum pumptakeoffConfig
+        DownStreamOfTakeoff = 0
+        UpstreamOfTakeoff = 1
+    End Enum
+
+    Friend Enum PumpTransientMethodEnum
+        NoTransientModeling = 0
+        QuasiSteadyFC = 1
+        QuasiSteadyOC = 2
+        UseForceTransient = 3
+        UseFourQuadrantCurve = 4
+        UseInterpolatedTripCurve = 5
+        UsePerformanceCurve = 6
+        UseTripCurve = 7
+    End Enum
+
+    Friend Enum PumpTransientModeEnum
+        ptNone = 0
+        ptElasticSurgeTank = 1
+        ptRigidColumn = 2
+    End Enum
+
+    Friend Enum pumptransientmodelEnum
+        DSFourQuad = 0
+        PumpTransientModelStartFourQuadKnownTorque = 1
+        PumpTransientModelTripInertiaFourQuad = 2
+        SSWHFourQuad = 3
+        ThermalFourQuad = 4
+    End Enum
+
+    Friend Enum pumptypeeffEnum
+        pteff = 0
+        ptpower = 1
+    End Enum
+
+    Friend Enum PumpTypeEnum
+        None = 0
+        Centrifugal = 1
+        CentrifugalPump = 2
+        Compressor = 3
+        CompressorCylinder = 4
+        Counter = 5
+        EmpiricalCurve = 6
+        FHP = 7
+        FixedCompressionRatio = 8
+        FixedDeltaHead = 9
+        FixedDeltaP = 10
+        FixedFlowRate = 11
+        FixedHeadPump = 12
+        FixedMassFlowRate = 13
+        FixedPressurePump = 14
+        FixedSpeed = 15
+        HR = 16
+        MF = 17
+        PC = 18
+        PDMetering = 19
+        PDPump = 20
+        POSITIVEDISP = 21
+        PositiveDisplacementPumps_Gear_and_vane = 22
+        PositiveDisplacementPumps_Other = 23
+        PR = 24
+        PUMPASTURBINE = 25
+        pumpMassFlowRate = 26
+        PumpTypeConstantFullSpeedCurve = 27
+        PumpTypeConstantFullSpeedHead = 28
+        PumpTypeCurve = 29
+        pumptypedefaultBEP = 30
+        pumpTypeExternalMethod = 31
+        PumpTypeFixedCompressionRatio = 32
+        PumpTypeFixedHeadRise = 33
+        PumpTypeFixedPressureRise = 34
+        pumpTypeFlatHeadConstant = 35
+        pumpTypeFlatPowerLawFlowHead = 36
+        PumpTypeMassFlow = 37
+        pumpTypeNoSolve = 38
+        pumpTypePowerLawFlowHead = 39
+        pumptypePUMPCRVE = 40
+        pumpTypeSingleHQ = 41
+        PumpTypeVolFlow = 42
+        pumpVolumeFlowRate = 43
+        ReciprocatingPD = 44
+        SensFlow = 45
+        SinglePointPump = 46
+        SinglePump = 47
+        VF = 48
+    End Enum
+
+    Friend Enum PumpTypEnum
+        Cent = 0
+        DAFNormalPumpType = 1
+        JetCntrlPumpType = 2
+    End Enum
+
+    Friend Enum RatedConditionEnum
+        BEP = 0
+    End Enum
+
+    Friend Enum RawDataTypeEnum
+        NodeRawData = 0
+    End Enum
+
+    Friend Enum refdensityEnum
+        NoCorrection = 0
+        UserSpecified = 1
+        WaterAtSTP = 2
+    End Enum
+
+    Friend Enum ReferencePressureTypeEnum
+        Head = 0
+        Pressure = 1
+    End Enum
+
+    Friend Enum refInletConditionsEnum
+        ISO = 0
+        UserSpecified = 1
+    End Enum
+
+    Friend Enum RelativeTimeEnum
+        RT_Closing = 0
+        RT_Opening = 1
+    End Enum
+
+    Friend Enum RelaxationTypeEnum
+        Automatic = 0
+    End Enum
+
+    Friend Enum ReliefValveModelType
+        ReliefSpray = 0
+    End Enum
+
+    Friend Enum RelValLossEnum
+        REL_VAL_LOSS_C_V = 0
+    End Enum
+
+    Friend Enum relValPressureEnum
+        REL_VAL_PRES_FEET = 0
+        REL_VAL_PRES_PSID = 1
+    End Enum
+
+    Friend Enum RemoteJctEnum
+        NotSet = 0
+    End Enum
+
+    Friend Enum RemoteJctInOutEnum
+        Suction = 0
+    End Enum
+
+    Friend Enum RENVEVIAUnitsEnum
+        Flow_MassUnit = 0
+        Flow_VolumetricUnit = 1
+        Fraction = 2
+        HeadLossPressure = 3
+        Power = 4
+        Pressure = 5
+        Temperature = 6
+        Velocity = 7
+        Length = 8
+    End Enum
+
+    Friend Enum RENVEVIAUnitType
+        TIME = 0
+    End Enum
+
+    Friend Enum ResultEnum
+        RESULT_NPSHR = 0
+        RESULT_PUMPEFFICIENCY = 1
+    End Enum
+
+    Friend Enum ReverseFlowType
+        ReverseFlowTypeUnknown = 0
+        ReverseFlowNotAllowed = 1
+    End Enum
+
+    Friend Enum RoughnessTypeEnum
+        Roughness_Colebrook = 0
+        Roughness_DarcyF = 1
+        Roughness_eps = 2
+        Roughness_epsD = 3
+        Roughness_HazWill = 4
+        Roughness_Millimeters = 5
+    End Enum
+
+    Friend Enum runmodeEnumType
+        normalop = 0
+    End Enum
+
+    Friend Enum RV_DataType
+        DATA_TYPE_SIMPLE = 0
+    End Enum
+
+    Friend Enum RVPilotEnum
+        rvpilotBackPressureRelief = 0
+        rvpilotClosed = 1
+    End Enum
+
+    Friend Enum ScenarioTypeEnum
+        ProgrammingMode = 0
+        Run_ATmosphericDeterministic_PressureVariableFrequency = 1
+        scenarioTypeMultiEvent = 2
+    End Enum
+
+    Friend Enum SectionInputType
+        AllSections = 0
+        MaxandMinPipeSections = 1
+        MaxandMinVferSection = 2
+        MaxandMinXSection = 3
+        MaxandSSXSection = 4
+        NoSection = 5
+    End Enum
+
+    Friend Enum sepTypeEnum
+        SepTypeNone = 0
+        cComma = 1
+        General = 2
+        septypeAny = 3
+        septypeColon = 4
+        SepTypeComma = 5
+        sepTypeTab = 6
+    End Enum
+
+    Friend Enum ShowButtonsEnum
+        Always = 0
+        WhenEditing = 1
+    End Enum
+
+    Friend Enum ShowInModelDataEnum
+        HideFromUser = 0
+    End Enum
+
+    Friend Enum ShowOnWorkspaceEnum
+        Show = 0
+    End Enum
+
+    Friend Enum SimpleJunctionType
+        PumpType = 0
+    End Enum
+
+    Friend Enum SinglePhaseEnum
+        phasenotSet = 0
+    End Enum
+
+    Friend Enum SizeMeshTypeEnum
+        Mesh = 0
+        Particle = 1
+    End Enum
+
+    Friend Enum slrSlurryTypeEnum
+        slurrytypeNotSet = 0
+        slurrytypeAdvanved = 1
+        slurrytypeSimple = 2
+    End Enum
+
+    Friend Enum slurrycalcEnum
+        Calculated = 0
+        LandHanratty = 1
+        slurrycalcDetailed = 2
+        slurrycalcMinimal = 3
+        slurrycalcSimple = 4
+        slurrycalcSimplified = 5
+    End Enum
+
+    Friend Enum SlurryDerateEnum
+        NotSet = 0
+    End Enum
+
+    Friend Enum SlurryDerateImpellerLinkEnum
+        Linked = 0
+        UseUserValue = 1
+    End Enum
+
+    Friend Enum SlurryDerateMethodEnum
+        SlurryDerateMethodNone = 0
+        Auto = 1
+        SlurryDerateMethod4CMHI = 2
+        SlurryDerateMethodHI = 3
+        SlurryDerateMethodUser = 4
+        SlurryDerateMethodWarman = 5
+    End Enum
+
+    Friend Enum SlurryDeratingEnum
+        UseZandiCorrelation = 0
+    End Enum
+
+    Friend Enum SlurryEffDeratingEnum
+        None = 0
+    End Enum
+
+    Friend Enum SlurryFlowEnum
+        NotSet = 0
+    End Enum
+
+    Friend Enum SlurryFormUsageEnum
+        SlurryDef = 0
+        Solids = 1
+    End Enum
+
+    Friend Enum SlurryImpellerLinkType
+        SeeConfig = 0
+    End Enum
+
+    Friend Enum slurrymodeEnum
+        slurrymodeNone = 0
+        slurrymodeAlcoa = 1
+        slurrymodeJalbelia = 2
+        slurryModeOFF = 3
+        slurrymodeSettling = 4
+    End Enum
+
+    Friend Enum slurrymodulesAccessEnum
+        slurrymodulesDisable = 0
+        slurrymodulesSettling = 1
+        slurrymodulesUnavailable = 2
+    End Enum
+
+    Friend Enum SlurryOutputEnum
+        C_CA = 0
+        C_CA95 = 1
+        CvmHeterogeneousNeutralBuoyance = 2
+        CvmLoop = 3
+        d50 = 4
+        d50_FullyStratified = 5
+        d50_Heterogeneous = 6
+        d50_PseudoHomogeneous = 7
+        d85 = 8
+        d_FullyStratified = 9
+        Dens_Fluid_PseudoHomogeneous = 10
+        Dens_Slurry = 11
+        dHdp = 12
+        dHdp_Avg = 13
+        dHdp_m = 14
+        Dia = 15
+        Diam = 16
+        dPdL_Total = 17
+        dPf_Total = 18
+        dPFL = 19
+        dPsdL_FullyStrat = 20
+        dPsdL_Heterogenous = 21
+        dPsdL_PsuedoHomogenous = 22
+        dPsdL_Sf = 23
+        fm_f = 24
+        fw = 25
+        He = 26
+        i_Fines = 27
+        i_FullyStrat = 28
+        i_Heterogenous = 29
+        i_PsuedoHomogenous = 30
+        iHeterogeneousNB = 31
+        iLoop = 32
+        im = 33
+        im_f = 34
+        ImSlurry = 35
+        j_Fines = 36
+        j_FullyStrat = 37
+        j_Heterogenous = 38
+        j_PsuedoHomogenous = 39
+        jm = 40
+        jmDimensionless = 41
+        M_Settle_Concentration = 42
+        MassFlowRate = 43
+        Mdot_at_VelocityMin = 44
+        Mdot_Carrier = 45
+        Mdot_Concentrate = 46
+        mu = 47
+        Mu_Fluid_PseudoHomogeneous = 48
+        mu_Liquid = 49
+        NR = 50
+        PctSolids = 51
+        PctSolidsm = 52
+        PipeAngle = 53
+        PipeAngleBeta = 54
+        Ql_at_VelocityMin = 55
+        QrtClearLiq = 56
+        QrtSlurry = 57
+        QrtSlurryC = 58
+        Qt_Limit = 59
+        S_Settle_Concentration = 60
+        S_Slurry = 61
+        Settle_Concentration = 62
+        SettleVel = 63
+        SlurMassFlow = 64
+        slurryoutName = 65
+        slurryoutRe = 66
+        Sm_Minus_Sf = 67
+        Sm_Sf = 68
+        T2_Factor_PseudoHomogeneous = 69
+        Tau = 70
+        Velocity = 71
+        Velocity1MeterPerSecond = 72
+        Velocity2MeterPerSecond = 73
+        Velocity50 = 74
+        VelocityLimit = 75
+        VelocityMin_FullyStratified = 76
+        VelocityMin_FullyStratifiedNeutralBuoyance = 77
+        VelocityMin_Heterogeneous = 78
+        VelocityMin_HeterogeneousNeutralBuoyance = 79
+        VelocityMin_man = 80
+        VelocitySpecific = 81
+        Vsm50 = 82
+        Vt50 = 83
+        X_Fines = 84
+        X_FullyStrat = 85
+        X_Heterogenous = 86
+        X_PsuedoHomogenous = 87
+    End Enum
+
+    Friend Enum SolidPropEnum
+        SolidBulkMod = 0
+        SolidConductivity = 1
+        SolidDensity = 2
+        SpecificHeat = 3
+    End Enum
+
+    Friend Enum SolidPropertyEnums
+        SOLIDBULKMODULUS = 0
+        SOLIDCP = 1
+        SOLIDMPOWCURVEFIT = 2
+        SOLIDTHERMALCONDUCTIVITY = 3
+    End Enum
+
+    Friend Enum SolidsModelEnum
+        Solids_Model = 0
+    End Enum
+
+    Friend Enum solidsourceEnum
+        solidsourceNone = 0
+        solidsourceDatabase = 1
+        solidsourceUser = 2
+    End Enum
+
+    Friend Enum solidsPropertyEnum
+        EmptyProp = 0
+        solidsPropertyBulkModulus = 1
+        solidsPropertyD100 = 2
+        solidsPropertyD50 = 3
+        solidsPropertyD85 = 4
+        SolidsPropertyDensity = 5
+        solidsPropertyMExponent = 6
+        solidsPropertyPSD = 7
+        solidsPropertyVoVs = 8
+    End Enum
+
+    Friend Enum SolidTypeEnum
+        Generic = 0
+    End Enum
+
+    Friend Enum SolStatusEnum
+        SolStatusNoSuccess = 0
+        SolStatusTooSmall = 1
+    End Enum
+
+    Friend Enum SolutionStageEnum
+        SolutionComplete = 0
+        SolutionError = 1
+        SolverInitialized = 2
+        SolverRunning = 3
+        TransientComplete = 4
+        TransientRunning = 5
+    End Enum
+
+    Friend Enum solverbicgEnum
+        solverbicgGaussElim = 0
+        solverbicgGAUSSStandard = 1
+        solverbicgLDUDecomp = 2
+    End Enum
+
+    Friend Enum solverGSCValueTypeEnum
+        solverGSCFlow = 0
+        solverGSCTemp = 1
+    End Enum
+
+    Friend Enum SOLVErrEnum
+        NoLimitVDepStyl = 0
+    End Enum
+
+    Friend Enum solverValueTypeEnum
+        solverValueTypeAll = 0
+        solverValueTypeGSC = 1
+        solverValueTypeXTS = 2
+    End Enum
+
+    Friend Enum solveStatusEnum
+        BlockageBehind = 0
+        BlockageDownstream = 1
+        SolvedAndUsedInTransientLeg = 2
+    End Enum
+
+    Friend Enum sortEnum
+        sortDescending = 0
+    End Enum
+
+    Friend Enum sortsetEnum
+        sortsetAll = 0
+        sortsetUser = 1
+    End Enum
+
+    Friend Enum SpecCondEnum
+        SPECIAL_NONE = 0
+        SpecCond_UnSolved = 1
+        SPECIAL_CLOSED = 2
+        SPECIAL_IGNORE = 3
+        SPECIAL_IGNORE_TRANSIENT = 4
+        SPECIAL_INFINITE = 5
+        SPECIAL_INFINITE_PIPE = 6
+        SPECIAL_OPEN = 7
+        SPECIAL_OPEN_NEVER_CONTROL = 8
+        SPECIAL_UNDOC1 = 9
+    End Enum
+
+    Friend Enum SpecConditionEnum
+        SpecCondActive = 0
+        SpecCondForwardActive = 1
+        SpecCondReverseActive = 2
+    End Enum
+
+    Friend Enum SpecialConditionCodeEnum
+        scolStatusCode = 0
+    End Enum
+
+    Friend Enum specialConditionEnum
+        None = 0
+        cPipeSettlingNoDeterm = 1
+        failed_closed = 2
+        failed_open = 3
+        NoCondition = 4
+        Normal = 5
+        OFF = 6
+        OFF_PASSFLOW = 7
+        specialConditionClosed = 8
+        specialConditionFixedFlow = 9
+        specialConditionOpen = 10
+    End Enum
+
+    Friend Enum SpecialConditionEnums
+        SpecialCondition_None = 0
+        SpecialCondition_Ignore = 1
+        SpecialCondition_InfinitePipe = 2
+        SpecialCondition_NA = 3
+    End Enum
+
+    Friend Enum specialJctCondEnum
+        BackOff = 0
+        IsClosed = 1
+        NoFlowCondition = 2
+    End Enum
+
+    Friend Enum SpecialOutputFlagsEnum
+        RNAOutput = 0
+        ZeroMaxEnum = 1
+    End Enum
+
+    Friend Enum specifiedEnum
+        ElevSpecIndividual = 0
+    End Enum
+
+    Friend Enum specwinUsageEnum
+        specwinUsageCustomJctEdit = 0
+        specwinUsageCustomJctReview = 1
+        specwinUsageDataReview = 2
+        specwinUsageGlobalEdit = 3
+        specwinUsageNormal = 4
+        specwinUsageNormalNoJump = 5
+        specwinUsageTransientDataReview = 6
+    End Enum
+
+    Friend Enum SSLderateeffEnum
+        SSLDerateUsingTDH = 0
+    End Enum
+
+    Friend Enum SSLderateimplinkEnum
+        SSLImpDiameterLinked = 0
+    End Enum
+
+    Friend Enum SSLderatemethodEnum
+        SSLDeratingByImpeller = 0
+    End Enum
+
+    Friend Enum StagnationEnum
+        NotSet = 0
+    End Enum
+
+    Friend Enum StagStaticTypeEnum
+        StagnationType = 0
+        StaticType = 1
+    End Enum
+
+    Friend Enum startpulsepakEnum
+        startpulsepakAskIfBothFound = 0
+        startpulsepakDefault = 1
+        startpulsepakFirst = 2
+    End Enum
+
+    Friend Enum StartTransientEnum
+        DualCyclic = 0
+        DualSequential = 1
+        [Single] = 2
+        Time = 3
+    End Enum
+
+    Friend Enum StateModelEnum
+        StateModelChempak = 0
+        StateModelIdealGas = 1
+        StateModelPengRobinson = 2
+        StateModelRedlichKwong = 3
+        StateModelRefProp = 4
+        StateModelSoaveRedlichKwong = 5
+        StateModelSteamTables = 6
+        StateModelTable = 7
+        StateModelThreeParameter = 8
+        StateModelZConstant = 9
+    End Enum
+
+    Friend Enum SubmergedPumpEnum
+        No = 0
+    End Enum
+
+    Friend Enum SubmergedPumpModels
+        NotModeled = 0
+    End Enum
+
+    Friend Enum SubmergedPumpSurfaceTypeEnum
+        Head = 0
+        Pressure = 1
+        SurfaceConditions = 2
+    End Enum
+
+    Friend Enum TableInterpolationEnum
+        TableNotDependent = 0
+    End Enum
+
+    Friend Enum TabSelEnum
+        tabselFORCES = 0
+    End Enum
+
+    Friend Enum TabularEffEnum
+        NotSet = 0
+    End Enum
+
+    Friend Enum tankCapType
+        Flat = 0
+        unspecified = 1
+        semiElliptical = 2
+        spherical = 3
+        ASME_F_and_D = 4
+        ASME_80_10_F_and_D = 5
+        ASME_80_6_F_and_D = 6
+    End Enum
+
+    Friend Enum tankFinTankTypeEnum
+        tankFinTankVertical = 0
+    End Enum
+
+    Friend Enum TankTypeEnum
+        Elevation = 0
+        Lagoon = 1
+        TANKTYPE_CYLINDER = 2
+    End Enum
+
+    Friend Enum TeeYType
+        AYABY = 0
+        BYABY = 1
+        YTY = 2
+    End Enum
+
+    Friend Enum TemperatureType
+        Celsius = 0
+        Fahrenheit = 1
+        Kelvin = 2
+        Rankine = 3
+    End Enum
+
+    Friend Enum textoptEnum
+        textoptLegendUnits = 0
+    End Enum
+
+    Friend Enum textTypeEnum
+        textIsJctIdentifier = 0
+        textIsJctShowName = 1
+        textIsJctShowNumber = 2
+    End Enum
+
+    Friend Enum ThreadedSaveStatusChoicesEnum
+        FileSaveInProgress = 0
+        RecoveryFileActive = 1
+    End Enum
+
+    Friend Enum TraceTypeEnum
+        Flux = 0
+    End Enum
+
+    Friend Enum transFilePipeEnum
+        transFileLiquidStation = 0
+        transFilePctLiquidFull = 1
+        transFilePipeBeta = 2
+        transFilePipeCumLength = 3
+        transFilePipeDensity = 4
+        transFilePipeDensityStag = 5
+        transFilePipeDynamicViscosity = 6
+        transFilePipeEGL = 7
+        transFilePipeElevation = 8
+        transFilePipeEnthalpy = 9
+        transFilePipeEnthalpyStag = 10
+        transFilePipeFFactor = 11
+        transFilePipeGamma = 12
+        transFilePipeHGL = 13
+        transFilePipeIm = 14
+        transFilePipeLiquidElevation = 15
+        transFilePipeLiquidHeight = 16
+        transFilePipeMachNumber = 17
+        transFilePipeMassFlow = 18
+        transFilePipeMassFlowDown = 19
+        transFilePipeMassFlowDownIntegrated = 20
+        transFilePipeMassFlowIntegrated = 21
+        transFilePipeMassFlowUp = 22
+        transFilePipeMassFlowUpIntegrated = 23
+        transFilePipeMassFluidStation = 24
+        transFilePipeName = 25
+        transFilePipePm = 26
+        transFilePipePressureStag = 27
+        transFilePipePressureStatic = 28
+        transFilePipeReynoldsNum = 29
+        transFilePipeReynoldsNumDown = 30
+        transFilePipeReynoldsNumUp = 31
+        transFilePipeSonicVelocity = 32
+        transFilePipeSpecHeat = 33
+        transFilePipeTemperature = 34
+        transFilePipeTemperatureInnerSurface = 35
+        transFilePipeTemperatureOuterSurface = 36
+        transFilePipeTemperatureSaturation = 37
+        transFilePipeTemperatureSelectLoc = 38
+        transFilePipeTemperatureStag = 39
+        transFilePipeTemperatureSuperheat = 40
+        transFilePipeVaporVolume = 41
+        transFilePipeVaporVolumeBubble = 42
+        transFilePipeVaporVolumePct = 43
+        transFilePipeVelocity = 44
+        transFilePipeVelocityDown = 45
+        transFilePipeVelocityUp = 46
+        transFilePipeVisc = 47
+        transFilePipeVm = 48
+        transFilePipeVmVsm = 49
+        transFilePipeVolFlow = 50
+        transFilePipeVolFlowDown = 51
+        transFilePipeVolFlowDownIntegrated = 52
+        transFilePipeVolFlowIntegrated = 53
+        transFilePipeVolFlowUp = 54
+        transFilePipeVolFlowUpIntegrated = 55
+        transFilePipeWm = 56
+    End Enum
+
+    Friend Enum transGraphChartType
+        transchartHeatExchanger = 0
+        transchartJunction = 1
+        transchartPipe = 2
+        transchartPump = 3
+        transchartSimpleReservoirNodes = 4
+        transchartValve = 5
+    End Enum
+
+    Friend Enum transientCavitateEnum
+        NoCavitation = 0
+    End Enum
+
+    Friend Enum transientCavitationModelEnum
+        Add_Void_Node = 0
+    End Enum
+
+    Friend Enum transientCavitationType
+        VaporPressure = 0
+    End Enum
+
+    Friend Enum TransientCriteriaEnum
+        Absolute = 0
+        Relative = 1
+    End Enum
+
+    Friend Enum TransientDataInputEnums
+        TransientDataInput_Failure = 0
+        TransientDataInput_Startup = 1
+        TransientDataInput_TransientCoeff = 2
+    End Enum
+
+    Friend Enum TransientEventEnum
+        CYCLIC_TRANSIENT = 0
+        FIRST_EVENT = 1
+        NEXT_EVENT = 2
+        SEQUENTIAL_TRANSIENT = 3
+        SINGLE_TRANSIENT = 4
+        TIME_DATA = 5
+    End Enum
+
+    Friend Enum TransientEventInitEnum
+        CyclicDualEvents = 0
+        SequentialDualEvents = 1
+        SingleEvent = 2
+        StartTime = 3
+    End Enum
+
+    Friend Enum transientEventInitiationEnum
+        initiateDualCycling = 0
+        initiateDualSequence = 1
+        initiateOnCycle = 2
+        initiateWithTime = 3
+    End Enum
+
+    Friend Enum TransientEventItemEnum
+        transEventMultiCondition = 0
+    End Enum
+
+    Friend Enum TransientEventParamEnum
+        ParameterFromExpression = 0
+    End Enum
+
+    Friend Enum TransientEventTypeEnums
+        TransientEventType_Off = 0
+        TransientEventType_On = 1
+    End Enum
+
+    Friend Enum transientFrictionModelEnum
+        TV_Brunone = 0
+        FixedSteady = 1
+        TV_Simple = 2
+    End Enum
+
+    Friend Enum TransientModelEnum
+        chEXPERT = 0
+    End Enum
+
+    Friend Enum TransientOrSteadyStateEnum
+        SteadyState = 0
+    End Enum
+
+    Friend Enum TransientOutputType
+        LastSOAValue = 0
+    End Enum
+
+    Friend Enum TransientOutputTypeEnum
+        TransientOutputNone = 0
+        Interior_Nodes = 1
+        Interior_Nodes_and_System_Outlet = 2
+        No_output = 3
+        System_Inlet = 4
+        System_Inlet_and_Outlet = 5
+        System_Outlet = 6
+    End Enum
+
+    Friend Enum transientParamTypeEnums
+        eventtypePIPE_EVENT = 0
+        eventtypePIPE_EVENT_TWO = 1
+    End Enum
+
+    Friend Enum transientPumpModelEnum
+        TransientModelCheckSimple = 0
+        TransientModelCheckSimpleWithInertia = 1
+        TransientModelPowerGrid = 2
+        TransientModelPowerLossWithInertia = 3
+        TransientModelPowerTwoStage = 4
+        TransientModelPumpCheck = 5
+        TransientModelPumpCheckWithInertia = 6
+        TransientModelTransCurve = 7
+    End Enum
+
+    Friend Enum TransientRepeatEnum
+        Off = 0
+    End Enum
+
+    Friend Enum transientSpecConEnums
+        transientSpecConForceMain = 0
+    End Enum
+
+    Friend Enum transientspecialConditionEnum
+        TransientSpecialConditionNone = 0
+        IgnoreTransient = 1
+        NormalTransient = 2
+        TransientSpecialConditionIgnoreTransientData = 3
+        transientSpecialConditionInfinitePipe = 4
+        TransientSpecialIgnore = 5
+        TransientSpecialNone = 0
+    End Enum
+
+    Friend Enum TransientSpecialEnum
+        [Default] = 0
+        IgnoreTransients = 1
+    End Enum
+
+    Friend Enum TransientTypeEnum
+        FixedXChange = 0
+        HCL = 1
+        InertialStart = 2
+        InertialTrip = 3
+        Shutdown = 4
+        Startup = 5
+        TransientTypeDualEventCyclic = 6
+        TransientTypeNormal = 7
+        TransientTypeSingleEvent = 8
+    End Enum
+
+    Friend Enum transJctOutEnum
+        transFileSurgeLiquidHeight = 0
+        transFileTankLiquidHeight = 1
+        transJctOutAirValveGasMassTotal = 2
+        transJctOutAirValveGasVolumeTotal = 3
+        transJctOutAirValveInMassFlow = 4
+        transJctOutAirValveInVolFlow = 5
+        transJctOutAllDH = 6
+        transJctOutAllDPFriction = 7
+        transJctOutAllDPTotal = 8
+        transJctOutAllEGLIn = 9
+        transJctOutAllEGLOut = 10
+        transJctOutAllHGLIn = 11
+        transJctOutAllHGLOut = 12
+        transJctOutAllMdotIn = 13
+        transJctOutAllMdotOut = 14
+        transJctOutAllPStagIn = 15
+        transJctOutAllPStagOut = 16
+        transJctOutAllPStaticIn = 17
+        transJctOutAllPStaticOut = 18
+        transJctOutAllVelocityIn = 19
+        transJctOutAllVelocityOut = 20
+        transJctOutAllVolFlowIn = 21
+        transJctOutAllVolFlowOut = 22
+        transJctOutBranchOutMassFlow = 23
+        transJctOutBranchOutMassFlowIntegrated = 24
+        transJctOutBranchOutVolFlow = 25
+        transJctOutBranchOutVolFlowIntegrated = 26
+        transJctOutCheckValveCv = 27
+        transJctOutCheckValveK = 28
+        transJctOutCheckValveKv_Metric = 29
+        transJctOutControlValveCv = 30
+        transJctOutControlValveK = 31
+        transJctOutControlValveKv_Metric = 32
+        transJctOutControlValvePctOpen = 33
+        transJctOutEGLOut = 34
+        transJctOutGasAccumInMassFlow = 35
+        transJctOutGasAccumInVolFlow = 36
+        transJctOutGasAccumLiqHeight = 37
+        transJctOutGasAccumLiqVol = 38
+        transJctOutGasAccumPctGasVolToMaxVol = 39
+        transJctOutGasAccumPctGasVolToMinVol = 40
+        transJctOutGasAccumPctGasVolToTotalTank = 41
+        transJctOutGasAccumPressure = 42
+        transjctoutJctpress = 43
+        transjctoutJctsum = 44
+        transJctOutLiqAccumVolume = 45
+        transJctOutMassFlowIn = 46
+        transJctOutPStagOut = 47
+        transJctOutPStaticIn = 48
+        transJctOutPump4QAngle = 49
+        transjctoutPumpBEP = 50
+        transJctOutPumpDH = 51
+        transJctOutPumpDPFriction = 52
+        transJctOutPumpDPTotal = 53
+        transJctOutPumpPower = 54
+        transJctOutPumpRPMSpeed = 55
+        transJctOutPumpSpeed = 56
+        transJctOutPumpTorqueHydraulic = 57
+        transJctOutPumpTorqueMotor = 58
+        transJctOutReliefValveCv = 59
+        transJctOutReliefValveK = 60
+        transJctOutReliefValveKv_Metric = 61
+        transJctOutReliefValveOutMassFlow = 62
+        transJctOutReliefValveOutMassFlowIntegrated = 63
+        transJctOutReliefValveOutVolFlow = 64
+        transJctOutReliefValveOutVolFlowIntegrated = 65
+        transJctOutSprayOutMassFlow = 66
+        transJctOutSprayOutMassFlowIntegrated = 67
+        transJctOutSprayOutVolFlow = 68
+        transJctOutSprayOutVolFlowIntegrated = 69
+        transJctOutSurgeTankInMassFlow = 70
+        transJctOutSurgeTankInMassFlowIntegrated = 71
+        transJctOutSurgeTankInVolFlow = 72
+        transJctOutSurgeTankInVolFlowIntegrated = 73
+        transJctOutSurgeTankLiquidHeight = 74
+        transJctOutSurgeTankSurfElev = 75
+        transJctOutTankInMassFlow = 76
+        transJctOutTankInMassFlowIntegrated = 77
+        transJctOutTankInVolFlow = 78
+        transJctOutTankInVolFlowIntegrated = 79
+        transJctOutTankLiquidHeight = 80
+        transJctOutTankSurfElev = 81
+        transJctOutTurbineGateOpenPct = 82
+        transJctOutTurbineSpeed = 83
+        transJctOutValveCv = 84
+        transJctOutValveK = 85
+        transJctOutValveKv_Metric = 86
+        transJctOutValvePctOpen = 87
+        transJctOutWeirDownGradeline = 88
+        transJctOutWeirDownLiquidHeight = 89
+        transJctOutWeirMassFlow = 90
+        transJctOutWeirMassFlowIntegrated = 91
+        transJctOutWeirUpGradeline = 92
+        transJctOutWeirUpLiquidHeight = 93
+        transJctOutWeirVolFlow = 94
+        transJctOutWeirVolFlowIntegrated = 95
+    End Enum
+
+    Friend Enum TransObjTypeEnum
+        TransObjTypeAddLossCostReport = 0
+        TransObjTypeChempakIR = 1
+        TransObjTypeFluidJctInfo = 2
+        TransObjTypeFluidPipeInfo = 3
+        TransObjTypeGoal = 4
+        TransObjTypeHex = 5
+        TransObjTypeJct = 6
+        TransObjTypeJctCostReport = 7
+        TransObjTypeOptCV = 8
+        TransObjTypeOptGenJct = 9
+        TransObjTypeOptPipe = 10
+        TransObjTypeOptPump = 11
+        TransObjTypePipe = 12
+        TransObjTypePipeCostReport = 13
+        TransObjTypePipeHT = 14
+        TransObjTypePump = 15
+        TransObjTypeSlurry = 16
+        TransObjTypeTank = 17
+        TransObjTypeValve = 18
+        TransObjTypeVariable = 19
+    End Enum
+
+    Friend Enum transWHOutputTypeEnum
+        transWHGridOutput = 0
+    End Enum
+
+    Friend Enum TripleStateEnum
+        None = 0
+    End Enum
+
+    Friend Enum tristateTvpEnum
+        tvpNotSet = 0
+    End Enum
+
+    Friend Enum TrueFalseEnum
+        aftTrue = 0
+    End Enum
+
+    Friend Enum TVSimpleTypeEnum
+        Haaland_Newton = 0
+        ModifiedSwamee_Fast_Method = 1
+    End Enum
+
+    Friend Enum UnitCodeEnum
+        ucPower = 0
+    End Enum
+
+    Friend Enum UnitConversionType
+        Flow = 0
+    End Enum
+
+    Friend Enum UnitFamEnum
+        FF_Length = 0
+        ff_PRESSURE = 1
+        ff_TEMPERATURE = 2
+    End Enum
+
+    Friend Enum UnitFamilyEnum
+        ufNone = 0
+        DeltaPressure = 1
+        DensityUnits = 2
+        Diameter = 3
+        Flow = 4
+        FracType = 5
+        Inertia = 6
+        LengthUnits = 7
+        MassFlow = 8
+        pcBulkModulus = 9
+        pcDensity = 10
+        pcSpecificHeat = 11
+        pcThermalConductivity = 12
+        PipeDiaUnits = 13
+        Power = 14
+        Pressure = 15
+        PressureUnits = 16
+        ResistanceCoeffUnits = 17
+        Temperature = 18
+        TemperatureUnits = 19
+        Velocity = 20
+        ViscosityUnits = 21
+        Volume = 22
+        WavespeedUnits = 23
+        Length = 24
+        Density = 25
+    End Enum
+
+    Friend Enum UnitsEnum
+        UnitsPercent = 0
+        UnitsPlasticViscosity = 1
+        UnitsTemperature = 2
+        ut_Time = 3
+    End Enum
+
+    Friend Enum UnitsOfMeasureCodeEnum
+        si = 0
+    End Enum
+
+    Friend Enum UnitSourceEnum
+        OpenModelSource = 0
+    End Enum
+
+    Friend Enum UnitStatusEnum
+        UnitDisabled = 0
+        UnitEnabled = 1
+    End Enum
+
+    Friend Enum UnitsType
+        MassFlowRate = 0
+        Pressure = 1
+    End Enum
+
+    Friend Enum UnitsTypeEnum
+        E_SI = 0
+        ENUM_FLOW_VOL = 1
+        ENUM_FLOW_VOL_VAR = 2
+        ENUM_LENGTH = 3
+        unitMapScaleFactor = 4
+        UnitsLength = 5
+        unitsTemper = 6
+        unitsTypeTIME_s = 7
+        UnitUsed = 8
+    End Enum
+
+    Friend Enum UnitSystemFamilyEnum
+        PressureFamily = 0
+    End Enum
+
+    Friend Enum UnitTypeEnum
+        unitsAngle = 0
+        unitsArea = 1
+        unitsCurrency = 2
+        unitsCustomDistanceUnits = 3
+        UnitsD = 4
+        unitsDensity = 5
+        unitsDiameter = 6
+        unitsEnergy = 7
+        unitsFORCE = 8
+        unitsFraction = 9
+        unitsHead = 10
+        unitsHeadLossPerLength = 11
+        unitsHeatFlux = 12
+        unitsHeatRate = 13
+        unitsHeatTransferCoef = 14
+        UnitsK = 15
+        unitsMass = 16
+        unitsMassFlow = 17
+        unitsMassFlUnitsAccumulate = 18
+        unitsPower = 19
+        unitsPressure = 20
+        unitsPressureAbs = 21
+        unitsPressureLoss = 22
+        unitsPressureLossPerLength = 23
+        unitsResistance = 24
+        unitsSoundPowerLevel = 25
+        unitsSpecificEnergyConsumption = 26
+        unitsSpecificVolume = 27
+        unitsTemperature = 28
+        unitsTime = 29
+        unitsTorque = 30
+        unitsVelocity = 31
+        unitsViscositydyn = 32
+        unitsVolume = 33
+        unitsVolumeAccumulate = 34
+        unitsVolumetricFlow = 35
+        UnitsW = 36
+        unittypeFLOW = 37
+        unittypeLENGTH = 38
+        unittypeROTATION_INERTIA = 39
+        unittypeTORQUE = 40
+        utTime = 41
+    End Enum
+
+    Friend Enum UnitTypes
+        AREA = 0
+        DENSITY = 1
+        ELEVATION_LOC = 2
+        HEAT_VOLUMETRIC = 3
+        PRESSURE = 4
+        TEMPERATURE = 5
+        VOLUME = 6
+        LENGTH = 7
+    End Enum
+
+    Friend Enum UniTypeEnum
+        unittypeLength = 0
+    End Enum
+
+    Friend Enum UsageType
+        EDIT_FLUID = 0
+        EDIT_FLUID_NO_PIPES = 1
+        EDIT_PIPE_FLOW_PARAMS = 2
+    End Enum
+
+    Friend Enum ValveExitEnum
+        openAtmos = 0
+    End Enum
+
+    Friend Enum ValveModelTypesEnum
+        vlvmodelClosed = 0
+        vlvmodelOpen = 1
+    End Enum
+
+    Friend Enum valveSourceEnum
+        valveSourceDarby3K = 0
+        valveSourceEquivLength = 1
+        valveSourceHandbook = 2
+        valveSourceUser = 3
+    End Enum
+
+    Friend Enum ValveStateEnum
+        Closed = 0
+        VALVESTATECONTROL = 1
+    End Enum
+
+    Friend Enum ValveTypeEnum
+        flowbalancefcv = 0
+        HCVValve = 1
+        ValveTypeFlowControl = 2
+        ValveTypePressureDrop = 3
+        ValveTypeSustainInlet = 4
+        ValveTypeSustainOutlet = 5
+    End Enum
+
+    Friend Enum VariabalePropertyTypeEnum
+        enumVariableSolids = 0
+    End Enum
+
+    Friend Enum VariablePropEnum
+        vpNONE = 0
+        vpPIPES = 1
+    End Enum
+
+    Friend Enum VariablePropertiesTypeEnum
+        variablePropertiesNone = 0
+        variablePropertiesBand = 1
+        variablePropertiesFluid = 2
+        variablePropertiesMixture = 3
+    End Enum
+
+    Friend Enum VariancePropertiesEnum
+        VARIABLE_PROPERTIES_ON = 0
+    End Enum
+
+    Friend Enum VariationType
+        Constant = 0
+        Polynomial = 1
+        Tabular = 2
+    End Enum
+
+    Friend Enum VariationTypeEnum
+        VARIABLEIMPELLERVAR_NONE = 0
+        VARIABLEIMPELLERVAR_RATIO = 1
+        VARIABLEIMPELLERVAR_SIZE = 2
+    End Enum
+
+    Friend Enum VarPropertiesEnum
+        NoVariable = 0
+    End Enum
+
+    Friend Enum VaryThicknessEnum
+        VaryThickness_None = 0
+        VaryThickness_All = 1
+    End Enum
+
+    Friend Enum ViewType
+        Line = 0
+    End Enum
+
+    Friend Enum ViscConstTypeEnum
+        ViscConstBingham = 0
+        ViscConstBlackHawkStock = 1
+        ViscConstDuffyStock = 2
+        ViscConstHerschelBulkLey = 3
+        ViscConstHomogeneousMixture = 4
+        ViscConstOther = 5
+        ViscConstPowerLaw = 6
+        ViscConstWater = 7
+    End Enum
+
+    Friend Enum viscModelConsts
+        viscAusilio1998 = 0
+        viscBingham = 1
+        viscDiaoDurand = 2
+        viscFourComponentModel = 3
+        viscHerschelBulkley = 4
+        viscMOsheninKashani = 5
+        viscNewtonian = 6
+        viscNonNewtonianSlurryModel = 7
+        viscPowerLaw = 8
+        viscSRC2Layer = 9
+        viscThomasChienKlinzingVanden = 10
+        viscWASPMethod = 11
+        viscWilsonAddieClift = 12
+    End Enum
+
+    Friend Enum ViscosityCorrectionType
+        NoViscosityCorrection = 0
+    End Enum
+
+    Friend Enum ViscosityCorrectionTypes
+        User_Defined_SSL_Viscosity = 0
+    End Enum
+
+    Friend Enum ViscosityCorrelationType
+        BrechtHeller = 0
+        Duffy = 1
+    End Enum
+
+    Friend Enum ViscosityModelEnum
+        BinghamReferenceDirect = 0
+        constant = 1
+    End Enum
+
+    Friend Enum viscosityspecEnum
+        viscspecSwamee = 0
+    End Enum
+
+    Friend Enum visualReportModeEnum
+        visualreportModeNone = 0
+        visualreportModeAnnotate = 1
+        visualreportModeGroupDrag = 2
+        visualreportModePan = 3
+    End Enum
+
+    Friend Enum VMVariablePropertiesEnum
+        ComputeProperties = 0
+        SolveConstantProperties = 1
+    End Enum
+
+    Friend Enum WaveSpeedEnum
+        UserSpecified = 0
+    End Enum
+
+    Friend Enum WeirEquationEnum
+        Francis = 0
+        KindsvaterCarter = 1
+    End Enum
+
+    Friend Enum WeirTypeEnum
+        Cipolletti = 0
+        RectangularSharp = 1
+        VNotchSharp = 2
+    End Enum
+
+    Friend Enum WorkspaceComponentEnum
+        wkspComponentJct = 0
+        wkspComponentPipe = 1
+    End Enum
+
+    Friend Enum workspaceModeEnum
+        workspaceModeNone = 0
+        workspaceModeAnnotate = 1
+        workspaceModeDrawMultipleJunctions = 2
+        workspaceModeDrawMultiplePipe = 3
+        workspaceModeDrawSinglePipe = 4
+        workspaceModePan = 5
+        workspaceModePrepaste = 6
+        workspaceModeRenumberWizard = 7
+        workspaceModeScreenCap = 8
+        workspaceModeSelectObjects = 9
+    End Enum
+
+    Friend Enum yesnoEnum
+        AboveCurve = 0
+        BelowCurve = 1
+        No = 2
+    End Enum
+
+End Module

@@ -1,0 +1,53 @@
+Partial Module GlobalDeclarations
+
+#Region "Model objects"
+    'Pipes and junctions of the model, indexed 1 to MaxPipeIndex / MaxJctIndex
+    Friend PipeObj() As Pipe_Cls
+    Friend JctObj() As JunctionCommon
+    'Junctions of one type, indexed by their JctTypeIndex
+    Friend JctPump(), JctTank(), JctControlValve(), JctTeeWye(), JctPressureKnown() As JunctionCommon
+    Friend TransOutFile As New TransientOutputFile
+    Friend PathObj() As FilePathObj
+    Friend StoredWarnings() As StoredWarning
+#End Region
+
+#Region "Managers"
+    Friend LanguageObj As Language
+    Friend MessageManager As New MessageMgr
+    Friend UndoRedoManager As New UndoRedoMgr
+    Friend ExcelExportMgr As New ExcelExportManager
+    Friend AutoSaveObj As New BackupObjMgr
+#End Region
+
+#Region "Windows"
+    'The toolbars and menus are on the main window
+    Friend FORMMenus As MDIMain
+    Friend FORMWorkspace As Workspace_Form
+    Friend FORMInput As ModelData_Form
+    Friend FORMOutput As Output_Form
+    Friend FORMGraph As Graph
+    Friend FORMGraphData As GraphData_Form
+    Friend FORMVisual As VisualReport_Form
+    Friend FORMSolutionProgress As SolutionProgress_Form
+    Friend FormGlobalMesssage As Cancel_Form
+    Friend FormCancelGlobal As Cancel_Form
+#End Region
+
+    'A warning found while solving, shown with the output once the run ends
+    Friend Structure StoredWarning
+        Friend WarningLevel As Output_Mod.warninglevelEnum
+        Friend LangGroup As LangGroupEnum
+        Friend MsgString As String
+        Friend ObjType As ComponentData.objtypesEnum
+        Friend ObjIndex As Integer
+    End Structure
+
+    'Pump station (pump with the piping between its inlet and outlet junctions) used for the
+    'corrected pump curves
+    Friend Class PumpStationClass
+        Friend PumpJctIndex, GroupIndex, InletJctIndex, OutletJctIndex, NumFlowPoints As Integer
+        Friend FlowPoint(), PipingdH(), dEGL(), PumpdH(), SystemdH() As Single
+        Friend PumpStationPipingdP As RawDataSet
+    End Class
+
+End Module

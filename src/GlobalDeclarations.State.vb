@@ -1,0 +1,75 @@
+Partial Module GlobalDeclarations
+
+#Region "Program and licence state"
+    'True when running as the built program: routines then pass over run-time errors
+    '(On Error Resume Next) instead of stopping in the debugger
+    Friend EXE_Mode As Boolean = Not Debugger.IsAttached
+    'Licence state: 0 = full licence, 1 to 4 = the demo levels (4 = read-only)
+    Friend DemoType As Integer
+    Friend ViewerVersion As Boolean
+    Friend ComplexityLevel As Integer
+    Friend AppName As String = ""
+    Friend AFTAppName As String = ""
+    Friend RENVEVIAAppName As String = ""
+    Friend INI_FileName As String = ""
+    Friend GeneralDebugFlag As gendebugEnum = gendebugEnum.gendebugNone
+    Friend DecimalSymbol As String = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+    Friend BatchMode As Boolean
+    Friend BatchRunTypeSelected As BatchRunTypeEnum
+#End Region
+
+#Region "Modules in use and their tokens"
+    Friend XTSEnabled, SSLEnabled, PFAEnabled, ANSEnabled, GSCEnabled, APSEnabled As Boolean
+    Friend GSCTotkenState, XTSTotkenState, SSLTotkenState, ANSTotkenState, PFATotkenState As copyproStateEnum
+    Friend EnableMisaVoFeatures, EnableJalbeliaFeatures, EnableHPTFeatures As Boolean
+    Friend VariableGUsed As Boolean
+    Friend UseControlValveOverrides As Boolean
+    Friend ChempakStatus As Integer
+#End Region
+
+#Region "Model"
+    'Highest pipe and junction indexes in use (objects are indexed from 1)
+    Friend MaxPipeIndex As Integer
+    Friend MaxJctIndex As Integer
+    Friend ProjectName As String = "Untitled"
+    Friend ProjectPathName As String = ""
+    Friend ModelSavedFlag As ModelSaveFlagEnum = ModelSaveFlagEnum.modelIsSaved
+    Friend SuppressClearOutput As Boolean
+    Friend GraphicsChange As Boolean
+    'Application and version of the model file last opened
+    Friend OriginalFileAppNum As appNumbers = appNumbers.appNumberCurrent
+    Friend OriginalFileVersion As Single
+    Friend CheckpointIsActive As Boolean
+    Friend TVSimpleType As Integer
+    Friend WriteOutputForceSetNum As Integer = -1
+    Friend WriteForceCalcDetails As Integer
+    Friend ForceFilePipeStressSoftwareName As String = ""
+    Friend GraphMaxTotalPoints As Integer = 500000
+    Friend NumStoredWarnings As Integer
+    Friend SolverTimeElapsed As New Stopwatch
+    Friend FlashColor As Color = Color.Yellow
+    Friend TabIcons As New ImageList
+#End Region
+
+#Region "Automatic valve variation (batch runs)"
+    'Up to six valves, indexed 1 to 6
+    Friend NumAutoVaryValves As Integer
+    Friend AutoVaryValveJctTag(6), AutoVaryValveJctIndex(6), AutoVaryValvePhase(6), AutoVaryFileNum(6) As Integer
+    Friend AutoVaryFileNameFullPath(6) As String
+    Friend AutoVaryValveFullOpenCv, AutoVaryValveOpeningTime_ms, AutoVaryValveClosingTime_ms, AutoVaryValveDutyCycle_pct As Single
+    Friend AutoVaryValveSearchMinTime_ms, AutoVaryValveSearchMaxTime_ms, AutoVaryValveSearchIncrTime_ms, AutoVaryCurrentCycleTime_ms As Single
+    Friend AutoVaryValveSteadyVolFlow, AutoVaryValveCdA, AutoVaryValveCdA_ft2, AutoVaryValvePerformanceStartTime_sec As Single
+    Friend AutoVaryValveSteadyVolFlowUnits As String = "", AutoVaryValveCdAUnits As String = ""
+    Friend AutoVaryIncludeMomemtum, AutoVaryIncludeFriction As Boolean
+#End Region
+
+#Region "Solver units"
+    'Internal units the solver works in, by parameter index (0 length, 1 area, 2 volume,
+    '3 velocity, 5 volumetric flow, 6 pressure, 7 temperature, 10 diameter, 14 heat flux,
+    '17 convection coefficient, 25 heat rate, 28 mass, 32 rotational inertia, 33 torque, 36 force)
+    Friend SolverUnits() As String = {"feet", "feet2", "feet3", "feet/sec", "", "ft3/sec", "psia", "deg. R", "", "", "feet",
+        "", "", "", "Btu/sec-ft2", "", "", "Btu/sec-ft2-R", "", "", "", "", "", "", "", "Btu/sec", "", "", "lbm", "", "", "",
+        "lbm-ft2", "lbf-ft", "", "", "lbf"}
+#End Region
+
+End Module
