@@ -42,6 +42,16 @@ Partial Module ComponentData
         Pulsation_PSI = 1
     End Enum
 
+    Friend Enum fluiddatasourceEnum
+        fluiddatasourceDefault = 0
+        fluiddatasourceASME = 1
+        fluiddatasourceASMESteam = 2
+        fluiddatasourceCHEMPAK = 3
+        fluiddatasourceUserChempak = 4
+        fluiddatasourceREFPROP = 5
+        fluiddatasourceUserREFPROP = 6
+    End Enum
+
     Friend Enum fluidType
         ftypeIdealGas = 0
         ftypeLiquidWater = 1
@@ -50,21 +60,113 @@ Partial Module ComponentData
         stmcalcTypeBayer = 4
         stmcalcTypeStandard = 5
         UserMix = 6
+        SingleLiquid = 7
+        RefProp = 8
+        CoolProp = 9
+        IF97 = 10
     End Enum
 
     Friend Enum IODefinedID
         propertyUndefined = 0
     End Enum
 
+    ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
     Friend Enum JctTypesEnum
-        JctType_HeatExch = 0
-        JctType_Pump = 1
+        JctType_HeatExch = 15
+        JctType_Pump = 17
         JctType_Tank = 2
-        JctType_ValveCRV = 3
-        JctType_ValveFCV = 4
-        JctType_ValvePSV = 5
-        JctType_ValveTCV = 6
-        JctType_ValveTHCV = 7
+        JctType_ValveCRV = 8
+        JctType_ValveFCV = 8
+        JctType_ValvePSV = 21
+        JctType_ValveTCV = 8
+        JctType_ValveTHCV = 8
+        mputVariablejct = 100
+        jctVariableHead = 101
+        jctPump = 17
+        jctPRV = 21
+        jctPSV = 21
+        jctValve = 8
+        jctMMV = 102
+        jctCentrifugalPump = 17
+        jctPBV = 103
+        jctBOV = 104
+        jctFCV = 9
+        jctBVBPRV = 21
+        jctCircVPipe = 105
+        jctTeeBranch = 1
+        jctStorageTank = 2
+        jctSurgeTank = 24
+        jctLevelControl = 106
+        jctGeneralPressureJunct = 4
+        jctGeneralFlowJunct = 3
+        jctFlowSwitch = 107
+        jctPSVPoppet = 21
+        jctDisContinuity = 108
+        jctOrifice = 12
+        jctDeadEnd = 11
+    End Enum
+
+    ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
+    Friend Enum JunctionType
+        AirtValve = 25
+        AreaChange = 5
+        ATeeBullheadCombining = 100
+        ATeeBullheadDividing = 101
+        BallVA = 102
+        Branch = 1
+        CheckValve = 10
+        CoefficientOfDrag = 103
+        ControlValve = 9
+        DeadEnd = 11
+        Elbow = 6
+        FLangId = 104
+        FlowKnown = 3
+        FThetaPhiRadius = 105
+        GasAcc = 22
+        GasAccumulator = 22
+        GateVA = 106
+        GateValve = 8
+        GenComp = 13
+        Heat_Exchanger = 15
+        HRMBDCVLV_POS = 8
+        HXJCT_MULTIPLEPIPEHT = 15
+        jctCONTROLVALVE = 9
+        jctPump = 17
+        jctSurgeTank = 24
+        jctypeCHECKVALVE = 10
+        jctypePUMPSTATION = 17
+        jctypeSURGETANK = 24
+        LiquidAcc = 23
+        Orifice = 12
+        Pressure = 4
+        PRValve = 21
+        Pump = 17
+        PumpDischargeHead = 17
+        PumpDschge = 17
+        PumpJct = 17
+        ReliefValve = 21
+        ResistanceRatioFixed = 107
+        Screen = 14
+        Spray = 16
+        SurgeD = 24
+        Tank = 2
+        TANKTJCT = 2
+        Tee = 7
+        TeeTwoInOneOutDividing = 108
+        TeeWye = 7
+        Turbine = 29
+        Valve = 8
+        VarSpdPump = 17
+        Venturi = 20
+        VolBal = 19
+        Weir = 28
+        dynamic_flow = 109
+        KnownPressureFlow = 4
+        HeadControl_Valve = 9
+        ONEDVALVE = 8
+        TJUNCTION = 7
+        TJUNCTION_STEAM = 7
+        HoldingTankTJct = 2
     End Enum
 
     Friend Enum LossTypeEnum
@@ -154,6 +256,7 @@ Partial Module ComponentData
         DiffPressureactivated = 0
         Internal_Relief_Valve = 1
         rvDownStream = 2
+        AutomaticPRValve = 3
     End Enum
 
     Friend Enum RLVClosingTypeEnum

@@ -3,11 +3,11 @@
 
 Partial Module GlobalDeclarations
 
-    Friend Enum absolutetimeEnum
-        AbsoluteTimeDualCyclic = 0
-        AbsoluteTimeDualSequential = 1
-        AbsoluteTimeSingle = 2
-        AbsoluteTimeTime = 3
+    Friend Enum AbsoluteTimeEnum
+        AbsoluteTimeTime = 0
+        AbsoluteTimeSingle = 1
+        AbsoluteTimeDualCyclic = 2
+        AbsoluteTimeDualSequential = 3
         StartTime = 4
     End Enum
 
@@ -29,6 +29,10 @@ Partial Module GlobalDeclarations
         SquareTask = 0
         TallTask = 1
         WideTask = 2
+    End Enum
+
+    Friend Enum aftHASPKeyType
+        None = 0
     End Enum
 
     Friend Enum aftOptimizeRetType
@@ -108,11 +112,17 @@ Partial Module GlobalDeclarations
         UseTable = 2
     End Enum
 
+    ' As kept in scenario files: 1 steady only, 2 extended-time transient, 3 waterhammer transient
     Friend Enum analysisTypeEnum
-        analysisTypeSteady = 0
-        analysisTypeSteadyMOC = 1
-        analysisTypeTransientWH = 2
-        analysisTypeTransientXTS = 3
+        analysisTypeSteady = 1
+        analysisTypeSteadyState = 1
+        analysisTypeTransientXTS = 2
+        analysisTypeTransientWH = 3
+        analysisTypeSteadyMOC = 4
+        analysisTypeExtendTS = 5
+        analysisTypeSINGLE = 6
+        analysisTypeTransSingle = 6
+        analysisTypeTransEnsemble = 7
     End Enum
 
     Friend Enum AnimationModeEnum
@@ -140,18 +150,19 @@ Partial Module GlobalDeclarations
         DormeFen = 0
     End Enum
 
+    ' Application numbers kept in model files; appNumberCurrent is this program (the waterhammer one)
     Friend Enum appNumbers
         appNumberNone = 0
-        appNumberArrow = 1
-        appNumberCurrent = 2
-        appNumberFathom = 3
-        appNumberImpulse = 4
-        appNumberMercury = 5
-        appNumberPSIM = 6
+        appNumberFathom = 1
+        appNumberMercury = 2
+        appNumberArrow = 6
         appNumberTitan = 7
-        appNumberXStream = 8
+        appNumberImpulse = 9
+        appNumberXStream = 20
+        appNumberPSIM = 30
+        impTransient = 9
         impHammer = 9
-        impTransient = 10
+        appNumberCurrent = 9
     End Enum
 
     Friend Enum AppType
@@ -274,6 +285,10 @@ Partial Module GlobalDeclarations
     Friend Enum CavitationTypeEnum
         cavitationRAVINOKKE = 0
         cavitationWYLIE = 1
+    End Enum
+
+    Friend Enum cavTypeEnum
+        NoCavitation = 0
     End Enum
 
     Friend Enum CBoolEnum
@@ -410,29 +425,34 @@ Partial Module GlobalDeclarations
         CompReservoir = 6
         CompSurgeTank = 7
         CompGasAccumulator = 8
+        compValve = 9
+        CompBoundary = 10
+        reliefValveType = 11
+        CompSprayHead = 12
     End Enum
 
+    ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
     Friend Enum ComponentEnum
-        JctAreaChange = 0
-        JctBend = 1
-        JctBranch = 2
-        JctCheckValve = 3
-        JctControlValve = 4
-        JctDeadEnd = 5
-        JctGenComp = 6
-        JctHex = 7
-        JctJetPump = 8
-        JctOrifice = 9
-        JctPumpSuction = 10
-        JctReliefValve = 11
-        JctReservoir = 12
-        JctScreen = 13
-        JctSprayDischarge = 14
-        JctTeeWye = 15
-        JctThreeWayValve = 16
-        JctValve = 17
-        JctVenturi = 18
-        NO = 19
+        JctAreaChange = 5
+        JctBend = 6
+        JctBranch = 1
+        JctCheckValve = 10
+        JctControlValve = 9
+        JctDeadEnd = 11
+        JctGenComp = 13
+        JctHex = 15
+        JctJetPump = 18
+        JctOrifice = 12
+        JctPumpSuction = 17
+        JctReliefValve = 21
+        JctReservoir = 2
+        JctScreen = 14
+        JctSprayDischarge = 16
+        JctTeeWye = 7
+        JctThreeWayValve = 27
+        JctValve = 8
+        JctVenturi = 20
+        NO = 100
     End Enum
 
     Friend Enum componenttype
@@ -459,6 +479,33 @@ Partial Module GlobalDeclarations
 
     Friend Enum CompType
         cJPump = 0
+        cJVSource = 1
+        cJChange = 2
+        cJPipeConn = 3
+        cJCheckValve = 4
+        cJControl = 5
+        cJDeadEnd = 6
+        cJElbow = 7
+        cJFlowPath = 8
+        cJJunction = 9
+        cJGeneralComponent = 10
+        cJGenJunction = 11
+        cJHeatExchanger = 12
+        cJOutlet = 13
+        cJOrifice = 14
+        cJPipe = 15
+        cJReliefValve = 16
+        cJSurgeTank = 17
+        cJScreen = 18
+        cJTee = 19
+        cJSPRAY = 20
+        cJSparyCommon = 21
+        cJMeter = 22
+        cJSystem = 23
+        cJValve = 24
+        cJVenturi = 25
+        cJTank1 = 26
+        cJTank2 = 27
     End Enum
 
     Friend Enum CompTypeEnum
@@ -474,6 +521,7 @@ Partial Module GlobalDeclarations
 
     Friend Enum ComputationType
         None = 0
+        CalcFlow = 1
     End Enum
 
     Friend Enum conctypeEnum
@@ -577,6 +625,7 @@ Partial Module GlobalDeclarations
         Polynomial = 7
         polynomialCurveFit = 8
         xyCurveFit = 9
+        datavarCurveWithRawData = 10
     End Enum
 
     Friend Enum curvefittypeEnums
@@ -594,6 +643,10 @@ Partial Module GlobalDeclarations
 
     Friend Enum CustomDataType
         CustomJunctionType = 0
+    End Enum
+
+    Friend Enum customjctstatusEnum
+        None = 0
     End Enum
 
     Friend Enum cvclassEnum
@@ -639,6 +692,8 @@ Partial Module GlobalDeclarations
         cvoverrideFunctionHighFlow = 1
         cvoverrideFunctionHighOutletPressure = 2
         cvoverrideFunctionLowInletPressure = 3
+        cvoverrideFunctionPressure = 4
+        cvoverrideFunctionLowFlow = 5
     End Enum
 
     Friend Enum cvoverrideStateEnum
@@ -708,6 +763,7 @@ Partial Module GlobalDeclarations
         SteamTables = 7
         User_Specified = 8
         WaterInterpolation = 9
+        Dependent = 10
     End Enum
 
     Friend Enum DataUnitsEnum
@@ -764,12 +820,12 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum diaChangeEnum
-        diaANSSized = 0
-        diaANSSizedReduced = 1
-        diaInput = 2
-        diaInputReduced = 3
-        diaSolver = 4
-        diaSolverReduced = 5
+        diaInput = 0
+        diaInputReduced = 1
+        diaSolver = 2
+        diaSolverReduced = 3
+        diaANSSized = 4
+        diaANSSizedReduced = 5
     End Enum
 
     Friend Enum diaFluidType
@@ -822,36 +878,37 @@ Partial Module GlobalDeclarations
         eclTime = 3
     End Enum
 
+    ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
     Friend Enum eComponentType
-        cieAirtValve = 0
-        cieAreaChange = 1
-        cieBranch = 2
-        cieCheckVlv = 3
-        cieControlVlv = 4
-        cieDeadEnd = 5
+        cieAirtValve = 25
+        cieAreaChange = 5
+        cieBranch = 1
+        cieCheckVlv = 10
+        cieControlVlv = 8
+        cieDeadEnd = 11
         cieElbow = 6
-        cieFlowJct = 7
-        cieGasAccumulator = 8
-        cieGenComp = 9
-        cieLiquidAccumulator = 10
-        cieOrifice = 11
-        ciePressureJct = 12
-        ciePump = 13
-        cieReliefVlv = 14
-        cieScreen = 15
+        cieFlowJct = 3
+        cieGasAccumulator = 22
+        cieGenComp = 13
+        cieLiquidAccumulator = 23
+        cieOrifice = 12
+        ciePressureJct = 4
+        ciePump = 17
+        cieReliefVlv = 21
+        cieScreen = 14
         cieSpray = 16
-        cieSurgeTank = 17
-        cieTank = 18
-        cieTeeWye = 19
-        cieThreeWayValve = 20
-        cieTurbine = 21
-        cieValve = 22
-        cieVenturi = 23
-        cieVolumeBal = 24
-        cieWeir = 25
-        ControlValve = 26
-        pump = 27
-        relief = 28
+        cieSurgeTank = 24
+        cieTank = 2
+        cieTeeWye = 7
+        cieThreeWayValve = 27
+        cieTurbine = 29
+        cieValve = 8
+        cieVenturi = 20
+        cieVolumeBal = 19
+        cieWeir = 28
+        ControlValve = 9
+        pump = 17
+        relief = 21
     End Enum
 
     Friend Enum eControlValveTransientType
@@ -932,8 +989,28 @@ Partial Module GlobalDeclarations
         TrialString = 0
     End Enum
 
+    ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
     Friend Enum eJunctionTypes
-        ControlValve = 0
+        ControlValve = 9
+        Pump = 17
+        PressureKnown = 4
+        ReliefValve = 21
+        TankLevel = 2
+        SprinkerValve = 8
+        SurgeTank = 24
+        Afd = 100
+        Area = 101
+        Gas = 102
+        BranchWye = 7
+        Junction = 103
+        BearingSpaceBodyAndPlate = 104
+        RootsBlowerSpace = 105
+        GasTank = 2
+        Blank = 106
+        Boundary = 107
+        CheckValve = 10
+        FlowKnown = 3
+        Valve = 8
     End Enum
 
     Friend Enum eJuncType
@@ -966,6 +1043,12 @@ Partial Module GlobalDeclarations
     Friend Enum enamForceSetAmbientPressureType
         AmbientAtmSpecific = 0
         AmbientForceSetSpecific = 1
+    End Enum
+
+    Friend Enum EnthalpyModelEnum
+        EnthalpyModelTable = 0
+        EnthalpyModelReference = 1
+        EnthalpyModelGeneralized = 2
     End Enum
 
     Friend Enum enumDynPumpBndryType
@@ -1044,7 +1127,9 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ePumpMaxEfficiencyType
-        FROM_HI_ESTIMATE = 0
+        FROM_DATA_SHEET = 0
+        FROM_HI_ESTIMATE = 1
+        USE_HI_CALCULATION = 2
     End Enum
 
     Friend Enum ePumpSlurryDeratingType
@@ -1053,6 +1138,7 @@ Partial Module GlobalDeclarations
 
     Friend Enum ePumpType
         CentrifugalPump = 0
+        PositiveDisplacement = 1
     End Enum
 
     Friend Enum ePumpViscosityDeratingType
@@ -1188,8 +1274,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum FlowRateType
-        Mass = 0
-        Normal = 1
+        Normal = 0
+        Mass = 1
     End Enum
 
     Friend Enum FlowType
@@ -1291,6 +1377,71 @@ Partial Module GlobalDeclarations
         GasFluid = 0
     End Enum
 
+    Friend Enum FluidTypeEnum
+        AFTStandard = 0
+        Baker = 1
+        BayerLiquorFluid = 2
+        bayerType = 3
+        fltypeMIXTURE = 4
+        fltypeSPECIFIED = 5
+        FLUID_CEDERWALL = 6
+        FLUID_COMMERCIAL_STEEL = 7
+        FLUID_LIQUID = 8
+        FLUID_MIXTURE = 9
+        FLUID_SINGLE_PHASE_GAS = 10
+        FLUID_SINGLE_PHASE_REFRIGERENT = 11
+        FLUID_SLURRY = 12
+        FLUID_SUPERCRITICAL_GAS = 13
+        FLUID_TYPE_ASME = 14
+        FLUID_TYPE_CHEMPAK = 15
+        FLUID_TYPE_CUSTOM = 16
+        FLUID_TYPE_LDBPURE = 17
+        FLUID_TYPE_PURE = 18
+        FLUID_TYPE_REFPROP_MIX = 19
+        FLUID_TYPE_REFPROP_PURE = 20
+        FLUID_WHITE_COLEBROOK = 21
+        fluidAdvancedSlurry = 22
+        fluidBayer = 23
+        fluidCoolProp = 24
+        fluidCustom = 25
+        fluidPCSAFT = 26
+        fluidRefProp = 27
+        fluidSteam = 28
+        fluidTypeAFT = 29
+        fluidtypeChempakConstant = 30
+        fluidtypeChempakMixture = 31
+        fluidtypeChempakPhase = 32
+        fluidtypeCoolPropConstant = 33
+        fluidtypeCoolPropMixture = 34
+        fluidtypeHTFMixture = 35
+        fluidtypeLiquid = 36
+        fluidtypeMin = 37
+        fluidtypeProjectFluid = 38
+        fluidtypeSolidsSlurry = 39
+        ftChemPak = 40
+        ftGas = 41
+        ftLiquid = 42
+        ftOther = 43
+        ftr1111 = 44
+        ftr1234 = 45
+        ftRefProp = 46
+        ftRefPropMixture = 47
+        ftSteam = 48
+        idChempak = 49
+        idPureFluidMixture = 50
+        idRefPropFluid = 51
+        idRefPropMixture = 52
+        idSteamCalc = 53
+        Liquid = 54
+        liquidType = 55
+        MixtureFluid = 56
+        PFBC = 57
+        TwoPhase = 58
+        Unspecified = 59
+        UserSpecified = 60
+        WaterAirBayer = 61
+    End Enum
+
     Friend Enum FluidTypes
         Bayer = 0
         ExternalGas = 1
@@ -1347,8 +1498,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum formmodeEnum
-        formmodeAdvancedSlurry = 0
-        formmodeNormal = 1
+        formmodeNormal = 0
+        formmodeAdvancedSlurry = 1
         formmodeSimpleSlurry = 2
     End Enum
 
@@ -1404,9 +1555,21 @@ Partial Module GlobalDeclarations
         fqtSSOP = 2
     End Enum
 
+    Friend Enum fractiontypeEnum
+        fractiontypeMass = 0
+    End Enum
+
     Friend Enum FracType
         pFracMass = 0
         pFracMole = 1
+    End Enum
+
+    Friend Enum gammainterpolationEnum
+        GammaStandard = 0
+    End Enum
+
+    Friend Enum gammasourceEnum
+        gammasourceUser = 0
     End Enum
 
     Friend Enum geDialogFieldID
@@ -1519,8 +1682,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum GTypeEnum
-        IVModel = 0
-        NoCavVapor = 1
+        NoCavVapor = 0
+        IVModel = 1
     End Enum
 
     Friend Enum HighlightOnEnum
@@ -1535,19 +1698,20 @@ Partial Module GlobalDeclarations
         gapInsulationIndex = 0
     End Enum
 
+    ' Pipe heat transfer model (0 = none modelled)
     Friend Enum HT
         Adiabatic = 0
-        BuriedPipe = 1
-        Convection = 2
-        Convection_HeatFlux = 3
-        Convection_HeatTrace = 4
-        ConvectionReverse = 5
-        FixedHeatRate = 6
-        HeatFlux = 7
+        Isothermal = 1
+        HeatFlux = 2
+        FixedHeatRate = 3
+        Convection = 4
+        Convection_HeatFlux = 5
+        Convection_HeatTrace = 6
+        BuriedPipe = 7
         HeatFluxConvection = 8
         HeatFluxWithConvection = 9
         HeatFluxWithConvectionOverall = 10
-        Isothermal = 11
+        ConvectionReverse = 11
     End Enum
 
     Friend Enum HTPropertyVariationEnum
@@ -1623,6 +1787,10 @@ Partial Module GlobalDeclarations
         fltheatTransferInterpStandardAccuracy = 1
         High = 2
         Standard = 3
+    End Enum
+
+    Friend Enum interpolationmethodEnum
+        InterpolationmethodStandard = 0
     End Enum
 
     Friend Enum JctConditionEnum
@@ -1719,6 +1887,8 @@ Partial Module GlobalDeclarations
         jctstatusOpen = 6
         jctstatusOpening = 7
         jctstatusRunoutPDF = 8
+        jctstatusReliefOpen = 9
+        jctstatusBlocked = 10
     End Enum
 
     Friend Enum JctTransientOutputEnum
@@ -1729,149 +1899,183 @@ Partial Module GlobalDeclarations
         PDCV = 0
         Pump = 1
         Tank = 2
+        LateralAttached = 3
     End Enum
 
+    ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
     Friend Enum JctTypeEnum
+        ccontrolvalve = 9
+        ClosedAllPipesIn = 100
+        ClosedbySysCurveJct = 101
+        ControlValve = 9
+        CVn = 102
+        CVRV = 103
+        CVs = 10
+        CVsw = 10
+        Elbow = 6
+        gvalve = 8
+        Impeller = 104
+        jctAirValve = 25
+        jctAreaChange = 5
+        Jctassignedflow = 3
+        JctBoundary = 105
+        jctBranch = 1
+        jctCapacity = 106
+        jctCheckValve = 10
+        JctCheckVlv = 10
+        JctCntlVlv = 9
+        jctComboTeeWye = 7
+        jctComboTeeWyeSpecial = 7
+        jctControlValve = 9
+        jctCTRLVALVE = 9
+        jctDeadEnd = 11
+        jctElbow = 6
+        jctENTRANCEHEADLOSS = 107
+        jctExpander = 5
+        jctFCV = 9
+        jctFlowKnown = 3
+        jctGasAccumulator = 22
+        jctGenComp = 13
+        jctGENERALHEADLOSS = 108
+        jctGENERALLOSS = 109
+        jctHeatExchanger = 15
+        jctHX = 15
+        jctINFLOWCONTROLSTRUCTURE = 110
+        jctJETPUMP = 18
+        jctLiqAccumulator = 23
+        JctManVlv = 8
+        jctMultiWye = 7
+        jctNode = 111
+        jctNOFRICTIONLOSS = 112
         jctNone = 0
-        ccontrolvalve = 1
-        ClosedAllPipesIn = 2
-        ClosedbySysCurveJct = 3
-        ControlValve = 4
-        CVn = 5
-        CVRV = 6
-        CVs = 7
-        CVsw = 8
-        Elbow = 9
-        gvalve = 10
-        Impeller = 11
-        jctAirValve = 12
-        jctAreaChange = 13
-        Jctassignedflow = 14
-        JctBoundary = 15
-        jctBranch = 16
-        jctCapacity = 17
-        jctCheckValve = 18
-        JctCheckVlv = 19
-        JctCntlVlv = 20
-        jctComboTeeWye = 21
-        jctComboTeeWyeSpecial = 22
-        jctControlValve = 23
-        jctCTRLVALVE = 24
-        jctDeadEnd = 25
-        jctElbow = 26
-        jctENTRANCEHEADLOSS = 27
-        jctExpander = 28
-        jctFCV = 29
-        jctFlowKnown = 30
-        jctGasAccumulator = 31
-        jctGenComp = 32
-        jctGENERALHEADLOSS = 33
-        jctGENERALLOSS = 34
-        jctHeatExchanger = 35
-        jctHX = 36
-        jctINFLOWCONTROLSTRUCTURE = 37
-        jctJETPUMP = 38
-        jctLiqAccumulator = 39
-        JctManVlv = 40
-        jctMultiWye = 41
-        jctNode = 42
-        jctNOFRICTIONLOSS = 43
-        jctOrifice = 44
-        jctOther = 45
-        jctPCV = 46
-        JctPipe = 47
-        jctPipeEntranceBorda = 48
-        jctPipeEntranceMitered = 49
-        JctPresKnown = 50
-        jctPressureKnown = 51
-        jctPressureVessel = 52
-        JctPRVBurstDisk = 53
-        jctPump = 54
-        jctPumpIndex = 55
-        jctReducer = 56
-        jctReliefValve = 57
-        jctRISERBLOWOFFVALVE = 58
-        jctScreen = 59
-        jctSpray = 60
-        jctStartValve = 61
-        jctSUCTAP = 62
-        jctSurgeTank = 63
-        jctTank = 64
-        jctTCV = 65
-        jctTee = 66
-        jctTeeWye = 67
-        jctTreeValve = 68
-        JctTurbine = 69
-        jctTypeAccumTank = 70
-        jcttypeActuator = 71
-        jcttypeBranchFlow = 72
-        jctTypeCheckValve = 73
-        jcttypeConstGageCounterPress = 74
-        jcttypeConstPressure = 75
-        jcttypeCV = 76
-        jcttypeFLO = 77
-        jctTypeFlowKnown = 78
-        jcttypeGCVRef = 79
-        jctTypeHeatExchangerPTM = 80
-        jctTypeInfiniteRadiusBendAdjust = 81
-        jcttypeJetpump = 82
-        jctTypePolynomial = 83
-        JctTypePresKnown = 84
-        JctTypePressureValveH = 85
-        jcttypePump = 86
-        jctTypePumpCrv = 87
-        jcttypeReliefValve = 88
-        JctTypeReservoir = 89
-        jctTypeSimple = 90
-        jcttypeSpray = 91
-        jctTypeSurgeTank = 92
-        JctTypeTank = 93
-        jcttypeValve = 94
-        jcttypeVesselBurst = 95
-        jctTypeVolCompensatingChokeOrifice = 96
-        JctValve = 97
-        jctVALVERECIRCPUMP = 98
-        jctVenturi = 99
-        jctVolBalance = 100
-        jctWeir = 101
-        jctWye = 102
-        jTPump = 103
-        lassignedflow = 104
-        lassignedhead = 105
-        lblankjunction = 106
-        lcheckvalve = 107
-        lcriticaldepth = 108
-        levelvessel = 109
-        lfreesurface = 110
-        lgasaccumulator = 111
-        lgasmassbc = 112
-        lgasvolbc = 113
-        lhglassigned = 114
-        liftingelev = 115
-        lookupelev = 116
-        lorifice = 117
-        lpump = 118
-        lreliefvalve = 119
-        lreservoir = 120
-        lsurgetankhgl = 121
-        ltwophaseboundary = 122
-        lvalve = 123
-        MassFluxRateJct = 124
-        MFRn = 125
-        numJctTypes = 126
-        OpenBranch = 127
-        pipejunction = 128
-        PresKnown = 129
-        PressureReference = 130
-        PressureReferenceAsControlValve = 131
-        Pump = 132
+        jctOrifice = 12
+        jctOther = 113
+        jctPCV = 9
+        JctPipe = 0
+        jctPipeEntranceBorda = 114
+        jctPipeEntranceMitered = 115
+        JctPresKnown = 4
+        jctPressureKnown = 4
+        jctPressureVessel = 2
+        JctPRVBurstDisk = 21
+        jctPump = 17
+        jctPumpIndex = 17
+        jctReducer = 5
+        jctReliefValve = 21
+        jctRISERBLOWOFFVALVE = 8
+        jctScreen = 14
+        jctSpray = 16
+        jctStartValve = 8
+        jctSUCTAP = 116
+        jctSurgeTank = 24
+        jctTank = 2
+        jctTCV = 9
+        jctTee = 7
+        jctTeeWye = 7
+        jctTreeValve = 8
+        JctTurbine = 29
+        jctTypeAccumTank = 23
+        jcttypeActuator = 117
+        jcttypeBranchFlow = 1
+        jctTypeCheckValve = 10
+        jcttypeConstGageCounterPress = 118
+        jcttypeConstPressure = 4
+        jcttypeCV = 119
+        jcttypeFLO = 120
+        jctTypeFlowKnown = 3
+        jcttypeGCVRef = 121
+        jctTypeHeatExchangerPTM = 15
+        jctTypeInfiniteRadiusBendAdjust = 6
+        jcttypeJetpump = 18
+        jctTypePolynomial = 122
+        JctTypePresKnown = 4
+        JctTypePressureValveH = 8
+        jcttypePump = 17
+        jctTypePumpCrv = 17
+        jcttypeReliefValve = 21
+        JctTypeReservoir = 2
+        jctTypeSimple = 123
+        jcttypeSpray = 16
+        jctTypeSurgeTank = 24
+        JctTypeTank = 2
+        jcttypeValve = 8
+        jcttypeVesselBurst = 2
+        jctTypeVolCompensatingChokeOrifice = 12
+        JctValve = 8
+        jctVALVERECIRCPUMP = 17
+        jctVenturi = 20
+        jctVolBalance = 19
+        jctWeir = 28
+        jctWye = 7
+        jTPump = 17
+        lassignedflow = 3
+        lassignedhead = 124
+        lblankjunction = 0
+        lcheckvalve = 10
+        lcriticaldepth = 125
+        levelvessel = 2
+        lfreesurface = 126
+        lgasaccumulator = 22
+        lgasmassbc = 127
+        lgasvolbc = 128
+        lhglassigned = 4
+        liftingelev = 129
+        lookupelev = 130
+        lorifice = 12
+        lpump = 17
+        lreliefvalve = 21
+        lreservoir = 2
+        lsurgetankhgl = 24
+        ltwophaseboundary = 131
+        lvalve = 8
+        MassFluxRateJct = 3
+        MFRn = 3
+        numJctTypes = 29
+        OpenBranch = 1
+        pipejunction = 0
+        PresKnown = 4
+        PressureReference = 132
+        PressureReferenceAsControlValve = 9
+        Pump = 17
         regulator = 133
-        tankjct = 134
-        TankNormal = 135
-        Turbine = 136
-        TVALVE = 137
-        TwoPipeCVs = 138
-        Valve = 139
+        tankjct = 2
+        TankNormal = 2
+        Turbine = 29
+        TVALVE = 8
+        TwoPipeCVs = 134
+        Valve = 8
+        Reservoir = 2
+        UserDefinedSource = 135
+        AirChamber = 136
+        SurgeTank = 24
+        FlowKnown = 3
+        jctReliefNO = 21
+        jctTypeOrifice = 12
+        jctTypeRestOrfc = 12
+        JTairvalve = 25
+        JTareachange = 5
+        JTbranch = 1
+        JTcheckvalve = 10
+        JTcontrolvalve = 9
+        JTdeadend = 11
+        JTbend = 6
+        JTflowknown = 3
+        JTgasaccumulator = 22
+        JTgeneralcomponent = 13
+        JTliquidaccumulator = 23
+        JTturbine = 29
+        JTpressureknown = 4
+        JTreliefvalve = 21
+        JTreservoir = 2
+        JTspray = 16
+        JTsurgetank = 24
+        JTteewye = 7
+        JTvalve = 8
+        JTvolumebalance = 19
+        JTdowndrill = 137
+        JTscreen = 14
+        JTorifice = 12
+        JTweir = 28
     End Enum
 
     Friend Enum JDataTypeEnum
@@ -1882,17 +2086,18 @@ Partial Module GlobalDeclarations
         PUMP = 0
     End Enum
 
+    ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
     Friend Enum JunctionEnum
-        ExternalFlow = 0
-        ExternalPressure = 1
-        FCV = 2
-        GasAccumulator = 3
-        Pump = 4
-        PumpJct = 5
-        ReliefValve = 6
-        SurgeTank = 7
-        Tank = 8
-        Weir = 9
+        ExternalFlow = 3
+        ExternalPressure = 4
+        FCV = 9
+        GasAccumulator = 22
+        Pump = 17
+        PumpJct = 17
+        ReliefValve = 21
+        SurgeTank = 24
+        Tank = 2
+        Weir = 28
     End Enum
 
     Friend Enum JunctionEnums
@@ -1964,134 +2169,104 @@ Partial Module GlobalDeclarations
         TanksTransJunction = 0
     End Enum
 
-    Friend Enum junctionType
-        TeeTwoInOneOutDividing = 0
-        AirtValve = 1
-        AreaChange = 2
-        ATeeBullheadCombining = 3
-        ATeeBullheadDividing = 4
-        BallVA = 5
-        Branch = 6
-        CheckValve = 7
-        CoefficientOfDrag = 8
-        ControlValve = 9
-        DeadEnd = 10
-        Elbow = 11
-        FLangId = 12
-        FlowKnown = 13
-        FThetaPhiRadius = 14
-        GasAcc = 15
-        GasAccumulator = 16
-        GateVA = 17
-        GateValve = 18
-        GenComp = 19
-        Heat_Exchanger = 20
-        HRMBDCVLV_POS = 21
-        HXJCT_MULTIPLEPIPEHT = 22
-        jctCONTROLVALVE = 23
-        jctPump = 24
-        jctSurgeTank = 25
-        jctypeCHECKVALVE = 26
-        jctypePUMPSTATION = 27
-        jctypeSURGETANK = 28
-        LiquidAcc = 29
-        Orifice = 30
-        Pressure = 31
-        PRValve = 32
-        Pump = 33
-        PumpDischargeHead = 34
-        PumpDschge = 35
-        PumpJct = 36
-        ReliefValve = 37
-        ResistanceRatioFixed = 38
-        Screen = 39
-        Spray = 40
-        SurgeD = 41
-        Tank = 42
-        TANKTJCT = 43
-        Tee = 44
-        TeeWye = 45
-        Turbine = 46
-        Valve = 47
-        VarSpdPump = 48
-        Venturi = 49
-        VolBal = 50
-        Weir = 51
-    End Enum
-
+    ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
     Friend Enum JunctionTypeEnum
-        AIR_VALVE = 0
-        AREA_CHANGE = 1
-        BRANCH = 2
-        CHECK_VALVE = 3
-        CONTROL_VALVE = 4
-        CONTROL_VALVE_TYPE = 5
-        DCV_Junc = 6
-        DEAD_END = 7
-        ELBOW = 8
-        FixedHeadPumpPwr = 9
-        FLOW_KNOWN = 10
-        FlowMeter = 11
-        GAS_ACCUMULATOR = 12
+        AIR_VALVE = 25
+        AREA_CHANGE = 5
+        BRANCH = 1
+        CHECK_VALVE = 10
+        CONTROL_VALVE = 9
+        CONTROL_VALVE_TYPE = 9
+        DCV_Junc = 100
+        DEAD_END = 11
+        ELBOW = 6
+        FixedHeadPumpPwr = 17
+        FLOW_KNOWN = 3
+        FlowMeter = 101
+        GAS_ACCUMULATOR = 22
         GENCOMP = 13
-        HEAT_EXCH = 14
+        HEAT_EXCH = 15
         HEAT_EXCHANGER = 15
-        HXsJunc = 16
-        jAccum = 17
-        jCheckValve = 18
-        jctoption = 19
-        JctType_SVBR = 20
-        JctTypeBranchCentrifugalPump = 21
-        JctTypeBranchCheckValve = 22
-        JctTypeBranchControlValve = 23
-        JctTypeBranchReliefValve = 24
-        JctTypeBranchValve = 25
-        JET_PUMP = 26
-        jOrifice = 27
-        jPump = 28
-        jReliefValve = 29
-        jSingleLine = 30
-        jSpecial = 31
-        jSurgeTank = 32
-        jTank = 33
-        jTee = 34
-        jTypePump = 35
-        jTypeReliefValve = 36
-        jtypisGasAccumulator = 37
-        JUNCTION_LAST = 38
-        jValve = 39
-        LIQUID_ACCUMULATOR = 40
-        ORIFICE = 41
-        PRESSURE_KNOWN = 42
-        PRV_Junc = 43
-        PUMP = 44
-        PumpJunc = 45
-        RELIEF_VALVE = 46
-        RELIEF_VALVE_TYPE = 47
-        SCREEN_LOSS = 48
-        SEPARATOR_JCT = 49
-        SPRAY = 50
-        SURGE_TANK = 51
-        TANK = 52
-        TANK_TYPE = 53
-        TankJunc = 54
-        TankOrReservoir = 55
-        TC_Junc = 56
-        Tee = 57
-        TEE_AND_WYE = 58
-        THREE_WAY_VALVE = 59
-        TM_Junc = 60
-        TranslatingCheckValve = 61
-        TURBINE = 62
-        UserValve = 63
-        VALVE = 64
-        VENTURI = 65
-        VOLUME_BALANCE = 66
-        WEIR = 67
+        HXsJunc = 15
+        jAccum = 102
+        jCheckValve = 10
+        jctoption = 103
+        JctType_SVBR = 104
+        JctTypeBranchCentrifugalPump = 17
+        JctTypeBranchCheckValve = 10
+        JctTypeBranchControlValve = 9
+        JctTypeBranchReliefValve = 21
+        JctTypeBranchValve = 1
+        JET_PUMP = 18
+        jOrifice = 12
+        jPump = 17
+        jReliefValve = 21
+        jSingleLine = 105
+        jSpecial = 106
+        jSurgeTank = 24
+        jTank = 2
+        jTee = 7
+        jTypePump = 17
+        jTypeReliefValve = 21
+        jtypisGasAccumulator = 22
+        JUNCTION_LAST = 29
+        jValve = 8
+        LIQUID_ACCUMULATOR = 23
+        ORIFICE = 12
+        PRESSURE_KNOWN = 4
+        PRV_Junc = 21
+        PUMP = 17
+        PumpJunc = 17
+        RELIEF_VALVE = 21
+        RELIEF_VALVE_TYPE = 21
+        SCREEN_LOSS = 14
+        SEPARATOR_JCT = 26
+        SPRAY = 16
+        SURGE_TANK = 24
+        TANK = 2
+        TANK_TYPE = 2
+        TankJunc = 2
+        TankOrReservoir = 2
+        TC_Junc = 107
+        Tee = 7
+        TEE_AND_WYE = 7
+        THREE_WAY_VALVE = 27
+        TM_Junc = 108
+        TranslatingCheckValve = 10
+        TURBINE = 29
+        UserValve = 8
+        VALVE = 8
+        VENTURI = 20
+        VOLUME_BALANCE = 19
+        WEIR = 28
+        PKNOWN = 4
+        jFlowKnown = 3
+        jPresKnown = 4
+        jSpray = 16
+        jReservoir = 2
+        FlowDivider = 109
+        FlowCombining = 110
+        SwingCheck = 10
+        PipeCap = 11
+        JctFDHeader = 111
+        JctIDHeader = 112
+        JctPipeEntrance = 113
+        JctPipeExit = 114
+        JctValveEntrance = 8
+        JctValveExit = 8
+        JctVessel = 2
+        JctBodyForceDP = 115
+        JctFlowBoundaryCondition = 3
+        JctPressureBoundaryCondition = 4
     End Enum
 
     Friend Enum JunctionTypes
         PUMP_JUNCTION = 0
+        Valve = 1
+        Orifice = 2
+        Screen = 3
+        CheckValve = 4
+        ReliefValve = 5
     End Enum
 
     Friend Enum LangEnum
@@ -2424,6 +2599,8 @@ Partial Module GlobalDeclarations
 
     Friend Enum MinorLossTypeEnum
         LWC = 0
+        eBranchTypes = 1
+        eUpstreamPipeEnd = 2
     End Enum
 
     Friend Enum modeComponentType_Enum
@@ -2461,6 +2638,11 @@ Partial Module GlobalDeclarations
     Friend Enum modJunctionTypeEnum
         SurgeTank = 0
         TANK = 1
+        FLOW = 2
+        PRESSURE = 3
+        AIR_VALVE = 4
+        SPRAY_DISCHARGE = 5
+        VALVE = 6
     End Enum
 
     Friend Enum ModuleEnum
@@ -2528,6 +2710,9 @@ Partial Module GlobalDeclarations
         PipeObj = 2
         Pump = 3
         Valve = 4
+        Pcheck = 5
+        PRV = 6
+        PCV = 7
     End Enum
 
     Friend Enum ObjItemTypeEnum
@@ -2538,6 +2723,10 @@ Partial Module GlobalDeclarations
 
     Friend Enum ObjSelectEnum
         ObjSelectAll = 0
+    End Enum
+
+    Friend Enum OpenPctProfileEnum
+        None = 0
     End Enum
 
     Friend Enum operatorEnum
@@ -2576,12 +2765,13 @@ Partial Module GlobalDeclarations
         on_TW = 0
     End Enum
 
+    ' Sizing level of a pipe or junction (its OptimizeFlag)
     Friend Enum optlevelEnum
+        optlvlNone = 0
         optlevelNone = 0
         optlevelCostReportOnly = 1
-        optlevelDependentDesignCase = 2
-        optlevelDiscrete = 3
-        optlvlNone = 0
+        optlevelDiscrete = 2
+        optlevelDependentDesignCase = 3
     End Enum
 
     Friend Enum optobjCostTypeEnum
@@ -2754,11 +2944,11 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum PartialPipeStatusEnum
-        AllButFirstRemoved_CavitationNowAtStart = 0
-        AllButLastAdded_CavitationInMiddle = 1
-        AllButLastRemoved_CavitationNowAtEnd = 2
-        PipeDrained = 3
-        PipeFull = 4
+        PipeFull = 0
+        AllButFirstRemoved_CavitationNowAtStart = 1
+        AllButLastAdded_CavitationInMiddle = 2
+        AllButLastRemoved_CavitationNowAtEnd = 3
+        PipeDrained = 4
     End Enum
 
     Friend Enum PartialStatusEnum
@@ -2909,9 +3099,12 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum pipeTransOutFileEnum
-        pipeTransOutFileAll = 0
-        pipeTransOutFileInOut = 1
-        pipeTransOutFileUser = 2
+        pipeTransOutFileNone = 0
+        pipeTransOutFileAll = 1
+        pipeTransOutFileInOut = 2
+        pipeTransOutFileUser = 3
+        pipeTransOutFileIn = 4
+        pipeTransOutFileOut = 5
     End Enum
 
     Friend Enum PopUpConstants
@@ -2982,6 +3175,7 @@ Partial Module GlobalDeclarations
 
     Friend Enum PressureType
         PRESSURE_TYPE_GA = 0
+        Vapor = 1
     End Enum
 
     Friend Enum PressureTypeEnum
@@ -3012,17 +3206,20 @@ Partial Module GlobalDeclarations
         TYPE_PRESSURE = 24
         TYPE_PRESSURE_GRADIENT = 25
         TYPE_SHEARSTRESS_TAU = 26
+        PressureInputElev = 27
+        PressureInputP = 28
     End Enum
 
+    ' Primary window numbers as ChangeMenus takes them
     Friend Enum PrimaryWindowEnum
-        GRAPH_RESULTS_WINDOW = 0
-        MODEL_DATA_WINDOW = 1
-        OUTPUT_WINDOW = 2
+        WORKSPACE_WINDOW = 1
+        MODEL_DATA_WINDOW = 2
+        OUTPUT_WINDOW = 3
         OutputWindow = 3
-        SIZING_WINDOW = 4
-        SurgeWindow = 5
-        VISUAL_REPORT_WINDOW = 6
-        WORKSPACE_WINDOW = 7
+        GRAPH_RESULTS_WINDOW = 4
+        VISUAL_REPORT_WINDOW = 5
+        SIZING_WINDOW = 6
+        SurgeWindow = 7
     End Enum
 
     Friend Enum ProductTypeEnum
@@ -3107,6 +3304,7 @@ Partial Module GlobalDeclarations
     Friend Enum PumpCatEnum
         CompressorMap = 0
         PumpCategoryPD = 1
+        pumpAsTurbine = 2
     End Enum
 
     Friend Enum PumpCateogryEnum
@@ -3133,15 +3331,21 @@ Partial Module GlobalDeclarations
         PumpControlPressureStagnation = 0
     End Enum
 
+    ' Pump control codes as the pump junction keeps them
     Friend Enum PumpControlType
-        cntrlTypeDischargeHead = 0
-        cntrlTypeDischargePressure = 1
+        cntrlTypeSpeed = 0
+        Constant_Speed = 0
+        cntrlTypeVolumeFlow = 1
         cntrlTypeMassFlow = 2
-        cntrlTypeSpeed = 3
-        cntrlTypeSuctionHead = 4
-        cntrlTypeSuctionPressure = 5
-        cntrlTypeVolumeFlow = 6
-        Constant_Speed = 7
+        cntrlTypeDischargeHead = 3
+        cntrlTypeDischargePressure = 4
+        cntrlTypeSuctionHead = 5
+        cntrlTypeSuctionPressure = 6
+        Flow_Controller = 100
+        Efficiency_Controller = 101
+        One_Way_Check_Valve = 102
+        Check_Valve_Controller = 103
+        On_Off = 104
     End Enum
 
     Friend Enum PumpCtrlEnum
@@ -3159,17 +3363,17 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum PumpCtrlTypeEnum
+        NoControl = 0
         CTPCSpeed = 0
-        DischargeVelocityHead = 1
-        NoControl = 2
+        VariableSpeed = 0
+        PumpCtrlTypeVolFlow = 1
+        PumpCtrlTypeMassFlow = 2
         PumpCtrlTypeHeadDischarge = 3
-        PumpCtrlTypeHeadSuction = 4
-        PumpCtrlTypeMassFlow = 5
-        PumpCtrlTypePressureDischarge = 6
-        PumpCtrlTypePressureSuction = 7
-        PumpCtrlTypeVolFlow = 8
-        SuctionVelocityHead = 9
-        VariableSpeed = 10
+        PumpCtrlTypePressureDischarge = 4
+        PumpCtrlTypeHeadSuction = 5
+        PumpCtrlTypePressureSuction = 6
+        DischargeVelocityHead = 7
+        SuctionVelocityHead = 8
     End Enum
 
     Friend Enum PumpCurveFitTypeEnum
@@ -3180,6 +3384,7 @@ Partial Module GlobalDeclarations
     Friend Enum PumpCurveTypeEnum
         curvefitLinear = 0
         curvefitPoly = 1
+        ManufacturersCurves = 2
     End Enum
 
     Friend Enum PumpEquationEnum
@@ -3358,6 +3563,25 @@ Partial Module GlobalDeclarations
         PumpTransientModelTripInertiaFourQuad = 2
         SSWHFourQuad = 3
         ThermalFourQuad = 4
+        PumpTransient3 = 5
+        PumpTransient6 = 6
+        Variable = 7
+        Curve_Tripped = 8
+        Curve_PowerFail = 9
+        GOOS_HPS = 10
+        GOOS_Static = 11
+        GOOS_Turbine = 12
+    End Enum
+
+    ' Pump type codes as the pump junction keeps them
+    Friend Enum PumpType
+        NormalCentrifugal = 0
+        FixedDischargeFlow = 1
+        ConstantSpeed = 2
+        FixedHeadRise = 3
+        FixedDischargePressure = 4
+        FixedCompRatio = 5
+        PD_Pump = 6
     End Enum
 
     Friend Enum pumptypeeffEnum
@@ -3415,6 +3639,18 @@ Partial Module GlobalDeclarations
         SinglePointPump = 46
         SinglePump = 47
         VF = 48
+        pumptypeFIXVOLFLOW = 49
+        pumptypeFIXMASSFLOW = 50
+        pumptypeFIXHEADRISE = 51
+        pumptypePRESRISE = 52
+        pumptypeCOMPRATIO = 53
+        pumptypeRECPCOMPR = 54
+        ptControlDischargePressure = 55
+        ptControlSuctionPressure = 56
+        ptFixedSpeed = 57
+        ptVSD_DynamicHead_SysCurve_Pump = 58
+        ptControlDischarge_Pressure_Drop = 59
+        ptControlDischargeFlow = 60
     End Enum
 
     Friend Enum PumpTypEnum
@@ -3510,6 +3746,9 @@ Partial Module GlobalDeclarations
         Roughness_epsD = 3
         Roughness_HazWill = 4
         Roughness_Millimeters = 5
+        roughnessAbsolute = 6
+        roughnessPipeMaterialAbsolute = 7
+        roughnessPipeMaterialTransAbsolute = 8
     End Enum
 
     Friend Enum runmodeEnumType
@@ -3600,13 +3839,14 @@ Partial Module GlobalDeclarations
         UseUserValue = 1
     End Enum
 
+    ' Slurry derate method codes as DerateMethodText reads them
     Friend Enum SlurryDerateMethodEnum
         SlurryDerateMethodNone = 0
-        Auto = 1
-        SlurryDerateMethod4CMHI = 2
-        SlurryDerateMethodHI = 3
-        SlurryDerateMethodUser = 4
-        SlurryDerateMethodWarman = 5
+        SlurryDerateMethodHI = 1
+        SlurryDerateMethodWarman = 2
+        SlurryDerateMethodUser = 3
+        SlurryDerateMethod4CMHI = 4
+        Auto = 5
     End Enum
 
     Friend Enum SlurryDeratingEnum
@@ -3816,6 +4056,10 @@ Partial Module GlobalDeclarations
         SolvedAndUsedInTransientLeg = 2
     End Enum
 
+    Friend Enum sonicspeedmethodEnum
+        Sonicspeedmethodstandard = 0
+    End Enum
+
     Friend Enum sortEnum
         sortDescending = 0
     End Enum
@@ -3860,6 +4104,10 @@ Partial Module GlobalDeclarations
         specialConditionClosed = 8
         specialConditionFixedFlow = 9
         specialConditionOpen = 10
+        JctTransBoundaryConditions = 11
+        JctTransInteriorPipe = 12
+        NodeEmptyPipeExists = 13
+        specialConditionNone = 0
     End Enum
 
     Friend Enum SpecialConditionEnums
@@ -3885,11 +4133,11 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum specwinUsageEnum
-        specwinUsageCustomJctEdit = 0
-        specwinUsageCustomJctReview = 1
-        specwinUsageDataReview = 2
-        specwinUsageGlobalEdit = 3
-        specwinUsageNormal = 4
+        specwinUsageNormal = 0
+        specwinUsageCustomJctEdit = 1
+        specwinUsageCustomJctReview = 2
+        specwinUsageDataReview = 3
+        specwinUsageGlobalEdit = 4
         specwinUsageNormalNoJump = 5
         specwinUsageTransientDataReview = 6
     End Enum
@@ -3916,8 +4164,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum startpulsepakEnum
-        startpulsepakAskIfBothFound = 0
-        startpulsepakDefault = 1
+        startpulsepakDefault = 0
+        startpulsepakAskIfBothFound = 1
         startpulsepakFirst = 2
     End Enum
 
@@ -3988,9 +4236,9 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum TeeYType
-        AYABY = 0
-        BYABY = 1
-        YTY = 2
+        YTY = 0
+        AYABY = 1
+        BYABY = 2
     End Enum
 
     Friend Enum TemperatureType
@@ -4161,6 +4409,16 @@ Partial Module GlobalDeclarations
         SteadyState = 0
     End Enum
 
+    ' Pipe output stations, as GetPipeSectionOutfileText numbers them
+    Friend Enum TransientOutputEnum
+        transientOutputAll = 0
+        transientOutputEnds = 1
+        transientOutputUpstream = 2
+        transientOutputDownstream = 3
+        transientOutputNone = 4
+        transientOutputPresetLocation = 5
+    End Enum
+
     Friend Enum TransientOutputType
         LastSOAValue = 0
     End Enum
@@ -4197,6 +4455,7 @@ Partial Module GlobalDeclarations
 
     Friend Enum transientSpecConEnums
         transientSpecConForceMain = 0
+        transientSpecConInfinitePipe = 1
     End Enum
 
     Friend Enum transientspecialConditionEnum
@@ -4215,14 +4474,14 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum TransientTypeEnum
-        FixedXChange = 0
-        HCL = 1
-        InertialStart = 2
-        InertialTrip = 3
-        Shutdown = 4
-        Startup = 5
-        TransientTypeDualEventCyclic = 6
-        TransientTypeNormal = 7
+        TransientTypeNormal = 0
+        FixedXChange = 1
+        HCL = 2
+        InertialStart = 3
+        InertialTrip = 4
+        Shutdown = 5
+        Startup = 6
+        TransientTypeDualEventCyclic = 7
         TransientTypeSingleEvent = 8
     End Enum
 
@@ -4367,6 +4626,8 @@ Partial Module GlobalDeclarations
     Friend Enum TVSimpleTypeEnum
         Haaland_Newton = 0
         ModifiedSwamee_Fast_Method = 1
+        Haaland_Fast_Method = 2
+        Swamee_Fast_Method = 3
     End Enum
 
     Friend Enum UnitCodeEnum
@@ -4383,33 +4644,34 @@ Partial Module GlobalDeclarations
         ff_TEMPERATURE = 2
     End Enum
 
+    ' Unit family indexes as GetCustomDisplayUnit takes them
     Friend Enum UnitFamilyEnum
-        ufNone = 0
-        DeltaPressure = 1
-        DensityUnits = 2
-        Diameter = 3
-        Flow = 4
-        FracType = 5
-        Inertia = 6
-        LengthUnits = 7
-        MassFlow = 8
-        pcBulkModulus = 9
-        pcDensity = 10
-        pcSpecificHeat = 11
-        pcThermalConductivity = 12
-        PipeDiaUnits = 13
-        Power = 14
-        Pressure = 15
-        PressureUnits = 16
-        ResistanceCoeffUnits = 17
-        Temperature = 18
-        TemperatureUnits = 19
-        Velocity = 20
-        ViscosityUnits = 21
-        Volume = 22
-        WavespeedUnits = 23
-        Length = 24
-        Density = 25
+        Length = 0
+        LengthUnits = 0
+        Volume = 2
+        Velocity = 3
+        WavespeedUnits = 3
+        MassFlow = 4
+        Flow = 5
+        Pressure = 6
+        PressureUnits = 6
+        Temperature = 7
+        TemperatureUnits = 7
+        Density = 8
+        DensityUnits = 8
+        Diameter = 10
+        PipeDiaUnits = 10
+        DeltaPressure = 11
+        ViscosityUnits = 19
+        FracType = 22
+        Inertia = 32
+        ResistanceCoeffUnits = 100
+        Power = 101
+        pcDensity = 102
+        pcSpecificHeat = 103
+        pcThermalConductivity = 104
+        ufNone = 105
+        pcBulkModulus = 106
     End Enum
 
     Friend Enum UnitsEnum
@@ -4547,6 +4809,11 @@ Partial Module GlobalDeclarations
         ValveTypePressureDrop = 3
         ValveTypeSustainInlet = 4
         ValveTypeSustainOutlet = 5
+        ValveTypePressure = 6
+        valveHCV = 7
+        valvePRCV = 8
+        valveFCV = 9
+        valvePDCV = 10
     End Enum
 
     Friend Enum VariabalePropertyTypeEnum
@@ -4686,6 +4953,10 @@ Partial Module GlobalDeclarations
         workspaceModeRenumberWizard = 7
         workspaceModeScreenCap = 8
         workspaceModeSelectObjects = 9
+    End Enum
+
+    Friend Enum wsTBBtnStateEnum
+        None = 0
     End Enum
 
     Friend Enum yesnoEnum

@@ -9,6 +9,8 @@ Partial Module GlobalDeclarations
     Friend TransOutFile As New TransientOutputFile
     Friend PathObj() As FilePathObj
     Friend StoredWarnings() As StoredWarning
+    'Checkpoint the transient run continues from
+    Friend Checkpoint As Global.CodeBase.Checkpoint
 #End Region
 
 #Region "Managers"
@@ -32,6 +34,18 @@ Partial Module GlobalDeclarations
     Friend FormGlobalMesssage As Cancel_Form
     Friend FormCancelGlobal As Cancel_Form
 #End Region
+
+    'True when any pipe or junction is set for automated sizing (a sizing level above cost
+    'report only)
+    Friend Function IsAutomatedSizingUsedAny() As Boolean
+        For PipeIndex As Integer = 1 To MaxPipeIndex
+            If PipeObj(PipeIndex).OptimizeFlag > optlevelEnum.optlevelCostReportOnly Then Return True
+        Next
+        For JctIndex As Integer = 1 To MaxJctIndex
+            If JctObj(JctIndex).JctOptimizationLevel > optlevelEnum.optlevelCostReportOnly Then Return True
+        Next
+        Return False
+    End Function
 
     'A warning found while solving, shown with the output once the run ends
     Friend Structure StoredWarning
