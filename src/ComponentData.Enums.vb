@@ -3,6 +3,16 @@
 
 Partial Module ComponentData
 
+    ' Base area a valve loss refers to (0 upstream pipe, 1 downstream pipe, 2 user area, 3 user diameter, 4 and 5 the pipes reduced)
+    Friend Enum BaseAreaType
+        Piping = 0
+        PipingNominal = 1
+        Analog = 2
+        DiameterAnalog = 3
+        PipingReduced = 4
+        PipingNominalReduced = 5
+    End Enum
+
     Friend Enum BulkModulusMethodENUM
         ModuliSpecified = 0
     End Enum
@@ -50,20 +60,6 @@ Partial Module ComponentData
         fluiddatasourceUserChempak = 4
         fluiddatasourceREFPROP = 5
         fluiddatasourceUserREFPROP = 6
-    End Enum
-
-    Friend Enum fluidType
-        ftypeIdealGas = 0
-        ftypeLiquidWater = 1
-        MIXTURE = 2
-        SLURRY = 3
-        stmcalcTypeBayer = 4
-        stmcalcTypeStandard = 5
-        UserMix = 6
-        SingleLiquid = 7
-        RefProp = 8
-        CoolProp = 9
-        IF97 = 10
     End Enum
 
     Friend Enum IODefinedID
@@ -167,6 +163,30 @@ Partial Module ComponentData
         TJUNCTION = 7
         TJUNCTION_STEAM = 7
         HoldingTankTJct = 2
+        RESERVOIR_JCT = 2
+        TANK_JCT = 2
+        GENPUMP_JCT = 17
+        PUMPCONTROLVALVE_JCT = 9
+        SURGETANK_JCT = 24
+        ACCUMULATOR_JCT = 110
+        INITCONDB_JCT = 111
+        RESTRICTOR_JCT = 112
+        LEAK_JCT = 113
+        VALVESERIES_JCT = 8
+        GENVALVE_JCT = 8
+        SURGEANTIC_EX_JCT = 24
+        AIRVALVE_JCT = 25
+        BRANCH_JCT = 1
+        SPECIALJCT_JCT = 114
+        CONSERVATION_JCT = 115
+        SOLID_CONDITION = 116
+        SURGETANKGROUND_JCT = 24
+        CYLINDER_JCT = 117
+        GENERIC_HVAC_EQUIP_JCT = 118
+        PCHV = 119
+        PROSV = 120
+        V_LEV = 121
+        LVREL = 122
     End Enum
 
     Friend Enum LossTypeEnum

@@ -216,12 +216,12 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum BaseAreaTypeEnum
-        baseareaDownstream = 0
-        baseareaDownstreamReduced = 1
-        baseareaUpstream = 2
-        baseareaUpstreamReduced = 3
-        baseareaUserArea = 4
-        baseareaUserDiameter = 5
+        baseareaUpstream = 0
+        baseareaDownstream = 1
+        baseareaUserArea = 2
+        baseareaUserDiameter = 3
+        baseareaUpstreamReduced = 4
+        baseareaDownstreamReduced = 5
     End Enum
 
     Friend Enum BaseJunctionType
@@ -408,7 +408,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ComplexityLevelEnum
-        ComplexityLevel_New = 0
+        ComplexityLevel_New = 100
     End Enum
 
     Friend Enum CompNameEnum
@@ -429,6 +429,10 @@ Partial Module GlobalDeclarations
         CompBoundary = 10
         reliefValveType = 11
         CompSprayHead = 12
+        angleType = 13
+        directType = 14
+        backPressureType = 15
+        spring = 16
     End Enum
 
     ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
@@ -1377,6 +1381,20 @@ Partial Module GlobalDeclarations
         GasFluid = 0
     End Enum
 
+    Friend Enum fluidType
+        ftypeIdealGas = 0
+        ftypeLiquidWater = 1
+        MIXTURE = 2
+        SLURRY = 3
+        stmcalcTypeBayer = 4
+        stmcalcTypeStandard = 5
+        UserMix = 6
+        SingleLiquid = 7
+        RefProp = 8
+        CoolProp = 9
+        IF97 = 10
+    End Enum
+
     Friend Enum FluidTypeEnum
         AFTStandard = 0
         Baker = 1
@@ -1877,18 +1895,19 @@ Partial Module GlobalDeclarations
         jctFixedFlow = 2
     End Enum
 
+    ' Junction model status; above jctstatusAdequate the junction cannot do what it is set to
     Friend Enum jctstatusEnum
-        CLOSED_ = 0
-        jctstatusAdequate = 1
-        jctstatusAlwaysControl = 2
-        jctstatusClosed = 3
-        jctstatusClosing = 4
-        jctstatusInadequate = 5
-        jctstatusOpen = 6
-        jctstatusOpening = 7
-        jctstatusRunoutPDF = 8
-        jctstatusReliefOpen = 9
-        jctstatusBlocked = 10
+        jctstatusOpen = 0
+        jctstatusAlwaysControl = 1
+        jctstatusAdequate = 2
+        jctstatusInadequate = 3
+        jctstatusClosed = 4
+        CLOSED_ = 4
+        jctstatusClosing = 5
+        jctstatusOpening = 6
+        jctstatusRunoutPDF = 7
+        jctstatusReliefOpen = 8
+        jctstatusBlocked = 9
     End Enum
 
     Friend Enum JctTransientOutputEnum
@@ -2629,10 +2648,10 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum modelStatusEnum
-        modelGasVolumeOutOfBounds = 0
-        modelPumpIsDecoupled = 1
+        modelStatusNoFlow = 1
         modelStatusFullyClosed = 2
-        modelStatusNoFlow = 3
+        modelGasVolumeOutOfBounds = 3
+        modelPumpIsDecoupled = 4
     End Enum
 
     Friend Enum modJunctionTypeEnum
@@ -2774,18 +2793,19 @@ Partial Module GlobalDeclarations
         optlevelDependentDesignCase = 3
     End Enum
 
+    ' Cost types, the ones summed per item up to optobjCostTypeOther
     Friend Enum optobjCostTypeEnum
         optobjCostTypeNone = 0
-        optobjCostTypeDowntime = 1
-        optobjCostTypeFlowVolume = 2
-        optobjCostTypeInnerSurface = 3
-        optobjCostTypeInstallation = 4
-        optobjCostTypeMaintenance = 5
-        optobjCostTypeMaterial = 6
-        optobjCostTypeOperation = 7
-        optobjCostTypeOther = 8
-        optobjCostTypePipeFluidWeight = 9
-        optobjCostTypePipeWeight = 10
+        optobjCostTypeMaterial = 1
+        optobjCostTypeInstallation = 2
+        optobjCostTypeOperation = 3
+        optobjCostTypeMaintenance = 4
+        optobjCostTypeDowntime = 5
+        optobjCostTypeOther = 6
+        optobjCostTypeFlowVolume = 7
+        optobjCostTypeInnerSurface = 8
+        optobjCostTypePipeWeight = 9
+        optobjCostTypePipeFluidWeight = 10
     End Enum
 
     Friend Enum OutParamObjType
@@ -2876,24 +2896,25 @@ Partial Module GlobalDeclarations
         Time = 0
     End Enum
 
+    ' Event parameters, grouped in the ranges Pipe_Mod.EventParameterType tests
     Friend Enum ParameterListEnum
-        ColebrookEvent = 0
-        ColebrookSecondValEvent = 1
-        DemandEvent = 2
+        PressureEvent = 0
+        PulseWavePeriodEvent = 1
+        SpeedPumpQNEvent = 2
         DiameterEvent = 3
-        DuctAspectRatioEvent = 4
-        ElasticityEvent = 5
-        HazenWillEvent = 6
-        LeakDiameterEvent = 7
-        LeakKEvent = 8
-        LossCoeffEvent = 9
-        PressureEvent = 10
-        PulseWavePeriodEvent = 11
-        RoughnessEvent = 12
-        SpeedEvent = 13
-        SpeedPumpQNEvent = 14
-        TimeDelayEvent = 15
-        VarCdEvent = 16
+        ElasticityEvent = 4
+        SpeedEvent = 5
+        RoughnessEvent = 6
+        DuctAspectRatioEvent = 7
+        VarCdEvent = 8
+        TimeDelayEvent = 9
+        DemandEvent = 10
+        LossCoeffEvent = 11
+        LeakKEvent = 12
+        LeakDiameterEvent = 13
+        ColebrookEvent = 14
+        ColebrookSecondValEvent = 15
+        HazenWillEvent = 16
     End Enum
 
     Friend Enum ParameterUnitCategoryEnum
@@ -3843,10 +3864,10 @@ Partial Module GlobalDeclarations
     Friend Enum SlurryDerateMethodEnum
         SlurryDerateMethodNone = 0
         SlurryDerateMethodHI = 1
+        Auto = 1
         SlurryDerateMethodWarman = 2
         SlurryDerateMethodUser = 3
         SlurryDerateMethod4CMHI = 4
-        Auto = 5
     End Enum
 
     Friend Enum SlurryDeratingEnum
@@ -4069,17 +4090,18 @@ Partial Module GlobalDeclarations
         sortsetUser = 1
     End Enum
 
+    ' Special condition of a junction; SPECIAL_CLOSED and above are set
     Friend Enum SpecCondEnum
+        SpecCond_UnSolved = -1
         SPECIAL_NONE = 0
-        SpecCond_UnSolved = 1
-        SPECIAL_CLOSED = 2
-        SPECIAL_IGNORE = 3
-        SPECIAL_IGNORE_TRANSIENT = 4
-        SPECIAL_INFINITE = 5
-        SPECIAL_INFINITE_PIPE = 6
-        SPECIAL_OPEN = 7
-        SPECIAL_OPEN_NEVER_CONTROL = 8
-        SPECIAL_UNDOC1 = 9
+        SPECIAL_CLOSED = 1
+        SPECIAL_OPEN = 2
+        SPECIAL_OPEN_NEVER_CONTROL = 3
+        SPECIAL_IGNORE = 4
+        SPECIAL_IGNORE_TRANSIENT = 5
+        SPECIAL_INFINITE = 6
+        SPECIAL_INFINITE_PIPE = 7
+        SPECIAL_UNDOC1 = 8
     End Enum
 
     Friend Enum SpecConditionEnum
@@ -4170,10 +4192,10 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum StartTransientEnum
-        DualCyclic = 0
-        DualSequential = 1
-        [Single] = 2
-        Time = 3
+        Time = 0
+        [Single] = 1
+        DualCyclic = 2
+        DualSequential = 3
     End Enum
 
     Friend Enum StateModelEnum
@@ -4259,8 +4281,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ThreadedSaveStatusChoicesEnum
-        FileSaveInProgress = 0
         RecoveryFileActive = 1
+        FileSaveInProgress = 2
     End Enum
 
     Friend Enum TraceTypeEnum
@@ -4359,13 +4381,14 @@ Partial Module GlobalDeclarations
         TransientDataInput_TransientCoeff = 2
     End Enum
 
+    ' Transient data modes (time data, then single and dual events); and the event order
     Friend Enum TransientEventEnum
-        CYCLIC_TRANSIENT = 0
-        FIRST_EVENT = 1
-        NEXT_EVENT = 2
+        TIME_DATA = 0
+        SINGLE_TRANSIENT = 1
+        CYCLIC_TRANSIENT = 2
         SEQUENTIAL_TRANSIENT = 3
-        SINGLE_TRANSIENT = 4
-        TIME_DATA = 5
+        FIRST_EVENT = 0
+        NEXT_EVENT = 1
     End Enum
 
     Friend Enum TransientEventInitEnum
@@ -4475,113 +4498,114 @@ Partial Module GlobalDeclarations
 
     Friend Enum TransientTypeEnum
         TransientTypeNormal = 0
-        FixedXChange = 1
-        HCL = 2
-        InertialStart = 3
-        InertialTrip = 4
-        Shutdown = 5
-        Startup = 6
-        TransientTypeDualEventCyclic = 7
-        TransientTypeSingleEvent = 8
+        TransientTypeSingleEvent = 1
+        TransientTypeDualEventCyclic = 2
+        FixedXChange = 3
+        HCL = 4
+        InertialStart = 5
+        InertialTrip = 6
+        Shutdown = 7
+        Startup = 8
     End Enum
 
+    ' Junction parameters of the transient output file (numbers as the junction code notes them; the in/out pairs 4 to 17 run mass flow, volumetric flow, static and stagnation pressure, HGL, EGL, velocity)
     Friend Enum transJctOutEnum
-        transFileSurgeLiquidHeight = 0
-        transFileTankLiquidHeight = 1
-        transJctOutAirValveGasMassTotal = 2
-        transJctOutAirValveGasVolumeTotal = 3
-        transJctOutAirValveInMassFlow = 4
-        transJctOutAirValveInVolFlow = 5
-        transJctOutAllDH = 6
-        transJctOutAllDPFriction = 7
-        transJctOutAllDPTotal = 8
-        transJctOutAllEGLIn = 9
-        transJctOutAllEGLOut = 10
-        transJctOutAllHGLIn = 11
-        transJctOutAllHGLOut = 12
-        transJctOutAllMdotIn = 13
-        transJctOutAllMdotOut = 14
-        transJctOutAllPStagIn = 15
-        transJctOutAllPStagOut = 16
-        transJctOutAllPStaticIn = 17
-        transJctOutAllPStaticOut = 18
-        transJctOutAllVelocityIn = 19
-        transJctOutAllVelocityOut = 20
-        transJctOutAllVolFlowIn = 21
-        transJctOutAllVolFlowOut = 22
-        transJctOutBranchOutMassFlow = 23
-        transJctOutBranchOutMassFlowIntegrated = 24
-        transJctOutBranchOutVolFlow = 25
-        transJctOutBranchOutVolFlowIntegrated = 26
-        transJctOutCheckValveCv = 27
-        transJctOutCheckValveK = 28
-        transJctOutCheckValveKv_Metric = 29
-        transJctOutControlValveCv = 30
-        transJctOutControlValveK = 31
-        transJctOutControlValveKv_Metric = 32
-        transJctOutControlValvePctOpen = 33
-        transJctOutEGLOut = 34
-        transJctOutGasAccumInMassFlow = 35
-        transJctOutGasAccumInVolFlow = 36
-        transJctOutGasAccumLiqHeight = 37
-        transJctOutGasAccumLiqVol = 38
-        transJctOutGasAccumPctGasVolToMaxVol = 39
-        transJctOutGasAccumPctGasVolToMinVol = 40
-        transJctOutGasAccumPctGasVolToTotalTank = 41
-        transJctOutGasAccumPressure = 42
-        transjctoutJctpress = 43
-        transjctoutJctsum = 44
-        transJctOutLiqAccumVolume = 45
-        transJctOutMassFlowIn = 46
-        transJctOutPStagOut = 47
-        transJctOutPStaticIn = 48
-        transJctOutPump4QAngle = 49
-        transjctoutPumpBEP = 50
-        transJctOutPumpDH = 51
-        transJctOutPumpDPFriction = 52
-        transJctOutPumpDPTotal = 53
-        transJctOutPumpPower = 54
-        transJctOutPumpRPMSpeed = 55
-        transJctOutPumpSpeed = 56
-        transJctOutPumpTorqueHydraulic = 57
-        transJctOutPumpTorqueMotor = 58
-        transJctOutReliefValveCv = 59
-        transJctOutReliefValveK = 60
-        transJctOutReliefValveKv_Metric = 61
-        transJctOutReliefValveOutMassFlow = 62
-        transJctOutReliefValveOutMassFlowIntegrated = 63
-        transJctOutReliefValveOutVolFlow = 64
-        transJctOutReliefValveOutVolFlowIntegrated = 65
-        transJctOutSprayOutMassFlow = 66
-        transJctOutSprayOutMassFlowIntegrated = 67
-        transJctOutSprayOutVolFlow = 68
-        transJctOutSprayOutVolFlowIntegrated = 69
-        transJctOutSurgeTankInMassFlow = 70
-        transJctOutSurgeTankInMassFlowIntegrated = 71
-        transJctOutSurgeTankInVolFlow = 72
-        transJctOutSurgeTankInVolFlowIntegrated = 73
-        transJctOutSurgeTankLiquidHeight = 74
-        transJctOutSurgeTankSurfElev = 75
-        transJctOutTankInMassFlow = 76
-        transJctOutTankInMassFlowIntegrated = 77
-        transJctOutTankInVolFlow = 78
-        transJctOutTankInVolFlowIntegrated = 79
-        transJctOutTankLiquidHeight = 80
-        transJctOutTankSurfElev = 81
-        transJctOutTurbineGateOpenPct = 82
-        transJctOutTurbineSpeed = 83
-        transJctOutValveCv = 84
-        transJctOutValveK = 85
-        transJctOutValveKv_Metric = 86
-        transJctOutValvePctOpen = 87
-        transJctOutWeirDownGradeline = 88
-        transJctOutWeirDownLiquidHeight = 89
-        transJctOutWeirMassFlow = 90
-        transJctOutWeirMassFlowIntegrated = 91
-        transJctOutWeirUpGradeline = 92
-        transJctOutWeirUpLiquidHeight = 93
-        transJctOutWeirVolFlow = 94
+        transJctOutAllDPTotal = 1
+        transJctOutAllDPFriction = 2
+        transJctOutAllDH = 3
+        transJctOutAllMdotIn = 4
+        transJctOutAllMdotOut = 5
+        transJctOutAllVolFlowIn = 6
+        transJctOutAllVolFlowOut = 7
+        transJctOutAllPStaticIn = 8
+        transJctOutAllPStaticOut = 9
+        transJctOutAllPStagIn = 10
+        transJctOutAllPStagOut = 11
+        transJctOutAllHGLIn = 12
+        transJctOutAllHGLOut = 13
+        transJctOutAllEGLIn = 14
+        transJctOutAllEGLOut = 15
+        transJctOutAllVelocityIn = 16
+        transJctOutAllVelocityOut = 17
+        transJctOutWeirUpLiquidHeight = 36
+        transJctOutWeirDownLiquidHeight = 37
+        transJctOutReliefValveOutMassFlow = 38
+        transJctOutReliefValveOutVolFlow = 39
+        transJctOutWeirMassFlow = 40
+        transJctOutWeirVolFlow = 41
+        transJctOutLiqAccumVolume = 42
+        transJctOutTurbineSpeed = 43
+        transJctOutTurbineGateOpenPct = 44
+        transJctOutTankSurfElev = 45
+        transJctOutPumpSpeed = 46
+        transJctOutPumpDPTotal = 47
+        transJctOutPumpDH = 48
+        transJctOutValveCv = 49
+        transJctOutControlValveCv = 50
+        transJctOutCheckValveCv = 51
+        transJctOutReliefValveCv = 52
+        transJctOutValveK = 53
+        transJctOutControlValveK = 54
+        transJctOutCheckValveK = 55
+        transJctOutReliefValveK = 56
+        transJctOutValvePctOpen = 57
+        transJctOutControlValvePctOpen = 58
+        transJctOutTankLiquidHeight = 66
+        transJctOutTankInMassFlow = 72
+        transJctOutTankInVolFlow = 73
+        transJctOutReliefValveOutMassFlowIntegrated = 92
+        transJctOutReliefValveOutVolFlowIntegrated = 93
+        transJctOutWeirMassFlowIntegrated = 94
         transJctOutWeirVolFlowIntegrated = 95
+        transJctOutTankInMassFlowIntegrated = 96
+        transJctOutTankInVolFlowIntegrated = 97
+        transJctOutValveKv_Metric = 132
+        transJctOutControlValveKv_Metric = 133
+        transJctOutCheckValveKv_Metric = 134
+        transJctOutReliefValveKv_Metric = 135
+        transJctOutWeirUpGradeline = 155
+        transJctOutWeirDownGradeline = 156
+        transJctOutMassFlowIn = 4
+        transJctOutPStaticIn = 8
+        transJctOutPStagOut = 11
+        transJctOutEGLOut = 15
+        transJctOutPumpDPFriction = 200
+        transjctoutJctpress = 201
+        transjctoutJctsum = 202
+        transjctoutPumpBEP = 203
+        transFileTankLiquidHeight = 204
+        transFileSurgeLiquidHeight = 205
+        transJctOutAirValveGasVolumeTotal = 206
+        transJctOutPumpTorqueMotor = 207
+        transJctOutPumpTorqueHydraulic = 208
+        transJctOutPumpPower = 209
+        transJctOutPumpRPMSpeed = 210
+        transJctOutGasAccumInMassFlow = 211
+        transJctOutGasAccumInVolFlow = 212
+        transJctOutSurgeTankLiquidHeight = 213
+        transJctOutSurgeTankSurfElev = 214
+        transJctOutGasAccumPressure = 215
+        transJctOutAirValveGasMassTotal = 216
+        transJctOutGasAccumLiqHeight = 217
+        transJctOutPump4QAngle = 218
+        transJctOutSprayOutVolFlow = 219
+        transJctOutSurgeTankInVolFlow = 220
+        transJctOutAirValveInVolFlow = 221
+        transJctOutBranchOutVolFlow = 222
+        transJctOutSprayOutMassFlowIntegrated = 223
+        transJctOutSurgeTankInMassFlowIntegrated = 224
+        transJctOutBranchOutMassFlowIntegrated = 225
+        transJctOutSprayOutVolFlowIntegrated = 226
+        transJctOutSurgeTankInVolFlowIntegrated = 227
+        transJctOutBranchOutVolFlowIntegrated = 228
+        transJctOutGasAccumLiqVol = 229
+        transJctOutGasAccumPctGasVolToTotalTank = 230
+        transJctOutGasAccumPctGasVolToMaxVol = 231
+        transJctOutGasAccumPctGasVolToMinVol = 232
+        transJctOutSprayOutMassFlow = 233
+        transJctOutSurgeTankInMassFlow = 234
+        transJctOutAirValveInMassFlow = 235
+        transJctOutBranchOutMassFlow = 236
     End Enum
 
     Friend Enum TransObjTypeEnum

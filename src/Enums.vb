@@ -1,0 +1,57 @@
+' Keys of the pump junction's parameter lists (Pump.11), in the order the lists hold them.
+
+Namespace Enums
+
+    Friend Enum Pump
+        SPECIAL_CONDITION_KEY = 0
+        PUMP_CATEGORY_KEY = 1
+        PUMP_TYPE_KEY = 2
+        PUMP_INTERSTAGE_BLEED_KEY = 3
+        FLOW_RATE_KEY = 4
+        PERIODIC_FLOWS_KEY = 5
+        CURRENT_CONFIG_KEY = 6
+        CURVEFIT_PARMS_KEY = 7
+        PUMP_CURVE_CONSTANTS_KEY = 8
+        NPSH_CURVE_CONSTANTS_KEY = 9
+        POWER_CURVE_CONSTANTS_KEY = 10
+        NPSH_AFFINITY_EXP_KEY = 11
+        REFERENCE_DENSITY_KEY = 12
+        REFERENCE_CONDITIONS_KEY = 13
+        RUNOUT_FLOW_KEY = 14
+        SPEED_KEY = 15
+        PUMP_CONTROL_SETTING_KEY = 16
+        PUMP_CONTROL_TYPE_KEY = 17
+        VISCOSITY_CORRECTION_KEY = 18
+        NUMBER_OF_PUMPS_KEY = 19
+        IMPELLER_RATIO_KEY = 20
+        CHECK_VALVE_DATA_KEY = 21
+        SUBMERGED_PUMP_DATA_KEY = 22
+        PD_PUMP_INERTIAL_HEAD_KEY = 23
+        BACKWARDS_ROTATION_KEY = 24
+        TRANSIENT_TYPE_KEY = 25
+        PUMP_ROTATING_INERTIA_KEY = 26
+        PUMP_RATED_SPEED_KEY = 27
+        PUMP_CURVE_USED_KEY = 28
+        PUMP_FOUR_Q_TABLE_KEY = 29
+        PUMP_FOUR_Q_POINT_KEY = 30
+        NPSH_REF_ELEV_KEY = 31
+        USER_CH_KEY = 32
+        USER_CQ_KEY = 33
+        USER_CE_KEY = 34
+        FIRST_EVENT_NUM_KEY = 35
+        SECOND_EVENT_NUM_KEY = 36
+        ABSOLUTE_DATA_KEY = 37
+        SPECIAL_CONST_KEY = 38
+        MULTI_EVENT_NUM_KEY = 39
+        EVENT_START_TIME_KEY = 40
+        EVENT1_KEY = 41
+        EVENT2_KEY = 42
+        SIZING_LEVEL_KEY = 43
+        DESIGN_REQ_CODE_KEY = 44
+        MINIMUM_SPEED_KEY = 45
+        PIPING_GROUP_KEY = 46
+        POR_SETTINGS_KEY = 47
+        AOR_SETTINGS_KEY = 48
+    End Enum
+
+End Namespace
