@@ -467,6 +467,7 @@ Partial Module ComponentData
         chngerrScenarioNotFound = 9
         chngerrScenarioNotUnique = 10
         chngerrJctTypeInvalid = 11
+        chngerrErrorInRoutine = 12
     End Enum
 
 End Module

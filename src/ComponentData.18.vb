@@ -161,6 +161,9 @@ Partial Module ComponentData
         paramGroupForces
         paramGroupPipeSpecial
         paramGroupJctSpecial
+        paramGroupHT = paramGroupPipeHT
+        OutParmGroupCostValue = 23
+        OutParmGroupFracLiquid = 24
 
     End Enum
 
@@ -278,6 +281,26 @@ Partial Module ComponentData
         ''' it.
         ''' </summary>
         objtypeLast = 58
+        'Junction kinds of the other programs' data, and the projection report
+        objtypePump = 60
+        objtypeJctPump = 61
+        objtypeVariPump = 62
+        objtypeValve = 63
+        objtypeCheckValve = 64
+        objtypeFlowCntl = 65
+        objtypePressReducing = 66
+        objtypePreRelief = 67
+        objtypeReliefValve = 68
+        objtypeHeatExchanger = 69
+        objtypeSurgeTank = 70
+        ObjTypeTank = 71
+        objtypeTank_Pressurized = 72
+        ObjTypeFCV = 73
+        objtypeCV_Spear_Manual = 74
+        objtypeCV_Spear_Auto = 75
+        objtypeCV_Needle = 76
+        objtypeCV_ControlPack = 77
+        objtypeProjectionReport = 78
 
 
     End Enum
@@ -305,6 +328,7 @@ Partial Module ComponentData
     Friend Enum PFAPulseSourceEnum
         PFAPulseSourcePDPump
         PFAPulseSourceOther
+        PFAtodevice
 
     End Enum
 
