@@ -1282,10 +1282,6 @@ Partial Module GlobalDeclarations
         Mass = 1
     End Enum
 
-    Friend Enum FlowType
-        VolumeFlow = 0
-    End Enum
-
     Friend Enum FlowType_ENUM
         Volume = 0
     End Enum

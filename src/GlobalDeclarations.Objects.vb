@@ -7,7 +7,8 @@ Partial Module GlobalDeclarations
     'Junctions of one type, indexed by their JctTypeIndex
     Friend JctPump(), JctTank(), JctControlValve(), JctTeeWye(), JctPressureKnown() As JunctionCommon
     Friend TransOutFile As New TransientOutputFile
-    Friend PathObj() As FilePathObj
+    'Search paths of the program's files, indexed 0 to 18
+    Friend PathObj(18) As FilePathObj
     Friend StoredWarnings() As StoredWarning
     'Checkpoint the transient run continues from
     Friend Checkpoint As Global.CodeBase.Checkpoint
