@@ -5,7 +5,12 @@ Partial Module GlobalDeclarations
     Friend PipeObj() As Pipe_Cls
     Friend JctObj() As JunctionCommon
     'Junctions of one type, indexed by their JctTypeIndex
-    Friend JctPump(), JctTank(), JctControlValve(), JctTeeWye(), JctPressureKnown() As JunctionCommon
+    Friend JcAirtValve(), JctAreaChange(), JctBranch(), JctCheckValve(), JctControlValve(), JctDeadEnd(), JctElbow(),
+        JctFlowKnown(), JctGasAccumulator(), JctGenComp(), JctLiquidAccumulator(), JctOrifice(), JctPressureKnown(), JctPump(),
+        JctReliefValve(), JctScreen(), JctSpray(), JctSurgeTank(), JctTank(), JctTeeWye(), JctThreeWayValve(), JctTurbine(),
+        JctValve(), JctVenturi(), JctVolBal(), JctWeir() As JunctionCommon
+    'A junction holding every junction type's data, for type defaults and lists
+    Friend AllJctTypeObj As New JunctionCommon
     Friend TransOutFile As New TransientOutputFile
     'Search paths of the program's files, indexed 0 to 18
     Friend PathObj(18) As FilePathObj

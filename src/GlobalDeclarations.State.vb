@@ -6,11 +6,17 @@ Partial Module GlobalDeclarations
     Friend EXE_Mode As Boolean = Not Debugger.IsAttached
     'Licence state: 0 = full licence, 1 to 4 = the demo levels (4 = read-only)
     Friend DemoType As Integer
-    Friend ViewerVersion As Boolean
+    Friend ViewerVersion, AcademicVersion As Boolean
     Friend ComplexityLevel As Integer
-    Friend AppName As String = ""
-    Friend AFTAppName As String = ""
-    Friend RENVEVIAAppName As String = ""
+    Friend Const DT_NO_DEMO As Integer = 0, CL_NONE As Integer = 0
+    Friend AppName As String = "", AppNameVer As String = "", AppVersion As String = "", AppRD As String = ""
+    Friend AFTAppName As String = "", AFTAppNameVer As String = ""
+    Friend ChempakVersionRequired As String = ""
+    Friend ReadOnly Property RENVEVIAAppName As String
+        Get
+            Return AFTAppName
+        End Get
+    End Property
     Friend INI_FileName As String = ""
     Friend GeneralDebugFlag As gendebugEnum = gendebugEnum.gendebugNone
     Friend DecimalSymbol As String = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
@@ -40,6 +46,17 @@ Partial Module GlobalDeclarations
     Friend OriginalFileAppNum As appNumbers = appNumbers.appNumberCurrent
     Friend OriginalFileVersion As Single
     Friend CheckpointIsActive As Boolean
+    Friend CheckpointStopTimeSeconds As Single
+    Friend PipesSupportPartiallyFull As Boolean
+    Friend UserMinFlowSplit As Single = -1
+    Friend OutputFilePathName As String = "", OutputPDFFilePathName As String = ""
+    Friend PrevAppVersion As String = ""
+    Friend GeneralDebugValue As Single
+    'Run time estimate: measured time per computation (1 to NumberofTimePerComputation, from
+    'the INI file) and the counts of the run being estimated
+    Friend NumberofTimePerComputation As Integer
+    Friend TimePerComputation() As Single
+    Friend TotalComputations, TotalDiskWrites As Double
     Friend TVSimpleType As Integer
     Friend WriteOutputForceSetNum As Integer = -1
     Friend WriteForceCalcDetails As Integer
@@ -49,6 +66,20 @@ Partial Module GlobalDeclarations
     Friend SolverTimeElapsed As New Stopwatch
     Friend FlashColor As Color = Color.Yellow
     Friend TabIcons As New ImageList
+#End Region
+
+#Region "Recent files and fluids (INI file)"
+    'Most recent model files, 1 to 4
+    Friend LastFile(4) As String
+    Friend NumRecentFluids As Integer
+    Friend RecentFluidList() As RecentFluid
+
+    Friend Structure RecentFluid
+        Friend Name, FluidString, PressureUnits, TemperatureUnits As String
+        Friend FluidDBType, IsMixture, MassMoleFlag, Phase, Accuracy, ModelHT As Integer
+        Friend Pressure, Temperature As Single
+        Friend FluidIR As Long
+    End Structure
 #End Region
 
 #Region "Automatic valve variation (batch runs)"
