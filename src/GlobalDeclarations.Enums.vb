@@ -2468,13 +2468,13 @@ Partial Module GlobalDeclarations
 
     Friend Enum MaxMinEnum
         MaxFlag = 0
-        MaxForceFlag = 1
-        MaxMinAverage = 2
-        MaxOverTime = 3
+        MinFlag = 1
+        MaxOverTime = 2
+        MinOverTime = 3
         maxWHValue = 4
-        MinFlag = 5
-        MinOverTime = 6
-        minWHValue = 7
+        minWHValue = 5
+        MaxMinAverage = 6
+        MaxForceFlag = 7
     End Enum
 
     Friend Enum MenuAreaEnum
@@ -3799,12 +3799,12 @@ Partial Module GlobalDeclarations
 
     Friend Enum sepTypeEnum
         SepTypeNone = 0
+        SepTypeComma = 1
         cComma = 1
-        General = 2
-        septypeAny = 3
-        septypeColon = 4
-        SepTypeComma = 5
-        sepTypeTab = 6
+        septypeColon = 2
+        sepTypeTab = 3
+        septypeAny = 4
+        General = 5
     End Enum
 
     Friend Enum ShowButtonsEnum
@@ -3890,10 +3890,10 @@ Partial Module GlobalDeclarations
 
     Friend Enum slurrymodeEnum
         slurrymodeNone = 0
-        slurrymodeAlcoa = 1
+        slurryModeOFF = 0
+        slurrymodeSettling = 1
         slurrymodeJalbelia = 2
-        slurryModeOFF = 3
-        slurrymodeSettling = 4
+        slurrymodeAlcoa = 3
     End Enum
 
     Friend Enum slurrymodulesAccessEnum
