@@ -239,27 +239,32 @@ Partial Module ComponentData
         WellHead = 1
     End Enum
 
+    ' Fluid property variation as SystemData.VariableProperties keeps it (0 constant, 1 variable, 2 and 3 with heat transfer); from 101 on the junction list keys
     Friend Enum PropertiesEnum
-        jctCostSizeLibrary = 0
-        jctOptFlag = 1
-        jctSpecialCondition = 2
-        jctturbinelistAbsoluteTime = 3
-        jctturbinelistFirstEvent = 4
-        jctturbinelistFirstTransientData = 5
-        jctturbinelistFourQuadData = 6
-        jctturbinelistInitialOpenPct = 7
-        jctturbinelistInitialSpeed = 8
-        jctturbinelistPctValues = 9
-        jctturbinelistRatedFlow = 10
-        jctturbinelistRatedHead = 11
-        jctturbinelistRatedSpeed = 12
-        jctturbinelistRatedTorque = 13
-        jctturbinelistRepeatTransient = 14
-        jctturbinelistRotatingInertia = 15
-        jctturbinelistSecondEvent = 16
-        jctturbinelistSecondTransientData = 17
-        jctturbinelistTransientSpecialCondition = 18
-        PropertiesConstant = 19
+        PropertiesConstant = 0
+        propertiesFIXED = 0
+        propertiesVARIABLE = 1
+        propertiesHEATTRANSFER = 2
+        propertiesHEATTRANSFER_MULTIFLUID = 3
+        jctSpecialCondition = 101
+        jctturbinelistFirstEvent = 102
+        jctturbinelistSecondEvent = 103
+        jctOptFlag = 104
+        jctturbinelistRatedHead = 105
+        jctturbinelistRatedFlow = 106
+        jctturbinelistRatedTorque = 107
+        jctturbinelistRatedSpeed = 108
+        jctturbinelistRotatingInertia = 109
+        jctturbinelistInitialSpeed = 110
+        jctturbinelistInitialOpenPct = 111
+        jctturbinelistFourQuadData = 112
+        jctturbinelistFirstTransientData = 113
+        jctturbinelistSecondTransientData = 114
+        jctturbinelistPctValues = 115
+        jctturbinelistTransientSpecialCondition = 116
+        jctturbinelistRepeatTransient = 117
+        jctturbinelistAbsoluteTime = 118
+        jctCostSizeLibrary = 119
     End Enum
 
     Friend Enum PropertyTypeEnum

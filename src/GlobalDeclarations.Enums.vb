@@ -1470,9 +1470,9 @@ Partial Module GlobalDeclarations
 
     Friend Enum fluidVariablePropertiesEnum
         fluidVariablePropertiesConstant = 0
-        fluidVariablePropertiesHeatTransfer = 1
-        fluidVariablePropertiesHeatTransferMultiFluid = 2
-        fluidVariablePropertiesVariable = 3
+        fluidVariablePropertiesVariable = 1
+        fluidVariablePropertiesHeatTransfer = 2
+        fluidVariablePropertiesHeatTransferMultiFluid = 3
     End Enum
 
     Friend Enum flwTypeEnum

@@ -89,7 +89,7 @@ Module SolverTransientCommon
                 If .JctType = ComponentData.CompTypes.iCompType_AirValve Then
                     ' This junction needs transient temperature data if temperature data is entered for this project.  Not needed for ideal gases.
                     ' 10/10/2010 Modify so that temperature values are not shared for liquid, steam and air-water project types.
-                    If ComponentData.SystemData.VariableProperties > 0 Or ComponentData.SystemData.ProjectFluid(1).FluidType = ComponentData.FluidType.ftypeIdealGas Or Not Units_Mod.IsUnitsInFamily(UnitConstants.UnitFamilies.Temperature, ComponentData.SystemData.TemperatureUnits) Then
+                    If ComponentData.SystemData.VariableProperties > 0 Or ComponentData.SystemData.ProjectFluid(1).FluidType = GlobalDeclarations.fluidType.ftypeIdealGas Or Not Units_Mod.IsUnitsInFamily(UnitConstants.UnitFamilies.Temperature, ComponentData.SystemData.TemperatureUnits) Then
                         ' SteadyTransientConsistent fills msg. It is printed above the heading
                         ' only for the first failing air valve.
                         If Not .JAirValve.SteadyTransientConsistent(GlobalDeclarations.JctObj(j), msg) Then
@@ -461,7 +461,7 @@ Module SolverTransientCommon
                                 ' always replaced by special flag 3, overriding anything read or
                                 ' converted above.
                                 If CurItemIndex = transFilePipeEnum.transFilePipeVisc Or CurItemIndex = transFilePipeEnum.transFilePipeVaporVolumeBubble Then
-                                    If ComponentData.SystemData.ProjectFluid(1).FluidType = ComponentData.FluidType.ftypeLiquidWater Then
+                                    If ComponentData.SystemData.ProjectFluid(1).FluidType = GlobalDeclarations.fluidType.ftypeLiquidWater Then
                                         CurSectionValues(RowCount) = Common_Mod.GetSpecialOutputFlags(3, False)
                                     End If
                                 End If

@@ -31,11 +31,11 @@ Partial Module SolverTransient_Mod
             Dim thisJunction As JunctionCommon = JctObj(jct)
             Dim isMultiBranch As Boolean = False
             Select Case thisJunction.JctType
-                Case GlobalDeclarations.junctionType.Branch
+                Case ComponentData.JunctionType.Branch
                     If JctObj(jct).JBranch.ResistanceDataExists Then
                         isMultiBranch = True
                     End If
-                Case GlobalDeclarations.junctionType.TeeWye
+                Case ComponentData.JunctionType.TeeWye
                     If JctObj(jct).JTeeWye.ResistanceDataExists Then
                         isMultiBranch = True
                     End If

@@ -483,7 +483,7 @@ Partial Friend Class SurgeTank_Form
         If CurrentJctIndex > 0 Or JctObj(0) Is Nothing Then
             JctObj(0) = Nothing
             JctObj(0) = New JunctionCommon
-            JctObj(0).InitializeJctType(ComponentData.JctTypeEnum.jctTypeSurgeTank)
+            JctObj(0).InitializeJctType(GlobalDeclarations.JctTypeEnum.jctTypeSurgeTank)
         End If
 
         ' Pending edits on the form are moved into FormJctObj first, so any fields the copy does

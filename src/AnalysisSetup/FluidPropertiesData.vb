@@ -71,10 +71,10 @@ Friend Class FluidPropertiesData
                         Case ComponentData.fluiddatasourceEnum.fluiddatasourceREFPROP, ComponentData.fluiddatasourceEnum.fluiddatasourceUserREFPROP
                             If LocalFluidData.FractionUnitsType <> .LocalFluidData.FractionUnitsType Then Return False
                     End Select
-                    If LocalFluidData.DatabaseSource = GlobalDeclarations.fluiddatasourceEnum.fluiddatasourceCHEMPAK Or _
-                       LocalFluidData.DatabaseSource = GlobalDeclarations.fluiddatasourceEnum.fluiddatasourceUserChempak Or _
-                       LocalFluidData.DatabaseSource = GlobalDeclarations.fluiddatasourceEnum.fluiddatasourceREFPROP Or _
-                       LocalFluidData.DatabaseSource = GlobalDeclarations.fluiddatasourceEnum.fluiddatasourceUserREFPROP Then
+                    If LocalFluidData.DatabaseSource = ComponentData.fluiddatasourceEnum.fluiddatasourceCHEMPAK Or _
+                       LocalFluidData.DatabaseSource = ComponentData.fluiddatasourceEnum.fluiddatasourceUserChempak Or _
+                       LocalFluidData.DatabaseSource = ComponentData.fluiddatasourceEnum.fluiddatasourceREFPROP Or _
+                       LocalFluidData.DatabaseSource = ComponentData.fluiddatasourceEnum.fluiddatasourceUserREFPROP Then
                         For jj As Integer = 1 To LocalFluidData.NumberOfProjectFluids
                             ' Mixture sizes are compared before the inner loop so CPMixture(kk)
                             ' stays in range on both sides.
@@ -262,7 +262,7 @@ Friend Class FluidPropertiesData
             Case Section.MultipleFluids
                 ' FIXED properties are the default. Any other choice counts as a user-defined
                 ' option.
-                If Me.LocalFluidData.VariableProperties = GlobalDeclarations.propertiesEnum.propertiesFIXED Then Return Status.OptionalDefault Else Return Status.OptionalUserDefined
+                If Me.LocalFluidData.VariableProperties = ComponentData.PropertiesEnum.propertiesFIXED Then Return Status.OptionalDefault Else Return Status.OptionalUserDefined
             Case Section.LaminarNonNewtonianCorrections
                 Return CorrectionsStatus()
             Case Section.SSL_SlurryModel
@@ -325,7 +325,7 @@ Friend Class FluidPropertiesData
             End If
             ' In settling slurry mode, a mixture fluid is not accepted.
             If SlurryMode() = slurrymodeEnum.slurrymodeSettling Then
-                If LocalFluidData.ProjectFluid(1).FluidType = Fluid_Mod.FluidTypeEnum.FLUID_MIXTURE Then Return Status.Undefined
+                If LocalFluidData.ProjectFluid(1).FluidType = GlobalDeclarations.FluidTypeEnum.FLUID_MIXTURE Then Return Status.Undefined
             End If
             ' Bulk modulus is required only for transient water hammer runs, and it must be
             ' positive with known units.
@@ -381,7 +381,7 @@ Friend Class FluidPropertiesData
         Return Status.OptionalUserDefined
     End Function
     Private Function HeatTransferStatus() As Status
-        If Me.LocalFluidData.VariableProperties = GlobalDeclarations.propertiesEnum.propertiesFIXED Then Return Status.OptionalDefault Else Return Status.OptionalUserDefined
+        If Me.LocalFluidData.VariableProperties = ComponentData.PropertiesEnum.propertiesFIXED Then Return Status.OptionalDefault Else Return Status.OptionalUserDefined
     End Function
     Private Function CorrectionsStatus() As Status
         Dim DefaultSysData As New SystemProperties
@@ -606,7 +606,7 @@ Friend Class FluidPropertiesData
                 If ii <> 1 Then t &= vbNewLine
                 ' Under SSL with the default data source, the fluid name "User Specified" is shown
                 ' as "Unspecified".
-                If (SSLEnabled) AndAlso (LocalFluidData.DatabaseSource = GlobalDeclarations.fluiddatasourceEnum.fluiddatasourceDefault) AndAlso (LocalFluidData.ProjectFluid(ii).FluidName = "User Specified") Then
+                If (SSLEnabled) AndAlso (LocalFluidData.DatabaseSource = ComponentData.fluiddatasourceEnum.fluiddatasourceDefault) AndAlso (LocalFluidData.ProjectFluid(ii).FluidName = "User Specified") Then
                     t &= "Unspecified"
                 Else
                     t &= LocalFluidData.ProjectFluid(ii).FluidName
@@ -703,15 +703,15 @@ Friend Class FluidPropertiesData
     End Function
     Private Function HeatTransferModelString() As String
         Select Case LocalFluidData.VariableProperties
-            Case GlobalDeclarations.propertiesEnum.propertiesFIXED
+            Case ComponentData.PropertiesEnum.propertiesFIXED
                 Return "Constant"
-            Case GlobalDeclarations.propertiesEnum.propertiesVARIABLE
+            Case ComponentData.PropertiesEnum.propertiesVARIABLE
                 ' The constant-density note is added to Variable and to single-fluid heat
                 ' transfer, but never to the multiple-fluid case.
                 Return "Variable" & CStr(If(LocalFluidData.ConstantDensity <> 0, " (Constant Density)", ""))
-            Case GlobalDeclarations.propertiesEnum.propertiesHEATTRANSFER
+            Case ComponentData.PropertiesEnum.propertiesHEATTRANSFER
                 Return "Heat Transfer With Energy Balance (Single Fluid)" & CStr(If(LocalFluidData.ConstantDensity <> 0, " (Constant Density)", ""))
-            Case GlobalDeclarations.propertiesEnum.propertiesHEATTRANSFER_MULTIFLUID
+            Case ComponentData.PropertiesEnum.propertiesHEATTRANSFER_MULTIFLUID
                 Return "Heat Transfer With Energy Balance (Multiple Fluids)"
         End Select
     End Function
