@@ -434,7 +434,7 @@ Partial Module ComponentData
                                 ' inside, so it is not shown when they are off.
                                 If .ApplyApparentViscosity Then
                                     slurryText &= "Apparent Slurry Properties Enabled" & vbCrLf
-                                    If .ApparentViscosityModel = Fluid_Mod.WaspViscType.ConstantUserSpecified Then
+                                    If .ApparentViscosityModel = CType(-1, Fluid_Mod.WaspViscType) Then
                                         slurryText &= "Apparent Viscosity Model = Constant User Specified" & vbCrLf
                                         ' A user viscosity value is shown only for the constant
                                         ' model; zero or negative reads Undefined.

@@ -238,6 +238,13 @@ Partial Module ComponentData
     ''' iteration limits and balance switches.
     ''' </summary>
     Structure SolutionInfo
+        'Tolerance kind of FlowType, PressureType and the other tolerance types
+        Enum variableEnum
+            Fixed = 0
+            Relative = 1
+            FixedAND = 2
+            Imported = 3
+        End Enum
         Public PressureType As Integer
         Public AbsPressureType As Integer
         Public AbsPressure As Single
