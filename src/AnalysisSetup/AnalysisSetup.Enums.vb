@@ -92,19 +92,20 @@ Namespace AnalysisSetup
         Staggered = 1
     End Enum
 
+    ' Status of an Analysis Setup section (20 on); the Database_ members are the fluid source numbers the fluid windows give (GetFluidTypeFromForm)
     Friend Enum Status
-        Undefined = 0
-        Defined = 1
-        OptionalDefault = 2
-        OptionalUserDefined = 3
-        Blocked = 4
-        Database_Unspecified = 5
-        Database_AFTStandard = 6
-        Database_ASMESteam = 7
-        Database_Chempak = 8
-        Database_RefProp = 9
-        Database_Solid = 10
-        Settling_Slurry = 11
+        Undefined = 20
+        Defined = 21
+        OptionalDefault = 22
+        OptionalUserDefined = 23
+        Blocked = 24
+        Database_Unspecified = 0
+        Database_AFTStandard = 1
+        Database_Chempak = 2
+        Database_ASMESteam = 4
+        Database_RefProp = 6
+        Database_Solid = 8
+        Settling_Slurry = 9
     End Enum
 
 End Namespace
