@@ -1167,19 +1167,21 @@ Partial Module GlobalDeclarations
         Design = 0
     End Enum
 
+    ' Unit family indexes, as GetCustomDisplayUnit and SolverUnits number them
     Friend Enum eUnitsType
-        Flow = 0
-        VelocityPipe = 1
+        Flow = 5
+        VelocityPipe = 3
     End Enum
 
+    ' Unit family indexes, as GetCustomDisplayUnit and SolverUnits number them
     Friend Enum eUnitType
-        utArea = 0
-        utDeltaPressure = 1
-        utGageOrPressure = 2
-        utLength = 3
+        utArea = 1
+        utDeltaPressure = 11
+        utGageOrPressure = 6
+        utLength = 0
         utMassFlow = 4
         utVolumeFlow = 5
-        utXSectDimension = 6
+        utXSectDimension = 10
     End Enum
 
     Friend Enum eValveType
@@ -4695,11 +4697,12 @@ Partial Module GlobalDeclarations
         pcBulkModulus = 106
     End Enum
 
+    ' Unit family indexes, as GetCustomDisplayUnit and SolverUnits number them
     Friend Enum UnitsEnum
-        UnitsPercent = 0
-        UnitsPlasticViscosity = 1
-        UnitsTemperature = 2
-        ut_Time = 3
+        UnitsPercent = 22
+        UnitsPlasticViscosity = 19
+        UnitsTemperature = 7
+        ut_Time = 24
     End Enum
 
     Friend Enum UnitsOfMeasureCodeEnum
@@ -4736,60 +4739,62 @@ Partial Module GlobalDeclarations
         PressureFamily = 0
     End Enum
 
+    ' Unit family indexes, as GetCustomDisplayUnit and SolverUnits number them
     Friend Enum UnitTypeEnum
-        unitsAngle = 0
+        unitsAngle = 110
         unitsArea = 1
-        unitsCurrency = 2
-        unitsCustomDistanceUnits = 3
-        UnitsD = 4
-        unitsDensity = 5
-        unitsDiameter = 6
-        unitsEnergy = 7
-        unitsFORCE = 8
-        unitsFraction = 9
-        unitsHead = 10
-        unitsHeadLossPerLength = 11
-        unitsHeatFlux = 12
-        unitsHeatRate = 13
-        unitsHeatTransferCoef = 14
-        UnitsK = 15
-        unitsMass = 16
-        unitsMassFlow = 17
-        unitsMassFlUnitsAccumulate = 18
-        unitsPower = 19
-        unitsPressure = 20
-        unitsPressureAbs = 21
-        unitsPressureLoss = 22
-        unitsPressureLossPerLength = 23
-        unitsResistance = 24
-        unitsSoundPowerLevel = 25
-        unitsSpecificEnergyConsumption = 26
-        unitsSpecificVolume = 27
-        unitsTemperature = 28
-        unitsTime = 29
-        unitsTorque = 30
-        unitsVelocity = 31
-        unitsViscositydyn = 32
-        unitsVolume = 33
-        unitsVolumeAccumulate = 34
-        unitsVolumetricFlow = 35
-        UnitsW = 36
-        unittypeFLOW = 37
-        unittypeLENGTH = 38
-        unittypeROTATION_INERTIA = 39
-        unittypeTORQUE = 40
-        utTime = 41
+        unitsCurrency = 111
+        unitsCustomDistanceUnits = 0
+        UnitsD = 10
+        unitsDensity = 8
+        unitsDiameter = 10
+        unitsEnergy = 25
+        unitsFORCE = 36
+        unitsFraction = 22
+        unitsHead = 0
+        unitsHeadLossPerLength = 100
+        unitsHeatFlux = 14
+        unitsHeatRate = 25
+        unitsHeatTransferCoef = 17
+        UnitsK = 112
+        unitsMass = 28
+        unitsMassFlow = 4
+        unitsMassFlUnitsAccumulate = 28
+        unitsPower = 25
+        unitsPressure = 6
+        unitsPressureAbs = 6
+        unitsPressureLoss = 11
+        unitsPressureLossPerLength = 103
+        unitsResistance = 113
+        unitsSoundPowerLevel = 114
+        unitsSpecificEnergyConsumption = 115
+        unitsSpecificVolume = 101
+        unitsTemperature = 7
+        unitsTime = 24
+        unitsTorque = 33
+        unitsVelocity = 3
+        unitsViscositydyn = 19
+        unitsVolume = 2
+        unitsVolumeAccumulate = 2
+        unitsVolumetricFlow = 5
+        UnitsW = 116
+        unittypeFLOW = 5
+        unittypeLENGTH = 0
+        unittypeROTATION_INERTIA = 32
+        unittypeTORQUE = 33
+        utTime = 24
     End Enum
 
+    ' Unit family indexes, as GetCustomDisplayUnit and SolverUnits number them
     Friend Enum UnitTypes
-        AREA = 0
-        DENSITY = 1
-        ELEVATION_LOC = 2
-        HEAT_VOLUMETRIC = 3
-        PRESSURE = 4
-        TEMPERATURE = 5
-        VOLUME = 6
-        LENGTH = 7
+        AREA = 1
+        DENSITY = 8
+        ELEVATION_LOC = 0
+        HEAT_VOLUMETRIC = 102
+        PRESSURE = 6
+        TEMPERATURE = 7
+        VOLUME = 2
+        LENGTH = 0
     End Enum
 
     Friend Enum UniTypeEnum
