@@ -50,14 +50,5 @@ Partial Module GlobalDeclarations
         BINARYMIX_REFPROP_TWO_PHASE As Integer = 104, BINARYMIX_REFPROP_SUBCOOLED_LIQUID As Integer = 105
 #End Region
 
-#Region "Unit families"
-    'Unit family indexes as GetCustomDisplayUnit takes them
-    Friend Const unitsLengthFamily As Integer = 0, unitsVolumeFamily As Integer = 2, unitsVelocityFamily As Integer = 3, unitsFlowMassFamily As Integer = 4,
-        unitsFlowFamily As Integer = 5, unitsPressureAbsFamily As Integer = 6, unitsTempFamily As Integer = 7, unitsDensityFamily As Integer = 8,
-        unitsLengthSmallFamily As Integer = 10, unitsPressureDifFamily As Integer = 11, unitsFrictionFactorFamily As Integer = 22
-    Friend Const piSectionHeadUnits As Integer = 0, piVelocityUnits As Integer = 3, piMassFlowUnits As Integer = 4, piVolumeFlowUnits As Integer = 5,
-        piPressureUnits As Integer = 6, piTemperatureUnits As Integer = 7, piSizeUnits As Integer = 10, piPressureRiseUnits As Integer = 11,
-        piPowerUnits As Integer = 25, piMassMomentInertiaUnits As Integer = 32, piVolumeUnits As Integer = 2, piDensityUnits As Integer = 8
-#End Region
 
 End Module

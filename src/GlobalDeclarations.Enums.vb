@@ -609,11 +609,6 @@ Partial Module GlobalDeclarations
         CostTypeConstruction = 0
     End Enum
 
-    Friend Enum cUnitTypes
-        unitAreaNamesPerInch2 = 0
-        unitLengths = 1
-    End Enum
-
     Friend Enum CurveFittingType
         Affinity = 0
     End Enum
@@ -768,12 +763,6 @@ Partial Module GlobalDeclarations
         User_Specified = 8
         WaterInterpolation = 9
         Dependent = 10
-    End Enum
-
-    Friend Enum DataUnitsEnum
-        uFlow = 0
-        uPressure = 1
-        uTime = 2
     End Enum
 
     Friend Enum DELTAPRESTypeEnum
@@ -1122,10 +1111,6 @@ Partial Module GlobalDeclarations
         Solids_Entry_Liquid_Exit = 4
     End Enum
 
-    Friend Enum ePrimaryUnitsFamily
-        Pressure = 0
-    End Enum
-
     Friend Enum ePumpEffDeratingType
         DeratingSameAsHead = 0
     End Enum
@@ -1167,23 +1152,6 @@ Partial Module GlobalDeclarations
         Design = 0
     End Enum
 
-    ' Unit family indexes, as GetCustomDisplayUnit and SolverUnits number them
-    Friend Enum eUnitsType
-        Flow = 5
-        VelocityPipe = 3
-    End Enum
-
-    ' Unit family indexes, as GetCustomDisplayUnit and SolverUnits number them
-    Friend Enum eUnitType
-        utArea = 1
-        utDeltaPressure = 11
-        utGageOrPressure = 6
-        utLength = 0
-        utMassFlow = 4
-        utVolumeFlow = 5
-        utXSectDimension = 10
-    End Enum
-
     Friend Enum eValveType
         FCV = 0
         PDCV = 1
@@ -1196,41 +1164,43 @@ Partial Module GlobalDeclarations
         VariableBasedOnSetpoints = 1
     End Enum
 
+    'Event parameters as the junction data stores them: 8 and 9 are the check and control valve
+    'states, 10 the relief valve state, 31 a multi-condition event; the rest compare a value
     Friend Enum eventEnum
-        eventCheckValve = 0
-        eventControlValve = 1
-        eventEGL = 2
-        eventGasAccumulatorLiquidHeight = 3
+        eventTime = 0
+        eventTimeDiff = 1
+        eventStaticPressure = 2
+        eventStagPressure = 3
         eventHGL = 4
-        eventJctDiffEGL = 5
-        eventJctDiffHGL = 6
-        eventJctDiffPress = 7
-        eventJctDiffStagPress = 8
-        eventMassFlow = 9
-        eventMultiCondition = 10
-        eventPipeDiffEGL = 11
-        eventPipeDiffHGL = 12
-        eventPipeDiffPress = 13
-        eventPipeDiffStagPress = 14
-        eventPumpSpeed = 15
-        eventReliefValve = 16
-        eventReservoirGradeline = 17
-        eventReservoirLiquidHeight = 18
-        eventReservoirLiquidVolume = 19
-        eventReservoirSurfacePressure = 20
-        eventSprayOutflow = 21
-        eventStagPressure = 22
-        eventStaticPressure = 23
-        eventSurgeTankGradeline = 24
-        eventSurgeTankLiquidHeight = 25
-        eventTime = 26
-        eventTimeDiff = 27
-        eventValveCv = 28
-        eventValveKv = 29
-        eventValvePercentOpen = 30
-        eventVelocity = 31
-        eventVolFlow = 32
-        EvMultiCondition = 33
+        eventEGL = 5
+        eventVolFlow = 6
+        eventMassFlow = 7
+        eventCheckValve = 8
+        eventControlValve = 9
+        eventReliefValve = 10
+        eventVelocity = 11
+        eventPipeDiffPress = 12
+        eventPipeDiffStagPress = 13
+        eventPipeDiffHGL = 14
+        eventPipeDiffEGL = 15
+        eventJctDiffPress = 16
+        eventJctDiffStagPress = 17
+        eventJctDiffHGL = 18
+        eventJctDiffEGL = 19
+        eventValvePercentOpen = 20
+        eventValveCv = 21
+        eventValveKv = 22
+        eventPumpSpeed = 23
+        eventSprayOutflow = 24
+        eventReservoirLiquidHeight = 25
+        eventReservoirLiquidVolume = 26
+        eventReservoirGradeline = 27
+        eventReservoirSurfacePressure = 28
+        eventSurgeTankLiquidHeight = 29
+        eventSurgeTankGradeline = 30
+        eventMultiCondition = 31
+        eventGasAccumulatorLiquidHeight = 32
+        EvMultiCondition = 31
     End Enum
 
     Friend Enum eventNumberEnumType
@@ -2316,7 +2286,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum languageNames
-        UserSpecified = 0
+        English = 0
+        UserSpecified = 1
     End Enum
 
     Friend Enum LayerCatEnum
@@ -2396,61 +2367,6 @@ Partial Module GlobalDeclarations
         K_Factor = 2
         K_Variable = 3
         ResistanceCurve = 4
-    End Enum
-
-    Friend Enum magnitudeValueTypeEnum
-        none = 0
-        AndEqualTo = 1
-        equalOrBigger = 2
-        Exclusive = 3
-        ge = 4
-        Greater = 5
-        Greater_NotEqualTo = 6
-        GreaterOrEqualTo = 7
-        GreaterThan = 8
-        GreaterThanEqualTo = 9
-        GreaterThanOrEqualTo = 10
-        GreaterThanValue = 11
-        gt = 12
-        GTvalue = 13
-        Less = 14
-        LessOrEqualTo = 15
-        LessThanEqualTo = 16
-        LessThanOrEqualTo = 17
-        magnitudeExclusive = 18
-        magnitudeInclusive = 19
-        magnitudeNoLimit = 20
-        magnitudeNotChecked = 21
-        magValueGreaterThan = 22
-        magValueGreaterThanOrEqualTo = 23
-        magValueLessThan = 24
-        magvaluepositivelargerorequaltozero = 25
-        magvaluepositivelargerthanzero = 26
-        mvtMin = 27
-        NoBound = 28
-        NoCheck = 29
-        NoLimit = 30
-        NonNegative = 31
-        Novalue = 32
-        Positive = 33
-        POSITIVE_NOT_ZERO = 34
-        specifiedOrBetter = 35
-        StrictlyGreaterThan = 36
-        StrictlyLessThan = 37
-        StrictPositive = 38
-        TextBoxMAX_OFF = 39
-        TextBoxMAX_ON = 40
-        TextBoxMIN_OFF = 41
-        TextBoxMIN_ON = 42
-        TextBoxMIN_ZERO = 43
-        type_blank = 44
-        type_greaterThan_or_equal_to = 45
-        TypicallyGreaterThanOrEqualTo = 46
-        UNCHECKED = 47
-        valuetypeDontCheck = 48
-        valuetypePositive = 49
-        Zero = 50
-        ZERO_OR_POSITIVE = 51
     End Enum
 
     Friend Enum MaterialFractionTypeEnum
@@ -3733,22 +3649,6 @@ Partial Module GlobalDeclarations
         Suction = 0
     End Enum
 
-    Friend Enum RENVEVIAUnitsEnum
-        Flow_MassUnit = 0
-        Flow_VolumetricUnit = 1
-        Fraction = 2
-        HeadLossPressure = 3
-        Power = 4
-        Pressure = 5
-        Temperature = 6
-        Velocity = 7
-        Length = 8
-    End Enum
-
-    Friend Enum RENVEVIAUnitType
-        TIME = 0
-    End Enum
-
     Friend Enum ResultEnum
         RESULT_NPSHR = 0
         RESULT_PUMPEFFICIENCY = 1
@@ -4653,74 +4553,8 @@ Partial Module GlobalDeclarations
         Swamee_Fast_Method = 3
     End Enum
 
-    Friend Enum UnitCodeEnum
-        ucPower = 0
-    End Enum
-
-    Friend Enum UnitConversionType
-        Flow = 0
-    End Enum
-
-    Friend Enum UnitFamEnum
-        FF_Length = 0
-        ff_PRESSURE = 1
-        ff_TEMPERATURE = 2
-    End Enum
-
-    ' Unit family indexes as GetCustomDisplayUnit takes them
-    Friend Enum UnitFamilyEnum
-        Length = 0
-        LengthUnits = 0
-        Volume = 2
-        Velocity = 3
-        WavespeedUnits = 3
-        MassFlow = 4
-        Flow = 5
-        Pressure = 6
-        PressureUnits = 6
-        Temperature = 7
-        TemperatureUnits = 7
-        Density = 8
-        DensityUnits = 8
-        Diameter = 10
-        PipeDiaUnits = 10
-        DeltaPressure = 11
-        ViscosityUnits = 19
-        FracType = 22
-        Inertia = 32
-        ResistanceCoeffUnits = 100
-        Power = 101
-        pcDensity = 102
-        pcSpecificHeat = 103
-        pcThermalConductivity = 104
-        ufNone = 105
-        pcBulkModulus = 106
-    End Enum
-
-    ' Unit family indexes, as GetCustomDisplayUnit and SolverUnits number them
-    Friend Enum UnitsEnum
-        UnitsPercent = 22
-        UnitsPlasticViscosity = 19
-        UnitsTemperature = 7
-        ut_Time = 24
-    End Enum
-
     Friend Enum UnitsOfMeasureCodeEnum
         si = 0
-    End Enum
-
-    Friend Enum UnitSourceEnum
-        OpenModelSource = 0
-    End Enum
-
-    Friend Enum UnitStatusEnum
-        UnitDisabled = 0
-        UnitEnabled = 1
-    End Enum
-
-    Friend Enum UnitsType
-        MassFlowRate = 0
-        Pressure = 1
     End Enum
 
     Friend Enum UnitsTypeEnum
@@ -4733,72 +4567,6 @@ Partial Module GlobalDeclarations
         unitsTemper = 6
         unitsTypeTIME_s = 7
         UnitUsed = 8
-    End Enum
-
-    Friend Enum UnitSystemFamilyEnum
-        PressureFamily = 0
-    End Enum
-
-    ' Unit family indexes, as GetCustomDisplayUnit and SolverUnits number them
-    Friend Enum UnitTypeEnum
-        unitsAngle = 110
-        unitsArea = 1
-        unitsCurrency = 111
-        unitsCustomDistanceUnits = 0
-        UnitsD = 10
-        unitsDensity = 8
-        unitsDiameter = 10
-        unitsEnergy = 25
-        unitsFORCE = 36
-        unitsFraction = 22
-        unitsHead = 0
-        unitsHeadLossPerLength = 100
-        unitsHeatFlux = 14
-        unitsHeatRate = 25
-        unitsHeatTransferCoef = 17
-        UnitsK = 112
-        unitsMass = 28
-        unitsMassFlow = 4
-        unitsMassFlUnitsAccumulate = 28
-        unitsPower = 25
-        unitsPressure = 6
-        unitsPressureAbs = 6
-        unitsPressureLoss = 11
-        unitsPressureLossPerLength = 103
-        unitsResistance = 113
-        unitsSoundPowerLevel = 114
-        unitsSpecificEnergyConsumption = 115
-        unitsSpecificVolume = 101
-        unitsTemperature = 7
-        unitsTime = 24
-        unitsTorque = 33
-        unitsVelocity = 3
-        unitsViscositydyn = 19
-        unitsVolume = 2
-        unitsVolumeAccumulate = 2
-        unitsVolumetricFlow = 5
-        UnitsW = 116
-        unittypeFLOW = 5
-        unittypeLENGTH = 0
-        unittypeROTATION_INERTIA = 32
-        unittypeTORQUE = 33
-        utTime = 24
-    End Enum
-
-    ' Unit family indexes, as GetCustomDisplayUnit and SolverUnits number them
-    Friend Enum UnitTypes
-        AREA = 1
-        DENSITY = 8
-        ELEVATION_LOC = 0
-        HEAT_VOLUMETRIC = 102
-        PRESSURE = 6
-        TEMPERATURE = 7
-        VOLUME = 2
-        LENGTH = 0
-    End Enum
-
-    Friend Enum UniTypeEnum
-        unittypeLength = 0
     End Enum
 
     Friend Enum UsageType

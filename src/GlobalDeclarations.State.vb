@@ -102,13 +102,5 @@ Partial Module GlobalDeclarations
     End Function
 #End Region
 
-#Region "Solver units"
-    'Internal units the solver works in, by parameter index (0 length, 1 area, 2 volume,
-    '3 velocity, 5 volumetric flow, 6 pressure, 7 temperature, 10 diameter, 14 heat flux,
-    '17 convection coefficient, 25 heat rate, 28 mass, 32 rotational inertia, 33 torque, 36 force)
-    Friend SolverUnits() As String = {"feet", "feet2", "feet3", "feet/sec", "", "ft3/sec", "psia", "deg. R", "", "", "feet",
-        "", "", "", "Btu/sec-ft2", "", "", "Btu/sec-ft2-R", "", "", "", "", "", "", "", "Btu/sec", "", "", "lbm", "", "", "",
-        "lbm-ft2", "lbf-ft", "", "", "lbf"}
-#End Region
 
 End Module

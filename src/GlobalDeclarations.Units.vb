@@ -64,6 +64,7 @@ Partial Module GlobalDeclarations
     Friend Const piSizeUnits As Integer = 10
     Friend Const piPressureRiseUnits As Integer = 11
     Friend Const piMassMomentInertiaUnits As Integer = 32
+    Friend Const piVolumeUnits As Integer = 2
     Friend Const unitsLengthFamily As Integer = 0
     Friend Const unitsVolumeFamily As Integer = 2
     Friend Const unitsVelocityFamily As Integer = 3
