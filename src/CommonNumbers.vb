@@ -252,9 +252,7 @@ Friend Module CommonNumbers
         Return Math.Sqrt(Value)
     End Function
 
-    ''' <summary>Base 10 logarithm; 0 or less gives the flag value of the special outputs.</summary>
     Friend Function log10(ByVal Value As Double) As Double
-        If Value <= 0 Then Return -1.0E+30
         Return Math.Log10(Value)
     End Function
 
