@@ -1,4 +1,5 @@
 Imports System.Globalization
+Imports System.Runtime.CompilerServices
 Imports System.Text
 
 ''' <summary>
@@ -27,6 +28,11 @@ Partial Friend Module CommonStrings
         If TypeOf Value Is [Enum] Then Return Convert.ToInt64(Value).ToString(CultureInfo.InvariantCulture)
         If TypeOf Value Is IFormattable Then Return DirectCast(Value, IFormattable).ToString(Nothing, CultureInfo.CurrentCulture)
         Return Value.ToString
+    End Function
+
+    <Extension()>
+    Friend Function ToSTR(ByVal Value As Single) As String
+        Return Value.ToString("R", CultureInfo.CurrentCulture)
     End Function
 
     ''' <summary>True when the units text names a unit (not blank and not "None").</summary>
