@@ -5,22 +5,24 @@
 Partial Friend Module Common_Mod
 
     ''' <summary>
-    ''' Shows Message in a message box and returns the button pressed. In batch mode nothing is
-    ''' shown: the message goes to the log and the default button's result is returned, so an
-    ''' unattended run never waits. HelpID is accepted for the callers' help topics.
+    ''' Shows Message (text or a StringBuilder) in a message box and returns the button pressed.
+    ''' In batch mode nothing is shown: the message goes to the log and the default button's
+    ''' result is returned, so an unattended run never waits. HelpID is accepted for the
+    ''' callers' help topics.
     ''' </summary>
-    Friend Function ShowMessage(ByVal Message As String, Optional ByVal Buttons As MessageBoxButtons = MessageBoxButtons.OK,
+    Friend Function ShowMessage(ByVal Message As Object, Optional ByVal Buttons As MessageBoxButtons = MessageBoxButtons.OK,
                                 Optional ByVal Icon As MessageBoxIcon = MessageBoxIcon.Exclamation, Optional ByVal Owner As Object = Nothing,
                                 Optional ByVal HelpID As Integer = -1, Optional ByVal DefaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1,
                                 Optional ByVal Caption As String = Nothing, Optional ByVal Options As MessageBoxOptions = 0) As DialogResult
         If String.IsNullOrEmpty(Caption) Then Caption = AFTAppName
+        Dim Text As String = If(Message Is Nothing, "", Message.ToString)
         If BatchMode Then
-            CommonFiles.WriteLog(Caption & ": " & Message)
+            CommonFiles.WriteLog(Caption & ": " & Text)
             Return DefaultResult(Buttons, DefaultButton)
         End If
         Dim Window As IWin32Window = TryCast(Owner, IWin32Window)
-        If Window IsNot Nothing Then Return MessageBox.Show(Window, Message, Caption, Buttons, Icon, DefaultButton, Options)
-        Return MessageBox.Show(Message, Caption, Buttons, Icon, DefaultButton, Options)
+        If Window IsNot Nothing Then Return MessageBox.Show(Window, Text, Caption, Buttons, Icon, DefaultButton, Options)
+        Return MessageBox.Show(Text, Caption, Buttons, Icon, DefaultButton, Options)
     End Function
 
     ''' <summary>Logs the exception and shows its message, with Text before it when given.</summary>
@@ -70,7 +72,7 @@ Partial Friend Module Common_Mod
     Friend Function GetAppNumber(Optional ByVal AppName As String = "") As Integer
         If Not String.IsNullOrEmpty(AppName) Then
             Dim Number As appNumbers
-            If [Enum].TryParse("appNumber" & AppName.Trim, True, Number) Then Return Number
+            If [Enum].TryParse(Of appNumbers)("appNumber" & AppName.Trim, True, Number) Then Return Number
         End If
         Return appNumbers.appNumberImpulse
     End Function

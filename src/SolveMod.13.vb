@@ -144,7 +144,7 @@ Partial Module SolveMod
 
             ' Fits T as a function of the property, so evaluating the fit at Known gives the next
             ' temperature directly.
-            CommonNumbers.PolynomialCurveFitD(H, T, J, K, C)
+            ComponentData.PolynomialCurveFitD(H, T, J, K, C)
 
             'calculate next new temperature value
             temp_input_value = C(0) + C(1) * Known + C(2) * (Known ^ 2.0)
