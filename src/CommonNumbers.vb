@@ -8,8 +8,10 @@ Imports System.Globalization
 Friend Module CommonNumbers
 
     Friend Enum ValidationDataType
+        Int = 0
         [Integer] = 0
         Float = 1
+        DoubleFloat = 2
     End Enum
 
     ' ---------------------------------------------------------------------------------------
@@ -224,7 +226,7 @@ Friend Module CommonNumbers
                             Optional ByVal DataType As ValidationDataType = ValidationDataType.Float) As Boolean
         Dim Number As Double
         If Text Is Nothing OrElse Not TryParseNumber(Text, Number) Then Return False
-        If DataType = ValidationDataType.Integer AndAlso Number <> Math.Floor(Number) Then Return False
+        If DataType = ValidationDataType.Int AndAlso Number <> Math.Floor(Number) Then Return False
         If If(MinInclusive, Number < MinValue, Number <= MinValue) Then Return False
         If If(MaxInclusive, Number > MaxValue, Number >= MaxValue) Then Return False
         Return True
@@ -372,7 +374,7 @@ Friend Module CommonNumbers
     ''' descending when Descending is set), so that Index - 1 and Index bracket Value. Values
     ''' outside the table give 1 or Count.
     ''' </summary>
-    Friend Function FindIndexJustAfterSingle(ByVal Values As Array, ByVal Value As Double, ByVal Count As Integer, ByVal Descending As Boolean) As Integer
+    Friend Function FindIndexJustAfterSingle(ByVal Value As Double, ByVal Values As Array, ByVal Count As Integer, ByVal Descending As Boolean) As Integer
         Count = Math.Min(Count, Values.GetUpperBound(0))
         For i As Integer = 1 To Count
             Dim Item As Double = CDbl(Values.GetValue(i))
@@ -381,8 +383,8 @@ Friend Module CommonNumbers
         Return Count
     End Function
 
-    Friend Function FindIndexJustAfterInteger(ByVal Values As Array, ByVal Value As Double, ByVal Count As Integer, ByVal Descending As Boolean) As Integer
-        Return FindIndexJustAfterSingle(Values, Value, Count, Descending)
+    Friend Function FindIndexJustAfterInteger(ByVal Value As Double, ByVal Values As Array, ByVal Count As Integer, ByVal Descending As Boolean) As Integer
+        Return FindIndexJustAfterSingle(Value, Values, Count, Descending)
     End Function
 
     ''' <summary>

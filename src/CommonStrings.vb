@@ -203,7 +203,7 @@ Partial Friend Module CommonStrings
     End Function
 
     ''' <summary>True when every comma separated field after the first StartField is blank.</summary>
-    Friend Function AreAllFieldsNull(ByVal Text As String, ByVal StartField As Integer) As Boolean
+    Friend Function AreAllFieldsNull(ByVal Text As String, Optional ByVal StartField As Integer = 0) As Boolean
         If String.IsNullOrEmpty(Text) Then Return True
         Dim Fields() As String = Text.Split(","c)
         For i As Integer = Math.Max(0, StartField) To Fields.Length - 1

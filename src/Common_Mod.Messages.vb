@@ -5,17 +5,17 @@
 Partial Friend Module Common_Mod
 
     ''' <summary>
-    ''' Shows Message (text or a StringBuilder) in a message box and returns the button pressed.
+    ''' Shows Message in a message box and returns the button pressed.
     ''' In batch mode nothing is shown: the message goes to the log and the default button's
     ''' result is returned, so an unattended run never waits. HelpID is accepted for the
     ''' callers' help topics.
     ''' </summary>
-    Friend Function ShowMessage(ByVal Message As Object, Optional ByVal Buttons As MessageBoxButtons = MessageBoxButtons.OK,
+    Friend Function ShowMessage(ByVal Message As String, Optional ByVal Buttons As MessageBoxButtons = MessageBoxButtons.OK,
                                 Optional ByVal Icon As MessageBoxIcon = MessageBoxIcon.Exclamation, Optional ByVal Owner As Object = Nothing,
                                 Optional ByVal HelpID As Integer = -1, Optional ByVal DefaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1,
                                 Optional ByVal Caption As String = Nothing, Optional ByVal Options As MessageBoxOptions = 0) As DialogResult
         If String.IsNullOrEmpty(Caption) Then Caption = AFTAppName
-        Dim Text As String = If(Message Is Nothing, "", Message.ToString)
+        Dim Text As String = If(Message, "")
         If BatchMode Then
             CommonFiles.WriteLog(Caption & ": " & Text)
             Return DefaultResult(Buttons, DefaultButton)
@@ -25,10 +25,21 @@ Partial Friend Module Common_Mod
         Return MessageBox.Show(Text, Caption, Buttons, Icon, DefaultButton, Options)
     End Function
 
-    ''' <summary>Logs the exception and shows its message, with Text before it when given.</summary>
-    Friend Function ShowMessage(ByVal ex As Exception, Optional ByVal Owner As Object = Nothing, Optional ByVal Text As String = "") As DialogResult
+    Friend Function ShowMessage(ByVal Message As System.Text.StringBuilder, Optional ByVal Buttons As MessageBoxButtons = MessageBoxButtons.OK,
+                                Optional ByVal Icon As MessageBoxIcon = MessageBoxIcon.Exclamation, Optional ByVal Owner As Object = Nothing,
+                                Optional ByVal HelpID As Integer = -1, Optional ByVal DefaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1,
+                                Optional ByVal Caption As String = Nothing, Optional ByVal Options As MessageBoxOptions = 0) As DialogResult
+        Return ShowMessage(Message.ToString, Buttons, Icon, Owner, HelpID, DefaultButton, Caption, Options)
+    End Function
+
+    ''' <summary>
+    ''' Logs the exception and shows its message, with Text before it when Text is a string (one
+    ''' caller passes a button and an icon code there instead).
+    ''' </summary>
+    Friend Function ShowMessage(ByVal ex As Exception, Optional ByVal Owner As Object = Nothing, Optional ByVal Text As Object = "") As DialogResult
         CommonFiles.WriteLog(ex)
-        Dim Message As String = If(String.IsNullOrEmpty(Text), ex.Message, Text & vbNewLine & ex.Message)
+        Dim Prefix As String = TryCast(Text, String)
+        Dim Message As String = If(String.IsNullOrEmpty(Prefix), ex.Message, Prefix & vbNewLine & ex.Message)
         Return ShowMessage(Message, MessageBoxButtons.OK, MessageBoxIcon.Error, Owner)
     End Function
 
