@@ -387,6 +387,45 @@ Friend Module CommonNumbers
         Return FindIndexJustAfterSingle(Value, Values, Count, Descending)
     End Function
 
+    ''' <summary>Sorts Values(1 to Count) ascending.</summary>
+    Friend Sub Sort_Integer_Array(ByRef Values() As Integer, ByVal Count As Integer)
+        If Values Is Nothing Then Exit Sub
+        Array.Sort(Values, 1, Math.Max(0, Math.Min(Count, Values.Length - 1)))
+    End Sub
+
+    ''' <summary>Sorts Values(1 to Count) descending, moving Texts along with them.</summary>
+    Friend Sub SortSingleArrayWithStringDescending(ByRef Values() As Single, ByRef Texts() As String, ByVal Count As Integer)
+        If Values Is Nothing OrElse Texts Is Nothing Then Exit Sub
+        Count = Math.Max(0, Math.Min(Count, Math.Min(Values.Length, Texts.Length) - 1))
+        Dim Keys(Count - 1) As Single, Items(Count - 1) As String
+        Array.Copy(Values, 1, Keys, 0, Count)
+        Array.Copy(Texts, 1, Items, 0, Count)
+        Array.Sort(Keys, Items)
+        For i As Integer = 0 To Count - 1
+            Values(i + 1) = Keys(Count - 1 - i)
+            Texts(i + 1) = Items(Count - 1 - i)
+        Next
+    End Sub
+
+    ''' <summary>True when Values(1 to Count) all equal Value.</summary>
+    Friend Function IsBoolArrayAll(ByVal Value As Boolean, ByVal Values() As Boolean, ByVal Count As Integer) As Boolean
+        If Values Is Nothing Then Return Count < 1
+        For i As Integer = 1 To Math.Min(Count, Values.Length - 1)
+            If Values(i) <> Value Then Return False
+        Next
+        Return True
+    End Function
+
+    ''' <summary>The whole numbers of comma separated text; blank fields (a trailing comma) are skipped.</summary>
+    Friend Function ReadCSVDataToIntList(ByVal Text As String, Optional ByVal SkipBlanks As Boolean = True) As List(Of Integer)
+        Dim Result As New List(Of Integer)
+        For Each Field As String In If(Text, "").Split(","c)
+            If Field.Trim.Length = 0 AndAlso SkipBlanks Then Continue For
+            Result.Add(CInteger(Field))
+        Next
+        Return Result
+    End Function
+
     ''' <summary>
     ''' Splits Items into at most NumBins lists of about equal total size (Size of each item),
     ''' largest items first, each into the list with the smallest total so far. Lists are made

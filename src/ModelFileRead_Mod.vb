@@ -349,6 +349,38 @@ Friend Module ModelFileRead_Mod
         If GetNumberField(Source, Position, Number, ErrorFlag) Then Value = Number
     End Sub
 
+    ''' <summary>
+    ''' Reads whole numbers from Position on into Values(1), Values(2) ... (the array grows as
+    ''' needed). LastIndex going in limits the count when above 0; coming out it is the index of
+    ''' the last value read. A blank field keeps its element (or sets 0 unless KeepBlanks);
+    ''' blanks at the end are not counted. ErrorCode is 1 for a field that is not a number,
+    ''' with ErrorLocation kept for the message.
+    ''' </summary>
+    Friend Sub GetIntArray(ByVal Source As String, ByRef Position As Integer, ByRef LastIndex As Integer, ByRef Values() As Integer,
+                           ByRef ErrorCode As Integer, ByRef ErrorLocation As String, Optional ByVal KeepBlanks As Boolean = True)
+        Dim Limit As Integer = If(LastIndex > 0, LastIndex, Integer.MaxValue)
+        Dim Index As Integer = 0, Field As String = Nothing
+        ErrorCode = 0
+        LastIndex = 0
+        Do While Index < Limit AndAlso NextField(Source, Position, Field)
+            Index += 1
+            If Values Is Nothing OrElse Values.Length <= Index Then ReDim Preserve Values(Index)
+            If Field.Trim.Length = 0 Then
+                If Not KeepBlanks Then Values(Index) = 0
+                Continue Do
+            End If
+            Dim Number As Double
+            Try
+                Number = CommonNumbers.CDouble(Field, False, True)
+            Catch ex As FormatException
+                ErrorCode = 1
+                Exit Do
+            End Try
+            Values(Index) = CommonNumbers.CInteger(Number)
+            LastIndex = Index
+        Loop
+    End Sub
+
     ''' <summary>True/False or a number (non-zero is True).</summary>
     Friend Sub GetBooleanData(ByVal Source As String, ByRef Position As Integer, ByVal SepType As Integer, ByRef Value As Boolean, ByRef ErrorFlag As Integer)
         Dim Field As String = Nothing
