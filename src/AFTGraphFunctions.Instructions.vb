@@ -531,7 +531,7 @@ Partial Module AFTGraphFunctions
             ' Any extreme at or below the ZeroMaxEnum flag value is replaced with 1 for a maximum
             ' and 0 for a minimum. Minimums reaching here are already 0 or below, because of the
             ' clamp in MaxOrMinXOrY.
-            If ReturnVal <= GetSpecialOutputFlags(SpecialOutputFlagsEnum.ZeroMaxEnum, False) Then ReturnVal = If(MaxMinFlag = GlobalDeclarations.MaxMinEnum.MaxFlag, 1, 0)
+            If ReturnVal <= GetSpecialOutputFlags(SpecialOutputFlagEnum.ZeroMaxEnum, False) Then ReturnVal = If(MaxMinFlag = GlobalDeclarations.MaxMinEnum.MaxFlag, 1, 0)
             ' If the seed is still here, no series passed the axis filter, and the limits default
             ' to 1 for a maximum and 0 for a minimum.
             If ReturnVal = If(MaxMinFlag = GlobalDeclarations.MaxMinEnum.MaxFlag, Single.MinValue, Single.MaxValue) Then ReturnVal = If(MaxMinFlag = GlobalDeclarations.MaxMinEnum.MaxFlag, 1, 0)

@@ -409,7 +409,7 @@ Partial Module SolveMod
                                     TempArray(Row) = (TempPress)
                                 End If
                             ElseIf JctObj(JctIndex).ModelStatus >= modelStatusEnum.modelStatusNoFlow Then
-                                TempArray(Row) = GetSpecialOutputFlags(SpecialOutputFlagsEnum.RNAOutput)
+                                TempArray(Row) = GetSpecialOutputFlags(SpecialOutputFlagEnum.RNAOutput)
                             Else
                                 TempArray(Row) = GetSpecialOutputFlags()
                             End If
