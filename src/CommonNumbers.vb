@@ -5,7 +5,7 @@ Imports System.Globalization
 ''' model and INI files carries a '.' decimal point whatever the culture; text typed by the user
 ''' carries the culture's own separator. The conversions here accept both.
 ''' </summary>
-Friend Module CommonNumbers
+Partial Friend Module CommonNumbers
 
     Friend Enum ValidationDataType
         Int = 0
