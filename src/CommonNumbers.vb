@@ -40,38 +40,34 @@ Partial Friend Module CommonNumbers
     End Function
 
     ''' <summary>
-    ''' A bad value is logged when LogError is set and raises a FormatException when ThrowError
-    ''' is set; otherwise it reads as 0.
+    ''' Text (or a number) to a number: blank reads as 0; text that is not a number reads as 0
+    ''' and sets NotANumber. The callers clear the flags they test before the call.
     ''' </summary>
-    Private Function ParseOrZero(ByVal Value As Object, ByVal LogError As Boolean, ByVal ThrowError As Boolean) As Double
+    Friend Function CDouble(ByVal Value As Object, Optional ByRef NotANumber As Boolean = False, Optional ByRef OutOfRange As Boolean = False) As Double
         Dim Result As Double
         If TryParseNumber(Value, Result) Then Return Result
-        Dim Text As String = If(Value Is Nothing, "", Value.ToString)
-        If Text.Trim.Length > 0 Then
-            If ThrowError Then Throw New FormatException("Not a number: " & Text)
-            If LogError Then CommonFiles.WriteLog("Not a number: '" & Text & "'")
-        End If
+        If Value IsNot Nothing AndAlso Value.ToString.Trim.Length > 0 Then NotANumber = True
         Return 0
     End Function
 
-    Friend Function CSingle(ByVal Value As Object, Optional ByVal LogError As Boolean = False, Optional ByVal ThrowError As Boolean = False) As Single
-        Dim Result As Double = ParseOrZero(Value, LogError, ThrowError)
-        If Result > Single.MaxValue Then Return Single.MaxValue
-        If Result < -Single.MaxValue Then Return -Single.MaxValue
+    ''' <summary>CDouble for Single; a value beyond the Single range is clipped and sets OutOfRange.</summary>
+    Friend Function CSingle(ByVal Value As Object, Optional ByRef NotANumber As Boolean = False, Optional ByRef OutOfRange As Boolean = False) As Single
+        Dim Result As Double = CDouble(Value, NotANumber)
+        If Math.Abs(Result) > Single.MaxValue Then OutOfRange = True : Return If(Result > 0, Single.MaxValue, -Single.MaxValue)
         Return CSng(Result)
     End Function
 
-    Friend Function CDouble(ByVal Value As Object, Optional ByVal LogError As Boolean = False, Optional ByVal ThrowError As Boolean = False) As Double
-        Return ParseOrZero(Value, LogError, ThrowError)
+    ''' <summary>Rounds to the nearest whole number; beyond the Integer range it is clipped and sets NotANumber.</summary>
+    Friend Function CInteger(ByVal Value As Object, Optional ByRef NotANumber As Boolean = False) As Integer
+        Dim Result As Double = Math.Round(CDouble(Value, NotANumber), MidpointRounding.AwayFromZero)
+        If Result > Integer.MaxValue OrElse Result < Integer.MinValue Then NotANumber = True : Return If(Result > 0, Integer.MaxValue, Integer.MinValue)
+        Return CInt(Result)
     End Function
 
-    ''' <summary>Rounds to the nearest whole number and clips to the Integer range.</summary>
-    Friend Function CInteger(ByVal Value As Object, Optional ByVal LogError As Boolean = False) As Integer
-        Return CInt(Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Math.Round(ParseOrZero(Value, LogError, False), MidpointRounding.AwayFromZero))))
-    End Function
-
-    Friend Function CLong(ByVal Value As Object, Optional ByVal LogError As Boolean = False) As Long
-        Return CLng(Math.Max(Long.MinValue, Math.Min(Long.MaxValue, Math.Round(ParseOrZero(Value, LogError, False), MidpointRounding.AwayFromZero))))
+    Friend Function CLong(ByVal Value As Object, Optional ByRef NotANumber As Boolean = False) As Long
+        Dim Result As Double = Math.Round(CDouble(Value, NotANumber), MidpointRounding.AwayFromZero)
+        If Result >= Long.MaxValue OrElse Result <= Long.MinValue Then NotANumber = True : Return If(Result > 0, Long.MaxValue, Long.MinValue)
+        Return CLng(Result)
     End Function
 
     ''' <summary>True, -1, 1 and any other non-zero number are True; False, 0 and blank are False.</summary>

@@ -325,13 +325,11 @@ Friend Module ModelFileRead_Mod
         If Not NextField(Source, Position, Field) Then ErrorFlag = 1 : Return False
         ErrorFlag = 0
         If Field.Trim.Length = 0 Then Return False
-        Try
-            Value = CommonNumbers.CDouble(Field, False, True)
-            Return True
-        Catch ex As FormatException
-            ErrorFlag = 2
-            Return False
-        End Try
+        Dim NotANumber As Boolean
+        Dim Number As Double = CommonNumbers.CDouble(Field, NotANumber)
+        If NotANumber Then ErrorFlag = 2 : Return False
+        Value = Number
+        Return True
     End Function
 
     Friend Sub GetIntegerData(ByVal Source As String, ByRef Position As Integer, ByVal SepType As Integer, ByRef Value As Integer, ByRef ErrorFlag As Integer)
@@ -369,13 +367,9 @@ Friend Module ModelFileRead_Mod
                 If Not KeepBlanks Then Values(Index) = 0
                 Continue Do
             End If
-            Dim Number As Double
-            Try
-                Number = CommonNumbers.CDouble(Field, False, True)
-            Catch ex As FormatException
-                ErrorCode = 1
-                Exit Do
-            End Try
+            Dim NotANumber As Boolean
+            Dim Number As Double = CommonNumbers.CDouble(Field, NotANumber)
+            If NotANumber Then ErrorCode = 1 : Exit Do
             Values(Index) = CommonNumbers.CInteger(Number)
             LastIndex = Index
         Loop
