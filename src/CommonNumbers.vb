@@ -283,6 +283,26 @@ Partial Friend Module CommonNumbers
         Value2 = Temp
     End Sub
 
+    Friend Sub SwapSingle(ByRef Value1 As Single, ByRef Value2 As Single)
+        Dim Temp As Single = Value1
+        Value1 = Value2
+        Value2 = Temp
+    End Sub
+
+    ''' <summary>Sorts Values(1 to Count) descending, moving Items along with them.</summary>
+    Friend Sub SortSingleArrayWithIntegerDescending(ByRef Values() As Single, ByRef Items() As Integer, ByVal Count As Integer)
+        If Values Is Nothing OrElse Items Is Nothing Then Exit Sub
+        Count = Math.Max(0, Math.Min(Count, Math.Min(Values.Length, Items.Length) - 1))
+        Dim Keys(Count - 1) As Single, Moved(Count - 1) As Integer
+        Array.Copy(Values, 1, Keys, 0, Count)
+        Array.Copy(Items, 1, Moved, 0, Count)
+        Array.Sort(Keys, Moved)
+        For i As Integer = 0 To Count - 1
+            Values(i + 1) = Keys(Count - 1 - i)
+            Items(i + 1) = Moved(Count - 1 - i)
+        Next
+    End Sub
+
     ''' <summary>Bit Position (1 is the lowest bit) of Value, as 0 or 1.</summary>
     Friend Function GetBit(ByVal Position As Integer, ByVal Value As Long) As Integer
         If Position < 1 OrElse Position > 63 Then Return 0

@@ -140,6 +140,38 @@ Partial Friend Module CommonStrings
     End Function
 
     ''' <summary>
+    ''' The place (from 0) of occurrence N of Character in Text, counted from the start, or from
+    ''' the end when N is negative (-1 the last); -1 when there is no such occurrence.
+    ''' </summary>
+    Friend Function FindNthCharacterOccurrence(ByVal Text As String, ByVal Character As String, ByVal N As Integer) As Integer
+        If String.IsNullOrEmpty(Text) OrElse String.IsNullOrEmpty(Character) OrElse N = 0 Then Return -1
+        Dim Position As Integer = If(N > 0, -1, Text.Length)
+        For i As Integer = 1 To Math.Abs(N)
+            Position = If(N > 0, Text.IndexOf(Character(0), Position + 1), If(Position > 0, Text.LastIndexOf(Character(0), Position - 1), -1))
+            If Position < 0 Then Return -1
+        Next
+        Return Position
+    End Function
+
+    ''' <summary>The text with each line break replaced by a space.</summary>
+    Friend Function Non_vbCrLf_String(ByVal Text As String) As String
+        Return If(Text, "").Replace(vbCrLf, " ").Replace(vbCr, " ").Replace(vbLf, " ")
+    End Function
+
+    ''' <summary>
+    ''' Applies ChangeCode to Value: 21 sets it to NewValue, 22 appends NewValue, 23 removes
+    ''' NewValue from it. Any other code gives chngerrChangeTypeInvalid (5) in ErrorCode.
+    ''' </summary>
+    Friend Sub ChangeStringValue(ByVal ChangeCode As Integer, ByVal NewValue As String, ByRef Value As String, ByRef ErrorCode As Integer)
+        Select Case ChangeCode
+            Case 21 : Value = NewValue
+            Case 22 : Value &= NewValue
+            Case 23 : Value = If(Value, "").Replace(If(NewValue, ""), "")
+            Case Else : ErrorCode = 5
+        End Select
+    End Sub
+
+    ''' <summary>
     ''' Text fit for a name: control characters (tabs, line breaks) and double quotes removed,
     ''' and any character of Remove as well; ends trimmed.
     ''' </summary>
