@@ -54,6 +54,15 @@ Partial Friend Module CommonFiles
         WriteLog("Error " & ErrorNumber.ToString & " in " & Source & "." & Routine & ": " & Description)
     End Sub
 
+    ''' <summary>Logs the current VB error (Err) raised in Location; Log False skips it.</summary>
+    Friend Sub HandleError(ByVal Log As Boolean, ByVal Location As String)
+        If Log AndAlso Err.Number <> 0 Then LogError(Location, "", Err.Number, Err.Description)
+    End Sub
+
+    Friend Sub HandleAndReportError(ByVal ErrorNumber As Integer, ByVal Description As String, ByVal Location As String)
+        LogError(Location, "", ErrorNumber, Description)
+    End Sub
+
     Friend Sub WriteToErrorLogFile(ByVal Text As String)
         WriteLog(Text)
     End Sub

@@ -244,6 +244,27 @@ Partial Friend Module CommonNumbers
         Return (Value1 + Value2) / 2.0
     End Function
 
+    Friend Function Avg_S(ByVal Value1 As Single, ByVal Value2 As Single) As Single
+        Return (Value1 + Value2) / 2.0F
+    End Function
+
+    ''' <summary>
+    ''' Where the line through (X1, Y1) and (X2, Y2) crosses the line through (X3, Y3) and
+    ''' (X4, Y4); parallel lines give the middle of the four points.
+    ''' </summary>
+    Friend Sub InterpolateTwoLineIntersection(ByVal X1 As Double, ByVal X2 As Double, ByVal X3 As Double, ByVal X4 As Double,
+                                              ByVal Y1 As Double, ByVal Y2 As Double, ByVal Y3 As Double, ByVal Y4 As Double,
+                                              ByRef X As Double, ByRef Y As Double)
+        Dim Denominator As Double = (X1 - X2) * (Y3 - Y4) - (Y1 - Y2) * (X3 - X4)
+        If Denominator = 0 Then
+            X = (X1 + X2 + X3 + X4) / 4 : Y = (Y1 + Y2 + Y3 + Y4) / 4
+            Exit Sub
+        End If
+        Dim A As Double = X1 * Y2 - Y1 * X2, B As Double = X3 * Y4 - Y3 * X4
+        X = (A * (X3 - X4) - (X1 - X2) * B) / Denominator
+        Y = (A * (Y3 - Y4) - (Y1 - Y2) * B) / Denominator
+    End Sub
+
     ''' <summary>Square root that gives 0 for a negative argument rather than NaN.</summary>
     Friend Function Sqrt(ByVal Value As Double) As Double
         If Value <= 0 Then Return 0
@@ -287,20 +308,6 @@ Partial Friend Module CommonNumbers
         Dim Temp As Single = Value1
         Value1 = Value2
         Value2 = Temp
-    End Sub
-
-    ''' <summary>Sorts Values(1 to Count) descending, moving Items along with them.</summary>
-    Friend Sub SortSingleArrayWithIntegerDescending(ByRef Values() As Single, ByRef Items() As Integer, ByVal Count As Integer)
-        If Values Is Nothing OrElse Items Is Nothing Then Exit Sub
-        Count = Math.Max(0, Math.Min(Count, Math.Min(Values.Length, Items.Length) - 1))
-        Dim Keys(Count - 1) As Single, Moved(Count - 1) As Integer
-        Array.Copy(Values, 1, Keys, 0, Count)
-        Array.Copy(Items, 1, Moved, 0, Count)
-        Array.Sort(Keys, Moved)
-        For i As Integer = 0 To Count - 1
-            Values(i + 1) = Keys(Count - 1 - i)
-            Items(i + 1) = Moved(Count - 1 - i)
-        Next
     End Sub
 
     ''' <summary>Bit Position (1 is the lowest bit) of Value, as 0 or 1.</summary>
@@ -402,26 +409,6 @@ Partial Friend Module CommonNumbers
     Friend Function FindIndexJustAfterInteger(ByVal Value As Double, ByVal Values As Array, ByVal Count As Integer, ByVal Descending As Boolean) As Integer
         Return FindIndexJustAfterSingle(Value, Values, Count, Descending)
     End Function
-
-    ''' <summary>Sorts Values(1 to Count) ascending.</summary>
-    Friend Sub Sort_Integer_Array(ByRef Values() As Integer, ByVal Count As Integer)
-        If Values Is Nothing Then Exit Sub
-        Array.Sort(Values, 1, Math.Max(0, Math.Min(Count, Values.Length - 1)))
-    End Sub
-
-    ''' <summary>Sorts Values(1 to Count) descending, moving Texts along with them.</summary>
-    Friend Sub SortSingleArrayWithStringDescending(ByRef Values() As Single, ByRef Texts() As String, ByVal Count As Integer)
-        If Values Is Nothing OrElse Texts Is Nothing Then Exit Sub
-        Count = Math.Max(0, Math.Min(Count, Math.Min(Values.Length, Texts.Length) - 1))
-        Dim Keys(Count - 1) As Single, Items(Count - 1) As String
-        Array.Copy(Values, 1, Keys, 0, Count)
-        Array.Copy(Texts, 1, Items, 0, Count)
-        Array.Sort(Keys, Items)
-        For i As Integer = 0 To Count - 1
-            Values(i + 1) = Keys(Count - 1 - i)
-            Texts(i + 1) = Items(Count - 1 - i)
-        Next
-    End Sub
 
     ''' <summary>True when Values(1 to Count) all equal Value.</summary>
     Friend Function IsBoolArrayAll(ByVal Value As Boolean, ByVal Values() As Boolean, ByVal Count As Integer) As Boolean

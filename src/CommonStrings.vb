@@ -117,6 +117,21 @@ Partial Friend Module CommonStrings
         Return Text.Replace(" Avg.", "").Replace("Avg. ", "").Replace("Avg.", "").Trim
     End Function
 
+    ''' <summary>The text without any Character.</summary>
+    Friend Function StripCharacter(ByVal Text As String, ByVal Character As String) As String
+        If String.IsNullOrEmpty(Character) Then Return If(Text, "")
+        Return If(Text, "").Replace(Character, "")
+    End Function
+
+    ''' <summary>A parameter name without its Avg., Max. and Min. words.</summary>
+    Friend Function StripAvgMaxMinWords(ByVal Text As String) As String
+        Dim Result As String = " " & If(Text, "") & " "
+        For Each Word As String In {"Avg.", "Max.", "Min.", "Avg", "Max", "Min", "Average", "Maximum", "Minimum"}
+            Result = Result.Replace(" " & Word & " ", " ")
+        Next
+        Return Result.Trim
+    End Function
+
     ''' <summary>The text without a closing "(...)" part, e.g. "Water (Standard)" gives "Water".</summary>
     Friend Function RemoveEndParentheticalString(ByVal Text As String) As String
         If Text Is Nothing Then Return ""

@@ -348,6 +348,19 @@ Friend Module ModelFileRead_Mod
     End Sub
 
     ''' <summary>
+    ''' The fields from Position on for the Get...Array readers: at most Limit fields when Limit is
+    ''' above 0, else all that are left.
+    ''' </summary>
+    Private Function ArrayFields(ByVal Source As String, ByRef Position As Integer, ByVal Limit As Integer) As List(Of String)
+        Dim Fields As New List(Of String), Field As String = Nothing
+        Position = Math.Max(1, Position)
+        Do While (Limit <= 0 OrElse Fields.Count < Limit) AndAlso NextField(Source, Position, Field)
+            Fields.Add(Field.Trim)
+        Loop
+        Return Fields
+    End Function
+
+    ''' <summary>
     ''' Reads whole numbers from Position on into Values(1), Values(2) ... (the array grows as
     ''' needed). LastIndex going in limits the count when above 0; coming out it is the index of
     ''' the last value read. A blank field keeps its element (or sets 0 unless KeepBlanks);
@@ -356,23 +369,51 @@ Friend Module ModelFileRead_Mod
     ''' </summary>
     Friend Sub GetIntArray(ByVal Source As String, ByRef Position As Integer, ByRef LastIndex As Integer, ByRef Values() As Integer,
                            ByRef ErrorCode As Integer, ByRef ErrorLocation As String, Optional ByVal KeepBlanks As Boolean = True)
-        Dim Limit As Integer = If(LastIndex > 0, LastIndex, Integer.MaxValue)
-        Dim Index As Integer = 0, Field As String = Nothing
+        Dim Numbers() As Double = Nothing
+        GetNumberArray(Source, Position, LastIndex, Numbers, ErrorCode)
+        If Values Is Nothing OrElse Values.Length <= LastIndex Then ReDim Preserve Values(LastIndex)
+        For i As Integer = 1 To LastIndex
+            If Not Double.IsNaN(Numbers(i)) Then Values(i) = CommonNumbers.CInteger(Numbers(i)) Else If Not KeepBlanks Then Values(i) = 0
+        Next
+    End Sub
+
+    ''' <summary>GetIntArray for Single values (blank fields keep their element).</summary>
+    Friend Sub GetSingleArray(ByVal Source As String, ByRef Position As Integer, ByRef LastIndex As Integer, ByRef Values() As Single,
+                              ByRef ErrorCode As Integer, ByRef ErrorLocation As String)
+        Dim Numbers() As Double = Nothing
+        GetNumberArray(Source, Position, LastIndex, Numbers, ErrorCode)
+        If Values Is Nothing OrElse Values.Length <= LastIndex Then ReDim Preserve Values(LastIndex)
+        For i As Integer = 1 To LastIndex
+            If Not Double.IsNaN(Numbers(i)) Then Values(i) = CommonNumbers.CSingle(Numbers(i))
+        Next
+    End Sub
+
+    ''' <summary>GetIntArray for text fields; LastIndex gives the number of fields read.</summary>
+    Friend Sub GetStringArray(ByVal Source As String, ByRef Position As Integer, ByRef LastIndex As Integer, ByRef Values() As String,
+                              ByRef ErrorCode As Integer, ByRef ErrorLocation As String)
+        Dim Fields As List(Of String) = ArrayFields(Source, Position, LastIndex)
+        ErrorCode = 0
+        LastIndex = Fields.Count
+        If Values Is Nothing OrElse Values.Length <= LastIndex Then ReDim Preserve Values(LastIndex)
+        For i As Integer = 1 To LastIndex
+            Values(i) = Fields(i - 1)
+        Next
+    End Sub
+
+    ''' <summary>The numbers of the fields (NaN for blanks) from index 1, LastIndex the last one given.</summary>
+    Private Sub GetNumberArray(ByVal Source As String, ByRef Position As Integer, ByRef LastIndex As Integer, ByRef Numbers() As Double, ByRef ErrorCode As Integer)
+        Dim Fields As List(Of String) = ArrayFields(Source, Position, LastIndex)
+        ReDim Numbers(Fields.Count)
         ErrorCode = 0
         LastIndex = 0
-        Do While Index < Limit AndAlso NextField(Source, Position, Field)
-            Index += 1
-            If Values Is Nothing OrElse Values.Length <= Index Then ReDim Preserve Values(Index)
-            If Field.Trim.Length = 0 Then
-                If Not KeepBlanks Then Values(Index) = 0
-                Continue Do
-            End If
+        For i As Integer = 1 To Fields.Count
+            Numbers(i) = Double.NaN
+            If Fields(i - 1).Length = 0 Then Continue For
             Dim NotANumber As Boolean
-            Dim Number As Double = CommonNumbers.CDouble(Field, NotANumber)
-            If NotANumber Then ErrorCode = 1 : Exit Do
-            Values(Index) = CommonNumbers.CInteger(Number)
-            LastIndex = Index
-        Loop
+            Numbers(i) = CommonNumbers.CDouble(Fields(i - 1), NotANumber)
+            If NotANumber Then ErrorCode = 1 : Numbers(i) = Double.NaN : Exit For
+            LastIndex = i
+        Next
     End Sub
 
     ''' <summary>True/False or a number (non-zero is True).</summary>
