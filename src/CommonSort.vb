@@ -29,6 +29,11 @@ Partial Friend Module CommonSort
         SortRange(Values, Data, Count, Descending)
     End Sub
 
+    ''' <summary>Sorts ascending, or descending for Direction 1 (GlobalDeclarations.sortEnum.sortDescending).</summary>
+    Friend Sub Sort_Double_Array(ByRef Values() As Double, ByVal Count As Integer, Optional ByVal Direction As Integer = 0)
+        SortRange(Of Double, Integer)(Values, Nothing, Count, Direction = 1)
+    End Sub
+
     ''' <summary>Sorts text ascending, ignoring case.</summary>
     Friend Sub Sort_String_Array(ByRef Values() As String, ByVal Count As Integer)
         SortRange(Of String, Integer)(Values, Nothing, Count, False, StringComparer.InvariantCultureIgnoreCase)
@@ -45,5 +50,34 @@ Partial Friend Module CommonSort
     Friend Sub SortStringArrayWithIntegerDescending(ByRef Values() As String, ByRef Items() As Integer, ByVal Count As Integer)
         SortRange(Values, Items, Count, True, StringComparer.InvariantCultureIgnoreCase)
     End Sub
+
+    ''' <summary>
+    ''' Orders the rows of a ListView by the text of column SortColumn (numbers by value), in
+    ''' Order; None leaves the rows as they are.
+    ''' </summary>
+    Friend Class ListViewColumnSorter
+        Implements IComparer
+
+        Friend Property SortColumn As Integer = 0
+        Friend Property Order As SortOrder = SortOrder.None
+
+        Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
+            If Order = SortOrder.None Then Return 0
+            Dim Text1 As String = CellText(TryCast(x, ListViewItem)), Text2 As String = CellText(TryCast(y, ListViewItem))
+            Dim Number1, Number2 As Double
+            Dim Result As Integer
+            If Double.TryParse(Text1, Number1) AndAlso Double.TryParse(Text2, Number2) Then
+                Result = Number1.CompareTo(Number2)
+            Else
+                Result = String.Compare(Text1, Text2, StringComparison.CurrentCultureIgnoreCase)
+            End If
+            Return If(Order = SortOrder.Descending, -Result, Result)
+        End Function
+
+        Private Function CellText(ByVal Item As ListViewItem) As String
+            If Item Is Nothing OrElse SortColumn < 0 OrElse SortColumn >= Item.SubItems.Count Then Return ""
+            Return Item.SubItems(SortColumn).Text
+        End Function
+    End Class
 
 End Module
