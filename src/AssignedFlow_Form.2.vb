@@ -16,13 +16,13 @@ Partial Friend Class AssignedFlow_Form
 
 #Region "Form Level Declarations"
 
-    Public ReadOnly Property cBTN_EditFailureTransGrid_OpeningTransient As Button
+    Public ReadOnly Property cBTN_EditFailureTransGrid_OpeningTransient As Button Implements iCommonJunctionTransientform.cBTN_EditFailureTransGrid_OpeningTransient
         Get
             Return New Button
         End Get
     End Property
 
-    Public ReadOnly Property cBTN_ShowFailureGraph_OpeningTransient As Button
+    Public ReadOnly Property cBTN_ShowFailureGraph_OpeningTransient As Button Implements iCommonJunctionTransientform.cBTN_ShowFailureGraph_OpeningTransient
         Get
             Return New Button
         End Get
@@ -772,7 +772,7 @@ Partial Friend Class AssignedFlow_Form
 
 #End Region
 
-    Public Sub cShowCustomJctEdit(ByRef CustomIndex As Integer)
+    Public Sub cShowCustomJctEdit(ByRef CustomIndex As Integer) Implements iCommonJunctionForm.cShowCustomJctEdit
 
         If EXE_Mode Then On Error Resume Next
 
