@@ -27,6 +27,16 @@ Public Class AFTBarItem
             Next
         End Set
     End Property
+    ' A check (or press) state the handlers read and set; Pressed is the same state.
+    Public Property Checked As Boolean
+    Public Property Pressed As Boolean
+        Get
+            Return Checked
+        End Get
+        Set(ByVal value As Boolean)
+            Checked = value
+        End Set
+    End Property
 End Class
 
 Public Class AFTBarButtonItem
@@ -52,6 +62,7 @@ End Class
 Public Class AFTBarSubItem
     Inherits BarSubItem
     Public Class Commands
+        Implements IEnumerable(Of BarItemLink)
         Private ReadOnly Owner As BarSubItem
         Friend Sub New(ByVal Owner As BarSubItem)
             Me.Owner = Owner
@@ -59,9 +70,23 @@ Public Class AFTBarSubItem
         Public Sub Add(ByVal Item As BarItem)
             Owner.LinksPersistInfo.Add(New LinkPersistInfo(Item))
         End Sub
+        Public Function GetEnumerator() As IEnumerator(Of BarItemLink) Implements IEnumerable(Of BarItemLink).GetEnumerator
+            Return Owner.ItemLinks.GetEnumerator()
+        End Function
+        Private Function GetEnumerator1() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
+            Return GetEnumerator()
+        End Function
     End Class
     Public ReadOnly Property CommandLinks As Commands
     Public Property UserData As Object
+    Public Property Visible As Boolean
+        Get
+            Return Visibility <> BarItemVisibility.Never
+        End Get
+        Set(ByVal value As Boolean)
+            Visibility = If(value, BarItemVisibility.Always, BarItemVisibility.Never)
+        End Set
+    End Property
     Public Sub New()
         CommandLinks = New Commands(Me)
     End Sub

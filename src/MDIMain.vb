@@ -4,6 +4,7 @@ Friend Class MDIMain
 
     Private Sub MDIMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Text = My.Application.Info.Title
+        BuildMenus()
     End Sub
 
     Private Sub MNU_FileExit_Click(sender As Object, e As EventArgs) Handles MNU_FileExit.Click
