@@ -190,6 +190,17 @@ Namespace DevExpress.XtraBars.Docking
         Inherits Component
         Public Property Form As Control
         Public Property Controller As BarAndDockingController
+        ' The panel that has the focus; making a panel active shows it and brings it to the front.
+        Private _active As DockPanel
+        Public Property ActivePanel As DockPanel
+            Get
+                Return _active
+            End Get
+            Set(v As DockPanel)
+                _active = v
+                If v IsNot Nothing Then v.Visibility = DockVisibility.Visible : v.BringToFront()
+            End Set
+        End Property
         Public Event EndSizing As EndSizingEventHandler
         Public Event StartDocking As DockPanelCancelEventHandler
         Friend Sub OnEndSizing(p As DockPanel)
@@ -315,6 +326,10 @@ Namespace DevExpress.XtraBars.Docking2010.Views
         Public Property Caption As String = ""
         Public Property ControlName As String = ""
         Public Property Image As Image
+        Public ReadOnly Property Properties As New DocumentProperties
+    End Class
+    Public Class DocumentProperties
+        Public Property AllowActivate As DevExpress.Utils.DefaultBoolean = DevExpress.Utils.DefaultBoolean.Default
     End Class
 End Namespace
 

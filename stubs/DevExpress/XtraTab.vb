@@ -54,6 +54,14 @@ Namespace DevExpress.XtraTab
         Inherits TabPage
         Private Home As TabControl, HomeIndex As Integer
         Public Property Image As Image
+        Public Property PageEnabled As Boolean
+            Get
+                Return Enabled
+            End Get
+            Set(v As Boolean)
+                Enabled = v
+            End Set
+        End Property
         Public Property PageVisible As Boolean
             Get
                 Return Parent IsNot Nothing OrElse Home Is Nothing
