@@ -7,6 +7,29 @@ Friend Class MDIMain
         BuildMenus()
     End Sub
 
+    'Shows a message on the status bar
+    Friend Sub displayStatus(ByVal Message As String)
+        STA_Status.Text = Message
+        STA_Main.Refresh()
+    End Sub
+
+    'The file dialogs, the help file and the window colour the other windows use
+    Friend CMDialogOpen As New OpenFileDialog
+    Friend CMDialogSave As New SaveFileDialog
+    Friend CMDialogFont As New FontDialog
+    Friend CMDialogPrint As New PrintDialog
+    Friend Application_Help As New HelpProvider
+    Friend MDIBackColor As Color = SystemColors.AppWorkspace
+
+    'Preferences of the main window (written to and read from the preference file)
+    Friend ShowTooltipsOnJunctions, ShowTooltipsOnToolbars, ShowTooltipsOnToolbox As Boolean
+    Friend ToolbarsTextStyle As Integer
+    Friend DockableMainMenu As Boolean
+    Friend ClosingAnalysisSetup As Boolean
+
+    'Enabled states of the File and Window menu commands, by position
+    Friend MDIFile_MenuItems(10), mnuWindowItems(10) As Boolean
+
     Private Sub MNU_FileExit_Click(sender As Object, e As EventArgs) Handles MNU_FileExit.Click
         Me.Close()
     End Sub
