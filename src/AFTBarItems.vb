@@ -41,6 +41,14 @@ End Class
 
 Public Class AFTBarButtonItem
     Inherits AFTBarItem
+    Public Property Image As Image
+        Get
+            Return ImageOptions.Image
+        End Get
+        Set(ByVal value As Image)
+            ImageOptions.Image = value
+        End Set
+    End Property
     Public Property Text As String
         Get
             Return Caption

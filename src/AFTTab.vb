@@ -45,6 +45,13 @@ Public Class AFTTab
             Padding = New Point(6 + value, Padding.Y)
         End Set
     End Property
+    ' The page whose Name is Key, or Nothing.
+    Public Function TabPageFromKey(ByVal Key As String) As TabPage
+        For Each Page As TabPage In TabPages
+            If Page.Name = Key Then Return Page
+        Next
+        Return Nothing
+    End Function
 End Class
 
 Public Class AFTTabPage

@@ -73,6 +73,9 @@ Partial Class MDIMain
     Friend WithEvents ts_sm_Arrange_Primary_Windows As New AFTBarSubItem With {.Name = "ts_sm_Arrange_Primary_Windows", .Caption = "Primary Windows"}
     Friend WithEvents tb_Analysis_SolutionControl As New AFTBarButtonItem With {.Name = "tb_Analysis_SolutionControl", .Caption = "Solution Control"}
     Friend WithEvents TB_ARRANGE_PRIMARY_SAVEWINDOWPOSITIONSONEXIT As New AFTBarButtonItem With {.Name = "TB_ARRANGE_PRIMARY_SAVEWINDOWPOSITIONSONEXIT", .Caption = "Arrange Primary Savewindowpositionsonexit"}
+    Friend WithEvents MNU_ANALYSIS_Pipes As New AFTBarButtonItem With {.Name = "MNU_ANALYSIS_Pipes", .Caption = "Pipes"}
+    Friend WithEvents MNU_ANALYSIS_Transients As New AFTBarButtonItem With {.Name = "MNU_ANALYSIS_Transients", .Caption = "Transients"}
+    Friend WithEvents MNU_ANALYSIS_ValveTransient As New AFTBarButtonItem With {.Name = "MNU_ANALYSIS_ValveTransient", .Caption = "Valve Transient"}
     Friend WithEvents tb_Analysis_Steady As New AFTBarButtonItem With {.Name = "tb_Analysis_Steady", .Caption = "Steady"}
     Friend WithEvents tb_Analysis_TransientControl As New AFTBarButtonItem With {.Name = "tb_Analysis_TransientControl", .Caption = "Transient Control"}
     Friend WithEvents ts_sm_Analysis_Type As New AFTBarSubItem With {.Name = "ts_sm_Analysis_Type", .Caption = "Type"}
@@ -92,6 +95,8 @@ Partial Class MDIMain
     Friend WithEvents tb_Window_GraphResults As New AFTBarButtonItem With {.Name = "tb_Window_GraphResults", .Caption = "&Graph Results"}
     Friend WithEvents tb_Window_VisualReport As New AFTBarButtonItem With {.Name = "tb_Window_VisualReport", .Caption = "&Visual Report"}
     Friend WithEvents tb_WhatsNew As New AFTBarButtonItem With {.Name = "tb_WhatsNew", .Caption = "Whats New"}
+    Friend WithEvents tb_Help_HowtoOrder As New AFTBarButtonItem With {.Name = "tb_Help_HowtoOrder", .Caption = "How to Order"}
+    Friend WithEvents tb_Help_ChangeDemoOption As New AFTBarButtonItem With {.Name = "tb_Help_ChangeDemoOption", .Caption = "Change Demo Option"}
     Friend WithEvents ts_File As New AFTBarSubItem With {.Name = "ts_File", .Caption = "&File"}
     Friend WithEvents ts_Edit As New AFTBarSubItem With {.Name = "ts_Edit", .Caption = "&Edit"}
     Friend WithEvents ts_View As New AFTBarSubItem With {.Name = "ts_View", .Caption = "&View"}
@@ -199,7 +204,7 @@ Partial Class MDIMain
         For Each Item As BarItem In New BarItem() {TB_ARRANGE_PRIMARY_SAVEWINDOWPOSITIONSONEXIT}
             ts_sm_Arrange_Primary_Windows.CommandLinks.Add(Item)
         Next
-        For Each Item As BarItem In New BarItem() {tb_Analysis_Steady, tb_Analysis_TransientControl, ts_sm_Analysis_Type, ts_sm_Analysis_GSC, ts_sm_Analysis_AutoSize}
+        For Each Item As BarItem In New BarItem() {MNU_ANALYSIS_Pipes, MNU_ANALYSIS_Transients, MNU_ANALYSIS_ValveTransient, tb_Analysis_Steady, tb_Analysis_TransientControl, ts_sm_Analysis_Type, ts_sm_Analysis_GSC, ts_sm_Analysis_AutoSize}
             ts_Analysis.CommandLinks.Add(Item)
         Next
         For Each Item As BarItem In New BarItem() {tb_Database_SuggestPump, TB_OPENSPEC}
@@ -214,7 +219,7 @@ Partial Class MDIMain
         For Each Item As BarItem In New BarItem() {tb_Window_Workspace, tb_Window_ModelData, tb_Window_Output, tb_Window_GraphResults, tb_Window_VisualReport}
             ts_Window.CommandLinks.Add(Item)
         Next
-        For Each Item As BarItem In New BarItem() {tb_WhatsNew}
+        For Each Item As BarItem In New BarItem() {tb_WhatsNew, tb_Help_HowtoOrder, tb_Help_ChangeDemoOption}
             ts_Help.CommandLinks.Add(Item)
         Next
         For Each Item As BarItem In New BarItem() {ts_File, ts_Edit, ts_View, ts_Tools, ts_Arrange, ts_Analysis, ts_Database, ts_Optimization, ts_Developer, ts_Window, ts_Help}
