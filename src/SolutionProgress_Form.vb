@@ -1,0 +1,125 @@
+' The Solution Progress window (FORMSolutionProgress): shown while the solver runs. When it opens it
+' starts the run (RunSolver); the solver writes its messages and progress here, and reads Cancelled
+' and Paused. When the run ends, the View buttons close the window with the window to go to.
+Friend Class SolutionProgress_Form
+    Inherits System.Windows.Forms.Form
+
+    Friend Enum solutionformEnum
+        solutionformRunning = 0
+        solutionformDone = 1
+    End Enum
+
+    Friend Cancelled, Paused, UseTimer As Boolean
+    Friend SolutionFormStatus As solutionformEnum = solutionformEnum.solutionformRunning
+    'The primary window to show when the window closes
+    Friend ActiveFrm As Form
+
+    Friend WithEvents LST_Message As New AFTListBox With {.Dock = DockStyle.Fill, .HorizontalScrollbar = True}
+    Friend WithEvents FRM_Transient As New GroupBox With {.Text = "Transient", .Dock = DockStyle.Bottom, .Height = 70}
+    Friend WithEvents PRG_Transient As New ProgressBar With {.Dock = DockStyle.Top, .Maximum = 100}
+    Friend WithEvents LBL_PercentComplete As New Label With {.Dock = DockStyle.Left, .Width = 60}
+    Friend WithEvents LBL_Time As New Label With {.Text = "Time", .Dock = DockStyle.Left, .Width = 40}
+    Friend WithEvents TXT_Time As New TextBox With {.ReadOnly = True, .Dock = DockStyle.Left, .Width = 90}
+    Friend WithEvents LBL_EstimatedTimeToDone As New Label With {.Text = "Time to finish", .Dock = DockStyle.Left, .Width = 90}
+    Friend WithEvents TXT_EstimatedTimeToDone As New TextBox With {.ReadOnly = True, .Dock = DockStyle.Left, .Width = 90}
+    Friend WithEvents IMG_SlowRunWarning As New PictureBox With {.Dock = DockStyle.Left, .Width = 20, .Visible = False}
+    Friend WithEvents LBL_Relaxation As New Label With {.Dock = DockStyle.Top, .Height = 18}
+    Friend WithEvents LBL_Flow As New Label With {.Dock = DockStyle.Top, .Height = 32}
+    Friend WithEvents PNL_Pulse As New Panel With {.Dock = DockStyle.Top, .Height = 24}
+    Friend WithEvents TXT_SSPulseRunNumber As New TextBox With {.ReadOnly = True, .Dock = DockStyle.Left, .Width = 60}
+    Friend WithEvents TXT_SSPulseTolValue As New TextBox With {.ReadOnly = True, .Dock = DockStyle.Left, .Width = 120}
+    'The steady solution: iterations and the largest change of each parameter
+    Friend WithEvents FRM_Steady As New TableLayoutPanel With {.Dock = DockStyle.Top, .Height = 110, .ColumnCount = 4}
+    Friend WithEvents LBL_MaxIter As New Label With {.AutoSize = True}
+    Friend WithEvents LBL_Pressure As New Label With {.Text = "Pressure", .AutoSize = True}
+    Friend WithEvents LBL_TemperatureEnthalpy As New Label With {.Text = "Temperature", .AutoSize = True}
+    Friend WithEvents TXT_P_Iter, TXT_Q_Iter, TXT_TH_Iter As TextBox
+    Friend WithEvents TXT_P_Out_Abs, TXT_P_Out_Rel, TXT_Q_Out_Abs, TXT_Q_Out_Rel As TextBox
+    Friend WithEvents TXT_TH_Out_Abs, TXT_TH_Out_Rel, TXT_Concentration_Out_Abs, TXT_Concentration_Out_Rel As TextBox
+    Friend WithEvents PNL_Buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 34, .FlowDirection = FlowDirection.RightToLeft}
+    Friend WithEvents BTN_Cancel As New Button With {.Text = "Cancel", .AutoSize = True}
+    Friend WithEvents BTN_Pause As New Button With {.Text = "Pause", .AutoSize = True}
+    Friend WithEvents BTN_ViewGraphs As New Button With {.Text = "View Graphs", .AutoSize = True, .Enabled = False}
+    Friend WithEvents BTN_ViewWorkspace As New Button With {.Text = "View Workspace", .AutoSize = True, .Enabled = False}
+    Friend WithEvents BTN_ViewOutput As New Button With {.Text = "View Output", .AutoSize = True, .Enabled = False}
+    Friend WithEvents TIM_Auto As New Timer
+    Private ReadOnly TTP_SlowRun As New ToolTip
+
+    Public Sub New()
+        Text = "Solution Progress"
+        ClientSize = New Size(520, 380)
+        StartPosition = FormStartPosition.CenterParent
+        ShowInTaskbar = False
+        Dim Box = Function() New TextBox With {.ReadOnly = True, .Width = 110}
+        TXT_P_Iter = Box() : TXT_Q_Iter = Box() : TXT_TH_Iter = Box()
+        TXT_P_Out_Abs = Box() : TXT_P_Out_Rel = Box() : TXT_Q_Out_Abs = Box() : TXT_Q_Out_Rel = Box()
+        TXT_TH_Out_Abs = Box() : TXT_TH_Out_Rel = Box() : TXT_Concentration_Out_Abs = Box() : TXT_Concentration_Out_Rel = Box()
+        FRM_Steady.Controls.AddRange(New Control() {LBL_MaxIter, New Label With {.Text = "Iterations", .AutoSize = True}, New Label With {.Text = "Absolute change", .AutoSize = True}, New Label With {.Text = "Relative change", .AutoSize = True},
+            New Label With {.Text = "Flow", .AutoSize = True}, TXT_Q_Iter, TXT_Q_Out_Abs, TXT_Q_Out_Rel,
+            LBL_Pressure, TXT_P_Iter, TXT_P_Out_Abs, TXT_P_Out_Rel,
+            LBL_TemperatureEnthalpy, TXT_TH_Iter, TXT_TH_Out_Abs, TXT_TH_Out_Rel,
+            New Label With {.Text = "Concentration", .AutoSize = True}, New Label, TXT_Concentration_Out_Abs, TXT_Concentration_Out_Rel})
+        FRM_Transient.Controls.AddRange(New Control() {IMG_SlowRunWarning, TXT_EstimatedTimeToDone, LBL_EstimatedTimeToDone, TXT_Time, LBL_Time, LBL_PercentComplete, PRG_Transient})
+        PNL_Pulse.Controls.AddRange(New Control() {TXT_SSPulseTolValue, TXT_SSPulseRunNumber})
+        PNL_Buttons.Controls.AddRange(New Control() {BTN_Cancel, BTN_Pause, BTN_ViewGraphs, BTN_ViewWorkspace, BTN_ViewOutput})
+        Controls.AddRange(New Control() {LST_Message, FRM_Transient, LBL_Flow, LBL_Relaxation, PNL_Pulse, FRM_Steady, PNL_Buttons})
+        CancelButton = BTN_Cancel
+    End Sub
+
+    Friend ReadOnly Property Minimized As Boolean
+        Get
+            Return WindowState = FormWindowState.Minimized
+        End Get
+    End Property
+
+    'Starts the run once the window shows
+    Private Sub SolutionProgress_Form_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        Application.DoEvents()
+        RunSolver(runsolverEnum.runsolver_Iterate, False, "")
+        If SolverError <> SolverErrorEnum.NO_ERRORS AndAlso Not BTN_ViewOutput.Enabled Then BTN_Cancel.Text = "Close"
+    End Sub
+
+    Private Sub BTN_Cancel_Click(sender As Object, e As EventArgs) Handles BTN_Cancel.Click
+        Cancelled = True
+        Paused = False
+        SolverCancelFlag = True
+        If SolutionFormStatus = solutionformEnum.solutionformDone OrElse BTN_ViewOutput.Enabled OrElse BTN_Cancel.Text = "Close" Then
+            DialogResult = DialogResult.Cancel
+        End If
+    End Sub
+
+    Private Sub BTN_Pause_Click(sender As Object, e As EventArgs) Handles BTN_Pause.Click
+        Paused = Not Paused
+        BTN_Pause.Text = If(Paused, "Resume", "Pause")
+    End Sub
+
+    Private Sub BTN_View_Click(sender As Object, e As EventArgs) Handles BTN_ViewOutput.Click, BTN_ViewWorkspace.Click, BTN_ViewGraphs.Click
+        TIM_Auto.Enabled = False
+        If sender Is BTN_ViewOutput Then
+            ActiveFrm = FORMOutput
+        ElseIf sender Is BTN_ViewWorkspace Then
+            ActiveFrm = FORMWorkspace
+        Else
+            ActiveFrm = FormGraphTabber
+        End If
+        DialogResult = DialogResult.OK
+    End Sub
+
+    'After a run with printer or file output the window closes itself after Seconds
+    Friend Sub StartTimer(ByVal Seconds As Integer)
+        TIM_Auto.Interval = Math.Max(1, Seconds) * 1000
+        TIM_Auto.Enabled = True
+    End Sub
+
+    Private Sub TIM_Auto_Tick(sender As Object, e As EventArgs) Handles TIM_Auto.Tick
+        TIM_Auto.Enabled = False
+        If BTN_ViewOutput.Enabled Then BTN_View_Click(BTN_ViewOutput, EventArgs.Empty) Else DialogResult = DialogResult.OK
+    End Sub
+
+    'Tells that the transient run will take long
+    Friend Sub ShowLongRuntimeFlyout()
+        IMG_SlowRunWarning.Visible = True
+        TTP_SlowRun.Show("This run may take a long time. The time step or the duration can be changed in Transient Control.", IMG_SlowRunWarning, 0, -40, 8000)
+    End Sub
+
+End Class
