@@ -187,6 +187,7 @@ Namespace DevExpress.XtraCharts
     End Class
 
     Public Class Title
+        Public Property Tag As Object
         Public Property Text As String = ""
         Public Property Font As Font = New Font("Tahoma", 10)
         Public Property TextColor As Color = Color.Black
