@@ -30,6 +30,26 @@ Namespace DevExpress.XtraTreeList
         Public Sub ClearNodes()
             Nodes.Clear()
         End Sub
+        ' The selected node.
+        Public Property FocusedNode As TreeListNode
+            Get
+                Return If(SelectedNode Is Nothing, Nothing, TryCast(SelectedNode.Tag, TreeListNode))
+            End Get
+            Set(v As TreeListNode)
+                SelectedNode = If(v Is Nothing, Nothing, v.View)
+            End Set
+        End Property
+        ' Puts the children of node (the top nodes when Nothing) in the order of a column's values.
+        Public Sub Sort(node As TreeListNode, column As Columns.TreeListColumn, order As SortOrder, recursive As Boolean)
+            Dim list = If(node Is Nothing, Nodes, node.Nodes)
+            Dim sorted = list.OrderBy(Function(n) n.GetValue(column), Comparer(Of Object).Default).ToList()
+            If order = SortOrder.Descending Then sorted.Reverse()
+            list.Clear()
+            For Each n In sorted
+                list.Add(n)
+                If recursive Then Sort(n, column, order, True)
+            Next
+        End Sub
         Friend Function ColumnIndex(col As Object) As Integer
             If TypeOf col Is TreeListColumn Then Return Columns.IndexOf(CType(col, TreeListColumn))
             If TypeOf col Is String Then Return Columns.FindIndex(Function(c) c.FieldName = CStr(col) OrElse c.Name = CStr(col))

@@ -1,0 +1,90 @@
+Imports DevExpress.XtraBars
+
+' The graph list of the main window (FORMMDI.GraphList): the model's saved graphs in folders, each
+' node's Tag its graph set (Graph_Cls). Double-clicking a graph draws it in the Graph Results
+' window; the batch run exports the listed graphs as pictures.
+Friend Class GraphList_UC
+    Inherits UserControl
+
+    Friend WithEvents lst_Current As New TreeView With {.Dock = DockStyle.Fill, .HideSelection = False}
+    'The graph a multi-scenario batch run exports (none when empty)
+    Friend BatchMultiScenarioGraphName As String = ""
+    'Pictures of the graphs made during an export, by graph name
+    Private ReadOnly GraphPictures As New Dictionary(Of String, Bitmap)
+    Private SavedSelection As TreeNode
+
+    Public Sub New()
+        Controls.Add(lst_Current)
+    End Sub
+
+    'Draws a graph set in the Graph Results window
+    Private Function BuildGraph(ByVal Node As TreeNode) As Boolean
+        If Not TypeOf Node.Tag Is Graph_Cls Then Return False
+        FORMGraphData.DataGraphSet = New Graph_Cls(CType(Node.Tag, Graph_Cls))
+        FORMGraphData.GraphParamsLoad(FORMGraphData.DataGraphSet.GetProperties())
+        Return FORMGraphData.BuildGraph(Node.Text)
+    End Function
+
+    Private Sub lst_Current_NodeMouseDoubleClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles lst_Current.NodeMouseDoubleClick
+        GraphProcessStart(False)
+        If BuildGraph(e.Node) Then FORMMDI.SetActiveForm(FormGraphTabber)
+        GraphProcessEnd(False, False)
+    End Sub
+
+    'The graph menus of the workspace: a graph of the selected objects of the kind the item says
+    Friend Sub CreateGraphFromWorkspace(sender As Object, e As ItemClickEventArgs)
+        Dim Item = TryCast(e.Item, AFTBarButtonItem)
+        If Item Is Nothing OrElse Item.UserData Is Nothing Then Return
+        FORMGraphData.FormUsageType = CType(Item.UserData, GraphData_Form.formusageEnum)
+        FORMGraphData.ReLoad()
+        If FORMGraphData.BuildGraph() Then FORMMDI.SetActiveForm(FormGraphTabber)
+    End Sub
+
+    'Before graphs are drawn for an export or a list item: the list waits (ClearPictures forgets
+    'the pictures of the last export)
+    Friend Sub GraphProcessStart(ByVal ClearPictures As Boolean)
+        If ClearPictures Then GraphPictures.Clear()
+        SavedSelection = lst_Current.SelectedNode
+        lst_Current.Enabled = False
+        Cursor.Current = Cursors.WaitCursor
+    End Sub
+
+    Friend Sub GraphProcessEnd(ByVal ClearPictures As Boolean, ByVal RestoreSelection As Boolean)
+        If ClearPictures Then GraphPictures.Clear()
+        If RestoreSelection Then lst_Current.SelectedNode = SavedSelection
+        lst_Current.Enabled = True
+        Cursor.Current = Cursors.Default
+    End Sub
+
+    'Saves a picture of every listed graph into Folder, named after the model and the graph
+    Friend Sub BatchExport(ByVal Folder As String, ByVal ModelName As String)
+        GraphProcessStart(True)
+        For Each GraphFolder As TreeNode In lst_Current.Nodes
+            For Each GraphNode As TreeNode In GraphFolder.Nodes
+                If BuildGraph(GraphNode) Then SaveGraphPicture(Folder, ModelName & "_" & GraphNode.Text)
+            Next
+        Next
+        GraphProcessEnd(True, True)
+    End Sub
+
+    'Saves the picture of the multi-scenario batch graph
+    Friend Sub BatchMultiScenario()
+        Dim Found() As TreeNode = lst_Current.Nodes.Cast(Of TreeNode).SelectMany(Function(f) f.Nodes.Cast(Of TreeNode)).Where(Function(n) n.Text = BatchMultiScenarioGraphName).ToArray
+        If Found.Length = 0 Then Return
+        GraphProcessStart(True)
+        If BuildGraph(Found(0)) Then SaveGraphPicture(BuildFilePath("", 2), ProjectName & "_" & BatchMultiScenarioGraphName)
+        GraphProcessEnd(True, True)
+    End Sub
+
+    Private Sub SaveGraphPicture(ByVal Folder As String, ByVal Name As String)
+        Dim Chart = FORMGraph.GRA_Data
+        Dim Picture As New Bitmap(Math.Max(1, Chart.Width), Math.Max(1, Chart.Height))
+        Chart.DrawToBitmap(Picture, New Rectangle(Point.Empty, Picture.Size))
+        GraphPictures(Name) = Picture
+        For Each Bad As Char In IO.Path.GetInvalidFileNameChars()
+            Name = Name.Replace(Bad, "_"c)
+        Next
+        Picture.Save(IO.Path.Combine(Folder, Name & ".png"), Imaging.ImageFormat.Png)
+    End Sub
+
+End Class
