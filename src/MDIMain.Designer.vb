@@ -21,6 +21,7 @@ Partial Class MDIMain
         Me.MNU_FileExit = New System.Windows.Forms.ToolStripMenuItem()
         Me.STA_Main = New System.Windows.Forms.StatusStrip()
         Me.STA_Status = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.PRG_Main = New System.Windows.Forms.ToolStripProgressBar() With {.Visible = False}
         Me.MNU_Main.SuspendLayout()
         Me.STA_Main.SuspendLayout()
         Me.SuspendLayout()
@@ -43,7 +44,7 @@ Partial Class MDIMain
         '
         'STA_Main
         '
-        Me.STA_Main.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.STA_Status})
+        Me.STA_Main.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.STA_Status, Me.PRG_Main})
         Me.STA_Main.Name = "STA_Main"
         '
         'STA_Status
@@ -76,4 +77,5 @@ Partial Class MDIMain
     Friend WithEvents MNU_FileExit As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents STA_Main As System.Windows.Forms.StatusStrip
     Friend WithEvents STA_Status As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents PRG_Main As System.Windows.Forms.ToolStripProgressBar
 End Class
