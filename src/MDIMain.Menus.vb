@@ -249,9 +249,12 @@ Partial Class MDIMain
         Next
         BarManager1.BeginInit()
         BarManager1.Form = Me
-        BarManager1.Bars.Add(ts_Main)
+        'Each bar added later docks above the one before: the common tool bar, the menu bar, then
+        'the window's own menu strip on top
         BarManager1.Bars.Add(tsb_Common)
+        BarManager1.Bars.Add(ts_Main)
         BarManager1.EndInit()
+        MNU_Main.SendToBack()
     End Sub
 
 End Class
