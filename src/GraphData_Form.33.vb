@@ -261,7 +261,7 @@ Partial Friend Class GraphData_Form
         ' Tag holds a PumpData index, and the item's text becomes that pump's group name.
         Dim I As Integer = CType(CType(o, ToolStripMenuItem).Tag, Integer)
 
-        PumpData.Item(I).GroupSelected = CType(o, ToolStripMenuItem).Text
+        PumpData(I).GroupSelected = CType(o, ToolStripMenuItem).Text
 
         ValidateMe()
     End Sub
@@ -280,7 +280,7 @@ Partial Friend Class GraphData_Form
 
         ' Pumps are 1-based up to NumPumpsWithFlow, and the first matching Number wins.
         For I As Integer = 1 To NumPumpsWithFlow
-            If PumpData.Item(I).Number = JctTag Then
+            If PumpData(I).Number = JctTag Then
                 Return I
             End If
         Next

@@ -132,6 +132,13 @@ Friend Class WorkspaceLayers_UC
         OpenLayerSettings()
     End Sub
 
+    'The tip listing the pipes that have too few sections to animate
+    Friend Function GetPipesCannotAnimateToolTip() As DevExpress.Utils.SuperToolTip
+        Dim Tip As New DevExpress.Utils.SuperToolTip
+        Tip.Items.Add(New DevExpress.Utils.ToolTipItem With {.Text = "Pipes that cannot animate: " & String.Join(", ", PipesUnableToAnimate)})
+        Return Tip
+    End Function
+
     'The note that layers came in with the model and are not saved yet
     Friend Sub ShowImportInfoFlyout()
         LBL_ImportInfo.Visible = True
