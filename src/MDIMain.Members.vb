@@ -49,6 +49,10 @@ Partial Class MDIMain
             Window.MdiParent = Me
         Next
         TIM_AutoSave.Interval = 60000
+    End Sub
+
+    'The Workspace is the first window shown (once the menus are built)
+    Private Sub MDIMain_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         SetActiveForm(FORMWorkspace)
     End Sub
 
