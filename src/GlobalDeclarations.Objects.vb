@@ -33,7 +33,7 @@ Partial Module GlobalDeclarations
     Friend FORMWorkspace As Workspace_Form
     Friend FORMInput As ModelData_Form
     Friend FORMOutput As Output_Form
-    Friend FORMGraph As Graph
+    Friend FORMGraph As Graph_UC
     Friend FORMGraphData As GraphData_Form
     Friend FORMVisual As VisualReport_Form
     Friend FORMSolutionProgress As SolutionProgress_Form
