@@ -34,6 +34,9 @@ Partial Friend Class Workspace_Layers_DS
         Friend Function AddLayerRow(ByVal LayerID As Integer, ByVal LayerCategory As Integer, ByVal LayerSort As Integer, ByVal LayerName As String, ByVal LayerVisible As Boolean, ByVal LayerEditable As Boolean) As LayerRow
             Return AddRow(LayerID, LayerCategory, LayerSort, LayerName, LayerVisible, LayerEditable)
         End Function
+        Friend Function FindByLayerID(ByVal LayerID As Integer) As LayerRow
+            Return Find(LayerID)
+        End Function
     End Class
 
     Friend Class LayerRow
