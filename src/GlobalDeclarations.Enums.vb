@@ -1226,10 +1226,6 @@ Partial Module GlobalDeclarations
         Pressure = 0
     End Enum
 
-    Friend Enum ExportEnum
-        pdf = 0
-    End Enum
-
     Friend Enum FailureTypeEnum
         FailureTypeClosed = 0
         FailureTypeOpen = 1
