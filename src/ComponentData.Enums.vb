@@ -38,12 +38,13 @@ Partial Module ComponentData
         iCompType_SurgeTank = 5
     End Enum
 
+    ''' <summary>Settings file sections, by their DatabaseObject.GetDBSectionHeader numbers (ProjectDBSectionEnum).</summary>
     Friend Enum eCompModelConstants
-        FittingAndLossesFavoritesHeader = 0
-        GraphPDFParametersHeader = 1
-        PipeParametersHeader = 2
-        UnitsHeader = 3
-        VisualPrefsHeader = 4
+        FittingAndLossesFavoritesHeader = 22
+        GraphPDFParametersHeader = 12
+        PipeParametersHeader = 11
+        UnitsHeader = 8
+        VisualPrefsHeader = 10
         WorkspacePrefHeader = 5
     End Enum
 

@@ -2294,10 +2294,11 @@ Partial Module GlobalDeclarations
         FillTypeColorMap = 0
     End Enum
 
+    ''' <summary>The LayerObjectType of the layer data set's objects.</summary>
     Friend Enum LayerObjectTypeEnum
-        Annotation = 0
         Jct = 1
         Pipe = 2
+        Annotation = 4
     End Enum
 
     Friend Enum LegTypeEnum
@@ -3156,10 +3157,6 @@ Partial Module GlobalDeclarations
 
     Friend Enum ProductTypeEnum
         ImprovedPLUS = 0
-    End Enum
-
-    Friend Enum ProjectDBSectionEnum
-        VisReportSection = 0
     End Enum
 
     Friend Enum ProjectFluidType
