@@ -1,6 +1,10 @@
+Imports System.IO
+Imports System.Text
+
 ''' <summary>
 ''' The connected libraries (ComponentData.DatabaseObj) and what they hold: the program's own
-''' static libraries, and the custom fluids and custom components looked up by name.
+''' static libraries, the custom fluids and custom components looked up by name, and the solids
+''' kept in the libraries' files.
 ''' </summary>
 Friend Module DBCustom_Mod
 
@@ -74,5 +78,116 @@ Friend Module DBCustom_Mod
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' The heat transfer a fluid's data allows: 2 with enthalpy tables (a table fit), 1 with only
+    ''' a specific heat fit, 0 without either.
+    ''' </summary>
+    Friend Function HTModel(ByVal FluidObj As Fluid) As Integer
+        If FluidObj.EnthalpyCurveFitType = CurveFitEnum.tbFit Then Return 2
+        If FluidObj.EnthalpyCurveFitType = CurveFitEnum.CpFit Or FluidObj.SpecificHeatCurveFitType = CurveFitEnum.CpFit Then Return 1
+        Return 0
+    End Function
+
+    ''' <summary>Adds a fluid to the custom fluids, as one of the user's local library.</summary>
+    Friend Sub AddCustomFluid(ByVal NewFluid As Fluid)
+        NumCustomFluids += 1
+        ReDim Preserve CustomFluidObj(NumCustomFluids)
+        NewFluid.DBSourceNum = 2
+        CustomFluidObj(NumCustomFluids) = NewFluid
+    End Sub
+
+#Region "Solids libraries"
+    ' A library file keeps its solids in the section headed GetDBSectionHeader(SolidsSection): a
+    ' "Number = n" line and n records, one solid each as Solid.BuildSolidsString writes it.
+
+    ''' <summary>Reloads SolidsObj (1 to NumSolidsObjs) from the solids sections of the connected libraries.</summary>
+    Friend Sub ReadSolids()
+        Dim Solids As New List(Of Solid)
+        For i As Integer = 1 To NumDatabases
+            If DatabaseObj(i) Is Nothing Then Continue For
+            For Each Record As String In ReadRecords(DatabaseObj(i), ProjectDBSectionEnum.SolidsSection)
+                Dim NewSolid As Solid = ParseSolid(Record)
+                NewSolid.DBSourceNum = i
+                NewSolid.SolidsReadOnly = DatabaseObj(i).DBReadOnly
+                Solids.Add(NewSolid)
+            Next
+        Next
+        ReDim SolidsObj(Solids.Count)
+        For i As Integer = 1 To Solids.Count
+            SolidsObj(i) = Solids(i - 1)
+        Next
+        NumSolidsObjs = Solids.Count
+    End Sub
+
+    ''' <summary>Adds a solid to the library DBIndex; DBIndex comes back 0 when it cannot be written.</summary>
+    Friend Sub AddCustomSolids(ByRef DBIndex As Integer, ByVal NewSolid As Solid)
+        Try
+            Dim Records As List(Of String) = ReadRecords(DatabaseObj(DBIndex), ProjectDBSectionEnum.SolidsSection)
+            Records.Add(NewSolid.BuildSolidsString())
+            WriteRecords(DatabaseObj(DBIndex), ProjectDBSectionEnum.SolidsSection, Records)
+        Catch ex As Exception
+            DBIndex = 0
+        End Try
+    End Sub
+
+    ''' <summary>Replaces the solid named OldName in the library DBIndex with ChangedSolid.</summary>
+    Friend Sub ChangeSolidsData(ByVal DBIndex As Integer, ByVal ChangedSolid As Solid, ByVal OldName As String)
+        Dim Records As List(Of String) = ReadRecords(DatabaseObj(DBIndex), ProjectDBSectionEnum.SolidsSection)
+        Dim Index As Integer = Records.FindIndex(Function(R) String.Equals(ParseSolid(R).SolidName, OldName, StringComparison.OrdinalIgnoreCase))
+        If Index < 0 Then Exit Sub
+        Records(Index) = ChangedSolid.BuildSolidsString()
+        WriteRecords(DatabaseObj(DBIndex), ProjectDBSectionEnum.SolidsSection, Records)
+    End Sub
+
+    ''' <summary>Deletes the solid named SolidName from the library DBIndex.</summary>
+    Friend Sub DelCstmSolids(ByVal DBIndex As Integer, ByVal SolidName As String)
+        Dim Records As List(Of String) = ReadRecords(DatabaseObj(DBIndex), ProjectDBSectionEnum.SolidsSection)
+        If Records.RemoveAll(Function(R) String.Equals(ParseSolid(R).SolidName, SolidName, StringComparison.OrdinalIgnoreCase)) > 0 Then
+            WriteRecords(DatabaseObj(DBIndex), ProjectDBSectionEnum.SolidsSection, Records)
+        End If
+    End Sub
+
+    Private Function ParseSolid(ByVal Record As String) As Solid
+        Dim NewSolid As New Solid
+        Dim IPos As Integer = 1
+        NewSolid.ParseSolidsString(Record, IPos)
+        Return NewSolid
+    End Function
+
+    ''' <summary>The records of a section of the library's file (none when the file or section is missing).</summary>
+    Private Function ReadRecords(ByVal Library As DatabaseObject, ByVal Section As Integer) As List(Of String)
+        Dim Records As New List(Of String)
+        If Not File.Exists(Library.FileName) Then Return Records
+        Dim Lines As String() = File.ReadAllLines(Library.FileName, Encoding.Default)
+        Dim Start As Integer = Array.FindIndex(Lines, Function(L) String.Equals(L.Trim, Library.GetDBSectionHeader(Section), StringComparison.OrdinalIgnoreCase))
+        If Start < 0 OrElse Start + 1 >= Lines.Length OrElse Not Lines(Start + 1).Contains("=") Then Return Records
+        Dim Count As Integer = CInt(Val(Lines(Start + 1).Split("="c)(1)))
+        For i As Integer = Start + 2 To Math.Min(Start + 1 + Count, Lines.Length - 1)
+            Records.Add(Lines(i))
+        Next
+        Return Records
+    End Function
+
+    ''' <summary>Writes a section of the library's file anew, in place of the old one or at the end.</summary>
+    Private Sub WriteRecords(ByVal Library As DatabaseObject, ByVal Section As Integer, ByVal Records As List(Of String))
+        Dim Lines As New List(Of String)
+        If File.Exists(Library.FileName) Then Lines.AddRange(File.ReadAllLines(Library.FileName, Encoding.Default))
+        Dim Header As String = Library.GetDBSectionHeader(Section)
+        Dim Start As Integer = Lines.FindIndex(Function(L) String.Equals(L.Trim, Header, StringComparison.OrdinalIgnoreCase))
+        If Start < 0 Then
+            Lines.Add("")
+            Lines.Add(Header)
+            Start = Lines.Count - 1
+        Else
+            Dim HasCount As Boolean = Start + 1 < Lines.Count AndAlso Lines(Start + 1).Contains("=")
+            If HasCount Then Lines.RemoveRange(Start + 1, Math.Min(ReadRecords(Library, Section).Count + 1, Lines.Count - Start - 1))
+        End If
+        Lines.Insert(Start + 1, "Number = " & CStr(Records.Count))
+        Lines.InsertRange(Start + 2, Records)
+        Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(Library.FileName)))
+        File.WriteAllLines(Library.FileName, Lines, Encoding.Default)
+    End Sub
+#End Region
 
 End Module

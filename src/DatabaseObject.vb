@@ -12,6 +12,7 @@ Friend Enum ProjectDBSectionEnum
     VisReportSection = 10
     PipeParametersSection = 11
     GraphPDFParametersSection = 12
+    SolidsSection = 19
     GraphFormatSection = 21
     FittingsAndLossesFavoritesSection = 22
     PrintPageConfigSection = 23
@@ -78,6 +79,7 @@ Friend Class DatabaseObject
             Case ProjectDBSectionEnum.VisReportSection : Name = "VISUAL REPORT"
             Case ProjectDBSectionEnum.PipeParametersSection : Name = "PIPE PARAMETERS"
             Case ProjectDBSectionEnum.GraphPDFParametersSection : Name = "GRAPH PDF PARAMETERS"
+            Case ProjectDBSectionEnum.SolidsSection : Name = "SOLIDS"
             Case ProjectDBSectionEnum.GraphFormatSection : Name = "GRAPH FORMAT"
             Case ProjectDBSectionEnum.FittingsAndLossesFavoritesSection : Name = "FITTINGS AND LOSSES FAVORITES"
             Case ProjectDBSectionEnum.PrintPageConfigSection : Name = "PrintPageConfig"
