@@ -31,10 +31,12 @@ Friend Module DBCustom_Mod
         Return 0
     End Function
 
-    ''' <summary>The file of the connected library with this description, or "None".</summary>
+    ''' <summary>The file of the library with this description, connected or listed, or "None".</summary>
     Friend Function GetDBFileName(ByVal Description As String) As String
         Dim Index As Integer = GetDBIndex(Description)
-        Return If(Index > 0, DatabaseObj(Index).FileName, "None")
+        If Index > 0 Then Return DatabaseObj(Index).FileName
+        Dim Library As DatabaseObject = AvailableLibraries.FirstOrDefault(Function(L) String.Equals(L.Description, Description, StringComparison.OrdinalIgnoreCase))
+        Return If(Library Is Nothing, "None", Library.FileName)
     End Function
 
     ''' <summary>The number of the custom fluid of this name (1 to NumCustomFluids), or 0.</summary>
@@ -96,6 +98,75 @@ Friend Module DBCustom_Mod
         NewFluid.DBSourceNum = 2
         CustomFluidObj(NumCustomFluids) = NewFluid
     End Sub
+
+#Region "Available libraries"
+    ' The libraries a user can connect are listed in the program's library list (PathObj(2)) and
+    ' the user's own (PathObj(3)): one library a line, as a connection line (DatabaseObject).
+
+    ''' <summary>The libraries of both lists, their files found in the list's folder or the library locations.</summary>
+    Private Function AvailableLibraries() As List(Of DatabaseObject)
+        Dim Libraries As New List(Of DatabaseObject)
+        For Each ListObj As FilePathObj In {PathObj(2), PathObj(3)}
+            If ListObj Is Nothing OrElse Not File.Exists(ListObj.FileNameAndPath) Then Continue For
+            For Each Line As String In File.ReadAllLines(ListObj.FileNameAndPath, Encoding.Default)
+                If Line.Trim = "" Then Continue For
+                Dim Library As New DatabaseObject
+                Library.ParseDBInfo(Line)
+                Library.FileName = FindLibraryFile(Library.FileName, ListObj.CurrentPath)
+                Libraries.Add(Library)
+            Next
+        Next
+        Return Libraries
+    End Function
+
+    Private Function FindLibraryFile(ByVal FileName As String, ByVal ListFolder As String) As String
+        If Path.IsPathRooted(FileName) Then Return FileName
+        Dim Folders As New List(Of String) From {ListFolder}
+        If GeneralPref.DatabaseLocations IsNot Nothing Then Folders.AddRange(GeneralPref.DatabaseLocations.Where(Function(F) Not String.IsNullOrEmpty(F)))
+        For Each Folder As String In Folders
+            If File.Exists(Path.Combine(Folder, FileName)) Then Return Path.Combine(Folder, FileName)
+        Next
+        Return Path.Combine(ListFolder, FileName)
+    End Function
+
+    ''' <summary>Whether a library of this description is in the library lists.</summary>
+    Friend Function DBExists(ByVal Description As String) As Boolean
+        Return AvailableLibraries.Any(Function(L) String.Equals(L.Description, Description, StringComparison.OrdinalIgnoreCase))
+    End Function
+
+    ''' <summary>The description of the library in this file (the file's name when it is not listed); WithFile adds the file.</summary>
+    Friend Function GetDBName(ByVal FileName As String, ByVal WithFile As Boolean) As String
+        Dim Library As DatabaseObject = AvailableLibraries.FirstOrDefault(Function(L) String.Equals(Path.GetFileName(L.FileName), Path.GetFileName(FileName), StringComparison.OrdinalIgnoreCase))
+        Dim Name As String = If(Library Is Nothing, Path.GetFileNameWithoutExtension(FileName), Library.Description)
+        Return If(WithFile, Name & " (" & FileName & ")", Name)
+    End Function
+
+    ''' <summary>The listed pipe material libraries (1 to Count): file, description, source type, read only.</summary>
+    Friend Sub FindMaterialDBs(ByRef Count As Integer, ByRef FileNames() As String, ByRef Descriptions() As String, ByRef SourceTypes() As DatabaseObject.dbsourcetypeEnum, ByRef ReadOnlyFiles() As Boolean)
+        Dim Materials As List(Of DatabaseObject) = AvailableLibraries.Where(Function(L) L.DBSourceType = DatabaseObject.dbsourcetypeEnum.dbsourcetypePipeMaterial).ToList
+        Count = Materials.Count
+        ReDim FileNames(Count), Descriptions(Count), SourceTypes(Count), ReadOnlyFiles(Count)
+        For i As Integer = 1 To Count
+            FileNames(i) = Materials(i - 1).FileName
+            Descriptions(i) = Materials(i - 1).Description
+            SourceTypes(i) = Materials(i - 1).DBSourceType
+            ReadOnlyFiles(i) = CheckDatbaseReadOnly(Materials(i - 1).FileName)
+        Next
+    End Sub
+
+    ''' <summary>Adds libraries (1 to Count) to the user's library list.</summary>
+    Friend Sub AddFilesToDatabaseLib(ByVal Count As Integer, ByVal FileNames() As String, ByVal Descriptions() As String, ByVal Categories() As DatabaseObject.dbcategoryEnum, ByVal ParentFileNames() As String, ByVal ParentDescriptions() As String)
+        Dim Lines As New List(Of String)
+        For i As Integer = 1 To Count
+            Dim Library As New DatabaseObject With {.FileName = FileNames(i), .Description = Descriptions(i), .DBCategory = Categories(i),
+                .DBParentFileName = If(ParentFileNames(i), "None"), .DBParentDesc = If(ParentDescriptions(i), "")}
+            Lines.Add(Library.BuildDBString())
+        Next
+        Directory.CreateDirectory(PathObj(3).CurrentPath)
+        File.AppendAllLines(PathObj(3).FileNameAndPath, Lines, Encoding.Default)
+    End Sub
+#End Region
+
 
 #Region "Solids libraries"
     ' A library file keeps its solids in the section headed GetDBSectionHeader(SolidsSection): a
