@@ -189,7 +189,7 @@ Partial Friend Class GraphData_Form
     ''' </summary>
     ''' <param name="ForceFullTimeRange">If true, ignores time range currently set on graph selection form</param>
     ''' <remarks>Sets properties for time step range</remarks>
-    Friend Function GetTimeStepRangeForScenario(ByVal ScenarioIndex As Integer, Optional ByVal UserTimeUnits As String = "seconds", Optional ByVal ForceFullTimeRange As Boolean = False) As TimeRangeInfo
+    Friend Function GetTimeStepRangeForScenario(ByVal ScenarioIndex As Integer, Optional ByVal UserTimeUnits As String = "seconds", Optional ByVal ForceFullTimeRange As Boolean = False) As AFTGraphInstruction_Standard.TimeRangeInfo
 
         Dim startTime As Single
         Dim stopTime As Single
@@ -251,7 +251,7 @@ Partial Friend Class GraphData_Form
             .CloseFile(False)
 
             'Set new time range
-            Return New TimeRangeInfo(ActualStartTimeIndex, UserStartTime, ActualStopTimeIndex, UserStoptime, freq)
+            Return New AFTGraphInstruction_Standard.TimeRangeInfo(ActualStartTimeIndex, UserStartTime, ActualStopTimeIndex, UserStoptime, freq)
 
         End With
 
