@@ -189,13 +189,13 @@ Friend Class DesignAlert
     ' and section (DesignAlertMgr_Cls.NumOutFileRecsPerObj records).
 
     Friend Function GetTotalDAOutputRecords() As Integer
-        Return 3 + 3 * Hits.Values.Count(Function(h) h.Hit)
+        Return 3 + 3 * Enumerable.Count(Hits.Values, Function(h) h.Hit)
     End Function
 
     Friend Sub GetOutFileRecArray(ByRef NumRecords As Integer, ByRef OutFileRecs() As Integer, ByRef TempCount As Integer)
         TempCount += 1 : OutFileRecs(TempCount) = Parameter
         TempCount += 1 : OutFileRecs(TempCount) = CInt(ObjType)
-        TempCount += 1 : OutFileRecs(TempCount) = Hits.Values.Count(Function(h) h.Hit)
+        TempCount += 1 : OutFileRecs(TempCount) = Enumerable.Count(Hits.Values, Function(h) h.Hit)
         For Each kvp As KeyValuePair(Of Integer, HitInfo) In Hits
             If Not kvp.Value.Hit Then Continue For
             TempCount += 1 : OutFileRecs(TempCount) = kvp.Key
