@@ -161,7 +161,7 @@ Namespace Graph
             With OneGraph
                 ParameterX = .GraphTitleGetParm(.GraphAxisX.Title.Tag) : UnitsX = .GraphTitleGetUnits(.GraphAxisX.Title.Tag)
                 ParameterY = .GraphTitleGetParm(.GraphAxisY.Title.Tag) : UnitsY = .GraphTitleGetUnits(.GraphAxisY.Title.Tag)
-                For Each ChartSeries As DevExpress.XtraCharts.Series In .GRA_Graph.Series
+                For Each ChartSeries As DevExpress.XtraCharts.Series In .GRA_Data.Series
                     Series.Add(New GraphExportSeries(ChartSeries) With {.ParameterY = ParameterY, .UnitsY = UnitsY})
                 Next
             End With

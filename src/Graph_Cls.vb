@@ -2,13 +2,10 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' The graph list: the saved graph sets (graph list items) and the groups (folders) they sit in,
-''' both saved in the model file under [GRAPH GROUPS] and [GRAPH SETS].
+''' Text helpers of the graph list (the saved graph sets, CurrentGraphSets, and the groups they sit
+''' in, CurrentGraphGroups), which is saved in the model file under [GRAPH GROUPS] and [GRAPH SETS].
 ''' </summary>
 Friend Module GraphSets
-
-    Friend CurrentGraphSets As New List(Of Graph_Cls)
-    Friend CurrentGraphGroups As New Dictionary(Of String, CGraphGroup)
 
     ' Separators of the one-line texts (control characters no entry holds): fields of a graph set,
     ' items of a list, fields of a list item, fields of a format, child formats, parts of a file line.
@@ -311,10 +308,10 @@ Friend Class Graph_Cls
         SaveFile.WriteLine()
         SaveFile.WriteLine("[GRAPH SETS]")
         SaveFile.WriteLine("NumberOfGraphSets =" & CurrentGraphSets.Count.ToString)
-        For i As Integer = 0 To CurrentGraphSets.Count - 1
-            With CurrentGraphSets(i)
-                SaveFile.WriteLine("Graph Set " & (i + 1).ToString & " =" & String.Join(SepLine, .Name, .GroupKey, .Format.GetProperties(), .GetProperties()))
-            End With
+        Dim n As Integer = 0
+        For Each GraphSet As Graph_Cls In CurrentGraphSets
+            n += 1
+            SaveFile.WriteLine("Graph Set " & n.ToString & " =" & String.Join(SepLine, GraphSet.Name, GraphSet.GroupKey, GraphSet.Format.GetProperties(), GraphSet.GetProperties()))
         Next
     End Sub
 
@@ -333,6 +330,23 @@ Friend Class Graph_Cls
             GraphSet.Format.SetProperties(PartOf(Parts, 2))
             GraphSet.SetProperties(PartOf(Parts, 3))
             CurrentGraphSets.Add(GraphSet)
+        Next
+        FillGraphList()
+    End Sub
+
+    ''' <summary>The main window's graph list shows the groups as folders and each graph set under its group's folder.</summary>
+    Friend Shared Sub FillGraphList()
+        If FORMMDI Is Nothing OrElse FORMMDI.GraphList Is Nothing Then Exit Sub
+        Dim Tree As TreeView = FORMMDI.GraphList.lst_Current
+        Tree.Nodes.Clear()
+        For Each Group As CGraphGroup In CurrentGraphGroups.Values
+            Tree.Nodes.Add("G" & Group.Key, Group.DisplayName)
+        Next
+        For Each GraphSet As Graph_Cls In CurrentGraphSets
+            ' folder keys carry a "G" in front: a tree finds no node by an empty key
+            Dim FolderKey As String = "G" & GraphSet.GroupKey
+            If Not Tree.Nodes.ContainsKey(FolderKey) Then Tree.Nodes.Add(FolderKey, If(GraphSet.GroupKey = "", "My Graphs", GraphSet.GroupKey))
+            Tree.Nodes(FolderKey).Nodes.Add(GraphSet.Name, GraphSet.Name).Tag = GraphSet
         Next
     End Sub
 End Class
