@@ -130,13 +130,13 @@ Partial Friend Class ExcelExportManager
         Next
     End Function
 
-    Default Friend ReadOnly Property ExcelExportItem(ByVal Index As Integer) As ExcelExportItem
+    Default Friend ReadOnly Property Item(ByVal Index As Integer) As ExcelExportItem
         Get
             Dim count As Integer
             count = ExcelExportItemList.Count
             ' An out-of-range index returns Nothing rather than throwing.
             If Index >= 0 And Index < count Then
-                ExcelExportItem = CType(ExcelExportItemList.Item(Index), ExcelExportItem)
+                Item = CType(ExcelExportItemList.Item(Index), ExcelExportItem)
             End If
         End Get
     End Property

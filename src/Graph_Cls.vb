@@ -114,6 +114,7 @@ Friend Class GraphMultiPump
     Friend show As Boolean
     Friend showCatalog As Boolean
     Friend showCorrected As Boolean
+    Friend showCorrection As Boolean
     Friend showFull As Boolean
     Friend ShowMin As Boolean
     Friend showAOR As Boolean
@@ -121,13 +122,13 @@ Friend Class GraphMultiPump
 
     Friend Function BuildData() As String
         Return String.Join(SepSub, Tag.ToString, index.ToString, BoolText(show), BoolText(showCatalog), BoolText(showCorrected),
-                           BoolText(showFull), BoolText(ShowMin), BoolText(showAOR), BoolText(showPOR))
+                           BoolText(showFull), BoolText(ShowMin), BoolText(showAOR), BoolText(showPOR), BoolText(showCorrection))
     End Function
 
     Friend Shared Function FromData(ByVal Text As String) As GraphMultiPump
         Dim p() As String = SplitText(Text, SepSub)
         Return New GraphMultiPump With {.Tag = ToInt(PartOf(p, 0)), .index = ToInt(PartOf(p, 1)), .show = ToBool(PartOf(p, 2)), .showCatalog = ToBool(PartOf(p, 3)),
-            .showCorrected = ToBool(PartOf(p, 4)), .showFull = ToBool(PartOf(p, 5)), .ShowMin = ToBool(PartOf(p, 6)), .showAOR = ToBool(PartOf(p, 7)), .showPOR = ToBool(PartOf(p, 8))}
+            .showCorrected = ToBool(PartOf(p, 4)), .showFull = ToBool(PartOf(p, 5)), .ShowMin = ToBool(PartOf(p, 6)), .showAOR = ToBool(PartOf(p, 7)), .showPOR = ToBool(PartOf(p, 8)), .showCorrection = ToBool(PartOf(p, 9))}
     End Function
 End Class
 

@@ -43,7 +43,7 @@ Namespace RefPropWrapper
 
         ''' <summary>A property at pressure and temperature. Without the library: 0, Phase 0, FailedToConverge True and the reason.</summary>
         Public Function GetProperty_FromPT(ByVal Prop As DynamicPropertyEnum, ByVal Pressure As Double, ByVal Temperature As Double, ByVal Composition() As Double,
-                                           ByRef Phase As Integer, ByVal ShowErrors As Boolean, ByRef FailedToConverge As Boolean, ByRef ReasonForFailure As String) As Double
+                                           ByRef Phase As Integer, Optional ByVal ShowErrors As Boolean = False, Optional ByRef FailedToConverge As Boolean = False, Optional ByRef ReasonForFailure As String = "") As Double
             Phase = 0
             FailedToConverge = True
             ReasonForFailure = NotAvailable
