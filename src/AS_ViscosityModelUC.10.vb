@@ -70,7 +70,7 @@ Partial Friend Class AS_ViscosityModelUC
                             AddNewAlias(node.Text)
                             SetAliasName(node.Text, .ProjectFluid(FluidIndex).FluidNameAlias)
                             'switch to new RefProp fluid
-                            Call Initialize(.ProjectFluid(FluidIndex).CPFluid_IR, True)
+                            Call RefProp.Initialize(.ProjectFluid(FluidIndex).CPFluid_IR, True)
                         Case Else
                             'This is a mixture
                             ParentID = MixKey(1, .ProjectFluid(FluidIndex).CPMixtureNumber)
