@@ -59,7 +59,7 @@ Friend Class DesignAlert
 
     ''' <summary>Parameter, MinMax, Value and Units, comma separated, as DesignAlertGroup.BuildData writes them.</summary>
     Friend Function BuildData() As String
-        Return ToSTR(Parameter) & "," & ToSTR(MinMax) & "," & ToSTR(Value) & "," & RemoveFluidComma(Units)
+        Return ToSTR(Parameter) & "," & ToSTR(MinMax) & "," & CDecimalWrite(ToSTR(Value)) & "," & RemoveFluidComma(Units)
     End Function
 
     ''' <summary>Reads what BuildData wrote, from LocStartLookAt on, which it moves past the fields.</summary>

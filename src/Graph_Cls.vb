@@ -300,7 +300,7 @@ Friend Class Graph_Cls
         ShowMaxMin = ToInt(PartOf(p, 26)) : ShowAnimationUsing = ToInt(PartOf(p, 27)) : PORAOR = ToInt(PartOf(p, 28))
         ShowIndividualPumpCurves = ToBool(PartOf(p, 29)) : ShowEfficiencyCurve = ToBool(PartOf(p, 30))
         ShowAllCompositeCombinations = ToBool(PartOf(p, 31)) : AllowValveStateChanges = ToBool(PartOf(p, 32)) : AutoRun = ToBool(PartOf(p, 33))
-        Converted = PartOf(p, 0) <> "1"
+        Converted = p.Length > 0 AndAlso p(0) <> "1"
     End Sub
 
     ''' <summary>Writes CurrentGraphSets: name, group, format and parameters of each.</summary>

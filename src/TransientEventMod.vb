@@ -285,7 +285,7 @@ Friend Class TransientEventSimple
 
     Friend Function BuildData() As String
         With Data
-            Return String.Join("|", EventID, ToSTR(.EventParameter), ToSTR(.EventOperator), ToSTR(.EventValue), .EventValueUnits,
+            Return String.Join("|", EventID, ToSTR(.EventParameter), ToSTR(.EventOperator), CDecimalWrite(.EventValue), .EventValueUnits,
                                ToSTR(.EventFirstLocation), ToSTR(.EventFirstObject), ToSTR(.EventSecondLocation), ToSTR(.EventSecondObject))
         End With
     End Function

@@ -279,7 +279,8 @@ Friend Class ViscosityModel
         Next
         Text.Append(",").Append(ToSTR(NSLDataUsed)).Append(",").Append(CDecimalWrite(ToSTR(NSLConstant0))).Append(",").Append(CDecimalWrite(ToSTR(NSLConstant1)))
         Text.Append(",").Append(CDecimalWrite(ToSTR(NSLConstant2))).Append(",").Append(CDecimalWrite(ToSTR(NSLSlopeConstant))).Append(",").Append(ToSTR(NSLRawDataType))
-        If NSLDataUsed <> 0 Then Text.Append(",").Append(NSLData.BuildDataSetData(False))
+        ' the set's text without its key starts with the comma
+        If NSLDataUsed <> 0 Then Text.Append(NSLData.BuildDataSetData(False))
         Return Text.ToString
     End Function
 
