@@ -236,6 +236,8 @@ Friend Class Graph_Cls
     Friend GroupKey As String = ""
     Friend Format As New CGraphSetFormat
     Friend OriginalFormat As String = ""
+    ''' <summary>The format was changed since the graph set was saved (its tab is painted in the edit colour).</summary>
+    Friend ChangedFormat As Boolean
 
     Friend GraphType As Integer
     Friend AnalysisType As Integer = -1
