@@ -12,6 +12,9 @@ Namespace RefPropWrapper
             Density
             Viscosity
             BulkModulus
+            Cp
+            ThermalConductivity
+            BETA
         End Enum
 
         ''' <summary>One fluid of the library's fluid directory.</summary>
@@ -39,6 +42,11 @@ Namespace RefPropWrapper
         End Sub
 
         Public Sub ConfigureProjectFluidCompositionArrays(Optional ByVal FluidIndex As Integer = 0)
+        End Sub
+
+        ''' <summary>The composition of a single fluid: all of it that one fluid.</summary>
+        Public Sub ConfigCompositionArray_SingleFLuid(ByVal FluidIR As Long, ByRef Composition() As Double)
+            Composition = New Double() {1.0}
         End Sub
 
         ''' <summary>A property at pressure and temperature. Without the library: 0, Phase 0, FailedToConverge True and the reason.</summary>
