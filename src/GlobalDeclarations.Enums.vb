@@ -4659,20 +4659,21 @@ Partial Module GlobalDeclarations
         ViscConstWater = 7
     End Enum
 
+    'Viscosity models as ViscosityModel stores them (GetViscText and the model lists of Pipe_Mod)
     Friend Enum viscModelConsts
-        viscAusilio1998 = 0
-        viscBingham = 1
-        viscDiaoDurand = 2
-        viscFourComponentModel = 3
-        viscHerschelBulkley = 4
-        viscMOsheninKashani = 5
-        viscNewtonian = 6
-        viscNonNewtonianSlurryModel = 7
-        viscPowerLaw = 8
+        viscNewtonian = 0
+        viscPowerLaw = 3
+        viscBingham = 4
+        viscWilsonAddieClift = 5
+        viscNonNewtonianSlurryModel = 6
+        viscHerschelBulkley = 8
         viscSRC2Layer = 9
-        viscThomasChienKlinzingVanden = 10
-        viscWASPMethod = 11
-        viscWilsonAddieClift = 12
+        viscFourComponentModel = 10
+        viscAusilio1998 = 11
+        viscDiaoDurand = 12
+        viscMOsheninKashani = 13
+        viscThomasChienKlinzingVanden = 14
+        viscWASPMethod = 15
     End Enum
 
     Friend Enum ViscosityCorrectionType
