@@ -275,7 +275,7 @@ Partial Friend Class CheckValve_Form
         curveFitType = FormJctObj.JCheckValve.DecelCurveFitType
         numCurveFitConsts = FormJctObj.JCheckValve.DecelNumCurveFitConsts
         For X = 0 To numCurveFitConsts - 1
-            curveFitConst(X) = FormJctObj.JCheckValve.get_DecelCurveFitConstant(X)
+            curveFitConst(X) = FormJctObj.JCheckValve.DecelCurveFitConstant(X)
         Next X
         maxX = FormJctObj.JCheckValve.DecelMaxGraphX
 
@@ -303,7 +303,7 @@ Partial Friend Class CheckValve_Form
         FormJctObj.JCheckValve.DecelCurveFitType = curveFitType
         FormJctObj.JCheckValve.DecelNumCurveFitConsts = numCurveFitConsts
         For X = 0 To numCurveFitConsts - 1
-            FormJctObj.JCheckValve.set_DecelCurveFitConstant(X, curveFitConst(X))
+            FormJctObj.JCheckValve.DecelCurveFitConstant(X) = curveFitConst(X)
         Next X
         FormJctObj.JCheckValve.DecelMaxGraphX = maxX
         FormJctObj.JCheckValve.DecelUserRawData.CopyMeFrom(RawData)

@@ -440,7 +440,7 @@ Partial Friend Class CheckValve_Form
 			' The array uses indices 1 to NumDesignAlerts. Index 0 stays unused.
 			ReDim SaveDAIDs(.NumDesignAlerts)
 			For i = 1 To .NumDesignAlerts
-				SaveDAIDs(i) = .DesignAlertID(i)
+				SaveDAIDs(i) = .DesignAlertSetID(i)
 			Next 
 			
 			DesignAlertMgr.FillDesignAlertCheckedList(LST_DesignAlerts, 23, True)
@@ -448,7 +448,7 @@ Partial Friend Class CheckValve_Form
 			For i = 1 To .NumDesignAlerts
 				' Only alerts of version 2 or later are checked. IDs not in the list are skipped.
 				If .DesignAlertVersion(i) >= 2 Then
-					Dim ItemNum As Integer = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, .DesignAlertID(i))
+					Dim ItemNum As Integer = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, .DesignAlertSetID(i))
 					If ItemNum >= 0 Then
 						LST_DesignAlerts.SetItemChecked(ItemNum, True)
 					End If

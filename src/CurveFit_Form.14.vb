@@ -18,7 +18,7 @@ Partial Friend Class CurveFit_Form
 
     Public WithEvents LBL_RefDensityAllConfigs As System.Windows.Forms.Label
 
-    Private Sub BTN_PrintGraph_Click(ByVal gra As ElbeNix)
+    Private Sub BTN_PrintGraph_Click(ByVal gra As AFTGraph)
         Dim oldcolor As System.Drawing.Color
         Dim frmPrint As New Print_Form
         Dim dia As New DordeTia

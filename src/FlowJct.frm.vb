@@ -362,7 +362,7 @@ Partial Friend Class AssignedFlow_Form
             ' The copy is taken before the checked list is rebuilt.
             ReDim SaveDAIDs(NumSaveDAIDs)
             For I = 1 To .NumDesignAlerts
-                SaveDAIDs(I) = .DesignAlert(I)
+                SaveDAIDs(I) = .DesignAlertSetID(I)
             Next
 
             DesignAlertMgr.FillDesignAlertCheckedList(LST_DesignAlerts, 1, False)
@@ -370,7 +370,7 @@ Partial Friend Class AssignedFlow_Form
                 ' Only alerts with DesignAlertVersion 2 or higher are checked. Older ones stay in
                 ' SaveDAIDs but appear unchecked.
                 If (Not (.DesignAlertVersion(I) < 2)) Then
-                    iDataPoint = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, .DesignAlert(I))
+                    iDataPoint = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, .DesignAlertSetID(I))
                     ' Alert IDs that are not in the list are skipped silently.
                     If iDataPoint >= 0 Then LST_DesignAlerts.SetItemChecked(iDataPoint, True)
                 End If

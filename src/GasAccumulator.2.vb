@@ -149,12 +149,12 @@ ReSetFunction:
                             ' A fixed geometry already chosen here is kept. The source geometry is
                             ' taken only when this object's geometry is undefined or
                             ' variableGeometry.
-                            If Me.TankGeometry = tankGeometryType.undefined Or Me.TankGeometry = tankGeometryType.variableGeometry Then
+                            If Me.TankGeometry = tankGeometryType.unspecified Or Me.TankGeometry = tankGeometryType.variableGeometry Then
                                 Me.TankGeometry = .TankGeometry
                             End If
                             Me.TankCaps = .TankCaps
                         Case jctgasaccumlistItems.jctgasaccumlistGasVolumeCalculationType
-                            If Me.TankGeometry = tankGeometryType.undefined Or Me.TankGeometry = tankGeometryType.variableGeometry Then
+                            If Me.TankGeometry = tankGeometryType.unspecified Or Me.TankGeometry = tankGeometryType.variableGeometry Then
                                 Me.TankGeometry = .TankGeometry
                                 Me.TankCaps = .TankCaps
                             End If
@@ -162,7 +162,7 @@ ReSetFunction:
                         Case jctgasaccumlistItems.jctgasaccumlistTankVolume
                             ' Besides geometry and caps, the calculated dimension is also taken
                             ' from the source, but only when this object has no fixed geometry.
-                            If Me.TankGeometry = tankGeometryType.undefined Or Me.TankGeometry = tankGeometryType.variableGeometry Then
+                            If Me.TankGeometry = tankGeometryType.unspecified Or Me.TankGeometry = tankGeometryType.variableGeometry Then
                                 Me.TankGeometry = .TankGeometry
                                 Me.TankCaps = .TankCaps
                                 Me.CalculatedTankDimension = .CalculatedTankDimension
@@ -170,14 +170,14 @@ ReSetFunction:
                             Me.TankVolume = .TankVolume
                             Me.TankVolumeUnits = .TankVolumeUnits
                         Case jctgasaccumlistItems.jctgasaccumlistTankDiameter
-                            If Me.TankGeometry = tankGeometryType.undefined Or Me.TankGeometry = tankGeometryType.variableGeometry Then
+                            If Me.TankGeometry = tankGeometryType.unspecified Or Me.TankGeometry = tankGeometryType.variableGeometry Then
                                 Me.TankGeometry = .TankGeometry
                                 Me.TankCaps = .TankCaps
                             End If
                             Me.TankDiameter = .TankDiameter
                             Me.TankDiameterUnits = .TankDiameterUnits
                         Case jctgasaccumlistItems.jctgasaccumlistTankLength
-                            If Me.TankGeometry = tankGeometryType.undefined Or Me.TankGeometry = tankGeometryType.variableGeometry Then
+                            If Me.TankGeometry = tankGeometryType.unspecified Or Me.TankGeometry = tankGeometryType.variableGeometry Then
                                 Me.TankGeometry = .TankGeometry
                                 Me.TankCaps = .TankCaps
                             End If

@@ -119,6 +119,32 @@ Friend Class Group_Cls
     End Sub
 
     ''' <summary>
+    ''' The index of a member pipe or junction as of SetObjectIndices (0 when not in the model).
+    ''' </summary>
+    Public ReadOnly Property PipeIndex(ByVal Index As Integer) As Integer
+        Get
+            If Index < 1 Or Index > mvarPipeIndices.Count Then Return 0
+            Return mvarPipeIndices(Index - 1)
+        End Get
+    End Property
+
+    Public ReadOnly Property JctIndex(ByVal Index As Integer) As Integer
+        Get
+            If Index < 1 Or Index > mvarJctIndices.Count Then Return 0
+            Return mvarJctIndices(Index - 1)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A group holds pipes and junctions only, never other groups.
+    ''' </summary>
+    Public ReadOnly Property NumSubGroups() As Integer
+        Get
+            Return 0
+        End Get
+    End Property
+
+    ''' <summary>
     ''' The 1-based position of a member given by tag or by index (as of SetObjectIndices), 0 when
     ''' it is not in the group.
     ''' </summary>

@@ -1,5 +1,9 @@
 Option Strict Off
 Option Explicit On
 
-Friend Class JctSpecialParameters
-End Class
+'The junction's own label parameters (output group paramGroupJctSpecial); 1 is the name.
+Friend Enum JctSpecialParameters
+    Name = 1
+    Number = 2
+    OutputParamSpecialJctElevation = 3
+End Enum

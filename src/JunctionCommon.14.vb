@@ -669,7 +669,7 @@ Partial Friend Class JunctionCommon
             Call ClearAllDesignAlerts()
             If CopyLevel < 4 Then
                 For i = 1 To .NumDesignAlerts
-                    Call AddDesignAlert(.DesignAlert(i), .DesignAlertVersion(i), .DesignAlertObjType(i))
+                    Call AddDesignAlert(.DesignAlertSetID(i), .DesignAlertVersion(i), .DesignAlertObjType(i))
                 Next i
             End If
             If CopyLevel < 5 Then

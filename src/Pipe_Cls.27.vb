@@ -193,7 +193,7 @@ jump2:
 
         ' Reynolds number is |Q| * D / (A * mu) from here on. The area uses the solver-reduced
         ' diameter.
-        RMult = CSng(mvarIDFeet / (get_Area(GlobalDeclarations.diaChangeEnum.diaSolverReduced) * mvarmu))
+        RMult = CSng(mvarIDFeet / (Area(GlobalDeclarations.diaChangeEnum.diaSolverReduced) * mvarmu))
         ' Sections run from 0 to NSections inclusive, which is NSections + 1 nodes.
         For i = 0 To NSections
             ' The comparisons are strict, so on a tie the time of the first occurrence is kept.

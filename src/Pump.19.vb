@@ -198,7 +198,7 @@ Partial Friend Class Pump
                         For i = 0 To .NumNPSHCurveFitConsts - 1
                             ' The NPSH value is the polynomial sum of c(i)·Q^i. For example,
                             ' constants 2 and 0.1 at Q = 10 give 3.
-                            ReturnValue += .NPSHCurveFitConst(i) * Flowrate ^ i
+                            ReturnValue += .NPSHCurveFitConstant(i) * Flowrate ^ i
                         Next
                     Case GlobalDeclarations.NPSHCurveFitTypeEnum.npshByRawDataSet
                         TempFlowrate = Flowrate

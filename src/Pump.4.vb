@@ -37,7 +37,7 @@ Partial Friend Class Pump
                     ' Xarr holds indices 0 to 4, so at most five constants can be copied.
                     numpts = .NumNPSHCurveFitConsts
                     For i = 0 To numpts - 1
-                        Xarr(i) = .NPSHCurveFitConst(i)
+                        Xarr(i) = .NPSHCurveFitConstant(i)
                     Next i
                     NPSHDataExists = PolyDataExists(numpts, Xarr)
                 End If

@@ -277,7 +277,7 @@ Public Sub FillJctTypeMDGrid(ByRef ParentObj As JunctionCommon, ByRef ParamNum A
                     If .NPSHCurveFitType = PumpCurveFitTypeEnum.FiveETAsConstants Then
                         For i = 0 To 4
                             If i <= .NumNPSHCurveFitConsts Then
-                                ClipSB.Append(vbTab & ToSTR(.NPSHCurveFitConst(i)))
+                                ClipSB.Append(vbTab & ToSTR(.NPSHCurveFitConstant(i)))
                             Else
                                 ClipSB.Append(vbTab & ToSTR(0))
                             End If

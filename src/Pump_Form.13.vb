@@ -1129,7 +1129,7 @@ Partial Friend Class Pump_Form
                 ' versions are saved here.
                 ReDim SaveDAIDs(NumSaveDAIDs)
                 For index As Integer = 1 To .NumDesignAlerts
-                    SaveDAIDs(index) = .DesignAlertID(index)
+                    SaveDAIDs(index) = .DesignAlertSetID(index)
                 Next
 
                 ComponentData.DesignAlertMgr.FillDesignAlertCheckedList(LST_DesignAlerts, GO_Pump.icopump)
@@ -1137,7 +1137,7 @@ Partial Friend Class Pump_Form
                     ' Only version 2 and higher alerts are checked. IDs missing from the list are
                     ' skipped.
                     If .DesignAlertVersion(index) >= 2 Then 'Only want v2 and higher
-                        Dim ListIndex As Integer = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, .DesignAlertID(index))
+                        Dim ListIndex As Integer = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, .DesignAlertSetID(index))
                         If ListIndex >= 0 Then
                             LST_DesignAlerts.SetItemChecked(ListIndex, True) ' Set the listbox item to show as checked
                         End If

@@ -235,8 +235,8 @@ Partial Module SolveMod
             ' counted. For example, a 0.5 ft bore with one 0.1 ft layer gives 0.7 ft.
             ODAmb = .IDFeet(diaSolverReduced)
             For InsulationNum = calledFromExternalConv To 5
-                If .get_HTResistance(.HTResistanceOrder(InsulationNum)).Applied Then
-                    ODAmb += .get_HTResistance(.HTResistanceOrder(InsulationNum)).ThicknessFeet(diaSolver) * 2
+                If .HTResistance(.HTResistanceOrder(InsulationNum)).Applied Then
+                    ODAmb += .HTResistance(.HTResistanceOrder(InsulationNum)).ThicknessFeet(diaSolver) * 2
                 End If
             Next
         End With

@@ -335,7 +335,7 @@ Partial Module SolveMod
                     Case JunctionCommon.jcttypeENUM.jctPump
                         'use state to figure out where the pump is hydraulically
                         With .JPump
-                            If .PumpType = Pump.pumptypeEnum.ControlFlow And
+                            If .PumpType = PumpTypeEnum.PumpTypeVolFlow And
                                UnitsExist(.DesignFlowHeadUnits) Then
                                 ' The flow is DesignFlowHead times the density of the first
                                 ' connected pipe, the volume conversion, and the pump count, then
@@ -343,18 +343,18 @@ Partial Module SolveMod
                                 ' with a multiplier of 1.1 that gives 396.
                                 .JctObj.FlowJct = .DesignFlowHead * (PipeObj(.JctObj.PipeIndex(1)).rho * Convert_To_CFS(.DesignFlowHeadUnits)) * .NumberParallelPumps
                                 .JctObj.FlowJct = .JctObj.FlowJct * .SlurryFlowMultiplier
-                            ElseIf .PumpType = Pump.pumptypeEnum.BooseFlow And
+                            ElseIf .PumpType = PumpTypeEnum.PumpTypeMassFlow And
                                UnitsExist(.DesignFlowHeadUnits) Then
                                 .JctObj.FlowJct = .DesignFlowHead * Convert_To_lbm_s(.DesignFlowHeadUnits, -1, JctCount) * .NumberParallelPumps
                                 .JctObj.FlowJct = .JctObj.FlowJct * .SlurryFlowMultiplier
-                            ElseIf .PumpType = Pump.pumptypeEnum.BooseCH And
+                            ElseIf .PumpType = PumpTypeEnum.PumpTypeFixedHeadRise And
                                UnitsExist(.DesignFlowHeadUnits) Then
 
-                            ElseIf .PumpType = Pump.pumptypeEnum.ConeDF And
+                            ElseIf .PumpType = PumpTypeEnum.PumpTypeFixedPressureRise And
                                UnitsExist(.DesignFlowHeadUnits) Then
 
-                            ElseIf .PumpType = Pump.pumptypeEnum.ConeCF OrElse
-                                .PumpType = Pump.pumptypeEnum.ConeCAUTION Then
+                            ElseIf .PumpType = PumpTypeEnum.PumpTypeFixedCompressionRatio OrElse
+                                .PumpType = PumpTypeEnum.ReciprocatingPD Then
 
                             ElseIf UnitsExist(.PressureUnits) And
                                UnitsExist(.FlowUnits) Then

@@ -577,7 +577,7 @@ Partial Module SolveMod
                         ' are not already controlling and have an empty JctClosedBy.
                         ' IsPumpControlling is only ever set True in this function, so once a pump
                         ' controls, these tests are skipped for it on later passes.
-                        If .PumpType = Pump.pumpTypeEnum.InlineCentrifugal Then
+                        If .PumpType = PumpTypeEnum.PumpTypeCurve Then
                             'check for upstream rupture of suction line
                             'check for reverse operation (flow still meet existing control - acts like a pressure reducing valve) based on the control criteria
                             'acts downstream of check valve so only does something when integral check valve is closed.
@@ -723,7 +723,7 @@ Partial Module SolveMod
                         End If
                         ' The runout test applies to every DynamicPDF pump regardless of PumpType.
                         ' It runs only until the pump is first marked RunoutPDF.
-                        If .PumpCategory = Pump.pumpCategoryEnum.DynamicPDF And Not JctObj(jct).ModelStatus = jctstatusEnum.jctstatusRunoutPDF Then
+                        If .PumpCategory = PumpCategoryEnum.PositiveDisp And Not JctObj(jct).ModelStatus = jctstatusEnum.jctstatusRunoutPDF Then
                             Dim UpstreamPressure As Single = .SpeedSolver
                             Dim DownstreamFlow As Double = PipeObj(JctObj(jct).PipeIndex(2)).OutputFlowPipe
                             Dim hp As Double = .CalcPowerSolverUnits(.CurrentConfig, DownstreamFlow, True, UpstreamPressure, False)

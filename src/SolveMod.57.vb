@@ -168,7 +168,7 @@ Partial Module SolveMod
                     End If
                     'UPGRADE_WARNING: Couldn't resolve default property of object pf.get_Area(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                     'UPGRADE_WARNING: Couldn't resolve default property of object pf.get_IDFeet(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                    Re_ATKF = (10 ^ 8) * (pf.get_Area(diaChangeEnum.diaSolverReduced) * PipeViscosity(PipeIndex)) / pf.get_IDFeet(diaChangeEnum.diaSolverReduced)
+                    Re_ATKF = (10 ^ 8) * (pf.Area(diaChangeEnum.diaSolverReduced) * PipeViscosity(PipeIndex)) / pf.IDFeet(diaChangeEnum.diaSolverReduced)
                     pf = Nothing
 
                     ' Both branches evaluate f_factor at the same Re_ATKF and differ only in

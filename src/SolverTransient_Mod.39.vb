@@ -222,7 +222,7 @@ Partial Module SolverTransient_Mod
                                 If Not PipeClosedAlrdy(ICount) Then
                                     ' The check applies only while the pipe connection sits above
                                     ' the liquid surface computed for this time index.
-                                    If TankPtr.get_PipeElevFt(ICount, -1, False) > TankLevel Then
+                                    If TankPtr.PipeElevFt(ICount, -1, False) > TankLevel Then
                                         ' Abs strips the orientation sign to get the pipe number.
                                         ' The section read is the NSections value stored above.
                                         PipeFlow = TransOutFile.GetSinglePipeTransWHValue(transFilePipeEnum.transFilePipeMassFlow, Abs(Cnctd_Pipes(ICount)), Pipe_Sects(ICount), 0, TimeIndex, "None", False)

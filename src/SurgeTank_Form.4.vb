@@ -916,7 +916,7 @@ ERR_HAND:
                 JO = Nothing
 
 
-                TD = FormJctObj.JSurgeTank.Item(Index)
+                TD = FormJctObj.JSurgeTank.TransientData(Index)
                 ' With no valid rows, no graph opens and the method returns quietly.
                 If TD.NumDataPoints > 0 Then
                     ' The axis units are taken from the grid header text, so the graph labels
@@ -925,7 +925,7 @@ ERR_HAND:
                     TD.YUnits(1) = Me.GRD_TransientData_FirstTransient.TextMatrix(0, 2)
 
                     ' For junction number 12, the title reads "Junction J12 Transient Data".
-                    Call CommonControls.DisplayQuickGraphData(Me, Me.FormJctObj.JSurgeTank.Item(Index), , , "Junction J" & ToSTR(FormJctObj.Number) & " Transient Data", , , , , 1)
+                    Call CommonControls.DisplayQuickGraphData(Me, Me.FormJctObj.JSurgeTank.TransientData(Index), , , "Junction J" & ToSTR(FormJctObj.Number) & " Transient Data", , , , , 1)
                 End If
                 TD = Nothing
 
@@ -945,12 +945,12 @@ ERR_HAND:
                 Next 'I
                 JO = Nothing
 
-                TD = FormJctObj.JSurgeTank.Item(Index)
+                TD = FormJctObj.JSurgeTank.TransientData(Index)
                 If TD.NumDataPoints > 0 Then
                     TD.XUnits = Me.GRD_TransientData_SecondTransient.TextMatrix(0, 1)
                     TD.YUnits(1) = Me.GRD_TransientData_SecondTransient.TextMatrix(0, 2)
 
-                    Call CommonControls.DisplayQuickGraphData(Me, Me.FormJctObj.JSurgeTank.Item(Index), , , "Junction J" & ToSTR(Me.FormJctObj.Number) & " Transient Data", , , , , 1)
+                    Call CommonControls.DisplayQuickGraphData(Me, Me.FormJctObj.JSurgeTank.TransientData(Index), , , "Junction J" & ToSTR(Me.FormJctObj.Number) & " Transient Data", , , , , 1)
                 End If
                 TD = Nothing
 

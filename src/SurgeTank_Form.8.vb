@@ -429,10 +429,10 @@ Partial Friend Class SurgeTank_Form
                 .ClearAllTransientData(iTransient)
                 Select Case iTransient
                     Case 0
-                        .Item(iTransient).TransferDataFromGrid(GRD_TransientData_FirstTransient, 1, 1, 1)
+                        .TransientData(iTransient).TransferDataFromGrid(GRD_TransientData_FirstTransient, 1, 1, 1)
                         .RepeatTransient(iTransient) = CBool(CHK_RepeatTransient_FirstTransient.CheckState)
                     Case 1
-                        .Item(iTransient).TransferDataFromGrid(GRD_TransientData_SecondTransient, 1, 1, 1)
+                        .TransientData(iTransient).TransferDataFromGrid(GRD_TransientData_SecondTransient, 1, 1, 1)
                         .RepeatTransient(iTransient) = CBool(CHK_RepeatTransient_SecondTransient.CheckState)
 
                 End Select
@@ -451,11 +451,11 @@ Partial Friend Class SurgeTank_Form
                 Else
                     TempStr = CMB_SurfacePressureUnits.Text
                 End If
-                .Item(0).YUnits(1) = TempStr
-                .Item(1).YUnits(1) = TempStr
+                .TransientData(0).YUnits(1) = TempStr
+                .TransientData(1).YUnits(1) = TempStr
             Else
-                .Item(0).YUnits(1) = "Percent"
-                .Item(1).YUnits(1) = "Percent"
+                .TransientData(0).YUnits(1) = "Percent"
+                .TransientData(1).YUnits(1) = "Percent"
             End If
 
             For iTransient = 0 To 1
@@ -563,7 +563,7 @@ Partial Friend Class SurgeTank_Form
             ' Global edit is exempt.
             If (mvarFormUsage <> specwinUsageEnum.specwinUsageGlobalEdit) Then
                 If (.TransientSpecialCondition > 0) Then
-                    If .Item(0).NumDataPoints = 0 And .Item(1).NumDataPoints = 0 Then
+                    If .TransientData(0).NumDataPoints = 0 And .TransientData(1).NumDataPoints = 0 Then
                         .TransientSpecialCondition = 0
 
                     End If

@@ -594,7 +594,7 @@ Partial Friend Class Tank_Form
             ' unused. This keeps the junction's alert IDs as they were before the list is shown.
             ReDim SaveDAIDs(NumSaveDAIDs)
             For I = 1 To .NumDesignAlerts
-                SaveDAIDs(I) = .jDesignAlertIDs(I)
+                SaveDAIDs(I) = .DesignAlertSetID(I)
             Next
             DesignAlertMgr.FillDesignAlertCheckedList(LST_DesignAlerts)
 
@@ -603,7 +603,7 @@ Partial Friend Class Tank_Form
                 ' Only alerts of version 2 or higher are ticked. Older IDs stay in SaveDAIDs but
                 ' are not ticked. PipeIndex is reused here as a list index.
                 If .DesignAlertVersion(I) >= 2 Then
-                    PipeIndex = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, .jDesignAlertIDs(I))
+                    PipeIndex = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, .DesignAlertSetID(I))
                     If PipeIndex >= 0 Then
                         LST_DesignAlerts.SetItemChecked(PipeIndex, True)
                     End If

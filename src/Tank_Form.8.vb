@@ -207,26 +207,26 @@ Partial Friend Class Tank_Form
 			Case 0
 				With FormJctObj.JTank
 					.ClearAllTransientData(Index, False, 1)
-					.Item(Index).TransferDataFromGrid(GRD_TransientData_FirstTransient, 1, 1, 1)
-					With .Item(Index)
+					.TransientData(Index).TransferDataFromGrid(GRD_TransientData_FirstTransient, 1, 1, 1)
+					With .TransientData(Index)
 						' A graph is shown only when the grid yielded at least one point.
 						If .NumDataPoints > 0 Then
 							' Axis units are taken from the grid's header text in columns 1 and 2.
 							.XUnits = GRD_TransientData_FirstTransient.get_TextMatrix(0, 1)
 							.YUnits(1) = GRD_TransientData_FirstTransient.get_TextMatrix(0, 2)
-							DisplayQuickGraphData(Me, FormJctObj.JTank.Item(Index), "", "", "Junction J" & ToSTR(FormJctObj.Number) & " Transient Data", 0)
+							DisplayQuickGraphData(Me, FormJctObj.JTank.TransientData(Index), "", "", "Junction J" & ToSTR(FormJctObj.Number) & " Transient Data", 0)
 						End If
 					End With
 				End With
 			Case 1
 				With FormJctObj.JTank
 					.ClearAllTransientData(Index, False, 1)
-					.Item(Index).TransferDataFromGrid(GRD_TransientData_SecondTransient, 1, 1, 1)
-					With .Item(Index)
+					.TransientData(Index).TransferDataFromGrid(GRD_TransientData_SecondTransient, 1, 1, 1)
+					With .TransientData(Index)
 						If .NumDataPoints > 0 Then
 							.XUnits = GRD_TransientData_SecondTransient.get_TextMatrix(0, 1)
 							.YUnits(1) = GRD_TransientData_SecondTransient.get_TextMatrix(0, 2)
-							DisplayQuickGraphData(Me, FormJctObj.JTank.Item(Index), "", "", "Junction J" & ToSTR(FormJctObj.Number) & " Transient Data", 0)
+							DisplayQuickGraphData(Me, FormJctObj.JTank.TransientData(Index), "", "", "Junction J" & ToSTR(FormJctObj.Number) & " Transient Data", 0)
 						End If
 					End With
 				End With

@@ -220,7 +220,7 @@ Partial Friend Class Turbine_Form
 			' their stored signs.
 			ReDim SaveDAIDs(NumSaveDAIDs)
 			For i = 1 To .NumDesignAlerts
-				SaveDAIDs(i) = .DesignAlertID(i)
+				SaveDAIDs(i) = .DesignAlertSetID(i)
 			Next
 
 			'Fill the checklist box with only the built-in design alerts
@@ -230,7 +230,7 @@ Partial Friend Class Turbine_Form
 			For i = 1 To .NumDesignAlerts
 				If .DesignAlertVersion(i) >= 2 Then
 					' A result of -1 means the alert is not in the list, and it stays unchecked.
-					ctEvent = CommonControls.Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, .DesignAlertID(i))
+					ctEvent = CommonControls.Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, .DesignAlertSetID(i))
 					If ctEvent >= 0 Then
 						LST_DesignAlerts.SetItemChecked(ctEvent, True)
 					End If

@@ -182,8 +182,8 @@ Partial Friend Class Weir_Form
                     Case 0 'Transient1Frame
                         ' Runs before the fill loop, which writes rows 1 to NumDataPoints.
                         Call ResetMaxGridRowsOnDataLoad(GRD_TransientData_FirstTransient, _
-                                                                                .Transients(J).NumDataPoints, 1, True)
-                        With .Transients(J)
+                                                                                .TransientData(J).NumDataPoints, 1, True)
+                        With .TransientData(J)
                             ' Rows start at 1; row 0 holds the headers.
                             For I = 1 To .NumDataPoints
                                 ' X values stored in the preferred units for parameter 24 are
@@ -208,8 +208,8 @@ Partial Friend Class Weir_Form
                         SetCheckBox(CHK_RepeatTransient_FirstTransient, FormJctObj.JWeir.RepeatTransient(J))
                     Case 1 'Transient2Frame
                         Call ResetMaxGridRowsOnDataLoad(GRD_TransientData_SecondTransient, _
-                                                                                .Transients(J).NumDataPoints, 1, True)
-                        With .Transients(J)
+                                                                                .TransientData(J).NumDataPoints, 1, True)
+                        With .TransientData(J)
                             For I = 1 To .NumDataPoints
                                 If ComponentData.ParameterData.PreferredUnits(24) = .XUnits Then
                                     GRD_TransientData_SecondTransient.TextMatrix(I, 1) = .XValue(I)

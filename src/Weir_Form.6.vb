@@ -209,8 +209,8 @@ Partial Friend Class Weir_Form
                 .ClearAllTransientData(iTransientIndex, False)
                 Select Case iTransientIndex
                     ' CBool of CheckState is True for both Checked and Indeterminate.
-                    Case 0 : .Transient_Data(iTransientIndex).TransferDataFromGrid(GRD_TransientData_FirstTransient, 1, 1, 1, 0) : .RepeatTransient(iTransientIndex) = CBool(CHK_RepeatTransient_FirstTransient.CheckState)
-                    Case 1 : .Transient_Data(iTransientIndex).TransferDataFromGrid(GRD_TransientData_SecondTransient, 1, 1, 1, 0) : .RepeatTransient(iTransientIndex) = CBool(CHK_RepeatTransient_SecondTransient.CheckState)
+                    Case 0 : .TransientData(iTransientIndex).TransferDataFromGrid(GRD_TransientData_FirstTransient, 1, 1, 1, 0) : .RepeatTransient(iTransientIndex) = CBool(CHK_RepeatTransient_FirstTransient.CheckState)
+                    Case 1 : .TransientData(iTransientIndex).TransferDataFromGrid(GRD_TransientData_SecondTransient, 1, 1, 1, 0) : .RepeatTransient(iTransientIndex) = CBool(CHK_RepeatTransient_SecondTransient.CheckState)
                 End Select
             Next iTransientIndex
 
@@ -237,11 +237,11 @@ Partial Friend Class Weir_Form
                 Else
                     sUnsteadyHeadUnits = CMB_SurfacePressureUnits.Text
                 End If
-                .Transient_Data(enumTransDataType.AbsoluteTransData_SurfacePressure).YUnits(1) = sUnsteadyHeadUnits
-                .Transient_Data(enumTransDataType.RelativeTransData_SurfacePressurePct).YUnits(1) = sUnsteadyHeadUnits
+                .TransientData(enumTransDataType.AbsoluteTransData_SurfacePressure).YUnits(1) = sUnsteadyHeadUnits
+                .TransientData(enumTransDataType.RelativeTransData_SurfacePressurePct).YUnits(1) = sUnsteadyHeadUnits
             Else
-                .Transient_Data(enumTransDataType.AbsoluteTransData_SurfacePressure).YUnits(1) = "Percent"
-                .Transient_Data(enumTransDataType.RelativeTransData_SurfacePressurePct).YUnits(1) = "Percent"
+                .TransientData(enumTransDataType.AbsoluteTransData_SurfacePressure).YUnits(1) = "Percent"
+                .TransientData(enumTransDataType.RelativeTransData_SurfacePressurePct).YUnits(1) = "Percent"
             End If
 
             For iTransientIndex = 0 To 1

@@ -1,5 +1,0 @@
-Option Strict Off
-Option Explicit On
-
-Friend Class ElbeNix
-End Class

@@ -1,0 +1,289 @@
+Option Strict Off
+Option Explicit On
+
+Partial Friend Class JunctionCommon
+
+    ''' <summary>
+    ''' Junction type numbers (JctType) under the names the junction and solver code use; the
+    ''' numbers are those of the model files (GlobalDeclarations.JctTypeEnum).
+    ''' </summary>
+    Friend Enum JctTypeEnum
+        ccontrolvalve = 9
+        gvalve = 8
+        jctAirValve = 25
+        jctAreaChange = 5
+        jctBallCheckValve = 10
+        jctbconn = 1
+        jctBoundary = 105
+        jctBranch = 1
+        jctCheckValve = 10
+        JctCheckVlv = 10
+        JctCntlVlv = 9
+        jctControlValve = 9
+        jctDeadEnd = 11
+        jctElbow = 6
+        jctFlkwn = 3
+        jctFlowKnown = 3
+        jctGasAccumulator = 22
+        jctGenComp = 13
+        jctHeatExchanger = 15
+        jctjdmd = 4
+        jctLiqAccumulator = 23
+        JctManVlv = 8
+        jctMultiWye = 7
+        jctNone = 0
+        jctofe = 12
+        jctOrifice = 12
+        JctPipe = 0
+        JctPresKnown = 4
+        jctPressureKnown = 4
+        JctPRVBurstDisk = 21
+        jctPump = 17
+        jctReliefValve = 21
+        jctScreen = 14
+        jctSeriesPump = 17
+        jctSpray = 16
+        jctSurgeTank = 24
+        jcttank = 2
+        jctTeeWye = 7
+        jctTurbine = 29
+        jcttypeAccumulator = 22
+        jcttypeCheckValve = 10
+        jcttypeEnergySrc = 4
+        jcttypeKnownFlow = 3
+        jcttypeOrifice = 12
+        jcttypePRV = 9
+        jcttypePRValve = 9
+        jcttypePump = 17
+        jcttypeReliefValve = 21
+        jcttypeSpray = 16
+        jcttypeSurgeTank = 24
+        jcttypeTank = 2
+        jcttypeValve = 8
+        jctvalve = 8
+        jctVenturi = 20
+        jctVolBalance = 19
+        jctWeir = 28
+        jsControlValve = 9
+        jsReliefValve = 21
+        jsSource = 2
+        jsSpray = 16
+        lassignedflow = 3
+        lassignedhead = 124
+        lblankjunction = 0
+        lcheckvalve = 10
+        lcriticaldepth = 125
+        levelvessel = 2
+        lfreesurface = 126
+        lgasaccumulator = 22
+        lgasmassbc = 127
+        lgasvolbc = 128
+        lhglassigned = 4
+        liftingelev = 129
+        lookupelev = 130
+        lorifice = 12
+        lpump = 17
+        lreliefvalve = 21
+        lreservoir = 2
+        lsurgetankhgl = 24
+        ltwophaseboundary = 131
+        lvalve = 8
+        pipejunction = 0
+        regulator = 133
+    End Enum
+
+    'Junction types as the steady solver's loss setup sees them; the extra kinds are never a JctType.
+    Friend Enum cJctType
+        jctInvalid = 0
+        jctBranch = 1
+        jctTank = 2
+        jctFlowKnown = 3
+        jctPresKnown = 4
+        jctHGL = 4
+        jctValve = 8
+        jctControlValve = 9
+        jctCheckValve = 10
+        jctOrifice = 12
+        jctGeneralComponent = 13
+        jctSpray = 16
+        jctPump = 17
+        jctReliefValve = 21
+        jctAir = 25
+        jctAtmosphericRelief = 101
+        jctComplex = 102
+        jctInterpipe = 103
+        jctValveCustom = 104
+    End Enum
+
+    Friend Enum eJctType
+        JValve = 8
+    End Enum
+
+    'Junction types as the transient (method of characteristics) solver names them.
+    Friend Enum Transient_Junction_Type
+        eBook_Branch = 1
+        eBook_Tank = 2
+        eBook_TeeOrY = 7
+        eBook_PumpedStorage = 17
+        eBook_SurgeTank = 24
+        eBook_Weir = 28
+        eBook_HydroTurbine = 29
+    End Enum
+
+    'Status of a junction in the run, as the Output shows it.
+    Friend Enum JctModelStatusEnum
+        jNormal = 0
+        jCloseByUser = 1
+        jOpenByUser = 2
+        jCloseByModel = 3
+        jtankClosebyModel = 4
+        jOpenFailClose = 5
+        jOpenFailOpen = 6
+        jCrackedOpen = 7
+        jIndeterminent = 8
+        jFailedAddedP = 9
+        jPATIsOpenEarly = 10
+    End Enum
+
+    'ModelStatus values past the junction states (jctstatusEnum); JunctionClosed is jctstatusClosed.
+    Friend Enum ModelStatusEnum
+        JunctionClosed = 4
+        MinorLoss = 10
+        MinorLossWithElevChange = 11
+        EmptyPipe = 12
+        PartiallyEmptyPipe = 13
+        SurgePipe = 14
+    End Enum
+
+    'SpecialCondition as the user sets it: none, closed (no flow), failed open, ignored ...
+    Friend Enum SpecialConditionEnum
+        NoSpecial = 0
+        [Default] = 0
+        NoFlow = 1
+        FailedOpen = 2
+        IgnorePressureStagnation = 3
+        LocalInternalHead = 4
+        jctSCDistal = 5
+    End Enum
+
+    'SpecialConditionSolver: the condition the solver puts on a junction; 1 is closed.
+    Friend Enum specialconditionsolverEnum
+        specialconditionNone = 0
+        specialconditionNoFlow = 1
+        specialconditionNoFlows = 1
+    End Enum
+
+    'Which side of a valve a pipe is on.
+    Friend Enum IsInOrOut
+        isatinletofvalve = 1
+        isatoutletofvalve = 2
+    End Enum
+
+    'Which elevation of a junction a pipe meets: the inlet (1) where it enters, the outlet (2) where it leaves.
+    Friend Enum PipeCode
+        Entering = 1
+        Leaving = 2
+    End Enum
+
+    'CopyMeFrom levels: a whole junction (boundary copies to and from slot 0), or what a
+    'specification window changes (keeps the connected pipes).
+    Friend Enum enumCopyComponentDataMode
+        copyComponentDataModeBoundary = 0
+        copyComponentDataModeSpecWin = 2
+    End Enum
+
+    ''' <summary>
+    ''' Makes this junction one of the given type: the old type object is released and a new one,
+    ''' with the type's initial data, becomes the internal type; the connection arrays are sized
+    ''' to the type's number of pipes and the special condition reset to the type's default.
+    ''' </summary>
+    Public Sub InitializeJctType(ByVal NewJctType As Integer)
+        Call ReleaseInternalType()
+        JctType = NewJctType
+        Select Case JctType
+            Case JctTypeEnum.jctBranch
+                mvarBranch = New Branch
+                mvarInternalType = mvarBranch
+            Case JctTypeEnum.jctTank
+                mvarTank = New Tank
+                mvarInternalType = mvarTank
+            Case JctTypeEnum.jctFlowKnown
+                mvarFlowKnown = New AssignedFlow
+                mvarInternalType = mvarFlowKnown
+            Case JctTypeEnum.jctPressureKnown
+                mvarPressureKnown = New AssignedPressure
+                mvarInternalType = mvarPressureKnown
+            Case JctTypeEnum.jctAreaChange
+                mvarAreaChange = New AreaChange
+                mvarInternalType = mvarAreaChange
+            Case JctTypeEnum.jctElbow
+                mvarElbow = New Bend
+                mvarInternalType = mvarElbow
+            Case JctTypeEnum.jctTeeWye
+                mvarTeeWye = New TeeWye
+                mvarInternalType = mvarTeeWye
+            Case JctTypeEnum.jctValve
+                mvarValve = New Valve
+                mvarInternalType = mvarValve
+            Case JctTypeEnum.jctControlValve
+                mvarControlValve = New ControlValve
+                mvarInternalType = mvarControlValve
+            Case JctTypeEnum.jctCheckValve
+                mvarCheckValve = New CheckValve
+                mvarInternalType = mvarCheckValve
+            Case JctTypeEnum.jctDeadEnd
+                mvarDeadEnd = New DeadEnd
+                mvarInternalType = mvarDeadEnd
+            Case JctTypeEnum.jctOrifice
+                mvarOrifice = New Orifice
+                mvarInternalType = mvarOrifice
+            Case JctTypeEnum.jctGenComp
+                mvarGenComp = New GeneralComponent
+                mvarInternalType = mvarGenComp
+            Case JctTypeEnum.jctScreen
+                mvarScreen = New Screen_Cls
+                mvarInternalType = mvarScreen
+            Case JctTypeEnum.jctSpray
+                mvarSpray = New Spray
+                mvarInternalType = mvarSpray
+            Case JctTypeEnum.jctPump
+                mvarPump = New Pump
+                mvarInternalType = mvarPump
+            Case JctTypeEnum.jctVolBalance
+                mvarVolBal = New VolumeBalance
+                mvarInternalType = mvarVolBal
+            Case JctTypeEnum.jctVenturi
+                mvarVenturi = New Venturi
+                mvarInternalType = mvarVenturi
+            Case JctTypeEnum.jctReliefValve
+                mvarReliefValve = New ReliefValve
+                mvarInternalType = mvarReliefValve
+            Case JctTypeEnum.jctGasAccumulator
+                mvarGasAccumulator = New GasAccumulator
+                mvarInternalType = mvarGasAccumulator
+            Case JctTypeEnum.jctLiqAccumulator
+                mvarLiqAccumulator = New LiquidAccumulator
+                mvarInternalType = mvarLiqAccumulator
+            Case JctTypeEnum.jctSurgeTank
+                mvarSurgeTank = New SurgeTank
+                mvarInternalType = mvarSurgeTank
+            Case JctTypeEnum.jctAirValve
+                mvarAirValve = New AirValve
+                mvarInternalType = mvarAirValve
+            Case JctTypeEnum.jctWeir
+                mvarWeir = New Weir
+                mvarInternalType = mvarWeir
+            Case JctTypeEnum.jctTurbine
+                mvarTurbine = New Turbine
+                mvarInternalType = mvarTurbine
+        End Select
+        If mvarInternalType Is Nothing Then Exit Sub
+        Dim TypeName As String = ""
+        Dim SpcCond As Integer
+        mvarInternalType.InitializeJctType(TypeName, mvarMaxNumPipes, SpcCond)
+        mvarSpecialCondition = SpcCond
+        ReDim Preserve mvarPipeNumber(Math.Max(mvarMaxNumPipes, mvarNumberOfPipes))
+        PipeIndex(0) = 0
+    End Sub
+
+End Class
