@@ -566,21 +566,7 @@ Friend Module Junction_Mod
     ''' Lists the other junctions of a type, by number, to copy data from.
     ''' </summary>
     Friend Sub LoadJctsIntoCombo(ByRef Combo As AFTComboBox, ByVal JctType As Integer, Optional ByVal IncludeNone As Boolean = False, Optional ByVal ExcludeNumber As Integer = 0, Optional ByVal AllTypes As Boolean = False, Optional ByVal OnlyDefined As Boolean = False, Optional ByVal ShowName As Boolean = True, Optional ByVal ShowJ As Boolean = False)
-        With Combo
-            .BindStart()
-            .AFTList.Clear()
-            If IncludeNone Then .AFTListAdd("(None)", 0)
-            For I As Integer = 1 To MaxJctIndex
-                With JctObj(I)
-                    If (AllTypes Or .JctType = JctType) And .Number <> ExcludeNumber Then
-                        If Not OnlyDefined OrElse .IsJctDefined(False, False) <> 0 Then
-                            Combo.AFTListAdd(If(ShowName, .NumberAndName(ShowJ, 1), ToSTR(.Number)), .Number)
-                        End If
-                    End If
-                End With
-            Next
-            .BindEnd()
-        End With
+        LoadJctsIntoList(Combo, JctType, IncludeNone, ExcludeNumber, AllTypes, OnlyDefined, ShowName, ShowJ)
     End Sub
 
     ''' <summary>

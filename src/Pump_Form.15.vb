@@ -542,7 +542,7 @@ Partial Class Pump_Form
                         With FormJctObj.JPump.PumpConfig(mvarRawDataConfigIndex(iConfig))
                             'If overwriting an existing object, update all references to the original file key
                             If mvarTempRawDataOverwrite(iConfig) = Junction_Mod.RawDataOverwriteEnum.rawdataObjDuplicatedInHdwFile Then
-                                RawDataManager.UpdateDataForAllReferences(FormJctObj, Junction_Mod.datasourceEnum.datasourceHydraulic, .RawDataFileName, mvarTempRawDataObj(iConfig).RefKey, 7)
+                                RawDataManager.UpdateDataForAllReferences(FormJctObj, datasourceEnum.datasourceHydraulic, .RawDataFileName, mvarTempRawDataObj(iConfig).RefKey, 7)
                             End If
                             .RawDataFileName = mvarTempRawDataObj(iConfig).RefKey
 
