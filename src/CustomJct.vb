@@ -43,7 +43,7 @@ Friend Class CustomJct
         If mvarInternalJctObj Is Nothing Then ErrFlag = 1 : Exit Sub
         ErrFlag = 0
         If String.IsNullOrEmpty(JctTypeData) Then Exit Sub
-        Dim IPos As Integer = 1
+        Dim IPos As Integer = If(JctTypeData.StartsWith(","), 2, 1)
         mvarInternalJctObj.ParseJctTypeData(JctTypeData, IPos, 0, True, Jct.JctDataVersion, ErrFlag)
     End Sub
 

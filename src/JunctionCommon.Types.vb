@@ -195,7 +195,8 @@ Partial Friend Class JunctionCommon
     ''' <summary>
     ''' Makes this junction one of the given type: the old type object is released and a new one,
     ''' with the type's initial data, becomes the internal type; the connection arrays are sized
-    ''' to the type's number of pipes and the special condition reset to the type's default.
+    ''' to the type's number of pipes, the special condition reset to the type's default and the
+    ''' data version set to the type's.
     ''' </summary>
     Public Sub InitializeJctType(ByVal NewJctType As Integer)
         Call ReleaseInternalType()
@@ -282,8 +283,19 @@ Partial Friend Class JunctionCommon
         Dim SpcCond As Integer
         mvarInternalType.InitializeJctType(TypeName, mvarMaxNumPipes, SpcCond)
         mvarSpecialCondition = SpcCond
+        SetDataVersionFromType()
         ReDim Preserve mvarPipeNumber(Math.Max(mvarMaxNumPipes, mvarNumberOfPipes))
         PipeIndex(0) = 0
+    End Sub
+
+    ''' <summary>
+    ''' The junction's data is written in the version its type object writes (the type's
+    ''' JctTypeVerNum, where it has one).
+    ''' </summary>
+    Private Sub SetDataVersionFromType()
+        If mvarInternalType Is Nothing Then Exit Sub
+        Dim VersionField As Reflection.FieldInfo = mvarInternalType.GetType().GetField("JctTypeVerNum")
+        If VersionField IsNot Nothing Then JctDataVersion = CInt(VersionField.GetValue(mvarInternalType))
     End Sub
 
 End Class

@@ -333,13 +333,14 @@ Friend MustInherit Class JunctionTypeBase
     End Function
 
     ''' <summary>
-    ''' The type's data for the model file: each public field in order, comma separated.
+    ''' The type's data for the model file: each public field in order, each after a comma (the
+    ''' junction's common data comes before it).
     ''' </summary>
     Public Function BuildJctTypeData(Optional ByRef CustomJctDataOnly As Boolean = False) As String
         Dim SB As New System.Text.StringBuilder
         For Each F As FieldInfo In DataFields()
             Dim V As Object = F.GetValue(Me)
-            If SB.Length > 0 Then SB.Append(",")
+            SB.Append(",")
             Select Case True
                 Case TypeOf V Is String : SB.Append(AddFluidComma(CStr(V), False))
                 Case TypeOf V Is Single, TypeOf V Is Double : SB.Append(CDecimalWrite(CDbl(V)))

@@ -49,6 +49,7 @@ Partial Friend Class Pump
         JctName = JctTypeName 'Junction Name
         MaxNumPipes = mvarMaxNumPipes 'Max Number of Pipes
         SpcCond = 0
+        JctTypeVerNum = PumpDataVersion
 
         PumpState = PumpStateEnum.Off
         PumpCategory = PumpTypeEnum.None
