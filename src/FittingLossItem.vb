@@ -24,8 +24,7 @@ Friend Class FittingLossItem
 
     Friend Enum addlossSourceEnum
         addlossSourceUser = 0
-        addlossSourceHandbook = 1
-        addlossSourceDarby3K = 2
+        addlossSourceDarby3K = 1
     End Enum
 
     'How a custom item's loss is given (its LossID).

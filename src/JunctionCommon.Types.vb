@@ -168,7 +168,6 @@ Partial Friend Class JunctionCommon
 
     'SpecialConditionSolver: the condition the solver puts on a junction; 1 is closed.
     Friend Enum specialconditionsolverEnum
-        specialconditionNone = 0
         specialconditionNoFlow = 1
         specialconditionNoFlows = 1
     End Enum

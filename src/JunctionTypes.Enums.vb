@@ -17,12 +17,10 @@ Partial Friend Class ControlValve
     End Enum
     'SolverFailureState
     Friend Enum specialvalvefailurestateEnum
-        specialvalvefailureNone = 0
         specialvalvefailureBlockflow = 1
     End Enum
     'TransientParameter_Cv / TransientState
     Friend Enum TransientOption
-        NotUsed = 0
         Used = 1
         UsedWorking = 2
     End Enum
@@ -77,7 +75,6 @@ Partial Friend Class CheckValve
     End Enum
     'OptimizeFlag
     Friend Enum checkvalveOptiSizeType
-        optiNone = 0
         optiWeightInSizing = 1
         optiCostSizing = 2
         optiCostReport = 3
@@ -130,6 +127,15 @@ Partial Module Pipe_Mod
     'ReferencePressureLocation of a pipe's series reference pressure: 1 upstream, 2 downstream.
     Friend Enum ReferencePressureLocationEnum
         refpressLocation_Up = 1
-        refpressLocation_Down = 2
+    End Enum
+    'Force sets as the graph lists them, by the kind of node they are taken at: between two pipe
+    'points (a fitting's force or head), at one point (grade pressure), or at an exit (the content
+    'change of the connected pipes).
+    Friend Enum ForceSetType_GT
+        FittingForce = enumForceSetNodeType.NodeTypeDifference
+        FittingHead = enumForceSetNodeType.NodeTypeDifferenceMulti
+        GradePressure = enumForceSetNodeType.NodeTypePoint
+        ConnectedPipeContentChange = enumForceSetNodeType.NodeTypeDifferenceExit
+        ForcesConnectedPipeContentChange = enumForceSetNodeType.NodeTypeDifferenceExitMulti
     End Enum
 End Module

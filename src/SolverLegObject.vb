@@ -24,8 +24,7 @@ Friend Class SolverLegObject
 
     Friend Enum GeneralSolverStatusEnum
         solverstatusNOTSTARTED = 0
-        solverstatusINPROGRESS = 1
-        solverstatusCOMPLETED = 2
+        solverstatusCOMPLETED = 1
     End Enum
 
     Public LegType As Integer
