@@ -8,7 +8,7 @@ Option Explicit On
 Friend Class AreaChange
     Inherits JunctionTypeBase
 
-    Public AreaChangeType As Integer
+    Public Transition As Integer
     Public Angle As Single
 
     Public Sub New()
@@ -17,7 +17,7 @@ Friend Class AreaChange
     End Sub
 
     Protected Overrides Function PropertiesOK(ByVal Parent As JunctionCommon) As Boolean
-        Return AddPropDef("Loss Coefficient", LossValueUser >= 0 Or AreaChangeType > 0)
+        Return AddPropDef("Loss Coefficient", LossValueUser >= 0 Or Transition > 0)
     End Function
 
 End Class

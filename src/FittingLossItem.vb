@@ -32,7 +32,7 @@ Friend Class FittingLossItem
     Friend Const LOSS_TYPE_KL As Integer = 2
     Friend Const LOSS_TYPE_DP As Integer = 3
     Friend Const LOSS_TYPE_FORMULA As Integer = 4
-    Friend Const LOSS_TYPE_TABL As Integer = 5
+    Friend Const LOSS_TYPE_TABLE As Integer = 5
 
     Public RefID As Integer
     Public Category As addlossCatEnum

@@ -159,7 +159,7 @@ Partial Friend Class GraphData_Form
                 For n1 = 1 To Me.chklst_PvSMultiplePumps.CheckedItems.Count
                     ' Math.Abs drops the sign of the first pipe index before it is used as a
                     ' PipeObj index.
-                    trueP = Math.Abs(JctObj(trueJct(n1)).get_PipeIndex(1))
+                    trueP = Math.Abs(JctObj(trueJct(n1)).PipeIndex(1))
                     sumflow = sumflow + PipeObj(trueP).OutputFlowPipe
                 Next
                 ' This is the average flow in the first connected pipe of each checked pump, and
@@ -199,7 +199,7 @@ Partial Friend Class GraphData_Form
                             EfficiencyCurveExists = False
                             Exit Function
                         End If
-                        EfficiencyCurveExists = .get_PumpConfig(.CurrentConfig).EfficiencyDataExists
+                        EfficiencyCurveExists = .PumpConfig(.CurrentConfig).EfficiencyDataExists
                     End With
                 End If
 
@@ -216,7 +216,7 @@ Partial Friend Class GraphData_Form
                         If JctObj(trueJct).JPump.PumpType <> PumpConfigRepresentationType.HeadFlow Or JctObj(trueJct).JPump.CurrentConfig = 0 Then
                             Continue For
                         Else
-                            EfficiencyCurveExists = JctObj(trueJct).JPump.get_PumpConfig(JctObj(trueJct).JPump.CurrentConfig).EfficiencyDataExists
+                            EfficiencyCurveExists = JctObj(trueJct).JPump.PumpConfig(JctObj(trueJct).JPump.CurrentConfig).EfficiencyDataExists
                             If EfficiencyCurveExists = True Then Exit For
                         End If
                     Next

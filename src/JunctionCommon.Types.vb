@@ -191,6 +191,36 @@ Partial Friend Class JunctionCommon
         copyComponentDataModeSpecWin = 2
     End Enum
 
+    'Junction types as the pipe lumping sees them: a branch with a boundary flow, a valve, and an
+    'area change, which between pipes of one diameter is no change at all.
+    Friend Enum jctTypeConstants
+        jTypBoundFlow = 1
+        jTypNotch = 5
+        jTypValve = 8
+    End Enum
+
+    'SpecialConditionSolver of a junction the solver holds fully open.
+    Friend Enum cSpecialCondition
+        condSimOpen = 2
+    End Enum
+
+    'Position of an assigned flow: into the system (0) or out of it (1).
+    Friend Enum JunctionFlowPositionEnum
+        InFlow = 0
+        OutFlow = 1
+    End Enum
+
+    'ReferencePressureType: 0 a head (from the junction's elevation), 1 a pressure.
+    Friend Enum PeValueTypeEnum
+        PeValueTypeElevation = 0
+        PeValueTypeAbsolute = 1
+    End Enum
+
+    'Direction a controlled pump lets the flow take when the control is exceeded.
+    Friend Enum FlowDirectionEnum
+        FlowBackward = 1
+    End Enum
+
     ''' <summary>
     ''' Makes this junction one of the given type: the old type object is released and a new one,
     ''' with the type's initial data, becomes the internal type; the connection arrays are sized
@@ -200,83 +230,7 @@ Partial Friend Class JunctionCommon
     Public Sub InitializeJctType(ByVal NewJctType As Integer)
         Call ReleaseInternalType()
         JctType = NewJctType
-        Select Case JctType
-            Case JctTypeEnum.jctBranch
-                mvarBranch = New Branch
-                mvarInternalType = mvarBranch
-            Case JctTypeEnum.jctTank
-                mvarTank = New Tank
-                mvarInternalType = mvarTank
-            Case JctTypeEnum.jctFlowKnown
-                mvarFlowKnown = New AssignedFlow
-                mvarInternalType = mvarFlowKnown
-            Case JctTypeEnum.jctPressureKnown
-                mvarPressureKnown = New AssignedPressure
-                mvarInternalType = mvarPressureKnown
-            Case JctTypeEnum.jctAreaChange
-                mvarAreaChange = New AreaChange
-                mvarInternalType = mvarAreaChange
-            Case JctTypeEnum.jctElbow
-                mvarElbow = New Bend
-                mvarInternalType = mvarElbow
-            Case JctTypeEnum.jctTeeWye
-                mvarTeeWye = New TeeWye
-                mvarInternalType = mvarTeeWye
-            Case JctTypeEnum.jctValve
-                mvarValve = New Valve
-                mvarInternalType = mvarValve
-            Case JctTypeEnum.jctControlValve
-                mvarControlValve = New ControlValve
-                mvarInternalType = mvarControlValve
-            Case JctTypeEnum.jctCheckValve
-                mvarCheckValve = New CheckValve
-                mvarInternalType = mvarCheckValve
-            Case JctTypeEnum.jctDeadEnd
-                mvarDeadEnd = New DeadEnd
-                mvarInternalType = mvarDeadEnd
-            Case JctTypeEnum.jctOrifice
-                mvarOrifice = New Orifice
-                mvarInternalType = mvarOrifice
-            Case JctTypeEnum.jctGenComp
-                mvarGenComp = New GeneralComponent
-                mvarInternalType = mvarGenComp
-            Case JctTypeEnum.jctScreen
-                mvarScreen = New Screen_Cls
-                mvarInternalType = mvarScreen
-            Case JctTypeEnum.jctSpray
-                mvarSpray = New Spray
-                mvarInternalType = mvarSpray
-            Case JctTypeEnum.jctPump
-                mvarPump = New Pump
-                mvarInternalType = mvarPump
-            Case JctTypeEnum.jctVolBalance
-                mvarVolBal = New VolumeBalance
-                mvarInternalType = mvarVolBal
-            Case JctTypeEnum.jctVenturi
-                mvarVenturi = New Venturi
-                mvarInternalType = mvarVenturi
-            Case JctTypeEnum.jctReliefValve
-                mvarReliefValve = New ReliefValve
-                mvarInternalType = mvarReliefValve
-            Case JctTypeEnum.jctGasAccumulator
-                mvarGasAccumulator = New GasAccumulator
-                mvarInternalType = mvarGasAccumulator
-            Case JctTypeEnum.jctLiqAccumulator
-                mvarLiqAccumulator = New LiquidAccumulator
-                mvarInternalType = mvarLiqAccumulator
-            Case JctTypeEnum.jctSurgeTank
-                mvarSurgeTank = New SurgeTank
-                mvarInternalType = mvarSurgeTank
-            Case JctTypeEnum.jctAirValve
-                mvarAirValve = New AirValve
-                mvarInternalType = mvarAirValve
-            Case JctTypeEnum.jctWeir
-                mvarWeir = New Weir
-                mvarInternalType = mvarWeir
-            Case JctTypeEnum.jctTurbine
-                mvarTurbine = New Turbine
-                mvarInternalType = mvarTurbine
-        End Select
+        mvarInternalType = JctTypeObject(JctType, True)
         If mvarInternalType Is Nothing Then Exit Sub
         Dim TypeName As String = ""
         Dim SpcCond As Integer
@@ -286,6 +240,101 @@ Partial Friend Class JunctionCommon
         ReDim Preserve mvarPipeNumber(Math.Max(mvarMaxNumPipes, mvarNumberOfPipes))
         PipeIndex(0) = 0
     End Sub
+
+    ''' <summary>
+    ''' Points the junction at its object of the given type (one made by SetObjWithAllJctTypes or
+    ''' InitializeJctType; Create makes it when there is none). -1 (True) when done, 0 when the
+    ''' junction has no object of that type.
+    ''' </summary>
+    Public Function SetInternalToJctType(ByVal NewJctType As Integer, ByVal Create As Boolean) As Integer
+        Dim TypeObj As Object = JctTypeObject(NewJctType, Create)
+        If TypeObj Is Nothing Then Return 0
+        JctType = NewJctType
+        mvarInternalType = TypeObj
+        Return -1
+    End Function
+
+    'The junction's object of a type, made first when Create and there is none.
+    Private Function JctTypeObject(ByVal TypeNumber As Integer, ByVal Create As Boolean) As Object
+        Select Case TypeNumber
+            Case JctTypeEnum.jctBranch
+                If mvarBranch Is Nothing And Create Then mvarBranch = New Branch
+                Return mvarBranch
+            Case JctTypeEnum.jctTank
+                If mvarTank Is Nothing And Create Then mvarTank = New Tank
+                Return mvarTank
+            Case JctTypeEnum.jctFlowKnown
+                If mvarFlowKnown Is Nothing And Create Then mvarFlowKnown = New AssignedFlow
+                Return mvarFlowKnown
+            Case JctTypeEnum.jctPressureKnown
+                If mvarPressureKnown Is Nothing And Create Then mvarPressureKnown = New AssignedPressure
+                Return mvarPressureKnown
+            Case JctTypeEnum.jctAreaChange
+                If mvarAreaChange Is Nothing And Create Then mvarAreaChange = New AreaChange
+                Return mvarAreaChange
+            Case JctTypeEnum.jctElbow
+                If mvarElbow Is Nothing And Create Then mvarElbow = New Bend
+                Return mvarElbow
+            Case JctTypeEnum.jctTeeWye
+                If mvarTeeWye Is Nothing And Create Then mvarTeeWye = New TeeWye
+                Return mvarTeeWye
+            Case JctTypeEnum.jctValve
+                If mvarValve Is Nothing And Create Then mvarValve = New Valve
+                Return mvarValve
+            Case JctTypeEnum.jctControlValve
+                If mvarControlValve Is Nothing And Create Then mvarControlValve = New ControlValve
+                Return mvarControlValve
+            Case JctTypeEnum.jctCheckValve
+                If mvarCheckValve Is Nothing And Create Then mvarCheckValve = New CheckValve
+                Return mvarCheckValve
+            Case JctTypeEnum.jctDeadEnd
+                If mvarDeadEnd Is Nothing And Create Then mvarDeadEnd = New DeadEnd
+                Return mvarDeadEnd
+            Case JctTypeEnum.jctOrifice
+                If mvarOrifice Is Nothing And Create Then mvarOrifice = New Orifice
+                Return mvarOrifice
+            Case JctTypeEnum.jctGenComp
+                If mvarGenComp Is Nothing And Create Then mvarGenComp = New GeneralComponent
+                Return mvarGenComp
+            Case JctTypeEnum.jctScreen
+                If mvarScreen Is Nothing And Create Then mvarScreen = New Screen_Cls
+                Return mvarScreen
+            Case JctTypeEnum.jctSpray
+                If mvarSpray Is Nothing And Create Then mvarSpray = New Spray
+                Return mvarSpray
+            Case JctTypeEnum.jctPump
+                If mvarPump Is Nothing And Create Then mvarPump = New Pump
+                Return mvarPump
+            Case JctTypeEnum.jctVolBalance
+                If mvarVolBal Is Nothing And Create Then mvarVolBal = New VolumeBalance
+                Return mvarVolBal
+            Case JctTypeEnum.jctVenturi
+                If mvarVenturi Is Nothing And Create Then mvarVenturi = New Venturi
+                Return mvarVenturi
+            Case JctTypeEnum.jctReliefValve
+                If mvarReliefValve Is Nothing And Create Then mvarReliefValve = New ReliefValve
+                Return mvarReliefValve
+            Case JctTypeEnum.jctGasAccumulator
+                If mvarGasAccumulator Is Nothing And Create Then mvarGasAccumulator = New GasAccumulator
+                Return mvarGasAccumulator
+            Case JctTypeEnum.jctLiqAccumulator
+                If mvarLiqAccumulator Is Nothing And Create Then mvarLiqAccumulator = New LiquidAccumulator
+                Return mvarLiqAccumulator
+            Case JctTypeEnum.jctSurgeTank
+                If mvarSurgeTank Is Nothing And Create Then mvarSurgeTank = New SurgeTank
+                Return mvarSurgeTank
+            Case JctTypeEnum.jctAirValve
+                If mvarAirValve Is Nothing And Create Then mvarAirValve = New AirValve
+                Return mvarAirValve
+            Case JctTypeEnum.jctWeir
+                If mvarWeir Is Nothing And Create Then mvarWeir = New Weir
+                Return mvarWeir
+            Case JctTypeEnum.jctTurbine
+                If mvarTurbine Is Nothing And Create Then mvarTurbine = New Turbine
+                Return mvarTurbine
+        End Select
+        Return Nothing
+    End Function
 
     ''' <summary>
     ''' The junction's data is written in the version its type object writes (the type's

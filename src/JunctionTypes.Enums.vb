@@ -24,13 +24,54 @@ Partial Friend Class ControlValve
         Used = 1
         UsedWorking = 2
     End Enum
-    'ValveType past the control types (0 PRV, 1 PSV, 2 FCV, 3 pressure regulator).
+    'ValveType past the control types (0 PRV, 1 PSV, 2 FCV, 3 pressure drop or regulator).
     Friend Enum Model
         iCompModel_CVFixedLoss = 4
+    End Enum
+    'ValveType: 0 pressure reducing (controls the outlet pressure), 1 pressure sustaining (the
+    'inlet pressure), 2 flow control, 3 pressure drop control or pressure regulator, under the
+    'names the valve and the solvers use.
+    Friend Enum ValveTypeEnum
+        ValveTypeSustainOutlet = 0
+        Control = 0
+        cvPressureIndepent = 0
+        ValveTypeSustainInlet = 1
+        Velocity = 1
+        cvPressureDependent = 1
+        ValveTypeFlowControl = 2
+        cvFlow = 2
+        flowController = 2
+        FlowRegulator = 2
+        ValveTypePressureDrop = 3
+        cvTCV = 3
+        PressureRegulator = 3
+        'relief valve types (ReliefValve.ValveType) as the state checks name them
+        valvetypeRVGT = 1
+        valvetypePVB = 2
+        valvetypeAVB = 3
+    End Enum
+    Friend Enum ValveStateEnum
+        Closed = 1
+        stateClosed = 1
+    End Enum
+    'ControlType: 0 the control value is a pressure (or head) for the pressure valves and a
+    'volumetric flow for the flow valves, else a mass flow.
+    Friend Enum ControlTypeEnum
+        ctPressure = 0
+    End Enum
+    Friend Enum controlValueTypeEnum
+        Concentration_Volume = 0
     End Enum
 End Class
 
 Partial Friend Class Pump
+    'TransientModel: 0 on its curve, 1 speed or flow in time, 5 four quadrant, 7 no transient.
+    Friend Enum ptModels
+        QCurve = 0
+        KinDeg = 1
+        FourQuad = 5
+        Constrained = 7
+    End Enum
     'ControlIfExceeded (0 or 1).
     Friend Enum PumpControlIfExceeded
         MaintainSetpoint = 0
@@ -39,9 +80,13 @@ Partial Friend Class Pump
 End Class
 
 Partial Friend Class ReliefValve
+    'ValveType: 1 internal, 2 at an exit, 3 inline at an exit.
     Friend Enum ReliefValveTypeEnum
-        rvRelief = 0
         rvBreaker = 1
+        rvRelief = 2
+    End Enum
+    Friend Enum ValveTypeEnum
+        BulkeheadControl = 3
     End Enum
     'ValveState: relief valves start closed (0).
     Friend Enum ValveStateEnum
@@ -49,14 +94,31 @@ Partial Friend Class ReliefValve
         Open = 1
         BackPressureIndependent = 2
     End Enum
+    'The loss types whose Cv comes from the valve's maximum Cv (5 from Cv, 8 from Kv).
     Friend Enum ReliefValveLossTypes
-        NoLoss = 0
-        JunctionArea = 1
+        JunctionArea = 5
+        NoLoss = 8
+    End Enum
+    'LossType: 0 Cv, 1 K, 2 and 3 a variable curve, 7 Kv.
+    Friend Enum LossTypeEnum
+        K = 1
+        cgVariable = 2
+    End Enum
+    Friend Enum FitTypeEnum
+        ftUserSpecified = -2
     End Enum
     'VariableDataType of a variable loss (as the curve fit types).
     Friend Enum VariableType
         Polynomial = 1
         Tabular = 2
+    End Enum
+    'CrackPressureType: 0 a head (gauge, a drop over the back pressure), 1 a pressure (absolute,
+    'a spring setting).
+    Friend Enum CrackPressureTypeEnum
+        cpPressureDrop = 0
+        CrackPressureTypeGauge = 0
+        cpSpringSetting = 1
+        CrackPressureTypeAbsolute = 1
     End Enum
 End Class
 
@@ -83,6 +145,14 @@ Partial Friend Class CheckValve
     Friend Enum checkvalveInputDataSourceType
         UserDefinedData = 5
     End Enum
+    'LossType values whose loss the valve holds as a Cv: a Cv (0) or a Kv (2).
+    Friend Enum CheckValveLossTypes
+        LossValueUser = 0
+        LossValueKUsCV = 2
+    End Enum
+    Friend Enum FitTypeEnum
+        ftUserSpecified = -2
+    End Enum
 End Class
 
 Partial Friend Class AssignedFlow
@@ -95,6 +165,18 @@ Partial Friend Class AssignedFlow
     Friend Enum flowRadioEnum
         VolumetricFlow = 0
         MassFlow = 1
+    End Enum
+    Friend Enum PositionEnums
+        Upstream = 0
+        Downstream = 1
+    End Enum
+End Class
+
+Partial Friend Class SurgeTank
+    'InitialCheckValveState of a one-way surge tank's check valve (as the check box's state:
+    'checked is open).
+    Friend Enum CheckValveStateEnum
+        Open = 1
     End Enum
 End Class
 

@@ -1300,7 +1300,7 @@ Friend Class LiquidAccumulator_Form
             ' After the manager refills the list, the checks are restored from the stored
             ' junction's alerts.
             For j = 1 To JctObj(CurrentJctIndex).NumDesignAlerts
-                i = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, CInt(JctObj(CurrentJctIndex).DesignAlert(j)))
+                i = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, CInt(JctObj(CurrentJctIndex).DesignAlertSetID(j)))
                 If i >= 0 Then LST_DesignAlerts.SetItemChecked(i, True)
             Next j
         End If

@@ -319,13 +319,13 @@ Partial Module ModelData_Mod
 											LineOut = "  " & NPSHString & " = "
 											If .NPSHCurveFitType = 1 Then
 												For JP = 0 To .NumNPSHCurveFitConsts - 1
-													If .NPSHCurveFitConst(JP) <> 0 Then
+													If .NPSHCurveFitConstant(JP) <> 0 Then
 														If JP = 0 Then
-															LineOut = LineOut & ToSTR(.NPSHCurveFitConst(JP))
+															LineOut = LineOut & ToSTR(.NPSHCurveFitConstant(JP))
 														ElseIf JP = 1 Then
-															LineOut = LineOut & " + " & ToSTR(.NPSHCurveFitConst(JP)) & " * " & FlowString
+															LineOut = LineOut & " + " & ToSTR(.NPSHCurveFitConstant(JP)) & " * " & FlowString
 														Else
-															LineOut = LineOut & " + " & ToSTR(.NPSHCurveFitConst(JP)) & " * " & FlowString & "^" & ToSTR(JP)
+															LineOut = LineOut & " + " & ToSTR(.NPSHCurveFitConstant(JP)) & " * " & FlowString & "^" & ToSTR(JP)
 														End If
 													End If
 												Next JP

@@ -103,7 +103,7 @@ Partial Module SolveMod
             'For each design alarm set assigned to the junction
             For L = 1 To JctObj(J).NumDesignAlerts
                 'what is the design alert index
-                AlarmIndex = DesignAlertMgr.GetDAIndexFromSetID(JctObj(J).DAArray(L))
+                AlarmIndex = DesignAlertMgr.GetDAIndexFromSetID(JctObj(J).DesignAlertSetID(L))
                 ' Only alert sets built for the pump summary apply here, and other set types are
                 ' skipped.
                 If Not (DesignAlertMgr.DesignAlertSet(AlarmIndex).DASetObjType = objtypesEnum.objtypePumpSummary) Then GoTo NextL

@@ -174,7 +174,7 @@ Partial Module SolveMod
                         End With
                     Case JunctionCommon.cJctType.jctCheckValve
                         With .JCheckValve
-                            If .LossType = CheckValve.LossTypeEnum.cgVariable Then
+                            If .LossType = CheckValve.checkvalveLossType.ReynoldsCurve Then
                                 If Not .CurveFitType = CheckValve.FitTypeEnum.ftUserSpecified Then
                                     For J = 0 To 4
                                         tempCoefficient(J) = .CurveFitConstant(J) * .LossMultiplierValue

@@ -293,19 +293,19 @@ Partial Module SolveMod
 
                                     If UnitsExist(.ControlUnits) Then
                                         If .ControlType = ControlValve.controlValueTypeEnum.Concentration_Volume Then
-                                            .JctObj.FlowJct = AvgRhoAtJct(JctCount) * .ControlValue * Convert_To_CFS(.ControlUnits)
+                                            JctObj(JctCount).FlowJct = AvgRhoAtJct(JctCount) * .ControlValue * Convert_To_CFS(.ControlUnits)
                                         Else
-                                            .JctObj.FlowJct = .ControlValue * Convert_To_lbm_s(.ControlUnits, -1, JctCount)
+                                            JctObj(JctCount).FlowJct = .ControlValue * Convert_To_lbm_s(.ControlUnits, -1, JctCount)
                                         End If
                                     Else
                                         ' When no control units are given, the flow is set to zero
                                         ' rather than left at its previous value.
-                                        .JctObj.FlowJct = 0.0#
+                                        JctObj(JctCount).FlowJct = 0.0#
                                     End If
 
                                     ' A closed valve forces zero even when a control value and
                                     ' units were given.
-                                    If .ValveState = ControlValve.valvestateEnum.stateClosed Then .JctObj.FlowJct = 0.0#
+                                    If .ValveState = ControlValve.valvestateEnum.stateClosed Then JctObj(JctCount).FlowJct = 0.0#
 
                             End Select
                             'This is where we need to provide the limited override.  If limited, then we set the flow to the override controlling solver value
@@ -320,7 +320,7 @@ Partial Module SolveMod
                     Case JunctionCommon.jcttypeENUM.jctFlowKnown
                         With .JFlowKnown
                             If UnitsExist(.FlowUnits) Then
-                                .JctObj.FlowJct = .FlowSolver
+                                JctObj(JctCount).FlowJct = .FlowSolver
                                 Select Case .Position
                                     Case AssignedFlow.PositionEnums.Upstream
                                     Case AssignedFlow.PositionEnums.Downstream
@@ -341,12 +341,12 @@ Partial Module SolveMod
                                 ' connected pipe, the volume conversion, and the pump count, then
                                 ' the slurry multiplier. For example, 2 × 60 × 1 × 3 = 360, and
                                 ' with a multiplier of 1.1 that gives 396.
-                                .JctObj.FlowJct = .DesignFlowHead * (PipeObj(.JctObj.PipeIndex(1)).rho * Convert_To_CFS(.DesignFlowHeadUnits)) * .NumberParallelPumps
-                                .JctObj.FlowJct = .JctObj.FlowJct * .SlurryFlowMultiplier
+                                JctObj(JctCount).FlowJct = .DesignFlowHead * (PipeObj(JctObj(JctCount).PipeIndex(1)).rho * Convert_To_CFS(.DesignFlowHeadUnits)) * .NumberParallelPumps
+                                JctObj(JctCount).FlowJct = JctObj(JctCount).FlowJct * .SlurryFlowMultiplier
                             ElseIf .PumpType = PumpTypeEnum.PumpTypeMassFlow And
                                UnitsExist(.DesignFlowHeadUnits) Then
-                                .JctObj.FlowJct = .DesignFlowHead * Convert_To_lbm_s(.DesignFlowHeadUnits, -1, JctCount) * .NumberParallelPumps
-                                .JctObj.FlowJct = .JctObj.FlowJct * .SlurryFlowMultiplier
+                                JctObj(JctCount).FlowJct = .DesignFlowHead * Convert_To_lbm_s(.DesignFlowHeadUnits, -1, JctCount) * .NumberParallelPumps
+                                JctObj(JctCount).FlowJct = JctObj(JctCount).FlowJct * .SlurryFlowMultiplier
                             ElseIf .PumpType = PumpTypeEnum.PumpTypeFixedHeadRise And
                                UnitsExist(.DesignFlowHeadUnits) Then
 
@@ -364,8 +364,8 @@ Partial Module SolveMod
                                 ' This is reached only when neither pressure-control flag is set,
                                 ' so a pressure-control pump keeps its earlier FlowJct.
                                 ElseIf .IsControlFlowPump Then
-                                    .JctObj.FlowJct = .PumpControlFlow
-                                    .JctObj.FlowJct = .JctObj.FlowJct * .SlurryFlowMultiplier
+                                    JctObj(JctCount).FlowJct = .PumpControlFlow
+                                    JctObj(JctCount).FlowJct = JctObj(JctCount).FlowJct * .SlurryFlowMultiplier
                                 End If
                             End If
                         End With

@@ -676,7 +676,7 @@ Partial Module SolveMod
         Dim Seg As Integer
         For i = 1 To MaxPipeIndex
             With PipeObj(i)
-                xwdelev = Abs(.get_PipeElevationFeet(1) - .get_PipeElevationFeet(2))
+                xwdelev = Abs(.PipeElevationFeet(1) - .PipeElevationFeet(2))
                 ' There is a 0.1% tolerance. For example, a 100 ft pipe warns only when the
                 ' elevation change exceeds 100.1 ft.
                 If xwdelev > 1.001 * .LengthTotalFeet Then
@@ -701,11 +701,11 @@ Partial Module SolveMod
                         If Seg = 1 Then
                             ' The first segment is measured from the pipe's begin elevation, later
                             ' ones from the previous segment's end.
-                            SegSign = .get_LengthSegmentEndElevFeet(Seg) - .BeginElevFeet
+                            SegSign = .LengthSegmentEndElevFeet(Seg) - .BeginElevFeet
                         Else
-                            SegSign = .get_LengthSegmentEndElevFeet(Seg) - .get_LengthSegmentEndElevFeet(Seg - 1)
+                            SegSign = .LengthSegmentEndElevFeet(Seg) - .LengthSegmentEndElevFeet(Seg - 1)
                         End If
-                        If Abs(SegSign) > 1.001 * .get_LengthSegmentLengthFeet(Seg) Then
+                        If Abs(SegSign) > 1.001 * .LengthSegmentLengthFeet(Seg) Then
                             Dim MessageData As New List(Of String)
                             MessageData.Add(.NumberAndName(False, 1, True))
                             ' The segment number goes into the message so the user can find the

@@ -207,7 +207,7 @@ Partial Module SolveMod
                         ' BEP, POR and AOR checks are done only for PumpType 0.
                         If .PumpType = 0 Then 'check the Best Efficiency point and POR settings
                             cPRpipe = GlobalDeclarations.JctObj(cPRJunct).PipeIndex(1)
-                            With .get_PumpConfig(.CurrentConfig)
+                            With .PumpConfig(.CurrentConfig)
                                 ' A negative PORSourceType skips the POR check; the AOR check
                                 ' after this block still runs.
                                 If .PORSourceType >= 0 Then
@@ -470,14 +470,14 @@ Partial Module SolveMod
                                     Dim Pump_Max_Message As Boolean = False, total_time_bull As Boolean = False, Neg_Head_Bull As Boolean = False
                                     Dim Bull_check As Boolean
 
-                                    Select Case .get_PumpConfig(.CurrentConfig).CurveFitType
+                                    Select Case .PumpConfig(.CurrentConfig).CurveFitType
                                         Case 1
-                                            With .get_PumpConfig(.CurrentConfig)
+                                            With .PumpConfig(.CurrentConfig)
                                                 ' The last index is NumCurveFitConsts - 1. A
                                                 ' positive last head or efficiency coefficient turns
                                                 ' off the standard-curve head checks.
-                                                If .get_CurveFitConstant(.NumCurveFitConsts - 1) > 0.0# _
-                                                        Or .get_EffCurveFitConstant(.NumCurveFitConsts - 1) > 0.0# Then
+                                                If .CurveFitConstant(.NumCurveFitConsts - 1) > 0.0# _
+                                                        Or .EffCurveFitConstant(.NumCurveFitConsts - 1) > 0.0# Then
                                                     'if an EFF has been specified, then a cubic is likely being used... no checks can be done
                                                     checkCDPR = False
                                                 Else
@@ -489,8 +489,8 @@ Partial Module SolveMod
                                             ' head or power still rises there, the curve is not
                                             ' falling at runout and the head-rise checks are
                                             ' turned off.
-                                            If (.CalcHeadRise(.CurrentConfig, .get_PumpConfig(.CurrentConfig).RunoutFlowEstimated + 10) > .CalcHeadRise(.CurrentConfig, .get_PumpConfig(.CurrentConfig).RunoutFlowEstimated) _
-                            Or .CalcPower(.CurrentConfig, .get_PumpConfig(.CurrentConfig).RunoutFlowEstimated + 10) > .CalcPower(.CurrentConfig, .get_PumpConfig(.CurrentConfig).RunoutFlowEstimated)) Then
+                                            If (.CalcHeadRise(.CurrentConfig, .PumpConfig(.CurrentConfig).RunoutFlowEstimated + 10) > .CalcHeadRise(.CurrentConfig, .PumpConfig(.CurrentConfig).RunoutFlowEstimated) _
+                            Or .CalcPower(.CurrentConfig, .PumpConfig(.CurrentConfig).RunoutFlowEstimated + 10) > .CalcPower(.CurrentConfig, .PumpConfig(.CurrentConfig).RunoutFlowEstimated)) Then
                                                 'spline curve check... if this is true, then don't check it
                                                 checkCDPR = False
                                             Else

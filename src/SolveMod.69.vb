@@ -323,7 +323,7 @@ Partial Module SolveMod
                         With .JGenComp
                             Select Case .LossType
                                 Case GeneralComponentLossTypeEnum.gcConstantK
-                                    JctConstant(JctCounter, 0) = .Item(diaChangeEnum.diaInput) / Math.Pow(JctObj(JctCounter).BaseAreaRatio, 2) * .LossMultiplierValue
+                                    JctConstant(JctCounter, 0) = .LossValue(diaChangeEnum.diaInput) / Math.Pow(JctObj(JctCounter).BaseAreaRatio, 2) * .LossMultiplierValue
 
                                 Case GeneralComponentLossTypeEnum.gcCurveFit, GeneralComponentLossTypeEnum.gcCurveFitReverse
                                     If SetAll And .CurveFitType <> CurveFitTypeEnum.datavarCurveWithRawData Then

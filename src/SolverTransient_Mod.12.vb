@@ -207,7 +207,7 @@ Partial Module SolverTransient_Mod
             With GlobalDeclarations.JctObj(jct).JGasAccumulator
                 SubmergedVolume = OldUnkSubmergedVol - DeltaTime * FlowRateOld / Jct_rho
                 Select Case .TankGeometry
-                    Case GasAccumulator.tankGeometryType.verticalCylinder, GasAccumulator.tankGeometryType.horizontalCylinder
+                    Case GasAccumulator.tankGeometryType.vertical, GasAccumulator.tankGeometryType.horizontal
                         ' Cylinder tables always extrapolate. Variable geometry follows
                         ' SolveMod.AllowExtrapolation.
                         NewLiquidHeight = .liquidHeightVsSubmergedVolume.GetInterpolatedValueSolverUnits(CSng(SubmergedVolume), 1, True, 0, False, False, False)
@@ -271,7 +271,7 @@ Partial Module SolverTransient_Mod
                             Else
                                 SubmergedVolume = .TankTotalVolumeFt3 - NewGasVolume
                                 Select Case .TankGeometry
-                                    Case GasAccumulator.tankGeometryType.verticalCylinder, GasAccumulator.tankGeometryType.horizontalCylinder
+                                    Case GasAccumulator.tankGeometryType.vertical, GasAccumulator.tankGeometryType.horizontal
                                         NewLiquidHeight = .liquidHeightVsSubmergedVolume.GetInterpolatedValueSolverUnits(CSng(SubmergedVolume), 1, True, 0, False, False, False)
                                     Case GasAccumulator.tankGeometryType.variableGeometry
                                         NewLiquidHeight = .TankVariableGeometryData.GetInterpolatedXValueFromY(SubmergedVolume, 1, SolveMod.AllowExtrapolation, 0, False)
@@ -428,7 +428,7 @@ Partial Module SolverTransient_Mod
                         Else
                             SubmergedVolume = .TankTotalVolumeFt3 - NewGasVolume
                             Select Case .TankGeometry
-                                Case GasAccumulator.tankGeometryType.verticalCylinder, GasAccumulator.tankGeometryType.horizontalCylinder
+                                Case GasAccumulator.tankGeometryType.vertical, GasAccumulator.tankGeometryType.horizontal
                                     NewLiquidHeight = .liquidHeightVsSubmergedVolume.GetInterpolatedValueSolverUnits(CSng(SubmergedVolume), 1, True, 0, False, False, False)
                                 Case GasAccumulator.tankGeometryType.variableGeometry
                                     NewLiquidHeight = .TankVariableGeometryData.GetInterpolatedXValueFromY(SubmergedVolume, 1, SolveMod.AllowExtrapolation, 0, False)
@@ -450,7 +450,7 @@ SaveResults:
                     If .TankGeometry <> GasAccumulator.tankGeometryType.unspecified Then
                         SubmergedVolume = .TankTotalVolumeFt3 - NewGasVolume
                         Select Case .TankGeometry
-                            Case GasAccumulator.tankGeometryType.verticalCylinder, GasAccumulator.tankGeometryType.horizontalCylinder
+                            Case GasAccumulator.tankGeometryType.vertical, GasAccumulator.tankGeometryType.horizontal
                                 NewLiquidHeight = .liquidHeightVsSubmergedVolume.GetInterpolatedValueSolverUnits(CSng(SubmergedVolume), 1, True, 0, False, False, False)
                             Case GasAccumulator.tankGeometryType.variableGeometry
                                 NewLiquidHeight = .TankVariableGeometryData.GetInterpolatedXValueFromY(SubmergedVolume, 1, SolveMod.AllowExtrapolation, 0, False)

@@ -196,7 +196,7 @@ Partial Module SolverTransient_Mod
                         Msg = 0
 
                         For ICount = 1 To JctObj(JIN).NumberOfPipes
-                            Cnctd_Pipes(ICount) = JctObj(JIN).get_PipeNumber(ICount)
+                            Cnctd_Pipes(ICount) = JctObj(JIN).PipeNumber(ICount)
                             ' Only positive pipe numbers get a section count looked up. Any other
                             ' value leaves the count at 0.
                             If Cnctd_Pipes(ICount) > 0 Then
@@ -373,9 +373,9 @@ Routine_Exit:
                     ' The junction at the higher end is the one checked. For example, with 10 ft
                     ' at end 1 and 25 ft at end 2, the downstream junction is used. Equal
                     ' elevations are reported as horizontal.
-                    If .get_PipeElevationFeet(2) > .get_PipeElevationFeet(1) Then
+                    If .PipeElevationFeet(2) > .PipeElevationFeet(1) Then
                         JIN = .DownstreamJctIndex
-                    ElseIf .get_PipeElevationFeet(1) > .get_PipeElevationFeet(2) Then
+                    ElseIf .PipeElevationFeet(1) > .PipeElevationFeet(2) Then
                         JIN = .UpstreamJctIndex
                     Else
                         SNumb = SNumb + 1

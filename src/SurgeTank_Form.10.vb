@@ -70,7 +70,7 @@ Partial Friend Class SurgeTank_Form
 		' index and are skipped.
 		If CurrentJctIndex > 0 Then
 			For AlertCount = 1 To JctObj(CurrentJctIndex).NumDesignAlerts
-				AlertIndex = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, JctObj(CurrentJctIndex).GetIDAt(AlertCount))
+				AlertIndex = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, JctObj(CurrentJctIndex).DesignAlertSetID(AlertCount))
 				If AlertIndex >= 0 Then LST_DesignAlerts.SetItemChecked(AlertIndex, True)
 			Next
 		End If

@@ -240,7 +240,7 @@ Partial Friend Class Turbine_Form
             ' The turbine's design alert list is read from 1 to NumDesignAlerts. An index below 0
             ' means the alert is no longer in the refilled list, and it is skipped.
             For i = 1 To JctObj(CurrentJctIndex).NumDesignAlerts
-                index = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, JctObj(CurrentJctIndex).DesignAlert(i))
+                index = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, JctObj(CurrentJctIndex).DesignAlertSetID(i))
                 If index >= 0 Then LST_DesignAlerts.SetItemChecked(index, True)
             Next
         End If
