@@ -192,4 +192,134 @@ Partial Friend Module Junction_Mod
         CMB_Units.Change_ComboBox_ListIndex(LastElevationUnits)
     End Sub
 
+    ''' <summary>
+    ''' Marks a window's sizing tab when the junction takes part in sizing or cost: an
+    ''' optimization level of 0 or more, a cost option above 0 or any constraint.
+    ''' </summary>
+    Friend Sub CheckOptimizationOnTab(ByRef TAB_Sizing As AFTTabPage, ByVal OptimizationLevel As Integer, ByVal CostOption As Integer, ByVal NumConstraints As Integer)
+        Dim Title As String = TAB_Sizing.Text.TrimEnd("*"c).TrimEnd()
+        TAB_Sizing.Text = If(OptimizationLevel >= 0 Or CostOption > 0 Or NumConstraints > 0, Title & " *", Title)
+    End Sub
+
+    Friend Function GetWeirTypeText(ByVal WeirType As Integer) As String
+        Select Case WeirType
+            Case WeirTypeEnum.RectangularSharp : Return "Rectangular, Sharp-Crested"
+            Case WeirTypeEnum.VNotchSharp : Return "V-Notch, Sharp-Crested"
+            Case WeirTypeEnum.Cipolletti : Return "Cipolletti (Trapezoidal)"
+        End Select
+        Return "Unspecified"
+    End Function
+
+    ''' <summary>
+    ''' Shows a junction's loss curve on its window: Mode 0 the whole display (axis limit, axis
+    ''' titles and curve), 2 the curve only, 3 the axis titles only. The curve is the junction's
+    ''' fitted constants up to MaxGraphX, with the window's raw data points over it.
+    ''' </summary>
+    Friend Sub DisplaySpecWinCurveData(ByRef Form As iSpecWinCurveData, ByRef Jct As JunctionCommon, ByVal Mode As Integer)
+        Dim TypeObj As Object = Jct.SpecificJunctionType
+        If TypeObj Is Nothing Then Exit Sub
+        Dim Graph As AFTGraph = Form.cGRA_Curve
+        If Mode = 0 And TypeObj.MaxGraphX > 0 Then Form.cTXT_MaxAxisValue.Text = ToSTR(TypeObj.MaxGraphX)
+        If Mode = 0 Or Mode = 3 Then
+            Graph.AxisX.Title.Text = FlowParameterText(TypeObj.FlowType, 0) & " (" & TypeObj.FlowUnits & ")"
+            Graph.AxisY.Title.Text = PressureParameterText(TypeObj.PressureType, 1, 0) & " (" & TypeObj.PressureUnits & ")"
+        End If
+        If Mode = 3 Then Exit Sub
+        Dim N As Integer = TypeObj.NumCurveFitConsts
+        Dim Consts(Math.Max(N, 1) - 1) As Single
+        For I As Integer = 0 To N - 1
+            Consts(I) = TypeObj.CurveFitConstant(I)
+        Next
+        Dim XMax As Single = If(TypeObj.MaxGraphX > 0, CSng(TypeObj.MaxGraphX), 50.0!), XMin As Single = 0, NumPoints As Integer = 50
+        Graph.Series.Clear()
+        Graph.SetDefaultStyle(False, New Single() {0, -1, -1}, New Single() {XMax, -1, -1})
+        If N > 0 Then Graph.DrawCurve(TypeObj.CurveFitType, N, Consts, XMax, XMin, NumPoints, False, 0, "Curve Fit")
+        Dim Raw As RawDataSet = Form.cTempRawDataObj
+        If Raw IsNot Nothing AndAlso Raw.NumDataPoints > 0 Then
+            Dim X(Raw.NumDataPoints) As Single, Y(Raw.NumDataPoints) As Single
+            For I As Integer = 1 To Raw.NumDataPoints
+                X(I) = Raw.XValue(I) : Y(I) = Raw.YValue(I)
+            Next
+            Graph.OverlayDataPointsOnGraph(Raw.NumDataPoints, X, Y, False)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Copies a window's data grid to the clipboard, tab separated, one line a row with data:
+    ''' the data columns, also the fixed columns when WithFixedColumns, and first the header rows
+    ''' when WithHeaders.
+    ''' </summary>
+    Friend Sub SpecWindowCopyMultipliers(ByRef Grid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, ByVal WithFixedColumns As Boolean, ByVal WithHeaders As Boolean)
+        Dim Text As New System.Text.StringBuilder
+        Dim FirstCol As Integer = If(WithFixedColumns, 0, Grid.FixedCols)
+        For R As Integer = If(WithHeaders, 0, Grid.FixedRows) To Grid.Rows - 1
+            Dim Cells As New List(Of String)
+            Dim HasData As Boolean = R < Grid.FixedRows
+            For C As Integer = FirstCol To Grid.Cols - 1
+                Cells.Add(Grid.TextMatrix(R, C))
+                If C >= Grid.FixedCols AndAlso Not String.IsNullOrWhiteSpace(Grid.TextMatrix(R, C)) Then HasData = True
+            Next
+            If HasData Then Text.AppendLine(String.Join(vbTab, Cells))
+        Next
+        If Text.Length > 0 Then Clipboard.SetText(Text.ToString)
+    End Sub
+
+    ''' <summary>
+    ''' Pastes tab separated text from the clipboard into a window's data grid at the selected
+    ''' cell, or at the first data cell when FromFirstCell; the grid grows to take the rows.
+    ''' </summary>
+    Friend Sub SpecWindowPasteMultipliers(ByRef Grid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, Optional ByVal FromFirstCell As Boolean = False)
+        If Not Clipboard.ContainsText Then Exit Sub
+        PutTextInGrid(Grid, Clipboard.GetText, If(FromFirstCell, Grid.FixedRows, Math.Max(Grid.Row, Grid.FixedRows)), If(FromFirstCell, Grid.FixedCols, Math.Max(Grid.Col, Grid.FixedCols)))
+    End Sub
+
+    ''' <summary>
+    ''' Reads a text file of values (tab, comma or space separated lines) chosen by the user into
+    ''' a window's data grid, from its first data row and the data column FirstColumn (0 the
+    ''' first); Append puts them after the rows that have data.
+    ''' </summary>
+    Friend Sub SpecWindowImportMultipliers(ByRef Grid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, ByVal FirstColumn As Integer, ByVal Append As Boolean)
+        Using Dialog As New OpenFileDialog
+            Dialog.Filter = "Text files (*.txt;*.csv;*.dat)|*.txt;*.csv;*.dat|All files (*.*)|*.*"
+            If Dialog.ShowDialog <> DialogResult.OK Then Exit Sub
+            Dim Row As Integer = Grid.FixedRows
+            If Append Then
+                Do While Row < Grid.Rows AndAlso Not String.IsNullOrWhiteSpace(Grid.TextMatrix(Row, Grid.FixedCols))
+                    Row += 1
+                Loop
+            End If
+            Dim Lines As New List(Of String)
+            For Each Line As String In System.IO.File.ReadAllLines(Dialog.FileName)
+                Dim Fields() As String = Line.Split({vbTab(0), ","c, " "c}, StringSplitOptions.RemoveEmptyEntries)
+                If Fields.Length > 0 AndAlso IsNumeric(Fields(0)) Then Lines.Add(String.Join(vbTab, Fields))
+            Next
+            PutTextInGrid(Grid, String.Join(vbLf, Lines), Row, Grid.FixedCols + FirstColumn)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Adds a time the user enters to the times (the first data column) of a window's data grid.
+    ''' </summary>
+    Friend Sub SpecWindowAddTimeOffset(ByRef Grid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, ByRef Owner As Form)
+        Dim Answer As String = InputBox("Time to add to every time in the table:", "Add Time Offset", "0")
+        If String.IsNullOrWhiteSpace(Answer) OrElse Not IsNumeric(Answer) Then Exit Sub
+        Dim Offset As Double = CDbl(Answer)
+        Dim C As Integer = Grid.FixedCols
+        For R As Integer = Grid.FixedRows To Grid.Rows - 1
+            If IsNumeric(Grid.TextMatrix(R, C)) Then Grid.TextMatrix(R, C) = ToSTR(CDbl(Grid.TextMatrix(R, C)) + Offset)
+        Next
+    End Sub
+
+    'Tab separated lines into a grid from a cell on, the grid growing to take them.
+    Private Sub PutTextInGrid(ByVal Grid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, ByVal Text As String, ByVal Row As Integer, ByVal Col As Integer)
+        For Each Line As String In Text.Replace(vbCr, "").Split({vbLf(0)}, StringSplitOptions.RemoveEmptyEntries)
+            If Row >= Grid.Rows Then Grid.Rows = Row + 1
+            Dim Fields() As String = Line.Split(vbTab(0))
+            For I As Integer = 0 To Fields.Length - 1
+                If Col + I < Grid.Cols Then Grid.TextMatrix(Row, Col + I) = Fields(I).Trim
+            Next
+            Row += 1
+        Next
+    End Sub
+
 End Module
