@@ -177,15 +177,15 @@ Partial Class JunctionCommon
                 AbsoluteTime = .AbsoluteTime
                 StartIndex = 1
                 For i = 0 To 1
-                    RepeatTransient(i) = .RepeatTransient(i)
-                    EventParameter(i) = .EventParameter(i)
-                    EventOperator(i) = .EventOperator(i)
-                    EventFirstLocation(i) = .EventFirstLocation(i)
-                    EventFirstObject(i) = .EventFirstObject(i)
-                    EventSecondLocation(i) = .EventSecondLocation(i)
-                    EventSecondObject(i) = .EventSecondObject(i)
-                    EventFirstObjectIndex(i) = .EventFirstObjectIndex(i)
-                    EventSecondObjectIndex(i) = .EventSecondObjectIndex(i)
+                    mvarRepeatTransient(i) = .RepeatTransient(i)
+                    mvarEventParameter(i) = .EventParameter(i)
+                    mvarEventOperator(i) = .EventOperator(i)
+                    mvarEventFirstLocation(i) = .EventFirstLocation(i)
+                    mvarEventFirstObject(i) = .EventFirstObject(i)
+                    mvarEventSecondLocation(i) = .EventSecondLocation(i)
+                    mvarEventSecondObject(i) = .EventSecondObject(i)
+                    mvarEventFirstObjectIndex(i) = .EventFirstObjectIndex(i)
+                    mvarEventSecondObjectIndex(i) = .EventSecondObjectIndex(i)
                 Next i
 
                 TransientData0 = .TransientData(0)
@@ -294,77 +294,77 @@ Partial Class JunctionCommon
                         ' events resolve both objects, and time events resolve none.
                         Select Case .EventParameter(i1)
                             Case eventEnum.eventTime, eventEnum.eventTimeDiff
-                                EventValueSolver(i1) = .EventValue(i1) * ConvertTimeToSeconds(.EventValueUnits(i1))
+                                mvarEventValueSolver(i1) = .EventValue(i1) * ConvertTimeToSeconds(.EventValueUnits(i1))
                             Case eventEnum.eventStaticPressure, eventEnum.eventStagPressure
-                                EventValueSolver(i1) = ConvertPressure(.EventValue(i1), .EventValueUnits(i1))
-                                EventFirstObjectIndex(i1) = PipeIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = ConvertPressure(.EventValue(i1), .EventValueUnits(i1))
+                                mvarEventFirstObjectIndex(i1) = PipeIndexFromTag(.EventFirstObject(i1))
                             Case eventEnum.eventMassFlow
-                                EventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(5, .EventValueUnits(i1), UnitFamily(5).BaseUnit)
-                                EventFirstObjectIndex(i1) = PipeIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(5, .EventValueUnits(i1), UnitFamily(5).BaseUnit)
+                                mvarEventFirstObjectIndex(i1) = PipeIndexFromTag(.EventFirstObject(i1))
                             Case eventEnum.eventVolFlow
-                                EventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(4, .EventValueUnits(i1), UnitFamily(4).BaseUnit)
-                                EventFirstObjectIndex(i1) = PipeIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(4, .EventValueUnits(i1), UnitFamily(4).BaseUnit)
+                                mvarEventFirstObjectIndex(i1) = PipeIndexFromTag(.EventFirstObject(i1))
                             Case eventEnum.eventVelocity
-                                EventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(3, .EventValueUnits(i1), UnitFamily(3).BaseUnit)
-                                EventFirstObjectIndex(i1) = PipeIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(3, .EventValueUnits(i1), UnitFamily(3).BaseUnit)
+                                mvarEventFirstObjectIndex(i1) = PipeIndexFromTag(.EventFirstObject(i1))
                             Case eventEnum.eventHGL, eventEnum.eventEGL
-                                EventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(0, .EventValueUnits(i1), UnitFamily(0).BaseUnit)
-                                EventFirstObjectIndex(i1) = PipeIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(0, .EventValueUnits(i1), UnitFamily(0).BaseUnit)
+                                mvarEventFirstObjectIndex(i1) = PipeIndexFromTag(.EventFirstObject(i1))
                             Case eventEnum.eventPumpSpeed
                                 ' When the units are missing, this writes "Decimal" back into
                                 ' the stored event definition, so the default stays there
                                 ' after this call returns. It is not just a local choice.
                                 If Not UnitsExist(.EventValueUnits(i1)) Then .EventValueUnits(i1) = "Decimal"
-                                EventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(22, .EventValueUnits(i1), UnitFamily(22).BaseUnit)
-                                EventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(22, .EventValueUnits(i1), UnitFamily(22).BaseUnit)
+                                mvarEventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
                             Case eventEnum.eventCheckValve, eventEnum.eventReliefValve, eventEnum.eventControlValve
-                                EventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
+                                mvarEventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
                                 ' For check, relief and control valve state events the solver
                                 ' value is the event operator itself, not a converted number.
-                                EventValueSolver(i1) = .EventOperator(i1)
+                                mvarEventValueSolver(i1) = .EventOperator(i1)
                             Case eventEnum.eventJctDiffPress, eventEnum.eventJctDiffStagPress
-                                EventValueSolver(i1) = ConvertPressure(.EventValue(i1), .EventValueUnits(i1))
-                                EventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = ConvertPressure(.EventValue(i1), .EventValueUnits(i1))
+                                mvarEventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
                             Case eventEnum.eventJctDiffHGL, eventEnum.eventJctDiffEGL
-                                EventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(0, .EventValueUnits(i1), UnitFamily(0).BaseUnit)
-                                EventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(0, .EventValueUnits(i1), UnitFamily(0).BaseUnit)
+                                mvarEventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
                             Case eventEnum.eventPipeDiffPress, eventEnum.eventPipeDiffStagPress
-                                EventValueSolver(i1) = ConvertPressure(.EventValue(i1), .EventValueUnits(i1))
-                                EventFirstObjectIndex(i1) = PipeIndexFromTag(.EventFirstObject(i1))
-                                EventSecondObjectIndex(i1) = PipeIndexFromTag(.EventSecondObject(i1))
+                                mvarEventValueSolver(i1) = ConvertPressure(.EventValue(i1), .EventValueUnits(i1))
+                                mvarEventFirstObjectIndex(i1) = PipeIndexFromTag(.EventFirstObject(i1))
+                                mvarEventSecondObjectIndex(i1) = PipeIndexFromTag(.EventSecondObject(i1))
                             Case eventEnum.eventPipeDiffHGL, eventEnum.eventPipeDiffEGL
-                                EventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(0, .EventValueUnits(i1), UnitFamily(0).BaseUnit)
-                                EventFirstObjectIndex(i1) = PipeIndexFromTag(.EventFirstObject(i1))
-                                EventSecondObjectIndex(i1) = PipeIndexFromTag(.EventSecondObject(i1))
+                                mvarEventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(0, .EventValueUnits(i1), UnitFamily(0).BaseUnit)
+                                mvarEventFirstObjectIndex(i1) = PipeIndexFromTag(.EventFirstObject(i1))
+                                mvarEventSecondObjectIndex(i1) = PipeIndexFromTag(.EventSecondObject(i1))
                             Case eventEnum.eventSprayOutflow
-                                EventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(4, .EventValueUnits(i1), UnitFamily(4).BaseUnit)
-                                EventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(4, .EventValueUnits(i1), UnitFamily(4).BaseUnit)
+                                mvarEventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
                             Case eventEnum.eventReservoirGradeline, eventEnum.eventReservoirLiquidHeight
-                                EventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(0, .EventValueUnits(i1), UnitFamily(0).BaseUnit)
-                                EventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(0, .EventValueUnits(i1), UnitFamily(0).BaseUnit)
+                                mvarEventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
                             Case eventEnum.eventReservoirLiquidVolume
-                                EventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(2, .EventValueUnits(i1), UnitFamily(2).BaseUnit)
-                                EventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(2, .EventValueUnits(i1), UnitFamily(2).BaseUnit)
+                                mvarEventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
                             Case eventEnum.eventSurgeTankGradeline, eventEnum.eventSurgeTankLiquidHeight
-                                EventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(0, .EventValueUnits(i1), UnitFamily(0).BaseUnit)
-                                EventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(0, .EventValueUnits(i1), UnitFamily(0).BaseUnit)
+                                mvarEventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
                             Case eventEnum.eventGasAccumulatorLiquidHeight
-                                EventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(0, .EventValueUnits(i1), UnitFamily(0).BaseUnit)
-                                EventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(0, .EventValueUnits(i1), UnitFamily(0).BaseUnit)
+                                mvarEventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
                             Case eventEnum.eventValvePercentOpen
                                 ' Percent open uses unit family 22, the same family as pump
                                 ' speed.
-                                EventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(22, .EventValueUnits(i1), UnitFamily(22).BaseUnit)
-                                EventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = .EventValue(i1) * GetConversionFactor(22, .EventValueUnits(i1), UnitFamily(22).BaseUnit)
+                                mvarEventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
                             Case eventEnum.eventValveCv
-                                EventValueSolver(i1) = .EventValue(i1)
-                                EventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = .EventValue(i1)
+                                mvarEventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
                             Case eventEnum.eventValveKv
                                 ' Kv is changed to Cv so both valve-coefficient triggers are
                                 ' held in Cv, which is why the Cv case above stores its value
                                 ' unchanged.
-                                EventValueSolver(i1) = Kv_To_Cv(.EventValue(i1))
-                                EventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
+                                mvarEventValueSolver(i1) = Kv_To_Cv(.EventValue(i1))
+                                mvarEventFirstObjectIndex(i1) = JctIndexFromTag(.EventFirstObject(i1))
                         End Select
                     Next i1
                 End If

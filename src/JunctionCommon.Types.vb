@@ -92,6 +92,37 @@ Partial Friend Class JunctionCommon
         regulator = 133
     End Enum
 
+    'Junction type numbers under the short names the type lists and transient setups use
+    Private Const jtypeAirValve As Integer = JctTypeEnum.jctAirValve
+    Private Const jtypeAreaChange As Integer = JctTypeEnum.jctAreaChange
+    Private Const jtypeBranch As Integer = JctTypeEnum.jctBranch
+    Private Const jtypeCheckValve As Integer = JctTypeEnum.jctCheckValve
+    Private Const jtypeControlValve As Integer = JctTypeEnum.jctControlValve
+    Private Const jtypeDeadEnd As Integer = JctTypeEnum.jctDeadEnd
+    Private Const JtypeElbow As Integer = JctTypeEnum.jctElbow
+    Private Const jTypeFlowKnown As Integer = JctTypeEnum.jctFlowKnown
+    Private Const jtypeGasAccumulator As Integer = JctTypeEnum.jctGasAccumulator
+    Private Const jtypeGeneralComponent As Integer = JctTypeEnum.jctGenComp
+    Private Const jtypeLiquidAccumulator As Integer = JctTypeEnum.jctLiqAccumulator
+    Private Const jtypeOrifice As Integer = JctTypeEnum.jctOrifice
+    Private Const jtypeAssignedPressure As Integer = JctTypeEnum.jctPressureKnown
+    Private Const jtypePump As Integer = JctTypeEnum.jctPump
+    Private Const jtypeReliefValve As Integer = JctTypeEnum.jctReliefValve
+    Private Const jTypeTank As Integer = JctTypeEnum.jctTank
+    Private Const jtypeScreen As Integer = JctTypeEnum.jctScreen
+    Private Const jtypeSpray As Integer = JctTypeEnum.jctSpray
+    Private Const jtypeSurgeTank As Integer = JctTypeEnum.jctSurgeTank
+    Private Const jTypeTeeWye As Integer = JctTypeEnum.jctTeeWye
+    Private Const jtypeValve As Integer = JctTypeEnum.jctValve
+    Private Const jtypeWeir As Integer = JctTypeEnum.jctWeir
+    Private Const jtypeTurbine As Integer = JctTypeEnum.jctTurbine
+    Private Const jtypeVenturi As Integer = JctTypeEnum.jctVenturi
+    Private Const ctValve As Integer = JctTypeEnum.jctValve
+    Private Const ctControlValve As Integer = JctTypeEnum.jctControlValve
+    Private Const ctReliefValve As Integer = JctTypeEnum.jctReliefValve
+    Private Const ctPump As Integer = JctTypeEnum.jctPump
+    Private Const ctCheckValve As Integer = JctTypeEnum.jctCheckValve
+
     'Junction types as the steady solver's loss setup sees them; the extra kinds are never a JctType.
     Friend Enum cJctType
         jctInvalid = 0

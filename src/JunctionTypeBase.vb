@@ -55,7 +55,7 @@ Friend MustInherit Class JunctionTypeBase
     Public CurveFitType As Integer
     Public NumCurveFitConsts As Integer
     Public MaxGraphX As Single
-    Public LossMultipliers As String = ""
+    Public LossMultipliers As New RawDataSet
     Public LossMultiplierValue As Single = 1
     Public BaseAreaType As Integer
     Public BaseAreaValue As Single
@@ -343,6 +343,7 @@ Friend MustInherit Class JunctionTypeBase
             SB.Append(",")
             Select Case True
                 Case TypeOf V Is String : SB.Append(AddFluidComma(CStr(V), False))
+                Case TypeOf V Is RawDataSet : SB.Append(DirectCast(V, RawDataSet).BuildDataSetData(True))
                 Case TypeOf V Is Single, TypeOf V Is Double : SB.Append(CDecimalWrite(CDbl(V)))
                 Case TypeOf V Is Boolean : SB.Append(If(CBool(V), "1", "0"))
                 Case Else : SB.Append(ToSTR(CInt(V)))
@@ -360,6 +361,10 @@ Friend MustInherit Class JunctionTypeBase
     Public Sub ParseJctTypeData(ByRef DataString As String, ByRef IPos As Integer, ByRef SepType As Integer, ByRef CustomJctDataOnly As Boolean, ByRef DataStringVersion As Integer, ByRef ErrFlag As Integer, Optional ByRef OrigFileAppNum As GlobalDeclarations.appNumbers = GlobalDeclarations.appNumbers.appNumberCurrent, Optional ByRef ConvertFromVer As Single = 0.0)
         For Each F As FieldInfo In DataFields()
             Select Case F.FieldType
+                Case GetType(RawDataSet)
+                    Dim D As New RawDataSet
+                    D.ParseDataSetData(DataString, IPos, True)
+                    F.SetValue(Me, D)
                 Case GetType(String)
                     Dim S As String = ""
                     ModelFileRead_Mod.GetStringData(DataString, IPos, SepType, S, ErrFlag, True)
@@ -389,6 +394,11 @@ Friend MustInherit Class JunctionTypeBase
             For Each F As FieldInfo In T.GetFields(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
                 Dim V As Object = F.GetValue(Other)
                 If TypeOf V Is Array Then V = DirectCast(V, Array).Clone()
+                If TypeOf V Is RawDataSet Then
+                    Dim D As New RawDataSet
+                    D.CopyMeFrom(DirectCast(V, RawDataSet))
+                    V = D
+                End If
                 F.SetValue(Me, V)
             Next
             T = T.BaseType
