@@ -745,6 +745,7 @@ Partial Module GlobalDeclarations
     Friend Enum datasourceEnum
         datasourceParent = 0
         datasourceScenario = 1
+        datasourceHydraulic = 2
     End Enum
 
     Friend Enum DataSourceType
@@ -3519,67 +3520,67 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum PumpTypeEnum
-        None = 0
-        Centrifugal = 1
-        CentrifugalPump = 2
-        Compressor = 3
-        CompressorCylinder = 4
-        Counter = 5
-        EmpiricalCurve = 6
-        FHP = 7
-        FixedCompressionRatio = 8
-        FixedDeltaHead = 9
-        FixedDeltaP = 10
-        FixedFlowRate = 11
-        FixedHeadPump = 12
-        FixedMassFlowRate = 13
-        FixedPressurePump = 14
-        FixedSpeed = 15
-        HR = 16
-        MF = 17
-        PC = 18
-        PDMetering = 19
-        PDPump = 20
-        POSITIVEDISP = 21
-        PositiveDisplacementPumps_Gear_and_vane = 22
-        PositiveDisplacementPumps_Other = 23
-        PR = 24
-        PUMPASTURBINE = 25
-        pumpMassFlowRate = 26
-        PumpTypeConstantFullSpeedCurve = 27
-        PumpTypeConstantFullSpeedHead = 28
-        PumpTypeCurve = 29
-        pumptypedefaultBEP = 30
-        pumpTypeExternalMethod = 31
-        PumpTypeFixedCompressionRatio = 32
-        PumpTypeFixedHeadRise = 33
-        PumpTypeFixedPressureRise = 34
-        pumpTypeFlatHeadConstant = 35
-        pumpTypeFlatPowerLawFlowHead = 36
-        PumpTypeMassFlow = 37
-        pumpTypeNoSolve = 38
-        pumpTypePowerLawFlowHead = 39
-        pumptypePUMPCRVE = 40
-        pumpTypeSingleHQ = 41
-        PumpTypeVolFlow = 42
-        pumpVolumeFlowRate = 43
-        ReciprocatingPD = 44
-        SensFlow = 45
-        SinglePointPump = 46
-        SinglePump = 47
-        VF = 48
-        pumptypeFIXVOLFLOW = 49
-        pumptypeFIXMASSFLOW = 50
-        pumptypeFIXHEADRISE = 51
-        pumptypePRESRISE = 52
-        pumptypeCOMPRATIO = 53
-        pumptypeRECPCOMPR = 54
-        ptControlDischargePressure = 55
-        ptControlSuctionPressure = 56
-        ptFixedSpeed = 57
-        ptVSD_DynamicHead_SysCurve_Pump = 58
-        ptControlDischarge_Pressure_Drop = 59
-        ptControlDischargeFlow = 60
+        None = 100
+        Centrifugal = 101
+        CentrifugalPump = 102
+        Compressor = 103
+        CompressorCylinder = 104
+        Counter = 105
+        EmpiricalCurve = 106
+        FHP = 107
+        FixedCompressionRatio = 108
+        FixedDeltaHead = 109
+        FixedDeltaP = 110
+        FixedFlowRate = 111
+        FixedHeadPump = 112
+        FixedMassFlowRate = 113
+        FixedPressurePump = 114
+        FixedSpeed = 115
+        HR = 116
+        MF = 117
+        PC = 118
+        PDMetering = 119
+        PDPump = 120
+        POSITIVEDISP = 121
+        PositiveDisplacementPumps_Gear_and_vane = 122
+        PositiveDisplacementPumps_Other = 123
+        PR = 124
+        PUMPASTURBINE = 125
+        pumpMassFlowRate = 126
+        PumpTypeConstantFullSpeedCurve = 127
+        PumpTypeConstantFullSpeedHead = 128
+        PumpTypeCurve = 0
+        pumptypedefaultBEP = 129
+        pumpTypeExternalMethod = 130
+        PumpTypeFixedCompressionRatio = 5
+        PumpTypeFixedHeadRise = 3
+        PumpTypeFixedPressureRise = 4
+        pumpTypeFlatHeadConstant = 131
+        pumpTypeFlatPowerLawFlowHead = 132
+        PumpTypeMassFlow = 2
+        pumpTypeNoSolve = 133
+        pumpTypePowerLawFlowHead = 134
+        pumptypePUMPCRVE = 0
+        pumpTypeSingleHQ = 135
+        PumpTypeVolFlow = 1
+        pumpVolumeFlowRate = 136
+        ReciprocatingPD = 137
+        SensFlow = 138
+        SinglePointPump = 139
+        SinglePump = 140
+        VF = 141
+        pumptypeFIXVOLFLOW = 1
+        pumptypeFIXMASSFLOW = 2
+        pumptypeFIXHEADRISE = 3
+        pumptypePRESRISE = 4
+        pumptypeCOMPRATIO = 5
+        pumptypeRECPCOMPR = 6
+        ptControlDischargePressure = 142
+        ptControlSuctionPressure = 143
+        ptFixedSpeed = 144
+        ptVSD_DynamicHead_SysCurve_Pump = 145
+        ptControlDischarge_Pressure_Drop = 146
+        ptControlDischargeFlow = 147
     End Enum
 
     Friend Enum PumpTypEnum
@@ -4590,17 +4591,17 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ValveTypeEnum
-        flowbalancefcv = 0
-        HCVValve = 1
+        flowbalancefcv = 100
+        HCVValve = 101
         ValveTypeFlowControl = 2
         ValveTypePressureDrop = 3
-        ValveTypeSustainInlet = 4
-        ValveTypeSustainOutlet = 5
-        ValveTypePressure = 6
-        valveHCV = 7
-        valvePRCV = 8
-        valveFCV = 9
-        valvePDCV = 10
+        ValveTypeSustainInlet = 1
+        ValveTypeSustainOutlet = 102
+        ValveTypePressure = 0
+        valveHCV = 103
+        valvePRCV = 0
+        valveFCV = 2
+        valvePDCV = 3
     End Enum
 
     Friend Enum VariabalePropertyTypeEnum
@@ -4720,9 +4721,9 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum WeirTypeEnum
-        Cipolletti = 0
-        RectangularSharp = 1
-        VNotchSharp = 2
+        Cipolletti = 2
+        RectangularSharp = 0
+        VNotchSharp = 1
     End Enum
 
     Friend Enum WorkspaceComponentEnum
