@@ -406,7 +406,7 @@ Partial Module ComponentData
 
         'FluidChange
         Dim i, j As Integer
-        Dim ThisTank As ImpulsePDTypeLibrary.DBTank
+        Dim ThisTank As Tank
 
         ' Text display updates are suppressed while many objects change. They are then applied
         ' once, at the end.

@@ -23,6 +23,8 @@ Imports CodeBase.PIPEDataProcs_Mod
 Imports CodeBase.JUNCTIONDataProcs_Mod
 Imports CodeBase.FileIO_Mod
 Imports CodeBase.Output_Mod
+Imports CodeBase.ComponentData.objtypesEnum
+Imports CodeBase.ComponentData.ChangeParamsEnum
 
 
 Partial Module ComponentData

@@ -1,4 +1,7 @@
 Option Compare Text
+Imports CodeBase.ComponentData.objtypesEnum
+Imports CodeBase.ComponentData.ChangeObjErrorEnum
+Imports CodeBase.ComponentData.ChangeCodeEnum
 
 Partial Module ComponentData
 
