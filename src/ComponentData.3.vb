@@ -43,7 +43,7 @@ Partial Module ComponentData
             Case GSBmod.jctVolumeBalance : Return "Volume Balance" ' April 26, 2018
             Case GSBmod.jctSeparator : Return "Separator" ' May 9, 2018
             Case GSBmod.jctWeir : Return "Weir" ' May 9, 2018
-            Case jctTurbine : Return "Turbine" ' July 7, 2018
+            Case GSBmod.jctTurbine : Return "Turbine" ' July 7, 2018
         End Select
     End Function
 

@@ -31,4 +31,5 @@ Friend Enum GSBmod
     jctSeparator = 26
     jctThreeWayValve = 27
     jctWeir = 28
+    jctTurbine = 29
 End Enum
