@@ -15,6 +15,7 @@ Partial Module ComponentData
         DoubleArrow = 6
         DoubleArrow_UpBut = 7
         LightningBolt = 8
+        UpTriangle45Solid = 9
     End Enum
 
     'Places of the junction types in the toolbox, 1 first; NoPosition keeps a type out of it
@@ -52,11 +53,14 @@ Partial Module ComponentData
         None = RotateFlipType.RotateNoneFlipNone
     End Enum
 
-    'Entries of ParameterData.PreferredUnits holding the preferred flow rate units of each kind
+    'Entries of ParameterData.PreferredUnits holding the preferred flow rate and pressure units of each kind
     Friend Enum ParmUnits
         PreferredFlowRate_Speed = UnitTypeEnum.unitsVelocity
         PreferredFlowRate_Volumetric = UnitTypeEnum.unitsVolumetricFlow
         PreferredFlowRate_Mass = UnitTypeEnum.unitsMassFlow
+        PreferredPressure_Gage = UnitTypeEnum.unitsPressure
+        PreferredPressure_Differential = UnitTypeEnum.unitsPressureLoss
+        PreferredPressure_Absolute = UnitTypeEnum.unitsPressureAbs
     End Enum
 
     'Groups of transient control settings; the numbers are those of TransientControlParameterID
