@@ -38,22 +38,22 @@ Partial Module Output_Mod
     Private Const PipeP2 As Integer = 106, PipeP3 As Integer = 107, PipeP4 As Integer = 108
     Private Const PipeNumOutputs As Integer = 108
 
-    'Junction steady state outputs
+    'Junction steady state outputs; the junction loss table reads 6, 11 and 38 by number
     Private Const JctPstatIN As Integer = 1, JctPstatOut As Integer = 2, JctPstagIN As Integer = 3, JctPstagOUT As Integer = 4
     Private Const JctPstatTot As Integer = 5, JctPstagTotNoPVap As Integer = 6, JctHGLIn As Integer = 7, JctHGLOut As Integer = 8
     Private Const JctEGLIN As Integer = 9, JctEGLOut As Integer = 10, JctDH As Integer = 11, JctPvap As Integer = 12
     Private Const JctPvapMIN As Integer = 13, JctPstatTotWithPVap As Integer = 14, JctQnet As Integer = 15, JctVnet As Integer = 16
     Private Const JctQthru As Integer = 17, JctVthru As Integer = 18, JctHeatTransfer As Integer = 19, JctEIN As Integer = 20
-    Private Const JctJType As Integer = 21, JctK As Integer = 22, JctPIPE_NUMS_CONNECTED As Integer = 23, JctName As Integer = 24
-    Private Const JctStatus As Integer = 25, JctElevOut As Integer = 26, JctPstatFric As Integer = 27, JctPstatGRAV As Integer = 28
-    Private Const JctVapFrac As Integer = 29, JctDsgnFac As Integer = 30, JctMNetAcc As Integer = 31, JctQNetAcc As Integer = 32
-    Private Const JctMThruAcc As Integer = 33, JctQThruAcc As Integer = 34, JctSMSTAT As Integer = 35, JctSLVSTAT As Integer = 36
-    Private Const JctSCSPCL As Integer = 37, JctSSTAT As Integer = 38, JctSTYPE As Integer = 39, JctPAMBin As Integer = 40
+    Private Const JctJType As Integer = 21, JctK As Integer = 38, JctPIPE_NUMS_CONNECTED As Integer = 22, JctName As Integer = 23
+    Private Const JctStatus As Integer = 24, JctElevOut As Integer = 25, JctPstatFric As Integer = 26, JctPstatGRAV As Integer = 27
+    Private Const JctVapFrac As Integer = 28, JctDsgnFac As Integer = 29, JctMNetAcc As Integer = 30, JctQNetAcc As Integer = 31
+    Private Const JctMThruAcc As Integer = 32, JctQThruAcc As Integer = 33, JctSMSTAT As Integer = 34, JctSLVSTAT As Integer = 35
+    Private Const JctSCSPCL As Integer = 36, JctSSTAT As Integer = 37, JctSTYPE As Integer = 39, JctPAMBin As Integer = 40
     Private Const JctPAMBout As Integer = 41, JctLEQ_K As Integer = 42, JctLamNewtCorrectionStrength As Integer = 43, JctLamNewtCorrectionState As Integer = 44
     Private Const JctSoundPowerLevel As Integer = 45
     Private Const JctNumOutputs As Integer = 45
 
-    'Pump summary
+    'Pump summary; the reciprocating pump report reads the acceleration head as 47
     Private Const PumpSumVR As Integer = 1, PumpSumMR As Integer = 2, PumpSumDP As Integer = 3, PumpSumH As Integer = 4
     Private Const PumpSumEFFOverall As Integer = 5, PumpSumSpeed As Integer = 6, PumpSumPOverall As Integer = 7, PumpSumBEP As Integer = 8
     Private Const PumpSumPercentBEP As Integer = 9, PumpSumNPSHA As Integer = 10, PumpSumNPSHR As Integer = 11, PumpSumCH As Integer = 12
@@ -61,10 +61,10 @@ Partial Module Output_Mod
     Private Const PumpSumVRACC As Integer = 17, PumpSumMRACC As Integer = 18, PumpSumPOverallAcc As Integer = 19, PumpSumPIDEAL As Integer = 20
     Private Const PumpSumPSHAFT As Integer = 21, PumpSumPMOT As Integer = 22, PumpSumNum_Pumps As Integer = 23, PumpSumImpellerInfo As Integer = 24
     Private Const PumpSumModel As Integer = 25, PumpSumPSTIN As Integer = 26, PumpSumPSTOUT As Integer = 27, PumpSumPTOTIN As Integer = 28
-    Private Const PumpSumPTOTOUT As Integer = 29, PumpSum4QDRP As Integer = 30, PumpSumHAC As Integer = 31, PumpSumVRAORmin As Integer = 32
-    Private Const PumpSumVRAORmax As Integer = 33, PumpSumVRPORmin As Integer = 34, PumpSumVRPORmax As Integer = 35, PumpSumRho As Integer = 36
-    Private Const PumpSumRPM As Integer = 37, PumpSumCorrectedSpeedRPM As Integer = 38, PumpSumCorrectedFlow As Integer = 39
-    Private Const PumpSumNumOutputs As Integer = 39
+    Private Const PumpSumPTOTOUT As Integer = 29, PumpSum4QDRP As Integer = 30, PumpSumHAC As Integer = 47, PumpSumVRAORmin As Integer = 48
+    Private Const PumpSumVRAORmax As Integer = 49, PumpSumVRPORmin As Integer = 50, PumpSumVRPORmax As Integer = 51, PumpSumRho As Integer = 52
+    Private Const PumpSumRPM As Integer = 53, PumpSumCorrectedSpeedRPM As Integer = 54, PumpSumCorrectedFlow As Integer = 55
+    Private Const PumpSumNumOutputs As Integer = 55
 
     'Valve summary
     Private Const ValveSumTYPE As Integer = 1, ValveSumVR As Integer = 2, ValveSumMR As Integer = 3, ValveSumDPSTAGFRIC As Integer = 4
@@ -85,7 +85,8 @@ Partial Module Output_Mod
     Private Const PipeTransNumOutputs As Integer = 53, JctNumTransGraphOutputs As Integer = 101, ForceSumNumOutputs As Integer = 16
     Private Const PipeNumSpecialParams As Integer = 5, JctNumSpecialParams As Integer = 3
 
-    'Slurry outputs of a pipe
+    'Slurry outputs of a pipe, 1 to 88 (the slurry change texts and the transient output file
+    'number them so)
     Private Enum SlurryCON
         SPIPE = 1
         SCVOL
@@ -121,7 +122,7 @@ Partial Module Output_Mod
         SDELIVSOL
         SFFRICSLR
         SFFRICFLUID
-        SREMG
+        SREMG = 36
         SIMINUSIW
         SVMSM
         SSPENGCON
@@ -172,7 +173,7 @@ Partial Module Output_Mod
         SWD_YS
         SWD_HE
     End Enum
-    Private Const NumSlurryVars As Integer = 84
+    Private Const NumSlurryVars As Integer = 88
 
     'The same sizes under the names the output style and the lists use
     Friend Const NUMPIPEPARAMS As Integer = PipeNumOutputs, NUMJCTPARAMS As Integer = JctNumOutputs, NUMPIPETRANSPARAMS As Integer = PipeTransNumOutputs
