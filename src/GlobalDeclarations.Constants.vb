@@ -1,11 +1,6 @@
 Partial Module GlobalDeclarations
 
 #Region "Output flags"
-    'Codes passed to GetSpecialOutputFlags: values at or below the TYPICAL_VALUE flag are flags,
-    'not results. 1 = see general, 2 = see losses, 3 = not applicable, 4 = no solution
-    Friend Const TYPICAL_VALUE As Integer = 0
-    Friend Const INVALID_VALUE As Integer = 3
-    Friend Const BLANK_VALUE As Integer = 5
     Friend Const DOES_NOT_EXIST_VALUE As Integer = -1
     Friend Const EmptyInteger As Integer = -1
 #End Region

@@ -1493,12 +1493,6 @@ Partial Module GlobalDeclarations
         frmTransientControl = 2
     End Enum
 
-    Friend Enum FormStyleEnum
-        None = 0
-        FTForm = 1
-        IPV = 2
-    End Enum
-
     Friend Enum FormUsageEnum
         FlowsheetSlurryUsage = 0
         formUsageConditions = 1
@@ -2320,11 +2314,6 @@ Partial Module GlobalDeclarations
         LiqLevelAll = 0
         LiqLevelHydro = 1
         LiqLevelInitial = 2
-    End Enum
-
-    Friend Enum ListSelectEnum
-        ListSelectAll = 0
-        ListSelectWorkspacePipes = 1
     End Enum
 
     Friend Enum LocationChoiceEnum
@@ -3941,12 +3930,6 @@ Partial Module GlobalDeclarations
         SolverRunning = 3
         TransientComplete = 4
         TransientRunning = 5
-    End Enum
-
-    Friend Enum solverbicgEnum
-        solverbicgGaussElim = 0
-        solverbicgGAUSSStandard = 1
-        solverbicgLDUDecomp = 2
     End Enum
 
     Friend Enum solverGSCValueTypeEnum
