@@ -94,13 +94,6 @@ Partial Module GlobalDeclarations
     Friend AutoVaryIncludeMomemtum, AutoVaryIncludeFriction As Boolean
 #End Region
 
-#Region "Analysis Setup"
-    'Sections of this program are numbered from Section.Modules up to those of the other
-    'programs (100 on); below that are ALL_SECTIONS_IN_GROUP and the output station choices
-    Friend Function IsAnalysisSetupSectionValidForApp(ByVal Section As AnalysisSetup.Section) As Boolean
-        Return Section >= AnalysisSetup.Section.Modules AndAlso Section < 100
-    End Function
-#End Region
 
 
 End Module
