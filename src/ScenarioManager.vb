@@ -29,8 +29,8 @@ Friend Class ScenarioManager
     Private Const DisconnectTag As String = " (Disconnected)"
     Private Const BaseScenarioName As String = "Base Scenario"
 
-    Private ReadOnly Scenarios As New List(Of Global.CodeBase.Scenario)
-    Private mvarCurrentNumber As Integer
+    Private ReadOnly ScenarioList As New List(Of Global.CodeBase.Scenario)
+    Private mvarCurrentNumber As Integer = 1
     ''' <summary>The scenario current when the model was saved (read from the file).</summary>
     Friend InitialScenarioNum As Integer = 1
     ''' <summary>True while archived output is being put back (no new messages are made then).</summary>
@@ -46,17 +46,18 @@ Friend Class ScenarioManager
     Private ReadOnly ParentPipeTags As New List(Of Integer)
     Private ReadOnly ParentPipeData As New List(Of String)
 
-    Friend Sub New()
-        ClearAllScenarios()
-    End Sub
-
-    ' Only the base scenario, current
-    Private Sub ClearAllScenarios()
-        Scenarios.Clear()
-        Scenarios.Add(New Global.CodeBase.Scenario With {.Name = BaseScenarioName, .FullPath = BaseScenarioName, .Parent = ""})
-        mvarCurrentNumber = 1
-        InitialScenarioNum = 1
-    End Sub
+    ' The scenarios; a new model has only the base scenario, made when first asked for (the
+    ' manager is made with ComponentData, before the defaults a scenario starts from)
+    Private ReadOnly Property Scenarios As List(Of Global.CodeBase.Scenario)
+        Get
+            If ScenarioList.Count = 0 Then
+                ScenarioList.Add(New Global.CodeBase.Scenario With {.Name = BaseScenarioName, .FullPath = BaseScenarioName, .Parent = ""})
+                mvarCurrentNumber = 1
+                InitialScenarioNum = 1
+            End If
+            Return ScenarioList
+        End Get
+    End Property
 
 #Region "The tree"
 
@@ -760,7 +761,7 @@ Friend Class ScenarioManager
         Dim Count As Integer = CommonNumbers.CInteger(Read("NumberOfScenarios"), False)
         If Count < 1 Then ErrMsg = "Reading Scenario Manager Parameters" : Exit Sub
         Dim Current As Integer = CommonNumbers.CInteger(Read("CurrentScenario"), False)
-        Scenarios.Clear()
+        ScenarioList.Clear()
         For n As Integer = 1 To Count
             Dim Key As String = "Scenario " & CommonStrings.ToSTR(n)
             Dim S As New Global.CodeBase.Scenario With {.Name = Read(Key & " Name"), .Parent = Read(Key & " Parent")}
@@ -777,7 +778,7 @@ Friend Class ScenarioManager
             S.TransientOutputFileName = Read(Key & " TransientOutputFile")
             S.KBaseOutputFileName = Read(Key & " KBaseOutputFile")
             S.Notes = Read(Key & " Notes").Replace(Chr(21), vbCrLf)
-            Scenarios.Add(S)
+            ScenarioList.Add(S)
         Next
         InitialScenarioNum = If(Current >= 1 AndAlso Current <= Count, Current, 1)
         mvarCurrentNumber = 1
