@@ -708,9 +708,9 @@ Partial Module ComponentData
             bdelete = False
         End If
         GetStringData(DataString, StartIndex, sepType, sValue, BadLoc, True)
-        ' Pipe lines have one extra leading field, so the first read is discarded and the second
-        ' field is used. Junction lines use the first field.
-        If ObjType = ObjectType.PipeObj Then
+        ' Junction lines begin with the junction type, so their tag is the second field. Pipe
+        ' lines begin with the tag.
+        If ObjType = ObjectType.JctObj Then
             GetStringData(DataString, StartIndex, sepType, sValue, BadLoc, True)
         End If
 
