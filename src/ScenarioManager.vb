@@ -308,6 +308,8 @@ Friend Class ScenarioManager
         FORMWorkspace.DiagramWS.Document.Clear()
         FORMWorkspace.DiagramWS.BeginUpdate()
         Dim Result As String = ActiveScenario.LoadScenario(True)
+        ' A load that stopped part way leaves the workspace to be drawn as it is
+        If Result <> "" Then FORMWorkspace.DiagramWS.EndUpdate()
         FORMMDI.displayStatus(CommonStrings.GetTrimmedScenarioName(CurrentPathName, "Scenario: "))
         Return Result
     End Function
