@@ -29,6 +29,7 @@ Partial Class MDIMain
 #End Region
 
     Private Sub MDIMain_LoadWindows(sender As Object, e As EventArgs) Handles MyBase.Load
+        StartProgram()
         FORMMenus = Me
         FORMMDIControls = New MDIControls With {.Dock = DockStyle.Fill}
         DockLayer = New DockLayer(Me)
