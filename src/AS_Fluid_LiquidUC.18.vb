@@ -147,8 +147,8 @@ Partial Friend Class AS_Fluid_LiquidUC
                         ' AndAlso makes sure DBSourceNum is read only when the custom fluid was
                         ' found. Custom fluids from the standard directory show as AFT Standard.
                         ' All other custom fluids, including unfound ones, show as User Library.
-                        If (Not (CustomFluidObj.Item(GetCustomFluidIndex(.FluidName)) Is Nothing)) AndAlso
-                            (CustomFluidObj.Item(GetCustomFluidIndex(.FluidName)).DBSourceNum = DB_FLUID_DIR_AFT_STANDARD) Then
+                        If (Not (CustomFluidObj(GetCustomFluidIndex(.FluidName)) Is Nothing)) AndAlso
+                            (CustomFluidObj(GetCustomFluidIndex(.FluidName)).DBSourceNum = DB_FLUID_DIR_AFT_STANDARD) Then
                             OPT_Database_AFTStandard.Checked = True
                         Else
                             Me.OPT_Database_UserLib.Checked = True
@@ -212,7 +212,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                                     ' The independent variable type is read from
                                     ' ProjectFluid.Item(1) only. Solids are loaded only for
                                     ' constant-pressure fluids in settling slurry mode.
-                                    If (SystemData.ProjectFluid.Item(1).IndependentVariableType = invartypeConstantPress) Then
+                                    If (SystemData.ProjectFluid(1).IndependentVariableType = invartypeConstantPress) Then
                                         If UnitsExist(SystemData.TemperatureUnits) Then
                                             ' LoadSolidInfo takes degrees Celsius. When the saved
                                             ' temperature units are not recognised, 0 °C is passed
@@ -227,7 +227,7 @@ Partial Friend Class AS_Fluid_LiquidUC
 
                                 ' All three independent-variable types load the temperature the
                                 ' same way. None of them sets the pressure field here.
-                                Select Case SystemData.ProjectFluid.Item(1).IndependentVariableType
+                                Select Case SystemData.ProjectFluid(1).IndependentVariableType
 
                                     Case invartypeConstantPress
 

@@ -158,7 +158,7 @@ Partial Friend Class AS_HeatTransferUC
 
             ' After the copy, the current fluid is taken again as the first project fluid (index
             ' 1) rather than keeping the old reference.
-            CurrentFluidObj = SystemData.ProjectFluid.Item(1)
+            CurrentFluidObj = SystemData.ProjectFluid(1)
         ElseIf RightClickMenuName = mViscosityModelData.Name Then
             ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(CopySection.Viscosity)
         ElseIf RightClickMenuName = mSystemData.Name Then
@@ -171,7 +171,7 @@ Partial Friend Class AS_HeatTransferUC
             ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(CopySection.ALL) 'copy all sections
             CurrentFluidObj = Nothing
 
-            CurrentFluidObj = SystemData.ProjectFluid.Item(1)
+            CurrentFluidObj = SystemData.ProjectFluid(1)
         End If
 
         ' The tree is cleared before Load_SystemData so the reload shows only the copied data.

@@ -309,18 +309,18 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
                 With CurrentFluidObj
                     Select Case .IndependentVariableType
                         Case 0
-                            Min = ConvertTemperature(.MinTemp, .TemperatureUnits, ParameterData.PreferredUnits.Item(7))
-                            Max = ConvertTemperature(.MaxTemp, .TemperatureUnits, ParameterData.PreferredUnits.Item(7))
+                            Min = ConvertTemperature(.MinTemp, .TemperatureUnits, ParameterData.PreferredUnits(7))
+                            Max = ConvertTemperature(.MaxTemp, .TemperatureUnits, ParameterData.PreferredUnits(7))
 
                             ' A minimum within 0.05 of zero is written as a literal 0.0. The
                             ' "#####.##" pattern has no required digit, so it cannot be relied on
                             ' to print zero; 12.5 formats as 12.5.
                             If Math.Abs(Min) > 0.05 Then
                                 LBL_TempRange.Text = "Range: " & Format(Min, "#####.##").Trim & " to " & Format(Max, "#####.##").Trim & _
-                                                    " " & ParameterData.PreferredUnits.Item(7)
+                                                    " " & ParameterData.PreferredUnits(7)
                             Else
                                 LBL_TempRange.Text = "Range: 0.0 to " & Format(Max, "#####.##").Trim & _
-                                                    " " & ParameterData.PreferredUnits.Item(7)
+                                                    " " & ParameterData.PreferredUnits(7)
                             End If
                             LBL_TempRange.Visible = True
 
@@ -338,25 +338,25 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 
                 ' The label is updated only when the converted maximum is above zero. Otherwise it
                 ' keeps its previous text and visibility.
-                If ConvertTemperature(TempMaxTemperature, ParameterData.PreferredUnits.Item(7), "") > 0 Then
+                If ConvertTemperature(TempMaxTemperature, ParameterData.PreferredUnits(7), "") > 0 Then
                     If Math.Abs(TempMinTemperature) > 0.05 Then
                         LBL_TempRange.Text = "Range: " & Format(TempMinTemperature, "#####.##").Trim & " to " & Format(TempMaxTemperature, "#####.##").Trim & _
-                        " " & ParameterData.PreferredUnits.Item(7)
+                        " " & ParameterData.PreferredUnits(7)
                     Else
                         LBL_TempRange.Text = "Range: 0.0 to " & Format(TempMaxTemperature, "#####.##").Trim & _
-                                               " " & ParameterData.PreferredUnits.Item(7)
+                                               " " & ParameterData.PreferredUnits(7)
                     End If
                     LBL_TempRange.Visible = True
                 End If
 
             Case 4
-                If ConvertTemperature(TempMaxTemperature, ParameterData.PreferredUnits.Item(7), "") > 0 Then
+                If ConvertTemperature(TempMaxTemperature, ParameterData.PreferredUnits(7), "") > 0 Then
                     If TempMinTemperature > 0.05 Then
                         LBL_TempRange.Text = "Range: " & Format(TempMinTemperature, "#####.##").Trim & " to " & Format(TempMaxTemperature, "#####.##").Trim & _
-                        " " & ParameterData.PreferredUnits.Item(7)
+                        " " & ParameterData.PreferredUnits(7)
                     Else
                         LBL_TempRange.Text = "Range: 0.0 to " & Format(TempMaxTemperature, "#####.##").Trim & _
-                                                 " " & ParameterData.PreferredUnits.Item(7)
+                                                 " " & ParameterData.PreferredUnits(7)
                     End If
                     LBL_TempRange.Visible = True
                 End If
@@ -364,13 +364,13 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
             Case 6, 7
 
 
-                If ConvertTemperature(TempMaxTemperature, ParameterData.PreferredUnits.Item(7), "") > 0 Then
+                If ConvertTemperature(TempMaxTemperature, ParameterData.PreferredUnits(7), "") > 0 Then
                     If Math.Abs(TempMinTemperature) > 0.05 Then
                         LBL_TempRange.Text = "Range: " & Format(TempMinTemperature, "#####.##").Trim & " to " & Format(TempMaxTemperature, "#####.##").Trim & _
-                        " " & ParameterData.PreferredUnits.Item(7)
+                        " " & ParameterData.PreferredUnits(7)
                     Else
                         LBL_TempRange.Text = "Range: 0.0 to " & Format(TempMaxTemperature, "#####.##").Trim & _
-                                               " " & ParameterData.PreferredUnits.Item(7)
+                                               " " & ParameterData.PreferredUnits(7)
                     End If
                     LBL_TempRange.Visible = True
                 End If

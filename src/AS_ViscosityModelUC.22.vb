@@ -22,7 +22,7 @@ Partial Friend Class AS_ViscosityModelUC
         ' scenario's own fluid.
         ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(Scenario.SysPropSameAsParentSection.Fluid)
         CurrentFluidObj = Nothing
-        CurrentFluidObj = SystemData.ProjectFluid.Item(CFS_CurrentFluidNum)
+        CurrentFluidObj = SystemData.ProjectFluid(CFS_CurrentFluidNum)
       Case mViscosityModelData.Name
         ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(Scenario.SysPropSameAsParentSection.Viscosity)
       Case mSystemData.Name
@@ -34,7 +34,7 @@ Partial Friend Class AS_ViscosityModelUC
       Case mAllData.Name
         ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(Scenario.SysPropSameAsParentSection.ALL)
         CurrentFluidObj = Nothing
-        CurrentFluidObj = SystemData.ProjectFluid.Item(CFS_CurrentFluidNum)
+        CurrentFluidObj = SystemData.ProjectFluid(CFS_CurrentFluidNum)
     End Select
 
     'Added this 7/18/01. This code was probably in the FormatTheScreen sub to begin with. 

@@ -329,7 +329,7 @@ Partial Module ComponentData
             Dim SectionCount As Integer
 
             'Load the element heading data to the database
-            Dim obj As DatabaseObject = DatabaseObj.Item(1)
+            Dim obj As DatabaseObject = DatabaseObj(1)
             Dim Heading As String = obj.GetDBSectionHeader(24, False) 'THIS must be changed every time the number of sections changes.
             LoadHeadingData(fnum, Heading, SectionCount, False, False) 'this routine loads the data into the graph parameters database
 

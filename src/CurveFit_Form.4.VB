@@ -104,7 +104,7 @@ Partial Friend Class CurveFit_Form
                                         End Select
                                     End If
                                     If FlowType <> 3 Then
-                                        PrevUnit = ComponentData.ParameterData.PreferredUnits.Item(newunittype)
+                                        PrevUnit = ComponentData.ParameterData.PreferredUnits(newunittype)
                                         NewUnit = GetCustomDisplayUnit(newunittype, PrevUnit)
                                     Else
                                         PrevUnit = ""
@@ -139,7 +139,7 @@ Partial Friend Class CurveFit_Form
                                     If PressureType = 8 Then
                                         PrevUnit = "Decimal"
                                     Else
-                                        PrevUnit = ComponentData.ParameterData.PreferredUnits.Item(newunittype)
+                                        PrevUnit = ComponentData.ParameterData.PreferredUnits(newunittype)
                                     End If
 
                                     NewUnit = GetCustomDisplayUnit(newunittype, PrevUnit)
@@ -173,7 +173,7 @@ Partial Friend Class CurveFit_Form
                                     newunittype = EfficiencyParameterUnitType(PowerType)
                                     ColUnitFamily(eventArgs.Col) = newunittype
 
-                                    PrevUnit = ComponentData.ParameterData.PreferredUnits.Item(newunittype)
+                                    PrevUnit = ComponentData.ParameterData.PreferredUnits(newunittype)
                                     NewUnit = GetCustomDisplayUnit(newunittype, PrevUnit)
 
                                     .Cell(CellPropertySettings.flexcpText, 2, eventArgs.Col) = NewUnit
@@ -212,7 +212,7 @@ Partial Friend Class CurveFit_Form
                                     ColUnitFamily(eventArgs.Col) = newunittype
 
                                     If FlowType <> 3 Then
-                                        PrevUnit = ComponentData.ParameterData.PreferredUnits.Item(newunittype)
+                                        PrevUnit = ComponentData.ParameterData.PreferredUnits(newunittype)
                                         NewUnit = GetCustomDisplayUnit(newunittype, PrevUnit)
                                     Else
                                         PrevUnit = ""
@@ -230,7 +230,7 @@ Partial Friend Class CurveFit_Form
                                     newunittype = PressureParameterUnitType(PressureType)
                                     ColUnitFamily(eventArgs.Col) = newunittype
 
-                                    PrevUnit = ComponentData.ParameterData.PreferredUnits.Item(newunittype)
+                                    PrevUnit = ComponentData.ParameterData.PreferredUnits(newunittype)
                                     NewUnit = GetCustomDisplayUnit(newunittype, PrevUnit)
                                     .Cell(CellPropertySettings.flexcpText, 2, eventArgs.Col) = NewUnit
 
@@ -254,7 +254,7 @@ Partial Friend Class CurveFit_Form
                                     newunittype = PressureParameterUnitType(PressureType)
                                     ColUnitFamily(eventArgs.Col) = newunittype
 
-                                    PrevUnit = ComponentData.ParameterData.PreferredUnits.Item(newunittype)
+                                    PrevUnit = ComponentData.ParameterData.PreferredUnits(newunittype)
                                     NewUnit = GetCustomDisplayUnit(newunittype, PrevUnit)
                                     .Cell(CellPropertySettings.flexcpText, 2, eventArgs.Col) = NewUnit
 
@@ -266,7 +266,7 @@ Partial Friend Class CurveFit_Form
                                     newunittype = 31
                                     ColUnitFamily(eventArgs.Col) = newunittype
 
-                                    PrevUnit = ComponentData.ParameterData.PreferredUnits.Item(newunittype)
+                                    PrevUnit = ComponentData.ParameterData.PreferredUnits(newunittype)
                                     NewUnit = GetCustomDisplayUnit(newunittype, PrevUnit)
 
                                     .Cell(CellPropertySettings.flexcpText, 2, eventArgs.Col) = NewUnit
@@ -278,7 +278,7 @@ Partial Friend Class CurveFit_Form
                                     newunittype = 40
                                     ColUnitFamily(eventArgs.Col) = newunittype
 
-                                    PrevUnit = ComponentData.ParameterData.PreferredUnits.Item(newunittype)
+                                    PrevUnit = ComponentData.ParameterData.PreferredUnits(newunittype)
                                     NewUnit = GetCustomDisplayUnit(newunittype, PrevUnit)
 
                                     .Cell(CellPropertySettings.flexcpText, 2, eventArgs.Col) = NewUnit
@@ -293,7 +293,7 @@ Partial Friend Class CurveFit_Form
                                     newunittype = FlowParameterUnitType(FlowType)
                                     ColUnitFamily(eventArgs.Col) = newunittype
 
-                                    PrevUnit = ComponentData.ParameterData.PreferredUnits.Item(newunittype)
+                                    PrevUnit = ComponentData.ParameterData.PreferredUnits(newunittype)
                                     NewUnit = GetCustomDisplayUnit(newunittype, PrevUnit)
 
                                     .Cell(CellPropertySettings.flexcpText, 2, eventArgs.Col) = NewUnit
@@ -304,7 +304,7 @@ Partial Friend Class CurveFit_Form
                                     newunittype = 25
                                     ColUnitFamily(eventArgs.Col) = newunittype
 
-                                    PrevUnit = ComponentData.ParameterData.PreferredUnits.Item(newunittype)
+                                    PrevUnit = ComponentData.ParameterData.PreferredUnits(newunittype)
                                     NewUnit = GetCustomDisplayUnit(newunittype, PrevUnit)
 
                                     .Cell(CellPropertySettings.flexcpText, 2, eventArgs.Col) = NewUnit

@@ -317,7 +317,7 @@ Partial Friend Class GraphData_Form
                 PFADatapopulatedTagSectionList.Add(lstitem.Name.ToUpper.Replace(vbTab, ",").Replace("INLET", "0").Replace("P", ""))
             ElseIf lstitem.Name.ToUpper.Contains("OUTLET") Then
                 Dim TempPipeTag As Integer = CInt(lstitem.Name.ToUpper.Split(CChar(vbTab))(0).Replace("P", ""))
-                PFADatapopulatedTagSectionList.Add(lstitem.Name.ToUpper.Replace(vbTab, ",").Replace("OUTLET", CStr(PipeObj.Item(Workspace_Mod.PipeIndexFromTag(TempPipeTag)).NSections)).Replace("P", ""))
+                PFADatapopulatedTagSectionList.Add(lstitem.Name.ToUpper.Replace(vbTab, ",").Replace("OUTLET", CStr(PipeObj(Workspace_Mod.PipeIndexFromTag(TempPipeTag)).NSections)).Replace("P", ""))
             Else
                 PFADatapopulatedTagSectionList.Add(lstitem.Name.ToUpper.Replace(vbTab, ",").Replace("P", ""))
             End If
@@ -458,7 +458,7 @@ Partial Friend Class GraphData_Form
 
         Dim TextSeries As String
         'Add Points
-        If PipeObj.Item(Workspace_Mod.PipeIndexFromTag(PipeTag)).NSections = CDbl(PipeSection) Then
+        If PipeObj(Workspace_Mod.PipeIndexFromTag(PipeTag)).NSections = CDbl(PipeSection) Then
             TextSeries = "Outlet"
         ElseIf CDbl(PipeSection) = 0 Then
             TextSeries = "Inlet"

@@ -289,7 +289,7 @@ Partial Friend Class GraphData_Form
                             SectionStr = ", Sta. " + Item.Name.Substring(Item.Name.IndexOf(Chr(9)) + 1)
                         End If
 
-                        Graphics.NumSetTitles(ColIndex) = PipeTransOutputParams.Item(cmb_TransientPipeParameters.AFTListSelectedValue).HeaderNoUnits _
+                        Graphics.NumSetTitles(ColIndex) = PipeTransOutputParams(cmb_TransientPipeParameters.AFTListSelectedValue).HeaderNoUnits _
                             & " - P" & PipeIndx & " " & SectionStr
 
                         ' The scenario prefix is added only when more than one scenario is
@@ -358,7 +358,7 @@ Partial Friend Class GraphData_Form
                                 SectionStr = ", Sta. " + Item.Name.Substring(Item.Name.IndexOf(Chr(9)) + 2)
                             End If
 
-                            Graphics.NumSetTitles(ColIndex) = PipeTransOutputParams.Item(cmb_TransientPipeParametersY2.AFTListSelectedValue).HeaderNoUnits _
+                            Graphics.NumSetTitles(ColIndex) = PipeTransOutputParams(cmb_TransientPipeParametersY2.AFTListSelectedValue).HeaderNoUnits _
                                 & " - P" & PipeIndx & " " & SectionStr
 
                             If (ScenarioIDXsExisting.Count > 1) Then
@@ -399,7 +399,7 @@ Partial Friend Class GraphData_Form
 
                 With cmb_TransientPipeParameters
                     If .SelectedIndex > -1 Then
-                        ParameterCaption = PipeTransOutputParams.Item(cmb_TransientPipeParameters.AFTListSelectedValue).OutputCtrlName
+                        ParameterCaption = PipeTransOutputParams(cmb_TransientPipeParameters.AFTListSelectedValue).OutputCtrlName
                     End If
                 End With
 
@@ -409,7 +409,7 @@ Partial Friend Class GraphData_Form
                 ' first, so one parameter shown on both axes is listed once.
                 If cmb_TransientPipeParametersY2.AFTListSelectedValue > -1 And cmb_TransientPipeParametersY2.AFTListSelectedValue <> cmb_TransientPipeParameters.AFTListSelectedValue Then
 
-                    TempGraphTitle = TempGraphTitle & ", " & LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, PipeTransOutputParams.Item(cmb_TransientPipeParametersY2.AFTListSelectedValue).OutputCtrlName)
+                    TempGraphTitle = TempGraphTitle & ", " & LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, PipeTransOutputParams(cmb_TransientPipeParametersY2.AFTListSelectedValue).OutputCtrlName)
 
                 End If
 
@@ -429,7 +429,7 @@ Partial Friend Class GraphData_Form
 
                 With cmb_TransientPipeParametersY2
                     If cmb_TransientPipeParametersY2.AFTListSelectedValue > -1 Then
-                        ParameterCaption = PipeTransOutputParams.Item(cmb_TransientPipeParametersY2.AFTListSelectedValue).OutputCtrlName
+                        ParameterCaption = PipeTransOutputParams(cmb_TransientPipeParametersY2.AFTListSelectedValue).OutputCtrlName
                     End If
                 End With
 
@@ -531,7 +531,7 @@ Partial Friend Class GraphData_Form
                         Next Itm
 
                         With cmb_TransientJunctionsParameterY2
-                            ParameterCaption = JctTransGraphOutputParams.Item(cmb_TransientJunctionsParameterY2.AFTListSelectedValue).OutputCtrlName
+                            ParameterCaption = JctTransGraphOutputParams(cmb_TransientJunctionsParameterY2.AFTListSelectedValue).OutputCtrlName
                         End With
 
                         If UnitsExist(cmb_TransientJunctionsY2Units.Text) Then
@@ -554,7 +554,7 @@ Partial Friend Class GraphData_Form
                 Next Scenario
 
                 With cmb_TransientJunctionsParameter
-                    ParameterCaption = JctTransGraphOutputParams.Item(cmb_TransientJunctionsParameter.AFTListSelectedValue).OutputCtrlName
+                    ParameterCaption = JctTransGraphOutputParams(cmb_TransientJunctionsParameter.AFTListSelectedValue).OutputCtrlName
                 End With
 
                 TempGraphTitle = ParameterCaption & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "vs.") & " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Time")
@@ -625,7 +625,7 @@ Partial Friend Class GraphData_Form
                         ' With water-hammer transient data, the caption comes from the output
                         ' parameter header. Otherwise it comes from the selected axis combo text.
                         If ((GlobalDeclarations.FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeTransientWH) And (TransientDataExists = True)) Then
-                            ParameterCaption = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, PipeTransOutputParams.Item(Parameter).HeaderNoUnits)
+                            ParameterCaption = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, PipeTransOutputParams(Parameter).HeaderNoUnits)
                         Else
 
                             If (YAxis = 1) Then

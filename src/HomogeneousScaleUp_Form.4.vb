@@ -351,7 +351,7 @@ ERROR_HANDLER:
         LocalType.BindStart()
         ' Sizes and types are 1-based. A zero or negative material or size value loads no types.
         If LocalNewPipeMaterial > 0 And LocalNewPipeSize > 0 Then
-            SizeData = PipeMaterialList.Item(LocalNewPipeMaterial).PipeSize(LocalNewPipeSize)
+            SizeData = PipeMaterialList(LocalNewPipeMaterial).PipeSize(LocalNewPipeSize)
             With SizeData
                 For m = 1 To .NumTypes
                     LocalType.AFTListAdd(.PipeType(m).Name, m)
@@ -395,7 +395,7 @@ ERROR_HANDLER:
         End If
         ' A missing size or type is marked as -1 above, and then the diameter is left as it is.
         If LocalNewMaterial > 0 And LocalNewSize > 0 And LocalNewType > 0 Then
-            SizeData = PipeMaterialList.Item(LocalNewMaterial).PipeSize(LocalNewSize).PipeType(LocalNewType)
+            SizeData = PipeMaterialList(LocalNewMaterial).PipeSize(LocalNewSize).PipeType(LocalNewType)
             TXT_InnerDiameter.Text = ""
             ' The unit list is reloaded and set to the preferred display unit before the value is
             ' written, so the number and the unit shown agree.
@@ -445,7 +445,7 @@ ERROR_HANDLER:
             LocalNewType = CMB_GraphPipeType.SelectedItem.value
         End If
         If LocalNewMaterial > 0 And LocalNewSize > 0 And LocalNewType > 0 Then
-            SizeData = PipeMaterialList.Item(LocalNewMaterial).PipeSize(LocalNewSize).PipeType(LocalNewType)
+            SizeData = PipeMaterialList(LocalNewMaterial).PipeSize(LocalNewSize).PipeType(LocalNewType)
             TXT_GraphID.Text = ""
             Units_Mod.Load_Diameter_Units(CMB_GraphIDUnits)
             LocalStatus = CommonControls.Change_ComboBox_ListIndex(CMB_GraphIDUnits, Units_Mod.GetCustomDisplayUnit(EnumStructs.ParamType.pipe_ID, ParameterData.PreferredUnits(EnumStructs.ParamType.pipe_ID)), False, False, False)

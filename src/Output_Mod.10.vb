@@ -59,9 +59,9 @@ Partial Module Output_Mod
                     ' Each DisplayOrder list is read from index 1 up to its used count, so a count
                     ' of 0 skips the group. A ParamID of 0 or less marks a slot with no parameter
                     ' and is skipped. A positive ID indexes the group's parameter table directly.
-                    ParamID = ComponentData.OutputData.DisplayOrderPipe.Item(ii).ParamID
+                    ParamID = ComponentData.OutputData.DisplayOrderPipe(ii).ParamID
                     If ParamID > 0 Then
-                        With ComponentData.PipeOutputParams.Item(ParamID)
+                        With ComponentData.PipeOutputParams(ParamID)
                             ' Parameters that carry no units are skipped in both modes.
                             If .UsesUnits Then
                                 If CheckUnitsOnly Then
@@ -69,10 +69,10 @@ Partial Module Output_Mod
                                     ' ignore case. Check mode only reads the current units and
                                     ' never writes them. It also ignores which unit types were
                                     ' ticked in the dialog.
-                                    If ComponentData.OutputData.DisplayOrderPipe.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                    If ComponentData.OutputData.DisplayOrderPipe(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
                                         ' Nothing to be done here as the current display units
                                         '   already match the default for the approriate unit system.
-                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderPipe.Item(ii).OutputDisplayUnits) Then
+                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderPipe(ii).OutputDisplayUnits) Then
                                         ' Units do not match the default for the unit system but they exist in the other system.
                                         If CheckResult = 0 Then CheckResult = 1
                                     Else
@@ -91,24 +91,24 @@ Partial Module Output_Mod
                                         ' become meters, an accepted inches setting stays inches,
                                         ' and a rejected unit becomes meters.
                                         If TryToKeepCurrentUnits = True Then
-                                            If ComponentData.OutputData.DisplayOrderPipe.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                            If ComponentData.OutputData.DisplayOrderPipe(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
                                                 ' The output still shows the default of the system
                                                 ' being checked, so it takes the preferred units.
-                                                ComponentData.OutputData.DisplayOrderPipe.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                                ComponentData.OutputData.DisplayOrderPipe(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                             Else
                                                 ' Units that are not the default but pass
                                                 ' IsUnitsCurrentlyAvaiable are kept as they are.
-                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderPipe.Item(ii).OutputDisplayUnits) Then
+                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderPipe(ii).OutputDisplayUnits) Then
                                                     ' Do nothing as this output already uses an approved units
                                                 Else
                                                     ' Units that fail IsUnitsCurrentlyAvaiable are
                                                     ' always replaced, even when current units are to be
                                                     ' kept.
-                                                    ComponentData.OutputData.DisplayOrderPipe.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                                    ComponentData.OutputData.DisplayOrderPipe(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                                 End If
                                             End If
                                         Else
-                                            ComponentData.OutputData.DisplayOrderPipe.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                            ComponentData.OutputData.DisplayOrderPipe(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                         End If
                                     End If
                                 End If
@@ -123,15 +123,15 @@ Partial Module Output_Mod
                     ' These are the same per-entry rules as in the pipe loop. The seven group
                     ' loops differ only in the count, the display-order list and the parameter
                     ' table, so a change to one must be repeated in all of them.
-                    ParamID = ComponentData.OutputData.DisplayOrderPipeTrans.Item(ii).ParamID
+                    ParamID = ComponentData.OutputData.DisplayOrderPipeTrans(ii).ParamID
                     If ParamID > 0 Then
-                        With ComponentData.PipeTransOutputParams.Item(ParamID)
+                        With ComponentData.PipeTransOutputParams(ParamID)
                             If .UsesUnits Then
                                 If CheckUnitsOnly Then
-                                    If ComponentData.OutputData.DisplayOrderPipeTrans.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                    If ComponentData.OutputData.DisplayOrderPipeTrans(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
                                         ' Nothing to be done here as the current display units
                                         '   already match the default for the approriate unit system.
-                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderPipeTrans.Item(ii).OutputDisplayUnits) Then
+                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderPipeTrans(ii).OutputDisplayUnits) Then
                                         ' Units do not match the default for the unit system but they exist in the other system.
                                         If CheckResult = 0 Then CheckResult = 1
                                     Else
@@ -141,17 +141,17 @@ Partial Module Output_Mod
                                 Else
                                     If UnitsForm.LST_Units.AFTListItemDataIsChecked(.UnitType) = True Then
                                         If TryToKeepCurrentUnits = True Then
-                                            If ComponentData.OutputData.DisplayOrderPipeTrans.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
-                                                ComponentData.OutputData.DisplayOrderPipeTrans.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                            If ComponentData.OutputData.DisplayOrderPipeTrans(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                                ComponentData.OutputData.DisplayOrderPipeTrans(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                             Else
-                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderPipeTrans.Item(ii).OutputDisplayUnits) Then
+                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderPipeTrans(ii).OutputDisplayUnits) Then
                                                     ' Do nothing as this output already uses an approved units
                                                 Else
-                                                    ComponentData.OutputData.DisplayOrderPipeTrans.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                                    ComponentData.OutputData.DisplayOrderPipeTrans(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                                 End If
                                             End If
                                         Else
-                                            ComponentData.OutputData.DisplayOrderPipeTrans.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                            ComponentData.OutputData.DisplayOrderPipeTrans(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                         End If
                                     End If
                                 End If
@@ -163,15 +163,15 @@ Partial Module Output_Mod
 
                 ' Junction Parameters
                 For ii = 1 To ComponentData.OutputData.NumJctParamsUsed
-                    ParamID = ComponentData.OutputData.DisplayOrderJct.Item(ii).ParamID
+                    ParamID = ComponentData.OutputData.DisplayOrderJct(ii).ParamID
                     If ParamID > 0 Then
-                        With ComponentData.JctOutputParams.Item(ParamID)
+                        With ComponentData.JctOutputParams(ParamID)
                             If .UsesUnits Then
                                 If CheckUnitsOnly Then
-                                    If ComponentData.OutputData.DisplayOrderJct.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                    If ComponentData.OutputData.DisplayOrderJct(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
                                         ' Nothing to be done here as the current display units
                                         '   already match the default for the approriate unit system.
-                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderJct.Item(ii).OutputDisplayUnits) Then
+                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderJct(ii).OutputDisplayUnits) Then
                                         ' Units do not match the default for the unit system but they exist in the other system.
                                         If CheckResult = 0 Then CheckResult = 1
                                     Else
@@ -181,17 +181,17 @@ Partial Module Output_Mod
                                 Else
                                     If UnitsForm.LST_Units.AFTListItemDataIsChecked(.UnitType) = True Then
                                         If TryToKeepCurrentUnits = True Then
-                                            If ComponentData.OutputData.DisplayOrderJct.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
-                                                ComponentData.OutputData.DisplayOrderJct.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                            If ComponentData.OutputData.DisplayOrderJct(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                                ComponentData.OutputData.DisplayOrderJct(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                             Else
-                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderJct.Item(ii).OutputDisplayUnits) Then
+                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderJct(ii).OutputDisplayUnits) Then
                                                     ' Do nothing as this output already uses an approved units
                                                 Else
-                                                    ComponentData.OutputData.DisplayOrderJct.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                                    ComponentData.OutputData.DisplayOrderJct(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                                 End If
                                             End If
                                         Else
-                                            ComponentData.OutputData.DisplayOrderJct.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                            ComponentData.OutputData.DisplayOrderJct(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                         End If
                                     End If
                                 End If
@@ -203,15 +203,15 @@ Partial Module Output_Mod
 
                 ' Junction Transient Parameters
                 For ii = 1 To ComponentData.OutputData.NumJctTransParamsUsed
-                    ParamID = ComponentData.OutputData.DisplayOrderJctTrans.Item(ii).ParamID
+                    ParamID = ComponentData.OutputData.DisplayOrderJctTrans(ii).ParamID
                     If ParamID > 0 Then
-                        With ComponentData.JctTransOutputParams.Item(ParamID)
+                        With ComponentData.JctTransOutputParams(ParamID)
                             If .UsesUnits Then
                                 If CheckUnitsOnly Then
-                                    If ComponentData.OutputData.DisplayOrderJctTrans.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                    If ComponentData.OutputData.DisplayOrderJctTrans(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
                                         ' Nothing to be done here as the current display units
                                         '   already match the default for the approriate unit system.
-                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderJctTrans.Item(ii).OutputDisplayUnits) Then
+                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderJctTrans(ii).OutputDisplayUnits) Then
                                         ' Units do not match the default for the unit system but they exist in the other system.
                                         If CheckResult = 0 Then CheckResult = 1
                                     Else
@@ -221,17 +221,17 @@ Partial Module Output_Mod
                                 Else
                                     If UnitsForm.LST_Units.AFTListItemDataIsChecked(.UnitType) = True Then
                                         If TryToKeepCurrentUnits = True Then
-                                            If ComponentData.OutputData.DisplayOrderJctTrans.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
-                                                ComponentData.OutputData.DisplayOrderJctTrans.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                            If ComponentData.OutputData.DisplayOrderJctTrans(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                                ComponentData.OutputData.DisplayOrderJctTrans(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                             Else
-                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderJctTrans.Item(ii).OutputDisplayUnits) Then
+                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderJctTrans(ii).OutputDisplayUnits) Then
                                                     ' Do nothing as this output already uses an approved units
                                                 Else
-                                                    ComponentData.OutputData.DisplayOrderJctTrans.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                                    ComponentData.OutputData.DisplayOrderJctTrans(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                                 End If
                                             End If
                                         Else
-                                            ComponentData.OutputData.DisplayOrderJctTrans.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                            ComponentData.OutputData.DisplayOrderJctTrans(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                         End If
                                     End If
                                 End If
@@ -243,15 +243,15 @@ Partial Module Output_Mod
 
                 ' Pump Summary Parameters
                 For ii = 1 To ComponentData.OutputData.NumPumpSumParamsUsed
-                    ParamID = ComponentData.OutputData.DisplayOrderPumpSum.Item(ii).ParamID
+                    ParamID = ComponentData.OutputData.DisplayOrderPumpSum(ii).ParamID
                     If ParamID > 0 Then
-                        With ComponentData.PumpSumOutputParams.Item(ParamID)
+                        With ComponentData.PumpSumOutputParams(ParamID)
                             If .UsesUnits Then
                                 If CheckUnitsOnly Then
-                                    If ComponentData.OutputData.DisplayOrderPumpSum.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                    If ComponentData.OutputData.DisplayOrderPumpSum(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
                                         ' Nothing to be done here as the current display units
                                         '   already match the default for the approriate unit system.
-                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderPumpSum.Item(ii).OutputDisplayUnits) Then
+                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderPumpSum(ii).OutputDisplayUnits) Then
                                         ' Units do not match the default for the unit system but they exist in the other system.
                                         If CheckResult = 0 Then CheckResult = 1
                                     Else
@@ -261,17 +261,17 @@ Partial Module Output_Mod
                                 Else
                                     If UnitsForm.LST_Units.AFTListItemDataIsChecked(.UnitType) = True Then
                                         If TryToKeepCurrentUnits = True Then
-                                            If ComponentData.OutputData.DisplayOrderPumpSum.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
-                                                ComponentData.OutputData.DisplayOrderPumpSum.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                            If ComponentData.OutputData.DisplayOrderPumpSum(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                                ComponentData.OutputData.DisplayOrderPumpSum(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                             Else
-                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderPumpSum.Item(ii).OutputDisplayUnits) Then
+                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderPumpSum(ii).OutputDisplayUnits) Then
                                                     ' Do nothing as this output already uses an approved units
                                                 Else
-                                                    ComponentData.OutputData.DisplayOrderPumpSum.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                                    ComponentData.OutputData.DisplayOrderPumpSum(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                                 End If
                                             End If
                                         Else
-                                            ComponentData.OutputData.DisplayOrderPumpSum.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                            ComponentData.OutputData.DisplayOrderPumpSum(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                         End If
                                     End If
                                 End If
@@ -283,15 +283,15 @@ Partial Module Output_Mod
 
                 ' Valve Summary Parameters
                 For ii = 1 To ComponentData.OutputData.NumValveSumParamsUsed
-                    ParamID = ComponentData.OutputData.DisplayOrderValveSum.Item(ii).ParamID
+                    ParamID = ComponentData.OutputData.DisplayOrderValveSum(ii).ParamID
                     If ParamID > 0 Then
-                        With ComponentData.ValveSumOutputParams.Item(ParamID)
+                        With ComponentData.ValveSumOutputParams(ParamID)
                             If .UsesUnits Then
                                 If CheckUnitsOnly Then
-                                    If ComponentData.OutputData.DisplayOrderValveSum.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                    If ComponentData.OutputData.DisplayOrderValveSum(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
                                         ' Nothing to be done here as the current display units
                                         '   already match the default for the approriate unit system.
-                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderValveSum.Item(ii).OutputDisplayUnits) Then
+                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderValveSum(ii).OutputDisplayUnits) Then
                                         ' Units do not match the default for the unit system but they exist in the other system.
                                         If CheckResult = 0 Then CheckResult = 1
                                     Else
@@ -301,17 +301,17 @@ Partial Module Output_Mod
                                 Else
                                     If UnitsForm.LST_Units.AFTListItemDataIsChecked(.UnitType) = True Then
                                         If TryToKeepCurrentUnits = True Then
-                                            If ComponentData.OutputData.DisplayOrderValveSum.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
-                                                ComponentData.OutputData.DisplayOrderValveSum.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                            If ComponentData.OutputData.DisplayOrderValveSum(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                                ComponentData.OutputData.DisplayOrderValveSum(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                             Else
-                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderValveSum.Item(ii).OutputDisplayUnits) Then
+                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderValveSum(ii).OutputDisplayUnits) Then
                                                     ' Do nothing as this output already uses an approved units
                                                 Else
-                                                    ComponentData.OutputData.DisplayOrderValveSum.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                                    ComponentData.OutputData.DisplayOrderValveSum(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                                 End If
                                             End If
                                         Else
-                                            ComponentData.OutputData.DisplayOrderValveSum.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                            ComponentData.OutputData.DisplayOrderValveSum(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                         End If
                                     End If
                                 End If
@@ -323,15 +323,15 @@ Partial Module Output_Mod
 
                 ' Slurry Parameters
                 For ii = 1 To ComponentData.OutputData.NumSlurryParamsUsed
-                    ParamID = ComponentData.OutputData.DisplayOrderSlurry.Item(ii).ParamID
+                    ParamID = ComponentData.OutputData.DisplayOrderSlurry(ii).ParamID
                     If ParamID > 0 Then
-                        With ComponentData.SlurryOutputParams.Item(ParamID)
+                        With ComponentData.SlurryOutputParams(ParamID)
                             If .UsesUnits Then
                                 If CheckUnitsOnly Then
-                                    If ComponentData.OutputData.DisplayOrderSlurry.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                    If ComponentData.OutputData.DisplayOrderSlurry(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
                                         ' Nothing to be done here as the current display units
                                         '   already match the default for the approriate unit system.
-                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderSlurry.Item(ii).OutputDisplayUnits) Then
+                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderSlurry(ii).OutputDisplayUnits) Then
                                         ' Units do not match the default for the unit system but they exist in the other system.
                                         If CheckResult = 0 Then CheckResult = 1
                                     Else
@@ -341,17 +341,17 @@ Partial Module Output_Mod
                                 Else
                                     If UnitsForm.LST_Units.AFTListItemDataIsChecked(.UnitType) = True Then
                                         If TryToKeepCurrentUnits = True Then
-                                            If ComponentData.OutputData.DisplayOrderSlurry.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
-                                                ComponentData.OutputData.DisplayOrderSlurry.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                            If ComponentData.OutputData.DisplayOrderSlurry(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                                ComponentData.OutputData.DisplayOrderSlurry(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                             Else
-                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderSlurry.Item(ii).OutputDisplayUnits) Then
+                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderSlurry(ii).OutputDisplayUnits) Then
                                                     ' Do nothing as this output already uses an approved units
                                                 Else
-                                                    ComponentData.OutputData.DisplayOrderSlurry.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                                    ComponentData.OutputData.DisplayOrderSlurry(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                                 End If
                                             End If
                                         Else
-                                            ComponentData.OutputData.DisplayOrderSlurry.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                            ComponentData.OutputData.DisplayOrderSlurry(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                         End If
                                     End If
                                 End If
@@ -363,15 +363,15 @@ Partial Module Output_Mod
 
                 ' Forces Parameters
                 For ii = 1 To ComponentData.OutputData.NumForceSumParamsUsed
-                    ParamID = ComponentData.OutputData.DisplayOrderForceSum.Item(ii).ParamID
+                    ParamID = ComponentData.OutputData.DisplayOrderForceSum(ii).ParamID
                     If ParamID > 0 Then
-                        With ComponentData.ForceSumOutputParams.Item(ParamID)
+                        With ComponentData.ForceSumOutputParams(ParamID)
                             If .UsesUnits Then
                                 If CheckUnitsOnly Then
-                                    If ComponentData.OutputData.DisplayOrderForceSum.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                    If ComponentData.OutputData.DisplayOrderForceSum(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
                                         ' Nothing to be done here as the current display units
                                         '   already match the default for the approriate unit system.
-                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderForceSum.Item(ii).OutputDisplayUnits) Then
+                                    ElseIf IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderForceSum(ii).OutputDisplayUnits) Then
                                         ' Units do not match the default for the unit system but they exist in the other system.
                                         If CheckResult = 0 Then CheckResult = 1
                                     Else
@@ -381,17 +381,17 @@ Partial Module Output_Mod
                                 Else
                                     If UnitsForm.LST_Units.AFTListItemDataIsChecked(.UnitType) = True Then
                                         If TryToKeepCurrentUnits = True Then
-                                            If ComponentData.OutputData.DisplayOrderForceSum.Item(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
-                                                ComponentData.OutputData.DisplayOrderForceSum.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                            If ComponentData.OutputData.DisplayOrderForceSum(ii).OutputDisplayUnits = GetDefaultUnits(.UnitType, UnitSystemToCheck, CheckMetric) Then
+                                                ComponentData.OutputData.DisplayOrderForceSum(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                             Else
-                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderForceSum.Item(ii).OutputDisplayUnits) Then
+                                                If IsUnitsCurrentlyAvaiable(.UnitType, ComponentData.OutputData.DisplayOrderForceSum(ii).OutputDisplayUnits) Then
                                                     ' Do nothing as this output already uses an approved units
                                                 Else
-                                                    ComponentData.OutputData.DisplayOrderForceSum.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                                    ComponentData.OutputData.DisplayOrderForceSum(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                                 End If
                                             End If
                                         Else
-                                            ComponentData.OutputData.DisplayOrderForceSum.Item(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits.Item(.UnitType)
+                                            ComponentData.OutputData.DisplayOrderForceSum(ii).OutputDisplayUnits = ComponentData.ParameterData.PreferredUnits(.UnitType)
                                         End If
                                     End If
                                 End If
@@ -401,7 +401,7 @@ Partial Module Output_Mod
                     End If
                 Next ii
                 ' Time
-                ComponentData.OutputData.TimeFormat = ComponentData.ParameterData.PreferredUnits.Item(24)
+                ComponentData.OutputData.TimeFormat = ComponentData.ParameterData.PreferredUnits(24)
             Catch ex As Exception
                 ' Failure is reported only through the return value; the exception is not rethrown
                 ' here. CheckResult keeps whatever was found before the failure.
@@ -450,7 +450,7 @@ Partial Module Output_Mod
             ' are the localized fields filled with the English text below. The ID passed here must
             ' match the Item index used in the With blocks that follow.
             If LanguageObj.SetOutputParameterGroupPhrasesForSingleParameter(Language.OutputParamHeadingEnum.HeadingPipe, "Sized Pipe Nominal Size", 112, PipeOutputParams, "", False) = False Then
-                With PipeOutputParams.Item(112)
+                With PipeOutputParams(112)
                     .OutputCtrlName = "Sized Pipe Nominal Size"
                     .SetHeaderText("Sized - Nominal Size")
                     .VRText = "Sized = "
@@ -459,7 +459,7 @@ Partial Module Output_Mod
             End If
             ' The ENGLISH fields are written on every call, whether or not a translation was
             ' found, so the English wording is always kept beside the localized one.
-            With PipeOutputParams.Item(112)
+            With PipeOutputParams(112)
                 .OutputCtrlNameENGLISH = "Sized Pipe Nominal Size"
                 .HeaderTextENGLISH = "Sized - Nominal Size"
                 .VRTextENGLISH = "Sized="          ' same VRText
@@ -467,14 +467,14 @@ Partial Module Output_Mod
             End With
 
             If LanguageObj.SetOutputParameterGroupPhrasesForSingleParameter(Language.OutputParamHeadingEnum.HeadingPipe, "Sized Pipe Schedule/Type", 113, PipeOutputParams, "", False) = False Then
-                With PipeOutputParams.Item(113)
+                With PipeOutputParams(113)
                     .OutputCtrlName = "Sized Pipe Schedule/Type"
                     .SetHeaderText("Sized - Schedule/Type")
                     .VRText = "Sized = "
                     .Description = "Pipe schedule/type after the automated sizing process"
                 End With
             End If
-            With PipeOutputParams.Item(113)
+            With PipeOutputParams(113)
                 .OutputCtrlNameENGLISH = "Sized Pipe Schedule/Type"
                 .HeaderTextENGLISH = "Sized - Schedule/Type"
                 .VRTextENGLISH = "Sized="      ' same VRText
@@ -482,14 +482,14 @@ Partial Module Output_Mod
             End With
 
             If LanguageObj.SetOutputParameterGroupPhrasesForSingleParameter(Language.OutputParamHeadingEnum.HeadingPipe, "Sized Pipe Cost/Value Total", 121, PipeOutputParams, "", False) = False Then
-                With PipeOutputParams.Item(121)
+                With PipeOutputParams(121)
                     .OutputCtrlName = "Sized Pipe Cost/Value Total"
                     .SetHeaderText("Sized - Cost/Value")
                     .VRText = "Cost = "
                     .Description = "Cost or value of the pipe based on the automated sizing parameter. Preferred units will be used."
                 End With
             End If
-            With PipeOutputParams.Item(121)
+            With PipeOutputParams(121)
                 .OutputCtrlNameENGLISH = "Sized Pipe Cost/Value Total"
                 .HeaderTextENGLISH = "Sized - Cost/Value"
                 .VRTextENGLISH = "Cost="
@@ -502,13 +502,13 @@ Partial Module Output_Mod
 
             ' Parameters 169 to 171 are always displayed when sizing is used and never displayed
             ' otherwise.
-            With PipeOutputParams.Item(169)
+            With PipeOutputParams(169)
                 .DisplayStatus = OutputDisplayStatusEnum.DisplayParamAlways        ' legacy for reports
             End With
-            With PipeOutputParams.Item(170)
+            With PipeOutputParams(170)
                 .DisplayStatus = OutputDisplayStatusEnum.DisplayParamAlways        ' legacy for reports
             End With
-            With PipeOutputParams.Item(171)
+            With PipeOutputParams(171)
                 .DisplayStatus = OutputDisplayStatusEnum.DisplayParamAlways        ' legacy for reports
                 ' Only 171 also changes its transient archive level, and it does so in both
                 ' branches.
@@ -518,14 +518,14 @@ Partial Module Output_Mod
             ' This branch uses the same lookup-then-fallback order as the sizing branch, with the
             ' plain labels. VRText is empty for size and schedule here, unlike the cost entry.
             If LanguageObj.SetOutputParameterGroupPhrasesForSingleParameter(Language.OutputParamHeadingEnum.HeadingPipe, "Nominal Size", 112, PipeOutputParams, "", False) = False Then
-                With PipeOutputParams.Item(112)
+                With PipeOutputParams(112)
                     .OutputCtrlName = "Nominal Size"
                     .SetHeaderText("Pipe Nominal Size")
                     .VRText = ""
                     .Description = "Nominal size of pipe"
                 End With
             End If
-            With PipeOutputParams.Item(112)
+            With PipeOutputParams(112)
                 .OutputCtrlNameENGLISH = "Nominal Size"
                 .HeaderTextENGLISH = "Pipe Nominal Size"
                 .VRTextENGLISH = ""
@@ -533,14 +533,14 @@ Partial Module Output_Mod
             End With
 
             If LanguageObj.SetOutputParameterGroupPhrasesForSingleParameter(Language.OutputParamHeadingEnum.HeadingPipe, "Schedule/Type", 113, PipeOutputParams, "", False) = False Then
-                With PipeOutputParams.Item(113)
+                With PipeOutputParams(113)
                     .OutputCtrlName = "Schedule/Type"
                     .SetHeaderText("Pipe Schedule/Type")
                     .VRText = ""
                     .Description = "Schedule or type of material for pipe"
                 End With
             End If
-            With PipeOutputParams.Item(113)
+            With PipeOutputParams(113)
                 .OutputCtrlNameENGLISH = "Schedule/Type"
                 .HeaderTextENGLISH = "Pipe Schedule/Type"
                 .VRTextENGLISH = ""
@@ -548,14 +548,14 @@ Partial Module Output_Mod
             End With
 
             If LanguageObj.SetOutputParameterGroupPhrasesForSingleParameter(Language.OutputParamHeadingEnum.HeadingPipe, "Pipe Cost/Value Total", 121, PipeOutputParams, "", False) = False Then
-                With PipeOutputParams.Item(121)
+                With PipeOutputParams(121)
                     .OutputCtrlName = "Pipe Cost/Value Total"
                     .SetHeaderText("Cost/Value")
                     .VRText = "Cost = "
                     .Description = "Cost or value of the pipe. Preferred units will be used."
                 End With
             End If
-            With PipeOutputParams.Item(121)
+            With PipeOutputParams(121)
                 .OutputCtrlNameENGLISH = "Pipe Cost/Value Total"
                 .HeaderTextENGLISH = "Cost/Value"
                 .VRTextENGLISH = "Cost="
@@ -563,13 +563,13 @@ Partial Module Output_Mod
                 .OutputGroup = OutputParamGroupEnum.OutParmGroupFracLiquid
             End With
 
-            With PipeOutputParams.Item(169)
+            With PipeOutputParams(169)
                 .DisplayStatus = OutputDisplayStatusEnum.DisplayParamNever        ' legacy for reports
             End With
-            With PipeOutputParams.Item(170)
+            With PipeOutputParams(170)
                 .DisplayStatus = OutputDisplayStatusEnum.DisplayParamNever        ' legacy for reports
             End With
-            With PipeOutputParams.Item(171)
+            With PipeOutputParams(171)
                 .DisplayStatus = OutputDisplayStatusEnum.DisplayParamNever        ' legacy for reports
                 .ArchiveTransient = archivelevelEnum.archivelevelNever
             End With

@@ -134,31 +134,31 @@ Partial Module Output_Mod
         ' An ObjType not listed here leaves TempParam unassigned.
         Select Case ObjType
             Case objtypesEnum.objtypePipe
-                TempParam = PipeOutputParams.Item(Index)
+                TempParam = PipeOutputParams(Index)
             Case objtypesEnum.objtypePipeTransient
-                TempParam = PipeTransOutputParams.Item(Index)
+                TempParam = PipeTransOutputParams(Index)
             Case objtypesEnum.objtypeJct
-                TempParam = JctOutputParams.Item(Index)
+                TempParam = JctOutputParams(Index)
             Case objtypesEnum.objtypeJctTransient
-                TempParam = JctTransOutputParams.Item(Index)
+                TempParam = JctTransOutputParams(Index)
             Case objtypesEnum.objtypePumpSummary
-                TempParam = PumpSumOutputParams.Item(Index)
+                TempParam = PumpSumOutputParams(Index)
             Case objtypesEnum.objtypePumpTransient
-                TempParam = PumpTransSumOutputParams.Item(Index)
+                TempParam = PumpTransSumOutputParams(Index)
             Case objtypesEnum.objtypeValveSummary
-                TempParam = ValveSumOutputParams.Item(Index)
+                TempParam = ValveSumOutputParams(Index)
             Case objtypesEnum.objtypeValveTransient
-                TempParam = ValveTransSumOutputParams.Item(Index)
+                TempParam = ValveTransSumOutputParams(Index)
             Case objtypesEnum.objtypeHexSummary
-                TempParam = HexSumOutputParams.Item(Index)
+                TempParam = HexSumOutputParams(Index)
             Case objtypesEnum.objtypeHexTransient
-                TempParam = HexTransSumOutputParams.Item(Index)
+                TempParam = HexTransSumOutputParams(Index)
             Case objtypesEnum.objtypeTankSummary
-                TempParam = TankSumOutputParams.Item(Index)
+                TempParam = TankSumOutputParams(Index)
             Case objtypesEnum.objtypeTankTransient
-                TempParam = TankTransSumOutputParams.Item(Index)
+                TempParam = TankTransSumOutputParams(Index)
             Case objtypesEnum.objtypeForceSet
-                TempParam = ForceSumOutputParams.Item(Index)
+                TempParam = ForceSumOutputParams(Index)
         End Select
 
         With TempParam

@@ -116,23 +116,23 @@ Partial Friend Class Pipe_Cls
         If ComponentData.SystemData.VariableProperties = 0 Then
             If ComponentData.SystemData.ProjectFluid(1).FluidType > 0 Then
                 If UnitsExist(ComponentData.SystemData.TemperatureUnits) And IsUnitsInFamily(7, ComponentData.SystemData.TemperatureUnits) Then
-                    MD = ComponentData.PipeMaterialList.Item(PM).GetPhysicalPropertyValue(GlobalDeclarations.pipeMaterialPropertyEnum.pipeMaterialPropertyBulkModulus, ComponentData.SystemData.Temperature, ComponentData.SystemData.TemperatureUnits)
-                    MDUnitsString = ComponentData.PipeMaterialList.Item(PM).PropertyUnits(3)
+                    MD = ComponentData.PipeMaterialList(PM).GetPhysicalPropertyValue(GlobalDeclarations.pipeMaterialPropertyEnum.pipeMaterialPropertyBulkModulus, ComponentData.SystemData.Temperature, ComponentData.SystemData.TemperatureUnits)
+                    MDUnitsString = ComponentData.PipeMaterialList(PM).PropertyUnits(3)
                 End If
             End If
         ElseIf ComponentData.SystemData.VariableProperties = 1 Then
             If FluidType > 0 Then
                 If UnitsExist(FluidTemperatureUnits) And IsUnitsInFamily(7, FluidTemperatureUnits) Then
-                    MD = ComponentData.PipeMaterialList.Item(PM).GetPhysicalPropertyValue(GlobalDeclarations.pipeMaterialPropertyEnum.pipeMaterialPropertyBulkModulus, FluidTemperature, FluidTemperatureUnits)
-                    MDUnitsString = ComponentData.PipeMaterialList.Item(PM).PropertyUnits(3)
+                    MD = ComponentData.PipeMaterialList(PM).GetPhysicalPropertyValue(GlobalDeclarations.pipeMaterialPropertyEnum.pipeMaterialPropertyBulkModulus, FluidTemperature, FluidTemperatureUnits)
+                    MDUnitsString = ComponentData.PipeMaterialList(PM).PropertyUnits(3)
                 End If
             End If
         End If
         ' Falls back to the table value at 70 deg F when no usable temperature gave a positive
         ' modulus.
         If MD <= 0.0# Then
-            MD = ComponentData.PipeMaterialList.Item(PM).GetPhysicalPropertyValue(GlobalDeclarations.pipeMaterialPropertyEnum.pipeMaterialPropertyBulkModulus, 70.0!, "deg. F")
-            MDUnitsString = ComponentData.PipeMaterialList.Item(PM).PropertyUnits(3)
+            MD = ComponentData.PipeMaterialList(PM).GetPhysicalPropertyValue(GlobalDeclarations.pipeMaterialPropertyEnum.pipeMaterialPropertyBulkModulus, 70.0!, "deg. F")
+            MDUnitsString = ComponentData.PipeMaterialList(PM).PropertyUnits(3)
         End If
         If MDUnitsString <> ModulusElasticityUnits Then
             If UnitsExist(MDUnitsString) And UnitsExist(ModulusElasticityUnits) Then
@@ -356,7 +356,7 @@ jump2:
         End Select
         ' An index of 0 means no match, including a diaChangeType outside the cases above.
         If PM = 0 Or PS = 0 Or SM = 0 Then Exit Sub
-        With ComponentData.PipeMaterialList.Item(PM).PipeSize(PS).PipeType(SM)
+        With ComponentData.PipeMaterialList(PM).PipeSize(PS).PipeType(SM)
             FIndex = .FrictionDataSetIndex(RoughDBName, -1)
             ' Falls back to the size's default friction data set when the named one is missing.
             ' "None" is set only when both are missing.
@@ -494,7 +494,7 @@ jump2:
         If PM <= 0 Or PS <= 0 Or SM <= 0 Then
             Exit Sub
         End If
-        NewWall = ComponentData.PipeMaterialList.Item(PM).PipeSize(PS).PipeType(SM).WallThicknessFeet
+        NewWall = ComponentData.PipeMaterialList(PM).PipeSize(PS).PipeType(SM).WallThicknessFeet
         ' Missing wall thickness units default to preferred units 10 before conversion from the
         ' table's feet.
         If Not UnitsExist(WallThicknessUnits) Then WallThicknessUnits = ComponentData.ParameterData.PreferredUnits(10)

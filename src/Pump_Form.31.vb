@@ -474,7 +474,7 @@ Partial Friend Class Pump_Form
             ' from the system settings. An index of zero or less means no upstream pipe.
             If .VariableProperties = 1 Then
                 If idx > 0 Then
-                    upstreamPipe = PipeObj.Item(idx)
+                    upstreamPipe = PipeObj(idx)
                     'SYSTEM DENSITY NOT DEFINED
                     If upstreamPipe.FluidDensity < 0 Or Not UnitsExist(upstreamPipe.FluidDensityUnits) Then
                         msg = msg & vbNewLine & iCount.ToString & ". System fluid must be defined."

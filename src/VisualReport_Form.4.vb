@@ -154,14 +154,14 @@ Partial Friend Class VisualReport_Form
             For PI As Integer = 1 To MaxPipeIndex
                 ' AnimatePipeTagsDisabled holds pipe numbers, so the number is tested here rather
                 ' than the index.
-                If VisualOutput.AnimatePipeTagsDisabled.Contains(PipeObj.Item(PI).Number) Then Continue For
+                If VisualOutput.AnimatePipeTagsDisabled.Contains(PipeObj(PI).Number) Then Continue For
                 Dim NSec As Integer
                 Dim PipeSSValues() As Single
 
                 ' Parameter -1 at step 0 is used only to learn NSec and get a sized array. Every
                 ' element is overwritten below by the summary value.
                 If Not TransOutFile.GetPipeWHValuesForEntirePipe( _
-                    CType(-1, transFilePipeEnum), PipeObj.Item(PI).Number, 0, NSec, PipeSSValues, -1) Then
+                    CType(-1, transFilePipeEnum), PipeObj(PI).Number, 0, NSec, PipeSSValues, -1) Then
                     ' One failed pipe ends the whole loop. The exception is swallowed below, so
                     ' later pipes keep their previous blends.
                     Throw New Exception("GetPipeWHValuesForEntirePipe Failed")
@@ -181,7 +181,7 @@ Partial Friend Class VisualReport_Form
                     ' The summary value is requested already in AnimateParameterUnits, so FactorY
                     ' and OffsetY are not applied in this mode.
                     PipeSSValues(SI) = TransOutFile.GetMaxMinTransWHSummaryValue( _
-                        VisualOutput.AnimateParameter, PipeObj.Item(PI).Number, SI, _
+                        VisualOutput.AnimateParameter, PipeObj(PI).Number, SI, _
                         MinMaxFlag, VisualOutput.AnimateParameterUnits, False)
                     DrawPipeColors(SI) = SelectColorFromSpectrum(FORMVisual.PipeAnimationColors, PipeSSValues(SI), _
                         VisualOutput.AnimateScaleMin, VisualOutput.AnimateScaleMax)
@@ -197,7 +197,7 @@ Partial Friend Class VisualReport_Form
                     ' 1.
                     DrawColorBlend.Positions(DrawColorBlend.Positions.Length - 1) = 1
                 End If
-                PipeObj.Item(PI).VRObject.ColorBlend = DrawColorBlend
+                PipeObj(PI).VRObject.ColorBlend = DrawColorBlend
             Next
         Catch ex As Exception
             'ignore
@@ -255,7 +255,7 @@ Partial Friend Class VisualReport_Form
                     Dim NSec As Integer
                     Dim InitialSSValues() As Single
                     If Not TransOutFile.GetPipeWHValuesForEntirePipe( _
-                        VisualOutput.AnimateParameter, PipeObj.Item(PI).Number, 0, _
+                        VisualOutput.AnimateParameter, PipeObj(PI).Number, 0, _
                         NSec, InitialSSValues, PipeObj(PI).VRAnimateFilePipeIndex) Then
                         Throw New Exception("GetPipeWHValuesForEntirePipe Failed")
                     End If
@@ -324,7 +324,7 @@ Partial Friend Class VisualReport_Form
                 Dim NSec As Integer
                 Dim PipeSSValues() As Single
                 If Not TransOutFile.GetPipeWHValuesForEntirePipe( _
-                    VisualOutput.AnimateParameter, PipeObj.Item(PI).Number, Step1, _
+                    VisualOutput.AnimateParameter, PipeObj(PI).Number, Step1, _
                     NSec, PipeSSValues, PipeObj(PI).VRAnimateFilePipeIndex) Then
                     Throw New Exception("GetPipeWHValuesForEntirePipe Failed")
                 End If

@@ -44,7 +44,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
             ' Index 0 of PipeObj is skipped, so PipeNums holds Count - 1 pipe numbers, filled from
             ' slot 0.
             For PCnt = 1 To PipeObj.Count - 1
-                PipeNums(PCnt - 1) = PipeObj.Item(PCnt).Number
+                PipeNums(PCnt - 1) = PipeObj(PCnt).Number
             Next PCnt
 
             If CHK_AutoScale.Checked = True Then
@@ -80,7 +80,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
 
                             Dim PipeIndex As Integer = PipeIndexFromTag(PNum)
 
-                            Dim Pp = PipeObj.Item(PipeIndex)
+                            Dim Pp = PipeObj(PipeIndex)
                             'find pipe index in transient file
                             Pp.VRAnimateFilePipeIndex = TransOutFile.GetObjIndexFromTag(TransObjTypeEnum.TransObjTypePipe, PNum, 0)
 
@@ -93,23 +93,23 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
                                 Throw New Exception("GetPipeWHValuesForEntirePipe Failed")
                             End If
 
-                            PipeObj.Item(PipeIndex).VRAnimateSSVal = New Double(SolvedQSecElevs) {}
+                            PipeObj(PipeIndex).VRAnimateSSVal = New Double(SolvedQSecElevs) {}
 
                             If HasDownstreamPressure = True Then
-                                PipeObj.Item(PipeIndex).VRAnimatePAmb = New Single(SolvedQSecElevs) {}
+                                PipeObj(PipeIndex).VRAnimatePAmb = New Single(SolvedQSecElevs) {}
                             End If
 
                             ' VRAnimateSSVal keeps each section's initial value in display units.
                             ' Relative change is measured against it.
                             For QSEcCnt = 0 To SolvedQSecElevs - 1
                                 If HasDownstreamPressure = True Then
-                                    PipeObj.Item(PipeIndex).VRAnimatePAmb(QSEcCnt) = TransOutFile.GetPAmbientTransValue(TransOutFile.GetPipeZSecElev(PipeObj.Item(PipeIndex).VRAnimateFilePipeIndex, QSEcCnt))
+                                    PipeObj(PipeIndex).VRAnimatePAmb(QSEcCnt) = TransOutFile.GetPAmbientTransValue(TransOutFile.GetPipeZSecElev(PipeObj(PipeIndex).VRAnimateFilePipeIndex, QSEcCnt))
 
                                     'This is the initial animation value adjusted for the downstream pressure.
-                                    PipeObj.Item(PipeIndex).VRAnimateSSVal(QSEcCnt) = ConvertPressure(SolvedPVals(QSEcCnt), UnitFamily(UnitSystemFamilyEnum.PressureFamily).BaseUnit, LocalColorMapInfo.AnimSettings.AnimParamUnits, PipeObj.Item(PipeIndex).VRAnimatePAmb(QSEcCnt))
+                                    PipeObj(PipeIndex).VRAnimateSSVal(QSEcCnt) = ConvertPressure(SolvedPVals(QSEcCnt), UnitFamily(UnitSystemFamilyEnum.PressureFamily).BaseUnit, LocalColorMapInfo.AnimSettings.AnimParamUnits, PipeObj(PipeIndex).VRAnimatePAmb(QSEcCnt))
                                 Else
                                     'This is the initial animation value.
-                                    PipeObj.Item(PipeIndex).VRAnimateSSVal(QSEcCnt) = (SolvedPVals(QSEcCnt) * PAdjustVal) + ZAdjustVal
+                                    PipeObj(PipeIndex).VRAnimateSSVal(QSEcCnt) = (SolvedPVals(QSEcCnt) * PAdjustVal) + ZAdjustVal
                                 End If
                             Next QSEcCnt
 
@@ -119,13 +119,13 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
                             For tTime As Long = 0 To SolvedQSecElevs - 1
                                 If HasDownstreamPressure = True Then
                                     FoundMax = TransOutFile.GetMaxMinTransWHSummaryValue(LocalColorMapInfo.AnimSettings.AnimParameter, PNum, tTime, MaxMinEnum.MaxFlag, "None", False)
-                                    FoundMax = ConvertPressure(FoundMax, UnitFamily(UnitSystemFamilyEnum.PressureFamily).BaseUnit, LocalColorMapInfo.AnimSettings.AnimParamUnits, PipeObj.Item(PipeIndex).VRAnimatePAmb(tTime))
+                                    FoundMax = ConvertPressure(FoundMax, UnitFamily(UnitSystemFamilyEnum.PressureFamily).BaseUnit, LocalColorMapInfo.AnimSettings.AnimParamUnits, PipeObj(PipeIndex).VRAnimatePAmb(tTime))
                                 Else
                                     FoundMax = TransOutFile.GetMaxMinTransWHSummaryValue(LocalColorMapInfo.AnimSettings.AnimParameter, PNum, tTime, MaxMinEnum.MaxFlag, "None", False)
                                     FoundMax = (FoundMax * PAdjustVal) + ZAdjustVal
                                 End If
 
-                                FoundMax = CSng(FoundMax - (PipeObj.Item(PipeIndex).VRAnimateSSVal(tTime)))
+                                FoundMax = CSng(FoundMax - (PipeObj(PipeIndex).VRAnimateSSVal(tTime)))
                                 AllMax = Math.Max(AllMax, FoundMax)
                             Next tTime
 
@@ -134,13 +134,13 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
                             For tTime As Long = 0 To SolvedQSecElevs - 1
                                 If HasDownstreamPressure = True Then
                                     FoundMin = TransOutFile.GetMaxMinTransWHSummaryValue(LocalColorMapInfo.AnimSettings.AnimParameter, PNum, tTime, MaxMinEnum.MinFlag, "None", False)
-                                    FoundMin = ConvertPressure(FoundMin, UnitFamily(UnitSystemFamilyEnum.PressureFamily).BaseUnit, LocalColorMapInfo.AnimSettings.AnimParamUnits, PipeObj.Item(PipeIndex).VRAnimatePAmb(tTime))
+                                    FoundMin = ConvertPressure(FoundMin, UnitFamily(UnitSystemFamilyEnum.PressureFamily).BaseUnit, LocalColorMapInfo.AnimSettings.AnimParamUnits, PipeObj(PipeIndex).VRAnimatePAmb(tTime))
                                 Else
                                     FoundMin = TransOutFile.GetMaxMinTransWHSummaryValue(LocalColorMapInfo.AnimSettings.AnimParameter, PNum, tTime, MaxMinEnum.MinFlag, "None", False)
                                     FoundMin = (FoundMin * PAdjustVal) + ZAdjustVal
                                 End If
 
-                                FoundMin = CSng(FoundMin - (PipeObj.Item(PipeIndex).VRAnimateSSVal(tTime)))
+                                FoundMin = CSng(FoundMin - (PipeObj(PipeIndex).VRAnimateSSVal(tTime)))
                                 AllMin = Math.Min(AllMin, FoundMin)
                             Next tTime
                         Next
