@@ -147,7 +147,7 @@ Public Class AS_OutputStationsUC
                 TempPip(1) = PipeIndexFromTag(Pipe_Mod.ForceSetManager(I).FromPipeTag)
                 TempStnDist = CSingle(Pipe_Mod.ForceSetManager(I).FromPipeStationLengthFeet, False, False)
                 FindClosestPipeStation(TempPip(1), TempStnDist, TempStn(1), ClosestStationDist)
-                If Pipe_Mod.ForceSetManager(I).ForceSetType = ForceSet.ForceSetTypeEnum.SpecifiedForce Then
+                If Pipe_Mod.ForceSetManager(I).ForceSetType = enumForceSetNodeType.NodeTypePoint Then
                     'If a specified force there will be no end
                     SetType = 1
                 Else

@@ -60,7 +60,7 @@ Partial Friend Class Pump_Form
     ''' of these fields are filled during construction, after MyBase.New and before
     ''' InitializeComponent.
     ''' </summary>
-    Private pump As New Bitmap(My.Resources.pmpfrm_diagramPump)
+    Private pumpImage As New Bitmap(My.Resources.pmpfrm_diagramPump)
     Private pumpCover As New Bitmap(My.Resources.pmpfrm_diagramPumpCover)
     Private pumpSub As New Bitmap(My.Resources.pmpfrm_diagramSubmerged)
     Private SubCover As New Bitmap(My.Resources.pmpfrm_diagramSubmergedCover)

@@ -143,7 +143,7 @@ Partial Class Pump_Form
             g.DrawImage(tankDash, 0, 0)
             g.DrawImage(pumpSub, 0, 0)
         Else
-            g.DrawImage(pump, 0, 0)
+            g.DrawImage(pumpImage, 0, 0)
 
         End If
 

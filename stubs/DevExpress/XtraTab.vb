@@ -48,11 +48,68 @@ Namespace DevExpress.XtraTab
             RaiseEvent SelectedPageChanged(Me, New TabPageChangedEventArgs(Prev, SelectedTabPage))
             Prev = SelectedTabPage
         End Sub
+        ' Pages whose PageVisible is False: out of the tab strip, still counted in TabPages.
+        Friend ReadOnly Hidden As New List(Of XtraTabPage)
+        Public Shadows ReadOnly Property TabPages As XtraTabPageCollection
+            Get
+                Return New XtraTabPageCollection(Me)
+            End Get
+        End Property
+        Friend Function BasePages() As TabPageCollection
+            Return MyBase.TabPages
+        End Function
+    End Class
+    ' The pages in their order, hidden ones included, so an index names the same page whatever is shown.
+    Public Class XtraTabPageCollection
+        Implements IEnumerable
+        Private ReadOnly Owner As XtraTabControl
+        Friend Sub New(o As XtraTabControl)
+            Owner = o
+        End Sub
+        Friend Function All() As List(Of TabPage)
+            Dim l As New List(Of TabPage)(Owner.BasePages().Cast(Of TabPage))
+            For Each p In Owner.Hidden.OrderBy(Function(h) h.HomeIndex)
+                l.Insert(Math.Min(p.HomeIndex, l.Count), p)
+            Next
+            Return l
+        End Function
+        Default Public ReadOnly Property Item(i As Integer) As XtraTabPage
+            Get
+                Return DirectCast(All()(i), XtraTabPage)
+            End Get
+        End Property
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Owner.BasePages().Count + Owner.Hidden.Count
+            End Get
+        End Property
+        Public Sub Add(p As TabPage)
+            Owner.BasePages().Add(p)
+        End Sub
+        Public Sub AddRange(ParamArray pages() As TabPage)
+            Owner.BasePages().AddRange(pages)
+        End Sub
+        Public Sub Remove(p As TabPage)
+            Owner.Hidden.Remove(TryCast(p, XtraTabPage)) : Owner.BasePages().Remove(p)
+        End Sub
+        Public Sub Clear()
+            Owner.Hidden.Clear() : Owner.BasePages().Clear()
+        End Sub
+        Public Function Contains(p As TabPage) As Boolean
+            Return All().Contains(p)
+        End Function
+        Public Function IndexOf(p As TabPage) As Integer
+            Return All().IndexOf(p)
+        End Function
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return All().GetEnumerator()
+        End Function
     End Class
     ' A tab page that can be taken out of its tab control and put back in its place.
     Public Class XtraTabPage
         Inherits TabPage
-        Private Home As TabControl, HomeIndex As Integer
+        Private Home As XtraTabControl
+        Friend HomeIndex As Integer
         Public Property Image As Image
         Public Property PageEnabled As Boolean
             Get
@@ -64,14 +121,17 @@ Namespace DevExpress.XtraTab
         End Property
         Public Property PageVisible As Boolean
             Get
-                Return Parent IsNot Nothing OrElse Home Is Nothing
+                Return Home Is Nothing
             End Get
             Set(v As Boolean)
-                Dim tc = TryCast(Parent, TabControl)
+                Dim tc = TryCast(Parent, XtraTabControl)
                 If Not v AndAlso tc IsNot Nothing Then
-                    Home = tc : HomeIndex = tc.TabPages.IndexOf(Me) : tc.TabPages.Remove(Me)
-                ElseIf v AndAlso tc Is Nothing AndAlso Home IsNot Nothing Then
-                    Home.TabPages.Insert(Math.Min(HomeIndex, Home.TabPages.Count), Me) : Home = Nothing
+                    ' Taken out of the strip; it keeps its place among the control's pages.
+                    HomeIndex = tc.TabPages.IndexOf(Me) : tc.BasePages().Remove(Me) : tc.Hidden.Add(Me) : Home = tc
+                ElseIf v AndAlso Home IsNot Nothing Then
+                    Home.Hidden.Remove(Me)
+                    Dim shown = Home.TabPages.All().Take(HomeIndex).Count(Function(p) p.Parent Is Home)
+                    Home.BasePages().Insert(shown, Me) : Home = Nothing
                 End If
             End Set
         End Property
