@@ -94,7 +94,7 @@ Partial Friend Class AS_HeatTransferUC
         ComponentData.SystemData.InterpolationAccuracy = CommonControls.GetOption(FRM_PropertyAccuracy)
 
         'Get density
-        DenSingle = Chempak.RENVEVIAGetChempakPropertyPT(2, PabsDbl, TAbsDbl, 0, ErrNum, Vapor, False, 1)
+        DenSingle = Chempak.AFTGetChempakPropertyPT(2, PabsDbl, TAbsDbl, 0, ErrNum, Vapor, False, 1)
 
         ' A density error ends the routine before any text box is written, so the previously
         ' displayed values stay on screen.
@@ -106,10 +106,10 @@ Partial Friend Class AS_HeatTransferUC
         End If
 
         'Get viscosity
-        VSingle = Chempak.RENVEVIAGetChempakPropertyPT(6, PabsDbl, TAbsDbl, 0, ErrNum, Vapor, False, 1)
+        VSingle = Chempak.AFTGetChempakPropertyPT(6, PabsDbl, TAbsDbl, 0, ErrNum, Vapor, False, 1)
 
         'Get Bulk modulus
-        BSingle = Chempak.RENVEVIAGetChempakPropertyPT(12, PabsDbl, TAbsDbl, 0, ErrNum, Vapor, False, 1)
+        BSingle = Chempak.AFTGetChempakPropertyPT(12, PabsDbl, TAbsDbl, 0, ErrNum, Vapor, False, 1)
 
         'Get Vapor pressure
         If IsLDBFluid() Then
@@ -120,7 +120,7 @@ Partial Friend Class AS_HeatTransferUC
             ' Vapor was set by the property calls above. Vapor pressure is requested only when
             ' that state is liquid only.
             If Vapor = 0 Then     'Liquid Only
-                PvSingle = Chempak.RENVEVIAGetChempakPropertyPT(0, 0,
+                PvSingle = Chempak.AFTGetChempakPropertyPT(0, 0,
                                                            TAbsDbl, -1, ErrNum, Vapor, False, 1)
                 If ErrNum > 0 Then
                     ' Only ErrNum 2 (above the critical point) is reported. PvSingle is then set
@@ -282,7 +282,7 @@ Partial Friend Class AS_HeatTransferUC
             End If
         End If
         '2/18/2016 Chempak concentrations may be liquid or vapor basis - need all of them here.
-        Chempak.RENVEVIASetPipeConcentrations(HoldMixConcent, ConstituentCount, 1, True, 1)
+        Chempak.AFTSetPipeConcentrations(HoldMixConcent, ConstituentCount, 1, True, 1)
 
         ' Once set, CalculateChempakProps skips this setup on later calculations.
         ChempakInitializedFlag = True

@@ -67,7 +67,7 @@ Partial Friend Class AS_ViscosityModelUC
         ' before the override.
         SystemData.InterpolationAccuracy = CommonControls.GetOption(FRM_PropertyAccuracy, -1)
 
-        CalcDensity = Chempak.RENVEVIAGetChempakPropertyPT(eChempakProperty.CP_Density, CalcPR, CalcTR, 0, _
+        CalcDensity = Chempak.AFTGetChempakPropertyPT(eChempakProperty.CP_Density, CalcPR, CalcTR, 0, _
                                              CPErrNum, TempFluidState, False, 1)
         ' Only a density error aborts the calculation. CPErrNum is not checked again until after
         ' the vapor pressure step.
@@ -79,10 +79,10 @@ Partial Friend Class AS_ViscosityModelUC
             Exit Sub
         End If
 
-        CalcViscosity = Chempak.RENVEVIAGetChempakPropertyPT(eChempakProperty.CP_Viscosity, CalcPR, CalcTR, 0, _
+        CalcViscosity = Chempak.AFTGetChempakPropertyPT(eChempakProperty.CP_Viscosity, CalcPR, CalcTR, 0, _
          CPErrNum, TempFluidState, False, 1)
 
-        CalcBulkModulus = Chempak.RENVEVIAGetChempakPropertyPT(eChempakProperty.CP_BulkModulus, CalcPR, CalcTR, 0, _
+        CalcBulkModulus = Chempak.AFTGetChempakPropertyPT(eChempakProperty.CP_BulkModulus, CalcPR, CalcTR, 0, _
          CPErrNum, TempFluidState, False, 1)
 
 
@@ -92,7 +92,7 @@ Partial Friend Class AS_ViscosityModelUC
             ' Vapor pressure is only requested for the liquid state (0), with zero pressure and -1
             ' passed in place of the other calls' 0.
             If TempFluidState = 0 Then
-                CalcVapPress = Chempak.RENVEVIAGetChempakPropertyPT(eChempakProperty.CP_VaporPressure, 0, CalcTR, -1, _
+                CalcVapPress = Chempak.AFTGetChempakPropertyPT(eChempakProperty.CP_VaporPressure, 0, CalcTR, -1, _
                 CPErrNum, TempFluidState, False, 1)
             Else
                 '* Initializing the variable appropriately.
@@ -254,7 +254,7 @@ Partial Friend Class AS_ViscosityModelUC
             End If
         End If
 
-        Chempak.RENVEVIASetPipeConcentrations(CPMixture, CPCompIndex, 1, True, 1)
+        Chempak.AFTSetPipeConcentrations(CPMixture, CPCompIndex, 1, True, 1)
         ChempakInitializedFlag = True
     End Sub
 

@@ -1164,10 +1164,10 @@ Partial Friend Module Chempak
             ThisLine.Add(Pressure / 100000 / 0.0001450377)
             ThisLine.Add(CurrT / 1.8)
             ThisLine.Add(RENVEVIAGetChempakPropertyPT(SolveMod.ChempakConstants.CP_DENSITY, Pressure, CurrT, 0, ichar, ienth, PHASECHG, ITYP) / 0.06242796548856326) 'kg/m3
-            ThisLine.Add(RENVEVIAGetChempakPropertyPT(SolveMod.ChempakConstants.CP_SPECIFIC_HEAT, Pressure, CurrT, 0, ichar, ienth, PHASECHG, ITYP) / 0.00023900575509760996 / 1000)
-            ThisLine.Add(RENVEVIAGetChempakPropertyPT(SolveMod.ChempakConstants.CP_THERMAL_CONDUCTIVITY, Pressure, CurrT, 0, ichar, ienth, PHASECHG, ITYP) / 0.5781761089702667)
-            ThisLine.Add(RENVEVIAGetChempakPropertyPT(SolveMod.ChempakConstants.CP_ISENTHALPIC_BULK_MODULUS, Pressure, CurrT, 0, ichar, ienth, PHASECHG, ITYP) / 0.0001450377 / 100000)
-            ThisLine.Add(RENVEVIAGetChempakPropertyPT(SolveMod.ChempakConstants.CP_DYNAMIC_VISCOSITY, Pressure, CurrT, 0, ichar, ienth, PHASECHG, ITYP) * Units_Mod.Convert_From_lbm_p_sec_ft("centipoise"))
+            ThisLine.Add(RENVEVIAGetChempakPropertyPT(SolveMod.ChempakConstants.CP_SPECHEAT_P, Pressure, CurrT, 0, ichar, ienth, PHASECHG, ITYP) / 0.00023900575509760996 / 1000)
+            ThisLine.Add(RENVEVIAGetChempakPropertyPT(SolveMod.ChempakConstants.CP_CONDUCTIVITY, Pressure, CurrT, 0, ichar, ienth, PHASECHG, ITYP) / 0.5781761089702667)
+            ThisLine.Add(RENVEVIAGetChempakPropertyPT(SolveMod.ChempakConstants.CP_BULKMODULUS, Pressure, CurrT, 0, ichar, ienth, PHASECHG, ITYP) / 0.0001450377 / 100000)
+            ThisLine.Add(RENVEVIAGetChempakPropertyPT(SolveMod.ChempakConstants.CP_VISCOSITY, Pressure, CurrT, 0, ichar, ienth, PHASECHG, ITYP) * Units_Mod.Convert_From_lbm_p_sec_ft("centipoise"))
             ThisLine.Add(RENVEVIAGetChempakPropertyPT(0, Pressure, CurrT, -1, ichar, ienth, PHASECHG, ITYP) / 0.0001450377 / 100000)
             WriteArray.Add(ThisLine)
         Next

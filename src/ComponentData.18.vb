@@ -301,6 +301,9 @@ Partial Module ComponentData
         objtypeCV_Needle = 76
         objtypeCV_ControlPack = 77
         objtypeProjectionReport = 78
+        objtypeJctGE = 79
+        objtypeJctWQ = 80
+        objtypeJctControlValve = 81
 
 
     End Enum

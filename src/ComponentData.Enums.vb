@@ -194,6 +194,7 @@ Partial Module ComponentData
         baffle_plate_equal_diameter = 1
         Constant_Cv = 2
         constant_K = 3
+        K = 3
         constant_Kv = 4
         hazen_williams = 5
         ltRLVCrackPresCdaUserData = 6
@@ -226,6 +227,7 @@ Partial Module ComponentData
 
     Friend Enum OutputTabIndexEnum
         iOutputTab_TransMaxMin = 0
+        iOutputTab_TransData = 1
     End Enum
 
     Friend Enum OverlayColorMapEnum

@@ -51,13 +51,13 @@ Partial Friend Class Fluid
 				Case 2, 3
 					InputPressureDouble = InputPressure
 					InputTemperatureDouble = InputTemperature
-					DensityPureFluid = Chempak.RENVEVIAGetChempakPropertyPT(2, InputPressureDouble, InputTemperatureDouble, 0, chempakIDENT, 0, False, 1)
+					DensityPureFluid = Chempak.AFTGetChempakPropertyPT(2, InputPressureDouble, InputTemperatureDouble, 0, chempakIDENT, 0, False, 1)
 					DensityPureFluid = DensityPureFluid / 0.06242796548856326
-					ViscosityPureFluid = Chempak.RENVEVIAGetChempakPropertyPT(6, InputPressureDouble, InputTemperatureDouble, 0, chempakIDENT, 0, False, 1)
+					ViscosityPureFluid = Chempak.AFTGetChempakPropertyPT(6, InputPressureDouble, InputTemperatureDouble, 0, chempakIDENT, 0, False, 1)
 					' A zero viscosity is retried once with the sixth argument set to 1. If that
 					' also returns 0, the viscosity stays 0.
 					If ViscosityPureFluid = 0 Then
-						ViscosityPureFluid = Chempak.RENVEVIAGetChempakPropertyPT(6, InputPressureDouble, InputTemperatureDouble, 0, chempakIDENT, 1, False, 1)
+						ViscosityPureFluid = Chempak.AFTGetChempakPropertyPT(6, InputPressureDouble, InputTemperatureDouble, 0, chempakIDENT, 1, False, 1)
 					End If
 					ViscosityPureFluid = ViscosityPureFluid * Convert_From_lbm_p_sec_ft("Pa-sec")
 				Case 6, 7
@@ -98,11 +98,11 @@ Partial Friend Class Fluid
 				Case 2, 3
 					InputPressureDouble = InputPressure
 					InputTemperatureDouble = InputTemperature
-					DensityPureFluid = Chempak.RENVEVIAGetChempakPropertyPT(2, InputPressureDouble, InputTemperatureDouble, 0, chempakIDENT, 0, False, 1)
+					DensityPureFluid = Chempak.AFTGetChempakPropertyPT(2, InputPressureDouble, InputTemperatureDouble, 0, chempakIDENT, 0, False, 1)
 					DensityPureFluid = DensityPureFluid / 0.06242796548856326
-					ViscosityPureFluid = Chempak.RENVEVIAGetChempakPropertyPT(6, InputPressureDouble, InputTemperatureDouble, 0, chempakIDENT, 0, False, 1)
+					ViscosityPureFluid = Chempak.AFTGetChempakPropertyPT(6, InputPressureDouble, InputTemperatureDouble, 0, chempakIDENT, 0, False, 1)
 					If ViscosityPureFluid = 0 Then
-						ViscosityPureFluid = Chempak.RENVEVIAGetChempakPropertyPT(6, InputPressureDouble, InputTemperatureDouble, 0, chempakIDENT, 1, False, 1)
+						ViscosityPureFluid = Chempak.AFTGetChempakPropertyPT(6, InputPressureDouble, InputTemperatureDouble, 0, chempakIDENT, 1, False, 1)
 					End If
 					ViscosityPureFluid = ViscosityPureFluid * Convert_From_lbm_p_sec_ft("Pa-sec")
 				Case 6, 7

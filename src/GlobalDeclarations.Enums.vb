@@ -3895,11 +3895,12 @@ Partial Module GlobalDeclarations
         X_PsuedoHomogenous = 87
     End Enum
 
+    ' The same numbers as ParticlePropertyEnum, which Solid's properties select on
     Friend Enum SolidPropEnum
-        SolidBulkMod = 0
-        SolidConductivity = 1
+        SolidBulkMod = 1
         SolidDensity = 2
         SpecificHeat = 3
+        SolidConductivity = 4
     End Enum
 
     Friend Enum SolidPropertyEnums
@@ -3921,6 +3922,7 @@ Partial Module GlobalDeclarations
 
     Friend Enum solidsPropertyEnum
         EmptyProp = 0
+        [New] = 0 ' a new solid: every property is loaded
         solidsPropertyBulkModulus = 1
         solidsPropertyD100 = 2
         solidsPropertyD50 = 3

@@ -148,17 +148,17 @@ Partial Friend Class Tank
                 Case TT_CLOSED
                     If TransientModel = 1 Then 'Levels is being used
                         If mvarTransientData(NONTIMED).NumDataPoints > 0 Then
-                            Call mvarTransientData(NONTIMED).set_YUnits(TRANS_DEP_VAR, LiquidElevationUnits)
+                            mvarTransientData(NONTIMED).YUnits(TRANS_DEP_VAR) = LiquidElevationUnits
                         End If
                         If mvarTransientData(TIMED).NumDataPoints > 0 Then
-                            Call mvarTransientData(TIMED).set_YUnits(TRANS_DEP_VAR, LiquidElevationUnits)
+                            mvarTransientData(TIMED).YUnits(TRANS_DEP_VAR) = LiquidElevationUnits
                         End If
                     ElseIf TransientModel = 2 Then 'pressures being used
                         If mvarTransientData(NONTIMED).NumDataPoints > 0 Then
-                            Call mvarTransientData(NONTIMED).set_YUnits(TRANS_DEP_VAR, SurfacePressureUnits)
+                            mvarTransientData(NONTIMED).YUnits(TRANS_DEP_VAR) = SurfacePressureUnits
                         End If
                         If mvarTransientData(TIMED).NumDataPoints > 0 Then
-                            Call mvarTransientData(TIMED).set_YUnits(TRANS_DEP_VAR, SurfacePressureUnits)
+                            mvarTransientData(TIMED).YUnits(TRANS_DEP_VAR) = SurfacePressureUnits
                         End If
                     ElseIf TransientModel = 3 Then   'table lookup
                         Call WriteLog()
@@ -167,20 +167,20 @@ Partial Friend Class Tank
                 Case 1
 
                     If mvarTransientData(NONTIMED).NumDataPoints > 0 Then
-                        Call mvarTransientData(NONTIMED).set_YUnits(TRANS_DEP_VAR, SurfacePressureUnits)
+                        mvarTransientData(NONTIMED).YUnits(TRANS_DEP_VAR) = SurfacePressureUnits
                     End If
                     If mvarTransientData(TIMED).NumDataPoints > 0 Then
-                        Call mvarTransientData(TIMED).set_YUnits(TRANS_DEP_VAR, SurfacePressureUnits)
+                        mvarTransientData(TIMED).YUnits(TRANS_DEP_VAR) = SurfacePressureUnits
                     End If
                 Case 2
                     If FiniteTankThermodynamics = FiniteTankThermodynamicType.KnownHeatAndVolume Then
 
                     Else
                         If mvarTransientData(NONTIMED).NumDataPoints > 0 Then
-                            Call mvarTransientData(NONTIMED).set_YUnits(TRANS_DEP_VAR, PressureMaxUnits)
+                            mvarTransientData(NONTIMED).YUnits(TRANS_DEP_VAR) = PressureMaxUnits
                         End If
                         If mvarTransientData(TIMED).NumDataPoints > 0 Then
-                            Call mvarTransientData(TIMED).set_YUnits(TRANS_DEP_VAR, PressureMaxUnits)
+                            mvarTransientData(TIMED).YUnits(TRANS_DEP_VAR) = PressureMaxUnits
                         End If
                     End If
             End Select
@@ -422,7 +422,7 @@ Partial Friend Class Tank
                 Call .ResetNumYGroups(NumYGroups)
                 .XUnits = ComponentData.ParameterData.PreferredUnits(24)
                 For iGroup As Integer = 1 To NumYGroups
-                    Call .set_YUnits(iGroup, "None")
+                    .YUnits(iGroup) = "None"
                 Next
             End With
         End If
@@ -451,7 +451,7 @@ Partial Friend Class Tank
                 Call .ClearAllXYData()
                 Call .ResetNumYGroups(1)
                 .XUnits = "feet"
-                Call .set_YUnits(1, "None")
+                .YUnits(1) = "None"
             End With
         End If
     End Sub
@@ -505,7 +505,7 @@ Partial Friend Class Tank
         With mvarTankVolumeData
             Call .ResetNumYGroups(1)
             .XUnits = "feet"
-            Call .set_YUnits(1, "None")
+            .YUnits(1) = "None"
         End With
         TankType = TT_CLOSED
         KnownParametersInitially = FKP_ELEVATION
@@ -542,7 +542,7 @@ Partial Friend Class Tank
             With mvarTransientData(IPoint)
                 Call .ResetNumYGroups(1)
                 .XUnits = ComponentData.ParameterData.PreferredUnits(24)
-                Call .set_YUnits(1, "None")
+                .YUnits(1) = "None"
             End With
             'initialize event list information
             mvarEventParameter(IPoint) = -1
