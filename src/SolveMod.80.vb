@@ -320,6 +320,8 @@ Partial Module SolveMod
         runsolverArchive
         runsolverGraph
         RunSolverTransient
+        runsolverNormal = runsolverNewRun
+        runsolver_Iterate = runsolverNewRun
     End Enum
 
 
