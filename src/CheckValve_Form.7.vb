@@ -176,7 +176,7 @@ Partial Friend Class CheckValve_Form
 				' Only visible units are listed. Each entry is named with a "/deg" suffix, so
 				' lookups must add it.
 				For i = 1 To UnitFamily(33).NumUnits
-					If .UnitType(i).Status = modUnitType.custom_Unit_status_enum.Visible Then
+					If .UnitType(i).Status = UnitStatusEnum.UnitEnabled Then
 						longname = GetCustomDisplayUnit(33, .UnitType(i).Name)
 						CMB_SpringConstantUnits.AFTListAdd(longname, .UnitType(i).Name & "/deg", i)
 					End If

@@ -67,6 +67,7 @@ Partial Module GlobalDeclarations
     Friend Enum aftVRShowEnum
         Data_Block = 0
         Number = 1
+        Name = 2
     End Enum
 
     Friend Enum AirValveEnum
@@ -634,6 +635,9 @@ Partial Module GlobalDeclarations
         curvefittypeSpecialValve = 3
         curvefittypeVariableK = 4
         curvefittypeXYInterpolation = 5
+        curvefittypeSpline = 6
+        curvefittypeNeural = 7
+        curvefittypeLogData = 8
     End Enum
 
     Friend Enum CurveFitTypes
@@ -1285,11 +1289,21 @@ Partial Module GlobalDeclarations
         Volumetric = 23
         VOLUMETRIC_MODE = 24
         VolumetricFlowRate = 25
+        TYPE_CORRECTED_FLOW = flowcorrected
+        TYPE_NONDIMENSIONAL_FLOW = flownondimensional
+        TYPE_REYNOLDS = Reynolds
+        flowtypeCurveFit = 26
     End Enum
 
     Friend Enum fltPropertyDatabaseEnum
         fltUnknownDatabase = 0
         fltUserDefinedDatabase = 1
+        fltChempakDatabase = 2
+        fltOldCHEMPAKDatabase = 3
+        fltSteamDatabase = 4
+        fltBayerLiquor = 5
+        fltREFPROPDatabase = 6
+        fltREFPROPMixtureDatabase = 7
     End Enum
 
     Friend Enum FluidGroupTypeEnum
@@ -1297,7 +1311,9 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum FluidIndVarEnum
-        fluidIndVarQuality = 0
+        fluidIndVarQuality = 2
+        fluidIndVarTemperature = 0
+        fluidIndVarStrain = 1
     End Enum
 
     Friend Enum fluidLibraryTypeEnum
@@ -1343,6 +1359,10 @@ Partial Module GlobalDeclarations
         fpThermalConductivity = 17
         fpVaporPressure = 18
         fpYieldPoint = 19
+        fluidDensity = fluidPropertyDensity
+        fluidproperty_DensityTable = fluidPropertyDensityTable
+        fluidproperty_EnthalpyTable = 20
+        fluidHeatOfVaporization = 21
     End Enum
 
     Friend Enum FluidSourceType
@@ -1354,13 +1374,19 @@ Partial Module GlobalDeclarations
         ftypeLiquidWater = 1
         MIXTURE = 2
         SLURRY = 3
-        stmcalcTypeBayer = 4
-        stmcalcTypeStandard = 5
+        stmcalcTypeBayer = 5
+        stmcalcTypeStandard = 0
         UserMix = 6
         SingleLiquid = 7
         RefProp = 8
         CoolProp = 9
         IF97 = 10
+        stmcalcTypeLookupTable = 1
+        stmcalcTypePropsGenerator = 2
+        stmcalcTypeWWShell = 3
+        stmcalcTypeSteam = 4
+        stmcalcTypeRefPropNBS = 6
+        stmcalcTypeRefPropNist = 7
     End Enum
 
     ' Fluid source as the fluid windows number it: 0 none, 1 standard liquid, 2 and 3 Chempak pure and mixture, 4 steam, 5 Bayer liquor, 6 and 7 REFPROP pure and mixture; the other kinds from 200 on
@@ -1678,6 +1704,7 @@ Partial Module GlobalDeclarations
         gridDataTypePowerUnits = 3
         gridDataTypePressureParameter = 4
         gridDataTypePressureUnits = 5
+        GridDataTypeLossConstants = 10
     End Enum
 
     Friend Enum grouptypeEnum
@@ -1763,10 +1790,15 @@ Partial Module GlobalDeclarations
 
     Friend Enum IndependentPropertyVariableEnum
         IndepVarTemperature = 0
+        IndepVarPressure = 1
+        IndepVarSpecificVolume = 2
+        IndepVarVapPressure = 3
     End Enum
 
     Friend Enum independentVariableEnum
         ivTemperature = 0
+        ivAltitude = 1
+        ivAbsoluteHeadLoss = 2
     End Enum
 
     Friend Enum indvartype
@@ -2276,6 +2308,7 @@ Partial Module GlobalDeclarations
         JctBodyForceDP = 115
         JctFlowBoundaryCondition = 3
         JctPressureBoundaryCondition = 4
+        STANDARD = 0
     End Enum
 
     Friend Enum JunctionTypes
@@ -2285,6 +2318,7 @@ Partial Module GlobalDeclarations
         Screen = 3
         CheckValve = 4
         ReliefValve = 5
+        Valve2 = 6
     End Enum
 
     Friend Enum LangEnum
@@ -3174,6 +3208,9 @@ Partial Module GlobalDeclarations
         TYPE_SHEARSTRESS_TAU = 26
         PressureInputElev = 27
         PressureInputP = 28
+        pressuretypeCurveFit = 23
+        pressuretypeExpressionEvaluator = 24
+        pressuretypeAdvanceCompressor = 25
     End Enum
 
     ' Primary window numbers as ChangeMenus takes them
@@ -3255,6 +3292,10 @@ Partial Module GlobalDeclarations
         pumpCentrifugal = 8
         pumpVariableSpeed = 9
         Turbine = 10
+        Standard = 0
+        VariableLevel = 1
+        FixedSpeed = 2
+        VariableSpeed = 4
     End Enum
 
     Friend Enum PumpCategoryType
@@ -3617,6 +3658,7 @@ Partial Module GlobalDeclarations
         ptVSD_DynamicHead_SysCurve_Pump = 58
         ptControlDischarge_Pressure_Drop = 59
         ptControlDischargeFlow = 60
+        jctTypePump = 0
     End Enum
 
     Friend Enum PumpTypEnum
@@ -3826,6 +3868,8 @@ Partial Module GlobalDeclarations
         slurrymodeSettling = 1
         slurrymodeJalbelia = 2
         slurrymodeAlcoa = 3
+        ModeHeterogeneous = slurrymodeSettling
+        ModeHomogeneous = slurrymodeJalbelia
     End Enum
 
     Friend Enum slurrymodulesAccessEnum
@@ -3948,6 +3992,9 @@ Partial Module GlobalDeclarations
         solidsourceNone = 0
         solidsourceDatabase = 1
         solidsourceUser = 2
+        solidsourceNoSolids = 0
+        solidsourceUserDefinedMass = 1
+        solidsourceCalculateMass = 2
     End Enum
 
     Friend Enum solidsPropertyEnum
@@ -4598,7 +4645,7 @@ Partial Module GlobalDeclarations
         UnitsLength = 5
         unitsTemper = 6
         unitsTypeTIME_s = 7
-        UnitUsed = 8
+        UnitUsed = 0
     End Enum
 
     Friend Enum UsageType
@@ -4640,6 +4687,10 @@ Partial Module GlobalDeclarations
         valvePRCV = 8
         valveFCV = 9
         valvePDCV = 10
+        ValveSimplePair = 0
+        ValveInflowOnly = 1
+        ValveOutflowOnly = 2
+        ValveIntermediateOrifice = 3
     End Enum
 
     Friend Enum VariabalePropertyTypeEnum
@@ -4683,10 +4734,6 @@ Partial Module GlobalDeclarations
         VaryThickness_All = 1
     End Enum
 
-    Friend Enum ViewType
-        Line = 0
-    End Enum
-
     Friend Enum ViscConstTypeEnum
         ViscConstBingham = 0
         ViscConstBlackHawkStock = 1
@@ -4712,6 +4759,8 @@ Partial Module GlobalDeclarations
         viscThomasChienKlinzingVanden = 10
         viscWASPMethod = 11
         viscWilsonAddieClift = 12
+        viscDuffy = 13
+        viscBH = 14
     End Enum
 
     Friend Enum ViscosityCorrectionType
