@@ -213,7 +213,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                             For i = 1 To .ProjectFluid(fluidIndex).CPNumFluidsInMixture
                                 ' Fractions are stored as 0 to 1 and shown as percentages, so 0.25
                                 ' displays as "(25%)".
-                                IR = .ProjectFluid(fluidIndex)(i).Fluidname & " (" & CommonStrings.ToSTR(100 * .ProjectFluid(fluidIndex)(i).MixtureFraction) & "%)"
+                                IR = .ProjectFluid(fluidIndex).CPMixture(i).Fluidname & " (" & CommonStrings.ToSTR(100 * .ProjectFluid(fluidIndex).CPMixture(i).MixtureFraction) & "%)"
 
                                 'Create a unique Node key that can be parsed to rebuild mix later. 
                                 nodeKey = Fluid_Mod.MixKey(CInt(eSystemPropFluidKeys.eMixtureComponent), .ProjectFluid(fluidIndex).CPMixtureNumber)
@@ -222,19 +222,19 @@ Partial Friend Class AS_Fluid_LiquidUC
                                 ' The component key is the mixture component prefix plus the
                                 ' mixture number plus the component IR, so the mix can be parsed
                                 ' back from the keys.
-                                nodeKey &= CStr(.ProjectFluid(fluidIndex)(i).Fluid_IR)
+                                nodeKey &= CStr(.ProjectFluid(fluidIndex).CPMixture(i).Fluid_IR)
 
                                 ' The parent is found through the mixture node's Tag, so this must
                                 ' run before anything replaces that Tag.
                                 Dim LiquidButton As TreeNode = CommonControls.AddNodeToTreeView(TVW_ProjectFluids, CType(newButton.Tag, String), nodeKey, IR)
-                                Me.AddNewAlias(.ProjectFluid(fluidIndex)(i).Fluidname)
+                                Me.AddNewAlias(.ProjectFluid(fluidIndex).CPMixture(i).Fluidname)
 
-                                Me.SetAliasName(.ProjectFluid(fluidIndex)(i).Fluidname, .ProjectFluid(fluidIndex)(i).FluidNameAlias)
+                                Me.SetAliasName(.ProjectFluid(fluidIndex).CPMixture(i).Fluidname, .ProjectFluid(fluidIndex).CPMixture(i).FluidNameAlias)
 
                                 ' The component node's Tag is replaced with its numeric fraction.
                                 ' Only root-node Tags hold key strings, which is why name checks
                                 ' cast Tag to String only on root nodes.
-                                LiquidButton.Tag = .ProjectFluid(fluidIndex)(i).MixtureFraction
+                                LiquidButton.Tag = .ProjectFluid(fluidIndex).CPMixture(i).MixtureFraction
                             Next i
 
                             newButton.Expand()
@@ -319,20 +319,20 @@ Partial Friend Class AS_Fluid_LiquidUC
                                                                                                   My.Resources.FluidUI_Text_Fluid_Mixture_Descriptor)
 
                             For i = 1 To .ProjectFluid(FluidIndex).CPNumFluidsInMixture
-                                IR = .ProjectFluid(FluidIndex)(i).Fluidname & " (" & CommonStrings.ToSTR(100 * .ProjectFluid(FluidIndex)(i).MixtureFraction) & "%)"
+                                IR = .ProjectFluid(FluidIndex).CPMixture(i).Fluidname & " (" & CommonStrings.ToSTR(100 * .ProjectFluid(FluidIndex).CPMixture(i).MixtureFraction) & "%)"
 
                                 'Create a unique Node key that can be parsed to rebuild mix later. 
                                 NodeKey = Fluid_Mod.MixKey(2, .ProjectFluid(FluidIndex).CPMixtureNumber)
-                                NodeKey &= CStr(.ProjectFluid(FluidIndex)(i).Fluid_IR)
+                                NodeKey &= CStr(.ProjectFluid(FluidIndex).CPMixture(i).Fluid_IR)
 
                                 Dim LiquidButton As TreeNode = CommonControls.AddNodeToTreeView(TVW_ProjectFluids, _
                                                                                                 CType(Activebutton.Tag, String), _
                                                                                                 NodeKey, IR)
 
-                                Me.AddNewAlias(.ProjectFluid(FluidIndex)(i).Fluidname)
-                                Me.SetAliasName(.ProjectFluid(FluidIndex)(i).Fluidname, .ProjectFluid(FluidIndex)(i).FluidNameAlias)
+                                Me.AddNewAlias(.ProjectFluid(FluidIndex).CPMixture(i).Fluidname)
+                                Me.SetAliasName(.ProjectFluid(FluidIndex).CPMixture(i).Fluidname, .ProjectFluid(FluidIndex).CPMixture(i).FluidNameAlias)
 
-                                LiquidButton.Tag = .ProjectFluid(FluidIndex)(i).MixtureFraction
+                                LiquidButton.Tag = .ProjectFluid(FluidIndex).CPMixture(i).MixtureFraction
                             Next i
                             Activebutton.Expand()
                     End Select
