@@ -28,6 +28,7 @@ Namespace DevExpress.XtraCharts
         Public Property Kind As MarkerKind = MarkerKind.Square
         Public Property Size As Integer = 6
         Public Property Color As Color = Color.Empty
+        Public Property BorderColor As Color = Color.Empty
         Public Property FillStyle As Object
     End Class
 
@@ -193,6 +194,14 @@ Namespace DevExpress.XtraCharts
         Public Property TextColor As Color = Color.Black
         Public Property Visibility As DefaultBoolean = DefaultBoolean.Default
         Public Property Alignment As StringAlignment = StringAlignment.Center
+        Public Property Visible As Boolean
+            Get
+                Return Visibility <> DefaultBoolean.False
+            End Get
+            Set(v As Boolean)
+                Visibility = If(v, DefaultBoolean.True, DefaultBoolean.False)
+            End Set
+        End Property
     End Class
     Public Class ChartTitle
         Inherits Title
@@ -283,6 +292,14 @@ Namespace DevExpress.XtraCharts
         Public Property Name As String = ""
         Public Property Visibility As DefaultBoolean = DefaultBoolean.Default
         Public Property Font As Font = New Font("Tahoma", 8)
+        Public Property Visible As Boolean
+            Get
+                Return Visibility <> DefaultBoolean.False
+            End Get
+            Set(v As Boolean)
+                Visibility = If(v, DefaultBoolean.True, DefaultBoolean.False)
+            End Set
+        End Property
     End Class
 
     Public Class AxisCoordinate
@@ -371,6 +388,14 @@ Namespace DevExpress.XtraCharts
         Public ReadOnly Property Legend As New Legend
         Public ReadOnly Property AnnotationRepository As New List(Of Annotation)
         Public Property AutoLayout As Boolean = True
+        Public Property CrosshairEnabled As DefaultBoolean = DefaultBoolean.Default
+        ' Writes the chart as drawn on screen to the stream in the given format.
+        Public Sub ExportToImage(stream As IO.Stream, format As Imaging.ImageFormat)
+            Using bmp As New Bitmap(Math.Max(1, Width), Math.Max(1, Height))
+                DrawToBitmap(bmp, New Rectangle(0, 0, bmp.Width, bmp.Height))
+                bmp.Save(stream, format)
+            End Using
+        End Sub
         Public Property BorderStyle As BorderStyle
         Public Property SeriesSerializable As Series()
             Get
