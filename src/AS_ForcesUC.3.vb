@@ -228,7 +228,7 @@ Partial Public Class AS_ForcesUC
 		Dim delimiter As String = "|"
 		Dim Indices(1) As Integer
 
-		SortedObjects(ComponentData.objtypesEnum.objtypePipe, CommonSort.sortsetEnum.sortsetAll, MaxPipeIndex, Indices)
+		SortedObjects(ComponentData.objtypesEnum.objtypePipe, sortsetEnum.sortsetAll, MaxPipeIndex, Indices)
 
 		' In this mode the delimiter goes only between entries, so there is no leading or trailing
 		' "|".

@@ -97,7 +97,7 @@ Partial Public Class AS_OutputJunctionsUC
         ' must hold at least MaxJctIndex + 1 entries.
         Dim jctarrayindex(1) As Integer
         Dim Found As Boolean
-        SortedObjects(ComponentData.objtypesEnum.objtypeJct, CommonSort.sortsetEnum.sortsetAll, MaxJctIndex, jctarrayindex, 0)
+        SortedObjects(ComponentData.objtypesEnum.objtypeJct, sortsetEnum.sortsetAll, MaxJctIndex, jctarrayindex, 0)
 
         'do the listbox thingy
         'brings back jcts by junction name in sorted order

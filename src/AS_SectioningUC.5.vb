@@ -55,7 +55,7 @@ Partial Friend Class AS_SectioningUC
 
             'Populate the grid
             'Sort the pipes
-            CommonSort.SortedObjects(objtypesEnum.objtypePipe, CommonSort.sortsetEnum.sortsetAll, MaxPipeIndex, PipeSortIndex, 0)
+            CommonSort.SortedObjects(objtypesEnum.objtypePipe, sortsetEnum.sortsetAll, MaxPipeIndex, PipeSortIndex, 0)
 
 
             For p = 1 To MaxPipeIndex

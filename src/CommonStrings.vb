@@ -57,6 +57,7 @@ Partial Friend Module CommonStrings
         Return "[" & If(Text, "").Trim & "]"
     End Function
 
+    <Extension()>
     Friend Function ToUpperAFT(ByVal Text As String) As String
         Return If(Text, "").ToUpperInvariant
     End Function
@@ -65,6 +66,7 @@ Partial Friend Module CommonStrings
         Return If(Text, "").ToUpperInvariant
     End Function
 
+    <Extension()>
     Friend Function ToLowerAFT(ByVal Text As String) As String
         Return If(Text, "").ToLowerInvariant
     End Function

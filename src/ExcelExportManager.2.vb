@@ -471,7 +471,7 @@ BatchModePastMsgBox:
                                     Dim iPos As Integer
                                     Dim vSPOrder As Integer()
 
-                                    CommonSort.SortedObjects(objtypesEnum.objtypePipe, CommonSort.sortsetEnum.sortsetTagRegistry, iPos, vSPOrder, 0)
+                                    CommonSort.SortedObjects(objtypesEnum.objtypePipe, sortsetEnum.sortsetTagRegistry, iPos, vSPOrder, 0)
 
                                     For Each elem As Integer In vSPOrder
                                         If elem <> 0 Then
@@ -489,7 +489,7 @@ BatchModePastMsgBox:
                                     Dim iPos As Integer
                                     Dim vSPOrder As Integer()
 
-                                    CommonSort.SortedObjects(objtypesEnum.objtypeJct, CommonSort.sortsetEnum.sortsetTagRegistry, iPos, vSPOrder, 0)
+                                    CommonSort.SortedObjects(objtypesEnum.objtypeJct, sortsetEnum.sortsetTagRegistry, iPos, vSPOrder, 0)
 
                                     For Each elem As Integer In vSPOrder
 

@@ -4066,6 +4066,7 @@ Partial Module GlobalDeclarations
     Friend Enum sortsetEnum
         sortsetAll = 0
         sortsetUser = 1
+        sortsetTagRegistry = 2
     End Enum
 
     ' Special condition of a junction; SPECIAL_CLOSED and above are set

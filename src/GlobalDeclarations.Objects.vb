@@ -24,7 +24,7 @@ Partial Module GlobalDeclarations
     Friend MessageManager As New MessageMgr
     Friend UndoRedoManager As New UndoRedoMgr
     Friend ExcelExportMgr As New ExcelExportManager
-    Friend AutoSaveObj As New BackupObjMgr
+    Friend AutoSaveObj As New AutoSave
 #End Region
 
 #Region "Windows"

@@ -394,7 +394,7 @@ Partial Module ModelData_Mod
 
     If TypeOf FORMInput.ActiveControlLast Is AftGrid Then
       With CType(FORMInput.ActiveControlLast, AftGrid)
-        Cursor.Current = Cursors.WaitCursor
+        System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
         'Copy the selected area into the clipboard
         '-----------------------------------------
@@ -428,13 +428,13 @@ Partial Module ModelData_Mod
             End If
           Next i
         End With
-        Cursor.Current = Cursors.Default
+        System.Windows.Forms.Cursor.Current = Cursors.Default
       End With
     ElseIf TypeOf FORMInput.ActiveControlLast Is ListBox Then
       'For listboxes
       '--------------
       With CType(FORMInput.ActiveControlLast, ListBox)
-        Cursor.Current = Cursors.WaitCursor
+        System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         For i = 0 To .Items.Count - 1
           If .SelectedIndices.Contains(i) Then text.Append(.Items(i).ToString & vbCrLf)
         Next
