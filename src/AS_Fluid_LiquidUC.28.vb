@@ -23,6 +23,7 @@ Partial Friend Class AS_Fluid_LiquidUC
 	Private Enum formusageEnum
 		formusageSystemProperties = 1
 		formusagePipeProperties = 2
+		FormUsagePipe_Hyd = 2
 		formusageGroupProperties = 3
 	End Enum
 	

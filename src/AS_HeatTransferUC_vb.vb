@@ -14,6 +14,10 @@ Partial Friend Class AS_HeatTransferUC
         formmodeNormal = 0
         formmodeSimpleSlurry = 1
         formmodeAdvancedSlurry = 2
+        ' Fluid types as LayoutControls lays the window out for them
+        formmodeFluid = 1
+        formmodeASMESteam = 4
+        formmodeBayerLiquor = 5
     End Enum
 	Private Sub BTN_UserDefault_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_UserDefault.Click
         ' Only the executable build traps errors here; otherwise a failure propagates to the

@@ -479,7 +479,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 
         If FormDisplayMode = formmodeEnum.formmodeNormal Then
             ResetSolidsObjInfo()
-        ElseIf FormDisplayMode = AS_SSLSolidsSlurryDefUC.formmodeEnum.formmodeAdvancedSlurry Then
+        ElseIf FormDisplayMode = formmodeEnum.formmodeAdvancedSlurry Then
             ' TransferSolidsInfo must run before the getters below so that the slurry values read
             ' reflect the solids data just copied in.
             TransferSolidsInfo(SystemData.PAmbientPSIA, Temperature)

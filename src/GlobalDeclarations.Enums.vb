@@ -3853,11 +3853,6 @@ Partial Module GlobalDeclarations
         NotSet = 0
     End Enum
 
-    Friend Enum SlurryFormUsageEnum
-        SlurryDef = 0
-        Solids = 1
-    End Enum
-
     Friend Enum SlurryImpellerLinkType
         SeeConfig = 0
     End Enum

@@ -391,6 +391,8 @@ Partial Module Workspace_Layers_Module
         Standard
         ColorResultsAnimations
         ScenarioComparison
+        GeneralModelData = Standard
+        All = -1
     End Enum
 
     #End Region
