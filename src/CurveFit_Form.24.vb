@@ -94,7 +94,7 @@ Partial Friend Class CurveFit_Form
             DimNum = 1
             ColDataType(DimNum) = colDataTypeEnum.colDataTypeTemperature
             ColEditType(DimNum) = colEditTypeEnum.colEditYes
-            ColUnitFamily(DimNum) = UnitFamily.uftemp
+            ColUnitFamily(DimNum) = UnitFamilyEnum.uftemp
             ColDependantType(DimNum) = colDependantTypeEnum.colIndependantX
             ' A ColYRawDataIndex of 0 marks the X column, values above 0 pick a Y group in the raw
             ' data set, and -1 means no raw data.
@@ -103,7 +103,7 @@ Partial Friend Class CurveFit_Form
             DimNum = 2
             ColDataType(DimNum) = colDataTypeEnum.colDataTypeThermalConductivity
             ColEditType(DimNum) = colEditTypeEnum.colEditOptional
-            ColUnitFamily(DimNum) = UnitFamily.ufthermCond
+            ColUnitFamily(DimNum) = UnitFamilyEnum.ufthermCond
             ColDependantType(DimNum) = colDependantTypeEnum.colDependantY
             ColYRawDataIndex(DimNum) = 1
             ' ColPropertyObjIndex picks the material property slot: 1 for thermal conductivity and
@@ -112,7 +112,7 @@ Partial Friend Class CurveFit_Form
             DimNum = 3
             ColDataType(DimNum) = colDataTypeEnum.colDataTypeBulkModulus
             ColEditType(DimNum) = colEditTypeEnum.colEditYes
-            ColUnitFamily(DimNum) = UnitFamily.ufbulkModulus
+            ColUnitFamily(DimNum) = UnitFamilyEnum.ufbulkModulus
             ColDependantType(DimNum) = colDependantTypeEnum.colDependantY
             ColYRawDataIndex(DimNum) = 2
             ColPropertyObjIndex(DimNum) = 3

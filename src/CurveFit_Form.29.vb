@@ -100,6 +100,13 @@ Partial Friend Class CurveFit_Form
         colDataTypeKvVariable
         colDataTypeVelocity
         colDataTypeAcceleration
+        colDataTypeEnthalpyCurveFit
+        colDataTypeEnthropyCurveFit
+        'The pump curve's columns
+        colDataTypeHead = colDataTypeHeadPressure
+        colHead = colDataTypeHeadPressure
+        colPressure = colDataTypeNPSH
+        colEff = colDataTypeEffPower
     End Enum
     Friend Enum colDependantTypeEnum
         colNotCurveFit = 0
@@ -129,6 +136,9 @@ Partial Friend Class CurveFit_Form
         formusageNSLBinghamPlastic = 11
         formusageCheckValveDecelData = 12
         formusageNSLHerschelBulkley = 13
+        formusageSpecialFC = 14
+        formusageNSLVaporPressure = 15
+        formusageNSLRecondenserPressure = 16
     End Enum
 
     Private Enum pumpconfigtype

@@ -65,6 +65,9 @@ Partial Friend Module Units_Mod
         FracType = 22
         Inertia = 32
         ResistanceCoeffUnits = 43
+        uftemp = 7
+        ufthermCond = 15
+        ufbulkModulus = 12
     End Enum
 
     Friend Enum UnitFamilyIndexes

@@ -13,6 +13,8 @@ Partial Friend Module Units_Mod
         unitsystemEnglish = 1
         unitsystemSI = 2
         UnitsMixedSIWater = 3
+        UnitsUKEngineering = 1
+        UnitsSI = 2
     End Enum
 
     Friend Enum unitcommonlevelEnum
