@@ -11,6 +11,12 @@ Partial Module SolveMod
         endPt = 2
     End Enum
 
+    ''' <summary>The two pipes of a two-pipe junction, as PipeIndex(1 To 2) holds them.</summary>
+    Friend Enum DIR
+        upStream = 1
+        downStream = 2
+    End Enum
+
     ''' <summary>Flow taken as positive into the junction; any value but the surge window's
     ''' (PrimaryWindowEnum.SurgeWindow) reads the ordinary output.</summary>
     Friend Enum posdirEnum
