@@ -279,9 +279,9 @@ Partial Class AS_ViscosityModelUC
                                 OPT_Database_ASMESteam_CheckedChanged(OPT_Database_ASMESteam, New EventArgs())
                             End If
                             Select Case ComponentData.SystemData.ChempakPhase
-                                Case PhaseEnum.Liquid
+                                Case FluidPhaseType.fltLiquidType
                                     OPT_Phase_Liquid.Checked = True
-                                Case PhaseEnum.Gas
+                                Case FluidPhaseType.fltGasType
                                     OPT_Phase_Gas.Checked = True
                             End Select
                             Call AddNewAlias(.FluidName)

@@ -92,7 +92,7 @@ Partial Class AS_ViscosityModelUC
             ' raises an error that On Error Resume Next passes over, so the old name stays while
             ' the mixtures are still cleared.
             .FluidName = TVW_ProjectFluids.Nodes.Item(0).Text
-            .FluidNameAlias = Fluid_Mod.GetAliasName(.FluidName)
+            .FluidNameAlias = GetAliasName(.FluidName)
 
             ' Set mixture composition to empty (pass empty collection object)
             .ClearAllMixtures()

@@ -47,4 +47,12 @@ Partial Friend Class Fluid
         mixtureChild = CPFLUID_MIX_CHILD
     End Enum
 
+    ''' <summary>Whether a physical property (0 density ... 9) is in use for this fluid, as
+    ''' PhysicalPropertyIsUsed.</summary>
+    Friend ReadOnly Property PhysicalPropertyEnabled(ByVal propertyIndex As Integer) As Boolean
+        Get
+            Return PhysicalPropertyIsUsed(propertyIndex)
+        End Get
+    End Property
+
 End Class

@@ -1485,6 +1485,7 @@ Friend Module Fluid_Mod
         FeiXiangjunCoal = 0
         FeiXiangjunMineral = 1
         Thomas = 2
+        WaspViscUser = 3 ' a constant apparent viscosity the user gives
 
     End Enum
 

@@ -296,6 +296,9 @@ Partial Module Graphics
         RelChange
         MaxValues
         MinValues
+        ActualWH = AbsValue
+        MaxWH = MaxValues
+        MinWH = MinValues
     End Enum
 
     Friend Enum PipeAnimationTypeEnum
@@ -303,6 +306,7 @@ Partial Module Graphics
         Relative
         Maximum
         Minimum
+        AutoScale
     End Enum
 
     Friend Structure PipeProfileParameterInfo

@@ -309,9 +309,9 @@ Namespace My.Resources
                 Return CType(ResourceManager.GetObject("COSTDB_JunctionType", resourceCulture), System.Drawing.Bitmap)
             End Get
         End Property
-        Friend ReadOnly Property COSTDB_Pipe() As System.Drawing.Bitmap
+        Friend ReadOnly Property COSTDB_Pipe() As System.Drawing.Icon
             Get
-                Return CType(ResourceManager.GetObject("COSTDB_Pipe", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("COSTDB_Pipe", resourceCulture), System.Drawing.Icon)
             End Get
         End Property
         Friend ReadOnly Property CurveGraph_16x16_blue() As System.Drawing.Bitmap
