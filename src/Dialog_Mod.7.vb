@@ -111,7 +111,7 @@ Partial Module Dialog_Mod
         FORMWorkspace.SaveLastWorkspaceView(False)
 
         'load undefined objects listboxes
-        FORMWorkspace.UndefinedObjectsForm1.LoadListBoxes()
+        FORMWorkspace.UndefinedObjectsForm1.FillList()
 
 
         ' A freshly opened model starts in the saved state, so the next open does not ask to save

@@ -269,7 +269,7 @@ Partial Friend Class GraphData_Form
         With NewInstruction
             'Add additional information to the instruction
             'Define X axis info
-            .XAxisUnits = cmb_XUnits_Forces.AFTListSelectedNameText
+            .XUnits = cmb_XUnits_Forces.AFTListSelectedNameText
 
             'Define Y axes info
             Dim YAxisUnits As String = cmb_YUnits_Forces.AFTListSelectedNameText

@@ -114,37 +114,37 @@ Partial Class Pipe_Cls
                 End If
 
                 Select Case mvarRoughnessType
-                    Case RoughnessType.Roughness
+                    Case Pipe_Mod.RoughnessType.Roughness
                         If UnitsExist(RoughnessUnits) Then
                             GetMDParameterValue = tmpStr & ToSTR(Roughness) & " " & GetCustomDisplayUnit(UnitFamilyIndexes.D_UNIT_FAMILY, RoughnessUnits)
                         Else
                             GetMDParameterValue = tmpStr & "Undefined"
                         End If
-                    Case RoughnessType.Absolute_Roughness
+                    Case Pipe_Mod.RoughnessType.Absolute_Roughness
                         If UnitsExist(RoughnessUnits) Then
                             GetMDParameterValue = tmpStr & ToSTR(Roughness) & " " & GetCustomDisplayUnit(UnitFamilyIndexes.ABSOLUTE_ROUGHNESS_UNIT_FAMILY, RoughnessUnits)
                         Else
                             GetMDParameterValue = tmpStr & "Undefined"
                         End If
-                    Case RoughnessType.Roughness_Eps_D
+                    Case Pipe_Mod.RoughnessType.Roughness_Eps_D
                         ' Eps/D is a ratio, so no unit check or unit lookup is done.
                         GetMDParameterValue = tmpStr & ToSTR(mvarRoughness) & " Eps/D"
-                    Case RoughnessType.Smooth_pipe
+                    Case Pipe_Mod.RoughnessType.Smooth_pipe
                         GetMDParameterValue = tmpStr & "Smooth"
-                    Case RoughnessType.Roughness_C_HW
+                    Case Pipe_Mod.RoughnessType.Roughness_C_HW
                         ' A value of 0 or less drops the number and keeps only the label. With
                         ' database X, 120 gives "X - 120 C Hazen-Williams" and 0 gives "X - C
                         ' Hazen-Williams".
                         If mvarRoughness > 0 Then tmpStr = tmpStr & ToSTR(mvarRoughness) & " "
                         GetMDParameterValue = tmpStr & "C Hazen-Williams"
-                    Case RoughnessType.FromExplicitFcNumber
+                    Case Pipe_Mod.RoughnessType.FromExplicitFcNumber
                         If mvarRoughness > 0 Then tmpStr = tmpStr & ToSTR(mvarRoughness) & " "
                         GetMDParameterValue = tmpStr & "Explicit f"
-                    Case RoughnessType.Roughness_Frictionless
+                    Case Pipe_Mod.RoughnessType.Roughness_Frictionless
                         GetMDParameterValue = tmpStr & "Frictionless"
-                    Case RoughnessType.RoughnessByMITCrudeOil
+                    Case Pipe_Mod.RoughnessType.RoughnessByMITCrudeOil
                         GetMDParameterValue = tmpStr & "MIT Crude Oil"
-                    Case RoughnessType.RoughnessByMillerTurbulent
+                    Case Pipe_Mod.RoughnessType.RoughnessByMillerTurbulent
                         GetMDParameterValue = tmpStr & "Miller Turbulent"
                     Case Else
                         GetMDParameterValue = tmpStr & "Undefined"

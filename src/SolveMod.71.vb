@@ -654,7 +654,7 @@ Partial Module SolveMod
 
         Dim i As Integer
 
-        For i = 1 To NumberOfComponentTypes(Component.CompPump)
+        For i = 1 To NumberOfComponentTypes(JunctionEnum.Pump)
             With JctPump(i).JPump
 
                 .InitializeSolverVariables(ForceUpdate)
