@@ -4104,6 +4104,7 @@ Partial Module GlobalDeclarations
         JctTransInteriorPipe = 12
         NodeEmptyPipeExists = 13
         specialConditionNone = 0
+        CONTROLVALVE_ALWAYS_OPEN = 2 ' a control valve's special condition 2: off with flow through, held open
     End Enum
 
     Friend Enum SpecialConditionEnums

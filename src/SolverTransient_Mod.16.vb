@@ -108,7 +108,7 @@ Partial Module SolverTransient_Mod
 						Kj = .JSurgeTank.Resistance(leftConnectCount, j)
 						Zj = -.JSurgeTank.PipeElevDeltaFt(leftConnectCount) * GlobalDeclarations.PipeObj(Math.Abs(Pipe)).HToP
 					Case JunctionCommon.Transient_Junction_Type.eBook_Tank
-						If .JTank.TankType = GlobalDeclarations.clsTank.TankTypeEnum.eSurgeTank Then
+						If .JTank.TankType = GlobalDeclarations.tankType.FiniteOpenReservoir Then
 							If Pipe > 0 Then
 								j = 2
 							Else
@@ -218,7 +218,7 @@ Partial Module SolverTransient_Mod
 						Zj = JctPressureSolution - .JSurgeTank.PipeElevDeltaFt(PStart) * GlobalDeclarations.PipeObj(Math.Abs(PipeIdx)).HToP
 						PjctInterior = PInterior - .JSurgeTank.PipeElevDeltaFt(PStart) * GlobalDeclarations.PipeObj(Math.Abs(PipeIdx)).HToP
 					Case JunctionCommon.Transient_Junction_Type.eBook_Tank
-						If .JTank.TankType = GlobalDeclarations.clsTank.TankTypeEnum.eSurgeTank Then
+						If .JTank.TankType = GlobalDeclarations.tankType.FiniteOpenReservoir Then
 							' A connection above the liquid level sees the surface pressure, not a
 							' liquid column.
 							If .JTank.PipeElevFt(PStart, -1, False) > .JTank.LiquidElevationFt(GlobalDeclarations.LiqLevelEnum.LiqLevelHydro) Then 
@@ -298,7 +298,7 @@ Partial Module SolverTransient_Mod
 							End If
 						End If
 					Case JunctionCommon.Transient_Junction_Type.eBook_Tank
-						If .JTank.TankType = GlobalDeclarations.clsTank.TankTypeEnum.eSurgeTank Then
+						If .JTank.TankType = GlobalDeclarations.tankType.FiniteOpenReservoir Then
 							If .JTank.ResistanceDataExists Then
 								 If PipeIdx > 0 Then
 									kp = GlobalDeclarations.PipeObj(Math.Abs(PipeIdx)).NSections

@@ -61,7 +61,7 @@ Partial Module SolverTransient_Mod
             GetCharacteristicConstants(PipeUpNum, PipeUpSect, PipeDnNum, PipeDnSect, aCoeff, bCoeff, cCoeff, dCoeff)
 
             With JctObj(J).JControlValve
-                If JctObj(J).SpecialCondition = Common_Mod.specialConditionEnum.CONTROLVALVE_ALWAYS_OPEN Then
+                If JctObj(J).SpecialCondition = specialConditionEnum.CONTROLVALVE_ALWAYS_OPEN Then
                     ControlCV = .FullyOpenCV
                 Else
                     Select Case .LossType
