@@ -749,6 +749,7 @@ Partial Module GlobalDeclarations
     Friend Enum datasourceEnum
         datasourceParent = 0
         datasourceScenario = 1
+        datasourceHydraulic = 2
     End Enum
 
     Friend Enum DataSourceType
@@ -1230,10 +1231,6 @@ Partial Module GlobalDeclarations
         Pressure = 0
     End Enum
 
-    Friend Enum ExportEnum
-        pdf = 0
-    End Enum
-
     Friend Enum FailureTypeEnum
         FailureTypeClosed = 0
         FailureTypeOpen = 1
@@ -1550,12 +1547,6 @@ Partial Module GlobalDeclarations
         frmProjectFluids = 0
         frmSystemData = 1
         frmTransientControl = 2
-    End Enum
-
-    Friend Enum FormStyleEnum
-        None = 0
-        FTForm = 1
-        IPV = 2
     End Enum
 
     Friend Enum FormUsageEnum
@@ -2362,10 +2353,11 @@ Partial Module GlobalDeclarations
         FillTypeColorMap = 0
     End Enum
 
+    ''' <summary>The LayerObjectType of the layer data set's objects.</summary>
     Friend Enum LayerObjectTypeEnum
-        Annotation = 0
         Jct = 1
         Pipe = 2
+        Annotation = 4
     End Enum
 
     Friend Enum LegTypeEnum
@@ -2386,11 +2378,6 @@ Partial Module GlobalDeclarations
         LiqLevelAll = 0
         LiqLevelHydro = 1
         LiqLevelInitial = 2
-    End Enum
-
-    Friend Enum ListSelectEnum
-        ListSelectAll = 0
-        ListSelectWorkspacePipes = 1
     End Enum
 
     Friend Enum LocationChoiceEnum
@@ -3229,10 +3216,6 @@ Partial Module GlobalDeclarations
         ImprovedPLUS = 0
     End Enum
 
-    Friend Enum ProjectDBSectionEnum
-        VisReportSection = 0
-    End Enum
-
     Friend Enum ProjectFluidType
         HighSolver_Chempak = 0
         LowSolver_Chempak = 1
@@ -3597,67 +3580,67 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum PumpTypeEnum
-        None = 0
-        Centrifugal = 1
-        CentrifugalPump = 2
-        Compressor = 3
-        CompressorCylinder = 4
-        Counter = 5
-        EmpiricalCurve = 6
-        FHP = 7
-        FixedCompressionRatio = 8
-        FixedDeltaHead = 9
-        FixedDeltaP = 10
-        FixedFlowRate = 11
-        FixedHeadPump = 12
-        FixedMassFlowRate = 13
-        FixedPressurePump = 14
-        FixedSpeed = 15
-        HR = 16
-        MF = 17
-        PC = 18
-        PDMetering = 19
-        PDPump = 20
-        POSITIVEDISP = 21
-        PositiveDisplacementPumps_Gear_and_vane = 22
-        PositiveDisplacementPumps_Other = 23
-        PR = 24
-        PUMPASTURBINE = 25
-        pumpMassFlowRate = 26
-        PumpTypeConstantFullSpeedCurve = 27
-        PumpTypeConstantFullSpeedHead = 28
-        PumpTypeCurve = 29
-        pumptypedefaultBEP = 30
-        pumpTypeExternalMethod = 31
-        PumpTypeFixedCompressionRatio = 32
-        PumpTypeFixedHeadRise = 33
-        PumpTypeFixedPressureRise = 34
-        pumpTypeFlatHeadConstant = 35
-        pumpTypeFlatPowerLawFlowHead = 36
-        PumpTypeMassFlow = 37
-        pumpTypeNoSolve = 38
-        pumpTypePowerLawFlowHead = 39
-        pumptypePUMPCRVE = 40
-        pumpTypeSingleHQ = 41
-        PumpTypeVolFlow = 42
-        pumpVolumeFlowRate = 43
-        ReciprocatingPD = 44
-        SensFlow = 45
-        SinglePointPump = 46
-        SinglePump = 47
-        VF = 48
-        pumptypeFIXVOLFLOW = 49
-        pumptypeFIXMASSFLOW = 50
-        pumptypeFIXHEADRISE = 51
-        pumptypePRESRISE = 52
-        pumptypeCOMPRATIO = 53
-        pumptypeRECPCOMPR = 54
-        ptControlDischargePressure = 55
-        ptControlSuctionPressure = 56
-        ptFixedSpeed = 57
-        ptVSD_DynamicHead_SysCurve_Pump = 58
-        ptControlDischarge_Pressure_Drop = 59
-        ptControlDischargeFlow = 60
+        None = 100
+        Centrifugal = 101
+        CentrifugalPump = 102
+        Compressor = 103
+        CompressorCylinder = 104
+        Counter = 105
+        EmpiricalCurve = 106
+        FHP = 107
+        FixedCompressionRatio = 108
+        FixedDeltaHead = 109
+        FixedDeltaP = 110
+        FixedFlowRate = 111
+        FixedHeadPump = 112
+        FixedMassFlowRate = 113
+        FixedPressurePump = 114
+        FixedSpeed = 115
+        HR = 116
+        MF = 117
+        PC = 118
+        PDMetering = 119
+        PDPump = 120
+        POSITIVEDISP = 121
+        PositiveDisplacementPumps_Gear_and_vane = 122
+        PositiveDisplacementPumps_Other = 123
+        PR = 124
+        PUMPASTURBINE = 125
+        pumpMassFlowRate = 126
+        PumpTypeConstantFullSpeedCurve = 127
+        PumpTypeConstantFullSpeedHead = 128
+        PumpTypeCurve = 0
+        pumptypedefaultBEP = 129
+        pumpTypeExternalMethod = 130
+        PumpTypeFixedCompressionRatio = 5
+        PumpTypeFixedHeadRise = 3
+        PumpTypeFixedPressureRise = 4
+        pumpTypeFlatHeadConstant = 131
+        pumpTypeFlatPowerLawFlowHead = 132
+        PumpTypeMassFlow = 2
+        pumpTypeNoSolve = 133
+        pumpTypePowerLawFlowHead = 134
+        pumptypePUMPCRVE = 0
+        pumpTypeSingleHQ = 135
+        PumpTypeVolFlow = 1
+        pumpVolumeFlowRate = 136
+        ReciprocatingPD = 137
+        SensFlow = 138
+        SinglePointPump = 139
+        SinglePump = 140
+        VF = 141
+        pumptypeFIXVOLFLOW = 1
+        pumptypeFIXMASSFLOW = 2
+        pumptypeFIXHEADRISE = 3
+        pumptypePRESRISE = 4
+        pumptypeCOMPRATIO = 5
+        pumptypeRECPCOMPR = 6
+        ptControlDischargePressure = 142
+        ptControlSuctionPressure = 143
+        ptFixedSpeed = 144
+        ptVSD_DynamicHead_SysCurve_Pump = 145
+        ptControlDischarge_Pressure_Drop = 146
+        ptControlDischargeFlow = 147
         jctTypePump = 0
     End Enum
 
@@ -4021,12 +4004,6 @@ Partial Module GlobalDeclarations
         SolverRunning = 3
         TransientComplete = 4
         TransientRunning = 5
-    End Enum
-
-    Friend Enum solverbicgEnum
-        solverbicgGaussElim = 0
-        solverbicgGAUSSStandard = 1
-        solverbicgLDUDecomp = 2
     End Enum
 
     Friend Enum solverGSCValueTypeEnum
@@ -4673,17 +4650,17 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ValveTypeEnum
-        flowbalancefcv = 0
-        HCVValve = 1
+        flowbalancefcv = 100
+        HCVValve = 101
         ValveTypeFlowControl = 2
         ValveTypePressureDrop = 3
-        ValveTypeSustainInlet = 4
-        ValveTypeSustainOutlet = 5
-        ValveTypePressure = 6
-        valveHCV = 7
-        valvePRCV = 8
-        valveFCV = 9
-        valvePDCV = 10
+        ValveTypeSustainInlet = 1
+        ValveTypeSustainOutlet = 102
+        ValveTypePressure = 0
+        valveHCV = 103
+        valvePRCV = 0
+        valveFCV = 2
+        valvePDCV = 3
         ValveSimplePair = 0
         ValveInflowOnly = 1
         ValveOutflowOnly = 2
@@ -4742,22 +4719,23 @@ Partial Module GlobalDeclarations
         ViscConstWater = 7
     End Enum
 
+    'Viscosity models as ViscosityModel stores them (GetViscText and the model lists of Pipe_Mod)
     Friend Enum viscModelConsts
-        viscAusilio1998 = 0
-        viscBingham = 1
-        viscDiaoDurand = 2
-        viscFourComponentModel = 3
-        viscHerschelBulkley = 4
-        viscMOsheninKashani = 5
-        viscNewtonian = 6
-        viscNonNewtonianSlurryModel = 7
-        viscPowerLaw = 8
+        viscNewtonian = 0
+        viscPowerLaw = 3
+        viscBingham = 4
+        viscWilsonAddieClift = 5
+        viscNonNewtonianSlurryModel = 6
+        viscHerschelBulkley = 8
         viscSRC2Layer = 9
-        viscThomasChienKlinzingVanden = 10
-        viscWASPMethod = 11
-        viscWilsonAddieClift = 12
-        viscDuffy = 13
-        viscBH = 14
+        viscFourComponentModel = 10
+        viscAusilio1998 = 11
+        viscDiaoDurand = 12
+        viscMOsheninKashani = 13
+        viscThomasChienKlinzingVanden = 14
+        viscWASPMethod = 15
+        viscDuffy = 16
+        viscBH = 17
     End Enum
 
     Friend Enum ViscosityCorrectionType
@@ -4804,9 +4782,9 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum WeirTypeEnum
-        Cipolletti = 0
-        RectangularSharp = 1
-        VNotchSharp = 2
+        Cipolletti = 2
+        RectangularSharp = 0
+        VNotchSharp = 1
     End Enum
 
     Friend Enum WorkspaceComponentEnum
