@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-' The force sets by index and the values of ForceSetAmbientPressureUsage.
+' The force sets by index under the callers' names, and the values of ForceSetAmbientPressureUsage.
 Partial Friend Class ForceSetManager_Cls
 
     ''' <summary>
@@ -13,34 +13,35 @@ Partial Friend Class ForceSetManager_Cls
         User = 1
     End Enum
 
-    ''' <summary>The force set at Index, 1 to NumberofForceSets.</summary>
-    Default Friend ReadOnly Property Item(ByVal Index As Integer) As ForceSet
+    ''' <summary>The force set at Index, 1 to NumberofForceSets, as the default ForceSetObj gives
+    ''' it (Nothing out of range), under the other names the callers use.</summary>
+    Friend ReadOnly Property Item(ByVal Index As Integer) As ForceSet
         Get
-            Return mvarForceSetObj(Index)
+            Return ForceSetObj(Index)
         End Get
     End Property
 
     Friend ReadOnly Property ForceSet(ByVal Index As Integer) As ForceSet
         Get
-            Return mvarForceSetObj(Index)
+            Return ForceSetObj(Index)
         End Get
     End Property
 
     Friend ReadOnly Property ForceSets(ByVal Index As Integer) As ForceSet
         Get
-            Return mvarForceSetObj(Index)
+            Return ForceSetObj(Index)
         End Get
     End Property
 
     Friend ReadOnly Property ForceSetObjs(ByVal Index As Integer) As ForceSet
         Get
-            Return mvarForceSetObj(Index)
+            Return ForceSetObj(Index)
         End Get
     End Property
 
     Friend ReadOnly Property ItemStored(ByVal Index As Integer) As ForceSet
         Get
-            Return mvarForceSetObj(Index)
+            Return ForceSetObj(Index)
         End Get
     End Property
 
