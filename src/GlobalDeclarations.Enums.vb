@@ -67,6 +67,7 @@ Partial Module GlobalDeclarations
     Friend Enum aftVRShowEnum
         Data_Block = 0
         Number = 1
+        Name = 2
     End Enum
 
     Friend Enum AirValveEnum
@@ -634,6 +635,9 @@ Partial Module GlobalDeclarations
         curvefittypeSpecialValve = 3
         curvefittypeVariableK = 4
         curvefittypeXYInterpolation = 5
+        curvefittypeSpline = 6
+        curvefittypeNeural = 7
+        curvefittypeLogData = 8
     End Enum
 
     Friend Enum CurveFitTypes
@@ -1282,11 +1286,21 @@ Partial Module GlobalDeclarations
         Volumetric = 23
         VOLUMETRIC_MODE = 24
         VolumetricFlowRate = 25
+        TYPE_CORRECTED_FLOW = flowcorrected
+        TYPE_NONDIMENSIONAL_FLOW = flownondimensional
+        TYPE_REYNOLDS = Reynolds
+        flowtypeCurveFit = 26
     End Enum
 
     Friend Enum fltPropertyDatabaseEnum
         fltUnknownDatabase = 0
         fltUserDefinedDatabase = 1
+        fltChempakDatabase = 2
+        fltOldCHEMPAKDatabase = 3
+        fltSteamDatabase = 4
+        fltBayerLiquor = 5
+        fltREFPROPDatabase = 6
+        fltREFPROPMixtureDatabase = 7
     End Enum
 
     Friend Enum FluidGroupTypeEnum
@@ -1294,7 +1308,9 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum FluidIndVarEnum
-        fluidIndVarQuality = 0
+        fluidIndVarQuality = 2
+        fluidIndVarTemperature = 0
+        fluidIndVarStrain = 1
     End Enum
 
     Friend Enum fluidLibraryTypeEnum
@@ -1340,6 +1356,10 @@ Partial Module GlobalDeclarations
         fpThermalConductivity = 17
         fpVaporPressure = 18
         fpYieldPoint = 19
+        fluidDensity = fluidPropertyDensity
+        fluidproperty_DensityTable = fluidPropertyDensityTable
+        fluidproperty_EnthalpyTable = 20
+        fluidHeatOfVaporization = 21
     End Enum
 
     Friend Enum FluidSourceType
@@ -1351,13 +1371,19 @@ Partial Module GlobalDeclarations
         ftypeLiquidWater = 1
         MIXTURE = 2
         SLURRY = 3
-        stmcalcTypeBayer = 4
-        stmcalcTypeStandard = 5
+        stmcalcTypeBayer = 5
+        stmcalcTypeStandard = 0
         UserMix = 6
         SingleLiquid = 7
         RefProp = 8
         CoolProp = 9
         IF97 = 10
+        stmcalcTypeLookupTable = 1
+        stmcalcTypePropsGenerator = 2
+        stmcalcTypeWWShell = 3
+        stmcalcTypeSteam = 4
+        stmcalcTypeRefPropNBS = 6
+        stmcalcTypeRefPropNist = 7
     End Enum
 
     ' Fluid source as the fluid windows number it: 0 none, 1 standard liquid, 2 and 3 Chempak pure and mixture, 4 steam, 5 Bayer liquor, 6 and 7 REFPROP pure and mixture; the other kinds from 200 on
@@ -1371,28 +1397,60 @@ Partial Module GlobalDeclarations
         ftLiquid = 1
         Liquid = 1
         liquidType = 1
+        StandardFluid = 1
+        fluidtypeStandard = 1
+        PureFluid = 1
+        ftIdealLiquid = 1
+        ftCavitatingLiquid = 1
+        fluidtypeProjectFluid = 1
         FLUID_TYPE_CHEMPAK = 2
         fluidtypeChempakConstant = 2
         fluidtypeChempakPhase = 2
         ftChemPak = 2
         idChempak = 2
+        Chempak = 2
+        fluidtypePhase = 2
+        ftGasSinglePhase = 2
         fluidtypeChempakMixture = 3
+        ChemPakVLE = 3
+        other_Antoine = 3
+        ftGasMultiphase = 3
+        fluidtypeSolidsSlurry = 3
         FLUID_TYPE_ASME = 4
         fluidSteam = 4
         ftSteam = 4
         idSteamCalc = 4
+        Steam = 4
+        fluidtypeSTMCALCSteam = 4
+        StmASME = 4
+        StmNist = 4
+        ftSteamLiquidVapor = 4
         BayerLiquorFluid = 5
         bayerType = 5
         fluidBayer = 5
         WaterAirBayer = 5
+        BayerLiquor = 5
+        fluidtypeBayer = 5
+        Alcoa = 5
+        Baker = 5
         FLUID_TYPE_REFPROP_PURE = 6
         fluidRefProp = 6
         ftRefProp = 6
         idRefPropFluid = 6
+        RefPropCycle = 6
+        fluidtypeNistRefProp = 6
+        REFPROP = 6
+        other_RefProp = 6
+        fluidTypeRef7 = 6
         FLUID_TYPE_REFPROP_MIX = 7
         ftRefPropMixture = 7
         idRefPropMixture = 7
-        Baker = 200
+        RefPropMix = 7
+        fluidtypeREFPROPMixture = 7
+        EntrainedAir = 7
+        ftRefpropMix = 7
+        other_Table = 7
+        fluidTypeRef9 = 7
         fltypeMIXTURE = 201
         fltypeSPECIFIED = 202
         FLUID_CEDERWALL = 203
@@ -1413,8 +1471,6 @@ Partial Module GlobalDeclarations
         fluidtypeCoolPropConstant = 218
         fluidtypeCoolPropMixture = 219
         fluidtypeHTFMixture = 220
-        fluidtypeProjectFluid = 221
-        fluidtypeSolidsSlurry = 222
         ftGas = 223
         ftOther = 224
         ftr1111 = 225
@@ -1639,6 +1695,7 @@ Partial Module GlobalDeclarations
         gridDataTypePowerUnits = 3
         gridDataTypePressureParameter = 4
         gridDataTypePressureUnits = 5
+        GridDataTypeLossConstants = 10
     End Enum
 
     Friend Enum grouptypeEnum
@@ -1724,10 +1781,15 @@ Partial Module GlobalDeclarations
 
     Friend Enum IndependentPropertyVariableEnum
         IndepVarTemperature = 0
+        IndepVarPressure = 1
+        IndepVarSpecificVolume = 2
+        IndepVarVapPressure = 3
     End Enum
 
     Friend Enum independentVariableEnum
         ivTemperature = 0
+        ivAltitude = 1
+        ivAbsoluteHeadLoss = 2
     End Enum
 
     Friend Enum indvartype
@@ -2237,6 +2299,7 @@ Partial Module GlobalDeclarations
         JctBodyForceDP = 115
         JctFlowBoundaryCondition = 3
         JctPressureBoundaryCondition = 4
+        STANDARD = 0
     End Enum
 
     Friend Enum JunctionTypes
@@ -2246,6 +2309,7 @@ Partial Module GlobalDeclarations
         Screen = 3
         CheckValve = 4
         ReliefValve = 5
+        Valve2 = 6
     End Enum
 
     Friend Enum LangEnum
@@ -3131,6 +3195,9 @@ Partial Module GlobalDeclarations
         TYPE_SHEARSTRESS_TAU = 26
         PressureInputElev = 27
         PressureInputP = 28
+        pressuretypeCurveFit = 23
+        pressuretypeExpressionEvaluator = 24
+        pressuretypeAdvanceCompressor = 25
     End Enum
 
     ' Primary window numbers as ChangeMenus takes them
@@ -3208,6 +3275,10 @@ Partial Module GlobalDeclarations
         pumpCentrifugal = 8
         pumpVariableSpeed = 9
         Turbine = 10
+        Standard = 0
+        VariableLevel = 1
+        FixedSpeed = 2
+        VariableSpeed = 4
     End Enum
 
     Friend Enum PumpCategoryType
@@ -3570,6 +3641,7 @@ Partial Module GlobalDeclarations
         ptVSD_DynamicHead_SysCurve_Pump = 145
         ptControlDischarge_Pressure_Drop = 146
         ptControlDischargeFlow = 147
+        jctTypePump = 0
     End Enum
 
     Friend Enum PumpTypEnum
@@ -3764,11 +3836,6 @@ Partial Module GlobalDeclarations
         NotSet = 0
     End Enum
 
-    Friend Enum SlurryFormUsageEnum
-        SlurryDef = 0
-        Solids = 1
-    End Enum
-
     Friend Enum SlurryImpellerLinkType
         SeeConfig = 0
     End Enum
@@ -3779,6 +3846,8 @@ Partial Module GlobalDeclarations
         slurrymodeSettling = 1
         slurrymodeJalbelia = 2
         slurrymodeAlcoa = 3
+        ModeHeterogeneous = slurrymodeSettling
+        ModeHomogeneous = slurrymodeJalbelia
     End Enum
 
     Friend Enum slurrymodulesAccessEnum
@@ -3878,11 +3947,12 @@ Partial Module GlobalDeclarations
         X_PsuedoHomogenous = 87
     End Enum
 
+    ' The same numbers as ParticlePropertyEnum, which Solid's properties select on
     Friend Enum SolidPropEnum
-        SolidBulkMod = 0
-        SolidConductivity = 1
+        SolidBulkMod = 1
         SolidDensity = 2
         SpecificHeat = 3
+        SolidConductivity = 4
     End Enum
 
     Friend Enum SolidPropertyEnums
@@ -3900,10 +3970,14 @@ Partial Module GlobalDeclarations
         solidsourceNone = 0
         solidsourceDatabase = 1
         solidsourceUser = 2
+        solidsourceNoSolids = 0
+        solidsourceUserDefinedMass = 1
+        solidsourceCalculateMass = 2
     End Enum
 
     Friend Enum solidsPropertyEnum
         EmptyProp = 0
+        [New] = 0 ' a new solid: every property is loaded
         solidsPropertyBulkModulus = 1
         solidsPropertyD100 = 2
         solidsPropertyD50 = 3
@@ -3964,6 +4038,7 @@ Partial Module GlobalDeclarations
     Friend Enum sortsetEnum
         sortsetAll = 0
         sortsetUser = 1
+        sortsetTagRegistry = 2
     End Enum
 
     ' Special condition of a junction; SPECIAL_CLOSED and above are set
@@ -4006,6 +4081,7 @@ Partial Module GlobalDeclarations
         JctTransInteriorPipe = 12
         NodeEmptyPipeExists = 13
         specialConditionNone = 0
+        CONTROLVALVE_ALWAYS_OPEN = 2 ' a control valve's special condition 2: off with flow through, held open
     End Enum
 
     Friend Enum SpecialConditionEnums
@@ -4543,7 +4619,7 @@ Partial Module GlobalDeclarations
         UnitsLength = 5
         unitsTemper = 6
         unitsTypeTIME_s = 7
-        UnitUsed = 8
+        UnitUsed = 0
     End Enum
 
     Friend Enum UsageType
@@ -4585,6 +4661,10 @@ Partial Module GlobalDeclarations
         valvePRCV = 0
         valveFCV = 2
         valvePDCV = 3
+        ValveSimplePair = 0
+        ValveInflowOnly = 1
+        ValveOutflowOnly = 2
+        ValveIntermediateOrifice = 3
     End Enum
 
     Friend Enum VariabalePropertyTypeEnum
@@ -4628,10 +4708,6 @@ Partial Module GlobalDeclarations
         VaryThickness_All = 1
     End Enum
 
-    Friend Enum ViewType
-        Line = 0
-    End Enum
-
     Friend Enum ViscConstTypeEnum
         ViscConstBingham = 0
         ViscConstBlackHawkStock = 1
@@ -4658,6 +4734,8 @@ Partial Module GlobalDeclarations
         viscMOsheninKashani = 13
         viscThomasChienKlinzingVanden = 14
         viscWASPMethod = 15
+        viscDuffy = 16
+        viscBH = 17
     End Enum
 
     Friend Enum ViscosityCorrectionType
