@@ -1020,17 +1020,18 @@ Partial Module GlobalDeclarations
         FromTable = 1
     End Enum
 
+    'Loss types as the relief valve stores them: 0 constant Cv, 1 constant K, 7 constant Kv, 5 a Cv curve
     Friend Enum eLossTypes
-        AGA = 0
-        CdA = 1
-        ConstantCkV = 2
-        ConstantCv = 3
-        ConstantCvOverride = 4
-        ConstantK = 5
-        ConstantKv = 6
-        GPA = 7
-        VariableCv = 8
-        VariableCvOverride = 9
+        AGA = 100
+        CdA = 101
+        ConstantCkV = 102
+        ConstantCv = 0
+        ConstantCvOverride = 103
+        ConstantK = 1
+        ConstantKv = 7
+        GPA = 104
+        VariableCv = 5
+        VariableCvOverride = 105
     End Enum
 
     Friend Enum EMaxEffType
