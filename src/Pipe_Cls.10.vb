@@ -275,11 +275,11 @@ Partial Friend Class Pipe_Cls
         End With
 
 
-        mvarAP = 0
+        AP = 0
         If mvarrho > 0 And Me.Area(diaChangeEnum.diaSolverReduced) > 0 Then
             ' AP turns flow squared into the stagnation-to-static pressure difference used in
             ' ResetMaxMinToStepZero. It stays 0 when density or reduced area is not positive.
-            mvarAP = 0.0002158399718807119 * Pipe_DP_FrictionTotalFeet / (((2) * mvarrho * (Me.Area(diaChangeEnum.diaSolverReduced) ^ 2)))
+            AP = 0.0002158399718807119 * Pipe_DP_FrictionTotalFeet / (((2) * mvarrho * (Me.Area(diaChangeEnum.diaSolverReduced) ^ 2)))
         End If
 
         'Added for function of gravity variable
@@ -514,7 +514,7 @@ Partial Friend Class Pipe_Cls
         If OutputFlowPipe >= 0 Then
             For i = 0 To mvarNumLengthSegments
                 If i = 0 Then
-                    mvarPStagSecNew(i) = mvarOutputPressureStag(1)
+                    mvarPStagSecNew(i) = OutputPressureStag(1)
                 Else
                     ' Partially filled sections contribute only their filled fraction of friction
                     ' and head.
@@ -531,7 +531,7 @@ Partial Friend Class Pipe_Cls
             For i = mvarNumLengthSegments To 0 Step -1
                 'Begin at dn end and move upstream back to pt 0
                 If i = mvarNumLengthSegments Then
-                    mvarPStagSecNew(i) = mvarOutputPressureStag(2)
+                    mvarPStagSecNew(i) = OutputPressureStag(2)
                 Else
                     DZNow = SectionFractionFull(i + 1)
                     ' Reverse-flow march runs from the downstream end toward node 0. It uses
@@ -567,10 +567,10 @@ Partial Friend Class Pipe_Cls
                             mvarVmVsmSecNew(i) = GetSpecialOutputFlags(specialConditionEnum.cPipeSettlingNoDeterm)
                         End If
                     Else
-                        If mvarSLROutput_V50 > 0 Then
+                        If SLROutput_V50 > 0 Then
                             ' The V50 check gates a division by Vsm50, giving the same ft/s to m/s
                             ' ratio as above.
-                            mvarVmVsmSecNew(i) = (Math.Abs(mvarFlowUpSecNew(i)) / (Me.Area(diaChangeEnum.diaSolverReduced) * rho)) / mvarSLROutput_Vsm50 / 3.28084
+                            mvarVmVsmSecNew(i) = (Math.Abs(mvarFlowUpSecNew(i)) / (Me.Area(diaChangeEnum.diaSolverReduced) * rho)) / SLROutput_Vsm50 / 3.28084
                         Else
                             mvarVmVsmSecNew(i) = 0
                         End If
@@ -602,7 +602,7 @@ Partial Friend Class Pipe_Cls
                 ' Vapour mass is spread so interior nodes each get a full share and the two end
                 ' nodes a half share. The total is always P·alpha·V. With N=4, that is three
                 ' quarters plus two eighths, which is 1.
-                mvarRTM(i) = mvarVoidReferencePressurePSIA * mvarVoidFraction * mvarVolume / CSng(mvarNumLengthSegments)
+                mvarRTM(i) = TransientControl.VoidReferencePressurePSIA * TransientControl.VoidFraction * Volume / CSng(mvarNumLengthSegments)
                 If i = 0 Or i = mvarNumLengthSegments Then mvarRTM(i) = mvarRTM(i) / 2
 
 
@@ -716,8 +716,8 @@ Partial Friend Class Pipe_Cls
                 If (ComponentData.SystemData.ProjectFluid(FluidIndex).NumSolidsAdded >= 1 And SolutionStatus = inputOKComputed) Then
 
                     'No need to do this if data coming from slscaledata
-                    If 0 < mvarSLROutput_V50 Then
-                        mvarVmVsmSecMax(i) = ((Math.Abs(mvarFlowUpSecNew(i)) / (Me.Area(diaChangeEnum.diaSolverReduced) * rho)) / mvarSLROutput_Vsm50) / 3.28084
+                    If 0 < SLROutput_V50 Then
+                        mvarVmVsmSecMax(i) = ((Math.Abs(mvarFlowUpSecNew(i)) / (Me.Area(diaChangeEnum.diaSolverReduced) * rho)) / SLROutput_Vsm50) / 3.28084
                         mvarVmVsmSecMin(i) = mvarVmVsmSecMax(i)
                     End If
                     mvarVmVsmSecMaxTime(i) = 0

@@ -73,7 +73,7 @@ Partial Friend Class Pipe_Cls
         If JctIndex > 0 Then
             j = JctObj(JctIndex)
             Select Case j.JctType
-                Case ImpLibrary.optJctTypeEnum.optJctTank
+                Case JunctionType.Tank
                     jt = j.JTank
                     If Not EmptyString(jt.DepthUnits) Then
                         mvarBeginElevation = jt.PipeElevFt(0, PipeIndex, True) * Convert_From_Feet(jt.DepthUnits)
@@ -118,7 +118,7 @@ Partial Friend Class Pipe_Cls
         ' keeps its end elevation untouched.
         If JctIndex > 0 And mvarNumLengthSegments > 0 Then
             j = JctObj(JctIndex)
-            If j.JctType = ImpLibrary.optJctTypeEnum.optJctTank Then
+            If j.JctType = JunctionType.Tank Then
                 jt = j.JTank
                 ' The tank's depth units are adopted when the pipe has no units yet or already
                 ' uses the same ones.

@@ -193,7 +193,7 @@ jump2:
 
         ' Reynolds number is |Q| * D / (A * mu) from here on. The area uses the solver-reduced
         ' diameter.
-        RMult = CSng(mvarIDFeet / (get_Area(GlobalDeclarations.diaChangeEnum.diaSolverReduced) * mvarmu))
+        RMult = CSng(mvarIDFeet / (Area(GlobalDeclarations.diaChangeEnum.diaSolverReduced) * mvarmu))
         ' Sections run from 0 to NSections inclusive, which is NSections + 1 nodes.
         For i = 0 To NSections
             ' The comparisons are strict, so on a tie the time of the first occurrence is kept.
@@ -207,10 +207,10 @@ jump2:
 
             End If
             'Static stuff
-            PStaticSecNew = mvarPStagSecNew(i) - AP * get_FlowSecNew(i) ^ 2
+            PStaticSecNew = mvarPStagSecNew(i) - AP * FlowSecNew(i) ^ 2
             ' With a cavitation model active, static pressure is clamped at vapour pressure, so
-            ' the recorded minimum never goes below get_vp(1).
-            If PStaticSecNew < get_vp(1) And ComponentData.TransientControl.CavitationModel > 0 Then PStaticSecNew = CDbl(get_vp(1))
+            ' the recorded minimum never goes below vp(1).
+            If PStaticSecNew < vp(1) And ComponentData.TransientControl.CavitationModel > 0 Then PStaticSecNew = CDbl(vp(1))
             If PStaticSecNew > mvarPStaticSecMax(i) Then
                 mvarPStaticSecMax(i) = PStaticSecNew
                 mvarPStaticSecMaxTime(i) = CurrentTime
@@ -506,7 +506,7 @@ jump2:
         ' Walks backwards from the last interior point, so a removal does not shift the indices
         ' still to be checked. Only horizontal or vertical runs count as redundant.
         For Index = (CType(mGoPipe.RealLink, GoStroke).PointsCount - 1) To 2 Step -1
-            If (get_Xwksp(Index) = get_Xwksp(Index - 1) And get_Xwksp(Index) = get_Xwksp(Index + 1)) Or (get_Ywksp(Index) = get_Ywksp(Index - 1) And get_Ywksp(Index) = get_Ywksp(Index + 1)) Then RemoveVertex(Index)
+            If (Xwksp(Index) = Xwksp(Index - 1) And Xwksp(Index) = Xwksp(Index + 1)) Or (Ywksp(Index) = Ywksp(Index - 1) And Ywksp(Index) = Ywksp(Index + 1)) Then RemoveVertex(Index)
         Next Index
     End Sub
     ''' <summary>
@@ -517,7 +517,7 @@ jump2:
         Dim Vertex As Integer
         IsPipeOrthogonal = True
         For Vertex = 2 To NumVerticies
-            If get_Xwksp(Vertex) = get_Xwksp(Vertex - 1) Or get_Ywksp(Vertex) = get_Ywksp(Vertex - 1) Then
+            If Xwksp(Vertex) = Xwksp(Vertex - 1) Or Ywksp(Vertex) = Ywksp(Vertex - 1) Then
             Else
                 IsPipeOrthogonal = False
                 Exit Function
@@ -530,12 +530,12 @@ jump2:
     ''' unchanged. VertIndex must have vertices on both sides.
     ''' </summary>
     Friend Sub FlipVertex(ByRef VertIndex As Integer)
-        If get_Xwksp(VertIndex) = get_Xwksp(VertIndex + 1) And get_Ywksp(VertIndex) = get_Ywksp(VertIndex - 1) Then
-            set_Xwksp(VertIndex, get_Xwksp(VertIndex - 1))
-            set_Ywksp(VertIndex, get_Ywksp(VertIndex + 1))
-        ElseIf get_Xwksp(VertIndex) = get_Xwksp(VertIndex - 1) And get_Ywksp(VertIndex) = get_Ywksp(VertIndex + 1) Then
-            set_Xwksp(VertIndex, get_Xwksp(VertIndex + 1))
-            set_Ywksp(VertIndex, get_Ywksp(VertIndex - 1))
+        If Xwksp(VertIndex) = Xwksp(VertIndex + 1) And Ywksp(VertIndex) = Ywksp(VertIndex - 1) Then
+            Xwksp(VertIndex) = Xwksp(VertIndex - 1)
+            Ywksp(VertIndex) = Ywksp(VertIndex + 1)
+        ElseIf Xwksp(VertIndex) = Xwksp(VertIndex - 1) And Ywksp(VertIndex) = Ywksp(VertIndex + 1) Then
+            Xwksp(VertIndex) = Xwksp(VertIndex + 1)
+            Ywksp(VertIndex) = Ywksp(VertIndex - 1)
         End If
     End Sub
     Friend Function IsVertexOrthogonal(ByRef Vertex As Integer) As Boolean
@@ -543,17 +543,17 @@ jump2:
         ' The first vertex is tested against the next one. The other vertices are tested against
         ' the previous one.
         If Vertex = 1 Then
-            If get_Xwksp(Vertex) = get_Xwksp(Vertex + 1) Or get_Ywksp(Vertex) = get_Ywksp(Vertex + 1) Then
+            If Xwksp(Vertex) = Xwksp(Vertex + 1) Or Ywksp(Vertex) = Ywksp(Vertex + 1) Then
             Else
                 IsVertexOrthogonal = False
             End If
         ElseIf Vertex = NumVerticies Then
-            If get_Xwksp(Vertex) = get_Xwksp(Vertex - 1) Or get_Ywksp(Vertex) = get_Ywksp(Vertex - 1) Then
+            If Xwksp(Vertex) = Xwksp(Vertex - 1) Or Ywksp(Vertex) = Ywksp(Vertex - 1) Then
             Else
                 IsVertexOrthogonal = False
             End If
         Else
-            If get_Xwksp(Vertex) = get_Xwksp(Vertex - 1) Or get_Ywksp(Vertex) = get_Ywksp(Vertex - 1) Then
+            If Xwksp(Vertex) = Xwksp(Vertex - 1) Or Ywksp(Vertex) = Ywksp(Vertex - 1) Then
             Else
                 IsVertexOrthogonal = False
             End If
@@ -577,21 +577,21 @@ jump2:
         End If
 
         ' Starts from the inlet value, so the inlet is always a candidate for the max or min.
-        PStagOld = get_OutputPressureStag(1)
+        PStagOld = OutputPressureStag(1)
         If BaseOnGagePressure Then PStagOld = PStagOld - GetPAmbientAt(GlobalDeclarations.PressureAmbientLocationEnum.UseElevation, 0, 0, mvarBeginElevationFeet, 0)
         PStagNew = PStagOld
         LengthAlongPipe = 0.0#
         For Section = 1 To mvarNumLengthSegments
-            LengthAlongPipe = LengthAlongPipe + get_LengthSegmentLengthFeet(Section)
-            ElevNew = Interpolate_Y(LengthAlongPipe, 0, LengthTotalFeet, mvarBeginElevationFeet, get_LengthSegmentEndElevFeet(mvarNumLengthSegments))
+            LengthAlongPipe = LengthAlongPipe + LengthSegmentLengthFeet(Section)
+            ElevNew = Interpolate_Y(LengthAlongPipe, 0, LengthTotalFeet, mvarBeginElevationFeet, LengthSegmentEndElevFeet(mvarNumLengthSegments))
             ' Pressure is interpolated linearly by length between inlet and outlet. It is then
             ' corrected by the gap between the straight-line elevation and the real segment end
             ' elevation. For example, 100 to 80 over 100 ft gives 90 at 50 ft. With a
             ' straight-line elevation of 10 ft, an actual elevation of 15 ft and GVal 0.433, the
             ' result is 90 - 5 * 0.433 = 87.8.
-            LenTemp = Interpolate_Y(LengthAlongPipe, 0, LengthTotalFeet, get_OutputPressureStag(1), get_OutputPressureStag(2))
-            PStagNew = LenTemp + (ElevNew - get_LengthSegmentEndElevFeet(Section)) * GVal
-            If BaseOnGagePressure Then PStagNew = PStagNew - GetPAmbientAt(GlobalDeclarations.PressureAmbientLocationEnum.UseElevation, 0, 0, get_LengthSegmentEndElevFeet(Section), 0)
+            LenTemp = Interpolate_Y(LengthAlongPipe, 0, LengthTotalFeet, OutputPressureStag(1), OutputPressureStag(2))
+            PStagNew = LenTemp + (ElevNew - LengthSegmentEndElevFeet(Section)) * GVal
+            If BaseOnGagePressure Then PStagNew = PStagNew - GetPAmbientAt(GlobalDeclarations.PressureAmbientLocationEnum.UseElevation, 0, 0, LengthSegmentEndElevFeet(Section), 0)
             ' Any flag other than MaxFlag gives the minimum.
             If maxMinFlag = GlobalDeclarations.MaxMinEnum.MaxFlag Then
                 PStagOld = CSng(Maximum(PStagOld, PStagNew))

@@ -96,7 +96,7 @@ Partial Friend Class Pipe_Cls
         'Convert to Meters
         LenConvert = Convert_From_Feet("meters")
         mvarLengthTotalMeters = mvarLengthTotalFeet * LenConvert
-        IDMeters = get_IDFeet(diaChangeEnum.diaSolverReduced) * LenConvert
+        IDMeters = IDFeet(diaChangeEnum.diaSolverReduced) * LenConvert
         epsMeters = mvareps * LenConvert
 
         'Solids Information through the Fluid Object
@@ -405,7 +405,7 @@ Partial Friend Class Pipe_Cls
 
         ' d10 is 0.015 × pipe diameter in microns, capped at the largest particle. A 0.5 ft pipe
         ' gives 152400 µm × 0.015 = 2286 µm.
-        d10 = Minimum(0.015 * Me.get_IDFeet(diaChangeEnum.diaSolverReduced) * Convert_From_Feet("microns"), ComponentData.SystemData.ProjectFluid(FluidIndex).FluidSolid.maxParticleDiameter_micrometers)
+        d10 = Minimum(0.015 * Me.IDFeet(diaChangeEnum.diaSolverReduced) * Convert_From_Feet("microns"), ComponentData.SystemData.ProjectFluid(FluidIndex).FluidSolid.maxParticleDiameter_micrometers)
         strPct = RDS.GetInterpolatedValue(d10, 1, True, , 0) / 100 - Me.SLROutput_X_Pseudohomogenous - Me.SLROutput_X_Fines
         If strPct < 0 Then strPct = 0
 
@@ -417,7 +417,7 @@ Partial Friend Class Pipe_Cls
 
         ' Stratified solids exist only when the largest particle exceeds 0.015·D. Their share is
         ' whatever the other three regimes left.
-        If ComponentData.SystemData.ProjectFluid(FluidIndex).FluidSolid.maxParticleDiameter_micrometers > 0.015 * Me.get_IDFeet(diaChangeEnum.diaSolverReduced) * Convert_From_Feet("microns") Then
+        If ComponentData.SystemData.ProjectFluid(FluidIndex).FluidSolid.maxParticleDiameter_micrometers > 0.015 * Me.IDFeet(diaChangeEnum.diaSolverReduced) * Convert_From_Feet("microns") Then
             Return 1 - Me.SLROutput_X_Heterogenous - Me.SLROutput_X_Pseudohomogenous - Me.SLROutput_X_Fines
         Else
             Return 0
@@ -545,7 +545,7 @@ Partial Friend Class Pipe_Cls
 
         ' This is the same 0.015·D cut used for d10, but in metres: a 0.5 ft pipe gives 0.002286
         ' m.
-        Return 0.015 * Me.get_IDFeet(diaChangeEnum.diaSolverReduced) * Convert_From_Feet("meters")
+        Return 0.015 * Me.IDFeet(diaChangeEnum.diaSolverReduced) * Convert_From_Feet("meters")
 
     End Function
 
