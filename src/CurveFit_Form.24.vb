@@ -351,7 +351,7 @@ Partial Friend Class CurveFit_Form
             Case Else
                 '--- do nothing 
         End Select
-        GetMinXAxisValue = ImpulseDevExComponents.CommonNumbers.RoundNumber(GetMinXAxisValue, -1, 1)
+        GetMinXAxisValue = CommonNumbers.RoundNumber(GetMinXAxisValue, -1, 1)
     End Function
 
     Private Function GetNumTableCurves(ByRef DataType As colDataTypeEnum) As Integer
@@ -612,13 +612,13 @@ Partial Friend Class CurveFit_Form
                 ' Rate and stress both go to log10 so that a power law, stress = K·rate^n, becomes
                 ' a straight line with slope n. Entries must be positive for the log to be
                 ' defined.
-                X1(RowNum) = ImpulseDevExComponents.CommonNumbers.log10(X1(RowNum))
+                X1(RowNum) = CommonNumbers.log10(X1(RowNum))
                 ' Converted values are written two columns to the right of the source shear rate
                 ' and shear stress columns. The grid layout must keep those result columns at that
                 ' offset.
                 .TextMatrix(GridRowNum, ShearRateColNum + 2) = X1(RowNum).ToString()
                 Y1(RowNum) = CommonNumbers.CSingle(.TextMatrix(GridRowNum, ShearStressColNum), False, False)
-                Y1(RowNum) = ImpulseDevExComponents.CommonNumbers.log10(Y1(RowNum))
+                Y1(RowNum) = CommonNumbers.log10(Y1(RowNum))
                 .TextMatrix(GridRowNum, ShearStressColNum + 2) = Y1(RowNum).ToString()
 
             Next

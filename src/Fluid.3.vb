@@ -626,7 +626,7 @@ Partial Friend Class Fluid
         End If
 
         '............................................. Find the number of fluids here
-        Call ReadNumberOfItems(DBFileNum, "Number", NItems, ErrFlag, False)
+        Call NEWReadNumberOfItems(DBFileNum, "Number", NItems, ErrFlag, False)
         If ErrFlag Then
             Exit Sub
         End If

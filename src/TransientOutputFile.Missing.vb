@@ -1,0 +1,52 @@
+Option Strict Off
+Option Explicit On
+
+' TransientOutputFile: the junction type numbers its transient records are written by.
+Partial Friend Class TransientOutputFile
+
+    Friend Enum ValueTypeEnum
+        TypeBranch = 1
+        TypeTank = 2
+        TypeTankVented = 2
+        TypeValve = 8
+        TypeControlValve = 9
+        TypeCheckValve = 10
+        TypeSpray = 16
+        TypePump = 17
+        TypeRelief = 21
+        TypeGasAccumulator = 22
+        TypeLiquidAccumulator = 23
+        TypeSurgeTank = 24
+        TypeAirValve = 25
+        TypeWeir = 28
+        TypeTurbine = 29
+    End Enum
+
+    ''' <summary>The junction type number of a short type name ("Pump", "RV", "CO" ...); 0 for a name not known.</summary>
+    Private Shared Function GetJctTypeNumber(ByVal ShortName As String) As Integer
+        Select Case ShortName.ToUpperInvariant
+            Case "BRANCH" : Return ValueTypeEnum.TypeBranch
+            Case "TANK" : Return ValueTypeEnum.TypeTank
+            Case "VALVE" : Return ValueTypeEnum.TypeValve
+            Case "CO", "CV" : Return ValueTypeEnum.TypeControlValve
+            Case "CHECK" : Return ValueTypeEnum.TypeCheckValve
+            Case "SPRAYER", "SPRAY" : Return ValueTypeEnum.TypeSpray
+            Case "PUMP" : Return ValueTypeEnum.TypePump
+            Case "RV" : Return ValueTypeEnum.TypeRelief
+            Case "ACCUM" : Return ValueTypeEnum.TypeGasAccumulator
+            Case "LIQACCUM" : Return ValueTypeEnum.TypeLiquidAccumulator
+            Case "SURGETANK" : Return ValueTypeEnum.TypeSurgeTank
+            Case "AIRVALVE" : Return ValueTypeEnum.TypeAirValve
+            Case "WEIR" : Return ValueTypeEnum.TypeWeir
+            Case "TURBINE" : Return ValueTypeEnum.TypeTurbine
+        End Select
+        Return 0
+    End Function
+
+    ''' <summary>The flow type number (flwTypeEnum) of "Volume" or "Mass".</summary>
+    Private Shared Function GetVariableFlowTypeNumber(ByVal FlowName As String) As Integer
+        If String.Compare(FlowName, "Volume", True) = 0 Then Return flwTypeEnum.flwVolumeFlow
+        Return flwTypeEnum.flwMassFlow
+    End Function
+
+End Class
