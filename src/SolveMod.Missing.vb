@@ -231,4 +231,310 @@ Partial Module SolveMod
     Friend NumberOfBatchFiles As Integer
     Friend BatchFileError, BatchExportOnly, AutoVaryBatchError, AutoVaryComplete, CheckpointDisable, VacValveMgsShown As Boolean
 
+    ' Loss model number of the fittings correction for a junction's own loss (GetKCorrectForNonnewtonian).
+    Friend Const UPJCT As Integer = 0
+    Private Const diaSolverReduced As diaChangeEnum = diaChangeEnum.diaSolverReduced
+    Private Const diaSolver As diaChangeEnum = diaChangeEnum.diaSolver
+
+    ' Junction output parameters read back from the output file (JctOutputParams numbers).
+    Friend Enum OutputParameters
+        pParameterJunctionMassFlowImbalance = 15
+        pParameterJunctionVolumeFlowImbalance = 16
+        pParameterJunctionMassFlowMassBalance = 31
+        pParameterJunctionVolumeFlowMassBalance = 32
+        pParameterJunctionFirstPressureAmbient = 40
+        pParameterJunctionSecondPressureAmbient = 41
+        pParameterJunctionSoundPowerLevel = 44
+    End Enum
+    Friend Enum Col_in
+        P_atm = OutputParameters.pParameterJunctionFirstPressureAmbient
+        P_atm_out = OutputParameters.pParameterJunctionSecondPressureAmbient
+    End Enum
+    ' Pipe output parameter of the velocity (GetPipeOutputVars).
+    Friend Enum OutputVariables
+        Velocity = 9
+    End Enum
+
+    ' Special output flag indexes (GetSpecialOutputFlags) of a junction pressure not given.
+    Friend Const JS_HammerNeutral As Integer = 4, JS_SpecialCase As Integer = 6
+
+    ' Loss models of sprays and relief valves, and their curve fit kinds.
+    Friend Const klossK As Integer = 0, klossCvCdA As Integer = 1, klossKV As Integer = 2, klossValveCurve As Integer = 3
+    Friend Const klossReliefValvePressure As Integer = 4, klossReliefValveRatio As Integer = 5
+    Friend Const ktcfDataPoints As Integer = 2, ktcfLeastSquared As Integer = 3
+    Friend Const ktFlowTypeMass As Integer = flwTypeEnum.flwMassFlow
+    ' The pressure unit family, the time unit family.
+    Friend Const kuPstd As Integer = 6, unittypeTRTime As Integer = 24
+    Friend Const BackPressureTypeHead As Integer = 0
+    Friend Const CSCheckValveOpen As Integer = 0
+    ' Relief valve special condition of a valve that passes no flow.
+    Friend Const kSCRVNoFlow As Integer = 1
+    Friend Const jctstatusClosed As Integer = jctstatusEnum.jctstatusClosed
+    ' Output values at or below this are special flags, not results.
+    Friend ReadOnly SpecialValueBlocker As Single = GetSpecialOutputFlags(0, True)
+
+    Friend Enum ComponentStatusEnum
+        NoFlowCalc = 0
+        KnownFlow = 1
+        KnownPressure = 2
+        IgnoredComponent = 3
+    End Enum
+    Friend Enum OrificeLossTypeEnum
+        OrificeLossTypeKIn = 0
+        OrificeLossTypeCd = 1
+        OrificeLossTypeCurveFitLP = 2
+        OrificeLossTypeCurveFitReverse = 3
+    End Enum
+    Friend Enum VenturiLossTypeEnum
+        VenturiLossTypeKVenturi = 0
+        VenturiLossTypeKCd = 1
+        VenturiLossTypeKCurveFitLP = 2
+        VenturiLossTypeKCurveFitReverse = 3
+    End Enum
+    Friend Enum GeneralComponentLossTypeEnum
+        gcConstantK = 0
+        gcCurveFit = 1
+        gcCurveFitReverse = 2
+    End Enum
+    Friend Enum ScreenLossTypeEnum
+        SLT_ConstantK = 0
+        SLT_CurveFit = 1
+        SLT_CurveFitReverse = 2
+    End Enum
+    Friend Enum RelValveTypeEnum
+        RelValveTypeInternal = 0
+        RelValveTypeSpray = 1
+    End Enum
+    Friend Enum InternalReliefValveLossTypeEnum
+        CV_Variable = 0
+        Electric_V2 = 1
+    End Enum
+    Friend Enum OpeningEnum
+        Snap_Full_11 = 0
+    End Enum
+    Friend Enum enumLTeeWye
+        nocomp = 0
+    End Enum
+    Friend Enum eLossMethod
+        ModeratingELV = 1
+    End Enum
+    Friend Enum ControlValveLevelTreatmentEnum
+        ValveCtlLevelTemperature = 3
+    End Enum
+    ' Legs of a tee (PipeIndex slots).
+    Friend Enum enumJunctionFLnum
+        FLin = 1
+        FLstrght = 2
+        FLbrnch = 3
+    End Enum
+    Friend Enum jctposEnum
+        uplegs = 0
+        dnlegs = 1
+    End Enum
+    Friend Enum PercentDependance
+        Independant = 0
+        Dependant = 1
+    End Enum
+    Friend Enum SysCurveTypeEnum
+        SysCurveTypeUserPoints = 0
+        SysCurveTypeRaw = 1
+    End Enum
+    Friend Enum BoundaryFlowTypeEnum
+        bftFlow = 0
+        bftPressure = 1
+    End Enum
+    Friend Enum SendTo
+        sendNone = 0
+    End Enum
+    Friend Enum AvailableFluidProperty
+        Jtable = 0
+        REFPROP = 1
+    End Enum
+    Friend Enum EnumThermoDynamicModel
+        ideal = 0
+        real = 1
+    End Enum
+    Friend Enum AFT_YESNO
+        No = 0
+        Yes = 1
+    End Enum
+    Friend Enum RENVEVIATripleStateOptions
+        No = 0
+        Yes = 1
+        Ask = 2
+    End Enum
+    Friend Enum ePumpImpellerLinkage
+        Unlinked = 0
+        Linked = 1
+    End Enum
+    Friend Enum SpecialTabs
+        PipeSlurry = 1
+    End Enum
+    Friend Enum JctSpecialCondition
+        UtilityCanAddPressureToRestorePressure = 4
+    End Enum
+    ' Junction type numbers by other names.
+    Friend Enum componentID
+        JReliefValveID = 21
+        PayneVesselID = 201
+    End Enum
+    Friend Enum JunctionDescriptor
+        jncSprayJct = 16
+        jncReliefValve = 21
+    End Enum
+
+    Friend Class ValveCommon
+        Friend Enum DirectionEnum
+            flowForward = 0
+            flowReverse = 1
+        End Enum
+    End Class
+    Friend Class FlowDivider
+        Friend Enum ValveTypes
+            Internal = 0
+            ExitValve = 1
+        End Enum
+    End Class
+    Friend Class JSpray
+        Friend Enum ValveTypeEnum
+            Internal = 0
+            ExternalControl = 1
+        End Enum
+    End Class
+    Friend Class CEnthalpy_Mod
+        Friend Enum Calculation_Enum
+            CalculateNo = 0
+            CalculateYes = 1
+        End Enum
+    End Class
+    Friend Class ComponentOutput
+        Friend Enum Control
+            Flow = 0
+            Pressure = 1
+        End Enum
+    End Class
+    Friend Class PipesNS
+        Friend Enum unitsLegend
+            Time = 24
+        End Enum
+    End Class
+    Friend Class RENVEVIAScenarioData
+        Friend Enum ScenarioOutputOptions
+            CurrentScenarioOnly = 0
+            MultipleScenarios = 1
+        End Enum
+    End Class
+    Friend Class ScenDisplayMgr
+        Friend Const MultiScenarioDisp As Integer = RENVEVIAScenarioData.ScenarioOutputOptions.MultipleScenarios
+    End Class
+    Friend Class PipeNetworkSim
+        Friend Enum FlowTypeEnum
+            SteadyState = 0
+            Transient = 1
+        End Enum
+    End Class
+
+    ' Valves saved for the automatic variation runs.
+    Friend AutoVaryValveBackup() As JunctionCommon = New JunctionCommon() {Nothing}
+    Friend AutoVaryValveBackupTransientData() As RawDataSet = New RawDataSet() {Nothing}
+
+    Friend Sub ResetOutputGridInformation(ByVal Output As MultiScenarioOutput)
+        If Output IsNot Nothing Then Output.ClearAll()
+    End Sub
+
+    ''' <summary>The orifice flow area that gives loss factor K (on the pipe area) with discharge coefficient Cd.</summary>
+    Friend Function Orifice_Area_From_K(ByVal K As Single, ByVal PipeArea As Single, ByVal Cd As Single) As Single
+        If K <= 0 Or Cd <= 0 Then Return PipeArea
+        Return CSng(PipeArea / (Cd * (Math.Sqrt(K) + 1)))
+    End Function
+
+    ''' <summary>Whole number Value right aligned in the width of the largest number MaxValue.</summary>
+    Friend Function FormatIntValue(ByVal Value As Integer, ByVal Decimals As Integer, ByVal MaxValue As Integer) As String
+        Return CStr(Value).PadLeft(CStr(Math.Max(MaxValue, Value)).Length)
+    End Function
+
+    ''' <summary>A time in seconds in words, as hours, minutes and seconds.</summary>
+    Friend Function TimeSpanReadable(ByVal Seconds As Double) As String
+        Dim Span As TimeSpan = TimeSpan.FromSeconds(Seconds)
+        If Span.TotalHours >= 1 Then Return String.Format("{0} hr {1} min {2} sec", Math.Floor(Span.TotalHours), Span.Minutes, Span.Seconds)
+        If Span.TotalMinutes >= 1 Then Return String.Format("{0} min {1} sec", Span.Minutes, Span.Seconds)
+        Return Span.TotalSeconds.ToString("0.00") & " sec"
+    End Function
+
+    ''' <summary>Seconds as text: hours, minutes and seconds when over a minute, else seconds with Decimals places.</summary>
+    Friend Function TimeDisplay(ByVal Seconds As Double, ByVal LongForm As Boolean, ByVal ShowUnits As Boolean, ByVal Decimals As Integer, ByVal Unused As Integer) As String
+        If Seconds >= 60 Then Return TimeSpanReadable(Seconds)
+        Return Format(Seconds, "0." & New String("0"c, Math.Max(Decimals, 1))) & " sec"
+    End Function
+
+    ''' <summary>Splits Text at the space nearest its middle into First and Second.</summary>
+    Friend Sub SplitTextInTwo(ByVal Text As String, ByRef First As String, ByRef Second As String)
+        Text = If(Text, "").Trim
+        Dim Mid As Integer = Text.Length \ 2, Cut As Integer = -1
+        For D As Integer = 0 To Mid
+            If Mid + D < Text.Length AndAlso Text(Mid + D) = " "c Then Cut = Mid + D : Exit For
+            If Mid - D >= 0 AndAlso Mid - D < Text.Length AndAlso Text(Mid - D) = " "c Then Cut = Mid - D : Exit For
+        Next
+        If Cut < 0 Then
+            First = Text : Second = ""
+        Else
+            First = Text.Substring(0, Cut) : Second = Text.Substring(Cut + 1)
+        End If
+    End Sub
+
+    ''' <summary>True when a form of this name is open.</summary>
+    Friend Function IsFormLoaded(ByVal FormName As String) As Boolean
+        For Each F As Form In Application.OpenForms
+            If String.Compare(F.Name, FormName, True) = 0 Then Return True
+        Next
+        Return False
+    End Function
+
+    ''' <summary>A width in pixels scaled for the screen's text size (96 dpi is 1:1).</summary>
+    Friend Function Zoom_Adjustment(ByVal Pixels As Integer) As Integer
+        Using G As System.Drawing.Graphics = System.Drawing.Graphics.FromHwnd(IntPtr.Zero)
+            Return CInt(Pixels * G.DpiX / 96)
+        End Using
+    End Function
+
+    ''' <summary>True when the object's closed-by list (numbers, comma separated) names only the object itself.</summary>
+    Friend Function IsObjClosedByItself(ByVal ObjType As Integer, ByVal ObjNumber As Integer, ByVal ClosedBy As String) As Boolean
+        If String.IsNullOrEmpty(ClosedBy) Then Return False
+        For Each Part As String In ClosedBy.Split({","c, " "c}, StringSplitOptions.RemoveEmptyEntries)
+            If Val(Part.Trim("J"c, "P"c, "j"c, "p"c)) <> ObjNumber Then Return False
+        Next
+        Return True
+    End Function
+
+    ' Special conditions, loss models and positions SolveMods reads.
+    Friend Const SpecialCondition_controlValveSpecified As Integer = 1, SpecialCondition_reliefValveBreaksSpecified As Integer = 2
+    Friend Const CONTROLVALVE_ONOFF As Integer = 4
+    Friend Const ELBOW_CATALOG As Integer = 0, VALVE_EQUIV As Integer = 1, UNSPECIFIED As Integer = 0
+    Friend Const ELBOW_MULTIPLE As Integer = 1, MITER_ELBOW As Integer = 2, ELBOW_EQUIV As Integer = 3
+    Friend Const FLOWKNOWN_ENTRANCE As Integer = 0, FLOWKNOWN_EXIT As Integer = 1
+    ' Flow kind FindKFactor takes for a flow that is not the junction's through flow.
+    Friend Const OTHERFLOW As Integer = 2
+    ' Cubic feet per second in one gallon per minute.
+    Friend Const GPM_FPS As Double = 0.002228009259
+
+    ' Pump control valve kinds, open model status, predefined friction (Solver3).
+    Friend Enum eControlValveType
+        FlowControl = 0
+        DischargePressure_Control = 1
+        SuctionVacuumBreaker = 2
+        DischargeVacuumBreaker = 3
+    End Enum
+    Friend Enum ModelStatusOptions
+        eOpen = 0
+        eClosed = 1
+    End Enum
+    Friend Enum FrictionMethods
+        fPreDefined = 5
+    End Enum
+    Friend Class reservoir
+        Friend Enum tankTypeEnum
+            tankFinite = 0
+            tankInfinite = 1
+        End Enum
+    End Class
 End Module

@@ -61,4 +61,95 @@ Partial Module SolverTransient_Mod
         ImmediateVSDUsingMotorSpeed = 2
     End Enum
 
+
+    ' Steady and staggered solution grids (SectioningData.SolutionGridType).
+    Private Const SolutionGridSingle As Integer = 0, SolutionGridStaggered As Integer = 1
+    ' Control valve transient state while an override holds the target flow.
+    Private Const csFCV_TargetFlowrate_1 As Integer = cvStateEnum.cvStateOverrideControl
+    ' The frequency setting that varies with time.
+    Private Const FrequencyTimeVariant As Integer = 1
+    ' Which four-quadrant curve PumpQuadValue reads, and its default interpolation.
+    Private Const HEAD As Integer = 1, TORQUE As Integer = 2, ratio As Integer = 0
+    ' Folder number of BuildFilePath for output and scratch files.
+    Private Const AppDataPath As Integer = 7
+
+    Friend Enum PumpCurveTypes
+        Head_v_Flow = 0
+        Efficiency_v_Flow = 1
+    End Enum
+    Friend Enum TransModelNewtInertiaEnum
+        TransModelNewtInertiaHead = 1
+        TransModelNewtInertiaPower = 2
+    End Enum
+    Friend Enum VSDTransModelEnum
+        TransModelVariSpeedInertiaHead = 5
+        TransModelVariSpeedInertiaPower = 6
+    End Enum
+    Friend Enum PumpFourQuadAngleTypeEnum
+        DegreesZeroToPlus720 = 0
+        DegreesMinusThreeSixtyToPlusThreeSixty = 1
+    End Enum
+    Friend Enum CompareOperatorEnum
+        IsEqualTo = 0
+        IsGreaterThan = 1
+        IsLessThan = 2
+    End Enum
+    Friend Enum ObjectSubType
+        Pump = 0
+        PRT = 1
+    End Enum
+    Friend Enum TankType
+        OpenTank = 0
+        VesselType = 1
+    End Enum
+    Friend Enum ValveLossType
+        Cv = 0
+        Kv = 1
+        K = 2
+    End Enum
+    Friend Enum ValveState
+        ValveOpen = 0
+        ValveClosed = 1
+    End Enum
+    Friend Enum jctSpecialCondition
+        None = 0
+        KnownFlow = 1
+        EmptyPipe = 2
+    End Enum
+    Friend Enum PipeRoughnessTypeEnum
+        fConstant = 0
+        fRangeAlbertson = 1
+    End Enum
+    Friend Enum ValveEntryType
+        TimeFunction = 0
+        PercentFunction = 1
+    End Enum
+    Friend Enum spraySpecialLossTypeEnum
+        STEADY_CDA = 0
+        STEADY_KFIRE = 1
+    End Enum
+    Friend Enum PumpControlExceededReset
+        ReturnToMax = 0
+        StayAtLimit = 1
+    End Enum
+    Friend Class StartingPoint
+        ' Loss model number of the fittings correction (GetKCorrectForNonnewtonian) for a junction.
+        Friend Const JCT As Integer = 0
+    End Class
+    Friend Class JPump_Cls
+        Friend Enum PumpControlTypes
+            SteadyState = 0
+            Transient = 1
+        End Enum
+    End Class
+    Friend Class JctValveReliefCommon
+        Friend Enum ReliefValveTypes
+            Internal = 0
+            [Exit] = 1
+        End Enum
+    End Class
+
+    Private Function SqrtDbl(ByVal Value As Double) As Double
+        Return Math.Sqrt(Math.Max(Value, 0))
+    End Function
 End Module
