@@ -52,4 +52,9 @@ Partial Friend Module CommonControls
         StartRow = Row
     End Sub
 
+
+    ''' <summary>"Prefix n of Total" for the checked items of a checked list.</summary>
+    Friend Function BuildSelectedItemCountDescription(ByVal List As CheckedListBox, ByVal Total As Integer, ByVal Prefix As String) As String
+        Return Prefix & " " & List.CheckedItems.Count & " of " & Math.Max(Total, 0)
+    End Function
 End Module

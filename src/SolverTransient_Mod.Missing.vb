@@ -152,4 +152,9 @@ Partial Module SolverTransient_Mod
     Private Function SqrtDbl(ByVal Value As Double) As Double
         Return Math.Sqrt(Math.Max(Value, 0))
     End Function
+
+    ' Pump transient models from this one on use the pump's efficiency curve.
+    Friend Enum PumpModel
+        ReverseMaximumHeadCapacity = 2
+    End Enum
 End Module

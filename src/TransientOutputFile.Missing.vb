@@ -49,4 +49,19 @@ Partial Friend Class TransientOutputFile
         Return flwTypeEnum.flwMassFlow
     End Function
 
+
+    ' Control valve loss type of a valve given by its position, pump category of a turbine.
+    Friend Class DataStructures
+        Friend Enum EnumLossType
+            VALVEPRPOSITION = 3
+        End Enum
+        Friend Enum EnumPumpCategory
+            PUMP = 0
+            HYDRAULICTURBINE = 1
+        End Enum
+    End Class
+    ' Special output flag index of a vented tank's pressure.
+    Friend Enum EnumTanks
+        Vented = 7
+    End Enum
 End Class

@@ -1,0 +1,73 @@
+Option Strict Off
+Option Explicit On
+
+' AS_Fluid_LiquidUC: the fluid type numbers, option values and enums its pieces use.
+Partial Class AS_Fluid_LiquidUC
+
+    ' Fluid types (FluidTypeEnum numbers) and the property sources the form offers for them.
+    Private Const fldtypeUnspecified As Integer = FluidTypeEnum.Unspecified, fldtypeChempak As Integer = FluidTypeEnum.FLUID_TYPE_CHEMPAK
+    Private Const fldtypeSteam As Integer = FluidTypeEnum.FLUID_TYPE_ASME, fldtypeBeltetecRMD As Integer = FluidTypeEnum.BayerLiquorFluid
+    Private Const fldtypeREFPROP As Integer = FluidTypeEnum.FLUID_TYPE_REFPROP_PURE, fldtypeREFPROPLDB As Integer = FluidTypeEnum.FLUID_TYPE_LDBPURE
+    Private Const fldtypeCustom As Integer = FluidTypeEnum.FLUID_TYPE_CUSTOM, fldtypeDWSIM As Integer = FluidTypeEnum.fluidtypeChempakMixture
+    Private Enum Status
+        Database_Unspecified = FluidTypeEnum.Unspecified
+        Database_AFTStandard = FluidTypeEnum.AFTStandard
+        Database_Chempak = FluidTypeEnum.FLUID_TYPE_CHEMPAK
+        Settling_Slurry = FluidTypeEnum.fluidtypeChempakMixture
+        Database_ASMESteam = FluidTypeEnum.FLUID_TYPE_ASME
+        Database_Solid = FluidTypeEnum.BayerLiquorFluid
+        Database_RefProp = FluidTypeEnum.FLUID_TYPE_REFPROP_PURE
+    End Enum
+    ' The custom fluid library of the program (CustomFluidDef.DBSourceNum 1).
+    Private Const DB_FLUID_DIR_AFT_STANDARD As Integer = 1
+
+    ' SystemData.VariableProperties choices.
+    Private Const PROPVAR_CONSTANT As Integer = 0, PROPVAR_VARIABLE As Integer = 1
+    Private Enum VariablePropertyCalculationConstants
+        CONSTANT_PROPERTIES = fluidVariablePropertiesEnum.fluidVariablePropertiesConstant
+        VARIABLE_PROPERTIES = fluidVariablePropertiesEnum.fluidVariablePropertiesVariable
+        HEAT_TRANSFER_PROPERTIES = fluidVariablePropertiesEnum.fluidVariablePropertiesHeatTransfer
+        MULTIFLUID_HEAT_TRANSFER_PROPERTIES = fluidVariablePropertiesEnum.fluidVariablePropertiesHeatTransferMultiFluid
+    End Enum
+    ' Property accuracy options (InterpolationAccuracy) and the Chempak phase options, in tab order.
+    Private Const INTERP_STANDARD As Integer = 0, INTERP_HIGH As Integer = 1
+    Private Const LIQUID_PHASE As Integer = 0, GAS_PHASE As Integer = 1
+    ' Independent variable type of a property table held at constant pressure.
+    Private Const invartypeConstantPress As Integer = 1
+    ' The liquid viscosity model, first in the slurry model list.
+    Private Const VISC_LIQUID As Integer = 0
+    Private Const DEGREES_CELSIUS As String = "deg. C"
+
+    ' Keys of the project fluid tree (Fluid_Mod.MixKey types).
+    Private Enum eSystemPropFluidKeys
+        eTag = CPFLUID_PURE
+        eMixture = CPFLUID_MIX_PARENT
+        eMixtureComponent = CPFLUID_MIX_CHILD
+    End Enum
+    ' The constant-property option that reads a Chempak property, and the last gas mixture option.
+    Private Enum eFluidConstantsOp
+        eCP_Property = 0
+    End Enum
+    Private Enum eGasMixOps
+        eTemperature_Pressure = 3
+    End Enum
+
+    ' How the panel is used.
+    Private Const FORM_FUNCTION_EDIT As Integer = 0, FORM_FUNCTION_DISPATCHING As Integer = 3
+    Private Enum FormUsageType
+        editOneProperty = 1
+        formUseSelectFluid_FluidBlob = 4
+        formUseColdShrink_FluidInBlob = 5
+    End Enum
+
+    Private gq As Boolean
+
+    Private Sub HandleException(ByVal E As ErrObject)
+        If E IsNot Nothing AndAlso E.Number <> 0 Then CommonFiles.WriteLog(Name & ": " & E.Description)
+    End Sub
+
+
+    ' The standard and user libraries are one type on this form; the grid data is read along Y.
+    Private Const fluidlibrarytypeuserdefined As Integer = fluidLibraryTypeEnum.fluidLibraryAFT
+    Private Const dataDirectionY As Integer = 1
+End Class

@@ -1,0 +1,33 @@
+Option Strict Off
+Option Explicit On
+
+' AS_HeatTransferUC: the fluid type numbers and options its pieces use.
+Partial Friend Class AS_HeatTransferUC
+
+    ' Fluid types as GetFluidTypeFromForm returns them (FluidTypeEnum numbers).
+    Private Const cnstFluidTypeProjectDefault As Integer = FluidTypeEnum.Unspecified, cmbSlurry_AFT As Integer = FluidTypeEnum.AFTStandard
+    Private Const cmbPureFluid_AFT As Integer = FluidTypeEnum.FLUID_TYPE_CHEMPAK, cmbMixture_AFT As Integer = FluidTypeEnum.fluidtypeChempakMixture
+    Private Const cmbEquilibriumGas_AFT As Integer = FluidTypeEnum.FLUID_TYPE_ASME
+    Private Const conMethod2 As Integer = FluidTypeEnum.FLUID_TYPE_CHEMPAK, cnstFluidTypePipe As Integer = FluidTypeEnum.FLUID_TYPE_REFPROP_PURE
+    Private Enum FluidFormulationBasis
+        fluidBasisHC = FluidTypeEnum.FLUID_TYPE_CHEMPAK
+    End Enum
+
+    ' Mixture fraction options (FRM_MixFractionBasis, in tab order).
+    Private Enum FractionBasisEnum
+        FractionBasisMass = 0
+        FractionBasisMole = 1
+    End Enum
+
+    ' Where the panel is used (mvarFormUsageType).
+    Private Const FormUsageEdit As Integer = 1, FormUsageFromPipe As Integer = 2, FormUsageFromGroup As Integer = 3
+
+    ' HeatTransferModelChosen results up to this one mean no heat transfer model.
+    Private Const heatTransferSystemUnknown As Integer = fluidVariablePropertiesEnum.fluidVariablePropertiesVariable
+    Private Enum HTAvail
+        htNA = 0
+    End Enum
+
+    Private gu As Boolean
+
+End Class

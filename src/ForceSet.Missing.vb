@@ -1,0 +1,7 @@
+Option Strict Off
+Option Explicit On
+
+Partial Friend Class ForceSet
+    ' The length unit family (GetConversionFactor).
+    Private Const UNIT_TYPE_LENGTH As Integer = 0
+End Class
