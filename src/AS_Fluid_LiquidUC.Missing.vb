@@ -70,4 +70,24 @@ Partial Class AS_Fluid_LiquidUC
     ' The standard and user libraries are one type on this form; the grid data is read along Y.
     Private Const fluidlibrarytypeuserdefined As Integer = fluidLibraryTypeEnum.fluidLibraryAFT
     Private Const dataDirectionY As Integer = 1
+
+    ' Independent variable types of a property table by the CoolProp input pair they stand for.
+    Friend Class CoolProp
+        Friend Enum INPUTS
+            PT_INPUTS = 0
+            QT_INPUTS = 1
+            HmassP_INPUTS = 2
+        End Enum
+    End Class
+
+    ' The project's own fluid (SystemData.ProjectFluid is 1-based).
+    Private Enum Fluids
+        prjProjectFluid = 1
+    End Enum
+    Friend Class Fathom
+        Friend Enum FluidType
+            FLUID_LIQUID = FluidTypeEnum.FLUID_LIQUID
+            FLUID_SLURRY = FluidTypeEnum.FLUID_SLURRY
+        End Enum
+    End Class
 End Class

@@ -491,7 +491,7 @@ Partial Friend Class Pump_Form
 				With trans
 					.ResetNumYGroups(1)
 
-					.XUnits = PreferredUnits(parameterTime)
+					.XUnits = ParameterData.PreferredUnits(parameterTime)
 
 					.YUnits(1) = Message(125)    ' "None"
 				End With

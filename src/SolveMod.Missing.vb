@@ -537,4 +537,14 @@ Partial Module SolveMod
             tankInfinite = 1
         End Enum
     End Class
+
+    ' Pump categories (JPump.PumpCategory); 1 is the turbine (ObjectSubType.PRT).
+    Friend Enum ePumpCategory
+        Centrifugal = 0
+        Positive_Displacement = 2
+        ConstantPower = 3
+        HermeticCompressor = 4
+    End Enum
+    ' A checkpointed transient appends to the output file it started.
+    Friend CheckpointAppendMode As Boolean
 End Module
