@@ -30,4 +30,11 @@ Partial Friend Class AS_HeatTransferUC
 
     Private gu As Boolean
 
+
+    ' The preferred units of a unit family (ParameterData.PreferredUnits).
+    Private ReadOnly Property PreferredUnits(ByVal Family As Integer) As String
+        Get
+            Return ParameterData.PreferredUnits(Family)
+        End Get
+    End Property
 End Class

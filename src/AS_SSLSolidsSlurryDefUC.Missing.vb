@@ -155,4 +155,10 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
         Change_ComboBox_ListIndex(UnitsCombo, "microns", False, False, False)
     End Sub
 
+
+    ' Which definition the panel shows: the solids or the slurry.
+    Friend Enum SlurryFormUsageEnum
+        Solids = 0
+        SlurryDef = 1
+    End Enum
 End Class

@@ -27,11 +27,4 @@ Partial Friend Class Fluid
     Private Const UniformModelInputData As Integer = 7
     Private Const BeginSolidDataVersion As Integer = 8
 
-
-    ' Reads the next field as a whole number (the Chempak fluid numbers).
-    Private Shared Sub GetLongData(ByVal Source As String, ByRef Position As Integer, ByVal SepType As Integer, ByRef Value As Long, ByRef ErrorFlag As Integer)
-        Dim Number As Double = Value
-        GetDoubleData(Source, Position, SepType, Number, ErrorFlag)
-        If ErrorFlag = 0 Then Value = CLng(Number)
-    End Sub
 End Class
