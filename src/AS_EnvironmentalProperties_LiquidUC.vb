@@ -205,13 +205,13 @@ Partial Public Class AS_EnvironmentalProperties_LiquidUC
 
             .ReTransTurb = CSingle(TXT_Turbulent.Text)
 
-            If NumberOfProjectFluids > 0 Then
-                If ProjectFluid(1).FluidType <> GlobalDeclarations.FluidSourceType.GasFluid Then
+            If .NumberOfProjectFluids > 0 Then
+                If .ProjectFluid(1).FluidType <> GlobalDeclarations.FluidSourceType.GasFluid Then
                     ' Density is reset to -1 only when at least one fluid exists, fluid 1 is not a
                     ' gas, and some value differs from the snapshot taken before the controls were
                     ' read.
                     If Not EnvironmentalPropData.IsEquivalentTo(Old_EnvironmentalProps, AnalysisSetup.Section.ALL_SECTIONS_IN_GROUP) Then
-                        Density = -1
+                        .Density = -1
                     End If
                 End If
             End If

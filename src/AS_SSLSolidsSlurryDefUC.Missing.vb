@@ -96,6 +96,8 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
         OptionReg_GroupDiscipline = 3
         OptionReg_PipeDiscipline = 4
     End Enum
+    Private Const OptionReg_Component As Integer = FormUsage.OptionReg_Component, OptionReg_GroupDiscipline As Integer = FormUsage.OptionReg_GroupDiscipline
+    Private Const OptionReg_PipeDiscipline As Integer = FormUsage.OptionReg_PipeDiscipline
 
     ' Size distribution kinds of the size grid (the mesh type list values).
     Friend Class Particles

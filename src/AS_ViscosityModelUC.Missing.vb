@@ -91,4 +91,22 @@ Partial Friend Class AS_ViscosityModelUC
         End Get
     End Property
 
+
+    ' Property sources as GetFluidTypeFromForm returns them (FluidData.FluidDatabases numbers).
+    Private Const CHEMPAK_COMPUTED As Integer = 2, CHEMPAK_DATABASE As Integer = 3, ASME_DATABASE As Integer = 4
+    Private Const NIST_REFPROP As Integer = 6, LDB_DATABASE As Integer = 7
+    ' GlobalDeclarations.ChempakStatus once Chempak is running.
+    Private Enum ChempakStatuses
+        NotActivated = 0
+        Activated = 1
+    End Enum
+    ' SystemData.HeatXferAvailable when the fluid offers no heat transfer.
+    Private Enum HeatXferSetting
+        setHeatXferNA = 0
+    End Enum
+    ' Which way a table moves between its data and its grid.
+    Private Enum eGridDataDirection
+        FromGrid = 0
+        ToGrid = 1
+    End Enum
 End Class

@@ -206,4 +206,18 @@ Partial Friend Class Pipe_Cls
     Private Const mdid_SeriesReferencePressureLocation As Integer = 103, mdid_thermalConductivitySW As Integer = 104, mdid_thermalConductivityOtherSW As Integer = 105, mdid_specificHeatSW As Integer = 106, mdid_specificHeatOtherSW As Integer = 107, mdid_volEThermalExpansionCoeffSW As Integer = 108
     Private Const mdid_volEThermalExpansionCoeffOtherSW As Integer = 109, mdid_solidSpGrSW As Integer = 110, mdid_flowEffCenterE As Integer = 111
 
+
+    ' The kinds of reference pressure (ReferencePressureType): absolute pressure, or head.
+    Friend Class GlobalDataModule
+        Friend Enum PressureReferenceType
+            Head = ReferencePressureTypeEnum.Head
+            Absolute = ReferencePressureTypeEnum.Pressure
+        End Enum
+    End Class
+    ' The program numbers GetAppNumber gives.
+    Friend Class SystemOperation_Mod
+        Friend Enum AppNumber
+            Impulse = appNumbers.appNumberImpulse
+        End Enum
+    End Class
 End Class

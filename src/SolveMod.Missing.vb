@@ -547,4 +547,13 @@ Partial Module SolveMod
     End Enum
     ' A checkpointed transient appends to the output file it started.
     Friend CheckpointAppendMode As Boolean
+
+    ' Fluids of the model the property library could not find (filled as the fluids are set up).
+    Friend SystemFluidIRsNotFound As New List(Of Integer), MixtureFluidIRsNotFound As New List(Of Integer), ConvectionFluidsNotFound As New List(Of String)
+    ' Pump category of a pump run as a turbine.
+    Friend Class SolverMathLib
+        Friend Enum IdealPumpModels
+            PumpAsTurbine = 1
+        End Enum
+    End Class
 End Module
