@@ -220,4 +220,9 @@ Partial Friend Class Pipe_Cls
             Impulse = appNumbers.appNumberImpulse
         End Enum
     End Class
+
+    ' Logs an error caught in a pipe routine (Location) with the pipe it happened to.
+    Private Sub ErrHandler(ByVal E As ErrObject, ByVal Location As String)
+        CommonFiles.HandleAndReportError(E.Number, E.Description, "Pipe_Cls." & Location & " (pipe " & mvarNumber & ")")
+    End Sub
 End Class

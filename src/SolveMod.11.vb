@@ -52,7 +52,7 @@ Partial Module SolveMod
         Dim FluidEndIndex As Integer = FluidIndexEnd
 
         For k = FluidStartIndex To FluidEndIndex
-            With ProjectFluid(k)
+            With SystemData.ProjectFluid(k)
                 'Check if the fluid is a pipe stack
                 '-------------------------------------------------------------------------------
                 If .CPNumFluidsInMixture = 0 Then

@@ -33,9 +33,9 @@ Partial Module SolveMod
 
         Dim apf As Pipe_Cls
 
-        Dim jf As Junc_Cls
+        Dim jf As JunctionCommon
 
-        Dim ajf As Junc_Cls
+        Dim ajf As JunctionCommon
 
         Dim PumpDP, Area_Renamed, Mdot, Visc, fATKF, Re_ATKF As Double
         Dim PipesInLeg() As Integer
