@@ -50,4 +50,27 @@ Partial Module Pipe_Mod
         Return Math.Max(0, Math.Min(1, Value))
     End Function
 
+
+    ' Width and height of a duct (the two cross-section dimensions of its material, size and type), in feet; 0 when not found.
+    Friend Function GetMaterialDuctWidth_Feet(ByVal MatName As String, ByVal MatSize As String, ByVal MatType As String) As Single
+        Dim T As PipeTypeSchedule = FindPipeType(MatName, MatSize, MatType)
+        If T Is Nothing Then Return 0
+        Return T.NonCylinder1 * Convert_To_Feet(T.NonCylinder1Units)
+    End Function
+
+    Friend Function GetMaterialDuctHeight_Feet(ByVal MatName As String, ByVal MatSize As String, ByVal MatType As String) As Single
+        Dim T As PipeTypeSchedule = FindPipeType(MatName, MatSize, MatType)
+        If T Is Nothing Then Return 0
+        Return T.NonCylinder2 * Convert_To_Feet(T.NonCylinder2Units)
+    End Function
+
+    Private Function FindPipeType(ByVal MatName As String, ByVal MatSize As String, ByVal MatType As String) As PipeTypeSchedule
+        Dim M As Integer = GetMatNameIndex(MatName)
+        If M = 0 Then Return Nothing
+        Dim S As Integer = ComponentData.PipeMaterialList(M).GetSizeIndex(If(MatSize, "").Trim)
+        If S = 0 Then Return Nothing
+        Dim T As Integer = ComponentData.PipeMaterialList(M).PipeSize(S).GetTypeIndex(If(MatType, "").Trim)
+        If T = 0 Then Return Nothing
+        Return ComponentData.PipeMaterialList(M).PipeSize(S).PipeType(T)
+    End Function
 End Module
