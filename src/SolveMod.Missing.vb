@@ -270,6 +270,7 @@ Partial Module SolveMod
     ' Relief valve special condition of a valve that passes no flow.
     Friend Const kSCRVNoFlow As Integer = 1
     Friend Const jctstatusClosed As Integer = jctstatusEnum.jctstatusClosed
+    Friend Const jctstatusInadequate As Integer = jctstatusEnum.jctstatusInadequate
     ' Output values at or below this are special flags, not results.
     Friend ReadOnly SpecialValueBlocker As Single = GetSpecialOutputFlags(0, True)
 
