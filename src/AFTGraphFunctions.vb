@@ -29,11 +29,11 @@ Partial Module AFTGraphFunctions
         'Setup generic series booleans based on graph type
         Select Case Instruction.GraphType
             Case GraphTypeEnum.TransientPipe, GraphTypeEnum.TransientJct
-                FORMGraphData.SetupScenarios(NeedWholePath:=False, NeedTransientTimes:=True)
+                FORMGraphData.SetupScenarios(CheckSectionDifferences:=False, CheckTimeDifferences:=True)
             Case GraphTypeEnum.Forces
-                FORMGraphData.SetupScenarios(NeedWholePath:=False, NeedTransientTimes:=False)
+                FORMGraphData.SetupScenarios(CheckSectionDifferences:=False, CheckTimeDifferences:=False)
             Case GraphTypeEnum.Profile
-                FORMGraphData.SetupScenarios(NeedWholePath:=False, NeedTransientTimes:=False)
+                FORMGraphData.SetupScenarios(CheckSectionDifferences:=False, CheckTimeDifferences:=False)
         End Select
 
 

@@ -260,7 +260,7 @@ Partial Friend Class AS_Fluid_LiquidUC
     ''' A LocalType of -1 reloads every solid property; any other value reloads only the matching
     ''' one.
     ''' </summary>
-    Private Sub LoadSolidProperties(ByRef LocalType As solidsPropertyEnum)
+    Private Sub LoadSolidProperties(Optional ByRef LocalType As solidsPropertyEnum = CType(-1, solidsPropertyEnum))
         Dim TestValue As Single
         Dim ComboIndex As Integer
         Dim Temp As Single

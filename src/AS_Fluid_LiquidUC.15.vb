@@ -308,7 +308,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                             Me.SetAliasName(Activebutton.Text, .ProjectFluid(FluidIndex).FluidNameAlias)
                             ' Unlike the Chempak load, each pure RefProp fluid is also initialized
                             ' with its IR.
-                            Call Initialize(.ProjectFluid(FluidIndex).CPFluid_IR, True)
+                            Call RefProp.Initialize(.ProjectFluid(FluidIndex).CPFluid_IR, True)
 
                         Case Else
 

@@ -90,7 +90,7 @@ Partial Friend Class AS_Fluid_LiquidUC
             ' Vapor pressure is requested only when ndx is still zero after the earlier calls;
             ' otherwise the box is left blank below, using the same test.
             If ndx = 0 Then
-                ChempakVaporPressure = CSng(AFTGetChempakPropertyPT(0, , ChempakTemperature, , ChompakStatus, ndx, False, 1))
+                ChempakVaporPressure = CSng(AFTGetChempakPropertyPT(0, 0, ChempakTemperature, -1, ChompakStatus, ndx, False, 1))
             Else
                 ChempakVaporPressure = 0.0#
             End If

@@ -41,7 +41,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
     ''' LocalType -1 reloads every property, and any other value reloads only the matching group.
     ''' LocalType is passed ByRef but never assigned here.
     ''' </summary>
-    Private Sub LoadSolidProperties(ByRef LocalType As solidsPropertyEnum)
+    Private Sub LoadSolidProperties(Optional ByRef LocalType As solidsPropertyEnum = CType(-1, solidsPropertyEnum))
 
         Dim Ti_K As Single
         Dim UnitsAvailable As Boolean, SolidIndex As Integer

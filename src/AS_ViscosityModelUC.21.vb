@@ -75,7 +75,7 @@ Partial Friend Class AS_ViscosityModelUC
             End If
 
 
-            LayoutControls()
+            LayoutControls(LookupListEnum.LookupList_RENVEVIAStandard)
             BTN_EditMixture.Enabled = False
             BTN_EditFluids.Enabled = True
             BTN_AddToDatabase.Enabled = False
@@ -237,8 +237,7 @@ Partial Friend Class AS_ViscosityModelUC
             End If
 
 
-            ' This call passes the RefProp layout, unlike the parameterless call in the
-            ' Unspecified handler.
+            ' This call passes the RefProp layout.
             LayoutControls(LookupListEnum.LookupList_RefProp)
 
             BTN_EditMixture.Enabled = False

@@ -201,10 +201,10 @@ Partial Public Class AnalysisSetup_Form
         ' scenario is updated, then its output data is built.
         If InitialAnalysisData.ModulesData.IsEquivalentTo(WorkingAnalysisData.ModulesData, AnalysisSetup.Section.ALL_SECTIONS_IN_GROUP) = False Then
             Output_Mod.SetUpOutputParamObjects()
-            ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).UpdateScenario(show_dialogs:=True, sync_events:=False)
-            ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).UpdateCurrentScenarioOutputData(need_to_sync:=False)
+            ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).UpdateScenario(UpdateStatus:=True, Threaded:=False)
+            ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).UpdateCurrentScenarioOutputData(ForceFullBuild:=False)
             ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SendDataToReadMod(1)
-            BuildOutputData(ScenarioMgr.CurrentNumber, OutputData)
+            BuildOutputData(ScenarioMgr.CurrentNumber, OutputData, "")
         End If
         Return True
     End Function

@@ -16,6 +16,13 @@ Friend Class AreaChange
         JctHasRestrictedArea = True
     End Sub
 
+    ''' <summary>The loss value, which the solvers read as .JAreaChange(DiaChange).</summary>
+    Default Public ReadOnly Property Item(ByVal DiaChange As diaChangeEnum) As Single
+        Get
+            Return LossValue(DiaChange)
+        End Get
+    End Property
+
     Protected Overrides Function PropertiesOK(ByVal Parent As JunctionCommon) As Boolean
         Return AddPropDef("Loss Coefficient", LossValueUser >= 0 Or Transition > 0)
     End Function

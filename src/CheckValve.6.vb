@@ -99,8 +99,8 @@ Partial Friend Class CheckValve
 					End If
 				Else
 					
-					' The repeat check runs only when the start already matched and Me(1) is True.
-					If Me(1) = True Then
+					' The repeat check runs only when the start already matched and RepeatTransient(1) is True.
+					If RepeatTransient(1) = True Then
 						ClosingInitialValue = TransientData(1).YValue(1, 1)
 						ClosingFinalValue = TransientData(1).YValue(TransientData(1).NumDataPoints, 1)
 						' This uses a different tolerance argument than the steady comparison
@@ -158,7 +158,7 @@ Partial Friend Class CheckValve
 					End If
 				Else
 					' The repeat check runs only when the opening start already matched.
-					If Me(0) = True Then
+					If RepeatTransient(0) = True Then
 						ErrorMessage = "Inconsistent input." & vbCrLf & vbCrLf & ErrorMessage
 						OpeningInitialValue = TransientData(0).YValue(1, 1)
 						OpeningFinalValue = TransientData(0).YValue(TransientData(0).NumDataPoints, 1)

@@ -255,9 +255,9 @@ Partial Friend Class CheckValve_Form
             'DeltaP
             .DeltaPressureType = GetOption(FRM_DeltaPressure, -1)
             If OPT_DeltaPressureType_Head.Checked Then
-                .DeltaPressureType = CheckValve.deltaPressureType.Head
+                .DeltaPressureType = ReferencePressureTypeEnum.Head
             ElseIf OPT_DeltaPressureType_Pressure.Checked Then
-                .DeltaPressureType = CheckValve.deltaPressureType.Pressure
+                .DeltaPressureType = ReferencePressureTypeEnum.Pressure
             End If
 
             ' A pressure drop is kept only with the user-specified velocity option. In every other

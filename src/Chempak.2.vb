@@ -479,7 +479,7 @@ Partial Module Chempak
         End Select
 
     End Function
-    Friend Sub AFTSetPipeConcentrations(C_Local(,) As Double, NPureFluids As Integer, Index As Integer, CBalance As Boolean, Optional FluidIndex As Integer = 1)
+    Friend Sub AFTSetPipeConcentrations(C_Local(,) As Double, NPureFluids As Integer, Optional Index As Integer = 1, Optional CBalance As Boolean = True, Optional FluidIndex As Integer = 1)
 
         ' Stored mixtures (IR 601 to 755) keep their own composition, so pipe concentrations are
         ' ignored.

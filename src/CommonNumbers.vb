@@ -176,14 +176,14 @@ Partial Friend Module CommonNumbers
     ' ---------------------------------------------------------------------------------------
 
     ''' <summary>
-    ''' True when the two values agree to within Ratio (smaller over larger magnitude, 0.99999
-    ''' allows a difference of 0.001 percent). Against zero the allowance 1 - Ratio is absolute.
+    ''' True when the two values agree to within RelFracErr (smaller over larger magnitude, 0.99999
+    ''' allows a difference of 0.001 percent). Against zero the allowance 1 - RelFracErr is absolute.
     ''' </summary>
-    Friend Function NearRealNumbers(ByVal Value1 As Double, ByVal Value2 As Double, Optional ByVal Ratio As Double = 0.99999) As Boolean
+    Friend Function NearRealNumbers(ByVal Value1 As Double, ByVal Value2 As Double, Optional ByVal RelFracErr As Double = 0.99999) As Boolean
         If Value1 = Value2 Then Return True
-        If Value1 = 0 OrElse Value2 = 0 Then Return Math.Abs(Value1 - Value2) <= 1 - Ratio
+        If Value1 = 0 OrElse Value2 = 0 Then Return Math.Abs(Value1 - Value2) <= 1 - RelFracErr
         If Math.Sign(Value1) <> Math.Sign(Value2) Then Return False
-        Return Math.Min(Math.Abs(Value1), Math.Abs(Value2)) / Math.Max(Math.Abs(Value1), Math.Abs(Value2)) >= Ratio
+        Return Math.Min(Math.Abs(Value1), Math.Abs(Value2)) / Math.Max(Math.Abs(Value1), Math.Abs(Value2)) >= RelFracErr
     End Function
 
     ''' <summary>Nearest whole number (halves away from zero), clipped to the Long range.</summary>

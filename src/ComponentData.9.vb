@@ -222,7 +222,7 @@ Partial Module ComponentData
                         NewStringParam)
 
             'Handle other book-keeping
-            Call .IsJctDefined(, True)
+            Call .IsJctDefined(False, True)
 
           End With
         End If

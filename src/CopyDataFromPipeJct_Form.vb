@@ -20,7 +20,7 @@ Friend Class CopyDataFromPipeJct_Form
     Friend WithEvents BTN_OK As New Button With {.Text = "Copy", .Location = New Drawing.Point(212, 68), .Width = 75, .DialogResult = DialogResult.OK}
     Friend WithEvents BTN_Cancel As New Button With {.Text = "Cancel", .Location = New Drawing.Point(293, 68), .Width = 75, .DialogResult = DialogResult.Cancel}
 
-    Friend Sub New()
+    Public Sub New()
         Text = "Copy Junction Data"
         FormBorderStyle = FormBorderStyle.FixedDialog
         MaximizeBox = False

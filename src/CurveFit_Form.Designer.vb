@@ -7,6 +7,7 @@ Partial Class CurveFit_Form
     End Sub
 
 #Region "MICORSOFT STUFF"
+    Private dd As Boolean ' set once the form has been disposed
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()>
     Protected Overrides Sub Dispose(ByVal Disposing As Boolean)

@@ -919,7 +919,7 @@ Friend Class DBManage_Fluid_Form
 							istat = .InterpolatedColumn(0)
                             ' Nothing here means the set has no rows for this property's column,
                             ' which is shown as "Not defined".
-                            stsTmp = CurrentFluidObj.RawDataSet.DataList(istat, True, sepTypeEnum.sepTypeTab, True)
+                            stsTmp = CurrentFluidObj.RawDataSet.DataList(istat, True, sepTypeEnum.sepTypeTab, True)?.Split({vbNewLine}, StringSplitOptions.None)
                             If Not stsTmp Is Nothing Then
                                 LST_Properties.AFTListAdd("X-Y Interpolated Data")
                                 LST_Properties.AFTListAdd("Rho (" & .DensityUnits & ") vs. " & svIVUnit)
@@ -997,7 +997,7 @@ Friend Class DBManage_Fluid_Form
                         Else
 							
 							istat = .InterpolatedColumn(1)
-                            stsTmp = CurrentFluidObj.RawDataSet.DataList(istat, True, sepTypeEnum.sepTypeTab, True)
+                            stsTmp = CurrentFluidObj.RawDataSet.DataList(istat, True, sepTypeEnum.sepTypeTab, True)?.Split({vbNewLine}, StringSplitOptions.None)
                             If Not stsTmp Is Nothing Then
                                 LST_Properties.AFTListAdd("X-Y Interpolated Data")
                                 LST_Properties.AFTListAdd("Mu (" & .ViscosityUnits & ") vs. " & svIVUnit)
@@ -1092,7 +1092,7 @@ Friend Class DBManage_Fluid_Form
                         Else
 							
 							istat = .InterpolatedColumn(5)
-                            stsTmp = CurrentFluidObj.RawDataSet.DataList(istat, True, sepTypeEnum.sepTypeTab, True)
+                            stsTmp = CurrentFluidObj.RawDataSet.DataList(istat, True, sepTypeEnum.sepTypeTab, True)?.Split({vbNewLine}, StringSplitOptions.None)
                             If Not stsTmp Is Nothing Then
                                 LST_Properties.AFTListAdd("X-Y Interpolated Data")
                                 LST_Properties.AFTListAdd("K (" & .BulkModulusUnits & ") vs. " & svIVUnit)
@@ -1167,7 +1167,7 @@ Friend Class DBManage_Fluid_Form
                                 Else
 
                                     istat = .InterpolatedColumn(4)
-                                    stsTmp = CurrentFluidObj.RawDataSet.DataList(istat, True, sepTypeEnum.sepTypeTab, True)
+                                    stsTmp = CurrentFluidObj.RawDataSet.DataList(istat, True, sepTypeEnum.sepTypeTab, True)?.Split({vbNewLine}, StringSplitOptions.None)
                                     If Not stsTmp Is Nothing Then
                                         LST_Properties.AFTListAdd("X-Y Interpolated Data")
                                         LST_Properties.AFTListAdd("Pv (" & .VaporPressureUnits & ") vs. " & svIVUnit)
@@ -1288,7 +1288,7 @@ Friend Class DBManage_Fluid_Form
 								Else
 									
 									istat = .InterpolatedColumn(6)
-                                    stsTmp = CurrentFluidObj.RawDataSet.DataList(istat, True, sepTypeEnum.sepTypeTab, True)
+                                    stsTmp = CurrentFluidObj.RawDataSet.DataList(istat, True, sepTypeEnum.sepTypeTab, True)?.Split({vbNewLine}, StringSplitOptions.None)
                                     If Not stsTmp Is Nothing Then
                                         LST_Properties.AFTListAdd("X-Y Interpolated Data")
                                         LST_Properties.AFTListAdd("Rc (" & .RigidityCoefUnits & ") vs. " & svIVUnit)
@@ -1335,7 +1335,7 @@ Friend Class DBManage_Fluid_Form
                                 Else
 
                                     istat = .InterpolatedColumn(7)
-                                    stsTmp = CurrentFluidObj.RawDataSet.DataList(istat, True, sepTypeEnum.sepTypeTab, True)
+                                    stsTmp = CurrentFluidObj.RawDataSet.DataList(istat, True, sepTypeEnum.sepTypeTab, True)?.Split({vbNewLine}, StringSplitOptions.None)
                                     If Not stsTmp Is Nothing Then
                                         LST_Properties.AFTListAdd("X-Y Interpolated Data")
                                         LST_Properties.AFTListAdd("YS (" & .YieldStressUnits & ") vs. " & svIVUnit)
@@ -1356,7 +1356,7 @@ Friend Class DBManage_Fluid_Form
                                 Else
 
                                     istat = .InterpolatedColumn(4)
-                                    stsTmp = CurrentFluidObj.RawDataSet.DataList(istat, True, sepTypeEnum.sepTypeTab, True)
+                                    stsTmp = CurrentFluidObj.RawDataSet.DataList(istat, True, sepTypeEnum.sepTypeTab, True)?.Split({vbNewLine}, StringSplitOptions.None)
                                     If Not stsTmp Is Nothing Then
                                         LST_Properties.AFTListAdd("X-Y Interpolated Data")
                                         LST_Properties.AFTListAdd("Pv (" & .VaporPressureUnits & ") vs. " & svIVUnit)

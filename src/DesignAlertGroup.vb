@@ -435,7 +435,7 @@ Friend Class DesignAlertGroup
                                         ' divided by HToP, and the section elevation ZSec is
                                         ' added. Example: PStag 20, ambient 14, HToP 0.5 and
                                         ' ZSec 100 give 6 / 0.5 + 100 = 112.
-                                        ParamVal = (PipeObj(lInd).PStagSecNew(l2) - GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, , , PipeObj(lInd).ZSec(l2))) / PipeObj(lInd).HToP + PipeObj(lInd).ZSec(l2)
+                                        ParamVal = (PipeObj(lInd).PStagSecNew(l2) - GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, PipeObj(lInd).ZSec(l2))) / PipeObj(lInd).HToP + PipeObj(lInd).ZSec(l2)
                                     End If
                                 Case 141  'DA HGL
                                     If DesignAlertParam(ln).DAParamMustBeConverted(lIDTag) Then
@@ -446,7 +446,7 @@ Friend Class DesignAlertGroup
                                         End If
                                         ' The static pressure from case 10 is converted here
                                         ' in the same way as case 140.
-                                        ParamVal = (ParamVal - GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, , , PipeObj(lInd).ZSec(l2))) / PipeObj(lInd).HToP + PipeObj(lInd).ZSec(l2)
+                                        ParamVal = (ParamVal - GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, PipeObj(lInd).ZSec(l2))) / PipeObj(lInd).HToP + PipeObj(lInd).ZSec(l2)
                                     End If
                                 Case 164 'localized HGL excluding elev (same as above BUT no elev subtracted)
                                     With PipeObj(lInd)
@@ -556,7 +556,7 @@ Friend Class DesignAlertGroup
                                 If ParamVal < PipeObj(PipeIndex).vp(1) And TransientControl.CavitationModel > 0 Then
                                     ParamVal = PipeObj(PipeIndex).vp(1)
                                 End If
-                                ParamVal = ParamVal - GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, , , JctObj(lInd).JctElevation(1)) / PipeObj(PipeIndex).HToP + JctObj(lInd).JctElevation(1)
+                                ParamVal = ParamVal - GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(lInd).JctElevation(1)) / PipeObj(PipeIndex).HToP + JctObj(lInd).JctElevation(1)
                             Case 8  '** Pressure at Node 2
                                 If Is_Exit_Type(lInd) OrElse JctIndex = 0 Then
                                     GetJctBackOrExitPressure(lInd, ParamVal, ubound)
@@ -567,17 +567,17 @@ Friend Class DesignAlertGroup
                                         ParamVal = PipeObj(JctIndex).vp(1)
                                     End If
                                 End If
-                                ParamVal = ParamVal - GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, , , JctObj(lInd).JctElevation(2)) / PipeObj(JctIndex).HToP + JctObj(lInd).JctElevation(2)
+                                ParamVal = ParamVal - GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(lInd).JctElevation(2)) / PipeObj(JctIndex).HToP + JctObj(lInd).JctElevation(2)
                             Case 9  '** HGL At Node
                                 ParamVal = PipeObj(PipeIndex).PStagSecNew(PipeObj(PipeIndex).NSections)
-                                ParamVal = ParamVal - GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, , , JctObj(lInd).JctElevation(1)) / PipeObj(PipeIndex).HToP + JctObj(lInd).JctElevation(1)
+                                ParamVal = ParamVal - GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(lInd).JctElevation(1)) / PipeObj(PipeIndex).HToP + JctObj(lInd).JctElevation(1)
                             Case 10  '** HGL At Node 2
                                 If Is_Exit_Type(lInd) OrElse JctIndex = 0 Then
                                     GetJctBackOrExitPressure(lInd, ParamVal, ubound)
                                 Else
                                     ParamVal = PipeObj(JctIndex).PStagSecNew(0)
                                 End If
-                                ParamVal = ParamVal - GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, , , JctObj(lInd).JctElevation(2)) / PipeObj(JctIndex).HToP + JctObj(lInd).JctElevation(2)
+                                ParamVal = ParamVal - GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(lInd).JctElevation(2)) / PipeObj(JctIndex).HToP + JctObj(lInd).JctElevation(2)
                         End Select
                         Select Case DesignAlertParam(ln).MinMax
                             Case 0 'Min:

@@ -54,7 +54,7 @@ Partial Friend Module Dialog_Mod
         'Saves PDF - used in Tables and Model Debugging 
         Dim PrintDialog As New Print_Form
         Dim PrintDoc As New AFTDiagram
-        Dim PrintVar As New PrintFormatProps
+        Dim PrintVar As PrintFormatProps
         Dim LocalFont As Single
 
         PrintVar = FORMOutput.PrintFormat
@@ -64,7 +64,7 @@ Partial Friend Module Dialog_Mod
         PrintDoc.AFTCustomPagePrinting = True
         PrintDoc.AFTCustomPrintSectionNewPage = PrintVar.PrintSectionNewPage
         If PrintVar.PrintModelDataExtra Then
-            Dim PrintVarInput As New PrintFormatProps
+            Dim PrintVarInput As PrintFormatProps
             PrintVarInput = FORMInput.PrintFormat
             'Need to set the Input Labels
             FORMInput.SetupPrintFormatting()

@@ -233,7 +233,7 @@ Partial Friend Class ExcelExportManager
             ExcelWorksheet.Cells(CurrentGuideRowNumber, ExcelColumn).Value2 = TempString
             CurrentGuideRowNumber += 1
 
-            TempString = LanguageObj.GetLangString(GlobalDeclarations.LangGroupEnum.langgroupSOLUTION_INFO, "Scenario") & ": " & ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).FullPath()
+            TempString = LanguageObj.GetLangString(GlobalDeclarations.LangGroupEnum.langgroupSOLUTION_INFO, "Scenario") & ": " & ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).FullPath
             CheckForCellData(ExcelWorkbook.Name, ExcelWorksheet, WhatDataIsOverwritten.GuideData, GuideRowNumber, CurrentGuideRowNumber, ExcelColumn)
             ExcelWorksheet.Cells(CurrentGuideRowNumber, ExcelColumn).Value2 = TempString
             CurrentGuideRowNumber += 1

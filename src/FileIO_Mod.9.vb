@@ -460,19 +460,19 @@ SetLanguageToDefault:
                     ' fields. For example, "Arial,8.25,1" gives Arial at 8.25 points, Bold. A font
                     ' name that contains a comma would break the split.
                     SplitStr = InputString.Split(",")
-                    .LabelFont = New Font(SplitStr(0), CSingle(SplitStr(1), True, False), CInt(SplitStr(2)))
+                    .LabelFont = New Font(SplitStr(0), CSingle(SplitStr(1), True, False), CType(CInt(SplitStr(2)), FontStyle))
                 End If
 
                 GetInputLine("TitleFont", FlagValue, InputString, Disp_String)
                 If FlagValue > 0 Then
                     SplitStr = InputString.Split(",")
-                    .TitleFont = New Font(SplitStr(0), CSingle(SplitStr(1), True, False), CInt(SplitStr(2)))
+                    .TitleFont = New Font(SplitStr(0), CSingle(SplitStr(1), True, False), CType(CInt(SplitStr(2)), FontStyle))
                 End If
 
                 GetInputLine("LegendFont", FlagValue, InputString, Disp_String)
                 If FlagValue > 0 Then
                     SplitStr = InputString.Split(",")
-                    .LegendFont = New Font(SplitStr(0), CSingle(SplitStr(1), True, False), CInt(SplitStr(2)))
+                    .LegendFont = New Font(SplitStr(0), CSingle(SplitStr(1), True, False), CType(CInt(SplitStr(2)), FontStyle))
                 End If
 
             End With

@@ -164,7 +164,7 @@ Partial Friend Class Fluid
 
 					ListBox.Items.Add("Rho (" & Me.DensityUnits & ") vs. " & IndVariable)
 					ListBox.Items.Add("Num" & Microsoft.VisualBasic.ControlChars.Tab & "X Data" & Microsoft.VisualBasic.ControlChars.Tab & "Y Data")
-					Dim DataList() As String = Me.RawDataSet.DataList(XYGroup, True, sepTypeEnum.sepTypeTab, True, False, False)
+					Dim DataList() As String = Me.RawDataSet.DataList(XYGroup, True, sepTypeEnum.sepTypeTab, True, False, False)?.Split({vbNewLine}, StringSplitOptions.None)
 					CommonControls.AddStringArrayToListBox_NotAFT(ListBox, DataList, True, False)
 				' This type adds nothing beyond the "Density:" heading.
 				Case -2
@@ -184,7 +184,7 @@ Partial Friend Class Fluid
 					ListBox.Items.Add("Function")
 					ListBox.Items.Add("Rho (" & Me.DensityUnits & ") vs. " & IndVariable)
 					ListBox.Items.Add("Rho(" & ivar & ") = 10^(a + b /" & ivar & " + c * Log10(" & ivar & ") + d" & ivar & " + e" & ivar & "^2)")
-					For I = 0 To Fluid.NumDensityCurveFitConstants - 1
+					For I = 0 To Me.NumDensityCurveFitConstants - 1
 						ListBox.Items.Add(Convert.ToChar(97 + I) & "= " & Microsoft.VisualBasic.ControlChars.Tab & ToSTR(Me.DensityConstant(I)))
 					Next
 			End Select
@@ -230,7 +230,7 @@ End_Density:
 					ListBox.Items.Add("Function")
 					ListBox.Items.Add("Mu (" & Me.ViscosityUnits & ") vs. " & IndVariable)
 					ListBox.Items.Add("Mu(" & ivar & ") = 10^(a + b /" & ivar & " + c *" & ivar & " + d" & ivar & "^2)")
-					For I = 0 To Fluid.NumViscosityCurveFitConstants - 1
+					For I = 0 To Me.NumViscosityCurveFitConstants - 1
 						ListBox.Items.Add(Convert.ToChar(97 + I) & "= " & Microsoft.VisualBasic.ControlChars.Tab & ToSTR(Me.ViscosityConstant(I)))
 					Next
 				Case -7
@@ -248,7 +248,7 @@ End_Density:
 					ListBox.Items.Add("Function")
 					ListBox.Items.Add("Mu (" & Me.ViscosityUnits & ") vs. " & IndVariable)
 					ListBox.Items.Add("Mu(" & ivar & ") = 10^(a + b /" & ivar & " + c * Log10(" & ivar & ") + d" & ivar & " + e" & ivar & "^2)")
-					For I = 0 To Fluid.NumViscosityCurveFitConstants - 1
+					For I = 0 To Me.NumViscosityCurveFitConstants - 1
 						ListBox.Items.Add(Convert.ToChar(97 + I) & "= " & Microsoft.VisualBasic.ControlChars.Tab & ToSTR(Me.ViscosityConstant(I)))
 					Next
 				Case 2
@@ -261,7 +261,7 @@ End_Density:
 					ListBox.Items.Add("X-Y Interpolated Data")
 					ListBox.Items.Add("Mu (" & Me.ViscosityUnits & ") vs. " & IndVariable)
 					ListBox.Items.Add("Num" & Microsoft.VisualBasic.ControlChars.Tab & "X Data" & Microsoft.VisualBasic.ControlChars.Tab & "Y Data")
-					Dim DataList() As String = Me.RawDataSet.DataList(XYGroup, True, sepTypeEnum.sepTypeTab, True, False, False)
+					Dim DataList() As String = Me.RawDataSet.DataList(XYGroup, True, sepTypeEnum.sepTypeTab, True, False, False)?.Split({vbNewLine}, StringSplitOptions.None)
 					CommonControls.AddStringArrayToListBox_NotAFT(ListBox, DataList, True, False)
 			End Select
 
@@ -299,7 +299,7 @@ End_Viscosity:
 					ListBox.Items.Add("X-Y Interpolated Data")
 					ListBox.Items.Add("K (" & Me.BulkModulusUnits & ") vs. " & IndVariable)
 					ListBox.Items.Add("Num" & Microsoft.VisualBasic.ControlChars.Tab & "X Data" & Microsoft.VisualBasic.ControlChars.Tab & "Y Data")
-					Dim DataList() As String = Me.RawDataSet.DataList(XYGroup, True, sepTypeEnum.sepTypeTab, True, False, False)
+					Dim DataList() As String = Me.RawDataSet.DataList(XYGroup, True, sepTypeEnum.sepTypeTab, True, False, False)?.Split({vbNewLine}, StringSplitOptions.None)
 					CommonControls.AddStringArrayToListBox_NotAFT(ListBox, DataList, True, False)
 				Case -2
 
@@ -370,7 +370,7 @@ End_BulkModulus:
 							' This shows LN where the -7 case shows Log10. It is display text
 							' only, and no value is evaluated here.
 							ListBox.Items.Add("Pv(" & ivar & ") = 10^(a + b /" & ivar & " + c * LN(" & ivar & ") + d" & ivar & " + e" & ivar & "^2)")
-							For I = 0 To Fluid.NumVaporPressureCurveFitConstants - 1
+							For I = 0 To Me.NumVaporPressureCurveFitConstants - 1
 								ListBox.Items.Add(Convert.ToChar(97 + I) & "= " & Microsoft.VisualBasic.ControlChars.Tab & ToSTR(Me.VaporPressureConstant(I)))
 							Next
 						Case -7
@@ -389,7 +389,7 @@ End_BulkModulus:
 							ListBox.Items.Add("Pv (" & Me.VaporPressureUnits & ") vs. " & IndVariable)
 							ListBox.Items.Add("Pv(" & ivar & ") = 10^(a + b /" & ivar & " + c * Log10(" & ivar & ") + d" & ivar & " + e" & ivar & "^2)")
 
-							For I = 0 To Fluid.NumVaporPressureCurveFitConstants - 1
+							For I = 0 To Me.NumVaporPressureCurveFitConstants - 1
 								ListBox.Items.Add(Convert.ToChar(97 + I) & "= " & Microsoft.VisualBasic.ControlChars.Tab & ToSTR(Me.VaporPressureConstant(I)))
 							Next
 						Case 2
@@ -402,7 +402,7 @@ End_BulkModulus:
 							ListBox.Items.Add("X-Y Interpolated Data")
 							ListBox.Items.Add("Pv (" & Me.VaporPressureUnits & ") vs. " & IndVariable)
 							ListBox.Items.Add("Num" & Microsoft.VisualBasic.ControlChars.Tab & "X Data" & Microsoft.VisualBasic.ControlChars.Tab & "Y Data")
-							Dim DataList() As String = Me.RawDataSet.DataList(XYGroup, True, sepTypeEnum.sepTypeTab, True, False, False)
+							Dim DataList() As String = Me.RawDataSet.DataList(XYGroup, True, sepTypeEnum.sepTypeTab, True, False, False)?.Split({vbNewLine}, StringSplitOptions.None)
 							CommonControls.AddStringArrayToListBox_NotAFT(ListBox, DataList, True, False)
 						Case -2
 					End Select
@@ -439,7 +439,7 @@ End_BulkModulus:
 							ListBox.Items.Add("X-Y Interpolated Data")
 							ListBox.Items.Add("Rc (" & Me.RigidityCoefUnits & ") vs. " & IndVariable)
 							ListBox.Items.Add("Num" & Microsoft.VisualBasic.ControlChars.Tab & "X Data" & Microsoft.VisualBasic.ControlChars.Tab & "Y Data")
-							Dim DataList() As String = Me.RawDataSet.DataList(XYGroup, True, sepTypeEnum.sepTypeTab, True, False, False)
+							Dim DataList() As String = Me.RawDataSet.DataList(XYGroup, True, sepTypeEnum.sepTypeTab, True, False, False)?.Split({vbNewLine}, StringSplitOptions.None)
 							CommonControls.AddStringArrayToListBox_NotAFT(ListBox, DataList, True, False)
 					End Select
 End_RigidityCoef:
@@ -475,7 +475,7 @@ End_RigidityCoef:
 							ListBox.Items.Add("X-Y Interpolated Data")
 							ListBox.Items.Add("YS (" & Me.YieldStressUnits & ") vs. " & IndVariable)
 							ListBox.Items.Add("Num" & Microsoft.VisualBasic.ControlChars.Tab & "X Data" & Microsoft.VisualBasic.ControlChars.Tab & "Y Data")
-							Dim DataList() As String = Me.RawDataSet.DataList(XYGroup, True, sepTypeEnum.sepTypeTab, True, False, False)
+							Dim DataList() As String = Me.RawDataSet.DataList(XYGroup, True, sepTypeEnum.sepTypeTab, True, False, False)?.Split({vbNewLine}, StringSplitOptions.None)
 							CommonControls.AddStringArrayToListBox_NotAFT(ListBox, DataList, True, False)
 					End Select
 End_YieldStress:
@@ -514,7 +514,7 @@ End_YieldStress:
 							ListBox.Items.Add("X-Y Interpolated Data")
 							ListBox.Items.Add("Pv (" & Me.VaporPressureUnits & ") vs. " & IndVariable)
 							ListBox.Items.Add("Num" & Microsoft.VisualBasic.ControlChars.Tab & "X Data" & Microsoft.VisualBasic.ControlChars.Tab & "Y Data")
-							Dim DataList() As String = Me.RawDataSet.DataList(XYGroup, True, sepTypeEnum.sepTypeTab, True, False, False)
+							Dim DataList() As String = Me.RawDataSet.DataList(XYGroup, True, sepTypeEnum.sepTypeTab, True, False, False)?.Split({vbNewLine}, StringSplitOptions.None)
 							CommonControls.AddStringArrayToListBox_NotAFT(ListBox, DataList, True, False)
 						Case -7
 							PointsExist = False
@@ -531,7 +531,7 @@ End_YieldStress:
 							ListBox.Items.Add("Function")
 							ListBox.Items.Add("Pv (" & Me.VaporPressureUnits & ") vs. " & IndVariable)
 							ListBox.Items.Add("Pv(" & ivar & ") = 10^(a + b /" & ivar & " + c * Log10(" & ivar & ") + d" & ivar & " + e" & ivar & "^2)")
-							For I = 0 To Fluid.NumVaporPressureCurveFitConstants - 1
+							For I = 0 To Me.NumVaporPressureCurveFitConstants - 1
 								ListBox.Items.Add(Convert.ToChar(97 + I) & "= " & Microsoft.VisualBasic.ControlChars.Tab & ToSTR(Me.VaporPressureConstant(I)))
 							Next
 					End Select

@@ -22,7 +22,7 @@ Partial Friend Class Fluid
     'model data structures
     Private mvarNSLScaleIDFeet As Single
 
-    Friend Function GetSolidEffect(ByVal LocalPropertyType As GlobalDeclarations.fluidPropertyTypeEnum, ByVal NoSolidPropertyValue As Double, ByVal LocalPropertyUnits As String, ByVal FluidTemperature As Double, ByVal FluidTemperatureUnits As String) As Double
+    Friend Function GetSolidEffect(ByVal LocalPropertyType As GlobalDeclarations.fluidPropertyTypeEnum, ByVal NoSolidPropertyValue As Double, ByVal LocalPropertyUnits As String, ByVal FluidTemperature As Double, Optional ByVal FluidTemperatureUnits As String = "deg. R") As Double
 
         'returns the physical property as the effect of solids on the
         'liquid phase properties

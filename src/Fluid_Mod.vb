@@ -1001,7 +1001,7 @@ Friend Module Fluid_Mod
     ''' MixNum is written as four digits. A number above 9999 would widen the key and shift the IR,
     ''' which SysPropGetIR always reads from character 6.
     ''' </summary>
-    Friend Function MixKey(ByVal AType As Integer, ByVal MixNum As Integer) As String
+    Friend Function MixKey(ByVal AType As Integer, Optional ByVal MixNum As Integer = 0) As String
 
         Select Case AType
             Case CPFLUID_PURE '= 0                        'PURE COMPONENT

@@ -493,7 +493,7 @@ Friend Class GraphTransient
             YFactorIndexCounter = 2
         End If
 
-        Timestamp = Timer
+        Timestamp = DateAndTime.Timer
 
         ' The file time step is resolved only when an animate-from-file plot is present;
         ' otherwise TimeStepAtTime stays 0. A localTimeStep of 0 or more is used as given. Any
@@ -1103,9 +1103,9 @@ NEXTPlot:
             Next profilegroup
         Next
         ' Timer gives seconds, so these totals are seconds. SetupGraph resets them.
-        TimeBuildingArray += Timer - Timestamp
+        TimeBuildingArray += DateAndTime.Timer - Timestamp
 
-        Timestamp = Timer
+        Timestamp = DateAndTime.Timer
 
         If FirstPlot Then
             For Each JctData In JunctionLabel.Values

@@ -213,7 +213,7 @@ Partial Module Graphics
                 AngleX = 0
             ElseIf CurPipe.Xwksp(1) = CurPipe.PointEnd.X Then  ''vertical
                 ' A vertical first segment takes PI/4 here rather than PI/2.
-                AngleX = PI / 4
+                AngleX = Math.PI / 4
             Else
                 ' The angle of the first segment from horizontal is always in the range 0 to PI/2,
                 ' because Atan gets an absolute slope.
@@ -230,7 +230,7 @@ Partial Module Graphics
             ElseIf CurPipe.Xwksp(1) < CurPipe.PointEnd.X And CurPipe.Ywksp(1) < CurPipe.PointEnd.Y Then
                 PipeCenterX = CurPipe.AbsoluteLabelX * ScaleRatio
                 ' 15 degrees is about 0.2618 radians.
-                If AngleX > 15 * PI / 180 Then  '''' >15 degree
+                If AngleX > 15 * Math.PI / 180 Then  '''' >15 degree
                     NewX = PipeCenterX
                 Else
                     ' At 15 degrees, 1.41 * Sin gives about 0.365, so the label shifts left by
@@ -242,21 +242,21 @@ Partial Module Graphics
             ElseIf CurPipe.Xwksp(1) > CurPipe.PointEnd.X And CurPipe.Ywksp(1) > CurPipe.PointEnd.Y Then
                 PipeCenterX = CurPipe.AbsoluteLabelX * ScaleRatio
                 NewX = PipeCenterX
-                If AngleX > 15 * PI / 180 Then  '''' >15 degree
+                If AngleX > 15 * Math.PI / 180 Then  '''' >15 degree
                     NewX = PipeCenterX
                 Else
                     NewX = PipeCenterX - (1 - 1.41 * Math.Sin(AngleX)) * LabelWidth / 2   '''' do not understand 1.41
                     NewY = NewY - 1.41 * Math.Sin(AngleX) * LabelHeight
                 End If
             ElseIf CurPipe.Xwksp(1) < CurPipe.PointEnd.X And CurPipe.Ywksp(1) > CurPipe.PointEnd.Y Then
-                If AngleX > 15 * PI / 180 Then  '''' >15 degree
+                If AngleX > 15 * Math.PI / 180 Then  '''' >15 degree
                     NewX = PipeCenterX - LabelWidth
                 Else
                     NewX = PipeCenterX - (1 - 1.41 * Math.Sin(AngleX)) * LabelWidth / 2   '''' do not understand 1.41
                     NewY = NewY - 1.41 * Math.Sin(AngleX) * LabelHeight
                 End If
             ElseIf CurPipe.Xwksp(1) < CurPipe.PointEnd.X And CurPipe.Ywksp(1) < CurPipe.PointEnd.Y Then
-                If AngleX > 15 * PI / 180 Then  '''' >15 degree
+                If AngleX > 15 * Math.PI / 180 Then  '''' >15 degree
                     NewX = PipeCenterX - LabelWidth
                 Else
                     NewX = PipeCenterX - (1 - 1.41 * Math.Sin(AngleX)) * LabelWidth / 2   '''' do not understand 1.41

@@ -332,7 +332,7 @@ Module JoinPipes
                     End If
                 Case JunctionTypeEnum.VENTURI
                     If Junction.JVenturi.LossType = lossModelEnum.lossModelCD Then
-                        Dim FlowArea As Single = Convert_To_Feet_Squared(Junction.JVenturi.FlowAreaUnits) * Junction.JVenturi.FlowArea()
+                        Dim FlowArea As Single = Convert_To_Feet_Squared(Junction.JVenturi.FlowAreaUnits) * Junction.JVenturi.FlowArea
                         Dim AreaRatio As Single = FlowArea / Pipe1.Area(diaChangeEnum.diaSolverReduced)
                         NewK = K_Orifice_From_Cd(Junction.JVenturi.LossValue(diaChangeEnum.diaInput), AreaRatio)
                     Else

@@ -7,7 +7,7 @@ Friend Class PipeFittingLoss_Form
 
     Friend WithEvents TAB_Losses As New System.Windows.Forms.TabControl With {.Dock = System.Windows.Forms.DockStyle.Fill}
 
-    Friend Sub New()
+    Public Sub New()
         Text = "Pipe Fittings & Losses"
         Controls.Add(TAB_Losses)
     End Sub

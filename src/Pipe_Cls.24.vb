@@ -291,7 +291,7 @@ Partial Friend Class Pipe_Cls
                                 PopString(NumCount) = .GetViscText(-1)
                                 ListItemData(NumCount) = 60
                             End If
-                        Case ViscosityModel.ViscType.VISC_STOCK_DUFFY_MODEL
+                        Case ViscosityModel.ViscosityModelEnum.BinghamPaste
                             NumCount = NumCount + 1
                             'RH equation constant
                             PopString(NumCount) = .GetViscText(-1)
@@ -310,7 +310,7 @@ Partial Friend Class Pipe_Cls
                                 PopString(NumCount) = "Safety Factor= " & ToSTR(mvarViscosityData(2))
                                 ListItemData(NumCount) = 63
                             End If
-                        Case ViscosityModel.ViscType.VISC_STOCK_BINGHAM_HEAD_MODEL
+                        Case ViscosityModel.ViscosityModelEnum.BinghamTODCO
                             NumCount = NumCount + 1
                             'B & H equation constant
                             PopString(NumCount) = .GetViscText(-1)
@@ -323,7 +323,7 @@ Partial Friend Class Pipe_Cls
                             'Dryness % = xx.x
                             PopString(NumCount) = "Dryness %= " & ToSTR(mvarViscosityData(1))
                             ListItemData(NumCount) = 62
-                        Case ViscosityModel.ViscType.VISC_POWER_LAW_MODEL
+                        Case ViscosityModel.ViscosityModelEnum.BinghamPlastic
                             NumCount = NumCount + 1
                             'Viscosity = x.xxx .umu.
                             PopString(NumCount) = .GetViscText(-1)
@@ -336,7 +336,7 @@ Partial Friend Class Pipe_Cls
                             NumCount = NumCount + 1
                             PopString(NumCount) = "n= " & ToSTR(mvarViscosityData(2))
                             ListItemData(NumCount) = 63
-                        Case ViscosityModel.ViscType.VISC_BINGHAM_PLASTIC_MODEL
+                        Case ViscosityModel.ViscosityModelEnum.BinghamLaminarTurbulent
                             NumCount = NumCount + 1
                             'Equation = .tau. = .tau.o + k.gamma.dot;
                             PopString(NumCount) = .GetViscText(-1)
@@ -349,7 +349,7 @@ Partial Friend Class Pipe_Cls
                             NumCount = NumCount + 1
                             PopString(NumCount) = "Yield Stress= " & ToSTR(mvarViscosityData(2)) & " " & GetCustomDisplayUnit(UnitType.utViscosity, .ViscosityConstantUnits(2))
                             ListItemData(NumCount) = 63
-                        Case ViscosityModel.ViscType.VISC_HERSCHEL_BULKLEY_MODEL
+                        Case ViscosityModel.ViscosityModelEnum.HerschelBulkley
                             NumCount = NumCount + 1
                             'Equation = .tau. = .tau.o + k.gamma.^n;
                             PopString(NumCount) = .GetViscText(-1)

@@ -389,12 +389,12 @@ Partial Class Pipe_Cls
                 Case 3
 
                     If ResetFlag = False Then
-                        mvarStoredInsulationThickness = Me.HTResistance(3).Thickness()
-                        Me.HTResistance(3).Thickness() = Me.GetSolverValueInUserUnits(solverValueTypeEnum.solverValueTypeGSC, GSCParameter)
+                        mvarStoredInsulationThickness = Me.HTResistance(3).Thickness
+                        Me.HTResistance(3).Thickness = Me.GetSolverValueInUserUnits(solverValueTypeEnum.solverValueTypeGSC, GSCParameter)
 
                     Else
 
-                        Me.HTResistance(3).Thickness() = Me.mvarStoredInsulationThickness
+                        Me.HTResistance(3).Thickness = Me.mvarStoredInsulationThickness
 
                     End If
 
@@ -422,7 +422,7 @@ Partial Class Pipe_Cls
 
                     Case 0
 
-                        SolverValue = Me.DesignFactorSolver()
+                        SolverValue = Me.DesignFactorSolver
 
                         ' A negative solver value means none has been set, so the user value is
                         ' returned instead.
@@ -473,7 +473,7 @@ Partial Class Pipe_Cls
 
                             Case RoughnessTypeEnum.Roughness_epsD
 
-                                SolverValue = Me.epsSolver()
+                                SolverValue = Me.epsSolver
 
                                 If SolverValue >= 0 Then
 
@@ -491,7 +491,7 @@ Partial Class Pipe_Cls
 
                             Case RoughnessTypeEnum.Roughness_DarcyF
 
-                                SolverValue = Me.DesignFactorSolver()
+                                SolverValue = Me.DesignFactorSolver
 
                                 ' Here only a strictly positive factor counts as a solver value.
                                 ' The design factor, eps, scaling and thickness branches also
@@ -520,7 +520,7 @@ Partial Class Pipe_Cls
 
                             Case RoughnessTypeEnum.Roughness_HazWill
 
-                                SolverValue = Me.DesignFactorSolver()
+                                SolverValue = Me.DesignFactorSolver
 
                                 If SolverValue > 0 Then
 
@@ -542,7 +542,7 @@ Partial Class Pipe_Cls
 
                             Case RoughnessTypeEnum.Roughness_Millimeters
 
-                                SolverValue = Me.epsSolver()
+                                SolverValue = Me.epsSolver
 
                                 ' Zero counts as unset for Millimeters, unlike the eps case, which
                                 ' accepts zero.
@@ -629,11 +629,11 @@ Partial Class Pipe_Cls
 
                 Case 0
 
-                    DesignFactorSolver() = ValueToSet
+                    DesignFactorSolver = ValueToSet
 
                 Case 2
 
-                    ScalingFactorSolver() = ValueToSet
+                    ScalingFactorSolver = ValueToSet
 
                 Case 1
 
@@ -641,13 +641,13 @@ Partial Class Pipe_Cls
 
                         Case RoughnessTypeEnum.Roughness_eps, RoughnessTypeEnum.Roughness_epsD, RoughnessTypeEnum.Roughness_Millimeters
 
-                            epsSolver() = ValueToSet
+                            epsSolver = ValueToSet
 
                         Case RoughnessTypeEnum.Roughness_DarcyF, RoughnessTypeEnum.Roughness_HazWill
 
                             ' For DarcyF and HazWill, roughness writes the same DesignFactorSolver
                             ' slot as GSC parameter 0. Setting one therefore replaces the other.
-                            DesignFactorSolver() = ValueToSet
+                            DesignFactorSolver = ValueToSet
 
                         Case Else
 
@@ -661,7 +661,7 @@ Partial Class Pipe_Cls
                         ' models and the solver-level resistance of row 3 is positive.
                         If HTResistance(3)(diaChangeEnum.diaSolver) > 0 Then
 
-                            HTResistance(3).SolverThickness() = ValueToSet
+                            HTResistance(3).SolverThickness = ValueToSet
 
                         End If
 

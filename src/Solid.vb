@@ -515,7 +515,7 @@ Friend Class Solid
         End Set
     End Property
 
-    Friend Property DensityConstant(ByVal Index As Integer) As Single
+    Friend Property DensityConstant(Optional ByVal Index As Integer = 0) As Single
         Get
             If EXE_Mode Then On Error Resume Next
             If Index >= 0 And Index < NumDensityCurveFitConstants Then
@@ -583,7 +583,7 @@ Friend Class Solid
         End Set
     End Property
 
-    Friend Property BulkModulusConstant(ByVal Index As Integer) As Single
+    Friend Property BulkModulusConstant(Optional ByVal Index As Integer = 0) As Single
         Get
             If EXE_Mode Then On Error Resume Next
             If Index >= 0 And Index < NumBulkModulusCurveFitConstants Then

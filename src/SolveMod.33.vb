@@ -409,7 +409,7 @@ ErrHandler:
     Private Function IsKnownPressure(ByRef JctIndex As Integer) As Boolean
         With JctObj(JctIndex)
             ' A fixed-flow system curve never has known pressure, whatever the junction type.
-            If .SystemCurveIsFixedFlow() Then
+            If .SystemCurveIsFixedFlow Then
                 Return False
             ElseIf (.JctType = JT_Tank) Then   'reservoirs
                 ' A tank without reference pressure falls through and returns False.

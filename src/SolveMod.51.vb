@@ -701,12 +701,12 @@ Partial Module SolveMod
 
             'Update the form about every 50 iterations
             If (PIterations > jz + 50 Or _
-                 Timer > jy + 1 Or PIterations = 1 Or _
+                 DateAndTime.Timer > jy + 1 Or PIterations = 1 Or _
                  PConvergenceFlag) Then
                 'This is a very relaxed update on the form parameters
                 'The parameters are usually updated every 50 iterations, or when there is a difference of 1 second.
 
-                jy = Timer
+                jy = DateAndTime.Timer
                 ' The form refreshes after more than 50 iterations since the last refresh, after
                 ' more than 1 second, on the first iteration, or at convergence.
                 jz = PIterations

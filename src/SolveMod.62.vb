@@ -535,7 +535,7 @@ L0:
                     Dim str As String = "No Design Alerts Exist"
                     ' "Defined" is shown when no alert sets exist at all, and "Exist" when sets
                     ' exist but none fired for this scenario.
-                    If DesignAlertMgr.NumDesignAlertSets() = 0 Then
+                    If DesignAlertMgr.NumDesignAlertSets = 0 Then
                         str = "No Design Alerts Defined"
                     End If
                     FORMOutput.TREE_DesignAlerts.AppendNode(New Object() {LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, str, "", "", "", "", "", "")}, treeScenarioNode)

@@ -376,7 +376,7 @@ Partial Module SolveMod
 							With JctObj(JctIndex)
 								For I = 1 To .NumberOfPipes
 									If .PipeIndex(I) <> US Then
-										If PipeObj(.PipeIndex(I)).PipeInWhichLeg() = LegIndex Then
+										If PipeObj(.PipeIndex(I)).PipeInWhichLeg = LegIndex Then
 											PipeLocation = .PipeIndex(I)
 											Exit For
 										End If

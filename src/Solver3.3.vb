@@ -215,7 +215,7 @@ Partial Module Solver3
         If CalcTransient = True And FORMMDI.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH And SolveMod.TransientSolverError = SolverErrorEnum.NO_ERRORS Then
             With TransOutFile
                 .OpenFile(False, -1, False, False)
-                If TransOutFile.FileIsOpen() = True Then
+                If TransOutFile.FileIsOpen = True Then
                     ' Takes the minimum stagnation pressure over the transient at section
                     ' NSections of the first connected pipe, which is treated as the pump suction
                     ' pipe.

@@ -131,7 +131,7 @@ Partial Module Solver3
 
     End Function
 
-    Friend Sub ChempakError(ByRef ErrorFlag As Integer, ByRef ErrorString As String, ByRef Display As Boolean, Optional ByVal UserUnits As String = "")
+    Friend Sub ChempakError(ByRef ErrorFlag As Integer, Optional ByRef ErrorString As String = "", Optional ByRef Display As Boolean = True, Optional ByVal UserUnits As String = "")
 
         Dim Units As String
         Dim Value As Single

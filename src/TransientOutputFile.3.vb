@@ -320,7 +320,7 @@ Friend Partial Class TransientOutputFile
                     Else
                         ' Without append mode the file starts at the checkpoint's current time, so
                         ' both the step count and the start time are taken from there.
-                        StartTime = Checkpoint.AnalysisData.CurrentTime
+                        StartTime = GlobalDeclarations.Checkpoint.AnalysisData.CurrentTime
                         NumTimeSteps = CInt(Math.Floor((CheckpointStopTimeSeconds - StartTime) / TransientControl.TimeStepSeconds))
                         NumDataSets = CInt(NumTimeSteps / TransientControl.Frequency + 1)
                     End If

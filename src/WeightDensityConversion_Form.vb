@@ -18,7 +18,7 @@ Friend Class WeightDensityConversion_Form
     Friend WithEvents BTN_OK As New Button With {.Text = "OK", .Location = New Drawing.Point(170, 80), .Width = 75}
     Friend WithEvents BTN_Cancel As New Button With {.Text = "Cancel", .Location = New Drawing.Point(251, 80), .Width = 75, .DialogResult = DialogResult.Cancel}
 
-    Friend Sub New()
+    Public Sub New()
         Text = "Weight Density Conversion"
         FormBorderStyle = FormBorderStyle.FixedDialog
         MaximizeBox = False

@@ -354,7 +354,7 @@ Partial Class Workspace_Form
                             NewJct.ElevationUnits = "meters"
                         End If
                         'set the flow units
-                        NewJct.JSpray.LossValue = CommonJcts(JCount).emitter.FlowCoefficient
+                        NewJct.JSpray.LossValueUser = CommonJcts(JCount).emitter.FlowCoefficient
                         ' The emitter coefficient becomes the spray loss value under a
                         ' flow-squared loss law.
                         NewJct.JSpray.LossType = UNIT_FLOW_LOSS_TYPES.FROM_X_SQUARED
@@ -364,7 +364,7 @@ Partial Class Workspace_Form
                             Case "MGD"
                                 ' As for MGD flows, the coefficient is scaled by 1,000,000 to
                                 ' match gal/day.
-                                NewJct.JSpray.LossValue *= 1000000.0
+                                NewJct.JSpray.LossValueUser *= 1000000.0
                                 NewJct.JSpray.FlowUnits = "gal/day"
                             Case "IMGD"
                             Case "AFD"

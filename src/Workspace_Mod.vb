@@ -160,6 +160,11 @@ Friend Module Workspace_Mod
         If lines Is Nothing Then Exit Sub
         globalToolTip.Show(String.Join(vbCrLf, lines.Skip(1).Take(n)), Ctl, AtCursor)
     End Sub
+    ' The same for a pipe (Pipe_Cls) or junction object.
+    Friend Sub globalToolTipShow(ByVal Obj As Object, ByVal Ctl As Control, ByVal TypeFlag As PopUpConstants, Optional ByVal AtCursor As Boolean = False)
+        If Obj Is Nothing Then Exit Sub
+        globalToolTipShow(If(TypeOf Obj Is Pipe_Cls, ComponentData.objtypesEnum.objtypePipe, ComponentData.objtypesEnum.objtypeJct), CInt(Obj.Number), Ctl, TypeFlag, AtCursor)
+    End Sub
 
 #End Region
 

@@ -10,8 +10,8 @@ Namespace AnalysisSetup
     Friend MustInherit Class StructureDataSection(Of T As Structure)
         Inherits DataSection
 
-        ''' <summary>The working copy the panels edit.</summary>
-        Protected Data As T
+        ''' <summary>The working copy the panels edit (a field of the group, so callers can set its members).</summary>
+        Protected MustOverride Property Data As T
 
         ''' <summary>The fields of a subsection; Nothing for a subsection of another group.</summary>
         Protected MustOverride Function FieldNames(ByVal SubSection As Section) As String()
@@ -99,18 +99,20 @@ Namespace AnalysisSetup
         Inherits StructureDataSection(Of SolutionInfo)
 
         Friend Sub New()
-            Data.CopyMeFrom(SolutionData)
+            hm.CopyMeFrom(SolutionData)
         End Sub
 
-        ''' <summary>The working copy of the solver controls.</summary>
-        Friend Property hm As SolutionInfo
+        Protected Overrides Property Data As SolutionInfo
             Get
-                Return Data
+                Return hm
             End Get
             Set(ByVal value As SolutionInfo)
-                Data = value
+                hm = value
             End Set
         End Property
+
+        ''' <summary>The working copy of the solver controls.</summary>
+        Friend hm As SolutionInfo
 
         Protected Overrides Function FieldNames(ByVal SubSection As Section) As String()
             Select Case SubSection
@@ -154,18 +156,20 @@ Namespace AnalysisSetup
         Inherits StructureDataSection(Of SystemProperties)
 
         Friend Sub New()
-            Data.CopyMeFrom(SystemData, Section.EnvironmentalProperties, False)
+            hn.CopyMeFrom(SystemData, Section.EnvironmentalProperties, False)
         End Sub
 
-        ''' <summary>The working copy of the system properties.</summary>
-        Friend Property hn As SystemProperties
+        Protected Overrides Property Data As SystemProperties
             Get
-                Return Data
+                Return hn
             End Get
             Set(ByVal value As SystemProperties)
-                Data = value
+                hn = value
             End Set
         End Property
+
+        ''' <summary>The working copy of the system properties.</summary>
+        Friend hn As SystemProperties
 
         Protected Overrides Function FieldNames(ByVal SubSection As Section) As String()
             If SubSection = Section.ALL_SECTIONS_IN_GROUP Or SubSection = Section.EnvironmentalProperties Then

@@ -8,7 +8,7 @@ Namespace CompareTools
 ''' </summary>
 Public Class Compare_Export
     ''' <summary>Version of the root data model. This should not be changed unless the change is backward incompatible.</summary>
-    Public ReadOnly Property DataModelVersion As New Version(1, 0, 0, 0)
+    Public ReadOnly Property DataModelVersion As New System.Version(1, 0, 0, 0)
 
     ''' <summary>Directory in which the original results were found, possibly with forward slashes.</summary>
     Public Property OriginalResultDirectory As String
@@ -17,7 +17,7 @@ Public Class Compare_Export
     Public Property Application As String
 
     ''' <summary>Version of the original results, i.e. "1.2.3.4" for Impulse v1.2.3.4.</summary>
-    Public Property Version As Version
+    Public Property Version As System.Version
 
     ''' <summary>Time that the simulation tool was run to export the original results. In local timezone, ISO 8601 (no milliseconds) when serialized as string.</summary>
     Public Property DateTime As DateTime

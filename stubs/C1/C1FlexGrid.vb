@@ -732,9 +732,10 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        Public ReadOnly Property ColumnCollection(col As Integer) As Column
+        ''' <summary>The columns; ColumnCollection(col) is one of them.</summary>
+        Public ReadOnly Property ColumnCollection As List(Of Column)
             Get
-                Return ColList(col)
+                Return ColList
             End Get
         End Property
 
@@ -786,6 +787,12 @@ Namespace C1.Win.C1FlexGrid
         Public Sub AutoSizeCols()
             For c = 0 To Cols - 1
                 AutoSizeCol(c)
+            Next
+        End Sub
+
+        Public Sub AutoSizeCols(col1 As Integer, col2 As Integer, extraSpace As Integer)
+            For c = col1 To col2
+                AutoSizeCol(c, extraSpace)
             Next
         End Sub
 

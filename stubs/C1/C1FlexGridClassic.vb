@@ -9,6 +9,21 @@ Namespace C1.Win.C1FlexGrid.Classic
 
     Public Class C1FlexGridClassic
         Inherits C1FlexGrid
+
+        ''' <summary>VB6-style: sizes columns col1 to col2 (col1 alone when col2 is left out) to
+        ''' their contents; equal gives them all the widest width.</summary>
+        Public Shadows Sub AutoSize(col1 As Integer, Optional col2 As Integer = -1, Optional equal As Boolean = False, Optional extraSpace As Integer = 0)
+            If col2 < col1 Then col2 = col1
+            AutoSizeCols(col1, col2, extraSpace)
+            If Not equal Then Return
+            Dim w = 0
+            For c = col1 To col2
+                w = Math.Max(w, ColWidth(c))
+            Next
+            For c = col1 To col2
+                ColWidth(c) = w
+            Next
+        End Sub
     End Class
 
     Public Enum EditableSettings

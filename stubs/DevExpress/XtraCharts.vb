@@ -205,6 +205,9 @@ Namespace DevExpress.XtraCharts
     End Class
     ' The range an axis shows: worked out from the data while Auto, else the values set.
     Public Class AxisRange
+        Inherits Range
+    End Class
+    Public Class Range
         Public Property Auto As Boolean = True
         Public Property MinValue As Object
         Public Property MaxValue As Object

@@ -262,6 +262,15 @@ Namespace Northwoods.Go
 
         ''' <summary>A detached copy; env maps each copied object to its copy, so overrides can
         ''' re-point their references to children.</summary>
+        ''' <summary>Takes this object out of its group, or else out of its layer.</summary>
+        Public Overridable Sub Remove()
+            If myParent IsNot Nothing Then
+                myParent.Remove(Me)
+            ElseIf myLayer IsNot Nothing Then
+                myLayer.Remove(Me)
+            End If
+        End Sub
+
         Public Overridable Function CopyObject(env As Dictionary(Of GoObject, GoObject)) As GoObject
             Dim found As GoObject = Nothing
             If env.TryGetValue(Me, found) Then Return found
@@ -301,7 +310,7 @@ Namespace Northwoods.Go
             InvalidateViews()
         End Sub
 
-        Public Overridable Function Remove(obj As GoObject) As Boolean
+        Public Overridable Overloads Function Remove(obj As GoObject) As Boolean
             If obj Is Nothing OrElse obj.myParent IsNot Me Then Return False
             InvalidateViews()
             myChildren.Remove(obj)
