@@ -45,7 +45,7 @@ Public Class AFTGraph
 
     ' Axis titles and grid lines shown, the legend shown or not. MinValues and MaxValues hold the
     ' X, Y and Y2 limits (in that order); -1, or no array, leaves a limit to the data.
-    Public Sub SetDefaultStyle(ByVal ShowLegend As Boolean, Optional ByVal MinValues() As Single = Nothing, Optional ByVal MaxValues() As Single = Nothing)
+    Public Sub SetDefaultStyle(Optional ByVal ShowLegend As Boolean = True, Optional ByVal MinValues() As Single = Nothing, Optional ByVal MaxValues() As Single = Nothing)
         Legend.Visibility = If(ShowLegend, DevExpress.Utils.DefaultBoolean.True, DevExpress.Utils.DefaultBoolean.False)
         Dim axes() As Axis = {AxisX, AxisY, AxisY2}
         For i As Integer = 0 To 2

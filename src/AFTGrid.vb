@@ -20,7 +20,7 @@ Public Class AFTGrid
 
     ' Readies the grid for a fresh fill in the window FormName; Reset drops the lines drawn under
     ' cells and the collapsed state.
-    Public Sub InitAFTGrid(ByVal FormName As String, ByVal Reset As Boolean)
+    Public Sub InitAFTGrid(ByVal FormName As String, Optional ByVal Reset As Boolean = True)
         OwnerFormName = FormName
         If Reset Then
             Borders.Clear()
@@ -52,6 +52,10 @@ Public Class AFTGrid
     Public Sub DrawBottomBorder(ByVal Row1 As Integer, ByVal Col1 As Integer, ByVal Row2 As Integer, ByVal Col2 As Integer, ByVal Width As Integer)
         Borders.Add({Row1, Col1, Row2, Col2, Width})
         Invalidate()
+    End Sub
+    ' The same under the one cell Row, Col.
+    Public Sub DrawBottomBorder(ByVal Row As Integer, ByVal Col As Integer, ByVal Width As Integer)
+        DrawBottomBorder(Row, Col, Row, Col, Width)
     End Sub
     Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
         Dim h As HitTestInfo = HitTest(e.Location)

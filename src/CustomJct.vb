@@ -35,7 +35,7 @@ Friend Class CustomJct
     ''' Makes the type object from the library data (or DataString, which then becomes the
     ''' library data); ErrFlag is the parse's error flag.
     ''' </summary>
-    Public Sub SetUpCustomData(ByRef ErrFlag As Integer, Optional ByVal DataString As String = "")
+    Public Sub SetUpCustomData(Optional ByRef ErrFlag As Integer = 0, Optional ByVal DataString As String = "")
         If Not String.IsNullOrEmpty(DataString) Then JctTypeData = DataString
         Dim Jct As New JunctionCommon
         Jct.InitializeJctType(JctType)

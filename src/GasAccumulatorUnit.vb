@@ -597,7 +597,7 @@ Partial Friend Class GasAccumulator
             ClearAllJctTypeMDParams()
             With mvarMDStore
                 For I = 1 To .NumElements
-                    SetJctTypeMDParam(.Item(I))
+                    SetJctTypeMDParam(.Item(I), True)
                 Next I
             End With
 

@@ -125,7 +125,7 @@ Partial Friend Class GraphData_Form
                 'update grid
                 SetupProfileGrid()
                 With GRD_ProfilePipes
-                    For Each G In GrObjSelectList
+                    For Each G As Tuple(Of Integer, String, String) In GrObjSelectList
                         .Cell(CellPropertySettings.flexcpChecked, G.Item1, 0, G.Item1, 0) = CellCheckedSettings.flexChecked
                         .Cell(CellPropertySettings.flexcpText, G.Item1, 2, G.Item1, 2) = G.Item2
                         .Cell(CellPropertySettings.flexcpText, G.Item1, 3, G.Item1, 3) = G.Item3

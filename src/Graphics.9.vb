@@ -152,7 +152,7 @@ Partial Module Graphics
             End If
 
             If OpParams(Abs(ParamID)).InputType Then
-                GetPipeOutputVars(EvaluatedValue, ParamID, Units,, True)
+                GetPipeOutputVars(EvaluatedValue, ParamID, Units, PipeIndex, True)
             ElseIf Group = ComponentData.OutputParamGroupEnum.paramGroupPipe _
                 Or XTSEnabled Then
                 Dim TimeStepSkipOffset As Integer

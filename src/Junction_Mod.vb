@@ -287,7 +287,7 @@ Friend Module Junction_Mod
     ''' Text of a valve-state event: the operator holds the state (0 closed, 1 open). Relief valves
     ''' also have 3 (opens) and 4 (closes) for their opening and closing transients.
     ''' </summary>
-    Friend Function GetValveStateText(ByVal EventOperator As Integer, ByVal IsReliefValve As Boolean) As String
+    Friend Function GetValveStateText(ByVal EventOperator As Integer, Optional ByVal IsReliefValve As Boolean = False) As String
         Select Case EventOperator
             Case 0 : Return If(IsReliefValve, "Valve Is Closed", "Valve Closes")
             Case 1 : Return If(IsReliefValve, "Valve Is Open", "Valve Opens")
@@ -300,7 +300,7 @@ Friend Module Junction_Mod
     ''' <summary>
     ''' TextType 0 is the full name, 1 the short name of a data file column, 2 a grid header.
     ''' </summary>
-    Friend Function FlowParameterText(ByVal FlowType As Integer, ByVal TextType As Integer) As String
+    Friend Function FlowParameterText(ByVal FlowType As Integer, Optional ByVal TextType As Integer = 0) As String
         Dim Names() As String
         Select Case FlowType
             Case 1 : Names = {"Mass Flow Rate", "Mass Flow", "Mass"}
@@ -317,7 +317,7 @@ Friend Module Junction_Mod
     ''' pressure. Use 0 is a rise (pumps), 1 a drop (losses), 2 the plain quantity. TextType as in
     ''' FlowParameterText. StaticValue asks for the static variant of a stagnation quantity.
     ''' </summary>
-    Friend Function PressureParameterText(ByVal PressureType As Integer, ByVal Use As Integer, ByVal TextType As Integer, Optional ByVal StaticValue As Boolean = False) As String
+    Friend Function PressureParameterText(ByVal PressureType As Integer, ByVal Use As Integer, Optional ByVal TextType As Integer = 0, Optional ByVal StaticValue As Boolean = False) As String
         Dim Quantity As String
         Select Case PressureType
             Case 0 : Quantity = "Head"
@@ -572,7 +572,7 @@ Friend Module Junction_Mod
     ''' <summary>
     ''' Pressure units for the initial pressure: lengths for a head (type 0), pressures otherwise.
     ''' </summary>
-    Friend Sub LoadInitialPressureUnits(ByVal ReferenceType As Integer, ByRef Combo As AFTUnitComboBox, ByVal KeepSelection As Boolean)
+    Friend Sub LoadInitialPressureUnits(ByVal ReferenceType As Integer, ByRef Combo As AFTUnitComboBox, Optional ByVal KeepSelection As Boolean = False)
         Dim Selected As String = Combo.Text
         If ReferenceType = ReferencePressureTypeEnum.Head Then
             Load_Length_Units(Combo)

@@ -180,7 +180,7 @@ Friend Class Output_Form
 
 #Region "Transient time"
     'The time of an output step in the output time units (with the units when AddUnits)
-    Friend Function CurrentTimeText(ByVal OutputStep As Integer, ByVal AddUnits As Boolean) As String
+    Friend Function CurrentTimeText(ByVal OutputStep As Integer, Optional ByVal AddUnits As Boolean = True) As String
         Dim Time As Single = OutputStep * TransientControl.Frequency * SectioningData.TimeStep * Convert_From_seconds(OutputData.TimeFormat)
         Return FormatStandard(Time, True) & If(AddUnits, " " & OutputData.TimeFormat, "")
     End Function

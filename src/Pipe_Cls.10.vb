@@ -659,7 +659,7 @@ Partial Friend Class Pipe_Cls
         If Me.isJctConnector = True Then  'Force this connector pipe to use the upstream presssure
             ' A connector pipe carries its stagnation pressure and flow forward for the connector
             ' calculations.
-            ConnectorPressure = Me.OutputPressureStag
+            ConnectorPressure = Me.OutputPressureStag(1)
             ConnectorMassFlow = OutputFlowPipe
         End If
 

@@ -759,7 +759,7 @@ ErrHandler:
         If EXE_Mode Then On Error GoTo ErrHandler
         ' Change the tag
         PipeTagRegister.ChangeTag(mvarNumber, vData, ScenarioMgr.CurrentPathName, PipeIndex)
-        ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).ChangeScenarioJctPipe(objtypesEnum.objtypePipe, 0, vData, mvarName)
+        ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).ChangeScenarioJctPipe(objtypesEnum.objtypePipe, 0, vData, mvarName, 0)
         ScenarioMgr.ChangeChildrenTags(CollectionIDEnum.collPipes, ScenarioMgr.CurrentPathName, 0, vData, mvarName)
         'Change the label
         GraphicsChange = True

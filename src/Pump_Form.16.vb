@@ -182,7 +182,7 @@ Partial Friend Class Pump_Form
 			Next k
 			If GeneralMessage Then
 				With ComponentData.ScenarioMgr
-					.Scenario(.CurrentNumber).UpdateScenarioJct(CurrentJctIndex, CheckNothingFile)
+					.Scenario(.CurrentNumber).UpdateScenarioJct(CurrentJctIndex, CheckNothingFile, False)
 				End With
 			End If
 		End If

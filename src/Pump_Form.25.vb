@@ -346,7 +346,7 @@ Partial Class Pump_Form
     ''' </summary>
     Private Sub SetEstTotalRotInertiaEnableState()
         Dim quitFlag As Boolean = True 'estimated option not available
-        Dim pipeK As Integer = Me.FormJctObj.GetUpstreamPipeIndex(bUseDarcy:=False)
+        Dim pipeK As Integer = Me.FormJctObj.GetUpstreamPipeIndex(False)
         With Me.FormJctObj.JPump
 
             If .EfficiencyDataExists(0) Then

@@ -355,7 +355,7 @@ Partial Friend Class Pump_Form
 
             'Get average flow and display
             If OPT_FixedCond_Periodic_Detailed.Checked Then
-                Dim fAverageFlowRate As Single = GetAveragePDPumpFlow(iPumpHeads, fBore, fStroke, fRodLength, fPumpRotationSpeed) * fFlowRateUnitsConversionConstant
+                Dim fAverageFlowRate As Single = GetAveragePDPumpFlow(iPumpHeads, fBore, fStroke, fRodLength, fPumpRotationSpeed, 1.0!) * fFlowRateUnitsConversionConstant
                 ' Decimals shrink as the flow grows: over 1000 gives 0, over 100 gives 1, over 10
                 ' gives 2, and anything else gives 3. For example, 250.456 shows as 250.5.
                 TXT_AssignedFlowPressure.Text = FormatNumber(fAverageFlowRate, IIf(fAverageFlowRate > 1000, 0, IIf(fAverageFlowRate > 100, 1, IIf(fAverageFlowRate > 10, 2, 3))))

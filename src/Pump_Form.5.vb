@@ -493,7 +493,7 @@ Partial Friend Class Pump_Form
 
 					.XUnits = PreferredUnits(parameterTime)
 
-					.YUnits(1) = Message(125)    ' "None"
+					.YUnits(1) = "None"
 				End With
 
 				' A time-based event counts only when its Y data varies. A flat curve shows no tab

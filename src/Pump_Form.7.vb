@@ -84,7 +84,7 @@ Partial Friend Class Pump_Form
 
                 mvarTempRawDataObj(i).RefKey = "None"
 
-                ComponentData.SetRawData(mvarTempRawDataObj(i))
+                ComponentData.SetRawData(mvarTempRawDataObj(i), 1)
                 ' The set count is read straight after SetRawData, so TempObjIndex points at the
                 ' set registered last.
                 mvarTempRawDataObj(i).TempObjIndex = ComponentData.RawDataManager.NumRawDataSets

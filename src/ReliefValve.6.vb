@@ -134,7 +134,7 @@ Partial Friend Class ReliefValve
 		' otherwise mvarMDStore is Nothing.
 		With mvarMDStore
 			For I = 1 To .NumElements
-				Call SetJctTypeMDParam(.Item(I))
+				Call SetJctTypeMDParam(.Item(I), True)
 			Next I
 		End With
 	End Sub

@@ -131,7 +131,7 @@ Partial Module SolveMod
         End If
     End Function
 
-    Private Function GetReliefValveDP(ByRef JctIndex As Integer, ByRef DPType As Integer, Optional ByRef UpdatePressures As Boolean = True) As Single
+    Private Function GetReliefValveDP(ByRef JctIndex As Integer, Optional ByRef DPType As Integer = 0, Optional ByRef UpdatePressures As Boolean = True) As Single
         Dim Pipe1 As Integer
         Dim PipeEndP As Integer
         GetReliefValveDP = 0.0

@@ -30,7 +30,7 @@ Partial Module SolveMod
         '  Calculate the turndown ratio, if reducer or expander present.
         If AllJctTypeObj.IconIndex > 0 Then
             ' there are some reducers, find any undone ones and correct them
-            ScaleRatio = AllJctTypeObj.CheckAndSetIconColors()
+            ScaleRatio = AllJctTypeObj.CheckAndSetIconColors(AllJctTypeObj.IconIndex)
             If GeneralDebugFlag = gendebugEnum.gendebugMatLib Then
                 Call WriteDebugLineToFile("Ratio = " & CStr(ScaleRatio))
             End If

@@ -307,7 +307,7 @@ Partial Friend Module SolveMod
                         If CurJctType = 0 Then
                             .Tag = FORMOutput.GridTagJct 'indicates its a junction output format grid
                         Else
-                            .Tag = FORMOutput(CurJctType)
+                            .Tag = FORMOutput.GridTagJctSet(CurJctType)
                         End If
                         .ColData(0) = 0
                         If CurJctType = 0 Then

@@ -235,7 +235,7 @@ Partial Module SolveMod
                                             JctConstant(JctCounter, 0) = K_From_Cv_Fathom(PipeIndex, CvValue)
                                         Else
                                             'get cv frr 100% open
-                                            CvValue = .OpenPctInfo.GetInterpolatedValue(100, Solver.ControlValveLookupType.PctCv, True, False, 0)
+                                            CvValue = .OpenPctInfo.GetInterpolatedValue(100, 1, True, False, 0)
                                             JctConstant(JctCounter, 0) = K_From_Cv_Fathom(PipeIndex, CvValue)
                                         End If
 
@@ -247,7 +247,7 @@ Partial Module SolveMod
                                             XtSolver = .FullOpenXt
                                             JctConstant(JctCounter, 0) = K_From_Kv_Fathom(PipeIndex, Kv)
                                         Else
-                                            Kv = .OpenPctInfo.GetInterpolatedValue(100, Solver.ControlValveLookupType.PctKv, True, False, 0)
+                                            Kv = .OpenPctInfo.GetInterpolatedValue(100, 1, True, False, 0)
                                             JctConstant(JctCounter, 0) = K_From_Kv_Fathom(PipeIndex, Kv)
                                         End If
 

@@ -1,6 +1,5 @@
 Partial Friend Class SurgeTank
 
-    Inherits ComponentData
     '==========[BEGIN] (1/31/07)=========================================================================
     '   below values should only be stored in internal units
     '   Side Piping Geometry Data

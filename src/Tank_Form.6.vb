@@ -596,7 +596,7 @@ Partial Friend Class Tank_Form
             For I = 1 To .NumDesignAlerts
                 SaveDAIDs(I) = .DesignAlertSetID(I)
             Next
-            DesignAlertMgr.FillDesignAlertCheckedList(LST_DesignAlerts)
+            DesignAlertMgr.FillDesignAlertCheckedList(LST_DesignAlerts, 1, False)
 
 
             For I = 1 To .NumDesignAlerts

@@ -6,6 +6,7 @@ Partial Friend Class Turbine_Form
     Implements Junction_Mod.iCommonJunctionForm
     Implements Junction_Mod.iCommonJunctionTransientform
 
+    Private fv As Boolean ' set once the form has been disposed
     Dim AFTComboBoxesInitialized As Boolean = False
     Dim AFTListBoxesInitialized As Boolean = False
     ''' <summary>

@@ -32,7 +32,7 @@ Module Version
         HideDemoMenus()
     End Sub
 
-    Friend Function GetAppVersionString(ByRef VersionType As Integer) As String
+    Friend Function GetAppVersionString(Optional ByRef VersionType As Integer = 0) As String
         'VersionType=0  Returns full 'About Box' version
         'VersionType=1  Returns 'About Box' version for inside Chempak
         'VersionType=2  Returns 'Update-Version' from FileVersionForUpdate Table

@@ -314,7 +314,7 @@ Partial Friend Class Weir_Form
         ' OriginalCustomData is not all null, the custom name is dropped to "None".
         If Not CommonStrings.EmptyString(FormJctObj.CustomName) Then
             sJctTypeData = FormJctObj.JWeir.BuildJctTypeData(True)
-            If Not AreAllFieldsNull(FormJctObj.JWeir.BuildJctTypeScenarioData(3, 2, sJctTypeData, 0, 2, OriginalCustomData), 0) Then FormJctObj.CustomName = "None"
+            If Not AreAllFieldsNull(FormJctObj.JWeir.BuildJctTypeScenarioData(3, 2, sJctTypeData, 0, 2, OriginalCustomData, 0, 0, Nothing), 0) Then FormJctObj.CustomName = "None"
         End If
 
         Exit Sub

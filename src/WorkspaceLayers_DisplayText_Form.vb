@@ -186,7 +186,7 @@ Partial Class WorkspaceLayers_DisplayText_Form
                 Dim unitVal As Integer = outgridunits(pair.Key)
                 ' A unit type of -1 means the parameter has no unit, so the unit text stays blank.
                 If unitVal > -1 Then
-                    .set_TextMatrix(.Rows - 1, 2, GetCustomDisplayUnit(CShort(unitVal), PreferredUnits(unitVal)))
+                    .set_TextMatrix(.Rows - 1, 2, GetCustomDisplayUnit(CShort(unitVal), ComponentData.ParameterData.PreferredUnits(unitVal)))
                 End If
                 ' The unit type is kept in the cell data even when it is -1, so each row's unit
                 ' kind can be read back without parsing the text.
@@ -230,7 +230,7 @@ Partial Class WorkspaceLayers_DisplayText_Form
             With GRD_AvailableParameters
                 Dim unitVal As Integer = outgridunits(pair.Key)
                 If unitVal > -1 Then
-                    .set_TextMatrix(.Rows - 1, 2, GetCustomDisplayUnit(CShort(unitVal), PreferredUnits(unitVal)))
+                    .set_TextMatrix(.Rows - 1, 2, GetCustomDisplayUnit(CShort(unitVal), ComponentData.ParameterData.PreferredUnits(unitVal)))
                 End If
                 .set_Cell(CellPropertySettings.flexcpData, .Rows - 1, 2, unitVal)
                 .set_Cell(CellPropertySettings.flexcpChecked, .Rows - 1, 0, C1.Win.C1FlexGrid.CheckEnum.Unchecked)

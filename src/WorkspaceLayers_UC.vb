@@ -28,7 +28,7 @@ Friend Class WorkspaceLayers_UC
     End Sub
 
     'A node for a layer, in its place by sort order
-    Friend Function AddLayerNode(ByVal LayerID As Integer, ByVal LayerSort As Integer, ByVal Category As LayerCategoryEnum, ByVal Name As String, ByVal Visible As Boolean) As TreeListNode
+    Friend Function AddLayerNode(ByVal LayerID As Integer, ByVal LayerSort As Integer, ByVal Category As LayerCategoryEnum, ByVal Name As String, ByVal Visible As Boolean, Optional ByVal Editable As Boolean = True) As TreeListNode
         Dim Node As TreeListNode = TreeList_Layer.AppendNode(New Object() {Name, LayerSort}, Nothing)
         Node.Tag = WorkspaceLayersDS.Layer.FindByLayerID(LayerID)
         Node.Checked = Visible

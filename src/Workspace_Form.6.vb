@@ -224,7 +224,7 @@ Partial Friend Class Workspace_Form
 
 	End Sub
 
-	Public Sub SetRenumberCursor(Optional ByVal mousedown As Boolean = False)
+	Public Sub SetRenumberCursorAtMouse(Optional ByVal mousedown As Boolean = False)
 		' Set mouse position for cursor to the renumber view so object selection mimics actual clicking
 		Dim SnapPoint As Point = DiagramRenumber.PointToClient(Cursor.Position)
 		' Get point in renumber view for observers mouse with convert

@@ -32,22 +32,20 @@ Namespace AnalysisSetup
             Dim i As Integer
 
             PipeOutputStations = New Dictionary(Of Integer, Tuple(Of Integer, List(Of Integer)))
-            With GlobalDeclarations
-                For i = 1 To .MaxPipeIndex
-                    PipeOutputStations.Add(i, Tuple.Create(Of Integer, List(Of Integer))(.PipeObj(i).TransientOutputType, New List(Of Integer)))
+                For i = 1 To MaxPipeIndex
+                    PipeOutputStations.Add(i, Tuple.Create(Of Integer, List(Of Integer))(PipeObj(i).TransientOutputType, New List(Of Integer)))
                     ' Always five entries, so later loops can index positions 0 to 4 without
                     ' checking the count.
                     For j = 1 To 5
-                        PipeOutputStations(i).Item2.Add(.PipeObj(i).TransientOutputSectionsUser(j))
+                        PipeOutputStations(i).Item2.Add(PipeObj(i).TransientOutputSectionsUser(j))
                     Next j
                 Next i
 
 
                 JctOutputStations = New Dictionary(Of Integer, Boolean)
-                For i = 1 To .MaxJctIndex
-                    JctOutputStations.Add(i, .JctObj(i).TransientOutput)
+                For i = 1 To MaxJctIndex
+                    JctOutputStations.Add(i, JctObj(i).TransientOutput)
                 Next i
-            End With
 
         End Sub
 
@@ -71,20 +69,18 @@ Namespace AnalysisSetup
             Dim i As Integer
 
             PipeOutputStations = New Dictionary(Of Integer, Tuple(Of Integer, List(Of Integer)))
-            With GlobalDeclarations
-                For i = 1 To .MaxPipeIndex
-                    PipeOutputStations.Add(i, Tuple.Create(Of Integer, List(Of Integer))(.PipeObj(i).TransientOutputType, New List(Of Integer)))
+                For i = 1 To MaxPipeIndex
+                    PipeOutputStations.Add(i, Tuple.Create(Of Integer, List(Of Integer))(PipeObj(i).TransientOutputType, New List(Of Integer)))
                     For j = 1 To 5
-                        PipeOutputStations(i).Item2.Add(.PipeObj(i).TransientOutputSectionsUser(j))
+                        PipeOutputStations(i).Item2.Add(PipeObj(i).TransientOutputSectionsUser(j))
                     Next j
                 Next i
 
 
                 JctOutputStations = New Dictionary(Of Integer, Boolean)
-                For i = 1 To .MaxJctIndex
-                    JctOutputStations.Add(i, .JctObj(i).TransientOutput)
+                For i = 1 To MaxJctIndex
+                    JctOutputStations.Add(i, JctObj(i).TransientOutput)
                 Next i
-            End With
         End Sub
 
         Friend Overrides Sub CopyMeFrom(ByVal SectioningDataIn As DataSection, Optional ByVal SubSection As Section = Section.ALL_SECTIONS_IN_GROUP)
@@ -182,27 +178,23 @@ Namespace AnalysisSetup
             Dim pipeSN, user_num, sectionNum As Integer          'index number for pipe components
 
             If SubSection = Section.OutputStations Or SubSection = Section.ALL_SECTIONS_IN_GROUP Then
-                With GlobalDeclarations
                     For Each pipeSN In PipeOutputStations.Keys
-                        .PipeObj(pipeSN).TransientOutputType = PipeOutputStations(pipeSN).Item1
+                        PipeObj(pipeSN).TransientOutputType = PipeOutputStations(pipeSN).Item1
                         user_num = PipeOutputStations(pipeSN).Item2.Count
                         For sectionNum = 1 To user_num
-                            .PipeObj(pipeSN).TransientOutputSectionsUser(sectionNum) = PipeOutputStations(pipeSN).Item2(sectionNum - 1)
+                            PipeObj(pipeSN).TransientOutputSectionsUser(sectionNum) = PipeOutputStations(pipeSN).Item2(sectionNum - 1)
                         Next
                         ' Called after the type and user sections are set, so the model rebuilds
                         ' its stations from the new values.
-                        .PipeObj(pipeSN).SetupTransOutSections()
+                        PipeObj(pipeSN).SetupTransOutSections()
                     Next pipeSN
-                End With
             End If
 
             If SubSection = Section.OutputJunctions Or SubSection = Section.ALL_SECTIONS_IN_GROUP Then
                 Dim jctSN As Integer
-                With GlobalDeclarations
                     For Each jctSN In JctOutputStations.Keys
-                        .JctObj(jctSN).TransientOutput = JctOutputStations(jctSN)
+                        JctObj(jctSN).TransientOutput = JctOutputStations(jctSN)
                     Next
-                End With
             End If
 
             'transfer data from private structure to the shared data structure

@@ -41,7 +41,7 @@ Public Module Tools
             ' Controls nested deeper are not visited.
             Dim tabs As New List(Of AFTTab) From {FORMOutput.TAB_GeneralOutput, FORMOutput.TAB_PipeOutput, FORMOutput.TAB_JunctionOutput}
 
-            For Each tab In tabs
+            For Each tab As AFTTab In tabs
 
                 ExportLog.Add($"Processing Top Level Tab: {tab.Name}")
 

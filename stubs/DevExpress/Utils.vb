@@ -94,6 +94,12 @@ Namespace DevExpress.Utils
     Public Class ToolTipController
         Inherits Component
         Private ReadOnly Tip As New ToolTip
+        Public Sub New()
+        End Sub
+        ''' <summary>As a designer makes it: added to the form's components, so it is disposed with them.</summary>
+        Public Sub New(container As System.ComponentModel.IContainer)
+            If container IsNot Nothing Then container.Add(Me)
+        End Sub
         Private Shown As Control
         Public ReadOnly Property Appearance As New AppearanceObject
         Public ReadOnly Property AppearanceTitle As New AppearanceObject
@@ -173,10 +179,10 @@ Namespace DevExpress.Utils
             Visible = False
             RaiseEvent Hidden(Me, New FlyoutPanelEventArgs)
         End Sub
-        Public Sub ShowBeakForm()
+        Public Sub ShowBeakForm(Optional immediate As Boolean = False)
             ShowPopup()
         End Sub
-        Public Sub HideBeakForm()
+        Public Sub HideBeakForm(Optional immediate As Boolean = False)
             HidePopup()
         End Sub
     End Class

@@ -41,6 +41,12 @@ Namespace DevExpress.XtraBars
         Inherits Component
         Implements ISupportInitialize
         Public ReadOnly Property Bars As New List(Of Bar)
+        Public Sub New()
+        End Sub
+        ''' <summary>As a designer makes it: added to the form's components, so it is disposed with them.</summary>
+        Public Sub New(container As System.ComponentModel.IContainer)
+            If container IsNot Nothing Then container.Add(Me)
+        End Sub
         Public ReadOnly Property DockControls As New List(Of BarDockControl)
         Public ReadOnly Property Items As New List(Of BarItem)
         Public Property Form As Control
@@ -406,10 +412,15 @@ Namespace DevExpress.XtraBars
                 _visible = value : UpdateStripItem()
             End Set
         End Property
-        Public Overridable ReadOnly Property Caption As String
+        Private _caption As String
+        ''' <summary>The item's caption unless this link was given its own.</summary>
+        Public Overridable Property Caption As String
             Get
-                Return Item.Caption
+                Return If(_caption, Item.Caption)
             End Get
+            Set(value As String)
+                _caption = value : UpdateStripItem()
+            End Set
         End Property
         Friend Function CreateStripItem() As ToolStripItem
             StripItem = Item.CreateStripItem(Me)
@@ -426,9 +437,9 @@ Namespace DevExpress.XtraBars
             Dim it = Item
             StripItem.Visible = _visible AndAlso it.Visibility <> BarItemVisibility.Never AndAlso it.Visibility <> BarItemVisibility.OnlyInCustomizing
             StripItem.Enabled = it.Enabled
-            If CaptionLabel IsNot Nothing Then CaptionLabel.Visible = StripItem.Visible : CaptionLabel.Text = it.Caption : CaptionLabel.Alignment = StripItem.Alignment
+            If CaptionLabel IsNot Nothing Then CaptionLabel.Visible = StripItem.Visible : CaptionLabel.Text = Caption : CaptionLabel.Alignment = StripItem.Alignment
             If Not TypeOf StripItem Is ToolStripControlHost Then
-                StripItem.Text = System.Text.RegularExpressions.Regex.Replace(it.Caption, "<[^>]*>", "")
+                StripItem.Text = System.Text.RegularExpressions.Regex.Replace(Caption, "<[^>]*>", "")
                 StripItem.Image = it.Image()
                 StripItem.DisplayStyle = If(StripItem.Image Is Nothing OrElse it.PaintStyle = BarItemPaintStyle.CaptionGlyph OrElse TypeOf StripItem Is ToolStripStatusLabel, If(StripItem.Image Is Nothing, ToolStripItemDisplayStyle.Text, ToolStripItemDisplayStyle.ImageAndText), If(it.PaintStyle = BarItemPaintStyle.Caption, ToolStripItemDisplayStyle.Text, ToolStripItemDisplayStyle.Image))
             End If

@@ -170,6 +170,11 @@ Namespace DevExpress.XtraCharts
         Friend Sub New(chart As ChartControl)
             Me.Chart = chart
         End Sub
+        ''' <summary>Adds a series and returns its index.</summary>
+        Public Shadows Function Add(item As Series) As Integer
+            MyBase.Add(item)
+            Return Count - 1
+        End Function
         Public Sub AddRange(items As IEnumerable(Of Series))
             For Each s In items
                 Add(s)
@@ -324,7 +329,7 @@ Namespace DevExpress.XtraCharts
         Public Property TextColor As Color = Color.Black
         Public Property ShapeKind As ShapeKind
         Public Property EnableAntialiasing As DefaultBoolean = DefaultBoolean.Default
-        Public Property Padding As New Padding(0)
+        Public Padding As New Padding(0) ' a field, so Padding.All can be set
         Public ReadOnly Property Border As New AnnotationBorder
     End Class
     Public Class AnnotationBorder
@@ -369,6 +374,8 @@ Namespace DevExpress.XtraCharts
         Implements ISupportInitialize
         Private Shared ReadOnly Palette As Color() = {Color.RoyalBlue, Color.Firebrick, Color.ForestGreen, Color.DarkOrange, Color.Purple, Color.Teal, Color.Goldenrod, Color.DeepPink, Color.SaddleBrown, Color.SlateGray}
         Private _diagram As XYDiagram2D = New SwiftPlotDiagram
+        ''' <summary>Space kept clear round the chart; a field, so its sides can be set one by one.</summary>
+        Public Shadows Padding As New Padding(0)
         Public ReadOnly Property Series As SeriesCollection
         Public ReadOnly Property Titles As New List(Of ChartTitle)
         Public ReadOnly Property Legend As New Legend
@@ -463,7 +470,7 @@ Namespace DevExpress.XtraCharts
             Next
             Dim f = Font
             Dim right = 20 + 60 * d.SecondaryAxesY.Count
-            d.Plot = New Rectangle(70, top + 10, Math.Max(10, Width - 70 - right), Math.Max(10, Height - top - 10 - 45))
+            d.Plot = New Rectangle(70 + Padding.Left, top + 10 + Padding.Top, Math.Max(10, Width - 70 - right - Padding.Horizontal), Math.Max(10, Height - top - 10 - 45 - Padding.Vertical))
             Dim p = d.Plot
             Using gp As New Pen(d.AxisX.GridLines.Color), ap As New Pen(Color.Gray), tb As New SolidBrush(Color.Black)
                 Dim stX = NiceStep((d.AxisX.Max - d.AxisX.Min) / Math.Max(2, p.Width \ 80))

@@ -113,6 +113,10 @@ Namespace Northwoods.Go
             PointsChanged()
         End Sub
 
+        Public Function AddPoint(x As Single, y As Single) As Integer
+            Return AddPoint(New PointF(x, y))
+        End Function
+
         Public Overridable Function AddPoint(p As PointF) As Integer
             InsertPoint(myPoints.Count, p)
             Return myPoints.Count - 1
@@ -324,10 +328,16 @@ Namespace Northwoods.Go
             End Set
         End Property
 
-        Public ReadOnly Property Font As Font
+        ''' <summary>The font of FamilyName, FontSize and Bold; setting it sets those three.</summary>
+        Public Property Font As Font
             Get
                 Return New Font(myFamily, mySize, If(myBold, FontStyle.Bold, FontStyle.Regular))
             End Get
+            Set(value As Font)
+                If value Is Nothing Then Return
+                myFamily = value.FontFamily.Name : mySize = value.Size : myBold = value.Bold
+                Measure()
+            End Set
         End Property
 
         Private Sub Measure()
