@@ -466,9 +466,9 @@ Partial Friend Class ReliefValve
         If EXE_Mode Then On Error Resume Next
 
         With mvarUserCvKv_XtInfo
-            CvIDX = .AddXYData(XValue:=Cv, YValue:=xT, Ygroup:=1, index:=-2, AddingPair:=False)
-            PctIDX = .AddXYData(XValue:=Cv, YValue:=Pct, Ygroup:=2, index:=CvIDX, AddingPair:=False)
-            AreaIDX = .AddXYData(XValue:=Cv, YValue:=Area, Ygroup:=3, index:=CvIDX, AddingPair:=False)
+            CvIDX = .AddXYData(XDataPoint:=Cv, YDataPoint:=xT, Column:=1, AddTo:=-2)
+            PctIDX = .AddXYData(XDataPoint:=Cv, YDataPoint:=Pct, Column:=2, AddTo:=CvIDX)
+            AreaIDX = .AddXYData(XDataPoint:=Cv, YDataPoint:=Area, Column:=3, AddTo:=CvIDX)
         End With
 
     End Sub

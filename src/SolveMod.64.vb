@@ -197,7 +197,7 @@ Partial Module SolveMod
                 Next i0
             Else  'time variable output
                 ReDim sOutput(NumRows)
-                Call GetPumpSumOutputVars(NumRows, Rng, sOutput, paramEnum(k), UnitTypeString(k), , True, ViscPumpCorExist, TimeStep, UseMultipleScens)
+                Call GetPumpSumOutputVars(NumRows, Rng, sOutput, paramEnum(k), UnitTypeString(k), 0, ViscPumpCorExist, True, TimeStep, UseMultipleScens)
 
                 ' The column's Max and Min are passed to FormattedNumber, so every row in one
                 ' column is formatted against the same range.
