@@ -1522,7 +1522,7 @@ Friend Class ChangeUnits_Form
 
                     ' Cells showing N/A are kept as flag 3, so they are written back as text
                     ' rather than parsed.
-                    If TextHolderA = LanguageObj.GetLangString(langgroupGENERAL, "N/A", "", "", "", "", "", "") Then
+                    If TextHolderA = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "N/A", "", "", "", "", "", "") Then
                         TempValue(RowIndex) = GetSpecialOutputFlags(3, False)
                         Continue For
                     End If
@@ -1560,22 +1560,22 @@ Friend Class ChangeUnits_Form
                     HalfColIndex = ((ColIndex + 1) \ 2)
 
                     If IsEvenNumber(HalfColIndex) Then
-                        MaxOrMin = LanguageObj.GetLangString(langgroupGENERAL, "Max. Pct.", "", "", "", "", "", "")
+                        MaxOrMin = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Max. Pct.", "", "", "", "", "", "")
                     Else
-                        MaxOrMin = LanguageObj.GetLangString(langgroupGENERAL, "Max.", "", "", "", "", "", "")
+                        MaxOrMin = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Max.", "", "", "", "", "", "")
                     End If
 
                 ElseIf ComponentData.OutputData.MaxMinTransientType = 0 Then
                     If .Col Mod 4 = 1 Then
-                        MaxOrMin = LanguageObj.GetLangString(langgroupGENERAL, "Max.", "", "", "", "", "", "")
+                        MaxOrMin = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Max.", "", "", "", "", "", "")
                     ElseIf .Col Mod 4 = 3 Then
-                        MaxOrMin = LanguageObj.GetLangString(langgroupGENERAL, "Min.", "", "", "", "", "", "")
+                        MaxOrMin = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Min.", "", "", "", "", "", "")
                     End If
                 ElseIf ComponentData.OutputData.MaxMinTransientType = 1 Then
                     If .Col Mod 6 = 1 Then
-                        MaxOrMin = LanguageObj.GetLangString(langgroupGENERAL, "Max.", "", "", "", "", "", "")
+                        MaxOrMin = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Max.", "", "", "", "", "", "")
                     ElseIf .Col Mod 6 = 4 Then
-                        MaxOrMin = LanguageObj.GetLangString(langgroupGENERAL, "Min.", "", "", "", "", "", "")
+                        MaxOrMin = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Min.", "", "", "", "", "", "")
                     End If
                 End If
 
@@ -1686,13 +1686,13 @@ Friend Class ChangeUnits_Form
                 If TextHolderA = GetSpecialOutputTextNA() Then
                     TempValue(RowIndex) = GetSpecialOutputFlags(3, False)
 
-                ElseIf TextHolderA = LanguageObj.GetLangString(langgroupJCT_STATUS, "No Solution", "", "", "", "", "", "") Then
+                ElseIf TextHolderA = LanguageObj.GetLangString(LangGroupEnum.langgroupJCT_STATUS, "No Solution", "", "", "", "", "", "") Then
                     TempValue(RowIndex) = GetSpecialOutputFlags(4, False)
 
-                ElseIf TextHolderA = LanguageObj.GetLangString(langgroupGENERAL, "See General", "", "", "", "", "", "") Then
+                ElseIf TextHolderA = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "See General", "", "", "", "", "", "") Then
                     TempValue(RowIndex) = GetSpecialOutputFlags(1, False)
 
-                ElseIf TextHolderA = LanguageObj.GetLangString(langgroupGENERAL, "See Losses", "", "", "", "", "", "") Then
+                ElseIf TextHolderA = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "See Losses", "", "", "", "", "", "") Then
                     TempValue(RowIndex) = GetSpecialOutputFlags(2, False)
 
                 Else

@@ -468,7 +468,7 @@ Partial Module Dialog_Mod
                 If SystemData.VariableProperties = 0 Then
                     ' if file is using constant values for bulk modulus convert to preferred units
                     SystemData.BulkModulus = ConvertPressure(SystemData.ProjectFluid(1).GetBulkModulusValue(ConvertTemperature(SystemData.Temperature, SystemData.TemperatureUnits, SystemData.ProjectFluid(1).TemperatureUnits), True), SystemData.ProjectFluid(1).BulkModulusUnits, SystemData.BulkModulusUnits, -1)
-                    SetAllPipesWaveSpeed(analysisTypeTransientWH)
+                    SetAllPipesWaveSpeed(analysisTypeEnum.analysisTypeTransientWH)
                 End If
             End If
 

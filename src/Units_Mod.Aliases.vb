@@ -144,6 +144,24 @@ Partial Friend Module Units_Mod
         TIME = 24
     End Enum
 
+    Friend Enum Units
+        unitsLength = 0
+        unitsArea = 1
+        unitsVelocity = 3
+        unitsFlow = 4
+        unitsMassFlow = 5
+        unitsPressure = 6
+        unitsDensity = 8
+        unitsSize = 10
+        unitsPressureDrop = 11
+        TimeEnum = 24
+        unitsMass = 28
+        unitsMoI = 32
+        unitsForce = 36
+        unitsAngle = 37
+        unitsSpringConstant = 42
+    End Enum
+
     Friend NotInheritable Class UnitConstants
         Friend Enum UnitFamilies
             Pressure = 6

@@ -1,0 +1,70 @@
+Partial Module GlobalDeclarations
+
+#Region "Program settings"
+    'The message of the last error a routine met
+    Friend ErrMsg As String = ""
+    'What went wrong while the model loaded
+    Friend ModelLoadError As ModelLoadErrorEnum
+    'A batch run that shows no windows or messages
+    Friend SilentBatchRun As Boolean
+    'The program runs as the pulsation (PFA) program alone
+    Friend PulsePakMode As Boolean
+    Friend StartPulsePak As startpulsepakEnum
+    'Scenario groups of the general kind may be made
+    Friend AllowGeneralScenarioGroups As Boolean
+    'The largest model the licence allows
+    Friend MaxAllowedPipes As Integer = 100000
+    Friend MaxAllowedJcts As Integer = 100000
+    'Help opens the online pages instead of the help file
+    Friend UseURLHelpLinks As Boolean
+    'Graphs are copied as the graph control's own image
+    Friend UseNewGraphCopyMethod As Boolean = True
+    Friend EnableBrownGarnerelFeatures As Boolean
+    'Set while the Workspace renumbers objects, so the renumbering tag may be taken
+    Friend RenumberFlag As Boolean
+    'The most previous files (File menu) and recent fluids kept
+    Friend Const NumLastFiles As Integer = 4
+    Friend Const MaxRecentFluids As Integer = 10
+#End Region
+
+#Region "Licence and protection (as read from the INI file; the key check itself decides)"
+    Friend ProtectionMode As protectmodeEnum = protectmodeEnum.protectmodeELicense
+    Friend ChempakProtectionMode As protectmodeEnum = protectmodeEnum.protectmodeELicense
+    Friend ProtectionCheckType As Integer
+    Friend ChempakProtectionCheckType As Integer
+    Friend AppProtectionID As String = ""
+    Friend AppKeyType As Integer
+    Friend AppLicenseNum As String = ""
+    Friend DebugTokens, DebugCheckTime, CheckTokenOnlyAtStart, AllowAFTAPI As Boolean
+    Friend USBNetworkIdleTimeMin As Integer = 720
+    Friend SeminarInstall As Boolean
+    Friend SemRD As String = ""
+#End Region
+
+#Region "Model file"
+    'The program version that first wrote the model, and the model's previous name
+    Friend ProjectOrigAppVer As String = ""
+    Friend ProjectPathNamePrev As String = ""
+    'The folder of the model file
+    Friend ReadOnly Property ProjectDir As String
+        Get
+            If String.IsNullOrEmpty(ProjectPathName) OrElse Not ProjectPathName.Contains(IO.Path.DirectorySeparatorChar) AndAlso Not ProjectPathName.Contains("\") Then Return CurDir()
+            Return IO.Path.GetDirectoryName(ProjectPathName.Replace("\", IO.Path.DirectorySeparatorChar))
+        End Get
+    End Property
+    'The font of printed and exported text
+    Friend PrintFontName As String = "Courier New"
+    Friend PrintFontSize As Single = 10
+    Friend PrintFontBold, PrintFontItalic As Boolean
+    'How objects whose number a pasted or merged scenario already holds are taken: left out, or
+    'renumbered up from their number + IncrementObjTagBy
+    Friend IgnoreDuplicateOjects As Boolean
+    Friend IncrementDuplicateOjects As Boolean
+    Friend IncrementObjTagBy As Integer = 1
+    Friend ShowMisaVoMenu As Boolean
+    Friend ShowAnnotationsInCurrentScenario As Boolean
+    'Absolute roughness (feet) of the ATKF friction correction; not above 0 uses 0.00015
+    Friend UserATKFRoughnessFeet As Single = -1
+#End Region
+
+End Module

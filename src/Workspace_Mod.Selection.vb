@@ -1,0 +1,129 @@
+Imports Northwoods.Go
+
+Partial Friend Module Workspace_Mod
+
+    ' The pipes, junctions and annotations selected on the Workspace.
+    Friend SelectedObjs As New WorkspaceSelection
+
+    ''' <summary>
+    ''' The Workspace selection by model object: pipes and junctions by index, annotations by
+    ''' number. It is read from and written to the Workspace diagram's selection, so selecting
+    ''' there and here are the same thing. Pipes and junctions are counted from 1 in the
+    ''' GetSelectedPipe/GetSelectedJct/GetSelectedAnnotation calls and from 0 in the lists.
+    ''' </summary>
+    Friend Class WorkspaceSelection
+
+        ' One-shot: when set, the next move on the Workspace records no undo step.
+        Friend SuppressWorkspaceUndo As Boolean
+
+        Private Function Sel() As GoSelection
+            If FORMWorkspace Is Nothing Then Return Nothing
+            Return FORMWorkspace.DiagramWS.Selection
+        End Function
+
+        Friend Function GetSelectedPipes() As List(Of Integer)
+            Dim l As New List(Of Integer)
+            If Sel() Is Nothing Then Return l
+            For Each o As GoObject In Sel()
+                If TypeOf o Is AFTView_Pipe Then
+                    Dim p As Pipe_Cls = DirectCast(o, AFTView_Pipe).AFTPipe
+                    For i As Integer = 1 To MaxPipeIndex
+                        If PipeObj(i) Is p Then l.Add(i) : Exit For
+                    Next
+                End If
+            Next
+            Return l
+        End Function
+
+        Friend Function GetSelectedJcts() As List(Of Integer)
+            Dim l As New List(Of Integer)
+            If Sel() Is Nothing Then Return l
+            For Each o As GoObject In Sel()
+                Dim j As JunctionCommon = Nothing
+                If TypeOf o Is AFTView_Junction Then j = DirectCast(o, AFTView_Junction).AFTJunction
+                If TypeOf o Is AFTDiagramImage Then j = DirectCast(o, AFTDiagramImage).AFTJunction
+                If j IsNot Nothing AndAlso Not l.Contains(j.JctIndex) Then l.Add(j.JctIndex)
+            Next
+            Return l
+        End Function
+
+        Friend Function GetSelectedAnnotations() As List(Of Integer)
+            Dim l As New List(Of Integer)
+            If Sel() Is Nothing Then Return l
+            For Each o As GoObject In Sel()
+                If TypeOf o Is AFTView_Annotation Then l.Add(AnnotationMgr.GetAnnotationIndex(DirectCast(o, AFTView_Annotation)))
+            Next
+            Return l
+        End Function
+
+        Friend Function NumSelectedPipes() As Integer
+            Return GetSelectedPipes.Count
+        End Function
+        Friend Function NumSelectedJcts() As Integer
+            Return GetSelectedJcts.Count
+        End Function
+        Friend Function NumSelectedAnnotations() As Integer
+            Return GetSelectedAnnotations.Count
+        End Function
+        Friend Function NumTotalSelected() As Integer
+            Return NumSelectedPipes() + NumSelectedJcts() + NumSelectedAnnotations()
+        End Function
+        ' True when a pipe or junction is selected.
+        Friend Function AnySelected() As Boolean
+            Return NumSelectedPipes() + NumSelectedJcts() > 0
+        End Function
+
+        Friend Function GetSelectedPipe(ByVal n As Integer) As Integer
+            Return GetSelectedPipes(n - 1)
+        End Function
+        Friend Function GetSelectedJct(ByVal n As Integer) As Integer
+            Return GetSelectedJcts(n - 1)
+        End Function
+        Friend Function GetSelectedAnnotation(ByVal n As Integer) As Integer
+            Return GetSelectedAnnotations(n - 1)
+        End Function
+        Friend Function ContainsPipe(ByVal PipeIndex As Integer) As Boolean
+            Return GetSelectedPipes.Contains(PipeIndex)
+        End Function
+
+        Friend Sub AddSelectedPipe(ByVal PipeIndex As Integer)
+            If Sel() IsNot Nothing AndAlso PipeIndex > 0 Then Sel().Add(PipeObj(PipeIndex).GoPipe)
+        End Sub
+        Friend Sub AddSelectedJct(ByVal JctIndex As Integer)
+            If Sel() IsNot Nothing AndAlso JctIndex > 0 Then Sel().Add(JctObj(JctIndex).GoJunction)
+        End Sub
+        Friend Sub ClearAllSelections()
+            If Sel() IsNot Nothing Then Sel().Clear()
+        End Sub
+        Friend Sub ClearSelectedPipes()
+            If Sel() Is Nothing Then Exit Sub
+            For Each o As GoObject In Sel().CopyArray
+                If TypeOf o Is AFTView_Pipe Then Sel().Remove(o)
+            Next
+        End Sub
+
+        ' The undo list keeps the objects added and removed (UndoRedoMgr); moves of objects,
+        ' labels, pipe vertices and annotation sizes make no undo step of their own, so these
+        ' mark where a move begins and ends and close the open undo set.
+        Friend Sub BeginLabelMovement(ByVal ObjType As UndoRedoMgr.actionObjTypeEnum, ByVal ObjNumber As Integer, ByVal Location As PointF)
+        End Sub
+        Friend Sub EndLabelMovement(ByVal Location As PointF)
+            UndoRedoManager.FinalizeUndoSet(False)
+        End Sub
+        Friend Sub PipeVertexBeginMove()
+        End Sub
+        Friend Sub PipeVertexEndMove()
+            UndoRedoManager.FinalizeUndoSet(False)
+        End Sub
+        Friend Sub AnnotationBeginResize()
+        End Sub
+        Friend Sub AnnotationEndResize()
+            UndoRedoManager.FinalizeUndoSet(False)
+        End Sub
+        Friend Sub SelectionMoved(ByVal SetType As UndoRedoMgr.ActionSetTypeEnum, ByVal Finalize As Boolean, ByVal KeepRedo As Boolean)
+            If Finalize Then UndoRedoManager.FinalizeUndoSet(KeepRedo)
+        End Sub
+
+    End Class
+
+End Module
