@@ -54,9 +54,9 @@ Partial Module Dialog_Mod
         ErrorFlag = NOERRORS
         FileVersion = 0
         ' These three application names take "an" in the warning text, and all others take "a".
-        If (OrigFileAppNum = appNumberArrow Or
-            OrigFileAppNum = appNumberImpulse Or
-            OrigFileAppNum = appNumberXStream) Then
+        If (OrigFileAppNum = appNumbers.appNumberArrow Or
+            OrigFileAppNum = appNumbers.appNumberImpulse Or
+            OrigFileAppNum = appNumbers.appNumberXStream) Then
             DialogMessage = "You are trying to open an " & GetAppNameFromNumber(OrigFileAppNum)
         Else
             DialogMessage = "You are trying to open a " & GetAppNameFromNumber(OrigFileAppNum)
@@ -91,7 +91,7 @@ Partial Module Dialog_Mod
         End If
 
         ' if model is Fathom Version 7 or Lower read unit system setting
-        If OrigFileAppNum = appNumberFathom And OrigFileVer <= 7 Then
+        If OrigFileAppNum = appNumbers.appNumberFathom And OrigFileVer <= 7 Then
             ' before version 8 US and SI units were stored as a setting
             Line = "CST Use"
             GetInputLine(Line, LineLen, ModelFileVersion, ErrorString)
@@ -331,9 +331,9 @@ Partial Module Dialog_Mod
             ' These version limits must match the ones used for the old display-settings
             ' conversion further down. Older files with no [Layer] section get the second
             ' InitializeLayers flag set to True.
-            If (OrigFileAppNum = appNumberFathom And OrigFileVer <= 12) Or
-                    ((OrigFileAppNum = appNumberArrow Or OrigFileAppNum = appNumberImpulse) And OrigFileVer <= 9) Or
-                    (OrigFileAppNum = appNumberXStream And OrigFileVer <= 2) Then
+            If (OrigFileAppNum = appNumbers.appNumberFathom And OrigFileVer <= 12) Or
+                    ((OrigFileAppNum = appNumbers.appNumberArrow Or OrigFileAppNum = appNumbers.appNumberImpulse) And OrigFileVer <= 9) Or
+                    (OrigFileAppNum = appNumbers.appNumberXStream And OrigFileVer <= 2) Then
                 InitializeLayers(True, True)
             Else
                 InitializeLayers(True, False)
@@ -408,9 +408,9 @@ Partial Module Dialog_Mod
 
         ' This must run after LoadReference and SetScenario, since ScenarioMgr needs references
         ' loaded before old junction and pipe display settings can be turned into layers.
-        If (OrigFileAppNum = appNumberFathom And OrigFileVer <= 12) Or 'probably not necessary, but just to be safe on the orig versions
-                ((OrigFileAppNum = appNumberArrow Or OrigFileAppNum = appNumberImpulse) And OrigFileVer <= 9) Or
-                (OrigFileAppNum = appNumberXStream And OrigFileVer <= 2) Then
+        If (OrigFileAppNum = appNumbers.appNumberFathom And OrigFileVer <= 12) Or 'probably not necessary, but just to be safe on the orig versions
+                ((OrigFileAppNum = appNumbers.appNumberArrow Or OrigFileAppNum = appNumbers.appNumberImpulse) And OrigFileVer <= 9) Or
+                (OrigFileAppNum = appNumbers.appNumberXStream And OrigFileVer <= 2) Then
             ' need to call these here because need to make sure ScenarioMgr is initialized (& can't call it before references loaded
             ScenarioMgr.GetOldModelJctDisplaySettings(-1)
             ScenarioMgr.GetOldModelPipeDisplaySettings(-1)
@@ -441,7 +441,7 @@ Partial Module Dialog_Mod
             ' saved without erasing output.
             ProjectName = ProjectName.Substring(0, ProjectName.Length - 3) & "imp"
             ProjectPathName = ProjectPathName.Substring(0, ProjectPathName.Length - 3) & "imp"
-            ModelSavedFlag = modelNotSavedDoNotEraseOutput
+            ModelSavedFlag = ModelSaveFlagEnum.modelNotSavedDoNotEraseOutput
         End If
 
         ' The default titles of the source products are replaced with this application's default

@@ -294,7 +294,7 @@ Partial Module Dialog_Mod
             SaveBuildFile(0, 0, True, ShowStatusMsgs, True, Nothing) 'Saves build file and saves backup
             ' Uses the path captured at 241, because ProjectPathName already holds the new name by
             ' this point. This call must stay after the save at 271.
-            CopyAllExistingCheckpointsToNewName(lclsavepath) 'Check to see whether there are any checkpoints to copy
+            Checkpoint.CopyAllExistingCheckpointsToNewName(lclsavepath) 'Check to see whether there are any checkpoints to copy
             LockBuildFile(True, "")
             GeneralPref.NumBackups = -GeneralPref.NumBackups
             '

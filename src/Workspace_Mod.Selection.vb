@@ -126,4 +126,27 @@ Partial Friend Module Workspace_Mod
 
     End Class
 
+    ' Lines up the selected junctions (with objtypeBoth also the annotations) of View with the
+    ' primary selection (the first one selected) by the edge or middle How names.
+    Friend Sub AlignObjects(ByVal ObjType As ComponentData.objtypesEnum, ByVal How As AlignObjectsEnum, ByVal View As GoView)
+        Dim Objs As New List(Of GoObject)
+        For Each o As GoObject In View.Selection
+            If TypeOf o Is AFTView_Junction OrElse (ObjType = ComponentData.objtypesEnum.objtypeBoth AndAlso TypeOf o Is AFTView_Annotation) Then Objs.Add(o)
+        Next
+        If Objs.Count < 2 Then Exit Sub
+        Dim Ref As GoObject = If(Objs.Contains(View.Selection.Primary), View.Selection.Primary, Objs(0))
+        For Each o As GoObject In Objs
+            If o Is Ref Then Continue For
+            Select Case How
+                Case AlignObjectsEnum.Lefts : o.Left = Ref.Left
+                Case AlignObjectsEnum.Rights : o.Left = Ref.Right - o.Width
+                Case AlignObjectsEnum.Tops : o.Top = Ref.Top
+                Case AlignObjectsEnum.Bottoms : o.Top = Ref.Bottom - o.Height
+                Case AlignObjectsEnum.Centers : o.Center = New PointF(Ref.Center.X, o.Center.Y)
+                Case AlignObjectsEnum.Middles : o.Center = New PointF(o.Center.X, Ref.Center.Y)
+            End Select
+        Next
+        View.Invalidate()
+    End Sub
+
 End Module
