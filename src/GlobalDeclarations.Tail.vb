@@ -42,14 +42,16 @@ Partial Module GlobalDeclarations
 #End Region
 
 #Region "Model file"
+    'The output file of the active scenario
+    Friend OutputFileName As String = ""
     'The program version that first wrote the model, and the model's previous name
     Friend ProjectOrigAppVer As String = ""
     Friend ProjectPathNamePrev As String = ""
     'The folder of the model file
     Friend ReadOnly Property ProjectDir As String
         Get
-            If String.IsNullOrEmpty(ProjectPathName) OrElse Not ProjectPathName.Contains(IO.Path.DirectorySeparatorChar) AndAlso Not ProjectPathName.Contains("\") Then Return CurDir()
-            Return IO.Path.GetDirectoryName(ProjectPathName.Replace("\", IO.Path.DirectorySeparatorChar))
+            If String.IsNullOrEmpty(ProjectPathName) Then Return Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+            Return IO.Path.GetDirectoryName(IO.Path.GetFullPath(ProjectPathName))
         End Get
     End Property
     'The font of printed and exported text
@@ -66,5 +68,11 @@ Partial Module GlobalDeclarations
     'Absolute roughness (feet) of the ATKF friction correction; not above 0 uses 0.00015
     Friend UserATKFRoughnessFeet As Single = -1
 #End Region
+
+    'The checklist items the scenario loading sets (ChecklistEnum)
+    Friend Enum ChecklistSelections
+        FLUID = ChecklistEnum.analysisDefineFluid
+        SECTIONS = ChecklistEnum.checkListSectionPipes
+    End Enum
 
 End Module

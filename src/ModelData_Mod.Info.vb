@@ -39,3 +39,45 @@ Partial Module ModelData_Mod
     End Function
 
 End Module
+
+' The sub kinds of the components the model data lists write, by component.
+Friend NotInheritable Class ComponentSublevels
+    Friend Enum elbow
+        Unspecified = 0
+        StandardThreaded = 1
+        Mitre = 2
+        SmoothFlanged = 3
+    End Enum
+    Friend Enum valve
+        Unspecified = 0
+    End Enum
+    Friend Enum CheckValve
+        Unspecified = 0
+    End Enum
+    Friend Enum GenComp
+        Unspecified = 0
+    End Enum
+End Class
+
+' Fluid kinds as the recent fluid list sorts them (GlobalDeclarations.FluidTypeEnum).
+Friend Module ModelData
+    Friend Enum FluidTypeEnum
+        NotSet = GlobalDeclarations.FluidTypeEnum.Unspecified
+        CPFluid = GlobalDeclarations.FluidTypeEnum.fluidtypeChempakConstant
+        Multiphase = GlobalDeclarations.FluidTypeEnum.fluidtypeChempakMixture
+        CoolProp = GlobalDeclarations.FluidTypeEnum.fluidCoolProp
+        Manualdensity_constant = GlobalDeclarations.FluidTypeEnum.UserSpecified
+    End Enum
+End Module
+
+Partial Module ModelData_Mod
+    ' Model data preference choices (MDPref).
+    Friend Enum cmnPrefsShow
+        No = 0
+        Yes = 1
+    End Enum
+    Friend Enum cmnPrefsInclude
+        No = 0
+        Yes = 1
+    End Enum
+End Module
