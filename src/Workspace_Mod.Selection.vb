@@ -134,7 +134,7 @@ Partial Friend Module Workspace_Mod
             If TypeOf o Is AFTView_Junction OrElse (ObjType = ComponentData.objtypesEnum.objtypeBoth AndAlso TypeOf o Is AFTView_Annotation) Then Objs.Add(o)
         Next
         If Objs.Count < 2 Then Exit Sub
-        Dim Ref As GoObject = If(Objs.Contains(View.Selection.Primary), View.Selection.Primary, Objs(0))
+        Dim Ref As GoObject = If(Objs.Contains(View.Selection.First), View.Selection.First, Objs(0))
         For Each o As GoObject In Objs
             If o Is Ref Then Continue For
             Select Case How
