@@ -76,3 +76,10 @@ Friend Module JunctionImages
     End Sub
 
 End Module
+
+Partial Friend Module Common_Mod
+    ' The list without repeated numbers, in the order they first come.
+    Friend Function GetIntegerListDupesRemoved(ByVal List As List(Of Integer)) As List(Of Integer)
+        Return List.Distinct.ToList
+    End Function
+End Module

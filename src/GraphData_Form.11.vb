@@ -671,7 +671,7 @@ Partial Friend Class GraphData_Form
     'check selected 
     With objcomb
       If .SelectedIndex < 0 Then Exit Sub
-      j = CType(objcomb.Items(.SelectedIndex), AFTComboBoxes.AFTComboBoxEntry).Value
+      j = CType(objcomb.Items(.SelectedIndex), AFTListItem).Value
       If j = -1 Then Exit Sub
       UnitSel = JctTransGraphOutputParams(j).UnitType
       If UnitSel = pfaXYNoUnits Then

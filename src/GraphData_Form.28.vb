@@ -63,7 +63,7 @@ Partial Friend Class GraphData_Form
             ' series remain.
             FORMGraph.docGraphTiler.GraphsAndChildren.Clear()
             FORMGraph.clear(False)
-            Dim gravals = BuildAFTGraphData()
+            Dim gravals = BuildRENVEVIAGraphData()
             ' notfirst starts True and is cleared on the first result, so this branch runs only
             ' for the first result.
             Dim notfirst As Boolean = True
