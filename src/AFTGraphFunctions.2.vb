@@ -141,7 +141,7 @@ Partial Module AFTGraphFunctions
                         Dim PipeTransObjIndex As Integer = TransOutFile.GetObjIndexFromTag(TransObjTypeEnum.TransObjTypePipe, PipeNum, 0)
 
                         'Now get the StdFlow (or StdMassFlow) as a single value
-                        If IsStdMassFlowType(ParamInfo.YUnits) Then
+                        If IsStdNormFlow(ParamInfo.YUnits) Then
                             Dim StdMFlow As Single = TransOutFile.GetSingleValue(TransObjTypeEnum.TransObjTypePipe, PipeTransObjIndex, 177, 0, -1, "None", True, 0)
                             OffFactor = Convert_from_lbm_s(YUnits, -1, StdMFlow, StdMFlow)
                         Else
@@ -403,7 +403,7 @@ Partial Module AFTGraphFunctions
                             Dim PipeTransObjIndex As Integer = TransOutFile.GetObjIndexFromTag(TransObjTypeEnum.TransObjTypePipe, PipeNum, 0)
 
                             'Now get the StdFlow (or StdMassFlow) as a single value
-                            If IsStdMassFlowType(ParamInfo.YUnits) Then
+                            If IsStdNormFlow(ParamInfo.YUnits) Then
                                 Dim StdMFlow As Single = TransOutFile.GetSingleValue(TransObjTypeEnum.TransObjTypePipe, PipeTransObjIndex, 177, 0, -1, "None", True, 0)
                                 OffFactor = Convert_from_lbm_s(YUnits, -1, StdMFlow, StdMFlow)
                             Else

@@ -7,3 +7,22 @@ Partial Friend Module CommonStrings
     End Function
 
 End Module
+
+Partial Friend Module CommonStrings
+
+    ' An HTML table of the rows given (a string per cell), with the border and the table
+    ' attributes given; Style is put on each cell when not empty.
+    Friend Function ToHTMLTable(ByVal Rows As List(Of String()), ByVal Border As String, ByVal Attributes As String, ByVal Style As String) As String
+        Dim b As New Text.StringBuilder
+        b.Append("<table border=""").Append(Border).Append(""" ").Append(Attributes).Append(">")
+        For Each Row As String() In Rows
+            b.Append("<tr>")
+            For Each Cell As String In Row
+                b.Append(If(String.IsNullOrEmpty(Style), "<td>", "<td style=""" & Style & """>")).Append(Net.WebUtility.HtmlEncode(Cell)).Append("</td>")
+            Next
+            b.Append("</tr>")
+        Next
+        Return b.Append("</table>").ToString
+    End Function
+
+End Module

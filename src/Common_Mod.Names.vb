@@ -83,3 +83,10 @@ Partial Friend Module Common_Mod
         Return List.Distinct.ToList
     End Function
 End Module
+
+Partial Friend Module Common_Mod
+    ' The message of a file or dialog error number for the error boxes.
+    Friend Function CMDialogErrorCheck(ByVal ErrNumber As Integer) As String
+        Return "Error " & ErrNumber.ToString & ": " & ErrorToString(ErrNumber)
+    End Function
+End Module

@@ -101,7 +101,7 @@ Partial Module AFTGraphFunctions
 
                         Dim PipeIndex = TransOutFile.GetObjIndexFromTag(TransObjTypeEnum.TransObjTypePipe, PipeNumber, 0)
 
-                        If IsStdMassFlowType(ParamInfo.YUnits) Then
+                        If IsStdNormFlow(ParamInfo.YUnits) Then
                             Dim StdMassFlow As Single = TransOutFile.GetSingleValue(TransObjTypeEnum.TransObjTypePipe, PipeIndex, 177, 0, -1, "None", True, 0)
                             ' The replaced factor stays in ConversionFactor for the remaining
                             ' points and for later junctions.
@@ -278,7 +278,7 @@ Partial Module AFTGraphFunctions
                             DoPipeIndex = TransOutFile.GetObjIndexFromTag(TransObjTypeEnum.TransObjTypePipe, PipeNumber, 0)
                         End If
 
-                        If IsStdMassFlowType(ParamInfo.YUnits) Then
+                        If IsStdNormFlow(ParamInfo.YUnits) Then
                             Dim StdMassFlow As Single = TransOutFile.GetSingleValue(TransObjTypeEnum.TransObjTypePipe, DoPipeIndex, 177, 0, -1, "None", True, 0)
                             ConversionFactor = Convert_from_lbm_s(YUnits, -1, StdMassFlow, StdMassFlow)
 

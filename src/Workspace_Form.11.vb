@@ -443,7 +443,7 @@ Partial Class Workspace_Form
         AddHandler dropDown.Closing, AddressOf Dropdownclose
         dropDown.Items.Add(controlHost)
 
-        HideToolTipHTML()
+        TooltipTools.HideToolTipHTML()
 
         ' The button's tooltip is blanked while the drop-down opens, so it does not pop over the
         ' dialog. It is restored right after Show.
