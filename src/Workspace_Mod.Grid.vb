@@ -28,7 +28,6 @@ Partial Friend Module Workspace_Mod
     ' Turns snapping of moved objects to the grid on (State not 0) or off.
     Friend Sub SetSnapToState(ByVal State As Integer)
         ComponentData.WorkspacePref.SnapToGrid = State
-        FORMMenus.tb_Arrange_SnaptoGridMenu.Checked = State <> 0
         If FORMWorkspace IsNot Nothing Then FORMWorkspace.DiagramWS.GridSnapDrag = If(State <> 0, GoViewSnapStyle.After, GoViewSnapStyle.None)
     End Sub
 
