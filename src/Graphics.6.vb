@@ -363,7 +363,7 @@ Partial Module Graphics
         ParamIdArray = VisualOutput.GetVRParamIDGroupArray(GroupEnum)
         UnitsArray = VisualOutput.GetVRUnitsGroupArray(GroupEnum)
 
-        OutputParamArray = VisualReportControl_Form.GetOutputParamGroupFromGroupNumber(GroupEnum)
+        OutputParamArray = ComponentData.GetOutputParamGroupFromGroupNumber(GroupEnum)
 
         'fill Dictionary with all the line numbers
 

@@ -522,7 +522,7 @@ Partial Module Graphics
 
         Friend Function GetVRGroupParamStringForFileWrite(GroupEnum As OutputParamGroupEnum, GroupName As String, VRMode As VRModeEnum) As String
 
-            Dim TempStringBuilder As New Text.StringBuilder
+            Dim TempStringBuilder As New System.Text.StringBuilder
             ' These arrays come from the shared Graphics.VisualOutput instance, not from this
             ' structure, so the text always reflects VisualOutput whichever instance is called.
             Dim TempNumGroupArray As Integer() = Graphics.VisualOutput.GetVRNumGroupArray(GroupEnum)
@@ -557,7 +557,7 @@ Partial Module Graphics
 
         Friend Function GetVRGroupUnitStringForFileWrite(GroupEnum As OutputParamGroupEnum, GroupName As String, VRMode As VRModeEnum) As String
 
-            Dim TempStringBuilder As New Text.StringBuilder
+            Dim TempStringBuilder As New System.Text.StringBuilder
             ' Like the parameter writer, this reads Graphics.VisualOutput rather than this
             ' instance.
             Dim TempNumGroupArray As Integer() = Graphics.VisualOutput.GetVRNumGroupArray(GroupEnum)

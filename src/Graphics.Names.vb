@@ -16,3 +16,100 @@ Partial Module Graphics
     End Enum
 
 End Module
+
+Partial Module Graphics
+
+    ' Pipe profile parameters (LoadPipeProfileParameters): the ID is the entry's index.
+    Friend Const VRParam_EnergyGradeLine As Integer = 0
+    Friend Const VRParam_Elevation As Integer = 1
+    Friend Const VRParam_FrictionFactor As Integer = 2
+    Friend Const VRParam_HydraulicGradeline As Integer = 3
+    Friend Const VRParam_MFlow As Integer = 4
+    Friend Const VRParam_PressureStag As Integer = 5
+    Friend Const VRParam_PressureStatic As Integer = 6
+    Friend Const VRParam_ResidenceTime As Integer = 7
+    Friend Const VRParam_ReynoldsNumber As Integer = 8
+    Friend Const VRParam_Temperature As Integer = 9
+    Friend Const VRParam_Velocity As Integer = 10
+    Friend Const VRParam_VolFlow As Integer = 11
+    Friend Const VRParam_TemperatureWall As Integer = 12
+    Friend Const VRParam_TemperatureOuterSurface As Integer = 13
+
+    ' The pipe output (transient file parameter) read at the inlet and at the outlet of a pipe
+    ' for each profile parameter; the residence time is not kept in the file (-1).
+    Friend Const q_OutletEGL As Integer = transFilePipeEnum.transFilePipeEGL
+    Friend Const q_EnergyGL As Integer = transFilePipeEnum.transFilePipeEGL
+    Friend Const q_Elevation_In As Integer = transFilePipeEnum.transFilePipeElevation
+    Friend Const q_Elevation_Out As Integer = transFilePipeEnum.transFilePipeElevation
+    Friend Const q_FrictionFactor As Integer = transFilePipeEnum.transFilePipeFFactor
+    Friend Const q_HydraulicGL As Integer = transFilePipeEnum.transFilePipeHGL
+    Friend Const q_HydraulicGLOut As Integer = transFilePipeEnum.transFilePipeHGL
+    Friend Const q_MassFlowRate As Integer = transFilePipeEnum.transFilePipeMassFlow
+    Friend Const q_StagPressureInlet As Integer = transFilePipeEnum.transFilePipePressureStag
+    Friend Const q_StagPressureOutlet As Integer = transFilePipeEnum.transFilePipePressureStag
+    Friend Const q_StaticPressureIn As Integer = transFilePipeEnum.transFilePipePressureStatic
+    Friend Const q_StaticPressureOut As Integer = transFilePipeEnum.transFilePipePressureStatic
+    Friend Const q_ResTime As Integer = -1
+    Friend Const q_ReynoldsNumber As Integer = transFilePipeEnum.transFilePipeReynoldsNum
+    Friend Const q_StagTempIn As Integer = transFilePipeEnum.transFilePipeTemperatureStag
+    Friend Const q_StagTempOut As Integer = transFilePipeEnum.transFilePipeTemperatureStag
+    Friend Const q_TWallInletOutput As Integer = transFilePipeEnum.transFilePipeTemperatureInnerSurface
+    Friend Const q_TWallOutletOutput As Integer = transFilePipeEnum.transFilePipeTemperatureInnerSurface
+    Friend Const q_InsulationOutsideTemperatureInletOutput As Integer = transFilePipeEnum.transFilePipeTemperatureOuterSurface
+    Friend Const q_InsulationOutsideTemperatureOutletOutput As Integer = transFilePipeEnum.transFilePipeTemperatureOuterSurface
+    Friend Const q_Velocity As Integer = transFilePipeEnum.transFilePipeVelocity
+    Friend Const q_VolFlowRate As Integer = transFilePipeEnum.transFilePipeVolFlow
+
+End Module
+
+Partial Module Graphics
+
+    ' Whether the series of Values(1 to NumSeries, 1 to NumPoints) are all the same as the first.
+    Friend Function AllArrayValuesSame(ByVal Values(,) As Double, ByVal NumSeries As Integer, ByVal NumPoints As Integer) As Boolean
+        For i As Integer = 2 To NumSeries
+            For j As Integer = 1 To NumPoints
+                If Values(i, j) <> Values(1, j) AndAlso Not (Double.IsNaN(Values(i, j)) AndAlso Double.IsNaN(Values(1, j))) Then Return False
+            Next
+        Next
+        Return True
+    End Function
+
+    ' Makes the Visual Report's object labels: one per pipe, then one per junction, each at its
+    ' object's place, and gives the objects their label index.
+    Friend Sub LoadVRLabCtrls()
+        Dim Index As Integer = 0
+        For i As Integer = 1 To MaxPipeIndex
+            PipeObj(i).VRIndex = Index
+            AddVRLabel(PipeObj(i).GoPipe.Label.Center)
+            Index += 1
+        Next
+        For i As Integer = 1 To MaxJctIndex
+            JctObj(i).VRIndex = Index
+            AddVRLabel(JctObj(i).GoJunction.AFTLabel.Center)
+            Index += 1
+        Next
+    End Sub
+
+    Private Sub AddVRLabel(ByVal At As PointF)
+        Dim Label As New AFTDiagramLabel With {.Text = ""}
+        Label.Center = At
+        FORMVisual.LBL_ObjText.Add(Label)
+        FORMVisual.DiagramVR.Document.Add(Label)
+    End Sub
+
+End Module
+
+Partial Module Graphics
+
+    ' After the output is cleared, the windows drawn from it are emptied: the Graph Results graph
+    ' and the Visual Report's object labels.
+    Friend Sub ClearOutputDependentWindows()
+        If FORMGraph IsNot Nothing Then FORMGraph.clear(False)
+        If FORMVisual IsNot Nothing Then
+            For Each Label As AFTDiagramLabel In FORMVisual.LBL_ObjText
+                Label.Text = ""
+            Next
+        End If
+    End Sub
+
+End Module

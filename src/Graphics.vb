@@ -779,7 +779,7 @@ ErrHandler:
             For ii As Integer = 1 To ComponentData.AnnotationMgr.NumAnnotations Step 1
                 ' Only annotations owned by the VR form and shown for the current scenario path
                 ' are placed.
-                If ComponentData.AnnotationMgr.Item(ii).OwnerForm = AnnotationMgr.FORMVR AndAlso ComponentData.AnnotationMgr.Item(ii).ShowOnThisForm(FORMVR, ComponentData.ScenarioMgr.CurrentPathName) = True Then
+                If ComponentData.AnnotationMgr.Item(ii).OwnerForm = AnnotationMgr.FORMVR AndAlso ComponentData.AnnotationMgr.Item(ii).ShowOnThisForm(AnnotationMgr.FORMVR, ComponentData.ScenarioMgr.CurrentPathName) = True Then
                     ' Errors are ignored for each annotation, so one failure does not stop the
                     ' rest.
                     Try
