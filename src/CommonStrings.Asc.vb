@@ -26,3 +26,16 @@ Partial Friend Module CommonStrings
     End Function
 
 End Module
+
+Partial Friend Module CommonStrings
+
+    ''' <summary>The text inside a closing "(...)" part, e.g. "Time (12.5)" gives "12.5"; text without one comes back trimmed.</summary>
+    Friend Function GetEndParentheticalString(ByVal Text As String) As String
+        If Text Is Nothing Then Return ""
+        Dim Trimmed As String = Text.Trim
+        Dim OpenAt As Integer = Trimmed.LastIndexOf("("c)
+        If Not Trimmed.EndsWith(")") OrElse OpenAt < 0 Then Return Trimmed
+        Return Trimmed.Substring(OpenAt + 1, Trimmed.Length - OpenAt - 2).Trim
+    End Function
+
+End Module

@@ -162,6 +162,10 @@ Partial Friend Module Units_Mod
         unitsSpringConstant = 42
     End Enum
 
+    Friend Enum ctUnits
+        ctTime = 24
+    End Enum
+
     Friend NotInheritable Class UnitConstants
         Friend Enum UnitFamilies
             Pressure = 6
