@@ -1,3 +1,6 @@
+Imports C1.Win.C1FlexGrid
+Imports C1.Win.C1FlexGrid.Classic
+
 Partial Friend Module CommonControls
 
     ' The index of the item of a list or combo box whose text (or internal name) is Text; -1 when
@@ -33,6 +36,55 @@ Partial Friend Module CommonControls
     ' Shows or hides a form's control box (the system menu and the buttons of its title bar).
     Friend Sub AddOrRemoveControlBox(ByVal Frm As Form, ByVal Show As Boolean)
         Frm.ControlBox = Show
+    End Sub
+
+End Module
+
+Partial Friend Module CommonControls
+
+    Friend Function GetGridCellDataString(ByVal Grid As C1FlexGridClassic, ByVal Row As Integer, ByVal Col As Integer) As String
+        Dim d As Object = Grid.Cell(CellPropertySettings.flexcpData, Row, Col)
+        Return If(d Is Nothing, "", d.ToString)
+    End Function
+
+    Friend Sub SetGridCellDataString(ByVal Grid As C1FlexGridClassic, ByVal Value As String, ByVal Row As Integer, ByVal Col As Integer)
+        Grid.Cell(CellPropertySettings.flexcpData, Row, Col) = Value
+    End Sub
+
+    ' Takes out the columns (from FirstCol, and past the fixed ones and the columns grouped
+    ' with ColData 1) whose data cells are all empty; the columns after move left with their
+    ' text and cell data.
+    Friend Sub RemoveUnusedColumns(ByVal Grid As C1FlexGridClassic, ByVal FirstCol As Integer)
+        Dim c As Integer = Grid.Cols - 1
+        Do While c >= Math.Max(FirstCol, Grid.FixedCols)
+            Dim Used As Boolean = CInt(Val(If(Grid.ColData(c), 0).ToString)) = 1
+            For r As Integer = Grid.FixedRows To Grid.Rows - 1
+                If Used Then Exit For
+                Used = Grid.TextMatrix(r, c).Trim <> ""
+            Next
+            If Not Used Then
+                For cc As Integer = c To Grid.Cols - 2
+                    For r As Integer = 0 To Grid.Rows - 1
+                        Grid.TextMatrix(r, cc) = Grid.TextMatrix(r, cc + 1)
+                        Grid.Cell(CellPropertySettings.flexcpData, r, cc) = Grid.Cell(CellPropertySettings.flexcpData, r, cc + 1)
+                    Next
+                    Grid.ColData(cc) = Grid.ColData(cc + 1)
+                Next
+                Grid.Cols -= 1
+            End If
+            c -= 1
+        Loop
+    End Sub
+
+    ' Sets the font size of the grids and lists on a form (and in its containers).
+    Friend Sub SetFontsize(ByVal Parent As Control, ByVal Size As Single, ByVal Depth As Integer)
+        For Each Ctl As Control In Parent.Controls
+            If TypeOf Ctl Is C1FlexGridClassic OrElse TypeOf Ctl Is ListBox Then
+                Ctl.Font = New Font(Ctl.Font.FontFamily, Math.Max(1, Size), Ctl.Font.Style)
+            ElseIf Ctl.HasChildren Then
+                SetFontsize(Ctl, Size, Depth)
+            End If
+        Next
     End Sub
 
 End Module

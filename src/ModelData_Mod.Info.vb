@@ -81,3 +81,11 @@ Partial Module ModelData_Mod
         Yes = 1
     End Enum
 End Module
+
+Partial Module ModelData_Mod
+    ' The Tag of the Model Data window's pipe elevations tab (junction tabs carry their type,
+    ' the other tabs 0 to -2).
+    Friend Const TAB_INPUT_PIPEELEV As Integer = -3
+    ' A valve special condition of none.
+    Friend Const NoValveCondition As Integer = SpecCondEnum.SPECIAL_NONE
+End Module

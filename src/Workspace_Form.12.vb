@@ -302,7 +302,7 @@ Partial Friend Class Workspace_Form
         Dim PickPoint As PointF
         Dim PickRect As RectangleF
         Dim PickedObject As GoObject = Nothing
-        Dim PickedView As AFTObj = Nothing
+        Dim PickedView As GoObject = Nothing
         Dim PickObj1, PickObj2, PickObj3 As GoObject
         Dim PickedGoJct As AFTView_Junction = Nothing
         Dim DrawSelectedFlag As Boolean
