@@ -76,7 +76,7 @@ Partial Friend Class ExcelExportManager
 End Class
 
 ' The values the system data's variable property and constant density settings take.
-Friend Module SystemPropertiesNS
+Friend NotInheritable Class SystemPropertiesNS
     Friend Enum VariableEnum
         varPROPERTIESDENSITY = 0
         varPROPERTIESVISCOSITY = 1
@@ -87,4 +87,4 @@ Friend Module SystemPropertiesNS
         No = 0
         Yes = -1
     End Enum
-End Module
+End Class

@@ -1,6 +1,6 @@
 ' The names the slurry system curve code (RENVEVIAGraphFunctions) gives to junction types, copy
 ' levels, unit families, solver runs and output archives, on this program's values.
-Friend Module GJDgraphGO
+Friend NotInheritable Class GJDgraphGO
 
     Friend Enum jcttype
         ' No junction of this program is a slurry machine.
@@ -28,4 +28,4 @@ Friend Module GJDgraphGO
         ActiveArch = 1
     End Enum
 
-End Module
+End Class

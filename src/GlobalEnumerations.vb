@@ -1,5 +1,5 @@
 ' Choices of the general preferences as the INI reading names them.
-Friend Module GlobalEnumerations
+Friend NotInheritable Class GlobalEnumerations
 
     ' What Read_INI_GeneralPref loads the defaults for first: everything, or the items asked for.
     Friend Enum LoadOptions
@@ -22,4 +22,4 @@ Friend Module GlobalEnumerations
         Automatic = 0
     End Enum
 
-End Module
+End Class

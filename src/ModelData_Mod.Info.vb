@@ -60,7 +60,7 @@ Friend NotInheritable Class ComponentSublevels
 End Class
 
 ' Fluid kinds as the recent fluid list sorts them (GlobalDeclarations.FluidTypeEnum).
-Friend Module ModelData
+Friend NotInheritable Class ModelData
     Friend Enum FluidTypeEnum
         NotSet = GlobalDeclarations.FluidTypeEnum.Unspecified
         CPFluid = GlobalDeclarations.FluidTypeEnum.fluidtypeChempakConstant
@@ -68,7 +68,7 @@ Friend Module ModelData
         CoolProp = GlobalDeclarations.FluidTypeEnum.fluidCoolProp
         Manualdensity_constant = GlobalDeclarations.FluidTypeEnum.UserSpecified
     End Enum
-End Module
+End Class
 
 Partial Module ModelData_Mod
     ' Model data preference choices (MDPref).

@@ -66,10 +66,10 @@ Partial Friend Class Scenario
 End Class
 
 ' File kinds of BuildFilePath.
-Friend Module AFT_File
+Friend NotInheritable Class AFT_File
     Friend Enum AFTfileTypeIndex
         ProgramFiles = 1
         ProjectFiles = 2
         XMLDataFiles = 2
     End Enum
-End Module
+End Class
