@@ -25,6 +25,13 @@ Partial Module GlobalDeclarations
     'The most previous files (File menu) and recent fluids kept
     Friend Const NumLastFiles As Integer = 4
     Friend Const MaxRecentFluids As Integer = 10
+
+    'The product name and version (RENVEVIA names of AFTAppName and AFTAppNameVer)
+    Friend ReadOnly Property RENVEVIAAppNameVer As String
+        Get
+            Return AFTAppNameVer
+        End Get
+    End Property
 #End Region
 
 #Region "Licence and protection (as read from the INI file; the key check itself decides)"
