@@ -69,4 +69,36 @@ Partial Friend Module Dialog_Mod
         Next
     End Sub
 
+    ' The main window's caption names the program and the model.
+    Friend Sub SetWindowCaptions()
+        FORMMDI.Text = My.Application.Info.Title & " - " & ProjectName
+    End Sub
+
+    ' The model's settings and the shared pipe and junction data start over before a model is
+    ' read into them.
+    Friend Sub InitializeProjectObjects()
+        ComponentData.Initialize()
+        GeneralPipeDataObj = New Pipe_Cls
+        AllJctTypeObj = New JunctionCommon
+    End Sub
+
+    ' The labels of all pipes and junctions take the Workspace font of the preferences.
+    Friend Sub UpdateWorkspaceLabelFonts()
+        Dim F As Font = ComponentData.WorkspacePref.WkspFont
+        If F Is Nothing Then Exit Sub
+        For i As Integer = 1 To MaxPipeIndex
+            SetLabelFont(PipeObj(i)?.GoPipe?.Label, F)
+        Next
+        For i As Integer = 1 To MaxJctIndex
+            SetLabelFont(JctObj(i)?.GoJunction?.AFTLabel, F)
+        Next
+    End Sub
+
+    Private Sub SetLabelFont(ByVal Label As AFTDiagramLabel, ByVal F As Font)
+        If Label Is Nothing Then Exit Sub
+        Label.FamilyName = F.Name
+        Label.FontSize = F.SizeInPoints
+        Label.Bold = F.Bold
+    End Sub
+
 End Module
