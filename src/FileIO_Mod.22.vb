@@ -253,7 +253,7 @@ Partial Module FileIO_Mod
         If ValidFolder Then
           GlobalDeclarations.PathObj(9).FullPathString = FolderPath
           PathResult = GlobalDeclarations.PathObj(9).FindPathToFile(1, False)
-          Updated = UpdateControlAFT(9)
+          Updated = UpdateControlRENVEVIA(9)
           Return Updated
         End If
       Else

@@ -40,3 +40,33 @@ Friend Module Encryption
         Return ""
     End Function
 End Module
+
+Partial Module FileIO_Mod
+
+    ' A path shortened to MaxLen characters for the File menu: its start and end with "..."
+    ' between.
+    Friend Function TrimFileName(ByVal PathName As String, ByVal MaxLen As Integer) As String
+        If PathName Is Nothing OrElse PathName.Length <= MaxLen OrElse MaxLen < 8 Then Return PathName
+        Dim Tail As Integer = MaxLen \ 2
+        Return PathName.Substring(0, MaxLen - Tail - 3) & "..." & PathName.Substring(PathName.Length - Tail)
+    End Function
+
+    Friend Sub SwapStrings(ByRef A As String, ByRef B As String)
+        Dim T As String = A
+        A = B
+        B = T
+    End Sub
+
+    ' The folder a path is in (the path without its last part).
+    Friend Function GetFolderPathOnly(ByVal PathName As String) As String
+        Return IO.Path.GetDirectoryName(PathName.TrimEnd("\"c, "/"c))
+    End Function
+
+    ' The name of a database file, without its folder (and without its extension unless
+    ' WithExtension).
+    Friend Function GetDBName(ByVal FileName As String, ByVal WithExtension As Boolean) As String
+        Dim Name As String = IO.Path.GetFileName(If(FileName, "").Replace("\", IO.Path.DirectorySeparatorChar))
+        Return If(WithExtension, Name, IO.Path.GetFileNameWithoutExtension(Name))
+    End Function
+
+End Module

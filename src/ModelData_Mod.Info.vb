@@ -89,3 +89,19 @@ Partial Module ModelData_Mod
     ' A valve special condition of none.
     Friend Const NoValveCondition As Integer = SpecCondEnum.SPECIAL_NONE
 End Module
+
+Partial Module ModelData_Mod
+    ' Junction types the raw data listing names: the pump, elbow, tee and general (user K)
+    ' component of this program; the loss junctions of other programs it names (exit K,
+    ' entrainment, flow split and combine, user C and Y) do not exist here (-1).
+    Private Const objtypePump As Integer = JctTypeEnum.jctPump
+    Private Const objtypeElbow As Integer = JctTypeEnum.jctElbow
+    Private Const objtypeTee As Integer = JctTypeEnum.jctTeeWye
+    Private Const objtypeUserK As Integer = JctTypeEnum.jctGenComp
+    Private Const objtypeExitK As Integer = -1
+    Private Const objtypeEntrainment As Integer = -1
+    Private Const objtypeFlowSplit As Integer = -1
+    Private Const objtypeFlowCombine As Integer = -1
+    Private Const objtypeUserC As Integer = -1
+    Private Const objtypeUserY As Integer = -1
+End Module

@@ -149,4 +149,16 @@ Partial Friend Module Workspace_Mod
         View.Invalidate()
     End Sub
 
+    ' Opens the annotation editor for annotation Index of a window (1 the Workspace).
+    Friend Sub EditAnnotation(ByVal Form As Integer, ByVal Index As Integer)
+        If Index < 1 OrElse Index > AnnotationMgr.NumAnnotations Then Exit Sub
+        AnnotationMgr.DoAnnotationDoubleClick(Form, AnnotationMgr.Item(Index).View(Form))
+    End Sub
+
+    ' After edits of the Workspace were undone or redone the model changed, so its output no
+    ' longer holds (the user is asked before it is cleared).
+    Friend Sub CheckForClearOutput(ByVal Archetype As UndoRedoMgr.actionListArchetypeEnum, ByVal NumSets As Integer, ByVal List As UndoRedoMgr.actionListEnum)
+        If NumSets > 0 Then ComponentData.ModelChangeEffect(-1, True, False)
+    End Sub
+
 End Module
