@@ -161,4 +161,15 @@ Partial Friend Module Workspace_Mod
         If NumSets > 0 Then ComponentData.ModelChangeEffect(-1, True, False)
     End Sub
 
+    ' Sets the Selected flag of every pipe and junction from the Workspace selection.
+    Friend Sub SetSelectedArrays()
+        Dim Pipes As List(Of Integer) = SelectedObjs.GetSelectedPipes, Jcts As List(Of Integer) = SelectedObjs.GetSelectedJcts
+        For i As Integer = 1 To MaxPipeIndex
+            If PipeObj(i) IsNot Nothing Then PipeObj(i).Selected = Pipes.Contains(i)
+        Next
+        For i As Integer = 1 To MaxJctIndex
+            If JctObj(i) IsNot Nothing Then JctObj(i).Selected = Jcts.Contains(i)
+        Next
+    End Sub
+
 End Module
