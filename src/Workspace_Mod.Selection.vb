@@ -172,4 +172,25 @@ Partial Friend Module Workspace_Mod
         Next
     End Sub
 
+    ''' <summary>
+    ''' The text of the selected junctions and pipes as the model file keeps them, for the
+    ''' clipboard and the undo list: "NumberOfJunctions= n" and a data line per junction, then
+    ''' "NumberOfPipes= m" and a line per pipe (ProcessClipStr reads it back). StringIndex
+    ''' comes back as the number of lines.
+    ''' </summary>
+    Friend Sub BuildClipString(ByRef ClipString As String, ByRef StringIndex As Integer)
+        Dim b As New Text.StringBuilder
+        Dim Jcts As List(Of Integer) = SelectedObjs.GetSelectedJcts, Pipes As List(Of Integer) = SelectedObjs.GetSelectedPipes
+        b.AppendLine("NumberOfJunctions= " & ToSTR(Jcts.Count))
+        For Each j As Integer In Jcts
+            b.AppendLine(CStr(JctObj(j).BuildData(False, False)))
+        Next
+        b.AppendLine("NumberOfPipes= " & ToSTR(Pipes.Count))
+        For Each p As Integer In Pipes
+            b.AppendLine(PipeObj(p).BuildData(False))
+        Next
+        ClipString = b.ToString
+        StringIndex = Jcts.Count + Pipes.Count + 2
+    End Sub
+
 End Module
