@@ -30,4 +30,40 @@ Partial Friend Module Workspace_Mod
         If UpdateLabels Then JctObj(JctIndex).UpdateJctLabel(False)
     End Sub
 
+    ''' <summary>
+    ''' Deletes a pipe: its drawing leaves the Workspace (with RemoveView), its number is freed,
+    ''' and the last pipe takes its index; the junctions' pipe lists are rebuilt. PipeRef is the
+    ''' pipe the caller keeps (its index is not needed here).
+    ''' </summary>
+    Friend Sub SwitchAndDelPipe(ByVal PipeIndex As Integer, ByVal PipeRef As Integer, ByVal RemoveView As Boolean)
+        If PipeIndex < 1 OrElse PipeIndex > MaxPipeIndex OrElse PipeObj(PipeIndex) Is Nothing Then Exit Sub
+        Dim Pipe As Pipe_Cls = PipeObj(PipeIndex)
+        If RemoveView Then
+            FORMWorkspace?.DiagramWS.Selection.Remove(Pipe.GoPipe)
+            Pipe.GoPipe.Remove()
+        End If
+        PipeTagRegister.DeleteTag(Pipe.Number, ScenarioMgr.CurrentPathName, False)
+        If PipeIndex < MaxPipeIndex Then
+            PipeObj(PipeIndex) = PipeObj(MaxPipeIndex)
+            PipeTagRegister.UpdateTagIndexMap(PipeObj(PipeIndex).Number, PipeIndex)
+        End If
+        PipeObj(MaxPipeIndex) = Nothing
+        MaxPipeIndex -= 1
+        ReDim Preserve PipeObj(Math.Max(MaxPipeIndex, 1))
+        SetSolverObjConnectionIndexes(ComponentData.objtypesEnum.objtypeJct, 0)
+    End Sub
+
+    ''' <summary>
+    ''' Deletes a junction through DestroyJctObject (the last junction takes its index); its
+    ''' number stays taken with KeepTag (a junction changed into another type keeps it).
+    ''' </summary>
+    Friend Sub SwitchAndDelJct(ByVal JctIndex As Integer, ByVal PipeRef As Integer, ByVal KeepTag As Boolean, ByVal RemoveView As Boolean)
+        If JctIndex < 1 OrElse JctIndex > MaxJctIndex OrElse JctObj(JctIndex) Is Nothing Then Exit Sub
+        If Not KeepTag Then JctTagRegister.DeleteTag(JctObj(JctIndex).Number, ScenarioMgr.CurrentPathName, False)
+        FORMWorkspace?.DiagramWS.Selection.Remove(JctObj(JctIndex).GoJunction)
+        Dim ErrFlag As Integer
+        DestroyJctObject(JctIndex, False, ErrFlag, RemoveView)
+        SetSolverObjConnectionIndexes(ComponentData.objtypesEnum.objtypePipe, 0)
+    End Sub
+
 End Module
