@@ -88,3 +88,23 @@ Partial Friend Module CommonControls
     End Sub
 
 End Module
+
+Partial Friend Module CommonControls
+
+    ''' <summary>
+    ''' With the rows of a model data grid listed by scenario ancestry, marks (in red) the cells
+    ''' of Row (every data row when Row is 0) whose value differs from the row above it, the same
+    ''' object's data in the parent scenario. A row of another object is not compared.
+    ''' </summary>
+    Friend Sub ShowDataChangesOnGrid(ByVal Grid As C1FlexGridClassic, ByVal Row As Integer, ByVal RowColor As Object)
+        Dim First As Integer = If(Row > 0, Row, Grid.FixedRows + 1)
+        Dim Last As Integer = If(Row > 0, Row, Grid.Rows - 1)
+        For r As Integer = Math.Max(First, Grid.FixedRows + 1) To Math.Min(Last, Grid.Rows - 1)
+            If Grid.TextMatrix(r, 0) <> Grid.TextMatrix(r - 1, 0) Then Continue For
+            For c As Integer = 1 To Grid.Cols - 1
+                If Grid.TextMatrix(r, c) <> Grid.TextMatrix(r - 1, c) Then Grid.Cell(CellPropertySettings.flexcpForeColor, r, c) = Color.Red
+            Next
+        Next
+    End Sub
+
+End Module
