@@ -22,7 +22,7 @@ Partial Friend Class GraphData_Form
 
         Dim iUnitID As Integer
         Dim TempUnitsDict As Dictionary(Of Integer, String)
-        Dim ParamItem As RENVEVIA.ObjectModel.OutputParameter
+        Dim ParamItem As OutputParameter
         Dim PreferredUnits As String
 
         '----------------------------------------------

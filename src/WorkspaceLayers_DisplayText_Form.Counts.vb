@@ -7,7 +7,7 @@ Partial Friend Class WorkspaceLayers_DisplayText_Form
     Private ResetDBFlag As Boolean
 
     ' The number of parameters of an output parameter group (its array runs from 1).
-    Private Shared Function ParamCount(ByVal Params() As ComponentData.OutputParameter) As Integer
+    Private Shared Function ParamCount(ByVal Params() As OutputParameter) As Integer
         Return If(Params Is Nothing, 0, Params.GetUpperBound(0))
     End Function
 

@@ -138,7 +138,7 @@ Partial Class WorkspaceLayers_DisplayText_Form
         LoadFlag = PrevLoadFlag
     End Sub
 
-    Private Sub LoadParamGridGroupFromParamObject(ByVal GroupName As String, ByVal GroupEnum As ComponentData.OutputParamGroupEnum, ByVal NumParams As Integer, ByVal ParamGroup() As ComponentData.OutputParameter, Optional ByVal isInputParam As Boolean = False, Optional ByVal isPipe As Boolean = False)
+    Private Sub LoadParamGridGroupFromParamObject(ByVal GroupName As String, ByVal GroupEnum As ComponentData.OutputParamGroupEnum, ByVal NumParams As Integer, ByVal ParamGroup() As OutputParameter, Optional ByVal isInputParam As Boolean = False, Optional ByVal isPipe As Boolean = False)
         ' A group is skipped entirely when the model has no objects of its type. It then gets no
         ' header, no rows, and no entry in ParamGroupAvailable.
         If GetNumObjType(GroupEnum) = 0 Then Exit Sub 'no pipes in model
@@ -199,7 +199,7 @@ Partial Class WorkspaceLayers_DisplayText_Form
         ParamGroupAvailable.Add(GroupEnum)
     End Sub
 
-    Private Sub LoadParamGridGroupFromParamObjectTransient(ByVal GroupName As String, ByVal GroupEnum As ComponentData.OutputParamGroupEnum, ByVal NumParams As Integer, ByVal ParamGroup() As ComponentData.OutputParameter, Optional ByVal isPipe As Boolean = True)
+    Private Sub LoadParamGridGroupFromParamObjectTransient(ByVal GroupName As String, ByVal GroupEnum As ComponentData.OutputParamGroupEnum, ByVal NumParams As Integer, ByVal ParamGroup() As OutputParameter, Optional ByVal isPipe As Boolean = True)
         If GetNumObjType(GroupEnum) = 0 Then Exit Sub 'no pipes in model
 
         If NumParams > 0 Then ' If numparams=0 the group header will not be displayed
