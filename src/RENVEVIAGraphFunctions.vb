@@ -315,7 +315,7 @@ Partial Module AFTGraphFunctions
 
     End Function
 
-    Friend Function BuildProfileSeriesForScenarioAtTimeStep(ByVal RENVEVIAGraph As RENVEVIAAnimatedGraphData, ScenarioIndex As Integer, TimeStep As Integer, ByVal OpenFile As Boolean) As List(Of AFTSeries)
+    Friend Function BuildProfileSeriesForScenarioAtTimeStep(ByVal RENVEVIAGraph As AFTAnimatedGraphData, ScenarioIndex As Integer, TimeStep As Integer, ByVal OpenFile As Boolean) As List(Of AFTSeries)
 
         ' Other output files are closed before the scenario's file is opened, so only one is open
         ' at a time.

@@ -212,7 +212,7 @@ Friend Class VisualReportPipeAnimation_UC
         Next
         ' After sorting, row position no longer follows PipeObj order. That is why the PipeObj
         ' index is kept in column 3.
-        LST_SelectedPipes.ListViewItemSorter = New ListViewItemComparer(1)
+        LST_SelectedPipes.ListViewItemSorter = New ListViewColumnSorter With {.SortColumn = 1, .Order = SortOrder.Ascending}
         LST_SelectedPipes.Sorting = SortOrder.Ascending
         LST_SelectedPipes.Sort()
         LBL_SelectedPipesMessage.Visible = SomePipesNotAnimated
