@@ -40,7 +40,7 @@ Partial Friend Module Workspace_Mod
         Dim Pipe As Pipe_Cls = PipeObj(PipeIndex)
         If RemoveView Then
             FORMWorkspace?.DiagramWS.Selection.Remove(Pipe.GoPipe)
-            Pipe.GoPipe.Remove()
+            Pipe.GoPipe.Document?.Remove(Pipe.GoPipe)
         End If
         PipeTagRegister.DeleteTag(Pipe.Number, ScenarioMgr.CurrentPathName, False)
         If PipeIndex < MaxPipeIndex Then
