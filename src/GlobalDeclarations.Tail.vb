@@ -76,6 +76,17 @@ Partial Module GlobalDeclarations
     Friend UserATKFRoughnessFeet As Single = -1
 #End Region
 
+    'Transient data of a junction: absolute values, or percents of the steady value
+    Friend Enum AFTDependentValues
+        AbsoluteValues = 0
+        PercentOfDefault = 1
+    End Enum
+
+    'Junction type numbers a junction window sets its type object up with (JctTypeEnum)
+    Friend Enum JunctionTypeLists
+        CheckValve = JctTypeEnum.jctCheckValve
+    End Enum
+
     'The checklist items the scenario loading sets (ChecklistEnum)
     Friend Enum ChecklistSelections
         FLUID = ChecklistEnum.analysisDefineFluid
