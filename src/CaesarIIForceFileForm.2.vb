@@ -435,7 +435,7 @@ TransWriteErr:
                 For i = 1 To (.Rows - 1)
                     If .Cell(CellPropertySettings.flexcpChecked, i, 0, i, 0) = CellCheckedSettings.flexChecked Then
                         j = j + 1
-                        Call WriteOneForceToForceFile_RENVEVIA(TransientForceArray, i, j, Cancel_Op)
+                        Call WriteOneForceToForceFile_AFT(TransientForceArray, i, j, Cancel_Op)
                     End If
                 Next i
             End With

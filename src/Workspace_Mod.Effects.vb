@@ -66,4 +66,15 @@ Partial Friend Module Workspace_Mod
         SetSolverObjConnectionIndexes(ComponentData.objtypesEnum.objtypePipe, 0)
     End Sub
 
+    ''' <summary>
+    ''' Whether a junction may be changed into another type where it stands: 0 no, 1 yes keeping
+    ''' its number, 2 yes but the new junction takes another number because a parent scenario
+    ''' still has a junction of the old type under it.
+    ''' </summary>
+    Friend Function CanJctBeMorphed(ByVal JctIndex As Integer) As Integer
+        If JctIndex < 1 OrElse JctIndex > MaxJctIndex OrElse JctObj(JctIndex) Is Nothing Then Return 0
+        If JctTagRegister.IsTagUsedInAParentScenario(JctObj(JctIndex).Number) Then Return 2
+        Return 1
+    End Function
+
 End Module
