@@ -77,4 +77,16 @@ Partial Friend Module Workspace_Mod
         Return 1
     End Function
 
+    ' With the Workspace preference AutoAdjust, a pipe's ends are put on the centers of the
+    ' junctions it connects.
+    Friend Sub AdjustSinglePipe(ByVal PipeIndex As Integer)
+        If Not ComponentData.WorkspacePref.AutoAdjust Then Exit Sub
+        If PipeIndex < 1 OrElse PipeIndex > MaxPipeIndex OrElse PipeObj(PipeIndex) Is Nothing Then Exit Sub
+        Dim Link As Northwoods.Go.GoStroke = PipeObj(PipeIndex).GoPipe.RealLink
+        If Link Is Nothing OrElse Link.PointsCount < 2 Then Exit Sub
+        Dim Up As Integer = PipeObj(PipeIndex).UpstreamJctIndex, Dn As Integer = PipeObj(PipeIndex).DownstreamJctIndex
+        If Up > 0 AndAlso JctObj(Up) IsNot Nothing Then Link.SetPoint(0, JctObj(Up).GoJunction.Center)
+        If Dn > 0 AndAlso JctObj(Dn) IsNot Nothing Then Link.SetPoint(Link.PointsCount - 1, JctObj(Dn).GoJunction.Center)
+    End Sub
+
 End Module
