@@ -113,3 +113,33 @@ Partial Module Graphics
     End Sub
 
 End Module
+
+Partial Module Graphics
+
+    ''' <summary>
+    ''' Writes the chosen parameter values into the Visual Report's object labels: the pipe groups
+    ''' (steady or transient by the image shown, with heat transfer, slurry and sizing, and the
+    ''' force sets on their pipes), then the junction groups (junctions, pumps, valves, tanks).
+    ''' </summary>
+    Friend Sub PlaceVRParameterValueTextOnDiagram(ByVal SetupOutput As Boolean, ByVal TimeStep As Integer, ByVal CallFromRun As Boolean)
+        Dim Transient As Boolean = VisualOutput.CurrentVRImage = VisualReportImage.Transient
+        Dim ScaleRatio As Single = 1, UseColor As Integer = 0
+        Dim PipeValues As New List(Of Dictionary(Of Integer, Dictionary(Of Integer, String)))
+        For Each Group As OutputParamGroupEnum In {If(Transient, OutputParamGroupEnum.paramGroupPipeTransient, OutputParamGroupEnum.paramGroupPipe),
+                                                  OutputParamGroupEnum.paramGroupPipeHT,
+                                                  If(Transient, OutputParamGroupEnum.paramGroupSlurryTransient, OutputParamGroupEnum.paramGroupSlurry),
+                                                  OutputParamGroupEnum.paramGroupPipeSizing}
+            PipeValues.Add(GetAllSelectedPipeVRParamValues(objtypesEnum.objtypePipe, Group, TimeStep))
+        Next
+        PipeValues.Add(GetAllSelectedForceVRParamValues(TimeStep))
+        MakeAllVRLabels(True, ScaleRatio, UseColor, PipeValues, PipeValues.Count - 1)
+        Dim JctValues As New List(Of Dictionary(Of Integer, Dictionary(Of Integer, String)))
+        For Each Group As OutputParamGroupEnum In If(Transient,
+                {OutputParamGroupEnum.paramGroupJctTransient, OutputParamGroupEnum.paramGroupPmpTransient, OutputParamGroupEnum.paramGroupValveTransient, OutputParamGroupEnum.paramGroupTankTransient},
+                {OutputParamGroupEnum.paramGroupJct, OutputParamGroupEnum.paramGroupPmpSmry, OutputParamGroupEnum.paramGroupValveSmry, OutputParamGroupEnum.paramGroupTankSmry})
+            JctValues.Add(GetAllSelectedJunctionVRParamValues(objtypesEnum.objtypeJct, Group, TimeStep, CallFromRun))
+        Next
+        MakeAllVRLabels(False, ScaleRatio, UseColor, JctValues)
+    End Sub
+
+End Module
