@@ -101,7 +101,7 @@ Partial Module AFTGraphFunctions
 
                         Dim PipeIndex = TransOutFile.GetObjIndexFromTag(TransObjTypeEnum.TransObjTypePipe, PipeNumber, 0)
 
-                        If IsStdMassFlowType(ParamInfo.YUnits) Then
+                        If IsStdNormFlow(ParamInfo.YUnits) Then
                             Dim StdMassFlow As Single = TransOutFile.GetSingleValue(TransObjTypeEnum.TransObjTypePipe, PipeIndex, 177, 0, -1, "None", True, 0)
                             ' The replaced factor stays in ConversionFactor for the remaining
                             ' points and for later junctions.
@@ -278,7 +278,7 @@ Partial Module AFTGraphFunctions
                             DoPipeIndex = TransOutFile.GetObjIndexFromTag(TransObjTypeEnum.TransObjTypePipe, PipeNumber, 0)
                         End If
 
-                        If IsStdMassFlowType(ParamInfo.YUnits) Then
+                        If IsStdNormFlow(ParamInfo.YUnits) Then
                             Dim StdMassFlow As Single = TransOutFile.GetSingleValue(TransObjTypeEnum.TransObjTypePipe, DoPipeIndex, 177, 0, -1, "None", True, 0)
                             ConversionFactor = Convert_from_lbm_s(YUnits, -1, StdMassFlow, StdMassFlow)
 
@@ -315,7 +315,7 @@ Partial Module AFTGraphFunctions
 
     End Function
 
-    Friend Function BuildProfileSeriesForScenarioAtTimeStep(ByVal RENVEVIAGraph As RENVEVIAAnimatedGraphData, ScenarioIndex As Integer, TimeStep As Integer, ByVal OpenFile As Boolean) As List(Of AFTSeries)
+    Friend Function BuildProfileSeriesForScenarioAtTimeStep(ByVal RENVEVIAGraph As AFTAnimatedGraphData, ScenarioIndex As Integer, TimeStep As Integer, ByVal OpenFile As Boolean) As List(Of AFTSeries)
 
         ' Other output files are closed before the scenario's file is opened, so only one is open
         ' at a time.
