@@ -91,7 +91,7 @@ Partial Friend Class Pump
                             ' User-specified reference conditions need a positive pressure and a
                             ' positive temperature, each with units. A zero or negative
                             ' temperature value is rejected.
-                            If (mvarRefInletPressure <= 0) Or (mvarRefInletPressureUnits = "") Or (mvarRefInletTemperature <= 0) Or (mvarRefInletTemperatureUnits = "") Then
+                            If (RefInletPressure <= 0) Or (RefInletPressureUnits = "") Or (RefInletTemperature <= 0) Or (RefInletTemperatureUnits = "") Then
                                 JctPropertiesOK = False
                                 mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_INVALID
                             Else
@@ -101,7 +101,7 @@ Partial Friend Class Pump
                 ElseIf PumpCategory = PMP_VSD Then
                     mvarPropDefString(mvarNumPropDefs) = "Reference Inlet Conditions"
 
-                    If (mvarRefInletPressure <= 0) Or (mvarRefInletPressureUnits = "") Or (mvarRefInletTemperature <= 0) Or (mvarRefInletTemperatureUnits = "") Then
+                    If (RefInletPressure <= 0) Or (RefInletPressureUnits = "") Or (RefInletTemperature <= 0) Or (RefInletTemperatureUnits = "") Then
                         JctPropertiesOK = False
                         mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_INVALID
                     Else
@@ -123,7 +123,7 @@ Partial Friend Class Pump
 
                         Case Is = GlobalDeclarations.refdensityEnum.UserSpecified
                             ' User density must be positive and carry units.
-                            If (mvarRefDensityUserValue <= 0) Or (mvarRefDensityUserUnits = "") Then
+                            If (RefDensityUserValue <= 0) Or (RefDensityUserUnits = "") Then
                                 JctPropertiesOK = False
                                 mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_INVALID
                             Else
@@ -689,7 +689,7 @@ Partial Friend Class Pump
                             PMP_EMPT_FILL, PMP_SPIN_REVERSE
                     mvarNumPropDefs = mvarNumPropDefs + 1
                     mvarPropDefString(mvarNumPropDefs) = "Rated Speed"
-                    If mvarRatedSpeed <= 0 Then
+                    If RatedSpeed <= 0 Then
                         JctPropertiesOK = False
                         mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_INVALID
                     Else
@@ -804,10 +804,10 @@ Partial Friend Class Pump
                             mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_VALID
                         End If
                         ' Starting to synchronous motor speed also needs a positive motor speed.
-                        If mvarStartupSpeedType = cngSPEEDTOSYNCMOTOR Then
+                        If StartupSpeedType = cngSPEEDTOSYNCMOTOR Then
                             mvarNumPropDefs = mvarNumPropDefs + 1
                             mvarPropDefString(mvarNumPropDefs) = "Synchronous Motor Speed"
-                            If mvarSynchMotorSpeedRPM <= 0 Then
+                            If SynchronousMotorSpeedRPM <= 0 Then
                                 JctPropertiesOK = False
                                 mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_INVALID
                             Else
@@ -826,10 +826,10 @@ Partial Friend Class Pump
                         mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_VALID
                     End If
 
-                    If mvarStartupSpeedType = cngSPEEDTOSYNCMOTOR Then
+                    If StartupSpeedType = cngSPEEDTOSYNCMOTOR Then
                         mvarNumPropDefs = mvarNumPropDefs + 1
                         mvarPropDefString(mvarNumPropDefs) = "Synchronous Motor Speed"
-                        If mvarSynchMotorSpeedRPM <= 0 Then
+                        If SynchronousMotorSpeedRPM <= 0 Then
                             JctPropertiesOK = False
                             mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_INVALID
                         Else

@@ -12,7 +12,6 @@ Imports ImpulseComponents
 Imports Impulse_Mod
 
 Partial Friend Class ReliefValve
-    Inherits JunctionComponent
 
 #Region " Property and Method Definitions "
 
