@@ -80,11 +80,6 @@ Partial Friend Class Pump
     End Enum
     'Units_Mod families of the solver's units
     Private Const SolverVelocity As Integer = UnitFamilyEnum.Velocity, SolverTemperature As Integer = UnitFamilyEnum.Temperature
-    'Transient data sets of a compressor: turndown flow (0) and head (1)
-    Friend Enum TRANSIENTINDEX
-        IndexCompQDCurve = 0
-        IndexCompHDCurve = 1
-    End Enum
     'The model data list shows fewer entries to a user above this complexity
     Private Const ComplexitySimpleThreshold As Integer = ComplexityLevelEnum.ComplexityLevel_New
     'Four quadrant data sets offered, by quality

@@ -5,35 +5,7 @@ Option Explicit On
 ' integer fields (valve, opening, closing, loss, flow and base area types ...) are compared with.
 Partial Friend Class ReliefValve
 
-    'Model data parameter IDs; the same numbers under both names
-    Friend Enum ePropID
-        SpecialCondition = 101
-        LossModel = 102
-        LossValue = 103
-        CurveFitParameters = 105
-        ValveType = 106
-        SetPressure = 107
-        ConstantBackpressure = 108
-        BaseArea = 110
-        SizingLevel = 111
-        AbsoluteTransientData = 118
-        TransientSpecialCondition = 119
-        TransDataExists_AO = 120
-        TransDataExists_AC = 121
-        ReferenceDensity = 122
-        OpeningType = 123
-        ClosingType = 124
-        VarLossDataOption = 126
-        OverPressure = 127
-        BlowdownPressure = 128
-        UseRemoteSensingLocation = 130
-        RateLimitsApplied = 131
-        CDADataFmt = 132
-        CvOpenVsStem = 133
-        ExitPressure = 135
-        LossConstants = 136
-        CostLibraryName = 137
-    End Enum
+    'Model data parameter IDs (GetMDParameterValue)
     Private Const mdUserSpecifiedLoss As Integer = 102, mdUserSpecifiedLossValue As Integer = 103, mdFlowLossUnits As Integer = 104
     Private Const mdLossDataTable As Integer = 105, mdValveType As Integer = 106, mdCrackPressure As Integer = 107, mdBackPressure As Integer = 108
     Private Const mdExitTemperature As Integer = 109, mdBaseArea As Integer = 110, mdCostOptimizationSetting As Integer = 111
@@ -114,20 +86,6 @@ Partial Friend Class ReliefValve
     Private Const baseareaUserDefinedPerDP As Integer = 3, baseareaUpstreamReduced As Integer = 4, baseareaDownstreamReduce As Integer = 5
     'OptimizeFlag
     Private Const OptReportOnly As Integer = 2, OptIncludeInSizing As Integer = 3, OptSized As Integer = 5
-    'Unit families (Units_Mod); Cv and Kv have no unit of their own and take the dimensionless family
-    Friend Enum tUnitGroup
-        tugLinDimension = 0
-        tugHeadLoss = 0
-        tugArea = 1
-        tugVelocity = 3
-        tugVolFlowRate = 4
-        tugMassFlowRate = 5
-        tugPressure = 6
-        tugDensity = 8
-        tugSpecificPressure = 11
-        tugCv = 22
-        tugKv = 22
-    End Enum
     Private Const basUnitLength As Integer = 0, basUnitArea As Integer = 1, basUnitVelocity As Integer = 3, basUnitVolumetricFlowrate As Integer = 4
     Private Const basUnitMassFlowrate As Integer = 5, basUnitPressure As Integer = 6, basUnitTemperature As Integer = 7, basUnitDensity As Integer = 8
     Private Const basUnitPressureLoss As Integer = 11, basunitCV As Integer = 22, basunitKv As Integer = 22

@@ -36,12 +36,6 @@ Partial Friend Class Tank
     Private Const FLS_LIQUID As Integer = 0, FLS_HEIGHT As Integer = 1
     'TransientModel
     Private Const tmNone As Integer = 0, tmLiqElev As Integer = 1, tmSurfPress As Integer = 2, tmReliefPress As Integer = 3
-    Friend Enum TransientTypeChoices
-        None = tmNone
-        TimeLiquidElevation = tmLiqElev
-        TimeSurfacePressure = tmSurfPress
-        TimeMaxPressure = tmReliefPress
-    End Enum
     Friend Enum TransientDataModel
         None = tmNone
         HGL = tmLiqElev
@@ -55,8 +49,6 @@ Partial Friend Class Tank
         Ignore = tscIgnoreTransient
     End Enum
     Private Const TableNotDependent As Integer = TableInterpolationEnum.TableNotDependent
-    'Transient data sets: 0 on events, 1 on time; the Y data is group 1
-    Private Const NONTIMED As Integer = 0, TIMED As Integer = 1, TRANS_DEP_VAR As Integer = 1
     'AbsoluteTime and the event numbers
     Friend Enum AbsoluteEvents
         StartTime = AbsoluteTimeEnum.AbsoluteTimeTime
