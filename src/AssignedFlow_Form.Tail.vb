@@ -1,0 +1,26 @@
+Option Strict Off
+Option Explicit On
+Imports C1.Win.C1FlexGrid.Classic
+
+' The assigned flow window's named values: the columns of its transient grids and their
+' alignment, the time unit family, and the states of its options.
+Partial Friend Class AssignedFlow_Form
+
+    Private Const TransientData_PointCol As Integer = 0, TransientData_TimeCol As Integer = 1, TransientData_FlowCol As Integer = 2
+    Private Const C1AlignHCCC As AlignmentSettings = AlignmentSettings.flexAlignCenterCenter, C1AlignHRDD As AlignmentSettings = AlignmentSettings.flexAlignRightBottom
+    Private Const MinGridRows As Integer = 10
+    'Units_Mod family of the transient times
+    Private Const TimeUnits As Integer = 24, TransientTimeUnitsX As Integer = 24
+    'ParameterData.ElevationSpecified: each new junction takes the last elevation entered
+    Friend Enum ElevSpecStyleEnum1
+        elevspecRepeat = 2
+    End Enum
+    'UseReferencePressure holds a VB Boolean
+    Friend Enum xtpbool
+        [False] = 0
+        [True] = -1
+    End Enum
+    'Set once the window's resources are released
+    Private dw As Boolean
+
+End Class
