@@ -42,7 +42,7 @@ Partial Class GasAccumulator_Form
                 HeightOrLengthInFeet = CSng(TXT_TankHeightOrLength.Text) * Convert_To_Feet(CMB_TankHeightOrLengthUnits.Text)
 
                 ' 0 fills the volume argument because volume is the unknown here.
-                CalculatedTankDimension = CalculateTankDimension(tankDimension.volume, capType, DiameterInFeet, HeightOrLengthInFeet, 0)
+                CalculatedTankDimension = GasAccumulator.CalculateTankDimension(GasAccumulator.tankDimension.volume, capType, DiameterInFeet, HeightOrLengthInFeet, 0)
 
                 ' -1 is the calculation's failure value and is shown as "N/A" rather than
                 ' converted. Any other result, including 0, is treated as valid.
@@ -72,7 +72,7 @@ Partial Class GasAccumulator_Form
                 VolumeInFeetCubed = CSng(TXT_TankVolume.Text) * Convert_To_Feet_Cubed(CMB_TankVolumeUnits.Text)
 
                 ' 0 fills the height/length argument because it is the unknown here.
-                CalculatedTankDimension = CalculateTankDimension(tankDimension.height, capType, DiameterInFeet, 0, VolumeInFeetCubed)
+                CalculatedTankDimension = GasAccumulator.CalculateTankDimension(GasAccumulator.tankDimension.height, capType, DiameterInFeet, 0, VolumeInFeetCubed)
 
                 If CalculatedTankDimension = -1 Then
                     'Data proved problematic
@@ -98,7 +98,7 @@ Partial Class GasAccumulator_Form
                 VolumeInFeetCubed = CSng(TXT_TankVolume.Text) * Convert_To_Feet_Cubed(CMB_TankVolumeUnits.Text)
 
                 ' 0 fills the diameter argument because it is the unknown here.
-                CalculatedTankDimension = CalculateTankDimension(tankDimension.diameter, capType, 0, HeightOrLengthInFeet, VolumeInFeetCubed)
+                CalculatedTankDimension = GasAccumulator.CalculateTankDimension(GasAccumulator.tankDimension.diameter, capType, 0, HeightOrLengthInFeet, VolumeInFeetCubed)
 
                 If CalculatedTankDimension = -1 Then
                     'Data proved problematic

@@ -1,0 +1,54 @@
+Option Strict Off
+Option Explicit On
+
+Partial Friend Module CommonNumbers
+
+    ''' <summary>
+    ''' Real roots of A x² + B x + C = 0 in Root1 and Root2, their number in NumRoots (0, 1 when
+    ''' A is 0, or 2; a double root is given twice).
+    ''' </summary>
+    Friend Sub QUADRATIC(ByVal A As Double, ByVal B As Double, ByVal C As Double, ByRef Root1 As Double, ByRef Root2 As Double, ByRef NumRoots As Integer)
+        NumRoots = 0
+        If A = 0 Then
+            If B <> 0 Then Root1 = -C / B : NumRoots = 1
+            Exit Sub
+        End If
+        Dim Disc As Double = B * B - 4 * A * C
+        If Disc < 0 Then Exit Sub
+        'the sum is taken with B's sign, so no two near equal numbers are subtracted
+        Dim q As Double = -0.5 * (B + If(B < 0, -1, 1) * Math.Sqrt(Disc))
+        If q = 0 Then
+            Root1 = 0 : Root2 = 0
+        Else
+            Root1 = q / A : Root2 = C / q
+        End If
+        NumRoots = 2
+    End Sub
+
+    ''' <summary>
+    ''' Real roots of A x³ + B x² + C x + D = 0, their number in NumRoots. With one real root it is
+    ''' Root1; with three, Root1 is the smallest, Root2 the largest and Root3 the middle one.
+    ''' </summary>
+    Friend Sub CUBIC(ByVal A As Double, ByVal B As Double, ByVal C As Double, ByVal D As Double, ByRef Root1 As Double, ByRef Root2 As Double, ByRef Root3 As Double, ByRef NumRoots As Integer)
+        If A = 0 Then
+            QUADRATIC(B, C, D, Root1, Root2, NumRoots)
+            Exit Sub
+        End If
+        Dim p As Double = B / A, s As Double = C / A, t As Double = D / A
+        Dim Q As Double = (p * p - 3 * s) / 9
+        Dim R As Double = (2 * p ^ 3 - 9 * p * s + 27 * t) / 54
+        If R * R < Q ^ 3 Then
+            Dim Theta As Double = Math.Acos(R / Math.Sqrt(Q ^ 3))
+            Dim M As Double = -2 * Math.Sqrt(Q)
+            Root1 = M * Math.Cos(Theta / 3) - p / 3
+            Root2 = M * Math.Cos((Theta + 2 * Math.PI) / 3) - p / 3
+            Root3 = M * Math.Cos((Theta - 2 * Math.PI) / 3) - p / 3
+            NumRoots = 3
+        Else
+            Dim U As Double = -Math.Sign(R) * (Math.Abs(R) + Math.Sqrt(R * R - Q ^ 3)) ^ (1 / 3)
+            Root1 = U + If(U = 0, 0, Q / U) - p / 3
+            NumRoots = 1
+        End If
+    End Sub
+
+End Module
