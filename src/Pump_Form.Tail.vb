@@ -72,6 +72,19 @@ Partial Friend Class Pump_Form
     Friend Enum CurveType2
         TabularLook_Up = 2
     End Enum
+    'Pump.FourQuadRatedConditions where the four quadrant data holds in steady state too
+    Friend NotInheritable Class modFourQuadrant
+        Friend Enum FourQuadNondimensionalModeEnum
+            NormalizeHR91EREV = 2
+        End Enum
+    End Class
+    'SystemData.VariableProperties: with constant properties the thermal tab is hidden
+    Friend Enum enumAFTLimitations
+        AFT_LimLicenseReached = -1
+        AFT_Lite = 0
+        AFT_Full = 1
+        AFT_NoLimit = 2
+    End Enum
     Friend NotInheritable Class FourQuadTransforms
         Friend Enum TransformEnum
             SingleSpeedSinglePhase = 1
