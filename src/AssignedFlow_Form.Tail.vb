@@ -20,6 +20,17 @@ Partial Friend Class AssignedFlow_Form
         [False] = 0
         [True] = -1
     End Enum
+    Friend Enum TransientsGridColumns
+        colXvalue = TransientData_TimeCol
+        colYvalue = TransientData_FlowCol
+    End Enum
+    Friend Enum ParameterCode
+        TimeUnits = 24
+    End Enum
+    'Event operators past the comparisons (Junction_Mod.GetOperatorText): the value changes over
+    Friend Enum eEventConditionCode
+        eventcondChanges_Over = 5
+    End Enum
     'Set once the window's resources are released
     Private dw As Boolean
 

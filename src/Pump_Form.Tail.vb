@@ -28,7 +28,7 @@ Partial Friend Class Pump_Form
     Private Const JPTran2Event As Integer = JPTranBothConditions
     'Event defaults: the end time operator, no location or object
     Private Const PumpTransientEventOperatorEndTime As Integer = 0, PumpTransientEventLocationNone As Integer = -1, PumpTransientEventObjectNone As Integer = -1
-    Private Const EventOperatorNone As Integer = -1, EventOperatorEqual As Integer = 0
+    Private Const EventOperatorNone As Integer = -1, EventOperatorEqual As Integer = 2
     'PumpCategory; four quadrant data from the parameters, on normalized angles
     Private Const JPCategoryConstantSpeed As Integer = 0, JP4Q_XAxisValue_Norm As Integer = 0, JP4Q_Source_Param As Integer = 0
     Friend Enum SpeedID
