@@ -84,5 +84,24 @@ Partial Friend Class Pump
     Private Const ComplexitySimpleThreshold As Integer = ComplexityLevelEnum.ComplexityLevel_New
     'Four quadrant data sets offered, by quality
     Friend PumpFourQuadDataSetFilters As FourQuadQualityCategory() = CType([Enum].GetValues(GetType(FourQuadQualityCategory)), FourQuadQualityCategory())
+    'Unit families (Units_Mod) of the pump's values
+    Private Const cus_Length As Integer = UnitFamilyEnum.Length, cus_Velocity As Integer = UnitFamilyEnum.Velocity
+    Private Const cus_Pressure As Integer = UnitFamilyEnum.Pressure, cus_Force As Integer = UnitFamilyEnum.DeltaPressure
+    Private Const cus_Temperature As Integer = UnitFamilyEnum.Temperature, cus_Density As Integer = UnitFamilyEnum.Density
+    Private Const cus_EfficiencyRatioPercent As Integer = UnitFamilyEnum.FracType, cus_Inertia As Integer = UnitFamilyEnum.Inertia
+    Friend Enum enumLibraryCategories
+        cus_VolFlow = UnitFamilyEnum.Flow
+        cus_SolidsFraction = UnitFamilyEnum.MassFlow
+    End Enum
+    Friend Enum TableIndex
+        Time = 24
+    End Enum
+    'Variables a goal seek and control (GSC) can set on a pump
+    Private Const gsVarSpeed As Integer = 1, gsVarControlValue As Integer = 2, gsVarPumpSpeedRPM As Integer = 3
+    Private Const gsVarImpellerRatio As Integer = 4, gsVarPumpFlow As Integer = 5, gsVarPressureRise As Integer = 6
+    'The special output flag of an efficiency that is not given
+    Private Const soEfficiency As Integer = Common_Mod.INVALID_VALUE
+    'PD_FlowrateType of a positive displacement pump
+    Private Const pdFlowTypeSteady As Integer = 0, pdFlowTypePeriodicSimple As Integer = 1, pdFlowTypeDetailed As Integer = 2
 
 End Class

@@ -123,5 +123,13 @@ Partial Friend Class Pump_Form
     Private Const ZERO As Single = 0
     'Set while the sizing list is being filled, so the custom list is not reloaded meanwhile
     Private SettingOptimizationList As Boolean
+    'Unit families (Units_Mod) of the transient times and the impeller diameter
+    Private Const parameterTime As Integer = 24, parameterDiameterImpeller As Integer = UnitFamilyEnum.Diameter
+    'FRM_ApplyTransient: no transient applied
+    Friend Enum enumOptions
+        None = 0
+    End Enum
+    'Set once the window's resources are released
+    Private ep As Boolean
 
 End Class

@@ -29,5 +29,9 @@ Partial Friend Class Tank_Form
             JunctionType = 2
         End Enum
     End Class
+    'SteamCalcProp's phase: left to the steam tables
+    Friend Enum stmphaseEnum
+        stmphaseUndefined = -1
+    End Enum
 
 End Class
