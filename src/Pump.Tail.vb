@@ -82,8 +82,8 @@ Partial Friend Class Pump
     Private Const SolverVelocity As Integer = UnitFamilyEnum.Velocity, SolverTemperature As Integer = UnitFamilyEnum.Temperature
     'The model data list shows fewer entries to a user above this complexity
     Private Const ComplexitySimpleThreshold As Integer = ComplexityLevelEnum.ComplexityLevel_New
-    'Four quadrant data sets offered, by quality
-    Friend PumpFourQuadDataSetFilters As FourQuadQualityCategory() = CType([Enum].GetValues(GetType(FourQuadQualityCategory)), FourQuadQualityCategory())
+    'Qualities of the four quadrant data sets a suggested set is taken from (the four quadrant window sets them)
+    Friend PumpFourQuadDataSetFilters As FourQuadQualityCategory() = {FourQuadQualityCategory.Preferred, FourQuadQualityCategory.Average}
     'Unit families (Units_Mod) of the pump's values
     Private Const cus_Length As Integer = UnitFamilyEnum.Length, cus_Velocity As Integer = UnitFamilyEnum.Velocity
     Private Const cus_Pressure As Integer = UnitFamilyEnum.Pressure, cus_Force As Integer = UnitFamilyEnum.DeltaPressure
