@@ -25,32 +25,6 @@ Partial Friend Module CommonNumbers
         NumRoots = 2
     End Sub
 
-    ''' <summary>
-    ''' Real roots of A x³ + B x² + C x + D = 0, their number in NumRoots. With one real root it is
-    ''' Root1; with three, Root1 is the smallest, Root2 the largest and Root3 the middle one.
-    ''' </summary>
-    Friend Sub CUBIC(ByVal A As Double, ByVal B As Double, ByVal C As Double, ByVal D As Double, ByRef Root1 As Double, ByRef Root2 As Double, ByRef Root3 As Double, ByRef NumRoots As Integer)
-        If A = 0 Then
-            QUADRATIC(B, C, D, Root1, Root2, NumRoots)
-            Exit Sub
-        End If
-        Dim p As Double = B / A, s As Double = C / A, t As Double = D / A
-        Dim Q As Double = (p * p - 3 * s) / 9
-        Dim R As Double = (2 * p ^ 3 - 9 * p * s + 27 * t) / 54
-        If R * R < Q ^ 3 Then
-            Dim Theta As Double = Math.Acos(R / Math.Sqrt(Q ^ 3))
-            Dim M As Double = -2 * Math.Sqrt(Q)
-            Root1 = M * Math.Cos(Theta / 3) - p / 3
-            Root2 = M * Math.Cos((Theta + 2 * Math.PI) / 3) - p / 3
-            Root3 = M * Math.Cos((Theta - 2 * Math.PI) / 3) - p / 3
-            NumRoots = 3
-        Else
-            Dim U As Double = -Math.Sign(R) * (Math.Abs(R) + Math.Sqrt(R * R - Q ^ 3)) ^ (1 / 3)
-            Root1 = U + If(U = 0, 0, Q / U) - p / 3
-            NumRoots = 1
-        End If
-    End Sub
-
     ''' <summary>Slope of the polynomial C(0) + C(1)*X + ... + C(Order)*X^Order at X.</summary>
     Friend Function GetPolyFirstDerivative(ByVal X As Double, ByVal C As Single(), ByVal Order As Integer) As Double
         Return PolySlope(C, Order, X)
