@@ -1,32 +1,17 @@
-Option Strict Off
 Option Explicit On
+
 Imports System.Runtime.CompilerServices
 
-' The error reports of the junction classes and windows, each written to the error log.
 Partial Friend Module CommonFiles
 
-    ''' <summary>Logs an error caught in Location and hands back its text, for the caller to keep.</summary>
-    Friend Function ErrorExceptionThrown(ByVal Description As String, ByVal Location As String, ByVal Ex As Exception) As String
-        LogError(Location, "", Err.Number, Description)
-        If Ex IsNot Nothing Then WriteLog(Ex)
-        Return Description
-    End Function
-
-    ''' <summary>Logs the current error (Err) of a window's routine.</summary>
-    Friend Sub ErrorDialogShow(ByVal Location As String)
-        HandleError(True, Location)
+    ''' <summary>The error handlers' common end: logs the current error (Err) with the routine it came from and clears it.</summary>
+    Friend Sub ProcessError(<CallerMemberName> Optional ByVal Member As String = "", <CallerFilePath> Optional ByVal SourceFile As String = "", <CallerLineNumber> Optional ByVal SourceLine As Integer = 0)
+        If Err.Number <> 0 Then WriteLog("Error " & Err.Number.ToString & ": " & Err.Description, Member, SourceFile, SourceLine)
+        Err.Clear()
     End Sub
 
-    Friend Sub ReportError(ByVal E As ErrObject, ByVal Location As String)
-        If E.Number <> 0 Then LogError(Location, "", E.Number, E.Description)
-    End Sub
-
-    Friend Sub SystemERRORHandler(<CallerMemberName> Optional ByVal Member As String = "")
-        HandleError(True, Member)
-    End Sub
-
-    Friend Sub WriteDeveloperErrorMessageToLog(ByVal Location As String, ByVal Description As String)
-        LogError(Location, "", Err.Number, Description)
+    Friend Sub CycleErrorHandler(<CallerMemberName> Optional ByVal Member As String = "", <CallerFilePath> Optional ByVal SourceFile As String = "", <CallerLineNumber> Optional ByVal SourceLine As Integer = 0)
+        ProcessError(Member, SourceFile, SourceLine)
     End Sub
 
 End Module
