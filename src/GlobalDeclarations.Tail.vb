@@ -1,4 +1,3 @@
-<<<<<<< HEAD
 Partial Module GlobalDeclarations
 
 #Region "Program settings"
@@ -92,23 +91,6 @@ Partial Module GlobalDeclarations
     Friend Enum ChecklistSelections
         FLUID = ChecklistEnum.analysisDefineFluid
         SECTIONS = ChecklistEnum.checkListSectionPipes
-=======
-Option Strict Off
-Option Explicit On
-
-Partial Module GlobalDeclarations
-
-    'LossType of a valve as the transient solver converts it to a Cv (CvFromParameter): the Cv
-    'kinds, the Kv kinds and the K kinds
-    Friend Enum ValveLossTypeEnum
-        Cv = 0
-        K_Fact = 0
-        K = 1
-        Monitor = 5
-        FIREHOSEK = 6
-        Kv = 7
-        Kv2 = 8
->>>>>>> tailC
     End Enum
 
 End Module
