@@ -7,8 +7,8 @@ Partial Friend Class Pump_Form
 
     'Pump.TransientModel (Pump_Mod.GetPumpModelText)
     Private Const JPTransientNone As Integer = 0, JPTransientAllConditions As Integer = 1, JPTransientCutOff As Integer = 2
-    Private Const JPTransient4QCutOff As Integer = 3, JPTransient4Q As Integer = 4, JPTransientStartup As Integer = 5
-    Private Const JPTransient4QStartup As Integer = 6, JPTransient4Q2D As Integer = 7
+    Private Const JPTransient4QCutOff As Integer = 3, JPTransient4Q2D As Integer = 4, JPTransientStartup As Integer = 5
+    Private Const JPTransient4QStartup As Integer = 6, JPTransient4Q As Integer = 7
     Friend NotInheritable Class AFT
         Friend NotInheritable Class Trans_ZetaEnum
             Friend Enum TransientModelEnum
@@ -85,9 +85,10 @@ Partial Friend Class Pump_Form
         AFT_Full = 1
         AFT_NoLimit = 2
     End Enum
+    'FourQuadEntry_TransformType: at the best efficiency point (0), not the steady state operating point
     Friend NotInheritable Class FourQuadTransforms
         Friend Enum TransformEnum
-            SingleSpeedSinglePhase = 1
+            SingleSpeedSinglePhase = 0
         End Enum
     End Class
     Friend Enum UnitsControl
