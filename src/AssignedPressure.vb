@@ -2904,7 +2904,7 @@ Friend Class AssignedPressure
 
         Dim MDGCtr As Integer
 
-        If OtherJct.JctType() = JctTypeNumbers.JctTypeEnum.JctTypePresKnown Then
+        If OtherJct.JctType = JctTypeNumbers.JctTypeEnum.JctTypePresKnown Then
             With OtherJct.JPresKnown
                 Me.Stagnation = .Stagnation
                 Me.Pressure = .Pressure

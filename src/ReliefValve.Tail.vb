@@ -4,6 +4,7 @@ Option Explicit On
 ' The relief valve's named values: its model data (MD) parameter IDs, and the numbers its
 ' integer fields (valve, opening, closing, loss, flow and base area types ...) are compared with.
 Partial Friend Class ReliefValve
+    Implements IComponentMultipleDataManager
 
     'Model data parameter IDs (GetMDParameterValue)
     Private Const mdUserSpecifiedLoss As Integer = 102, mdUserSpecifiedLossValue As Integer = 103, mdFlowLossUnits As Integer = 104

@@ -5,9 +5,11 @@ Option Explicit On
 ' transient data, and the view for reviewing transient data.
 Partial Friend Class Weir_Form
 
+    'CMB_WeirType's values, in the order of its list and of the schematics
     Friend Enum JunctionWeirTypes
-        Trapezoidal = WeirTypeEnum.Cipolletti
-        V_Plate = WeirTypeEnum.VNotchSharp
+        Thin_Plate = 0
+        V_Plate = 1
+        Trapezoidal = 2
     End Enum
     'Unit families (Units_Mod): flow, time, and the angle of a V notch
     Friend Enum Parameters
