@@ -143,3 +143,14 @@ Partial Module Graphics
     End Sub
 
 End Module
+
+Partial Module Graphics
+
+    ' The units a junction's input parameter is shown in ("None" for a parameter without units
+    ' or a junction that does not exist).
+    Friend Function ChkInUnits(ByVal JctIndex As Integer, ByVal ParamID As Integer) As String
+        If JctIndex < 1 OrElse JctIndex > MaxJctIndex OrElse JctObj(JctIndex) Is Nothing Then Return "None"
+        Return GetJctInUnits(ParamID)
+    End Function
+
+End Module
