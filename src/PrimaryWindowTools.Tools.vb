@@ -39,11 +39,12 @@ Partial Module PrimaryWindowTools
         If FORMVisual IsNot Nothing AndAlso FORMVisual.DiagramVR IsNot Nothing Then CheckZoomMenu(FORMVisual.DiagramVR.DocScale)
     End Sub
 
-    ' The Edit items that act on the Workspace selection are enabled while something is selected.
+    ' In the Workspace the Edit items that act on the selection are enabled while something is
+    ' selected; the other windows copy their own contents.
     Friend Sub UpdateStaticEditMenus()
-        Dim AnySel As Boolean = SelectedObjs.NumTotalSelected > 0
-        FORMMenus.tb_Edit_Copy.Enabled = AnySel
-        FORMMenus.tb_Edit_Delete.Enabled = AnySel
+        Dim Enable As Boolean = FORMMDI.PrimaryWindowActive <> PrimaryWindowEnum.WORKSPACE_WINDOW OrElse SelectedObjs.NumTotalSelected > 0
+        FORMMenus.tb_Edit_Copy.Enabled = Enable
+        FORMMenus.tb_Edit_Delete.Enabled = Enable
     End Sub
 
     ' With a single object selected (ObjType: pipe, junction or annotation; Index its index),
