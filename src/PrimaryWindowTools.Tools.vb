@@ -8,11 +8,13 @@ Partial Module PrimaryWindowTools
     Friend Function CheckToolVisible(ByVal PrimaryWindow As Integer, ByVal Link As BarItemLink) As Integer
         Dim Name As String = If(Link.Item.Name, "").ToLower
         Dim Own As Integer = 0
-        If Name.EndsWith("vr") OrElse Name.StartsWith("tb_vr_") OrElse Name.Contains("visual") Then
+        If Name.StartsWith("tb_window_") Then
+            Own = 0
+        ElseIf Name.EndsWith("vr") OrElse Name.StartsWith("tb_vr_") OrElse Name.Contains("visual") Then
             Own = PrimaryWindowEnum.VISUAL_REPORT_WINDOW
         ElseIf Name.StartsWith("tb_workspace_") OrElse Name.StartsWith("tsbp") OrElse Name.StartsWith("tsbmagnifier") OrElse Name = "tb_zoomws" Then
             Own = PrimaryWindowEnum.WORKSPACE_WINDOW
-        ElseIf Name.StartsWith("tb_gr") OrElse Name.Contains("graph") AndAlso Not Name.StartsWith("tb_window_") AndAlso Not Name.StartsWith("tb_view_") Then
+        ElseIf Name.StartsWith("tb_gr") OrElse Name.Contains("graph") AndAlso Not Name.StartsWith("tb_view_") Then
             Own = PrimaryWindowEnum.GRAPH_RESULTS_WINDOW
         ElseIf Name.StartsWith("tb_output_") Then
             Own = PrimaryWindowEnum.OUTPUT_WINDOW
