@@ -8,7 +8,7 @@ Option Explicit On
 Friend Class AreaChange
     Inherits JunctionTypeBase
 
-    Public AreaChangeType As Integer
+    Public Transition As Integer
     Public Angle As Single
 
     Public Sub New()
@@ -16,8 +16,15 @@ Friend Class AreaChange
         JctHasRestrictedArea = True
     End Sub
 
+    ''' <summary>The loss value, which the solvers read as .JAreaChange(DiaChange).</summary>
+    Default Public ReadOnly Property Item(ByVal DiaChange As diaChangeEnum) As Single
+        Get
+            Return LossValue(DiaChange)
+        End Get
+    End Property
+
     Protected Overrides Function PropertiesOK(ByVal Parent As JunctionCommon) As Boolean
-        Return AddPropDef("Loss Coefficient", LossValueUser >= 0 Or AreaChangeType > 0)
+        Return AddPropDef("Loss Coefficient", LossValueUser >= 0 Or Transition > 0)
     End Function
 
 End Class

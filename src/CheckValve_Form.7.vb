@@ -176,7 +176,7 @@ Partial Friend Class CheckValve_Form
 				' Only visible units are listed. Each entry is named with a "/deg" suffix, so
 				' lookups must add it.
 				For i = 1 To UnitFamily(33).NumUnits
-					If .UnitType(i).Status = modUnitType.custom_Unit_status_enum.Visible Then
+					If .UnitType(i).Status = UnitStatusEnum.UnitEnabled Then
 						longname = GetCustomDisplayUnit(33, .UnitType(i).Name)
 						CMB_SpringConstantUnits.AFTListAdd(longname, .UnitType(i).Name & "/deg", i)
 					End If
@@ -440,7 +440,7 @@ Partial Friend Class CheckValve_Form
 			' The array uses indices 1 to NumDesignAlerts. Index 0 stays unused.
 			ReDim SaveDAIDs(.NumDesignAlerts)
 			For i = 1 To .NumDesignAlerts
-				SaveDAIDs(i) = .DesignAlertID(i)
+				SaveDAIDs(i) = .DesignAlertSetID(i)
 			Next 
 			
 			DesignAlertMgr.FillDesignAlertCheckedList(LST_DesignAlerts, 23, True)
@@ -448,7 +448,7 @@ Partial Friend Class CheckValve_Form
 			For i = 1 To .NumDesignAlerts
 				' Only alerts of version 2 or later are checked. IDs not in the list are skipped.
 				If .DesignAlertVersion(i) >= 2 Then
-					Dim ItemNum As Integer = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, .DesignAlertID(i))
+					Dim ItemNum As Integer = Find_ListBox_ItemData_ListIndex(LST_DesignAlerts, .DesignAlertSetID(i))
 					If ItemNum >= 0 Then
 						LST_DesignAlerts.SetItemChecked(ItemNum, True)
 					End If

@@ -1,4 +1,7 @@
 Option Compare Text
+Imports CodeBase.ComponentData.objtypesEnum
+Imports CodeBase.ComponentData.ChangeObjErrorEnum
+Imports CodeBase.ComponentData.ChangeCodeEnum
 
 Partial Module ComponentData
 
@@ -219,7 +222,7 @@ Partial Module ComponentData
                         NewStringParam)
 
             'Handle other book-keeping
-            Call .IsJctDefined(, True)
+            Call .IsJctDefined(False, True)
 
           End With
         End If

@@ -38,12 +38,13 @@ Partial Module ComponentData
         iCompType_SurgeTank = 5
     End Enum
 
+    ''' <summary>Settings file sections, by their DatabaseObject.GetDBSectionHeader numbers (ProjectDBSectionEnum).</summary>
     Friend Enum eCompModelConstants
-        FittingAndLossesFavoritesHeader = 0
-        GraphPDFParametersHeader = 1
-        PipeParametersHeader = 2
-        UnitsHeader = 3
-        VisualPrefsHeader = 4
+        FittingAndLossesFavoritesHeader = 22
+        GraphPDFParametersHeader = 12
+        PipeParametersHeader = 11
+        UnitsHeader = 8
+        VisualPrefsHeader = 10
         WorkspacePrefHeader = 5
     End Enum
 
@@ -194,6 +195,7 @@ Partial Module ComponentData
         baffle_plate_equal_diameter = 1
         Constant_Cv = 2
         constant_K = 3
+        K = 3
         constant_Kv = 4
         hazen_williams = 5
         ltRLVCrackPresCdaUserData = 6
@@ -226,6 +228,7 @@ Partial Module ComponentData
 
     Friend Enum OutputTabIndexEnum
         iOutputTab_TransMaxMin = 0
+        iOutputTab_TransData = 1
     End Enum
 
     Friend Enum OverlayColorMapEnum

@@ -94,7 +94,7 @@ Partial Friend Class CurveFit_Form
             DimNum = 1
             ColDataType(DimNum) = colDataTypeEnum.colDataTypeTemperature
             ColEditType(DimNum) = colEditTypeEnum.colEditYes
-            ColUnitFamily(DimNum) = UnitFamily.uftemp
+            ColUnitFamily(DimNum) = UnitFamilyEnum.uftemp
             ColDependantType(DimNum) = colDependantTypeEnum.colIndependantX
             ' A ColYRawDataIndex of 0 marks the X column, values above 0 pick a Y group in the raw
             ' data set, and -1 means no raw data.
@@ -103,7 +103,7 @@ Partial Friend Class CurveFit_Form
             DimNum = 2
             ColDataType(DimNum) = colDataTypeEnum.colDataTypeThermalConductivity
             ColEditType(DimNum) = colEditTypeEnum.colEditOptional
-            ColUnitFamily(DimNum) = UnitFamily.ufthermCond
+            ColUnitFamily(DimNum) = UnitFamilyEnum.ufthermCond
             ColDependantType(DimNum) = colDependantTypeEnum.colDependantY
             ColYRawDataIndex(DimNum) = 1
             ' ColPropertyObjIndex picks the material property slot: 1 for thermal conductivity and
@@ -112,7 +112,7 @@ Partial Friend Class CurveFit_Form
             DimNum = 3
             ColDataType(DimNum) = colDataTypeEnum.colDataTypeBulkModulus
             ColEditType(DimNum) = colEditTypeEnum.colEditYes
-            ColUnitFamily(DimNum) = UnitFamily.ufbulkModulus
+            ColUnitFamily(DimNum) = UnitFamilyEnum.ufbulkModulus
             ColDependantType(DimNum) = colDependantTypeEnum.colDependantY
             ColYRawDataIndex(DimNum) = 2
             ColPropertyObjIndex(DimNum) = 3
@@ -351,7 +351,7 @@ Partial Friend Class CurveFit_Form
             Case Else
                 '--- do nothing 
         End Select
-        GetMinXAxisValue = ImpulseDevExComponents.CommonNumbers.RoundNumber(GetMinXAxisValue, -1, 1)
+        GetMinXAxisValue = CommonNumbers.RoundNumber(GetMinXAxisValue, -1, 1)
     End Function
 
     Private Function GetNumTableCurves(ByRef DataType As colDataTypeEnum) As Integer
@@ -612,13 +612,13 @@ Partial Friend Class CurveFit_Form
                 ' Rate and stress both go to log10 so that a power law, stress = K·rate^n, becomes
                 ' a straight line with slope n. Entries must be positive for the log to be
                 ' defined.
-                X1(RowNum) = ImpulseDevExComponents.CommonNumbers.log10(X1(RowNum))
+                X1(RowNum) = CommonNumbers.log10(X1(RowNum))
                 ' Converted values are written two columns to the right of the source shear rate
                 ' and shear stress columns. The grid layout must keep those result columns at that
                 ' offset.
                 .TextMatrix(GridRowNum, ShearRateColNum + 2) = X1(RowNum).ToString()
                 Y1(RowNum) = CommonNumbers.CSingle(.TextMatrix(GridRowNum, ShearStressColNum), False, False)
-                Y1(RowNum) = ImpulseDevExComponents.CommonNumbers.log10(Y1(RowNum))
+                Y1(RowNum) = CommonNumbers.log10(Y1(RowNum))
                 .TextMatrix(GridRowNum, ShearStressColNum + 2) = Y1(RowNum).ToString()
 
             Next

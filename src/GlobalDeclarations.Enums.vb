@@ -67,6 +67,7 @@ Partial Module GlobalDeclarations
     Friend Enum aftVRShowEnum
         Data_Block = 0
         Number = 1
+        Name = 2
     End Enum
 
     Friend Enum AirValveEnum
@@ -634,6 +635,9 @@ Partial Module GlobalDeclarations
         curvefittypeSpecialValve = 3
         curvefittypeVariableK = 4
         curvefittypeXYInterpolation = 5
+        curvefittypeSpline = 6
+        curvefittypeNeural = 7
+        curvefittypeLogData = 8
     End Enum
 
     Friend Enum CurveFitTypes
@@ -745,6 +749,7 @@ Partial Module GlobalDeclarations
     Friend Enum datasourceEnum
         datasourceParent = 0
         datasourceScenario = 1
+        datasourceHydraulic = 2
     End Enum
 
     Friend Enum DataSourceType
@@ -1015,17 +1020,18 @@ Partial Module GlobalDeclarations
         FromTable = 1
     End Enum
 
+    'Loss types as the relief valve stores them: 0 constant Cv, 1 constant K, 7 constant Kv, 5 a Cv curve
     Friend Enum eLossTypes
-        AGA = 0
-        CdA = 1
-        ConstantCkV = 2
-        ConstantCv = 3
-        ConstantCvOverride = 4
-        ConstantK = 5
-        ConstantKv = 6
-        GPA = 7
-        VariableCv = 8
-        VariableCvOverride = 9
+        AGA = 100
+        CdA = 101
+        ConstantCkV = 102
+        ConstantCv = 0
+        ConstantCvOverride = 103
+        ConstantK = 1
+        ConstantKv = 7
+        GPA = 104
+        VariableCv = 5
+        VariableCvOverride = 105
     End Enum
 
     Friend Enum EMaxEffType
@@ -1226,10 +1232,6 @@ Partial Module GlobalDeclarations
         Pressure = 0
     End Enum
 
-    Friend Enum ExportEnum
-        pdf = 0
-    End Enum
-
     Friend Enum FailureTypeEnum
         FailureTypeClosed = 0
         FailureTypeOpen = 1
@@ -1285,11 +1287,21 @@ Partial Module GlobalDeclarations
         Volumetric = 23
         VOLUMETRIC_MODE = 24
         VolumetricFlowRate = 25
+        TYPE_CORRECTED_FLOW = flowcorrected
+        TYPE_NONDIMENSIONAL_FLOW = flownondimensional
+        TYPE_REYNOLDS = Reynolds
+        flowtypeCurveFit = 26
     End Enum
 
     Friend Enum fltPropertyDatabaseEnum
         fltUnknownDatabase = 0
         fltUserDefinedDatabase = 1
+        fltChempakDatabase = 2
+        fltOldCHEMPAKDatabase = 3
+        fltSteamDatabase = 4
+        fltBayerLiquor = 5
+        fltREFPROPDatabase = 6
+        fltREFPROPMixtureDatabase = 7
     End Enum
 
     Friend Enum FluidGroupTypeEnum
@@ -1297,7 +1309,9 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum FluidIndVarEnum
-        fluidIndVarQuality = 0
+        fluidIndVarQuality = 2
+        fluidIndVarTemperature = 0
+        fluidIndVarStrain = 1
     End Enum
 
     Friend Enum fluidLibraryTypeEnum
@@ -1343,6 +1357,10 @@ Partial Module GlobalDeclarations
         fpThermalConductivity = 17
         fpVaporPressure = 18
         fpYieldPoint = 19
+        fluidDensity = fluidPropertyDensity
+        fluidproperty_DensityTable = fluidPropertyDensityTable
+        fluidproperty_EnthalpyTable = 20
+        fluidHeatOfVaporization = 21
     End Enum
 
     Friend Enum FluidSourceType
@@ -1354,13 +1372,19 @@ Partial Module GlobalDeclarations
         ftypeLiquidWater = 1
         MIXTURE = 2
         SLURRY = 3
-        stmcalcTypeBayer = 4
-        stmcalcTypeStandard = 5
+        stmcalcTypeBayer = 5
+        stmcalcTypeStandard = 0
         UserMix = 6
         SingleLiquid = 7
         RefProp = 8
         CoolProp = 9
         IF97 = 10
+        stmcalcTypeLookupTable = 1
+        stmcalcTypePropsGenerator = 2
+        stmcalcTypeWWShell = 3
+        stmcalcTypeSteam = 4
+        stmcalcTypeRefPropNBS = 6
+        stmcalcTypeRefPropNist = 7
     End Enum
 
     ' Fluid source as the fluid windows number it: 0 none, 1 standard liquid, 2 and 3 Chempak pure and mixture, 4 steam, 5 Bayer liquor, 6 and 7 REFPROP pure and mixture; the other kinds from 200 on
@@ -1374,28 +1398,60 @@ Partial Module GlobalDeclarations
         ftLiquid = 1
         Liquid = 1
         liquidType = 1
+        StandardFluid = 1
+        fluidtypeStandard = 1
+        PureFluid = 1
+        ftIdealLiquid = 1
+        ftCavitatingLiquid = 1
+        fluidtypeProjectFluid = 1
         FLUID_TYPE_CHEMPAK = 2
         fluidtypeChempakConstant = 2
         fluidtypeChempakPhase = 2
         ftChemPak = 2
         idChempak = 2
+        Chempak = 2
+        fluidtypePhase = 2
+        ftGasSinglePhase = 2
         fluidtypeChempakMixture = 3
+        ChemPakVLE = 3
+        other_Antoine = 3
+        ftGasMultiphase = 3
+        fluidtypeSolidsSlurry = 3
         FLUID_TYPE_ASME = 4
         fluidSteam = 4
         ftSteam = 4
         idSteamCalc = 4
+        Steam = 4
+        fluidtypeSTMCALCSteam = 4
+        StmASME = 4
+        StmNist = 4
+        ftSteamLiquidVapor = 4
         BayerLiquorFluid = 5
         bayerType = 5
         fluidBayer = 5
         WaterAirBayer = 5
+        BayerLiquor = 5
+        fluidtypeBayer = 5
+        Alcoa = 5
+        Baker = 5
         FLUID_TYPE_REFPROP_PURE = 6
         fluidRefProp = 6
         ftRefProp = 6
         idRefPropFluid = 6
+        RefPropCycle = 6
+        fluidtypeNistRefProp = 6
+        REFPROP = 6
+        other_RefProp = 6
+        fluidTypeRef7 = 6
         FLUID_TYPE_REFPROP_MIX = 7
         ftRefPropMixture = 7
         idRefPropMixture = 7
-        Baker = 200
+        RefPropMix = 7
+        fluidtypeREFPROPMixture = 7
+        EntrainedAir = 7
+        ftRefpropMix = 7
+        other_Table = 7
+        fluidTypeRef9 = 7
         fltypeMIXTURE = 201
         fltypeSPECIFIED = 202
         FLUID_CEDERWALL = 203
@@ -1416,8 +1472,6 @@ Partial Module GlobalDeclarations
         fluidtypeCoolPropConstant = 218
         fluidtypeCoolPropMixture = 219
         fluidtypeHTFMixture = 220
-        fluidtypeProjectFluid = 221
-        fluidtypeSolidsSlurry = 222
         ftGas = 223
         ftOther = 224
         ftr1111 = 225
@@ -1494,12 +1548,6 @@ Partial Module GlobalDeclarations
         frmProjectFluids = 0
         frmSystemData = 1
         frmTransientControl = 2
-    End Enum
-
-    Friend Enum FormStyleEnum
-        None = 0
-        FTForm = 1
-        IPV = 2
     End Enum
 
     Friend Enum FormUsageEnum
@@ -1648,6 +1696,7 @@ Partial Module GlobalDeclarations
         gridDataTypePowerUnits = 3
         gridDataTypePressureParameter = 4
         gridDataTypePressureUnits = 5
+        GridDataTypeLossConstants = 10
     End Enum
 
     Friend Enum grouptypeEnum
@@ -1733,10 +1782,15 @@ Partial Module GlobalDeclarations
 
     Friend Enum IndependentPropertyVariableEnum
         IndepVarTemperature = 0
+        IndepVarPressure = 1
+        IndepVarSpecificVolume = 2
+        IndepVarVapPressure = 3
     End Enum
 
     Friend Enum independentVariableEnum
         ivTemperature = 0
+        ivAltitude = 1
+        ivAbsoluteHeadLoss = 2
     End Enum
 
     Friend Enum indvartype
@@ -2246,6 +2300,7 @@ Partial Module GlobalDeclarations
         JctBodyForceDP = 115
         JctFlowBoundaryCondition = 3
         JctPressureBoundaryCondition = 4
+        STANDARD = 0
     End Enum
 
     Friend Enum JunctionTypes
@@ -2255,6 +2310,7 @@ Partial Module GlobalDeclarations
         Screen = 3
         CheckValve = 4
         ReliefValve = 5
+        Valve2 = 6
     End Enum
 
     Friend Enum LangEnum
@@ -2298,10 +2354,11 @@ Partial Module GlobalDeclarations
         FillTypeColorMap = 0
     End Enum
 
+    ''' <summary>The LayerObjectType of the layer data set's objects.</summary>
     Friend Enum LayerObjectTypeEnum
-        Annotation = 0
         Jct = 1
         Pipe = 2
+        Annotation = 4
     End Enum
 
     Friend Enum LegTypeEnum
@@ -2322,11 +2379,6 @@ Partial Module GlobalDeclarations
         LiqLevelAll = 0
         LiqLevelHydro = 1
         LiqLevelInitial = 2
-    End Enum
-
-    Friend Enum ListSelectEnum
-        ListSelectAll = 0
-        ListSelectWorkspacePipes = 1
     End Enum
 
     Friend Enum LocationChoiceEnum
@@ -3144,6 +3196,9 @@ Partial Module GlobalDeclarations
         TYPE_SHEARSTRESS_TAU = 26
         PressureInputElev = 27
         PressureInputP = 28
+        pressuretypeCurveFit = 23
+        pressuretypeExpressionEvaluator = 24
+        pressuretypeAdvanceCompressor = 25
     End Enum
 
     ' Primary window numbers as ChangeMenus takes them
@@ -3160,10 +3215,6 @@ Partial Module GlobalDeclarations
 
     Friend Enum ProductTypeEnum
         ImprovedPLUS = 0
-    End Enum
-
-    Friend Enum ProjectDBSectionEnum
-        VisReportSection = 0
     End Enum
 
     Friend Enum ProjectFluidType
@@ -3225,6 +3276,10 @@ Partial Module GlobalDeclarations
         pumpCentrifugal = 8
         pumpVariableSpeed = 9
         Turbine = 10
+        Standard = 0
+        VariableLevel = 1
+        FixedSpeed = 2
+        VariableSpeed = 4
     End Enum
 
     Friend Enum PumpCategoryType
@@ -3526,67 +3581,68 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum PumpTypeEnum
-        None = 0
-        Centrifugal = 1
-        CentrifugalPump = 2
-        Compressor = 3
-        CompressorCylinder = 4
-        Counter = 5
-        EmpiricalCurve = 6
-        FHP = 7
-        FixedCompressionRatio = 8
-        FixedDeltaHead = 9
-        FixedDeltaP = 10
-        FixedFlowRate = 11
-        FixedHeadPump = 12
-        FixedMassFlowRate = 13
-        FixedPressurePump = 14
-        FixedSpeed = 15
-        HR = 16
-        MF = 17
-        PC = 18
-        PDMetering = 19
-        PDPump = 20
-        POSITIVEDISP = 21
-        PositiveDisplacementPumps_Gear_and_vane = 22
-        PositiveDisplacementPumps_Other = 23
-        PR = 24
-        PUMPASTURBINE = 25
-        pumpMassFlowRate = 26
-        PumpTypeConstantFullSpeedCurve = 27
-        PumpTypeConstantFullSpeedHead = 28
-        PumpTypeCurve = 29
-        pumptypedefaultBEP = 30
-        pumpTypeExternalMethod = 31
-        PumpTypeFixedCompressionRatio = 32
-        PumpTypeFixedHeadRise = 33
-        PumpTypeFixedPressureRise = 34
-        pumpTypeFlatHeadConstant = 35
-        pumpTypeFlatPowerLawFlowHead = 36
-        PumpTypeMassFlow = 37
-        pumpTypeNoSolve = 38
-        pumpTypePowerLawFlowHead = 39
-        pumptypePUMPCRVE = 40
-        pumpTypeSingleHQ = 41
-        PumpTypeVolFlow = 42
-        pumpVolumeFlowRate = 43
-        ReciprocatingPD = 44
-        SensFlow = 45
-        SinglePointPump = 46
-        SinglePump = 47
-        VF = 48
-        pumptypeFIXVOLFLOW = 49
-        pumptypeFIXMASSFLOW = 50
-        pumptypeFIXHEADRISE = 51
-        pumptypePRESRISE = 52
-        pumptypeCOMPRATIO = 53
-        pumptypeRECPCOMPR = 54
-        ptControlDischargePressure = 55
-        ptControlSuctionPressure = 56
-        ptFixedSpeed = 57
-        ptVSD_DynamicHead_SysCurve_Pump = 58
-        ptControlDischarge_Pressure_Drop = 59
-        ptControlDischargeFlow = 60
+        None = 100
+        Centrifugal = 101
+        CentrifugalPump = 102
+        Compressor = 103
+        CompressorCylinder = 104
+        Counter = 105
+        EmpiricalCurve = 106
+        FHP = 107
+        FixedCompressionRatio = 108
+        FixedDeltaHead = 109
+        FixedDeltaP = 110
+        FixedFlowRate = 111
+        FixedHeadPump = 112
+        FixedMassFlowRate = 113
+        FixedPressurePump = 114
+        FixedSpeed = 115
+        HR = 116
+        MF = 117
+        PC = 118
+        PDMetering = 119
+        PDPump = 120
+        POSITIVEDISP = 121
+        PositiveDisplacementPumps_Gear_and_vane = 122
+        PositiveDisplacementPumps_Other = 123
+        PR = 124
+        PUMPASTURBINE = 125
+        pumpMassFlowRate = 126
+        PumpTypeConstantFullSpeedCurve = 127
+        PumpTypeConstantFullSpeedHead = 128
+        PumpTypeCurve = 0
+        pumptypedefaultBEP = 129
+        pumpTypeExternalMethod = 130
+        PumpTypeFixedCompressionRatio = 5
+        PumpTypeFixedHeadRise = 3
+        PumpTypeFixedPressureRise = 4
+        pumpTypeFlatHeadConstant = 131
+        pumpTypeFlatPowerLawFlowHead = 132
+        PumpTypeMassFlow = 2
+        pumpTypeNoSolve = 133
+        pumpTypePowerLawFlowHead = 134
+        pumptypePUMPCRVE = 0
+        pumpTypeSingleHQ = 135
+        PumpTypeVolFlow = 1
+        pumpVolumeFlowRate = 136
+        ReciprocatingPD = 137
+        SensFlow = 138
+        SinglePointPump = 139
+        SinglePump = 140
+        VF = 141
+        pumptypeFIXVOLFLOW = 1
+        pumptypeFIXMASSFLOW = 2
+        pumptypeFIXHEADRISE = 3
+        pumptypePRESRISE = 4
+        pumptypeCOMPRATIO = 5
+        pumptypeRECPCOMPR = 6
+        ptControlDischargePressure = 142
+        ptControlSuctionPressure = 143
+        ptFixedSpeed = 144
+        ptVSD_DynamicHead_SysCurve_Pump = 145
+        ptControlDischarge_Pressure_Drop = 146
+        ptControlDischargeFlow = 147
+        jctTypePump = 0
     End Enum
 
     Friend Enum PumpTypEnum
@@ -3781,11 +3837,6 @@ Partial Module GlobalDeclarations
         NotSet = 0
     End Enum
 
-    Friend Enum SlurryFormUsageEnum
-        SlurryDef = 0
-        Solids = 1
-    End Enum
-
     Friend Enum SlurryImpellerLinkType
         SeeConfig = 0
     End Enum
@@ -3796,6 +3847,8 @@ Partial Module GlobalDeclarations
         slurrymodeSettling = 1
         slurrymodeJalbelia = 2
         slurrymodeAlcoa = 3
+        ModeHeterogeneous = slurrymodeSettling
+        ModeHomogeneous = slurrymodeJalbelia
     End Enum
 
     Friend Enum slurrymodulesAccessEnum
@@ -3895,11 +3948,12 @@ Partial Module GlobalDeclarations
         X_PsuedoHomogenous = 87
     End Enum
 
+    ' The same numbers as ParticlePropertyEnum, which Solid's properties select on
     Friend Enum SolidPropEnum
-        SolidBulkMod = 0
-        SolidConductivity = 1
+        SolidBulkMod = 1
         SolidDensity = 2
         SpecificHeat = 3
+        SolidConductivity = 4
     End Enum
 
     Friend Enum SolidPropertyEnums
@@ -3917,10 +3971,14 @@ Partial Module GlobalDeclarations
         solidsourceNone = 0
         solidsourceDatabase = 1
         solidsourceUser = 2
+        solidsourceNoSolids = 0
+        solidsourceUserDefinedMass = 1
+        solidsourceCalculateMass = 2
     End Enum
 
     Friend Enum solidsPropertyEnum
         EmptyProp = 0
+        [New] = 0 ' a new solid: every property is loaded
         solidsPropertyBulkModulus = 1
         solidsPropertyD100 = 2
         solidsPropertyD50 = 3
@@ -3947,12 +4005,6 @@ Partial Module GlobalDeclarations
         SolverRunning = 3
         TransientComplete = 4
         TransientRunning = 5
-    End Enum
-
-    Friend Enum solverbicgEnum
-        solverbicgGaussElim = 0
-        solverbicgGAUSSStandard = 1
-        solverbicgLDUDecomp = 2
     End Enum
 
     Friend Enum solverGSCValueTypeEnum
@@ -3987,6 +4039,7 @@ Partial Module GlobalDeclarations
     Friend Enum sortsetEnum
         sortsetAll = 0
         sortsetUser = 1
+        sortsetTagRegistry = 2
     End Enum
 
     ' Special condition of a junction; SPECIAL_CLOSED and above are set
@@ -4029,6 +4082,7 @@ Partial Module GlobalDeclarations
         JctTransInteriorPipe = 12
         NodeEmptyPipeExists = 13
         specialConditionNone = 0
+        CONTROLVALVE_ALWAYS_OPEN = 2 ' a control valve's special condition 2: off with flow through, held open
     End Enum
 
     Friend Enum SpecialConditionEnums
@@ -4566,7 +4620,7 @@ Partial Module GlobalDeclarations
         UnitsLength = 5
         unitsTemper = 6
         unitsTypeTIME_s = 7
-        UnitUsed = 8
+        UnitUsed = 0
     End Enum
 
     Friend Enum UsageType
@@ -4597,17 +4651,21 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ValveTypeEnum
-        flowbalancefcv = 0
-        HCVValve = 1
+        flowbalancefcv = 100
+        HCVValve = 101
         ValveTypeFlowControl = 2
         ValveTypePressureDrop = 3
-        ValveTypeSustainInlet = 4
-        ValveTypeSustainOutlet = 5
-        ValveTypePressure = 6
-        valveHCV = 7
-        valvePRCV = 8
-        valveFCV = 9
-        valvePDCV = 10
+        ValveTypeSustainInlet = 1
+        ValveTypeSustainOutlet = 102
+        ValveTypePressure = 0
+        valveHCV = 103
+        valvePRCV = 0
+        valveFCV = 2
+        valvePDCV = 3
+        ValveSimplePair = 0
+        ValveInflowOnly = 1
+        ValveOutflowOnly = 2
+        ValveIntermediateOrifice = 3
     End Enum
 
     Friend Enum VariabalePropertyTypeEnum
@@ -4651,10 +4709,6 @@ Partial Module GlobalDeclarations
         VaryThickness_All = 1
     End Enum
 
-    Friend Enum ViewType
-        Line = 0
-    End Enum
-
     Friend Enum ViscConstTypeEnum
         ViscConstBingham = 0
         ViscConstBlackHawkStock = 1
@@ -4666,20 +4720,23 @@ Partial Module GlobalDeclarations
         ViscConstWater = 7
     End Enum
 
+    'Viscosity models as ViscosityModel stores them (GetViscText and the model lists of Pipe_Mod)
     Friend Enum viscModelConsts
-        viscAusilio1998 = 0
-        viscBingham = 1
-        viscDiaoDurand = 2
-        viscFourComponentModel = 3
-        viscHerschelBulkley = 4
-        viscMOsheninKashani = 5
-        viscNewtonian = 6
-        viscNonNewtonianSlurryModel = 7
-        viscPowerLaw = 8
+        viscNewtonian = 0
+        viscPowerLaw = 3
+        viscBingham = 4
+        viscWilsonAddieClift = 5
+        viscNonNewtonianSlurryModel = 6
+        viscHerschelBulkley = 8
         viscSRC2Layer = 9
-        viscThomasChienKlinzingVanden = 10
-        viscWASPMethod = 11
-        viscWilsonAddieClift = 12
+        viscFourComponentModel = 10
+        viscAusilio1998 = 11
+        viscDiaoDurand = 12
+        viscMOsheninKashani = 13
+        viscThomasChienKlinzingVanden = 14
+        viscWASPMethod = 15
+        viscDuffy = 16
+        viscBH = 17
     End Enum
 
     Friend Enum ViscosityCorrectionType
@@ -4726,9 +4783,9 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum WeirTypeEnum
-        Cipolletti = 0
-        RectangularSharp = 1
-        VNotchSharp = 2
+        Cipolletti = 2
+        RectangularSharp = 0
+        VNotchSharp = 1
     End Enum
 
     Friend Enum WorkspaceComponentEnum

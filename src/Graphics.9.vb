@@ -152,7 +152,7 @@ Partial Module Graphics
             End If
 
             If OpParams(Abs(ParamID)).InputType Then
-                GetPipeOutputVars(EvaluatedValue, ParamID, Units,, True)
+                GetPipeOutputVars(EvaluatedValue, ParamID, Units, PipeIndex, True)
             ElseIf Group = ComponentData.OutputParamGroupEnum.paramGroupPipe _
                 Or XTSEnabled Then
                 Dim TimeStepSkipOffset As Integer
@@ -296,6 +296,9 @@ Partial Module Graphics
         RelChange
         MaxValues
         MinValues
+        ActualWH = AbsValue
+        MaxWH = MaxValues
+        MinWH = MinValues
     End Enum
 
     Friend Enum PipeAnimationTypeEnum
@@ -303,6 +306,7 @@ Partial Module Graphics
         Relative
         Maximum
         Minimum
+        AutoScale
     End Enum
 
     Friend Structure PipeProfileParameterInfo

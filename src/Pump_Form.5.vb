@@ -491,9 +491,9 @@ Partial Friend Class Pump_Form
 				With trans
 					.ResetNumYGroups(1)
 
-					.XUnits = PreferredUnits(parameterTime)
+					.XUnits = ParameterData.PreferredUnits(parameterTime)
 
-					.YUnits(1) = Message(125)    ' "None"
+					.YUnits(1) = "None"
 				End With
 
 				' A time-based event counts only when its Y data varies. A flat curve shows no tab

@@ -33,9 +33,9 @@ Partial Module SolveMod
 
         Dim apf As Pipe_Cls
 
-        Dim jf As Junc_Cls
+        Dim jf As JunctionCommon
 
-        Dim ajf As Junc_Cls
+        Dim ajf As JunctionCommon
 
         Dim PumpDP, Area_Renamed, Mdot, Visc, fATKF, Re_ATKF As Double
         Dim PipesInLeg() As Integer
@@ -168,7 +168,7 @@ Partial Module SolveMod
                     End If
                     'UPGRADE_WARNING: Couldn't resolve default property of object pf.get_Area(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                     'UPGRADE_WARNING: Couldn't resolve default property of object pf.get_IDFeet(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                    Re_ATKF = (10 ^ 8) * (pf.get_Area(diaChangeEnum.diaSolverReduced) * PipeViscosity(PipeIndex)) / pf.get_IDFeet(diaChangeEnum.diaSolverReduced)
+                    Re_ATKF = (10 ^ 8) * (pf.Area(diaChangeEnum.diaSolverReduced) * PipeViscosity(PipeIndex)) / pf.IDFeet(diaChangeEnum.diaSolverReduced)
                     pf = Nothing
 
                     ' Both branches evaluate f_factor at the same Re_ATKF and differ only in
@@ -676,7 +676,7 @@ Partial Module SolveMod
         Dim Seg As Integer
         For i = 1 To MaxPipeIndex
             With PipeObj(i)
-                xwdelev = Abs(.get_PipeElevationFeet(1) - .get_PipeElevationFeet(2))
+                xwdelev = Abs(.PipeElevationFeet(1) - .PipeElevationFeet(2))
                 ' There is a 0.1% tolerance. For example, a 100 ft pipe warns only when the
                 ' elevation change exceeds 100.1 ft.
                 If xwdelev > 1.001 * .LengthTotalFeet Then
@@ -701,11 +701,11 @@ Partial Module SolveMod
                         If Seg = 1 Then
                             ' The first segment is measured from the pipe's begin elevation, later
                             ' ones from the previous segment's end.
-                            SegSign = .get_LengthSegmentEndElevFeet(Seg) - .BeginElevFeet
+                            SegSign = .LengthSegmentEndElevFeet(Seg) - .BeginElevFeet
                         Else
-                            SegSign = .get_LengthSegmentEndElevFeet(Seg) - .get_LengthSegmentEndElevFeet(Seg - 1)
+                            SegSign = .LengthSegmentEndElevFeet(Seg) - .LengthSegmentEndElevFeet(Seg - 1)
                         End If
-                        If Abs(SegSign) > 1.001 * .get_LengthSegmentLengthFeet(Seg) Then
+                        If Abs(SegSign) > 1.001 * .LengthSegmentLengthFeet(Seg) Then
                             Dim MessageData As New List(Of String)
                             MessageData.Add(.NumberAndName(False, 1, True))
                             ' The segment number goes into the message so the user can find the

@@ -28,6 +28,7 @@ Namespace DevExpress.XtraCharts
         Public Property Kind As MarkerKind = MarkerKind.Square
         Public Property Size As Integer = 6
         Public Property Color As Color = Color.Empty
+        Public Property BorderColor As Color = Color.Empty
         Public Property FillStyle As Object
     End Class
 
@@ -170,6 +171,11 @@ Namespace DevExpress.XtraCharts
         Friend Sub New(chart As ChartControl)
             Me.Chart = chart
         End Sub
+        ''' <summary>Adds a series and returns its index.</summary>
+        Public Shadows Function Add(item As Series) As Integer
+            MyBase.Add(item)
+            Return Count - 1
+        End Function
         Public Sub AddRange(items As IEnumerable(Of Series))
             For Each s In items
                 Add(s)
@@ -193,6 +199,14 @@ Namespace DevExpress.XtraCharts
         Public Property TextColor As Color = Color.Black
         Public Property Visibility As DefaultBoolean = DefaultBoolean.Default
         Public Property Alignment As StringAlignment = StringAlignment.Center
+        Public Property Visible As Boolean
+            Get
+                Return Visibility <> DefaultBoolean.False
+            End Get
+            Set(v As Boolean)
+                Visibility = If(v, DefaultBoolean.True, DefaultBoolean.False)
+            End Set
+        End Property
     End Class
     Public Class ChartTitle
         Inherits Title
@@ -205,6 +219,9 @@ Namespace DevExpress.XtraCharts
     End Class
     ' The range an axis shows: worked out from the data while Auto, else the values set.
     Public Class AxisRange
+        Inherits Range
+    End Class
+    Public Class Range
         Public Property Auto As Boolean = True
         Public Property MinValue As Object
         Public Property MaxValue As Object
@@ -283,6 +300,14 @@ Namespace DevExpress.XtraCharts
         Public Property Name As String = ""
         Public Property Visibility As DefaultBoolean = DefaultBoolean.Default
         Public Property Font As Font = New Font("Tahoma", 8)
+        Public Property Visible As Boolean
+            Get
+                Return Visibility <> DefaultBoolean.False
+            End Get
+            Set(v As Boolean)
+                Visibility = If(v, DefaultBoolean.True, DefaultBoolean.False)
+            End Set
+        End Property
     End Class
 
     Public Class AxisCoordinate
@@ -321,7 +346,7 @@ Namespace DevExpress.XtraCharts
         Public Property TextColor As Color = Color.Black
         Public Property ShapeKind As ShapeKind
         Public Property EnableAntialiasing As DefaultBoolean = DefaultBoolean.Default
-        Public Property Padding As New Padding(0)
+        Public Padding As New Padding(0) ' a field, so Padding.All can be set
         Public ReadOnly Property Border As New AnnotationBorder
     End Class
     Public Class AnnotationBorder
@@ -366,11 +391,21 @@ Namespace DevExpress.XtraCharts
         Implements ISupportInitialize
         Private Shared ReadOnly Palette As Color() = {Color.RoyalBlue, Color.Firebrick, Color.ForestGreen, Color.DarkOrange, Color.Purple, Color.Teal, Color.Goldenrod, Color.DeepPink, Color.SaddleBrown, Color.SlateGray}
         Private _diagram As XYDiagram2D = New SwiftPlotDiagram
+        ''' <summary>Space kept clear round the chart; a field, so its sides can be set one by one.</summary>
+        Public Shadows Padding As New Padding(0)
         Public ReadOnly Property Series As SeriesCollection
         Public ReadOnly Property Titles As New List(Of ChartTitle)
         Public ReadOnly Property Legend As New Legend
         Public ReadOnly Property AnnotationRepository As New List(Of Annotation)
         Public Property AutoLayout As Boolean = True
+        Public Property CrosshairEnabled As DefaultBoolean = DefaultBoolean.Default
+        ' Writes the chart as drawn on screen to the stream in the given format.
+        Public Sub ExportToImage(stream As IO.Stream, format As Imaging.ImageFormat)
+            Using bmp As New Bitmap(Math.Max(1, Width), Math.Max(1, Height))
+                DrawToBitmap(bmp, New Rectangle(0, 0, bmp.Width, bmp.Height))
+                bmp.Save(stream, format)
+            End Using
+        End Sub
         Public Property BorderStyle As BorderStyle
         Public Property SeriesSerializable As Series()
             Get
@@ -460,7 +495,7 @@ Namespace DevExpress.XtraCharts
             Next
             Dim f = Font
             Dim right = 20 + 60 * d.SecondaryAxesY.Count
-            d.Plot = New Rectangle(70, top + 10, Math.Max(10, Width - 70 - right), Math.Max(10, Height - top - 10 - 45))
+            d.Plot = New Rectangle(70 + Padding.Left, top + 10 + Padding.Top, Math.Max(10, Width - 70 - right - Padding.Horizontal), Math.Max(10, Height - top - 10 - 45 - Padding.Vertical))
             Dim p = d.Plot
             Using gp As New Pen(d.AxisX.GridLines.Color), ap As New Pen(Color.Gray), tb As New SolidBrush(Color.Black)
                 Dim stX = NiceStep((d.AxisX.Max - d.AxisX.Min) / Math.Max(2, p.Width \ 80))
