@@ -73,13 +73,6 @@ End Module
 
 Partial Module PrimaryWindowTools
 
-    ' Whether the Workspace selection holds a locked object (LockState not 0).
-    Friend SelectionLocked As Boolean
-
-    Friend Sub SetLockState(ByVal LockState As Integer)
-        SelectionLocked = LockState <> 0
-    End Sub
-
     ' Special conditions can be set while the selection holds pipes or junctions.
     Friend Sub SetSpclCondMenu(ByVal Available As Boolean)
         FORMMenus.tb_Edit_specialconditions.Enabled = Available
