@@ -8,11 +8,13 @@ Partial Module PrimaryWindowTools
     Friend Function CheckToolVisible(ByVal PrimaryWindow As Integer, ByVal Link As BarItemLink) As Integer
         Dim Name As String = If(Link.Item.Name, "").ToLower
         Dim Own As Integer = 0
-        If Name.EndsWith("vr") OrElse Name.StartsWith("tb_vr_") OrElse Name.Contains("visual") Then
+        If Name.StartsWith("tb_window_") Then
+            Own = 0
+        ElseIf Name.EndsWith("vr") OrElse Name.StartsWith("tb_vr_") OrElse Name.Contains("visual") Then
             Own = PrimaryWindowEnum.VISUAL_REPORT_WINDOW
         ElseIf Name.StartsWith("tb_workspace_") OrElse Name.StartsWith("tsbp") OrElse Name.StartsWith("tsbmagnifier") OrElse Name = "tb_zoomws" Then
             Own = PrimaryWindowEnum.WORKSPACE_WINDOW
-        ElseIf Name.StartsWith("tb_gr") OrElse Name.Contains("graph") AndAlso Not Name.StartsWith("tb_window_") AndAlso Not Name.StartsWith("tb_view_") Then
+        ElseIf Name.StartsWith("tb_gr") OrElse Name.Contains("graph") AndAlso Not Name.StartsWith("tb_view_") Then
             Own = PrimaryWindowEnum.GRAPH_RESULTS_WINDOW
         ElseIf Name.StartsWith("tb_output_") Then
             Own = PrimaryWindowEnum.OUTPUT_WINDOW
@@ -39,11 +41,12 @@ Partial Module PrimaryWindowTools
         If FORMVisual IsNot Nothing AndAlso FORMVisual.DiagramVR IsNot Nothing Then CheckZoomMenu(FORMVisual.DiagramVR.DocScale)
     End Sub
 
-    ' The Edit items that act on the Workspace selection are enabled while something is selected.
+    ' In the Workspace the Edit items that act on the selection are enabled while something is
+    ' selected; the other windows copy their own contents.
     Friend Sub UpdateStaticEditMenus()
-        Dim AnySel As Boolean = SelectedObjs.NumTotalSelected > 0
-        FORMMenus.tb_Edit_Copy.Enabled = AnySel
-        FORMMenus.tb_Edit_Delete.Enabled = AnySel
+        Dim Enable As Boolean = FORMMDI.PrimaryWindowActive <> PrimaryWindowEnum.WORKSPACE_WINDOW OrElse SelectedObjs.NumTotalSelected > 0
+        FORMMenus.tb_Edit_Copy.Enabled = Enable
+        FORMMenus.tb_Edit_Delete.Enabled = Enable
     End Sub
 
     ' With a single object selected (ObjType: pipe, junction or annotation; Index its index),
@@ -69,13 +72,6 @@ Partial Module PrimaryWindowTools
 End Module
 
 Partial Module PrimaryWindowTools
-
-    ' Whether the Workspace selection holds a locked object (LockState not 0).
-    Friend SelectionLocked As Boolean
-
-    Friend Sub SetLockState(ByVal LockState As Integer)
-        SelectionLocked = LockState <> 0
-    End Sub
 
     ' Special conditions can be set while the selection holds pipes or junctions.
     Friend Sub SetSpclCondMenu(ByVal Available As Boolean)
