@@ -249,7 +249,7 @@ Partial Class MDIMain
 
     Private Sub AutoSave_BackgroundWorker_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles AutoSave_BackgroundWorker.RunWorkerCompleted
         AutoSaveThreadInProgress = False
-        AutoSaveStarted = False
+        AutoSaveObj.AutoSaveStarted = False
         displayStatus("")
     End Sub
 

@@ -6,7 +6,11 @@ Partial Module PrimaryWindowTools
     ' Workspace, Visual Report, Graph Results and Output items by their names show only in their
     ' own window, the rest everywhere. Returns 1 to show, 0 to hide.
     Friend Function CheckToolVisible(ByVal PrimaryWindow As Integer, ByVal Link As BarItemLink) As Integer
-        Dim Name As String = If(Link.Item.Name, "").ToLower
+        Return CheckToolVisible(PrimaryWindow, Link.Item)
+    End Function
+
+    Friend Function CheckToolVisible(ByVal PrimaryWindow As Integer, ByVal Item As BarItem) As Integer
+        Dim Name As String = If(Item.Name, "").ToLower
         Dim Own As Integer = 0
         If Name.StartsWith("tb_window_") Then
             Own = 0
@@ -20,6 +24,12 @@ Partial Module PrimaryWindowTools
             Own = PrimaryWindowEnum.OUTPUT_WINDOW
         End If
         Return If(Own = 0 OrElse Own = PrimaryWindow, 1, 0)
+    End Function
+
+    ' Whether a menu or tool bar item is enabled in the primary window: -1 enables it, 0 disables
+    ' it. The items of another primary window are disabled, the rest enabled.
+    Private Function CheckToolEnable(ByRef PrimaryWindowIndex As Integer, ByRef Tool As AFTBarItem) As Integer
+        Return If(CheckToolVisible(PrimaryWindowIndex, Tool) = 1, -1, 0)
     End Function
 
     ' Checks the zoom item of the menus matching a diagram's scale, Zoom Custom for any other.

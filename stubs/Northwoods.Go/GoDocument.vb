@@ -133,6 +133,13 @@ Namespace Northwoods.Go
             Return True
         End Function
 
+        ''' <summary>The first selected object, or Nothing.</summary>
+        Public ReadOnly Property Primary As GoObject
+            Get
+                Return If(Count > 0, Items(0), Nothing)
+            End Get
+        End Property
+
         ''' <summary>Makes obj the only selected object.</summary>
         Public Sub [Select](obj As GoObject)
             For Each o In Items.ToArray()

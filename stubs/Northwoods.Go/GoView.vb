@@ -213,6 +213,23 @@ Namespace Northwoods.Go
             End Get
         End Property
 
+        ''' <summary>Copies the objects of sel into the document, moved by offset; with reselect the copies become the selection.</summary>
+        Public Sub CopySelection(sel As GoSelection, offset As SizeF, reselect As Boolean)
+            Dim Copies As New List(Of GoObject)
+            For Each o As GoObject In sel.Items.ToArray()
+                Dim c As GoObject = o.Copy()
+                c.Position = New PointF(o.Position.X + offset.Width, o.Position.Y + offset.Height)
+                Document.Add(c)
+                Copies.Add(c)
+            Next
+            If reselect Then
+                mySelection.Clear()
+                For Each c In Copies
+                    mySelection.Add(c)
+                Next
+            End If
+        End Sub
+
         Public Property DocScale As Single
             Get
                 Return myDocScale
