@@ -1,0 +1,586 @@
+Partial Friend Class GraphData_Form
+    Inherits System.Windows.Forms.Form
+
+    'One tab page for each kind of graph (gradeline, profile, solutions, pump vs. system, system
+    'curve, slurry system, XTS, transient junctions, transient pipes, PFA, forces), each holding
+    'its controls in a table that scrolls; Apply and Close with the directions and error text below.
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.cmb_XTSYUnits = New AFTUnitComboBox With {.Name = "cmb_XTSYUnits"}
+        Me.chklst_XTSObjects = New AFTCheckedListBox With {.Name = "chklst_XTSObjects", .Size = New Size(220, 110)}
+        Me.chklst_SolutionsParameters = New AFTCheckedListBox With {.Name = "chklst_SolutionsParameters", .Size = New Size(220, 110)}
+        Me.cmb_XTSTypes = New AFTComboBox With {.Name = "cmb_XTSTypes"}
+        Me.cmb_XTSParameterY = New AFTComboBox With {.Name = "cmb_XTSParameterY"}
+        Me.cmb_XTSParameterY2 = New AFTComboBox With {.Name = "cmb_XTSParameterY2"}
+        Me.cmb_XTSY2Units = New AFTUnitComboBox With {.Name = "cmb_XTSY2Units"}
+        Me.cmb_TransientJunctionsYUnits = New AFTUnitComboBox With {.Name = "cmb_TransientJunctionsYUnits"}
+        Me.cmb_ProfileYUnits = New AFTUnitComboBox With {.Name = "cmb_ProfileYUnits"}
+        Me.cmb_ProfileXUnits = New AFTUnitComboBox With {.Name = "cmb_ProfileXUnits"}
+        Me.cmb_GradelineXUnits = New AFTUnitComboBox With {.Name = "cmb_GradelineXUnits"}
+        Me.cmb_GradelineYUnits = New AFTUnitComboBox With {.Name = "cmb_GradelineYUnits"}
+        Me.lbl_GradelineXUnits = New System.Windows.Forms.Label With {.Name = "lbl_GradelineXUnits"}
+        Me.lbl_GradelineYUnits = New System.Windows.Forms.Label With {.Name = "lbl_GradelineYUnits"}
+        Me.cmb_SolutionsXUnits = New AFTUnitComboBox With {.Name = "cmb_SolutionsXUnits"}
+        Me.cmb_SolutionsYUnits = New AFTUnitComboBox With {.Name = "cmb_SolutionsYUnits"}
+        Me.cmb_XTSXUnits = New AFTUnitComboBox With {.Name = "cmb_XTSXUnits"}
+        Me.cmb_SlurryXUnits = New AFTUnitComboBox With {.Name = "cmb_SlurryXUnits"}
+        Me.cmb_SlurryYUnits = New AFTUnitComboBox With {.Name = "cmb_SlurryYUnits"}
+        Me.cmb_XUnits_Forces = New AFTUnitComboBox With {.Name = "cmb_XUnits_Forces"}
+        Me.cmb_YUnits_Forces = New AFTUnitComboBox With {.Name = "cmb_YUnits_Forces"}
+        Me.lbl_ForcesXUnits = New System.Windows.Forms.Label With {.Name = "lbl_ForcesXUnits"}
+        Me.tab_Specs = New DevExpress.XtraTab.XtraTabControl With {.Name = "tab_Specs", .Dock = DockStyle.Fill}
+        Me.lbl_ProfileXUnits = New System.Windows.Forms.Label With {.Name = "lbl_ProfileXUnits"}
+        Me.cmb_ProfileParameters = New AFTComboBox With {.Name = "cmb_ProfileParameters"}
+        Me.cmb_SystemYUnits = New AFTUnitComboBox With {.Name = "cmb_SystemYUnits"}
+        Me.cmb_SystemXUnits = New AFTUnitComboBox With {.Name = "cmb_SystemXUnits"}
+        Me.cmb_ProfileParametersY2 = New AFTComboBox With {.Name = "cmb_ProfileParametersY2"}
+        Me.cmb_YUnits_ForcesY2 = New AFTUnitComboBox With {.Name = "cmb_YUnits_ForcesY2"}
+        Me.cmb_PvSXUnits = New AFTUnitComboBox With {.Name = "cmb_PvSXUnits"}
+        Me.cmb_PvSYUnits = New AFTUnitComboBox With {.Name = "cmb_PvSYUnits"}
+        Me.tab_SlurrySystem = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_SlurrySystem", .Text = "tab Slurry System"}
+        Me.cmb_PFAPressureUnits = New AFTUnitComboBox With {.Name = "cmb_PFAPressureUnits"}
+        Me.cmb_PFAFlowUnits = New AFTUnitComboBox With {.Name = "cmb_PFAFlowUnits"}
+        Me.lbl_PvSValveStateChanges = New System.Windows.Forms.Label With {.Name = "lbl_PvSValveStateChanges", .Text = "lbl Pv SValve State Changes"}
+        Me.txt_PvSFlowEnd = New TextBox With {.Name = "txt_PvSFlowEnd"}
+        Me.txt_PvSFlowStart = New TextBox With {.Name = "txt_PvSFlowStart"}
+        Me.chk_ProfileDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "chk_ProfileDesignAlerts", .Text = "chk Profile Design Alerts"}
+        Me.chk_GradelineSteadyState = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineSteadyState", .Text = "chk Gradeline Steady State"}
+        Me.chklst_GradelineParameters = New AFTCheckedListBox With {.Name = "chklst_GradelineParameters", .Size = New Size(220, 110)}
+        Me.opt_StartStoptimeForce_AllTimes = New System.Windows.Forms.RadioButton With {.Name = "opt_StartStoptimeForce_AllTimes", .Text = "opt Start Stoptime Force All Times"}
+        Me.pnl_PvSPumpsDDLeft = New System.Windows.Forms.Panel With {.Name = "pnl_PvSPumpsDDLeft"}
+        Me.chklst_GradelinePipes = New AFTCheckedListBox With {.Name = "chklst_GradelinePipes", .Size = New Size(220, 110)}
+        Me.chk_ProfileSteadyState = New System.Windows.Forms.CheckBox With {.Name = "chk_ProfileSteadyState", .Text = "chk Profile Steady State"}
+        Me.chk_GradelineDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineDesignAlerts", .Text = "chk Gradeline Design Alerts"}
+        Me.chk_SystemValveStateChanges = New System.Windows.Forms.CheckBox With {.Name = "chk_SystemValveStateChanges", .Text = "chk System Valve State Changes"}
+        Me.cmb_SystemDataPoints = New AFTComboBox With {.Name = "cmb_SystemDataPoints"}
+        Me.chk_GradelineMin = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineMin", .Text = "chk Gradeline Min"}
+        Me.chk_GradelineMax = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineMax", .Text = "chk Gradeline Max"}
+        Me.lbl_PFAFlowUnits = New System.Windows.Forms.Label With {.Name = "lbl_PFAFlowUnits"}
+        Me.lbl_PvSShowCompositeEfficiencyCurve = New System.Windows.Forms.Label With {.Name = "lbl_PvSShowCompositeEfficiencyCurve", .Text = "lbl Pv SShow Composite Efficiency Curve"}
+        Me.chk_PvSShowCompositeEfficiencyCurve = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSShowCompositeEfficiencyCurve", .Text = "chk Pv SShow Composite Efficiency Curve"}
+        Me.chk_PVSAOR = New System.Windows.Forms.CheckBox With {.Name = "chk_PVSAOR", .Text = "chk PVSAOR"}
+        Me.chk_PVSPOR = New System.Windows.Forms.CheckBox With {.Name = "chk_PVSPOR", .Text = "chk PVSPOR"}
+        Me.chk_PvSShowCompositePumpCurves = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSShowCompositePumpCurves", .Text = "chk Pv SShow Composite Pump Curves"}
+        Me.btn_PvSCurveGenerationHelp = New System.Windows.Forms.Button With {.Name = "btn_PvSCurveGenerationHelp", .Text = "btn Pv SCurve Generation Help"}
+        Me.chk_PvSShowIndividualPumpCurves = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSShowIndividualPumpCurves", .Text = "chk Pv SShow Individual Pump Curves"}
+        Me.opt_PvSFlowRangeAutomatic = New System.Windows.Forms.RadioButton With {.Name = "opt_PvSFlowRangeAutomatic", .Text = "opt Pv SFlow Range Automatic"}
+        Me.opt_PvSFlowRangeUser = New System.Windows.Forms.RadioButton With {.Name = "opt_PvSFlowRangeUser", .Text = "opt Pv SFlow Range User"}
+        Me.lbl_PvSFlowStartUnits = New System.Windows.Forms.Label With {.Name = "lbl_PvSFlowStartUnits"}
+        Me.pnl_PvSFlowRange = New System.Windows.Forms.Panel With {.Name = "pnl_PvSFlowRange"}
+        Me.chk_PvSValveStateChanges = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSValveStateChanges", .Text = "chk Pv SValve State Changes"}
+        Me.btn_PvSSelectAllControlValves = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectAllControlValves", .Text = "btn Pv SSelect All Control Valves"}
+        Me.btn_PvSSelectNoneControlValves = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectNoneControlValves", .Text = "btn Pv SSelect None Control Valves"}
+        Me.chklst_PvSMultiplePumps = New AFTCheckedListBox With {.Name = "chklst_PvSMultiplePumps", .Size = New Size(220, 110)}
+        Me.cmb_PvSDataPoints = New AFTComboBox With {.Name = "cmb_PvSDataPoints"}
+        Me.chklst_PvSControlValves = New AFTCheckedListBox With {.Name = "chklst_PvSControlValves", .Size = New Size(220, 110)}
+        Me.btn_PvSSelectAllPumps = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectAllPumps", .Text = "btn Pv SSelect All Pumps"}
+        Me.btn_PvSSelectNonePumps = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectNonePumps", .Text = "btn Pv SSelect None Pumps"}
+        Me.lst_PvSSinglePumps = New AFTListBox With {.Name = "lst_PvSSinglePumps", .Size = New Size(220, 110)}
+        Me.lbl_PvSDataPoints = New System.Windows.Forms.Label With {.Name = "lbl_PvSDataPoints", .Text = "lbl Pv SData Points"}
+        Me.tab_PvS = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_PvS", .Text = "tab Pv S"}
+        Me.tab_SystemCurve = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_SystemCurve", .Text = "tab System Curve"}
+        Me.cmb_TransientPipeYUnits = New AFTUnitComboBox With {.Name = "cmb_TransientPipeYUnits"}
+        Me.cmb_TransientPipeXUnits = New AFTUnitComboBox With {.Name = "cmb_TransientPipeXUnits"}
+        Me.lst_TransientPipeSections = New AFTListBox With {.Name = "lst_TransientPipeSections", .Size = New Size(220, 110)}
+        Me.btn_TransientPipeSelectAddPipe = New System.Windows.Forms.Button With {.Name = "btn_TransientPipeSelectAddPipe", .Text = "btn Transient Pipe Select Add Pipe"}
+        Me.btn_TransientPipeSelectRemovePipe = New System.Windows.Forms.Button With {.Name = "btn_TransientPipeSelectRemovePipe", .Text = "btn Transient Pipe Select Remove Pipe"}
+        Me.btn_TransientPipeSelectClearPipes = New System.Windows.Forms.Button With {.Name = "btn_TransientPipeSelectClearPipes", .Text = "btn Transient Pipe Select Clear Pipes"}
+        Me.TVW_TransientPipeSelect = New System.Windows.Forms.TreeView With {.Name = "TVW_TransientPipeSelect", .Size = New Size(220, 110)}
+        Me.lbl_TransientPipePipe = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipePipe", .Text = "lbl Transient Pipe Pipe"}
+        Me.lbl_TransientPipeSection = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeSection", .Text = "lbl Transient Pipe Section"}
+        Me.lbl_TransientPipeSectionHeader = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeSectionHeader", .Text = "lbl Transient Pipe Section Header"}
+        Me.opt_TransientPipeStartStoptimeAllTimes = New System.Windows.Forms.RadioButton With {.Name = "opt_TransientPipeStartStoptimeAllTimes", .Text = "opt Transient Pipe Start Stoptime All Times"}
+        Me.opt_TransientPipeStartStoptimeUserSpecified = New System.Windows.Forms.RadioButton With {.Name = "opt_TransientPipeStartStoptimeUserSpecified", .Text = "opt Transient Pipe Start Stoptime User Specified"}
+        Me.txt_TransientPipeStartTime = New System.Windows.Forms.TextBox With {.Name = "txt_TransientPipeStartTime"}
+        Me.txt_TransientPipeStoptime = New System.Windows.Forms.TextBox With {.Name = "txt_TransientPipeStoptime"}
+        Me.lbl_TransientPipeTimes = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeTimes", .Text = "lbl Transient Pipe Times"}
+        Me.pnl_TransientPipeTimeFrame = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeTimeFrame"}
+        Me.lbl_TransientPipeParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeParameterY2", .Text = "lbl Transient Pipe Parameter Y2"}
+        Me.lbl_TransientPipeXUnits = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeXUnits"}
+        Me.tab_TransientPipe = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_TransientPipe", .Text = "tab Transient Pipe"}
+        Me.opt_TransientJunctionsTimeUserSpecified = New System.Windows.Forms.RadioButton With {.Name = "opt_TransientJunctionsTimeUserSpecified", .Text = "opt Transient Junctions Time User Specified"}
+        Me.opt_TransientJunctionsTimeAllTimes = New System.Windows.Forms.RadioButton With {.Name = "opt_TransientJunctionsTimeAllTimes", .Text = "opt Transient Junctions Time All Times"}
+        Me.txt_TransientJunctionsStoptime = New System.Windows.Forms.TextBox With {.Name = "txt_TransientJunctionsStoptime"}
+        Me.txt_TransientJunctionsStartTime = New System.Windows.Forms.TextBox With {.Name = "txt_TransientJunctionsStartTime"}
+        Me.btn_GradelineSelectList_Workspace = New Button With {.Name = "btn_GradelineSelectList_Workspace", .Text = "btn Gradeline Select List Workspace"}
+        Me.btn_GradelineSelectList_Special = New Button With {.Name = "btn_GradelineSelectList_Special", .Text = "btn Gradeline Select List Special"}
+        Me.opt_XTSTimeRange_UserSpecified = New System.Windows.Forms.RadioButton With {.Name = "opt_XTSTimeRange_UserSpecified", .Text = "opt XTSTime Range User Specified"}
+        Me.opt_XTSTimeRange_AllTimes = New System.Windows.Forms.RadioButton With {.Name = "opt_XTSTimeRange_AllTimes", .Text = "opt XTSTime Range All Times"}
+        Me.txt_XTSTimeRangeStop = New System.Windows.Forms.TextBox With {.Name = "txt_XTSTimeRangeStop"}
+        Me.txt_XTSTimeRangeStart = New System.Windows.Forms.TextBox With {.Name = "txt_XTSTimeRangeStart"}
+        Me.chklst_SolutionsComponents = New CodeBase.AFTCheckedListBox With {.Name = "chklst_SolutionsComponents", .Size = New Size(220, 110)}
+        Me.chk_XTSDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "chk_XTSDesignAlerts", .Text = "chk XTSDesign Alerts"}
+        Me.cmb_SlurryFlowParameter = New CodeBase.AFTComboBox With {.Name = "cmb_SlurryFlowParameter"}
+        Me.txt_SlurryStart = New System.Windows.Forms.TextBox With {.Name = "txt_SlurryStart"}
+        Me.txt_SlurryEnd = New System.Windows.Forms.TextBox With {.Name = "txt_SlurryEnd"}
+        Me.lbl_SlurryStart = New System.Windows.Forms.Label With {.Name = "lbl_SlurryStart", .Text = "lbl Slurry Start"}
+        Me.lbl_SlurryOperatingPoint = New System.Windows.Forms.Label With {.Name = "lbl_SlurryOperatingPoint", .Text = "lbl Slurry Operating Point"}
+        Me.lbl_SlurryVsm = New System.Windows.Forms.Label With {.Name = "lbl_SlurryVsm", .Text = "lbl Slurry Vsm"}
+        Me.lbl_SlurryInverseTime = New System.Windows.Forms.Label With {.Name = "lbl_SlurryInverseTime", .Text = "lbl Slurry Inverse Time"}
+        Me.txt_Stoptimeforce = New System.Windows.Forms.TextBox With {.Name = "txt_Stoptimeforce"}
+        Me.txt_StartTimeForce = New System.Windows.Forms.TextBox With {.Name = "txt_StartTimeForce"}
+        Me.opt_StartStoptimeForce_UserSpecified = New System.Windows.Forms.RadioButton With {.Name = "opt_StartStoptimeForce_UserSpecified", .Text = "opt Start Stoptime Force User Specified"}
+        Me.opt_DisplayPairs_ShowApplied = New System.Windows.Forms.RadioButton With {.Name = "opt_DisplayPairs_ShowApplied", .Text = "opt Display Pairs Show Applied"}
+        Me.opt_DisplayPairs_ShowAll = New System.Windows.Forms.RadioButton With {.Name = "opt_DisplayPairs_ShowAll", .Text = "opt Display Pairs Show All"}
+        Me.LBL_SystemFlowUnits = New System.Windows.Forms.Label With {.Name = "LBL_SystemFlowUnits"}
+        Me.cmb_TransientPipeParameters = New CodeBase.AFTComboBox With {.Name = "cmb_TransientPipeParameters"}
+        Me.CHK_TransientPipeDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "CHK_TransientPipeDesignAlerts", .Text = "Transient Pipe Design Alerts"}
+        Me.chk_TransientJunctionsDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "chk_TransientJunctionsDesignAlerts", .Text = "chk Transient Junctions Design Alerts"}
+        Me.cmb_TransientPipeParametersY2 = New CodeBase.AFTComboBox With {.Name = "cmb_TransientPipeParametersY2"}
+        Me.cmb_TransientPipeYUnitsY2 = New CodeBase.AFTUnitComboBox With {.Name = "cmb_TransientPipeYUnitsY2"}
+        Me.cmb_TransientJunctionsY2Units = New CodeBase.AFTUnitComboBox With {.Name = "cmb_TransientJunctionsY2Units"}
+        Me.cmb_ProfileY2Units = New CodeBase.AFTUnitComboBox With {.Name = "cmb_ProfileY2Units"}
+        Me.lbl_ForcesTimes = New System.Windows.Forms.Label With {.Name = "lbl_ForcesTimes", .Text = "lbl Forces Times"}
+        Me.btn_TransientJunctionsRemoveJunction = New System.Windows.Forms.Button With {.Name = "btn_TransientJunctionsRemoveJunction", .Text = "btn Transient Junctions Remove Junction"}
+        Me.lst_TransientJunctions = New AFTListBox With {.Name = "lst_TransientJunctions", .Size = New Size(220, 110)}
+        Me.lst_TransientJunctionsSelect = New AFTListBox With {.Name = "lst_TransientJunctionsSelect", .Size = New Size(220, 110)}
+        Me.cmb_TransientJunctionsParameter = New AFTComboBox With {.Name = "cmb_TransientJunctionsParameter"}
+        Me.cmb_TransientJunctionsParameterY2 = New AFTComboBox With {.Name = "cmb_TransientJunctionsParameterY2"}
+        Me.btn_TransientJunctionsAddJunction = New Button With {.Name = "btn_TransientJunctionsAddJunction", .Text = "btn Transient Junctions Add Junction"}
+        Me.chk_ForcesComponentsMomentum = New CheckBox With {.Name = "chk_ForcesComponentsMomentum", .Text = "chk Forces Components Momentum"}
+        Me.chk_ForcesComponentsFriction = New CheckBox With {.Name = "chk_ForcesComponentsFriction", .Text = "chk Forces Components Friction"}
+        Me.Button1 = New Button With {.Name = "Button1", .Text = "Button1"}
+        Me.tvw_PFAPipeStationSelect = New TreeView With {.Name = "tvw_PFAPipeStationSelect", .Size = New Size(220, 110)}
+        Me.lst_PFAPipeStationSelected = New AFTListBox With {.Name = "lst_PFAPipeStationSelected", .Size = New Size(220, 110)}
+        Me.cmb_TransientJunctionsXUnits = New AFTUnitComboBox With {.Name = "cmb_TransientJunctionsXUnits"}
+        Me.chklst_ProfilePipes = New AFTCheckedListBox With {.Name = "chklst_ProfilePipes", .Size = New Size(220, 110)}
+        Me.lst_ForceWarnings = New AFTListBox With {.Name = "lst_ForceWarnings", .Size = New Size(220, 110)}
+        Me.btn_ForcesWarningHelp = New System.Windows.Forms.Button With {.Name = "btn_ForcesWarningHelp", .Text = "btn Forces Warning Help"}
+        Me.GRD_ForcesGraphData = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_ForcesGraphData", .Size = New Size(400, 150)}
+        Me.GRD_ProfilePipes = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_ProfilePipes", .Size = New Size(400, 150)}
+        Me.GRD_GradelinePipes = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_GradelinePipes", .Size = New Size(400, 150)}
+        Me.chklst_Forces = New AFTCheckedListBox With {.Name = "chklst_Forces", .Size = New Size(220, 110)}
+        Me.pnl_TransientJunctionsTimeFrame = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunctionsTimeFrame"}
+        Me.btn_TransientJunctionsClearJunctions = New System.Windows.Forms.Button With {.Name = "btn_TransientJunctionsClearJunctions", .Text = "btn Transient Junctions Clear Junctions"}
+        Me.lbl_TransientJunctionsXUnits = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsXUnits"}
+        Me.lbl_TransientJunctionsParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsParameterY2", .Text = "lbl Transient Junctions Parameter Y2"}
+        Me.tab_TransientJct = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_TransientJct", .Text = "tab Transient Jct"}
+        Me.btn_ProfilePipesSelectList_Workspace = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_Workspace", .Text = "btn Profile Pipes Select List Workspace"}
+        Me.btn_ProfilePipesSelectList_Invert = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_Invert", .Text = "btn Profile Pipes Select List Invert"}
+        Me.btn_ProfilePipesSelectList_None = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_None", .Text = "btn Profile Pipes Select List None"}
+        Me.btn_ProfilePipesSelectList_All = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_All", .Text = "btn Profile Pipes Select List All"}
+        Me.btn_ProfilePipesSelectList_Special = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_Special", .Text = "btn Profile Pipes Select List Special"}
+        Me.lbl_ProfileParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_ProfileParameterY2", .Text = "lbl Profile Parameter Y2"}
+        Me.tab_Profile = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Profile", .Text = "tab Profile"}
+        Me.btn_GradelineSelectList_Invert = New System.Windows.Forms.Button With {.Name = "btn_GradelineSelectList_Invert", .Text = "btn Gradeline Select List Invert"}
+        Me.btn_GradelineSelectList_All = New System.Windows.Forms.Button With {.Name = "btn_GradelineSelectList_All", .Text = "btn Gradeline Select List All"}
+        Me.btn_GradelineSelectList_None = New System.Windows.Forms.Button With {.Name = "btn_GradelineSelectList_None", .Text = "btn Gradeline Select List None"}
+        Me.tab_Gradeline = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Gradeline", .Text = "tab Gradeline"}
+        Me.btn_SolutionsComponentsSelectListSelected_Special = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_Special", .Text = "btn Solutions Components Select List Selected Special"}
+        Me.btn_SolutionsComponentsSelectListSelected_All = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_All", .Text = "btn Solutions Components Select List Selected All"}
+        Me.btn_SolutionsComponentsSelectListSelected_None = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_None", .Text = "btn Solutions Components Select List Selected None"}
+        Me.btn_SolutionsComponentsSelectListSelected_Invert = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_Invert", .Text = "btn Solutions Components Select List Selected Invert"}
+        Me.btn_SolutionsComponentsSelectListSelected_Workspace = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_Workspace", .Text = "btn Solutions Components Select List Selected Workspace"}
+        Me.lbl_SolutionsXUnits = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsXUnits"}
+        Me.lbl_SolutionsYUnits = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsYUnits"}
+        Me.tab_Solutions = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Solutions", .Text = "tab Solutions"}
+        Me.btn_XTSObjects_Special = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_Special", .Text = "btn XTSObjects Special"}
+        Me.btn_XTSObjects_All = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_All", .Text = "btn XTSObjects All"}
+        Me.btn_XTSObjects_None = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_None", .Text = "btn XTSObjects None"}
+        Me.btn_XTSObjects_Invert = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_Invert", .Text = "btn XTSObjects Invert"}
+        Me.btn_XTSObjects_Workspace = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_Workspace", .Text = "btn XTSObjects Workspace"}
+        Me.lbl_XTSObjects = New System.Windows.Forms.Label With {.Name = "lbl_XTSObjects", .Text = "lbl XTSObjects"}
+        Me.lbl_XTSParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_XTSParameterY2", .Text = "lbl XTSParameter Y2"}
+        Me.lbl_XTSXUnits = New System.Windows.Forms.Label With {.Name = "lbl_XTSXUnits"}
+        Me.tab_XTS = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_XTS", .Text = "tab XTS"}
+        Me.chk_SlurryShowWaterCurve = New System.Windows.Forms.CheckBox With {.Name = "chk_SlurryShowWaterCurve", .Text = "chk Slurry Show Water Curve"}
+        Me.cmb_SlurryPressureParameter = New AFTComboBox With {.Name = "cmb_SlurryPressureParameter"}
+        Me.cmb_SlurryDataPoints = New AFTComboBox With {.Name = "cmb_SlurryDataPoints"}
+        Me.lbl_SlurryStartSystemCurve = New System.Windows.Forms.Label With {.Name = "lbl_SlurryStartSystemCurve", .Text = "lbl Slurry Start System Curve"}
+        Me.lbl_SlurryOperatingPointHeader = New System.Windows.Forms.Label With {.Name = "lbl_SlurryOperatingPointHeader", .Text = "lbl Slurry Operating Point Header"}
+        Me.lbl_SlurryVsmHeader = New System.Windows.Forms.Label With {.Name = "lbl_SlurryVsmHeader", .Text = "lbl Slurry Vsm Header"}
+        Me.lbl_DataPointsSlurrySystem = New System.Windows.Forms.Label With {.Name = "lbl_DataPointsSlurrySystem", .Text = "lbl Data Points Slurry System"}
+        Me.chk_SlurryShowPumpCurve = New System.Windows.Forms.CheckBox With {.Name = "chk_SlurryShowPumpCurve", .Text = "chk Slurry Show Pump Curve"}
+        Me.lbl_SlurryFlowParameter = New System.Windows.Forms.Label With {.Name = "lbl_SlurryFlowParameter", .Text = "lbl Slurry Flow Parameter"}
+        Me.lbl_SlurryPressureParameter = New System.Windows.Forms.Label With {.Name = "lbl_SlurryPressureParameter", .Text = "lbl Slurry Pressure Parameter"}
+        Me.frm_TimeFrameForce = New System.Windows.Forms.Panel With {.Name = "frm_TimeFrameForce"}
+        Me.btn_SelectGridPair_Invert = New System.Windows.Forms.Button With {.Name = "btn_SelectGridPair_Invert", .Text = "btn Select Grid Pair Invert"}
+        Me.btn_SelectGridPair_None = New System.Windows.Forms.Button With {.Name = "btn_SelectGridPair_None", .Text = "btn Select Grid Pair None"}
+        Me.btn_SelectGridPair_All = New System.Windows.Forms.Button With {.Name = "btn_SelectGridPair_All", .Text = "btn Select Grid Pair All"}
+        Me.btn_ForcesComponentsDefault = New System.Windows.Forms.Button With {.Name = "btn_ForcesComponentsDefault", .Text = "btn Forces Components Default"}
+        Me.btn_ForcesComponentsIncludeFrictionHelp = New System.Windows.Forms.Button With {.Name = "btn_ForcesComponentsIncludeFrictionHelp", .Text = "btn Forces Components Include Friction Help"}
+        Me.lbl_ForcesYUnits = New System.Windows.Forms.Label With {.Name = "lbl_ForcesYUnits"}
+        Me.tab_Forces = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Forces", .Text = "tab Forces"}
+        Me.Panel2 = New System.Windows.Forms.Panel With {.Name = "Panel2"}
+        Me.pnl_PVSControlValvesListCommands = New System.Windows.Forms.Panel With {.Name = "pnl_PVSControlValvesListCommands"}
+        Me.tt_GraphDat = New System.Windows.Forms.ToolTip(Me.components)
+        Me.pnl_GradelineParameters = New System.Windows.Forms.Panel With {.Name = "pnl_GradelineParameters"}
+        Me.pnl_ForceGrid = New System.Windows.Forms.Panel With {.Name = "pnl_ForceGrid"}
+        Me.lbl_PvSShowIndividualPumpCurves = New System.Windows.Forms.Label With {.Name = "lbl_PvSShowIndividualPumpCurves", .Text = "lbl Pv SShow Individual Pump Curves"}
+        Me.lbl_PvSGenerationMethod = New System.Windows.Forms.Label With {.Name = "lbl_PvSGenerationMethod", .Text = "lbl Pv SGeneration Method"}
+        Me.lbl_PvSControlValves = New System.Windows.Forms.Label With {.Name = "lbl_PvSControlValves", .Text = "lbl Pv SControl Valves"}
+        Me.lbl_PvSPumps = New System.Windows.Forms.Label With {.Name = "lbl_PvSPumps", .Text = "lbl Pv SPumps"}
+        Me.lbl_PvSFlowRange = New System.Windows.Forms.Label With {.Name = "lbl_PvSFlowRange", .Text = "lbl Pv SFlow Range"}
+        Me.pnl_PvSPumpsDDRight = New System.Windows.Forms.Panel With {.Name = "pnl_PvSPumpsDDRight"}
+        Me.pnl_PVSPumpsListCommands = New System.Windows.Forms.Panel With {.Name = "pnl_PVSPumpsListCommands"}
+        Me.cmb_PvSGenerationMethod = New System.Windows.Forms.ComboBox With {.Name = "cmb_PvSGenerationMethod"}
+        Me.btn_Apply = New AFTButtonSplit With {.Name = "btn_Apply", .Text = "Apply"}
+        Me.lbl_ProfileParameter = New AFTTableLayoutLabelWithButton With {.Name = "lbl_ProfileParameter", .Text = "lbl Profile Parameter"}
+        Me.lbl_ProfilePipes = New System.Windows.Forms.Label With {.Name = "lbl_ProfilePipes", .Text = "lbl Profile Pipes"}
+        Me.lbl_ProfilePathType = New System.Windows.Forms.Label With {.Name = "lbl_ProfilePathType", .Text = "lbl Profile Path Type"}
+        Me.pnl_ProfilePipesDDRight = New System.Windows.Forms.Panel With {.Name = "pnl_ProfilePipesDDRight"}
+        Me.pnl_ProfilePipeListCommands = New System.Windows.Forms.Panel With {.Name = "pnl_ProfilePipeListCommands"}
+        Me.lbl_ProfileMaxMin = New System.Windows.Forms.Label With {.Name = "lbl_ProfileMaxMin", .Text = "lbl Profile Max Min"}
+        Me.lbl_ProfileAnimate = New System.Windows.Forms.Label With {.Name = "lbl_ProfileAnimate", .Text = "lbl Profile Animate"}
+        Me.lbl_ProfileDesignAlert = New System.Windows.Forms.Label With {.Name = "lbl_ProfileDesignAlert", .Text = "lbl Profile Design Alert"}
+        Me.cmb_ProfilePathType = New System.Windows.Forms.ComboBox With {.Name = "cmb_ProfilePathType"}
+        Me.cmb_ProfileMaxMin = New System.Windows.Forms.ComboBox With {.Name = "cmb_ProfileMaxMin"}
+        Me.lbl_GradelinePathType = New System.Windows.Forms.Label With {.Name = "lbl_GradelinePathType", .Text = "lbl Gradeline Path Type"}
+        Me.pnl_GradelinePipesDDRight = New System.Windows.Forms.Panel With {.Name = "pnl_GradelinePipesDDRight"}
+        Me.pnl_GradelinePipesCommands = New System.Windows.Forms.Panel With {.Name = "pnl_GradelinePipesCommands"}
+        Me.lbl_GradelineMaxMin = New System.Windows.Forms.Label With {.Name = "lbl_GradelineMaxMin", .Text = "lbl Gradeline Max Min"}
+        Me.lbl_GradelineAnimate = New System.Windows.Forms.Label With {.Name = "lbl_GradelineAnimate", .Text = "lbl Gradeline Animate"}
+        Me.lbl_GradelineDesignAlert = New System.Windows.Forms.Label With {.Name = "lbl_GradelineDesignAlert", .Text = "lbl Gradeline Design Alert"}
+        Me.cmb_GradelinePathType = New System.Windows.Forms.ComboBox With {.Name = "cmb_GradelinePathType"}
+        Me.lbl_GradelineParametersDDLeft = New System.Windows.Forms.Label With {.Name = "lbl_GradelineParametersDDLeft", .Text = "lbl Gradeline Parameters DDLeft"}
+        Me.pnl_SolutionsParametersSelectedDDRight = New System.Windows.Forms.Panel With {.Name = "pnl_SolutionsParametersSelectedDDRight"}
+        Me.lbl_SolutionsParameterFilter = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsParameterFilter", .Text = "lbl Solutions Parameter Filter"}
+        Me.lbl_SolutionsComponents = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsComponents", .Text = "lbl Solutions Components"}
+        Me.lbl_SolutionsPipesOrJunctions = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsPipesOrJunctions", .Text = "lbl Solutions Pipes Or Junctions"}
+        Me.pnl_SolutionsComponentsDDRight = New System.Windows.Forms.Panel With {.Name = "pnl_SolutionsComponentsDDRight"}
+        Me.grd_SolutionsComponents = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "grd_SolutionsComponents", .Size = New Size(400, 150)}
+        Me.pnl_SolutionsComponentsCommands = New System.Windows.Forms.Panel With {.Name = "pnl_SolutionsComponentsCommands"}
+        Me.cmb_SolutionsComponentsFilter = New System.Windows.Forms.ComboBox With {.Name = "cmb_SolutionsComponentsFilter"}
+        Me.lbl_SolutionsParameters = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsParameters", .Text = "lbl Solutions Parameters"}
+        Me.cmb_SolutionsParameter = New System.Windows.Forms.ComboBox With {.Name = "cmb_SolutionsParameter"}
+        Me.ErrorProvider1 = New System.Windows.Forms.ErrorProvider(Me.components)
+        Me.pnl_PvSControlValvesDDLeft = New System.Windows.Forms.Panel With {.Name = "pnl_PvSControlValvesDDLeft"}
+        Me.lbl_ProfileSteadyState = New System.Windows.Forms.Label With {.Name = "lbl_ProfileSteadyState", .Text = "lbl Profile Steady State"}
+        Me.Panel4 = New System.Windows.Forms.Panel With {.Name = "Panel4"}
+        Me.lbl_GradelineSteadyState = New System.Windows.Forms.Label With {.Name = "lbl_GradelineSteadyState", .Text = "lbl Gradeline Steady State"}
+        Me.pnlBottom = New System.Windows.Forms.Panel With {.Name = "pnlBottom", .Dock = DockStyle.Bottom, .Width = 620}
+        Me.lbl_Directions = New System.Windows.Forms.Label With {.Name = "lbl_Directions", .Text = ""}
+        Me.txt_SystemFlowStart = New System.Windows.Forms.TextBox With {.Name = "txt_SystemFlowStart"}
+        Me.txt_SystemFlowEnd = New System.Windows.Forms.TextBox With {.Name = "txt_SystemFlowEnd"}
+        Me.lbl_SystemDataPoints = New System.Windows.Forms.Label With {.Name = "lbl_SystemDataPoints", .Text = "lbl System Data Points"}
+        Me.lbl_SystemValveStateChanges = New System.Windows.Forms.Label With {.Name = "lbl_SystemValveStateChanges", .Text = "lbl System Valve State Changes"}
+        Me.lbl_SystemJunctions = New System.Windows.Forms.Label With {.Name = "lbl_SystemJunctions", .Text = "lbl System Junctions"}
+        Me.lbl_SystemFlowRate = New System.Windows.Forms.Label With {.Name = "lbl_SystemFlowRate", .Text = "lbl System Flow Rate"}
+        Me.lbl_SystemPressureType = New System.Windows.Forms.Label With {.Name = "lbl_SystemPressureType", .Text = "lbl System Pressure Type"}
+        Me.lbl_SystemFlowType = New System.Windows.Forms.Label With {.Name = "lbl_SystemFlowType", .Text = "lbl System Flow Type"}
+        Me.lbl_SystemSearchMethod = New System.Windows.Forms.Label With {.Name = "lbl_SystemSearchMethod", .Text = "lbl System Search Method"}
+        Me.pnl_SystemFlowRate = New System.Windows.Forms.Panel With {.Name = "pnl_SystemFlowRate"}
+        Me.cmb_SystemFlowType = New System.Windows.Forms.ComboBox With {.Name = "cmb_SystemFlowType"}
+        Me.cmb_SystemPressureType = New System.Windows.Forms.ComboBox With {.Name = "cmb_SystemPressureType"}
+        Me.cmb_SystemSearchMethod = New System.Windows.Forms.ComboBox With {.Name = "cmb_SystemSearchMethod"}
+        Me.cmb_SystemJunctions = New AFTComboBox With {.Name = "cmb_SystemJunctions"}
+        Me.lbl_SlurryDataPoints = New System.Windows.Forms.Label With {.Name = "lbl_SlurryDataPoints", .Text = "lbl Slurry Data Points"}
+        Me.lbl_SlurryPumpCurve = New System.Windows.Forms.Label With {.Name = "lbl_SlurryPumpCurve", .Text = "lbl Slurry Pump Curve"}
+        Me.lbl_SlurryWaterSystemCurve = New System.Windows.Forms.Label With {.Name = "lbl_SlurryWaterSystemCurve", .Text = "lbl Slurry Water System Curve"}
+        Me.lbl_XTSParameters = New AFTTableLayoutLabelWithButton With {.Name = "lbl_XTSParameters", .Text = "lbl XTSParameters"}
+        Me.lbl_XTSTypes = New System.Windows.Forms.Label With {.Name = "lbl_XTSTypes", .Text = "lbl XTSTypes"}
+        Me.pnl_XTSObjectsRight = New System.Windows.Forms.Panel With {.Name = "pnl_XTSObjectsRight"}
+        Me.pnl_XTSObjectsCommands = New System.Windows.Forms.Panel With {.Name = "pnl_XTSObjectsCommands"}
+        Me.lbl_XTSDesignAlerts = New System.Windows.Forms.Label With {.Name = "lbl_XTSDesignAlerts", .Text = "lbl XTSDesign Alerts"}
+        Me.pnl_XTSObjectsLeft = New System.Windows.Forms.Panel With {.Name = "pnl_XTSObjectsLeft"}
+        Me.pnl_XTSTimeRange = New System.Windows.Forms.Panel With {.Name = "pnl_XTSTimeRange"}
+        Me.pnl_XTSTimeRangeOption = New System.Windows.Forms.Panel With {.Name = "pnl_XTSTimeRangeOption"}
+        Me.lbl_XTSParameterFilter = New System.Windows.Forms.Label With {.Name = "lbl_XTSParameterFilter", .Text = "lbl XTSParameter Filter"}
+        Me.lbl_XTSTimeRange = New System.Windows.Forms.Label With {.Name = "lbl_XTSTimeRange", .Text = "lbl XTSTime Range"}
+        Me.cmb_XTSParameterFilter = New System.Windows.Forms.ComboBox With {.Name = "cmb_XTSParameterFilter"}
+        Me.pnl_ProfilePipes = New System.Windows.Forms.Panel With {.Name = "pnl_ProfilePipes"}
+        Me.pnl_GradelinePipes = New System.Windows.Forms.Panel With {.Name = "pnl_GradelinePipes"}
+        Me.pnl_SolutionsPipes = New System.Windows.Forms.Panel With {.Name = "pnl_SolutionsPipes"}
+        Me.btn_Close = New System.Windows.Forms.Button With {.Name = "btn_Close", .Text = "Close"}
+        Me.pnl_PVSControlValves = New System.Windows.Forms.Panel With {.Name = "pnl_PVSControlValves"}
+        Me.pnl_Apply = New System.Windows.Forms.TableLayoutPanel With {.Name = "pnl_Apply"}
+        Me.lbl_Error = New System.Windows.Forms.Label With {.Name = "lbl_Error", .Text = "", .ForeColor = Color.Red, .Visible = False}
+        Me.tl_Profile = New AFTTableLayout With {.Name = "tl_Profile", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
+        Me.tl_Gradeline = New AFTTableLayout With {.Name = "tl_Gradeline", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
+        Me.tl_PvS = New AFTTableLayout With {.Name = "tl_PvS", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
+        Me.tl_XTS = New AFTTableLayout With {.Name = "tl_XTS", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
+        Me.tl_System = New AFTTableLayout With {.Name = "tl_System", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
+        Me.tl_Slurry = New AFTTableLayout With {.Name = "tl_Slurry", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
+        Me.tl_Solutions = New AFTTableLayout With {.Name = "tl_Solutions", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
+        Me.pnl_PVS = New System.Windows.Forms.Panel With {.Name = "pnl_PVS", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.pnl_SystemCurve = New System.Windows.Forms.Panel With {.Name = "pnl_SystemCurve", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.pnl_Profile = New System.Windows.Forms.Panel With {.Name = "pnl_Profile", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.pnl_Gradeline = New System.Windows.Forms.Panel With {.Name = "pnl_Gradeline", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.pnl_Solutions = New System.Windows.Forms.Panel With {.Name = "pnl_Solutions", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.pnl_XTS = New System.Windows.Forms.Panel With {.Name = "pnl_XTS", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.pnl_Slurry = New System.Windows.Forms.Panel With {.Name = "pnl_Slurry", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.Panel5 = New System.Windows.Forms.Panel With {.Name = "Panel5"}
+        Me.pnl_TransientPipe = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipe", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.tl_TransientPipe = New AFTTableLayout With {.Name = "tl_TransientPipe", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
+        Me.lbl_TransientPipeDesignAlerts = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeDesignAlerts", .Text = "lbl Transient Pipe Design Alerts"}
+        Me.lbl_TransientPipeParameterY1 = New AFTTableLayoutLabelWithButton With {.Name = "lbl_TransientPipeParameterY1", .Text = "lbl Transient Pipe Parameter Y1"}
+        Me.pnl_TransientPipeSelect = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeSelect"}
+        Me.pnl_TransientPipeSelectBtns = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeSelectBtns"}
+        Me.lbl_TransientPipeSelect = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeSelect", .Text = "lbl Transient Pipe Select"}
+        Me.pnl_TransientPipeSelected = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeSelected"}
+        Me.lbl_TransientPipePipeStation = New System.Windows.Forms.Panel With {.Name = "lbl_TransientPipePipeStation"}
+        Me.lbl_TransientPipeTimeFrame = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeTimeFrame", .Text = "lbl Transient Pipe Time Frame"}
+        Me.pnl_TransientPipeTimes = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeTimes"}
+        Me.pnl_TransientJunction = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunction", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.tl_TransientJunctions = New AFTTableLayout With {.Name = "tl_TransientJunctions", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
+        Me.lbl_TransientJunctionsDesignAlerts = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsDesignAlerts", .Text = "lbl Transient Junctions Design Alerts"}
+        Me.lbl_TransientJunctionsParameterY1 = New AFTTableLayoutLabelWithButton With {.Name = "lbl_TransientJunctionsParameterY1", .Text = "lbl Transient Junctions Parameter Y1"}
+        Me.lbl_TransientJunctionsTimeFrame = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsTimeFrame", .Text = "lbl Transient Junctions Time Frame"}
+        Me.pnl_TransientJunctionsSelect = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunctionsSelect"}
+        Me.pnl_TransientJunctionsBtns = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunctionsBtns"}
+        Me.pnl_TransientJunctionsSelected = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunctionsSelected"}
+        Me.pnl_TransientJunctionsTimeAuto = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunctionsTimeAuto"}
+        Me.pnl_ForcesAll = New System.Windows.Forms.Panel With {.Name = "pnl_ForcesAll", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.tl_Forces = New AFTTableLayout With {.Name = "tl_Forces", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
+        Me.lbl_ForcesTimeFrame = New System.Windows.Forms.Label With {.Name = "lbl_ForcesTimeFrame", .Text = "lbl Forces Time Frame"}
+        Me.Panel28 = New System.Windows.Forms.Panel With {.Name = "Panel28"}
+        Me.pnl_ForceSelected = New System.Windows.Forms.Panel With {.Name = "pnl_ForceSelected"}
+        Me.pnl_Forces = New System.Windows.Forms.Panel With {.Name = "pnl_Forces"}
+        Me.lbl_ForcesSets = New System.Windows.Forms.Label With {.Name = "lbl_ForcesSets", .Text = "lbl Forces Sets"}
+        Me.pnl_ForcesBtns = New System.Windows.Forms.Panel With {.Name = "pnl_ForcesBtns"}
+        Me.btn_ForcesInvert = New System.Windows.Forms.Button With {.Name = "btn_ForcesInvert", .Text = "btn Forces Invert"}
+        Me.btn_ForcesNone = New System.Windows.Forms.Button With {.Name = "btn_ForcesNone", .Text = "btn Forces None"}
+        Me.btn_ForcesAll = New System.Windows.Forms.Button With {.Name = "btn_ForcesAll", .Text = "btn Forces All"}
+        Me.btn_ForcesDetails = New System.Windows.Forms.Button With {.Name = "btn_ForcesDetails", .Text = "btn Forces Details"}
+        Me.pnl_ForceWarningsList = New System.Windows.Forms.Panel With {.Name = "pnl_ForceWarningsList"}
+        Me.pnl_ForcesWarnings = New System.Windows.Forms.Panel With {.Name = "pnl_ForcesWarnings"}
+        Me.lbl_ForcesWarningsHeader = New System.Windows.Forms.Label With {.Name = "lbl_ForcesWarningsHeader", .Text = "lbl Forces Warnings Header"}
+        Me.lbl_ForcesComponents = New System.Windows.Forms.Label With {.Name = "lbl_ForcesComponents", .Text = "lbl Forces Components"}
+        Me.pnl_ForceComponentsChk = New System.Windows.Forms.Panel With {.Name = "pnl_ForceComponentsChk"}
+        Me.lbl_PVSNeglectPressure = New System.Windows.Forms.Label With {.Name = "lbl_PVSNeglectPressure", .Text = "lbl PVSNeglect Pressure"}
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.pnl_TransientPipeY1 = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeY1"}
+        Me.pnl_TransientPipeY2 = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeY2"}
+        Me.RenveviaTableLayout1 = New AFTTableLayout With {.Name = "RenveviaTableLayout1"}
+        Me.pnl_TransientJctY2 = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJctY2"}
+        Me.pnl_TransientJctY1 = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJctY1"}
+        Me.tl_TransientJctTop = New AFTTableLayout With {.Name = "tl_TransientJctTop"}
+        Me.Panel11 = New System.Windows.Forms.Panel With {.Name = "Panel11"}
+        Me.lbl_TransientJunctions = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctions", .Text = "lbl Transient Junctions"}
+        Me.lbl_TransientJunctionsSelect = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsSelect", .Text = "lbl Transient Junctions Select"}
+        Me.pnl_ProfileParameterY2 = New System.Windows.Forms.Panel With {.Name = "pnl_ProfileParameterY2"}
+        Me.pnl_ProfileParameterY1 = New System.Windows.Forms.Panel With {.Name = "pnl_ProfileParameterY1"}
+        Me.pnl_XTSParameterY2 = New System.Windows.Forms.Panel With {.Name = "pnl_XTSParameterY2"}
+        Me.pnl_XTSParameterY = New System.Windows.Forms.Panel With {.Name = "pnl_XTSParameterY"}
+        Me.tvw_TransientPipeParameters = New GraphDataMultiGraph_Form With {.Name = "tvw_TransientPipeParameters", .Size = New Size(260, 200)}
+        Me.tvw_TransientJunctionParameters = New GraphDataMultiGraph_Form With {.Name = "tvw_TransientJunctionParameters", .Size = New Size(260, 200)}
+        Me.pnl_ProfileAnimate = New System.Windows.Forms.Panel With {.Name = "pnl_ProfileAnimate"}
+        Me.Opt_ProfileAnimateSolver = New System.Windows.Forms.RadioButton With {.Name = "Opt_ProfileAnimateSolver", .Text = "Opt Profile Animate Solver"}
+        Me.Opt_ProfileAnimateOutput = New System.Windows.Forms.RadioButton With {.Name = "Opt_ProfileAnimateOutput", .Text = "Opt Profile Animate Output"}
+        Me.opt_ProfileAnimateNone = New System.Windows.Forms.RadioButton With {.Name = "opt_ProfileAnimateNone", .Text = "opt Profile Animate None"}
+        Me.lbl_ProfileAnimationTimeUnits = New System.Windows.Forms.Label With {.Name = "lbl_ProfileAnimationTimeUnits"}
+        Me.cmb_ProfileAnimationTimeUnits = New AFTUnitComboBox With {.Name = "cmb_ProfileAnimationTimeUnits"}
+        Me.pnl_GradelineAnimate = New System.Windows.Forms.Panel With {.Name = "pnl_GradelineAnimate"}
+        Me.OPT_GradelineAnimateSolver = New System.Windows.Forms.RadioButton With {.Name = "OPT_GradelineAnimateSolver", .Text = "Gradeline Animate Solver"}
+        Me.OPT_GradelineAnimateOutput = New System.Windows.Forms.RadioButton With {.Name = "OPT_GradelineAnimateOutput", .Text = "Gradeline Animate Output"}
+        Me.OPT_GradelineAnimateNone = New System.Windows.Forms.RadioButton With {.Name = "OPT_GradelineAnimateNone", .Text = "Gradeline Animate None"}
+        Me.pnl_GradelineMaxMin = New System.Windows.Forms.Panel With {.Name = "pnl_GradelineMaxMin"}
+        Me.cmb_GradelineAnimationTimeUnits = New AFTUnitComboBox With {.Name = "cmb_GradelineAnimationTimeUnits"}
+        Me.lbl_GradelineAnimationTimeUnits = New System.Windows.Forms.Label With {.Name = "lbl_GradelineAnimationTimeUnits"}
+        Me.lbl_TransientPipeSelectPipeStationsHeader = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeSelectPipeStationsHeader", .Text = "lbl Transient Pipe Select Pipe Stations Header"}
+        Me.tl_TransientPipeTimes = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_TransientPipeTimes", .AutoSize = True, .ColumnCount = 4}
+        Me.lbl_TransientJunctionTimes = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionTimes", .Text = "lbl Transient Junction Times"}
+        Me.tl_TransientJunctionTimes = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_TransientJunctionTimes", .AutoSize = True, .ColumnCount = 4}
+        Me.tvw_ProfileParameters = New GraphDataMultiGraph_Form With {.Name = "tvw_ProfileParameters", .Size = New Size(260, 200)}
+        Me.tl_ForcesTimes = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_ForcesTimes", .AutoSize = True, .ColumnCount = 4}
+        Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel With {.Name = "TableLayoutPanel1"}
+        Me.TextBox1 = New System.Windows.Forms.TextBox With {.Name = "TextBox1"}
+        Me.TextBox2 = New System.Windows.Forms.TextBox With {.Name = "TextBox2"}
+        Me.lbl_ForcesYUnitsY2 = New System.Windows.Forms.Label With {.Name = "lbl_ForcesYUnitsY2"}
+        Me.Panel3 = New System.Windows.Forms.Panel With {.Name = "Panel3"}
+        Me.Label1 = New System.Windows.Forms.Label With {.Name = "Label1", .Text = "Label1"}
+        Me.Label2 = New System.Windows.Forms.Label With {.Name = "Label2", .Text = "Label2"}
+        Me.mnu_Generate = New System.Windows.Forms.ContextMenuStrip(Me.components) With {.Name = "mnu_Generate"}
+        Me.mnuGenerateReset = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mnuGenerateReset", .Text = "mnu Generate Reset"}
+        Me.mnuGenerate = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mnuGenerate", .Text = "mnu Generate"}
+        Me.tl_PvSFlowRateUser = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_PvSFlowRateUser", .AutoSize = True, .ColumnCount = 4}
+        Me.lbl_PvSFlowRateUser = New System.Windows.Forms.Label With {.Name = "lbl_PvSFlowRateUser", .Text = "lbl Pv SFlow Rate User"}
+        Me.pnl_SolutionsParameter = New System.Windows.Forms.Panel With {.Name = "pnl_SolutionsParameter"}
+        Me.Panel6 = New System.Windows.Forms.Panel With {.Name = "Panel6"}
+        Me.Panel7 = New System.Windows.Forms.Panel With {.Name = "Panel7"}
+        Me.Panel8 = New System.Windows.Forms.Panel With {.Name = "Panel8"}
+        Me.Panel10 = New System.Windows.Forms.Panel With {.Name = "Panel10"}
+        Me.Label3 = New System.Windows.Forms.Label With {.Name = "Label3", .Text = "Label3"}
+        Me.Label5 = New System.Windows.Forms.Label With {.Name = "Label5", .Text = "Label5"}
+        Me.tvw_XTSParameters = New GraphDataMultiGraph_Form With {.Name = "tvw_XTSParameters", .Size = New Size(260, 200)}
+        Me.lbl_XTSTimes = New System.Windows.Forms.Label With {.Name = "lbl_XTSTimes", .Text = "lbl XTSTimes"}
+        Me.tl_XTSTimes = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_XTSTimes", .AutoSize = True, .ColumnCount = 4}
+        Me.lbl_Stacked = New System.Windows.Forms.Label With {.Name = "lbl_Stacked", .Text = "lbl Stacked", .Visible = False}
+        Me.tab_PFA = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_PFA", .Text = "tab PFA"}
+        Me.Panel9 = New System.Windows.Forms.Panel With {.Name = "Panel9", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.RenveviaTableLayout4 = New AFTTableLayout With {.Name = "RenveviaTableLayout4", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
+        Me.lbl_PFAPipeStationSelect = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationSelect", .Text = "lbl PFAPipe Station Select"}
+        Me.pnl_PFAPipeStationSelected = New System.Windows.Forms.Panel With {.Name = "pnl_PFAPipeStationSelected"}
+        Me.lbl_PFAPipeStationSelectedStationHeader = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationSelectedStationHeader", .Text = "lbl PFAPipe Station Selected Station Header"}
+        Me.lbl_PFAPipeStationSelectedPipeHeader = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationSelectedPipeHeader", .Text = "lbl PFAPipe Station Selected Pipe Header"}
+        Me.lbl_PFAPressureUnits = New System.Windows.Forms.Label With {.Name = "lbl_PFAPressureUnits"}
+        Me.lbl_PFAPipeStationExisting = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationExisting", .Text = "lbl PFAPipe Station Existing"}
+        Me.lbl_PFAPipeStationSelected = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationSelected", .Text = "lbl PFAPipe Station Selected"}
+        Me.pnl_PFAPipeStationSelect = New System.Windows.Forms.Panel With {.Name = "pnl_PFAPipeStationSelect"}
+        Me.pnl_PFAPipeStationSelectCmds = New System.Windows.Forms.Panel With {.Name = "pnl_PFAPipeStationSelectCmds"}
+        Me.btn_PFAPipeStationSelectRemoveAll = New System.Windows.Forms.Button With {.Name = "btn_PFAPipeStationSelectRemoveAll", .Text = "btn PFAPipe Station Select Remove All"}
+        Me.btn_PFAPipeStationSelectRemove = New System.Windows.Forms.Button With {.Name = "btn_PFAPipeStationSelectRemove", .Text = "btn PFAPipe Station Select Remove"}
+        Me.btn_PFAPipeStationSelectAdd = New System.Windows.Forms.Button With {.Name = "btn_PFAPipeStationSelectAdd", .Text = "btn PFAPipe Station Select Add"}
+        Me.pnl_PFAPipeStationSelectedList = New System.Windows.Forms.Panel With {.Name = "pnl_PFAPipeStationSelectedList"}
+        Me.mnuSeparator = New System.Windows.Forms.ToolStripSeparator With {.Name = "mnuSeparator"}
+        Me.mnuGenerateToCSVFile = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mnuGenerateToCSVFile", .Text = "mnu Generate To CSVFile"}
+        Me.btn_PFAPipeStationSelectAddAll = New System.Windows.Forms.Button With {.Name = "btn_PFAPipeStationSelectAddAll", .Text = "btn PFAPipe Station Select Add All"}
+        Me.btn_PFA_Group = New System.Windows.Forms.Button With {.Name = "btn_PFA_Group", .Text = "btn PFA Group"}
+        Me.cmGroups = New System.Windows.Forms.ContextMenuStrip(Me.components) With {.Name = "cmGroups"}
+        Me.ToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem With {.Name = "ToolStripMenuItem2", .Text = "Tool Strip Menu Item2"}
+        Me.ToolStripMenuItem3 = New System.Windows.Forms.ToolStripMenuItem With {.Name = "ToolStripMenuItem3", .Text = "Tool Strip Menu Item3"}
+        Me.ToolStripMenuItem4 = New System.Windows.Forms.ToolStripMenuItem With {.Name = "ToolStripMenuItem4", .Text = "Tool Strip Menu Item4"}
+        Me.Label4 = New System.Windows.Forms.Label With {.Name = "Label4", .Text = "Label4"}
+        Me.lbl_PvSShowCompositePumpCurves = New System.Windows.Forms.Label With {.Name = "lbl_PvSShowCompositePumpCurves", .Text = "lbl Pv SShow Composite Pump Curves"}
+        Me.tvw_PVSMultiPump = New GraphDataMultiPump_Form With {.Name = "tvw_PVSMultiPump", .Size = New Size(260, 200)}
+        Me.tl_PVSTop = New AFTTableLayout With {.Name = "tl_PVSTop"}
+        Me.pnl_PvSXUnits = New System.Windows.Forms.Panel With {.Name = "pnl_PvSXUnits"}
+        Me.cmb_PVSFlowType = New System.Windows.Forms.ComboBox With {.Name = "cmb_PVSFlowType"}
+        Me.pnl_PvSYUnits = New System.Windows.Forms.Panel With {.Name = "pnl_PvSYUnits"}
+        Me.cmb_PvSPressureType = New System.Windows.Forms.ComboBox With {.Name = "cmb_PvSPressureType"}
+        Me.lbl_PvSFlowType = New System.Windows.Forms.Label With {.Name = "lbl_PvSFlowType", .Text = "lbl Pv SFlow Type"}
+        Me.lbl_PvSPressureType = New System.Windows.Forms.Label With {.Name = "lbl_PvSPressureType", .Text = "lbl Pv SPressure Type"}
+        Me.cmb_PvSCurveType = New System.Windows.Forms.ComboBox With {.Name = "cmb_PvSCurveType"}
+        Me.lbl_PVSCurveType = New System.Windows.Forms.Label With {.Name = "lbl_PVSCurveType", .Text = "lbl PVSCurve Type"}
+        Me.lbl_PVSPORAOR = New System.Windows.Forms.Label With {.Name = "lbl_PVSPORAOR", .Text = "lbl PVSPORAOR"}
+        Me.pnl_PVSPORAORChecks = New System.Windows.Forms.Panel With {.Name = "pnl_PVSPORAORChecks"}
+        Me.btn_ProfileScenario = New AFTButtonSplit With {.Name = "btn_ProfileScenario", .Text = "btn Profile Scenario"}
+        Me.pnl_TransientPipeScenarios = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeScenarios"}
+        Me.pnl_TransientPipeScenario = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeScenario"}
+        Me.lbl_TransientPipeScenarios = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeScenarios", .Text = "lbl Transient Pipe Scenarios"}
+        Me.lbl_ProfileScenario = New System.Windows.Forms.Label With {.Name = "lbl_ProfileScenario", .Text = "lbl Profile Scenario"}
+        Me.pnl_TransientJunctionsScenarios = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunctionsScenarios"}
+        Me.btn_TransientJunctionsScenario = New AFTButtonSplit With {.Name = "btn_TransientJunctionsScenario", .Text = "btn Transient Junctions Scenario"}
+        Me.pnl_TransientJctScenario = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJctScenario"}
+        Me.lbl_TransientJunctionsScenario = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsScenario", .Text = "lbl Transient Junctions Scenario"}
+        Me.pnl_ForcesScenarios = New System.Windows.Forms.Panel With {.Name = "pnl_ForcesScenarios"}
+        Me.btn_ForcesScenario = New AFTButtonSplit With {.Name = "btn_ForcesScenario", .Text = "btn Forces Scenario"}
+        Me.pnl_ForcesScenario = New System.Windows.Forms.Panel With {.Name = "pnl_ForcesScenario"}
+        Me.lbl_ForcesScenario = New System.Windows.Forms.Label With {.Name = "lbl_ForcesScenario", .Text = "lbl Forces Scenario"}
+        Me.pnl_ProfileScenarios = New System.Windows.Forms.Panel With {.Name = "pnl_ProfileScenarios"}
+        Me.pnl_ProfileScenario = New System.Windows.Forms.Panel With {.Name = "pnl_ProfileScenario"}
+        Me.lbl_SlurryError = New System.Windows.Forms.Label With {.Name = "lbl_SlurryError", .Text = "lbl Slurry Error"}
+        Me.tl_SlurryRange = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_SlurryRange", .AutoSize = True, .ColumnCount = 4}
+        Me.btn_TransientPipeScenarios = New AFTButtonSplit With {.Name = "btn_TransientPipeScenarios", .Text = "btn Transient Pipe Scenarios"}
+        Me.mnuMultiScenario = New System.Windows.Forms.ContextMenuStrip(Me.components) With {.Name = "mnuMultiScenario"}
+        Me.mSelectScenario = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mSelectScenario", .Text = "Select Scenario"}
+        Me.mCurrentScenarioOnly = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mCurrentScenarioOnly", .Text = "Current Scenario Only"}
+        Me.pnl_XTSScenarios = New System.Windows.Forms.Panel With {.Name = "pnl_XTSScenarios"}
+        Me.btn_XTSScenario = New AFTButtonSplit With {.Name = "btn_XTSScenario", .Text = "btn XTSScenario"}
+        Me.pnl_XTSScenario = New System.Windows.Forms.Panel With {.Name = "pnl_XTSScenario"}
+        Me.lbl_XTSScenario = New System.Windows.Forms.Label With {.Name = "lbl_XTSScenario", .Text = "lbl XTSScenario"}
+        Me.SuspendLayout()
+        PlaceInRows(Me.tl_XTSTimes, Me.txt_XTSTimeRangeStart, Me.txt_XTSTimeRangeStop)
+        PlaceInRows(Me.tl_TransientPipeTimes, Me.txt_TransientPipeStartTime, Me.txt_TransientPipeStoptime)
+        PlaceInRows(Me.tl_TransientJunctionTimes, Me.txt_TransientJunctionsStartTime, Me.txt_TransientJunctionsStoptime)
+        PlaceInRows(Me.tl_ForcesTimes, Me.txt_StartTimeForce, Me.txt_Stoptimeforce)
+        PlaceInRows(Me.tl_PvSFlowRateUser, Me.lbl_PvSFlowRateUser, Me.txt_PvSFlowStart, Me.txt_PvSFlowEnd, Me.lbl_PvSFlowStartUnits)
+        PlaceInRows(Me.tl_SlurryRange, Me.lbl_SlurryStart, Me.txt_SlurryStart, Me.txt_SlurryEnd)
+        PlaceInRows(Me.tl_TransientPipe, Me.cmb_TransientPipeYUnits, Me.cmb_TransientPipeXUnits, Me.lst_TransientPipeSections, Me.btn_TransientPipeSelectAddPipe, Me.btn_TransientPipeSelectRemovePipe, Me.btn_TransientPipeSelectClearPipes, Me.TVW_TransientPipeSelect, Me.lbl_TransientPipePipe, Me.lbl_TransientPipeSection, Me.lbl_TransientPipeSectionHeader, Me.opt_TransientPipeStartStoptimeAllTimes, Me.opt_TransientPipeStartStoptimeUserSpecified, Me.lbl_TransientPipeTimes, Me.lbl_TransientPipeParameterY2, Me.lbl_TransientPipeXUnits, Me.cmb_TransientPipeParameters, Me.CHK_TransientPipeDesignAlerts, Me.cmb_TransientPipeParametersY2, Me.cmb_TransientPipeYUnitsY2, Me.lbl_TransientPipeDesignAlerts, Me.lbl_TransientPipeParameterY1, Me.lbl_TransientPipeSelect, Me.lbl_TransientPipeTimeFrame, Me.tvw_TransientPipeParameters, Me.lbl_TransientPipeSelectPipeStationsHeader, Me.tl_TransientPipeTimes, Me.lbl_TransientPipeScenarios, Me.btn_TransientPipeScenarios, Me.tl_TransientPipeTimes)
+        Me.pnl_TransientPipe.Controls.Add(Me.tl_TransientPipe)
+        Me.tab_TransientPipe.Controls.Add(Me.pnl_TransientPipe)
+        PlaceInRows(Me.tl_TransientJunctions, Me.cmb_TransientJunctionsYUnits, Me.opt_TransientJunctionsTimeUserSpecified, Me.opt_TransientJunctionsTimeAllTimes, Me.chk_TransientJunctionsDesignAlerts, Me.cmb_TransientJunctionsY2Units, Me.btn_TransientJunctionsRemoveJunction, Me.lst_TransientJunctions, Me.lst_TransientJunctionsSelect, Me.cmb_TransientJunctionsParameter, Me.cmb_TransientJunctionsParameterY2, Me.btn_TransientJunctionsAddJunction, Me.cmb_TransientJunctionsXUnits, Me.btn_TransientJunctionsClearJunctions, Me.lbl_TransientJunctionsXUnits, Me.lbl_TransientJunctionsParameterY2, Me.lbl_TransientJunctionsDesignAlerts, Me.lbl_TransientJunctionsParameterY1, Me.lbl_TransientJunctionsTimeFrame, Me.lbl_TransientJunctions, Me.lbl_TransientJunctionsSelect, Me.tvw_TransientJunctionParameters, Me.lbl_TransientJunctionTimes, Me.tl_TransientJunctionTimes, Me.btn_TransientJunctionsScenario, Me.lbl_TransientJunctionsScenario, Me.tl_TransientJunctionTimes)
+        Me.pnl_TransientJunction.Controls.Add(Me.tl_TransientJunctions)
+        Me.tab_TransientJct.Controls.Add(Me.pnl_TransientJunction)
+        PlaceInRows(Me.tl_Forces, Me.opt_DisplayPairs_ShowAll, Me.opt_DisplayPairs_ShowApplied, Me.btn_SelectGridPair_All, Me.btn_SelectGridPair_None, Me.btn_SelectGridPair_Invert, Me.cmb_XUnits_Forces, Me.cmb_YUnits_Forces, Me.lbl_ForcesXUnits, Me.cmb_YUnits_ForcesY2, Me.opt_StartStoptimeForce_AllTimes, Me.opt_StartStoptimeForce_UserSpecified, Me.lbl_ForcesTimes, Me.chk_ForcesComponentsMomentum, Me.chk_ForcesComponentsFriction, Me.lst_ForceWarnings, Me.btn_ForcesWarningHelp, Me.GRD_ForcesGraphData, Me.chklst_Forces, Me.btn_ForcesComponentsDefault, Me.btn_ForcesComponentsIncludeFrictionHelp, Me.lbl_ForcesYUnits, Me.lbl_ForcesTimeFrame, Me.lbl_ForcesSets, Me.btn_ForcesInvert, Me.btn_ForcesNone, Me.btn_ForcesAll, Me.btn_ForcesDetails, Me.lbl_ForcesWarningsHeader, Me.lbl_ForcesComponents, Me.tl_ForcesTimes, Me.lbl_ForcesYUnitsY2, Me.btn_ForcesScenario, Me.lbl_ForcesScenario, Me.tl_ForcesTimes)
+        Me.pnl_ForcesAll.Controls.Add(Me.tl_Forces)
+        Me.tab_Forces.Controls.Add(Me.pnl_ForcesAll)
+        PlaceInRows(Me.tl_XTS, Me.cmb_XTSYUnits, Me.chklst_XTSObjects, Me.cmb_XTSTypes, Me.cmb_XTSParameterY, Me.cmb_XTSParameterY2, Me.cmb_XTSY2Units, Me.cmb_XTSXUnits, Me.opt_XTSTimeRange_UserSpecified, Me.opt_XTSTimeRange_AllTimes, Me.chk_XTSDesignAlerts, Me.btn_XTSObjects_Special, Me.btn_XTSObjects_All, Me.btn_XTSObjects_None, Me.btn_XTSObjects_Invert, Me.btn_XTSObjects_Workspace, Me.lbl_XTSObjects, Me.lbl_XTSParameterY2, Me.lbl_XTSXUnits, Me.lbl_XTSParameters, Me.lbl_XTSTypes, Me.lbl_XTSDesignAlerts, Me.lbl_XTSParameterFilter, Me.lbl_XTSTimeRange, Me.cmb_XTSParameterFilter, Me.tvw_XTSParameters, Me.lbl_XTSTimes, Me.tl_XTSTimes, Me.btn_XTSScenario, Me.lbl_XTSScenario, Me.tl_XTSTimes)
+        Me.pnl_XTS.Controls.Add(Me.tl_XTS)
+        Me.tab_XTS.Controls.Add(Me.pnl_XTS)
+        PlaceInRows(Me.RenveviaTableLayout4, Me.cmb_PFAPressureUnits, Me.cmb_PFAFlowUnits, Me.lbl_PFAFlowUnits, Me.tvw_PFAPipeStationSelect, Me.lst_PFAPipeStationSelected, Me.lbl_PFAPipeStationSelect, Me.lbl_PFAPipeStationSelectedStationHeader, Me.lbl_PFAPipeStationSelectedPipeHeader, Me.lbl_PFAPressureUnits, Me.lbl_PFAPipeStationExisting, Me.lbl_PFAPipeStationSelected, Me.btn_PFAPipeStationSelectRemoveAll, Me.btn_PFAPipeStationSelectRemove, Me.btn_PFAPipeStationSelectAdd, Me.btn_PFAPipeStationSelectAddAll, Me.btn_PFA_Group)
+        Me.Panel9.Controls.Add(Me.RenveviaTableLayout4)
+        Me.tab_PFA.Controls.Add(Me.Panel9)
+        PlaceInRows(Me.tl_Slurry, Me.cmb_SlurryXUnits, Me.cmb_SlurryYUnits, Me.cmb_SlurryFlowParameter, Me.lbl_SlurryOperatingPoint, Me.lbl_SlurryVsm, Me.lbl_SlurryInverseTime, Me.chk_SlurryShowWaterCurve, Me.cmb_SlurryPressureParameter, Me.cmb_SlurryDataPoints, Me.lbl_SlurryStartSystemCurve, Me.lbl_SlurryOperatingPointHeader, Me.lbl_SlurryVsmHeader, Me.lbl_DataPointsSlurrySystem, Me.chk_SlurryShowPumpCurve, Me.lbl_SlurryFlowParameter, Me.lbl_SlurryPressureParameter, Me.lbl_SlurryDataPoints, Me.lbl_SlurryPumpCurve, Me.lbl_SlurryWaterSystemCurve, Me.lbl_SlurryError, Me.tl_SlurryRange, Me.tl_SlurryRange)
+        Me.pnl_Slurry.Controls.Add(Me.tl_Slurry)
+        Me.tab_SlurrySystem.Controls.Add(Me.pnl_Slurry)
+        PlaceInRows(Me.tl_PvS, Me.cmb_PvSXUnits, Me.cmb_PvSYUnits, Me.lbl_PvSValveStateChanges, Me.lbl_PvSShowCompositeEfficiencyCurve, Me.chk_PvSShowCompositeEfficiencyCurve, Me.chk_PVSAOR, Me.chk_PVSPOR, Me.chk_PvSShowCompositePumpCurves, Me.btn_PvSCurveGenerationHelp, Me.chk_PvSShowIndividualPumpCurves, Me.opt_PvSFlowRangeAutomatic, Me.opt_PvSFlowRangeUser, Me.chk_PvSValveStateChanges, Me.btn_PvSSelectAllControlValves, Me.btn_PvSSelectNoneControlValves, Me.chklst_PvSMultiplePumps, Me.cmb_PvSDataPoints, Me.chklst_PvSControlValves, Me.btn_PvSSelectAllPumps, Me.btn_PvSSelectNonePumps, Me.lst_PvSSinglePumps, Me.lbl_PvSDataPoints, Me.lbl_PvSShowIndividualPumpCurves, Me.lbl_PvSGenerationMethod, Me.lbl_PvSControlValves, Me.lbl_PvSPumps, Me.lbl_PvSFlowRange, Me.cmb_PvSGenerationMethod, Me.lbl_PVSNeglectPressure, Me.tl_PvSFlowRateUser, Me.lbl_PvSShowCompositePumpCurves, Me.tvw_PVSMultiPump, Me.cmb_PVSFlowType, Me.cmb_PvSPressureType, Me.lbl_PvSFlowType, Me.lbl_PvSPressureType, Me.cmb_PvSCurveType, Me.lbl_PVSCurveType, Me.lbl_PVSPORAOR, Me.tl_PvSFlowRateUser)
+        Me.pnl_PVS.Controls.Add(Me.tl_PvS)
+        Me.tab_PvS.Controls.Add(Me.pnl_PVS)
+        PlaceInRows(Me.tl_System, Me.cmb_SystemYUnits, Me.cmb_SystemXUnits, Me.chk_SystemValveStateChanges, Me.cmb_SystemDataPoints, Me.LBL_SystemFlowUnits, Me.txt_SystemFlowStart, Me.txt_SystemFlowEnd, Me.lbl_SystemDataPoints, Me.lbl_SystemValveStateChanges, Me.lbl_SystemJunctions, Me.lbl_SystemFlowRate, Me.lbl_SystemPressureType, Me.lbl_SystemFlowType, Me.lbl_SystemSearchMethod, Me.cmb_SystemFlowType, Me.cmb_SystemPressureType, Me.cmb_SystemSearchMethod, Me.cmb_SystemJunctions)
+        Me.pnl_SystemCurve.Controls.Add(Me.tl_System)
+        Me.tab_SystemCurve.Controls.Add(Me.pnl_SystemCurve)
+        PlaceInRows(Me.tl_Solutions, Me.chklst_SolutionsParameters, Me.cmb_SolutionsXUnits, Me.cmb_SolutionsYUnits, Me.chklst_SolutionsComponents, Me.btn_SolutionsComponentsSelectListSelected_Special, Me.btn_SolutionsComponentsSelectListSelected_All, Me.btn_SolutionsComponentsSelectListSelected_None, Me.btn_SolutionsComponentsSelectListSelected_Invert, Me.btn_SolutionsComponentsSelectListSelected_Workspace, Me.lbl_SolutionsXUnits, Me.lbl_SolutionsYUnits, Me.lbl_SolutionsParameterFilter, Me.lbl_SolutionsComponents, Me.lbl_SolutionsPipesOrJunctions, Me.grd_SolutionsComponents, Me.cmb_SolutionsComponentsFilter, Me.lbl_SolutionsParameters, Me.cmb_SolutionsParameter)
+        Me.pnl_Solutions.Controls.Add(Me.tl_Solutions)
+        Me.tab_Solutions.Controls.Add(Me.pnl_Solutions)
+        PlaceInRows(Me.tl_Profile, Me.cmb_ProfileYUnits, Me.cmb_ProfileXUnits, Me.lbl_ProfileXUnits, Me.cmb_ProfileParameters, Me.cmb_ProfileParametersY2, Me.chk_ProfileDesignAlerts, Me.chk_ProfileSteadyState, Me.cmb_ProfileY2Units, Me.chklst_ProfilePipes, Me.GRD_ProfilePipes, Me.btn_ProfilePipesSelectList_Workspace, Me.btn_ProfilePipesSelectList_Invert, Me.btn_ProfilePipesSelectList_None, Me.btn_ProfilePipesSelectList_All, Me.btn_ProfilePipesSelectList_Special, Me.lbl_ProfileParameterY2, Me.lbl_ProfileParameter, Me.lbl_ProfilePipes, Me.lbl_ProfilePathType, Me.lbl_ProfileMaxMin, Me.lbl_ProfileAnimate, Me.lbl_ProfileDesignAlert, Me.cmb_ProfilePathType, Me.cmb_ProfileMaxMin, Me.lbl_ProfileSteadyState, Me.Opt_ProfileAnimateSolver, Me.Opt_ProfileAnimateOutput, Me.opt_ProfileAnimateNone, Me.lbl_ProfileAnimationTimeUnits, Me.cmb_ProfileAnimationTimeUnits, Me.tvw_ProfileParameters, Me.btn_ProfileScenario, Me.lbl_ProfileScenario)
+        Me.pnl_Profile.Controls.Add(Me.tl_Profile)
+        Me.tab_Profile.Controls.Add(Me.pnl_Profile)
+        PlaceInRows(Me.tl_Gradeline, Me.cmb_GradelineXUnits, Me.cmb_GradelineYUnits, Me.lbl_GradelineXUnits, Me.lbl_GradelineYUnits, Me.chk_GradelineSteadyState, Me.chklst_GradelineParameters, Me.chklst_GradelinePipes, Me.chk_GradelineDesignAlerts, Me.chk_GradelineMin, Me.chk_GradelineMax, Me.btn_GradelineSelectList_Workspace, Me.btn_GradelineSelectList_Special, Me.GRD_GradelinePipes, Me.btn_GradelineSelectList_Invert, Me.btn_GradelineSelectList_All, Me.btn_GradelineSelectList_None, Me.lbl_GradelinePathType, Me.lbl_GradelineMaxMin, Me.lbl_GradelineAnimate, Me.lbl_GradelineDesignAlert, Me.cmb_GradelinePathType, Me.lbl_GradelineParametersDDLeft, Me.lbl_GradelineSteadyState, Me.OPT_GradelineAnimateSolver, Me.OPT_GradelineAnimateOutput, Me.OPT_GradelineAnimateNone, Me.cmb_GradelineAnimationTimeUnits, Me.lbl_GradelineAnimationTimeUnits)
+        Me.pnl_Gradeline.Controls.Add(Me.tl_Gradeline)
+        Me.tab_Gradeline.Controls.Add(Me.pnl_Gradeline)
+        Me.tab_Specs.TabPages.AddRange(New DevExpress.XtraTab.XtraTabPage() {Me.tab_Gradeline, Me.tab_Profile, Me.tab_Solutions, Me.tab_PvS, Me.tab_SystemCurve, Me.tab_SlurrySystem, Me.tab_XTS, Me.tab_TransientJct, Me.tab_TransientPipe, Me.tab_PFA, Me.tab_Forces})
+        PlaceInRows(Me.pnlBottom, Me.lbl_Directions, Me.lbl_Error, Me.lbl_Stacked, Me.btn_Apply, Me.btn_Close)
+        Me.mnu_Generate.Items.AddRange(New ToolStripItem() {Me.mnuGenerate, Me.mnuGenerateReset, Me.mnuSeparator, Me.mnuGenerateToCSVFile})
+        Me.cmGroups.Items.AddRange(New ToolStripItem() {Me.ToolStripMenuItem2, Me.ToolStripMenuItem3, Me.ToolStripMenuItem4})
+        Me.mnuMultiScenario.Items.AddRange(New ToolStripItem() {Me.mSelectScenario, Me.mCurrentScenarioOnly})
+        Me.Controls.AddRange(New Control() {Me.tab_Specs, Me.pnlBottom})
+        '
+        'The handlers that name their control but carry no Handles clause
+        '
+        AddHandler Me.chklst_PvSMultiplePumps.SelectedIndexChanged, AddressOf chklst_PvSMultiplePumps_SelectedIndexChanged
+        AddHandler Me.cmb_ProfileParameters.SelectedIndexChanged, AddressOf cmb_ProfileParameters_SelectedIndexChanged
+        AddHandler Me.cmb_TransientJunctionsParameter.SelectedIndexChanged, AddressOf cmb_TransientJunctionsParameter_SelectedIndexChanged
+        AddHandler Me.cmb_TransientPipeParameters.SelectedIndexChanged, AddressOf cmb_TransientPipeParameters_SelectedIndexChanged
+        AddHandler Me.cmb_XTSParameterY.SelectedIndexChanged, AddressOf cmb_XTSParameterY_SelectedIndexChanged
+        AddHandler Me.GRD_GradelinePipes.AfterEdit, AddressOf GRD_GradelinePipes_AfterEdit
+        AddHandler Me.GRD_GradelinePipes.BeforeEdit, AddressOf GRD_GradelinePipes_BeforeEdit
+        AddHandler Me.cmb_PvSCurveType.SelectedIndexChanged, AddressOf cmb_PvSCurveType_SelectedIndexChanged
+        AddHandler Me.cmb_PVSFlowType.SelectedIndexChanged, AddressOf cmb_PVSFlowType_SelectedIndexChanged
+        AddHandler Me.cmb_PvSPressureType.SelectedIndexChanged, AddressOf cmb_PvSPressureType_SelectedIndexChanged
+        AddHandler Me.cmb_ProfilePathType.SelectedIndexChanged, AddressOf cmb_ProfilePathType_SelectedIndexChanged
+        AddHandler Me.cmb_XTSParameterFilter.SelectedIndexChanged, AddressOf cmb_XTSParameterFilter_SelectedIndexChanged
+        AddHandler Me.cmb_ProfileYUnits.SelectedIndexChanged, AddressOf cmb_ProfileYUnits_SelectedIndexChanged
+        AddHandler Me.txt_PvSFlowEnd.TextChanged, AddressOf txt_PvSFlowEnd_TextChanged
+        AddHandler Me.txt_PvSFlowStart.TextChanged, AddressOf txt_PvSFlowStart_TextChanged
+        AddHandler Me.chk_ProfileSteadyState.CheckedChanged, AddressOf chk_ProfileSteadyState_CheckedChanged
+        AddHandler Me.chk_ProfileDesignAlerts.CheckedChanged, AddressOf chk_ProfileDesignAlerts_CheckedChanged
+        AddHandler Me.chk_GradelineDesignAlerts.CheckedChanged, AddressOf chk_GradelineDesignAlerts_CheckedChanged
+        AddHandler Me.cmb_SystemSearchMethod.SelectedIndexChanged, AddressOf cmb_SystemSearchMethod_SelectedIndexChanged
+        AddHandler Me.txt_SystemFlowStart.TextChanged, AddressOf txt_SystemFlowStart_TextChanged
+        AddHandler Me.txt_SystemFlowEnd.TextChanged, AddressOf txt_SystemFlowEnd_TextChanged
+        AddHandler Me.cmb_SystemJunctions.SelectedIndexChanged, AddressOf cmb_SystemJunctions_SelectedIndexChanged
+        AddHandler Me.chk_SystemValveStateChanges.CheckedChanged, AddressOf chk_SystemValveStateChanges_CheckedChanged
+        AddHandler Me.cmb_SystemDataPoints.SelectedIndexChanged, AddressOf cmb_SystemDataPoints_SelectedIndexChanged
+        AddHandler Me.cmb_SolutionsParameter.SelectedIndexChanged, AddressOf cmb_SolutionsParameter_SelectedIndexChanged
+        AddHandler Me.cmb_SlurryPressureParameter.SelectedIndexChanged, AddressOf cmb_SlurryPressureParameter_SelectedIndexChanged
+        AddHandler Me.cmb_SlurryFlowParameter.SelectedIndexChanged, AddressOf cmb_SlurryFlowParameter_SelectedIndexChanged
+        AddHandler Me.txt_SlurryStart.TextChanged, AddressOf txt_SlurryStart_TextChanged
+        AddHandler Me.txt_SlurryEnd.TextChanged, AddressOf txt_SlurryEnd_TextChanged
+        AddHandler Me.cmb_SlurryDataPoints.SelectedIndexChanged, AddressOf cmb_SlurryDataPoints_SelectedIndexChanged
+        AddHandler Me.chk_SlurryShowWaterCurve.CheckedChanged, AddressOf chk_SlurryShowWaterCurve_CheckedChanged
+        AddHandler Me.chk_SlurryShowPumpCurve.CheckedChanged, AddressOf chk_SlurryShowPumpCurve_CheckedChanged
+        AddHandler Me.chklst_XTSObjects.ItemCheck, AddressOf chklst_XTSObjects_ItemCheck
+        AddHandler Me.txt_XTSTimeRangeStart.TextChanged, AddressOf txt_XTSTimeRangeStart_TextChanged
+        AddHandler Me.txt_XTSTimeRangeStop.TextChanged, AddressOf txt_XTSTimeRangeStop_TextChanged
+        AddHandler Me.chk_XTSDesignAlerts.CheckedChanged, AddressOf chk_XTSDesignAlerts_CheckedChanged
+        AddHandler Me.chklst_Forces.MouseMove, AddressOf chklst_Forces_MouseMove
+        AddHandler Me.pnl_Profile.Paint, AddressOf pnl_Profile_Paint
+        AddHandler Me.tab_Specs.Click, AddressOf tab_Specs_Click
+        AddHandler Me.pnl_TransientJunction.Paint, AddressOf pnl_TransientJunction_Paint
+        AddHandler Me.lbl_TransientPipeSelect.Click, AddressOf lbl_TransientPipeSelect_Click
+        AddHandler Me.Button1.Click, AddressOf Button1_Click
+        AddHandler Me.mnuGenerateReset.Click, AddressOf mnuGenerateReset_Click
+        AddHandler Me.mnuGenerate.Click, AddressOf mnuGenerate_Click
+        AddHandler Me.tvw_ProfileParameters.Load, AddressOf tvw_ProfileParameters_Load
+        AddHandler Me.lbl_Error.Click, AddressOf lbl_Error_Click
+        AddHandler Me.lbl_Error.Paint, AddressOf lbl_Error_Paint
+        AddHandler Me.lbl_Stacked.Click, AddressOf lbl_Stacked_Click
+        AddHandler Me.lbl_Stacked.Paint, AddressOf lbl_Stacked_Paint
+        AddHandler Me.tvw_PFAPipeStationSelect.AfterSelect, AddressOf tvw_PFAPipeStationSelect_AfterSelect
+        AddHandler Me.tvw_PFAPipeStationSelect.DoubleClick, AddressOf tvw_PFAPipeStationSelect_DoubleClick
+        AddHandler Me.tvw_PFAPipeStationSelect.NodeMouseDoubleClick, AddressOf tvw_PFAPipeStationSelect_NodeMouseDoubleClick
+        AddHandler Me.btn_PFAPipeStationSelectAdd.Click, AddressOf btn_PFAPipeStationSelectAdd_Click
+        AddHandler Me.lst_PFAPipeStationSelected.SelectedIndexChanged, AddressOf lst_PFAPipeStationSelected_SelectedIndexChanged
+        AddHandler Me.btn_PFAPipeStationSelectRemove.Click, AddressOf btn_PFAPipeStationSelectRemove_Click
+        AddHandler Me.btn_PFAPipeStationSelectRemoveAll.Click, AddressOf btn_PFAPipeStationSelectRemoveAll_Click
+        AddHandler Me.mnuGenerateToCSVFile.Click, AddressOf mnuGenerateToCSVFile_Click
+        AddHandler Me.btn_PFAPipeStationSelectAddAll.Click, AddressOf btn_PFAPipeStationSelectAddAll_Click
+        AddHandler Me.btn_PFA_Group.Click, AddressOf btn_PFA_Group_Click
+        AddHandler Me.cmb_PvSXUnits.SelectedIndexChanged, AddressOf cmb_PvSXUnits_SelectedIndexChanged
+        AddHandler Me.btn_ForcesComponentsIncludeFrictionHelp.Click, AddressOf btn_ForcesComponentsIncludeFrictionHelp_Click
+        AddHandler Me.btn_ForcesWarningHelp.Click, AddressOf btn_ForcesWarningHelp_Click
+        AddHandler Me.tab_Forces.VisibleChanged, AddressOf tab_Forces_VisibleChanged
+        AddHandler Me.GRD_ForcesGraphData.MouseWheel, AddressOf GRD_ForcesGraphData_MouseWheel
+        AddHandler Me.GRD_GradelinePipes.MouseWheel, AddressOf GRD_GradelinePipes_MouseWheel
+        AddHandler Me.GRD_ProfilePipes.MouseWheel, AddressOf GRD_ProfilePipes_MouseWheel
+        AddHandler Me.chklst_ProfilePipes.ItemCheck, AddressOf chklst_ProfilePipes_ItemCheck
+        AddHandler Me.chklst_ProfilePipes.Drawitem, AddressOf chklst_ProfilePipes_Drawitem
+        Me.ClientSize = New Size(640, 620)
+        Me.Name = "GraphData_Form"
+        Me.Text = "Graph Control"
+        Me.ResumeLayout(False)
+    End Sub
+
+End Class
