@@ -23,6 +23,15 @@ Friend Class Branch
 
     Private mvarK_In(25), mvarK_Out(25), mvarElevationDelta(25) As Single
 
+    Private ReadOnly mvarTransient() As RawDataSet = {New RawDataSet, New RawDataSet}
+
+    'The first (0) and second (1) transient data sets of the boundary flow
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As RawDataSet
+        Get
+            Return mvarTransient(Index)
+        End Get
+    End Property
+
     Public Sub New()
         MyBase.New("Branch", 1, 0)
         JctHasPipeValues = True
