@@ -280,6 +280,7 @@ Partial Friend Class Tank_Form
         Place(Me.FRM_PipeDepth, Me.LBL_PipeDepthUnits, Me.CMB_PipeDepthUnits)
         Place(Me.FRM_LiquidSurfaceBasis, Me.OPT_LiquidSurfaceType_HeightFromBottom, Me.OPT_LiquidSurfaceType_Absolute)
         Place(Me.FRM_TankArea, Me.CMB_TankAreaUnits, Me.OPT_TankArea_Constant, Me.OPT_TankArea_Variable)
+        Place(Me.SSTab, Me.SSTabPage1)
         Place(Me.FRM_Display, Me.CHK_DisplayName, Me.CHK_DisplayNumber)
         Place(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Absolute, Me.OPT_AbsoluteTransient_Relative)
         Place(Me._FRM_TabFolder_3, Me.TAB_TransientData, Me.TAB_Event, Me.FRM_TransientAccuracy, Me.CMB_TransientModel, Me.LBL_TransientType,
@@ -319,7 +320,7 @@ Partial Friend Class Tank_Form
         Place(Me.TAB_Optional, Me._FRM_TabFolder_4)
         Place(Me.TAB_Transient, Me._FRM_TabFolder_3)
         Place(Me.TAB_Specs, Me.TAB_ReservoirModel, Me.TAB_TankModel, Me.TAB_PipeDepthAndLossCoefficiencts, Me.TAB_Transient, Me.TAB_Optional,
-            Me.TAB_Sizing, Me.TAB_Notes, Me.TAB_Status, Me.TAB_DesignAlerts, Me.SSTabPage1)
+            Me.TAB_Sizing, Me.TAB_Notes, Me.TAB_Status, Me.TAB_DesignAlerts)
         Place(Me, Me.CMB_SameAs, Me.BTN_Jump, Me.CMB_Name, Me.TXT_JctNumber, Me.CMB_CustomList, Me.LBL_ReadOnly, Me.LBL_SameAs, Me.LBL_JctNumber,
             Me.LBL_Name, Me.LBL_CustomList, Me.LBL_LayersInfoHelp, Me.TAB_Specs, Me.BTN_OK, Me.BTN_Cancel, Me.BTN_Help)
     End Sub
