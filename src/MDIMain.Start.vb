@@ -1,12 +1,9 @@
-' The program's start, before the primary windows are made: the version, the licence key, the
-' file paths and preference file, the output language, and the model's managers.
+' The program's start, before the primary windows are made: the version, the file paths and
+' preference file, the output language, and the model's managers.
 Partial Class MDIMain
 
     Private Sub StartProgram()
         SetVersionInfo()
-        'The licence key: without one nothing is unlocked and the program runs as the Viewer
-        If Not (New aftHASPKey).Login() Then ViewerVersion = True
-
         SetupGlobalPaths()
         INI_FileName = PathObj(5).FileNameAndPath
         If Not IO.File.Exists(INI_FileName) Then

@@ -4,6 +4,8 @@ Friend Class MDIMain
 
     Private Sub MDIMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Text = My.Application.Info.Title
+        'The licence key: without one nothing is unlocked and the program runs as the Viewer
+        If Not (New aftHASPKey).Login() Then ViewerVersion = True
         BuildMenus()
     End Sub
 
