@@ -33,9 +33,17 @@ Partial Class AS_Fluid_LiquidUC
     Private Const INTERP_STANDARD As Integer = 0, INTERP_HIGH As Integer = 1
     Private Const LIQUID_PHASE As Integer = 0, GAS_PHASE As Integer = 1
     ' Independent variable type of a property table held at constant pressure.
-    Private Const invartypeConstantPress As Integer = 1
-    ' The liquid viscosity model, first in the slurry model list.
+    Private Const invartypeConstantPress As Integer = 1, invartypeConstantTemp As Integer = 0, invartypeConstantPressandTemp As Integer = 2
+    ' The liquid viscosity model, first in the slurry model list, and the other viscosity models (viscModelConsts).
     Private Const VISC_LIQUID As Integer = 0
+    Private Const VISC_PULP_SLURRY_DUFFY As Integer = viscModelConsts.viscDuffy, VISC_PULP_SLURRY_BECKER As Integer = viscModelConsts.viscBH
+    Private Const VISC_NS_SURFACE_POWERLAW As Integer = viscModelConsts.viscPowerLaw, VISC_NS_SURFACE_BINGHAM As Integer = viscModelConsts.viscBingham
+    Private Const VISC_NS_SURFACE_HERSCHEL_BULKLEY As Integer = viscModelConsts.viscHerschelBulkley
+    Private Const viscPowerLaw As Integer = viscModelConsts.viscPowerLaw, viscBingham As Integer = viscModelConsts.viscBingham, viscHerschelBulkley As Integer = viscModelConsts.viscHerschelBulkley
+    ' Models with no fields on this panel: Wilson-Addie-Clift, the scale-up data and the K function.
+    Private Const VISC_BAYER_LIQUOR As Integer = 5, VISC_SC_THIXO_CORK As Integer = 6, VISC_BAYER_SLURRY As Integer = 7
+    ' Herschel-Bulkley constants always come from shear rheometer data (CurveFit_Form).
+    Private Const NSL_RAW_FLOW_RATE As Integer = NSLRawDataTypeEnum.viscosityData
     Private Const DEGREES_CELSIUS As String = "deg. C"
 
     ' Keys of the project fluid tree (Fluid_Mod.MixKey types).

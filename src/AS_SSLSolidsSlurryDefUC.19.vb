@@ -283,8 +283,8 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
                         Response = TVW_ProjectFluids.Nodes(0).Text
 
                         SetUpCustomFluidData(Response, CurrentFluidObj, 0, CurrentSlot)
-                        MinTemp = TempMinTemperature
-                        MaxTemp = TempMaxTemperature
+                        CurrentFluidObj.MinTemp = TempMinTemperature
+                        CurrentFluidObj.MaxTemp = TempMaxTemperature
                 End Select
 
                 TempInDegR = ConvertTemperature(CSng(TXT_Temperature.Text), CMB_TemperatureUnits.Text, ParameterData.PreferredUnits(ParamIndex_Temperature))

@@ -158,6 +158,33 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
     End Sub
 
 
+    ' The main window's checklist marks a wave speed change voids: the pipes analyzed and the transient control.
+    Private Const menuResultsSummaries As Integer = ChecklistEnum.checkListSectionPipes, menuTransientAll As Integer = ChecklistEnum.checkListTransientControl
+
+    ' Drops what the panel's fluid data holds for the data now in SystemData.
+    Private Sub SyncInternalData()
+        FluidData.SyncInternalData()
+    End Sub
+
+    ''' <summary>
+    ''' The 4CM carrier viscosity: the liquid thickened by the fines (the solids finer than 40 microns,
+    ''' scaled by 2.65/Ss), as the solver's four component model takes it.
+    ''' </summary>
+    Private Function Get4CMFinesViscosityEffect(ByVal Viscosity As Single) As Single
+        With CurrentFluidObj
+            If .FluidSolid Is Nothing OrElse .FluidSolid.NumMeshPoints < 1 Then Return Viscosity
+            Dim Ss As Single = CSng(.DensitySolids * 0.06242796548856326 / 62.375)
+            Dim RDS As New RawDataSet
+            Dim Order = Enumerable.Range(1, .FluidSolid.NumMeshPoints).Where(Function(i) .FluidSolid.MeshPct(i) >= 0).OrderBy(Function(i) .FluidSolid.MeshSize(i))
+            For Each i As Integer In Order
+                RDS.AddXYData(.FluidSolid.MeshSize(i), 100 - .FluidSolid.MeshPct(i), 1)
+            Next
+            Dim X As Single = Math.Max(0, RDS.GetInterpolatedValue(If(Ss > 0, 40 * 2.65 / Ss, 40), 1, True, , 0) / 100)
+            Dim f As Double = X * .SolidVolFraction / (1 - .SolidVolFraction * (1 - X))
+            Return CSng(Viscosity * (1.0 + 2.5 * f + 10 * f ^ 2 + 0.0019 * Math.Exp(20 * f)))
+        End With
+    End Function
+
     ' Which definition the panel shows: the solids or the slurry.
     Friend Enum SlurryFormUsageEnum
         Solids = 0

@@ -21,7 +21,7 @@ Partial Friend Class CurveFit_Form
     Private Sub BTN_PrintGraph_Click(ByVal gra As AFTGraph)
         Dim oldcolor As System.Drawing.Color
         Dim frmPrint As New Print_Form
-        Dim dia As New DordeTia
+        Dim dia As New AFTDiagram
         Dim img As New Northwoods.Go.GoImage
 
         ' The graph is drawn on the window colour for the printed bitmap, and the old colour is
@@ -35,8 +35,8 @@ Partial Friend Class CurveFit_Form
         dia.Document.Add(img)
         dia.Margin = New System.Windows.Forms.Padding(10)
         ' ExportAs is set on the result of Clone, not on the shared PrintPageConfigs entry.
-        dia.ElriNix = Printer_Mod.PrintPageConfigs(4).Clone()
-        dia.ElriNix.ExportAs = Printer_Mod.ExportEnum.jpg
+        dia.AFTPageConfiguration = Printer_Mod.PrintPageConfigs(4).Clone()
+        dia.AFTPageConfiguration.ExportAs = Printer_Mod.ExportEnum.jpg
         dia.Print()
 
         gra.BackColor = oldcolor

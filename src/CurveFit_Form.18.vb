@@ -475,7 +475,7 @@ Partial Friend Class CurveFit_Form
                     ' passes the check. List positions 0 and 1 line up with units 3 and 4 only
                     ' when both are added.
                     For CurrentUnits As Integer = 3 To 4
-                        If .UnitType(CurrentUnits).Status = RENVEVIA.Unit.UnitStatus.NotInDemo Then CMB_RefInletTemperatureUnits.AFTListAdd(.UnitType(CurrentUnits).AlternateUnit, .UnitType(CurrentUnits).Name, CurrentUnits)
+                        If .UnitType(CurrentUnits).Status = UnitStatusEnum.UnitEnabled Then CMB_RefInletTemperatureUnits.AFTListAdd(.UnitType(CurrentUnits).AlternateUnit, .UnitType(CurrentUnits).Name, CurrentUnits)
                     Next
                 End With
                 CMB_RefInletTemperatureUnits.BindEnd()

@@ -86,8 +86,8 @@ Friend Module DBCustom_Mod
     ''' a specific heat fit, 0 without either.
     ''' </summary>
     Friend Function HTModel(ByVal FluidObj As Fluid) As Integer
-        If FluidObj.EnthalpyCurveFitType = CurveFitEnum.tbFit Then Return 2
-        If FluidObj.EnthalpyCurveFitType = CurveFitEnum.CpFit Or FluidObj.SpecificHeatCurveFitType = CurveFitEnum.CpFit Then Return 1
+        If FluidObj.EnthalpyCurveFitType = Fluid.CurveFitEnum.tbFit Then Return 2
+        If FluidObj.EnthalpyCurveFitType = Fluid.CurveFitEnum.CpFit Or FluidObj.SpecificHeatCurveFitType = Fluid.CurveFitEnum.CpFit Then Return 1
         Return 0
     End Function
 
@@ -98,6 +98,30 @@ Friend Module DBCustom_Mod
         NewFluid.DBSourceNum = 2
         CustomFluidObj(NumCustomFluids) = NewFluid
     End Sub
+
+    ''' <summary>Renames the custom fluid OldName of library DBIndex; FluidNum comes back its number (0 when not found).</summary>
+    Friend Sub ChngCstmFluidName(ByVal DBIndex As Integer, ByVal OldName As String, ByVal NewName As String, ByRef FluidNum As Integer)
+        FluidNum = CustomFluidNumber(DBIndex, OldName)
+        If FluidNum > 0 Then CustomFluidObj(FluidNum).FluidName = NewName
+    End Sub
+
+    ''' <summary>Removes the custom fluid FluidName of library DBIndex from the custom fluids.</summary>
+    Friend Sub DelCstmFluid(ByVal DBIndex As Integer, ByVal FluidName As String)
+        Dim Num As Integer = CustomFluidNumber(DBIndex, FluidName)
+        If Num = 0 Then Exit Sub
+        For i As Integer = Num To NumCustomFluids - 1
+            CustomFluidObj(i) = CustomFluidObj(i + 1)
+        Next
+        NumCustomFluids -= 1
+        ReDim Preserve CustomFluidObj(NumCustomFluids)
+    End Sub
+
+    Private Function CustomFluidNumber(ByVal DBIndex As Integer, ByVal FluidName As String) As Integer
+        For i As Integer = 1 To NumCustomFluids
+            If CustomFluidObj(i) IsNot Nothing AndAlso CustomFluidObj(i).DBSourceNum = DBIndex AndAlso String.Equals(CustomFluidObj(i).FluidName, FluidName, StringComparison.OrdinalIgnoreCase) Then Return i
+        Next
+        Return 0
+    End Function
 
 #Region "Available libraries"
     ' The libraries a user can connect are listed in the program's library list (PathObj(2)) and

@@ -12,7 +12,7 @@ Partial Module Dialog_Mod
     ''' a file. InitialFolder, when given, is where it opens.
     ''' </summary>
     Friend Function DisplayOpenFileDialog(ByVal Title As String, ByVal Filter As String, ByVal DefaultExt As String, ByVal FileName As String,
-                                          ByVal Owner As IWin32Window, ByVal InitialFolder As String) As DialogResult
+                                          ByVal Owner As IWin32Window, Optional ByVal InitialFolder As String = "") As DialogResult
         With FORMMDI.CMDialogOpen
             .Title = Title
             .Filter = Filter

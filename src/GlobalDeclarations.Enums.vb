@@ -4735,8 +4735,50 @@ Partial Module GlobalDeclarations
         viscMOsheninKashani = 13
         viscThomasChienKlinzingVanden = 14
         viscWASPMethod = 15
-        viscDuffy = 16
-        viscBH = 17
+        viscMissing = -1
+        ' the windows' other names for the stored model numbers
+        viscConstant = 0
+        viscNSLaboratory = 0
+        viscDuffy = 1
+        viscNSLDuffy = 1
+        viscDuffyPower = 1
+        viscBH = 2
+        viscBlackhurst = 2
+        viscNSLBHFixed = 2
+        viscBrechtHellerPower = 2
+        viscNSL_rheological = 3
+        viscBinghamPlastic = 4
+        viscNSL_PowerLaw = 4
+        viscNSL_Wilson = 5
+        viscIMPCustomLoss = 6
+        usersets = 6
+        viscBHPart1 = 25
+        viscNSL_HerschelBulkley = 8
+        ' models the windows name that no model list offers (no fields of their own)
+        viscParsons = 18
+        viscNSL_Schmidt = 19
+        viscToms = 20
+        viscNSL_Broomley = 21
+        viscNSL_Casson = 22
+        viscNSL_Friedman = 23
+        viscNSL_Papanastasiou = 24
+        ' positions of a model's constants in ViscosityModel.ViscosityConstant
+        viscDuffyDryness = 1
+        viscDuffyCorrectionFactor = 2
+        viscBlackDryness = 1
+        viscPowerLaw_K = 1
+        viscPowerLaw_n = 2
+        viscBingham_K = 1
+        viscBingham_n = 2
+        viscHerschelBulkley_K = 1
+        viscHerschelBulkley_N = 2
+        viscHerschelBulkley_HB = 3
+    End Enum
+
+    ' Raw rheological data of the non-Newtonian constants: tube flow (8V/D) or shear rheometer (du/dy).
+    Friend Enum NSLRawDataTypeEnum
+        tubeFlowData = 0
+        viscosityData = 1
     End Enum
 
     Friend Enum ViscosityCorrectionType

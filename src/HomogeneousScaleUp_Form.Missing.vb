@@ -11,6 +11,21 @@ Partial Friend Class HomogeneousScaleUp_Form
         End Enum
     End Class
 
+    ' The flow and pressure (y) parameters of the data grid and the graph: the types their headings read as.
+    Private Enum FlowParameter
+        Q = FlowTypeEnum.TYPE_VOLFLOW
+        M = FlowTypeEnum.TYPE_MASSFLOW
+        V = FlowTypeEnum.TYPE_VELOCITY
+        tau = FlowTypeEnum.TYPE_8VD
+    End Enum
+    Private Enum PressureParameter
+        h_f = PressureTypeEnum.TYPE_JM
+        Gradient_dP_dL = PressureTypeEnum.TYPE_PRESSURE_GRADIENT
+        P = PressureTypeEnum.TYPE_SHEARSTRESS_TAU
+    End Enum
+    ' Head loss gradient (ft/ft), pressure gradient (psi/ft) and wall shear stress (pressure x D/4).
+    Private Const TYPE_STPG_FF As Integer = PressureParameter.h_f, TYPE_RESPG_UM As Integer = PressureParameter.Gradient_dP_dL, TYPE_STPG_JM As Integer = PressureParameter.P
+
     ''' <summary>The flow type of a flow column heading (the texts of its type list); -1 for other text.</summary>
     Private Function GetFlowTypeFromText(ByVal Text As String) As Integer
         If TextIs(Text, "8V/D") Then Return FlowTypeEnum.TYPE_8VD

@@ -11,3 +11,7 @@ Partial Friend Class RawDataSet
     End Enum
 
 End Class
+
+' One column of a raw data set (CurveFit_Form declares one for the fluid source data).
+Friend Class RawDataCol
+End Class

@@ -155,6 +155,12 @@ Partial Friend Module Units_Mod
     Friend Sub Load_HeadGradient_Units(ByVal Combo As Object)
         LoadUnitsInCombo(Combo, 30)
     End Sub
+    Friend Sub Load_PressureGradient_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, 13)
+    End Sub
+    Friend Sub Load_Time_Inverse_Units(ByVal Combo As Object)
+        LoadUnitsInCombo(Combo, 39)
+    End Sub
     Friend Sub Load_Time_Units(ByVal Combo As Object)
         LoadUnitsInCombo(Combo, 24)
     End Sub

@@ -29,7 +29,14 @@ Namespace DevExpress.XtraCharts
         Public Property Size As Integer = 6
         Public Property Color As Color = Color.Empty
         Public Property BorderColor As Color = Color.Empty
-        Public Property FillStyle As Object
+        Public ReadOnly Property FillStyle As New PolygonFillStyle
+    End Class
+    Public Enum FillMode
+        Empty = 0 : Solid = 1 : Gradient = 2 : Hatch = 3
+    End Enum
+    ' How a marker is filled (markers are drawn solid).
+    Public Class PolygonFillStyle
+        Public Property FillMode As FillMode = FillMode.Empty
     End Class
 
     ' How a series is drawn: line colour and style, markers, and the axes it is measured on.

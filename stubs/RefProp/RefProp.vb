@@ -74,6 +74,11 @@ Namespace RefPropWrapper
             Return 0
         End Function
 
+        ''' <summary>The critical pressure (psia) of a composition. Without the library it is unknown: no pressure lies above it.</summary>
+        Public Function GetCriticalPressure(ByVal Composition() As Double) As Double
+            Return Double.PositiveInfinity
+        End Function
+
         Public Function GetMaxTemp_FromPandPhase(ByVal Pressure As Double, ByVal Composition() As Double, ByVal Phase As Integer) As Double
             Return 0
         End Function
