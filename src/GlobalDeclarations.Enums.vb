@@ -133,6 +133,9 @@ Partial Module GlobalDeclarations
         AnimationModePlay = 3
         AnimationModeStop = 4
         AnimationModeTerminate = 5
+        'the graph animates the transient while the solver runs, or replays it paused step by step
+        enumLive = AnimationModePlay
+        enumReplay = AnimationModePause
     End Enum
 
     Friend Enum APPID
@@ -364,6 +367,25 @@ Partial Module GlobalDeclarations
     Friend Enum checkvalvetransientEnum
         none = 0
         Ignore = 1
+    End Enum
+
+    'A check valve's TransientSpecialCondition as its output names it (-1 when none applies)
+    Friend Enum checkvalveTransientMode
+        checkvalveNoModeUsed = -1
+        checkvalveClosed = 0
+        checkvalveIgnoreTransient = 1
+        checkvalveInfinitePipe = 2
+    End Enum
+
+    'A check valve's CurveFitType: 1 or -2 a fit of constants; 2 the raw data set, where no fit applies
+    Friend Enum checkvalveCurveFitMethod
+        NotApplicable = 2
+    End Enum
+
+    'LossType of a valve or control valve: Cv (0) or Kv (7), as ValveLossTypeEnum
+    Friend Enum ValveLossEnum
+        VNCv = ValveLossTypeEnum.Cv
+        VNKv = ValveLossTypeEnum.Kv
     End Enum
 
     Friend Enum chemErrorEnum
@@ -2213,6 +2235,10 @@ Partial Module GlobalDeclarations
 
     ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
     Friend Enum JunctionTypeEnum
+        jctTypeValve = 8
+        jctTypeControlValve = 9
+        jctTypeCheckValve = 10
+        jctTypeReliefValve = 21
         AIR_VALVE = 25
         AREA_CHANGE = 5
         BRANCH = 1

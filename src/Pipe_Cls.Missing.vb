@@ -62,11 +62,6 @@ Partial Friend Class Pipe_Cls
         End Enum
     End Class
 
-    Friend Enum enumEndPts
-        EndPt1 = 1
-        EndPt2 = 2
-    End Enum
-
     ' Text blocks IsTextShownOnWksp takes.
     Friend Enum PipeTextBlock
         Number = 0

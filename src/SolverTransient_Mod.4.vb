@@ -12,7 +12,7 @@ Partial Module SolverTransient_Mod
     ''' Negative values are always rejected. The limits must stay in step with the fitted ranges
     ''' noted in GetCheckValveMaxClosingVelocity.
     ''' </summary>
-    Private Function DecelerationInValidRange( _
+    Friend Function DecelerationInValidRange( _
      ByRef LocalPerformanceDataType As checkvalvePerformanceDataType, _
      ByRef LocalValveType As checkvalvedynperfDataSource, _
      ByRef LocalDeceleration As Double, _
@@ -112,7 +112,7 @@ Partial Module SolverTransient_Mod
     ''' it is the user's polynomial or an interpolation of the raw data. Any type with no case here
     ''' leaves every coefficient at 0 and returns 0.
     ''' </summary>
-    Private Function GetCheckValveMaxClosingVelocity(ByRef PerformanceDataType As GlobalDeclarations.checkvalvePerformanceDataType, ByRef DynamicPerformanceType As GlobalDeclarations.checkvalvedynperfDataSource, ByRef Deceleration As Single, Optional ByVal JctIndex As Integer = -1) As Single
+    Friend Function GetCheckValveMaxClosingVelocity(ByRef PerformanceDataType As GlobalDeclarations.checkvalvePerformanceDataType, ByRef DynamicPerformanceType As GlobalDeclarations.checkvalvedynperfDataSource, ByRef Deceleration As Single, Optional ByVal JctIndex As Integer = -1) As Single
 
         ' ***************************************************************
         ' * Calculates the maximum closing velocity in fps as a function of the maximum 
