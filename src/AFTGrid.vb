@@ -57,6 +57,24 @@ Public Class AFTGrid
     Public Sub DrawBottomBorder(ByVal Row As Integer, ByVal Col As Integer, ByVal Width As Integer)
         DrawBottomBorder(Row, Col, Row, Col, Width)
     End Sub
+    ' The same above the cells Row1, Col1..Col2, and left of the cells Row1..Row2, Col1.
+    Public Sub DrawTopBorder(ByVal Row1 As Integer, ByVal Col1 As Integer, ByVal Row2 As Integer, ByVal Col2 As Integer, ByVal Width As Integer)
+        Borders.Add({Row1, Col1, Row2, Col2, Width, 1})
+        Invalidate()
+    End Sub
+    Public Sub DrawLeftBorder(ByVal Row1 As Integer, ByVal Col1 As Integer, ByVal Row2 As Integer, ByVal Col2 As Integer, ByVal Width As Integer)
+        Borders.Add({Row1, Col1, Row2, Col2, Width, 2})
+        Invalidate()
+    End Sub
+    ' True holds the grid's drawing while it is filled.
+    Public Property SupressDrawing As Boolean
+        Get
+            Return Redraw = RedrawSettings.flexRDNone
+        End Get
+        Set(ByVal Value As Boolean)
+            Redraw = If(Value, RedrawSettings.flexRDNone, RedrawSettings.flexRDDirect)
+        End Set
+    End Property
     Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
         Dim h As HitTestInfo = HitTest(e.Location)
         MouseDownRow = h.Row
@@ -69,7 +87,15 @@ Public Class AFTGrid
             If b(2) >= Rows OrElse b(3) >= Cols Then Continue For
             Dim r1 As Rectangle = GetCellRect(b(2), b(1)), r2 As Rectangle = GetCellRect(b(2), b(3))
             Using p As New Pen(Color.Black, b(4))
-                e.Graphics.DrawLine(p, r1.Left, r1.Bottom - 1, r2.Right, r2.Bottom - 1)
+                If b.Length = 5 Then
+                    e.Graphics.DrawLine(p, r1.Left, r1.Bottom - 1, r2.Right, r2.Bottom - 1)
+                ElseIf b(5) = 1 Then
+                    r1 = GetCellRect(b(0), b(1)) : r2 = GetCellRect(b(0), b(3))
+                    e.Graphics.DrawLine(p, r1.Left, r1.Top, r2.Right, r1.Top)
+                Else
+                    r1 = GetCellRect(b(0), b(1)) : r2 = GetCellRect(b(2), b(1))
+                    e.Graphics.DrawLine(p, r1.Left, r1.Top, r1.Left, r2.Bottom)
+                End If
             End Using
         Next
     End Sub

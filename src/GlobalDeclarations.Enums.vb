@@ -133,6 +133,9 @@ Partial Module GlobalDeclarations
         AnimationModePlay = 3
         AnimationModeStop = 4
         AnimationModeTerminate = 5
+        ' The solver's own animation while a transient runs (no code sets these yet).
+        modeANIMATION_TRANSIENT_RAPID = 6
+        modeANIMATION_TRANSIENT_ONEBYONE = 7
     End Enum
 
     Friend Enum APPID
@@ -2083,6 +2086,10 @@ Partial Module GlobalDeclarations
         tankjct = 2
         TankNormal = 2
         Turbine = 29
+        TCHECKVALVE = 10
+        TCONTROLVALVE = 9
+        TPUMP = 17
+        TRELIEFVALVE = 21
         TVALVE = 8
         TwoPipeCVs = 134
         Valve = 8
@@ -3296,6 +3303,7 @@ Partial Module GlobalDeclarations
         CompressorMap = 0
         PumpCategoryPD = 1
         pumpAsTurbine = 2
+        Turbine = 2
     End Enum
 
     Friend Enum PumpCateogryEnum
@@ -4206,6 +4214,8 @@ Partial Module GlobalDeclarations
 
     Friend Enum TankTypeEnum
         Elevation = 0
+        ' Type 0, the infinite reservoir, holds its liquid surface as a boundary condition.
+        boundarycondition = 0
         Lagoon = 1
         TANKTYPE_CYLINDER = 2
     End Enum

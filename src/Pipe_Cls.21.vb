@@ -30,7 +30,7 @@ Partial Friend Class Pipe_Cls
         Dim ShowArea As Boolean
         Dim LabelStr As String
         Dim SizeSchedInfoShown As Boolean
-        Dim DiagUnits As RENVEVIA.UnitsSet
+        Dim DiagUnits As Object
         Dim LabelLine As String
         Dim DisplayTexts As List(Of CodeBase.Workspace_Layers_Module.ParameterCombination)
         Dim AddCloseSymbol As Boolean

@@ -62,10 +62,37 @@ Partial Friend Class Pipe_Cls
         End Enum
     End Class
 
-    Friend Enum enumEndPts
-        EndPt1 = 1
-        EndPt2 = 2
+    ' Models of the pipe's viscosity data (StockModelType) its output text tells apart: the pulp
+    ' stock correlations (1 Duffy, 2 Brecht and Heller), the models whose constants are listed one
+    ' by one (3 power law, 4 Bingham plastic) and Herschel-Bulkley (8).
+    Friend Enum ViscModelEnum
+        Duffy = 1
+        BrownHerschel = 2
+        CrudeOil = 3
+        Miller = 4
+        Herschel = 8
     End Enum
+
+    ' The fittings of the equivalent length table (NumberID as Junction_Mod.EquivLengthLossTypeText_*
+    ' names them), as lengths in diameters (L/D): elbows 90 standard 30, 45 standard 16, 90 long
+    ' radius 20; tee through the run 20; gate, globe and ball valves fully open 8, 340 and 3.
+    ' EquivLength comes back in feet, KValue as L/D times the fully turbulent friction factor: eps
+    ' when the pipe gives a Darcy friction factor, else that of clean commercial steel
+    ' (0.0018 in roughness) of this inside diameter.
+    Private Sub EquivLengthLossTypeValues_Elbows(ByVal NumberID As Integer, ByVal IDInches As Single, ByRef KValue As Single, ByRef EquivLength As Single, ByVal eps As Single)
+        EquivLengthLD(Choose(NumberID + 1, 30, 16, 20), IDInches, KValue, EquivLength, eps)
+    End Sub
+    Private Sub EquivLengthLossTypeValues_Tees(ByVal NumberID As Integer, ByVal IDInches As Single, ByRef KValue As Single, ByRef EquivLength As Single, ByVal eps As Single)
+        EquivLengthLD(20, IDInches, KValue, EquivLength, eps)
+    End Sub
+    Private Sub EquivLengthLossTypeValues_Valves(ByVal NumberID As Integer, ByVal IDInches As Single, ByRef KValue As Single, ByRef EquivLength As Single, ByVal eps As Single)
+        EquivLengthLD(Choose(NumberID + 1, 8, 340, 3), IDInches, KValue, EquivLength, eps)
+    End Sub
+    Private Sub EquivLengthLD(ByVal LD As Single, ByVal IDInches As Single, ByRef KValue As Single, ByRef EquivLength As Single, ByVal eps As Single)
+        Dim fT As Double = If(eps <> 120, eps, If(IDInches > 0, 0.25 / Math.Log10(0.0018 / (3.7 * IDInches)) ^ 2, 0))
+        KValue = CSng(LD * fT)
+        EquivLength = LD * IDInches / 12
+    End Sub
 
     ' Text blocks IsTextShownOnWksp takes.
     Friend Enum PipeTextBlock

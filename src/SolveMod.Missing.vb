@@ -388,6 +388,9 @@ Partial Module SolveMod
         Friend Enum DirectionEnum
             flowForward = 0
             flowReverse = 1
+            ' The special condition (2, failed open) under which a valve passes the flow on
+            ' without acting as a boundary.
+            forward = 2
         End Enum
     End Class
     Friend Class FlowDivider
@@ -463,7 +466,7 @@ Partial Module SolveMod
     End Function
 
     ''' <summary>Seconds as text: hours, minutes and seconds when over a minute, else seconds with Decimals places.</summary>
-    Friend Function TimeDisplay(ByVal Seconds As Double, ByVal LongForm As Boolean, ByVal ShowUnits As Boolean, ByVal Decimals As Integer, ByVal Unused As Integer) As String
+    Friend Function TimeDisplay(ByVal Seconds As Double, Optional ByVal LongForm As Boolean = False, Optional ByVal ShowUnits As Boolean = False, Optional ByVal Decimals As Integer = 1, Optional ByVal Unused As Integer = -1) As String
         If Seconds >= 60 Then Return TimeSpanReadable(Seconds)
         Return Format(Seconds, "0." & New String("0"c, Math.Max(Decimals, 1))) & " sec"
     End Function
@@ -551,6 +554,135 @@ Partial Module SolveMod
 
     ' Fluids of the model the property library could not find (filled as the fluids are set up).
     Friend SystemFluidIRsNotFound As New List(Of Integer), MixtureFluidIRsNotFound As New List(Of Integer), ConvectionFluidsNotFound As New List(Of String)
+    ' A pipe's initial flow type (InitialFlowType): volumetric, mass or velocity.
+    Friend Const FlowTypeVol As Integer = 0, FlowTypeMass As Integer = 1, FlowTypeVelocity As Integer = 2
+
+    ' Ids of the force summary table's maximum forces that a time column follows (absolute,
+    ' positive, negative).
+    Friend Enum OutputDispParamEnum
+        outDispPressureHead = 2
+        outDispMaxPositivePressureHead = 4
+        outDispMaxNegativePressureHead = 6
+    End Enum
+
+    ' Elbow types (JElbow.ElbowType) the loss setup tells apart: a smooth bend of given R/D
+    ' (ELBOW_MULTIPLE), the sharp mitre (MITER_ELBOW) and the 45 degree elbow.
+    Friend Enum ElbowTypeEnum
+        ElbowTypeRefine = 1
+        ElbowType90Sharp = 2
+        ElbowType45 = 4
+    End Enum
+
+    ' The solver's special condition of a junction shut for the run (1, closed).
+    Friend Enum SpecialConditionSolverEnum
+        SCSolverIsComplete = 1
+    End Enum
+
+    ''' <summary>
+    ''' Miller's smooth bend of radius ratio 0.5 to 1: K at Re = 1e6 from the 90 degree curve (1.0
+    ''' at R/D 0.5, 0.42 at 0.75, 0.21 at 1), in proportion to the bend angle, and raised at lower
+    ''' Reynolds numbers by (1e6/Re)^0.2 (Re from 1e4).
+    ''' </summary>
+    Friend Function K_Bend_Miller_Smooth(ByVal JctIndex As Integer, ByVal PipeIndex As Integer, ByVal mdot As Double) As Double
+        Dim RD As Double = Math.Max(0.5, Math.Min(1.0, JctObj(JctIndex).JElbow.R_D))
+        Dim K As Double = If(RD <= 0.75, CommonNumbers.Interpolate_Y(RD, 0.5, 0.75, 1.0, 0.42), CommonNumbers.Interpolate_Y(RD, 0.75, 1.0, 0.42, 0.21))
+        K *= JctObj(JctIndex).JElbow.Angle / 90.0
+        mdot = Math.Abs(mdot)
+        Dim Re As Double = Re_Fathom(PipeIndex, mdot)
+        If Re > 0 And Re < 1000000.0 Then K *= (1000000.0 / Math.Max(Re, 10000.0)) ^ 0.2
+        Return K
+    End Function
+
+    ' Rounded tee losses on the combined-flow velocity head, from Idelchik's formulas for a run of
+    ' the common leg's area (TeeWye_Mod) with q = Qbranch/Qcommon, Fb = Abranch/Acommon and the
+    ' branch angle; rounding the branch corner takes the branch losses to 0.7 of the sharp tee's,
+    ' as in MillerTeeBranchFlow.
+    Private Function TeeDivergeRoundData(ByVal q As Single, ByVal Fb As Single, ByVal Angle As Single) As Single
+        Dim w As Double = q / Fb
+        Return CSng(0.7 * TeeWye_Mod.APrime(q, Fb, Angle) * (1 + w * w - 2 * w * Math.Cos(Angle * Math.PI / 180)))
+    End Function
+    Private Function TeeConvergeStraightRoundData(ByVal q As Single, ByVal Fb As Single, ByVal Angle As Single) As Single
+        Return CSng(1 - (1 - q) ^ 2 - 2 * q * q / Fb * Math.Cos(Angle * Math.PI / 180) + TeeWye_Mod.KsDPrime(Fb, Angle))
+    End Function
+    Private Function TeeConvergeBranchRoundData(ByVal q As Single, ByVal Fb As Single, ByVal Angle As Single) As Single
+        Return CSng(0.7 * TeeWye_Mod.A_Tee(q, Fb) * (1 + (q / Fb) ^ 2 - 2 * (1 - q) ^ 2 - 2 * q * q / Fb * Math.Cos(Angle * Math.PI / 180)))
+    End Function
+
+    ' As DispGenHexData and DispGenTankData, the balance detail adds no general output grid.
+    Private Sub DispGenMassEnergyBalance(Optional ByRef SetupOutput As Boolean = True, Optional ByRef TimeStep As Integer = -1)
+    End Sub
+
+    ' The model's simple events take their thresholds in solver units and their objects' indexes
+    ' before a run.
+    Friend Sub SetupMultiEventsForSolver()
+        For Each Simple As TransientEventSimple In TransientEventSimpleList.Values
+            Simple.Data.SetupSolverData()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Interstage bleed (takeoff) pumps come in pairs whose links name each other by number: a
+    ''' link must name a pump of the model whose opposite link names this pump back. Found and the
+    ''' message tell of the pumps that fail.
+    ''' </summary>
+    Friend Sub CheckInterstageBleedConfigurations(ByRef Found As Boolean, ByRef Message As String)
+        Dim List As String = ""
+        For i As Integer = 1 To MaxJctIndex
+            If JctObj(i) Is Nothing OrElse JctObj(i).JctType <> JT_Pump Then Continue For
+            With JctObj(i).JPump
+                If Not (LinkNamesBack(.DownstreamJctForTakeoffCalcs, JctObj(i).Number, True) And LinkNamesBack(.UpstreamJctForTakeoffCalcs, JctObj(i).Number, False)) Then
+                    List &= "    Pump " & JctObj(i).Number & vbCrLf
+                End If
+            End With
+        Next
+        If List = "" Then Exit Sub
+        Found = True
+        Message = "The interstage bleed links of these pumps do not pair with a linked pump:" & vbCrLf & List & vbCrLf & "Please make the necessary corrections."
+    End Sub
+    Private Function LinkNamesBack(ByVal LinkedNumber As Integer, ByVal ThisNumber As Integer, ByVal Downstream As Boolean) As Boolean
+        If LinkedNumber <= 0 Then Return True
+        Dim j As Integer = JctIndexFromTag(LinkedNumber)
+        If j <= 0 OrElse JctObj(j).JctType <> JT_Pump Then Return False
+        Return If(Downstream, JctObj(j).JPump.UpstreamJctForTakeoffCalcs, JctObj(j).JPump.DownstreamJctForTakeoffCalcs) = ThisNumber
+    End Function
+
+    ' The Workspace selection takes the pipes and junctions whose Selected flag is set.
+    Friend Sub SetSelectedArraysForDiagram()
+        With FORMWorkspace.DiagramWS.Selection
+            For i As Integer = 1 To MaxPipeIndex
+                If PipeObj(i) IsNot Nothing AndAlso PipeObj(i).Selected Then .Add(PipeObj(i).GoPipe)
+            Next
+            For i As Integer = 1 To MaxJctIndex
+                If JctObj(i) IsNot Nothing AndAlso JctObj(i).Selected Then .Add(JctObj(i).GoJunction)
+            Next
+        End With
+    End Sub
+
+    ' The batch run window's choices RunBatch reads: save each model's output file, save a PDF.
+    Friend FormBatchManager As New BatchManagerChoices
+    Friend Class BatchManagerChoices
+        Friend CHK_File As New CheckBox, CHK_PDFFile As New CheckBox
+    End Class
+
+    ' A batch run opens the model its list names (ProjectName, a full path) as the Open dialog
+    ' opens a chosen one.
+    Friend Sub OldProject()
+        ProjectPathName = ProjectName
+        ProjectName = IO.Path.GetFileName(ProjectName)
+        ClearModelObjects()
+        ClearOutputWindows(False, False, False, False, False)
+        InitializeProjectObjects()
+        OpenNamedBuildFile()
+    End Sub
+
+    ' After a batch run of model files the program holds a new, unnamed model.
+    Friend Sub SetupNewProject()
+        ProjectPathName = ""
+        ProjectName = "Untitled"
+        SetWindowCaptions()
+        ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+    End Sub
+
     ' Pump category of a pump run as a turbine.
     Friend Class SolverMathLib
         Friend Enum IdealPumpModels

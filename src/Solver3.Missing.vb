@@ -9,4 +9,18 @@ Partial Module Solver3
         Lowest = 6
     End Enum
 
+    ' The viscosity equation of a pipe's varying properties (ViscosityData.Equation_Selection).
+    Friend Class Pipe
+        Friend Enum equationSelectionEnum
+            aCoefficient = 0
+            bCoefficient = 1
+            constantGP = 2
+            billingtonEquations = 3
+            powerLaw = 4
+            saskatchewanBinghamPlastic = 5
+            expTabForm = 6
+            PolynominalCoefficients = 7
+        End Enum
+    End Class
+
 End Module

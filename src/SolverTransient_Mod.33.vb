@@ -28,7 +28,7 @@ Partial Module SolverTransient_Mod
         Dim PipePres1 As Double
         Dim PipePres2 As Double
         Dim constant As Double
-        Dim CDFunctionsKnown, CDFunctionsUnknown As UnknownRV_DischaargeCoefficientFunctions
+        Dim CDFunctionsKnown, CDFunctionsUnknown As Object
         Dim maxIterationsPressure As Long
         Dim maxIterationsCdFunctionError As Double
         Dim PressureProfile0, PressureProfile1, PressureProfile2, pressureProfile3 As Double

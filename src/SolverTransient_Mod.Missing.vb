@@ -140,6 +140,8 @@ Partial Module SolverTransient_Mod
         Friend Enum PumpControlTypes
             SteadyState = 0
             Transient = 1
+            ParameterOnly = 2
+            AngRate = 3
         End Enum
     End Class
     Friend Class JctValveReliefCommon
@@ -157,4 +159,10 @@ Partial Module SolverTransient_Mod
     Friend Enum PumpModel
         ReverseMaximumHeadCapacity = 2
     End Enum
+    ' How a flow or pressure junction held as an infinite pipe is solved (IniOptions.InfinitePipeMethod).
+    Friend Enum E_InfinitePipeMethod
+        InfinitePipeImplicit = 0
+        InfinitePipeVariable = 1
+    End Enum
+
 End Module

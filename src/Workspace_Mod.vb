@@ -64,6 +64,20 @@ Friend Module Workspace_Mod
         Next
     End Sub
 
+    ' The same for the pipes.
+    Friend Sub FillPipeArray(ByVal SelectMode As ObjSelectEnum, ByRef IDs() As Integer, ByRef NumPipes As Integer, Optional ByVal SortByNumber As Boolean = True, Optional ByVal Skip As Integer = -1)
+        Dim l As New List(Of Integer)
+        For i As Integer = 1 To MaxPipeIndex
+            If i <> Skip AndAlso PipeObj(i) IsNot Nothing Then l.Add(i)
+        Next
+        If SortByNumber Then l = l.OrderBy(Function(i) CInt(PipeObj(i).Number)).ToList()
+        NumPipes = l.Count
+        If IDs Is Nothing OrElse IDs.Length <= NumPipes Then ReDim Preserve IDs(NumPipes)
+        For k As Integer = 1 To NumPipes
+            IDs(k) = l(k - 1)
+        Next
+    End Sub
+
 #End Region
 
 #Region "Slurry mode"

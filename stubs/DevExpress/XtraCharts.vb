@@ -399,6 +399,10 @@ Namespace DevExpress.XtraCharts
         Public ReadOnly Property AnnotationRepository As New List(Of Annotation)
         Public Property AutoLayout As Boolean = True
         Public Property CrosshairEnabled As DefaultBoolean = DefaultBoolean.Default
+        ' Drawing cache and hit-test switches; they change nothing here.
+        Public Property RefreshDataOnRepaint As Boolean = True
+        Public Property CacheToMemory As Boolean
+        Public Property RuntimeHitTesting As Boolean = True
         ' Writes the chart as drawn on screen to the stream in the given format.
         Public Sub ExportToImage(stream As IO.Stream, format As Imaging.ImageFormat)
             Using bmp As New Bitmap(Math.Max(1, Width), Math.Max(1, Height))
