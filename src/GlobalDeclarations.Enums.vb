@@ -136,6 +136,9 @@ Partial Module GlobalDeclarations
         'the graph animates the transient while the solver runs, or replays it paused step by step
         enumLive = AnimationModePlay
         enumReplay = AnimationModePause
+        ' The solver's own animation while a transient runs (no code sets these yet).
+        modeANIMATION_TRANSIENT_RAPID = 6
+        modeANIMATION_TRANSIENT_ONEBYONE = 7
     End Enum
 
     Friend Enum APPID
@@ -2105,6 +2108,10 @@ Partial Module GlobalDeclarations
         tankjct = 2
         TankNormal = 2
         Turbine = 29
+        TCHECKVALVE = 10
+        TCONTROLVALVE = 9
+        TPUMP = 17
+        TRELIEFVALVE = 21
         TVALVE = 8
         TwoPipeCVs = 134
         Valve = 8
@@ -3322,6 +3329,7 @@ Partial Module GlobalDeclarations
         CompressorMap = 0
         PumpCategoryPD = 1
         pumpAsTurbine = 2
+        Turbine = 2
     End Enum
 
     Friend Enum PumpCateogryEnum
@@ -4232,6 +4240,8 @@ Partial Module GlobalDeclarations
 
     Friend Enum TankTypeEnum
         Elevation = 0
+        ' Type 0, the infinite reservoir, holds its liquid surface as a boundary condition.
+        boundarycondition = 0
         Lagoon = 1
         TANKTYPE_CYLINDER = 2
     End Enum
