@@ -43,7 +43,7 @@ Friend Module DesignerLayout
     ' A plain panel holding the controls given: option buttons of one choice that share their
     ' container with other controls go in one, so that checking one clears only the others of its
     ' choice.
-    Friend Function Group(ByVal ParamArray Controls() As Control) As Panel
+    Friend Function OptionGroup(ByVal ParamArray Controls() As Control) As Panel
         Dim p As New Panel
         Place(p, Controls)
         Return p

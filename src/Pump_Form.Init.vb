@@ -603,7 +603,7 @@ Partial Friend Class Pump_Form
             Me.TXT_DerateImpellerSize, Me.TXT_DeratePercentFines, Me.LBL_DerateImpellerSize, Me.LBL_DeratePercentFinesUnits, Me.LBL_DeratePercentFines)
         Place(Me.FRM_NumParallelPumps, Me.OPT_MultiplePumps_OnePump, Me.OPT_MultiplePumps_Parallel, Me.OPT_MultiplePumps_Series, Me.CMB_NumPumps,
             Me.LBL_NumPumps)
-        Place(Me.FRM_Speed, Me.OPT_Speed_Fixed, Me.OPT_Speed_Variable, Me.LBL_Speed, Me.LBL_FixedSpeedDisableInfo, Group(Me.TXT_Speed))
+        Place(Me.FRM_Speed, Me.OPT_Speed_Fixed, Me.OPT_Speed_Variable, Me.LBL_Speed, Me.LBL_FixedSpeedDisableInfo, OptionGroup(Me.TXT_Speed))
         Place(Me.FRM_Design, Me.TXT_DesignFactorJct, Me.LBL_DesignFactor)
         Place(Me.FRM_FixedCondition, Me.OPT_FixedCond_Fixed, Me.OPT_FixedCond_Periodic_Simple, Me.OPT_FixedCond_Periodic_Detailed,
             Me.LBL_FixedCond_NomFlow, Me.LBL_FixedCond_NumHeads, Me.LBL_FixedCond_PeriodicRPM, Me.TXT_FixedCond_NomFlow, Me.TXT_FixedCond_NumHeads,
@@ -663,7 +663,7 @@ Partial Friend Class Pump_Form
         Place(Me.FRM_DeratingMethod, Me.CMB_DeratingMethod)
         Place(Me._FRM_TabFolder_0, Me.FRM_Type, Me.GRD_Constants, Me.GRD_EfficiencyData, Me.TAB_Curve, Me.LBL_ImpellerTrimUnits, Me.CMB_TorqueUnits,
             Me.CMB_InertiaUnits, Me.CMB_FourQuadDataSource, Me.LST_Constraints, Me.FRM_Speed,
-            Group(Me.OPT_Category_PD, Me.OPT_Category_PAT, Me.OPT_Category_Centrifugal, Me.OPT_Category_Fan), Me.CMB_SelectUpstreamJct, Me.LBL_PAT,
+            OptionGroup(Me.OPT_Category_PD, Me.OPT_Category_PAT, Me.OPT_Category_Centrifugal, Me.OPT_Category_Fan), Me.CMB_SelectUpstreamJct, Me.LBL_PAT,
             Me.CMB_InertRotUnits, Me.BTN_Help_PumpBehavior, Me.TRK_4QOP, Me.BTN_Help_TransData, Me.LBL_Status_ConsolData, Me.PNL_PumpDataSpace,
             Me.TXT_PumpData, Me.CMB_NumHeads, Me.LBL_MCDisableInfo, Me.BTN_CopySet, Me.BTN_CopyImage, Me.LBL_EstDisableInfo, Me.LBL_4QDataSet,
             Me.LBL_4QDisableInfo, Me.IMG_DiagramReference, Me.LBL_wInertDisableInfo, Me.LBL_Visc_RatedRPM, Me.CMB_RodLengthUnits, Me.TXT_RodLength,
@@ -673,7 +673,7 @@ Partial Friend Class Pump_Form
             Me.BTN_UpdateGraph_Pump, Me.CMB_BoreUnits, Me.TXT_Bore, Me.LBL_Bore, Me.BTN_Category_PAT_Temp, Me.LBL_MaxAxis_Pump, Me.LBL_MaxAxis_NPSHR,
             Me.LBL_MaxAxis_Efficiency, Me.BTN_EditLossGrid, Me.GroupBox1, Me.LBL_InfoPopup, Me.PNL_4QOP, Me.LBL_PAT_TurbineSpeedRPM,
             Me.LBL_PAT_TurbineSpeed, Me.TXT_PAT_RatedTurbineSpeed, Me.RenveviaPanel1,
-            Group(Me.OPT_FixedFlowRate, Me.OPT_ReciprocatingCompressor, Me.OPT_RecipSingleActing, Me.OPT_RecipDoubleActing, Me.OPT_UpstreamJct, Me.OPT_DownstreamJct),
+            OptionGroup(Me.OPT_FixedFlowRate, Me.OPT_ReciprocatingCompressor, Me.OPT_RecipSingleActing, Me.OPT_RecipDoubleActing, Me.OPT_UpstreamJct, Me.OPT_DownstreamJct),
             Me.CMB_CylinderClearanceUnits, Me.LBL_CylinderClearance, Me.TXT_CylinderClearance, Me.FRM_SuctionValveTiming, Me.FRM_DischargeValveTiming,
             Me.CMB_CrankEndClearanceUnits, Me.LBL_CrankEndClearance, Me.TXT_CrankEndClearance, Me.CMB_RecipRodDiameterUnits, Me.TXT_RecipRodDiameter,
             Me.LBL_RecipRodDiameter, Me.LBL_RecipCylinderArrangement, Me.FRM_RecipInitialConditions, Me.LBL_RecipPressureCrankAngleOffset,
@@ -683,7 +683,7 @@ Partial Friend Class Pump_Form
             Me.LBL_RatedPumpSpeedRPM, Me.CMB_SelectDownstreamJct, Me.BTN_JumpToDischarge, Me.BTN_Help_TakeoffFlow, Me.PIC_MultiStagePump, Me.Label4,
             Me.Label2, Me.Label1, Me.LBL_InterstagePumpCurve, Me.LBL_ImpellerNotAvailable, Me.LBL_CheckValveNotAvaiable, Me.CMB_AccHead_FluidType,
             Me.TXT_AccHead_SpeedRPM, Me.LBL_AccHead_PDSpeed, Me.LBL_AccHead_K, Me.TXT_AccHead_K, Me.LBL_PDSpeedUnits, Me.TXT_AccHead_C, Me.LBL_Fan,
-            Me.BTN_Help_Inertia, Group(Me.OPT_InertRot_Custom, Me.OPT_InertRot_Estimated), Me.TXT_InertRot, Me.PNL_PumpDiagram, Me.FRM_PumpDiagram,
+            Me.BTN_Help_Inertia, OptionGroup(Me.OPT_InertRot_Custom, Me.OPT_InertRot_Estimated), Me.TXT_InertRot, Me.PNL_PumpDiagram, Me.FRM_PumpDiagram,
             Me.BTN_StartStopAnim, Me.FRM_DiagGraph, Me.IMG_4Q, Me.IMG_Diagram, Me.FRM_TurbineCurve, Me.FRM_HydroModel, Me.BTN_Help_4Q, Me.windowSize,
             Me.LBL_trans_WithoutInert, Me.LBL_trans_WithInert, Me.LBL_trans_wInertSep, Me.LBL_trans_woutInertSep, Me.LBL_trans_vTime,
             Me.LBL_trans_Startup, Me.LBL_trans_Trip, Me.LBL_trans_None, Me.CMB_PumpConfig_RPM, Me.CMB_PumpConfig_Impeller, Me.LBL_ConfigName,
@@ -693,11 +693,11 @@ Partial Friend Class Pump_Form
             Me.CMB_DeltaPressureUnits, Me.LBL_CloseVelocity, Me.LBL_DeltaPressure, Me.CMB_FlowTypeSlurry, Me.TXT_NominalNPSH, Me.CMB_NominalNPSHUnits,
             Me.TXT_NominalEfficiency, Me.CMB_NominalEfficiencyUnits, Me.CMB_FlowPressureUnits, Me.LBL_NominalNPSHOption, Me.LBL_NominalEfficiencyOption,
             Me.LBL_NominalNPSH, Me.LBL_NominalEfficiency,
-            Group(Me.OPT_HeatAddedType_PercentOfInefficiency, Me.OPT_HeatAddedType_PercentOfIdeal, Me.OPT_HeatAddedType_UserSpecified),
-            Me.TXT_RatedSpeed, Me.TXT_Inertia, Me.TXT_NumAngleIncr, Group(Me.OPT_AngleType_A, Me.OPT_AngleType_B), Me.IMG_AngleTypeDisabled_TypeB,
+            OptionGroup(Me.OPT_HeatAddedType_PercentOfInefficiency, Me.OPT_HeatAddedType_PercentOfIdeal, Me.OPT_HeatAddedType_UserSpecified),
+            Me.TXT_RatedSpeed, Me.TXT_Inertia, Me.TXT_NumAngleIncr, OptionGroup(Me.OPT_AngleType_A, Me.OPT_AngleType_B), Me.IMG_AngleTypeDisabled_TypeB,
             Me.IMG_AngleTypeDisabled_TypeA, Me.LBL_RatedSpeed, Me.LBL_RatedSpeedUnits, Me.LBL_Inertia, Me.LBL_NumAngleIncr, Me.LBL_FourQuadDataSource,
             Me.IMG_AngleTypeEnabled_TypeA, Me.IMG_AngleTypeEnabled_TypeB, Me.TXT_MaxEffFlowRate, Me.CMB_EffPowerUnits, Me.LBL_EffPowerUnits,
-            Me.LBL_OptionalColor, Me.CMB_LinkToPump, Group(Me.OPT_Optimize_Optimize, Me.OPT_Optimize_DoNotOptimize), Me.LST_PumpList,
+            Me.LBL_OptionalColor, Me.CMB_LinkToPump, OptionGroup(Me.OPT_Optimize_Optimize, Me.OPT_Optimize_DoNotOptimize), Me.LST_PumpList,
             Me.BTN_SelectConstraint_Invert, Me.BTN_SelectConstraint_All, Me.BTN_SelectConstraint_None, Me.BTN_Constraints, Me.LBL_Constraints,
             Me.LBL_PumpList, Me.GRA_Curve, Me.BTN_EstimateInertia, Me.FRM_RatedConditions, Me.Label3, Me.FRM_PipingGroup, Me.CMB_PipingGroup,
             Me.FRM_PumpCurve, Me.LBL_Centrifugal, Me.LBL_PD, Me.FRM_FixedCondition, Me.FRM_PDAccHead, Me.CMB_AccHead_PumpType, Me.LBL_AccHead_C,

@@ -294,16 +294,16 @@ Partial Friend Class Tank_Form
             Me.CHK_BalanceTankConcentration, Me.FRM_TankConditions, Me.CMB_TankPressureUnits, Me.TXT_TankPressure, Me.TXT_TankTemperature,
             Me.CMB_TankTemperatureUnits, Me.CMB_TankFluid, Me.LBL_TankPressure, Me.LBL_TankTemperature, Me.LBL_TankFluid, Me.CHK_BalanceTankEnergy,
             Me.LBL_VariableTankArea_Units_Caption, Me.FRM_ThermodynamicProcess,
-            Group(Me.OPT_ThermoHeatVol, Me.OPT_ThermoIsothermal, Me.OPT_ThermoAdiabatic), Me.FRM_Elevation, Me.LBL_ZeroDepthMessage, Me.LBL_NeededPipes,
+            OptionGroup(Me.OPT_ThermoHeatVol, Me.OPT_ThermoIsothermal, Me.OPT_ThermoAdiabatic), Me.FRM_Elevation, Me.LBL_ZeroDepthMessage, Me.LBL_NeededPipes,
             Me.CMB_InitialVolumeUnits, Me.CMB_HeatUnits, Me.BTN_TransAccInfo, Me.CMB_Known_Initially, Me.FRM_DepthType,
-            Group(Me.OPT_TableTab_DepthType_Depth, Me.OPT_TableTab_DepthType_Elevation), Me.BTN_DepthDefault, Me.FRM_VariableTankDiagram,
+            OptionGroup(Me.OPT_TableTab_DepthType_Depth, Me.OPT_TableTab_DepthType_Elevation), Me.BTN_DepthDefault, Me.FRM_VariableTankDiagram,
             Me.LBL_TankDiagramBottom, Me.LBL_TankVolume, Me.LBL_TankLevel, Me.IMG_VariableTankAreaDiagram, Me.FRM_TankGeometry, Me.BTN_EditAreaGrid,
             Me.LBL_TankVolumeUnits, Me.CMB_TankVolumeUnits, Me.GRD_TankVolume, Me.BTN_MakePipesSame, Me.GRD_PipeData, Me.CHK_SamePipeElev,
             Me.LBL_ReferenceElev, Me.FRM_ReservoirData, Me.TXT_LiquidTemperature, Me.CMB_LiquidTemperatureUnits, Me.TXT_LiquidDensity,
             Me.CMB_LiquidDensityUnits, Me.LBL_LiquidTemperature, Me.LBL_LiquidDensity, Me.FRM_LiquidSurfaceBasis, Me.FRM_TankArea,
             Me.BTN_VariableTankArea, Me.LBL_CrossSection, Me.TXT_TankArea, Me.CHK_UpdateDensity, Me.FRM_PipeLocationBasis, Me.SSTab, Me.Label3,
             Me.Label12, Me.LBL_InitialVolume, Me.TXT_InitialVolume, Me.FRM_TankModel, Me.FRM_FiniteTankParameters, Me.FRM_InitialConditions,
-            Group(Me.OPT_InitialCondition_Known, Me.OPT_InitialCondition_SS), Me.LBL_HeatUnits, Group(Me.OPT_TransAcc_High, Me.OPT_TransAcc_Standard))
+            OptionGroup(Me.OPT_InitialCondition_Known, Me.OPT_InitialCondition_SS), Me.LBL_HeatUnits, OptionGroup(Me.OPT_TransAcc_High, Me.OPT_TransAcc_Standard))
         Place(Me._FRM_TabFolder_4, Me.OPT_HeatType_Enthalpy, Me.OPT_HeatType_Temperature, Me.FRM_Display, Me.FRM_Design, Me.FRM_Icon)
         Place(Me._FRM_TabFolder_7, Me.LST_Undefined, Me.LBL_Undefined)
         Place(Me._FRM_DesignAlerts, Me.LST_DesignAlerts, Me.BTN_DAInvert, Me.BTN_DAAll, Me.BTN_DANone, Me.BTN_DAManager)
