@@ -51,11 +51,15 @@ Namespace DevExpress.XtraCharts
             Return MemberwiseClone()
         End Function
     End Class
-    Public Class LineSeriesView
+    ' The views drawn on an XY diagram.
+    Public Class XYDiagramSeriesViewBase
         Inherits SeriesViewBase
     End Class
+    Public Class LineSeriesView
+        Inherits XYDiagramSeriesViewBase
+    End Class
     Public Class PointSeriesView
-        Inherits SeriesViewBase
+        Inherits XYDiagramSeriesViewBase
         Public ReadOnly Property PointMarkerOptions As MarkerOptions
             Get
                 Return LineMarkerOptions
@@ -245,6 +249,35 @@ Namespace DevExpress.XtraCharts
             Me.Name = name
         End Sub
     End Class
+    ' The axes of an XY diagram: the primary X and Y axes and the secondary Y axes.
+    Public Class Axis
+        Inherits Axis2D
+        Public Sub New()
+        End Sub
+        Public Sub New(name As String)
+            MyBase.New(name)
+        End Sub
+    End Class
+    Public Class AxisX
+        Inherits Axis
+        Public Sub New()
+            MyBase.New("Primary AxisX")
+        End Sub
+    End Class
+    Public Class AxisY
+        Inherits Axis
+        Public Sub New()
+            MyBase.New("Primary AxisY")
+        End Sub
+    End Class
+    Public Class SecondaryAxisY
+        Inherits Axis
+        Public Sub New()
+        End Sub
+        Public Sub New(name As String)
+            MyBase.New(name)
+        End Sub
+    End Class
     Public Class GridLines
         Public Property Visible As Boolean = True
         Public Property Color As Color = Color.Gainsboro
@@ -269,9 +302,15 @@ Namespace DevExpress.XtraCharts
     End Class
     ' The pixel rectangle the series are drawn in and the axes' scales over it.
     Public Class XYDiagram2D
-        Public ReadOnly Property AxisX As New Axis2D("Primary AxisX")
-        Public ReadOnly Property AxisY As New Axis2D("Primary AxisY")
+        Public ReadOnly Property AxisX As Axis2D
+        Public ReadOnly Property AxisY As Axis2D
         Public ReadOnly Property SecondaryAxesY As New SecondaryAxesYCollection
+        Public Sub New()
+            Me.New(New Axis2D("Primary AxisX"), New Axis2D("Primary AxisY"))
+        End Sub
+        Protected Sub New(x As Axis2D, y As Axis2D)
+            AxisX = x : AxisY = y
+        End Sub
         Public Property Rotated As Boolean
         Friend Plot As Rectangle
         Friend Function ToPixel(x As Double, y As Double, ay As Axis2D) As PointF
@@ -291,6 +330,19 @@ Namespace DevExpress.XtraCharts
     End Class
     Public Class XYDiagram
         Inherits XYDiagram2D
+        Public Sub New()
+            MyBase.New(New AxisX, New AxisY)
+        End Sub
+        Public Shadows ReadOnly Property AxisX As AxisX
+            Get
+                Return CType(MyBase.AxisX, AxisX)
+            End Get
+        End Property
+        Public Shadows ReadOnly Property AxisY As AxisY
+            Get
+                Return CType(MyBase.AxisY, AxisY)
+            End Get
+        End Property
     End Class
     Public Class SwiftPlotDiagram
         Inherits XYDiagram
