@@ -3,6 +3,9 @@ Partial Module AFTGraphFunctions
     Partial Friend Class AFTGraphInstruction_Standard
         Inherits AFTGraphFunctions.AFTGraphInstruction
 
+        ' The X axis units the graph is drawn in.
+        Friend XUnits As String
+
         Friend Function ProfilePipeString() As String
 
             ' In this branch the result always starts with ", ", even when there are no groups;

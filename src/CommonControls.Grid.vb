@@ -38,6 +38,19 @@ Partial Friend Module CommonControls
         If Col2 < 0 Then Col2 = Col1
         Grid.Cell(CellPropertySettings.flexcpBackColor, Row1, Col1, Row2, Col2) = BackColor
     End Sub
+    ' The text of one cell: its colour (back to the grid's with ClearGridTextColor), italic or bold.
+    Friend Sub SetGridTextColor(ByVal Grid As C1FlexGridClassic, ByVal ForeColor As Color, ByVal Row As Integer, ByVal Col As Integer)
+        Grid.Cell(CellPropertySettings.flexcpForeColor, Row, Col) = ForeColor
+    End Sub
+    Friend Sub ClearGridTextColor(ByVal Grid As C1FlexGridClassic, ByVal Row As Integer, ByVal Col As Integer)
+        Grid.Cell(CellPropertySettings.flexcpForeColor, Row, Col) = Color.Empty
+    End Sub
+    Friend Sub SetGridCellItalic(ByVal Grid As C1FlexGridClassic, ByVal Italic As Boolean, ByVal Row As Integer, ByVal Col As Integer)
+        Grid.Cell(CellPropertySettings.flexcpFontItalic, Row, Col) = Italic
+    End Sub
+    Friend Sub SetGridCellBold(ByVal Grid As C1FlexGridClassic, ByVal Bold As Boolean, ByVal Row As Integer, ByVal Col As Integer)
+        Grid.Cell(CellPropertySettings.flexcpFontBold, Row, Col) = Bold
+    End Sub
     ' Writes the cell's text in the colour that stands out on its background (reversed design alert
     ' colours); Invert False gives it back the normal text colour.
     Friend Sub SetGridCellColorInvert(ByVal Grid As C1FlexGridClassic, Optional ByVal Invert As Boolean = True, Optional ByVal Row As Integer = -1, Optional ByVal Col As Integer = -1)

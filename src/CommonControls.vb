@@ -330,6 +330,15 @@ Friend Module CommonControls
     Friend Function FindTreeNodeByNameKey(ByVal Tree As TreeView, ByVal Key As String) As TreeNode
         Return AllNodes(Tree.Nodes).FirstOrDefault(Function(n) n.Name = Key)
     End Function
+    ' The node whose Tag reads Tag, selected and brought into view when SelectNode.
+    Friend Function FindTreeNodebyTag(ByVal Tree As TreeView, ByVal Tag As String, ByVal SelectNode As Boolean) As TreeNode
+        Dim n As TreeNode = AllNodes(Tree.Nodes).FirstOrDefault(Function(x) x.Tag IsNot Nothing AndAlso x.Tag.ToString = Tag)
+        If n IsNot Nothing AndAlso SelectNode Then
+            Tree.SelectedNode = n
+            n.EnsureVisible()
+        End If
+        Return n
+    End Function
     ' Selects the node keyed Key and brings it into view.
     Friend Sub HighlightCurrentNode(ByVal Tree As TreeView, ByVal Key As String)
         Dim n As TreeNode = FindTreeNodeByNameKey(Tree, Key)

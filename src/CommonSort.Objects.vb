@@ -34,4 +34,21 @@ Partial Friend Module CommonSort
         Order = Sorted
     End Sub
 
+    ' The number and name of the pipe or junction (ObjType) at index Index of a sorted order.
+    Friend Function GetObjNameAndNumber(ByVal ObjType As Integer, ByVal Index As Integer, ByVal Count As Integer, ByVal Order() As Integer) As String
+        If ObjType = ComponentData.objtypesEnum.objtypePipe Then Return PipeObj(Index).NumberAndName()
+        Return JctObj(Index).NumberAndName()
+    End Function
+
+    ' The number (tag) of the pipe or junction at index Index.
+    Friend Function GetSortedObjTag(ByVal ObjType As Integer, ByVal Index As Integer) As Integer
+        If ObjType = ComponentData.objtypesEnum.objtypePipe Then Return PipeObj(Index).Number
+        Return JctObj(Index).Number
+    End Function
+
+    ' The junction type of the junction at index Index.
+    Friend Function GetSortedJctType(ByVal Index As Integer) As Integer
+        Return JctObj(Index).JctType
+    End Function
+
 End Module

@@ -304,6 +304,9 @@ Partial Module ComponentData
         objtypeJctGE = 79
         objtypeJctWQ = 80
         objtypeJctControlValve = 81
+        objtypeSizingBranch = 82
+        objtypeBranchParams = 83
+        objtypeSlurryTransientOut = objtypeSlurryTransient
 
 
     End Enum

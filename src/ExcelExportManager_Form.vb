@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 ''' The Excel Export Manager window as the output tables open it: it shows the table being added
 ''' (SetInitialInfo with the grid) or the export items it already holds (with their IDs).
 ''' </summary>
-Friend Class ExcelExportManager_Form
+Partial Friend Class ExcelExportManager_Form
     Inherits Form
 
     Friend WithEvents LST_Items As New ListBox With {.Dock = DockStyle.Fill, .IntegralHeight = False}
@@ -21,7 +21,11 @@ Friend Class ExcelExportManager_Form
         CancelButton = BTN_Close
     End Sub
 
+    ' The table being added (SetInitialInfo with the grid), for SaveExportItems.
+    Private NewItemGrid As AFTGrid
+
     Friend Sub SetInitialInfo(ByVal QuickGrid As AFTGrid)
+        NewItemGrid = QuickGrid
         LST_Items.Items.Clear()
         LST_Items.Items.Add("New item: " & If(QuickGrid.Tag, QuickGrid.Name).ToString)
     End Sub

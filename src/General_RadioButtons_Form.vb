@@ -25,6 +25,8 @@ Friend Class General_RadioButtons_Form
     Friend NumOptions As Integer = 2
     Friend ShowCancel As Boolean = True
     Friend ShowRemember As Boolean
+    ' The remember box shown as a plain "do not show again" box.
+    Friend ShowOnlyDontShowAgain As Boolean
     Friend ShowHelp As Boolean = True
     Friend ShowExplanationLabel As Boolean = True
     Friend HelpID As Integer = -1
@@ -64,7 +66,8 @@ Friend Class General_RadioButtons_Form
         Next
         If CheckFirstIfNone And NumOptions > 0 And OptChosen < 0 Then Opts(0).Checked = True
         LBL_GeneralOptions.Visible = ShowExplanationLabel
-        CHK_RememberSelection.Visible = ShowRemember
+        CHK_RememberSelection.Visible = ShowRemember Or ShowOnlyDontShowAgain
+        If ShowOnlyDontShowAgain Then CHK_RememberSelection.Text = "Do not show this again"
         BTN_Cancel.Visible = ShowCancel
         BTN_Help.Visible = ShowHelp And HelpID >= 0
     End Sub

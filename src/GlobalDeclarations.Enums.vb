@@ -133,6 +133,7 @@ Partial Module GlobalDeclarations
         AnimationModePlay = 3
         AnimationModeStop = 4
         AnimationModeTerminate = 5
+        AnimationModeStep = 6
     End Enum
 
     Friend Enum APPID
@@ -2929,6 +2930,11 @@ Partial Module GlobalDeclarations
         HGLMax = 9
         HGLMin = 10
         HGLSteadyState = 11
+        ' the design alert's allowed maximum and minimum gradelines
+        EGLDesignAlertMax = 12
+        EGLDesignAlertMin = 13
+        HGLDesignAlertMax = 14
+        HGLDesignAlertMin = 15
     End Enum
 
     Friend Enum PartialPipeStatusEnum

@@ -62,7 +62,7 @@ Partial Friend Class GraphData_Form
             End With
 
             ' The flow path is taken from the grid row being edited.
-            With FORMGraph.GraphGrTransObj.get_GradelineFlowPaths(eventArgs.Row)
+            With FORMGraph.GraphGrTransObj.GradelineFlowPaths(eventArgs.Row)
                 If .NumPipes > 1 Then
                     ' A list is built only when both end pipe indices are set. Otherwise ComboList
                     ' stays empty.
@@ -79,9 +79,9 @@ Partial Friend Class GraphData_Form
                     ' number and name.
                     If .PipeTagFirst < .PipeTagLast Then
                         GRD_GradelinePipes.ComboList = _
-                            ToSTR(FORMGraph.GraphGrTransObj.get_GradelineFlowPaths(eventArgs.Row).PipeTagFirst) & ComboDelim & ToSTR(FORMGraph.GraphGrTransObj.get_GradelineFlowPaths(eventArgs.Row).PipeTagLast)
+                            ToSTR(FORMGraph.GraphGrTransObj.GradelineFlowPaths(eventArgs.Row).PipeTagFirst) & ComboDelim & ToSTR(FORMGraph.GraphGrTransObj.GradelineFlowPaths(eventArgs.Row).PipeTagLast)
                     Else
-                        GRD_GradelinePipes.ComboList = ToSTR(FORMGraph.GraphGrTransObj.get_GradelineFlowPaths(eventArgs.Row).PipeTagLast) & ComboDelim & ToSTR(FORMGraph.GraphGrTransObj.get_GradelineFlowPaths(eventArgs.Row).PipeTagFirst)
+                        GRD_GradelinePipes.ComboList = ToSTR(FORMGraph.GraphGrTransObj.GradelineFlowPaths(eventArgs.Row).PipeTagLast) & ComboDelim & ToSTR(FORMGraph.GraphGrTransObj.GradelineFlowPaths(eventArgs.Row).PipeTagFirst)
                     End If
                 End If
             End With

@@ -361,10 +361,10 @@ Partial Class GraphData_Form
                                         ' The group name goes in front of the tab, so the tab
                                         ' stays last. Example: "Pressure" + tab with group "A"
                                         ' becomes "Pressure - A" + tab.
-                                        Graphics.NumSetTitles(PlotsPerGroup) = Graphics.NumSetTitles(PlotsPerGroup).Replace(Strings.ChrW(9), " - " & FORMGraph.GraphGrTransObj.Item(FORMGraph.GraphGrTransObj.ProfileGroups.Item(ProfileIDX)).GroupName & Strings.ChrW(9))
+                                        Graphics.NumSetTitles(PlotsPerGroup) = Graphics.NumSetTitles(PlotsPerGroup).Replace(Strings.ChrW(9), " - " & FORMGraph.GraphGrTransObj(FORMGraph.GraphGrTransObj.ProfileGroups.Item(ProfileIDX)).GroupName & Strings.ChrW(9))
 
                                     Else
-                                        Graphics.NumSetTitles(PlotsPerGroup) = Graphics.NumSetTitles(PlotsPerGroup) + " - " + FORMGraph.GraphGrTransObj.Item(FORMGraph.GraphGrTransObj.ProfileGroups.Item(ProfileIDX)).GroupName
+                                        Graphics.NumSetTitles(PlotsPerGroup) = Graphics.NumSetTitles(PlotsPerGroup) + " - " + FORMGraph.GraphGrTransObj(FORMGraph.GraphGrTransObj.ProfileGroups.Item(ProfileIDX)).GroupName
                                     End If
                                 End If
 

@@ -766,9 +766,9 @@ Partial Friend Class GraphData_Form
                                     ' tab. All other titles get the group name appended at the
                                     ' end.
                                     If (Graphics.NumSetTitles(TempIndex).Contains(Chr(9))) Then
-                                        Graphics.NumSetTitles(TempIndex) = Graphics.NumSetTitles(TempIndex).Replace(Chr(9), " - " & FORMGraph.GraphGrTransObj.Item(FORMGraph.GraphGrTransObj.ProfileGroups.Item(GroupIndx)).GroupName & Chr(9))
+                                        Graphics.NumSetTitles(TempIndex) = Graphics.NumSetTitles(TempIndex).Replace(Chr(9), " - " & FORMGraph.GraphGrTransObj(FORMGraph.GraphGrTransObj.ProfileGroups.Item(GroupIndx)).GroupName & Chr(9))
                                     Else
-                                        Graphics.NumSetTitles(TempIndex) = Graphics.NumSetTitles(TempIndex) & " - " & FORMGraph.GraphGrTransObj.Item(FORMGraph.GraphGrTransObj.ProfileGroups.Item(GroupIndx)).GroupName
+                                        Graphics.NumSetTitles(TempIndex) = Graphics.NumSetTitles(TempIndex) & " - " & FORMGraph.GraphGrTransObj(FORMGraph.GraphGrTransObj.ProfileGroups.Item(GroupIndx)).GroupName
                                     End If
                                 End If
 

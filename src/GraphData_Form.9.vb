@@ -118,7 +118,7 @@ Partial Friend Class GraphData_Form
                         ' shown. Otherwise the raw value from the path list is shown instead.
                         If FORMGraph.GraphGrTransObj.ProfileFlowPaths(FORMGraph.GraphGrTransObj.NumProfileFlowPaths).PipeIndexFirst > 0 Then
                             'Set Start pipe property
-                            .TextMatrix(Index, 2) = PipeObj.Pipe(FORMGraph.GraphGrTransObj.ProfileFlowPaths(FORMGraph.GraphGrTransObj.NumProfileFlowPaths).PipeIndexFirst).NumberAndName(, 1)
+                            .TextMatrix(Index, 2) = PipeObj(FORMGraph.GraphGrTransObj.ProfileFlowPaths(FORMGraph.GraphGrTransObj.NumProfileFlowPaths).PipeIndexFirst).NumberAndName(, 1)
 
                             'Set Common property initially to be same as Start pipe
                             .TextMatrix(Index, 3) = .TextMatrix(Index, 2)
@@ -274,7 +274,7 @@ Partial Friend Class GraphData_Form
 
                         If FORMGraph.GraphGrTransObj.GradelineFlowPaths(FORMGraph.GraphGrTransObj.NumGradelineFlowPaths).PipeIndexFirst > 0 Then
                             'Set Start pipe property
-                            .TextMatrix(Index, 2) = PipeObj.Pipe(FORMGraph.GraphGrTransObj.GradelineFlowPaths(FORMGraph.GraphGrTransObj.NumGradelineFlowPaths).PipeIndexFirst).NumberAndName(, 1)
+                            .TextMatrix(Index, 2) = PipeObj(FORMGraph.GraphGrTransObj.GradelineFlowPaths(FORMGraph.GraphGrTransObj.NumGradelineFlowPaths).PipeIndexFirst).NumberAndName(, 1)
 
                             'Set Common property initially to be same as Start pipe
                             .TextMatrix(Index, 3) = .TextMatrix(Index, 2)

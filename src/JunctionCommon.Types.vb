@@ -92,6 +92,12 @@ Partial Friend Class JunctionCommon
         regulator = 133
     End Enum
 
+    ' The three-way valve: one junction whose two valve links (its pipes 2 and 3) the output
+    ' tells apart by the sign of the tag.
+    Friend Enum JunctionTypes
+        TwoValveLink = 27
+    End Enum
+
     'Junction type numbers under the short names the type lists and transient setups use
     Private Const jtypeAirValve As Integer = JctTypeEnum.jctAirValve
     Private Const jtypeAreaChange As Integer = JctTypeEnum.jctAreaChange

@@ -778,7 +778,7 @@ Friend Class VisualReportPipeAnimation_UC
         If CHK_ShowBorders.Enabled Then
             VisualOutput.AnimateShowBorders = CHK_ShowBorders.Checked
             If FormUsage = FormUsageEnum.FormUsageQAP Then
-                FORMVisual.GeneratePointsForPipeColoring()
+                GeneratePointsForPipeColoring()
                 RefreshVisual(CType(sender, Control).Tag)
             End If
         End If

@@ -167,7 +167,7 @@ Namespace C1.Win.C1FlexGrid
         Public BackColor As Color = Color.Empty
         Public ForeColor As Color = Color.Empty
         Public Picture As Image
-        Public Italic As Boolean
+        Public Italic As Boolean, Bold As Boolean
     End Class
 
     Public Class Row
@@ -552,6 +552,7 @@ Namespace C1.Win.C1FlexGrid
                     Case CellPropertySettings.flexcpForeColor : Return If(cd.ForeColor.IsEmpty, ForeColor, cd.ForeColor)
                     Case CellPropertySettings.flexcpPicture : Return cd.Picture
                     Case CellPropertySettings.flexcpFontItalic : Return cd.Italic
+                    Case CellPropertySettings.flexcpFontBold : Return cd.Bold
                     Case CellPropertySettings.flexcpWidth : Return ColWidth(col1)
                 End Select
                 Return Nothing
@@ -574,6 +575,7 @@ Namespace C1.Win.C1FlexGrid
                             Case CellPropertySettings.flexcpForeColor : cd.ForeColor = ToColor(value)
                             Case CellPropertySettings.flexcpPicture : cd.Picture = TryCast(value, Image)
                             Case CellPropertySettings.flexcpFontItalic : cd.Italic = CBool(value)
+                            Case CellPropertySettings.flexcpFontBold : cd.Bold = CBool(value)
                             Case CellPropertySettings.flexcpWidth : ColWidth(c) = CInt(value)
                         End Select
                     Next
@@ -1210,7 +1212,7 @@ Namespace C1.Win.C1FlexGrid
                 {TextFormatFlags.Left, TextFormatFlags.HorizontalCenter, TextFormatFlags.Right}(a \ 3) Or
                 {TextFormatFlags.Top, TextFormatFlags.VerticalCenter, TextFormatFlags.Bottom}(a Mod 3)
             Dim fnt = Font
-            If cd IsNot Nothing AndAlso cd.Italic Then fnt = New Font(Font, FontStyle.Italic)
+            If cd IsNot Nothing AndAlso (cd.Italic OrElse cd.Bold) Then fnt = New Font(Font, If(cd.Italic, FontStyle.Italic, FontStyle.Regular) Or If(cd.Bold, FontStyle.Bold, FontStyle.Regular))
             TextRenderer.DrawText(g, CellText(r, c), fnt, inner, fore, flags)
             If fnt IsNot Font Then fnt.Dispose()
             If r = mRow AndAlso c = mCol AndAlso Not isFixed AndAlso Focused AndAlso FocusRect <> FocusRectEnum.None Then

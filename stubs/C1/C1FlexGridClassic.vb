@@ -39,6 +39,7 @@ Namespace C1.Win.C1FlexGrid.Classic
         flexcpChecked = 5
         flexcpBackColor = 6
         flexcpForeColor = 7
+        flexcpFontBold = 13
         flexcpFontItalic = 14
         flexcpData = 20
         flexcpWidth = 21

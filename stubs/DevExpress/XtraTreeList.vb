@@ -50,6 +50,9 @@ Namespace DevExpress.XtraTreeList
                 If recursive Then Sort(n, column, order, True)
             Next
         End Sub
+        ' Commits the value of a cell being edited; the nodes here are edited by code only, so there is none.
+        Public Sub PostEditor()
+        End Sub
         Friend Function ColumnIndex(col As Object) As Integer
             If TypeOf col Is TreeListColumn Then Return Columns.IndexOf(CType(col, TreeListColumn))
             If TypeOf col Is String Then Return Columns.FindIndex(Function(c) c.FieldName = CStr(col) OrElse c.Name = CStr(col))
@@ -66,6 +69,11 @@ Namespace DevExpress.XtraTreeList.Columns
         Public Property Visible As Boolean = True
         Public Property VisibleIndex As Integer
         Public Property Width As Integer = 75
+        Public ReadOnly Property OptionsColumn As New OptionsColumn
+    End Class
+    ' What the user may do with a column: a fixed width keeps it from being resized.
+    Public Class OptionsColumn
+        Public Property FixedWidth As Boolean
     End Class
     Public Class TreeListColumnCollection
         Inherits List(Of TreeListColumn)
