@@ -229,6 +229,8 @@ Namespace DevExpress.XtraCharts
         Public Property Auto As Boolean = True
         Public Property MinValue As Object
         Public Property MaxValue As Object
+        ' The room left beyond the data at each end, in axis units.
+        Public Property SideMarginsValue As Double
         Public Sub SetMinMaxValues(min As Object, max As Object)
             MinValue = min : MaxValue = max : Auto = False
         End Sub
@@ -242,7 +244,12 @@ Namespace DevExpress.XtraCharts
         Public Property Logarithmic As Boolean
         Public Property Color As Color = Color.Gray
         Public ReadOnly Property GridLines As New GridLines
+        Public ReadOnly Property NumericScaleOptions As New NumericScaleOptions
         Friend Min As Double, Max As Double = 1
+        ' The step between grid lines: GridSpacing unless the grid is automatic.
+        Friend Function GridStep(auto As Double) As Double
+            Return If(NumericScaleOptions.AutoGrid OrElse NumericScaleOptions.GridSpacing <= 0 OrElse (Max - Min) / NumericScaleOptions.GridSpacing > 1000, auto, NumericScaleOptions.GridSpacing)
+        End Function
         Public Sub New()
         End Sub
         Public Sub New(name As String)
@@ -277,6 +284,12 @@ Namespace DevExpress.XtraCharts
         Public Sub New(name As String)
             MyBase.New(name)
         End Sub
+    End Class
+    ' How the grid lines of a numeric axis are spaced.
+    Public Class NumericScaleOptions
+        Public Property AutoGrid As Boolean = True
+        Public Property GridSpacing As Double = 1
+        Public Property MinGridSpacingLength As Integer = 10
     End Class
     Public Class GridLines
         Public Property Visible As Boolean = True
@@ -550,7 +563,7 @@ Namespace DevExpress.XtraCharts
             d.Plot = New Rectangle(70 + Padding.Left, top + 10 + Padding.Top, Math.Max(10, Width - 70 - right - Padding.Horizontal), Math.Max(10, Height - top - 10 - 45 - Padding.Vertical))
             Dim p = d.Plot
             Using gp As New Pen(d.AxisX.GridLines.Color), ap As New Pen(Color.Gray), tb As New SolidBrush(Color.Black)
-                Dim stX = NiceStep((d.AxisX.Max - d.AxisX.Min) / Math.Max(2, p.Width \ 80))
+                Dim stX = d.AxisX.GridStep(NiceStep((d.AxisX.Max - d.AxisX.Min) / Math.Max(2, p.Width \ 80)))
                 Dim x = Math.Ceiling(d.AxisX.Min / stX) * stX
                 While x <= d.AxisX.Max + stX * 0.001
                     Dim px = d.ToPixel(x, d.AxisY.Min, Nothing).X
@@ -561,7 +574,7 @@ Namespace DevExpress.XtraCharts
                 End While
                 Dim axes = {d.AxisY}.Concat(d.SecondaryAxesY).ToList()
                 For i = 0 To axes.Count - 1
-                    Dim a = axes(i), st = NiceStep((a.Max - a.Min) / Math.Max(2, p.Height \ 50))
+                    Dim a = axes(i), st = a.GridStep(NiceStep((a.Max - a.Min) / Math.Max(2, p.Height \ 50)))
                     Dim edge = If(i = 0, p.Left, p.Right + 60 * (i - 1))
                     g.DrawLine(ap, edge, p.Top, edge, p.Bottom)
                     Dim y = Math.Ceiling(a.Min / st) * st
