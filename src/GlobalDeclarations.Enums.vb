@@ -139,6 +139,7 @@ Partial Module GlobalDeclarations
         ' The solver's own animation while a transient runs (no code sets these yet).
         modeANIMATION_TRANSIENT_RAPID = 6
         modeANIMATION_TRANSIENT_ONEBYONE = 7
+        AnimationModeStep = 8
     End Enum
 
     Friend Enum APPID
@@ -2962,6 +2963,11 @@ Partial Module GlobalDeclarations
         HGLMax = 9
         HGLMin = 10
         HGLSteadyState = 11
+        ' the design alert's allowed maximum and minimum gradelines
+        EGLDesignAlertMax = 12
+        EGLDesignAlertMin = 13
+        HGLDesignAlertMax = 14
+        HGLDesignAlertMin = 15
     End Enum
 
     Friend Enum PartialPipeStatusEnum

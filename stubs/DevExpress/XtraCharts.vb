@@ -58,11 +58,15 @@ Namespace DevExpress.XtraCharts
             Return MemberwiseClone()
         End Function
     End Class
-    Public Class LineSeriesView
+    ' The views drawn on an XY diagram.
+    Public Class XYDiagramSeriesViewBase
         Inherits SeriesViewBase
     End Class
+    Public Class LineSeriesView
+        Inherits XYDiagramSeriesViewBase
+    End Class
     Public Class PointSeriesView
-        Inherits SeriesViewBase
+        Inherits XYDiagramSeriesViewBase
         Public ReadOnly Property PointMarkerOptions As MarkerOptions
             Get
                 Return LineMarkerOptions
@@ -232,6 +236,8 @@ Namespace DevExpress.XtraCharts
         Public Property Auto As Boolean = True
         Public Property MinValue As Object
         Public Property MaxValue As Object
+        ' The room left beyond the data at each end, in axis units.
+        Public Property SideMarginsValue As Double
         Public Sub SetMinMaxValues(min As Object, max As Object)
             MinValue = min : MaxValue = max : Auto = False
         End Sub
@@ -245,12 +251,52 @@ Namespace DevExpress.XtraCharts
         Public Property Logarithmic As Boolean
         Public Property Color As Color = Color.Gray
         Public ReadOnly Property GridLines As New GridLines
+        Public ReadOnly Property NumericScaleOptions As New NumericScaleOptions
         Friend Min As Double, Max As Double = 1
+        ' The step between grid lines: GridSpacing unless the grid is automatic.
+        Friend Function GridStep(auto As Double) As Double
+            Return If(NumericScaleOptions.AutoGrid OrElse NumericScaleOptions.GridSpacing <= 0 OrElse (Max - Min) / NumericScaleOptions.GridSpacing > 1000, auto, NumericScaleOptions.GridSpacing)
+        End Function
         Public Sub New()
         End Sub
         Public Sub New(name As String)
             Me.Name = name
         End Sub
+    End Class
+    ' The axes of an XY diagram: the primary X and Y axes and the secondary Y axes.
+    Public Class Axis
+        Inherits Axis2D
+        Public Sub New()
+        End Sub
+        Public Sub New(name As String)
+            MyBase.New(name)
+        End Sub
+    End Class
+    Public Class AxisX
+        Inherits Axis
+        Public Sub New()
+            MyBase.New("Primary AxisX")
+        End Sub
+    End Class
+    Public Class AxisY
+        Inherits Axis
+        Public Sub New()
+            MyBase.New("Primary AxisY")
+        End Sub
+    End Class
+    Public Class SecondaryAxisY
+        Inherits Axis
+        Public Sub New()
+        End Sub
+        Public Sub New(name As String)
+            MyBase.New(name)
+        End Sub
+    End Class
+    ' How the grid lines of a numeric axis are spaced.
+    Public Class NumericScaleOptions
+        Public Property AutoGrid As Boolean = True
+        Public Property GridSpacing As Double = 1
+        Public Property MinGridSpacingLength As Integer = 10
     End Class
     Public Class GridLines
         Public Property Visible As Boolean = True
@@ -276,9 +322,15 @@ Namespace DevExpress.XtraCharts
     End Class
     ' The pixel rectangle the series are drawn in and the axes' scales over it.
     Public Class XYDiagram2D
-        Public ReadOnly Property AxisX As New Axis2D("Primary AxisX")
-        Public ReadOnly Property AxisY As New Axis2D("Primary AxisY")
+        Public ReadOnly Property AxisX As Axis2D
+        Public ReadOnly Property AxisY As Axis2D
         Public ReadOnly Property SecondaryAxesY As New SecondaryAxesYCollection
+        Public Sub New()
+            Me.New(New Axis2D("Primary AxisX"), New Axis2D("Primary AxisY"))
+        End Sub
+        Protected Sub New(x As Axis2D, y As Axis2D)
+            AxisX = x : AxisY = y
+        End Sub
         Public Property Rotated As Boolean
         Friend Plot As Rectangle
         Friend Function ToPixel(x As Double, y As Double, ay As Axis2D) As PointF
@@ -298,6 +350,19 @@ Namespace DevExpress.XtraCharts
     End Class
     Public Class XYDiagram
         Inherits XYDiagram2D
+        Public Sub New()
+            MyBase.New(New AxisX, New AxisY)
+        End Sub
+        Public Shadows ReadOnly Property AxisX As AxisX
+            Get
+                Return CType(MyBase.AxisX, AxisX)
+            End Get
+        End Property
+        Public Shadows ReadOnly Property AxisY As AxisY
+            Get
+                Return CType(MyBase.AxisY, AxisY)
+            End Get
+        End Property
     End Class
     Public Class SwiftPlotDiagram
         Inherits XYDiagram
@@ -509,7 +574,7 @@ Namespace DevExpress.XtraCharts
             d.Plot = New Rectangle(70 + Padding.Left, top + 10 + Padding.Top, Math.Max(10, Width - 70 - right - Padding.Horizontal), Math.Max(10, Height - top - 10 - 45 - Padding.Vertical))
             Dim p = d.Plot
             Using gp As New Pen(d.AxisX.GridLines.Color), ap As New Pen(Color.Gray), tb As New SolidBrush(Color.Black)
-                Dim stX = NiceStep((d.AxisX.Max - d.AxisX.Min) / Math.Max(2, p.Width \ 80))
+                Dim stX = d.AxisX.GridStep(NiceStep((d.AxisX.Max - d.AxisX.Min) / Math.Max(2, p.Width \ 80)))
                 Dim x = Math.Ceiling(d.AxisX.Min / stX) * stX
                 While x <= d.AxisX.Max + stX * 0.001
                     Dim px = d.ToPixel(x, d.AxisY.Min, Nothing).X
@@ -520,7 +585,7 @@ Namespace DevExpress.XtraCharts
                 End While
                 Dim axes = {d.AxisY}.Concat(d.SecondaryAxesY).ToList()
                 For i = 0 To axes.Count - 1
-                    Dim a = axes(i), st = NiceStep((a.Max - a.Min) / Math.Max(2, p.Height \ 50))
+                    Dim a = axes(i), st = a.GridStep(NiceStep((a.Max - a.Min) / Math.Max(2, p.Height \ 50)))
                     Dim edge = If(i = 0, p.Left, p.Right + 60 * (i - 1))
                     g.DrawLine(ap, edge, p.Top, edge, p.Bottom)
                     Dim y = Math.Ceiling(a.Min / st) * st
