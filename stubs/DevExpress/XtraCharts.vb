@@ -231,6 +231,16 @@ Namespace DevExpress.XtraCharts
     ' The range an axis shows: worked out from the data while Auto, else the values set.
     Public Class AxisRange
         Inherits Range
+        Public Property AlwaysShowZeroLevel As Boolean = True
+        Public Property AutoSideMargins As Boolean = True
+    End Class
+    ' The axis labels' format and the tick marks' look (settings the chart keeps).
+    Public Class AxisLabel
+        Public Property TextPattern As String = ""
+    End Class
+    Public Class AxisTickmarks
+        Public Property Length As Integer = 5
+        Public Property CrossAxis As Boolean
     End Class
     Public Class Range
         Public Property Auto As Boolean = True
@@ -252,6 +262,9 @@ Namespace DevExpress.XtraCharts
         Public Property Color As Color = Color.Gray
         Public ReadOnly Property GridLines As New GridLines
         Public ReadOnly Property NumericScaleOptions As New NumericScaleOptions
+        Public ReadOnly Property Label As New AxisLabel
+        Public ReadOnly Property Tickmarks As New AxisTickmarks
+        Public Property MinorCount As Integer = 2
         Friend Min As Double, Max As Double = 1
         ' The step between grid lines: GridSpacing unless the grid is automatic.
         Friend Function GridStep(auto As Double) As Double
