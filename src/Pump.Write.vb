@@ -27,7 +27,6 @@ Partial Friend Class Pump
         Dim AddSet = Sub(D As RawDataSet) B.Append(",").Append(If(D Is Nothing, New RawDataSet, D).BuildDataSetData(True))
         Dim K As Integer
 
-        If EXE_Mode Then On Error Resume Next
         Add(PumpType) : Add(0) : Add(DesignFlowHead) : Add(DesignFlowHeadUnits)
         Add(Stagnation) : Add(PressureType) : Add(PressureUnits) : Add(FlowType) : Add(FlowUnits)
         Add(PowerType) : Add(PowerUnits)

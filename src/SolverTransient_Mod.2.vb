@@ -9,7 +9,6 @@ Partial Module SolverTransient_Mod
 #If VBC_VER >= 16.0 Then
 
 
-    Dim PSI As Single
 
 #End If
 

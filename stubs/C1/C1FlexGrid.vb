@@ -188,6 +188,12 @@ Namespace C1.Win.C1FlexGrid
     ''' <summary>The grid: owner-drawn, with a text box or drop-down list as cell editor.</summary>
     Public Class C1FlexGridBase
         Inherits Control
+        Implements System.ComponentModel.ISupportInitialize
+        ' The designer's initialisation brackets; nothing waits for them here.
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
 
         Private ReadOnly RowList As New List(Of Row)
         Private ReadOnly ColList As New List(Of Column)

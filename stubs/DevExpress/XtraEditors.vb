@@ -69,6 +69,12 @@ Namespace DevExpress.XtraEditors
     ' A group box whose header may carry extra buttons; they are shown as small buttons at the top right.
     Public Class GroupControl
         Inherits GroupBox
+        Implements System.ComponentModel.ISupportInitialize
+        ' The designer's initialisation brackets; nothing waits for them here.
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
         Public ReadOnly Property AppearanceCaption As New AppearanceObject
         Public ReadOnly Property CaptionImageOptions As New ImageOptions
         Public ReadOnly Property CustomHeaderButtons As New HeaderButtons(Me)
@@ -99,6 +105,12 @@ Namespace DevExpress.XtraEditors
     End Class
     Public Class SeparatorControl
         Inherits Control
+        Implements System.ComponentModel.ISupportInitialize
+        ' The designer's initialisation brackets; nothing waits for them here.
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
         Public Property LineColor As Color = SystemColors.ControlDark
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
@@ -246,6 +258,12 @@ Namespace DevExpress.XtraEditors.Repository
     ' The settings and events of an in-place editor; CreateEditor makes the Windows Forms control that edits the value.
     Public Class RepositoryItem
         Inherits Component
+        Implements System.ComponentModel.ISupportInitialize
+        ' The designer's initialisation brackets; nothing waits for them here.
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
         Public Property Name As String = ""
         Public Property AutoHeight As Boolean = True
         Public Property AllowFocused As Boolean = True

@@ -17,6 +17,12 @@ Namespace DevExpress.XtraTab
     Public Delegate Sub TabPageChangedEventHandler(sender As Object, e As TabPageChangedEventArgs)
     Public Class XtraTabControl
         Inherits TabControl
+        Implements System.ComponentModel.ISupportInitialize
+        ' The designer's initialisation brackets; nothing waits for them here.
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
         Private Prev As XtraTabPage
         Public Event SelectedPageChanged As TabPageChangedEventHandler
         Public Property HeaderLocation As TabHeaderLocation
@@ -148,6 +154,12 @@ Namespace DevExpress.XtraLayout
     ' Places each item's control at the place the designer gave the item, scaled to the control's width.
     Public Class LayoutControl
         Inherits Panel
+        Implements System.ComponentModel.ISupportInitialize
+        ' The designer's initialisation brackets; nothing waits for them here.
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
         Private _root As LayoutControlGroup
         Public ReadOnly Property OptionsCustomizationForm As New CustomizationFormOptions
         Public Property Root As LayoutControlGroup
@@ -176,6 +188,12 @@ Namespace DevExpress.XtraLayout
     End Class
     Public Class BaseLayoutItem
         Inherits Component
+        Implements System.ComponentModel.ISupportInitialize
+        ' The designer's initialisation brackets; nothing waits for them here.
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
         Friend Owner As LayoutControl
         Private _vis As Utils.LayoutVisibility
         Public Property Name As String = ""
@@ -255,6 +273,12 @@ Namespace DevExpress.XtraNavBar
     ' Group captions one under another; an expanded group shows its control container under its caption.
     Public Class NavBarControl
         Inherits Panel
+        Implements System.ComponentModel.ISupportInitialize
+        ' The designer's initialisation brackets; nothing waits for them here.
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
         Friend Const CaptionHeight As Integer = 22
         Public Property ActiveGroup As NavBarGroup
         Public ReadOnly Property Appearance As New NavBarAppearances
