@@ -308,13 +308,13 @@ Partial Module AFTGraphFunctions
         Next Point
         BleedPumpHeadSeries.Name = "Bleed Head"
 
-        For Each Point As PointF In OpenDischargeHead
+        For Each Point As PointF In ClosedDischargeHead
             ClosedDischargePumpSeries.XData.Add(Point.X)
             ClosedDischargePumpSeries.YData.Add(Point.Y)
         Next Point
         ClosedDischargePumpSeries.Name = "Discharge Head [Bleed Closed]"
 
-        For Each Point As PointF In ClosedDischargeHead
+        For Each Point As PointF In OpenDischargeHead
             OpenDischargePumpSeries.XData.Add(Point.X)
             OpenDischargePumpSeries.YData.Add(Point.Y)
         Next Point
