@@ -68,7 +68,9 @@ Public Class AFTBarButtonItem
 End Class
 
 Public Class AFTBarSubItem
-    Inherits BarSubItem
+    Inherits AFTBarItem
+    ' The drop-down that shows the sub menu's items.
+    Private ReadOnly Inner As New BarSubItem
     Public Class Commands
         Implements IEnumerable(Of BarItemLink)
         Private ReadOnly Owner As BarSubItem
@@ -86,18 +88,22 @@ Public Class AFTBarSubItem
         End Function
     End Class
     Public ReadOnly Property CommandLinks As Commands
-    Public Property UserData As Object
-    Public Property Visible As Boolean
+    Public ReadOnly Property LinksPersistInfo As List(Of LinkPersistInfo)
         Get
-            Return Visibility <> BarItemVisibility.Never
+            Return Inner.LinksPersistInfo
         End Get
-        Set(ByVal value As Boolean)
-            Visibility = If(value, BarItemVisibility.Always, BarItemVisibility.Never)
-        End Set
+    End Property
+    Public ReadOnly Property ItemLinks As BarItemLinkCollection
+        Get
+            Return Inner.ItemLinks
+        End Get
     End Property
     Public Sub New()
-        CommandLinks = New Commands(Me)
+        CommandLinks = New Commands(Inner)
     End Sub
+    Public Overrides Function CreateStripItem(ByVal link As BarItemLink) As ToolStripItem
+        Return Inner.CreateStripItem(link)
+    End Function
     Public Property Text As String
         Get
             Return Caption

@@ -25,11 +25,12 @@ Partial Class MDIMain
     Friend WithEvents GraphList As New GraphList_UC With {.Dock = DockStyle.Fill}
     Friend WithEvents ScenarioMgrControl1 As New ScenarioMgrControl With {.Dock = DockStyle.Fill}
     Friend WithEvents Renumberer As New Renumber_UC With {.Dock = DockStyle.Fill}
-    Friend WithEvents PulsationMgrControl1 As New PFAPanel_UC With {.Dock = DockStyle.Fill, .Visible = False}
+    Friend WithEvents PulsationMgrControl1 As New PFAPanel_UC With {.Dock = DockStyle.Fill}
 #End Region
 
     Private Sub MDIMain_LoadWindows(sender As Object, e As EventArgs) Handles MyBase.Load
         StartProgram()
+        PulsationMgrControl1.Visible = False
         FORMMenus = Me
         FORMMDIControls = New MDIControls With {.Dock = DockStyle.Fill}
         DockLayer = New DockLayer(Me)

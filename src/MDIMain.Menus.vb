@@ -89,11 +89,11 @@ Partial Class MDIMain
     Friend WithEvents TB_DEVELOPER_PRINTINDEXES As New AFTBarButtonItem With {.Name = "TB_DEVELOPER_PRINTINDEXES", .Caption = "Developer Printindexes"}
     Friend WithEvents TB_DEVELOPER_PRINTLEGS As New AFTBarButtonItem With {.Name = "TB_DEVELOPER_PRINTLEGS", .Caption = "Developer Printlegs"}
     Friend WithEvents TB_DEVELOPER_PRINTLEGTYPES As New AFTBarButtonItem With {.Name = "TB_DEVELOPER_PRINTLEGTYPES", .Caption = "Developer Printlegtypes"}
-    Friend WithEvents tb_Window_Workspace As New AFTBarButtonItem With {.Name = "tb_Window_Workspace", .Caption = "&Workspace"}
-    Friend WithEvents tb_Window_ModelData As New AFTBarButtonItem With {.Name = "tb_Window_ModelData", .Caption = "&Model Data"}
-    Friend WithEvents tb_Window_Output As New AFTBarButtonItem With {.Name = "tb_Window_Output", .Caption = "&Output"}
-    Friend WithEvents tb_Window_GraphResults As New AFTBarButtonItem With {.Name = "tb_Window_GraphResults", .Caption = "&Graph Results"}
-    Friend WithEvents tb_Window_VisualReport As New AFTBarButtonItem With {.Name = "tb_Window_VisualReport", .Caption = "&Visual Report"}
+    Friend WithEvents tb_Window_Workspace As New AFTBarButtonItem With {.Name = "tb_Window_Workspace", .Image = New Bitmap(16, 16), .Caption = "&Workspace"}
+    Friend WithEvents tb_Window_ModelData As New AFTBarButtonItem With {.Name = "tb_Window_ModelData", .Image = New Bitmap(16, 16), .Caption = "&Model Data"}
+    Friend WithEvents tb_Window_Output As New AFTBarButtonItem With {.Name = "tb_Window_Output", .Image = New Bitmap(16, 16), .Caption = "&Output"}
+    Friend WithEvents tb_Window_GraphResults As New AFTBarButtonItem With {.Name = "tb_Window_GraphResults", .Image = New Bitmap(16, 16), .Caption = "&Graph Results"}
+    Friend WithEvents tb_Window_VisualReport As New AFTBarButtonItem With {.Name = "tb_Window_VisualReport", .Image = New Bitmap(16, 16), .Caption = "&Visual Report"}
     Friend WithEvents tb_WhatsNew As New AFTBarButtonItem With {.Name = "tb_WhatsNew", .Caption = "Whats New"}
     Friend WithEvents tb_Help_HowtoOrder As New AFTBarButtonItem With {.Name = "tb_Help_HowtoOrder", .Caption = "How to Order"}
     Friend WithEvents tb_Help_ChangeDemoOption As New AFTBarButtonItem With {.Name = "tb_Help_ChangeDemoOption", .Caption = "Change Demo Option"}
@@ -177,11 +177,8 @@ Partial Class MDIMain
 
     'Fills the menus and tool bars and puts the menu bar and the common tool bar on the window
     Private Sub BuildMenus()
-        For Each Item As BarItem In New BarItem() {tb_File_New, tb_File_Open, tb_File_Save, tb_File_SaveAs, tb_File_Excel_Import, tb_File_LoadBackground, tb_File_savegraphas, tb_File_Previous1, tb_File_Previous2, tb_File_Previous3, tb_File_Previous4, tb_File_Exit}
+        For Each Item As BarItem In New BarItem() {tb_File_New, tb_File_Open, tb_File_Save, tb_File_SaveAs, tb_File_Excel_Import, tb_File_LoadBackgroundPicture, tb_File_savegraphas, tb_File_Previous1, tb_File_Previous2, tb_File_Previous3, tb_File_Previous4, tb_File_Exit}
             ts_File.CommandLinks.Add(Item)
-        Next
-        For Each Item As BarItem In New BarItem() {tb_File_LoadBackgroundPicture}
-            tb_File_LoadBackground.CommandLinks.Add(Item)
         Next
         For Each Item As BarItem In New BarItem() {tb_Workspace_Undo, tb_Workspace_Redo, tb_Edit_Copy, tb_Edit_Delete, tb_Edit_clear, tb_Edit_CreateAnnotation, tb_Edit_specialconditions, tb_Edit_GlobalPipeEdit, tb_Edit_GlobalJunctionEdit, ts_sm_Edit_Global_Junction, TB_GLOBAL_EDIT, tb_Edit_Groups, ts_sm_Edit_Groups, ts_sm_Edit_Flow_Path, ts_sm_Renumber}
             ts_Edit.CommandLinks.Add(Item)
@@ -249,12 +246,10 @@ Partial Class MDIMain
         Next
         BarManager1.BeginInit()
         BarManager1.Form = Me
-        'Each bar added later docks above the one before: the common tool bar, the menu bar, then
-        'the window's own menu strip on top
+        'Each bar added later docks above the one before: the common tool bar, then the menu bar
         BarManager1.Bars.Add(tsb_Common)
         BarManager1.Bars.Add(ts_Main)
         BarManager1.EndInit()
-        MNU_Main.SendToBack()
     End Sub
 
 End Class

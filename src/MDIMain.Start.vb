@@ -11,6 +11,8 @@ Partial Class MDIMain
             IO.File.WriteAllText(INI_FileName, "")
         End If
         Read_INI_Language()
+        InitializeProjectObjects()
+        LoadModuleStartDefaults()
 
         PipeTagRegister = New TagRegistry(2)
         JctTagRegister = New TagRegistry(1)

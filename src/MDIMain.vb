@@ -32,8 +32,5 @@ Friend Class MDIMain
     'Enabled states of the File and Window menu commands, by position
     Friend MDIFile_MenuItems(10), mnuWindowItems(10) As Boolean
 
-    Private Sub MNU_FileExit_Click(sender As Object, e As EventArgs) Handles MNU_FileExit.Click
-        Me.Close()
-    End Sub
 
 End Class

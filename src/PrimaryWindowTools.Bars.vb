@@ -12,7 +12,7 @@ Partial Module PrimaryWindowTools
         Next
     End Sub
 
-    Friend Sub SetToolBeginGroup(ByVal Menu As BarSubItem, ByVal Item As BarItem, ByVal BeginGroup As Boolean)
+    Friend Sub SetToolBeginGroup(ByVal Menu As AFTBarSubItem, ByVal Item As BarItem, ByVal BeginGroup As Boolean)
         For Each Info As LinkPersistInfo In Menu.LinksPersistInfo
             If Info.Item Is Item Then Info.BeginGroup = BeginGroup
         Next

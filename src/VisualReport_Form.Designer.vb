@@ -697,6 +697,8 @@ Partial Class VisualReport_Form
         'ImageList1
         '
         Me.ImageList1.ImageStream = CType(resources.GetObject("ImageList1.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        ' Without a stored image stream the list takes the four images it names from the resources
+        If Me.ImageList1.Images.Count = 0 Then Me.ImageList1.Images.AddRange(New System.Drawing.Image() {My.Resources.aft16_animationPlay, My.Resources.aft16_animationRecord, My.Resources.aft16_animationStop, My.Resources.aft16_animationPause})
         Me.ImageList1.TransparentColor = System.Drawing.Color.White
         Me.ImageList1.Images.SetKeyName(0, "aft16_animationPlay.png")
         Me.ImageList1.Images.SetKeyName(1, "aft16_animationRecord.png")

@@ -199,10 +199,11 @@ Friend Module Workspace_Mod
     Friend Sub LoadUndoRedoMenus(ByVal UndoButton As Object, ByVal UndoItem As Object, ByVal RedoButton As Object, ByVal RedoItem As Object, ByVal Archetype As UndoRedoMgr.actionListArchetypeEnum)
         Dim canUndo As Boolean = UndoRedoManager.CanUndo(Archetype)
         Dim canRedo As Boolean = UndoRedoManager.CanRedo(Archetype)
-        If UndoButton IsNot Nothing Then UndoButton.Enabled = canUndo
-        If UndoItem IsNot Nothing Then UndoItem.Enabled = canUndo
-        If RedoButton IsNot Nothing Then RedoButton.Enabled = canRedo
-        If RedoItem IsNot Nothing Then RedoItem.Enabled = canRedo
+        'The buttons and menu items are bar items; the drop-down lists of actions have no state
+        For Each Pair In {Tuple.Create(UndoButton, canUndo), Tuple.Create(UndoItem, canUndo), Tuple.Create(RedoButton, canRedo), Tuple.Create(RedoItem, canRedo)}
+            Dim Item = TryCast(Pair.Item1, DevExpress.XtraBars.BarItem)
+            If Item IsNot Nothing Then Item.Enabled = Pair.Item2
+        Next
     End Sub
 
     ' True when the fluid, every pipe and every junction are fully defined; ShowMessage names the

@@ -240,7 +240,7 @@ Namespace DevExpress.XtraBars
             Links.Add(l)
             Return l
         End Function
-        Friend Overridable Function CreateStripItem(link As BarItemLink) As ToolStripItem
+        Public Overridable Function CreateStripItem(link As BarItemLink) As ToolStripItem
             Return New ToolStripButton
         End Function
         Friend Function Image() As Image
@@ -261,7 +261,7 @@ Namespace DevExpress.XtraBars
     Public Class BarButtonItem
         Inherits BarItem
         Public Property DropDownControl As PopupMenu
-        Friend Overrides Function CreateStripItem(link As BarItemLink) As ToolStripItem
+        Public Overrides Function CreateStripItem(link As BarItemLink) As ToolStripItem
             If DropDownControl Is Nothing Then Return New ToolStripButton
             Dim d As New ToolStripSplitButton
             AddHandler d.DropDownOpening, Sub()
@@ -279,7 +279,7 @@ Namespace DevExpress.XtraBars
     Public Class BarStaticItem
         Inherits BarItem
         Public Shadows Property AutoSize As BarStaticItemSize = BarStaticItemSize.Content
-        Friend Overrides Function CreateStripItem(link As BarItemLink) As ToolStripItem
+        Public Overrides Function CreateStripItem(link As BarItemLink) As ToolStripItem
             Return New ToolStripStatusLabel With {.Spring = (AutoSize = BarStaticItemSize.Spring), .TextAlign = ContentAlignment.MiddleLeft}
         End Function
     End Class
@@ -299,7 +299,7 @@ Namespace DevExpress.XtraBars
                 Return Holder.ItemLinks
             End Get
         End Property
-        Friend Overrides Function CreateStripItem(link As BarItemLink) As ToolStripItem
+        Public Overrides Function CreateStripItem(link As BarItemLink) As ToolStripItem
             Dim d As New ToolStripDropDownButton
             Holder.FillStrip(d.DropDownItems)
             Return d
@@ -309,7 +309,7 @@ Namespace DevExpress.XtraBars
         Inherits BarItem
         Public ReadOnly Property Strings As New List(Of String)
         Public Property ItemIndex As Integer = -1
-        Friend Overrides Function CreateStripItem(link As BarItemLink) As ToolStripItem
+        Public Overrides Function CreateStripItem(link As BarItemLink) As ToolStripItem
             Dim d As New ToolStripDropDownButton
             For i = 0 To Strings.Count - 1
                 Dim n = i
@@ -359,7 +359,7 @@ Namespace DevExpress.XtraBars
                 c.Text = Convert.ToString(_value)
             End If
         End Sub
-        Friend Overrides Function CreateStripItem(link As BarItemLink) As ToolStripItem
+        Public Overrides Function CreateStripItem(link As BarItemLink) As ToolStripItem
             Dim c = If(Edit, New RepositoryItemTextEdit).CreateEditor()
             c.Width = If(link.Width > 0, link.Width, EditWidth)
             link.Editor = c
