@@ -1,0 +1,39 @@
+Imports System.Globalization
+Imports System.Threading
+Imports Xunit
+Imports CodeBase
+
+Public Class PipeDataTests
+
+    ' A pipe's model-file line (the save code's BuildData) reads back through ParseData to the same
+    ' pipe, in a comma-decimal culture too.
+    <Fact>
+    Public Sub PipeLineReadsBackToTheSamePipe()
+        Dim Saved As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Try
+            Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+            ' the model's managers as the program's start makes them
+            ComponentData.Initialize()
+            ComponentData.PipeTagRegister = New TagRegistry(2)
+            ComponentData.JctTagRegister = New TagRegistry(1)
+            ComponentData.Bookmarks = New Bookmark
+            ComponentData.AddLossMgr = New CAddLossMgr
+            ComponentData.RawDataManager = New RawDataSetMgr
+            Dim Pipe As New Pipe_Cls
+            Pipe.Number = 12
+            Pipe.Name = "Suction line"
+            Pipe.ID = 6.065!
+            Pipe.Roughness = 0.0018!
+            Dim Line As String = Pipe.BuildData(False)
+            Dim Copy As New Pipe_Cls
+            Copy.ParseData(Line)
+            Assert.Equal(12, Copy.Number)
+            Assert.Equal("Suction line", Copy.Name)
+            Assert.Equal(6.065!, Copy.ID)
+            Assert.Equal(0.0018!, Copy.Roughness)
+        Finally
+            Thread.CurrentThread.CurrentCulture = Saved
+        End Try
+    End Sub
+
+End Class
