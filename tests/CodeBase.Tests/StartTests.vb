@@ -1,5 +1,9 @@
+Imports System.Windows.Forms
 Imports System.Reflection
 Imports Xunit
+
+' The windows tests share the program's global windows, so tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class StartTests
 
@@ -15,6 +19,26 @@ Public Class StartTests
         CodeBase.GlobalDeclarations.ViewerVersion = False
         Main.Show()
         Assert.True(CodeBase.GlobalDeclarations.ViewerVersion)
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+
+    ' Each Window menu command of the main window brings its primary window up as the active one.
+    <Fact>
+    Public Sub WindowMenuOpensEachPrimaryWindow()
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim Main = CodeBase.GlobalDeclarations.FORMMDI
+        Main.Show()
+        Dim Click = GetType(CodeBase.MDIMain).GetMethod("tb_Window_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic)
+        For Each Pair In {Tuple.Create(Of Object, Form)(Main.tb_Window_ModelData, CodeBase.GlobalDeclarations.FORMInput),
+                          Tuple.Create(Of Object, Form)(Main.tb_Window_Output, CodeBase.GlobalDeclarations.FORMOutput),
+                          Tuple.Create(Of Object, Form)(Main.tb_Window_VisualReport, CodeBase.GlobalDeclarations.FORMVisual),
+                          Tuple.Create(Of Object, Form)(Main.tb_Window_Workspace, CodeBase.GlobalDeclarations.FORMWorkspace)}
+            Click.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Pair.Item1, Nothing)})
+            Assert.True(Pair.Item2.Visible)
+        Next
         Main.Close()
         Main.Dispose()
     End Sub
