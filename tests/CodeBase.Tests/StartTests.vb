@@ -35,6 +35,7 @@ Public Class StartTests
         For Each Pair In {Tuple.Create(Of Object, Form)(Main.tb_Window_ModelData, CodeBase.GlobalDeclarations.FORMInput),
                           Tuple.Create(Of Object, Form)(Main.tb_Window_Output, CodeBase.GlobalDeclarations.FORMOutput),
                           Tuple.Create(Of Object, Form)(Main.tb_Window_VisualReport, CodeBase.GlobalDeclarations.FORMVisual),
+                          Tuple.Create(Of Object, Form)(Main.tb_Window_GraphResults, CodeBase.GlobalDeclarations.FormGraphTabber),
                           Tuple.Create(Of Object, Form)(Main.tb_Window_Workspace, CodeBase.GlobalDeclarations.FORMWorkspace)}
             Click.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Pair.Item1, Nothing)})
             Assert.True(Pair.Item2.Visible)
