@@ -158,7 +158,8 @@ Partial Module GlobalDeclarations
         DormeFen = 0
     End Enum
 
-    ' Application numbers kept in model files; appNumberCurrent is this program (the waterhammer one)
+    ' Application numbers kept in model files; appNumberCurrent marks data of this program's own
+    ' current format (no application's number: the readers' old-version conversions test the others)
     Friend Enum appNumbers
         appNumberNone = 0
         appNumberFathom = 1
@@ -170,7 +171,7 @@ Partial Module GlobalDeclarations
         appNumberPSIM = 30
         impTransient = 9
         impHammer = 9
-        appNumberCurrent = 9
+        appNumberCurrent = -1
     End Enum
 
     Friend Enum AppType

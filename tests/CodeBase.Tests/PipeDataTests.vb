@@ -31,6 +31,10 @@ Public Class PipeDataTests
             Assert.Equal("Suction line", Copy.Name)
             Assert.Equal(6.065!, Copy.ID)
             Assert.Equal(0.0018!, Copy.Roughness)
+            ' Written again and read again, the line reaches a fixed point (no field is converted on each read).
+            Dim Again As New Pipe_Cls
+            Again.ParseData(Copy.BuildData(False))
+            Assert.Equal(Copy.BuildData(False), Again.BuildData(False))
         Finally
             Thread.CurrentThread.CurrentCulture = Saved
         End Try
