@@ -422,7 +422,7 @@ Partial Class MDIMain
         MNU_EditCopyGraphics()
     End Sub
     Private Sub tb_Common_Run_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_Common_Run.ItemClick
-        RunSolver(runsolverEnum.runsolverNewRun)
+        StartSolver()
     End Sub
     Private Sub tb_Common_ScenarioManager_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_Common_ScenarioManager.ItemClick
         FORMMDIControls.tabBottom.SelectedTabPage = FORMMDIControls.tbScenario
