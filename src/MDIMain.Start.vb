@@ -14,6 +14,9 @@ Partial Class MDIMain
         InitializeProjectObjects()
         LoadModuleStartDefaults()
         LoadSysDataDefaults(SystemData)
+        LoadSolutionCtrlPrefDefaults(SolutionData)
+        LoadSectioningDefaults(SectioningData)
+        LoadTransientControlDefaults(TransientControl)
 
         PipeTagRegister = New TagRegistry(2)
         JctTagRegister = New TagRegistry(1)

@@ -1,0 +1,33 @@
+Imports DevExpress.XtraBars
+
+' The main window's Analysis Setup items: each opens the Analysis Setup window on its own panel.
+Partial Class MDIMain
+
+    Private Sub tb_AnalysisSetup_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_Common_SystemProperties.ItemClick, tb_Common_EnvironmentalProps.ItemClick,
+            tb_Common_MOCTransient.ItemClick, tb_Common_SimMode.ItemClick, tb_Common_SolCtrl.ItemClick, tb_Common_Forces.ItemClick, tb_Common_Pulsation.ItemClick,
+            tb_Analysis_SolutionControl.ItemClick, tb_Analysis_Steady.ItemClick, tb_Analysis_TransientControl.ItemClick,
+            MNU_ANALYSIS_Pipes.ItemClick, MNU_ANALYSIS_Transients.ItemClick, MNU_ANALYSIS_ValveTransient.ItemClick
+        Dim Section As AnalysisSetup.Section
+        Select Case True
+            Case e.Item Is tb_Common_SystemProperties
+                Section = AnalysisSetup.Section.Fluid
+            Case e.Item Is tb_Common_EnvironmentalProps
+                Section = AnalysisSetup.Section.EnvironmentalProperties
+            Case e.Item Is tb_Common_Forces
+                Section = AnalysisSetup.Section.Forces
+            Case e.Item Is tb_Common_Pulsation
+                Section = AnalysisSetup.Section.PFA_PulseSetup
+            Case e.Item Is tb_Common_SolCtrl, e.Item Is tb_Analysis_SolutionControl, e.Item Is tb_Analysis_Steady
+                Section = AnalysisSetup.Section.SolutionMethod
+            Case e.Item Is MNU_ANALYSIS_Pipes
+                Section = AnalysisSetup.Section.PipeSectioning
+            Case e.Item Is MNU_ANALYSIS_ValveTransient
+                Section = AnalysisSetup.Section.TransientSolverInitiation
+            Case Else
+                Section = AnalysisSetup.Section.SimulationDuration
+        End Select
+        Dim AnalysisForm As New AnalysisSetup_Form(Section, False)
+        AnalysisForm.ShowDialog(FORMMDI)
+    End Sub
+
+End Class
