@@ -30,7 +30,18 @@ Friend Class MDIControls
         tbPipeAnimation.PageEnabled = False
         'The overview command shows in the panel's menu
         OverviewMenu.LinksPersistInfo.Add(New DevExpress.XtraBars.LinkPersistInfo(rbOverview))
-        OverviewMenu.ItemLinks.ToString()
+    End Sub
+
+    'A right click on the panel's tabs shows its menu
+    Private Sub Tabs_MouseUp(sender As Object, e As MouseEventArgs) Handles tabTop.MouseUp, tabBottom.MouseUp
+        If e.Button = MouseButtons.Right Then OverviewMenu.ShowPopup(Cursor.Position)
+    End Sub
+
+    'The overview shows the whole Workspace small
+    Private Sub rbOverview_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles rbOverview.ItemClick
+        FormOverview.DiagramMap.Observed = FORMWorkspace.DiagramWS
+        FormOverview.Show(FORMMDI)
+        FormOverview.ZoomToFit()
     End Sub
 
 End Class

@@ -51,6 +51,8 @@ Partial Class MDIMain
             Window.MdiParent = Me
         Next
         TIM_AutoSave.Interval = 60000
+        BuildCommandMenus()
+        If DemoType = DT_NO_DEMO Then SetupDemo()
     End Sub
 
     'The Workspace is the first window shown (once the menus are built)
@@ -86,6 +88,7 @@ Partial Class MDIMain
             Return
         End If
         PrimaryWindowActive = Primary
+        If Primary = PrimaryWindowEnum.GRAPH_RESULTS_WINDOW Then LoadGraphFromWorkspaceLinks()
         ChangeMenus(Primary)
     End Sub
 

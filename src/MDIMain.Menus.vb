@@ -177,7 +177,7 @@ Partial Class MDIMain
 
     'Fills the menus and tool bars and puts the menu bar and the common tool bar on the window
     Private Sub BuildMenus()
-        For Each Item As BarItem In New BarItem() {tb_File_New, tb_File_Open, tb_File_Save, tb_File_SaveAs, tb_File_Excel_Import, tb_File_LoadBackgroundPicture, tb_File_savegraphas, tb_File_Previous1, tb_File_Previous2, tb_File_Previous3, tb_File_Previous4, tb_File_Exit}
+        For Each Item As BarItem In New BarItem() {tb_File_New, tb_File_Open, tb_File_Save, tb_File_SaveAs, tb_File_Excel_Import, tb_File_LoadBackground, tb_File_savegraphas, tb_File_Previous1, tb_File_Previous2, tb_File_Previous3, tb_File_Previous4, tb_File_Exit}
             ts_File.CommandLinks.Add(Item)
         Next
         For Each Item As BarItem In New BarItem() {tb_Workspace_Undo, tb_Workspace_Redo, tb_Edit_Copy, tb_Edit_Delete, tb_Edit_clear, tb_Edit_CreateAnnotation, tb_Edit_specialconditions, tb_Edit_GlobalPipeEdit, tb_Edit_GlobalJunctionEdit, ts_sm_Edit_Global_Junction, TB_GLOBAL_EDIT, tb_Edit_Groups, ts_sm_Edit_Groups, ts_sm_Edit_Flow_Path, ts_sm_Renumber}
@@ -186,7 +186,7 @@ Partial Class MDIMain
         For Each Item As BarItem In New BarItem() {TB_EDIT_GLOBALJCTCOMMON, TB_EDIT_GLOBALJUNCTIONEDIT_CURRENT}
             ts_sm_Edit_Global_Junction.CommandLinks.Add(Item)
         Next
-        For Each Item As BarItem In New BarItem() {ts_View_Select, tb_View_ShowObjectStatus, tb_View_Checklist, tb_View_ExtendedModelCheck, tb_View_Calculator, tb_View_ColorDRs, tb_View_GenerateDisconnectScenario, tb_View_SelectGraphData, tb_View_ZoomNormal, tb_View_ZoomFit, tb_View_Zoom75, tb_View_Zoom50, tb_View_Zoom25, tb_View_ZoomCustom, ts_sm_View_Bookmarks, ts_Popup}
+        For Each Item As BarItem In New BarItem() {ts_View_Select, tb_View_ShowObjectStatus, tb_View_Checklist, tb_View_ExtendedModelCheck, tb_View_Calculator, tb_View_ColorDRs, tb_View_GenerateDisconnectScenario, tb_View_SelectGraphData, tb_View_ZoomNormal, tb_View_ZoomFit, tb_View_Zoom75, tb_View_Zoom50, tb_View_Zoom25, tb_View_ZoomCustom, ts_sm_View_Bookmarks}
             ts_View.CommandLinks.Add(Item)
         Next
         For Each Item As BarItem In New BarItem() {tb_Options, tb_Configure, tb_Output_SuggestPump, tb_Output_GenerateOptimizedScenario}
