@@ -17,14 +17,45 @@ Friend Class WorkspaceLayers_UC
     Private WithEvents LBL_Warning As New Label With {.Dock = DockStyle.Top, .Height = 18, .ForeColor = Color.DarkRed, .Visible = False}
     Private WithEvents LBL_ImportInfo As New Label With {.Dock = DockStyle.Top, .Height = 34, .BackColor = SystemColors.Info, .Visible = False,
         .Text = "Layers were imported with this model. Save the model to keep them."}
-    'The layer settings window while it is open (its form is not part of this panel)
-    Friend frmWorkspaceLayersSetup As Object
+    'The layer settings window (its form is not part of this panel)
+    Friend frmWorkspaceLayersSetup As New WorkspaceLayers_Setup_Form
+    'The layer list's menu: new layers, the settings of the layer picked, the layers saved to and loaded from a file
+    Private WithEvents LayerMenu As New ContextMenuStrip
+    Private WithEvents mnuAddLayer As New ToolStripMenuItem("Add Layer")
+    Private WithEvents mnuAddColorMapLayer As New ToolStripMenuItem("Add Colour Map Layer")
+    Private WithEvents mnuLayerSettings As New ToolStripMenuItem("Settings...")
+    Private WithEvents mnuSaveLayers As New ToolStripMenuItem("Save Layers...")
+    Private WithEvents mnuLoadLayers As New ToolStripMenuItem("Load Layers...")
     Private Loading As Boolean
 
     Public Sub New()
         TreeList_Layer.Columns.AddRange({cl_LayerName, cl_LayerSort})
         TreeList_LayerSet.Columns.AddRange({cl_LayerSnapshotName, cl_LayerSnapshotObj})
         Controls.AddRange(New Control() {TreeList_Layer, TreeList_LayerSet, LBL_Warning, LBL_ImportInfo})
+        LayerMenu.Items.AddRange(New ToolStripItem() {mnuAddLayer, mnuAddColorMapLayer, mnuLayerSettings, New ToolStripSeparator, mnuSaveLayers, mnuLoadLayers})
+        TreeList_Layer.ContextMenuStrip = LayerMenu
+    End Sub
+
+    'A new layer holds every pipe, junction and annotation; a colour map layer colours them by results
+    Private Sub mnuAddLayer_Click(sender As Object, e As EventArgs) Handles mnuAddLayer.Click, mnuAddColorMapLayer.Click
+        Dim Category As LayerCategoryEnum = If(sender Is mnuAddColorMapLayer, LayerCategoryEnum.ColorResultsAnimations, LayerCategoryEnum.Standard)
+        LayerInsert(If(sender Is mnuAddColorMapLayer, "Colour Map ", "Layer ") & ToSTR(WorkspaceLayersDS.Layer.Rows.Count + 1), Category, True, False)
+        LoadNodes()
+        ApplyCurrentLayersToWorkspace()
+    End Sub
+
+    Private Sub mnuLayerSettings_Click(sender As Object, e As EventArgs) Handles mnuLayerSettings.Click
+        OpenLayerSettings()
+    End Sub
+
+    Private Sub mnuSaveLayers_Click(sender As Object, e As EventArgs) Handles mnuSaveLayers.Click
+        WorkspaceLayersDSSave()
+    End Sub
+
+    Private Sub mnuLoadLayers_Click(sender As Object, e As EventArgs) Handles mnuLoadLayers.Click
+        If Not WorkspaceLayersDSLoad() Then Return
+        LoadNodes()
+        ApplyCurrentLayersToWorkspace()
     End Sub
 
     'A node for a layer, in its place by sort order
