@@ -168,7 +168,7 @@ Partial Friend Module ComponentData
     Friend SolidsObj() As Solid
     Friend PipeMaterialList() As PipeMaterial
     Friend NumberOfPipeMaterials As Integer
-    Friend ScenarioMgr As New ScenarioManager
+    Friend ScenarioMgr As ScenarioManager
     Friend PipeTagRegister As TagRegistry
     Friend JctTagRegister As TagRegistry
     Friend Bookmarks As Bookmark

@@ -9,7 +9,7 @@ Imports DevExpress.Spreadsheet
 
 Partial Friend Class ExcelExportManager
 
-    Private ExcelExportItemList As List(Of ExcelExportItem)
+    Private ExcelExportItemList As New List(Of ExcelExportItem)
 
     Friend Enum ExcelExportExistingItemEnum
         AddNewItem

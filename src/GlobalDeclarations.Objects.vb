@@ -10,7 +10,7 @@ Partial Module GlobalDeclarations
         JctReliefValve(), JctScreen(), JctSpray(), JctSurgeTank(), JctTank(), JctTeeWye(), JctThreeWayValve(), JctTurbine(),
         JctValve(), JctVenturi(), JctVolBal(), JctWeir() As JunctionCommon
     'A junction holding every junction type's data, for type defaults and lists
-    Friend AllJctTypeObj As New JunctionCommon
+    Friend AllJctTypeObj As JunctionCommon
     Friend TransOutFile As New TransientOutputFile
     'Search paths of the program's files, indexed 0 to 18
     Friend PathObj(18) As FilePathObj

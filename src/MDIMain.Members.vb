@@ -51,6 +51,7 @@ Partial Class MDIMain
             Window.MdiParent = Me
         Next
         TIM_AutoSave.Interval = 60000
+        StartPreferences()
     End Sub
 
     'The Workspace is the first window shown (once the menus are built)
@@ -348,12 +349,19 @@ Partial Class MDIMain
         TB_ZOOMWS.Text = CInt(View.DocScale * 100) & "%"
     End Sub
 
+    'A new, untitled model: the clearing that Open does before it reads, then the model's defaults
     Friend Sub MNU_FileNew()
+        Workspace_Layers_Module.CanShowLayersImportFlyout = False
+        WorkspaceLayers.HideImportInfoFlyout()
+        ClearModelObjects()
+        ClearOutputWindows(False, False, False, False, False)
+        InitializeProjectObjects()
         ProjectName = "Untitled"
-        MaxPipeIndex = 0
-        MaxJctIndex = 0
+        ProjectPathName = ""
         ClearModelStatus(True)
         If FORMWorkspace IsNot Nothing Then FORMWorkspace.DiagramWS.Document.Clear()
+        LoadModelDefaults()
+        ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
         Me.Text = My.Application.Info.Title & " - " & ProjectName
     End Sub
 

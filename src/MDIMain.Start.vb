@@ -19,6 +19,43 @@ Partial Class MDIMain
         RawDataManager = New RawDataSetMgr
         AddLossMgr = New CAddLossMgr
         Bookmarks = New Bookmark
+        Application_Help.HelpNamespace = HelpFile
+    End Sub
+
+    'Once the windows are made: the preference file and the libraries are read, and the model
+    'starts as a new one
+    Private Sub StartPreferences()
+        SetUpOutputParamObjects()
+        ScenarioMgr = New ScenarioManager
+        ScenarioMgr.ActiveScenario.InitializeParentDBConnects()
+        ReadApplicationInitializationFile()
+        Read_INI_File(0)
+        InitializeJunctionSizes()
+        LoadModelDefaults()
+        ScenarioMgrControl1.initialize()
+    End Sub
+
+    'A new model: no objects, the analysis data of the defaults and preferences (as a scenario's
+    'parent data is loaded), new groups and force sets, the model data columns and the base layer
+    Friend Sub LoadModelDefaults()
+        ReDim NumberOfComponentTypes(componentID.PayneVesselID)
+        ClearModelObjects()
+        LoadSysDataDefaults(SystemData)
+        LoadSolutionCtrlPrefDefaults(SolutionData, False)
+        LoadSectioningDefaults(SectioningData)
+        LoadTransientControlDefaults(TransientControl)
+        LoadPFAParameterDefaults(PFAParameters)
+        Read_INI_SystemDataPreferences(SystemData)
+        Read_INI_SolutionPreferences(SolutionData)
+        Read_INI_TransientControlPreferences(TransientControl)
+        Read_INI_Sectioning(SectioningData)
+        WkspGroups = New GroupManager
+        GroupMasterRegistry = New GroupManager
+        ForceSetManager = New ForceSetManager_Cls
+        Read_INI_ForceSets()
+        LoadMDDefaults()
+        InitializeLayers(True)
+        UpdateCheckList()
     End Sub
 
 End Class

@@ -55,12 +55,12 @@ Partial Class Workspace_Form
         Me.UndefinedObjectsForm1 = New UndefinedObjects_UC With {.Name = "UndefinedObjectsForm1", .Dock = DockStyle.Fill}
         Me.Splitter_Undefined = New System.Windows.Forms.Splitter With {.Name = "Splitter_Undefined", .Dock = DockStyle.Bottom, .Visible = False}
         Me.DockManager1 = New DevExpress.XtraBars.Docking.DockManager
-        Me.DockPanel1 = New DevExpress.XtraBars.Docking.DockPanel With {.Name = "DockPanel1", .Text = "Tools", .Width = 112, .Dock = DevExpress.XtraBars.Docking.DockingStyle.Left}
+        Me.DockPanel1 = New DevExpress.XtraBars.Docking.DockPanel With {.Name = "DockPanel1", .Text = "Magnifier", .Visible = False}
         Me.DockPanel1_Container = New DevExpress.XtraBars.Docking.ControlContainer With {.Name = "DockPanel1_Container", .Dock = DockStyle.Fill}
         Me.BarAndDockingController1 = New DevExpress.XtraBars.BarAndDockingController
         Me.DocumentManager1 = New DevExpress.XtraBars.Docking2010.DocumentManager
         Me.TabbedView1 = New DevExpress.XtraBars.Docking2010.Views.Tabbed.TabbedView
-        Me.DockPanel2 = New DevExpress.XtraBars.Docking.DockPanel With {.Name = "DockPanel2", .Text = "Panel", .Visible = False}
+        Me.DockPanel2 = New DevExpress.XtraBars.Docking.DockPanel With {.Name = "DockPanel2", .Text = "Tools", .Width = 112, .Dock = DevExpress.XtraBars.Docking.DockingStyle.Left}
         Me.DockPanel2_Container = New DevExpress.XtraBars.Docking.ControlContainer With {.Name = "DockPanel2_Container", .Dock = DockStyle.Fill}
         Me.DocumentGroup1 = New DevExpress.XtraBars.Docking2010.Views.Tabbed.DocumentGroup
         Me.Document1 = New DevExpress.XtraBars.Docking2010.Views.Tabbed.Document
@@ -209,7 +209,7 @@ Partial Class Workspace_Form
         Me.cmDock.Items.AddRange(New ToolStripItem() {Me.SetAllJunctionColorsToolStripMenuItem})
         Me.ContextMenuStrip1.Items.AddRange(New ToolStripItem() {Me.mShapeRectangle, Me.mShapeRoundedRectangle, Me.mShapeEllipse, Me.mShapeTriangle, Me.mShapeDiamond, Me.mShapePentagon, Me.mShapeHexagon, Me.mShapeOctagon, Me.mShapeCloud, Me.mShapeLine})
         Me.ToolStrip1.ContextMenuStrip = Me.cmToolbar
-        Me.DockPanel1_Container.Controls.Add(Me.ToolStrip1)
+        Me.DockPanel2_Container.Controls.Add(Me.ToolStrip1)
         Me.DockPanel1.Controls.Add(Me.DockPanel1_Container)
         Me.DockPanel2.Controls.Add(Me.DockPanel2_Container)
         Me.pnlUndefined.Controls.Add(Me.UndefinedObjectsForm1)
