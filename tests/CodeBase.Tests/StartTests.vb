@@ -44,4 +44,32 @@ Public Class StartTests
         Main.Dispose()
     End Sub
 
+    ' The start reads the preference file and the libraries and makes the model's objects and
+    ' managers before the first click: a junction can be made, and File > New clears it again.
+    <Fact>
+    Public Sub StartMakesAndReadsTheModelsObjects()
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim Main = CodeBase.GlobalDeclarations.FORMMDI
+        Main.Show()
+        Assert.NotNull(CodeBase.ComponentData.DatabaseObj)
+        Assert.Equal(1.0, CodeBase.ComponentData.ParameterData.DesignFactorJct, 6)
+        Assert.NotNull(CodeBase.ComponentData.ParameterData.PreferredUnits(0))
+        Assert.NotNull(CodeBase.ComponentData.WkspGroups)
+        Assert.NotNull(CodeBase.Pipe_Mod.ForceSetManager)
+        Assert.NotNull(CodeBase.ComponentData.SystemData.ProjectFluid)
+        Assert.Equal(1, Main.ScenarioMgrControl1.TVW_Scenarios.Nodes.Count)
+        Assert.Equal(1, CodeBase.Workspace_Layers_Module.WorkspaceLayersDS.Layer.Rows.Count)
+        Assert.False(Main.tb_Common_Run.Enabled)
+        Assert.True(CodeBase.GlobalDeclarations.FORMWorkspace.ToolStrip1.Visible)
+        CodeBase.GlobalDeclarations.ViewerVersion = False
+        CodeBase.GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(1, CodeBase.GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+        Assert.Equal(1, CodeBase.GlobalDeclarations.MaxJctIndex)
+        Main.MNU_FileNew()
+        Assert.Equal(0, CodeBase.GlobalDeclarations.MaxJctIndex)
+        Assert.Equal("", CodeBase.GlobalDeclarations.ProjectPathName)
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
