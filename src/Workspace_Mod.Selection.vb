@@ -130,7 +130,9 @@ Partial Friend Module Workspace_Mod
     ' primary selection (the first one selected) by the edge or middle How names.
     Friend Sub AlignObjects(ByVal ObjType As ComponentData.objtypesEnum, ByVal How As AlignObjectsEnum, ByVal View As GoView)
         Dim Objs As New List(Of GoObject)
-        For Each o As GoObject In View.Selection
+        For Each Picked As GoObject In View.Selection
+            'A junction is selected by its image
+            Dim o As GoObject = If(TypeOf Picked Is AFTDiagramImage AndAlso TypeOf Picked.Parent Is AFTView_Junction, Picked.Parent, Picked)
             If TypeOf o Is AFTView_Junction OrElse (ObjType = ComponentData.objtypesEnum.objtypeBoth AndAlso TypeOf o Is AFTView_Annotation) Then Objs.Add(o)
         Next
         If Objs.Count < 2 Then Exit Sub
