@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Windows.Forms
 Imports System.Text.RegularExpressions
 Imports DevExpress.XtraBars
 Imports Xunit
@@ -42,6 +43,30 @@ Public Class MenuTests
         Main.Close()
         Main.Dispose()
         Assert.True(Missing.Count = 0, "Without their routine: " & String.Join(", ", Missing))
+    End Sub
+
+    ' The Layers panel's menu adds a layer; unchecking it hides the layer, and its settings window
+    ' shows the layer's pipe and junction text.
+    <Fact>
+    Public Sub LayersPanelAddsHidesAndOpensALayer()
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim Main = CodeBase.GlobalDeclarations.FORMMDI
+        Main.Show()
+        Dim Layers = Main.WorkspaceLayers
+        Dim Count As Integer = Layers.TreeList_Layer.Nodes.Count
+        CType(GetType(CodeBase.WorkspaceLayers_UC).GetProperty("mnuAddLayer", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Layers), ToolStripMenuItem).PerformClick()
+        Assert.Equal(Count + 1, Layers.TreeList_Layer.Nodes.Count)
+        Dim Node = Layers.TreeList_Layer.Nodes(Count)
+        Node.Checked = False
+        Assert.False(CType(Node.Tag, CodeBase.Workspace_Layers_DS.LayerRow).LayerVisible)
+        Layers.TreeList_Layer.FocusedNode = Node
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Layers.TreeList_Layer, {EventArgs.Empty})
+        Assert.True(Layers.frmWorkspaceLayersSetup.Visible)
+        Assert.Equal(2, Layers.frmWorkspaceLayersSetup.Controls(0).Controls.Count)
+        Layers.frmWorkspaceLayersSetup.Hide()
+        Main.Close()
+        Main.Dispose()
     End Sub
 
     Private Shared Function SourceFile(<Runtime.CompilerServices.CallerFilePath> Optional ByVal Path As String = "") As String
