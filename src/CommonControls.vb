@@ -220,10 +220,10 @@ Friend Module CommonControls
         Return False
     End Function
 
-    ' Adds lines to a list, each an item whose value is its place among them.
-    Friend Sub AddStringArrayToListBox(ByVal List As AFTListControl, ByVal Lines As IEnumerable(Of String), Optional ByVal sortRequested As Boolean = False)
+    ' Adds lines to a list, each an item whose value is its place among them; SkipEmpty leaves out empty lines.
+    Friend Sub AddStringArrayToListBox(ByVal List As AFTListControl, ByVal Lines As IEnumerable(Of String), Optional ByVal SkipEmpty As Boolean = False, Optional ByVal sortRequested As Boolean = False)
         If Lines Is Nothing Then Exit Sub
-        Dim l As List(Of String) = Lines.ToList()
+        Dim l As List(Of String) = Lines.Where(Function(s) Not (SkipEmpty AndAlso String.IsNullOrEmpty(s))).ToList()
         If sortRequested Then l.Sort(StringComparer.CurrentCultureIgnoreCase)
         For i As Integer = 0 To l.Count - 1
             List.AFTListAdd(If(l(i), ""), i)
@@ -240,6 +240,17 @@ Friend Module CommonControls
         Next
         List.EndUpdate()
     End Sub
+
+    ' A single string is taken one line an item.
+    Friend Sub AddStringArrayToListBox(ByVal List As AFTListControl, ByVal Lines As String, Optional ByVal SkipEmpty As Boolean = False, Optional ByVal sortRequested As Boolean = False)
+        If Lines IsNot Nothing Then AddStringArrayToListBox(List, SplitLines(Lines), SkipEmpty, sortRequested)
+    End Sub
+    Friend Sub AddStringArrayToListBox_NotAFT(ByVal List As ListBox, ByVal Lines As String, Optional ByVal SkipEmpty As Boolean = False, Optional ByVal sortRequested As Boolean = False)
+        If Lines IsNot Nothing Then AddStringArrayToListBox_NotAFT(List, SplitLines(Lines), SkipEmpty, sortRequested)
+    End Sub
+    Private Function SplitLines(ByVal Lines As String) As String()
+        Return Lines.Split({vbCrLf, vbLf}, StringSplitOptions.None)
+    End Function
 
     Friend Sub CopyListToList(Of T)(ByVal Source As List(Of T), ByRef Destination As List(Of T))
         If Destination Is Nothing Then Destination = New List(Of T)
