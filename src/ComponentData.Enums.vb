@@ -18,24 +18,24 @@ Partial Module ComponentData
     End Enum
 
     Friend Enum ComponentTypeEnum
-        JctManifold = 0
-        JctPD_Pump = 1
-        JctPump = 2
-        JctReliefValve = 3
-        JctSprinklerType = 4
-        JctTank = 5
-        JctWeirType = 6
-        Pump = 7
-        tankType = 8
+        JctManifold = 9
+        JctPD_Pump = 17
+        JctPump = 17
+        JctReliefValve = 21
+        JctSprinklerType = 16
+        JctTank = 2
+        JctWeirType = 28
+        Pump = 17
+        tankType = 2
     End Enum
 
     Friend Enum CompTypes
-        iCompType_AirValve = 0
-        iCompType_ControlValve = 1
-        iCompType_GasAccumulator = 2
-        iCompType_Pump = 3
-        iCompType_Reservoir = 4
-        iCompType_SurgeTank = 5
+        iCompType_AirValve = 25
+        iCompType_ControlValve = 9
+        iCompType_GasAccumulator = 22
+        iCompType_Pump = 17
+        iCompType_Reservoir = 2
+        iCompType_SurgeTank = 24
     End Enum
 
     ''' <summary>Settings file sections, by their DatabaseObject.GetDBSectionHeader numbers (ProjectDBSectionEnum).</summary>

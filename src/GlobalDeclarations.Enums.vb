@@ -440,7 +440,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum CompNameEnum
-        COMPPUMP = 0
+        COMPPUMP = 17
     End Enum
 
     Friend Enum ComponentClass
@@ -488,20 +488,20 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum componenttype
-        controlenum = 0
-        crbreakerenum = 1
-        cvbckflenum = 2
-        hrtexchgrenum = 3
-        Pump = 4
-        pumpenum = 5
-        reliefenum = 6
-        reservoirenum = 7
+        controlenum = 9
+        crbreakerenum = 25
+        cvbckflenum = 10
+        hrtexchgrenum = 15
+        Pump = 17
+        pumpenum = 17
+        reliefenum = 21
+        reservoirenum = 2
         tankintakeenum = 8
-        VolBal = 9
+        VolBal = 19
     End Enum
 
     Friend Enum ComponentTypeIndexEnum
-        iJPump = 0
+        iJPump = 17
     End Enum
 
     Friend Enum CompressorMapTypeEnum
@@ -509,46 +509,48 @@ Partial Module GlobalDeclarations
         TYPE_NONDIMENSIONAL = 1
     End Enum
 
+    ' Junction types (JctType) under the names the steady loss setup (SetJctLossData) gives them; the
+    ' four cases that take SetPipeSpecificJctKValues are the types whose pipes carry their own K.
     Friend Enum CompType
-        cJPump = 0
-        cJVSource = 1
-        cJChange = 2
-        cJPipeConn = 3
-        cJCheckValve = 4
-        cJControl = 5
-        cJDeadEnd = 6
-        cJElbow = 7
-        cJFlowPath = 8
-        cJJunction = 9
-        cJGeneralComponent = 10
-        cJGenJunction = 11
-        cJHeatExchanger = 12
-        cJOutlet = 13
-        cJOrifice = 14
-        cJPipe = 15
-        cJReliefValve = 16
-        cJSurgeTank = 17
-        cJScreen = 18
-        cJTee = 19
-        cJSPRAY = 20
-        cJSparyCommon = 21
-        cJMeter = 22
-        cJSystem = 23
-        cJValve = 24
-        cJVenturi = 25
-        cJTank1 = 26
-        cJTank2 = 27
+        cJPump = 17
+        cJVSource = 25
+        cJChange = 5
+        cJPipeConn = 1
+        cJCheckValve = 10
+        cJControl = 9
+        cJDeadEnd = 11
+        cJElbow = 6
+        cJFlowPath = 3
+        cJJunction = 22
+        cJGeneralComponent = 13
+        cJGenJunction = 18
+        cJHeatExchanger = 15
+        cJOutlet = 23
+        cJOrifice = 12
+        cJPipe = 2
+        cJReliefValve = 21
+        cJSurgeTank = 7
+        cJScreen = 14
+        cJTee = 24
+        cJSPRAY = 16
+        cJSparyCommon = 16
+        cJMeter = 4
+        cJSystem = 19
+        cJValve = 8
+        cJVenturi = 20
+        cJTank1 = 28
+        cJTank2 = 29
     End Enum
 
     Friend Enum CompTypeEnum
-        comptypeJet = 0
-        comptypePRV = 1
-        comptypePump = 2
-        comptypeSpray = 3
-        comptypeThreeWayValve = 4
-        comptypeValve = 5
+        comptypeJet = 18
+        comptypePRV = 9
+        comptypePump = 17
+        comptypeSpray = 16
+        comptypeThreeWayValve = 27
+        comptypeValve = 9
         comptypeValveCrit = 6
-        comptypeXsection = 7
+        comptypeXsection = 3
     End Enum
 
     Friend Enum ComputationType
@@ -867,7 +869,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum DirectConnectEnum
-        Teewye = 0
+        Teewye = 7
     End Enum
 
     Friend Enum DoneStatusEnum
@@ -1011,7 +1013,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum eJunctionType
-        TrialString = 0
+        TrialString = 8
     End Enum
 
     ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
@@ -1021,7 +1023,7 @@ Partial Module GlobalDeclarations
         PressureKnown = 4
         ReliefValve = 21
         TankLevel = 2
-        SprinkerValve = 8
+        SprinkerValve = 16
         SurgeTank = 24
         Afd = 100
         Area = 101
@@ -1030,16 +1032,16 @@ Partial Module GlobalDeclarations
         Junction = 103
         BearingSpaceBodyAndPlate = 104
         RootsBlowerSpace = 105
-        GasTank = 2
+        GasTank = 22
         Blank = 106
-        Boundary = 107
+        Boundary = 1
         CheckValve = 10
         FlowKnown = 3
         Valve = 8
     End Enum
 
     Friend Enum eJuncType
-        eTankJunc = 0
+        eTankJunc = 2
     End Enum
 
     Friend Enum ElbowType
@@ -1098,7 +1100,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum enumJunctionType
-        PUMP = 0
+        PUMP = 17
     End Enum
 
     Friend Enum enumPumpCategory
@@ -1965,8 +1967,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JctType
-        PDCV = 0
-        Pump = 1
+        PDCV = 9
+        Pump = 17
         Tank = 2
         LateralAttached = 3
     End Enum
@@ -2067,7 +2069,8 @@ Partial Module GlobalDeclarations
         jcttypeSpray = 16
         jctTypeSurgeTank = 24
         JctTypeTank = 2
-        jcttypeValve = 8
+        'the control valve, as JctIsFCV/PRV/PSV/PDCV read it (JControlValve)
+        jcttypeValve = 9
         jcttypeVesselBurst = 2
         jctTypeVolCompensatingChokeOrifice = 12
         JctValve = 8
@@ -2156,7 +2159,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum Junction_Type
-        PUMP = 0
+        PUMP = 17
     End Enum
 
     ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
@@ -2174,7 +2177,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionEnums
-        junctionTURBINE = 0
+        junctionTURBINE = 29
     End Enum
 
     Friend Enum JunctionKindEnum
@@ -2182,10 +2185,10 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionLocalType
-        AIRVALVE = 0
-        CHECKVALVE = 1
-        CONTROLVALVE = 2
-        PUMP = 3
+        AIRVALVE = 25
+        CHECKVALVE = 10
+        CONTROLVALVE = 9
+        PUMP = 17
     End Enum
 
     Friend Enum JunctionLossType
@@ -2193,8 +2196,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionModelEnum
-        JctCheckValve = 0
-        JctReliefValve = 1
+        JctCheckValve = 10
+        JctReliefValve = 21
     End Enum
 
     Friend Enum JunctionObjectTypes
@@ -2239,7 +2242,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionSubType
-        TanksTransJunction = 0
+        TanksTransJunction = 2
     End Enum
 
     ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
@@ -2339,12 +2342,12 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionTypes
-        PUMP_JUNCTION = 0
-        Valve = 1
-        Orifice = 2
-        Screen = 3
-        CheckValve = 4
-        ReliefValve = 5
+        PUMP_JUNCTION = 17
+        Valve = 8
+        Orifice = 12
+        Screen = 14
+        CheckValve = 10
+        ReliefValve = 21
         Valve2 = 6
     End Enum
 
@@ -2625,8 +2628,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum modeComponentType_Enum
-        mCompPump = 0
-        mCompWeir = 1
+        mCompPump = 17
+        mCompWeir = 28
     End Enum
 
     Friend Enum ModelLoadErrorEnum
@@ -2657,13 +2660,13 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum modJunctionTypeEnum
-        SurgeTank = 0
-        TANK = 1
-        FLOW = 2
-        PRESSURE = 3
-        AIR_VALVE = 4
-        SPRAY_DISCHARGE = 5
-        VALVE = 6
+        SurgeTank = 24
+        TANK = 2
+        FLOW = 3
+        PRESSURE = 4
+        AIR_VALVE = 25
+        SPRAY_DISCHARGE = 16
+        VALVE = 8
     End Enum
 
     Friend Enum ModuleEnum
@@ -2710,10 +2713,10 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum myJunctionType
-        jctCV = 0
-        jctRelief = 1
-        jctSpray = 2
-        jctTank = 3
+        jctCV = 9
+        jctRelief = 21
+        jctSpray = 16
+        jctTank = 2
     End Enum
 
     Friend Enum NFPAmodeEnum
@@ -2729,11 +2732,11 @@ Partial Module GlobalDeclarations
         idPipe = 0
         JctObj = 1
         PipeObj = 2
-        Pump = 3
-        Valve = 4
-        Pcheck = 5
-        PRV = 6
-        PCV = 7
+        Pump = 17
+        Valve = 8
+        Pcheck = 10
+        PRV = 21
+        PCV = 9
     End Enum
 
     Friend Enum ObjItemTypeEnum
@@ -3820,7 +3823,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum SimpleJunctionType
-        PumpType = 0
+        PumpType = 17
     End Enum
 
     Friend Enum SinglePhaseEnum
@@ -4607,7 +4610,7 @@ Partial Module GlobalDeclarations
     Friend Enum TransObjTypeEnum
         TransObjTypeAddLossCostReport = 0
         TransObjTypeChempakIR = 1
-        TransObjTypeFluidJctInfo = 2
+        TransObjTypeFluidJctInfo = 17
         TransObjTypeFluidPipeInfo = 3
         TransObjTypeGoal = 4
         TransObjTypeHex = 5
@@ -4622,7 +4625,7 @@ Partial Module GlobalDeclarations
         TransObjTypePipeHT = 14
         TransObjTypePump = 15
         TransObjTypeSlurry = 16
-        TransObjTypeTank = 17
+        TransObjTypeTank = 2
         TransObjTypeValve = 18
         TransObjTypeVariable = 19
     End Enum

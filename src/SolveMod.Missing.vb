@@ -24,10 +24,12 @@ Partial Module SolveMod
     Friend Const JUNCTION_CONTROLVALVE As Integer = 9, JUNCTION_CHECKVALVE As Integer = 10, JUNCTION_CAPPED As Integer = 11, JUNCTION_ORIFICE As Integer = 12
     Friend Const JUNCTION_GENCOMPONENT As Integer = 13, JUNCTION_GENERALNOROE As Integer = 13, JUNCTION_SCREEN As Integer = 14, JUNCTION_SPRAY As Integer = 16
     Friend Const JUNCTION_PLENUM As Integer = 19, JUNCTION_VENTURI As Integer = 20, JUNCTION_RELIEFVALVE As Integer = 21, JUNCTION_TURBINE As Integer = 29
+    ' The junction types whose pipes carry their own K in and out (K_In, K_Out): branch, reservoir,
+    ' assigned pressure, surge tank.
+    Friend Const jctNetwork As Integer = 1, jctBoundary As Integer = 2, jctSystemCurve As Integer = 4, jctSeriesPump As Integer = 24
     ' Types no model of this program holds; their cases are never met.
     Friend Const jctTypeNone As Integer = 0, jctTypeStart As Integer = 200, JctTypeVesselVapor As Integer = 201, JctTypeVesselLiquid As Integer = 202
     Friend Const jcttypeFeed As Integer = 203, jctTypeXfer As Integer = 204, JctTypeVesselLiquidOut As Integer = 205, JctTypeSPXB As Integer = 206, jctTypeEnd As Integer = 207
-    Friend Const jctNetwork As Integer = 210, jctBoundary As Integer = 211, jctSystemCurve As Integer = 212, jctSeriesPump As Integer = 213
 
     Friend Enum ENumJuncTypes
         Branch = 1
