@@ -1083,12 +1083,13 @@ Partial Module GlobalDeclarations
         Steady = 0
     End Enum
 
+    ' A force set's type as kept: Difference, Point, Difference (3+ Pipes), Difference Exit, Difference Exit (3+ Pipes)
     Friend Enum enumForceSetNodeType
         NodeTypeDifference = 0
-        NodeTypeDifferenceExit = 1
-        NodeTypeDifferenceExitMulti = 2
-        NodeTypeDifferenceMulti = 3
-        NodeTypePoint = 4
+        NodeTypePoint = 1
+        NodeTypeDifferenceMulti = 2
+        NodeTypeDifferenceExit = 3
+        NodeTypeDifferenceExitMulti = 4
     End Enum
 
     Friend Enum enumGSCVariableTypes
@@ -3260,9 +3261,10 @@ Partial Module GlobalDeclarations
         ImprovedPLUS = 0
     End Enum
 
+    ' A project fluid's FluidType for the Chempak pure fluid (2) and mixture (3), as Fluid.FluidTypeEnum
     Friend Enum ProjectFluidType
-        HighSolver_Chempak = 0
-        LowSolver_Chempak = 1
+        HighSolver_Chempak = 3
+        LowSolver_Chempak = 2
     End Enum
 
     Friend Enum PropertyDefinitionTypeEnum
@@ -4891,7 +4893,8 @@ Partial Module GlobalDeclarations
         workspaceModePrepaste = 6
         workspaceModeRenumberWizard = 7
         workspaceModeScreenCap = 8
-        workspaceModeSelectObjects = 9
+        ' The idle mode, in which a double-click opens an object's window (vw_ObjectDoubleClicked)
+        workspaceModeSelectObjects = workspaceModeNone
     End Enum
 
     Friend Enum wsTBBtnStateEnum
