@@ -459,15 +459,31 @@ Friend Module CommonControls
     ' Checks the number in a text box against a lower and an upper bound (each greater/less than,
     ' or equal to as well, or not checked). A box without a number, or one out of bounds, sets
     ' ErrorFlag (which is never cleared here) and, with ShowMessage, says why and puts the cursor
-    ' in the box. A "typically" bound only warns. In change detection mode nothing is shown.
+    ' in the box. A "typically" bound only warns. In change detection mode nothing is shown. A box
+    ' not in use (BoxInUse) is not checked.
     Friend Sub CheckParameterMagnitude(ByVal Box As Control, ByVal Name As String, ByVal MinValue As Double, ByVal MinType As magnitudeValueTypeEnum, ByVal MaxValue As Double, ByVal MaxType As magnitudeValueTypeEnum, ByRef ErrorFlag As Boolean, Optional ByVal ShowMessage As Boolean = True, Optional ByVal bChangeDetectionMode As Boolean = False)
         Dim failed As Boolean
+        If Not BoxInUse(Box) Then Exit Sub
         CheckParameterMagnitudeAsValue(Box.Text, Name, MinValue, MinType, MaxValue, MaxType, ShowMessage AndAlso Not bChangeDetectionMode, "", failed)
         If failed Then
             ErrorFlag = True
             If ShowMessage AndAlso Not bChangeDetectionMode AndAlso Box.CanFocus Then Box.Focus()
         End If
     End Sub
+
+    ' A box the window disables, or hides while it is shown, is not in use; a box on a tab page
+    ' not in front still is.
+    Private Function BoxInUse(ByVal Box As Control) As Boolean
+        If Not Box.Enabled Then Return False
+        Dim f As Form = Box.FindForm()
+        If Box.Visible OrElse f Is Nothing OrElse Not f.Visible Then Return True
+        Dim c As Control = Box.Parent
+        Do While c IsNot Nothing AndAlso c IsNot f
+            If TypeOf c Is TabPage AndAlso Not c.Visible Then Return True
+            c = c.Parent
+        Loop
+        Return False
+    End Function
 
     ' The same check for a value (a number or its text); Extra is added to the message.
     Friend Sub CheckParameterMagnitudeAsValue(ByVal Value As Object, ByVal Name As String, ByVal MinValue As Double, ByVal MinType As magnitudeValueTypeEnum, ByVal MaxValue As Double, ByVal MaxType As magnitudeValueTypeEnum, ByVal ShowMessage As Boolean, ByVal Extra As String, ByRef ErrorFlag As Boolean)

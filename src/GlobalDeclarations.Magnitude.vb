@@ -16,7 +16,6 @@ Partial Module GlobalDeclarations
         GreaterOrEqualTo = magnitudeInclusive
         equalOrBigger = magnitudeInclusive
         ge = magnitudeInclusive
-        LessThanOrEqualTo = magnitudeInclusive
         LessThanEqualTo = magnitudeInclusive
         LessOrEqualTo = magnitudeInclusive
         magValueGreaterThanOrEqualTo = magnitudeInclusive
@@ -24,7 +23,6 @@ Partial Module GlobalDeclarations
         NonNegative = magnitudeInclusive
         magvaluepositivelargerorequaltozero = magnitudeInclusive
         VI_Zero_Positive = magnitudeInclusive
-        specifiedOrBetter = magnitudeInclusive
         type_greaterThan_or_equal_to = magnitudeInclusive
         mvtMin = magnitudeInclusive
         Zero = magnitudeInclusive
@@ -50,6 +48,7 @@ Partial Module GlobalDeclarations
         Less = magnitudeExclusive
         Positive = magnitudeExclusive
         valuetypePositive = magnitudeExclusive
+        specifiedOrBetter = magnitudeExclusive
         ' The bound is not checked.
         magnitudeNoLimit = 2
         none = magnitudeNoLimit
@@ -68,6 +67,8 @@ Partial Module GlobalDeclarations
         TextBoxMAX_OFF = magnitudeNoLimit
         Greater = magnitudeNoLimit
         AndEqualTo = magnitudeNoLimit
+        ' with the dummy maximum 0 or 1 of the surge tank and heat transfer windows
+        LessThanOrEqualTo = magnitudeNoLimit
         magvaluepositivelargerthanzero = magnitudeNoLimit
         ' Only a warning when the value is below the bound.
         magnitudeTypical = 3
