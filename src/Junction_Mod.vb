@@ -443,13 +443,17 @@ Friend Module Junction_Mod
 #Region "Junction helpers"
 
     ''' <summary>
-    ''' Index of a junction's Nth connected pipe, 0 if there is none. Signed gives it the sign of
-    ''' the pipe's tag at the junction, so the caller can tell which end is connected.
+    ''' Index of a junction's Nth connected pipe, 0 if there is none, found from the pipe's tag
+    ''' (PipeNumber), so it holds while SetSolverObjConnectionIndexes rebuilds PipeIndex from it.
+    ''' Signed gives it the sign of the pipe's tag at the junction, so the caller can tell which
+    ''' end is connected.
     ''' </summary>
     Friend Function GetNthPipeIndex(ByVal JctIndex As Integer, ByVal N As Integer, Optional ByVal Signed As Boolean = False) As Integer
         If JctIndex < 1 Or JctIndex > MaxJctIndex Then Return 0
-        If Signed Then Return JctObj(JctIndex).PipeIndexSigned(N)
-        Return JctObj(JctIndex).PipeIndex(N)
+        Dim Tag As Integer = JctObj(JctIndex).PipeNumber(N)
+        If Tag = 0 Then Return 0
+        GetNthPipeIndex = PipeIndexFromTag(Tag)
+        If Signed Then GetNthPipeIndex = Math.Sign(Tag) * GetNthPipeIndex
     End Function
 
     ''' <summary>

@@ -37,7 +37,7 @@ Friend Module Workspace_Mod
     ' The index of the pipe numbered Tag; 0 when the model has none.
     Friend Function PipeIndexFromTag(ByVal Tag As Integer) As Integer
         For i As Integer = 1 To MaxPipeIndex
-            If PipeObj(i) IsNot Nothing AndAlso PipeObj(i).Number = Tag Then Return i
+            If PipeObj(i) IsNot Nothing AndAlso PipeObj(i).Number = Math.Abs(Tag) Then Return i
         Next
         Return 0
     End Function
