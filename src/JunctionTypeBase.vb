@@ -484,6 +484,30 @@ Friend MustInherit Class JunctionTypeBase
         End Get
     End Property
 
+    ''' <summary>
+    ''' Sets LossMultiplierValue from the loss multiplier table (X a diameter) at the diameter of
+    ''' the loss area, the base area over the junction's area ratio (JunctionCommon
+    ''' UpdatePipeAreaForLoss calls it). Without a table or an area the multiplier is kept.
+    ''' </summary>
+    Public Overridable Sub UpdateLossFactor(Optional ByRef diaChangeType As diaChangeEnum = diaChangeEnum.diaInput)
+        Dim JctIndex As Integer = Math.Abs(ParentJctIndex)
+        If JctIndex = 0 OrElse BaseAreaSqFt <= 0 OrElse LossMultipliers.NumDataPoints = 0 Then Exit Sub
+        Dim DiamFt As Single = CSng(Math.Sqrt(4 * BaseAreaSqFt / JctObj(JctIndex).BaseAreaRatio / Math.PI))
+        If UnitsExist(LossMultipliers.XUnits) Then DiamFt *= Convert_From_Feet(LossMultipliers.XUnits)
+        LossMultiplierValue = LossMultipliers.GetInterpolatedValue(DiamFt, 1, True, False, 0)
+        If LossMultiplierValue <= 0 Then LossMultiplierValue = 1
+    End Sub
+
+    ''' <summary>
+    ''' Whether the initial transient input agrees with the steady-state input (SolveMod lists the
+    ''' junctions where it does not, with ErrorMessage). A type that keeps no steady setpoint to
+    ''' compare its transient data with always agrees.
+    ''' </summary>
+    Public Overridable Function SteadyTransientConsistent(ByRef ParentObj As JunctionCommon, ByRef ErrorMessage As String, Optional ByVal ReturnIssuesOnly As Boolean = False) As Boolean
+        ErrorMessage = ""
+        Return True
+    End Function
+
     'Changes one of the type's parameters from the change-parameters window; none by default
     Public Overridable Function ChangeJctSpecificParams(ByRef PrameterID As ComponentData.ChangeParamsEnum, ByRef ChangeCode As ComponentData.ChangeCodeEnum, ByRef NewSingleParam As Single, ByRef NewIntParam As Integer, ByRef NewStringParam As String) As Boolean
         Return False

@@ -122,6 +122,32 @@ Friend Class Valve
         End Get
     End Property
 
+    'The transient data sets as JunctionCommon.TransientDataExists reads them
+    Public ReadOnly Property TransientData(ByVal Index As Integer) As RawDataSet
+        Get
+            Return mvarTransient(Index)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The valve's transient data as the input listing shows it; "" when neither data set varies.
+    ''' </summary>
+    Public Function GetTransientTextData() As String
+        If Not (mvarTransient(0).YDataVaries(1) Or mvarTransient(1).YDataVaries(1)) Then Return ""
+        Dim T As New System.Text.StringBuilder
+        T.Append(JctObj(ParentJctIndex).NumberAndName(True, 1, False)).Append(" Transient Data:")
+        If PctDependentValues = 1 Then T.Append(vbCrLf).Append(vbTab).Append("Dependent values are a percent of steady-state values")
+        For Idx As Integer = 0 To 1
+            If mvarTransient(Idx).YDataVaries(1) Then
+                If Idx = 1 Then T.Append(vbCrLf).Append(vbTab).Append("Second Transient")
+                For P As Integer = 1 To mvarTransient(Idx).NumDataPoints
+                    T.Append(vbCrLf).Append(vbTab).Append(ToSTR(mvarTransient(Idx).XValue(P))).Append(vbTab).Append(ToSTR(mvarTransient(Idx).YValue(P, 1)))
+                Next
+            End If
+        Next
+        Return T.ToString
+    End Function
+
     ''' <summary>
     ''' Fraction open (0 to 1) at which the opening table gives this Cv (or Kv), by linear
     ''' interpolation; without a table the Cv is taken against the full-open Cv.
