@@ -34,7 +34,9 @@ Partial Module ComponentData
         iCompType_ControlValve = 9
         iCompType_GasAccumulator = 22
         iCompType_Pump = 17
-        iCompType_Reservoir = 2
+        'the assigned flow, whose reference pressure for steady-state zero flow ChkSpecialReferencePressures
+        'checks first (a reservoir's own reference pressure is what its legs start from)
+        iCompType_Reservoir = 3
         iCompType_SurgeTank = 24
     End Enum
 

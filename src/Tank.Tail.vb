@@ -31,8 +31,9 @@ Partial Friend Class Tank
         AccumulatorSimple = 1
         UseConstantGrossVolumeNoFlow = 2
     End Enum
-    'KnownParametersInitially and LiquidSurfaceType
-    Private Const FKP_ELEVATION As Integer = 0, FKP_EQPRESSURE As Integer = 1, FKP_HEIGHT As Integer = 2
+    'KnownParametersInitially (0 level and surface pressure known, 2 level known, 1 surface pressure
+    'known and the level found by the solver) and LiquidSurfaceType
+    Private Const FKP_ELEVATION As Integer = 0, FKP_EQPRESSURE As Integer = 2, FKP_HEIGHT As Integer = 1
     Private Const FLS_LIQUID As Integer = 0, FLS_HEIGHT As Integer = 1
     'TransientModel
     Private Const tmNone As Integer = 0, tmLiqElev As Integer = 1, tmSurfPress As Integer = 2, tmReliefPress As Integer = 3
