@@ -597,9 +597,9 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ControlValveEnum
-        FCV = 0
-        PRV = 1
-        PSV = 2
+        FCV = 2
+        PRV = 0
+        PSV = 1
     End Enum
 
     Friend Enum ControlValveTypeEnum
@@ -681,18 +681,19 @@ Partial Module GlobalDeclarations
         None = 0
     End Enum
 
+    ' A control valve's ValveType: 0 PRV, 1 PSV, 2 FCV, 3 PDCV (ControlValve), here and in the enums below
     Friend Enum cvclassEnum
-        cvclassFCV = 0
-        cvclassPDV = 1
-        cvclassPRV = 2
-        cvclassPSV = 3
+        cvclassFCV = 2
+        cvclassPDV = 3
+        cvclassPRV = 0
+        cvclassPSV = 1
     End Enum
 
     Friend Enum CVEnums
-        jctFCV = 0
-        jctPDCV = 1
-        jctPRV = 2
-        jctPSV = 3
+        jctFCV = 2
+        jctPDCV = 3
+        jctPRV = 0
+        jctPSV = 1
     End Enum
 
     Friend Enum CVFailedCause
@@ -758,10 +759,10 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum cvvalveEnums
-        FCVtype = 0
-        PDCVtype = 1
-        PRVtype = 2
-        PSVtype = 3
+        FCVtype = 2
+        PDCVtype = 3
+        PRVtype = 0
+        PSVtype = 1
     End Enum
 
     Friend Enum CVvsPctEnums
@@ -1189,10 +1190,10 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum eValveType
-        FCV = 0
-        PDCV = 1
-        PRV = 2
-        PSV = 3
+        FCV = 2
+        PDCV = 3
+        PRV = 0
+        PSV = 1
     End Enum
 
     Friend Enum eVariableDataTypes
