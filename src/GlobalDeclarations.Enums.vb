@@ -1537,11 +1537,12 @@ Partial Module GlobalDeclarations
         flwVolumeFlow = 1
     End Enum
 
+    ' A force set's type (enumForceSetNodeType numbers): Point (1) has no To pipe, the two exit types (3, 4) an exit area
     Friend Enum ForceSetTypeEnum
         ConstantForce = 0
         FORCE_SET_TYPE_BOTTOM_MASS_FLOW = 1
-        FORCE_SET_TYPE_INLET_FLOW = 2
-        FORCE_SET_TYPE_OUTLET_FLOW = 3
+        FORCE_SET_TYPE_INLET_FLOW = 3
+        FORCE_SET_TYPE_OUTLET_FLOW = 4
     End Enum
 
     Friend Enum ForceSumOutputEnum
