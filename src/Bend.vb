@@ -15,7 +15,7 @@ Friend Class Bend
     Public EquivLength As Single
     Public EquivLengthUnits As String = ""
 
-    Friend EquivLengthSolver As Single
+    Public EquivLengthSolver As Single
 
     Public Sub New()
         MyBase.New("Bend", 1, 2)

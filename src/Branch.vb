@@ -18,8 +18,8 @@ Friend Class Branch
     Public PctDependentValues As Boolean
     Public ResistanceDataExists As Boolean
 
-    Friend BoundaryFlowSolver As Single
-    Friend SteadyFlow As Single
+    Public BoundaryFlowSolver As Single
+    Public SteadyFlow As Single
 
     Private mvarK_In(25), mvarK_Out(25), mvarElevationDelta(25) As Single
 

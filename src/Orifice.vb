@@ -18,8 +18,8 @@ Friend Class Orifice
     Public BackTemperature As Single
     Public BackTemperatureUnits As String = ""
 
-    Friend FlowAreaSolver As Single
-    Friend BackPressureSolver As Single
+    Public FlowAreaSolver As Single
+    Public BackPressureSolver As Single
 
     Public Sub New()
         MyBase.New("Orifice", 1, 2)

@@ -24,16 +24,16 @@ Friend Class Spray
     Public PctDependentValues As Boolean
 
     'solver state
-    Friend RSpray As Single
-    Friend FlowState As Integer = 1
-    Friend ExitFlowrate As Single
-    Friend ExitPressureSolver As Single
-    Friend CdASolver As Single
-    Friend KFireSolver As Double
-    Friend SpargerHolesSolver As Integer
-    Friend SteadyCdA As Single
-    Friend LastCdA As Single
-    Friend SteadyKFire As Single
+    Public RSpray As Single
+    Public FlowState As Integer = 1
+    Public ExitFlowrate As Single
+    Public ExitPressureSolver As Single
+    Public CdASolver As Single
+    Public KFireSolver As Double
+    Public SpargerHolesSolver As Integer
+    Public SteadyCdA As Single
+    Public LastCdA As Single
+    Public SteadyKFire As Single
 
     Public Sub New()
         MyBase.New("Spray Discharge", 1, 1)

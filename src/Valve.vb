@@ -27,16 +27,16 @@ Friend Class Valve
     Public AbsoluteTime As Integer
 
     'solver state
-    Friend BackPressureSolver As Single
-    Friend EquivLengthSolver As Single
-    Friend LastCv As Single
-    Friend LastKv As Single
-    Friend SteadyK As Single
-    Friend SteadyKv As Single
-    Friend CrackPressureDPSolver As Single
-    Friend ValveState As Integer
-    Friend OutputVolFlowAcc As Single
-    Friend OutputMassFlowAcc As Single
+    Public BackPressureSolver As Single
+    Public EquivLengthSolver As Single
+    Public LastCv As Single
+    Public LastKv As Single
+    Public SteadyK As Single
+    Public SteadyKv As Single
+    Public CrackPressureDPSolver As Single
+    Public ValveState As Integer
+    Public OutputVolFlowAcc As Single
+    Public OutputMassFlowAcc As Single
 
     Private mvarOpenPctInfo As New RawDataSet
     Private mvarTransient(1) As RawDataSet
