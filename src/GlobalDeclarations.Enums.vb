@@ -912,7 +912,7 @@ Partial Module GlobalDeclarations
         cieAreaChange = 5
         cieBranch = 1
         cieCheckVlv = 10
-        cieControlVlv = 8
+        cieControlVlv = 9
         cieDeadEnd = 11
         cieElbow = 6
         cieFlowJct = 3
@@ -3823,7 +3823,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ShowOnWorkspaceEnum
-        Show = 0
+        Show = 5
     End Enum
 
     Friend Enum SimpleJunctionType
@@ -4401,11 +4401,12 @@ Partial Module GlobalDeclarations
         StartTime = 3
     End Enum
 
+    ' AbsoluteTime: 0 time, 1 a single event, 2 two events cycling, 3 two events in sequence
     Friend Enum transientEventInitiationEnum
-        initiateDualCycling = 0
-        initiateDualSequence = 1
-        initiateOnCycle = 2
-        initiateWithTime = 3
+        initiateDualCycling = 2
+        initiateDualSequence = 3
+        initiateOnCycle = 1
+        initiateWithTime = 0
     End Enum
 
     Friend Enum TransientEventItemEnum
@@ -4459,9 +4460,10 @@ Partial Module GlobalDeclarations
         System_Outlet = 6
     End Enum
 
+    ' Pipe_Mod.EventParameterType: 0 and -1 pipe events, 1 to 3 junction events
     Friend Enum transientParamTypeEnums
         eventtypePIPE_EVENT = 0
-        eventtypePIPE_EVENT_TWO = 1
+        eventtypePIPE_EVENT_TWO = -1
     End Enum
 
     Friend Enum transientPumpModelEnum
