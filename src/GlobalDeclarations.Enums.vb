@@ -440,7 +440,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum CompNameEnum
-        COMPPUMP = 0
+        COMPPUMP = 17
     End Enum
 
     Friend Enum ComponentClass
@@ -488,20 +488,20 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum componenttype
-        controlenum = 0
-        crbreakerenum = 1
-        cvbckflenum = 2
-        hrtexchgrenum = 3
-        Pump = 4
-        pumpenum = 5
-        reliefenum = 6
-        reservoirenum = 7
+        controlenum = 9
+        crbreakerenum = 25
+        cvbckflenum = 10
+        hrtexchgrenum = 15
+        Pump = 17
+        pumpenum = 17
+        reliefenum = 21
+        reservoirenum = 2
         tankintakeenum = 8
-        VolBal = 9
+        VolBal = 19
     End Enum
 
     Friend Enum ComponentTypeIndexEnum
-        iJPump = 0
+        iJPump = 17
     End Enum
 
     Friend Enum CompressorMapTypeEnum
@@ -509,46 +509,48 @@ Partial Module GlobalDeclarations
         TYPE_NONDIMENSIONAL = 1
     End Enum
 
+    ' Junction types (JctType) under the names the steady loss setup (SetJctLossData) gives them; the
+    ' four cases that take SetPipeSpecificJctKValues are the types whose pipes carry their own K.
     Friend Enum CompType
-        cJPump = 0
-        cJVSource = 1
-        cJChange = 2
-        cJPipeConn = 3
-        cJCheckValve = 4
-        cJControl = 5
-        cJDeadEnd = 6
-        cJElbow = 7
-        cJFlowPath = 8
-        cJJunction = 9
-        cJGeneralComponent = 10
-        cJGenJunction = 11
-        cJHeatExchanger = 12
-        cJOutlet = 13
-        cJOrifice = 14
-        cJPipe = 15
-        cJReliefValve = 16
-        cJSurgeTank = 17
-        cJScreen = 18
-        cJTee = 19
-        cJSPRAY = 20
-        cJSparyCommon = 21
-        cJMeter = 22
-        cJSystem = 23
-        cJValve = 24
-        cJVenturi = 25
-        cJTank1 = 26
-        cJTank2 = 27
+        cJPump = 17
+        cJVSource = 25
+        cJChange = 5
+        cJPipeConn = 1
+        cJCheckValve = 10
+        cJControl = 9
+        cJDeadEnd = 11
+        cJElbow = 6
+        cJFlowPath = 3
+        cJJunction = 22
+        cJGeneralComponent = 13
+        cJGenJunction = 18
+        cJHeatExchanger = 15
+        cJOutlet = 23
+        cJOrifice = 12
+        cJPipe = 2
+        cJReliefValve = 21
+        cJSurgeTank = 7
+        cJScreen = 14
+        cJTee = 24
+        cJSPRAY = 16
+        cJSparyCommon = 16
+        cJMeter = 4
+        cJSystem = 19
+        cJValve = 8
+        cJVenturi = 20
+        cJTank1 = 28
+        cJTank2 = 29
     End Enum
 
     Friend Enum CompTypeEnum
-        comptypeJet = 0
-        comptypePRV = 1
-        comptypePump = 2
-        comptypeSpray = 3
-        comptypeThreeWayValve = 4
-        comptypeValve = 5
+        comptypeJet = 18
+        comptypePRV = 9
+        comptypePump = 17
+        comptypeSpray = 16
+        comptypeThreeWayValve = 27
+        comptypeValve = 9
         comptypeValveCrit = 6
-        comptypeXsection = 7
+        comptypeXsection = 3
     End Enum
 
     Friend Enum ComputationType
@@ -595,9 +597,9 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ControlValveEnum
-        FCV = 0
-        PRV = 1
-        PSV = 2
+        FCV = 2
+        PRV = 0
+        PSV = 1
     End Enum
 
     Friend Enum ControlValveTypeEnum
@@ -679,18 +681,19 @@ Partial Module GlobalDeclarations
         None = 0
     End Enum
 
+    ' A control valve's ValveType: 0 PRV, 1 PSV, 2 FCV, 3 PDCV (ControlValve), here and in the enums below
     Friend Enum cvclassEnum
-        cvclassFCV = 0
-        cvclassPDV = 1
-        cvclassPRV = 2
-        cvclassPSV = 3
+        cvclassFCV = 2
+        cvclassPDV = 3
+        cvclassPRV = 0
+        cvclassPSV = 1
     End Enum
 
     Friend Enum CVEnums
-        jctFCV = 0
-        jctPDCV = 1
-        jctPRV = 2
-        jctPSV = 3
+        jctFCV = 2
+        jctPDCV = 3
+        jctPRV = 0
+        jctPSV = 1
     End Enum
 
     Friend Enum CVFailedCause
@@ -756,10 +759,10 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum cvvalveEnums
-        FCVtype = 0
-        PDCVtype = 1
-        PRVtype = 2
-        PSVtype = 3
+        FCVtype = 2
+        PDCVtype = 3
+        PRVtype = 0
+        PSVtype = 1
     End Enum
 
     Friend Enum CVvsPctEnums
@@ -867,7 +870,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum DirectConnectEnum
-        Teewye = 0
+        Teewye = 7
     End Enum
 
     Friend Enum DoneStatusEnum
@@ -909,7 +912,7 @@ Partial Module GlobalDeclarations
         cieAreaChange = 5
         cieBranch = 1
         cieCheckVlv = 10
-        cieControlVlv = 8
+        cieControlVlv = 9
         cieDeadEnd = 11
         cieElbow = 6
         cieFlowJct = 3
@@ -1011,7 +1014,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum eJunctionType
-        TrialString = 0
+        TrialString = 8
     End Enum
 
     ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
@@ -1021,7 +1024,7 @@ Partial Module GlobalDeclarations
         PressureKnown = 4
         ReliefValve = 21
         TankLevel = 2
-        SprinkerValve = 8
+        SprinkerValve = 16
         SurgeTank = 24
         Afd = 100
         Area = 101
@@ -1030,16 +1033,16 @@ Partial Module GlobalDeclarations
         Junction = 103
         BearingSpaceBodyAndPlate = 104
         RootsBlowerSpace = 105
-        GasTank = 2
+        GasTank = 22
         Blank = 106
-        Boundary = 107
+        Boundary = 1
         CheckValve = 10
         FlowKnown = 3
         Valve = 8
     End Enum
 
     Friend Enum eJuncType
-        eTankJunc = 0
+        eTankJunc = 2
     End Enum
 
     Friend Enum ElbowType
@@ -1081,12 +1084,13 @@ Partial Module GlobalDeclarations
         Steady = 0
     End Enum
 
+    ' A force set's type as kept: Difference, Point, Difference (3+ Pipes), Difference Exit, Difference Exit (3+ Pipes)
     Friend Enum enumForceSetNodeType
         NodeTypeDifference = 0
-        NodeTypeDifferenceExit = 1
-        NodeTypeDifferenceExitMulti = 2
-        NodeTypeDifferenceMulti = 3
-        NodeTypePoint = 4
+        NodeTypePoint = 1
+        NodeTypeDifferenceMulti = 2
+        NodeTypeDifferenceExit = 3
+        NodeTypeDifferenceExitMulti = 4
     End Enum
 
     Friend Enum enumGSCVariableTypes
@@ -1098,7 +1102,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum enumJunctionType
-        PUMP = 0
+        PUMP = 17
     End Enum
 
     Friend Enum enumPumpCategory
@@ -1186,10 +1190,10 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum eValveType
-        FCV = 0
-        PDCV = 1
-        PRV = 2
-        PSV = 3
+        FCV = 2
+        PDCV = 3
+        PRV = 0
+        PSV = 1
     End Enum
 
     Friend Enum eVariableDataTypes
@@ -1533,11 +1537,12 @@ Partial Module GlobalDeclarations
         flwVolumeFlow = 1
     End Enum
 
+    ' A force set's type (enumForceSetNodeType numbers): Point (1) has no To pipe, the two exit types (3, 4) an exit area
     Friend Enum ForceSetTypeEnum
         ConstantForce = 0
         FORCE_SET_TYPE_BOTTOM_MASS_FLOW = 1
-        FORCE_SET_TYPE_INLET_FLOW = 2
-        FORCE_SET_TYPE_OUTLET_FLOW = 3
+        FORCE_SET_TYPE_INLET_FLOW = 3
+        FORCE_SET_TYPE_OUTLET_FLOW = 4
     End Enum
 
     Friend Enum ForceSumOutputEnum
@@ -1965,8 +1970,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JctType
-        PDCV = 0
-        Pump = 1
+        PDCV = 9
+        Pump = 17
         Tank = 2
         LateralAttached = 3
     End Enum
@@ -2067,7 +2072,8 @@ Partial Module GlobalDeclarations
         jcttypeSpray = 16
         jctTypeSurgeTank = 24
         JctTypeTank = 2
-        jcttypeValve = 8
+        'the control valve, as JctIsFCV/PRV/PSV/PDCV read it (JControlValve)
+        jcttypeValve = 9
         jcttypeVesselBurst = 2
         jctTypeVolCompensatingChokeOrifice = 12
         JctValve = 8
@@ -2156,7 +2162,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum Junction_Type
-        PUMP = 0
+        PUMP = 17
     End Enum
 
     ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
@@ -2174,7 +2180,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionEnums
-        junctionTURBINE = 0
+        junctionTURBINE = 29
     End Enum
 
     Friend Enum JunctionKindEnum
@@ -2182,10 +2188,10 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionLocalType
-        AIRVALVE = 0
-        CHECKVALVE = 1
-        CONTROLVALVE = 2
-        PUMP = 3
+        AIRVALVE = 25
+        CHECKVALVE = 10
+        CONTROLVALVE = 9
+        PUMP = 17
     End Enum
 
     Friend Enum JunctionLossType
@@ -2193,8 +2199,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionModelEnum
-        JctCheckValve = 0
-        JctReliefValve = 1
+        JctCheckValve = 10
+        JctReliefValve = 21
     End Enum
 
     Friend Enum JunctionObjectTypes
@@ -2239,7 +2245,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionSubType
-        TanksTransJunction = 0
+        TanksTransJunction = 2
     End Enum
 
     ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
@@ -2339,12 +2345,12 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionTypes
-        PUMP_JUNCTION = 0
-        Valve = 1
-        Orifice = 2
-        Screen = 3
-        CheckValve = 4
-        ReliefValve = 5
+        PUMP_JUNCTION = 17
+        Valve = 8
+        Orifice = 12
+        Screen = 14
+        CheckValve = 10
+        ReliefValve = 21
         Valve2 = 6
     End Enum
 
@@ -2625,8 +2631,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum modeComponentType_Enum
-        mCompPump = 0
-        mCompWeir = 1
+        mCompPump = 17
+        mCompWeir = 28
     End Enum
 
     Friend Enum ModelLoadErrorEnum
@@ -2657,13 +2663,13 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum modJunctionTypeEnum
-        SurgeTank = 0
-        TANK = 1
-        FLOW = 2
-        PRESSURE = 3
-        AIR_VALVE = 4
-        SPRAY_DISCHARGE = 5
-        VALVE = 6
+        SurgeTank = 24
+        TANK = 2
+        FLOW = 3
+        PRESSURE = 4
+        AIR_VALVE = 25
+        SPRAY_DISCHARGE = 16
+        VALVE = 8
     End Enum
 
     Friend Enum ModuleEnum
@@ -2710,10 +2716,10 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum myJunctionType
-        jctCV = 0
-        jctRelief = 1
-        jctSpray = 2
-        jctTank = 3
+        jctCV = 9
+        jctRelief = 21
+        jctSpray = 16
+        jctTank = 2
     End Enum
 
     Friend Enum NFPAmodeEnum
@@ -2729,11 +2735,11 @@ Partial Module GlobalDeclarations
         idPipe = 0
         JctObj = 1
         PipeObj = 2
-        Pump = 3
-        Valve = 4
-        Pcheck = 5
-        PRV = 6
-        PCV = 7
+        Pump = 17
+        Valve = 8
+        Pcheck = 10
+        PRV = 21
+        PCV = 9
     End Enum
 
     Friend Enum ObjItemTypeEnum
@@ -3257,9 +3263,10 @@ Partial Module GlobalDeclarations
         ImprovedPLUS = 0
     End Enum
 
+    ' A project fluid's FluidType for the Chempak pure fluid (2) and mixture (3), as Fluid.FluidTypeEnum
     Friend Enum ProjectFluidType
-        HighSolver_Chempak = 0
-        LowSolver_Chempak = 1
+        HighSolver_Chempak = 3
+        LowSolver_Chempak = 2
     End Enum
 
     Friend Enum PropertyDefinitionTypeEnum
@@ -3816,11 +3823,11 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ShowOnWorkspaceEnum
-        Show = 0
+        Show = 5
     End Enum
 
     Friend Enum SimpleJunctionType
-        PumpType = 0
+        PumpType = 17
     End Enum
 
     Friend Enum SinglePhaseEnum
@@ -4394,11 +4401,12 @@ Partial Module GlobalDeclarations
         StartTime = 3
     End Enum
 
+    ' AbsoluteTime: 0 time, 1 a single event, 2 two events cycling, 3 two events in sequence
     Friend Enum transientEventInitiationEnum
-        initiateDualCycling = 0
-        initiateDualSequence = 1
-        initiateOnCycle = 2
-        initiateWithTime = 3
+        initiateDualCycling = 2
+        initiateDualSequence = 3
+        initiateOnCycle = 1
+        initiateWithTime = 0
     End Enum
 
     Friend Enum TransientEventItemEnum
@@ -4452,9 +4460,10 @@ Partial Module GlobalDeclarations
         System_Outlet = 6
     End Enum
 
+    ' Pipe_Mod.EventParameterType: 0 and -1 pipe events, 1 to 3 junction events
     Friend Enum transientParamTypeEnums
         eventtypePIPE_EVENT = 0
-        eventtypePIPE_EVENT_TWO = 1
+        eventtypePIPE_EVENT_TWO = -1
     End Enum
 
     Friend Enum transientPumpModelEnum
@@ -4607,7 +4616,7 @@ Partial Module GlobalDeclarations
     Friend Enum TransObjTypeEnum
         TransObjTypeAddLossCostReport = 0
         TransObjTypeChempakIR = 1
-        TransObjTypeFluidJctInfo = 2
+        TransObjTypeFluidJctInfo = 17
         TransObjTypeFluidPipeInfo = 3
         TransObjTypeGoal = 4
         TransObjTypeHex = 5
@@ -4622,7 +4631,7 @@ Partial Module GlobalDeclarations
         TransObjTypePipeHT = 14
         TransObjTypePump = 15
         TransObjTypeSlurry = 16
-        TransObjTypeTank = 17
+        TransObjTypeTank = 2
         TransObjTypeValve = 18
         TransObjTypeVariable = 19
     End Enum
@@ -4888,7 +4897,8 @@ Partial Module GlobalDeclarations
         workspaceModePrepaste = 6
         workspaceModeRenumberWizard = 7
         workspaceModeScreenCap = 8
-        workspaceModeSelectObjects = 9
+        ' The idle mode, in which a double-click opens an object's window (vw_ObjectDoubleClicked)
+        workspaceModeSelectObjects = workspaceModeNone
     End Enum
 
     Friend Enum wsTBBtnStateEnum
