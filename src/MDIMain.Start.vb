@@ -13,10 +13,6 @@ Partial Class MDIMain
         Read_INI_Language()
         InitializeProjectObjects()
         LoadModuleStartDefaults()
-        LoadSysDataDefaults(SystemData)
-        LoadSolutionCtrlPrefDefaults(SolutionData)
-        LoadSectioningDefaults(SectioningData)
-        LoadTransientControlDefaults(TransientControl)
 
         PipeTagRegister = New TagRegistry(2)
         JctTagRegister = New TagRegistry(1)
