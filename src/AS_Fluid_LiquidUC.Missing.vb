@@ -62,10 +62,12 @@ Partial Class AS_Fluid_LiquidUC
 
     ' How the panel is used.
     Private Const FORM_FUNCTION_EDIT As Integer = 0, FORM_FUNCTION_DISPATCHING As Integer = 3
+    ' mvarFormUsageType as ShowSystemData and ShowPipeData set it: 1 the model fluid, 2 a pipe's
+    ' fluid, 3 a group's fluid
     Private Enum FormUsageType
-        editOneProperty = 1
-        formUseSelectFluid_FluidBlob = 4
-        formUseColdShrink_FluidInBlob = 5
+        formUseSelectFluid_FluidBlob = 1
+        editOneProperty = 2
+        formUseColdShrink_FluidInBlob = 3
     End Enum
 
     Private gq As Boolean

@@ -223,8 +223,9 @@ Partial Public Class AnalysisSetup_Form
     End Sub
 
     Private Sub AnalysisSetup_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        ' Closing the window with the title bar counts as a cancel and runs the same restore path.
-        If e.CloseReason = CloseReason.UserClosing Then BTN_Cancel_Click(Nothing, Nothing)
+        ' Closing the window with the title bar counts as a cancel and runs the same restore path;
+        ' the close that follows OK (its DialogResult) is no cancel.
+        If e.CloseReason = CloseReason.UserClosing And DialogResult <> DialogResult.OK Then BTN_Cancel_Click(Nothing, Nothing)
         MyBase.Dispose()
     End Sub
 

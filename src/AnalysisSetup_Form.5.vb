@@ -216,6 +216,7 @@ Partial Public Class AnalysisSetup_Form
 
         SetChecklistStatuses(WorkingAnalysisData)
 
+        DialogResult = DialogResult.OK
         Dispose() 'Causes the calling workspace object (i.e., not the object being disposed here) to try running the solver
     End Sub
 
