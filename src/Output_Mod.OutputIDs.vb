@@ -36,7 +36,7 @@ Partial Module Output_Mod
     Private Const PipeNomsORIG As Integer = 97, PipeSchOrig As Integer = 98, PipeCostOrig As Integer = 99, PipeTotalR As Integer = 100
     Private Const PipeRecrit As Integer = 101, PipeLamNewtCorrectionStrength As Integer = 102, PipeLamNewtCorrectionState As Integer = 104, PipeP1 As Integer = 105
     Private Const PipeP2 As Integer = 106, PipeP3 As Integer = 107, PipeP4 As Integer = 108
-    Private Const PipeNumOutputs As Integer = 108
+    Private Const PipeNumOutputs As Integer = 196 'the transient output file's pipe record reads 1 to 196
 
     'Junction steady state outputs; the junction loss table reads 6, 11 and 38 by number
     Private Const JctPstatIN As Integer = 1, JctPstatOut As Integer = 2, JctPstagIN As Integer = 3, JctPstagOUT As Integer = 4
@@ -51,7 +51,7 @@ Partial Module Output_Mod
     Private Const JctSCSPCL As Integer = 36, JctSSTAT As Integer = 37, JctSTYPE As Integer = 39, JctPAMBin As Integer = 40
     Private Const JctPAMBout As Integer = 41, JctLEQ_K As Integer = 42, JctLamNewtCorrectionStrength As Integer = 43, JctLamNewtCorrectionState As Integer = 44
     Private Const JctSoundPowerLevel As Integer = 45
-    Private Const JctNumOutputs As Integer = 45
+    Private Const JctNumOutputs As Integer = 69 'the transient output file's junction record reads 1 to 69
 
     'Pump summary; the reciprocating pump report reads the acceleration head as 47
     Private Const PumpSumVR As Integer = 1, PumpSumMR As Integer = 2, PumpSumDP As Integer = 3, PumpSumH As Integer = 4
@@ -71,11 +71,11 @@ Partial Module Output_Mod
     Private Const ValveSumDHFRIC As Integer = 5, ValveSumPSTATIN As Integer = 6, ValveSumPSTATOUT As Integer = 7, ValveSumCV As Integer = 8
     Private Const ValveSumKV As Integer = 9, ValveSumK As Integer = 10, ValveSumPCTOPEN As Integer = 11, ValveSumAREAOPEN As Integer = 12
     Private Const ValveSumSTATUS As Integer = 13, ValveSumNAME As Integer = 14, ValveSumVRACC As Integer = 15, ValveSumMRACC As Integer = 16
-    Private Const ValveSumNumOutputs As Integer = 16
+    Private Const ValveSumNumOutputs As Integer = 26 'the transient output file's valve record reads 1 to 26
 
     'Tank summary: 3 to 10 are set up by number
     Private Const TankSumNAME As Integer = 1, TankSumTANKPIPETYPE As Integer = 2, TankSumMRACC As Integer = 11
-    Private Const TankSumNumOutputs As Integer = 11
+    Private Const TankSumNumOutputs As Integer = 16 'the transient output file's tank record reads 1 to 16
 
     'Cost report: 10 to 17 and 20 to 23 are set up by number
     Private Const CostReportTYPE As Integer = 1, CostReportNAME As Integer = 2
