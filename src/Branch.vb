@@ -101,6 +101,14 @@ Friend Class Branch
     ''' The boundary flow for the solver: mass flow in lbm/s when it is given as a mass flow (type
     ''' 0), otherwise volumetric flow in ft3/s; positive into the system.
     ''' </summary>
+    'The boundary flow is kept at a checkpoint
+    Public Overrides Function BuildCheckpoint() As Checkpoint.CheckpointJctCommon
+        Return New Checkpoint.CheckpointBranch With {.BoundaryFlowSolver = BoundaryFlowSolver}
+    End Function
+    Public Overrides Sub LoadCheckpoint(ByVal Chk As Checkpoint.CheckpointJctCommon)
+        BoundaryFlowSolver = CSng(DirectCast(Chk, Checkpoint.CheckpointBranch).BoundaryFlowSolver)
+    End Sub
+
     Public Overrides Sub SetupInitialSolverData(ByRef SolverType As GlobalDeclarations.analysisTypeEnum)
         If Not IsThereBoundaryFlow Then
             BoundaryFlowSolver = 0

@@ -499,6 +499,16 @@ Friend MustInherit Class JunctionTypeBase
     End Sub
 
     ''' <summary>
+    ''' The type's own checkpoint values (JunctionCommon adds the common ones); the simple types
+    ''' keep none between time steps.
+    ''' </summary>
+    Public Overridable Function BuildCheckpoint() As Checkpoint.CheckpointJctCommon
+        Return New Checkpoint.CheckpointJctCommon
+    End Function
+    Public Overridable Sub LoadCheckpoint(ByVal Chk As Checkpoint.CheckpointJctCommon)
+    End Sub
+
+    ''' <summary>
     ''' Whether the initial transient input agrees with the steady-state input (SolveMod lists the
     ''' junctions where it does not, with ErrorMessage). A type that keeps no steady setpoint to
     ''' compare its transient data with always agrees.

@@ -58,6 +58,15 @@ Friend Class Spray
     ''' Sets up the discharge for the solver: the exit pressure in psia, the orifice's Cd times
     ''' area in ft2 and the K factor in gpm/psi^0.5.
     ''' </summary>
+    'The exit flow and last CdA are kept at a checkpoint
+    Public Overrides Function BuildCheckpoint() As Checkpoint.CheckpointJctCommon
+        Return New Checkpoint.CheckpointSpray With {.ExitFlowrate = ExitFlowrate, .LastCdA = LastCdA}
+    End Function
+    Public Overrides Sub LoadCheckpoint(ByVal Chk As Checkpoint.CheckpointJctCommon)
+        ExitFlowrate = CSng(DirectCast(Chk, Checkpoint.CheckpointSpray).ExitFlowrate)
+        LastCdA = CSng(DirectCast(Chk, Checkpoint.CheckpointSpray).LastCdA)
+    End Sub
+
     Public Overrides Sub SetupInitialSolverData(ByRef SolverType As GlobalDeclarations.analysisTypeEnum)
         If ParentJctIndex > 0 Then ExitPressureSolver = ConvertExitValueToPressure(ParentJctIndex, ExitPressureType, ExitPressure, ExitPressureUnits, 2)
         Dim Area As Single = If(UnitsExist(FlowAreaUnits), FlowArea * Convert_To_Feet_Squared(FlowAreaUnits), 0)

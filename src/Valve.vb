@@ -184,6 +184,15 @@ Friend Class Valve
         Return Cv / (38.0F * 0.6F)
     End Function
 
+    'The valve's last Cv and Kv are kept at a checkpoint
+    Public Overrides Function BuildCheckpoint() As Checkpoint.CheckpointJctCommon
+        Return New Checkpoint.CheckpointValve With {.LastCv = LastCv, .LastKv = LastKv}
+    End Function
+    Public Overrides Sub LoadCheckpoint(ByVal Chk As Checkpoint.CheckpointJctCommon)
+        LastCv = DirectCast(Chk, Checkpoint.CheckpointValve).LastCv
+        LastKv = DirectCast(Chk, Checkpoint.CheckpointValve).LastKv
+    End Sub
+
     Public Overrides Sub SetupInitialSolverData(ByRef SolverType As GlobalDeclarations.analysisTypeEnum)
         If ExitType <> 0 And ParentJctIndex > 0 Then BackPressureSolver = ConvertExitValueToPressure(ParentJctIndex, BackPressureType, BackPressure, BackPressureUnits, 2)
         If UnitsExist(EquivLengthUnits) Then EquivLengthSolver = EquivLength * Convert_To_Feet(EquivLengthUnits)
