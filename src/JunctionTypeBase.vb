@@ -41,6 +41,8 @@ Friend MustInherit Class JunctionTypeBase
     Public JctSupportsTransientData As Boolean
     Public JctSupportsTransientDataInOutfile As Boolean
     Public NumConstraints As Integer
+    'type-specific transient output values per time step (the transient output file adds the common ones)
+    Public NumTransientOutput As Integer
     Public OptimizeFlag As Integer
 
     'loss model data
