@@ -3132,13 +3132,14 @@ Partial Module GlobalDeclarations
         PipeOutputNone = 0
     End Enum
 
+    ' A pipe's TransientOutputType: 0 every section, 1 both ends, 2 the inlet, 3 the outlet, 4 none, 5 the user's sections
     Friend Enum pipeTransOutFileEnum
-        pipeTransOutFileNone = 0
-        pipeTransOutFileAll = 1
-        pipeTransOutFileInOut = 2
-        pipeTransOutFileUser = 3
-        pipeTransOutFileIn = 4
-        pipeTransOutFileOut = 5
+        pipeTransOutFileNone = 4
+        pipeTransOutFileAll = 0
+        pipeTransOutFileInOut = 1
+        pipeTransOutFileUser = 5
+        pipeTransOutFileIn = 2
+        pipeTransOutFileOut = 3
     End Enum
 
     Friend Enum PopUpConstants
@@ -3794,13 +3795,14 @@ Partial Module GlobalDeclarations
         scenarioTypeMultiEvent = 2
     End Enum
 
+    ' A pipe's TransientOutputType: 0 every section, 1 both ends, 2 the inlet, 3 the outlet, 4 none, 5 the user's sections
     Friend Enum SectionInputType
         AllSections = 0
-        MaxandMinPipeSections = 1
+        MaxandMinPipeSections = 5
         MaxandMinVferSection = 2
-        MaxandMinXSection = 3
-        MaxandSSXSection = 4
-        NoSection = 5
+        MaxandMinXSection = 1
+        MaxandSSXSection = 3
+        NoSection = 4
     End Enum
 
     Friend Enum sepTypeEnum
@@ -4450,14 +4452,15 @@ Partial Module GlobalDeclarations
         LastSOAValue = 0
     End Enum
 
+    ' A pipe's TransientOutputType: 0 every section, 1 both ends, 2 the inlet, 3 the outlet, 4 none, 5 the user's sections
     Friend Enum TransientOutputTypeEnum
-        TransientOutputNone = 0
-        Interior_Nodes = 1
-        Interior_Nodes_and_System_Outlet = 2
-        No_output = 3
-        System_Inlet = 4
-        System_Inlet_and_Outlet = 5
-        System_Outlet = 6
+        TransientOutputNone = 4
+        Interior_Nodes = 5
+        Interior_Nodes_and_System_Outlet = 0
+        No_output = 4
+        System_Inlet = 2
+        System_Inlet_and_Outlet = 1
+        System_Outlet = 3
     End Enum
 
     ' Pipe_Mod.EventParameterType: 0 and -1 pipe events, 1 to 3 junction events
