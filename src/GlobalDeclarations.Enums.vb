@@ -1179,10 +1179,11 @@ Partial Module GlobalDeclarations
         equivLengthFittingTypeValve = 3
     End Enum
 
+    ' A relief valve's ValveType: 1 internal, 2 at an exit, 3 inline exit (ReliefValve)
     Friend Enum eReliefValveType
-        InlineExit = 0
-        ValveAtExit = 1
-        ValveInternal = 2
+        InlineExit = 3
+        ValveAtExit = 2
+        ValveInternal = 1
     End Enum
 
     Friend Enum eScnType

@@ -179,8 +179,8 @@ Partial Module SolveMod
         ControlPSVCouldNotCheckPressureReverseFlowPressureAdded = 7
         ControlPSVCouldNotCheckPressureFlowChoked = 8
     End Enum
-    ' Relief valve type of a surge relief valve.
-    Friend Const CSReliefValveTypeSurge As Integer = 1
+    ' Relief valve type (ValveType 1 internal, 2 at exit, 3 inline exit) of the valve that is an exit only while open.
+    Friend Const CSReliefValveTypeSurge As Integer = 3
 
     ' Source of a pump's preferred operating range.
     Friend Enum ePORSource
