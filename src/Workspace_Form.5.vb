@@ -251,11 +251,10 @@ Partial Friend Class Workspace_Form
             If e.Effect = DragDropEffects.Copy Then
 
                 ' GiveFeedback fires repeatedly during a drag, so the previous bitmap, cursor and
-                ' icon are released each time. Icon.FromHandle does not own its handle, so
-                ' DestroyIcon is needed to free it.
+                ' icon are released each time.
                 If (Not bmpDrag Is Nothing) Then bmpDrag.Dispose()
                 If crDrag IsNot Nothing Then crDrag.Dispose()
-                If (icoDrag IsNot Nothing) Then DestroyIcon(icoDrag.Handle)
+                If (icoDrag IsNot Nothing) Then icoDrag.Dispose()
 
                 Dim btn As ToolStripButton = CType(sender, ToolStripButton)
                 bmpDrag = New Bitmap(btn.Image)

@@ -138,9 +138,7 @@ Partial Friend Class Workspace_Form
 			crDrag.Dispose()
 		End If
 		If icoDrag IsNot Nothing Then
-			' Icon.FromHandle does not own the handle returned by GetHicon, so the handle must be
-			' freed with DestroyIcon.
-			DestroyIcon(icoDrag.Handle)
+			icoDrag.Dispose()
 		End If
 
 		' The object under the last input point decides whether the move cursor is shown.

@@ -1,10 +1,11 @@
 Partial Friend Module Workspace_Mod
 
-    ' After a pipe is drawn, moved or reconnected on the Workspace: its junctions are found again
-    ' from its end labels and those junctions' pipe lists rebuilt; with UpdateLabels the labels
+    ' After a pipe is drawn, moved or reconnected on the Workspace: its ends are connected to the
+    ' junctions they lie on and those junctions' pipe lists rebuilt; with UpdateLabels the labels
     ' are redrawn too.
     Friend Sub PipeChangeEffect(ByVal PipeIndex As Integer, ByVal UpdateLabels As Boolean)
         If PipeIndex < 1 OrElse PipeIndex > MaxPipeIndex OrElse PipeObj(PipeIndex) Is Nothing Then Exit Sub
+        PipeObj(PipeIndex).SetConnectedJcts(True)
         SetSolverObjConnectionIndexes(ComponentData.objtypesEnum.objtypePipe, PipeIndex)
         For Each j As Integer In {PipeObj(PipeIndex).UpstreamJctIndex, PipeObj(PipeIndex).DownstreamJctIndex}
             If j > 0 Then
@@ -15,10 +16,12 @@ Partial Friend Module Workspace_Mod
         If UpdateLabels Then PipeObj(PipeIndex).UpdateLabel(False)
     End Sub
 
-    ' After a junction is placed or moved: its pipe list and its pipes' junctions are rebuilt;
+    ' After a junction is placed or moved: the pipe ends on it are connected, its pipe list and
+    ' its pipes' junctions rebuilt;
     ' with UpdateLabels the labels are redrawn too.
     Friend Sub JctChangeEffect(ByVal JctIndex As Integer, ByVal UpdateLabels As Boolean)
         If JctIndex < 1 OrElse JctIndex > MaxJctIndex OrElse JctObj(JctIndex) Is Nothing Then Exit Sub
+        JctObj(JctIndex).SetConnectedPipes(True)
         SetSolverObjConnectionIndexes(ComponentData.objtypesEnum.objtypeJct, JctIndex)
         For k As Integer = 1 To JctObj(JctIndex).NumberOfPipes
             Dim p As Integer = JctObj(JctIndex).PipeIndex(k)

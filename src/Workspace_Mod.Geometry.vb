@@ -13,9 +13,9 @@ Partial Friend Module Workspace_Mod
     Friend Const HW_C_VALUES As Integer = RoughnessTypeEnum.Roughness_HazWill
     Friend Const DW_ROUGHNESS_FT As Integer = RoughnessTypeEnum.Roughness_Colebrook
 
-    ' A point of the view (pixels) in document coordinates.
+    ' A point of the screen (a drop's X, Y) in document coordinates of the view.
     Friend Function TranslateDiagramPoint(ByVal X As Integer, ByVal Y As Integer, ByVal View As GoView) As PointF
-        Return View.ConvertViewToDoc(New Point(X, Y))
+        Return View.ConvertViewToDoc(View.PointToClient(New Point(X, Y)))
     End Function
 
     Private Function DistanceToSegment(ByVal P As PointF, ByVal A As PointF, ByVal B As PointF) As Double

@@ -34,10 +34,11 @@ Friend Module Workspace_Mod
 
 #Region "Objects by number"
 
-    ' The index of the pipe numbered Tag; 0 when the model has none.
+    ' The index of the pipe numbered Tag (a junction's signed tag: negative for the upstream end);
+    ' 0 when the model has none.
     Friend Function PipeIndexFromTag(ByVal Tag As Integer) As Integer
         For i As Integer = 1 To MaxPipeIndex
-            If PipeObj(i) IsNot Nothing AndAlso PipeObj(i).Number = Tag Then Return i
+            If PipeObj(i) IsNot Nothing AndAlso PipeObj(i).Number = Math.Abs(Tag) Then Return i
         Next
         Return 0
     End Function
