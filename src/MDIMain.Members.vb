@@ -124,8 +124,10 @@ Partial Class MDIMain
     Friend Sub UpdateStatusBarObjectInfo(ByVal Hovering As Boolean)
         If FORMWorkspace Is Nothing Then Return
         Dim Selection = FORMWorkspace.DiagramWS.Selection
-        If Selection.Count = 1 AndAlso Selection.Primary IsNot Nothing Then
-            displayStatus(Selection.Primary.ToString())
+        Dim Obj As Object = WorkspaceModelObject(Selection.Primary)
+        UpdatePropertiesPanel(If(Selection.Count = 1, Obj, Nothing))
+        If Selection.Count = 1 AndAlso Obj IsNot Nothing AndAlso Not TypeOf Obj Is Annotation Then
+            displayStatus(Obj.NumberAndName(True, 1, False))
         ElseIf Selection.Count > 1 Then
             displayStatus(ToSTR(Selection.Count) & " objects selected")
         Else
@@ -369,8 +371,8 @@ Partial Class MDIMain
 
     'Copies the selected workspace objects and places the copies beside them
     Friend Sub MNU_EditDuplicate()
-        Dim View = FORMWorkspace.DiagramWS
-        View.CopySelection(View.Selection, New SizeF(40, 40), True)
+        MNU_EditCopyObjects()
+        MNU_EditPaste()
     End Sub
 
     'Copies the active window's picture to the clipboard
@@ -386,6 +388,11 @@ Partial Class MDIMain
     Friend Sub MNU_EditRenumberWizard()
         Renumberer.Visible = Not Renumberer.Visible
         If Renumberer.Visible Then FORMMDIControls.tabTop.SelectedTabPage = FORMMDIControls.tbProperties
+        'The Workspace is renumbered through its overview pane, clicked object by object
+        FORMWorkspace.DiagramRenumber.Observed = FORMWorkspace.DiagramWS
+        FORMWorkspace.DiagramRenumber.Visible = Renumberer.Visible
+        FORMWorkspace.DiagramRenumber.BringToFront()
+        FORMWorkspace.WorkspaceMode = If(Renumberer.Visible, workspaceModeEnum.workspaceModeRenumberWizard, workspaceModeEnum.workspaceModeNone)
     End Sub
 
     'Turns the highlighting of required input on or off

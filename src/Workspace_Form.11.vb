@@ -329,6 +329,8 @@ Partial Class Workspace_Form
 
     Friend Sub tb_P_Delete_Click(sender As Object, e As System.EventArgs)
         If ShowMessage("Do you want to delete all of the selected objects?", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, Me, , MessageBoxDefaultButton.Button2, Nothing, 0) = System.Windows.Forms.DialogResult.Yes Then
+            ' The selected pipes and junctions leave the model (and the undo list keeps them)
+            WorkspaceDelete(True, False, UndoRedoMgr.ActionSetTypeEnum.actionSetWkspcDelete, False, True, False)
             ' delete everything that is selected
             For i As Integer = 0 To DiagramWS.Selection.Count - 1
                 ' The count is fixed before the loop. Each pass removes whatever is last in the

@@ -237,6 +237,7 @@ Partial Class Workspace_Form
         AddHandler Me.cmToolbar.Opening, AddressOf cmToolbar_Opening
         AddHandler Me.ToolboxAnnotation.MouseMove, AddressOf ToolboxAnnotation_MouseMove
         AddHandler Me.ToolboxAnnotation.MouseDown, AddressOf ToolboxAnnotation_MouseDown
+        AddHandler Me.ToolboxAnnotation.Click, AddressOf ToolboxAnnotation_Click
         AddHandler Me.ToolboxPipe.MouseEnter, AddressOf ToolboxPipe_MouseEnter
         AddHandler Me.TimerRightMouseDown.Tick, AddressOf TimerRightMouseDown_Tick
         Me.ClientSize = New Size(900, 600)

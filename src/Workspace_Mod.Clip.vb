@@ -24,6 +24,7 @@ Partial Friend Module Workspace_Mod
             SwitchAndDelJct(JctIndex, 0, False, RemoveViews)
         Next
         If ClearSelection Then SelectedObjs.ClearAllSelections()
+        AutoConnectAll(True)
         ModelSavedFlag = False
     End Sub
 
@@ -31,7 +32,8 @@ Partial Friend Module Workspace_Mod
     ''' Pastes the junctions and pipes of a clip string (BuildClipString's "NumberOfJunctions= n"
     ''' and n junction lines, then "NumberOfPipes= m" and m pipe lines) into the model and onto
     ''' View, as a model file's objects are read. With Offset the copies are moved beside the
-    ''' originals; with Select they become the selection. StartLine is the first line to read.
+    ''' originals and numbered anew; with Select they become the selection. StartLine is the first
+    ''' line to read. The pipes and junctions are connected where they lie.
     ''' </summary>
     Friend Sub ProcessClipStr(ByVal ClipString As String, ByVal StartLine As Integer, ByVal View As AFTDiagram, ByVal Offset As ProcessClipStrOffsetEnum,
                               ByVal [Select] As Boolean, ByVal SetType As UndoRedoMgr.ActionSetTypeEnum)
@@ -48,6 +50,8 @@ Partial Friend Module Workspace_Mod
                 CreateJctObject(s, MaxJctIndex, JctType, False, ErrFlag)
                 If ErrFlag <> 0 Then MaxJctIndex -= 1 : Continue For
                 JctObj(MaxJctIndex).ParseData(s, False, appNumbers.appNumberCurrent, 0, -1)
+                'A copy takes a number of its own and finds its pipes where it is placed
+                If Offset = ProcessClipStrOffsetEnum.offset Then JctObj(MaxJctIndex).Number = FindAvailJctNum() : JctObj(MaxJctIndex).AddPipe(0, 0, True)
                 LoadAndSetupJctIcon(MaxJctIndex, View, False, 0, 0)
                 If Not Shift.IsEmpty Then JctObj(MaxJctIndex).GoJunction.Position = JctObj(MaxJctIndex).GoJunction.Position + Shift
                 JctObj(MaxJctIndex).UpdateJctLabel(True)
@@ -66,6 +70,10 @@ Partial Friend Module Workspace_Mod
                 PipeObj(MaxPipeIndex).PipeIndex = MaxPipeIndex
                 PipeObj(MaxPipeIndex).ScenarioName = ScenarioMgr.CurrentPathName
                 PipeObj(MaxPipeIndex).ParseData(s, appNumbers.appNumberCurrent, 0)
+                If Offset = ProcessClipStrOffsetEnum.offset Then
+                    PipeObj(MaxPipeIndex).Number = FindAvailPipeNum()
+                    PipeObj(MaxPipeIndex).UpstreamJctLabel = 0 : PipeObj(MaxPipeIndex).DownstreamJctLabel = 0
+                End If
                 View.Document.Add(PipeObj(MaxPipeIndex).GoPipe)
                 View.Document.LinksLayer.MoveBefore(Nothing, PipeObj(MaxPipeIndex).GoPipe)
                 PipeObj(MaxPipeIndex).GoPipe.AFTPipe = PipeObj(MaxPipeIndex)
@@ -76,6 +84,7 @@ Partial Friend Module Workspace_Mod
                 If [Select] Then SelectedObjs.AddSelectedPipe(MaxPipeIndex)
             Next
         End If
+        AutoConnectAll(True)
         SetSolverObjConnectionIndexes(ComponentData.objtypesEnum.objtypeJct, 0)
         ModelSavedFlag = False
     End Sub
