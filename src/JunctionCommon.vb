@@ -118,7 +118,7 @@ Partial Friend Class JunctionCommon
     Public JctType As Integer
     Public JctDataAppNum As Integer
     Public JctDataVersion As Integer
-    Private mvarName As String
+    Private mvarName As String = ""
     Private mvarTempNumPipes As Integer
     Private mvarPipeNumber() As Integer
     Private mvarImageSize As Single

@@ -127,8 +127,8 @@ Partial Class MDIMain
         Dim Selection = FORMWorkspace.DiagramWS.Selection
         Dim Obj As Object = WorkspaceModelObject(Selection.Primary)
         UpdatePropertiesPanel(If(Selection.Count = 1, Obj, Nothing))
-        If Selection.Count = 1 AndAlso Obj IsNot Nothing AndAlso Not TypeOf Obj Is Annotation Then
-            displayStatus(Obj.NumberAndName(True, 1, False))
+        If Selection.Count = 1 AndAlso WorkspaceObjectName(Obj) <> "" Then
+            displayStatus(WorkspaceObjectName(Obj))
         ElseIf Selection.Count > 1 Then
             displayStatus(ToSTR(Selection.Count) & " objects selected")
         Else

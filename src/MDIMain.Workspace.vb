@@ -118,6 +118,13 @@ Partial Class MDIMain
         Return Nothing
     End Function
 
+    'The number and name of a pipe or junction, as the status bar shows it
+    Friend Function WorkspaceObjectName(ByVal Obj As Object) As String
+        If TypeOf Obj Is Pipe_Cls Then Return DirectCast(Obj, Pipe_Cls).NumberAndName(True, 1, False)
+        If TypeOf Obj Is JunctionCommon Then Return DirectCast(Obj, JunctionCommon).NumberAndName(True, 1, False)
+        Return ""
+    End Function
+
     'Shows the data of the selected pipe or junction (its pop-up lines), or the selected
     'annotation's settings, in the Properties panel
     Friend Sub UpdatePropertiesPanel(ByVal Obj As Object)
@@ -125,13 +132,17 @@ Partial Class MDIMain
         LST_Properties.Items.Clear()
         PRP_Annotation.Visible = TypeOf Obj Is Annotation
         PRP_Annotation.SelectedObject = If(TypeOf Obj Is Annotation, Obj, Nothing)
-        If TypeOf Obj Is Pipe_Cls OrElse TypeOf Obj Is JunctionCommon Then
-            Dim Lines() As String = Obj.FillPopUp(PopUpConstants.popupAllData)
-            LST_Properties.Items.Add(Obj.NumberAndName(True, 1, False))
-            For i As Integer = 1 To If(Lines Is Nothing, 0, Math.Min(CInt(Obj.NumPopUpLines), Lines.Length - 1))
-                LST_Properties.Items.Add(Lines(i))
-            Next
+        Dim Lines() As String = Nothing, NumLines As Integer
+        If TypeOf Obj Is Pipe_Cls Then
+            Lines = DirectCast(Obj, Pipe_Cls).FillPopUp(PopUpConstants.popupAllData) : NumLines = DirectCast(Obj, Pipe_Cls).NumPopUpLines
+        ElseIf TypeOf Obj Is JunctionCommon Then
+            Lines = DirectCast(Obj, JunctionCommon).FillPopUp(PopUpConstants.popupAllData) : NumLines = DirectCast(Obj, JunctionCommon).NumPopUpLines
         End If
+        If Lines Is Nothing Then Exit Sub
+        LST_Properties.Items.Add(WorkspaceObjectName(Obj))
+        For i As Integer = 1 To Math.Min(NumLines, Lines.Length - 1)
+            LST_Properties.Items.Add(Lines(i))
+        Next
     End Sub
 #End Region
 

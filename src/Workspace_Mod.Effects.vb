@@ -16,19 +16,15 @@ Partial Friend Module Workspace_Mod
         If UpdateLabels Then PipeObj(PipeIndex).UpdateLabel(False)
     End Sub
 
-    ' After a junction is placed or moved: the pipe ends on it are connected, its pipe list and
-    ' its pipes' junctions rebuilt;
-    ' with UpdateLabels the labels are redrawn too.
+    ' After a junction is placed or moved: the pipe ends on it are connected, its pipe list
+    ' rebuilt and its pipes follow it; with UpdateLabels the labels are redrawn too.
     Friend Sub JctChangeEffect(ByVal JctIndex As Integer, ByVal UpdateLabels As Boolean)
         If JctIndex < 1 OrElse JctIndex > MaxJctIndex OrElse JctObj(JctIndex) Is Nothing Then Exit Sub
         JctObj(JctIndex).SetConnectedPipes(True)
         SetSolverObjConnectionIndexes(ComponentData.objtypesEnum.objtypeJct, JctIndex)
         For k As Integer = 1 To JctObj(JctIndex).NumberOfPipes
             Dim p As Integer = JctObj(JctIndex).PipeIndex(k)
-            If p > 0 Then
-                SetSolverObjConnectionIndexes(ComponentData.objtypesEnum.objtypePipe, p)
-                If UpdateLabels Then PipeObj(p).UpdateLabel(False)
-            End If
+            If p > 0 Then PipeChangeEffect(p, UpdateLabels)
         Next
         If UpdateLabels Then JctObj(JctIndex).UpdateJctLabel(False)
     End Sub
