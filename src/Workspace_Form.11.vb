@@ -328,6 +328,8 @@ Partial Class Workspace_Form
     End Sub
 
     Friend Sub tb_P_Delete_Click(sender As Object, e As System.EventArgs)
+        ' The viewer build cannot change items.
+        If ViewerVersion Then Exit Sub
         If ShowMessage("Do you want to delete all of the selected objects?", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, Me, , MessageBoxDefaultButton.Button2, Nothing, 0) = System.Windows.Forms.DialogResult.Yes Then
             ' The selected pipes and junctions leave the model (and the undo list keeps them)
             WorkspaceDelete(True, False, UndoRedoMgr.ActionSetTypeEnum.actionSetWkspcDelete, False, True, False)
@@ -569,6 +571,9 @@ Partial Class Workspace_Form
     Private Sub ToolboxPipe_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs)
 
         FORMMDI.SetActiveForm(Me)
+
+        ' The viewer build cannot add items.
+        If ViewerVersion Then Exit Sub
 
         ' Checks run in order and the first one that fails wins. Each failure leaves the workspace
         ' in mode None.
