@@ -1,0 +1,76 @@
+Imports System.Drawing
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports CodeBase
+Imports Xunit
+
+' Drawing and editing the network on the Workspace, as a user does it behind the Viewer gate.
+Public Class WorkspaceTests
+
+    Private Shared Function StartBehindTheGate() As MDIMain
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        GlobalDeclarations.FORMMDI.Show()
+        Application.DoEvents()
+        GlobalDeclarations.ViewerVersion = False
+        Return GlobalDeclarations.FORMMDI
+    End Function
+
+    ' A junction dropped from the toolbox at a point of the Workspace
+    Private Shared Sub Drop(ByVal Button As ToolStripButton, ByVal At As Point)
+        Dim View = GlobalDeclarations.FORMWorkspace.DiagramWS
+        Dim Screen As Point = View.PointToScreen(At)
+        GlobalDeclarations.FORMWorkspace.vw_DragDrop(View, New DragEventArgs(New DataObject("System.Windows.Forms.ToolStripItem", Button), 0, Screen.X, Screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
+    End Sub
+
+    ' A pipe drawn with the pipe tool from one point of the Workspace to another
+    Private Shared Sub DrawPipe(ByVal A As Point, ByVal B As Point)
+        Dim W = GlobalDeclarations.FORMWorkspace
+        GetType(Workspace_Form).GetMethod("ToolboxPipe_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        For Each Stage In {Tuple.Create("OnMouseDown", A), Tuple.Create("OnMouseMove", B), Tuple.Create("OnMouseUp", B)}
+            GetType(Control).GetMethod(Stage.Item1, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(W.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, Stage.Item2.X, Stage.Item2.Y, 0)})
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DroppedJunctionsLandWhereDroppedAndADrawnPipeConnectsThem()
+        Dim Main = StartBehindTheGate()
+        Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(100, 150))
+        Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(300, 150))
+        Assert.Equal(New PointF(100, 150), GlobalDeclarations.JctObj(1).GoJunction.Center)
+        Assert.Equal(New PointF(300, 150), GlobalDeclarations.JctObj(2).GoJunction.Center)
+        DrawPipe(New Point(100, 150), New Point(300, 150))
+        Assert.Equal(1, GlobalDeclarations.MaxPipeIndex)
+        Assert.Equal(GlobalDeclarations.JctObj(1).Number, GlobalDeclarations.PipeObj(1).UpstreamJctLabel)
+        Assert.Equal(GlobalDeclarations.JctObj(2).Number, GlobalDeclarations.PipeObj(1).DownstreamJctLabel)
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub EditDeleteTakesThePipeOutOfTheModelAndUndoBringsItBackConnected()
+        Dim Main = StartBehindTheGate()
+        Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(100, 150))
+        Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(300, 150))
+        DrawPipe(New Point(100, 150), New Point(300, 150))
+        GlobalDeclarations.FORMWorkspace.DiagramWS.Selection.Add(GlobalDeclarations.PipeObj(1).GoPipe)
+        ' The question "delete all of the selected objects?" is answered Yes
+        Dim Answer As New Timer With {.Interval = 200}
+        AddHandler Answer.Tick, Sub()
+                                    For Each Box As Form In Application.OpenForms
+                                        If Box.Modal Then Box.DialogResult = DialogResult.Yes : Box.Close() : Answer.Stop() : Exit For
+                                    Next
+                                End Sub
+        Answer.Start()
+        GetType(MDIMain).GetMethod("tb_Edit_Delete_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Edit_Delete, Nothing)})
+        Assert.Equal(0, GlobalDeclarations.MaxPipeIndex)
+        Assert.Equal(0, GlobalDeclarations.JctObj(1).NumberOfPipes)
+        GetType(MDIMain).GetMethod("tb_Workspace_Undo_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Workspace_Undo, Nothing)})
+        Assert.Equal(1, GlobalDeclarations.MaxPipeIndex)
+        Assert.Equal(GlobalDeclarations.JctObj(2).Number, GlobalDeclarations.PipeObj(1).DownstreamJctLabel)
+        Assert.Equal(1, GlobalDeclarations.JctObj(1).NumberOfPipes)
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+End Class
