@@ -242,7 +242,7 @@ Partial Module GlobalDeclarations
         Failed_Open = 5
         SuddeOpen = 6
         IgnoreData = 7
-        ControlValve = 8
+        ControlValve = 9
     End Enum
 
     Friend Enum basLosstypeEnums
@@ -867,7 +867,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum DirectConnectEnum
-        Teewye = 0
+        Teewye = 7
     End Enum
 
     Friend Enum DoneStatusEnum

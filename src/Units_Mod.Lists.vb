@@ -228,8 +228,8 @@ Partial Friend Module Units_Mod
         Dim U As UnitType_Cls = Fam.UnitType(I)
         If HasMember(Combo, "RENVEVIAListAdd") Then
             Combo.RENVEVIAListAdd(U.AlternateUnit, U.Name, I)
-        ElseIf HasMember(Combo, "AFTListAdd") Then
-            Combo.AFTListAdd(U.AlternateUnit, U.Name, I)
+        ElseIf TypeOf Combo Is AFTListControl Then
+            DirectCast(Combo, AFTListControl).AFTListAdd(U.AlternateUnit, U.Name, I)
         Else
             Combo.Items.Add(U.AlternateUnit)
         End If

@@ -819,6 +819,11 @@ Namespace C1.Win.C1FlexGrid
             RowHeight(row) = h
         End Sub
 
+        ''' <summary>Sizes every row to its text.</summary>
+        Public Sub AutoSizeRows()
+            AutoSizeRows(0, 0, Rows - 1, Cols - 1, 0, Nothing)
+        End Sub
+
         Public Sub AutoSizeRows(row1 As Integer, col1 As Integer, row2 As Integer, col2 As Integer, extraSpace As Integer, flags As AutoSizeFlags)
             For r = row1 To row2
                 AutoSizeRow(r)
