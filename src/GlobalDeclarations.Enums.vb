@@ -1966,7 +1966,7 @@ Partial Module GlobalDeclarations
 
     Friend Enum JctType
         PDCV = 0
-        Pump = 1
+        Pump = 17
         Tank = 2
         LateralAttached = 3
     End Enum
@@ -2339,7 +2339,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionTypes
-        PUMP_JUNCTION = 0
+        PUMP_JUNCTION = 17
         Valve = 1
         Orifice = 2
         Screen = 3
