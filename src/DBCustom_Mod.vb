@@ -71,8 +71,10 @@ Friend Module DBCustom_Mod
 
     ''' <summary>Selects the junction's custom component in the junction window's custom list.</summary>
     Friend Sub SetCustomCombo(ByVal JctForm As Object)
-        Dim Combo As ComboBox = JctForm.CMB_CustomList
-        Dim CustomName As String = JctForm.FormJctObj.CustomName
+        ' Read through the junction window interface: some windows keep FormJctObj Friend.
+        Dim Form As Junction_Mod.iCommonJunctionForm = JctForm
+        Dim Combo As ComboBox = Form.cCMB_CustomList
+        Dim CustomName As String = Form.cFormJCTObj.CustomName
         For i As Integer = 0 To Combo.Items.Count - 1
             If String.Equals(Combo.GetItemText(Combo.Items(i)), CustomName, StringComparison.OrdinalIgnoreCase) Then
                 Combo.SelectedIndex = i

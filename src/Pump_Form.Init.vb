@@ -6,6 +6,7 @@ Partial Friend Class Pump_Form
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
+        Me.Text = "Pump Properties"
         Me.FRM_Type = New System.Windows.Forms.GroupBox With {.Name = "FRM_Type", .Text = "Type"}
         Me.GRD_Constants = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_Constants", .Size = New Size(360, 180)}
         Me.GRD_EfficiencyData = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_EfficiencyData", .Size = New Size(360, 180)}

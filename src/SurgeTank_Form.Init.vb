@@ -6,6 +6,7 @@ Partial Friend Class SurgeTank_Form
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
+        Me.Text = "Surge Tank Properties"
         Me.LBL_FlowArea = New System.Windows.Forms.Label With {.Name = "LBL_FlowArea", .Text = "Flow Area", .AutoSize = True}
         Me.LBL_TankHeight = New System.Windows.Forms.Label With {.Name = "LBL_TankHeight", .Text = "Tank Height", .AutoSize = True}
         Me.LBL_SurfacePressure = New System.Windows.Forms.Label With {.Name = "LBL_SurfacePressure", .Text = "Surface Pressure", .AutoSize = True}

@@ -6,6 +6,7 @@ Partial Friend Class Tank_Form
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
+        Me.Text = "Reservoir Properties"
         Me.TAB_TransientData = New AFTTab With {.Name = "TAB_TransientData"}
         Me.TAB_TransientData_FirstTransient = New AFTTabPage With {.Name = "TAB_TransientData_FirstTransient", .Text = "Transient Data First Transient"}
         Me.GRD_TransientData_FirstTransient = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_TransientData_FirstTransient", .Size = New Size(360, 180)}
@@ -310,9 +311,9 @@ Partial Friend Class Tank_Form
         Place(Me._FRM_TabFolder_6, Me.TXT_Notes, Me.BTN_ClearText)
         Place(Me._FRM_TabFolder_5, Me.FRM_Sizing, Me.OPT_IncludeCost_All, Me.OPT_IncludeCost_CostReportOnly, Me.OPT_IncludeCost_DoNotInclude,
             Me.BTN_SetJctCost, Me.LST_CostsInfo, Me.LBL_CostDBDesc)
-        Place(Me.TAB_TankModel, Me._FRM_TabFolder_1)
+        Place(Me.TAB_TankModel, Me._FRM_TabFolder_0)
         Place(Me.TAB_PipeDepthAndLossCoefficiencts, Me._FRM_TabFolder_2)
-        Place(Me.TAB_ReservoirModel, Me._FRM_TabFolder_0)
+        Place(Me.TAB_ReservoirModel, Me._FRM_TabFolder_1)
         Place(Me.TAB_Status, Me._FRM_TabFolder_7)
         Place(Me.TAB_Notes, Me._FRM_TabFolder_6)
         Place(Me.TAB_Sizing, Me._FRM_TabFolder_5)
