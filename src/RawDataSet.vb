@@ -1749,7 +1749,7 @@ Friend Class RawDataSet
                         If IsNumeric(.get_TextMatrix(I, J)) Then
                             If K = 0 Then
                                 ' SortDirection 1 keeps ascending x order (-2) and -1 keeps
-                                ' descending order (-4). Any other value replaces the last point.
+                                ' descending order (-4). Any other value adds the point at the end.
                                 If SortDirection = 1 Then
                                     XVal = CSingle(.get_TextMatrix(I, XCol), False, False)
                                     YVal = CSingle(.get_TextMatrix(I, J), False, False)
@@ -1763,7 +1763,7 @@ Friend Class RawDataSet
                                 Else
                                     XVal = CSingle(.get_TextMatrix(I, XCol), False, False)
                                     YVal = CSingle(.get_TextMatrix(I, J), False, False)
-                                    K = AddXYData(XVal, YVal, J - XCol, -1, False)
+                                    K = AddXYData(XVal, YVal, J - XCol, 0, False)
                                 End If
                             Else
                                 ' Same name swap as above; the x cell is still passed first.
