@@ -1083,10 +1083,10 @@ Partial Module GlobalDeclarations
 
     Friend Enum enumForceSetNodeType
         NodeTypeDifference = 0
-        NodeTypeDifferenceExit = 1
-        NodeTypeDifferenceExitMulti = 2
-        NodeTypeDifferenceMulti = 3
-        NodeTypePoint = 4
+        NodeTypeDifferenceExit = 3
+        NodeTypeDifferenceExitMulti = 4
+        NodeTypeDifferenceMulti = 2
+        NodeTypePoint = 1
     End Enum
 
     Friend Enum enumGSCVariableTypes
