@@ -1342,13 +1342,13 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum fluidLibraryTypeEnum
-        fluidLibraryAFT = 0
-        fluidLibraryASMESteam = 1
-        fluidLibraryBayer = 2
-        fluidLibraryChempak = 3
-        fluidLibraryChempakMixture = 4
-        fluidLibraryRefProp = 5
-        fluidLibraryRefPropMixture = 6
+        fluidLibraryAFT = 1
+        fluidLibraryASMESteam = 4
+        fluidLibraryBayer = 5
+        fluidLibraryChempak = 2
+        fluidLibraryChempakMixture = 3
+        fluidLibraryRefProp = 6
+        fluidLibraryRefPropMixture = 7
     End Enum
 
     Friend Enum FluidPropertiesEnum

@@ -793,6 +793,7 @@ Partial Friend Class VolumeBalance_Form
 		LBL_InitialTemperature.Visible = False
 		TXT_InitialTemperature.Visible = False
 		CMB_InitialTemperatureUnits.Visible = False
+		Call Load_Length_Units(CMB_ElevationUnits)
 		' Move initial guess textbox and units combo down
 		TXT_InitialPressure.Top = TXT_InitialPressure.Top + 5
 		CMB_InitialPressureUnits.Top = CMB_InitialPressureUnits.Top + 5
