@@ -290,7 +290,7 @@ Partial Class AppConfigWizard_Form
         Me.TAB_Preferences.TabPages.Add(Me.C1DockingTabPage9)
         Me.TAB_Preferences.Location = New System.Drawing.Point(22, 69)
         Me.TAB_Preferences.Name = "TAB_Preferences"
-        Me.TAB_Preferences.SelectedIndex = 8
+        Me.TAB_Preferences.SelectedIndex = 0
         Me.TAB_Preferences.Size = New System.Drawing.Size(750, 500)
         Me.TAB_Preferences.TabIndex = 2
         Me.TAB_Preferences.TabsSpacing = 5

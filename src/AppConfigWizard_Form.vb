@@ -15,7 +15,13 @@ Partial Class AppConfigWizard_Form
 
     End Sub
 
-    Private Sub FirstTimeSetupForm_Load(sender As Object, e As EventArgs)
+    Private Sub BTN_Next_Click(sender As Object, e As EventArgs) Handles BTN_Next.Click
+        With TAB_Preferences
+            If .SelectedIndex < .TabPages.Count - 1 Then .SelectedIndex += 1
+        End With
+    End Sub
+
+    Private Sub FirstTimeSetupForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' With the Enter-to-close preference on, Enter acts as a click on Close. Otherwise Enter
         ' has no form-level default button.
@@ -34,7 +40,7 @@ Partial Class AppConfigWizard_Form
     ''' Controls are disposed while the form closes. Any exception from that is caught here, so the
     ''' close still goes ahead.
     ''' </summary>
-    Private Sub FrmClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub FrmClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
             CommonControls.DisposeControls(Me)
         Catch ex As Exception

@@ -91,18 +91,52 @@ Friend Module DBCustom_Mod
         Return 0
     End Function
 
-    ''' <summary>Adds a fluid to the custom fluids, as one of the user's local library.</summary>
+    ''' <summary>Adds a fluid to the custom fluids, as one of the user's local library, and writes that library.</summary>
     Friend Sub AddCustomFluid(ByVal NewFluid As Fluid)
         NumCustomFluids += 1
         ReDim Preserve CustomFluidObj(NumCustomFluids)
         NewFluid.DBSourceNum = 2
         CustomFluidObj(NumCustomFluids) = NewFluid
+        WriteCustomFluids(2)
+    End Sub
+
+    ''' <summary>
+    ''' Reloads the custom fluids (1 to NumCustomFluids) from the fluid constants sections of the
+    ''' connected libraries: one fluid a record, as Fluid.BuildData writes it.
+    ''' </summary>
+    Friend Sub ReadCustomFluids()
+        Dim Fluids As New List(Of Fluid)
+        For i As Integer = 1 To NumDatabases
+            If DatabaseObj(i) Is Nothing Then Continue For
+            For Each Record As String In ReadRecords(DatabaseObj(i), ProjectDBSectionEnum.FluidConstantsSection)
+                Dim NewFluid As New Fluid
+                NewFluid.ParseData(Record)
+                NewFluid.DBSourceNum = i
+                NewFluid.FluidReadOnly = DatabaseObj(i).DBReadOnly
+                Fluids.Add(NewFluid)
+            Next
+        Next
+        ReDim CustomFluidObj(Fluids.Count)
+        For i As Integer = 1 To Fluids.Count
+            CustomFluidObj(i) = Fluids(i - 1)
+        Next
+        NumCustomFluids = Fluids.Count
+    End Sub
+
+    ''' <summary>Writes the fluid constants section of library DBIndex anew from its custom fluids.</summary>
+    Private Sub WriteCustomFluids(ByVal DBIndex As Integer)
+        Dim Records As New List(Of String)
+        For i As Integer = 1 To NumCustomFluids
+            If CustomFluidObj(i) IsNot Nothing AndAlso CustomFluidObj(i).DBSourceNum = DBIndex Then Records.Add(CustomFluidObj(i).BuildData())
+        Next
+        WriteRecords(DatabaseObj(DBIndex), ProjectDBSectionEnum.FluidConstantsSection, Records)
     End Sub
 
     ''' <summary>Renames the custom fluid OldName of library DBIndex; FluidNum comes back its number (0 when not found).</summary>
     Friend Sub ChngCstmFluidName(ByVal DBIndex As Integer, ByVal OldName As String, ByVal NewName As String, ByRef FluidNum As Integer)
         FluidNum = CustomFluidNumber(DBIndex, OldName)
         If FluidNum > 0 Then CustomFluidObj(FluidNum).FluidName = NewName
+        If FluidNum > 0 Then WriteCustomFluids(DBIndex)
     End Sub
 
     ''' <summary>Removes the custom fluid FluidName of library DBIndex from the custom fluids.</summary>
@@ -114,6 +148,7 @@ Friend Module DBCustom_Mod
         Next
         NumCustomFluids -= 1
         ReDim Preserve CustomFluidObj(NumCustomFluids)
+        WriteCustomFluids(DBIndex)
     End Sub
 
     Private Function CustomFluidNumber(ByVal DBIndex As Integer, ByVal FluidName As String) As Integer

@@ -188,6 +188,7 @@ Partial Module FileIO_Mod
 		End If
 
 		FileClose(INIFile_Handle)
+		DBCustom_Mod.ReadCustomFluids()
 
 	End Sub
 
