@@ -189,6 +189,7 @@ Partial Module FileIO_Mod
 
 		FileClose(INIFile_Handle)
 		DBCustom_Mod.ReadCustomFluids()
+		DBCustom_Mod.ReadSolids()
 
 	End Sub
 
