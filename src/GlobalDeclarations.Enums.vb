@@ -1081,12 +1081,13 @@ Partial Module GlobalDeclarations
         Steady = 0
     End Enum
 
+    ' A force set's type as kept: Difference, Point, Difference (3+ Pipes), Difference Exit, Difference Exit (3+ Pipes)
     Friend Enum enumForceSetNodeType
         NodeTypeDifference = 0
+        NodeTypePoint = 1
+        NodeTypeDifferenceMulti = 2
         NodeTypeDifferenceExit = 3
         NodeTypeDifferenceExitMulti = 4
-        NodeTypeDifferenceMulti = 2
-        NodeTypePoint = 1
     End Enum
 
     Friend Enum enumGSCVariableTypes
