@@ -128,7 +128,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
     End Sub
 
     Private Sub GRD_MeshData_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles GRD_MeshData.AfterEdit
-        RemoveNonNumericInGrid(GRD_MeshData, e.Row, e.Col)
+        RemoveNonNumericInGrid(GRD_MeshData, e.Col, e.Row)
         ValidateInput()
     End Sub
 

@@ -224,8 +224,18 @@ Partial Friend Module CommonControls
         Grid.Rows = FixedRows + Math.Max(NumDataPoints, 0) + If(AddBlankRow, 1, 0)
     End Sub
 
-    ' Strips from the cell what cannot be part of a number; MaxPoints decimal points are kept.
-    Friend Sub RemoveNonNumericInGrid(ByVal Grid As C1FlexGridClassic, ByVal Row As Integer, ByVal Col As Integer, Optional ByVal MaxPoints As Integer = 1)
+    ' Strips from the cell of column Col and row Row (every row below the fixed and frozen heading
+    ' rows when Row is -1)
+    ' what cannot be part of a number; MaxPoints decimal points are kept.
+    Friend Sub RemoveNonNumericInGrid(ByVal Grid As C1FlexGridClassic, ByVal Col As Integer, ByVal Row As Integer, Optional ByVal MaxPoints As Integer = 1)
+        If Col < 0 OrElse Col >= Grid.Cols Then Exit Sub
+        If Row = -1 Then
+            For r As Integer = Grid.FixedRows + Grid.FrozenRows To Grid.Rows - 1
+                RemoveNonNumericInGrid(Grid, Col, r, MaxPoints)
+            Next
+            Exit Sub
+        End If
+        If Row < 0 OrElse Row >= Grid.Rows Then Exit Sub
         Dim s As String = Grid.TextMatrix(Row, Col)
         If IsNumeric(s) OrElse s = "" Then Exit Sub
         Dim sep As String = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator

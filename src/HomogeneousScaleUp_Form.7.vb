@@ -444,7 +444,7 @@ ErrHandler:
                     ' Only flow and pressure columns are scanned for non-numeric text. The regime
                     ' column holds words.
                     For TermCol = 1 To .Cols - 2
-                        RemoveNonNumericInGrid(GRD_Data, TermRow, TermCol, 1)
+                        RemoveNonNumericInGrid(GRD_Data, TermCol, TermRow, 1)
                     Next
                 Next
                 .Select(3, 3)
