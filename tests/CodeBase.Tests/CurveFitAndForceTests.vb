@@ -1,0 +1,67 @@
+Imports System.Reflection
+Imports Xunit
+Imports CodeBase
+
+Public Class CurveFitAndForceTests
+
+    Private Shared Function StartMain() As MDIMain
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        GlobalDeclarations.FORMMDI.Show()
+        GlobalDeclarations.ViewerVersion = False
+        Return GlobalDeclarations.FORMMDI
+    End Function
+
+    ' A check valve's loss curve fit of several points gives the polynomial through them, drawn
+    ' with the table's number of points.
+    <Fact>
+    Public Sub CurveFitOfSeveralPointsGivesTheirPolynomial()
+        Dim Main = StartMain()
+        GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(10, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+        Dim Valve As New CheckValve_Form
+        Valve.cCurrentJctIndex = 1
+        Valve.cSetupFormBeforeLoad()
+        Dim Fit As New CurveFit_Form
+        Fit.ShowJctData(Valve, False)
+        Dim First As Integer = Fit.GRD_Data.FrozenRows
+        Fit.GRD_Data.Rows = First + 7
+        For i As Integer = 1 To 5
+            Fit.GRD_Data.TextMatrix(First + i, 1) = CStr(100 * i)
+            Fit.GRD_Data.TextMatrix(First + i, 2) = CStr(2 + i + i * i)
+        Next
+        GetType(CurveFit_Form).GetMethod("BTN_PerformCurveFit_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Fit, {Fit, EventArgs.Empty})
+        Dim Constants = DirectCast(GetType(CurveFit_Form).GetField("ColCurveFitConstants", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Fit), Array).GetValue(2)
+        Dim Values = DirectCast(Constants.GetType.GetField("ConstVal").GetValue(Constants), Single())
+        Assert.Equal(2.0, Values(0), 2)
+        Assert.Equal(0.01, Values(1), 4)
+        Assert.Equal(0.0001, Values(2), 6)
+        Assert.True(Fit.GRA_Curve_0.Series(0).Points.Count > ComponentData.ParameterData.MaxDataPointsInTablesThisModel)
+        Fit.Dispose()
+        Valve.Dispose()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+    ' Force sets of each type the Forces panel offers keep their type when the panel shows them
+    ' and takes them back.
+    <Fact>
+    Public Sub ForceSetsKeepTheirTypeThroughTheForcesPanel()
+        Dim Main = StartMain()
+        Dim Types As Short() = {enumForceSetNodeType.NodeTypeDifference, enumForceSetNodeType.NodeTypePoint, enumForceSetNodeType.NodeTypeDifferenceExit}
+        ComponentData.PipeTagRegister.ChangeTag(0, 1, ComponentData.ScenarioMgr.CurrentPathName, 0)
+        For Each Type As Short In Types
+            With Pipe_Mod.ForceSetManager.Item(Pipe_Mod.ForceSetManager.AddForceSet())
+                .ForceSetType = Type
+                .FromPipeTag = 1
+                .ToPipeTag = 1
+            End With
+        Next
+        Dim Panel As New AS_ForcesUC(New AnalysisSetup.ForcesData)
+        Panel.TransferData(True)
+        Assert.Equal(Types, Enumerable.Range(1, Types.Length).Select(Function(i) Pipe_Mod.ForceSetManager.Item(i).ForceSetType).ToArray)
+        Panel.Dispose()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+End Class
