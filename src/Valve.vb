@@ -27,16 +27,16 @@ Friend Class Valve
     Public AbsoluteTime As Integer
 
     'solver state
-    Friend BackPressureSolver As Single
-    Friend EquivLengthSolver As Single
-    Friend LastCv As Single
-    Friend LastKv As Single
-    Friend SteadyK As Single
-    Friend SteadyKv As Single
-    Friend CrackPressureDPSolver As Single
-    Friend ValveState As Integer
-    Friend OutputVolFlowAcc As Single
-    Friend OutputMassFlowAcc As Single
+    Public BackPressureSolver As Single
+    Public EquivLengthSolver As Single
+    Public LastCv As Single
+    Public LastKv As Single
+    Public SteadyK As Single
+    Public SteadyKv As Single
+    Public CrackPressureDPSolver As Single
+    Public ValveState As Integer
+    Public OutputVolFlowAcc As Single
+    Public OutputMassFlowAcc As Single
 
     Private mvarOpenPctInfo As New RawDataSet
     Private mvarTransient(1) As RawDataSet
@@ -121,6 +121,32 @@ Friend Class Valve
             Return mvarTransient(0).NumDataPoints > 0 Or mvarTransient(1).NumDataPoints > 0
         End Get
     End Property
+
+    'The transient data sets as JunctionCommon.TransientDataExists reads them
+    Public ReadOnly Property TransientData(ByVal Index As Integer) As RawDataSet
+        Get
+            Return mvarTransient(Index)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The valve's transient data as the input listing shows it; "" when neither data set varies.
+    ''' </summary>
+    Public Function GetTransientTextData() As String
+        If Not (mvarTransient(0).YDataVaries(1) Or mvarTransient(1).YDataVaries(1)) Then Return ""
+        Dim T As New System.Text.StringBuilder
+        T.Append(JctObj(ParentJctIndex).NumberAndName(True, 1, False)).Append(" Transient Data:")
+        If PctDependentValues = 1 Then T.Append(vbCrLf).Append(vbTab).Append("Dependent values are a percent of steady-state values")
+        For Idx As Integer = 0 To 1
+            If mvarTransient(Idx).YDataVaries(1) Then
+                If Idx = 1 Then T.Append(vbCrLf).Append(vbTab).Append("Second Transient")
+                For P As Integer = 1 To mvarTransient(Idx).NumDataPoints
+                    T.Append(vbCrLf).Append(vbTab).Append(ToSTR(mvarTransient(Idx).XValue(P))).Append(vbTab).Append(ToSTR(mvarTransient(Idx).YValue(P, 1)))
+                Next
+            End If
+        Next
+        Return T.ToString
+    End Function
 
     ''' <summary>
     ''' Fraction open (0 to 1) at which the opening table gives this Cv (or Kv), by linear
