@@ -2478,8 +2478,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum MaxMinEnum
-        MaxFlag = 0
-        MinFlag = 1
+        MaxFlag = 1
+        MinFlag = 0
         MaxOverTime = 2
         MinOverTime = 3
         maxWHValue = 4
