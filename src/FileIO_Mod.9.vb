@@ -188,6 +188,8 @@ Partial Module FileIO_Mod
 		End If
 
 		FileClose(INIFile_Handle)
+		DBCustom_Mod.ReadCustomFluids()
+		DBCustom_Mod.ReadSolids()
 
 	End Sub
 
