@@ -4874,8 +4874,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum WorkspaceComponentEnum
-        wkspComponentJct = 0
-        wkspComponentPipe = 1
+        wkspComponentJct = 1
+        wkspComponentPipe = 2
     End Enum
 
     Friend Enum workspaceModeEnum

@@ -39,6 +39,8 @@ Friend Class ScenarioManager
     Private ReadOnly MSOutputScenarios As New List(Of Integer)
     Private ReadOnly MSOutputErrors As New List(Of Integer)
     Private ReadOnly SelectedScenarios As New List(Of Integer)
+    ' The scenario in the workspace and the one loaded before it
+    Private LoadedScenario, LastScenario As Global.CodeBase.Scenario
 
     ' The full data of the parent of the scenario being built (BuildParentData), by tag
     Private ReadOnly ParentJctTags As New List(Of Integer)
@@ -182,6 +184,25 @@ Friend Class ScenarioManager
     End Function
 
     ''' <summary>
+    ''' Makes a copy of scenario Index named NewName beside it (a child of the same parent) with its
+    ''' data and archived output, and loads it. Returns its number, 0 when it could not be made
+    ''' (the base scenario has no parent to hold a copy).
+    ''' </summary>
+    Friend Function CloneScenario(ByVal Index As Integer, ByVal NewName As String) As Integer
+        If Index <= 1 OrElse Index > NumScenarios Then Return 0
+        UpdateCurrentScenario(True, True, False)
+        Dim NewIndex As Integer = AddScenario(NewName, ParentIndexOf(Index))
+        If NewIndex = 0 Then Return 0
+        Scenario(NewIndex).DisconnectedFlag = Scenario(Index).DisconnectedFlag
+        BuildParentData(Index, False)
+        Scenario(NewIndex).CopyMeFrom(Scenario(Index), True)
+        Scenario(NewIndex).CopyArchiveDataFrom(Index)
+        Checkpoint.CopyScenarioCheckpointsToNewScenario(Index, NewIndex)
+        SetScenario(Scenario(NewIndex).FullPath)
+        Return NewIndex
+    End Function
+
+    ''' <summary>
     ''' Renames scenario Index to NewName, with the paths of it and its descendants. The base
     ''' scenario can be renamed too. Returns 0 when done, 1 when the name is not allowed and 2 when
     ''' a sibling has it. With ShowMessages a refusal is told to the user.
@@ -303,16 +324,29 @@ Friend Class ScenarioManager
     Friend Function SetScenario(ByVal ScenarioPath As String) As String
         Dim Index As Integer = GetScenarioIndex(ScenarioPath)
         If Index = 0 Then Return "Scenario not found: " & ScenarioPath
+        ' The workspace holds the base scenario until another is loaded
+        Dim Was As Global.CodeBase.Scenario = If(LoadedScenario, Scenario(1))
+        If Was IsNot Scenario(Index) Then LastScenario = Was
+        LoadedScenario = Scenario(Index)
         mvarCurrentNumber = Index
         Workspace_Mod.ClearModelObjects()
         FORMWorkspace.DiagramWS.Document.Clear()
         FORMWorkspace.DiagramWS.BeginUpdate()
+        ' The scenario's objects are its parent's with its own differences laid over them
+        BuildParentData(Index, False)
         Dim Result As String = ActiveScenario.LoadScenario(True)
         ' A load that stopped part way leaves the workspace to be drawn as it is
         If Result <> "" Then FORMWorkspace.DiagramWS.EndUpdate()
         FORMMDI.displayStatus(CommonStrings.GetTrimmedScenarioName(CurrentPathName, "Scenario: "))
         Return Result
     End Function
+
+    ''' <summary>The number of the scenario loaded before the current one (the Last Scenario button's), 0 when none is left.</summary>
+    Friend ReadOnly Property LastScenarioIndex As Integer
+        Get
+            Return Scenarios.IndexOf(LastScenario) + 1
+        End Get
+    End Property
 
     ''' <summary>
     ''' Loads the scenario of this path. When it is not the current one (or UpdateCurrent), the

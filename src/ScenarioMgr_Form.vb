@@ -65,7 +65,8 @@ Friend Class ScenarioMgrControl
 
 End Class
 
-' The Scenario Manager window: the scenario tree with a choice to load the selected scenario.
+' The Scenario Manager window: the scenario tree with choices to load the selected scenario, make
+' a child of it, clone, rename or delete it, or delete its children.
 Friend Class ScenarioMgr_Form
     Inherits Form
 
@@ -73,14 +74,19 @@ Friend Class ScenarioMgr_Form
     Friend FormUsage As Integer
     Friend WithEvents ScenarioMgrControl1 As New ScenarioMgrControl With {.Dock = DockStyle.Fill}
     Friend WithEvents BTN_Load As New Button With {.Text = "Load Scenario", .AutoSize = True}
+    Friend WithEvents BTN_Child As New Button With {.Text = "Create Child", .AutoSize = True}
+    Friend WithEvents BTN_Clone As New Button With {.Text = "Clone", .AutoSize = True}
+    Friend WithEvents BTN_Rename As New Button With {.Text = "Rename", .AutoSize = True}
+    Friend WithEvents BTN_Delete As New Button With {.Text = "Delete", .AutoSize = True}
+    Friend WithEvents BTN_DeleteChildren As New Button With {.Text = "Delete Children", .AutoSize = True}
     Friend WithEvents BTN_Close As New Button With {.Text = "Close", .AutoSize = True, .DialogResult = DialogResult.Cancel}
 
     Public Sub New()
         Text = "Scenario Manager"
-        ClientSize = New Size(420, 460)
+        ClientSize = New Size(560, 460)
         StartPosition = FormStartPosition.CenterParent
         Dim Buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 36, .FlowDirection = FlowDirection.RightToLeft}
-        Buttons.Controls.AddRange(New Control() {BTN_Close, BTN_Load})
+        Buttons.Controls.AddRange(New Control() {BTN_Close, BTN_Load, BTN_DeleteChildren, BTN_Delete, BTN_Rename, BTN_Clone, BTN_Child})
         Controls.Add(ScenarioMgrControl1)
         Controls.Add(Buttons)
         CancelButton = BTN_Close
@@ -98,6 +104,80 @@ Friend Class ScenarioMgr_Form
         ScenarioMgr.LoadNewScenario(Node.Name, False, False)
         FORMMDI.ScenarioMgrControl1.initialize()
         DialogResult = DialogResult.OK
+    End Sub
+
+    'The number of the selected scenario, 0 when none is selected
+    Private Function SelectedIndex() As Integer
+        Dim Node As TreeNode = ScenarioMgrControl1.TVW_Scenarios.SelectedNode
+        Return If(Node Is Nothing, 0, ScenarioMgr.GetScenarioIndex(Node.Name))
+    End Function
+
+    'Asks for a scenario name ("" when cancelled)
+    Private Function AskName(ByVal Title As String, ByVal Name As String) As String
+        Using Prompt As New General_Textbox_Form
+            Prompt.Text = Title
+            Prompt.LBL_Header.Text = "Scenario Name:"
+            Prompt.TXT_Name.Text = Name
+            If Prompt.ShowDialog(Me) <> DialogResult.OK Then Return ""
+            Return Prompt.TXT_Name.Text.Trim
+        End Using
+    End Function
+
+    'The tree here and on the side panel show the scenarios as they are now, the current one selected
+    Private Sub ShowScenarios()
+        ScenarioMgrControl1.LoadScenarioTreeView(True)
+        ScenarioMgrControl1.FindScenarioNode(ScenarioMgr.CurrentPathName)
+        FORMMDI.ScenarioMgrControl1.initialize()
+    End Sub
+
+    'Makes a child of the selected scenario (loaded first) and loads it
+    Friend Sub MakeChild(ByVal Name As String)
+        Dim Index As Integer = SelectedIndex()
+        If Index = 0 OrElse Name = "" Then Return
+        If Index <> ScenarioMgr.CurrentNumber Then ScenarioMgr.LoadNewScenario(ScenarioMgr.Scenario(Index).FullPath)
+        If ScenarioMgr.MakeDisconnectedScenario(Name, True, False, True) = 0 Then MessageBox.Show(Me, "A scenario named " & Name & " can't be made there.", Text)
+        ShowScenarios()
+    End Sub
+
+    Friend Sub CloneSelected(ByVal Name As String)
+        If Name = "" Then Return
+        If ScenarioMgr.CloneScenario(SelectedIndex, Name) = 0 Then MessageBox.Show(Me, "A clone named " & Name & " can't be made there.", Text)
+        ShowScenarios()
+    End Sub
+
+    Friend Sub RenameSelected(ByVal Name As String)
+        If SelectedIndex() = 0 OrElse Name = "" Then Return
+        ScenarioMgr.RenameScenario(SelectedIndex, Name, False, True, True)
+        ShowScenarios()
+    End Sub
+
+    Friend Sub DeleteSelected(ByVal Ask As Boolean)
+        Dim Index As Integer = SelectedIndex()
+        If Index <= 1 Then Return
+        If Ask AndAlso MessageBox.Show(Me, "Delete scenario " & ScenarioMgr.Scenario(Index).Name & " and its children?", Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Return
+        ScenarioMgr.DeleteScenario(Index)
+        ShowScenarios()
+    End Sub
+
+    Private Sub BTN_Child_Click(sender As Object, e As EventArgs) Handles BTN_Child.Click
+        MakeChild(AskName("Create Child Scenario", ""))
+    End Sub
+
+    Private Sub BTN_Clone_Click(sender As Object, e As EventArgs) Handles BTN_Clone.Click
+        If SelectedIndex() > 1 Then CloneSelected(AskName("Clone Scenario", ScenarioMgr.Scenario(SelectedIndex).Name & " Copy"))
+    End Sub
+
+    Private Sub BTN_Rename_Click(sender As Object, e As EventArgs) Handles BTN_Rename.Click
+        If SelectedIndex() > 0 Then RenameSelected(AskName("Rename Scenario", ScenarioMgr.Scenario(SelectedIndex).Name))
+    End Sub
+
+    Private Sub BTN_Delete_Click(sender As Object, e As EventArgs) Handles BTN_Delete.Click
+        DeleteSelected(True)
+    End Sub
+
+    Private Sub BTN_DeleteChildren_Click(sender As Object, e As EventArgs) Handles BTN_DeleteChildren.Click
+        ScenarioMgrControl1.DeleteAllChildren(True)
+        ShowScenarios()
     End Sub
 
 End Class
