@@ -80,6 +80,7 @@ Partial Friend Module Dialog_Mod
         ComponentData.Initialize()
         GeneralPipeDataObj = New Pipe_Cls
         AllJctTypeObj = New JunctionCommon
+        AllJctTypeObj.SetObjWithAllJctTypes()
     End Sub
 
     ' The labels of all pipes and junctions take the Workspace font of the preferences.

@@ -2516,19 +2516,19 @@ Partial Module GlobalDeclarations
 
     Friend Enum MetadataEnum
         AmbientFluidName = 0
-        AmbientFluidVelocity = 1
+        AmbientFluidVelocity = 99
         AmbientTemperature = 2
         AverageTemperature = 3
-        BuriedPipePercentWavespeedIncreased = 4
-        Char_Stock = 5
-        Charge_Capacity = 6
-        Constraints = 7
+        BuriedPipePercentWavespeedIncreased = 43
+        Char_Stock = 71
+        Charge_Capacity = 44
+        Constraints = 100
         CritInterval = 8
-        DatabaseKey = 9
+        DatabaseKey = 34
         Defined = 10
-        Delta_T = 11
+        Delta_T = 64
         Design_Alert_List = 12
-        Design_Factor = 13
+        Design_Factor = 42
         Design_Factor_HT = 14
         Design_Factor_Loss = 15
         Diameter = 16
@@ -2543,23 +2543,23 @@ Partial Module GlobalDeclarations
         Fluid_Viscosity = 25
         Geometry = 26
         Heat_Removed_or_Added = 27
-        Heat_Transfer = 28
+        Heat_Transfer = 37
         HeatPumpEfficiency = 29
         HeatTraceType = 30
         HFWithConvection_or_U = 31
         HT_Num_Turns_PerLen = 32
         HT_Power_PerLen = 33
-        ID = 34
+        ID = 9
         IDUnitsOnly = 35
         Impedance = 36
-        Initial_Flow = 37
+        Initial_Flow = 28
         InsideFilmCoeff = 38
         IsJctConnector = 39
-        IsOptimized = 40
-        Jct_Connectors = 41
-        Losses = 42
-        Material = 43
-        Material_Type = 44
+        IsOptimized = 41
+        Jct_Connectors = 40
+        Losses = 13
+        Material = 4
+        Material_Type = 6
         ModulusElasticity = 45
         Nominal_Duty = 46
         NonCylinder_Dim1 = 47
@@ -2579,14 +2579,14 @@ Partial Module GlobalDeclarations
         RestraintType = 61
         RestraintValue = 62
         RockSoilRigidity = 63
-        Roughness_Spec = 64
+        Roughness_Spec = 11
         ScalingFactor = 65
         Show_In_Output = 66
         Show_On_VR = 67
         ShowEquivalentLengths = 68
         ShowNameNumberCutbacks = 69
         ShowOnWorkspace = 70
-        Size = 71
+        Size = 5
         Special_Condition = 72
         Speed = 73
         Square = 74
@@ -2614,8 +2614,8 @@ Partial Module GlobalDeclarations
         Wide_Hydraulic_Diam = 96
         Wide_Wetted_Perimeter = 97
         ZeroCostIfOptIsInitial = 98
-        Tag = 99
-        Length = 100
+        Tag = 1
+        Length = 7
     End Enum
 
     Friend Enum MinorLossTypeEnum

@@ -193,21 +193,28 @@ Partial Friend Class Pipe_Cls
         Return 0
     End Function
 
-    ' Field codes of the model data grid columns (mvarMDParameters), in column order.
-    Private Const DMC_PipeName As Integer = 1, DMC_DefinedPipeBoolean As Integer = 2, DMC_ZeroLengthConnector As Integer = 3, DMC_Link_Length As Integer = 4, DMC_Link_Hyd_Dia As Integer = 5, DMC_FrictionDataSet As Integer = 6
-    Private Const DMC_AddedEquivLength As Integer = 7, DMC_PipeDesignFactor As Integer = 8, DMC_PipeDesignFactorForLosses As Integer = 9, DMC_PipeDesignFactorForHeatTransfer As Integer = 10, DMC_Link_Scaling_Factor As Integer = 11, DMC_Scaled_Link_Hyd_Dia As Integer = 12
-    Private Const DMC_ParallelPipeCount As Integer = 13, DMC_PartiallyFullInitially As Integer = 14, DMC_WavespeedSource As Integer = 15, DMC_WaveSpeed As Integer = 16, DMC_Impedance As Integer = 17, DMC_LinkFlowInitially As Integer = 18
-    Private Const DMC_LinkUpDownJuncs As Integer = 19, DMC_Link_Geometry As Integer = 20, DMC_Link_Material As Integer = 21, DMC_Link_Size As Integer = 22, DMC_SchedName As Integer = 23, DMC_LinkThermalBoundary As Integer = 24
-    Private Const DMC_Link_Ambient_T As Integer = 25, DMC_AmbientFluid As Integer = 26, DMC_AmbientFluidVelocity As Integer = 27, DMC_Link_Therm_Flux As Integer = 28, DMC_HeatTraceType As Integer = 29, DMC_HeatTraceFlux As Integer = 30
-    Private Const DMC_HeatTracePowerPerLength As Integer = 31, DMC_HeatTraceTurnsPerLength As Integer = 32, DMC_InsulationPropsForPipe As Integer = 33, DMC_SoilConductivity As Integer = 34, DMC_LinkLiquidViscosityModel As Integer = 35, DMC_LinkDynamicViscosityArray As Integer = 36
-    Private Const DMC_ViscosityDataArray As Integer = 37, DMC_LinkCalculatedFluid As Integer = 38, DMC_LinkCalculatedP As Integer = 39, DMC_LinkCalculatedT As Integer = 40, DMC_LinkCalculatedRho As Integer = 41, DMC_LinkCalculatedMu As Integer = 42
-    Private Const DMC_LinkCalculatedBulkMod As Integer = 43, DMC_LinkCalculatedPvap As Integer = 44, DMC_Link_Wall_Thickness As Integer = 45, DMC_Link_Modulus As Integer = 46, DMC_Link_PoissonRatio As Integer = 47, DMC_Link_RestraintConstant As Integer = 48
-    Private Const DMC_Link_Restraint As Integer = 49, DMC_Link_Soil_SupportModulus As Integer = 50, DMC_Link_ExtraWaveSpeed As Integer = 51, DMC_OuterPipeID As Integer = 52, DMC_InnerPipeOD As Integer = 53, DMC_DuctWidth As Integer = 54
-    Private Const DMC_DuctHeight As Integer = 55, DMC_FlowArea As Integer = 56, DMC_WettedPerimeter As Integer = 57, DMC_CoilDiameter As Integer = 58, DMC_SpecialLinkCondition As Integer = 59, DMC_Link_StagnantPressure As Integer = 60
-    Private Const DMC_AlertsForDesignReqs As Integer = 61, DMC_ShowNameOnDlgAndReports As Integer = 62, DMC_Show_On_Workspace As Integer = 63, DMC_Show_In_Output As Integer = 64, DMC_Show_On_VisualReport As Integer = 65, DMC_SizingLevel As Integer = 66
-    Private Const DMC_LinkCommonSizeGroup As Integer = 67, DMC_LinkCannotSizeMsg As Integer = 68, DMC_LinkDesignReason As Integer = 69, DMC_ZeroCostbool As Integer = 70, DMC_LinkCostLibraries As Integer = 71, DMC_LinkMaterialCostMultiplier As Integer = 72
-    Private Const DMC_LinkInstallationCostMultiplier As Integer = 73, DMC_LinkMaintenanceCostMultiplier As Integer = 74, DMC_LinkMinorCostMultiplier As Integer = 75, DMC_ServiceStartDate As Integer = 76, DMC_ServiceEndDate As Integer = 77, DMC_NumIntermediateElevations As Integer = 78
-    Private Const DMC_ShowEquivalentLengthsbool As Integer = 79
+    ' Field codes of the model data grid columns (mvarMDParameters), in column order: the fields that
+    ' FillMDGrid writes take its codes (MetadataEnum), so a pipe's row lies under the heading.
+    Private Const DMC_PipeName As Integer = MetadataEnum.Tag, DMC_DefinedPipeBoolean As Integer = MetadataEnum.Defined, DMC_ZeroLengthConnector As Integer = 201, DMC_Link_Length As Integer = MetadataEnum.Length
+    Private Const DMC_Link_Hyd_Dia As Integer = MetadataEnum.ID, DMC_FrictionDataSet As Integer = MetadataEnum.Roughness_Spec, DMC_AddedEquivLength As Integer = MetadataEnum.Losses, DMC_PipeDesignFactor As Integer = MetadataEnum.Design_Factor
+    Private Const DMC_PipeDesignFactorForLosses As Integer = MetadataEnum.Design_Factor_Loss, DMC_PipeDesignFactorForHeatTransfer As Integer = MetadataEnum.Design_Factor_HT, DMC_Link_Scaling_Factor As Integer = MetadataEnum.ScalingFactor, DMC_Scaled_Link_Hyd_Dia As Integer = 202
+    Private Const DMC_ParallelPipeCount As Integer = MetadataEnum.NumParallelPipes, DMC_PartiallyFullInitially As Integer = MetadataEnum.PartialFullPct, DMC_WavespeedSource As Integer = MetadataEnum.WavespeedSource, DMC_WaveSpeed As Integer = MetadataEnum.Wavespeed
+    Private Const DMC_Impedance As Integer = MetadataEnum.Impedance, DMC_LinkFlowInitially As Integer = MetadataEnum.Initial_Flow, DMC_LinkUpDownJuncs As Integer = MetadataEnum.Jct_Connectors, DMC_Link_Geometry As Integer = MetadataEnum.Geometry
+    Private Const DMC_Link_Material As Integer = MetadataEnum.Material, DMC_Link_Size As Integer = MetadataEnum.Size, DMC_SchedName As Integer = MetadataEnum.Material_Type, DMC_LinkThermalBoundary As Integer = MetadataEnum.Heat_Transfer
+    Private Const DMC_Link_Ambient_T As Integer = MetadataEnum.AmbientTemperature, DMC_AmbientFluid As Integer = MetadataEnum.AmbientFluidName, DMC_AmbientFluidVelocity As Integer = MetadataEnum.AmbientFluidVelocity, DMC_Link_Therm_Flux As Integer = 203
+    Private Const DMC_HeatTraceType As Integer = MetadataEnum.HeatTraceType, DMC_HeatTraceFlux As Integer = MetadataEnum.Trace_Flux, DMC_HeatTracePowerPerLength As Integer = MetadataEnum.HT_Power_PerLen, DMC_HeatTraceTurnsPerLength As Integer = MetadataEnum.HT_Num_Turns_PerLen
+    Private Const DMC_InsulationPropsForPipe As Integer = 204, DMC_SoilConductivity As Integer = 205, DMC_LinkLiquidViscosityModel As Integer = MetadataEnum.Viscosity_Model, DMC_LinkDynamicViscosityArray As Integer = 206
+    Private Const DMC_ViscosityDataArray As Integer = MetadataEnum.Viscosity_Data, DMC_LinkCalculatedFluid As Integer = MetadataEnum.Fluid_Name, DMC_LinkCalculatedP As Integer = MetadataEnum.Fluid_Pressure, DMC_LinkCalculatedT As Integer = MetadataEnum.Fluid_Temperature
+    Private Const DMC_LinkCalculatedRho As Integer = MetadataEnum.Fluid_Density, DMC_LinkCalculatedMu As Integer = MetadataEnum.Fluid_Viscosity, DMC_LinkCalculatedBulkMod As Integer = MetadataEnum.Fluid_BulkModulus, DMC_LinkCalculatedPvap As Integer = MetadataEnum.V_P
+    Private Const DMC_Link_Wall_Thickness As Integer = MetadataEnum.WallThickness, DMC_Link_Modulus As Integer = MetadataEnum.ModulusElasticity, DMC_Link_PoissonRatio As Integer = MetadataEnum.PoissonRatio, DMC_Link_RestraintConstant As Integer = MetadataEnum.RestraintValue
+    Private Const DMC_Link_Restraint As Integer = MetadataEnum.RestraintType, DMC_Link_Soil_SupportModulus As Integer = MetadataEnum.RockSoilRigidity, DMC_Link_ExtraWaveSpeed As Integer = MetadataEnum.BuriedPipePercentWavespeedIncreased, DMC_OuterPipeID As Integer = 207
+    Private Const DMC_InnerPipeOD As Integer = 208, DMC_DuctWidth As Integer = 209, DMC_DuctHeight As Integer = 210, DMC_FlowArea As Integer = 211
+    Private Const DMC_WettedPerimeter As Integer = 212, DMC_CoilDiameter As Integer = 213, DMC_SpecialLinkCondition As Integer = MetadataEnum.Special_Condition, DMC_Link_StagnantPressure As Integer = 214
+    Private Const DMC_AlertsForDesignReqs As Integer = MetadataEnum.Design_Alert_List, DMC_ShowNameOnDlgAndReports As Integer = MetadataEnum.ShowNameNumberCutbacks, DMC_Show_On_Workspace As Integer = MetadataEnum.ShowOnWorkspace, DMC_Show_In_Output As Integer = MetadataEnum.Show_In_Output
+    Private Const DMC_Show_On_VisualReport As Integer = MetadataEnum.Show_On_VR, DMC_SizingLevel As Integer = 215, DMC_LinkCommonSizeGroup As Integer = 216, DMC_LinkCannotSizeMsg As Integer = 217
+    Private Const DMC_LinkDesignReason As Integer = 218, DMC_ZeroCostbool As Integer = MetadataEnum.ZeroCostIfOptIsInitial, DMC_LinkCostLibraries As Integer = 219, DMC_LinkMaterialCostMultiplier As Integer = 220
+    Private Const DMC_LinkInstallationCostMultiplier As Integer = 221, DMC_LinkMaintenanceCostMultiplier As Integer = 222, DMC_LinkMinorCostMultiplier As Integer = 223, DMC_ServiceStartDate As Integer = 224
+    Private Const DMC_ServiceEndDate As Integer = 225, DMC_NumIntermediateElevations As Integer = MetadataEnum.NumLenSegments, DMC_ShowEquivalentLengthsbool As Integer = MetadataEnum.ShowEquivalentLengths
 
     ' Model data IDs that GetMDParameterValue answers; the Tag field is ModelDataIDs.mdID_Tag.
     Friend Enum ModelDataIDs

@@ -24,6 +24,18 @@ Namespace C1.Win.C1FlexGrid.Classic
                 ColWidth(c) = w
             Next
         End Sub
+
+        ''' <summary>VB6-style: the text of the cursor cell (Row, Col); the control's own text when
+        ''' the cursor is outside the cells.</summary>
+        Public Overrides Property Text As String
+            Get
+                If Row < 0 OrElse Col < 0 OrElse Row >= Rows OrElse Col >= Cols Then Return MyBase.Text
+                Return TextMatrix(Row, Col)
+            End Get
+            Set(value As String)
+                If Row < 0 OrElse Col < 0 OrElse Row >= Rows OrElse Col >= Cols Then MyBase.Text = value Else TextMatrix(Row, Col) = value
+            End Set
+        End Property
     End Class
 
     Public Enum EditableSettings
