@@ -13,7 +13,6 @@ Partial Class MDIMain
         Read_INI_Language()
         InitializeProjectObjects()
         LoadModuleStartDefaults()
-        LoadSysDataDefaults(SystemData)
 
         PipeTagRegister = New TagRegistry(2)
         JctTagRegister = New TagRegistry(1)
