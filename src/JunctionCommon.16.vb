@@ -546,7 +546,9 @@ Partial Class JunctionCommon
         End If
 
         PipeCnt = 0
-        objColl = FORMWorkspace.DiagramWS.PickObjectsInRectangle(True, True, GoJunction.Image.Bounds, GoPickInRectangleStyle.AnyContained, Nothing, 100)
+        ' A pipe reaches into the icon with one end only, so its bounds cross the icon's; the ends
+        ' are tested below.
+        objColl = FORMWorkspace.DiagramWS.PickObjectsInRectangle(True, True, GoJunction.Image.Bounds, GoPickInRectangleStyle.AnyIntersectsBounds, Nothing, 100)
 
         For Each obj In objColl
             If TypeOf obj Is AFTView_Pipe Then
