@@ -8,14 +8,14 @@ Partial Friend Class Scenario
         Next
     End Sub
 
-    ' Checks that every library component the junctions name is in a connected library; the user
+    ' Checks that every library component the junctions name ("None" names none) is in a connected library; the user
     ' is told of those that are not and the junctions keep their own data. Returns 0 to go on
     ' loading the scenario.
     Private Function CheckCustomJctDBData() As Integer
         Dim Missing As New List(Of String)
         For j As Integer = 1 To MaxJctIndex
             Dim Name As String = JctObj(j).CustomName
-            If Not EmptyString(Name) AndAlso GetCustomCompIndex(Name) = 0 AndAlso Not Missing.Contains(Name) Then Missing.Add(Name)
+            If Not EmptyString(Name) AndAlso Name <> "None" AndAlso GetCustomCompIndex(Name) = 0 AndAlso Not Missing.Contains(Name) Then Missing.Add(Name)
         Next
         If Missing.Count > 0 AndAlso Not BatchMode Then
             ShowMessage("These library components are not in a connected library; the junctions keep their own data:" & vbCrLf & String.Join(vbCrLf, Missing),
