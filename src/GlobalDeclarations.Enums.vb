@@ -242,7 +242,7 @@ Partial Module GlobalDeclarations
         Failed_Open = 5
         SuddeOpen = 6
         IgnoreData = 7
-        ControlValve = 8
+        ControlValve = 9
     End Enum
 
     Friend Enum basLosstypeEnums
@@ -1179,10 +1179,11 @@ Partial Module GlobalDeclarations
         equivLengthFittingTypeValve = 3
     End Enum
 
+    ' A relief valve's ValveType: 1 internal, 2 at an exit, 3 inline exit (ReliefValve)
     Friend Enum eReliefValveType
-        InlineExit = 0
-        ValveAtExit = 1
-        ValveInternal = 2
+        InlineExit = 3
+        ValveAtExit = 2
+        ValveInternal = 1
     End Enum
 
     Friend Enum eScnType
@@ -1346,13 +1347,13 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum fluidLibraryTypeEnum
-        fluidLibraryAFT = 0
-        fluidLibraryASMESteam = 1
-        fluidLibraryBayer = 2
-        fluidLibraryChempak = 3
-        fluidLibraryChempakMixture = 4
-        fluidLibraryRefProp = 5
-        fluidLibraryRefPropMixture = 6
+        fluidLibraryAFT = 1
+        fluidLibraryASMESteam = 4
+        fluidLibraryBayer = 5
+        fluidLibraryChempak = 2
+        fluidLibraryChempakMixture = 3
+        fluidLibraryRefProp = 6
+        fluidLibraryRefPropMixture = 7
     End Enum
 
     Friend Enum FluidPropertiesEnum
@@ -2478,8 +2479,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum MaxMinEnum
-        MaxFlag = 0
-        MinFlag = 1
+        MaxFlag = 1
+        MinFlag = 0
         MaxOverTime = 2
         MinOverTime = 3
         maxWHValue = 4
@@ -2522,19 +2523,19 @@ Partial Module GlobalDeclarations
 
     Friend Enum MetadataEnum
         AmbientFluidName = 0
-        AmbientFluidVelocity = 1
+        AmbientFluidVelocity = 99
         AmbientTemperature = 2
         AverageTemperature = 3
-        BuriedPipePercentWavespeedIncreased = 4
-        Char_Stock = 5
-        Charge_Capacity = 6
-        Constraints = 7
+        BuriedPipePercentWavespeedIncreased = 43
+        Char_Stock = 71
+        Charge_Capacity = 44
+        Constraints = 100
         CritInterval = 8
-        DatabaseKey = 9
+        DatabaseKey = 34
         Defined = 10
-        Delta_T = 11
+        Delta_T = 64
         Design_Alert_List = 12
-        Design_Factor = 13
+        Design_Factor = 42
         Design_Factor_HT = 14
         Design_Factor_Loss = 15
         Diameter = 16
@@ -2549,23 +2550,23 @@ Partial Module GlobalDeclarations
         Fluid_Viscosity = 25
         Geometry = 26
         Heat_Removed_or_Added = 27
-        Heat_Transfer = 28
+        Heat_Transfer = 37
         HeatPumpEfficiency = 29
         HeatTraceType = 30
         HFWithConvection_or_U = 31
         HT_Num_Turns_PerLen = 32
         HT_Power_PerLen = 33
-        ID = 34
+        ID = 9
         IDUnitsOnly = 35
         Impedance = 36
-        Initial_Flow = 37
+        Initial_Flow = 28
         InsideFilmCoeff = 38
         IsJctConnector = 39
-        IsOptimized = 40
-        Jct_Connectors = 41
-        Losses = 42
-        Material = 43
-        Material_Type = 44
+        IsOptimized = 41
+        Jct_Connectors = 40
+        Losses = 13
+        Material = 4
+        Material_Type = 6
         ModulusElasticity = 45
         Nominal_Duty = 46
         NonCylinder_Dim1 = 47
@@ -2585,14 +2586,14 @@ Partial Module GlobalDeclarations
         RestraintType = 61
         RestraintValue = 62
         RockSoilRigidity = 63
-        Roughness_Spec = 64
+        Roughness_Spec = 11
         ScalingFactor = 65
         Show_In_Output = 66
         Show_On_VR = 67
         ShowEquivalentLengths = 68
         ShowNameNumberCutbacks = 69
         ShowOnWorkspace = 70
-        Size = 71
+        Size = 5
         Special_Condition = 72
         Speed = 73
         Square = 74
@@ -2620,8 +2621,8 @@ Partial Module GlobalDeclarations
         Wide_Hydraulic_Diam = 96
         Wide_Wetted_Perimeter = 97
         ZeroCostIfOptIsInitial = 98
-        Tag = 99
-        Length = 100
+        Tag = 1
+        Length = 7
     End Enum
 
     Friend Enum MinorLossTypeEnum
@@ -3132,13 +3133,14 @@ Partial Module GlobalDeclarations
         PipeOutputNone = 0
     End Enum
 
+    ' A pipe's TransientOutputType: 0 every section, 1 both ends, 2 the inlet, 3 the outlet, 4 none, 5 the user's sections
     Friend Enum pipeTransOutFileEnum
-        pipeTransOutFileNone = 0
-        pipeTransOutFileAll = 1
-        pipeTransOutFileInOut = 2
-        pipeTransOutFileUser = 3
-        pipeTransOutFileIn = 4
-        pipeTransOutFileOut = 5
+        pipeTransOutFileNone = 4
+        pipeTransOutFileAll = 0
+        pipeTransOutFileInOut = 1
+        pipeTransOutFileUser = 5
+        pipeTransOutFileIn = 2
+        pipeTransOutFileOut = 3
     End Enum
 
     Friend Enum PopUpConstants
@@ -3794,13 +3796,14 @@ Partial Module GlobalDeclarations
         scenarioTypeMultiEvent = 2
     End Enum
 
+    ' A pipe's TransientOutputType: 0 every section, 1 both ends, 2 the inlet, 3 the outlet, 4 none, 5 the user's sections
     Friend Enum SectionInputType
         AllSections = 0
-        MaxandMinPipeSections = 1
+        MaxandMinPipeSections = 5
         MaxandMinVferSection = 2
-        MaxandMinXSection = 3
-        MaxandSSXSection = 4
-        NoSection = 5
+        MaxandMinXSection = 1
+        MaxandSSXSection = 3
+        NoSection = 4
     End Enum
 
     Friend Enum sepTypeEnum
@@ -4450,14 +4453,15 @@ Partial Module GlobalDeclarations
         LastSOAValue = 0
     End Enum
 
+    ' A pipe's TransientOutputType: 0 every section, 1 both ends, 2 the inlet, 3 the outlet, 4 none, 5 the user's sections
     Friend Enum TransientOutputTypeEnum
-        TransientOutputNone = 0
-        Interior_Nodes = 1
-        Interior_Nodes_and_System_Outlet = 2
-        No_output = 3
-        System_Inlet = 4
-        System_Inlet_and_Outlet = 5
-        System_Outlet = 6
+        TransientOutputNone = 4
+        Interior_Nodes = 5
+        Interior_Nodes_and_System_Outlet = 0
+        No_output = 4
+        System_Inlet = 2
+        System_Inlet_and_Outlet = 1
+        System_Outlet = 3
     End Enum
 
     ' Pipe_Mod.EventParameterType: 0 and -1 pipe events, 1 to 3 junction events
@@ -4883,8 +4887,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum WorkspaceComponentEnum
-        wkspComponentJct = 0
-        wkspComponentPipe = 1
+        wkspComponentJct = 1
+        wkspComponentPipe = 2
     End Enum
 
     Friend Enum workspaceModeEnum

@@ -41,6 +41,8 @@ Friend MustInherit Class JunctionTypeBase
     Public JctSupportsTransientData As Boolean
     Public JctSupportsTransientDataInOutfile As Boolean
     Public NumConstraints As Integer
+    'type-specific transient output values per time step (the transient output file adds the common ones)
+    Public NumTransientOutput As Integer
     Public OptimizeFlag As Integer
 
     'loss model data
@@ -496,6 +498,16 @@ Friend MustInherit Class JunctionTypeBase
         If UnitsExist(LossMultipliers.XUnits) Then DiamFt *= Convert_From_Feet(LossMultipliers.XUnits)
         LossMultiplierValue = LossMultipliers.GetInterpolatedValue(DiamFt, 1, True, False, 0)
         If LossMultiplierValue <= 0 Then LossMultiplierValue = 1
+    End Sub
+
+    ''' <summary>
+    ''' The type's own checkpoint values (JunctionCommon adds the common ones); the simple types
+    ''' keep none between time steps.
+    ''' </summary>
+    Public Overridable Function BuildCheckpoint() As Checkpoint.CheckpointJctCommon
+        Return New Checkpoint.CheckpointJctCommon
+    End Function
+    Public Overridable Sub LoadCheckpoint(ByVal Chk As Checkpoint.CheckpointJctCommon)
     End Sub
 
     ''' <summary>

@@ -34,7 +34,8 @@ Friend Module Workspace_Mod
 
 #Region "Objects by number"
 
-    ' The index of the pipe numbered Tag; 0 when the model has none.
+    ' The index of the pipe numbered Tag (a junction's signed tag: negative for the upstream end);
+    ' 0 when the model has none.
     Friend Function PipeIndexFromTag(ByVal Tag As Integer) As Integer
         For i As Integer = 1 To MaxPipeIndex
             If PipeObj(i) IsNot Nothing AndAlso PipeObj(i).Number = Math.Abs(Tag) Then Return i
