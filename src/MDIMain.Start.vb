@@ -45,6 +45,7 @@ Partial Class MDIMain
         LoadSectioningDefaults(SectioningData)
         LoadTransientControlDefaults(TransientControl)
         LoadPFAParameterDefaults(PFAParameters)
+        ResetVRSettings(VisualOutput)
         Read_INI_SystemDataPreferences(SystemData)
         Read_INI_SolutionPreferences(SolutionData)
         Read_INI_TransientControlPreferences(TransientControl)

@@ -95,6 +95,8 @@ Friend Class SolutionProgress_Form
 
     Private Sub BTN_View_Click(sender As Object, e As EventArgs) Handles BTN_ViewOutput.Click, BTN_ViewWorkspace.Click, BTN_ViewGraphs.Click
         TIM_Auto.Enabled = False
+        'The results of a run without errors are loaded into the output, as the batch run does
+        If SolverError = SolverErrorEnum.NO_ERRORS Then ViewResults(False, True, True, If(FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeSteady, -1, 0))
         If sender Is BTN_ViewOutput Then
             ActiveFrm = FORMOutput
         ElseIf sender Is BTN_ViewWorkspace Then
