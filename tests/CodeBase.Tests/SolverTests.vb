@@ -55,4 +55,63 @@ Public Class SolverTests
         Main.Dispose()
     End Sub
 
+    ' Drops junction type T from the Workspace toolbox at the view point P, as a drag and drop does.
+    Private Shared Sub Drop(ByVal W As CodeBase.Workspace_Form, ByVal T As Integer, ByVal P As Drawing.Point)
+        Dim Button = CType(GetType(CodeBase.Workspace_Form).GetProperty("IMGToolbox" & T.ToString("00"), BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(W), ToolStripButton)
+        Dim Screen = W.DiagramWS.PointToScreen(P)
+        W.vw_DragDrop(W.DiagramWS, New DragEventArgs(New DataObject("System.Windows.Forms.ToolStripItem", Button), 0, Screen.X, Screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
+    End Sub
+
+    Private Shared Sub Mouse(ByVal W As CodeBase.Workspace_Form, ByVal What As String, ByVal P As Drawing.Point)
+        W.DiagramWS.GetType().GetMethod("OnMouse" & What, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(W.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, P.X, P.Y, 0)})
+    End Sub
+
+    ' The steady run of two reservoirs (100 ft and 50 ft) joined by 1000 ft of 6.065 in pipe, from
+    ' Run Model with its progress window, completes.
+    <Fact>
+    Public Sub SteadyRunOfTwoReservoirsCompletes()
+        Dim Main = StartMain()
+        Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+        Drop(W, 2, New Drawing.Point(100, 100))
+        Drop(W, 2, New Drawing.Point(400, 100))
+        GetType(CodeBase.Workspace_Form).GetMethod("ToolboxPipe_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        Mouse(W, "Down", New Drawing.Point(100, 100)) : Mouse(W, "Move", New Drawing.Point(250, 100)) : Mouse(W, "Move", New Drawing.Point(400, 100)) : Mouse(W, "Up", New Drawing.Point(400, 100))
+        Assert.Equal(1, CodeBase.GlobalDeclarations.MaxPipeIndex)
+        For Each J In {Tuple.Create(1, 100.0!), Tuple.Create(2, 50.0!)}
+            With CodeBase.GlobalDeclarations.JctObj(J.Item1).JTank
+                .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+            End With
+        Next
+        With CodeBase.GlobalDeclarations.PipeObj(1)
+            .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0)
+            .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
+        End With
+        ' water as the Fluid panel keeps a user-specified fluid
+        With CodeBase.ComponentData.SystemData
+            .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+            .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+        End With
+        CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "SolverTests_steady.imp")
+        Dim Messages As New List(Of String)
+        Dim Closer As New Timer With {.Interval = 200}
+        AddHandler Closer.Tick, Sub()
+                                    Dim F = CodeBase.GlobalDeclarations.FORMSolutionProgress
+                                    If F IsNot Nothing AndAlso F.Visible AndAlso (F.BTN_ViewWorkspace.Enabled OrElse F.BTN_Cancel.Text = "Close") Then
+                                        For Each M In F.LST_Message.Items : Messages.Add(M.ToString) : Next
+                                        If F.BTN_ViewWorkspace.Enabled Then F.BTN_ViewWorkspace.PerformClick() Else F.BTN_Cancel.PerformClick()
+                                    End If
+                                    For Each Box As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                                        If Box.Modal AndAlso Box IsNot F AndAlso Box.Visible Then Box.DialogResult = DialogResult.Cancel
+                                    Next
+                                End Sub
+        Closer.Start()
+        GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+        Closer.Stop()
+        Assert.Contains("Running Steady-State Solver...", Messages)
+        Assert.Contains("Calculations complete.", Messages)
+        Assert.Equal(CodeBase.SolveMod.SolverErrorEnum.NO_ERRORS, CodeBase.SolveMod.SolverError)
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
