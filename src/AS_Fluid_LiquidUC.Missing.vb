@@ -78,7 +78,7 @@ Partial Class AS_Fluid_LiquidUC
 
 
     ' The standard and user libraries are one type on this form; the grid data is read along Y.
-    Private Const fluidlibrarytypeuserdefined As Integer = fluidLibraryTypeEnum.fluidLibraryAFT
+    Private Const fluidlibrarytypeuserdefined As Integer = 1
     Private Const dataDirectionY As Integer = 1
 
     ' Independent variable types of a property table by the CoolProp input pair they stand for.

@@ -1347,7 +1347,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum fluidLibraryTypeEnum
-        fluidLibraryAFT = 1
+        fluidLibraryAFT = 0 'the unspecified fluid (GetFluidTypeFromForm's last choice); the standard library is 1
         fluidLibraryASMESteam = 4
         fluidLibraryBayer = 5
         fluidLibraryChempak = 2
