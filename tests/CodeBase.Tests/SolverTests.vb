@@ -67,7 +67,7 @@ Public Class SolverTests
     End Sub
 
     ' The steady run of two reservoirs (100 ft and 50 ft) joined by 1000 ft of 6.065 in pipe, from
-    ' Run Model with its progress window, completes.
+    ' Run Model with its progress window, gives the flow of Darcy-Weisbach for the friction factor it reports.
     <Fact>
     Public Sub SteadyRunOfTwoReservoirsCompletes()
         Dim Main = StartMain()
@@ -93,11 +93,13 @@ Public Class SolverTests
         End With
         CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "SolverTests_steady.imp")
         Dim Messages As New List(Of String)
+        Dim MassFlow, Friction As Double
         Dim Closer As New Timer With {.Interval = 200}
         AddHandler Closer.Tick, Sub()
                                     Dim F = CodeBase.GlobalDeclarations.FORMSolutionProgress
                                     If F IsNot Nothing AndAlso F.Visible AndAlso (F.BTN_ViewWorkspace.Enabled OrElse F.BTN_Cancel.Text = "Close") Then
                                         For Each M In F.LST_Message.Items : Messages.Add(M.ToString) : Next
+                                        If CodeBase.SolveMod.NumSolverLegObjs > 0 Then MassFlow = CodeBase.SolveMod.SolverLegObj(1).FlowLeg : Friction = CodeBase.GlobalDeclarations.PipeObj(1).PreviousFfactor
                                         If F.BTN_ViewWorkspace.Enabled Then F.BTN_ViewWorkspace.PerformClick() Else F.BTN_Cancel.PerformClick()
                                     End If
                                     For Each Box As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
@@ -110,6 +112,9 @@ Public Class SolverTests
         Assert.Contains("Running Steady-State Solver...", Messages)
         Assert.Contains("Calculations complete.", Messages)
         Assert.Equal(CodeBase.SolveMod.SolverErrorEnum.NO_ERRORS, CodeBase.SolveMod.SolverError)
+        ' Darcy-Weisbach with the friction factor the run reports: the 50 ft of head is lost in the pipe
+        Dim D As Double = 6.065 / 12, V As Double = MassFlow / 62.3 / (Math.PI * D * D / 4)
+        Assert.InRange(Friction * 1000 / D * V * V / (2 * 32.174), 49.9, 50.1)
         Main.Close()
         Main.Dispose()
     End Sub
