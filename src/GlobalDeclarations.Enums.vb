@@ -242,7 +242,7 @@ Partial Module GlobalDeclarations
         Failed_Open = 5
         SuddeOpen = 6
         IgnoreData = 7
-        ControlValve = 8
+        ControlValve = 9
     End Enum
 
     Friend Enum basLosstypeEnums
@@ -1179,10 +1179,11 @@ Partial Module GlobalDeclarations
         equivLengthFittingTypeValve = 3
     End Enum
 
+    ' A relief valve's ValveType: 1 internal, 2 at an exit, 3 inline exit (ReliefValve)
     Friend Enum eReliefValveType
-        InlineExit = 0
-        ValveAtExit = 1
-        ValveInternal = 2
+        InlineExit = 3
+        ValveAtExit = 2
+        ValveInternal = 1
     End Enum
 
     Friend Enum eScnType
@@ -1346,13 +1347,13 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum fluidLibraryTypeEnum
-        fluidLibraryAFT = 0
-        fluidLibraryASMESteam = 1
-        fluidLibraryBayer = 2
-        fluidLibraryChempak = 3
-        fluidLibraryChempakMixture = 4
-        fluidLibraryRefProp = 5
-        fluidLibraryRefPropMixture = 6
+        fluidLibraryAFT = 1
+        fluidLibraryASMESteam = 4
+        fluidLibraryBayer = 5
+        fluidLibraryChempak = 2
+        fluidLibraryChempakMixture = 3
+        fluidLibraryRefProp = 6
+        fluidLibraryRefPropMixture = 7
     End Enum
 
     Friend Enum FluidPropertiesEnum
@@ -2478,8 +2479,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum MaxMinEnum
-        MaxFlag = 0
-        MinFlag = 1
+        MaxFlag = 1
+        MinFlag = 0
         MaxOverTime = 2
         MinOverTime = 3
         maxWHValue = 4
@@ -3132,13 +3133,14 @@ Partial Module GlobalDeclarations
         PipeOutputNone = 0
     End Enum
 
+    ' A pipe's TransientOutputType: 0 every section, 1 both ends, 2 the inlet, 3 the outlet, 4 none, 5 the user's sections
     Friend Enum pipeTransOutFileEnum
-        pipeTransOutFileNone = 0
-        pipeTransOutFileAll = 1
-        pipeTransOutFileInOut = 2
-        pipeTransOutFileUser = 3
-        pipeTransOutFileIn = 4
-        pipeTransOutFileOut = 5
+        pipeTransOutFileNone = 4
+        pipeTransOutFileAll = 0
+        pipeTransOutFileInOut = 1
+        pipeTransOutFileUser = 5
+        pipeTransOutFileIn = 2
+        pipeTransOutFileOut = 3
     End Enum
 
     Friend Enum PopUpConstants
@@ -3794,13 +3796,14 @@ Partial Module GlobalDeclarations
         scenarioTypeMultiEvent = 2
     End Enum
 
+    ' A pipe's TransientOutputType: 0 every section, 1 both ends, 2 the inlet, 3 the outlet, 4 none, 5 the user's sections
     Friend Enum SectionInputType
         AllSections = 0
-        MaxandMinPipeSections = 1
+        MaxandMinPipeSections = 5
         MaxandMinVferSection = 2
-        MaxandMinXSection = 3
-        MaxandSSXSection = 4
-        NoSection = 5
+        MaxandMinXSection = 1
+        MaxandSSXSection = 3
+        NoSection = 4
     End Enum
 
     Friend Enum sepTypeEnum
@@ -4450,14 +4453,15 @@ Partial Module GlobalDeclarations
         LastSOAValue = 0
     End Enum
 
+    ' A pipe's TransientOutputType: 0 every section, 1 both ends, 2 the inlet, 3 the outlet, 4 none, 5 the user's sections
     Friend Enum TransientOutputTypeEnum
-        TransientOutputNone = 0
-        Interior_Nodes = 1
-        Interior_Nodes_and_System_Outlet = 2
-        No_output = 3
-        System_Inlet = 4
-        System_Inlet_and_Outlet = 5
-        System_Outlet = 6
+        TransientOutputNone = 4
+        Interior_Nodes = 5
+        Interior_Nodes_and_System_Outlet = 0
+        No_output = 4
+        System_Inlet = 2
+        System_Inlet_and_Outlet = 1
+        System_Outlet = 3
     End Enum
 
     ' Pipe_Mod.EventParameterType: 0 and -1 pipe events, 1 to 3 junction events

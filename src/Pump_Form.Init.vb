@@ -6,6 +6,7 @@ Partial Friend Class Pump_Form
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
+        Me.Text = "Pump Properties"
         Me.FRM_Type = New System.Windows.Forms.GroupBox With {.Name = "FRM_Type", .Text = "Type"}
         Me.GRD_Constants = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_Constants", .Size = New Size(360, 180)}
         Me.GRD_EfficiencyData = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_EfficiencyData", .Size = New Size(360, 180)}
@@ -739,6 +740,127 @@ Partial Friend Class Pump_Form
         Place(Me.FLY_InfoPopup, Me.FlyoutPanelControl4)
         Place(Me, Me.BTN_Jump, Me.TXT_JctNumber, Me.LBL_JctNumber, Me.FLY_InfoPopup, Me.LBL_LayersInfoHelp, Me.CMB_SameAs, Me.CMB_CustomList,
             Me.CMB_Name, Me.LBL_ReadOnly, Me.LBL_SameAs, Me.LBL_Name, Me.LBL_CustomList, Me.TAB_Specs, Me.BTN_Cancel, Me.BTN_OK, Me.BTN_Help)
+        '
+        'The buttons, lists, options, boxes and grids run the form's own handlers
+        '
+        AddHandler Me.TAB_Curve.SelectedPageChanged, AddressOf GRA_Curve_SelectedTabChanged
+        AddHandler Me.BTN_ChangeIcon.Click, AddressOf BTN_ChangeIcon_Click
+        AddHandler Me.TXT_CloseVelocity.TextChanged, AddressOf TXT_CloseVelocity_TextChanged
+        AddHandler Me.GRD_TransientData_FirstTransient.BeforeMouseDown, AddressOf GRD_TransientData_FirstTransient_BeforeMouseDown
+        AddHandler Me.GRD_TransientData_FirstTransient.SetupEditor, AddressOf GRD_TransientData_FirstTransient_SetupEditor
+        AddHandler Me.GRD_TransientData_SecondTransient.BeforeMouseDown, AddressOf GRD_TransientData_SecondTransient_BeforeMouseDown
+        AddHandler Me.GRD_TransientData_SecondTransient.SetupEditor, AddressOf GRD_TransientData_SecondTransient_SetupEditor
+        AddHandler Me.FRM_TransientTab_FirstTransient.Click, AddressOf FRM_TransientTab_FirstTransient_Click
+        AddHandler Me.LST_DesignAlerts.ItemCheck, AddressOf LST_DesignAlerts_ItemCheck
+        AddHandler Me.LST_DesignAlerts.SelectedIndexChanged, AddressOf LST_DesignAlerts_SelectedIndexChanged
+        AddHandler Me.BTN_DAAll.Click, AddressOf BTN_DAAll_Click
+        AddHandler Me.BTN_DANone.Click, AddressOf BTN_DANone_Click
+        AddHandler Me.BTN_DAInvert.Click, AddressOf BTN_DAInvert_Click
+        AddHandler Me.BTN_DAManager.Click, AddressOf BTN_DAManager_Click
+        AddHandler Me.OPT_Type_FixedCompressionRatio.CheckedChanged, AddressOf OPT_Type_FixedCompressionRatio_CheckedChanged
+        AddHandler Me.OPT_Type_Sizing.CheckedChanged, AddressOf OPT_Type_Sizing_CheckedChanged
+        AddHandler Me.OPT_Category_Centrifugal.CheckedChanged, AddressOf OPT_Category_Centrifugal_CheckedChanged
+        AddHandler Me.OPT_Category_PD.CheckedChanged, AddressOf OPT_Category_PD_CheckedChanged
+        AddHandler Me.CHK_DefaultIconSize.CheckStateChanged, AddressOf CHK_DefaultIconSize_CheckStateChanged
+        AddHandler Me.BTN_Cancel.Click, AddressOf BTN_Cancel_Click
+        AddHandler Me.BTN_ClearText.Click, AddressOf BTN_ClearText_Click
+        AddHandler Me.TXT_Notes.Leave, AddressOf TXT_Notes_Leave
+        AddHandler Me.BTN_SizingSummary.Click, AddressOf BTN_SizingSummary_Click
+        AddHandler Me.BTN_Help.Click, AddressOf BTN_Help_Click
+        AddHandler Me.BTN_Jump.Click, AddressOf BTN_Jump_Click
+        AddHandler Me.BTN_OK.Click, AddressOf BTN_OK_Click
+        AddHandler Me.GRD_EfficiencyData.AfterEdit, AddressOf GRD_EfficiencyData_AfterEdit
+        AddHandler Me.GRD_EfficiencyData.BeforeEdit, AddressOf GRD_EfficiencyData_BeforeEdit
+        AddHandler Me.GRD_EfficiencyData.BeforeMouseDown, AddressOf GRD_EfficiencyData_BeforeMouseDown
+        AddHandler Me.GRD_EfficiencyData.SetupEditor, AddressOf GRD_EfficiencyData_SetupEditor
+        AddHandler Me.GRD_EfficiencyData.ValidateEdit, AddressOf GRD_EfficiencyData_ValidateEdit
+        AddHandler Me.mEditGrid.ItemClicked, AddressOf mEditGrid_ItemClicked
+        AddHandler Me.GRD_TransientData_FirstTransient.BeforeEdit, AddressOf GRD_TransientData_FirstTransient_BeforeEdit
+        AddHandler Me.GRD_TransientData_SecondTransient.BeforeEdit, AddressOf GRD_TransientData_SecondTransient_BeforeEdit
+        AddHandler Me.GRD_TransientData_FirstTransient.ValidateEdit, AddressOf GRD_TransientData_FirstTransient_ValidateEdit
+        AddHandler Me.GRD_TransientData_SecondTransient.ValidateEdit, AddressOf GRD_TransientData_SecondTransient_ValidateEdit
+        AddHandler Me.TAB_TransientData_FirstTransient.Click, AddressOf TAB_TransientData_FirstTransient_Click
+        AddHandler Me.TAB_TransientData_SecondTransient.Click, AddressOf TAB_TransientData_SecondTransient_Click
+        AddHandler Me.BTN_ShowGraph_FirstTransient.Click, AddressOf BTN_ShowGraph_FirstTransient_Click
+        AddHandler Me.BTN_ShowGraph_SecondTransient.Click, AddressOf BTN_ShowGraph_SecondTransient_Click
+        AddHandler Me.CMB_EventParameter_FirstEvent.SelectedIndexChanged, AddressOf CMB_EventParameter_FirstEvent_SelectedIndexChanged
+        AddHandler Me.CMB_EventParameter_SecondEvent.SelectedIndexChanged, AddressOf CMB_EventParameter_SecondEvent_SelectedIndexChanged
+        AddHandler Me.CMB_PumpConfig_Impeller.SelectedIndexChanged, AddressOf CMB_PumpConfig_Impeller_SelectedIndexChanged
+        AddHandler Me.CMB_PumpConfig_RPM.SelectedIndexChanged, AddressOf CMB_PumpConfig_RPM_SelectedIndexChanged
+        AddHandler Me.BTN_UpdateGraph_Efficiency.Click, AddressOf BTN_UpdateGraph_Efficiency_Click
+        AddHandler Me.BTN_UpdateGraph_NPSHR.Click, AddressOf BTN_UpdateGraph_NPSHR_Click
+        AddHandler Me.BTN_UpdateGraph_Pump.Click, AddressOf BTN_UpdateGraph_Pump_Click
+        AddHandler Me.TXT_MaxAxisValue_Efficiency.TextChanged, AddressOf TXT_MaxAxisValue_Efficiency_TextChanged
+        AddHandler Me.TXT_MaxAxisValue_NPSHR.TextChanged, AddressOf TXT_MaxAxisValue_NPSHR_TextChanged
+        AddHandler Me.TXT_MaxAxisValue_Pump.TextChanged, AddressOf TXT_MaxAxisValue_Pump_TextChanged
+        AddHandler Me.BTN_SelectConstraint_All.Click, AddressOf BTN_SelectConstraint_All_Click
+        AddHandler Me.BTN_SelectConstraint_Invert.Click, AddressOf BTN_SelectConstraint_Invert_Click
+        AddHandler Me.BTN_SelectConstraint_None.Click, AddressOf BTN_SelectConstraint_None_Click
+        AddHandler Me.OPT_AbsoluteTransient_Absolute.CheckedChanged, AddressOf OPT_AbsoluteTransient_Absolute_CheckedChanged
+        AddHandler Me.OPT_AbsoluteTransient_Relative.CheckedChanged, AddressOf OPT_AbsoluteTransient_Relative_CheckedChanged
+        AddHandler Me.OPT_BEPFlow_Calculated.CheckedChanged, AddressOf OPT_BEPFlow_Calculated_CheckedChanged
+        AddHandler Me.OPT_BEPFlow_UserSpecified.CheckedChanged, AddressOf OPT_BEPFlow_UserSpecified_CheckedChanged
+        AddHandler Me.OPT_ControlType_DischargeHead.CheckedChanged, AddressOf OPT_ControlType_DischargeHead_CheckedChanged
+        AddHandler Me.OPT_ControlType_DischargePressure.CheckedChanged, AddressOf OPT_ControlType_DischargePressure_CheckedChanged
+        AddHandler Me.OPT_ControlType_MassFlow.CheckedChanged, AddressOf OPT_ControlType_MassFlow_CheckedChanged
+        AddHandler Me.OPT_ControlType_SuctionHead.CheckedChanged, AddressOf OPT_ControlType_SuctionHead_CheckedChanged
+        AddHandler Me.OPT_ControlType_SuctionPressure.CheckedChanged, AddressOf OPT_ControlType_SuctionPressure_CheckedChanged
+        AddHandler Me.OPT_ControlType_VolumetricFlow.CheckedChanged, AddressOf OPT_ControlType_VolumetricFlow_CheckedChanged
+        AddHandler Me.CMB_ControlSetpointUnits.SelectedIndexChanged, AddressOf CMB_ControlSetpointUnits_SelectedIndexChanged
+        AddHandler Me.CMB_FlowPressureUnits.SelectedIndexChanged, AddressOf CMB_FlowPressureUnits_SelectedIndexChanged
+        AddHandler Me.LST_Constraints.SelectedIndexChanged, AddressOf LST_Constraints_SelectedIndexChanged
+        AddHandler Me.LST_PumpList.SelectedIndexChanged, AddressOf LST_PumpList_SelectedIndexChanged
+        AddHandler Me.LST_Undefined.SelectedIndexChanged, AddressOf LST_Undefined_SelectedIndexChanged
+        AddHandler Me.OPT_DownstreamJct.CheckedChanged, AddressOf OPT_DownstreamJct_CheckedChanged
+        AddHandler Me.CMB_SelectUpstreamJct.SelectedIndexChanged, AddressOf CMB_SelectUpstreamJct_SelectedIndexChanged
+        AddHandler Me.CMB_AccHead_PumpType.SelectedIndexChanged, AddressOf CMB_AccHead_PumpType_SelectedIndexChanged
+        AddHandler Me.OPT_ImpellerRatio_ActualImpeller.CheckedChanged, AddressOf OPT_ImpellerRatio_ActualImpeller_CheckedChanged
+        AddHandler Me.OPT_ImpellerRatio_RatioAsPercent.CheckedChanged, AddressOf OPT_ImpellerRatio_RatioAsPercent_CheckedChanged
+        AddHandler Me.OPT_HeatAddedType_PercentOfIdeal.CheckedChanged, AddressOf OPT_HeatAddedType_PercentOfIdeal_CheckedChanged
+        AddHandler Me.OPT_HeatAddedType_PercentOfInefficiency.CheckedChanged, AddressOf OPT_HeatAddedType_PercentOfInefficiency_CheckedChanged
+        AddHandler Me.OPT_HeatAddedType_UserSpecified.CheckedChanged, AddressOf OPT_HeatAddedType_UserSpecified_CheckedChanged
+        AddHandler Me.OPT_HeadCorrection_AssumeFlowAtBEP.CheckedChanged, AddressOf OPT_HeadCorrection_AssumeFlowAtBEP_CheckedChanged
+        AddHandler Me.OPT_HeadCorrection_BaseCorrectionOnBEP.CheckedChanged, AddressOf OPT_HeadCorrection_BaseCorrectionOnBEP_CheckedChanged
+        AddHandler Me.OPT_HeadCorrection_WarmanDerating.CheckedChanged, AddressOf OPT_HeadCorrection_WarmanDerating_CheckedChanged
+        AddHandler Me.OPT_EffDerating_EffSameAsHead.CheckedChanged, AddressOf OPT_EffDerating_EffSameAsHead_CheckedChanged
+        AddHandler Me.OPT_EffDerating_UserSpecified.CheckedChanged, AddressOf OPT_EffDerating_UserSpecified_CheckedChanged
+        AddHandler Me.OPT_DeratingImpellerLink_LinkToPumpCurve.CheckedChanged, AddressOf OPT_DeratingImpellerLink_LinkToPumpCurve_CheckedChanged
+        AddHandler Me.OPT_DeratingImpellerLink_Specify.CheckedChanged, AddressOf OPT_DeratingImpellerLink_Specify_CheckedChanged
+        AddHandler Me.GRA_Curve.DoubleClick, AddressOf GRA_Curve_DoubleClick
+        AddHandler Me.GRA_Efficiency.DoubleClick, AddressOf GRA_Efficiency_DoubleClick
+        AddHandler Me.GRA_NPSHR.DoubleClick, AddressOf GRA_NPSHR_DoubleClick
+        AddHandler Me.TAB_Specs.SelectedPageChanged, AddressOf TAB_Specs_SelectedIndexChanged
+        AddHandler Me.OPT_StartTransient_Single.CheckedChanged, AddressOf OPT_StartTransient_Single_CheckedChanged
+        AddHandler Me.OPT_StartTransient_Time.CheckedChanged, AddressOf OPT_StartTransient_Time_CheckedChanged
+        AddHandler Me.GRD_EfficiencyData.KeyDownEdit, AddressOf GRD_EfficiencyData_KeyDownEdit
+        AddHandler Me.CMB_EventOperator_FirstEvent.SelectedIndexChanged, AddressOf CMB_EventOperator_FirstEvent_SelectedIndexChanged
+        AddHandler Me.CMB_EventOperator_SecondEvent.SelectedIndexChanged, AddressOf CMB_EventOperator_SecondEvent_SelectedIndexChanged
+        AddHandler Me.TXT_AssignedFlowPressure.Leave, AddressOf TXT_AssignedFlowPressure_Leave
+        AddHandler Me.OPT_DeltaPressureType_Head.CheckedChanged, AddressOf OPT_DeltaPressureType_Head_CheckedChanged
+        AddHandler Me.OPT_DeltaPressureType_Pressure.CheckedChanged, AddressOf OPT_DeltaPressureType_Pressure_CheckedChanged
+        AddHandler Me.OPT_IncludeCost_All.CheckedChanged, AddressOf OPT_IncludeCost_All_CheckedChanged
+        AddHandler Me.OPT_IncludeCost_CostReportOnly.CheckedChanged, AddressOf OPT_IncludeCost_CostReportOnly_CheckedChanged
+        AddHandler Me.OPT_IncludeCost_DoNotInclude.CheckedChanged, AddressOf OPT_IncludeCost_DoNotInclude_CheckedChanged
+        AddHandler Me.OPT_InitialPressure_Head.CheckedChanged, AddressOf OPT_InitialPressure_Head_CheckedChanged
+        AddHandler Me.OPT_InitialPressure_Pressure.CheckedChanged, AddressOf OPT_InitialPressure_Pressure_CheckedChanged
+        AddHandler Me.OPT_MultiplePumps_OnePump.CheckedChanged, AddressOf OPT_MultiplePumps_OnePump_CheckedChanged
+        AddHandler Me.OPT_MultiplePumps_Parallel.CheckedChanged, AddressOf OPT_MultiplePumps_Parallel_CheckedChanged
+        AddHandler Me.OPT_MultiplePumps_Series.CheckedChanged, AddressOf OPT_MultiplePumps_Series_CheckedChanged
+        AddHandler Me.OPT_Optimize_DoNotOptimize.CheckedChanged, AddressOf OPT_Optimize_DoNotOptimize_CheckedChanged
+        AddHandler Me.OPT_Optimize_Optimize.CheckedChanged, AddressOf OPT_Optimize_Optimize_CheckedChanged
+        AddHandler Me.OPT_Speed_Fixed.CheckedChanged, AddressOf OPT_Speed_Fixed_CheckedChanged
+        AddHandler Me.OPT_Speed_Variable.CheckedChanged, AddressOf OPT_Speed_Variable_CheckedChanged
+        AddHandler Me.OPT_StartTransient_DualCyclic.CheckedChanged, AddressOf OPT_StartTransient_DualCyclic_CheckedChanged
+        AddHandler Me.OPT_StartTransient_DualSequential.CheckedChanged, AddressOf OPT_StartTransient_DualSequential_CheckedChanged
+        AddHandler Me.GRD_EfficiencyData.PreviewKeyDown, AddressOf GRD_EfficiencyData_PreviewKeyDown
+        AddHandler Me.GRD_TransientData_FirstTransient.KeyDownEdit, AddressOf GRD_TransientData_FirstTransient_KeyDownEdit
+        AddHandler Me.GRD_TransientData_SecondTransient.KeyDownEdit, AddressOf GRD_TransientData_SecondTransient_KeyDownEdit
+        AddHandler Me.GRD_Constants.MouseWheel, AddressOf GRD_Constants_MouseWheel
+        AddHandler Me.GRD_EfficiencyData.MouseWheel, AddressOf GRD_EfficiencyData_MouseWheel
+        AddHandler Me.GRD_TransientData_FirstTransient.MouseWheel, AddressOf GRD_TransientData_FirstTransient_MouseWheel
+        AddHandler Me.GRD_TransientData_SecondTransient.MouseWheel, AddressOf GRD_TransientData_SecondTransient_MouseWheel
+        AddHandler Me.BTN_SetJctCost.Click, AddressOf BTN_SetJctCost_Click
+        AddHandler Me.CMB_TorqueUnits.SelectedIndexChanged, AddressOf CMB_TorqueUnits_SelectedIndexChanged
     End Sub
 
     'The sizing frame's options: none, discharge pressure, flow; each knows its number in the frame.
