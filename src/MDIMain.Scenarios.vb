@@ -1,7 +1,6 @@
 Imports DevExpress.XtraBars
 
-' The main window's scenario and model data commands: Last Scenario and the Edit menu's global
-' edit and groups items.
+' The main window's scenario commands: Last Scenario (the Scenario Manager window holds the others).
 Partial Class MDIMain
 
     'Loads the scenario that was loaded before the current one
