@@ -471,7 +471,18 @@ Friend MustInherit Class JunctionTypeBase
     Public Overridable Sub SetupTransientData(Optional ByRef ClearMessagesFlag As Boolean = True)
     End Sub
 
+    'Takes the model data columns its type has in AllJctTypeObj, as each junction type's own
+    'TransferMDSettings does, so its row of the Model Data table lies under the heading
     Public Sub TransferMDSettings()
+        With AllJctTypeObj
+            For Each MDSettings As JunctionTypeBase In {.JAreaChange, .JElbow, .JBranch, .JDeadEnd, .JGenComp, .JOrifice, .JScreen, .JSpray, .JValve, .JVenturi}
+                If MDSettings Is Nothing OrElse MDSettings Is Me OrElse MDSettings.GetType IsNot Me.GetType Then Continue For
+                ClearAllJctTypeMDParams()
+                For I As Integer = 1 To MDSettings.NumMDParams
+                    SetJctTypeMDParam(MDSettings.MDParam(I), True)
+                Next
+            Next
+        End With
     End Sub
 
     Public Sub ShiftPipeValues(ByRef RemovedPipe As Integer)
