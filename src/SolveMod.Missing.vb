@@ -306,8 +306,8 @@ Partial Module SolveMod
         SLT_CurveFitReverse = 2
     End Enum
     Friend Enum RelValveTypeEnum
-        RelValveTypeInternal = 0
-        RelValveTypeSpray = 1
+        RelValveTypeInternal = 1
+        RelValveTypeSpray = 3
     End Enum
     Friend Enum InternalReliefValveLossTypeEnum
         CV_Variable = 0
