@@ -2195,8 +2195,9 @@ Partial Module GlobalDeclarations
         PUMP = 17
     End Enum
 
+    ' The Kv loss type of the valves (0 Cv, 1 K, 7 Kv)
     Friend Enum JunctionLossType
-        Kv = 0
+        Kv = 7
     End Enum
 
     Friend Enum JunctionModelEnum

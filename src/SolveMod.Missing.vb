@@ -121,10 +121,11 @@ Partial Module SolveMod
     End Enum
 
     ' Loss models of the valves, checks and sprays.
+    ' (a valve's and a control valve's LossType: 0 Cv, 1 K, 7 Kv)
     Friend Enum ControlValveLossDataEnum
         ValveVarLossCvLoss = 0
-        ValveVarLossKvLoss = 1
-        ValveVarLossConstantK = 2
+        ValveVarLossKvLoss = 7
+        ValveVarLossConstantK = 1
         ValveVarUser = 3
         ValveVarLossCurveFit = 4
         ValveVarLossCurveFitReverse = 5
@@ -133,17 +134,19 @@ Partial Module SolveMod
         ValveVarBlowerCurve_Total = 8
         ValveVarBlowerCurve_Static = 9
     End Enum
+    ' A relief valve's LossType: 0 Cv, 7 Kv, 1 K, 12 Cd constant; 2 K and 3 resistance (head or pressure)
+    ' curves, 5 Cv and 8 Kv against opening
     Friend Enum RelValveLossDataEnum
         DataVar_RelValveLoss_Cv = 0
-        DataVar_RelValveLoss_KV = 1
-        DataVar_RelValveLoss_ConstantK = 2
-        DataVar_RelValveLoss_K = 2
-        DataVar_RelValveLoss_CurveFit = 3
-        DataVar_RelValveLoss_CurveFit_LtoP = 4
+        DataVar_RelValveLoss_KV = 7
+        DataVar_RelValveLoss_ConstantK = 1
+        DataVar_RelValveLoss_K = 12
+        DataVar_RelValveLoss_CurveFit = 2
+        DataVar_RelValveLoss_CurveFit_LtoP = 3
         DataVar_RelValveLoss_CurveFit_PtoL = 5
-        DataVar_RelValveLoss_SleeveValveCv = 6
-        DataVar_RelValveLoss_PressureSetpointHead = 7
-        DataVar_RelValveLoss_PressureSetpointPressure = 8
+        DataVar_RelValveLoss_SleeveValveCv = 8
+        DataVar_RelValveLoss_PressureSetpointHead = 3
+        DataVar_RelValveLoss_PressureSetpointPressure = 3
     End Enum
     Friend Enum cvLossTypeEnum
         cvLossTypeCv = 0
