@@ -123,17 +123,17 @@ Partial Friend Class ReliefValve
 End Class
 
 Partial Friend Class CheckValve
-    'LossType: the global loss types (Cvfactor, Ffactor, KvFactor, LossCoeff) under the names of
-    'the window's options, and the resistance curve.
+    'LossType: 0 Cv, 1 K, 7 Kv, 3 the resistance curve (2, an old type, is read as Cv), also under
+    'the names of the window's options.
     Friend Enum checkvalveLossType
         Cvfactor = 0
         FlowCoefficientCv = 0
         Ffactor = 1
-        KvFactor = 2
-        AverageLossCoeffKv = 2
-        LossCoeff = 3
-        AverageLossCoeffK = 3
-        ReynoldsCurve = 4
+        KvFactor = 7
+        AverageLossCoeffKv = 7
+        LossCoeff = 1
+        AverageLossCoeffK = 1
+        ReynoldsCurve = 3
     End Enum
     'OptimizeFlag
     Friend Enum checkvalveOptiSizeType

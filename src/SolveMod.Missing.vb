@@ -151,12 +151,12 @@ Partial Module SolveMod
     Friend Enum cvLossTypeEnum
         cvLossTypeCv = 0
         CheckValveCvLoss = 0
-        cvLossTypeKv = 1
-        CheckValveKvLoss = 1
-        cvLossTypeKCoef = 2
-        CheckValveConstantK = 2
+        cvLossTypeKv = 7
+        CheckValveKvLoss = 7
+        cvLossTypeKCoef = 1
+        CheckValveConstantK = 1
         CheckValveCurveFit = 3
-        CheckValveCurveFitReverse = 4
+        CheckValveCurveFitReverse = 2
     End Enum
     Friend Enum SprayLossTypeEnum
         SprayLossTypeSprayCdA = 0
