@@ -8,8 +8,8 @@ Imports CodeBase
 Public Class EnumRuleTests
 
     ' Junction type numbers: a reservoir's loss data takes its pipes' K (not the area change's), a
-    ' control valve's ValveType 0 is a PRV and 2 an FCV, a standard fluid is no Chempak fluid, and a
-    ' force set kept as type 1 reads back as a Point.
+    ' control valve's ValveType 0 is a PRV and 2 an FCV, a standard fluid is no Chempak fluid, a valve
+    ' without varying data has no transient data, and a force set kept as type 1 reads back as a Point.
     <Fact>
     Public Sub JunctionAndFluidNumbersDecideTheirCases()
         Dim app As New CodeBase.My.MyApplication
@@ -28,6 +28,9 @@ Public Class EnumRuleTests
             Assert.True(SolveMod.JctIsFCV(2))
             Assert.False(SolveMod.JctIsPRV(2))
             Assert.Equal(0, Solver3.ChempakFluidIndex())
+            ' a valve without varying data has no transient data
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(8, GlobalDeclarations.JunctionTypeEnum), 600, 200, 0, False, Nothing, "")
+            Assert.False(GlobalDeclarations.JctObj(3).TransientDataExists())
 
             Dim PointSet As New ForceSet, ReadBack As New ForceSet
             PointSet.ForceSetType = 1
