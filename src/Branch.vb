@@ -97,6 +97,15 @@ Friend Class Branch
         End Get
     End Property
 
+    Public Overrides ReadOnly Property TransientData(ByVal Index As Integer) As RawDataSet
+        Get
+            Return mvarTransient(Index)
+        End Get
+    End Property
+    Protected Overrides Function DependentValuesArePercents() As Boolean
+        Return PctDependentValues
+    End Function
+
     ''' <summary>
     ''' The boundary flow for the solver: mass flow in lbm/s when it is given as a mass flow (type
     ''' 0), otherwise volumetric flow in ft3/s; positive into the system.

@@ -500,6 +500,36 @@ Friend MustInherit Class JunctionTypeBase
         If LossMultiplierValue <= 0 Then LossMultiplierValue = 1
     End Sub
 
+    'The type's first (0) and second (1) transient data sets; a type that keeps none has empty ones
+    Public Overridable ReadOnly Property TransientData(ByVal Index As Integer) As RawDataSet
+        Get
+            Return mvarNoTransientData
+        End Get
+    End Property
+    Private ReadOnly mvarNoTransientData As New RawDataSet
+
+    ''' <summary>
+    ''' The type's transient data as the input listing shows it; "" when neither data set varies.
+    ''' </summary>
+    Public Overridable Function GetTransientTextData() As String
+        If Not (TransientData(0).YDataVaries(1) Or TransientData(1).YDataVaries(1)) Then Return ""
+        Dim T As New System.Text.StringBuilder
+        T.Append(JctObj(ParentJctIndex).NumberAndName(True, 1, False)).Append(" Transient Data:")
+        If DependentValuesArePercents() Then T.Append(vbCrLf).Append(vbTab).Append("Dependent values are a percent of steady-state values")
+        For Idx As Integer = 0 To 1
+            If TransientData(Idx).YDataVaries(1) Then
+                If Idx = 1 Then T.Append(vbCrLf).Append(vbTab).Append("Second Transient")
+                For P As Integer = 1 To TransientData(Idx).NumDataPoints
+                    T.Append(vbCrLf).Append(vbTab).Append(ToSTR(TransientData(Idx).XValue(P))).Append(vbTab).Append(ToSTR(TransientData(Idx).YValue(P, 1)))
+                Next
+            End If
+        Next
+        Return T.ToString
+    End Function
+    Protected Overridable Function DependentValuesArePercents() As Boolean
+        Return False
+    End Function
+
     ''' <summary>
     ''' The type's own checkpoint values (JunctionCommon adds the common ones); the simple types
     ''' keep none between time steps.

@@ -14,6 +14,7 @@ Friend Class Valve
     Public Darby3KLossType As Integer
     Public CvKvFromTable As Integer
     Public PctOpen As Single = 100
+    Public ValveTypeSupportsOpenPct As Boolean = True
     Public PctDependentValues As PctDependenceEnum
     Public ExitType As Integer
     Public BackPressure As Single
@@ -123,29 +124,13 @@ Friend Class Valve
     End Property
 
     'The transient data sets as JunctionCommon.TransientDataExists reads them
-    Public ReadOnly Property TransientData(ByVal Index As Integer) As RawDataSet
+    Public Overrides ReadOnly Property TransientData(ByVal Index As Integer) As RawDataSet
         Get
             Return mvarTransient(Index)
         End Get
     End Property
-
-    ''' <summary>
-    ''' The valve's transient data as the input listing shows it; "" when neither data set varies.
-    ''' </summary>
-    Public Function GetTransientTextData() As String
-        If Not (mvarTransient(0).YDataVaries(1) Or mvarTransient(1).YDataVaries(1)) Then Return ""
-        Dim T As New System.Text.StringBuilder
-        T.Append(JctObj(ParentJctIndex).NumberAndName(True, 1, False)).Append(" Transient Data:")
-        If PctDependentValues = 1 Then T.Append(vbCrLf).Append(vbTab).Append("Dependent values are a percent of steady-state values")
-        For Idx As Integer = 0 To 1
-            If mvarTransient(Idx).YDataVaries(1) Then
-                If Idx = 1 Then T.Append(vbCrLf).Append(vbTab).Append("Second Transient")
-                For P As Integer = 1 To mvarTransient(Idx).NumDataPoints
-                    T.Append(vbCrLf).Append(vbTab).Append(ToSTR(mvarTransient(Idx).XValue(P))).Append(vbTab).Append(ToSTR(mvarTransient(Idx).YValue(P, 1)))
-                Next
-            End If
-        Next
-        Return T.ToString
+    Protected Overrides Function DependentValuesArePercents() As Boolean
+        Return PctDependentValues = 1
     End Function
 
     ''' <summary>
