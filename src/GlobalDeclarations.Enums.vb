@@ -549,7 +549,8 @@ Partial Module GlobalDeclarations
         comptypeSpray = 16
         comptypeThreeWayValve = 27
         comptypeValve = 9
-        comptypeValveCrit = 6
+        'a critical-flow valve, which no junction type of this program is
+        comptypeValveCrit = 0
         comptypeXsection = 3
     End Enum
 
