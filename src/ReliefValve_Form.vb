@@ -164,6 +164,8 @@ Friend Class ReliefValve_Form
         If FormJctObj Is Nothing Then SetupFormBeforeLoad()
         Load_Units()
         LoadJctData()
+        ' Data review (the Viewer) shows the data without taking it.
+        If FormUsage = specwinUsageEnum.specwinUsageDataReview Then BTN_OK.Visible = False : BTN_Jump.Enabled = False
     End Sub
 
     Private Sub Load_Units()

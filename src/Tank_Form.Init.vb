@@ -324,6 +324,63 @@ Partial Friend Class Tank_Form
             Me.TAB_Sizing, Me.TAB_Notes, Me.TAB_Status, Me.TAB_DesignAlerts)
         Place(Me, Me.CMB_SameAs, Me.BTN_Jump, Me.CMB_Name, Me.TXT_JctNumber, Me.CMB_CustomList, Me.LBL_ReadOnly, Me.LBL_SameAs, Me.LBL_JctNumber,
             Me.LBL_Name, Me.LBL_CustomList, Me.LBL_LayersInfoHelp, Me.TAB_Specs, Me.BTN_OK, Me.BTN_Cancel, Me.BTN_Help)
+        '
+        'The buttons, lists, options, boxes and grids run the form's own handlers
+        '
+        AddHandler Me.CHK_DefaultIconSize.CheckStateChanged, AddressOf CHK_DefaultIconSize_CheckStateChanged
+        AddHandler Me.mEditGrid.ItemClicked, AddressOf mEditGrid_ItemClicked
+        AddHandler Me.GRD_TankVolume.BeforeEdit, AddressOf GRD_TankVolume_BeforeEdit
+        AddHandler Me.BTN_SetJctCost.Click, AddressOf BTN_SetJctCost_Click
+        AddHandler Me.GRD_TransientData_FirstTransient.BeforeEdit, AddressOf GRD_TransientData_FirstTransient_BeforeEdit
+        AddHandler Me.GRD_TransientData_SecondTransient.BeforeEdit, AddressOf GRD_TransientData_SecondTransient_BeforeEdit
+        AddHandler Me.GRD_TransientData_FirstTransient.ValidateEdit, AddressOf GRD_TransientData_FirstTransient_ValidateEdit
+        AddHandler Me.GRD_TransientData_SecondTransient.ValidateEdit, AddressOf GRD_TransientData_SecondTransient_ValidateEdit
+        AddHandler Me.BTN_EditTransGrid_FirstTransient.Click, AddressOf BTN_EditTransGrid_FirstTransient_Click
+        AddHandler Me.BTN_EditTransGrid_SecondTransient.Click, AddressOf BTN_EditTransGrid_SecondTransient_Click
+        AddHandler Me.BTN_ShowGraph_FirstTransient.Click, AddressOf BTN_ShowGraph_FirstTransient_Click
+        AddHandler Me.BTN_ShowGraph_SecondTransient.Click, AddressOf BTN_ShowGraph_SecondTransient_Click
+        AddHandler Me.CMB_EventParameter_FirstEvent.SelectedIndexChanged, AddressOf CMB_EventParameter_FirstEvent_SelectedIndexChanged
+        AddHandler Me.CMB_EventParameter_SecondEvent.SelectedIndexChanged, AddressOf CMB_EventParameter_SecondEvent_SelectedIndexChanged
+        AddHandler Me.TAB_Event_FirstEvent.Click, AddressOf TAB_Event_FirstEvent_Click
+        AddHandler Me.TAB_Event_SecondEvent.Click, AddressOf TAB_Event_SecondEvent_Click
+        AddHandler Me.TAB_TransientData_FirstTransient.Click, AddressOf TAB_TransientData_FirstTransient_Click
+        AddHandler Me.TAB_TransientData_SecondTransient.Click, AddressOf TAB_TransientData_SecondTransient_Click
+        AddHandler Me.BTN_ClearText.Click, AddressOf BTN_ClearText_Click
+        AddHandler Me.TXT_Notes.Leave, AddressOf TXT_Notes_Leave
+        AddHandler Me.BTN_ChangeIcon.Click, AddressOf BTN_ChangeIcon_Click
+        AddHandler Me.OPT_IncludeCost_All.CheckedChanged, AddressOf OPT_IncludeCost_All_CheckedChanged
+        AddHandler Me.OPT_IncludeCost_CostReportOnly.CheckedChanged, AddressOf OPT_IncludeCost_CostReportOnly_CheckedChanged
+        AddHandler Me.OPT_IncludeCost_DoNotInclude.CheckedChanged, AddressOf OPT_IncludeCost_DoNotInclude_CheckedChanged
+        AddHandler Me.CMB_EventOperator_SecondEvent.SelectedIndexChanged, AddressOf CMB_EventOperator_SecondEvent_SelectedIndexChanged
+        AddHandler Me.OPT_AbsoluteTransient_Absolute.CheckedChanged, AddressOf OPT_AbsoluteTransient_Absolute_CheckedChanged
+        AddHandler Me.OPT_AbsoluteTransient_Relative.CheckedChanged, AddressOf OPT_AbsoluteTransient_Relative_CheckedChanged
+        AddHandler Me.OPT_StartTransient_DualCyclic.CheckedChanged, AddressOf OPT_StartTransient_DualCyclic_CheckedChanged
+        AddHandler Me.OPT_StartTransient_DualSequential.CheckedChanged, AddressOf OPT_StartTransient_DualSequential_CheckedChanged
+        AddHandler Me.OPT_StartTransient_Single.CheckedChanged, AddressOf OPT_StartTransient_Single_CheckedChanged
+        AddHandler Me.OPT_StartTransient_Time.CheckedChanged, AddressOf OPT_StartTransient_Time_CheckedChanged
+        AddHandler Me.GRD_TransientData_FirstTransient.BeforeMouseDown, AddressOf GRD_TransientData_FirstTransient_BeforeMouseDown
+        AddHandler Me.GRD_TransientData_FirstTransient.SetupEditor, AddressOf GRD_TransientData_FirstTransient_SetupEditor
+        AddHandler Me.GRD_TransientData_SecondTransient.BeforeMouseDown, AddressOf GRD_TransientData_SecondTransient_BeforeMouseDown
+        AddHandler Me.GRD_TransientData_SecondTransient.SetupEditor, AddressOf GRD_TransientData_SecondTransient_SetupEditor
+        AddHandler Me.GRD_TankVolume.BeforeMouseDown, AddressOf GRD_TankVolume_BeforeMouseDown
+        AddHandler Me.GRD_TankVolume.SetupEditor, AddressOf GRD_TankVolume_SetupEditor
+        AddHandler Me.TAB_Event.Click, AddressOf TAB_Event_Click
+        AddHandler Me.TAB_TransientData.Click, AddressOf TAB_TransientData_Click
+        AddHandler Me.LST_DesignAlerts.ItemCheck, AddressOf LST_DesignAlerts_ItemCheck
+        AddHandler Me.LST_DesignAlerts.SelectedIndexChanged, AddressOf LST_DesignAlerts_SelectedIndexChanged
+        AddHandler Me.BTN_DAAll.Click, AddressOf BTN_DAAll_Click
+        AddHandler Me.BTN_DANone.Click, AddressOf BTN_DANone_Click
+        AddHandler Me.BTN_DAInvert.Click, AddressOf BTN_DAInvert_Click
+        AddHandler Me.BTN_DAManager.Click, AddressOf BTN_DAManager_Click
+        AddHandler Me.CMB_TankVolumeUnits.SelectedIndexChanged, AddressOf CMB_TankVolumeUnits_SelectedIndexChanged
+        AddHandler Me.GRD_TankVolume.AfterEdit, AddressOf GRD_TankVolume_AfterEdit
+        AddHandler Me.GRD_TankVolume.ValidateEdit, AddressOf GRD_TankVolume_ValidateEdit
+        AddHandler Me.LST_Undefined.SelectedIndexChanged, AddressOf LST_Undefined_SelectedIndexChanged
+        AddHandler Me.GRD_TransientData_FirstTransient.KeyDownEdit, AddressOf GRD_TransientData_FirstTransient_KeyDownEdit
+        AddHandler Me.GRD_TransientData_SecondTransient.KeyDownEdit, AddressOf GRD_TransientData_SecondTransient_KeyDownEdit
+        AddHandler Me.GRD_TransientData_FirstTransient.MouseWheel, AddressOf GRD_TransientData_FirstTransient_MouseWheel
+        AddHandler Me.GRD_TransientData_SecondTransient.MouseWheel, AddressOf GRD_TransientData_SecondTransient_MouseWheel
+        AddHandler Me.CMB_EventOperator_FirstEvent.SelectedIndexChanged, AddressOf CMB_EventOperator_FirstEvent_SelectedIndexChanged
     End Sub
 
 End Class

@@ -40,6 +40,13 @@ Partial Friend Class Workspace_Form
             Window.cFormUsage = Usage
             Window.cCurrentJctIndex = JctIndex
             Window.cSetupFormBeforeLoad()
+            ' Data review takes nothing back: some windows set themselves to normal use as they load.
+            If Usage = specwinUsageEnum.specwinUsageDataReview Then
+                Window.cFormUsage = Usage
+                For Each OK As Control In Frm.Controls.Find("BTN_OK", True)
+                    OK.Visible = False
+                Next
+            End If
             PlaceSpecWindow(Frm, X, Y)
             Frm.ShowDialog(FORMMDI)
             Dim NextJct As Integer = Window.cJumpToJctIndex
