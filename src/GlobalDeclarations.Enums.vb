@@ -2204,7 +2204,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionObjectTypes
-        TankJctObj = 0
+        TankJctObj = 2
     End Enum
 
     Friend Enum JunctionParamEnum
