@@ -3156,11 +3156,12 @@ Partial Module GlobalDeclarations
         FlowrateFixed = 2
     End Enum
 
+    ' A pump's PowerType as its curve data keeps it (pumptypeeffEnum): 0 efficiency, 1 power
     Friend Enum PowerTypeEnum
-        DEVELOPED_MODE = 0
-        Efficiency = 1
-        EFFICIENCY_MODE = 2
-        Power = 3
+        DEVELOPED_MODE = 1
+        Efficiency = 0
+        EFFICIENCY_MODE = 0
+        Power = 1
         TYPE_EFFIC = 4
     End Enum
 
