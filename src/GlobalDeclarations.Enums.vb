@@ -2206,7 +2206,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionObjectTypes
-        TankJctObj = 0
+        TankJctObj = 2
     End Enum
 
     Friend Enum JunctionParamEnum
@@ -3159,11 +3159,12 @@ Partial Module GlobalDeclarations
         FlowrateFixed = 2
     End Enum
 
+    ' A pump's PowerType as its curve data keeps it (pumptypeeffEnum): 0 efficiency, 1 power
     Friend Enum PowerTypeEnum
-        DEVELOPED_MODE = 0
-        Efficiency = 1
-        EFFICIENCY_MODE = 2
-        Power = 3
+        DEVELOPED_MODE = 1
+        Efficiency = 0
+        EFFICIENCY_MODE = 0
+        Power = 1
         TYPE_EFFIC = 4
     End Enum
 
