@@ -85,8 +85,8 @@ Public Class Checkpoint
     ''' </summary>
     Public Shared Sub CopyAllExistingCheckpointsToNewName(OrigModelNameFullPath As String)
         Try
-            ' The literal path "Untitled" is skipped.
-            If OrigModelNameFullPath <> "Untitled" Then
+            ' An untitled model (path "Untitled" or none yet) has no checkpoints to copy.
+            If OrigModelNameFullPath <> "Untitled" And OrigModelNameFullPath <> "" Then
                 Dim fileNameWithoutExtension As String = Path.GetFileNameWithoutExtension(OrigModelNameFullPath)
                 Dim directoryWithoutFileName As String = Path.GetDirectoryName(OrigModelNameFullPath)
                 ' Matches a full path where the escaped model name is followed by "_" and the name

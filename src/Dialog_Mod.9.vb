@@ -270,8 +270,8 @@ Partial Module Dialog_Mod
             FileString = FileString.Substring(17)
             OrigFileAppNum = appNumbers.appNumberTitan
 
-        ElseIf (FileString.Substring(0, 19) = "AFT IMPULSE VERSION") Then
-            FileString = FileString.Substring(19)
+        ElseIf (FileString.Substring(0, 21) = "VIREO IMPULSE VERSION") Then
+            FileString = FileString.Substring(21)
             OrigFileAppNum = appNumbers.appNumberImpulse
 
         ElseIf (FileString.Substring(0, 19) = "AFT XSTREAM VERSION") Then

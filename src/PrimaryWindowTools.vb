@@ -72,8 +72,8 @@ Partial Module PrimaryWindowTools
 
         FORMMenus.ts_File.Visible = True
 
-        ' This loop writes ToolBar.Visible on the item itself, which affects every link of that
-        ' item. The later loops write TBLink.Visible, which affects only that one link.
+        ' Like the later loops this writes TBLink.Visible, which affects only that one link; the
+        ' item's own Visible stays as the recent-file list (Update_LastFileOnMenus) set it.
         For Each TBLink In FORMMenus.ts_File.CommandLinks
 
             ' Every item in ts_File must be an AFTBarItem; assigning any other item type to
@@ -81,7 +81,7 @@ Partial Module PrimaryWindowTools
             ToolBar = TBLink.Item
             Status = CheckToolVisible(PrimaryWindow, TBLink)
             ' CBool maps any non-zero Status to True, so 1 and -1 both show the item.
-            ToolBar.Visible = CBool(Status)
+            TBLink.Visible = CBool(Status)
             If Status Then Visible_flag = True
 
         Next TBLink

@@ -107,11 +107,10 @@ Partial Module Workspace_Layers_Module
     End Sub
 
     ''' <summary>
-    ''' Sorts only the children of the second root node by cl_LayerSort, so the tree needs at least
-    ''' two root nodes.
+    ''' Sorts the layer nodes by cl_LayerSort. LoadNodes lists every layer as a root node.
     ''' </summary>
     Public Sub SortNodes()
-        FORMMDI.WorkspaceLayers.TreeList_Layer.Sort(FORMMDI.WorkspaceLayers.TreeList_Layer.Nodes.Item(1), FORMMDI.WorkspaceLayers.cl_LayerSort, SortOrder.Ascending, False)
+        FORMMDI.WorkspaceLayers.TreeList_Layer.Sort(Nothing, FORMMDI.WorkspaceLayers.cl_LayerSort, SortOrder.Ascending, False)
     End Sub
 
 #End Region

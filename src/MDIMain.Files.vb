@@ -1,0 +1,54 @@
+Imports DevExpress.XtraBars
+
+' The main window's File menu commands for the model files: the recent files, the network
+' imports, and the model file's lock at exit.
+Partial Class MDIMain
+
+    'Opens the recent file of the item (File > 1-4 is LastFile(1-4)) as File > Open opens a chosen one
+    Private Sub tb_File_Previous_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_File_Previous1.ItemClick, tb_File_Previous2.ItemClick, tb_File_Previous3.ItemClick, tb_File_Previous4.ItemClick
+        ProjectName = LastFile(CInt(Val(e.Item.Name.Substring("tb_File_Previous".Length))))
+        OldProject()
+        FORMWorkspace.SaveLastWorkspaceView(False)
+        FORMWorkspace.UndefinedObjectsForm1.FillList()
+        ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
+    End Sub
+
+    'Imports an EPANET model (.inp) onto the Workspace
+    Private Sub tb_File_Import_EPANET_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_File_Import_EPANET.ItemClick
+        Using ImportForm As New TransferEPA_Form
+            ImportForm.ShowDialog(Me)
+        End Using
+    End Sub
+
+    'Imports GIS shapefiles onto the Workspace: a layer of lines becomes pipes, a layer of points
+    'branch junctions; the pipe layers go first, as the junctions are placed by their scale
+    Private Sub tb_File_Import_GIS_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_File_Import_GIS.ItemClick
+        Dim Layers As New List(Of EGISWrapper)
+        Using Dlg As New OpenFileDialog With {.Title = "Import GIS Shapefiles", .Filter = "Shapefiles (*.shp)|*.shp", .Multiselect = True}
+            If Dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            For Each FileName As String In Dlg.FileNames
+                Dim Layer As New EGISWrapper(FileName, ComponentData.objtypesEnum.objtypePipe)
+                If Layer.GetShapes.All(Function(s) s.GetParts.Values.All(Function(p) p.Count = 1)) Then
+                    Layer.ShapeFileObjectType = ComponentData.objtypesEnum.objtypeJct
+                    Layer.JunctionObjectType = JunctionTypeEnum.BRANCH
+                End If
+                Layers.Add(Layer)
+            Next
+        End Using
+        Dim Ordered As New Dictionary(Of Integer, EGISWrapper)
+        For Each Layer As EGISWrapper In Layers.OrderBy(Function(l) l.ShapeFileObjectType <> ComponentData.objtypesEnum.objtypePipe)
+            Ordered.Add(Ordered.Count + 1, Layer)
+        Next
+        FORMWorkspace.GISPlaceComponents(Ordered)
+    End Sub
+
+    'A normal exit removes the lock file of the model it leaves
+    Private Sub MDIMain_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        Dim LockFile As String = ProjectPathNameLocked(ProjectPathName)
+        If LockFile <> "" AndAlso IO.File.Exists(LockFile) Then
+            IO.File.SetAttributes(LockFile, IO.FileAttributes.Normal)
+            Kill(LockFile)
+        End If
+    End Sub
+
+End Class
