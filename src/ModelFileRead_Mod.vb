@@ -274,17 +274,22 @@ Friend Module ModelFileRead_Mod
         NumLines = SectionLines.Count
     End Sub
 
-    ''' <summary>Splits "value, units" into the number and the units text.</summary>
+    ''' <summary>
+    ''' Splits "value, units" into the number and the units text. The callers put the key's name in
+    ''' ErrorLocation first; it is cleared when the number reads, and left to name the key when not.
+    ''' </summary>
     Friend Sub SplitValueAndUnits(ByVal Text As String, ByRef Value As Single, ByRef Units As String, ByRef ErrorLocation As String)
         Dim Source As String = If(Text, "")
         Dim CommaAt As Integer = Source.IndexOf(","c)
+        Dim NotANumber As Boolean
         If CommaAt < 0 Then
-            Value = CommonNumbers.CSingle(Source)
+            Value = CommonNumbers.CSingle(Source, NotANumber)
             Units = ""
         Else
-            Value = CommonNumbers.CSingle(Source.Substring(0, CommaAt))
+            Value = CommonNumbers.CSingle(Source.Substring(0, CommaAt), NotANumber)
             Units = Source.Substring(CommaAt + 1).Trim
         End If
+        If Not NotANumber Then ErrorLocation = ""
     End Sub
 
     ' ---------------------------------------------------------------------------------------
