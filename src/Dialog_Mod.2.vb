@@ -540,7 +540,8 @@ Partial Module Dialog_Mod
             ErrMsg = "Reading Layers"
             FORMMDI.displayStatus(ErrMsg)
 
-            NEWLoadHeadingData(FileDes, "[Layer]", xLen)
+            ' The layer section has blank lines between its tables, so it runs to the next heading.
+            NEWLoadHeadingData(FileDes, "[Layer]", xLen, False, False, True)
 
             If xLen > 0 Then
                 ReadAllLayers(FileDes, ErrMsg)
