@@ -113,7 +113,7 @@ Partial Friend Class JunctionCommon
     Public Property WSLabelFontItalic As Integer
     Public Property WSLabelFontBold As Integer
     Public Property WSLabelFontSize As Single
-    Public Property WSLabelFontname As String
+    Public Property WSLabelFontname As String = ""
 
     Public JctType As Integer
     Public JctDataAppNum As Integer
