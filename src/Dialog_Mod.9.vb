@@ -230,8 +230,9 @@ Partial Module Dialog_Mod
         '// Check version number
         DlgTitle = "Checking " & AppName & " Version"
         ' Only the first line is examined. It is trimmed and upper-cased, so the prefix match
-        ' ignores case and leading spaces.
-        FileString = ToUpperAFT(AFTFiles(FileNum).Lines(0).Trim)
+        ' ignores case and leading spaces; it is padded to the longest prefix, so a shorter first
+        ' line falls to the not-an-input-file message below.
+        FileString = ToUpperAFT(AFTFiles(FileNum).Lines(0).Trim).PadRight(21)
 
         '// If file is a superfile then show message and exit.
         If FileString.IndexOf("SUPERFILE") >= 0 Then
