@@ -549,7 +549,8 @@ Partial Module GlobalDeclarations
         comptypeSpray = 16
         comptypeThreeWayValve = 27
         comptypeValve = 9
-        comptypeValveCrit = 6
+        'a critical-flow valve, which no junction type of this program is
+        comptypeValveCrit = 0
         comptypeXsection = 3
     End Enum
 
@@ -2195,8 +2196,9 @@ Partial Module GlobalDeclarations
         PUMP = 17
     End Enum
 
+    ' The Kv loss type of the valves (0 Cv, 1 K, 7 Kv)
     Friend Enum JunctionLossType
-        Kv = 0
+        Kv = 7
     End Enum
 
     Friend Enum JunctionModelEnum
@@ -2205,7 +2207,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionObjectTypes
-        TankJctObj = 0
+        TankJctObj = 2
     End Enum
 
     Friend Enum JunctionParamEnum
@@ -3158,11 +3160,12 @@ Partial Module GlobalDeclarations
         FlowrateFixed = 2
     End Enum
 
+    ' A pump's PowerType as its curve data keeps it (pumptypeeffEnum): 0 efficiency, 1 power
     Friend Enum PowerTypeEnum
-        DEVELOPED_MODE = 0
-        Efficiency = 1
-        EFFICIENCY_MODE = 2
-        Power = 3
+        DEVELOPED_MODE = 1
+        Efficiency = 0
+        EFFICIENCY_MODE = 0
+        Power = 1
         TYPE_EFFIC = 4
     End Enum
 

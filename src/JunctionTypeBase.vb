@@ -471,7 +471,18 @@ Friend MustInherit Class JunctionTypeBase
     Public Overridable Sub SetupTransientData(Optional ByRef ClearMessagesFlag As Boolean = True)
     End Sub
 
+    'Takes the model data columns its type has in AllJctTypeObj, as each junction type's own
+    'TransferMDSettings does, so its row of the Model Data table lies under the heading
     Public Sub TransferMDSettings()
+        With AllJctTypeObj
+            For Each MDSettings As JunctionTypeBase In {.JAreaChange, .JElbow, .JBranch, .JDeadEnd, .JGenComp, .JOrifice, .JScreen, .JSpray, .JValve, .JVenturi}
+                If MDSettings Is Nothing OrElse MDSettings Is Me OrElse MDSettings.GetType IsNot Me.GetType Then Continue For
+                ClearAllJctTypeMDParams()
+                For I As Integer = 1 To MDSettings.NumMDParams
+                    SetJctTypeMDParam(MDSettings.MDParam(I), True)
+                Next
+            Next
+        End With
     End Sub
 
     Public Sub ShiftPipeValues(ByRef RemovedPipe As Integer)
@@ -499,6 +510,36 @@ Friend MustInherit Class JunctionTypeBase
         LossMultiplierValue = LossMultipliers.GetInterpolatedValue(DiamFt, 1, True, False, 0)
         If LossMultiplierValue <= 0 Then LossMultiplierValue = 1
     End Sub
+
+    'The type's first (0) and second (1) transient data sets; a type that keeps none has empty ones
+    Public Overridable ReadOnly Property TransientData(ByVal Index As Integer) As RawDataSet
+        Get
+            Return mvarNoTransientData
+        End Get
+    End Property
+    Private ReadOnly mvarNoTransientData As New RawDataSet
+
+    ''' <summary>
+    ''' The type's transient data as the input listing shows it; "" when neither data set varies.
+    ''' </summary>
+    Public Overridable Function GetTransientTextData() As String
+        If Not (TransientData(0).YDataVaries(1) Or TransientData(1).YDataVaries(1)) Then Return ""
+        Dim T As New System.Text.StringBuilder
+        T.Append(JctObj(ParentJctIndex).NumberAndName(True, 1, False)).Append(" Transient Data:")
+        If DependentValuesArePercents() Then T.Append(vbCrLf).Append(vbTab).Append("Dependent values are a percent of steady-state values")
+        For Idx As Integer = 0 To 1
+            If TransientData(Idx).YDataVaries(1) Then
+                If Idx = 1 Then T.Append(vbCrLf).Append(vbTab).Append("Second Transient")
+                For P As Integer = 1 To TransientData(Idx).NumDataPoints
+                    T.Append(vbCrLf).Append(vbTab).Append(ToSTR(TransientData(Idx).XValue(P))).Append(vbTab).Append(ToSTR(TransientData(Idx).YValue(P, 1)))
+                Next
+            End If
+        Next
+        Return T.ToString
+    End Function
+    Protected Overridable Function DependentValuesArePercents() As Boolean
+        Return False
+    End Function
 
     ''' <summary>
     ''' The type's own checkpoint values (JunctionCommon adds the common ones); the simple types
