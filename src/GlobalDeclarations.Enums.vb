@@ -3116,8 +3116,9 @@ Partial Module GlobalDeclarations
         PIPE_STATUS = 0
     End Enum
 
+    ' FullyOpen is the status code 6 (Fully Open) of the junctions' special conditions
     Friend Enum pipestatusEnum
-        FullyOpen = 0
+        FullyOpen = 6
         OPEN1 = 1
         UserOpen = 2
     End Enum
