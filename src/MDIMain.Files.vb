@@ -40,6 +40,8 @@ Partial Class MDIMain
             Ordered.Add(Ordered.Count + 1, Layer)
         Next
         FORMWorkspace.GISPlaceComponents(Ordered)
+        'The junctions were placed without their change effects: the network is joined where its ends lie
+        AutoConnectAll(True)
     End Sub
 
     'A normal exit removes the lock file of the model it leaves
