@@ -18,8 +18,8 @@ Friend Class Branch
     Public PctDependentValues As Boolean
     Public ResistanceDataExists As Boolean
 
-    Friend BoundaryFlowSolver As Single
-    Friend SteadyFlow As Single
+    Public BoundaryFlowSolver As Single
+    Public SteadyFlow As Single
 
     Private mvarK_In(25), mvarK_Out(25), mvarElevationDelta(25) As Single
 
@@ -97,10 +97,27 @@ Friend Class Branch
         End Get
     End Property
 
+    Public Overrides ReadOnly Property TransientData(ByVal Index As Integer) As RawDataSet
+        Get
+            Return mvarTransient(Index)
+        End Get
+    End Property
+    Protected Overrides Function DependentValuesArePercents() As Boolean
+        Return PctDependentValues
+    End Function
+
     ''' <summary>
     ''' The boundary flow for the solver: mass flow in lbm/s when it is given as a mass flow (type
     ''' 0), otherwise volumetric flow in ft3/s; positive into the system.
     ''' </summary>
+    'The boundary flow is kept at a checkpoint
+    Public Overrides Function BuildCheckpoint() As Checkpoint.CheckpointJctCommon
+        Return New Checkpoint.CheckpointBranch With {.BoundaryFlowSolver = BoundaryFlowSolver}
+    End Function
+    Public Overrides Sub LoadCheckpoint(ByVal Chk As Checkpoint.CheckpointJctCommon)
+        BoundaryFlowSolver = CSng(DirectCast(Chk, Checkpoint.CheckpointBranch).BoundaryFlowSolver)
+    End Sub
+
     Public Overrides Sub SetupInitialSolverData(ByRef SolverType As GlobalDeclarations.analysisTypeEnum)
         If Not IsThereBoundaryFlow Then
             BoundaryFlowSolver = 0

@@ -242,7 +242,7 @@ Partial Module GlobalDeclarations
         Failed_Open = 5
         SuddeOpen = 6
         IgnoreData = 7
-        ControlValve = 8
+        ControlValve = 9
     End Enum
 
     Friend Enum basLosstypeEnums
@@ -440,7 +440,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum CompNameEnum
-        COMPPUMP = 0
+        COMPPUMP = 17
     End Enum
 
     Friend Enum ComponentClass
@@ -488,20 +488,20 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum componenttype
-        controlenum = 0
-        crbreakerenum = 1
-        cvbckflenum = 2
-        hrtexchgrenum = 3
-        Pump = 4
-        pumpenum = 5
-        reliefenum = 6
-        reservoirenum = 7
+        controlenum = 9
+        crbreakerenum = 25
+        cvbckflenum = 10
+        hrtexchgrenum = 15
+        Pump = 17
+        pumpenum = 17
+        reliefenum = 21
+        reservoirenum = 2
         tankintakeenum = 8
-        VolBal = 9
+        VolBal = 19
     End Enum
 
     Friend Enum ComponentTypeIndexEnum
-        iJPump = 0
+        iJPump = 17
     End Enum
 
     Friend Enum CompressorMapTypeEnum
@@ -509,46 +509,49 @@ Partial Module GlobalDeclarations
         TYPE_NONDIMENSIONAL = 1
     End Enum
 
+    ' Junction types (JctType) under the names the steady loss setup (SetJctLossData) gives them; the
+    ' four cases that take SetPipeSpecificJctKValues are the types whose pipes carry their own K.
     Friend Enum CompType
-        cJPump = 0
-        cJVSource = 1
-        cJChange = 2
-        cJPipeConn = 3
-        cJCheckValve = 4
-        cJControl = 5
-        cJDeadEnd = 6
-        cJElbow = 7
-        cJFlowPath = 8
-        cJJunction = 9
-        cJGeneralComponent = 10
-        cJGenJunction = 11
-        cJHeatExchanger = 12
-        cJOutlet = 13
-        cJOrifice = 14
-        cJPipe = 15
-        cJReliefValve = 16
-        cJSurgeTank = 17
-        cJScreen = 18
-        cJTee = 19
-        cJSPRAY = 20
-        cJSparyCommon = 21
-        cJMeter = 22
-        cJSystem = 23
-        cJValve = 24
-        cJVenturi = 25
-        cJTank1 = 26
-        cJTank2 = 27
+        cJPump = 17
+        cJVSource = 25
+        cJChange = 5
+        cJPipeConn = 1
+        cJCheckValve = 10
+        cJControl = 9
+        cJDeadEnd = 11
+        cJElbow = 6
+        cJFlowPath = 3
+        cJJunction = 22
+        cJGeneralComponent = 13
+        cJGenJunction = 18
+        cJHeatExchanger = 15
+        cJOutlet = 23
+        cJOrifice = 12
+        cJPipe = 2
+        cJReliefValve = 21
+        cJSurgeTank = 7
+        cJScreen = 14
+        cJTee = 24
+        cJSPRAY = 16
+        cJSparyCommon = 16
+        cJMeter = 4
+        cJSystem = 19
+        cJValve = 8
+        cJVenturi = 20
+        cJTank1 = 28
+        cJTank2 = 29
     End Enum
 
     Friend Enum CompTypeEnum
-        comptypeJet = 0
-        comptypePRV = 1
-        comptypePump = 2
-        comptypeSpray = 3
-        comptypeThreeWayValve = 4
-        comptypeValve = 5
-        comptypeValveCrit = 6
-        comptypeXsection = 7
+        comptypeJet = 18
+        comptypePRV = 9
+        comptypePump = 17
+        comptypeSpray = 16
+        comptypeThreeWayValve = 27
+        comptypeValve = 9
+        'a critical-flow valve, which no junction type of this program is
+        comptypeValveCrit = 0
+        comptypeXsection = 3
     End Enum
 
     Friend Enum ComputationType
@@ -595,9 +598,9 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ControlValveEnum
-        FCV = 0
-        PRV = 1
-        PSV = 2
+        FCV = 2
+        PRV = 0
+        PSV = 1
     End Enum
 
     Friend Enum ControlValveTypeEnum
@@ -679,18 +682,19 @@ Partial Module GlobalDeclarations
         None = 0
     End Enum
 
+    ' A control valve's ValveType: 0 PRV, 1 PSV, 2 FCV, 3 PDCV (ControlValve), here and in the enums below
     Friend Enum cvclassEnum
-        cvclassFCV = 0
-        cvclassPDV = 1
-        cvclassPRV = 2
-        cvclassPSV = 3
+        cvclassFCV = 2
+        cvclassPDV = 3
+        cvclassPRV = 0
+        cvclassPSV = 1
     End Enum
 
     Friend Enum CVEnums
-        jctFCV = 0
-        jctPDCV = 1
-        jctPRV = 2
-        jctPSV = 3
+        jctFCV = 2
+        jctPDCV = 3
+        jctPRV = 0
+        jctPSV = 1
     End Enum
 
     Friend Enum CVFailedCause
@@ -756,10 +760,10 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum cvvalveEnums
-        FCVtype = 0
-        PDCVtype = 1
-        PRVtype = 2
-        PSVtype = 3
+        FCVtype = 2
+        PDCVtype = 3
+        PRVtype = 0
+        PSVtype = 1
     End Enum
 
     Friend Enum CVvsPctEnums
@@ -867,7 +871,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum DirectConnectEnum
-        Teewye = 0
+        Teewye = 7
     End Enum
 
     Friend Enum DoneStatusEnum
@@ -909,7 +913,7 @@ Partial Module GlobalDeclarations
         cieAreaChange = 5
         cieBranch = 1
         cieCheckVlv = 10
-        cieControlVlv = 8
+        cieControlVlv = 9
         cieDeadEnd = 11
         cieElbow = 6
         cieFlowJct = 3
@@ -1011,7 +1015,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum eJunctionType
-        TrialString = 0
+        TrialString = 8
     End Enum
 
     ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
@@ -1021,7 +1025,7 @@ Partial Module GlobalDeclarations
         PressureKnown = 4
         ReliefValve = 21
         TankLevel = 2
-        SprinkerValve = 8
+        SprinkerValve = 16
         SurgeTank = 24
         Afd = 100
         Area = 101
@@ -1030,16 +1034,16 @@ Partial Module GlobalDeclarations
         Junction = 103
         BearingSpaceBodyAndPlate = 104
         RootsBlowerSpace = 105
-        GasTank = 2
+        GasTank = 22
         Blank = 106
-        Boundary = 107
+        Boundary = 1
         CheckValve = 10
         FlowKnown = 3
         Valve = 8
     End Enum
 
     Friend Enum eJuncType
-        eTankJunc = 0
+        eTankJunc = 2
     End Enum
 
     Friend Enum ElbowType
@@ -1081,12 +1085,13 @@ Partial Module GlobalDeclarations
         Steady = 0
     End Enum
 
+    ' A force set's type as kept: Difference, Point, Difference (3+ Pipes), Difference Exit, Difference Exit (3+ Pipes)
     Friend Enum enumForceSetNodeType
         NodeTypeDifference = 0
-        NodeTypeDifferenceExit = 1
-        NodeTypeDifferenceExitMulti = 2
-        NodeTypeDifferenceMulti = 3
-        NodeTypePoint = 4
+        NodeTypePoint = 1
+        NodeTypeDifferenceMulti = 2
+        NodeTypeDifferenceExit = 3
+        NodeTypeDifferenceExitMulti = 4
     End Enum
 
     Friend Enum enumGSCVariableTypes
@@ -1098,7 +1103,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum enumJunctionType
-        PUMP = 0
+        PUMP = 17
     End Enum
 
     Friend Enum enumPumpCategory
@@ -1175,10 +1180,11 @@ Partial Module GlobalDeclarations
         equivLengthFittingTypeValve = 3
     End Enum
 
+    ' A relief valve's ValveType: 1 internal, 2 at an exit, 3 inline exit (ReliefValve)
     Friend Enum eReliefValveType
-        InlineExit = 0
-        ValveAtExit = 1
-        ValveInternal = 2
+        InlineExit = 3
+        ValveAtExit = 2
+        ValveInternal = 1
     End Enum
 
     Friend Enum eScnType
@@ -1186,10 +1192,10 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum eValveType
-        FCV = 0
-        PDCV = 1
-        PRV = 2
-        PSV = 3
+        FCV = 2
+        PDCV = 3
+        PRV = 0
+        PSV = 1
     End Enum
 
     Friend Enum eVariableDataTypes
@@ -1342,13 +1348,13 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum fluidLibraryTypeEnum
-        fluidLibraryAFT = 0
-        fluidLibraryASMESteam = 1
-        fluidLibraryBayer = 2
-        fluidLibraryChempak = 3
-        fluidLibraryChempakMixture = 4
-        fluidLibraryRefProp = 5
-        fluidLibraryRefPropMixture = 6
+        fluidLibraryAFT = 1
+        fluidLibraryASMESteam = 4
+        fluidLibraryBayer = 5
+        fluidLibraryChempak = 2
+        fluidLibraryChempakMixture = 3
+        fluidLibraryRefProp = 6
+        fluidLibraryRefPropMixture = 7
     End Enum
 
     Friend Enum FluidPropertiesEnum
@@ -1533,11 +1539,12 @@ Partial Module GlobalDeclarations
         flwVolumeFlow = 1
     End Enum
 
+    ' A force set's type (enumForceSetNodeType numbers): Point (1) has no To pipe, the two exit types (3, 4) an exit area
     Friend Enum ForceSetTypeEnum
         ConstantForce = 0
         FORCE_SET_TYPE_BOTTOM_MASS_FLOW = 1
-        FORCE_SET_TYPE_INLET_FLOW = 2
-        FORCE_SET_TYPE_OUTLET_FLOW = 3
+        FORCE_SET_TYPE_INLET_FLOW = 3
+        FORCE_SET_TYPE_OUTLET_FLOW = 4
     End Enum
 
     Friend Enum ForceSumOutputEnum
@@ -1965,8 +1972,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JctType
-        PDCV = 0
-        Pump = 1
+        PDCV = 9
+        Pump = 17
         Tank = 2
         LateralAttached = 3
     End Enum
@@ -2067,7 +2074,8 @@ Partial Module GlobalDeclarations
         jcttypeSpray = 16
         jctTypeSurgeTank = 24
         JctTypeTank = 2
-        jcttypeValve = 8
+        'the control valve, as JctIsFCV/PRV/PSV/PDCV read it (JControlValve)
+        jcttypeValve = 9
         jcttypeVesselBurst = 2
         jctTypeVolCompensatingChokeOrifice = 12
         JctValve = 8
@@ -2156,7 +2164,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum Junction_Type
-        PUMP = 0
+        PUMP = 17
     End Enum
 
     ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
@@ -2174,7 +2182,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionEnums
-        junctionTURBINE = 0
+        junctionTURBINE = 29
     End Enum
 
     Friend Enum JunctionKindEnum
@@ -2182,23 +2190,24 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionLocalType
-        AIRVALVE = 0
-        CHECKVALVE = 1
-        CONTROLVALVE = 2
-        PUMP = 3
+        AIRVALVE = 25
+        CHECKVALVE = 10
+        CONTROLVALVE = 9
+        PUMP = 17
     End Enum
 
+    ' The Kv loss type of the valves (0 Cv, 1 K, 7 Kv)
     Friend Enum JunctionLossType
-        Kv = 0
+        Kv = 7
     End Enum
 
     Friend Enum JunctionModelEnum
-        JctCheckValve = 0
-        JctReliefValve = 1
+        JctCheckValve = 10
+        JctReliefValve = 21
     End Enum
 
     Friend Enum JunctionObjectTypes
-        TankJctObj = 0
+        TankJctObj = 2
     End Enum
 
     Friend Enum JunctionParamEnum
@@ -2239,7 +2248,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionSubType
-        TanksTransJunction = 0
+        TanksTransJunction = 2
     End Enum
 
     ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
@@ -2339,12 +2348,12 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JunctionTypes
-        PUMP_JUNCTION = 0
-        Valve = 1
-        Orifice = 2
-        Screen = 3
-        CheckValve = 4
-        ReliefValve = 5
+        PUMP_JUNCTION = 17
+        Valve = 8
+        Orifice = 12
+        Screen = 14
+        CheckValve = 10
+        ReliefValve = 21
         Valve2 = 6
     End Enum
 
@@ -2472,8 +2481,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum MaxMinEnum
-        MaxFlag = 0
-        MinFlag = 1
+        MaxFlag = 1
+        MinFlag = 0
         MaxOverTime = 2
         MinOverTime = 3
         maxWHValue = 4
@@ -2516,19 +2525,19 @@ Partial Module GlobalDeclarations
 
     Friend Enum MetadataEnum
         AmbientFluidName = 0
-        AmbientFluidVelocity = 1
+        AmbientFluidVelocity = 99
         AmbientTemperature = 2
         AverageTemperature = 3
-        BuriedPipePercentWavespeedIncreased = 4
-        Char_Stock = 5
-        Charge_Capacity = 6
-        Constraints = 7
+        BuriedPipePercentWavespeedIncreased = 43
+        Char_Stock = 71
+        Charge_Capacity = 44
+        Constraints = 100
         CritInterval = 8
-        DatabaseKey = 9
+        DatabaseKey = 34
         Defined = 10
-        Delta_T = 11
+        Delta_T = 64
         Design_Alert_List = 12
-        Design_Factor = 13
+        Design_Factor = 42
         Design_Factor_HT = 14
         Design_Factor_Loss = 15
         Diameter = 16
@@ -2543,23 +2552,23 @@ Partial Module GlobalDeclarations
         Fluid_Viscosity = 25
         Geometry = 26
         Heat_Removed_or_Added = 27
-        Heat_Transfer = 28
+        Heat_Transfer = 37
         HeatPumpEfficiency = 29
         HeatTraceType = 30
         HFWithConvection_or_U = 31
         HT_Num_Turns_PerLen = 32
         HT_Power_PerLen = 33
-        ID = 34
+        ID = 9
         IDUnitsOnly = 35
         Impedance = 36
-        Initial_Flow = 37
+        Initial_Flow = 28
         InsideFilmCoeff = 38
         IsJctConnector = 39
-        IsOptimized = 40
-        Jct_Connectors = 41
-        Losses = 42
-        Material = 43
-        Material_Type = 44
+        IsOptimized = 41
+        Jct_Connectors = 40
+        Losses = 13
+        Material = 4
+        Material_Type = 6
         ModulusElasticity = 45
         Nominal_Duty = 46
         NonCylinder_Dim1 = 47
@@ -2579,14 +2588,14 @@ Partial Module GlobalDeclarations
         RestraintType = 61
         RestraintValue = 62
         RockSoilRigidity = 63
-        Roughness_Spec = 64
+        Roughness_Spec = 11
         ScalingFactor = 65
         Show_In_Output = 66
         Show_On_VR = 67
         ShowEquivalentLengths = 68
         ShowNameNumberCutbacks = 69
         ShowOnWorkspace = 70
-        Size = 71
+        Size = 5
         Special_Condition = 72
         Speed = 73
         Square = 74
@@ -2614,8 +2623,8 @@ Partial Module GlobalDeclarations
         Wide_Hydraulic_Diam = 96
         Wide_Wetted_Perimeter = 97
         ZeroCostIfOptIsInitial = 98
-        Tag = 99
-        Length = 100
+        Tag = 1
+        Length = 7
     End Enum
 
     Friend Enum MinorLossTypeEnum
@@ -2625,8 +2634,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum modeComponentType_Enum
-        mCompPump = 0
-        mCompWeir = 1
+        mCompPump = 17
+        mCompWeir = 28
     End Enum
 
     Friend Enum ModelLoadErrorEnum
@@ -2657,13 +2666,13 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum modJunctionTypeEnum
-        SurgeTank = 0
-        TANK = 1
-        FLOW = 2
-        PRESSURE = 3
-        AIR_VALVE = 4
-        SPRAY_DISCHARGE = 5
-        VALVE = 6
+        SurgeTank = 24
+        TANK = 2
+        FLOW = 3
+        PRESSURE = 4
+        AIR_VALVE = 25
+        SPRAY_DISCHARGE = 16
+        VALVE = 8
     End Enum
 
     Friend Enum ModuleEnum
@@ -2710,10 +2719,10 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum myJunctionType
-        jctCV = 0
-        jctRelief = 1
-        jctSpray = 2
-        jctTank = 3
+        jctCV = 9
+        jctRelief = 21
+        jctSpray = 16
+        jctTank = 2
     End Enum
 
     Friend Enum NFPAmodeEnum
@@ -2729,11 +2738,11 @@ Partial Module GlobalDeclarations
         idPipe = 0
         JctObj = 1
         PipeObj = 2
-        Pump = 3
-        Valve = 4
-        Pcheck = 5
-        PRV = 6
-        PCV = 7
+        Pump = 17
+        Valve = 8
+        Pcheck = 10
+        PRV = 21
+        PCV = 9
     End Enum
 
     Friend Enum ObjItemTypeEnum
@@ -3127,13 +3136,14 @@ Partial Module GlobalDeclarations
         PipeOutputNone = 0
     End Enum
 
+    ' A pipe's TransientOutputType: 0 every section, 1 both ends, 2 the inlet, 3 the outlet, 4 none, 5 the user's sections
     Friend Enum pipeTransOutFileEnum
-        pipeTransOutFileNone = 0
-        pipeTransOutFileAll = 1
-        pipeTransOutFileInOut = 2
-        pipeTransOutFileUser = 3
-        pipeTransOutFileIn = 4
-        pipeTransOutFileOut = 5
+        pipeTransOutFileNone = 4
+        pipeTransOutFileAll = 0
+        pipeTransOutFileInOut = 1
+        pipeTransOutFileUser = 5
+        pipeTransOutFileIn = 2
+        pipeTransOutFileOut = 3
     End Enum
 
     Friend Enum PopUpConstants
@@ -3151,11 +3161,12 @@ Partial Module GlobalDeclarations
         FlowrateFixed = 2
     End Enum
 
+    ' A pump's PowerType as its curve data keeps it (pumptypeeffEnum): 0 efficiency, 1 power
     Friend Enum PowerTypeEnum
-        DEVELOPED_MODE = 0
-        Efficiency = 1
-        EFFICIENCY_MODE = 2
-        Power = 3
+        DEVELOPED_MODE = 1
+        Efficiency = 0
+        EFFICIENCY_MODE = 0
+        Power = 1
         TYPE_EFFIC = 4
     End Enum
 
@@ -3258,9 +3269,10 @@ Partial Module GlobalDeclarations
         ImprovedPLUS = 0
     End Enum
 
+    ' A project fluid's FluidType for the Chempak pure fluid (2) and mixture (3), as Fluid.FluidTypeEnum
     Friend Enum ProjectFluidType
-        HighSolver_Chempak = 0
-        LowSolver_Chempak = 1
+        HighSolver_Chempak = 3
+        LowSolver_Chempak = 2
     End Enum
 
     Friend Enum PropertyDefinitionTypeEnum
@@ -3788,13 +3800,14 @@ Partial Module GlobalDeclarations
         scenarioTypeMultiEvent = 2
     End Enum
 
+    ' A pipe's TransientOutputType: 0 every section, 1 both ends, 2 the inlet, 3 the outlet, 4 none, 5 the user's sections
     Friend Enum SectionInputType
         AllSections = 0
-        MaxandMinPipeSections = 1
+        MaxandMinPipeSections = 5
         MaxandMinVferSection = 2
-        MaxandMinXSection = 3
-        MaxandSSXSection = 4
-        NoSection = 5
+        MaxandMinXSection = 1
+        MaxandSSXSection = 3
+        NoSection = 4
     End Enum
 
     Friend Enum sepTypeEnum
@@ -3817,11 +3830,11 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ShowOnWorkspaceEnum
-        Show = 0
+        Show = 5
     End Enum
 
     Friend Enum SimpleJunctionType
-        PumpType = 0
+        PumpType = 17
     End Enum
 
     Friend Enum SinglePhaseEnum
@@ -4395,11 +4408,12 @@ Partial Module GlobalDeclarations
         StartTime = 3
     End Enum
 
+    ' AbsoluteTime: 0 time, 1 a single event, 2 two events cycling, 3 two events in sequence
     Friend Enum transientEventInitiationEnum
-        initiateDualCycling = 0
-        initiateDualSequence = 1
-        initiateOnCycle = 2
-        initiateWithTime = 3
+        initiateDualCycling = 2
+        initiateDualSequence = 3
+        initiateOnCycle = 1
+        initiateWithTime = 0
     End Enum
 
     Friend Enum TransientEventItemEnum
@@ -4443,19 +4457,21 @@ Partial Module GlobalDeclarations
         LastSOAValue = 0
     End Enum
 
+    ' A pipe's TransientOutputType: 0 every section, 1 both ends, 2 the inlet, 3 the outlet, 4 none, 5 the user's sections
     Friend Enum TransientOutputTypeEnum
-        TransientOutputNone = 0
-        Interior_Nodes = 1
-        Interior_Nodes_and_System_Outlet = 2
-        No_output = 3
-        System_Inlet = 4
-        System_Inlet_and_Outlet = 5
-        System_Outlet = 6
+        TransientOutputNone = 4
+        Interior_Nodes = 5
+        Interior_Nodes_and_System_Outlet = 0
+        No_output = 4
+        System_Inlet = 2
+        System_Inlet_and_Outlet = 1
+        System_Outlet = 3
     End Enum
 
+    ' Pipe_Mod.EventParameterType: 0 and -1 pipe events, 1 to 3 junction events
     Friend Enum transientParamTypeEnums
         eventtypePIPE_EVENT = 0
-        eventtypePIPE_EVENT_TWO = 1
+        eventtypePIPE_EVENT_TWO = -1
     End Enum
 
     Friend Enum transientPumpModelEnum
@@ -4608,7 +4624,7 @@ Partial Module GlobalDeclarations
     Friend Enum TransObjTypeEnum
         TransObjTypeAddLossCostReport = 0
         TransObjTypeChempakIR = 1
-        TransObjTypeFluidJctInfo = 2
+        TransObjTypeFluidJctInfo = 17
         TransObjTypeFluidPipeInfo = 3
         TransObjTypeGoal = 4
         TransObjTypeHex = 5
@@ -4623,7 +4639,7 @@ Partial Module GlobalDeclarations
         TransObjTypePipeHT = 14
         TransObjTypePump = 15
         TransObjTypeSlurry = 16
-        TransObjTypeTank = 17
+        TransObjTypeTank = 2
         TransObjTypeValve = 18
         TransObjTypeVariable = 19
     End Enum
@@ -4875,8 +4891,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum WorkspaceComponentEnum
-        wkspComponentJct = 0
-        wkspComponentPipe = 1
+        wkspComponentJct = 1
+        wkspComponentPipe = 2
     End Enum
 
     Friend Enum workspaceModeEnum
@@ -4889,7 +4905,8 @@ Partial Module GlobalDeclarations
         workspaceModePrepaste = 6
         workspaceModeRenumberWizard = 7
         workspaceModeScreenCap = 8
-        workspaceModeSelectObjects = 9
+        ' The idle mode, in which a double-click opens an object's window (vw_ObjectDoubleClicked)
+        workspaceModeSelectObjects = workspaceModeNone
     End Enum
 
     Friend Enum wsTBBtnStateEnum

@@ -41,6 +41,8 @@ Friend MustInherit Class JunctionTypeBase
     Public JctSupportsTransientData As Boolean
     Public JctSupportsTransientDataInOutfile As Boolean
     Public NumConstraints As Integer
+    'type-specific transient output values per time step (the transient output file adds the common ones)
+    Public NumTransientOutput As Integer
     Public OptimizeFlag As Integer
 
     'loss model data
@@ -483,6 +485,70 @@ Friend MustInherit Class JunctionTypeBase
             Return False
         End Get
     End Property
+
+    ''' <summary>
+    ''' Sets LossMultiplierValue from the loss multiplier table (X a diameter) at the diameter of
+    ''' the loss area, the base area over the junction's area ratio (JunctionCommon
+    ''' UpdatePipeAreaForLoss calls it). Without a table or an area the multiplier is kept.
+    ''' </summary>
+    Public Overridable Sub UpdateLossFactor(Optional ByRef diaChangeType As diaChangeEnum = diaChangeEnum.diaInput)
+        Dim JctIndex As Integer = Math.Abs(ParentJctIndex)
+        If JctIndex = 0 OrElse BaseAreaSqFt <= 0 OrElse LossMultipliers.NumDataPoints = 0 Then Exit Sub
+        Dim DiamFt As Single = CSng(Math.Sqrt(4 * BaseAreaSqFt / JctObj(JctIndex).BaseAreaRatio / Math.PI))
+        If UnitsExist(LossMultipliers.XUnits) Then DiamFt *= Convert_From_Feet(LossMultipliers.XUnits)
+        LossMultiplierValue = LossMultipliers.GetInterpolatedValue(DiamFt, 1, True, False, 0)
+        If LossMultiplierValue <= 0 Then LossMultiplierValue = 1
+    End Sub
+
+    'The type's first (0) and second (1) transient data sets; a type that keeps none has empty ones
+    Public Overridable ReadOnly Property TransientData(ByVal Index As Integer) As RawDataSet
+        Get
+            Return mvarNoTransientData
+        End Get
+    End Property
+    Private ReadOnly mvarNoTransientData As New RawDataSet
+
+    ''' <summary>
+    ''' The type's transient data as the input listing shows it; "" when neither data set varies.
+    ''' </summary>
+    Public Overridable Function GetTransientTextData() As String
+        If Not (TransientData(0).YDataVaries(1) Or TransientData(1).YDataVaries(1)) Then Return ""
+        Dim T As New System.Text.StringBuilder
+        T.Append(JctObj(ParentJctIndex).NumberAndName(True, 1, False)).Append(" Transient Data:")
+        If DependentValuesArePercents() Then T.Append(vbCrLf).Append(vbTab).Append("Dependent values are a percent of steady-state values")
+        For Idx As Integer = 0 To 1
+            If TransientData(Idx).YDataVaries(1) Then
+                If Idx = 1 Then T.Append(vbCrLf).Append(vbTab).Append("Second Transient")
+                For P As Integer = 1 To TransientData(Idx).NumDataPoints
+                    T.Append(vbCrLf).Append(vbTab).Append(ToSTR(TransientData(Idx).XValue(P))).Append(vbTab).Append(ToSTR(TransientData(Idx).YValue(P, 1)))
+                Next
+            End If
+        Next
+        Return T.ToString
+    End Function
+    Protected Overridable Function DependentValuesArePercents() As Boolean
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' The type's own checkpoint values (JunctionCommon adds the common ones); the simple types
+    ''' keep none between time steps.
+    ''' </summary>
+    Public Overridable Function BuildCheckpoint() As Checkpoint.CheckpointJctCommon
+        Return New Checkpoint.CheckpointJctCommon
+    End Function
+    Public Overridable Sub LoadCheckpoint(ByVal Chk As Checkpoint.CheckpointJctCommon)
+    End Sub
+
+    ''' <summary>
+    ''' Whether the initial transient input agrees with the steady-state input (SolveMod lists the
+    ''' junctions where it does not, with ErrorMessage). A type that keeps no steady setpoint to
+    ''' compare its transient data with always agrees.
+    ''' </summary>
+    Public Overridable Function SteadyTransientConsistent(ByRef ParentObj As JunctionCommon, ByRef ErrorMessage As String, Optional ByVal ReturnIssuesOnly As Boolean = False) As Boolean
+        ErrorMessage = ""
+        Return True
+    End Function
 
     'Changes one of the type's parameters from the change-parameters window; none by default
     Public Overridable Function ChangeJctSpecificParams(ByRef PrameterID As ComponentData.ChangeParamsEnum, ByRef ChangeCode As ComponentData.ChangeCodeEnum, ByRef NewSingleParam As Single, ByRef NewIntParam As Integer, ByRef NewStringParam As String) As Boolean

@@ -52,6 +52,8 @@ Partial Class MDIMain
         Next
         TIM_AutoSave.Interval = 60000
         StartPreferences()
+        BuildCommandMenus()
+        If DemoType = DT_NO_DEMO Then SetupDemo()
     End Sub
 
     'The Workspace is the first window shown (once the menus are built)
@@ -87,6 +89,7 @@ Partial Class MDIMain
             Return
         End If
         PrimaryWindowActive = Primary
+        If Primary = PrimaryWindowEnum.GRAPH_RESULTS_WINDOW Then LoadGraphFromWorkspaceLinks()
         ChangeMenus(Primary)
     End Sub
 
@@ -125,8 +128,10 @@ Partial Class MDIMain
     Friend Sub UpdateStatusBarObjectInfo(ByVal Hovering As Boolean)
         If FORMWorkspace Is Nothing Then Return
         Dim Selection = FORMWorkspace.DiagramWS.Selection
-        If Selection.Count = 1 AndAlso Selection.Primary IsNot Nothing Then
-            displayStatus(Selection.Primary.ToString())
+        Dim Obj As Object = WorkspaceModelObject(Selection.Primary)
+        UpdatePropertiesPanel(If(Selection.Count = 1, Obj, Nothing))
+        If Selection.Count = 1 AndAlso WorkspaceObjectName(Obj) <> "" Then
+            displayStatus(WorkspaceObjectName(Obj))
         ElseIf Selection.Count > 1 Then
             displayStatus(ToSTR(Selection.Count) & " objects selected")
         Else
@@ -377,8 +382,8 @@ Partial Class MDIMain
 
     'Copies the selected workspace objects and places the copies beside them
     Friend Sub MNU_EditDuplicate()
-        Dim View = FORMWorkspace.DiagramWS
-        View.CopySelection(View.Selection, New SizeF(40, 40), True)
+        MNU_EditCopyObjects()
+        MNU_EditPaste()
     End Sub
 
     'Copies the active window's picture to the clipboard
@@ -394,6 +399,11 @@ Partial Class MDIMain
     Friend Sub MNU_EditRenumberWizard()
         Renumberer.Visible = Not Renumberer.Visible
         If Renumberer.Visible Then FORMMDIControls.tabTop.SelectedTabPage = FORMMDIControls.tbProperties
+        'The Workspace is renumbered through its overview pane, clicked object by object
+        FORMWorkspace.DiagramRenumber.Observed = FORMWorkspace.DiagramWS
+        FORMWorkspace.DiagramRenumber.Visible = Renumberer.Visible
+        FORMWorkspace.DiagramRenumber.BringToFront()
+        FORMWorkspace.WorkspaceMode = If(Renumberer.Visible, workspaceModeEnum.workspaceModeRenumberWizard, workspaceModeEnum.workspaceModeNone)
     End Sub
 
     'Turns the highlighting of required input on or off
@@ -430,7 +440,7 @@ Partial Class MDIMain
         MNU_EditCopyGraphics()
     End Sub
     Private Sub tb_Common_Run_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_Common_Run.ItemClick
-        RunSolver(runsolverEnum.runsolverNewRun)
+        StartSolver()
     End Sub
     Private Sub tb_Common_ScenarioManager_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_Common_ScenarioManager.ItemClick
         FORMMDIControls.tabBottom.SelectedTabPage = FORMMDIControls.tbScenario

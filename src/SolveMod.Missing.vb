@@ -13,7 +13,8 @@ Partial Module SolveMod
     Friend Const ktTRUE As Integer = 1
 
     ' Junction type numbers (JunctionCommon.JctType, NumberOfComponentTypes index).
-    Friend Const JT_Branch As Integer = 1, JT_Tank As Integer = 2, JT_FlowKnown As Integer = 3, JT_ControlValve As Integer = 9
+    ' JT_ControlValve is the valve whose exit type (JValve.ExitType) the leg and exit checks read.
+    Friend Const JT_Branch As Integer = 1, JT_Tank As Integer = 2, JT_FlowKnown As Integer = 3, JT_ControlValve As Integer = 8
     Friend Const JT_PressureReducingValve As Integer = 9, JT_ExternalBoundary As Integer = 11, JT_Orifice As Integer = 12, JT_Spray As Integer = 16
     Friend Const JT_Pump As Integer = 17, JT_ReliefValve As Integer = 21, JT_GasAccumulator As Integer = 22, JT_SurgeTank As Integer = 24, JT_Weir As Integer = 28
     Friend Const JctTypeTank As Integer = 2, JctTypeFlowKnown As Integer = 3, JctTypePressure As Integer = 4, JctTypeValve As Integer = 8
@@ -24,10 +25,12 @@ Partial Module SolveMod
     Friend Const JUNCTION_CONTROLVALVE As Integer = 9, JUNCTION_CHECKVALVE As Integer = 10, JUNCTION_CAPPED As Integer = 11, JUNCTION_ORIFICE As Integer = 12
     Friend Const JUNCTION_GENCOMPONENT As Integer = 13, JUNCTION_GENERALNOROE As Integer = 13, JUNCTION_SCREEN As Integer = 14, JUNCTION_SPRAY As Integer = 16
     Friend Const JUNCTION_PLENUM As Integer = 19, JUNCTION_VENTURI As Integer = 20, JUNCTION_RELIEFVALVE As Integer = 21, JUNCTION_TURBINE As Integer = 29
+    ' The junction types whose pipes carry their own K in and out (K_In, K_Out): branch, reservoir,
+    ' assigned pressure, surge tank.
+    Friend Const jctNetwork As Integer = 1, jctBoundary As Integer = 2, jctSystemCurve As Integer = 4, jctSeriesPump As Integer = 24
     ' Types no model of this program holds; their cases are never met.
     Friend Const jctTypeNone As Integer = 0, jctTypeStart As Integer = 200, JctTypeVesselVapor As Integer = 201, JctTypeVesselLiquid As Integer = 202
     Friend Const jcttypeFeed As Integer = 203, jctTypeXfer As Integer = 204, JctTypeVesselLiquidOut As Integer = 205, JctTypeSPXB As Integer = 206, jctTypeEnd As Integer = 207
-    Friend Const jctNetwork As Integer = 210, jctBoundary As Integer = 211, jctSystemCurve As Integer = 212, jctSeriesPump As Integer = 213
 
     Friend Enum ENumJuncTypes
         Branch = 1
@@ -118,10 +121,11 @@ Partial Module SolveMod
     End Enum
 
     ' Loss models of the valves, checks and sprays.
+    ' (a valve's and a control valve's LossType: 0 Cv, 1 K, 7 Kv)
     Friend Enum ControlValveLossDataEnum
         ValveVarLossCvLoss = 0
-        ValveVarLossKvLoss = 1
-        ValveVarLossConstantK = 2
+        ValveVarLossKvLoss = 7
+        ValveVarLossConstantK = 1
         ValveVarUser = 3
         ValveVarLossCurveFit = 4
         ValveVarLossCurveFitReverse = 5
@@ -130,27 +134,29 @@ Partial Module SolveMod
         ValveVarBlowerCurve_Total = 8
         ValveVarBlowerCurve_Static = 9
     End Enum
+    ' A relief valve's LossType: 0 Cv, 7 Kv, 1 K, 12 Cd constant; 2 K and 3 resistance (head or pressure)
+    ' curves, 5 Cv and 8 Kv against opening
     Friend Enum RelValveLossDataEnum
         DataVar_RelValveLoss_Cv = 0
-        DataVar_RelValveLoss_KV = 1
-        DataVar_RelValveLoss_ConstantK = 2
-        DataVar_RelValveLoss_K = 2
-        DataVar_RelValveLoss_CurveFit = 3
-        DataVar_RelValveLoss_CurveFit_LtoP = 4
+        DataVar_RelValveLoss_KV = 7
+        DataVar_RelValveLoss_ConstantK = 1
+        DataVar_RelValveLoss_K = 12
+        DataVar_RelValveLoss_CurveFit = 2
+        DataVar_RelValveLoss_CurveFit_LtoP = 3
         DataVar_RelValveLoss_CurveFit_PtoL = 5
-        DataVar_RelValveLoss_SleeveValveCv = 6
-        DataVar_RelValveLoss_PressureSetpointHead = 7
-        DataVar_RelValveLoss_PressureSetpointPressure = 8
+        DataVar_RelValveLoss_SleeveValveCv = 8
+        DataVar_RelValveLoss_PressureSetpointHead = 3
+        DataVar_RelValveLoss_PressureSetpointPressure = 3
     End Enum
     Friend Enum cvLossTypeEnum
         cvLossTypeCv = 0
         CheckValveCvLoss = 0
-        cvLossTypeKv = 1
-        CheckValveKvLoss = 1
-        cvLossTypeKCoef = 2
-        CheckValveConstantK = 2
+        cvLossTypeKv = 7
+        CheckValveKvLoss = 7
+        cvLossTypeKCoef = 1
+        CheckValveConstantK = 1
         CheckValveCurveFit = 3
-        CheckValveCurveFitReverse = 4
+        CheckValveCurveFitReverse = 2
     End Enum
     Friend Enum SprayLossTypeEnum
         SprayLossTypeSprayCdA = 0
@@ -176,8 +182,8 @@ Partial Module SolveMod
         ControlPSVCouldNotCheckPressureReverseFlowPressureAdded = 7
         ControlPSVCouldNotCheckPressureFlowChoked = 8
     End Enum
-    ' Relief valve type of a surge relief valve.
-    Friend Const CSReliefValveTypeSurge As Integer = 1
+    ' Relief valve type (ValveType 1 internal, 2 at exit, 3 inline exit) of the valve that is an exit only while open.
+    Friend Const CSReliefValveTypeSurge As Integer = 3
 
     ' Source of a pump's preferred operating range.
     Friend Enum ePORSource
@@ -303,8 +309,8 @@ Partial Module SolveMod
         SLT_CurveFitReverse = 2
     End Enum
     Friend Enum RelValveTypeEnum
-        RelValveTypeInternal = 0
-        RelValveTypeSpray = 1
+        RelValveTypeInternal = 1
+        RelValveTypeSpray = 3
     End Enum
     Friend Enum InternalReliefValveLossTypeEnum
         CV_Variable = 0

@@ -24,16 +24,16 @@ Friend Class Spray
     Public PctDependentValues As Boolean
 
     'solver state
-    Friend RSpray As Single
-    Friend FlowState As Integer = 1
-    Friend ExitFlowrate As Single
-    Friend ExitPressureSolver As Single
-    Friend CdASolver As Single
-    Friend KFireSolver As Double
-    Friend SpargerHolesSolver As Integer
-    Friend SteadyCdA As Single
-    Friend LastCdA As Single
-    Friend SteadyKFire As Single
+    Public RSpray As Single
+    Public FlowState As Integer = 1
+    Public ExitFlowrate As Single
+    Public ExitPressureSolver As Single
+    Public CdASolver As Single
+    Public KFireSolver As Double
+    Public SpargerHolesSolver As Integer
+    Public SteadyCdA As Single
+    Public LastCdA As Single
+    Public SteadyKFire As Single
 
     Public Sub New()
         MyBase.New("Spray Discharge", 1, 1)
@@ -58,6 +58,15 @@ Friend Class Spray
     ''' Sets up the discharge for the solver: the exit pressure in psia, the orifice's Cd times
     ''' area in ft2 and the K factor in gpm/psi^0.5.
     ''' </summary>
+    'The exit flow and last CdA are kept at a checkpoint
+    Public Overrides Function BuildCheckpoint() As Checkpoint.CheckpointJctCommon
+        Return New Checkpoint.CheckpointSpray With {.ExitFlowrate = ExitFlowrate, .LastCdA = LastCdA}
+    End Function
+    Public Overrides Sub LoadCheckpoint(ByVal Chk As Checkpoint.CheckpointJctCommon)
+        ExitFlowrate = CSng(DirectCast(Chk, Checkpoint.CheckpointSpray).ExitFlowrate)
+        LastCdA = CSng(DirectCast(Chk, Checkpoint.CheckpointSpray).LastCdA)
+    End Sub
+
     Public Overrides Sub SetupInitialSolverData(ByRef SolverType As GlobalDeclarations.analysisTypeEnum)
         If ParentJctIndex > 0 Then ExitPressureSolver = ConvertExitValueToPressure(ParentJctIndex, ExitPressureType, ExitPressure, ExitPressureUnits, 2)
         Dim Area As Single = If(UnitsExist(FlowAreaUnits), FlowArea * Convert_To_Feet_Squared(FlowAreaUnits), 0)

@@ -14,6 +14,7 @@ Friend Class Valve
     Public Darby3KLossType As Integer
     Public CvKvFromTable As Integer
     Public PctOpen As Single = 100
+    Public ValveTypeSupportsOpenPct As Boolean = True
     Public PctDependentValues As PctDependenceEnum
     Public ExitType As Integer
     Public BackPressure As Single
@@ -27,16 +28,16 @@ Friend Class Valve
     Public AbsoluteTime As Integer
 
     'solver state
-    Friend BackPressureSolver As Single
-    Friend EquivLengthSolver As Single
-    Friend LastCv As Single
-    Friend LastKv As Single
-    Friend SteadyK As Single
-    Friend SteadyKv As Single
-    Friend CrackPressureDPSolver As Single
-    Friend ValveState As Integer
-    Friend OutputVolFlowAcc As Single
-    Friend OutputMassFlowAcc As Single
+    Public BackPressureSolver As Single
+    Public EquivLengthSolver As Single
+    Public LastCv As Single
+    Public LastKv As Single
+    Public SteadyK As Single
+    Public SteadyKv As Single
+    Public CrackPressureDPSolver As Single
+    Public ValveState As Integer
+    Public OutputVolFlowAcc As Single
+    Public OutputMassFlowAcc As Single
 
     Private mvarOpenPctInfo As New RawDataSet
     Private mvarTransient(1) As RawDataSet
@@ -122,6 +123,16 @@ Friend Class Valve
         End Get
     End Property
 
+    'The transient data sets as JunctionCommon.TransientDataExists reads them
+    Public Overrides ReadOnly Property TransientData(ByVal Index As Integer) As RawDataSet
+        Get
+            Return mvarTransient(Index)
+        End Get
+    End Property
+    Protected Overrides Function DependentValuesArePercents() As Boolean
+        Return PctDependentValues = 1
+    End Function
+
     ''' <summary>
     ''' Fraction open (0 to 1) at which the opening table gives this Cv (or Kv), by linear
     ''' interpolation; without a table the Cv is taken against the full-open Cv.
@@ -157,6 +168,15 @@ Friend Class Valve
     Public Function GetAreaFromCV(ByVal Cv As Single) As Single
         Return Cv / (38.0F * 0.6F)
     End Function
+
+    'The valve's last Cv and Kv are kept at a checkpoint
+    Public Overrides Function BuildCheckpoint() As Checkpoint.CheckpointJctCommon
+        Return New Checkpoint.CheckpointValve With {.LastCv = LastCv, .LastKv = LastKv}
+    End Function
+    Public Overrides Sub LoadCheckpoint(ByVal Chk As Checkpoint.CheckpointJctCommon)
+        LastCv = DirectCast(Chk, Checkpoint.CheckpointValve).LastCv
+        LastKv = DirectCast(Chk, Checkpoint.CheckpointValve).LastKv
+    End Sub
 
     Public Overrides Sub SetupInitialSolverData(ByRef SolverType As GlobalDeclarations.analysisTypeEnum)
         If ExitType <> 0 And ParentJctIndex > 0 Then BackPressureSolver = ConvertExitValueToPressure(ParentJctIndex, BackPressureType, BackPressure, BackPressureUnits, 2)
