@@ -53,7 +53,7 @@ Public Module Tools
                     ' verify the control is a tab page
                     If TypeOf tabPage IsNot AFTTabPage Then
 
-                        ExportLog.Add($"WARNING: Unexpected Control Type Encountered: '{GetType(Control).ToString()}'. Control skipped!")
+                        ExportLog.Add($"WARNING: Unexpected Control Type Encountered: '{tabPage.GetType().ToString()}'. Control skipped!")
                         Continue For
 
                     End If
@@ -65,7 +65,7 @@ Public Module Tools
                         ' acceptable child controls are aftgrid, listbox and treelist - if others are needed in the future,
                         ' they will need to be accounted for here
                         If TypeOf gridHolder IsNot AFTGrid AndAlso TypeOf gridHolder IsNot ListBox AndAlso TypeOf gridHolder IsNot TreeList Then
-                            ExportLog.Add($"WARNING: Child Control is unexpected type:'{GetType(Control).ToString()}'. Control skipped!")
+                            ExportLog.Add($"WARNING: Child Control is unexpected type:'{gridHolder.GetType().ToString()}'. Control skipped!")
 
                             Continue For
                         End If
