@@ -446,7 +446,37 @@ Partial Module SolveMod
     Friend AutoVaryValveBackupTransientData() As RawDataSet = New RawDataSet() {Nothing}
 
     Friend Sub ResetOutputGridInformation(ByVal Output As MultiScenarioOutput)
-        If Output IsNot Nothing Then Output.ClearAll()
+        If Output Is Nothing Then Return
+        Output.ClearAll()
+        'The rows of the current scenario: every pipe or junction, or the pumps, valves, heat
+        'exchangers or tanks of a summary, numbered in their kind as the output file numbers them
+        Dim Scenario As Integer = ScenarioMgr.CurrentNumber, MSScenario As Integer = 1, Count As Integer
+        If Output.GridType = objtypesEnum.objtypePipe OrElse Output.GridType = objtypesEnum.objtypePipeOptOutput OrElse Output.GridType = objtypesEnum.objtypeSlurryOutput Then
+            For PipeIndex As Integer = 1 To MaxPipeIndex
+                Count += 1
+                Output.AddGridItem(PipeIndex, PipeIndex, PipeObj(PipeIndex).Number, Scenario, MSScenario, ToSTR(PipeObj(PipeIndex).Number), Count)
+            Next
+            Return
+        End If
+        For JctIndex As Integer = 1 To MaxJctIndex
+            Dim Listed As Boolean
+            Select Case Output.GridType
+                Case objtypesEnum.objtypeJct : Listed = True
+                Case objtypesEnum.objtypePumpSummary : Listed = JctObj(JctIndex).JctType = JunctionType.PumpDischargeHead
+                Case objtypesEnum.objtypeValveSummary
+                    Select Case JctObj(JctIndex).JctType
+                        Case JunctionType.ONEDVALVE, JunctionType.TJUNCTION, JunctionType.TJUNCTION_STEAM, JunctionType.HoldingTankTJct : Listed = True
+                        Case Else : Listed = False
+                    End Select
+                Case objtypesEnum.objtypeHexSummary : Listed = JctObj(JctIndex).JctType = JunctionType.HXJCT_MULTIPLEPIPEHT
+                Case objtypesEnum.objtypeTankSummary : Listed = JctObj(JctIndex).JctType = JunctionType.TANKTJCT
+                Case Else : Listed = False
+            End Select
+            If Listed Then
+                Count += 1
+                Output.AddGridItem(JctIndex, JctIndex, JctObj(JctIndex).Number, Scenario, MSScenario, ToSTR(JctObj(JctIndex).Number), Count)
+            End If
+        Next
     End Sub
 
     ''' <summary>The orifice flow area that gives loss factor K (on the pipe area) with discharge coefficient Cd.</summary>
