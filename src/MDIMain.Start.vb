@@ -51,7 +51,6 @@ Partial Class MDIMain
         Read_INI_TransientControlPreferences(TransientControl)
         Read_INI_Sectioning(SectioningData)
         Read_INI_OutputPref(0, OutputData)
-        Graphics.ResetVRSettings(VisualOutput)
         WkspGroups = New GroupManager
         GroupMasterRegistry = New GroupManager
         ForceSetManager = New ForceSetManager_Cls

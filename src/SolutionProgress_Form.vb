@@ -76,8 +76,6 @@ Friend Class SolutionProgress_Form
     Private Sub SolutionProgress_Form_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Application.DoEvents()
         RunSolver(runsolverEnum.runsolver_Iterate, False, "")
-        'The results go into the Output window while the window is up, as a batch run shows them
-        If BTN_ViewOutput.Enabled Then ViewResults(False, True, True, If(FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeSteady, -1, 0))
         If SolverError <> SolverErrorEnum.NO_ERRORS AndAlso Not BTN_ViewOutput.Enabled Then BTN_Cancel.Text = "Close"
     End Sub
 
