@@ -30,4 +30,58 @@ Public Class ResultsTests
         Main.Dispose()
     End Sub
 
+    ' After the steady run of two reservoirs (100 ft and 50 ft, 1000 ft of 6.065 in pipe), View
+    ' Output shows the general, warnings, pipe and junction pages; the pipe table's row holds the
+    ' flow the solver left in the pipe.
+    <Fact>
+    Public Sub OutputWindowShowsTheSteadyRun()
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim Main = CodeBase.GlobalDeclarations.FORMMDI
+        Main.Show()
+        CodeBase.GlobalDeclarations.ViewerVersion = False
+        Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        For Each X In {100, 400}
+            Dim Button = GetType(CodeBase.Workspace_Form).GetProperty("IMGToolbox02", Flags).GetValue(W)
+            Dim Screen = W.DiagramWS.PointToScreen(New Drawing.Point(X, 100))
+            W.vw_DragDrop(W.DiagramWS, New DragEventArgs(New DataObject("System.Windows.Forms.ToolStripItem", Button), 0, Screen.X, Screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
+        Next
+        GetType(CodeBase.Workspace_Form).GetMethod("ToolboxPipe_MouseDown", Flags).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        For Each Step1 In {Tuple.Create("Down", 100), Tuple.Create("Move", 250), Tuple.Create("Move", 400), Tuple.Create("Up", 400)}
+            W.DiagramWS.GetType().GetMethod("OnMouse" & Step1.Item1, Flags).Invoke(W.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, Step1.Item2, 100, 0)})
+        Next
+        For Each J In {Tuple.Create(1, 100.0!), Tuple.Create(2, 50.0!)}
+            With CodeBase.GlobalDeclarations.JctObj(J.Item1).JTank
+                .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+            End With
+        Next
+        With CodeBase.GlobalDeclarations.PipeObj(1)
+            .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0)
+            .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
+        End With
+        CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "ResultsTests_steady.imp")
+        Dim Closer As New Timer With {.Interval = 200}
+        AddHandler Closer.Tick, Sub()
+                                    Dim F = CodeBase.GlobalDeclarations.FORMSolutionProgress
+                                    If F IsNot Nothing AndAlso F.Visible AndAlso F.BTN_ViewOutput.Enabled Then F.BTN_ViewOutput.PerformClick()
+                                    For Each Box As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                                        If Box.Modal AndAlso Box IsNot F AndAlso Box.Visible Then Box.DialogResult = DialogResult.Cancel
+                                    Next
+                                End Sub
+        Closer.Start()
+        GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+        Closer.Stop()
+        Dim Output = CodeBase.GlobalDeclarations.FORMOutput
+        For Each Page In {Output.TAB_GeneralOutput.TabPageFromKey("General"), Output.TAB_GeneralOutput.TabPageFromKey("Warnings"), Output.TAB_PipeOutput.TabPageFromKey("Pipe_Output_Table"), Output.TAB_JunctionOutput.TabPageFromKey("All_Junction_Table")}
+            Assert.NotNull(Page)
+        Next
+        Dim Flow = CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe
+        Assert.True(Flow > 0)
+        Dim Cells = Enumerable.Range(1, Output.GRD_PipeOutput.Cols - 1).Select(Function(C) Output.GRD_PipeOutput.TextMatrix(1, C))
+        Assert.Contains(Cells, Function(Cell) Math.Abs(Val(Cell) - Flow) < Flow * 0.001)
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
