@@ -30,6 +30,7 @@ Partial Class MDIMain
         ScenarioMgr.ActiveScenario.InitializeParentDBConnects()
         ReadApplicationInitializationFile()
         Read_INI_File(0)
+        GraphParameters.ReadTransferUserDefaults()
         InitializeJunctionSizes()
         LoadModelDefaults()
         ScenarioMgrControl1.initialize()
