@@ -35,7 +35,7 @@ Friend Class Graph_UC
     Friend GraphHeader As New ChartTitle
     Friend cmGraphsi As New DevExpress.XtraBars.PopupMenu
 
-    Friend GraphGraphset As Graph_Cls
+    Friend GraphGraphset As New Graph_Cls
     Friend GraphGrTransObj As New GraphTransient
     Friend AnimationGraph As AFTGraphData
     Friend AnimationMode As AnimationModeEnum
