@@ -30,6 +30,7 @@ Partial Class MDIMain
         ScenarioMgr.ActiveScenario.InitializeParentDBConnects()
         ReadApplicationInitializationFile()
         Read_INI_File(0)
+        GraphParameters.ReadTransferUserDefaults()
         InitializeJunctionSizes()
         LoadModelDefaults()
         ScenarioMgrControl1.initialize()
@@ -50,6 +51,7 @@ Partial Class MDIMain
         Read_INI_SolutionPreferences(SolutionData)
         Read_INI_TransientControlPreferences(TransientControl)
         Read_INI_Sectioning(SectioningData)
+        Read_INI_OutputPref(0, OutputData)
         WkspGroups = New GroupManager
         GroupMasterRegistry = New GroupManager
         ForceSetManager = New ForceSetManager_Cls
