@@ -1,0 +1,89 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+Imports CodeBase
+
+Public Class ModelFileRoundTripTests
+
+    ' A model of junctions and pipes with their data and a transient setting, saved with File > Save
+    ' and opened again with File > 1 (its recent file), is the same model: the same junction lines
+    ' (their common data as the save writes it; a branch's type data has values worked out on
+    ' opening), pipes, values, layers and setting.
+    <Fact>
+    Public Sub SavedModelOpensAsTheSameModel()
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim Main = GlobalDeclarations.FORMMDI
+        Main.Show()
+        GlobalDeclarations.ViewerVersion = False
+        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "RoundTrip" & Guid.NewGuid.ToString("N") & ".imp")
+        ' the notes the open shows (library sources of the pipes and junctions) are closed as a user would
+        Dim CloseNotes As New Timer With {.Interval = 300}
+        AddHandler CloseNotes.Tick, Sub()
+                                        For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
+                                            If F IsNot Main AndAlso F.Modal Then F.Close()
+                                        Next
+                                    End Sub
+        CloseNotes.Start()
+        Try
+            Dim Ws = GlobalDeclarations.FORMWorkspace
+            For Each J In {Tuple.Create(2, 100.0F), Tuple.Create(1, 300.0F), Tuple.Create(2, 500.0F)}
+                Ws.JunctionDragEnd(CType(J.Item1, GlobalDeclarations.JunctionTypeEnum), J.Item2, 150.0F, 0, False, Nothing, "")
+            Next
+            For i As Integer = 1 To 2
+                GlobalDeclarations.MaxPipeIndex += 1
+                ReDim Preserve GlobalDeclarations.PipeObj(i)
+                Dim P As New Pipe_Cls With {.PipeIndex = i, .ScenarioName = ComponentData.ScenarioMgr.CurrentPathName}
+                GlobalDeclarations.PipeObj(i) = P
+                P.Number = Workspace_Mod.FindAvailPipeNum(-1)
+                P.GoPipe.AFTPipe = P
+                Ws.DiagramWS.Document.Add(P.GoPipe)
+                CType(P.GoPipe.RealLink, Northwoods.Go.GoStroke).AddPoint(GlobalDeclarations.JctObj(i).GoJunction.Center)
+                CType(P.GoPipe.RealLink, Northwoods.Go.GoStroke).AddPoint(GlobalDeclarations.JctObj(i + 1).GoJunction.Center)
+                P.Name = "Line " & i : P.ID = 6.065! + i : P.IDUnits = "inches" : P.Roughness = 0.0018! : P.AddLengthSegment(100.0! * i, 0) : P.LengthUnits = "feet"
+            Next
+            ComponentData.AutoConnectAll(True)
+            For i As Integer = 1 To 3
+                GlobalDeclarations.JctObj(i).Name = "J" & i : GlobalDeclarations.JctObj(i).Elevation = 10 * i : GlobalDeclarations.JctObj(i).ElevationUnits = "feet"
+            Next
+            ComponentData.TransientControl.StopTime = 12.5!
+            Dim Common = Function(Line As String) Line.Substring(0, Line.IndexOf(",-999,"))
+            Dim Jcts = Enumerable.Range(1, 3).Select(Function(i) Common(GlobalDeclarations.JctObj(i).BuildData())).ToList
+            Dim Pipes = Enumerable.Range(1, 2).Select(Function(i) GlobalDeclarations.PipeObj(i)).Select(Function(p) String.Join("|", p.Number, p.Name, p.ID, p.IDUnits, p.Roughness, p.LengthTotal, p.LengthUnits, p.UpstreamJctLabel, p.DownstreamJctLabel)).ToList
+            GlobalDeclarations.ProjectPathName = Path
+            GlobalDeclarations.ProjectName = IO.Path.GetFileName(Path)
+            Main.MNU_FileSave()
+
+            Main.MNU_FileNew()
+            Assert.Equal(0, GlobalDeclarations.MaxJctIndex)
+            GlobalDeclarations.LastFile(1) = Path
+            GetType(MDIMain).GetMethod("tb_File_Previous_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_Previous1, Nothing)})
+
+            Assert.Equal(3, GlobalDeclarations.MaxJctIndex)
+            Assert.Equal(2, GlobalDeclarations.MaxPipeIndex)
+            For i As Integer = 1 To 3
+                ' an opened model's objects are locked (LoadScenario); as saved they were not
+                GlobalDeclarations.JctObj(i).Locked = False
+                Assert.Equal(Jcts(i - 1), Common(GlobalDeclarations.JctObj(i).BuildData()))
+            Next
+            Assert.Equal(Pipes, Enumerable.Range(1, 2).Select(Function(i) GlobalDeclarations.PipeObj(i)).Select(Function(p) String.Join("|", p.Number, p.Name, p.ID, p.IDUnits, p.Roughness, p.LengthTotal, p.LengthUnits, p.UpstreamJctLabel, p.DownstreamJctLabel)).ToList)
+            Assert.Equal(12.5!, ComponentData.TransientControl.StopTime)
+            Assert.Equal(1, LayerCount())
+            Main.MNU_FileNew()
+        Finally
+            CloseNotes.Dispose()
+            Main.Close()
+            Main.Dispose()
+            For Each F As String In IO.Directory.GetFiles(IO.Path.GetDirectoryName(Path), IO.Path.GetFileNameWithoutExtension(Path) & ".*")
+                IO.File.Delete(F)
+            Next
+        End Try
+    End Sub
+
+    ' Read in a method of its own: the layer module's shared data is made only once the start has
+    ' read the workspace preferences it takes its fonts from.
+    Private Shared Function LayerCount() As Integer
+        Return Workspace_Layers_Module.WorkspaceLayersDS.Layer.Rows.Count
+    End Function
+
+End Class
