@@ -115,6 +115,8 @@ Public Class SolverTests
         ' Darcy-Weisbach with the friction factor the run reports: the 50 ft of head is lost in the pipe
         Dim D As Double = 6.065 / 12, V As Double = MassFlow / 62.3 / (Math.PI * D * D / 4)
         Assert.InRange(Friction * 1000 / D * V * V / (2 * 32.174), 49.9, 50.1)
+        ' a new model leaves no output behind for the windows of later tests
+        Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()
     End Sub

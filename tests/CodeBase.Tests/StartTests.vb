@@ -59,7 +59,7 @@ Public Class StartTests
         Assert.NotNull(CodeBase.Pipe_Mod.ForceSetManager)
         Assert.NotNull(CodeBase.ComponentData.SystemData.ProjectFluid)
         Assert.Equal(1, Main.ScenarioMgrControl1.TVW_Scenarios.Nodes.Count)
-        Assert.Equal(1, CodeBase.Workspace_Layers_Module.WorkspaceLayersDS.Layer.Rows.Count)
+        Assert.Equal(1, LayerCount())
         Assert.False(Main.tb_Common_Run.Enabled)
         Assert.True(CodeBase.GlobalDeclarations.FORMWorkspace.ToolStrip1.Visible)
         CodeBase.GlobalDeclarations.ViewerVersion = False
@@ -71,5 +71,11 @@ Public Class StartTests
         Main.Close()
         Main.Dispose()
     End Sub
+
+    ' Read apart from the test's own body: Mono runs a module's initializer when a method that
+    ' names it is compiled, before the start has set the preferences it reads.
+    Private Shared Function LayerCount() As Integer
+        Return CodeBase.Workspace_Layers_Module.WorkspaceLayersDS.Layer.Rows.Count
+    End Function
 
 End Class
