@@ -154,7 +154,9 @@ Partial Class MDIMain
 
 #Region "Checklist"
     'The analysis checklist marks (ChecklistEnum); the old names reach the same marks
-    Private ReadOnly CheckListMarks(12) As Boolean
+    'Items the Analysis Setup does not require keep their state, so they start complete; the
+    'pipes and junctions item starts open until the Analysis Setup finds them defined
+    Private ReadOnly CheckListMarks() As Boolean = {True, True, True, True, True, True, True, False, True, True, True, True, True}
     Friend ModelReady As Boolean
 
     Default Friend Property Item(ByVal Index As Integer) As Boolean
@@ -230,10 +232,11 @@ Partial Class MDIMain
         End Set
     End Property
 
-    'The model is ready to run when the nine checklist items (0 to 8) are complete
+    'The model is ready to run when it has pipes and the checklist items that the Analysis Setup
+    'keeps (DataComplete.UpdateChecklistStatus: sectioning to pulsation) are complete
     Friend Sub UpdateCheckList()
-        ModelReady = True
-        For Index As Integer = 0 To 8
+        ModelReady = MaxPipeIndex > 0
+        For Index As Integer = ChecklistEnum.checkListSectionPipes To ChecklistEnum.checkListPFAParameters
             If Not CheckListMarks(Index) Then ModelReady = False
         Next
         tb_Common_Run.Enabled = ModelReady
