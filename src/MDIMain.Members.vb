@@ -363,6 +363,7 @@ Partial Class MDIMain
         WorkspaceLayers.HideImportInfoFlyout()
         ClearModelObjects()
         ClearOutputWindows(False, False, False, False, False)
+        OutputData.IsThereOutput = 0
         InitializeProjectObjects()
         ProjectName = "Untitled"
         ProjectPathName = ""

@@ -80,6 +80,7 @@ Public Class ResultsTests
         Assert.True(Flow > 0)
         Dim Cells = Enumerable.Range(1, Output.GRD_PipeOutput.Cols - 1).Select(Function(C) Output.GRD_PipeOutput.TextMatrix(1, C))
         Assert.Contains(Cells, Function(Cell) Math.Abs(Val(Cell) - Flow) < Flow * 0.001)
+        Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()
     End Sub
