@@ -32,15 +32,15 @@ Partial Class MDIMain
         Read_INI_File(0)
         GraphParameters.ReadTransferUserDefaults()
         InitializeJunctionSizes()
+        ClearModelObjects()
         LoadModelDefaults()
         ScenarioMgrControl1.initialize()
     End Sub
 
-    'A new model: no objects, the analysis data of the defaults and preferences (as a scenario's
+    'A new model (its objects cleared by the caller): the analysis data of the defaults and preferences (as a scenario's
     'parent data is loaded), new groups and force sets, the model data columns and the base layer
     Friend Sub LoadModelDefaults()
         ReDim NumberOfComponentTypes(componentID.PayneVesselID)
-        ClearModelObjects()
         LoadSysDataDefaults(SystemData)
         LoadSolutionCtrlPrefDefaults(SolutionData, False)
         LoadSectioningDefaults(SectioningData)
