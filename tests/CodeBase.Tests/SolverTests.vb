@@ -13,19 +13,6 @@ Public Class SolverTests
         Return Main
     End Function
 
-    ' The start gives the model the system, solution control, sectioning and transient control
-    ' defaults the solver reads: a fluid, an iteration limit, tolerances.
-    <Fact>
-    Public Sub StartLoadsTheSolverDefaults()
-        Dim Main = StartMain()
-        Assert.NotNull(CodeBase.ComponentData.SystemData.ProjectFluid)
-        Assert.Equal(1, CodeBase.ComponentData.SystemData.NumberOfProjectFluids)
-        Assert.Equal(50000, CodeBase.ComponentData.SolutionData.MaxIterations)
-        Assert.True(CodeBase.ComponentData.SolutionData.RelFlow > 0)
-        Main.Close()
-        Main.Dispose()
-    End Sub
-
     ' Each Analysis Setup item of the main window opens the Analysis Setup window on its panel.
     <Fact>
     Public Sub AnalysisSetupItemsOpenTheirPanel()

@@ -58,6 +58,7 @@ Public Class StartTests
         Assert.NotNull(CodeBase.ComponentData.WkspGroups)
         Assert.NotNull(CodeBase.Pipe_Mod.ForceSetManager)
         Assert.NotNull(CodeBase.ComponentData.SystemData.ProjectFluid)
+        Assert.Equal(50000, CodeBase.ComponentData.SolutionData.MaxIterations)
         Assert.Equal(1, Main.ScenarioMgrControl1.TVW_Scenarios.Nodes.Count)
         Assert.Equal(1, LayerCount())
         Assert.False(Main.tb_Common_Run.Enabled)
