@@ -257,11 +257,11 @@ Partial Friend Class CurveFit_Form
 #Region "General Global Procedures"
 
     ''' <summary>
-    ''' Fluid-property forms turn Polynomial into PolynomialFluid. A Constant selection is replaced
-    ''' by the first list entry whenever the list has one.
+    ''' Fluid-property forms turn Polynomial into PolynomialFluid. A Constant selection (or none, as
+    ''' for a new solid's constant properties) is replaced by the first list entry whenever the list has one.
     ''' </summary>
     Private Function getCurveType() As curvefittypeEnums
-        getCurveType = DirectCast(LST_CurveFitType.SelectedItem, AFTListItem).Value
+        getCurveType = If(DirectCast(LST_CurveFitType.SelectedItem, AFTListItem), New AFTListItem("", curvefittypeEnums.curvefittypeConstant)).Value
         If mvarFormUsageType = formusageEnum.formusageFluidProperties And
             getCurveType = curvefittypeEnums.curvefittypePolynomial Then
             getCurveType = curvefittypeEnums.curvefittypePolynomialFluid

@@ -3048,7 +3048,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum PhysicalPropertyTypeEnum
-        Constant = 0
+        Constant = 1 'a one-constant polynomial, the only fit type the solid writes and reads with its constants
     End Enum
 
     Friend Enum PipeDatColEnum

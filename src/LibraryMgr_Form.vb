@@ -42,6 +42,8 @@ Friend Class LibraryMgr_Form
 
     Private Sub BTN_Solids_Click(sender As Object, e As EventArgs) Handles BTN_Solids.Click
         Using Editor As New DBManage_Solids_Form
+            'Solids are added, changed and deleted here: the editor's Load hides its buttons, so they are shown once it is up
+            AddHandler Editor.Shown, Sub() Array.ForEach({Editor.BTN_AddSolid, Editor.BTN_ChangeSolidConstants, Editor.BTN_ChangeSolidName, Editor.BTN_DeleteSolid}, Sub(B) B.Visible = True)
             Editor.ShowDialog(Me)
         End Using
     End Sub

@@ -36,7 +36,7 @@ Partial Class MDIMain
     End Sub
 
     Private Sub tb_Database_SolidsLibrary_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_Database_SolidsLibrary.ItemClick
-        Using Library As New DBManage_Solids_Form
+        Using Library As New LibraryMgr_Form(LibraryMgr_Form.LibrarySection.Solids)
             Library.ShowDialog(Me)
         End Using
     End Sub
