@@ -127,8 +127,8 @@ Partial Module ComponentData
         GateValve = 8
         GenComp = 13
         Heat_Exchanger = 15
-        HRMBDCVLV_POS = 8
-        HXJCT_MULTIPLEPIPEHT = 15
+        HRMBDCVLV_POS = 123
+        HXJCT_MULTIPLEPIPEHT = 124
         jctCONTROLVALVE = 9
         jctPump = 17
         jctSurgeTank = 24
@@ -140,7 +140,7 @@ Partial Module ComponentData
         Pressure = 4
         PRValve = 21
         Pump = 17
-        PumpDischargeHead = 17
+        PumpDischargeHead = 125
         PumpDschge = 17
         PumpJct = 17
         ReliefValve = 21
@@ -149,7 +149,7 @@ Partial Module ComponentData
         Spray = 16
         SurgeD = 24
         Tank = 2
-        TANKTJCT = 2
+        TANKTJCT = 126
         Tee = 7
         TeeTwoInOneOutDividing = 108
         TeeWye = 7
@@ -162,10 +162,10 @@ Partial Module ComponentData
         dynamic_flow = 109
         KnownPressureFlow = 4
         HeadControl_Valve = 9
-        ONEDVALVE = 8
-        TJUNCTION = 7
-        TJUNCTION_STEAM = 7
-        HoldingTankTJct = 2
+        ONEDVALVE = 127
+        TJUNCTION = 128
+        TJUNCTION_STEAM = 129
+        HoldingTankTJct = 130
         RESERVOIR_JCT = 2
         TANK_JCT = 2
         GENPUMP_JCT = 17

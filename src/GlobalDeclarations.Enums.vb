@@ -278,8 +278,8 @@ Partial Module GlobalDeclarations
 
     Friend Enum cavitationModelEnum
         cavitationModelNone = 0
-        cavitationModelDGCM = 1
-        cavitationModelDVCM = 2
+        cavitationModelDGCM = 2
+        cavitationModelDVCM = 1
         None = 0
     End Enum
 
@@ -4373,7 +4373,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum transientCavitationModelEnum
-        Add_Void_Node = 0
+        Add_Void_Node = 2
     End Enum
 
     Friend Enum transientCavitationType
@@ -4510,7 +4510,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum TransientTypeEnum
-        TransientTypeNormal = 0
+        TransientTypeNormal = 1
         TransientTypeSingleEvent = 1
         TransientTypeDualEventCyclic = 2
         FixedXChange = 3

@@ -223,13 +223,13 @@ Partial Friend Class Pipe_Cls
 
         ' Wavespeed below divides by TimeStep·segments, so a zero time step or no segments leaves
         ' before any array is sized.
-        If ComponentData.SectioningData.TimeStep = 0 Or mvarNumLengthSegments <= 0 Then
+        If ComponentData.SectioningData.TimeStep = 0 Or mvarNSections <= 0 Then
             'Transient outputs will be set@status screen
             Exit Sub
         End If
 
         'Update wavespeed of this pipe for current segmentation constraint
-        WavespeedSolver = LengthTotalFeet / (mvarNumLengthSegments * ComponentData.SectioningData.TimeStep)   'No rounding is done here to increase speed
+        WavespeedSolver = LengthTotalFeet / (mvarNSections * ComponentData.SectioningData.TimeStep)   'No rounding is done here to increase speed
 
         'Get waterhammer constant for actual segmentation
         If Me.isJctConnector = False Then
@@ -286,7 +286,7 @@ Partial Friend Class Pipe_Cls
         If ComponentData.SystemData.VariableGExists = enumVariableExists.No Then
             ' HToP converts feet of elevation change into pressure for the DZ terms of the
             ' pressure march.
-            mvarHToP = mvarrho * ComponentData.SystemData.Gravity * 0.0002158399718807119
+            mvarHToP = mvarrho * ComponentData.SystemData.Gravity * 0.0069444438888889
         Else
             'Lookup pipe gravity 
             mvarHToP = mvarrho * G * 0.0002158399718807119
@@ -369,7 +369,7 @@ Partial Friend Class Pipe_Cls
                 CurrentLiquidLevelStation = 0
                 EndPointHighElevation = enumEndPts.EndPt1
             Else
-                CurrentLiquidLevelStation = mvarNumLengthSegments
+                CurrentLiquidLevelStation = mvarNSections
                 EndPointHighElevation = enumEndPts.EndPt2
             End If
 
@@ -377,74 +377,74 @@ Partial Friend Class Pipe_Cls
         End If
 
         'Add support for allocation of transient output arrays if SPM enabled
-        ReDim mvarPStagSecNew(mvarNumLengthSegments)
-        ' Each array holds N+1 nodes, indexed 0..N, for N length segments.
-        ReDim mvarPStagSecOld(mvarNumLengthSegments)
-        ReDim mvarFlowUpSecNew(mvarNumLengthSegments)
-        ReDim mvarFlowUpSecOld(mvarNumLengthSegments)
-        ReDim mvarFlowDnSecNew(mvarNumLengthSegments)
-        ReDim mvarFlowDnSecOld(mvarNumLengthSegments)
-        ReDim mvarVVSecOld(mvarNumLengthSegments)
-        ReDim mvarVVSecNew(mvarNumLengthSegments)
-        ReDim mvarVmVsmSecNew(mvarNumLengthSegments)
-        ReDim mvarImSecNew(mvarNumLengthSegments)
-        ReDim mvarffactorSecNew(mvarNumLengthSegments)
+        ReDim mvarPStagSecNew(mvarNSections)
+        ' Each array holds N+1 nodes, indexed 0..N, for N sections.
+        ReDim mvarPStagSecOld(mvarNSections)
+        ReDim mvarFlowUpSecNew(mvarNSections)
+        ReDim mvarFlowUpSecOld(mvarNSections)
+        ReDim mvarFlowDnSecNew(mvarNSections)
+        ReDim mvarFlowDnSecOld(mvarNSections)
+        ReDim mvarVVSecOld(mvarNSections)
+        ReDim mvarVVSecNew(mvarNSections)
+        ReDim mvarVmVsmSecNew(mvarNSections)
+        ReDim mvarImSecNew(mvarNSections)
+        ReDim mvarffactorSecNew(mvarNSections)
 
-        ReDim mvarPStagSecMax(mvarNumLengthSegments)
-        ReDim mvarPStagSecMin(mvarNumLengthSegments)
-        ReDim mvarPStaticSecMax(mvarNumLengthSegments)
-        ReDim mvarPStaticSecMin(mvarNumLengthSegments)
-        ReDim mvarFlowUpSecMax(mvarNumLengthSegments)
-        ReDim mvarFlowUpSecMin(mvarNumLengthSegments)
-        ReDim mvarFlowDnSecMax(mvarNumLengthSegments)
-        ReDim mvarFlowDnSecMin(mvarNumLengthSegments)
-        ReDim mvarVVSecMax(mvarNumLengthSegments)
-        ReDim mvarREUpSecMax(mvarNumLengthSegments)
-        ReDim mvarREUpSecMin(mvarNumLengthSegments)
-        ReDim mvarREDnSecMax(mvarNumLengthSegments)
-        ReDim mvarREDnSecMin(mvarNumLengthSegments)
+        ReDim mvarPStagSecMax(mvarNSections)
+        ReDim mvarPStagSecMin(mvarNSections)
+        ReDim mvarPStaticSecMax(mvarNSections)
+        ReDim mvarPStaticSecMin(mvarNSections)
+        ReDim mvarFlowUpSecMax(mvarNSections)
+        ReDim mvarFlowUpSecMin(mvarNSections)
+        ReDim mvarFlowDnSecMax(mvarNSections)
+        ReDim mvarFlowDnSecMin(mvarNSections)
+        ReDim mvarVVSecMax(mvarNSections)
+        ReDim mvarREUpSecMax(mvarNSections)
+        ReDim mvarREUpSecMin(mvarNSections)
+        ReDim mvarREDnSecMax(mvarNSections)
+        ReDim mvarREDnSecMin(mvarNSections)
 
-        ReDim mvarPStagSecMaxTime(mvarNumLengthSegments)
-        ReDim mvarPStagSecMinTime(mvarNumLengthSegments)
-        ReDim mvarPStaticSecMaxTime(mvarNumLengthSegments)
-        ReDim mvarPStaticSecMinTime(mvarNumLengthSegments)
-        ReDim mvarFlowUpSecMaxTime(mvarNumLengthSegments)
-        ReDim mvarFlowUpSecMinTime(mvarNumLengthSegments)
-        ReDim mvarFlowDnSecMaxTime(mvarNumLengthSegments)
-        ReDim mvarFlowDnSecMinTime(mvarNumLengthSegments)
-        ReDim mvarVVSecMaxTime(mvarNumLengthSegments)
-        ReDim mvarREUpSecMaxTime(mvarNumLengthSegments)
-        ReDim mvarREUpSecMinTime(mvarNumLengthSegments)
-        ReDim mvarREDnSecMaxTime(mvarNumLengthSegments)
-        ReDim mvarREDnSecMinTime(mvarNumLengthSegments)
+        ReDim mvarPStagSecMaxTime(mvarNSections)
+        ReDim mvarPStagSecMinTime(mvarNSections)
+        ReDim mvarPStaticSecMaxTime(mvarNSections)
+        ReDim mvarPStaticSecMinTime(mvarNSections)
+        ReDim mvarFlowUpSecMaxTime(mvarNSections)
+        ReDim mvarFlowUpSecMinTime(mvarNSections)
+        ReDim mvarFlowDnSecMaxTime(mvarNSections)
+        ReDim mvarFlowDnSecMinTime(mvarNSections)
+        ReDim mvarVVSecMaxTime(mvarNSections)
+        ReDim mvarREUpSecMaxTime(mvarNSections)
+        ReDim mvarREUpSecMinTime(mvarNSections)
+        ReDim mvarREDnSecMaxTime(mvarNSections)
+        ReDim mvarREDnSecMinTime(mvarNSections)
 
-        ReDim mvarVmVsmSecMax(mvarNumLengthSegments)
-        ReDim mvarVmVsmSecMin(mvarNumLengthSegments)
-        ReDim mvarImSecMax(mvarNumLengthSegments)
-        ReDim mvarImSecMin(mvarNumLengthSegments)
-        ReDim mvarVmVsmSecMaxTime(mvarNumLengthSegments)
-        ReDim mvarVmVsmSecMinTime(mvarNumLengthSegments)
-        ReDim mvarImSecMaxTime(mvarNumLengthSegments)
-        ReDim mvarImSecMinTime(mvarNumLengthSegments)
+        ReDim mvarVmVsmSecMax(mvarNSections)
+        ReDim mvarVmVsmSecMin(mvarNSections)
+        ReDim mvarImSecMax(mvarNSections)
+        ReDim mvarImSecMin(mvarNSections)
+        ReDim mvarVmVsmSecMaxTime(mvarNSections)
+        ReDim mvarVmVsmSecMinTime(mvarNSections)
+        ReDim mvarImSecMaxTime(mvarNSections)
+        ReDim mvarImSecMinTime(mvarNSections)
 
-        ReDim mvarRSec(mvarNumLengthSegments)
-        ReDim mvarDZ(mvarNumLengthSegments)
-        ReDim mvarZSec(mvarNumLengthSegments)
-        ReDim mvarCP(mvarNumLengthSegments)
-        ReDim mvarCM(mvarNumLengthSegments)
-        ReDim mvarBP(mvarNumLengthSegments)
-        ReDim mvarBM(mvarNumLengthSegments)
+        ReDim mvarRSec(mvarNSections)
+        ReDim mvarDZ(mvarNSections)
+        ReDim mvarZSec(mvarNSections)
+        ReDim mvarCP(mvarNSections)
+        ReDim mvarCM(mvarNSections)
+        ReDim mvarBP(mvarNSections)
+        ReDim mvarBM(mvarNSections)
         'Real time adjust event
-        If ComponentData.TransientControl.CavitationModel = transientCavitationModelEnum.Add_Void_Node And mvarNumLengthSegments > 0 Then
+        If ComponentData.TransientControl.CavitationModel = transientCavitationModelEnum.Add_Void_Node And mvarNSections > 0 Then
             ' These arrays exist only under the void-node model; the loop further down indexes
             ' them under the same model check.
-            ReDim mvarRTM(mvarNumLengthSegments)
-            ReDim mvarPInteriorOld(mvarNumLengthSegments)
-            ReDim mvarPInteriorNew(mvarNumLengthSegments)
+            ReDim mvarRTM(mvarNSections)
+            ReDim mvarPInteriorOld(mvarNSections)
+            ReDim mvarPInteriorNew(mvarNSections)
         End If
 
 
-        ReDim SavedResistanceMassFlow(mvarNumLengthSegments)
+        ReDim SavedResistanceMassFlow(mvarNSections)
 
         'The following line is in the InitializeAsNewComponent
         '   capture the pipe transient friction model at this time.
@@ -474,8 +474,8 @@ Partial Friend Class Pipe_Cls
                 OutputR = OutputRPipe
         End Select
 
-        DZMax = mvarNumLengthSegments - 1
-        For i = 0 To mvarNumLengthSegments
+        DZMax = mvarNSections - 1
+        For i = 0 To mvarNSections
             mvarFlowUpSecNew(i) = OutputFlowPipe
             mvarFlowUpSecOld(i) = OutputFlowPipe
             mvarFlowDnSecNew(i) = OutputFlowPipe
@@ -488,23 +488,23 @@ Partial Friend Class Pipe_Cls
             'Support for an elevation profile
             If i = 0 Then
                 mvarZSec(i) = PipeElevationFeet(enumEndPts.EndPt1)
-            ElseIf i = mvarNumLengthSegments Then
+            ElseIf i = mvarNSections Then
                 mvarZSec(i) = PipeElevationFeet(enumEndPts.EndPt2)
             Else
                 'Use the elevation profile data at a discrete 'i' location.
                 'Note this is a linear interpolation
-                If mvarNumLengthSegments = 1 Then
-                    mvarZSec(i) = CommonNumbers.Interpolate_Y(i, 0, mvarNumLengthSegments, PipeElevationFeet(enumEndPts.EndPt1), PipeElevationFeet(enumEndPts.EndPt2))
-                Else   'mvarNumLengthSegments >= 2  
+                If mvarNSections = 1 Then
+                    mvarZSec(i) = CommonNumbers.Interpolate_Y(i, 0, mvarNSections, PipeElevationFeet(enumEndPts.EndPt1), PipeElevationFeet(enumEndPts.EndPt2))
+                Else   'mvarNSections >= 2  
                     ' The profile is looked up at distance L·i/N. For example, L=1000 ft, N=4 and
                     ' i=1 give 250 ft.
-                    mvarZSec(i) = IntermedElevFt(LengthTotalFeet * (i / mvarNumLengthSegments))
+                    mvarZSec(i) = IntermedElevFt(LengthTotalFeet * (i / mvarNSections))
                 End If
 
             End If
 
             ' Total resistance is split evenly, so the section values sum back to OutputRPipe.
-            mvarRSec(i) = OutputRPipe / mvarNumLengthSegments
+            mvarRSec(i) = OutputRPipe / mvarNSections
             If i > 0 Then
                 ' DZ(i) is positive when the pipe drops from node i-1 to node i. DZ(0) stays 0.
                 mvarDZ(i) = mvarZSec(i - 1) - mvarZSec(i)
@@ -512,7 +512,7 @@ Partial Friend Class Pipe_Cls
         Next i
         ' Flow sign decides which end's stagnation pressure is the known start of the march.
         If OutputFlowPipe >= 0 Then
-            For i = 0 To mvarNumLengthSegments
+            For i = 0 To mvarNSections
                 If i = 0 Then
                     mvarPStagSecNew(i) = OutputPressureStag(1)
                 Else
@@ -528,9 +528,9 @@ Partial Friend Class Pipe_Cls
                 mvarPStagSecOld(i) = mvarPStagSecNew(i)
             Next i
         Else
-            For i = mvarNumLengthSegments To 0 Step -1
+            For i = mvarNSections To 0 Step -1
                 'Begin at dn end and move upstream back to pt 0
-                If i = mvarNumLengthSegments Then
+                If i = mvarNSections Then
                     mvarPStagSecNew(i) = OutputPressureStag(2)
                 Else
                     DZNow = SectionFractionFull(i + 1)
@@ -550,7 +550,7 @@ Partial Friend Class Pipe_Cls
 
             TransWarnFlag_DepositionVelocityViolated = False
 
-            For i = 0 To mvarNumLengthSegments
+            For i = 0 To mvarNSections
                 'Calculations when solids are present
                 If ComponentData.SystemData.ProjectFluid(FluidIndex).NumSolidsAdded >= 1 And SolutionStatus = inputOKComputed Then
 
@@ -585,7 +585,7 @@ Partial Friend Class Pipe_Cls
                 End If
             Next i
         Else
-            For i = 0 To mvarNumLengthSegments
+            For i = 0 To mvarNSections
                 ' Nothing stores 0 in these numeric elements.
                 mvarVmVsmSecNew(i) = Nothing
                 mvarImSecNew(i) = Nothing
@@ -598,12 +598,12 @@ Partial Friend Class Pipe_Cls
             'Enforce parabolic vapor profile.
             '      Spread vapor mass over all nodes, half amount on exterior nodes.
 
-            For i = 0 To mvarNumLengthSegments
+            For i = 0 To mvarNSections
                 ' Vapour mass is spread so interior nodes each get a full share and the two end
                 ' nodes a half share. The total is always P·alpha·V. With N=4, that is three
                 ' quarters plus two eighths, which is 1.
-                mvarRTM(i) = TransientControl.VoidReferencePressurePSIA * TransientControl.VoidFraction * Volume / CSng(mvarNumLengthSegments)
-                If i = 0 Or i = mvarNumLengthSegments Then mvarRTM(i) = mvarRTM(i) / 2
+                mvarRTM(i) = TransientControl.VoidReferencePressurePSIA * TransientControl.VoidFraction * Volume / CSng(mvarNSections)
+                If i = 0 Or i = mvarNSections Then mvarRTM(i) = mvarRTM(i) / 2
 
 
                 'Initial condition separated volume-velocity relation to account for upstream and downstream closed valves which
@@ -646,10 +646,10 @@ Partial Friend Class Pipe_Cls
             Else
                 ' Mirror case: the station node and everything downstream take the boundary
                 ' pressure, and flows beyond the station are zeroed.
-                For i = CurrentLiquidLevelStation To mvarNumLengthSegments
+                For i = CurrentLiquidLevelStation To mvarNSections
                     mvarPStagSecNew(i) = PressureAtMovingBoundary
                 Next i
-                For i = CurrentLiquidLevelStation + 1 To mvarNumLengthSegments
+                For i = CurrentLiquidLevelStation + 1 To mvarNSections
                     mvarFlowUpSecNew(i) = 0
                     mvarFlowDnSecNew(i) = 0
                 Next i
@@ -672,7 +672,7 @@ Partial Friend Class Pipe_Cls
         'reset transient range outputs at the start of each stepper
         Dim sngIDFtXPtrAreaxmu As Single = (mvarIDFeet / (Me.Area(diaChangeEnum.diaSolverReduced) * mvarmu))
         Dim i As Long
-        For i = 0 To mvarNumLengthSegments
+        For i = 0 To mvarNSections
             mvarPStagSecMax(i) = mvarPStagSecNew(i)
             mvarPStagSecMin(i) = mvarPStagSecMax(i)
             mvarFlowUpSecMax(i) = mvarFlowUpSecNew(i)

@@ -64,10 +64,10 @@ Partial Friend Class Tank
         REG_VALVE_STATUS = 9
         PUMP_APPLIED_ONOFF = 10
     End Enum
-    'UsePipeElevation
+    'UsePipeElevation: True (-1) when the pipes' entries are elevations, as the tank's own code sets it
     Friend Enum BooleanDirection
         BooleanDown = 0
-        BooleanUp = 1
+        BooleanUp = -1
     End Enum
 
 End Class

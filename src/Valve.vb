@@ -45,6 +45,9 @@ Friend Class Valve
     Private mvarEventParameter(1), mvarEventOperator(1) As Integer
     Private mvarEventValue(1) As Single
     Private mvarEventValueUnits(1) As String
+    'the objects and locations an event watches (first and second), as JunctionCommon copies them
+    Private mvarEventFirstObject(1), mvarEventFirstLocation(1), mvarEventFirstObjectIndex(1) As Integer
+    Private mvarEventSecondObject(1), mvarEventSecondLocation(1), mvarEventSecondObjectIndex(1) As Integer
 
     Public Sub New()
         MyBase.New("Valve", 1, 2)
@@ -114,6 +117,62 @@ Friend Class Valve
         End Get
         Set(ByVal Value As String)
             mvarEventValueUnits(Index) = Value
+        End Set
+    End Property
+
+    Public Property TransientSpecialCondition As Integer
+
+    Public Property EventFirstObject(ByVal Index As Integer) As Integer
+        Get
+            Return mvarEventFirstObject(Index)
+        End Get
+        Set(ByVal Value As Integer)
+            mvarEventFirstObject(Index) = Value
+        End Set
+    End Property
+
+    Public Property EventFirstLocation(ByVal Index As Integer) As Integer
+        Get
+            Return mvarEventFirstLocation(Index)
+        End Get
+        Set(ByVal Value As Integer)
+            mvarEventFirstLocation(Index) = Value
+        End Set
+    End Property
+
+    Public Property EventFirstObjectIndex(ByVal Index As Integer) As Integer
+        Get
+            Return mvarEventFirstObjectIndex(Index)
+        End Get
+        Set(ByVal Value As Integer)
+            mvarEventFirstObjectIndex(Index) = Value
+        End Set
+    End Property
+
+    Public Property EventSecondObject(ByVal Index As Integer) As Integer
+        Get
+            Return mvarEventSecondObject(Index)
+        End Get
+        Set(ByVal Value As Integer)
+            mvarEventSecondObject(Index) = Value
+        End Set
+    End Property
+
+    Public Property EventSecondLocation(ByVal Index As Integer) As Integer
+        Get
+            Return mvarEventSecondLocation(Index)
+        End Get
+        Set(ByVal Value As Integer)
+            mvarEventSecondLocation(Index) = Value
+        End Set
+    End Property
+
+    Public Property EventSecondObjectIndex(ByVal Index As Integer) As Integer
+        Get
+            Return mvarEventSecondObjectIndex(Index)
+        End Get
+        Set(ByVal Value As Integer)
+            mvarEventSecondObjectIndex(Index) = Value
         End Set
     End Property
 
