@@ -536,6 +536,10 @@ Partial Module Dialog_Mod
             Write_INI_Lastfiles()
             UpdateRecentFluidList()
             ArrangeWorkspaceToolbox()
+            ' The objects are joined and defined as a load leaves them, and the output the model
+            ' was saved with is shown again
+            AutoConnectAll(True, True)
+            If SetupSolverForUnarchive() = "" Then DisplayArchiveData()
             ' Recovery saves start only once a model has opened without error.
             FORMMDI.StartRecoveryFileTimer()
         ElseIf ErrorCode = -1 Then

@@ -253,7 +253,7 @@ Exit_Function:
     ''' Reloads archived output for the current scenario into the solver and shows it. IsThereOutput
     ''' becomes 0 on failure and -1 on success.
     ''' </summary>
-    Friend Sub DisplayArchiveData() 'Now Obsolete since we are not passing data back and forth from output
+    Friend Sub DisplayArchiveData()
 
         ' Cleared first so that UNARCHIVE_ERROR below can only come from this reload.
         SolverError = SolverErrorEnum.NO_ERRORS

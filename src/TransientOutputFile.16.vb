@@ -345,6 +345,9 @@ Partial Friend Class TransientOutputFile
         NumBytesWritten = 0
         ' Pipe and junction offset arrays are 1-based and sized to the current maximum index.
         ReDim PipeInputRec(MaxPipeIndex)
+        ' The input data starts where the reader looks for it, after the tag counts the header
+        ' gives, whatever number of tags was written before it.
+        If ASCIIFile = False Then Seek(OutFileNum, StartingPipeInputRecord)
 
         For PipeNum As Integer = 1 To MaxPipeIndex
 
@@ -353,8 +356,8 @@ Partial Friend Class TransientOutputFile
 
             If ASCIIFile = False Then
                 ' FilePut is called without a record number, so values go to the current file
-                ' position. The file must already sit at StartingPipeInputRecord, and the call
-                ' order here is the record layout.
+                ' position, from StartingPipeInputRecord on, and the call order here is the
+                ' record layout.
                 FilePut(OutFileNum, pPipeObj.rho)
 
                 FilePut(OutFileNum, CSng(pPipeObj.Area(GlobalDeclarations.diaChangeEnum.diaSolverReduced))) 'this will change if we change how we handle this.
