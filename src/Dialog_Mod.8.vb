@@ -540,6 +540,8 @@ Partial Module Dialog_Mod
             ' was saved with is shown again
             AutoConnectAll(True, True)
             If SetupSolverForUnarchive() = "" Then DisplayArchiveData()
+            ' The model's run capability is set as it is loaded (the Analysis Setup's checklist)
+            Call New AnalysisSetup.DataComplete().UpdateChecklistStatus()
             ' Recovery saves start only once a model has opened without error.
             FORMMDI.StartRecoveryFileTimer()
         ElseIf ErrorCode = -1 Then
