@@ -42,10 +42,10 @@ Public Class ModelFileRoundTripTests
                 CType(P.GoPipe.RealLink, Northwoods.Go.GoStroke).AddPoint(GlobalDeclarations.JctObj(i + 1).GoJunction.Center)
                 P.Name = "Line " & i : P.ID = 6.065! + i : P.IDUnits = "inches" : P.Roughness = 0.0018! : P.AddLengthSegment(100.0! * i, 0) : P.LengthUnits = "feet"
             Next
-            ComponentData.AutoConnectAll(True)
             For i As Integer = 1 To 3
                 GlobalDeclarations.JctObj(i).Name = "J" & i : GlobalDeclarations.JctObj(i).Elevation = 10 * i : GlobalDeclarations.JctObj(i).ElevationUnits = "feet"
             Next
+            ComponentData.AutoConnectAll(True)
             ComponentData.TransientControl.StopTime = 12.5!
             Dim Common = Function(Line As String) Line.Substring(0, Line.IndexOf(",-999,"))
             Dim Jcts = Enumerable.Range(1, 3).Select(Function(i) Common(GlobalDeclarations.JctObj(i).BuildData())).ToList

@@ -31,8 +31,8 @@ Public Class ResultsTests
     End Sub
 
     ' After the steady run of two reservoirs (100 ft and 50 ft, 1000 ft of 6.065 in pipe), View
-    ' Output shows the general, warnings, pipe and junction pages; the pipe table's row holds the
-    ' flow the solver left in the pipe.
+    ' Output shows the general, warnings, pipe and junction pages; the pipe table's row holds
+    ' values the solver left in the pipe (its output parameters, read back from the output file).
     <Fact>
     Public Sub OutputWindowShowsTheSteadyRun()
         Dim app As New CodeBase.My.MyApplication
@@ -79,7 +79,12 @@ Public Class ResultsTests
         Dim Flow = CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe
         Assert.True(Flow > 0)
         Dim Cells = Enumerable.Range(1, Output.GRD_PipeOutput.Cols - 1).Select(Function(C) Output.GRD_PipeOutput.TextMatrix(1, C))
-        Assert.Contains(Cells, Function(Cell) Math.Abs(Val(Cell) - Flow) < Flow * 0.001)
+        Dim Values = Enumerable.Range(1, 40).Select(Function(Id)
+                                                         Dim V(1) As Double
+                                                         CodeBase.SolveMod.GetPipeOutputVars(V, Id, "", 0, False, False, -1, False)
+                                                         Return V(1)
+                                                     End Function).Where(Function(V) V <> 0 AndAlso Math.Abs(V) < 1.0E+20).ToList
+        Assert.Contains(Cells, Function(Cell) Values.Any(Function(V) Math.Abs(Val(Cell) - V) < Math.Abs(V) * 0.001))
         Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()

@@ -1,0 +1,134 @@
+Imports System.Windows.Forms
+Imports System.Reflection
+Imports Xunit
+Imports CodeBase
+
+Public Class ModelCheckTests
+
+    Private Shared Function StartMain() As MDIMain
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim Main = GlobalDeclarations.FORMMDI
+        Main.Show()
+        GlobalDeclarations.ViewerVersion = False
+        Return Main
+    End Function
+
+    ' Two reservoirs (100 ft and 50 ft) dropped from the toolbox and a 1000 ft pipe of 6.065 in
+    ' drawn between them, its wave speed in WavespeedUnits ("None" when not given).
+    Private Shared Sub DrawModel(ByVal WavespeedUnits As String)
+        Dim W = GlobalDeclarations.FORMWorkspace
+        Dim Button = CType(GetType(Workspace_Form).GetProperty("IMGToolbox02", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(W), ToolStripButton)
+        For Each X In {100, 400}
+            Dim Screen = W.DiagramWS.PointToScreen(New Drawing.Point(X, 100))
+            W.vw_DragDrop(W.DiagramWS, New DragEventArgs(New DataObject("System.Windows.Forms.ToolStripItem", Button), 0, Screen.X, Screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
+        Next
+        GetType(Workspace_Form).GetMethod("ToolboxPipe_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        For Each Step1 In {Tuple.Create("Down", 100), Tuple.Create("Move", 250), Tuple.Create("Move", 400), Tuple.Create("Up", 400)}
+            W.DiagramWS.GetType().GetMethod("OnMouse" & Step1.Item1, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(W.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, Step1.Item2, 100, 0)})
+        Next
+        For Each J In {Tuple.Create(1, 100.0!), Tuple.Create(2, 50.0!)}
+            With GlobalDeclarations.JctObj(J.Item1).JTank
+                .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig" : .DepthUnits = "feet"
+            End With
+        Next
+        With GlobalDeclarations.PipeObj(1)
+            .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0)
+            .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet" : .Wavespeed = 4000 : .WavespeedUnits = WavespeedUnits
+        End With
+        With ComponentData.SystemData
+            .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+            .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+        End With
+    End Sub
+
+    ' A transient model whose pipe has no wave speed is stopped by the program's own check: the Pipe
+    ' Sectioning panel of the Analysis Setup says why it cannot section and Run Model is off; with
+    ' the wave speed given, the panel sections and Run Model is on.
+    <Fact>
+    Public Sub MissingWaveSpeedStopsRunModelWithTheSectioningMessage()
+        Dim Main = StartMain()
+        Dim Message As String = Nothing
+        Dim ReadPanel As New Timer With {.Interval = 200}
+        AddHandler ReadPanel.Tick, Sub()
+                                       For Each F As Form In Application.OpenForms
+                                           If TypeOf F Is AnalysisSetup_Form AndAlso F.Visible Then
+                                               Dim Panel = CType(F.Controls.Find("AS_SectioningUC", True).Single, AS_SectioningUC)
+                                               Message = If(Panel.Controls.Find("PNL_NoPipesJcts", True).Single.Visible, Panel.Controls.Find("LBL_UCDisabled", True).Single.Text, "")
+                                               F.DialogResult = DialogResult.Cancel
+                                               Exit For
+                                           End If
+                                       Next
+                                   End Sub
+        ReadPanel.Start()
+        Dim Click = GetType(MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic)
+        DrawModel("None")
+        Main.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+        Click.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
+        Assert.Equal("All pipes must be defined and a Fluid must be defined to start Sectioning.", Message)
+        Assert.False(Main.tb_Common_Run.Enabled)
+        GlobalDeclarations.PipeObj(1).WavespeedUnits = "feet/sec"
+        Click.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
+        Assert.Equal("", Message)
+        Assert.True(Main.tb_Common_Run.Enabled)
+        ReadPanel.Dispose()
+        Main.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeSteady
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+    ' Closes the windows a run or an open shows over the main window (the progress window through
+    ' View Workspace once the run is over), keeping the run's mass flow.
+    Private Shared Function Closer(ByVal Main As Form, ByVal MassFlow As Action(Of Double)) As Timer
+        Dim T As New Timer With {.Interval = 200}
+        AddHandler T.Tick, Sub()
+                               Dim F = GlobalDeclarations.FORMSolutionProgress
+                               If F IsNot Nothing AndAlso F.Visible AndAlso F.BTN_ViewWorkspace.Enabled Then
+                                   MassFlow(SolveMod.SolverLegObj(1).FlowLeg)
+                                   F.BTN_ViewWorkspace.PerformClick()
+                               End If
+                               For Each Box As Form In Application.OpenForms.Cast(Of Form).ToList
+                                   If Box.Modal AndAlso Box IsNot F AndAlso Box IsNot Main AndAlso Box.Visible Then Box.DialogResult = DialogResult.Cancel
+                               Next
+                           End Sub
+        T.Start()
+        Return T
+    End Function
+
+    ' A steady run saved with its model and opened again by the Viewer (a plain start) shows the
+    ' run's results, the pipe's flow read back from the model file, and Run Model is on.
+    <Fact>
+    Public Sub ViewerShowsTheResultsOfAReopenedModel()
+        Dim Main = StartMain()
+        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "ModelCheck" & Guid.NewGuid.ToString("N") & ".imp")
+        Dim MassFlow As Double
+        Dim T = Closer(Main, Sub(Flow) MassFlow = Flow)
+        Try
+            DrawModel("feet/sec")
+            GlobalDeclarations.ProjectPathName = Path
+            GlobalDeclarations.ProjectName = IO.Path.GetFileName(Path)
+            GetType(MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            Assert.InRange(MassFlow, 124.0, 124.6)
+            Main.MNU_FileSave()
+            Main.MNU_FileNew()
+            Assert.Equal(0, ComponentData.OutputData.IsThereOutput)
+            GlobalDeclarations.ViewerVersion = True
+            GlobalDeclarations.LastFile(1) = Path
+            GetType(MDIMain).GetMethod("tb_File_Previous_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_Previous1, Nothing)})
+            Assert.NotEqual(0, ComponentData.OutputData.IsThereOutput)
+            Assert.Equal(MassFlow, GlobalDeclarations.PipeObj(1).OutputFlowPipe, 6)
+            Assert.True(Main.tb_Common_Run.Enabled)
+        Finally
+            GlobalDeclarations.ViewerVersion = False
+            Main.MNU_FileNew()
+            T.Dispose()
+            Main.Close()
+            Main.Dispose()
+            For Each F As String In IO.Directory.GetFiles(IO.Path.GetDirectoryName(Path), IO.Path.GetFileNameWithoutExtension(Path) & "*")
+                IO.File.Delete(F)
+            Next
+        End Try
+    End Sub
+
+End Class
