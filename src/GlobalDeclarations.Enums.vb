@@ -3635,7 +3635,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum PumpTypeEnum
-        None = 100
+        None = -1
         Centrifugal = 101
         CentrifugalPump = 102
         Compressor = 103
@@ -3665,7 +3665,7 @@ Partial Module GlobalDeclarations
         PumpTypeConstantFullSpeedCurve = 127
         PumpTypeConstantFullSpeedHead = 128
         PumpTypeCurve = 0
-        pumptypedefaultBEP = 129
+        pumptypedefaultBEP = 0
         pumpTypeExternalMethod = 130
         PumpTypeFixedCompressionRatio = 5
         PumpTypeFixedHeadRise = 3
@@ -3706,7 +3706,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum RatedConditionEnum
-        BEP = 0
+        BEP = 1
     End Enum
 
     Friend Enum RawDataTypeEnum
