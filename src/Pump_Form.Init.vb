@@ -516,6 +516,8 @@ Partial Friend Class Pump_Form
         Me.GRA_Curve = New AFTGraph With {.Name = "GRA_Curve", .Size = New Size(360, 180)}
         Me.GRA_NPSHR = New AFTGraph With {.Name = "GRA_NPSHR", .Size = New Size(360, 180)}
         Me.GRA_Efficiency = New AFTGraph With {.Name = "GRA_Efficiency", .Size = New Size(360, 180)}
+        Me.GRA_Curve.Titles.Add(New DevExpress.XtraCharts.ChartTitle())
+        Me.GRA_Efficiency.Titles.Add(New DevExpress.XtraCharts.ChartTitle())
         Me.FRM_UserDeratingFactors = New System.Windows.Forms.GroupBox With {.Name = "FRM_UserDeratingFactors", .Text = "User Derating Factors"}
         Me.LBL_UserFlowDerating = New System.Windows.Forms.Label With {.Name = "LBL_UserFlowDerating", .Text = "User Flow Derating", .AutoSize = True}
         Me.LBL_UserEffDerating = New System.Windows.Forms.Label With {.Name = "LBL_UserEffDerating", .Text = "User Eff Derating", .AutoSize = True}
@@ -628,8 +630,8 @@ Partial Friend Class Pump_Form
             Me.BTN_ShowGraph_FirstTransient, Me.GRD_TransientData_FirstTransient)
         Place(Me.FRM_TransientTab_SecondTransient, Me.BTN_EditTransGrid_SecondTransient, Me.BTN_ShowGraph_SecondTransient,
             Me.CHK_RepeatTransient_SecondTransient, Me.GRD_TransientData_SecondTransient)
-        Place(Me.FRM_HydroModel, Me.OPT_HydroModel_4Q_UserSelected, Me.OPT_HydroModel_4Q_Automatic, Me.BTN_HydroModel_4Q, Me.OPT_HydroModel_MC,
-            Me.OPT_HydroModel_4Q)
+        Place(Me.GroupBox1, Me.OPT_HydroModel_4Q_UserSelected, Me.OPT_HydroModel_4Q_Automatic, Me.BTN_HydroModel_4Q)
+        Place(Me.FRM_HydroModel, Me.OPT_HydroModel_MC, Me.OPT_HydroModel_4Q, Me.GroupBox1)
         Place(Me.PNL_PDCompressor, Me.FRM_PDCompressorType)
         Place(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Absolute, Me.OPT_AbsoluteTransient_Relative)
         Place(Me.TAB_TransientData, Me.TAB_TransientData_FirstTransient, Me.TAB_TransientData_SecondTransient)
@@ -672,7 +674,7 @@ Partial Friend Class Pump_Form
             Me.FRM_Pipes, Me.CHK_PreventBackRotation, Me.FRM_SubmergedPump, Me.FRM_Stagnation, Me.BTN_PumpConfig, Me.LBL_TorqueUnits,
             Me.FRM_CloseVelocity, Me.FRM_ImpellerRatio, Me.TXT_CloseVelocity, Me.LBL_AssignedFlowPressure, Me.FRM_AssignedFlowPressure,
             Me.BTN_UpdateGraph_Pump, Me.CMB_BoreUnits, Me.TXT_Bore, Me.LBL_Bore, Me.BTN_Category_PAT_Temp, Me.LBL_MaxAxis_Pump, Me.LBL_MaxAxis_NPSHR,
-            Me.LBL_MaxAxis_Efficiency, Me.BTN_EditLossGrid, Me.GroupBox1, Me.LBL_InfoPopup, Me.PNL_4QOP, Me.LBL_PAT_TurbineSpeedRPM,
+            Me.LBL_MaxAxis_Efficiency, Me.BTN_EditLossGrid, Me.LBL_InfoPopup, Me.PNL_4QOP, Me.LBL_PAT_TurbineSpeedRPM,
             Me.LBL_PAT_TurbineSpeed, Me.TXT_PAT_RatedTurbineSpeed, Me.RenveviaPanel1,
             OptionGroup(Me.OPT_FixedFlowRate, Me.OPT_ReciprocatingCompressor, Me.OPT_RecipSingleActing, Me.OPT_RecipDoubleActing, Me.OPT_UpstreamJct, Me.OPT_DownstreamJct),
             Me.CMB_CylinderClearanceUnits, Me.LBL_CylinderClearance, Me.TXT_CylinderClearance, Me.FRM_SuctionValveTiming, Me.FRM_DischargeValveTiming,
