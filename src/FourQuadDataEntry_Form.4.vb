@@ -399,7 +399,7 @@ Partial Public Class FourQuadDataEntry_Form
         End If
     End Sub
 
-    Private Sub TXT_NumAngleIncr_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TXT_NumAngleIncr_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TXT_NumAngleIncr.TextChanged
         'Purpose: Allows the number of rows per segment to be changed
         'Inputs/Outputs: N/A
 

@@ -59,7 +59,7 @@ Partial Public Class FourQuadDataEntry_Form
     ''' CheckedChanged fires on both radio buttons when the selection moves, so redrawing only for
     ''' the newly checked one keeps it to one redraw per change. Skipped while the form is loading.
     ''' </summary>
-    Private Sub OPT_AngleType_A_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub OPT_AngleType_A_CheckedChanged(sender As Object, e As EventArgs) Handles OPT_AngleType_A.CheckedChanged
         If Not loadFlag Then
             If OPT_AngleType_A.Checked = True Then
                 DrawAndTransfer4QGraph(8)
@@ -72,7 +72,7 @@ Partial Public Class FourQuadDataEntry_Form
     ''' Same as the A handler: only the newly checked button triggers the redraw, and never during
     ''' loading.
     ''' </summary>
-    Private Sub OPT_AngleType_B_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub OPT_AngleType_B_CheckedChanged(sender As Object, e As EventArgs) Handles OPT_AngleType_B.CheckedChanged
         If Not loadFlag Then
             If OPT_AngleType_B.Checked = True Then
                 DrawAndTransfer4QGraph(8)
@@ -89,7 +89,7 @@ Partial Public Class FourQuadDataEntry_Form
     ''' The combo box is only reloaded after loading, so filter changes made while the form is being
     ''' set up do not trigger it.
     ''' </summary>
-    Private Sub FilterDatSet_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub FilterDatSet_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_FilterAverage.CheckedChanged, CHK_FilterCaution.CheckedChanged
         If Not loadFlag Then
             Load4QOptionsIntoCombobox()
         End If

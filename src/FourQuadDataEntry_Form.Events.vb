@@ -46,4 +46,24 @@ Partial Public Class FourQuadDataEntry_Form
         If PNL_4QData.IsExpanded Then DrawAllCompareGraphs()
     End Sub
 
+    ''' <summary>
+    ''' OK hands the grid's data, its data set, angle increments and angle type and the
+    ''' transformation to the pump; Cancel gives the pump back what it had when the window opened.
+    ''' </summary>
+    Private Sub BTN_OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTN_OK.Click
+        DrawAndTransfer4QGraph()
+        With FormJctObj.JPump
+            .FourQuadSource = CMB_FourQuadDataSource.AFTListSelectedValue
+            .NumAngleIncr = GRD_FourQuad.Rows - 2
+            .FourQuadDataAngleType = If(OPT_AngleType_B.Checked, 1, 0)
+        End With
+        Transfer4QInfoToFormObj(FormJctObj)
+        DialogResult = DialogResult.OK
+    End Sub
+
+    Private Sub BTN_Cancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTN_Cancel.Click
+        FormJctObj.CopyMeFrom(FormJctObj_Fallback, 5)
+        DialogResult = DialogResult.Cancel
+    End Sub
+
 End Class

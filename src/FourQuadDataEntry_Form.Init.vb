@@ -7,6 +7,7 @@ Partial Public Class FourQuadDataEntry_Form
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
+        Me.Text = "Four Quadrant Data"
         Me.GRD_FourQuad = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_FourQuad", .Size = New Size(360, 180)}
         Me.CMB_FourQuadDataSource = New AFTComboBox With {.Name = "CMB_FourQuadDataSource"}
         Me.TXT_NumAngleIncr = New System.Windows.Forms.TextBox With {.Name = "TXT_NumAngleIncr"}
@@ -57,6 +58,7 @@ Partial Public Class FourQuadDataEntry_Form
         Me.TAB_Curve_PowerGraph = New AFTTabPage With {.Name = "TAB_Curve_PowerGraph", .Text = "Curve Power Graph"}
         Me.GRA_Power = New AFTGraph With {.Name = "GRA_Power", .Size = New Size(360, 180)}
         Me.GRA_4Q = New AFTGraph With {.Name = "GRA_4Q", .Size = New Size(360, 180)}
+        Me.GRA_4Q.Titles.Add(New DevExpress.XtraCharts.ChartTitle())
         Me.CMB_Est_ImpellerDiamUnits = New AFTUnitComboBox With {.Name = "CMB_Est_ImpellerDiamUnits"}
         Me.TXT_Est_DiamMax = New System.Windows.Forms.TextBox With {.Name = "TXT_Est_DiamMax"}
         Me.BTN_EstNs = New System.Windows.Forms.Button With {.Name = "BTN_EstNs", .Text = "Est Ns"}

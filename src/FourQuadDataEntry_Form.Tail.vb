@@ -37,7 +37,7 @@ Partial Public Class FourQuadDataEntry_Form
         End Enum
         Friend Enum eBaseOperatingPoint
             BEP = RatedConditionEnum.BEP
-            SSOP = 1
+            SSOP = 0
         End Enum
     End Class
 
