@@ -458,16 +458,16 @@ Friend Module CommonControls
 
     ' Checks the number in a text box against a lower and an upper bound (each greater/less than,
     ' or equal to as well, or not checked). A box without a number, or one out of bounds, sets
-    ' ErrorFlag (which is never cleared here) and, with ShowMessage, says why and puts the cursor
-    ' in the box. A "typically" bound only warns. In change detection mode nothing is shown. A box
-    ' not in use (BoxInUse) is not checked.
-    Friend Sub CheckParameterMagnitude(ByVal Box As Control, ByVal Name As String, ByVal MinValue As Double, ByVal MinType As magnitudeValueTypeEnum, ByVal MaxValue As Double, ByVal MaxType As magnitudeValueTypeEnum, ByRef ErrorFlag As Boolean, Optional ByVal ShowMessage As Boolean = True, Optional ByVal bChangeDetectionMode As Boolean = False)
+    ' ErrorFlag (which is never cleared here), says why and puts the cursor in the box; an empty
+    ' box passes unless BlankIsError. A "typically" bound only warns. In change detection mode
+    ' nothing is shown. A box not in use (BoxInUse) is not checked.
+    Friend Sub CheckParameterMagnitude(ByVal Box As Control, ByVal Name As String, ByVal MinValue As Double, ByVal MinType As magnitudeValueTypeEnum, ByVal MaxValue As Double, ByVal MaxType As magnitudeValueTypeEnum, ByRef ErrorFlag As Boolean, Optional ByVal BlankIsError As Boolean = True, Optional ByVal bChangeDetectionMode As Boolean = False)
         Dim failed As Boolean
-        If Not BoxInUse(Box) Then Exit Sub
-        CheckParameterMagnitudeAsValue(Box.Text, Name, MinValue, MinType, MaxValue, MaxType, ShowMessage AndAlso Not bChangeDetectionMode, "", failed)
+        If Not BoxInUse(Box) OrElse (Not BlankIsError AndAlso String.IsNullOrWhiteSpace(Box.Text)) Then Exit Sub
+        CheckParameterMagnitudeAsValue(Box.Text, Name, MinValue, MinType, MaxValue, MaxType, Not bChangeDetectionMode, "", failed)
         If failed Then
             ErrorFlag = True
-            If ShowMessage AndAlso Not bChangeDetectionMode AndAlso Box.CanFocus Then Box.Focus()
+            If Not bChangeDetectionMode AndAlso Box.CanFocus Then Box.Focus()
         End If
     End Sub
 
