@@ -245,6 +245,9 @@ Partial Friend Class SurgeTank_Form
         Place(Me.TAB_TransientData, Me.TAB_TransientData_FirstTransient, Me.TAB_TransientData_SecondTransient)
         Place(Me.TAB_Event, Me.TAB_Event_FirstEvent, Me.TAB_Event_SecondEvent)
         Place(Me.FRM_CheckValve, Me.FRM_CheckValveLoss, Me.TXT_CheckValveCv)
+        Place(Me.FRM_ShortPipe, Me.LBL_FrictionFactor, Me.TXT_FrictionFactor, Me.LBL_Length, Me.TXT_Length, Me.CMB_LengthUnits, Me.LBL_PipeDiameter,
+            Me.TXT_PipeDiameter, Me.CMB_PipeDiameterUnits, Me.LBL_ElevChange, Me.TXT_ElevChange, Me.CMB_ElevChangeUnits)
+        Place(Me.FRM_FlowRestrictor, Me.LBL_Cd_In, Me.TXT_Cd_In, Me.LBL_Cd_Out, Me.TXT_Cd_Out, Me.TXT_FlowArea, Me.CMB_FlowAreaUnits)
         Place(Me.FRM_SurgeTankArea, Me.OPT_TankArea_Constant, Me.OPT_TankArea_Variable)
         Place(Me.FRM_InitialCheckValveState, Me.OPT_InitialCheckValveState_Open, Me.OPT_InitialCheckValveState_Closed)
         Place(Me.FRM_DeltaPressureType, Me.OPT_DeltaPressureType_Pressure, Me.OPT_DeltaPressureType_Head)
@@ -256,10 +259,8 @@ Partial Friend Class SurgeTank_Form
             Me.BTN_LiquidHeightKnown_FlowPossible_Info, Me.BTN_LiquidHeightKnown_FlowZero_Info, Me.BTN_LiquidHeightUnknown_Info,
             Me.BTN_VariableTankDetails, Me.CMB_TankVolumeUnits, Me.FRM_SurgeTankArea, Me.CMB_TankAreaUnits, Me.TXT_TankArea, Me.GRD_SurgeTankVolume,
             Me.FRM_CheckValve, Me.FRM_InitialCheckValveState, Me.FRM_DeltaPressureType, Me.CMB_DeltaPressureUnits, Me.TXT_DeltaPressure,
-            Me.TXT_TankHeight, Me.CMB_TankHeightUnits, Me.CMB_SurfacePressureUnits, Me.TXT_SurfacePressure, Me.FRM_ShortPipe, Me.TXT_FrictionFactor,
-            Me.CMB_LengthUnits, Me.TXT_Length, Me.TXT_PipeDiameter, Me.CMB_PipeDiameterUnits, Me.CMB_ElevChangeUnits, Me.TXT_ElevChange,
-            Me.LBL_FrictionFactor, Me.LBL_Length, Me.LBL_PipeDiameter, Me.LBL_ElevChange, Me.FRM_FlowRestrictor, Me.TXT_Cd_Out, Me.TXT_Cd_In,
-            Me.TXT_FlowArea, Me.CMB_FlowAreaUnits, Me.LBL_Cd_Out, Me.LBL_Cd_In, Me.IMG_SurgeTankUpper, Me.IMG_TankLower, Me.IMG_SurfacePressureLeader,
+            Me.TXT_TankHeight, Me.CMB_TankHeightUnits, Me.CMB_SurfacePressureUnits, Me.TXT_SurfacePressure, Me.FRM_ShortPipe,
+            Me.FRM_FlowRestrictor, Me.IMG_SurgeTankUpper, Me.IMG_TankLower, Me.IMG_SurfacePressureLeader,
             Me.IMG_DetailView, Me.IMG_CheckValve, Me.IMG_Orifice, Me.IMG_InitialLiquidHeight, Me.IMG_ConstantAreaDippingTube_Highlight,
             Me.IMG_VariableAreaDippingTube_Highlight, Me.IMG_InitialLiquidHeight_Diagram_Unknown, Me.IMG_InitialLiquidHeight_Diagram_KnownZero,
             Me.IMG_InitialLiquidHeight_Diagram_KnownPossible, Me.IMG_NoConnector_Mask, Me.LBL_TankDiagramBottom, Me.LBL_TankVolume, Me.LBL_TankLevel,
