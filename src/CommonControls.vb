@@ -471,10 +471,10 @@ Friend Module CommonControls
         End If
     End Sub
 
-    ' A box the window disables, or hides while it is shown, is not in use; a box on a tab page
-    ' not in front still is.
+    ' A box the window disables (or makes read-only, as EnableTextBox does), or hides while it is
+    ' shown, is not in use; a box on a tab page not in front still is.
     Private Function BoxInUse(ByVal Box As Control) As Boolean
-        If Not Box.Enabled Then Return False
+        If Not Box.Enabled OrElse (TypeOf Box Is TextBoxBase AndAlso DirectCast(Box, TextBoxBase).ReadOnly) Then Return False
         Dim f As Form = Box.FindForm()
         If Box.Visible OrElse f Is Nothing OrElse Not f.Visible Then Return True
         Dim c As Control = Box.Parent
