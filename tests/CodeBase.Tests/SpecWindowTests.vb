@@ -100,4 +100,63 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' The four quadrant data typed in its window reaches the pump once the pump has a curve with
+    ' efficiencies: the curve fit and the four quadrant window are answered as they open.
+    <Fact>
+    Public Sub FourQuadrantDataReachesThePump()
+        Dim Main = StartBehindTheGate()
+        Dim T As New Timer With {.Interval = 200}
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Dim J = GlobalDeclarations.MaxJctIndex
+            AddHandler T.Tick, Sub()
+                                   For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If TypeOf F Is CurveFit_Form AndAlso F.Visible Then
+                                           Dim C = DirectCast(F, CurveFit_Form)
+                                           C.GRD_Data.Rows = C.GRD_Data.FrozenRows + 4
+                                           For R = 0 To 2
+                                               C.GRD_Data.TextMatrix(C.GRD_Data.FrozenRows + 1 + R, 1) = {"0", "500", "1000"}(R)
+                                               C.GRD_Data.TextMatrix(C.GRD_Data.FrozenRows + 1 + R, 2) = {"100", "90", "70"}(R)
+                                               C.GRD_Data.TextMatrix(C.GRD_Data.FrozenRows + 1 + R, 4) = {"5", "65", "75"}(R)
+                                           Next
+                                           C.BTN_Select_All.PerformClick()
+                                           C.BTN_PerformCurveFit.PerformClick()
+                                           C.BTN_OK.PerformClick()
+                                       ElseIf TypeOf F Is FourQuadDataEntry_Form AndAlso F.Visible Then
+                                           Dim Q = DirectCast(F, FourQuadDataEntry_Form)
+                                           Q.CMB_FourQuadDataSource.SelectedIndex = 1
+                                           Q.TXT_NumAngleIncr.Text = "4"
+                                           For R = 1 To 5
+                                               Q.GRD_FourQuad.TextMatrix(R, 1) = {"1", "0.5", "-0.3", "0.2", "1"}(R - 1)
+                                               Q.GRD_FourQuad.TextMatrix(R, 2) = {"0.8", "0.1", "-0.6", "0.4", "0.8"}(R - 1)
+                                           Next
+                                           Q.BTN_OK.PerformClick()
+                                           If Q.Visible Then Q.Close()
+                                       End If
+                                   Next
+                               End Sub
+            T.Start()
+            Using Frm = DirectCast(OpenJunction(New Pump_Form, J), Pump_Form)
+                Frm.TXT_Inert_PumpSpeed.Text = "1800"
+                Frm.TXT_MaxEffFlowRate.Text = "100"
+                Frm.TXT_InertRot.Text = "2"
+                Frm.TXT_Trans_StartupSpeedSyncRPM.Text = "1750"
+                Frm.BTN_PumpConfig.PerformClick()
+                Frm.OPT_HydroModel_4Q.Checked = True
+                Frm.OPT_HydroModel_4Q_UserSelected.Checked = True
+                Frm.BTN_HydroModel_4Q.PerformClick()
+                Frm.BTN_OK.PerformClick()
+                Assert.Equal(DialogResult.OK, Frm.DialogResult)
+            End Using
+            With GlobalDeclarations.JctObj(J).JPump
+                Assert.Equal(1, .CurrentConfig)
+                Assert.Equal(5, .FourQuadData.NumDataPoints)
+                Assert.Equal(0.5!, .FourQuadData.YValue(2, 1))
+            End With
+        Finally
+            T.Dispose()
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class
