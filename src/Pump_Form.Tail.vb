@@ -20,7 +20,8 @@ Partial Friend Class Pump_Form
     'Transient data sets and their unit groups
     Private Const JPTransientFirstIndex As Integer = 0, JPTransientSecondIndex As Integer = 1
     Private Const JP_TranYUnitsGroupIndex As Integer = 1, JPTransientXUnitsGroupIndex As Integer = 24
-    Private Const FlowType As Integer = UnitFamilyEnum.Flow
+    'The family the load compares a transient table's X units with: its time, as the save writes them
+    Private Const FlowType As Integer = JPTransientXUnitsGroupIndex
     'PctDependentValues: absolute values (0) or percent of steady state (1)
     Private Const JP_FixedConditionValues As Integer = 0, JP_PctDepValues As Integer = 1
     'AbsoluteTime: on time (0), one event (1), two events (2 and up)
