@@ -393,6 +393,8 @@ Partial Module ComponentData
             'Model NOT defined, this change so will not affect model's definition status
             Call ModelChangeEffect(0, False, False)
         End If
+        ' An undefined model is not ready to run: Run Model follows the checklist's pipes and junctions item
+        If Not FORMMDI.MDIFile_MenuItems(3) Then FORMMDI(ChecklistEnum.checkListDefinePipesJcts) = False : FORMMDI.UpdateCheckList()
 
     End Sub
 

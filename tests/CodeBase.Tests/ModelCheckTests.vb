@@ -44,7 +44,8 @@ Public Class ModelCheckTests
 
     ' A transient model whose pipe has no wave speed is stopped by the program's own check: the Pipe
     ' Sectioning panel of the Analysis Setup says why it cannot section and Run Model is off; with
-    ' the wave speed given, the panel sections and Run Model is on.
+    ' the wave speed given, the panel sections and Run Model is on, until the pipe's window takes
+    ' the wave speed out again.
     <Fact>
     Public Sub MissingWaveSpeedStopsRunModelWithTheSectioningMessage()
         Dim Main = StartMain()
@@ -52,6 +53,11 @@ Public Class ModelCheckTests
         Dim ReadPanel As New Timer With {.Interval = 200}
         AddHandler ReadPanel.Tick, Sub()
                                        For Each F As Form In Application.OpenForms
+                                           If TypeOf F Is Pipe_Form AndAlso F.Visible Then
+                                               CType(F, Pipe_Form).Fields.Single(Function(Field) Field.Title = "Wave Speed").TXT_Value.Text = ""
+                                               CType(F, Pipe_Form).BTN_OK.PerformClick()
+                                               Exit For
+                                           End If
                                            If TypeOf F Is AnalysisSetup_Form AndAlso F.Visible Then
                                                Dim Panel = CType(F.Controls.Find("AS_SectioningUC", True).Single, AS_SectioningUC)
                                                Message = If(Panel.Controls.Find("PNL_NoPipesJcts", True).Single.Visible, Panel.Controls.Find("LBL_UCDisabled", True).Single.Text, "")
@@ -71,6 +77,10 @@ Public Class ModelCheckTests
         Click.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
         Assert.Equal("", Message)
         Assert.True(Main.tb_Common_Run.Enabled)
+        ' the wave speed taken out again in the pipe's window: Run Model is off at once
+        GlobalDeclarations.FORMWorkspace.LIN_Pipe_DblClick(0, 0, 1)
+        Assert.Equal("None", GlobalDeclarations.PipeObj(1).WavespeedUnits)
+        Assert.False(Main.tb_Common_Run.Enabled)
         ReadPanel.Dispose()
         Main.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeSteady
         Main.MNU_FileNew()
