@@ -80,6 +80,7 @@ Friend Class Output_Form
         For Index As Integer = 0 To 29
             GRDLST_JunctionOutput.Add(New AFTGrid With {.Name = "GRDLST_JunctionOutput" & Index, .Tag = GridTagJct, .Dock = DockStyle.Fill, .Visible = False})
             GRDLST_JunctionConstraints.Add(New AFTGrid With {.Name = "GRDLST_JunctionConstraints" & Index, .Tag = GridTagJctConstraints, .Dock = DockStyle.Fill, .Visible = False})
+            AddHandler GRDLST_JunctionOutput(Index).DoubleClick, AddressOf GRD_Output_DoubleClick
         Next
         For Index As Integer = 0 To 12
             GRDLST_Summary.Add(New SummaryGrid With {.Name = "GRDLST_Summary" & Index, .Tag = GridTagSummary(Index), .Dock = DockStyle.Fill, .Visible = False})
@@ -228,6 +229,22 @@ Friend Class Output_Form
         Return If(ToBeginning, Slider.Minimum, Slider.Maximum)
     End Function
 #End Region
+
+    'A double-click on a column heading of the pipe or junction table opens Change Units for that column
+    Private Sub GRD_Output_DoubleClick(sender As Object, e As EventArgs) Handles GRD_PipeOutput.DoubleClick
+        Dim Grid As AFTGrid = DirectCast(sender, AFTGrid)
+        Dim IsPipe As Boolean = Grid Is GRD_PipeOutput
+        Dim Order() As OutputDisplayStruct = If(IsPipe, OutputData.DisplayOrderPipe, OutputData.DisplayOrderJct)
+        If Grid.MouseDownRow <> 0 OrElse Grid.MouseDownCol < 1 Then Return
+        For I As Integer = 1 To If(IsPipe, OutputData.NumPipeParamsUsed, OutputData.NumJctParamsUsed)
+            If Order(I).GridColumn <> Grid.MouseDownCol Then Continue For
+            Dim Param As OutputParameter = If(IsPipe, PipeOutputParams(Order(I).ParamID), JctOutputParams(Order(I).ParamID))
+            Using Form As New ChangeUnits_Form With {.ObjType = If(IsPipe, 2, 1), .OutputParameter = Order(I).ParamID, .DisplayOrderIndex = I, .ChangeColumn = Grid.MouseDownCol, .UsesUnits = Param.UsesUnits}
+                Form.ShowDialog(Me)
+            End Using
+            Return
+        Next
+    End Sub
 
     'Shows or hides the help line above the tables
     Friend Sub ShowLabelDirections(ByVal Show As Boolean)
