@@ -50,6 +50,7 @@ Friend Class Pipe_Form
             .RoughnessUnits = FieldUnits(Roughness)
             .Wavespeed = FieldValue(Wavespeed)
             .WavespeedUnits = FieldUnits(Wavespeed)
+            .IsPipeDefined()
             .UpdateLabel(False)
         End With
         ModelChangeEffect(-1)
