@@ -281,11 +281,12 @@ Partial Module ComponentData
         ''' it.
         ''' </summary>
         objtypeLast = 58
-        'Junction kinds of the other programs' data, and the projection report
-        objtypePump = 60
-        objtypeJctPump = 61
+        'Junction kinds of the other programs' data, and the projection report; the pump, valve and tank
+        'kinds here are the junction type numbers whose counts (NumberOfComponentTypes) they read
+        objtypePump = 17
+        objtypeJctPump = 17
         objtypeVariPump = 62
-        objtypeValve = 63
+        objtypeValve = 8
         objtypeCheckValve = 64
         objtypeFlowCntl = 65
         objtypePressReducing = 66
@@ -293,10 +294,10 @@ Partial Module ComponentData
         objtypeReliefValve = 68
         objtypeHeatExchanger = 69
         objtypeSurgeTank = 70
-        ObjTypeTank = 71
+        ObjTypeTank = 2
         objtypeTank_Pressurized = 72
         ObjTypeFCV = 73
-        objtypeCV_Spear_Manual = 74
+        objtypeCV_Spear_Manual = 8
         objtypeCV_Spear_Auto = 75
         objtypeCV_Needle = 76
         objtypeCV_ControlPack = 77

@@ -127,8 +127,8 @@ Partial Module ComponentData
         GateValve = 8
         GenComp = 13
         Heat_Exchanger = 15
-        HRMBDCVLV_POS = 8
-        HXJCT_MULTIPLEPIPEHT = 15
+        HRMBDCVLV_POS = -1
+        HXJCT_MULTIPLEPIPEHT = -1
         jctCONTROLVALVE = 9
         jctPump = 17
         jctSurgeTank = 24
@@ -163,9 +163,9 @@ Partial Module ComponentData
         KnownPressureFlow = 4
         HeadControl_Valve = 9
         ONEDVALVE = 8
-        TJUNCTION = 7
-        TJUNCTION_STEAM = 7
-        HoldingTankTJct = 2
+        TJUNCTION = -1
+        TJUNCTION_STEAM = -1
+        HoldingTankTJct = -1
         RESERVOIR_JCT = 2
         TANK_JCT = 2
         GENPUMP_JCT = 17

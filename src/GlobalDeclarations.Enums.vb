@@ -1837,18 +1837,18 @@ Partial Module GlobalDeclarations
 
     Friend Enum InputTypePipeEnum
         PIPE_FLOW_RATE = 0
-        PIPE_FLUID_LABEL = 1
-        PIPE_HEAT_TRANSFER = 2
-        PIPE_LABEL = 3
-        PIPE_LAM_CORR = 4
-        PIPE_MAT_TYPE = 5
-        PIPE_MATERIAL = 6
-        PIPE_NODES = 7
-        PIPE_OPT_MAT_TYPE = 8
-        PIPE_OPT_SIZE = 9
-        PIPE_ROUGH = 10
-        PIPE_SIZE = 11
-        PIPE_STATUS = 12
+        PIPE_FLUID_LABEL = 109
+        PIPE_HEAT_TRANSFER = 108
+        PIPE_LABEL = 114
+        PIPE_LAM_CORR = 176
+        PIPE_MAT_TYPE = 113
+        PIPE_MATERIAL = 111
+        PIPE_NODES = 110
+        PIPE_OPT_MAT_TYPE = 170
+        PIPE_OPT_SIZE = 169
+        PIPE_ROUGH = 105
+        PIPE_SIZE = 112
+        PIPE_STATUS = 115
     End Enum
 
     Friend Enum InternalReportFileType
@@ -1925,8 +1925,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum JctOutNumEnum
-        jctoutArtHead = 0
-        jctoutArtPressure = 1
+        jctoutArtHead = -1
+        jctoutArtPressure = -2
         jctoutCavOutput = 2
         jctoutForce = 3
         jctoutLoss = 4
@@ -2939,14 +2939,14 @@ Partial Module GlobalDeclarations
 
     Friend Enum ParamsEnum
         PIPE_DeflectionFromStraightPct = 0
-        PIPE_PRESS_AVG_SOLIDS_STEADY = 1
-        PIPE_PRESS_BOTTOM_FILTERCAKE_STEADY = 2
-        PIPE_PRESS_SOLIDS_N_SIDE_OF_FILTER_CAKE_STEADY = 3
-        PIPE_PRESS_SOLIDS_OF_FILTER_CAKE_STEADY = 4
-        PIPE_PRESS_SOLIDS_S_SIDE_OF_FILTER_CAKE_STEADY = 5
-        PIPE_Pressure_End = 6
-        PIPE_Pressure_Start = 7
-        PIPE_TotNeutronAbsorpWtPerUnitLen = 8
+        PIPE_PRESS_AVG_SOLIDS_STEADY = -1
+        PIPE_PRESS_BOTTOM_FILTERCAKE_STEADY = -2
+        PIPE_PRESS_SOLIDS_N_SIDE_OF_FILTER_CAKE_STEADY = -3
+        PIPE_PRESS_SOLIDS_OF_FILTER_CAKE_STEADY = -4
+        PIPE_PRESS_SOLIDS_S_SIDE_OF_FILTER_CAKE_STEADY = -5
+        PIPE_Pressure_End = -6
+        PIPE_Pressure_Start = -7
+        PIPE_TotNeutronAbsorpWtPerUnitLen = -8
     End Enum
 
     Friend Enum paramValEnum

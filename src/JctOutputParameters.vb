@@ -3,7 +3,7 @@ Option Explicit On
 
 'Output quantities of a junction, in the order of the output tables; the values index their results.
 Friend Enum JctOutputParameters
-    OUT_JCT_P_IN
+    OUT_JCT_P_IN = 1
     OUT_JCT_P_OUT
     OUT_JCT_PO_IN
     OUT_JCT_PO_OUT

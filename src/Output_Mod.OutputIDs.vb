@@ -7,50 +7,49 @@ Option Explicit On
 ' the output style reads are Friend; the rest are the module's own.
 Partial Module Output_Mod
 
-    'Pipe steady state outputs, in the order of the pipe table. 103 is the hydraulic diameter,
-    'which the table matches by number.
-    Private Const PipeVdot As Integer = 1, PipeMdot As Integer = 2, PipeV As Integer = 3, PipePstatIN As Integer = 4
-    Private Const PipePstatOUT As Integer = 5, PipePstatAVG As Integer = 6, PipePstagIN As Integer = 7, PipePstagOUT As Integer = 8
-    Private Const PipePstagAVG As Integer = 9, PipePstatMAX As Integer = 10, PipePstatMIN As Integer = 11, PipePdyn As Integer = 12
-    Private Const PipePstatTOT As Integer = 13, PipePstatFTOT As Integer = 14, PipePstatKTOT As Integer = 15, PipePGRAV As Integer = 16
-    Private Const PipePstagTOT As Integer = 17, PipePstagDXTOT As Integer = 18, PipePstatFWALLDX As Integer = 19, PipePstatGRAVDX As Integer = 20
-    Private Const PipeHDX As Integer = 21, PipeHGLIN As Integer = 22, PipeHGLOUT As Integer = 23, PipeEGLIN As Integer = 24
-    Private Const PipeEGLOUT As Integer = 25, PipeDH As Integer = 26, PipeTstagIN As Integer = 27, PipeTstagOUT As Integer = 28
-    Private Const PipeTstagAVG As Integer = 29, PipeRhoAVG As Integer = 30, PipeRho As Integer = 31, PipeVisc As Integer = 32
-    Private Const PipePVAP_IN As Integer = 33, PipePVAP_OUT As Integer = 34, PipePvapMIN As Integer = 35, PipeqHeatRate As Integer = 36
-    Private Const PipeqHeatFlux As Integer = 37, PipeTWALLin As Integer = 38, PipeTwallOut As Integer = 39, PipeTwallAVG As Integer = 40
-    Private Const PipeFWall As Integer = 41, PipeEnergyIn As Integer = 42, PipeEnergyOut As Integer = 43, PipeHTcINT As Integer = 44
-    Private Const PipeHTcEXT As Integer = 45, PipeHTcTotal As Integer = 46, PipeFRic As Integer = 47, PipeRe As Integer = 48
-    Private Const PipeMach As Integer = 49, PipeKfric_LID As Integer = 50, PipeKfitt As Integer = 51, PipeKtot As Integer = 52
-    Private Const PipeL As Integer = 53, PipeA As Integer = 54, PipeRoughness As Integer = 55, PipeTAMB As Integer = 56
-    Private Const PipeHTModel As Integer = 57, PipeFTypeName As Integer = 58, PipeJNumsCONNECTED As Integer = 59, PipeMaterial As Integer = 60
-    Private Const PipeNoms As Integer = 61, PipeSch As Integer = 62, PipeName As Integer = 63, PipeStatus As Integer = 64
-    Private Const PipeHSS As Integer = 65, PipeHDYN As Integer = 66, PipeTimeResi As Integer = 67, PipeLeq As Integer = 68
-    Private Const PipeEIN As Integer = 69, PipeEOUT As Integer = 70, PipeDsgnFac As Integer = 71, PipeDsgnFacFl As Integer = 72
-    Private Const PipeDsgnFacHT As Integer = 73, PipeSVOL As Integer = 74, PipeQAcc As Integer = 75, PipeMAcc As Integer = 76
-    Private Const PipeEGL As Integer = 77, PipeHGL As Integer = 78, PipePstatTOTFRIC As Integer = 79, PipeSMSTAT As Integer = 80
-    Private Const PipeSLVSTAT As Integer = 81, PipeSCSPCL As Integer = 82, PipeScalePct As Integer = 83, PipeFVol As Integer = 84
-    Private Const PipeFMass As Integer = 85, PipeC As Integer = 86, PipePAMBin As Integer = 87, PipePAMBout As Integer = 88
-    Private Const PipeSMAXP As Integer = 89, PipeSMINP As Integer = 90, PipeTcomm As Integer = 91, PipeChw As Integer = 92
-    Private Const PipePVapMarginMin As Integer = 93, PipeOuterTempIn As Integer = 94, PipeOuterTempOut As Integer = 95, PipeOuterTempAvg As Integer = 96
-    Private Const PipeNomsORIG As Integer = 97, PipeSchOrig As Integer = 98, PipeCostOrig As Integer = 99, PipeTotalR As Integer = 100
-    Private Const PipeRecrit As Integer = 101, PipeLamNewtCorrectionStrength As Integer = 102, PipeLamNewtCorrectionState As Integer = 104, PipeP1 As Integer = 105
-    Private Const PipeP2 As Integer = 106, PipeP3 As Integer = 107, PipeP4 As Integer = 108
+    'Pipe steady state outputs, numbered as GetPipeOutputVars and GetPipeInputVars read them
+    Private Const PipeVdot As Integer = 3, PipeMdot As Integer = 4, PipeV As Integer = 7, PipePstatIN As Integer = 8
+    Private Const PipePstatOUT As Integer = 9, PipePstatAVG As Integer = 10, PipePstagIN As Integer = 11, PipePstagOUT As Integer = 12
+    Private Const PipePstagAVG As Integer = 13, PipePstatMAX As Integer = 14, PipePstatMIN As Integer = 15, PipePdyn As Integer = 16
+    Private Const PipePstatTOT As Integer = 17, PipePstatFTOT As Integer = 18, PipePstatKTOT As Integer = 19, PipePGRAV As Integer = 21
+    Private Const PipePstagTOT As Integer = 22, PipePstagDXTOT As Integer = 23, PipePstatFWALLDX As Integer = 24, PipePstatGRAVDX As Integer = 25
+    Private Const PipeHDX As Integer = 26, PipeHGLIN As Integer = 27, PipeHGLOUT As Integer = 28, PipeEGLIN As Integer = 29
+    Private Const PipeEGLOUT As Integer = 30, PipeDH As Integer = 31, PipeTstagIN As Integer = 35, PipeTstagOUT As Integer = 36
+    Private Const PipeTstagAVG As Integer = 37, PipeRhoAVG As Integer = 51, PipeRho As Integer = 52, PipeVisc As Integer = 61
+    Private Const PipePVAP_IN As Integer = 62, PipePVAP_OUT As Integer = 63, PipePvapMIN As Integer = 68, PipeqHeatRate As Integer = 69
+    Private Const PipeqHeatFlux As Integer = 70, PipeTWALLin As Integer = 71, PipeTwallOut As Integer = 72, PipeTwallAVG As Integer = 73
+    Private Const PipeFWall As Integer = 74, PipeEnergyIn As Integer = 78, PipeEnergyOut As Integer = 79, PipeHTcINT As Integer = 80
+    Private Const PipeHTcEXT As Integer = 168, PipeHTcTotal As Integer = 81, PipeFRic As Integer = 86, PipeRe As Integer = 89
+    Private Const PipeMach As Integer = 90, PipeKfric_LID As Integer = 99, PipeKfitt As Integer = 100, PipeKtot As Integer = 101
+    Private Const PipeL As Integer = 102, PipeA As Integer = 104, PipeRoughness As Integer = 105, PipeTAMB As Integer = 107
+    Private Const PipeHTModel As Integer = 108, PipeFTypeName As Integer = 109, PipeJNumsCONNECTED As Integer = 110, PipeMaterial As Integer = 111
+    Private Const PipeNoms As Integer = 112, PipeSch As Integer = 113, PipeName As Integer = 114, PipeStatus As Integer = 115
+    Private Const PipeHSS As Integer = 116, PipeHDYN As Integer = 127, PipeTimeResi As Integer = 128, PipeLeq As Integer = 129
+    Private Const PipeEIN As Integer = 130, PipeEOUT As Integer = 131, PipeDsgnFac As Integer = 132, PipeDsgnFacFl As Integer = 133
+    Private Const PipeDsgnFacHT As Integer = 134, PipeSVOL As Integer = 137, PipeQAcc As Integer = 138, PipeMAcc As Integer = 139
+    Private Const PipeEGL As Integer = 140, PipeHGL As Integer = 141, PipePstatTOTFRIC As Integer = 142, PipeSMSTAT As Integer = 143
+    Private Const PipeSLVSTAT As Integer = 144, PipeSCSPCL As Integer = 145, PipeScalePct As Integer = 153, PipeFVol As Integer = 154
+    Private Const PipeFMass As Integer = 174, PipeC As Integer = 156, PipePAMBin As Integer = 157, PipePAMBout As Integer = 158
+    Private Const PipeSMAXP As Integer = 160, PipeSMINP As Integer = 161, PipeTcomm As Integer = 162, PipeChw As Integer = 163
+    Private Const PipePVapMarginMin As Integer = 164, PipeOuterTempIn As Integer = 165, PipeOuterTempOut As Integer = 166, PipeOuterTempAvg As Integer = 167
+    Private Const PipeNomsORIG As Integer = 169, PipeSchOrig As Integer = 170, PipeCostOrig As Integer = 171, PipeTotalR As Integer = 172
+    Private Const PipeRecrit As Integer = 173, PipeLamNewtCorrectionStrength As Integer = 175, PipeLamNewtCorrectionState As Integer = 176, PipeP1 As Integer = 191
+    Private Const PipeP2 As Integer = 192, PipeP3 As Integer = 193, PipeP4 As Integer = 194
     Private Const PipeNumOutputs As Integer = 196 'the transient output file's pipe record reads 1 to 196
 
-    'Junction steady state outputs; the junction loss table reads 6, 11 and 38 by number
+    'Junction steady state outputs, numbered as GetJctOutputVars and GetJctInputVars read them
     Private Const JctPstatIN As Integer = 1, JctPstatOut As Integer = 2, JctPstagIN As Integer = 3, JctPstagOUT As Integer = 4
     Private Const JctPstatTot As Integer = 5, JctPstagTotNoPVap As Integer = 6, JctHGLIn As Integer = 7, JctHGLOut As Integer = 8
     Private Const JctEGLIN As Integer = 9, JctEGLOut As Integer = 10, JctDH As Integer = 11, JctPvap As Integer = 12
-    Private Const JctPvapMIN As Integer = 13, JctPstatTotWithPVap As Integer = 14, JctQnet As Integer = 15, JctVnet As Integer = 16
-    Private Const JctQthru As Integer = 17, JctVthru As Integer = 18, JctHeatTransfer As Integer = 19, JctEIN As Integer = 20
-    Private Const JctJType As Integer = 21, JctK As Integer = 38, JctPIPE_NUMS_CONNECTED As Integer = 22, JctName As Integer = 23
-    Private Const JctStatus As Integer = 24, JctElevOut As Integer = 25, JctPstatFric As Integer = 26, JctPstatGRAV As Integer = 27
-    Private Const JctVapFrac As Integer = 28, JctDsgnFac As Integer = 29, JctMNetAcc As Integer = 30, JctQNetAcc As Integer = 31
-    Private Const JctMThruAcc As Integer = 32, JctQThruAcc As Integer = 33, JctSMSTAT As Integer = 34, JctSLVSTAT As Integer = 35
-    Private Const JctSCSPCL As Integer = 36, JctSSTAT As Integer = 37, JctSTYPE As Integer = 39, JctPAMBin As Integer = 40
-    Private Const JctPAMBout As Integer = 41, JctLEQ_K As Integer = 42, JctLamNewtCorrectionStrength As Integer = 43, JctLamNewtCorrectionState As Integer = 44
-    Private Const JctSoundPowerLevel As Integer = 45
+    Private Const JctPvapMIN As Integer = 13, JctPstatTotWithPVap As Integer = 14, JctQnet As Integer = 27, JctVnet As Integer = 28
+    Private Const JctQthru As Integer = 29, JctVthru As Integer = 30, JctHeatTransfer As Integer = 35, JctEIN As Integer = 36
+    Private Const JctJType As Integer = 37, JctK As Integer = 38, JctPIPE_NUMS_CONNECTED As Integer = 39, JctName As Integer = 40
+    Private Const JctStatus As Integer = 41, JctElevOut As Integer = 51, JctPstatFric As Integer = 52, JctPstatGRAV As Integer = 53
+    Private Const JctVapFrac As Integer = 50, JctDsgnFac As Integer = 54, JctMNetAcc As Integer = 55, JctQNetAcc As Integer = 56
+    Private Const JctMThruAcc As Integer = 57, JctQThruAcc As Integer = 58, JctSMSTAT As Integer = 59, JctSLVSTAT As Integer = 60
+    Private Const JctSCSPCL As Integer = 61, JctSSTAT As Integer = 62, JctSTYPE As Integer = 63, JctPAMBin As Integer = 64
+    Private Const JctPAMBout As Integer = 65, JctLEQ_K As Integer = 66, JctLamNewtCorrectionStrength As Integer = 67, JctLamNewtCorrectionState As Integer = 68
+    Private Const JctSoundPowerLevel As Integer = 69
     Private Const JctNumOutputs As Integer = 69 'the transient output file's junction record reads 1 to 69
 
     'Pump summary; the reciprocating pump report reads the acceleration head as 47

@@ -3,7 +3,7 @@ Option Explicit On
 
 'Output quantities of a pipe, in the order of the output tables; the values index their results.
 Friend Enum PipeOutputParameters
-    OUT_PIPE_Q_IN
+    OUT_PIPE_Q_IN = 1
     OUT_PIPE_Q_OUT
     OUT_PIPE_Q_AVG
     OUT_PIPE_MDOT

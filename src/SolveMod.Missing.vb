@@ -244,13 +244,13 @@ Partial Module SolveMod
 
     ' Junction output parameters read back from the output file (JctOutputParams numbers).
     Friend Enum OutputParameters
-        pParameterJunctionMassFlowImbalance = 15
-        pParameterJunctionVolumeFlowImbalance = 16
-        pParameterJunctionMassFlowMassBalance = 31
-        pParameterJunctionVolumeFlowMassBalance = 32
-        pParameterJunctionFirstPressureAmbient = 40
-        pParameterJunctionSecondPressureAmbient = 41
-        pParameterJunctionSoundPowerLevel = 44
+        pParameterJunctionMassFlowImbalance = 27
+        pParameterJunctionVolumeFlowImbalance = 28
+        pParameterJunctionMassFlowMassBalance = 29
+        pParameterJunctionVolumeFlowMassBalance = 30
+        pParameterJunctionFirstPressureAmbient = 64
+        pParameterJunctionSecondPressureAmbient = 65
+        pParameterJunctionSoundPowerLevel = 69
     End Enum
     Friend Enum Col_in
         P_atm = OutputParameters.pParameterJunctionFirstPressureAmbient
@@ -258,7 +258,7 @@ Partial Module SolveMod
     End Enum
     ' Pipe output parameter of the velocity (GetPipeOutputVars).
     Friend Enum OutputVariables
-        Velocity = 9
+        Velocity = 7
     End Enum
 
     ' Special output flag indexes (GetSpecialOutputFlags) of a junction pressure not given.

@@ -31,8 +31,8 @@ Public Class ResultsTests
     End Sub
 
     ' After the steady run of two reservoirs (100 ft and 50 ft, 1000 ft of 6.065 in pipe), View
-    ' Output shows the general, warnings, pipe and junction pages; the pipe table's row holds the
-    ' flow the solver left in the pipe.
+    ' Output shows the general, warnings, pipe and junction pages; the pipe table's flow and
+    ' velocity columns hold the solver's flow in the pipe.
     <Fact>
     Public Sub OutputWindowShowsTheSteadyRun()
         Dim app As New CodeBase.My.MyApplication
@@ -78,8 +78,12 @@ Public Class ResultsTests
         Next
         Dim Flow = CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe
         Assert.True(Flow > 0)
-        Dim Cells = Enumerable.Range(1, Output.GRD_PipeOutput.Cols - 1).Select(Function(C) Output.GRD_PipeOutput.TextMatrix(1, C))
-        Assert.Contains(Cells, Function(Cell) Math.Abs(Val(Cell) - Flow) < Flow * 0.001)
+        ' Each column holds the value its heading names: the solver's flow in gal/min and its velocity
+        Dim Cell = Function(Head As String) Val(Output.GRD_PipeOutput.TextMatrix(1, Enumerable.Range(1, Output.GRD_PipeOutput.Cols - 1).First(Function(C) Output.GRD_PipeOutput.TextMatrix(0, C).StartsWith(Head))))
+        With CodeBase.GlobalDeclarations.PipeObj(1)
+            Assert.InRange(Cell("Vol. Flow") / (Flow / .rho * 448.83), 0.999, 1.001)
+            Assert.InRange(Cell("Velocity") / (Flow / .rho / .Area(CodeBase.GlobalDeclarations.diaChangeEnum.diaSolverReduced)), 0.999, 1.001)
+        End With
         Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()
