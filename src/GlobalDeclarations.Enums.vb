@@ -445,7 +445,7 @@ Partial Module GlobalDeclarations
 
     Friend Enum ComponentClass
         compType = 0
-        CompPump = 1
+        CompPump = 17
         CompCheckValve = 2
         CompReliefValve = 3
         CompControlValve = 4
