@@ -84,6 +84,21 @@ Public Class ResultsTests
             Assert.InRange(Cell("Vol. Flow") / (Flow / .rho * 448.83), 0.999, 1.001)
             Assert.InRange(Cell("Velocity") / (Flow / .rho / .Area(CodeBase.GlobalDeclarations.diaChangeEnum.diaSolverReduced)), 0.999, 1.001)
         End With
+        ' A double-click on the Velocity heading opens Change Units, and feet/min converts the column
+        Dim Before = Cell("Velocity")
+        Dim Chooser As New Timer With {.Interval = 100}
+        AddHandler Chooser.Tick, Sub()
+                                     For Each Units In Application.OpenForms.OfType(Of CodeBase.ChangeUnits_Form)().ToList()
+                                         Units.LST_Units.SelectedIndex = Units.LST_Units.FindStringExact("feet/min")
+                                         Units.BTN_OK.PerformClick()
+                                     Next
+                                 End Sub
+        Chooser.Start()
+        Output.GRD_PipeOutput.MouseDownRow = 0
+        Output.GRD_PipeOutput.MouseDownCol = Enumerable.Range(1, Output.GRD_PipeOutput.Cols - 1).First(Function(C) Output.GRD_PipeOutput.TextMatrix(0, C).StartsWith("Velocity"))
+        GetType(Control).GetMethod("OnDoubleClick", Flags).Invoke(Output.GRD_PipeOutput, {EventArgs.Empty})
+        Chooser.Stop()
+        Assert.InRange(Cell("Velocity") / (Before * 60), 0.999, 1.001)
         Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()
