@@ -151,9 +151,8 @@ Friend Module Workspace_Mod
         For i As Integer = 1 To MaxPipeIndex
             If PipeObj(i)?.GoPipe IsNot Nothing Then PipeObj(i).GoPipe.Remove()
         Next
-        For i As Integer = 1 To MaxJctIndex
-            If JctObj(i)?.GoJunction IsNot Nothing Then JctObj(i).GoJunction.Remove()
-        Next
+        'The junctions with their type lists and counts, so the model read next counts its own
+        ComponentData.DestroyAllJctObjs()
         MaxPipeIndex = 0
         MaxJctIndex = 0
         ReDim PipeObj(0)

@@ -75,6 +75,8 @@ Public Class ScenarioTests
                 Assert.Equal(2, M.NumScenarios)
                 Assert.Equal("Base Scenario", Main.ScenarioMgrControl1.TVW_Scenarios.SelectedNode.Name)
                 Assert.Equal(100.0!, PipeObj(1).LengthTotal)
+                ' Each load counts the scenario's own junctions, not those of the loads before
+                Assert.Equal(2, ComponentData.NumberOfComponentTypes(JunctionTypeEnum.jTank))
             End Using
         Finally
             Main.Close()
