@@ -31,8 +31,8 @@ Public Class ResultsTests
     End Sub
 
     ' After the steady run of two reservoirs (100 ft and 50 ft, 1000 ft of 6.065 in pipe), View
-    ' Output shows the general, warnings, pipe and junction pages; the pipe table's row holds
-    ' values the solver left in the pipe (its output parameters, read back from the output file).
+    ' Output shows the general, warnings, pipe and junction pages; the pipe table's flow and
+    ' velocity columns hold the solver's flow in the pipe.
     <Fact>
     Public Sub OutputWindowShowsTheSteadyRun()
         Dim app As New CodeBase.My.MyApplication
@@ -78,13 +78,27 @@ Public Class ResultsTests
         Next
         Dim Flow = CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe
         Assert.True(Flow > 0)
-        Dim Cells = Enumerable.Range(1, Output.GRD_PipeOutput.Cols - 1).Select(Function(C) Output.GRD_PipeOutput.TextMatrix(1, C))
-        Dim Values = Enumerable.Range(1, 40).Select(Function(Id)
-                                                         Dim V(1) As Double
-                                                         CodeBase.SolveMod.GetPipeOutputVars(V, Id, "", 0, False, False, -1, False)
-                                                         Return V(1)
-                                                     End Function).Where(Function(V) V <> 0 AndAlso Math.Abs(V) < 1.0E+20).ToList
-        Assert.Contains(Cells, Function(Cell) Values.Any(Function(V) Math.Abs(Val(Cell) - V) < Math.Abs(V) * 0.001))
+        ' Each column holds the value its heading names: the solver's flow in gal/min and its velocity
+        Dim Cell = Function(Head As String) Val(Output.GRD_PipeOutput.TextMatrix(1, Enumerable.Range(1, Output.GRD_PipeOutput.Cols - 1).First(Function(C) Output.GRD_PipeOutput.TextMatrix(0, C).StartsWith(Head))))
+        With CodeBase.GlobalDeclarations.PipeObj(1)
+            Assert.InRange(Cell("Vol. Flow") / (Flow / .rho * 448.83), 0.999, 1.001)
+            Assert.InRange(Cell("Velocity") / (Flow / .rho / .Area(CodeBase.GlobalDeclarations.diaChangeEnum.diaSolverReduced)), 0.999, 1.001)
+        End With
+        ' A double-click on the Velocity heading opens Change Units, and feet/min converts the column
+        Dim Before = Cell("Velocity")
+        Dim Chooser As New Timer With {.Interval = 100}
+        AddHandler Chooser.Tick, Sub()
+                                     For Each Units In Application.OpenForms.OfType(Of CodeBase.ChangeUnits_Form)().ToList()
+                                         Units.LST_Units.SelectedIndex = Units.LST_Units.FindStringExact("feet/min")
+                                         Units.BTN_OK.PerformClick()
+                                     Next
+                                 End Sub
+        Chooser.Start()
+        Output.GRD_PipeOutput.MouseDownRow = 0
+        Output.GRD_PipeOutput.MouseDownCol = Enumerable.Range(1, Output.GRD_PipeOutput.Cols - 1).First(Function(C) Output.GRD_PipeOutput.TextMatrix(0, C).StartsWith("Velocity"))
+        GetType(Control).GetMethod("OnDoubleClick", Flags).Invoke(Output.GRD_PipeOutput, {EventArgs.Empty})
+        Chooser.Stop()
+        Assert.InRange(Cell("Velocity") / (Before * 60), 0.999, 1.001)
         Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()
