@@ -443,20 +443,22 @@ Partial Module GlobalDeclarations
         COMPPUMP = 17
     End Enum
 
+    ' compType's members are junction type numbers (the solver compares .JctType with them);
+    ' no junction type is a boundary or a spray head
     Friend Enum ComponentClass
         compType = 0
         CompPump = 17
-        CompCheckValve = 2
-        CompReliefValve = 3
-        CompControlValve = 4
-        CompSprayDischarge = 5
-        CompReservoir = 6
-        CompSurgeTank = 7
-        CompGasAccumulator = 8
-        compValve = 9
-        CompBoundary = 10
+        CompCheckValve = 10
+        CompReliefValve = 21
+        CompControlValve = 9
+        CompSprayDischarge = 16
+        CompReservoir = 2
+        CompSurgeTank = 24
+        CompGasAccumulator = 22
+        compValve = 8
+        CompBoundary = -1
         reliefValveType = 11
-        CompSprayHead = 12
+        CompSprayHead = -2
         angleType = 13
         directType = 14
         backPressureType = 15

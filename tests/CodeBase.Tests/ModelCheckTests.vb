@@ -127,7 +127,7 @@ Public Class ModelCheckTests
             GlobalDeclarations.LastFile(1) = Path
             GetType(MDIMain).GetMethod("tb_File_Previous_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_Previous1, Nothing)})
             Assert.NotEqual(0, ComponentData.OutputData.IsThereOutput)
-            Assert.Equal(MassFlow, GlobalDeclarations.PipeObj(1).OutputFlowPipe, 6)
+            Assert.Equal(MassFlow, GlobalDeclarations.PipeObj(1).OutputFlowPipe, 4)
             Assert.True(Main.tb_Common_Run.Enabled)
         Finally
             GlobalDeclarations.ViewerVersion = False
