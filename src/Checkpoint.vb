@@ -122,8 +122,8 @@ Public Class Checkpoint
             ' step when it finds the file missing. The first exception ends the loop and is
             ' logged.
             For Each timestep As Integer In ScenarioMgr.Scenario(OldScenarioNumber).CheckpointFileTimeSteps
-                Dim oldCheckpointFileName As String = GenerateCheckpointFileNameWithTimestep(timestep, OldScenarioNumber)
-                Dim newCheckpointFileName As String = GenerateCheckpointFileNameWithTimestep(timestep, NewScenarioNumber)
+                Dim oldCheckpointFileName As String = BuildFilePath(GenerateCheckpointFileNameWithTimestep(timestep, OldScenarioNumber), 7, 0)
+                Dim newCheckpointFileName As String = BuildFilePath(GenerateCheckpointFileNameWithTimestep(timestep, NewScenarioNumber), 7, 0)
                 ScenarioMgr.Scenario(NewScenarioNumber).CheckpointFileTimeSteps.Add(timestep)
                 My.Computer.FileSystem.CopyFile(oldCheckpointFileName, newCheckpointFileName)
             Next timestep
@@ -158,7 +158,7 @@ Public Class Checkpoint
         ' Only existing files are deleted, and the list is cleared afterwards either way. An
         ' exception from DeleteFile propagates before the Clear, leaving the list intact.
         For Each timestep As Integer In ScenarioMgr.ActiveScenario.CheckpointFileTimeSteps
-            Dim filename As String = GenerateCheckpointFileNameWithTimestep(timestep, ScenarioMgr.CurrentNumber)
+            Dim filename As String = BuildFilePath(GenerateCheckpointFileNameWithTimestep(timestep, ScenarioMgr.CurrentNumber), 7, 0)
             If My.Computer.FileSystem.FileExists(filename) Then
                 My.Computer.FileSystem.DeleteFile(filename)
             End If
@@ -176,7 +176,7 @@ Public Class Checkpoint
             ' The test is strictly later. With steps 100, 200 and 300 and Timestep 200, only 300
             ' is deleted and the checkpoint at 200 is kept.
             If timestepCopy > Timestep Then
-                Dim filename As String = GenerateCheckpointFileNameWithTimestep(timestepCopy, ScenarioMgr.CurrentNumber)
+                Dim filename As String = BuildFilePath(GenerateCheckpointFileNameWithTimestep(timestepCopy, ScenarioMgr.CurrentNumber), 7, 0)
                 If My.Computer.FileSystem.FileExists(filename) Then
                     My.Computer.FileSystem.DeleteFile(filename)
                 End If
@@ -214,7 +214,7 @@ Public Class Checkpoint
     End Function
 
     Public Shared Function ReadCheckpointFromFile(TimeStep As Integer) As Checkpoint
-        Dim filename As String = GenerateCheckpointFileNameWithTimestep(TimeStep, ScenarioMgr.CurrentNumber)
+        Dim filename As String = BuildFilePath(GenerateCheckpointFileNameWithTimestep(TimeStep, ScenarioMgr.CurrentNumber), 7, 0)
         ' A missing file drops its step from the active scenario's list and returns Nothing. A
         ' file that exists but does not deserialize throws, and its step stays listed.
         If My.Computer.FileSystem.FileExists(filename) Then

@@ -203,7 +203,7 @@ Partial Class MDIMain
         For Each Item As BarItem In New BarItem() {TB_ARRANGE_PRIMARY_SAVEWINDOWPOSITIONSONEXIT}
             ts_sm_Arrange_Primary_Windows.CommandLinks.Add(Item)
         Next
-        For Each Item As BarItem In New BarItem() {MNU_ANALYSIS_Pipes, MNU_ANALYSIS_Transients, MNU_ANALYSIS_ValveTransient, tb_Analysis_Steady, tb_Analysis_TransientControl, ts_sm_Analysis_Type, ts_sm_Analysis_GSC, ts_sm_Analysis_AutoSize}
+        For Each Item As BarItem In New BarItem() {MNU_ANALYSIS_Pipes, MNU_ANALYSIS_Transients, MNU_ANALYSIS_ValveTransient, tb_Analysis_Steady, tb_Analysis_TransientControl, tb_Analysis_ContinueFromCheckpoint, ts_sm_Analysis_Type, ts_sm_Analysis_GSC, ts_sm_Analysis_AutoSize}
             ts_Analysis.CommandLinks.Add(Item)
         Next
         For Each Item As BarItem In New BarItem() {tb_Database_SuggestPump, TB_OPENSPEC}
