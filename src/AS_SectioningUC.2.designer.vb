@@ -276,7 +276,7 @@ Partial Class AS_SectioningUC
         Me.CMB_MaxSections.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.CMB_MaxSections.Size = New System.Drawing.Size(58, 21)
         Me.CMB_MaxSections.TabIndex = 1
-        Me.CMB_MaxSections.Text = "CMB_MaxSections"
+        Me.CMB_MaxSections.Text = "5"
         '
         'BTN_MaxPFATimeStepHelp
         '
