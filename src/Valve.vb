@@ -121,6 +121,8 @@ Friend Class Valve
     End Property
 
     Public Property TransientSpecialCondition As Integer
+    'Units of an elevation change across the valve's ends (JunctionCommon.PipeElevationFeet); none is entered for a valve
+    Public Property ElevationDeltaUnits As String = ""
 
     Public Property EventFirstObject(ByVal Index As Integer) As Integer
         Get
