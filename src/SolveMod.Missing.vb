@@ -71,7 +71,7 @@ Partial Module SolveMod
         Q2_junction = 2
         Q3_junction = 3
     End Enum
-    Friend Const INCHTOFEET As Double = 12
+    Friend Const INCHTOFEET As Double = 1.0# / 12.0#
 
     ' Summary variables the solver reports for a junction.
     Friend Enum sumvarChoices
