@@ -244,8 +244,9 @@ Namespace DevExpress.XtraCharts
     End Class
     Public Class Range
         Public Property Auto As Boolean = True
-        Public Property MinValue As Object
-        Public Property MaxValue As Object
+        ' An end that is not set reads NaN, as the graphs' callers test before a range is known.
+        Public Property MinValue As Object = Double.NaN
+        Public Property MaxValue As Object = Double.NaN
         ' The room left beyond the data at each end, in axis units.
         Public Property SideMarginsValue As Double
         Public Sub SetMinMaxValues(min As Object, max As Object)
@@ -357,6 +358,9 @@ Namespace DevExpress.XtraCharts
             Return (v - a.Min) / Math.Max(1.0E-300, a.Max - a.Min)
         End Function
         Public Function DiagramToPoint(x As Double, y As Double) As ControlCoordinates
+            ' A range end that is not known yet (NaN) stands at the axis's own start.
+            If Double.IsNaN(x) Then x = AxisX.Min
+            If Double.IsNaN(y) Then y = AxisY.Min
             Dim p = ToPixel(x, y, Nothing)
             Return New ControlCoordinates(Point.Round(p))
         End Function
