@@ -4299,64 +4299,66 @@ Partial Module GlobalDeclarations
         Flux = 0
     End Enum
 
+    ' The pipe transient output parameters (PipeTransOutputParams) as SetUpOutputParamObjects numbers
+    ' them; quantities it has no number for are numbered past them
     Friend Enum transFilePipeEnum
-        transFileLiquidStation = 0
-        transFilePctLiquidFull = 1
-        transFilePipeBeta = 2
-        transFilePipeCumLength = 3
-        transFilePipeDensity = 4
-        transFilePipeDensityStag = 5
-        transFilePipeDynamicViscosity = 6
-        transFilePipeEGL = 7
-        transFilePipeElevation = 8
-        transFilePipeEnthalpy = 9
-        transFilePipeEnthalpyStag = 10
-        transFilePipeFFactor = 11
-        transFilePipeGamma = 12
-        transFilePipeHGL = 13
-        transFilePipeIm = 14
-        transFilePipeLiquidElevation = 15
-        transFilePipeLiquidHeight = 16
-        transFilePipeMachNumber = 17
-        transFilePipeMassFlow = 18
-        transFilePipeMassFlowDown = 19
-        transFilePipeMassFlowDownIntegrated = 20
-        transFilePipeMassFlowIntegrated = 21
-        transFilePipeMassFlowUp = 22
-        transFilePipeMassFlowUpIntegrated = 23
-        transFilePipeMassFluidStation = 24
-        transFilePipeName = 25
-        transFilePipePm = 26
-        transFilePipePressureStag = 27
-        transFilePipePressureStatic = 28
-        transFilePipeReynoldsNum = 29
-        transFilePipeReynoldsNumDown = 30
-        transFilePipeReynoldsNumUp = 31
-        transFilePipeSonicVelocity = 32
-        transFilePipeSpecHeat = 33
-        transFilePipeTemperature = 34
-        transFilePipeTemperatureInnerSurface = 35
-        transFilePipeTemperatureOuterSurface = 36
-        transFilePipeTemperatureSaturation = 37
-        transFilePipeTemperatureSelectLoc = 38
-        transFilePipeTemperatureStag = 39
-        transFilePipeTemperatureSuperheat = 40
-        transFilePipeVaporVolume = 41
-        transFilePipeVaporVolumeBubble = 42
-        transFilePipeVaporVolumePct = 43
-        transFilePipeVelocity = 44
-        transFilePipeVelocityDown = 45
-        transFilePipeVelocityUp = 46
-        transFilePipeVisc = 47
-        transFilePipeVm = 48
-        transFilePipeVmVsm = 49
-        transFilePipeVolFlow = 50
-        transFilePipeVolFlowDown = 51
-        transFilePipeVolFlowDownIntegrated = 52
-        transFilePipeVolFlowIntegrated = 53
-        transFilePipeVolFlowUp = 54
-        transFilePipeVolFlowUpIntegrated = 55
-        transFilePipeWm = 56
+        transFileLiquidStation = 26
+        transFilePctLiquidFull = 25
+        transFilePipeBeta = 101
+        transFilePipeCumLength = 16
+        transFilePipeDensity = 102
+        transFilePipeDensityStag = 103
+        transFilePipeDynamicViscosity = 104
+        transFilePipeEGL = 3
+        transFilePipeElevation = 15
+        transFilePipeEnthalpy = 105
+        transFilePipeEnthalpyStag = 106
+        transFilePipeFFactor = 30
+        transFilePipeGamma = 107
+        transFilePipeHGL = 4
+        transFilePipeIm = 29
+        transFilePipeLiquidElevation = 24
+        transFilePipeLiquidHeight = 108
+        transFilePipeMachNumber = 109
+        transFilePipeMassFlow = 5
+        transFilePipeMassFlowDown = 7
+        transFilePipeMassFlowDownIntegrated = 19
+        transFilePipeMassFlowIntegrated = 17
+        transFilePipeMassFlowUp = 6
+        transFilePipeMassFlowUpIntegrated = 18
+        transFilePipeMassFluidStation = 110
+        transFilePipeName = 27
+        transFilePipePm = 111
+        transFilePipePressureStag = 1
+        transFilePipePressureStatic = 2
+        transFilePipeReynoldsNum = 31
+        transFilePipeReynoldsNumDown = 33
+        transFilePipeReynoldsNumUp = 32
+        transFilePipeSonicVelocity = 112
+        transFilePipeSpecHeat = 113
+        transFilePipeTemperature = 114
+        transFilePipeTemperatureInnerSurface = 115
+        transFilePipeTemperatureOuterSurface = 116
+        transFilePipeTemperatureSaturation = 117
+        transFilePipeTemperatureSelectLoc = 118
+        transFilePipeTemperatureStag = 119
+        transFilePipeTemperatureSuperheat = 120
+        transFilePipeVaporVolume = 14
+        transFilePipeVaporVolumeBubble = 121
+        transFilePipeVaporVolumePct = 53
+        transFilePipeVelocity = 11
+        transFilePipeVelocityDown = 13
+        transFilePipeVelocityUp = 12
+        transFilePipeVisc = 122
+        transFilePipeVm = 123
+        transFilePipeVmVsm = 28
+        transFilePipeVolFlow = 8
+        transFilePipeVolFlowDown = 10
+        transFilePipeVolFlowDownIntegrated = 22
+        transFilePipeVolFlowIntegrated = 20
+        transFilePipeVolFlowUp = 9
+        transFilePipeVolFlowUpIntegrated = 21
+        transFilePipeWm = 124
     End Enum
 
     Friend Enum transGraphChartType
@@ -4453,8 +4455,9 @@ Partial Module GlobalDeclarations
         transientOutputPresetLocation = 5
     End Enum
 
+    ' The pipe flow a flow path takes its direction from: the volumetric flow (GetPipeOutputVars 3)
     Friend Enum TransientOutputType
-        LastSOAValue = 0
+        LastSOAValue = 3
     End Enum
 
     ' A pipe's TransientOutputType: 0 every section, 1 both ends, 2 the inlet, 3 the outlet, 4 none, 5 the user's sections

@@ -246,14 +246,15 @@ Friend Class GraphDataMultiGraph_Form
                 .Y1 = CInt(Node.GetValue(clParameter)) : .Y1Show = Node.Checked
                 .Y1Units = Convert.ToString(Node.GetValue(clUnits)) : .Y1UnitsDisplay = DisplayUnits(.Y1, .Y1Units)
                 .Y1Maximum = CBool(Node.GetValue(clMax)) : .Y1Minimum = CBool(Node.GetValue(clMin))
-                .Y1SteadyState = CBool(Node.GetValue(clSS)) : .Y1DesignAlerts = CBool(Node.GetValue(clDA))
+                'With the Steady-State column hidden (a steady analysis) every graph is of the steady state
+                .Y1SteadyState = CBool(Node.GetValue(clSS)) Or Not clSS.Visible : .Y1DesignAlerts = CBool(Node.GetValue(clDA))
                 .Y2 = -1
                 If Node.Nodes.Count > 0 AndAlso (Node.Nodes(0).Checked Or Not OnlyShown) Then
                     Dim Child As TreeListNode = Node.Nodes(0)
                     .Y2 = CInt(Child.GetValue(clParameter)) : .Y2Show = Child.Checked
                     .Y2Units = Convert.ToString(Child.GetValue(clUnits)) : .Y2UnitsDisplay = DisplayUnits(.Y2, .Y2Units)
                     .Y2Maximum = CBool(Child.GetValue(clMax)) : .Y2Minimum = CBool(Child.GetValue(clMin))
-                    .Y2SteadyState = CBool(Child.GetValue(clSS)) : .Y2DesignAlerts = CBool(Child.GetValue(clDA))
+                    .Y2SteadyState = CBool(Child.GetValue(clSS)) Or Not clSS.Visible : .Y2DesignAlerts = CBool(Child.GetValue(clDA))
                 End If
             End With
             Graphs.Add(Graph)

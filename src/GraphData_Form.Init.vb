@@ -226,6 +226,8 @@ Partial Friend Class GraphData_Form
         Me.lbl_ProfileDesignAlert = New System.Windows.Forms.Label With {.Name = "lbl_ProfileDesignAlert", .Text = "lbl Profile Design Alert"}
         Me.cmb_ProfilePathType = New System.Windows.Forms.ComboBox With {.Name = "cmb_ProfilePathType"}
         Me.cmb_ProfileMaxMin = New System.Windows.Forms.ComboBox With {.Name = "cmb_ProfileMaxMin"}
+        Me.cmb_ProfilePathType.Items.AddRange({"Pipes", "Sequential Pipe Groups"})
+        Me.cmb_ProfileMaxMin.Items.AddRange({"None", "Maximum and Minimum", "Maximum", "Minimum"})
         Me.lbl_GradelinePathType = New System.Windows.Forms.Label With {.Name = "lbl_GradelinePathType", .Text = "lbl Gradeline Path Type"}
         Me.pnl_GradelinePipesDDRight = New System.Windows.Forms.Panel With {.Name = "pnl_GradelinePipesDDRight"}
         Me.pnl_GradelinePipesCommands = New System.Windows.Forms.Panel With {.Name = "pnl_GradelinePipesCommands"}
@@ -233,6 +235,7 @@ Partial Friend Class GraphData_Form
         Me.lbl_GradelineAnimate = New System.Windows.Forms.Label With {.Name = "lbl_GradelineAnimate", .Text = "lbl Gradeline Animate"}
         Me.lbl_GradelineDesignAlert = New System.Windows.Forms.Label With {.Name = "lbl_GradelineDesignAlert", .Text = "lbl Gradeline Design Alert"}
         Me.cmb_GradelinePathType = New System.Windows.Forms.ComboBox With {.Name = "cmb_GradelinePathType"}
+        Me.cmb_GradelinePathType.Items.AddRange({"Pipes", "Sequential Pipe Groups"})
         Me.lbl_GradelineParametersDDLeft = New System.Windows.Forms.Label With {.Name = "lbl_GradelineParametersDDLeft", .Text = "lbl Gradeline Parameters DDLeft"}
         Me.pnl_SolutionsParametersSelectedDDRight = New System.Windows.Forms.Panel With {.Name = "pnl_SolutionsParametersSelectedDDRight"}
         Me.lbl_SolutionsParameterFilter = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsParameterFilter", .Text = "lbl Solutions Parameter Filter"}
@@ -500,7 +503,8 @@ Partial Friend Class GraphData_Form
         Place(Me.tl_Gradeline, Me.cmb_GradelineXUnits, Me.cmb_GradelineYUnits, Me.lbl_GradelineXUnits, Me.lbl_GradelineYUnits, Me.chk_GradelineSteadyState, Me.chklst_GradelineParameters, Me.chklst_GradelinePipes, Me.chk_GradelineDesignAlerts, Me.chk_GradelineMin, Me.chk_GradelineMax, Me.btn_GradelineSelectList_Workspace, Me.btn_GradelineSelectList_Special, Me.GRD_GradelinePipes, Me.btn_GradelineSelectList_Invert, Me.btn_GradelineSelectList_All, Me.btn_GradelineSelectList_None, Me.lbl_GradelinePathType, Me.lbl_GradelineMaxMin, Me.lbl_GradelineAnimate, Me.lbl_GradelineDesignAlert, Me.cmb_GradelinePathType, Me.lbl_GradelineParametersDDLeft, Me.lbl_GradelineSteadyState, Me.OPT_GradelineAnimateSolver, Me.OPT_GradelineAnimateOutput, Me.OPT_GradelineAnimateNone, Me.cmb_GradelineAnimationTimeUnits, Me.lbl_GradelineAnimationTimeUnits)
         Me.pnl_Gradeline.Controls.Add(Me.tl_Gradeline)
         Me.tab_Gradeline.Controls.Add(Me.pnl_Gradeline)
-        Me.tab_Specs.TabPages.AddRange(New DevExpress.XtraTab.XtraTabPage() {Me.tab_Gradeline, Me.tab_Profile, Me.tab_Solutions, Me.tab_PvS, Me.tab_SystemCurve, Me.tab_SlurrySystem, Me.tab_XTS, Me.tab_TransientJct, Me.tab_TransientPipe, Me.tab_PFA, Me.tab_Forces})
+        'The tabs in the order of formusageEnum: ShowGraphTypes takes the selected tab's index as the graph kind
+        Me.tab_Specs.TabPages.AddRange(New DevExpress.XtraTab.XtraTabPage() {Me.tab_PvS, Me.tab_SystemCurve, Me.tab_TransientPipe, Me.tab_TransientJct, Me.tab_Profile, Me.tab_Gradeline, Me.tab_Solutions, Me.tab_XTS, Me.tab_SlurrySystem, Me.tab_Forces, Me.tab_PFA})
         Place(Me.pnlBottom, Me.lbl_Directions, Me.lbl_Error, Me.lbl_Stacked, Me.btn_Apply, Me.btn_Close)
         Me.mnu_Generate.Items.AddRange(New ToolStripItem() {Me.mnuGenerate, Me.mnuGenerateReset, Me.mnuSeparator, Me.mnuGenerateToCSVFile})
         Me.cmGroups.Items.AddRange(New ToolStripItem() {Me.ToolStripMenuItem2, Me.ToolStripMenuItem3, Me.ToolStripMenuItem4})
@@ -548,6 +552,7 @@ Partial Friend Class GraphData_Form
         AddHandler Me.chklst_Forces.MouseMove, AddressOf chklst_Forces_MouseMove
         AddHandler Me.pnl_Profile.Paint, AddressOf pnl_Profile_Paint
         AddHandler Me.tab_Specs.Click, AddressOf tab_Specs_Click
+        AddHandler Me.tab_Specs.SelectedPageChanged, AddressOf TAB_Specs_SelectedIndexChanged
         AddHandler Me.pnl_TransientJunction.Paint, AddressOf pnl_TransientJunction_Paint
         AddHandler Me.lbl_TransientPipeSelect.Click, AddressOf lbl_TransientPipeSelect_Click
         AddHandler Me.Button1.Click, AddressOf Button1_Click

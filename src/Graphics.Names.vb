@@ -35,30 +35,30 @@ Partial Module Graphics
     Friend Const VRParam_TemperatureWall As Integer = 12
     Friend Const VRParam_TemperatureOuterSurface As Integer = 13
 
-    ' The pipe output (transient file parameter) read at the inlet and at the outlet of a pipe
-    ' for each profile parameter; the residence time is not kept in the file (-1).
-    Friend Const q_OutletEGL As Integer = transFilePipeEnum.transFilePipeEGL
-    Friend Const q_EnergyGL As Integer = transFilePipeEnum.transFilePipeEGL
-    Friend Const q_Elevation_In As Integer = transFilePipeEnum.transFilePipeElevation
-    Friend Const q_Elevation_Out As Integer = transFilePipeEnum.transFilePipeElevation
-    Friend Const q_FrictionFactor As Integer = transFilePipeEnum.transFilePipeFFactor
-    Friend Const q_HydraulicGL As Integer = transFilePipeEnum.transFilePipeHGL
-    Friend Const q_HydraulicGLOut As Integer = transFilePipeEnum.transFilePipeHGL
-    Friend Const q_MassFlowRate As Integer = transFilePipeEnum.transFilePipeMassFlow
-    Friend Const q_StagPressureInlet As Integer = transFilePipeEnum.transFilePipePressureStag
-    Friend Const q_StagPressureOutlet As Integer = transFilePipeEnum.transFilePipePressureStag
-    Friend Const q_StaticPressureIn As Integer = transFilePipeEnum.transFilePipePressureStatic
-    Friend Const q_StaticPressureOut As Integer = transFilePipeEnum.transFilePipePressureStatic
-    Friend Const q_ResTime As Integer = -1
-    Friend Const q_ReynoldsNumber As Integer = transFilePipeEnum.transFilePipeReynoldsNum
-    Friend Const q_StagTempIn As Integer = transFilePipeEnum.transFilePipeTemperatureStag
-    Friend Const q_StagTempOut As Integer = transFilePipeEnum.transFilePipeTemperatureStag
-    Friend Const q_TWallInletOutput As Integer = transFilePipeEnum.transFilePipeTemperatureInnerSurface
-    Friend Const q_TWallOutletOutput As Integer = transFilePipeEnum.transFilePipeTemperatureInnerSurface
-    Friend Const q_InsulationOutsideTemperatureInletOutput As Integer = transFilePipeEnum.transFilePipeTemperatureOuterSurface
-    Friend Const q_InsulationOutsideTemperatureOutletOutput As Integer = transFilePipeEnum.transFilePipeTemperatureOuterSurface
-    Friend Const q_Velocity As Integer = transFilePipeEnum.transFilePipeVelocity
-    Friend Const q_VolFlowRate As Integer = transFilePipeEnum.transFilePipeVolFlow
+    ' The pipe output parameter (GetPipeOutputVars) read at the inlet and at the outlet of a pipe
+    ' for each profile parameter, as LoadInternalPipeSolutionParameters numbers them
+    Friend Const q_OutletEGL As Integer = 29
+    Friend Const q_EnergyGL As Integer = 30
+    Friend Const q_Elevation_In As Integer = 130
+    Friend Const q_Elevation_Out As Integer = 131
+    Friend Const q_FrictionFactor As Integer = 86
+    Friend Const q_HydraulicGL As Integer = 27
+    Friend Const q_HydraulicGLOut As Integer = 28
+    Friend Const q_MassFlowRate As Integer = 4
+    Friend Const q_StagPressureInlet As Integer = 11
+    Friend Const q_StagPressureOutlet As Integer = 12
+    Friend Const q_StaticPressureIn As Integer = 8
+    Friend Const q_StaticPressureOut As Integer = 9
+    Friend Const q_ResTime As Integer = 128
+    Friend Const q_ReynoldsNumber As Integer = 89
+    Friend Const q_StagTempIn As Integer = 35
+    Friend Const q_StagTempOut As Integer = 36
+    Friend Const q_TWallInletOutput As Integer = 71
+    Friend Const q_TWallOutletOutput As Integer = 72
+    Friend Const q_InsulationOutsideTemperatureInletOutput As Integer = 165
+    Friend Const q_InsulationOutsideTemperatureOutletOutput As Integer = 166
+    Friend Const q_Velocity As Integer = 7
+    Friend Const q_VolFlowRate As Integer = 3
 
 End Module
 

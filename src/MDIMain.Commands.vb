@@ -61,6 +61,7 @@ Partial Class MDIMain
 
     Private Sub tb_View_SelectGraphData_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_View_SelectGraphData.ItemClick
         FORMGraphData.ReLoad()
+        FORMGraphData.ReInit()
         FORMGraphData.Show(Me)
     End Sub
 

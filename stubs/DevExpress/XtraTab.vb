@@ -35,18 +35,20 @@ Namespace DevExpress.XtraTab
         End Property
         Public Property SelectedTabPage As XtraTabPage
             Get
+                If SelectedIndex >= BasePages().Count Then Return Nothing ' a page was taken out of the strip
                 Return TryCast(SelectedTab, XtraTabPage)
             End Get
             Set(v As XtraTabPage)
                 SelectedTab = v
             End Set
         End Property
+        ' The index among all the pages, hidden ones included
         Public Property SelectedTabPageIndex As Integer
             Get
-                Return SelectedIndex
+                Return TabPages.IndexOf(SelectedTabPage)
             End Get
             Set(v As Integer)
-                SelectedIndex = v
+                SelectedTabPage = TabPages(v)
             End Set
         End Property
         Protected Overrides Sub OnSelectedIndexChanged(e As EventArgs)
