@@ -553,6 +553,7 @@ Partial Friend Class GraphData_Form
         AddHandler Me.pnl_Profile.Paint, AddressOf pnl_Profile_Paint
         AddHandler Me.tab_Specs.Click, AddressOf tab_Specs_Click
         AddHandler Me.tab_Specs.SelectedPageChanged, AddressOf TAB_Specs_SelectedIndexChanged
+        AddHandler Me.btn_ProfilePipesSelectList_Workspace.Click, AddressOf BTN_SelectListProfile_Workspace_Click
         AddHandler Me.pnl_TransientJunction.Paint, AddressOf pnl_TransientJunction_Paint
         AddHandler Me.lbl_TransientPipeSelect.Click, AddressOf lbl_TransientPipeSelect_Click
         AddHandler Me.Button1.Click, AddressOf Button1_Click

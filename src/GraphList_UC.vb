@@ -37,6 +37,13 @@ Friend Class GraphList_UC
         If Item Is Nothing OrElse Item.UserData Is Nothing Then Return
         FORMGraphData.FormUsageType = CType(Item.UserData, GraphData_Form.formusageEnum)
         FORMGraphData.ReLoad()
+        FORMGraphData.ReInit()
+        'The kind's tab; a profile is of the pipes selected on the Workspace and the item's parameter
+        FORMGraphData.tab_Specs.SelectedTabPageIndex = Item.UserData
+        If FORMGraphData.FormUsageType = GraphData_Form.formusageEnum.formusageGraphProfile Then
+            FORMGraphData.btn_ProfilePipesSelectList_Workspace.PerformClick()
+            FORMGraphData.tvw_ProfileParameters.SetGraphs({New GraphMultiParms With {.Y1 = Item.ImageIndex, .Y1Show = True}})
+        End If
         If FORMGraphData.BuildGraph() Then FORMMDI.SetActiveForm(FormGraphTabber)
     End Sub
 

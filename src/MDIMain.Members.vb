@@ -47,6 +47,7 @@ Partial Class MDIMain
         FormGraphTabber = New GraphTabber_Form
         FORMGraph = FormGraphTabber.GraphMain
         FORMGraphData = New GraphData_Form
+        FORMGraphData.Init()
         For Each Window As Form In New Form() {FORMWorkspace, FORMInput, FORMOutput, FORMVisual, FormGraphTabber}
             Window.MdiParent = Me
         Next
