@@ -568,6 +568,17 @@ Namespace C1.Win.C1FlexGrid
                 If col1 < 0 Then col1 = mCol
                 If row2 < 0 Then row2 = row1
                 If col2 < 0 Then col2 = col1
+                If setting = CellPropertySettings.flexcpText AndAlso TypeOf value Is String AndAlso CStr(value).Contains(vbTab) AndAlso (row1 <> row2 OrElse col1 <> col2) Then
+                    ' Tab- and line-separated text over a range fills it as a clip string does
+                    Dim Lines = CStr(value).Replace(vbCrLf, vbCr).Split(ControlChars.Cr)
+                    For i = 0 To Math.Min(Lines.Length, Math.Abs(row2 - row1) + 1) - 1
+                        Dim Parts = Lines(i).Split(ControlChars.Tab)
+                        For j = 0 To Math.Min(Parts.Length, Math.Abs(col2 - col1) + 1) - 1
+                            SetText(Math.Min(row1, row2) + i, Math.Min(col1, col2) + j, Parts(j))
+                        Next
+                    Next
+                    Return
+                End If
                 For r = Math.Min(row1, row2) To Math.Max(row1, row2)
                     For c = Math.Min(col1, col2) To Math.Max(col1, col2)
                         If setting = CellPropertySettings.flexcpText Then SetText(r, c, If(value Is Nothing, "", value.ToString)) : Continue For
