@@ -320,6 +320,7 @@ Friend Module CommonControls
             If p IsNot Nothing Then nodes = p.Nodes
         End If
         Dim n As TreeNode = nodes.Add(Key, Text)
+        n.Tag = Key ' the callers read a node's key as its Tag
         If Image >= 0 Then
             n.ImageIndex = Image
             n.SelectedImageIndex = Image
