@@ -32,7 +32,7 @@ Public Class ResultsTests
 
     ' After the steady run of two reservoirs (100 ft and 50 ft, 1000 ft of 6.065 in pipe), View
     ' Output shows the general, warnings, pipe and junction pages; the pipe table's flow and
-    ' velocity columns hold the solver's flow in the pipe.
+    ' velocity columns hold the solver's flow in the pipe; its profile graph holds its pressures.
     <Fact>
     Public Sub OutputWindowShowsTheSteadyRun()
         Dim app As New CodeBase.My.MyApplication
@@ -84,6 +84,15 @@ Public Class ResultsTests
             Assert.InRange(Cell("Vol. Flow") / (Flow / .rho * 448.83), 0.999, 1.001)
             Assert.InRange(Cell("Velocity") / (Flow / .rho / .Area(CodeBase.GlobalDeclarations.diaChangeEnum.diaSolverReduced)), 0.999, 1.001)
         End With
+        ' View > Select Graph Data, Profile, the pipe, Generate: the static pressure runs from the pipe's inlet to its outlet pressure
+        GetType(CodeBase.MDIMain).GetMethod("tb_View_SelectGraphData_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_View_SelectGraphData, Nothing)})
+        Dim GraphData = CodeBase.GlobalDeclarations.FORMGraphData
+        GraphData.tab_Specs.SelectedTabPage = GraphData.tab_Profile
+        GraphData.chklst_ProfilePipes.SetItemChecked(0, True)
+        GetType(CodeBase.GraphData_Form).GetMethod("mnuGenerate_Click", Flags).Invoke(GraphData, {Nothing, EventArgs.Empty})
+        Dim Profile = CodeBase.GlobalDeclarations.FORMGraph.GRA_Data.Series(0).Points
+        Assert.Equal({CodeBase.SolveMod.MaxMinPipePress(1, 1), CodeBase.SolveMod.MaxMinPipePress(1, 2)}, {CSng(Profile(0).Values(0)), CSng(Profile(Profile.Count - 1).Values(0))})
+        GraphData.Hide()
         Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()
