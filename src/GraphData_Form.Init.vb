@@ -133,7 +133,7 @@ Partial Friend Class GraphData_Form
         Me.cmb_ProfileY2Units = New CodeBase.AFTUnitComboBox With {.Name = "cmb_ProfileY2Units"}
         Me.lbl_ForcesTimes = New System.Windows.Forms.Label With {.Name = "lbl_ForcesTimes", .Text = "lbl Forces Times"}
         Me.btn_TransientJunctionsRemoveJunction = New System.Windows.Forms.Button With {.Name = "btn_TransientJunctionsRemoveJunction", .Text = "btn Transient Junctions Remove Junction"}
-        Me.lst_TransientJunctions = New AFTListBox With {.Name = "lst_TransientJunctions", .Size = New Size(220, 110)}
+        Me.lst_TransientJunctions = New AFTListBox With {.Name = "lst_TransientJunctions", .Size = New Size(220, 110), .Tag = ""} ' the junction type listed, none at first
         Me.lst_TransientJunctionsSelect = New AFTListBox With {.Name = "lst_TransientJunctionsSelect", .Size = New Size(220, 110)}
         Me.cmb_TransientJunctionsParameter = New AFTComboBox With {.Name = "cmb_TransientJunctionsParameter"}
         Me.cmb_TransientJunctionsParameterY2 = New AFTComboBox With {.Name = "cmb_TransientJunctionsParameterY2"}
