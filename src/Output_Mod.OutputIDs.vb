@@ -81,7 +81,7 @@ Partial Module Output_Mod
     Private Const CostReportNumOutputs As Integer = 23
 
     'The tables set up by number run to their highest number
-    Private Const PipeTransNumOutputs As Integer = 53, JctNumTransGraphOutputs As Integer = 101, ForceSumNumOutputs As Integer = 16
+    Private Const PipeTransNumOutputs As Integer = 53, JctNumTransGraphOutputs As Integer = 102, ForceSumNumOutputs As Integer = 16
     Private Const PipeNumSpecialParams As Integer = 5, JctNumSpecialParams As Integer = 3
 
     'Slurry outputs of a pipe, 1 to 88 (the slurry change texts and the transient output file
