@@ -56,6 +56,7 @@ Friend Class Valve
         JctSupportsSpecialCondition = True
         JctSupportsTransientData = True
         JctSupportsTransientDataInOutfile = True
+        NumTransientOutput = 2 'its Cv and open fraction each time step, as the output file writes them
     End Sub
 
     'The first (0) and second (1) transient data sets
