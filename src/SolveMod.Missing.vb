@@ -550,7 +550,8 @@ Partial Module SolveMod
     Friend Const SpecialCondition_controlValveSpecified As Integer = 1, SpecialCondition_reliefValveBreaksSpecified As Integer = 2
     Friend Const CONTROLVALVE_ONOFF As Integer = 4
     ' The valve loss types of the catalog (3-K) and equivalent length methods: apart from the Cv (0), K (1) and Kv (7) types.
-    Friend Const ELBOW_CATALOG As Integer = 14, VALVE_EQUIV As Integer = 15, UNSPECIFIED As Integer = 0
+    ' UNSPECIFIED is the ExitType of a valve or orifice that ends the model (-1, its back pressure given; 0 between two pipes).
+    Friend Const ELBOW_CATALOG As Integer = 14, VALVE_EQUIV As Integer = 15, UNSPECIFIED As Integer = -1
     Friend Const ELBOW_MULTIPLE As Integer = 1, MITER_ELBOW As Integer = 2, ELBOW_EQUIV As Integer = 3
     Friend Const FLOWKNOWN_ENTRANCE As Integer = 0, FLOWKNOWN_EXIT As Integer = 1
     ' Flow kind FindKFactor takes for a flow that is not the junction's through flow.

@@ -280,8 +280,8 @@ Partial Module SolveMod
                         End If
 
                     Case JUNCTION_VALVE
-                        ' Valves and orifices at this end add a loss only when no exit type is
-                        ' set.
+                        ' Valves and orifices at this end add a loss only when they are the
+                        ' model's exit: between two pipes it is taken at the pipe leaving them.
                         If JctObj(jct).JValve.ExitType = UNSPECIFIED Then
                             If JctObj(jct).JValve.LossType = ELBOW_CATALOG Then
                                 KFact = FindJct3KFactor(jct, Pipe, mdot)
