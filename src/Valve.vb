@@ -246,6 +246,25 @@ Friend Class Valve
         ValveState = 1
     End Sub
 
+    'The steady Cv, Kv and K the transient data (percent or absolute) is taken from, as the check and relief valves set theirs
+    Public Overrides Sub SetupTransientData(Optional ByRef ClearMessagesFlag As Boolean = True)
+        Dim PipeIndex As Integer = JctObj(ParentJctIndex).PipeIndex(1)
+        Select Case LossType
+            Case 0 'CV
+                SteadyCV = LossValueUser
+                SteadyKv = Cv_To_Kv(SteadyCV)
+            Case 7 'KV
+                SteadyCV = Kv_To_Cv(LossValueUser)
+                SteadyKv = LossValueUser
+            Case 1 'K
+                SteadyK = LossValueUser
+                SteadyCV = Cv_From_K_Fathom(PipeIndex, SteadyK, diaChangeEnum.diaSolverReduced)
+                SteadyKv = Cv_To_Kv(SteadyCV)
+        End Select
+        LastCv = SteadyCV
+        LastKv = SteadyKv
+    End Sub
+
     Protected Overrides Function PropertiesOK(ByVal Parent As JunctionCommon) As Boolean
         Dim OK As Boolean = AddPropDef("Loss", LossType = LossTypeEnum.cgVariable OrElse LossValueUser >= 0)
         If ExitType <> 0 Then OK = AddPropDef("Exit Pressure", UnitsExist(BackPressureUnits)) And OK
