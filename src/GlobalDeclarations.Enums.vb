@@ -2340,8 +2340,8 @@ Partial Module GlobalDeclarations
         JctIDHeader = 112
         JctPipeEntrance = 113
         JctPipeExit = 114
-        JctValveEntrance = 8
-        JctValveExit = 8
+        JctValveEntrance = 116
+        JctValveExit = 117
         JctVessel = 2
         JctBodyForceDP = 115
         JctFlowBoundaryCondition = 3
