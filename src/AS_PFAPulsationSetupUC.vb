@@ -69,11 +69,11 @@ Public Class AS_PFAPulsationSetupUC
                     If .AFTListGetIndex(PulseLocationIndex) <> -1 Then
                         .AFTListSetSelectedItem(PulseLocationIndex, True)
                     Else
-                        .SelectedItem = 1
+                        .SelectedIndex = 0
                         ' Guards the JctObj lookup, so the tag is updated only when the selected
                         ' value is a valid junction index.
-                        If .SelectedValue <= MaxJctIndex Then
-                            PFAParameters.PFAPulseLocationTag = JctObj(.SelectedValue).Number
+                        If .AFTListSelectedValue <= MaxJctIndex Then
+                            PFAParameters.PFAPulseLocationTag = JctObj(.AFTListSelectedValue).Number
                         End If
                     End If
                 Else 'No valid pumps or assigned flow junctions
