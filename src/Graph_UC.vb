@@ -165,6 +165,24 @@ Friend Class Graph_UC
         GRA_Data.Invalidate()
     End Sub
 
+    'A click on a point of a frequency graph picks the nearest point's frequency in the pulsation panel
+    Private Sub GRA_Data_MouseClick(sender As Object, e As MouseEventArgs) Handles GRA_Data.MouseClick
+        Dim Diagram = TryCast(GRA_Data.Diagram, XYDiagram2D)
+        If Diagram Is Nothing Then Return
+        Dim Nearest As Double = 4, NearSeries As Integer = -1, NearPoint As Integer
+        For SeriesIndex As Integer = 0 To Math.Min(SeriesPipesAndSections.Count, GRA_Data.Series.Count) - 1
+            For PointIndex As Integer = 0 To GRA_Data.Series(SeriesIndex).Points.Count - 1
+                Dim Picked As SeriesPoint = GRA_Data.Series(SeriesIndex).Points(PointIndex)
+                Dim At As Point = Diagram.DiagramToPoint(Picked.NumericalArgument, Picked.Values(0)).Point
+                Dim Distance As Double = Math.Sqrt((At.X - e.X) ^ 2 + (At.Y - e.Y) ^ 2)
+                If Distance < Nearest Then Nearest = Distance : NearSeries = SeriesIndex : NearPoint = PointIndex
+            Next
+        Next
+        If NearSeries < 0 Then Return
+        FORMMDI.PulsationMgrControl1.AddUserSelectedFrequency(GRA_Data.Series(NearSeries).Points(NearPoint).NumericalArgument, SeriesPipesAndSections(NearSeries).Pipe, SeriesPipesAndSections(NearSeries).Section, NearPoint)
+        AddPFARecords(False)
+    End Sub
+
     'Takes away the series of junction labels
     Friend Sub ResetJunctionSeries()
         JunctionLabels.Clear()
