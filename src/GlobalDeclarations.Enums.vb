@@ -2128,7 +2128,7 @@ Partial Module GlobalDeclarations
         TwoPipeCVs = 134
         Valve = 8
         Reservoir = 2
-        UserDefinedSource = 135
+        UserDefinedSource = 3
         AirChamber = 136
         SurgeTank = 24
         FlowKnown = 3
