@@ -47,7 +47,17 @@ Namespace DevExpress.XtraCharts
         Public Property MarkerVisibility As DefaultBoolean = DefaultBoolean.Default
         Public ReadOnly Property LineMarkerOptions As New MarkerOptions
         Public Property AxisX As Axis2D
+        ' Until an axis is set, a series is measured on its diagram's primary Y axis.
+        Friend Owner As SeriesBase
+        Private _axisY As Axis2D
         Public Property AxisY As Axis2D
+            Get
+                Return If(_axisY, TryCast(Owner?.Chart?.Diagram, XYDiagram2D)?.AxisY)
+            End Get
+            Set(v As Axis2D)
+                _axisY = v
+            End Set
+        End Property
         Friend Overridable ReadOnly Property DrawsLine As Boolean = True
         Friend Overridable ReadOnly Property DrawsMarkers As Boolean
             Get
@@ -152,7 +162,15 @@ Namespace DevExpress.XtraCharts
         Public ReadOnly Property Points As New SeriesPointCollection With {.Owner = Me}
         Public Property ArgumentDataMember As String = ""
         Public Property DataSource As Object
-        Public Property View As SeriesViewBase = New LineSeriesView
+        Private _view As SeriesViewBase = New LineSeriesView
+        Public Property View As SeriesViewBase
+            Get
+                _view.Owner = Me : Return _view
+            End Get
+            Set(v As SeriesViewBase)
+                _view = v
+            End Set
+        End Property
     End Class
     Public Class Series
         Inherits SeriesBase
