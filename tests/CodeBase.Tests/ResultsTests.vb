@@ -107,6 +107,7 @@ Public Class ResultsTests
         GetType(CodeBase.GraphData_Form).GetMethod("mnuGenerate_Click", Flags).Invoke(GraphData, {Nothing, EventArgs.Empty})
         Dim Profile = CodeBase.GlobalDeclarations.FORMGraph.GRA_Data.Series(0).Points
         Assert.Equal({CodeBase.SolveMod.MaxMinPipePress(1, 1), CodeBase.SolveMod.MaxMinPipePress(1, 2)}, {CSng(Profile(0).Values(0)), CSng(Profile(Profile.Count - 1).Values(0))})
+        Assert.Contains(Profile(Profile.Count - 1).Values(0).ToString(), CStr(CodeBase.Graphics.CopyGraphDataToStr()))
         GraphData.Hide()
         Main.MNU_FileNew()
         Main.Close()
