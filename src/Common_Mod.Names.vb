@@ -23,7 +23,7 @@ Partial Friend Module Common_Mod
     ' Max; values outside take the end colors.
     Friend Function SelectColorFromSpectrum(ByVal Colors() As Color, ByVal Value As Single, ByVal Min As Single, ByVal Max As Single) As Color
         If Colors Is Nothing OrElse Colors.Length = 0 Then Return Color.Black
-        Dim Fraction As Double = If(Max > Min, (Value - Min) / (Max - Min), 0)
+        Dim Fraction As Double = If(Max <> Min, (Value - Min) / (Max - Min), 0)
         Fraction = Math.Max(0, Math.Min(1, Fraction))
         Return Colors(CInt(Math.Round(Fraction * (Colors.Length - 1))))
     End Function
