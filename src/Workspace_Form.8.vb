@@ -336,6 +336,7 @@ Partial Friend Class Workspace_Form
 
                             ' Each drawn pipe closes its own undo set.
                             UndoRedoManager.FinalizeUndoSet(False)
+                            LayerAddOrRemoveItems(False)
                         End If
 
                         UndoFlag = editEnum.EditNone
