@@ -373,7 +373,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
 
 	End Sub
 
-	Private Sub ButtonGenerateColorMap_Click(ByVal sender As Object, ByVal e As EventArgs)
+	Private Sub ButtonGenerateColorMap_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BTN_GenerateColorMap.Click
 		Dim nConditions As Integer
 
 		' CInt throws on text that is not a number, and it rounds. "160.4" becomes 160 and passes;
