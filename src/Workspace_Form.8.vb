@@ -336,7 +336,6 @@ Partial Friend Class Workspace_Form
 
                             ' Each drawn pipe closes its own undo set.
                             UndoRedoManager.FinalizeUndoSet(False)
-                            LayerAddOrRemoveItems(False)
                         End If
 
                         UndoFlag = editEnum.EditNone

@@ -169,7 +169,6 @@ Partial Friend Class Workspace_Form
         End If
         ' The undo set is closed once, whichever branch ran.
         UndoRedoManager.FinalizeUndoSet(False)
-        LayerAddOrRemoveItems(False)
 
         ' This holds when SnapToGrid is set and the drop was not a Ctrl merge; in a bitwise And,
         ' True counts as -1 and False as 0.
