@@ -39,6 +39,7 @@ Friend Class WorkspaceLayers_UC
     'A new layer holds every pipe, junction and annotation; a colour map layer colours them by results
     Private Sub mnuAddLayer_Click(sender As Object, e As EventArgs) Handles mnuAddLayer.Click, mnuAddColorMapLayer.Click
         Dim Category As LayerCategoryEnum = If(sender Is mnuAddColorMapLayer, LayerCategoryEnum.ColorResultsAnimations, LayerCategoryEnum.Standard)
+        LayerAddOrRemoveItems(False)
         LayerInsert(If(sender Is mnuAddColorMapLayer, "Colour Map ", "Layer ") & ToSTR(WorkspaceLayersDS.Layer.Rows.Count + 1), Category, True, False)
         LoadNodes()
         ApplyCurrentLayersToWorkspace()

@@ -101,6 +101,7 @@ Public Class LayersResultsTests
         Form.CMB_Parameter.SelectedIndex = Form.CMB_Parameter.FindStringExact("Max Pressure Static")
         Form.CMB_NumberOfConditions.Text = "5"
         Form.BTN_GenerateColorMap.PerformClick()
+        Assert.True(P.GoPipe.VisibleInLayer)
         Assert.NotEqual(Drawing.Color.Gray, P.GoPipe.LayerColor)
         Form.OPT_Animation.Checked = True
         W.TXT_Step.EditValue = 0
