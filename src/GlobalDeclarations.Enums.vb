@@ -2050,7 +2050,7 @@ Partial Module GlobalDeclarations
         jctTCV = 9
         jctTee = 7
         jctTeeWye = 7
-        jctTreeValve = 8
+        jctTreeValve = 68
         JctTurbine = 29
         jctTypeAccumTank = 23
         jcttypeActuator = 117

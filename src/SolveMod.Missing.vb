@@ -73,21 +73,21 @@ Partial Module SolveMod
     End Enum
     Friend Const INCHTOFEET As Double = 1.0# / 12.0#
 
-    ' Summary variables the solver reports for a junction.
+    ' Summary variables the solver reports for a valve, numbered as the valve summary table (ValveSumOutputParams) that the Output window passes them from
     Friend Enum sumvarChoices
-        CVflow = 0
-        MDOTflow = 1
-        DELTAP = 2
-        HEAD = 3
-        M_UP_PRES = 4
-        CVALVE = 5
-        KVALVE = 6
-        CalcK = 7
-        PercentOpen = 8
-        CalcAreaFromCV = 9
-        CalcAreaFromK = 10
-        CalcFlowAccum = 11
-        CalcMassAccum = 12
+        CVflow = 2
+        MDOTflow = 3
+        DELTAP = 4
+        HEAD = 5
+        M_UP_PRES = 6
+        CVALVE = 8
+        KVALVE = 9
+        CalcK = 10
+        PercentOpen = 11
+        CalcAreaFromCV = 12
+        CalcAreaFromK = 13
+        CalcFlowAccum = 15
+        CalcMassAccum = 16
     End Enum
 
     ' Special output flag indexes (GetSpecialOutputFlags) of values not calculated and not given.
