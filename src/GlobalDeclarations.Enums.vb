@@ -4583,10 +4583,10 @@ Partial Module GlobalDeclarations
         transJctOutReliefValveKv_Metric = 43
         transJctOutWeirUpGradeline = 38
         transJctOutWeirDownGradeline = 39
-        transJctOutMassFlowIn = 65
+        transJctOutMassFlowIn = 59
         transJctOutPStaticIn = 69
         transJctOutPStagOut = 72
-        transJctOutEGLOut = 76
+        transJctOutEGLOut = 78
         transJctOutPumpDPFriction = 60
         transjctoutJctpress = 201
         transjctoutJctsum = 202
