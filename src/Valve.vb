@@ -196,8 +196,9 @@ Friend Class Valve
     End Function
 
     ''' <summary>
-    ''' Fraction open (0 to 1) at which the opening table gives this Cv (or Kv), by linear
-    ''' interpolation; without a table the Cv is taken against the full-open Cv.
+    ''' Percent open (0 to 100, as its callers take it: 60% open gives 60, and the output file
+    ''' writes 0.6) at which the opening table gives this Cv (or Kv), by linear interpolation;
+    ''' without a table the Cv is taken against the full-open Cv.
     ''' </summary>
     Public Function GetOpenPctFromCV(ByVal Cv As Single, ByVal AsPercent As Boolean) As Single
         Dim Fraction As Single
@@ -220,7 +221,7 @@ Friend Class Valve
             End If
         End With
         Fraction = Math.Max(0, Math.Min(1, Fraction))
-        Return If(AsPercent, Fraction * 100, Fraction)
+        Return Fraction * 100
     End Function
 
     ''' <summary>
