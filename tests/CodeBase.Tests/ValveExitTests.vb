@@ -1,0 +1,107 @@
+Imports System.Windows.Forms
+Imports System.Reflection
+Imports Xunit
+
+Public Class ValveExitTests
+
+    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+
+    ' Closes each modal window a run opens: the Waterhammer Assistant's question is answered OK, the
+    ' progress window is left by View Workspace once the run is over, a message box by Cancel.
+    Private Shared Sub Answer(ByVal Messages As List(Of String))
+        For Each F As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+            If Not F.Modal OrElse Not F.Visible Then Continue For
+            If TypeOf F Is CodeBase.General_Info_Form Then
+                CType(F, CodeBase.General_Info_Form).BTN_OK.PerformClick()
+            ElseIf TypeOf F Is CodeBase.SolutionProgress_Form Then
+                With CType(F, CodeBase.SolutionProgress_Form)
+                    If .BTN_ViewWorkspace.Enabled OrElse .BTN_Cancel.Text = "Close" Then
+                        For Each M In .LST_Message.Items : Messages.Add(M.ToString) : Next
+                        If .BTN_ViewWorkspace.Enabled Then .BTN_ViewWorkspace.PerformClick() Else .BTN_Cancel.PerformClick()
+                    End If
+                End With
+            ElseIf Not TypeOf F Is CodeBase.AnalysisSetup_Form Then
+                F.DialogResult = DialogResult.Cancel
+            End If
+        Next
+    End Sub
+
+    ' A reservoir (100 ft) feeds 1000 ft of 6.065 in pipe to a valve exiting to 0 psig that closes by
+    ' percent in 0.5 s. Run from Run Model, the transient runs to its stop time (the valve summary of
+    ' each written step stopped it in MaxMinPipePress, as the valve has no outlet pipe), and the
+    ' valve summary's inlet pressure is the pressure at the pipe's valve end.
+    <Fact>
+    Public Sub ValveExitingToBackPressureRunsItsTransient()
+        Dim App As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", Flags).Invoke(App, Nothing)
+        Dim Main = CodeBase.GlobalDeclarations.FORMMDI
+        Main.Show()
+        CodeBase.GlobalDeclarations.ViewerVersion = False
+        Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+        For Each J In {Tuple.Create(2, 100), Tuple.Create(8, 400)}
+            Dim Button = CType(GetType(CodeBase.Workspace_Form).GetProperty("IMGToolbox" & J.Item1.ToString("00"), Flags).GetValue(W), ToolStripButton)
+            Dim Screen = W.DiagramWS.PointToScreen(New Drawing.Point(J.Item2, 100))
+            W.vw_DragDrop(W.DiagramWS, New DragEventArgs(New DataObject("System.Windows.Forms.ToolStripItem", Button), 0, Screen.X, Screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
+        Next
+        GetType(CodeBase.Workspace_Form).GetMethod("ToolboxPipe_MouseDown", Flags).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        For Each Step_ In {Tuple.Create("Down", 100), Tuple.Create("Move", 250), Tuple.Create("Move", 400), Tuple.Create("Up", 400)}
+            W.DiagramWS.GetType().GetMethod("OnMouse" & Step_.Item1, Flags).Invoke(W.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, Step_.Item2, 100, 0)})
+        Next
+        Assert.Equal(1, CodeBase.GlobalDeclarations.MaxPipeIndex)
+        With CodeBase.GlobalDeclarations.JctObj(1).JTank
+            .LiquidElevation = 100 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+            .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+        End With
+        With CodeBase.GlobalDeclarations.JctObj(2).JValve
+            .ExitType = -1 : .BackPressure = 0 : .BackPressureUnits = "psig" : .BackPressureType = 1
+            .LossType = 0 : .LossValueUser = 400 : .PctDependentValues = 1
+            For Each Point In {Tuple.Create(0.0!, 100.0!), Tuple.Create(0.5!, 0.0!), Tuple.Create(3.0!, 0.0!)}
+                .Item(0).AddXYData(Point.Item1, Point.Item2)
+            Next
+            .Item(0).XUnits = "seconds" : .Item(0).YUnits(1) = "Percent"
+        End With
+        Dim P = CodeBase.GlobalDeclarations.PipeObj(1)
+        With P
+            .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0)
+            .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+        End With
+        With CodeBase.ComponentData.SystemData
+            .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+            .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+        End With
+        Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+        With CodeBase.ComponentData.TransientControl
+            .StartTime = 0 : .StopTime = 2 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 2
+        End With
+        CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "ValveExitTests.imp")
+        Dim Click = GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags)
+        Dim Messages As New List(Of String)
+        Dim Closer As New Timer With {.Interval = 200}
+        ' Pipe Sectioning: the panel's search, then OK with the sectioning it selects; then the run's windows
+        Dim Sectioned As Boolean
+        AddHandler Closer.Tick, Sub()
+                                    Dim Setup = Application.OpenForms.OfType(Of CodeBase.AnalysisSetup_Form).FirstOrDefault
+                                    If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
+                                        Sectioned = True
+                                        CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
+                                        Setup.BTN_OK.PerformClick()
+                                    End If
+                                    Answer(Messages)
+                                End Sub
+        Closer.Start()
+        Click.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
+        Assert.True(CodeBase.ComponentData.SectioningData.TimeStep > 0)
+        GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+        Closer.Stop()
+        Assert.Contains("Running Transient Solver...", Messages)
+        Assert.Contains("Calculations complete.", Messages)
+        Dim Inlet(1) As Double
+        CodeBase.SolveMod.GetValveSumOutputVars(1, {0, 2}, Inlet, CodeBase.SolveMod.sumvarChoices.M_UP_PRES, "psia", 1, False, -1, False)
+        Assert.Equal(P.OutputPressureStag(2), Inlet(1), 3)
+        ' a new model leaves no output behind for the windows of later tests
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+End Class
