@@ -2050,7 +2050,7 @@ Partial Module GlobalDeclarations
         jctTCV = 9
         jctTee = 7
         jctTeeWye = 7
-        jctTreeValve = 8
+        jctTreeValve = 68
         JctTurbine = 29
         jctTypeAccumTank = 23
         jcttypeActuator = 117
@@ -4583,10 +4583,10 @@ Partial Module GlobalDeclarations
         transJctOutReliefValveKv_Metric = 43
         transJctOutWeirUpGradeline = 38
         transJctOutWeirDownGradeline = 39
-        transJctOutMassFlowIn = 65
+        transJctOutMassFlowIn = 59
         transJctOutPStaticIn = 69
         transJctOutPStagOut = 72
-        transJctOutEGLOut = 76
+        transJctOutEGLOut = 78
         transJctOutPumpDPFriction = 60
         transjctoutJctpress = 201
         transjctoutJctsum = 202
