@@ -178,7 +178,7 @@ Partial Friend Module Junction_Mod
                 If Special(I) IsNot Nothing AndAlso Special(I).Checked Then Jct.SpecialCondition = I
             Next
             If .cCHK_DisplayName IsNot Nothing Then Jct.ShowNameNum = If(.cCHK_DisplayName.Checked, 1, 0) Or If(.cCHK_DisplayNumber.Checked, 2, 0)
-            If .cCMB_IconSize IsNot Nothing Then Jct.ImageSize = If(.cCHK_DefaultIconSize.Checked, 0, .cCMB_IconSize.AFTListSelectedValue)
+            If .cCMB_IconSize IsNot Nothing Then Jct.ImageSize = If(.cCHK_DefaultIconSize.Checked, -1, .cCMB_IconSize.AFTListSelectedValue)
             If .cTXT_Notes IsNot Nothing Then Jct.Notes = .cTXT_Notes.Text
         End With
     End Sub
