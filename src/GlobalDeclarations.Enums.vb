@@ -1304,7 +1304,7 @@ Partial Module GlobalDeclarations
         FlowOr = 5
         flowvolume = 6
         Mass = 7
-        MASS_MODE = 8
+        MASS_MODE = 1
         MassCorrected = 9
         MassFlow = 10
         MassFlowRate = 11
@@ -1320,7 +1320,7 @@ Partial Module GlobalDeclarations
         Velocity = 21
         VF = 22
         Volumetric = 23
-        VOLUMETRIC_MODE = 24
+        VOLUMETRIC_MODE = 0
         VolumetricFlowRate = 25
         TYPE_CORRECTED_FLOW = flowcorrected
         TYPE_NONDIMENSIONAL_FLOW = flownondimensional
@@ -3223,10 +3223,10 @@ Partial Module GlobalDeclarations
     Friend Enum PressureTypeEnum
         AbsPressure = 0
         Head = 1
-        HEAD_MODE = 2
+        HEAD_MODE = 0
         pressTypeInlet = 3
         pressTypeOutlet = 4
-        PRESSURE_MODE = 5
+        PRESSURE_MODE = 1
         PressureAnd = 6
         pressurecompressionratio = 7
         pressurecompressionratioISO = 8
