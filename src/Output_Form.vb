@@ -51,7 +51,11 @@ Friend Class Output_Form
     Friend Const GridTagJct As String = "JunctionOutput"
     Friend Const GridTagJctTransient As String = "JunctionTransient"
     Friend Const GridTagJctConstraints As String = "JunctionConstraints"
-    Friend Const GridTagJctSet As String = "JunctionSet"
+    Friend ReadOnly Property GridTagJctSet(ByVal Index As Integer) As String
+        Get
+            Return "JunctionSet" & Index
+        End Get
+    End Property
     Friend Const GridTagJctOptimization As String = "JunctionOptimization"
     Friend Const GridTagJctDatabaseSource As String = "JunctionDatabaseSource"
     Friend Const GridTagForceSummary As String = "ForceSummary"
