@@ -99,12 +99,6 @@ Partial Class MDIMain
         SetSnapToState(If(tb_Arrange_SnapToGrid.Checked, 1, 0))
     End Sub
 
-    Private Sub tb_Analysis_SolutionControl_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_Analysis_SolutionControl.ItemClick
-        Using AnalysisForm As New AnalysisSetup_Form(AnalysisSetup.Section.SolutionMethod)
-            AnalysisForm.ShowDialog(Me)
-        End Using
-    End Sub
-
     'Opens the specification window of the one selected junction or pipe
     Private Sub TB_OPENSPEC_ItemClick(sender As Object, e As ItemClickEventArgs) Handles TB_OPENSPEC.ItemClick
         If SelectedObjs.NumSelectedJcts = 1 AndAlso SelectedObjs.NumSelectedPipes = 0 Then
