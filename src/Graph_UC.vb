@@ -135,10 +135,9 @@ Friend Class Graph_UC
 #End Region
 
 #Region "Series"
-    'A new fast line series on the chart
+    'A new fast line series for the chart; the caller adds it to the chart
     Friend Function GraphSeriesSwiftNew() As Series
         Dim NewSeries As New Series("Series " & (GRA_Data.Series.Count + 1), ViewType.SwiftPlot)
-        GRA_Data.Series.Add(NewSeries)
         Return NewSeries
     End Function
 
@@ -204,6 +203,7 @@ Friend Class Graph_UC
         SeriesPipesAndSections.Clear()
         ErrorMessages.Clear()
         ScenarioIDXsExisting.Clear()
+        GraphFormatIndexes.Clear()
         For Each Child As Control In pnlMultiGraph.Controls.Cast(Of Control).ToList
             pnlMultiGraph.Controls.Remove(Child)
             Child.Dispose()
@@ -211,7 +211,6 @@ Friend Class Graph_UC
         pnlMultiGraph.Visible = False
         lblError.Visible = False
         If All Then
-            GraphFormatIndexes.Clear()
             GraphExists = False
             Generated = False
             AnimationGraph = Nothing
@@ -219,8 +218,9 @@ Friend Class Graph_UC
         RemoveSeriesNotShownLabel()
     End Sub
 
+    'Puts the area's scales back to the chart's own; the series just drawn stay
     Friend Sub GraphReset(ByVal Area As GraphAreaEnum)
-        If Area = GraphAreaEnum.Graph Then clear(False) Else GraphSetMinMaxReset(GRA_Data)
+        GraphSetMinMaxReset(GRA_Data)
     End Sub
 
     'Shows the graph, or the messages of why it cannot be drawn; returns those messages
