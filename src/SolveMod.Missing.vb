@@ -458,6 +458,7 @@ Partial Module SolveMod
             For PipeIndex As Integer = 1 To MaxPipeIndex
                 Count += 1
                 Output.AddGridItem(PipeIndex, PipeIndex, PipeObj(PipeIndex).Number, Scenario, MSScenario, ToSTR(PipeObj(PipeIndex).Number), Count)
+                If Output.GridType = objtypesEnum.objtypePipe Then PipeObj(PipeIndex).OutputGridRow = Count 'the row the design alerts colour
             Next
             Return
         End If
@@ -478,6 +479,7 @@ Partial Module SolveMod
             If Listed Then
                 Count += 1
                 Output.AddGridItem(JctIndex, JctIndex, JctObj(JctIndex).Number, Scenario, MSScenario, ToSTR(JctObj(JctIndex).Number), Count)
+                If Output.GridType = objtypesEnum.objtypeJct Then JctObj(JctIndex).OutputGridRow = Count
             End If
         Next
     End Sub
