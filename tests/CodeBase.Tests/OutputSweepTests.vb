@@ -1,0 +1,67 @@
+Imports System.Windows.Forms
+Imports System.Reflection
+Imports Xunit
+
+Public Class OutputSweepTests
+
+    ' A pipe design alert set (max velocity 5 feet/sec) on the pipe of the steady run of two
+    ' reservoirs (100 ft and 50 ft, 1000 ft of 6.065 in pipe): after Run Model the Design Alerts
+    ' page lists it and the pipe table colours the pipe's velocity cell.
+    <Fact>
+    Public Sub DesignAlertIsListedAndMarkedAfterARun()
+        Dim app As New CodeBase.My.MyApplication
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", Flags).Invoke(app, Nothing)
+        Dim Main = CodeBase.GlobalDeclarations.FORMMDI
+        Main.Show()
+        CodeBase.GlobalDeclarations.ViewerVersion = False
+        Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+        For Each X In {100, 400}
+            Dim Screen = W.DiagramWS.PointToScreen(New Drawing.Point(X, 100))
+            W.vw_DragDrop(W.DiagramWS, New DragEventArgs(New DataObject("System.Windows.Forms.ToolStripItem", GetType(CodeBase.Workspace_Form).GetProperty("IMGToolbox02", Flags).GetValue(W)), 0, Screen.X, Screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
+        Next
+        GetType(CodeBase.Workspace_Form).GetMethod("ToolboxPipe_MouseDown", Flags).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        For Each Step1 In {Tuple.Create("Down", 100), Tuple.Create("Move", 250), Tuple.Create("Move", 400), Tuple.Create("Up", 400)}
+            W.DiagramWS.GetType().GetMethod("OnMouse" & Step1.Item1, Flags).Invoke(W.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, Step1.Item2, 100, 0)})
+        Next
+        For Each J In {Tuple.Create(1, 100.0!), Tuple.Create(2, 50.0!)}
+            With CodeBase.GlobalDeclarations.JctObj(J.Item1).JTank
+                .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+            End With
+        Next
+        With CodeBase.GlobalDeclarations.PipeObj(1)
+            .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0)
+            .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
+        End With
+        With CodeBase.ComponentData.SystemData
+            .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+        End With
+        ' The set as the Design Alert Manager makes it, and the pipe joined to it as its window does
+        Dim Manager = CodeBase.ComponentData.DesignAlertMgr
+        Dim SetIndex = Manager.CreateNewDASet("Max Velocity", CodeBase.ComponentData.objtypesEnum.objtypePipe, 0)
+        Manager.DesignAlertSet(SetIndex).AddDAParameter(7, 1, 5, "feet/sec")
+        CodeBase.GlobalDeclarations.PipeObj(1).UpdateDesignAlertUsage(SetIndex, True)
+        CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "OutputSweepTests.imp")
+        Dim Closer As New Timer With {.Interval = 200}
+        AddHandler Closer.Tick, Sub()
+                                    Dim F = CodeBase.GlobalDeclarations.FORMSolutionProgress
+                                    If F IsNot Nothing AndAlso F.Visible AndAlso F.BTN_ViewOutput.Enabled Then F.BTN_ViewOutput.PerformClick()
+                                    For Each Box As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                                        If Box.Modal AndAlso Box IsNot F AndAlso Box.Visible Then Box.DialogResult = DialogResult.Cancel
+                                    Next
+                                End Sub
+        Closer.Start()
+        GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+        Closer.Stop()
+        Dim Output = CodeBase.GlobalDeclarations.FORMOutput
+        Assert.StartsWith("Velocity above maximum 5 feet/sec", CStr(Output.TREE_DesignAlerts.Nodes(0).GetValue(0)))
+        Dim Grid = Output.GRD_PipeOutput
+        Dim Column = Enumerable.Range(1, Grid.Cols - 1).First(Function(C) Grid.TextMatrix(0, C).StartsWith("Velocity"))
+        Assert.Equal(CodeBase.ComponentData.OutputData.DesignAlertBackColor, Grid.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, 1, Column))
+        Manager.DeleteDesignAlert(SetIndex)
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+End Class
