@@ -696,11 +696,8 @@ Partial Module SolveMod
         End With
     End Sub
 
-    ' The batch run window's choices RunBatch reads: save each model's output file, save a PDF.
-    Friend FormBatchManager As New BatchManagerChoices
-    Friend Class BatchManagerChoices
-        Friend CHK_File As New CheckBox, CHK_PDFFile As New CheckBox
-    End Class
+    ' The Batch Run window whose choices RunBatch reads: save each model's output file, save a PDF.
+    Friend FormBatchManager As BatchManager_Form
 
     ' A batch run opens the model its list names (ProjectName, a full path) as the Open dialog
     ' opens a chosen one.
