@@ -115,7 +115,10 @@ Friend Class SolutionProgress_Form
 
     Private Sub TIM_Auto_Tick(sender As Object, e As EventArgs) Handles TIM_Auto.Tick
         TIM_Auto.Enabled = False
-        If BTN_ViewOutput.Enabled Then BTN_View_Click(BTN_ViewOutput, EventArgs.Empty) Else DialogResult = DialogResult.OK
+        If BTN_ViewOutput.Enabled Then BTN_View_Click(BTN_ViewOutput, EventArgs.Empty) : Exit Sub
+        'A batch run's View buttons are off: its results are loaded as a silent batch run loads them
+        If BatchMode AndAlso SolverError = SolverErrorEnum.NO_ERRORS Then ViewResults(False, True, True, If(FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeSteady, -1, 0))
+        DialogResult = DialogResult.OK
     End Sub
 
     'Tells that the transient run will take long
