@@ -215,12 +215,15 @@ Friend Class AFTDiagram
         Dim scale = If(PrintScale > 0, PrintScale, 1)
         Dim pageTop = area.Top, pageLeft = area.Left
         Using pd As New PrintDocument
-            pd.DefaultPageSettings.Landscape = pc.Landscape
-            pd.DefaultPageSettings.Margins = New Margins(CInt(pc.marginLeft), CInt(pc.marginRight), CInt(pc.marginTop), CInt(pc.marginBottom))
             If Not String.IsNullOrEmpty(pc.Filename) Then
                 pd.PrinterSettings.PrintToFile = True
                 pd.PrinterSettings.PrintFileName = pc.Filename
+            ElseIf FORMMDI IsNot Nothing Then
+                'The printer, print to file and copies chosen in the main window's print dialog
+                pd.PrinterSettings = FORMMDI.CMDialogPrint.PrinterSettings
             End If
+            pd.DefaultPageSettings.Landscape = pc.Landscape
+            pd.DefaultPageSettings.Margins = New Margins(CInt(pc.marginLeft), CInt(pc.marginRight), CInt(pc.marginTop), CInt(pc.marginBottom))
             AddHandler pd.PrintPage,
                 Sub(sender, e)
                     Dim m = e.MarginBounds

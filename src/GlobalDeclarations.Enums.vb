@@ -808,7 +808,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum DemoEnum
-        LIMITED_VERSION = 0
+        LIMITED_VERSION = 1
         STUDENT_VERSION = 1
     End Enum
 

@@ -23,6 +23,8 @@ Partial Class MDIMain
     Friend WithEvents tb_File_Import_EPANET As New AFTBarButtonItem With {.Name = "tb_File_Import_EPANET", .Caption = "Import EPANET Model..."}
     Friend WithEvents tb_File_Import_GIS As New AFTBarButtonItem With {.Name = "tb_File_Import_GIS", .Caption = "Import GIS Shapefiles..."}
     Friend WithEvents tb_File_LoadBackground As New AFTBarSubItem With {.Name = "tb_File_LoadBackground", .Caption = "Load Background"}
+    Friend WithEvents tb_File_Print As New AFTBarButtonItem With {.Name = "tb_File_Print", .Caption = "&Print..."}
+    Friend WithEvents tb_File_ExportOutput As New AFTBarButtonItem With {.Name = "tb_File_ExportOutput", .Caption = "&Export Output..."}
     Friend WithEvents tb_File_savegraphas As New AFTBarButtonItem With {.Name = "tb_File_savegraphas", .Caption = "Save Graph As..."}
     Friend WithEvents tb_File_Previous1 As New AFTBarButtonItem With {.Name = "tb_File_Previous1", .Caption = "Previous1"}
     Friend WithEvents tb_File_Previous2 As New AFTBarButtonItem With {.Name = "tb_File_Previous2", .Caption = "Previous2"}
@@ -179,7 +181,7 @@ Partial Class MDIMain
 
     'Fills the menus and tool bars and puts the menu bar and the common tool bar on the window
     Private Sub BuildMenus()
-        For Each Item As BarItem In New BarItem() {tb_File_New, tb_File_Open, tb_File_Save, tb_File_SaveAs, tb_File_Excel_Import, tb_File_Import_EPANET, tb_File_Import_GIS, tb_File_LoadBackground, tb_File_savegraphas, tb_File_Previous1, tb_File_Previous2, tb_File_Previous3, tb_File_Previous4, tb_File_Exit}
+        For Each Item As BarItem In New BarItem() {tb_File_New, tb_File_Open, tb_File_Save, tb_File_SaveAs, tb_File_Excel_Import, tb_File_Import_EPANET, tb_File_Import_GIS, tb_File_LoadBackground, tb_File_savegraphas, tb_File_ExportOutput, tb_File_Print, tb_File_Previous1, tb_File_Previous2, tb_File_Previous3, tb_File_Previous4, tb_File_Exit}
             ts_File.CommandLinks.Add(Item)
         Next
         For Each Item As BarItem In New BarItem() {tb_Workspace_Undo, tb_Workspace_Redo, tb_Edit_Copy, tb_Edit_Delete, tb_Edit_clear, tb_Edit_CreateAnnotation, tb_Edit_specialconditions, tb_Edit_GlobalPipeEdit, tb_Edit_GlobalJunctionEdit, ts_sm_Edit_Global_Junction, TB_GLOBAL_EDIT, tb_Edit_Groups, ts_sm_Edit_Groups, ts_sm_Edit_Flow_Path, ts_sm_Renumber}

@@ -90,7 +90,7 @@ Friend Module Printer_Mod
                 For r As Integer = 0 To .Rows - 1
                     Dim Row As New List(Of String)
                     For c As Integer = 0 To .Cols - 1
-                        Row.Add(.TextMatrix(r, c))
+                        Row.Add(If(.TextMatrix(r, c), "").Replace(vbCrLf, " "))
                     Next
                     Lines.Add(String.Join(vbTab, Row))
                 Next
