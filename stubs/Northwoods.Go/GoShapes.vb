@@ -353,9 +353,18 @@ Namespace Northwoods.Go
                     g.FillRectangle(b, Bounds)
                 End Using
             End If
+            'A line at a time at the origin moved to its place: on a printer page Mono puts the
+            'origin given to DrawString, and the lines under it, at 100/72 of their place
+            Dim Lines = myText.Replace(vbCrLf, vbLf).Split(ControlChars.Lf)
+            Dim State = g.Save()
+            g.TranslateTransform(Bounds.X, Bounds.Y)
             Using f = Font, b As New SolidBrush(myTextColor)
-                g.DrawString(myText, f, b, Bounds.Location)
+                For Each Line In Lines
+                    g.DrawString(Line, f, b, 0, 0)
+                    g.TranslateTransform(0, Bounds.Height / Lines.Length)
+                Next
             End Using
+            g.Restore(State)
         End Sub
     End Class
 
