@@ -155,6 +155,12 @@ Public Class AFTListBox
         If SelectedIndex >= 0 Then SelectedIndexLast = SelectedIndex
         MyBase.OnSelectedIndexChanged(e)
     End Sub
+    ' The selected item's value (-1 when none is selected).
+    Public Shadows ReadOnly Property SelectedValue As Object
+        Get
+            Return Me.AFTListSelectedValue
+        End Get
+    End Property
 End Class
 
 Public Class AFTCheckedListBox

@@ -111,6 +111,8 @@ Friend Class GraphDataMultiPump_Form
             End If
         Next
         If FindNode(CompositeTag) Is Nothing Then AddNode(CompositeTag, "")
+        ' As in the single pump list, the first pump is chosen until the user picks another
+        If tvw.FocusedNode Is Nothing AndAlso Pumps.Count > 0 Then tvw.FocusedNode = FindNode(Pumps.Keys.First)
         Loading = False
     End Sub
 

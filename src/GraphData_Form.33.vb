@@ -537,7 +537,7 @@ Partial Friend Class GraphData_Form
     End Sub
     Private Sub cmb_PvSXUnits_SelectedIndexChanged(sender As Object, e As EventArgs)
     End Sub
-    Private Sub tvw_PVSMultiPump_Changed()
+    Private Sub tvw_PVSMultiPump_Changed() Handles tvw_PVSMultiPump.Changed
 
         ' In multi-select mode the checked list is rebuilt only when the tree's checked pumps and
         ' the list's checked items differ in either direction.

@@ -233,7 +233,7 @@ Partial Class MDIMain
         For Each Item As BarItem In New BarItem() {tsbPointVR, tsbPanVR, tsbMagnifierVR, TB_ZOOMHEADER_VR, tb_VR_Copy, tb_VR_Create_Annotation, TB_VR_FONTS, TB_VR_FONT_INC, TB_VR_FONT_DEC, TB_VR_LEGEND}
             tsb_Visual_Report.LinksPersistInfo.Add(New LinkPersistInfo(Item))
         Next
-        For Each Item As BarItem In New BarItem() {tb_graphAll, tb_gr_GFWProfile, tb_gr_GFWTransientPipe, tb_gr_GFWTransientJunction}
+        For Each Item As BarItem In New BarItem() {tb_graphAll, tb_gr_GFWProfile, tb_gr_GFWTransientPipe, tb_gr_GFWTransientJunction, tb_gr_PumpSystem}
             tsb_Graph_Results.LinksPersistInfo.Add(New LinkPersistInfo(Item))
         Next
         ts_Popupsi.LinksPersistInfo.Add(New LinkPersistInfo(tb_Edit_Copy))
