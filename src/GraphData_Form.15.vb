@@ -160,7 +160,8 @@ Partial Class GraphData_Form
                     UnitLabel = ParameterData.PreferredUnits(5)
                 End If
 
-                Call GetJctOutputVars(JctData, 29, UnitLabel, JctIdx, vbTrue, -1, vbFalse, , vbTrue)
+                ' The flow in the units chosen: volumetric (30) when the X units are, else mass (29)
+                Call GetJctOutputVars(JctData, If(cmb_PvSXUnits.SelectedIndex >= 0 And cmb_PVSFlowType.SelectedIndex = 0, 30, 29), UnitLabel, JctIdx, vbTrue, -1, vbFalse, , vbTrue)
                 pfnvar = JctData(JctIdx)
 
                 ' The branches differ only in the last FormattedNumber argument (4 against 6).

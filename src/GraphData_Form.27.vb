@@ -217,7 +217,7 @@ Partial Friend Class GraphData_Form
 #End Region
 
 #Region "PUMP/CV VS SYSTEM"
-    Private Sub CMB_XUnits_PumpVsSystem_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub CMB_XUnits_PumpVsSystem_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_PvSXUnits.SelectedIndexChanged
         DirtyBottomTitle = True
         ' DirtyBottomTitle is already set when this exits on an unloaded unit list.
         If cmb_PvSXUnits.AFTList Is Nothing Then Exit Sub

@@ -64,7 +64,7 @@ Partial Friend Class GraphData_Form
         Me.chk_PvSShowCompositePumpCurves = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSShowCompositePumpCurves", .Text = "chk Pv SShow Composite Pump Curves"}
         Me.btn_PvSCurveGenerationHelp = New System.Windows.Forms.Button With {.Name = "btn_PvSCurveGenerationHelp", .Text = "btn Pv SCurve Generation Help"}
         Me.chk_PvSShowIndividualPumpCurves = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSShowIndividualPumpCurves", .Text = "chk Pv SShow Individual Pump Curves"}
-        Me.opt_PvSFlowRangeAutomatic = New System.Windows.Forms.RadioButton With {.Name = "opt_PvSFlowRangeAutomatic", .Text = "opt Pv SFlow Range Automatic"}
+        Me.opt_PvSFlowRangeAutomatic = New System.Windows.Forms.RadioButton With {.Name = "opt_PvSFlowRangeAutomatic", .Text = "opt Pv SFlow Range Automatic", .Checked = True}
         Me.opt_PvSFlowRangeUser = New System.Windows.Forms.RadioButton With {.Name = "opt_PvSFlowRangeUser", .Text = "opt Pv SFlow Range User"}
         Me.lbl_PvSFlowStartUnits = New System.Windows.Forms.Label With {.Name = "lbl_PvSFlowStartUnits"}
         Me.pnl_PvSFlowRange = New System.Windows.Forms.Panel With {.Name = "pnl_PvSFlowRange"}
