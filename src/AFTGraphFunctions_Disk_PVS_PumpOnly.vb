@@ -96,6 +96,11 @@ Partial Module AFTGraphFunctions
             End If
         End With
 
+        ' The fluid at the pump's inlet pipe, and the factor from the pump's psid to the graph's
+        ' pressure or head units
+        DensityLocal = PipeObj(JctObj(JctIndex).PipeIndex(1)).rho
+        PressureConvFactor = If(Instruction.PressureType = PressureTypeEnum.TYPE_HGL, PToH(JctObj(JctIndex).PipeIndex(1), 32.17404F) * Convert_From_Feet(Instruction.PressureUnits), Convert_From_psid(Instruction.PressureUnits))
+
         ' This factor takes graph flow units to lbm/s, which is the unit the station piping loss
         ' table is read in.
         Select Case Instruction.FlowType
@@ -189,6 +194,9 @@ Partial Module AFTGraphFunctions
                         FlowForThisData = RunoutFlowLocal_Corrected
                         LimitReached = True
                     End If
+
+                    ' The pump's rise at this flow and speed, in graph units
+                    HeadFromPumpCurve = CSng(PumpDP(JctIndex, FlowForThisData * FlowConvFactorAll, True, False, PumpSpeedFactorLocal, False, False) * PressureConvFactor)
 
                     ' A negative head is replaced by the last non-negative head and its flow, so
                     ' the explanation text and the series repeat the previous point instead of
