@@ -1,0 +1,105 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports CodeBase
+Imports Xunit
+
+Public Class PumpSystemGraphTests
+
+    ' A reservoir (10 ft), 100 ft of pipe, a pump (100/90/70 ft at 0/500/1000 gal/min), 1000 ft
+    ' of pipe and a reservoir (50 ft) run steady; the Graph Results bar's Pump vs. System Curve
+    ' opens the graph data window on its page with the pump chosen, and Generate draws the pump's
+    ' curve in feet over gal/min up to 120 % of the run's flow, with the system curve beside it.
+    <Fact>
+    Public Sub PumpVsSystemCurveDrawsThePumpCurveAtTheRunsFlow()
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim Main = GlobalDeclarations.FORMMDI
+        Main.Show()
+        GlobalDeclarations.ViewerVersion = False
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Dim Answer As New Timer With {.Interval = 200}
+        AddHandler Answer.Tick, Sub()
+                                    For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                        If TypeOf F Is CurveFit_Form AndAlso F.Visible Then
+                                            Dim C = DirectCast(F, CurveFit_Form)
+                                            C.GRD_Data.Rows = C.GRD_Data.FrozenRows + 4
+                                            For R = 0 To 2
+                                                C.GRD_Data.TextMatrix(C.GRD_Data.FrozenRows + 1 + R, 1) = {"0", "500", "1000"}(R)
+                                                C.GRD_Data.TextMatrix(C.GRD_Data.FrozenRows + 1 + R, 2) = {"100", "90", "70"}(R)
+                                                C.GRD_Data.TextMatrix(C.GRD_Data.FrozenRows + 1 + R, 4) = {"5", "65", "75"}(R)
+                                            Next
+                                            C.BTN_Select_All.PerformClick()
+                                            C.BTN_PerformCurveFit.PerformClick()
+                                            C.BTN_OK.PerformClick()
+                                        ElseIf F Is GlobalDeclarations.FORMSolutionProgress AndAlso F.Visible AndAlso GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.Enabled Then
+                                            GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.PerformClick()
+                                        ElseIf F.Modal AndAlso F.Visible AndAlso Not TypeOf F Is Pump_Form AndAlso F IsNot GlobalDeclarations.FORMSolutionProgress Then
+                                            F.DialogResult = DialogResult.Cancel
+                                        End If
+                                    Next
+                                End Sub
+        Answer.Start()
+        Try
+            Dim W = GlobalDeclarations.FORMWorkspace
+            For Each Drop In {Tuple.Create(2, 100), Tuple.Create(17, 250), Tuple.Create(2, 450)}
+                Dim Button = GetType(Workspace_Form).GetProperty("IMGToolbox" & Drop.Item1.ToString("00"), Flags).GetValue(W)
+                Dim Screen = W.DiagramWS.PointToScreen(New Drawing.Point(Drop.Item2, 100))
+                W.vw_DragDrop(W.DiagramWS, New DragEventArgs(New DataObject("System.Windows.Forms.ToolStripItem", Button), 0, Screen.X, Screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
+            Next
+            Dim AtJct = Function(J As Integer) New Drawing.Point(CInt((GlobalDeclarations.JctObj(J).GoJunction.Center.X - W.DiagramWS.DocPosition.X) * W.DiagramWS.DocScale), CInt((GlobalDeclarations.JctObj(J).GoJunction.Center.Y - W.DiagramWS.DocPosition.Y) * W.DiagramWS.DocScale))
+            For Each Ends In {Tuple.Create(1, 2), Tuple.Create(2, 3)}
+                GetType(Workspace_Form).GetMethod("ToolboxPipe_MouseDown", Flags).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                For Each Step1 In {Tuple.Create("Down", AtJct(Ends.Item1)), Tuple.Create("Move", AtJct(Ends.Item2)), Tuple.Create("Up", AtJct(Ends.Item2))}
+                    W.DiagramWS.GetType().GetMethod("OnMouse" & Step1.Item1, Flags).Invoke(W.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, Step1.Item2.X, Step1.Item2.Y, 0)})
+                Next
+            Next
+            For Each J In {Tuple.Create(1, 10.0!), Tuple.Create(3, 50.0!)}
+                With GlobalDeclarations.JctObj(J.Item1).JTank
+                    .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+                End With
+            Next
+            For Each P In {Tuple.Create(1, 100.0!), Tuple.Create(2, 1000.0!)}
+                With GlobalDeclarations.PipeObj(P.Item1)
+                    .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(P.Item2, 0)
+                    .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
+                End With
+            Next
+            Dim Pump As New Pump_Form
+            With DirectCast(Pump, Junction_Mod.iCommonJunctionForm)
+                .cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal
+                .cCurrentJctIndex = 2
+                .cSetupFormBeforeLoad()
+            End With
+            Pump.Show()
+            Pump.TXT_Inert_PumpSpeed.Text = "1800" : Pump.TXT_InertRot.Text = "2.5" : Pump.TXT_Trans_StartupSpeedSyncRPM.Text = "1750" : Pump.TXT_MaxEffFlowRate.Text = "800"
+            Pump.BTN_PumpConfig.PerformClick()
+            Pump.BTN_OK.PerformClick()
+            Pump.Dispose()
+            GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "PumpSystemGraphTests.imp")
+            GetType(MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            Dim RunFlow = GlobalDeclarations.PipeObj(1).OutputFlowPipe / GlobalDeclarations.PipeObj(1).rho * 448.83
+            ' Window > Graph Results, its bar's Pump vs. System Curve, Generate
+            GetType(MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_GraphResults, Nothing)})
+            GetType(MDIMain).GetMethod("tb_gr_PumpSystem_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_gr_PumpSystem, Nothing)})
+            Dim GraphData = GlobalDeclarations.FORMGraphData
+            Assert.Same(GraphData.tab_PvS, GraphData.tab_Specs.SelectedTabPage)
+            GetType(GraphData_Form).GetMethod("mnuGenerate_Click", Flags).Invoke(GraphData, {Nothing, EventArgs.Empty})
+            Dim Series = GlobalDeclarations.FORMGraph.GRA_Data.Series.Cast(Of DevExpress.XtraCharts.Series)()
+            Dim PumpCurve = Series.First(Function(S) S.Name = "Pump Curve (J2)").Points.Cast(Of DevExpress.XtraCharts.SeriesPoint)()
+            Dim SystemCurve = Series.First(Function(S) S.Name = "System Curve").Points.Cast(Of DevExpress.XtraCharts.SeriesPoint)()
+            Assert.InRange(CDbl(PumpCurve.Last().Argument) / RunFlow, 1.19, 1.21)
+            Assert.InRange(CDbl(SystemCurve.Last().Argument) / RunFlow, 1.19, 1.21)
+            ' The point nearest the run's flow lies on the curve typed in: 100 - 0.01 Q - 0.00002 Q² ft
+            Dim Near = PumpCurve.OrderBy(Function(Pt) Math.Abs(CDbl(Pt.Argument) - RunFlow)).First()
+            Dim Q = CDbl(Near.Argument)
+            Assert.InRange(Near.Values(0), 100 - 0.01 * Q - 0.00002 * Q * Q - 0.1, 100 - 0.01 * Q - 0.00002 * Q * Q + 0.1)
+            GraphData.Hide()
+        Finally
+            Answer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+End Class
