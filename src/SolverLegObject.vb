@@ -33,7 +33,13 @@ Friend Class SolverLegObject
     Public StartingJctMissing As Boolean
     Public FlowLeg As Double
     Public RLeg As Double
-    Public Property dPAddLeg As Double
+    ' The pressure the leg adds along its way: its pumps, jet pumps, the losses taken as added
+    ' pressure and its hydrostatic term, as CalcFlow_Fathom sums them for the leg's flow
+    Public ReadOnly Property dPAddLeg As Double
+        Get
+            Return PumpDPArray + JetPumpDPArray + AddedTYPressureInLeg + LegDP_Hydro
+        End Get
+    End Property
     Public LegDP_Hydro As Double
     Public PumpDPArray As Double
     Public JetPumpDPArray As Double
