@@ -232,6 +232,11 @@ Partial Module AFTGraphFunctions
          Instruction.CurveExplanation.Append(vbCr & "Note that the " & PumpTypeText & " is set to Fixed Flow at the flow rate reported below.")
          Instruction.CurveExplanation.Append(vbCr & "The resulting Head Rise across the " & PumpTypeText & " at the Fixed Flow is also reported below.")
          Instruction.CurveExplanation.AppendLine(vbCr & "The Head Rise across the " & PumpTypeText & " equals the system curve Head Loss at that flowrate.")
+         '   Set the pump to Fixed Flow in the graph's flow units (Restore_Pump puts it back)
+         With JctObj(SelUnit).JPump
+            .PumpType = If(Instruction.FlowType = GlobalDeclarations.FlowTypeEnum.TYPE_VOLFLOW, 1, 2)
+            .DesignFlowHeadUnits = Instruction.FlowUnits
+         End With
          '   Set all control valves that are to be ignored to FO
          For Each JctTag As Integer In Instruction.IgnoreControlValveByTag.Keys
             Dim JctNum As Integer = JctIndexFromTag(JctTag)

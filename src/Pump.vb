@@ -1128,9 +1128,9 @@ ErrHandler:
             ' Pump types not named in either case leave mvarIsFixedFlowPump at whatever value it
             ' held before.
             Select Case mvarPumpType
-                Case PumpTypeEnum.PumpTypeCurve, PumpTypeEnum.PumpTypeMassFlow, PumpTypeEnum.PumpTypeVolFlow, PumpTypeEnum.PumpTypeFixedPressureRise, PumpTypeEnum.PumpTypeFixedHeadRise
+                Case PumpTypeEnum.PumpTypeCurve, PumpTypeEnum.PumpTypeFixedPressureRise, PumpTypeEnum.PumpTypeFixedHeadRise
                     mvarIsFixedFlowPump = False
-                Case PumpTypeEnum.PumpTypeConstantFullSpeedCurve, PumpTypeEnum.PumpTypeConstantFullSpeedHead
+                Case PumpTypeEnum.PumpTypeMassFlow, PumpTypeEnum.PumpTypeVolFlow, PumpTypeEnum.PumpTypeConstantFullSpeedCurve, PumpTypeEnum.PumpTypeConstantFullSpeedHead
                     mvarIsFixedFlowPump = True
             End Select
 
