@@ -8,9 +8,10 @@ Public Class PumpSystemGraphTests
     ' A reservoir (10 ft), 100 ft of pipe, a pump (100/90/70 ft at 0/500/1000 gal/min), 1000 ft
     ' of pipe and a reservoir (50 ft) run steady; the Graph Results bar's Pump vs. System Curve
     ' opens the graph data window on its page with the pump chosen, and Generate draws the pump's
-    ' curve in feet over gal/min up to 120 % of the run's flow, with the system curve beside it.
+    ' curve in feet over gal/min up to 120 % of the run's flow, and the system curve from the
+    ' solver run with the pump at each flow.
     <Fact>
-    Public Sub PumpVsSystemCurveDrawsThePumpCurveAtTheRunsFlow()
+    Public Sub PumpVsSystemCurveDrawsThePumpAndSystemCurves()
         Dim app As New CodeBase.My.MyApplication
         GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
         Dim Main = GlobalDeclarations.FORMMDI
@@ -93,6 +94,10 @@ Public Class PumpSystemGraphTests
             Dim Near = PumpCurve.OrderBy(Function(Pt) Math.Abs(CDbl(Pt.Argument) - RunFlow)).First()
             Dim Q = CDbl(Near.Argument)
             Assert.InRange(Near.Values(0), 100 - 0.01 * Q - 0.00002 * Q * Q - 0.1, 100 - 0.01 * Q - 0.00002 * Q * Q + 0.1)
+            ' The system curve is the pump's rise with the pump held at each flow: the reservoirs'
+            ' 40 ft at the least flow, more as the flow grows
+            Assert.InRange(SystemCurve.First().Values(0), 39.9, 42.0)
+            Assert.True(SystemCurve.Last().Values(0) > SystemCurve.First().Values(0) + 1)
             GraphData.Hide()
         Finally
             Answer.Dispose()
