@@ -38,7 +38,7 @@ Partial Friend Class GraphData_Form
         Me.cmb_YUnits_ForcesY2 = New AFTUnitComboBox With {.Name = "cmb_YUnits_ForcesY2"}
         Me.cmb_PvSXUnits = New AFTUnitComboBox With {.Name = "cmb_PvSXUnits"}
         Me.cmb_PvSYUnits = New AFTUnitComboBox With {.Name = "cmb_PvSYUnits"}
-        Me.tab_SlurrySystem = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_SlurrySystem", .Text = "tab Slurry System"}
+        Me.tab_SlurrySystem = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_SlurrySystem", .Text = "tab Slurry System", .AutoScroll = True}
         Me.cmb_PFAPressureUnits = New AFTUnitComboBox With {.Name = "cmb_PFAPressureUnits"}
         Me.cmb_PFAFlowUnits = New AFTUnitComboBox With {.Name = "cmb_PFAFlowUnits"}
         Me.lbl_PvSValveStateChanges = New System.Windows.Forms.Label With {.Name = "lbl_PvSValveStateChanges", .Text = "lbl Pv SValve State Changes"}
@@ -78,8 +78,8 @@ Partial Friend Class GraphData_Form
         Me.btn_PvSSelectNonePumps = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectNonePumps", .Text = "btn Pv SSelect None Pumps"}
         Me.lst_PvSSinglePumps = New AFTListBox With {.Name = "lst_PvSSinglePumps", .Size = New Size(220, 110)}
         Me.lbl_PvSDataPoints = New System.Windows.Forms.Label With {.Name = "lbl_PvSDataPoints", .Text = "lbl Pv SData Points"}
-        Me.tab_PvS = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_PvS", .Text = "tab Pv S"}
-        Me.tab_SystemCurve = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_SystemCurve", .Text = "tab System Curve"}
+        Me.tab_PvS = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_PvS", .Text = "tab Pv S", .AutoScroll = True}
+        Me.tab_SystemCurve = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_SystemCurve", .Text = "tab System Curve", .AutoScroll = True}
         Me.cmb_TransientPipeYUnits = New AFTUnitComboBox With {.Name = "cmb_TransientPipeYUnits"}
         Me.cmb_TransientPipeXUnits = New AFTUnitComboBox With {.Name = "cmb_TransientPipeXUnits"}
         Me.lst_TransientPipeSections = New AFTListBox With {.Name = "lst_TransientPipeSections", .Size = New Size(220, 110)}
@@ -98,7 +98,7 @@ Partial Friend Class GraphData_Form
         Me.pnl_TransientPipeTimeFrame = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeTimeFrame"}
         Me.lbl_TransientPipeParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeParameterY2", .Text = "lbl Transient Pipe Parameter Y2"}
         Me.lbl_TransientPipeXUnits = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeXUnits"}
-        Me.tab_TransientPipe = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_TransientPipe", .Text = "tab Transient Pipe"}
+        Me.tab_TransientPipe = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_TransientPipe", .Text = "tab Transient Pipe", .AutoScroll = True}
         Me.opt_TransientJunctionsTimeUserSpecified = New System.Windows.Forms.RadioButton With {.Name = "opt_TransientJunctionsTimeUserSpecified", .Text = "opt Transient Junctions Time User Specified"}
         Me.opt_TransientJunctionsTimeAllTimes = New System.Windows.Forms.RadioButton With {.Name = "opt_TransientJunctionsTimeAllTimes", .Text = "opt Transient Junctions Time All Times"}
         Me.txt_TransientJunctionsStoptime = New System.Windows.Forms.TextBox With {.Name = "txt_TransientJunctionsStoptime"}
@@ -155,18 +155,18 @@ Partial Friend Class GraphData_Form
         Me.btn_TransientJunctionsClearJunctions = New System.Windows.Forms.Button With {.Name = "btn_TransientJunctionsClearJunctions", .Text = "btn Transient Junctions Clear Junctions"}
         Me.lbl_TransientJunctionsXUnits = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsXUnits"}
         Me.lbl_TransientJunctionsParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsParameterY2", .Text = "lbl Transient Junctions Parameter Y2"}
-        Me.tab_TransientJct = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_TransientJct", .Text = "tab Transient Jct"}
+        Me.tab_TransientJct = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_TransientJct", .Text = "tab Transient Jct", .AutoScroll = True}
         Me.btn_ProfilePipesSelectList_Workspace = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_Workspace", .Text = "btn Profile Pipes Select List Workspace"}
         Me.btn_ProfilePipesSelectList_Invert = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_Invert", .Text = "btn Profile Pipes Select List Invert"}
         Me.btn_ProfilePipesSelectList_None = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_None", .Text = "btn Profile Pipes Select List None"}
         Me.btn_ProfilePipesSelectList_All = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_All", .Text = "btn Profile Pipes Select List All"}
         Me.btn_ProfilePipesSelectList_Special = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_Special", .Text = "btn Profile Pipes Select List Special"}
         Me.lbl_ProfileParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_ProfileParameterY2", .Text = "lbl Profile Parameter Y2"}
-        Me.tab_Profile = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Profile", .Text = "tab Profile"}
+        Me.tab_Profile = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Profile", .Text = "tab Profile", .AutoScroll = True}
         Me.btn_GradelineSelectList_Invert = New System.Windows.Forms.Button With {.Name = "btn_GradelineSelectList_Invert", .Text = "btn Gradeline Select List Invert"}
         Me.btn_GradelineSelectList_All = New System.Windows.Forms.Button With {.Name = "btn_GradelineSelectList_All", .Text = "btn Gradeline Select List All"}
         Me.btn_GradelineSelectList_None = New System.Windows.Forms.Button With {.Name = "btn_GradelineSelectList_None", .Text = "btn Gradeline Select List None"}
-        Me.tab_Gradeline = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Gradeline", .Text = "tab Gradeline"}
+        Me.tab_Gradeline = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Gradeline", .Text = "tab Gradeline", .AutoScroll = True}
         Me.btn_SolutionsComponentsSelectListSelected_Special = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_Special", .Text = "btn Solutions Components Select List Selected Special"}
         Me.btn_SolutionsComponentsSelectListSelected_All = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_All", .Text = "btn Solutions Components Select List Selected All"}
         Me.btn_SolutionsComponentsSelectListSelected_None = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_None", .Text = "btn Solutions Components Select List Selected None"}
@@ -174,7 +174,7 @@ Partial Friend Class GraphData_Form
         Me.btn_SolutionsComponentsSelectListSelected_Workspace = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_Workspace", .Text = "btn Solutions Components Select List Selected Workspace"}
         Me.lbl_SolutionsXUnits = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsXUnits"}
         Me.lbl_SolutionsYUnits = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsYUnits"}
-        Me.tab_Solutions = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Solutions", .Text = "tab Solutions"}
+        Me.tab_Solutions = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Solutions", .Text = "tab Solutions", .AutoScroll = True}
         Me.btn_XTSObjects_Special = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_Special", .Text = "btn XTSObjects Special"}
         Me.btn_XTSObjects_All = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_All", .Text = "btn XTSObjects All"}
         Me.btn_XTSObjects_None = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_None", .Text = "btn XTSObjects None"}
@@ -183,7 +183,7 @@ Partial Friend Class GraphData_Form
         Me.lbl_XTSObjects = New System.Windows.Forms.Label With {.Name = "lbl_XTSObjects", .Text = "lbl XTSObjects"}
         Me.lbl_XTSParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_XTSParameterY2", .Text = "lbl XTSParameter Y2"}
         Me.lbl_XTSXUnits = New System.Windows.Forms.Label With {.Name = "lbl_XTSXUnits"}
-        Me.tab_XTS = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_XTS", .Text = "tab XTS"}
+        Me.tab_XTS = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_XTS", .Text = "tab XTS", .AutoScroll = True}
         Me.chk_SlurryShowWaterCurve = New System.Windows.Forms.CheckBox With {.Name = "chk_SlurryShowWaterCurve", .Text = "chk Slurry Show Water Curve"}
         Me.cmb_SlurryPressureParameter = New AFTComboBox With {.Name = "cmb_SlurryPressureParameter"}
         Me.cmb_SlurryDataPoints = New AFTComboBox With {.Name = "cmb_SlurryDataPoints"}
@@ -201,7 +201,7 @@ Partial Friend Class GraphData_Form
         Me.btn_ForcesComponentsDefault = New System.Windows.Forms.Button With {.Name = "btn_ForcesComponentsDefault", .Text = "btn Forces Components Default"}
         Me.btn_ForcesComponentsIncludeFrictionHelp = New System.Windows.Forms.Button With {.Name = "btn_ForcesComponentsIncludeFrictionHelp", .Text = "btn Forces Components Include Friction Help"}
         Me.lbl_ForcesYUnits = New System.Windows.Forms.Label With {.Name = "lbl_ForcesYUnits"}
-        Me.tab_Forces = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Forces", .Text = "tab Forces"}
+        Me.tab_Forces = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Forces", .Text = "tab Forces", .AutoScroll = True}
         Me.Panel2 = New System.Windows.Forms.Panel With {.Name = "Panel2"}
         Me.pnl_PVSControlValvesListCommands = New System.Windows.Forms.Panel With {.Name = "pnl_PVSControlValvesListCommands"}
         Me.tt_GraphDat = New System.Windows.Forms.ToolTip(Me.components)
@@ -296,15 +296,15 @@ Partial Friend Class GraphData_Form
         Me.tl_System = New AFTTableLayout With {.Name = "tl_System", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
         Me.tl_Slurry = New AFTTableLayout With {.Name = "tl_Slurry", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
         Me.tl_Solutions = New AFTTableLayout With {.Name = "tl_Solutions", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
-        Me.pnl_PVS = New System.Windows.Forms.Panel With {.Name = "pnl_PVS", .Dock = DockStyle.Fill, .AutoScroll = True}
-        Me.pnl_SystemCurve = New System.Windows.Forms.Panel With {.Name = "pnl_SystemCurve", .Dock = DockStyle.Fill, .AutoScroll = True}
-        Me.pnl_Profile = New System.Windows.Forms.Panel With {.Name = "pnl_Profile", .Dock = DockStyle.Fill, .AutoScroll = True}
-        Me.pnl_Gradeline = New System.Windows.Forms.Panel With {.Name = "pnl_Gradeline", .Dock = DockStyle.Fill, .AutoScroll = True}
-        Me.pnl_Solutions = New System.Windows.Forms.Panel With {.Name = "pnl_Solutions", .Dock = DockStyle.Fill, .AutoScroll = True}
-        Me.pnl_XTS = New System.Windows.Forms.Panel With {.Name = "pnl_XTS", .Dock = DockStyle.Fill, .AutoScroll = True}
-        Me.pnl_Slurry = New System.Windows.Forms.Panel With {.Name = "pnl_Slurry", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.pnl_PVS = New System.Windows.Forms.Panel With {.Name = "pnl_PVS", .Dock = DockStyle.Top, .AutoSize = True}
+        Me.pnl_SystemCurve = New System.Windows.Forms.Panel With {.Name = "pnl_SystemCurve", .Dock = DockStyle.Top, .AutoSize = True}
+        Me.pnl_Profile = New System.Windows.Forms.Panel With {.Name = "pnl_Profile", .Dock = DockStyle.Top, .AutoSize = True}
+        Me.pnl_Gradeline = New System.Windows.Forms.Panel With {.Name = "pnl_Gradeline", .Dock = DockStyle.Top, .AutoSize = True}
+        Me.pnl_Solutions = New System.Windows.Forms.Panel With {.Name = "pnl_Solutions", .Dock = DockStyle.Top, .AutoSize = True}
+        Me.pnl_XTS = New System.Windows.Forms.Panel With {.Name = "pnl_XTS", .Dock = DockStyle.Top, .AutoSize = True}
+        Me.pnl_Slurry = New System.Windows.Forms.Panel With {.Name = "pnl_Slurry", .Dock = DockStyle.Top, .AutoSize = True}
         Me.Panel5 = New System.Windows.Forms.Panel With {.Name = "Panel5"}
-        Me.pnl_TransientPipe = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipe", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.pnl_TransientPipe = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipe", .Dock = DockStyle.Top, .AutoSize = True}
         Me.tl_TransientPipe = New AFTTableLayout With {.Name = "tl_TransientPipe", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
         Me.lbl_TransientPipeDesignAlerts = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeDesignAlerts", .Text = "lbl Transient Pipe Design Alerts"}
         Me.lbl_TransientPipeParameterY1 = New AFTTableLayoutLabelWithButton With {.Name = "lbl_TransientPipeParameterY1", .Text = "lbl Transient Pipe Parameter Y1"}
@@ -315,7 +315,7 @@ Partial Friend Class GraphData_Form
         Me.lbl_TransientPipePipeStation = New System.Windows.Forms.Panel With {.Name = "lbl_TransientPipePipeStation"}
         Me.lbl_TransientPipeTimeFrame = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeTimeFrame", .Text = "lbl Transient Pipe Time Frame"}
         Me.pnl_TransientPipeTimes = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeTimes"}
-        Me.pnl_TransientJunction = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunction", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.pnl_TransientJunction = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunction", .Dock = DockStyle.Top, .AutoSize = True}
         Me.tl_TransientJunctions = New AFTTableLayout With {.Name = "tl_TransientJunctions", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
         Me.lbl_TransientJunctionsDesignAlerts = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsDesignAlerts", .Text = "lbl Transient Junctions Design Alerts"}
         Me.lbl_TransientJunctionsParameterY1 = New AFTTableLayoutLabelWithButton With {.Name = "lbl_TransientJunctionsParameterY1", .Text = "lbl Transient Junctions Parameter Y1"}
@@ -324,7 +324,7 @@ Partial Friend Class GraphData_Form
         Me.pnl_TransientJunctionsBtns = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunctionsBtns"}
         Me.pnl_TransientJunctionsSelected = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunctionsSelected"}
         Me.pnl_TransientJunctionsTimeAuto = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunctionsTimeAuto"}
-        Me.pnl_ForcesAll = New System.Windows.Forms.Panel With {.Name = "pnl_ForcesAll", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.pnl_ForcesAll = New System.Windows.Forms.Panel With {.Name = "pnl_ForcesAll", .Dock = DockStyle.Top, .AutoSize = True}
         Me.tl_Forces = New AFTTableLayout With {.Name = "tl_Forces", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
         Me.lbl_ForcesTimeFrame = New System.Windows.Forms.Label With {.Name = "lbl_ForcesTimeFrame", .Text = "lbl Forces Time Frame"}
         Me.Panel28 = New System.Windows.Forms.Panel With {.Name = "Panel28"}
@@ -400,8 +400,8 @@ Partial Friend Class GraphData_Form
         Me.lbl_XTSTimes = New System.Windows.Forms.Label With {.Name = "lbl_XTSTimes", .Text = "lbl XTSTimes"}
         Me.tl_XTSTimes = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_XTSTimes", .AutoSize = True, .ColumnCount = 4}
         Me.lbl_Stacked = New System.Windows.Forms.Label With {.Name = "lbl_Stacked", .Text = "lbl Stacked", .Visible = False}
-        Me.tab_PFA = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_PFA", .Text = "tab PFA"}
-        Me.Panel9 = New System.Windows.Forms.Panel With {.Name = "Panel9", .Dock = DockStyle.Fill, .AutoScroll = True}
+        Me.tab_PFA = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_PFA", .Text = "tab PFA", .AutoScroll = True}
+        Me.Panel9 = New System.Windows.Forms.Panel With {.Name = "Panel9", .Dock = DockStyle.Top, .AutoSize = True}
         Me.RenveviaTableLayout4 = New AFTTableLayout With {.Name = "RenveviaTableLayout4", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
         Me.lbl_PFAPipeStationSelect = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationSelect", .Text = "lbl PFAPipe Station Select"}
         Me.pnl_PFAPipeStationSelected = New System.Windows.Forms.Panel With {.Name = "pnl_PFAPipeStationSelected"}
