@@ -259,6 +259,8 @@ Partial Friend Class GraphData_Form
 
         SetFonts(Me)
         ReLoad()
+        'The Viewer shows the graph settings read-only
+        If Not ViewerVersion Then Exit Sub
         btn_Apply.Visible = False
         Dim indicator As New Label
         indicator.ForeColor = Color.Red

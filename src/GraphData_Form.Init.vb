@@ -559,6 +559,8 @@ Partial Friend Class GraphData_Form
         AddHandler Me.Button1.Click, AddressOf Button1_Click
         AddHandler Me.mnuGenerateReset.Click, AddressOf mnuGenerateReset_Click
         AddHandler Me.mnuGenerate.Click, AddressOf mnuGenerate_Click
+        AddHandler Me.btn_Apply.Click, AddressOf btnApply_Click
+        Me.btn_Apply.SplitMenuStrip = Me.mnu_Generate
         AddHandler Me.tvw_ProfileParameters.Load, AddressOf tvw_ProfileParameters_Load
         AddHandler Me.lbl_Error.Click, AddressOf lbl_Error_Click
         AddHandler Me.lbl_Error.Paint, AddressOf lbl_Error_Paint
