@@ -366,7 +366,8 @@ Friend Module ModelFileRead_Mod
     End Function
 
     ''' <summary>
-    ''' Reads whole numbers from Position on into Values(1), Values(2) ... (the array grows as
+    ''' Reads whole numbers from Position on into Values(1), Values(2) ..., or from Values(0) when
+    ''' Position is 0, as the scenario checklist flags (0 to 8) are read (the array grows as
     ''' needed). LastIndex going in limits the count when above 0; coming out it is the index of
     ''' the last value read. A blank field keeps its element (or sets 0 unless KeepBlanks);
     ''' blanks at the end are not counted. ErrorCode is 1 for a field that is not a number,
@@ -374,11 +375,11 @@ Friend Module ModelFileRead_Mod
     ''' </summary>
     Friend Sub GetIntArray(ByVal Source As String, ByRef Position As Integer, ByRef LastIndex As Integer, ByRef Values() As Integer,
                            ByRef ErrorCode As Integer, ByRef ErrorLocation As String, Optional ByVal KeepBlanks As Boolean = True)
-        Dim Numbers() As Double = Nothing
+        Dim Numbers() As Double = Nothing, First As Integer = If(Position = 0, 0, 1)
         GetNumberArray(Source, Position, LastIndex, Numbers, ErrorCode)
         If Values Is Nothing OrElse Values.Length <= LastIndex Then ReDim Preserve Values(LastIndex)
         For i As Integer = 1 To LastIndex
-            If Not Double.IsNaN(Numbers(i)) Then Values(i) = CommonNumbers.CInteger(Numbers(i)) Else If Not KeepBlanks Then Values(i) = 0
+            If Not Double.IsNaN(Numbers(i)) Then Values(i - 1 + First) = CommonNumbers.CInteger(Numbers(i)) Else If Not KeepBlanks Then Values(i - 1 + First) = 0
         Next
     End Sub
 
