@@ -394,15 +394,16 @@ Friend Module ModelFileRead_Mod
         Next
     End Sub
 
-    ''' <summary>GetIntArray for text fields; LastIndex gives the number of fields read.</summary>
+    ''' <summary>GetIntArray for text fields (from Values(0) when Position is 0, as the preferred units are read); LastIndex gives the number of fields read.</summary>
     Friend Sub GetStringArray(ByVal Source As String, ByRef Position As Integer, ByRef LastIndex As Integer, ByRef Values() As String,
                               ByRef ErrorCode As Integer, ByRef ErrorLocation As String)
+        Dim First As Integer = If(Position = 0, 0, 1)
         Dim Fields As List(Of String) = ArrayFields(Source, Position, LastIndex)
         ErrorCode = 0
         LastIndex = Fields.Count
         If Values Is Nothing OrElse Values.Length <= LastIndex Then ReDim Preserve Values(LastIndex)
         For i As Integer = 1 To LastIndex
-            Values(i) = Fields(i - 1)
+            Values(i - 1 + First) = Fields(i - 1)
         Next
     End Sub
 
