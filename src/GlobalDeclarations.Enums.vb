@@ -313,16 +313,16 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ChecklistEnum
-        analysisActive = 0
-        analysisDefineFluid = 1
-        checkListFrictionFactorWarnings = 2
-        checkListSectionPipes = 3
-        checkListTransientControl = 4
+        analysisActive = 5
+        analysisDefineFluid = 2
+        checkListFrictionFactorWarnings = 8
+        checkListSectionPipes = 8
+        checkListTransientControl = 5
         checkListValvePositions = 5
-        checkListOptimizationControl = 6
-        checkListDefinePipesJcts = 7
-        checkListSystemProperties = 8
-        checkListSolutionControl = 9
+        checkListOptimizationControl = 9
+        checkListDefinePipesJcts = 3
+        checkListSystemProperties = 2
+        checkListSolutionControl = 0
         checkListGSCSettings = 10
         checkListCostSettings = 11
         checkListPFAParameters = 12

@@ -157,7 +157,7 @@ Partial Class MDIMain
     'The analysis checklist marks (ChecklistEnum); the old names reach the same marks
     'Items the Analysis Setup does not require keep their state, so they start complete; the
     'pipes and junctions item starts open until the Analysis Setup finds them defined
-    Private ReadOnly CheckListMarks() As Boolean = {True, True, True, True, True, True, True, False, True, True, True, True, True}
+    Private ReadOnly CheckListMarks() As Boolean = {True, True, True, False, True, True, True, True, True, True, True, True, True}
     Friend ModelReady As Boolean
 
     Default Friend Property Item(ByVal Index As Integer) As Boolean
@@ -234,10 +234,10 @@ Partial Class MDIMain
     End Property
 
     'The model is ready to run when it has pipes and the checklist items that the Analysis Setup
-    'keeps (DataComplete.UpdateChecklistStatus: sectioning to pulsation) are complete
+    'keeps (DataComplete.UpdateChecklistStatus: the ChecklistEnum items) are complete
     Friend Sub UpdateCheckList()
         ModelReady = MaxPipeIndex > 0
-        For Index As Integer = ChecklistEnum.checkListSectionPipes To ChecklistEnum.checkListPFAParameters
+        For Each Index As Integer In [Enum].GetValues(GetType(ChecklistEnum))
             If Not CheckListMarks(Index) Then ModelReady = False
         Next
         tb_Common_Run.Enabled = ModelReady
