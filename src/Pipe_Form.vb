@@ -11,6 +11,7 @@ Friend Class Pipe_Form
 
     Private ReadOnly PipeIndex As Integer
     Private ReadOnly Length, Diameter, Roughness, Wavespeed As SpecField
+    Friend WithEvents BTN_DAManager As New Button With {.Text = "DA Manager"}
 
     Public Sub New(ByVal PipeIndex As Integer, ByVal Usage As specwinUsageEnum)
         MyBase.New()
@@ -32,6 +33,19 @@ Friend Class Pipe_Form
             Wavespeed.MinExclusive = True : Wavespeed.NoMin = False
         End With
         FinishLayout()
+        BTN_DAManager.SetBounds(12, BTN_OK.Top, 100, BTN_OK.Height)
+        BTN_DAManager.Visible = Not IsReadOnly
+        Controls.Add(BTN_DAManager)
+    End Sub
+
+    ''' <summary>
+    ''' The Design Alert Manager, as the junction windows open it; a pipe joins a set in its list of
+    ''' the set's objects.
+    ''' </summary>
+    Private Sub BTN_DAManager_Click(sender As Object, e As EventArgs) Handles BTN_DAManager.Click
+        Using DAManager As New DesignAlertMgr_Form
+            DAManager.ShowDialog(Me)
+        End Using
     End Sub
 
     Protected Overrides Function SaveData() As Boolean

@@ -4,9 +4,10 @@ Imports Xunit
 
 Public Class OutputSweepTests
 
-    ' A pipe design alert set (max velocity 5 feet/sec) on the pipe of the steady run of two
-    ' reservoirs (100 ft and 50 ft, 1000 ft of 6.065 in pipe): after Run Model the Design Alerts
-    ' page lists it and the pipe table colours the pipe's velocity cell.
+    ' A pipe design alert set (max velocity 5 feet/sec, entered in the Design Alert Manager) on
+    ' the pipe of the steady run of two reservoirs (100 ft and 50 ft, 1000 ft of 6.065 in pipe):
+    ' after Run Model the Design Alerts page lists it and the pipe table colours the pipe's
+    ' velocity cell.
     <Fact>
     Public Sub DesignAlertIsListedAndMarkedAfterARun()
         Dim app As New CodeBase.My.MyApplication
@@ -36,11 +37,18 @@ Public Class OutputSweepTests
         With CodeBase.ComponentData.SystemData
             .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
         End With
-        ' The set as the Design Alert Manager makes it, and the pipe joined to it as its window does
+        ' The set's parameter entered and the pipe checked in the Design Alert Manager
         Dim Manager = CodeBase.ComponentData.DesignAlertMgr
         Dim SetIndex = Manager.CreateNewDASet("Max Velocity", CodeBase.ComponentData.objtypesEnum.objtypePipe, 0)
-        Manager.DesignAlertSet(SetIndex).AddDAParameter(7, 1, 5, "feet/sec")
-        CodeBase.GlobalDeclarations.PipeObj(1).UpdateDesignAlertUsage(SetIndex, True)
+        Using DAWindow As New CodeBase.DesignAlertMgr_Form
+            DAWindow.Show()
+            DAWindow.LST_Sets.SelectedIndex = SetIndex - 1
+            DAWindow.CMB_Param.SelectedIndex = DAWindow.CMB_Param.FindStringExact("Velocity")
+            DAWindow.TXT_Value.Text = "5"
+            DAWindow.CMB_Units.Change_ComboBox_ListIndex("feet/sec")
+            DAWindow.BTN_AddParam.PerformClick()
+            DAWindow.LST_Objects.SetItemChecked(0, True)
+        End Using
         CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "OutputSweepTests.imp")
         Dim Closer As New Timer With {.Interval = 200}
         AddHandler Closer.Tick, Sub()
