@@ -875,8 +875,8 @@ Friend Class DesignAlertMgr_Cls
         Next PipeIndex
 
 
-        ' Each junction pass accepts one set type. An ID of any other type counts as rejected in
-        ' that pass and is removed at the end of it.
+        ' Each junction pass accepts one set type; the first leaves the summary sets to the passes
+        ' below, and each of those rejects only a set of its own type on another kind of junction.
         For JctIndex = 1 To MaxJctIndex
 
             NumInvalidDesignAlertsThisObject = 0
@@ -891,6 +891,9 @@ Friend Class DesignAlertMgr_Cls
                         Case ComponentData.objtypesEnum.objtypeJct
                             'compare alert set objecttag to actual pipe
                             ComponentData.DesignAlertMgr.AddObjectIndexToDASet(JctIndex, DesignAlertIndex)
+                            DAItemObjTypeOK = True
+                        Case ComponentData.objtypesEnum.objtypePumpSummary, ComponentData.objtypesEnum.objtypeValveSummary, ComponentData.objtypesEnum.objtypeHexSummary, ComponentData.objtypesEnum.objtypeTankSummary
+                            'the summary sets are checked by their own passes below
                             DAItemObjTypeOK = True
                     End Select
                 End If
@@ -928,7 +931,7 @@ Friend Class DesignAlertMgr_Cls
                     End If
                 End If
 
-                If DesignAlertIndex = 0 Or Not DAItemObjTypeOK Then
+                If DesignAlertIndex = 0 OrElse (Not DAItemObjTypeOK AndAlso ComponentData.DesignAlertMgr.DesignAlertSet(DesignAlertIndex).DASetObjType = ComponentData.objtypesEnum.objtypePumpSummary) Then
                     'compare alert set objecttag to actual pipe
                     NumInvalidDesignAlertsThisObject = NumInvalidDesignAlertsThisObject + 1
                     ReDim Preserve HoldDAIndex(NumInvalidDesignAlertsThisObject)
@@ -961,7 +964,7 @@ Friend Class DesignAlertMgr_Cls
                     End If
                 End If
 
-                If DesignAlertIndex = 0 Or Not DAItemObjTypeOK Then
+                If DesignAlertIndex = 0 OrElse (Not DAItemObjTypeOK AndAlso ComponentData.DesignAlertMgr.DesignAlertSet(DesignAlertIndex).DASetObjType = ComponentData.objtypesEnum.objtypeValveSummary) Then
                     'compare alert set objecttag to actual pipe
                     NumInvalidDesignAlertsThisObject = NumInvalidDesignAlertsThisObject + 1
                     ReDim Preserve HoldDAIndex(NumInvalidDesignAlertsThisObject)
@@ -993,7 +996,7 @@ Friend Class DesignAlertMgr_Cls
                     End If
                 End If
 
-                If DesignAlertIndex = 0 Or Not DAItemObjTypeOK Then
+                If DesignAlertIndex = 0 OrElse (Not DAItemObjTypeOK AndAlso ComponentData.DesignAlertMgr.DesignAlertSet(DesignAlertIndex).DASetObjType = ComponentData.objtypesEnum.objtypeHexSummary) Then
                     'compare alert set objecttag to actual pipe
                     NumInvalidDesignAlertsThisObject = NumInvalidDesignAlertsThisObject + 1
                     ReDim Preserve HoldDAIndex(NumInvalidDesignAlertsThisObject)
@@ -1024,7 +1027,7 @@ Friend Class DesignAlertMgr_Cls
                     End If
                 End If
 
-                If DesignAlertIndex = 0 Or Not DAItemObjTypeOK Then
+                If DesignAlertIndex = 0 OrElse (Not DAItemObjTypeOK AndAlso ComponentData.DesignAlertMgr.DesignAlertSet(DesignAlertIndex).DASetObjType = ComponentData.objtypesEnum.objtypeTankSummary) Then
                     'compare alert set objecttag to actual pipe
                     NumInvalidDesignAlertsThisObject = NumInvalidDesignAlertsThisObject + 1
                     ReDim Preserve HoldDAIndex(NumInvalidDesignAlertsThisObject)
