@@ -22,7 +22,7 @@ Partial Friend Class ExcelExportManager
         End Enum
     End Class
 
-    Private Function GetExportTypeFromKey(ByVal Key As Integer) As String
+    Friend Function GetExportTypeFromKey(ByVal Key As Integer) As String
         Select Case Key
             Case ExportTypeEnum.grdExportTypeSingleValue : Return "Single Value"
             Case ExportTypeEnum.grdExportTypeColumn : Return "Column"

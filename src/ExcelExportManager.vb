@@ -241,18 +241,43 @@ Partial Class ExcelExportManager
     End Function
 
     ''' <summary>
-    ''' Never exports. It always shows an exclamation message saying the viewer cannot export.
+    ''' The Viewer never exports: it shows an exclamation message saying the viewer cannot export.
+    ''' Otherwise the items are exported (after a run only when AutoExportAfterRun is set), the
+    ''' Export Guide sheet is added, Excel is shown, and the errors and completed tasks are listed.
     ''' </summary>
     Friend Sub ExecuteExcelExport(ByRef SendingForm As System.Windows.Forms.Form, Optional ByVal ClearErrorsAndCompletedTasks As Boolean = False, Optional ForceExport As Boolean = False)
         Dim Msg As String
         Dim rc As Integer
         Dim MessageIcon As Integer
 
+        If ViewerVersion Then
+            Msg = "The Viewer is not able to export."
+            rc = MessageBoxButtons.OK
+            MessageIcon = MsgBoxStyle.Exclamation
+            ShowMessage(Msg, rc, MessageIcon, Nothing, -1, MessageBoxDefaultButton.Button1, Nothing, 0)
+            Exit Sub
+        End If
 
-        Msg = "The Viewer is not able to export."
-        rc = MessageBoxButtons.OK
-        MessageIcon = MsgBoxStyle.Exclamation
-        ShowMessage(Msg, rc, MessageIcon, Nothing, -1, MessageBoxDefaultButton.Button1, Nothing, 0)
+        If Not (ForceExport OrElse AutoExportAfterRun) Then Exit Sub
+        If ClearErrorsAndCompletedTasks Then
+            ErrorList.Clear() : CompletedTaskList.Clear() : TableOfContentsList.Clear()
+        End If
+        ExportCancelled = False : ExceptionThrown = False : StopProcessing = False
+        CollisionOverwriteList = New SortedList(Of String, List(Of String))
+
+        ExportToExcel(SendingForm)
+        If Not (ExportCancelled OrElse ExceptionThrown) Then
+            If ExportGuide Then BuildExportGuide()
+            ExcelApp.ScreenUpdating = True
+            ExcelApp.Visible = True
+        End If
+
+        ClearCombinedList()
+        BuildCombinedList(False, True, 0, ErrorListStartingIndex, CompletedTaskListStartingIndex)
+        Msg = String.Join(vbCrLf, GetCombinedList())
+        ShowMessage(Msg, MessageBoxButtons.OK, If(ExportCancelled OrElse ExceptionThrown, MessageBoxIcon.Exclamation, MessageBoxIcon.Information))
+        ClearCombinedList()
+        ReleaseExcelObjects()
 
     End Sub
 

@@ -2712,7 +2712,7 @@ Partial Module GlobalDeclarations
 
     Friend Enum MultiScenErrorEnum
         multiscenerrorNone = 0
-        multiscenerrorNoError = 1
+        multiscenerrorNoError = 0
         multiscenerrorNoOutputFile = 2
         multiscenerrorXTSDeltaTime = 3
         multiscenerrorXTSFrequency = 4

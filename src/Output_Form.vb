@@ -90,6 +90,7 @@ Friend Class Output_Form
             GRDLST_Summary.Add(New SummaryGrid With {.Name = "GRDLST_Summary" & Index, .Tag = GridTagSummary(Index), .Dock = DockStyle.Fill, .Visible = False})
         Next
         PrintFormat = New PrintFormatProps(Me)
+        SetUpExcelExportMenu()
     End Sub
 
     'The page of the warnings (its icon shows the worst warning)

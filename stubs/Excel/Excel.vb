@@ -21,7 +21,18 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property DisplayAlerts As Boolean = True
         Public Property ScreenUpdating As Boolean = True
         Public Property Interactive As Boolean = True
+        Private _visible As Boolean
+
+        ''' <summary>Showing Excel shows its window, which hands the active workbook over (see Window).</summary>
         Public Property Visible As Boolean
+            Get
+                Return _visible
+            End Get
+            Set(value As Boolean)
+                _visible = value
+                If value Then ActiveWindow.WindowState = XlWindowState.xlNormal
+            End Set
+        End Property
 
         Public Sub New()
             Workbooks = New Workbooks(Me)
