@@ -29,6 +29,8 @@ Partial Friend Class ExcelExportManager_Form
         FileIO_Mod.GetListOfOutputParams(Item.SourceObjectType, Params, New List(Of Integer), New List(Of String), 0)
         Dim Objects As Integer = If(Item.ExportType Mod 2 = 1, FileIO_Mod.GetSortedTagIndexList(Item.SourceObjectType).Count, 1)
         Dim Columns As Integer = If(Item.ExportType >= 2, Params.Count, 1)
+        ' A max/min parameter takes the max and the min, each with its time and station.
+        If Item.SourceObjectType = ComponentData.objtypesEnum.objtypePipeTransientMaxMin Then Columns *= 6
         Return CommonStrings.BuildExcelA1String(Row + Objects + 1, Col + Columns)
     End Function
 

@@ -122,8 +122,8 @@ Partial Module GlobalDeclarations
         analysisTypeSteadyMOC = 4
         analysisTypeExtendTS = 5
         analysisTypeSINGLE = 6
-        analysisTypeTransSingle = 6
-        analysisTypeTransEnsemble = 7
+        analysisTypeTransSingle = 3
+        analysisTypeTransEnsemble = 2
     End Enum
 
     Friend Enum AnimationModeEnum

@@ -308,6 +308,8 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
 
         Friend Sub Move(sheet As Worksheet, before As Object, after As Object)
+            ' A sheet moved before or after itself stays where it is, as in Excel.
+            If before Is sheet OrElse after Is sheet Then Exit Sub
             _list.Remove(sheet)
             _list.Insert(Position(before, after, _list.Count), sheet)
         End Sub
