@@ -458,6 +458,7 @@ Partial Module SolveMod
             For PipeIndex As Integer = 1 To MaxPipeIndex
                 Count += 1
                 Output.AddGridItem(PipeIndex, PipeIndex, PipeObj(PipeIndex).Number, Scenario, MSScenario, ToSTR(PipeObj(PipeIndex).Number), Count)
+                If Output.GridType = objtypesEnum.objtypePipe Then PipeObj(PipeIndex).OutputGridRow = Count 'the row the design alerts colour
             Next
             Return
         End If
@@ -478,6 +479,7 @@ Partial Module SolveMod
             If Listed Then
                 Count += 1
                 Output.AddGridItem(JctIndex, JctIndex, JctObj(JctIndex).Number, Scenario, MSScenario, ToSTR(JctObj(JctIndex).Number), Count)
+                If Output.GridType = objtypesEnum.objtypeJct Then JctObj(JctIndex).OutputGridRow = Count
             End If
         Next
     End Sub
@@ -696,11 +698,8 @@ Partial Module SolveMod
         End With
     End Sub
 
-    ' The batch run window's choices RunBatch reads: save each model's output file, save a PDF.
-    Friend FormBatchManager As New BatchManagerChoices
-    Friend Class BatchManagerChoices
-        Friend CHK_File As New CheckBox, CHK_PDFFile As New CheckBox
-    End Class
+    ' The Batch Run window whose choices RunBatch reads: save each model's output file, save a PDF.
+    Friend FormBatchManager As BatchManager_Form
 
     ' A batch run opens the model its list names (ProjectName, a full path) as the Open dialog
     ' opens a chosen one.
