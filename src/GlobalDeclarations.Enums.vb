@@ -122,8 +122,8 @@ Partial Module GlobalDeclarations
         analysisTypeSteadyMOC = 4
         analysisTypeExtendTS = 5
         analysisTypeSINGLE = 6
-        analysisTypeTransSingle = 6
-        analysisTypeTransEnsemble = 7
+        analysisTypeTransSingle = 3
+        analysisTypeTransEnsemble = 2
     End Enum
 
     Friend Enum AnimationModeEnum
@@ -2712,7 +2712,7 @@ Partial Module GlobalDeclarations
 
     Friend Enum MultiScenErrorEnum
         multiscenerrorNone = 0
-        multiscenerrorNoError = 1
+        multiscenerrorNoError = 0
         multiscenerrorNoOutputFile = 2
         multiscenerrorXTSDeltaTime = 3
         multiscenerrorXTSFrequency = 4
