@@ -44,8 +44,8 @@ Public Class ModelCheckTests
 
     ' A transient model whose pipe has no wave speed is stopped by the program's own check: the Pipe
     ' Sectioning panel of the Analysis Setup says why it cannot section and Run Model is off; with
-    ' the wave speed given, the panel sections and Run Model is on, until the pipe's window takes
-    ' the wave speed out again.
+    ' the wave speed given (and a stop time), the panel's search and OK section the pipe and Run
+    ' Model is on, until the pipe's window takes the wave speed out again.
     <Fact>
     Public Sub MissingWaveSpeedStopsRunModelWithTheSectioningMessage()
         Dim Main = StartMain()
@@ -61,7 +61,7 @@ Public Class ModelCheckTests
                                            If TypeOf F Is AnalysisSetup_Form AndAlso F.Visible Then
                                                Dim Panel = CType(F.Controls.Find("AS_SectioningUC", True).Single, AS_SectioningUC)
                                                Message = If(Panel.Controls.Find("PNL_NoPipesJcts", True).Single.Visible, Panel.Controls.Find("LBL_UCDisabled", True).Single.Text, "")
-                                               F.DialogResult = DialogResult.Cancel
+                                               If Message = "" Then Panel.BTN_Search.PerformClick() : CType(F, AnalysisSetup_Form).BTN_OK.PerformClick() Else F.DialogResult = DialogResult.Cancel
                                                Exit For
                                            End If
                                        Next
@@ -70,10 +70,12 @@ Public Class ModelCheckTests
         Dim Click = GetType(MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic)
         DrawModel("None")
         Main.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+        ComponentData.TransientControl.StopTime = 2 : ComponentData.TransientControl.StopTimeSeconds = 2
         Click.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
         Assert.Equal("All pipes must be defined and a Fluid must be defined to start Sectioning.", Message)
         Assert.False(Main.tb_Common_Run.Enabled)
         GlobalDeclarations.PipeObj(1).WavespeedUnits = "feet/sec"
+        Assert.Equal(AnalysisSetup.Status.Undefined, New AnalysisSetup.DataComplete().Status(AnalysisSetup.Group.Sectioning)) ' not yet sectioned
         Click.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
         Assert.Equal("", Message)
         Assert.True(Main.tb_Common_Run.Enabled)
