@@ -379,7 +379,7 @@ Namespace DevExpress.XtraBars
                 AddHandler c.TextChanged, Sub() take()
             End If
             AddHandler c.GotFocus, Sub() RaiseEvent ShownEditor(Me, New ItemClickEventArgs(Me, link))
-            Return New ToolStripControlHost(c)
+            Return New StripHost(c)
         End Function
     End Class
 
@@ -463,5 +463,17 @@ Namespace DevExpress.XtraBars
     End Class
     Public Class StandaloneBarDockControl
         Inherits BarDockControl
+    End Class
+    ' A tool strip host whose finalizer leaves its control alone: a strip rebuilt drops its old hosts
+    ' undisposed, and Mono's finalizer would dispose their controls on its own thread, where the
+    ' strip's layout then measures fonts already freed.
+    Friend Class StripHost
+        Inherits ToolStripControlHost
+        Friend Sub New(c As Control)
+            MyBase.New(c)
+        End Sub
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing Then MyBase.Dispose(disposing)
+        End Sub
     End Class
 End Namespace

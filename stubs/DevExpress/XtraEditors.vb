@@ -197,7 +197,7 @@ Namespace DevExpress.XtraEditors
         Public Sub ShowPopup()
             If PopupControl Is Nothing Then Return
             Drop = New ToolStripDropDown
-            Drop.Items.Add(New ToolStripControlHost(PopupControl))
+            Drop.Items.Add(New XtraBars.StripHost(PopupControl))
             PopupControl.Visible = True
             Drop.Show(Me, New Point(0, Height))
         End Sub
