@@ -58,7 +58,7 @@ Friend Class BatchManager_Form
     End Sub
 
     Private Sub BTN_Browse_Click(sender As Object, e As EventArgs) Handles BTN_Browse.Click
-        Using Dlg As New OpenFileDialog With {.Title = "Add Models", .Filter = "Contoso Impulse (*.imp)|*.imp", .Multiselect = True}
+        Using Dlg As New OpenFileDialog With {.Title = "Add Models", .Filter = "Models (*.imp)|*.imp", .Multiselect = True}
             If Dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
             LST_Files.Items.AddRange(Dlg.FileNames)
         End Using
