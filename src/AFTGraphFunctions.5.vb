@@ -234,7 +234,7 @@ Partial Module AFTGraphFunctions
          Instruction.CurveExplanation.AppendLine(vbCr & "The Head Rise across the " & PumpTypeText & " equals the system curve Head Loss at that flowrate.")
          '   Set the pump to Fixed Flow in the graph's flow units (Restore_Pump puts it back)
          With JctObj(SelUnit).JPump
-            .PumpType = If(Instruction.FlowType = GlobalDeclarations.FlowTypeEnum.TYPE_VOLFLOW, 1, 2)
+            .PumpType = If(Instruction.FlowType = GlobalDeclarations.FlowTypeEnum.TYPE_VOLFLOW, PumpTypeEnum.PumpTypeVolFlow, PumpTypeEnum.PumpTypeMassFlow)
             .DesignFlowHeadUnits = Instruction.FlowUnits
          End With
          '   Set all control valves that are to be ignored to FO

@@ -62,7 +62,7 @@ Friend Class DesignAlertMgr_Form
             .FillDAParamListBox(LST_Params, 0)
             ' The parameters listed are those the run can check (numbered as the Output columns), as
             ' MakeAllDASetsValidForApp keeps them.
-            Dim Params As OutputParameter() = If(.DASetObjType = ComponentData.objtypesEnum.objtypePipe, ComponentData.PipeOutputParams, ComponentData.JctOutputParams)
+            Dim Params As OutputParameter() = SetParams(SetIndex)
             Dim NumCalc, CalcID, CalcLoc, TransID As Integer
             For Param As Integer = 1 To UBound(Params)
                 ComponentData.DesignAlertMgr.GetCalcOutputParamIDFromAlertParam(.DASetObjType, Param, 1, GlobalDeclarations.MaxMinEnum.MaxFlag, NumCalc, CalcID, CalcLoc, TransID)
@@ -83,12 +83,16 @@ Friend Class DesignAlertMgr_Form
         CMB_MaxMin.SelectedIndex = 1
     End Sub
 
+    ''' <summary>The output parameters of the set's object type: the pipes' or the junctions'.</summary>
+    Private Shared Function SetParams(ByVal SetIndex As Integer) As OutputParameter()
+        Return If(ComponentData.DesignAlertMgr.DesignAlertSet(SetIndex).DASetObjType = ComponentData.objtypesEnum.objtypePipe, ComponentData.PipeOutputParams, ComponentData.JctOutputParams)
+    End Function
+
     Private Sub CMB_Param_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CMB_Param.SelectedIndexChanged
         Dim SetIndex As Integer = LST_Sets.SelectedIndex + 1
         CMB_Units.Items.Clear()
         If SetIndex < 1 Or CMB_Param.SelectedIndex < 0 Then Exit Sub
-        Dim Params As OutputParameter() = If(ComponentData.DesignAlertMgr.DesignAlertSet(SetIndex).DASetObjType = ComponentData.objtypesEnum.objtypePipe, ComponentData.PipeOutputParams, ComponentData.JctOutputParams)
-        With Params(CMB_Param.AFTListSelectedValue)
+        With SetParams(SetIndex)(CMB_Param.AFTListSelectedValue)
             If .UsesUnits And .UnitType >= 0 Then LoadUnitsInCombo(CMB_Units, .UnitType)
         End With
     End Sub
