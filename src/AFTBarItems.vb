@@ -27,8 +27,16 @@ Public Class AFTBarItem
             Next
         End Set
     End Property
-    ' A check (or press) state the handlers read and set; Pressed is the same state.
+    ' A check (or press) state the handlers read and set, shown as the button's Down; Pressed is
+    ' the same state.
     Public Property Checked As Boolean
+        Get
+            Return Down
+        End Get
+        Set(ByVal value As Boolean)
+            Down = value
+        End Set
+    End Property
     Public Property Pressed As Boolean
         Get
             Return Checked

@@ -354,9 +354,13 @@ Friend Class AFTView_Pipe
         Return Math.Sign((b.X - a.X) * (p.Y - a.Y) - (b.Y - a.Y) * (p.X - a.X))
     End Function
 
-    ''' <summary>Moves every vertex of the pipe to its nearest grid point.</summary>
+    ''' <summary>With snapping on (GridSnapDrag After), moves each vertex of the pipe to its nearest
+    ''' grid point; an end connected to a junction stays on it.</summary>
     Friend Sub AFTSnapToGrid(view As GoView, actionSet As Integer)
-        For i = 0 To myRealLink.PointsCount - 1
+        If view.GridSnapDrag <> GoViewSnapStyle.After Then Return
+        Dim last = myRealLink.PointsCount - 1
+        For i = 0 To last
+            If AFTPipe IsNot Nothing AndAlso ((i = 0 AndAlso AFTPipe.UpstreamJctIndex > 0) OrElse (i = last AndAlso AFTPipe.DownstreamJctIndex > 0)) Then Continue For
             myRealLink.SetPoint(i, view.Grid.SnapPoint(myRealLink.GetPoint(i), Me, view))
         Next
     End Sub

@@ -261,8 +261,8 @@ Partial Friend Class JunctionCommon
     ''' <summary>
     ''' Makes this junction one of the given type: the old type object is released and a new one,
     ''' with the type's initial data, becomes the internal type; the connection arrays are sized
-    ''' to the type's number of pipes, the special condition reset to the type's default and the
-    ''' data version set to the type's.
+    ''' to the type's number of pipes, the special condition reset to the type's default, the
+    ''' data version set to the type's and the name to the type's name.
     ''' </summary>
     Public Sub InitializeJctType(ByVal NewJctType As Integer)
         Call ReleaseInternalType()
@@ -272,6 +272,7 @@ Partial Friend Class JunctionCommon
         Dim TypeName As String = ""
         Dim SpcCond As Integer
         mvarInternalType.InitializeJctType(TypeName, mvarMaxNumPipes, SpcCond)
+        mvarName = If(TypeName, "")
         mvarSpecialCondition = SpcCond
         SetDataVersionFromType()
         ReDim Preserve mvarPipeNumber(Math.Max(mvarMaxNumPipes, mvarNumberOfPipes))

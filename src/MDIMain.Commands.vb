@@ -18,6 +18,7 @@ Partial Class MDIMain
     Private Sub BuildCommandMenus()
         tb_File_LoadBackground.CommandLinks.Add(tb_File_LoadBackgroundPicture)
         ts_View_Select.CommandLinks.Add(tb_View_SelectAll)
+        ts_sm_Renumber.CommandLinks.Add(tb_Edit_RenumberWizard)
         tb_Arrange_SnaptoGridMenu.CommandLinks.Add(tb_Arrange_ShowGrid)
         tb_Arrange_SnaptoGridMenu.CommandLinks.Add(tb_Arrange_SnapToGrid)
         ts_Help.CommandLinks.Add(tb_Help_About)
@@ -72,6 +73,7 @@ Partial Class MDIMain
 
     Private Sub tb_View_SelectAll_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_View_SelectAll.ItemClick
         FORMWorkspace.SelectAll()
+        UpdateEditMenus()
     End Sub
 
     'Zoom Custom (and the zoom box of the Workspace bar) drops the Workspace's zoom panel: its
@@ -95,8 +97,7 @@ Partial Class MDIMain
         SetShowGrid(tb_Arrange_ShowGrid.Checked, True)
     End Sub
     Private Sub tb_Arrange_SnapToGrid_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_Arrange_SnapToGrid.ItemClick
-        tb_Arrange_SnapToGrid.Checked = ComponentData.WorkspacePref.SnapToGrid = 0
-        SetSnapToState(If(tb_Arrange_SnapToGrid.Checked, 1, 0))
+        SetSnapToState(If(ComponentData.WorkspacePref.SnapToGrid = 0, -1, 0))
     End Sub
 
     'Opens the specification window of the one selected junction or pipe

@@ -441,6 +441,9 @@ Partial Class MDIMain
     Private Sub tb_Edit_Delete_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_Edit_Delete.ItemClick
         MNU_EditDelete()
     End Sub
+    Private Sub tb_Edit_Duplicate_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_Edit_Duplicate.ItemClick
+        If Not ViewerVersion Then FORMWorkspace.tb_P_Duplicate_Click(Me, EventArgs.Empty)
+    End Sub
     Private Sub tb_Edit_Copy_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_Edit_Copy.ItemClick
         MNU_EditCopyGraphics()
     End Sub

@@ -37,6 +37,7 @@ Partial Class MDIMain
     Friend WithEvents tb_Workspace_Redo As New AFTBarButtonItem With {.Name = "tb_Workspace_Redo", .Caption = "&Redo"}
     Friend WithEvents tb_Edit_Copy As New AFTBarButtonItem With {.Name = "tb_Edit_Copy", .Caption = "Copy"}
     Friend WithEvents tb_Edit_Delete As New AFTBarButtonItem With {.Name = "tb_Edit_Delete", .Caption = "Delete"}
+    Friend WithEvents tb_Edit_Duplicate As New AFTBarButtonItem With {.Name = "tb_Edit_Duplicate", .Caption = "Duplicate"}
     Friend WithEvents tb_Edit_clear As New AFTBarButtonItem With {.Name = "tb_Edit_clear", .Caption = "clear"}
     Friend WithEvents tb_Edit_CreateAnnotation As New AFTBarButtonItem With {.Name = "tb_Edit_CreateAnnotation", .Caption = "Create Annotation"}
     Friend WithEvents tb_Edit_specialconditions As New AFTBarButtonItem With {.Name = "tb_Edit_specialconditions", .Caption = "specialconditions"}
@@ -185,7 +186,7 @@ Partial Class MDIMain
         For Each Item As BarItem In New BarItem() {tb_File_New, tb_File_Open, tb_File_Save, tb_File_SaveAs, tb_File_BatchRun, tb_File_Excel_Import, tb_File_Import_EPANET, tb_File_Import_GIS, tb_File_LoadBackground, tb_File_savegraphas, tb_File_ExportOutput, tb_File_Print, tb_File_Previous1, tb_File_Previous2, tb_File_Previous3, tb_File_Previous4, tb_File_Exit}
             ts_File.CommandLinks.Add(Item)
         Next
-        For Each Item As BarItem In New BarItem() {tb_Workspace_Undo, tb_Workspace_Redo, tb_Edit_Copy, tb_Edit_Delete, tb_Edit_clear, tb_Edit_CreateAnnotation, tb_Edit_specialconditions, tb_Edit_GlobalPipeEdit, tb_Edit_GlobalJunctionEdit, ts_sm_Edit_Global_Junction, TB_GLOBAL_EDIT, tb_Edit_Groups, ts_sm_Edit_Groups, ts_sm_Edit_Flow_Path, ts_sm_Renumber}
+        For Each Item As BarItem In New BarItem() {tb_Workspace_Undo, tb_Workspace_Redo, tb_Edit_Copy, tb_Edit_Delete, tb_Edit_Duplicate, tb_Edit_clear, tb_Edit_CreateAnnotation, tb_Edit_specialconditions, tb_Edit_GlobalPipeEdit, tb_Edit_GlobalJunctionEdit, ts_sm_Edit_Global_Junction, TB_GLOBAL_EDIT, tb_Edit_Groups, ts_sm_Edit_Groups, ts_sm_Edit_Flow_Path, ts_sm_Renumber}
             ts_Edit.CommandLinks.Add(Item)
         Next
         For Each Item As BarItem In New BarItem() {TB_EDIT_GLOBALJCTCOMMON, TB_EDIT_GLOBALJUNCTIONEDIT_CURRENT}
@@ -241,6 +242,7 @@ Partial Class MDIMain
         Next
         ts_Popupsi.LinksPersistInfo.Add(New LinkPersistInfo(tb_Edit_Copy))
         ts_Popupsi.LinksPersistInfo.Add(New LinkPersistInfo(tb_Edit_Delete))
+        ts_Popupsi.LinksPersistInfo.Add(New LinkPersistInfo(tb_Edit_Duplicate))
         tb_Workspace_Undo.DropDownControl = ts_Undo
         tb_Workspace_Redo.DropDownControl = ts_Redo
         For Each Item As BarItem In New BarItem() {tb_Workspace_Magnifier_EyeSizeMedium, tb_Workspace_Magnifier_ZoomSize100}

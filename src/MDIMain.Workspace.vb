@@ -12,10 +12,6 @@ Partial Class MDIMain
     Friend WithEvents LST_Properties As New ListBox With {.Dock = DockStyle.Fill, .IntegralHeight = False}
     Friend WithEvents PRP_Annotation As New PropertyGrid With {.Dock = DockStyle.Fill, .ToolbarVisible = False, .Visible = False}
 
-    Private Sub MDIMain_LoadWorkspaceCommands(sender As Object, e As EventArgs) Handles MyBase.Load
-        ts_sm_Renumber.CommandLinks.Add(tb_Edit_RenumberWizard)
-    End Sub
-
 #Region "Edit"
     'Undoes (with Redo: redoes) the last edit of the Workspace
     Friend Sub MNU_EditUndo(ByVal Redo As Boolean)

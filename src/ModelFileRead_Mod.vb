@@ -243,13 +243,17 @@ Friend Module ModelFileRead_Mod
     ''' </summary>
     Friend Sub GetInputLine(ByVal Key As String, ByRef LineNumber As Integer, ByRef Value As String, ByRef ErrorLocation As String)
         Dim Target As String = If(Key, "").Trim
-        For i As Integer = 0 To SectionLines.Count - 1
-            Dim LineKey As String = Nothing, LineValue As String = Nothing
-            If SplitKeyLine(SectionLines(i), LineKey, LineValue) AndAlso String.Equals(LineKey, Target, StringComparison.OrdinalIgnoreCase) Then
-                LineNumber = i + 1
-                Value = LineValue
-                Exit Sub
-            End If
+        ' The search starts after LineNumber (a line found before, such as a table's heading), so a
+        ' key that repeats in the section's tables is the one of that table; then from the top.
+        For Each First As Integer In {Math.Max(0, LineNumber), 0}
+            For i As Integer = First To SectionLines.Count - 1
+                Dim LineKey As String = Nothing, LineValue As String = Nothing
+                If SplitKeyLine(SectionLines(i), LineKey, LineValue) AndAlso String.Equals(LineKey, Target, StringComparison.OrdinalIgnoreCase) Then
+                    LineNumber = i + 1
+                    Value = LineValue
+                    Exit Sub
+                End If
+            Next
         Next
         LineNumber = 0
         ErrorLocation = Target

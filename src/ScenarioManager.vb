@@ -339,6 +339,8 @@ Friend Class ScenarioManager
         If Result <> "" Then FORMWorkspace.DiagramWS.EndUpdate()
         ' The scenario's run capability is set as it is loaded (the Analysis Setup's checklist), as for a model opened
         If Result = "" Then Call New AnalysisSetup.DataComplete().UpdateChecklistStatus()
+        ' The layers take in the scenario's objects and show them, with their labels, as they say
+        If Result = "" Then LayerAddOrRemoveItems(False)
         FORMMDI.displayStatus(CommonStrings.GetTrimmedScenarioName(CurrentPathName, "Scenario: "))
         Return Result
     End Function

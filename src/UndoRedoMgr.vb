@@ -74,6 +74,8 @@ Friend Class UndoRedoMgr
         Dim Done As ActionSet = OpenSet
         OpenSet = Nothing
         If Done Is Nothing OrElse (Done.Added.Count = 0 AndAlso Done.Removed.Count = 0) Then Exit Sub
+        ' The layers take in the objects the edit added and let go of those it removed.
+        LayerAddOrRemoveItems(False)
         If Replaying <> 0 AndAlso DiscardReplay Then
             ' A discarded undo keeps no set to redo.
         ElseIf Replaying = actionListEnum.actionListUndo Then

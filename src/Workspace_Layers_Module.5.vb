@@ -219,6 +219,7 @@ Partial Module Workspace_Layers_Module
         ' The dataset is emptied before the base layer is inserted, so the base layer is the only
         ' row and gets LayerID 1.
         WorkspaceLayersDS.Clear()
+        LayerClearSettingsObjects()
         If InsertBase Then
             ' The base layer starts with every pipe, junction and annotation visible.
             LayerInsert("[All Objects Layer]", LayerCategoryEnum.Standard, True, True, InitializeConverted, False, False)

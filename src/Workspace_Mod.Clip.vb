@@ -41,17 +41,22 @@ Partial Friend Module Workspace_Mod
         Dim Lines() As String = ClipString.Replace(vbCr, "").Split(ControlChars.Lf)
         Dim i As Integer = StartLine, Count As Integer, ErrFlag As Integer, JctType As Integer
         If [Select] Then SelectedObjs.ClearAllSelections()
-        Dim Shift As New SizeF(If(Offset = ProcessClipStrOffsetEnum.offset, 40, 0), If(Offset = ProcessClipStrOffsetEnum.offset, 40, 0))
+        'With snapping on the copies stand a grid cell away, so they stay on the grid
+        Dim Shift As SizeF = If(Offset <> ProcessClipStrOffsetEnum.offset, SizeF.Empty, If(View.GridSnapDrag = Northwoods.Go.GoViewSnapStyle.After, View.GridCellSize, New SizeF(40, 40)))
         If i < Lines.Length AndAlso Lines(i).StartsWith("NumberOfJunctions") Then
             Count = CInteger(Lines(i).Substring(Lines(i).IndexOf("="c) + 1).Trim) : i += 1
             For n As Integer = 1 To Count
                 Dim s As String = Lines(i) : i += 1
+                'A copy is read without its original's number (its line's second field), so taking
+                'a number of its own changes nothing of the original's (registers, layers, pipes)
+                If Offset = ProcessClipStrOffsetEnum.offset Then s = s.Substring(0, s.IndexOf(","c) + 1) & "0" & s.Substring(s.IndexOf(","c, s.IndexOf(","c) + 1))
                 MaxJctIndex += 1
                 CreateJctObject(s, MaxJctIndex, JctType, False, ErrFlag)
                 If ErrFlag <> 0 Then MaxJctIndex -= 1 : Continue For
                 JctObj(MaxJctIndex).ParseData(s, False, appNumbers.appNumberCurrent, 0, -1)
-                'A copy takes a number of its own and finds its pipes where it is placed
-                If Offset = ProcessClipStrOffsetEnum.offset Then JctObj(MaxJctIndex).Number = FindAvailJctNum() : JctObj(MaxJctIndex).AddPipe(0, 0, True)
+                'A copy finds its pipes where it is placed (its list of pipes emptied, then given room
+                'for as many as its type takes) and takes a number of its own
+                If Offset = ProcessClipStrOffsetEnum.offset Then JctObj(MaxJctIndex).AddPipe(0, 0, True) : JctObj(MaxJctIndex).RemoveAllPipes() : JctObj(MaxJctIndex).Number = FindAvailJctNum()
                 LoadAndSetupJctIcon(MaxJctIndex, View, False, 0, 0)
                 If Not Shift.IsEmpty Then JctObj(MaxJctIndex).GoJunction.Position = JctObj(MaxJctIndex).GoJunction.Position + Shift
                 JctObj(MaxJctIndex).UpdateJctLabel(True)
@@ -64,6 +69,8 @@ Partial Friend Module Workspace_Mod
             Count = CInteger(Lines(i).Substring(Lines(i).IndexOf("="c) + 1).Trim) : i += 1
             For n As Integer = 1 To Count
                 Dim s As String = Lines(i) : i += 1
+                'A copy is read without its original's number (its line's first field)
+                If Offset = ProcessClipStrOffsetEnum.offset Then s = "0" & s.Substring(s.IndexOf(","c))
                 MaxPipeIndex += 1
                 ReDim Preserve PipeObj(MaxPipeIndex)
                 PipeObj(MaxPipeIndex) = New Pipe_Cls
@@ -71,11 +78,12 @@ Partial Friend Module Workspace_Mod
                 PipeObj(MaxPipeIndex).ScenarioName = ScenarioMgr.CurrentPathName
                 PipeObj(MaxPipeIndex).ParseData(s, appNumbers.appNumberCurrent, 0)
                 If Offset = ProcessClipStrOffsetEnum.offset Then
-                    PipeObj(MaxPipeIndex).Number = FindAvailPipeNum()
                     PipeObj(MaxPipeIndex).UpstreamJctLabel = 0 : PipeObj(MaxPipeIndex).DownstreamJctLabel = 0
+                    PipeObj(MaxPipeIndex).Number = FindAvailPipeNum()
                 End If
                 View.Document.Add(PipeObj(MaxPipeIndex).GoPipe)
                 View.Document.LinksLayer.MoveBefore(Nothing, PipeObj(MaxPipeIndex).GoPipe)
+                If Not Shift.IsEmpty Then PipeObj(MaxPipeIndex).GoPipe.Position = PipeObj(MaxPipeIndex).GoPipe.Position + Shift
                 PipeObj(MaxPipeIndex).GoPipe.AFTPipe = PipeObj(MaxPipeIndex)
                 SetupObjectLabel(PipeObj(MaxPipeIndex).GoPipe)
                 PipeObj(MaxPipeIndex).GoPipe.SetPipeProperties(View)

@@ -28,6 +28,7 @@ Partial Friend Module Workspace_Mod
     ' Turns snapping of moved objects to the grid on (State not 0) or off.
     Friend Sub SetSnapToState(ByVal State As Integer)
         ComponentData.WorkspacePref.SnapToGrid = State
+        If FORMMenus IsNot Nothing Then FORMMenus.tb_Arrange_SnapToGrid.Checked = State <> 0
         If FORMWorkspace IsNot Nothing Then FORMWorkspace.DiagramWS.GridSnapDrag = If(State <> 0, GoViewSnapStyle.After, GoViewSnapStyle.None)
     End Sub
 
@@ -117,6 +118,10 @@ Partial Friend Module Workspace_Mod
         If Node.Document Is Nothing Then View.Document.Add(Node)
         If Node.AFTLabel.Document Is Nothing Then View.Document.Add(Node.AFTLabel)
         Node.Center = Center
+        ' With snapping on, a new junction dropped without Shift or Ctrl lands on the grid (the
+        ' Shift and Ctrl drops are snapped after their split or merge).
+        If IsNew AndAlso CtrlKey <> Workspace_Form.CtrlKeyDownEnum.Shift AndAlso CtrlKey <> Workspace_Form.CtrlKeyDownEnum.Ctrl AndAlso
+            View.GridSnapDrag = GoViewSnapStyle.After Then Node.AFTSnapToGrid(View, UndoRedoMgr.ActionSetTypeEnum.actionSetUndefined)
     End Sub
 
     Private Sub SetJctImage(ByVal Jct As JunctionCommon)

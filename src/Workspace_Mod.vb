@@ -190,6 +190,7 @@ Friend Module Workspace_Mod
         Dim hasModel As Boolean = MaxPipeIndex + MaxJctIndex > 0
         Dim selected As Integer = If(FORMWorkspace Is Nothing, 0, FORMWorkspace.DiagramWS.Selection.Count)
         FORMMenus.tb_Edit_Delete.Enabled = selected > 0
+        FORMMenus.tb_Edit_Duplicate.Enabled = selected > 0
         FORMMenus.tb_Edit_clear.Enabled = hasModel
         FORMMenus.tb_Edit_GlobalPipeEdit.Enabled = MaxPipeIndex > 0
         FORMMenus.tb_Edit_GlobalJunctionEdit.Enabled = MaxJctIndex > 0

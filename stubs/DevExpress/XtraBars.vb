@@ -261,6 +261,16 @@ Namespace DevExpress.XtraBars
     Public Class BarButtonItem
         Inherits BarItem
         Public Property DropDownControl As PopupMenu
+        Private _down As Boolean
+        ' A check button's state, shown as its tool strip buttons' check.
+        Public Property Down As Boolean
+            Get
+                Return _down
+            End Get
+            Set(value As Boolean)
+                _down = value : Refresh()
+            End Set
+        End Property
         Public Overrides Function CreateStripItem(link As BarItemLink) As ToolStripItem
             If DropDownControl Is Nothing Then Return New ToolStripButton
             Dim d As New ToolStripSplitButton
@@ -437,6 +447,7 @@ Namespace DevExpress.XtraBars
             Dim it = Item
             StripItem.Visible = _visible AndAlso it.Visibility <> BarItemVisibility.Never AndAlso it.Visibility <> BarItemVisibility.OnlyInCustomizing
             StripItem.Enabled = it.Enabled
+            If TypeOf StripItem Is ToolStripButton AndAlso TypeOf it Is BarButtonItem Then CType(StripItem, ToolStripButton).Checked = CType(it, BarButtonItem).Down
             If CaptionLabel IsNot Nothing Then CaptionLabel.Visible = StripItem.Visible : CaptionLabel.Text = Caption : CaptionLabel.Alignment = StripItem.Alignment
             If Not TypeOf StripItem Is ToolStripControlHost Then
                 StripItem.Text = System.Text.RegularExpressions.Regex.Replace(Caption, "<[^>]*>", "")

@@ -47,6 +47,29 @@ Public Class WorkspaceTests
         Main.Dispose()
     End Sub
 
+    ' A pipe drawn between junctions dropped off the grid connects to both, with Snap to Grid off
+    ' (the junctions stay where dropped) and on (they land on the grid, as the pipe's ends do)
+    <Fact>
+    Public Sub PipesDrawnBetweenOffGridJunctionsConnect()
+        Dim Main = StartBehindTheGate()
+        Dim Snap = GetType(MDIMain).GetMethod("tb_Arrange_SnapToGrid_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Dim SnapOn As Boolean = ComponentData.WorkspacePref.SnapToGrid <> 0
+        For Each Y In {87, 287}
+            Snap.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Arrange_SnapToGrid, Nothing)})
+            SnapOn = Not SnapOn
+            Assert.Equal(SnapOn, Main.tb_Arrange_SnapToGrid.Checked)
+            Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(73, Y))
+            Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(213, Y))
+            DrawPipe(New Point(73, Y), New Point(213, Y))
+            With GlobalDeclarations.PipeObj(GlobalDeclarations.MaxPipeIndex)
+                Assert.Equal(GlobalDeclarations.JctObj(GlobalDeclarations.MaxJctIndex - 1).Number, .UpstreamJctLabel)
+                Assert.Equal(GlobalDeclarations.JctObj(GlobalDeclarations.MaxJctIndex).Number, .DownstreamJctLabel)
+            End With
+        Next
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
     <Fact>
     Public Sub EditDeleteTakesThePipeOutOfTheModelAndUndoBringsItBackConnected()
         Dim Main = StartBehindTheGate()
