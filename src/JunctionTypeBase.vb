@@ -378,7 +378,7 @@ Friend MustInherit Class JunctionTypeBase
                 Case Else
                     Dim I As Integer
                     ModelFileRead_Mod.GetIntegerData(DataString, IPos, SepType, I, ErrFlag)
-                    F.SetValue(Me, If(F.FieldType Is GetType(Boolean), CObj(I <> 0), Convert.ChangeType(I, [Enum].GetUnderlyingType(If(F.FieldType.IsEnum, F.FieldType, GetType(Integer))))))
+                    F.SetValue(Me, If(F.FieldType Is GetType(Boolean), CObj(I <> 0), If(F.FieldType.IsEnum, [Enum].ToObject(F.FieldType, I), Convert.ChangeType(I, F.FieldType))))
             End Select
         Next
         For I As Integer = 0 To NumCurveFitConsts - 1

@@ -7,8 +7,8 @@ Public Class ModelFileRoundTripTests
 
     ' A model of junctions and pipes with their data and a transient setting, saved with File > Save
     ' and opened again with File > 1 (its recent file), is the same model: the same junction lines
-    ' (their common data as the save writes it; a branch's type data has values worked out on
-    ' opening), pipes, values, layers and setting.
+    ' (the reservoirs' whole, with their type data; the valve's common data and its K, as its base
+    ' area is worked out from its pipes on opening), pipes, values, layers and setting.
     <Fact>
     Public Sub SavedModelOpensAsTheSameModel()
         Dim app As New CodeBase.My.MyApplication
@@ -27,7 +27,7 @@ Public Class ModelFileRoundTripTests
         CloseNotes.Start()
         Try
             Dim Ws = GlobalDeclarations.FORMWorkspace
-            For Each J In {Tuple.Create(2, 100.0F), Tuple.Create(1, 300.0F), Tuple.Create(2, 500.0F)}
+            For Each J In {Tuple.Create(2, 100.0F), Tuple.Create(8, 300.0F), Tuple.Create(2, 500.0F)}
                 Ws.JunctionDragEnd(CType(J.Item1, GlobalDeclarations.JunctionTypeEnum), J.Item2, 150.0F, 0, False, Nothing, "")
             Next
             For i As Integer = 1 To 2
@@ -45,10 +45,11 @@ Public Class ModelFileRoundTripTests
             For i As Integer = 1 To 3
                 GlobalDeclarations.JctObj(i).Name = "J" & i : GlobalDeclarations.JctObj(i).Elevation = 10 * i : GlobalDeclarations.JctObj(i).ElevationUnits = "feet"
             Next
+            GlobalDeclarations.JctObj(2).JValve.LossValueUser = 3.2!
             ComponentData.AutoConnectAll(True)
             ComponentData.TransientControl.StopTime = 12.5!
-            Dim Common = Function(Line As String) Line.Substring(0, Line.IndexOf(",-999,"))
-            Dim Jcts = Enumerable.Range(1, 3).Select(Function(i) Common(GlobalDeclarations.JctObj(i).BuildData())).ToList
+            Dim Line = Function(i As Integer) If(i = 2, GlobalDeclarations.JctObj(i).BuildData().Split({",-999,"}, StringSplitOptions.None)(0), GlobalDeclarations.JctObj(i).BuildData())
+            Dim Jcts = Enumerable.Range(1, 3).Select(Line).ToList
             Dim Pipes = Enumerable.Range(1, 2).Select(Function(i) GlobalDeclarations.PipeObj(i)).Select(Function(p) String.Join("|", p.Number, p.Name, p.ID, p.IDUnits, p.Roughness, p.LengthTotal, p.LengthUnits, p.UpstreamJctLabel, p.DownstreamJctLabel)).ToList
             GlobalDeclarations.ProjectPathName = Path
             GlobalDeclarations.ProjectName = IO.Path.GetFileName(Path)
@@ -64,8 +65,9 @@ Public Class ModelFileRoundTripTests
             For i As Integer = 1 To 3
                 ' an opened model's objects are locked (LoadScenario); as saved they were not
                 GlobalDeclarations.JctObj(i).Locked = False
-                Assert.Equal(Jcts(i - 1), Common(GlobalDeclarations.JctObj(i).BuildData()))
+                Assert.Equal(Jcts(i - 1), Line(i))
             Next
+            Assert.Equal(3.2!, GlobalDeclarations.JctObj(2).JValve.LossValueUser)
             Assert.Equal(Pipes, Enumerable.Range(1, 2).Select(Function(i) GlobalDeclarations.PipeObj(i)).Select(Function(p) String.Join("|", p.Number, p.Name, p.ID, p.IDUnits, p.Roughness, p.LengthTotal, p.LengthUnits, p.UpstreamJctLabel, p.DownstreamJctLabel)).ToList)
             Assert.Equal(12.5!, ComponentData.TransientControl.StopTime)
             Assert.Equal(1, LayerCount())
