@@ -86,6 +86,7 @@ Partial Friend Module Junction_Mod
     Friend Sub LoadCommonJctData(ByRef Form As iCommonJunctionForm)
         Dim Jct As JunctionCommon = Form.cFormJCTObj
         With Form
+            Load_Length_Units(.cCMB_ElevationUnits)
             If UnitsExist(Jct.ElevationUnits) Then
                 .cTXT_Elevation.Text = ToSTR(Jct.Elevation)
                 .cCMB_ElevationUnits.Change_ComboBox_ListIndex(Jct.ElevationUnits)
@@ -107,6 +108,7 @@ Partial Friend Module Junction_Mod
                 End If
             End If
             If .cTXT_InitialTemperature IsNot Nothing Then
+                Load_Temperature_Units(.cCMB_InitialTemperatureUnits)
                 If UnitsExist(Jct.InitialTemperatureUnits) Then
                     .cTXT_InitialTemperature.Text = ToSTR(Jct.InitialTemperature)
                     .cCMB_InitialTemperatureUnits.Change_ComboBox_ListIndex(Jct.InitialTemperatureUnits)
