@@ -314,6 +314,8 @@ Partial Class MDIMain
     'Puts the menu captions into the output language
     Friend Sub UpdateMenuTextAndLanguage(ByVal MenusOnly As Boolean)
         For Each Item As BarItem In BarManagerItems()
+            'The recent files' items show their files (Update_LastFileOnMenus), not menu words
+            If Item.Name.StartsWith("tb_File_Previous") Then Continue For
             Dim English = TryCast(Item.Tag, String)
             If English Is Nothing Then English = Item.Caption : Item.Tag = English
             Item.Caption = LanguageObj.GetLangString(LangGroupEnum.langgroupMENUS, English)

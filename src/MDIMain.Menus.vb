@@ -246,9 +246,6 @@ Partial Class MDIMain
         For Each Item As BarItem In New BarItem() {tb_Workspace_Magnifier_EyeSizeMedium, tb_Workspace_Magnifier_ZoomSize100}
             CType(Item, AFTBarItem).Checked = True
         Next
-        For Each Item As AFTBarItem In New AFTBarItem() {tb_File_Previous1, tb_File_Previous2, tb_File_Previous3, tb_File_Previous4}
-            Item.Visible = False
-        Next
         BuildLibraryMenus()
         BarManager1.BeginInit()
         BarManager1.Form = Me
