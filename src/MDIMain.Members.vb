@@ -365,6 +365,9 @@ Partial Class MDIMain
         Workspace_Layers_Module.CanShowLayersImportFlyout = False
         WorkspaceLayers.HideImportInfoFlyout()
         ClearModelObjects()
+        'A new model has only its base scenario, as at the start
+        ScenarioMgr = New ScenarioManager
+        ScenarioMgr.ActiveScenario.InitializeParentDBConnects()
         ClearOutputWindows(False, False, False, False, False)
         OutputData.IsThereOutput = 0
         InitializeProjectObjects()
@@ -375,6 +378,7 @@ Partial Class MDIMain
         LoadModelDefaults()
         ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
         Me.Text = My.Application.Info.Title & " - " & ProjectName
+        ScenarioMgrControl1.initialize()
     End Sub
 
     Friend Sub MNU_FileSave()

@@ -148,6 +148,7 @@ Friend Module Workspace_Mod
     ' Empties the model: no pipes, no junctions, nothing on the Workspace.
     Friend Sub ClearModelObjects()
         FORMWorkspace?.DiagramWS.Selection.Clear()
+        FORMMDI?.UpdatePropertiesPanel(Nothing)
         For i As Integer = 1 To MaxPipeIndex
             If PipeObj(i)?.GoPipe IsNot Nothing Then PipeObj(i).GoPipe.Remove()
         Next
