@@ -561,9 +561,46 @@ Friend MustInherit Class JunctionTypeBase
         Return True
     End Function
 
-    'Changes one of the type's parameters from the change-parameters window; none by default
-    Public Overridable Function ChangeJctSpecificParams(ByRef PrameterID As ComponentData.ChangeParamsEnum, ByRef ChangeCode As ComponentData.ChangeCodeEnum, ByRef NewSingleParam As Single, ByRef NewIntParam As Integer, ByRef NewStringParam As String) As Boolean
-        Return False
+    'The type parameters a change (the Excel transfer sheet's, GetExcelParamForJctType) names, and
+    'the members they change; a member's units are the member named with "Units" after it
+    Private Shared ReadOnly ChangeMembers As New Dictionary(Of ComponentData.ChangeParamsEnum, String) From {
+        {ComponentData.ChangeParamsEnum.prmJctVlvLossValue, "LossValueUser"}, {ComponentData.ChangeParamsEnum.prmJctOrificeLossValue, "LossValueUser"},
+        {ComponentData.ChangeParamsEnum.prmJctAChangeLossValue, "LossValueUser"}, {ComponentData.ChangeParamsEnum.prmJctElbowLossValue, "LossValueUser"},
+        {ComponentData.ChangeParamsEnum.prmJctGenCompLossValue, "LossValueUser"}, {ComponentData.ChangeParamsEnum.prmJctScreenLossValue, "LossValueUser"},
+        {ComponentData.ChangeParamsEnum.prmJctSprayLossValue, "LossValueUser"}, {ComponentData.ChangeParamsEnum.prmJctVenturiLossValue, "LossValueUser"},
+        {ComponentData.ChangeParamsEnum.prmJctVlvBackPres, "BackPressure"}, {ComponentData.ChangeParamsEnum.prmJctOrificeBackPres, "BackPressure"},
+        {ComponentData.ChangeParamsEnum.prmJctVlvBackTemp, "BackTemperature"}, {ComponentData.ChangeParamsEnum.prmJctOrificeBackTemp, "BackTemperature"},
+        {ComponentData.ChangeParamsEnum.prmJctVlvOpenPercentage, "PctOpen"}, {ComponentData.ChangeParamsEnum.prmJctVlvRestrictArea, "RestrictedArea"},
+        {ComponentData.ChangeParamsEnum.prmJctOrificeAreaOrDiameter, "FlowArea"}, {ComponentData.ChangeParamsEnum.prmJctSprayFlowArea, "FlowArea"},
+        {ComponentData.ChangeParamsEnum.prmJctVenturiFlowArea, "FlowArea"}, {ComponentData.ChangeParamsEnum.prmJctSprayExitPres, "ExitPressure"},
+        {ComponentData.ChangeParamsEnum.prmJctSprayExitTemp, "ExitTemperature"}, {ComponentData.ChangeParamsEnum.prmJctSprayNumHoles, "SpargerHoles"},
+        {ComponentData.ChangeParamsEnum.prmJctBranchImposedFlow, "BoundaryFlow"}, {ComponentData.ChangeParamsEnum.prmJctBranchImposedTemp, "BoundaryTemperature"},
+        {ComponentData.ChangeParamsEnum.prmPipeOptLevel, "OptimizeFlag"}}
+
+    ''' <summary>
+    ''' Changes one of the type's parameters (a model change, as the Excel import makes them) and
+    ''' returns how it went: a parameter the type has no member for is invalid, one whose units are
+    ''' not set has none; the special condition is the junction's own.
+    ''' </summary>
+    Public Overridable Function ChangeJctSpecificParams(ByRef PrameterID As ComponentData.ChangeParamsEnum, ByRef ChangeCode As ComponentData.ChangeCodeEnum, ByRef NewSingleParam As Single, ByRef NewIntParam As Integer, ByRef NewStringParam As String, Optional ByVal SetInfo As FileIO_Mod.APISetInfo = Nothing, Optional ByVal NewUnitsParam As String = Nothing) As ComponentData.ChangeObjErrorEnum
+        Dim Status As ComponentData.ChangeObjErrorEnum = ComponentData.ChangeObjErrorEnum.chngerrNone
+        If PrameterID = ComponentData.ChangeParamsEnum.prmPipeSpecialCond Then Return Status
+        Dim Name As String = Nothing
+        Dim F As FieldInfo = If(ChangeMembers.TryGetValue(PrameterID, Name), Me.GetType().GetField(Name), Nothing)
+        If F Is Nothing Then Return ComponentData.ChangeObjErrorEnum.chngerrInvalidParamID
+        Dim Units As FieldInfo = Me.GetType().GetField(Name & "Units")
+        If Units IsNot Nothing AndAlso Not (NewUnitsParam Is Nothing OrElse NewUnitsParam = "None") Then Units.SetValue(Me, NewUnitsParam)
+        If Units IsNot Nothing AndAlso Not UnitsExist(CStr(Units.GetValue(Me))) Then Return ComponentData.ChangeObjErrorEnum.chngerrParamNoUnits
+        If F.FieldType Is GetType(Integer) Then
+            Dim I As Integer = CInt(F.GetValue(Me))
+            ChangeIntegerValue(ChangeCode, NewIntParam, I, Status)
+            If Status = ComponentData.ChangeObjErrorEnum.chngerrNone Then F.SetValue(Me, I)
+        Else
+            Dim V As Single = CSng(F.GetValue(Me))
+            ChangeSingleValue(ChangeCode, NewSingleParam, V, Status)
+            If Status = ComponentData.ChangeObjErrorEnum.chngerrNone Then F.SetValue(Me, V)
+        End If
+        Return Status
     End Function
 
 #End Region

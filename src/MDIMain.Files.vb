@@ -13,6 +13,11 @@ Partial Class MDIMain
         ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
     End Sub
 
+    'Applies the object changes of an Excel workbook's transfer sheet, then shows their log
+    Private Sub tb_File_Excel_Import_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_File_Excel_Import.ItemClick
+        ReadExcelObjChanges()
+    End Sub
+
     'Imports an EPANET model (.inp) onto the Workspace
     Private Sub tb_File_Import_EPANET_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_File_Import_EPANET.ItemClick
         Using ImportForm As New TransferEPA_Form
