@@ -33,6 +33,13 @@ Partial Class MDIMain
             If Dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
             For Each FileName As String In Dlg.FileNames
                 Dim Layer As New EGISWrapper(FileName, ComponentData.objtypesEnum.objtypePipe)
+                'A pipe's length is the length of its line in the layer's coordinates, whose unit the
+                'projection file (.prj) gives in metres (its last UNIT); without one they are taken
+                'as the preferred length unit
+                Dim Prj As String = IO.Path.ChangeExtension(FileName, ".prj")
+                Dim Unit = System.Text.RegularExpressions.Regex.Match(If(IO.File.Exists(Prj), IO.File.ReadAllText(Prj), ""), "^\s*PROJCS.*UNIT\[""[^""]*"",\s*([0-9.Ee+-]+)", System.Text.RegularExpressions.RegexOptions.Singleline)
+                Layer.ScalingFactor = If(Unit.Success, Val(Unit.Groups(1).Value), 1)
+                Layer.LengthUnits = If(Unit.Success, "meters", ComponentData.ParameterData.PreferredUnits(0))
                 If Layer.GetShapes.All(Function(s) s.GetParts.Values.All(Function(p) p.Count = 1)) Then
                     Layer.ShapeFileObjectType = ComponentData.objtypesEnum.objtypeJct
                     Layer.JunctionObjectType = JunctionTypeEnum.BRANCH
