@@ -314,6 +314,8 @@ Partial Class MDIMain
     'Puts the menu captions into the output language
     Friend Sub UpdateMenuTextAndLanguage(ByVal MenusOnly As Boolean)
         For Each Item As BarItem In BarManagerItems()
+            'The recent files' items show their files (Update_LastFileOnMenus), not menu words
+            If Item.Name.StartsWith("tb_File_Previous") Then Continue For
             Dim English = TryCast(Item.Tag, String)
             If English Is Nothing Then English = Item.Caption : Item.Tag = English
             Item.Caption = LanguageObj.GetLangString(LangGroupEnum.langgroupMENUS, English)
@@ -363,6 +365,9 @@ Partial Class MDIMain
         Workspace_Layers_Module.CanShowLayersImportFlyout = False
         WorkspaceLayers.HideImportInfoFlyout()
         ClearModelObjects()
+        'A new model has only its base scenario, as at the start
+        ScenarioMgr = New ScenarioManager
+        ScenarioMgr.ActiveScenario.InitializeParentDBConnects()
         ClearOutputWindows(False, False, False, False, False)
         OutputData.IsThereOutput = 0
         InitializeProjectObjects()
@@ -373,6 +378,7 @@ Partial Class MDIMain
         LoadModelDefaults()
         ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
         Me.Text = My.Application.Info.Title & " - " & ProjectName
+        ScenarioMgrControl1.initialize()
     End Sub
 
     Friend Sub MNU_FileSave()
