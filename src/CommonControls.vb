@@ -472,18 +472,28 @@ Friend Module CommonControls
         End If
     End Sub
 
-    ' A box the window disables (or makes read-only, as EnableTextBox does), or hides while it is
-    ' shown, is not in use; a box on a tab page not in front still is.
+    ' A box the window disables (or makes read-only, as EnableTextBox does), or hides (itself or
+    ' its frame) while it is shown, is not in use; a box hidden only by a tab page not in front
+    ' still is.
     Private Function BoxInUse(ByVal Box As Control) As Boolean
         If Not Box.Enabled OrElse (TypeOf Box Is TextBoxBase AndAlso DirectCast(Box, TextBoxBase).ReadOnly) Then Return False
         Dim f As Form = Box.FindForm()
         If Box.Visible OrElse f Is Nothing OrElse Not f.Visible Then Return True
-        Dim c As Control = Box.Parent
+        Dim c As Control = Box
         Do While c IsNot Nothing AndAlso c IsNot f
-            If TypeOf c Is TabPage AndAlso Not c.Visible Then Return True
+            If Not TypeOf c Is TabPage AndAlso Not OwnVisible(c) Then Return False
             c = c.Parent
         Loop
-        Return False
+        Return True
+    End Function
+    ' A control's own Visible setting, which Visible does not tell while a parent is hidden (Mono
+    ' keeps it in is_visible, the framework in state bit 2).
+    Private Function OwnVisible(ByVal c As Control) As Boolean
+        Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+        Dim Own As Reflection.FieldInfo = GetType(Control).GetField("is_visible", Flags)
+        If Own IsNot Nothing Then Return CBool(Own.GetValue(c))
+        Dim State As Reflection.MethodInfo = GetType(Control).GetMethod("GetState", Flags, Nothing, {GetType(Integer)}, Nothing)
+        Return If(State Is Nothing, c.Visible, CBool(State.Invoke(c, New Object() {2})))
     End Function
 
     ' The same check for a value (a number or its text); Extra is added to the message.

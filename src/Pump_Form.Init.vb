@@ -585,167 +585,561 @@ Partial Friend Class Pump_Form
         Me.OPT_Sizing_Flow = New IndexedOption With {.Name = "OPT_Sizing_Flow", .Tag = 2, .Text = "Flow", .AutoSize = True}
         Me.mEditGrid.Items.AddRange(New ToolStripItem() {Me.ToolStripSeparator1, Me.ToolStripSeparator2, Me.mChangeMaxDataPoints, Me.mPaste, Me.mClear, Me.mImport, Me.mCopy, Me.mAddTime})
         Me.mForQuadCompare.Items.AddRange(New ToolStripItem() {Me.mHeadVsFlow, Me.mEfficiencyVsFlow, Me.mPowerVsFlow})
-        Place(Me.FRM_EventTab_FirstEvent, Me.CMB_EventOperator_FirstEvent, Me.TXT_EventValue_FirstEvent, Me.CMB_EventSecondObject_FirstEvent,
-            Me.CMB_EventSecondLocation_FirstEvent, Me.CMB_EventFirstObject_FirstEvent, Me.CMB_EventFirstLocation_FirstEvent,
-            Me.CMB_EventValueUnits_FirstEvent, Me.CMB_EventParameter_FirstEvent, Me.LBL_Operator_FirstEvent, Me.LBL_EventSecondObject_FirstEvent,
-            Me.LBL_EventFirstObject_FirstEvent, Me.LBL_EventValue_FirstEvent, Me.LBL_EventParameter_FirstEvent)
-        Place(Me.FRM_EventTab_SecondEvent, Me.CMB_EventParameter_SecondEvent, Me.CMB_EventValueUnits_SecondEvent, Me.TXT_EventValue_SecondEvent,
-            Me.CMB_EventFirstLocation_SecondEvent, Me.CMB_EventFirstObject_SecondEvent, Me.CMB_EventSecondLocation_SecondEvent,
-            Me.CMB_EventSecondObject_SecondEvent, Me.CMB_EventOperator_SecondEvent, Me.LBL_EventParameter_SecondEvent, Me.LBL_EventValue_SecondEvent,
-            Me.LBL_EventFirstObject_SecondEvent, Me.LBL_EventSecondObject_SecondEvent, Me.LBL_Operator_SecondEvent)
-        Place(Me.FRM_PeriodicGraph, Me.GRA_Periodic)
-        Place(Me.TAB_Curve_PumpGraph, Me.pnl_Tab_Curve_PumpGraph)
-        Place(Me.TAB_Curve_NPSHRGraph, Me.pnl_TAB_Curve_NPSHRGraph, Me.GRA_NPSHR)
-        Place(Me.TAB_Curve_EfficiencyGraph, Me.pnl_TAB_Curve_EfficiencyGraph, Me.GRA_Efficiency)
-        Place(Me.TAB_Curve_ParametersAndConstants, Me.pnl_TAB_Curve_ParametersAndConstants)
-        Place(Me.TAB_Event_FirstEvent, Me.FRM_EventTab_FirstEvent)
-        Place(Me.TAB_Event_SecondEvent, Me.FRM_EventTab_SecondEvent)
-        Place(Me.TAB_Event_InertialData, Me.FRM_EventTab_InertialData)
-        Place(Me.FRM_CloseVelocity, Me.OPT_DeltaPressureType_Pressure, Me.OPT_DeltaPressureType_Head, Me.CMB_CloseVelocityUnits)
-        Place(Me.FRM_DeratingData, Me.OPT_DeratingImpellerLink_LinkToPumpCurve, Me.OPT_DeratingImpellerLink_Specify, Me.CMB_DerateImpellerSizeUnits,
-            Me.TXT_DerateImpellerSize, Me.TXT_DeratePercentFines, Me.LBL_DerateImpellerSize, Me.LBL_DeratePercentFinesUnits, Me.LBL_DeratePercentFines)
-        Place(Me.FRM_NumParallelPumps, Me.OPT_MultiplePumps_OnePump, Me.OPT_MultiplePumps_Parallel, Me.OPT_MultiplePumps_Series, Me.CMB_NumPumps,
-            Me.LBL_NumPumps)
-        Place(Me.FRM_Speed, Me.OPT_Speed_Fixed, Me.OPT_Speed_Variable, Me.LBL_Speed, Me.LBL_FixedSpeedDisableInfo, OptionGroup(Me.TXT_Speed))
-        Place(Me.FRM_Design, Me.TXT_DesignFactorJct, Me.LBL_DesignFactor)
-        Place(Me.FRM_FixedCondition, Me.OPT_FixedCond_Fixed, Me.OPT_FixedCond_Periodic_Simple, Me.OPT_FixedCond_Periodic_Detailed,
-            Me.LBL_FixedCond_NomFlow, Me.LBL_FixedCond_NumHeads, Me.LBL_FixedCond_PeriodicRPM, Me.TXT_FixedCond_NomFlow, Me.TXT_FixedCond_NumHeads,
-            Me.TXT_FixedCond_PeriodicRPM, Me.PNL_FixedCond_PeriodicControls, Me.CMB_FixedCond_NomFlowSlurry, Me.CMB_FixedCond_NomFlowUnits,
-            Me.FRM_PeriodicGraph, Me.LBL_FixedCond_PeriodicRPMUnits)
-        Place(Me.PNL_4QOP, Me.TXT_4QOP_OP, Me.LBL_4QOP_Sample)
-        Place(Me.FRM_Elevation, Me.TXT_Elevation, Me.CMB_ElevationUnits, Me.TXT_ElevationOut, Me.CHK_ElevationSame, Me.LBL_ElevationIn,
-            Me.LBL_ElevationOut)
-        Place(Me.FRM_Pipes, Me.LBL_ConnectedPipe_Downstream, Me.LBL_ConnectedPipe_Upstream, Me.LBL_DownstreamPipe, Me.LBL_UpstreamPipe)
-        Place(Me.FRM_SubmergedPump, Me.OPT_SubmergedPressureType_Pressure, Me.OPT_SubmergedPressureType_Head, Me.OPT_SubmergedPressureType_Surface,
-            Me.TXT_SubmergedPressure, Me.CMB_SubmergedPressureUnits, Me.LBL_SubmergedPressure, Me.TXT_SubmergedDepth, Me.CMB_SubmergedDepthUnits,
-            Me.LBL_SubmergedDepth, Me.LBL_SubmergedNotAvailable, Me.TXT_SubmergedTemperature, Me.CMB_SubmergedTemperatureUnits,
-            Me.LBL_SubmergedTemperature)
-        Place(Me.FRM_Stagnation, Me.OPT_Stagnation_Stagnation, Me.OPT_Stagnation_Static)
-        Place(Me.FRM_Type, Me.OPT_Type_PumpCurve, Me.OPT_Type_VolumetricFlowFixed, Me.OPT_Type_MassFlowFixed, Me.OPT_Type_HeadRiseFixed,
-            Me.OPT_Type_PressureRiseFixed, Me.OPT_Type_FixedCompressionRatio, Me.OPT_Type_Sizing, Me.OPT_Type_CompressorMap)
-        Place(Me.FRM_Event, Me.OPT_StartTransient_Time, Me.OPT_StartTransient_Single, Me.OPT_StartTransient_DualCyclic,
-            Me.OPT_StartTransient_DualSequential)
-        Place(Me.TAB_Curve, Me.TAB_Curve_EfficiencyGraph, Me.TAB_Curve_PumpGraph, Me.TAB_Curve_NPSHRGraph, Me.TAB_Curve_ParametersAndConstants)
-        Place(Me.FRM_TransientTab_FirstTransient, Me.BTN_EditTransGrid_FirstTransient, Me.CHK_RepeatTransient_FirstTransient,
-            Me.BTN_ShowGraph_FirstTransient, Me.GRD_TransientData_FirstTransient)
-        Place(Me.FRM_TransientTab_SecondTransient, Me.BTN_EditTransGrid_SecondTransient, Me.BTN_ShowGraph_SecondTransient,
-            Me.CHK_RepeatTransient_SecondTransient, Me.GRD_TransientData_SecondTransient)
-        Place(Me.GroupBox1, Me.OPT_HydroModel_4Q_UserSelected, Me.OPT_HydroModel_4Q_Automatic, Me.BTN_HydroModel_4Q)
-        Place(Me.FRM_HydroModel, Me.OPT_HydroModel_MC, Me.OPT_HydroModel_4Q, Me.GroupBox1)
-        Place(Me.PNL_PDCompressor, Me.FRM_PDCompressorType)
-        Place(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Absolute, Me.OPT_AbsoluteTransient_Relative)
-        Place(Me.TAB_TransientData, Me.TAB_TransientData_FirstTransient, Me.TAB_TransientData_SecondTransient)
-        Place(Me.FRM_BEPFlow, Me.OPT_BEPFlow_Calculated, Me.OPT_BEPFlow_UserSpecified)
-        Place(Me.FRM_Viscosity, Me.OPT_HeadCorrection_AssumeFlowAtBEP, Me.OPT_HeadCorrection_BaseCorrectionOnBEP, Me.OPT_HeadCorrection_WarmanDerating,
-            Me.CHK_ViscosityCorrection, Me.LBL_4CMViscosityCorrectionNote)
-        Place(Me.FRM_PDAccHead, Me.BTN_PDAccHead_Help)
-        Place(Me.FRM_ImpellerDia, Me.LBL_ImpellerDia, Me.TXT_MinImpellerDia, Me.TXT_MaxImpellerDia, Me.CMB_ImpellerDiaUnits, Me.LBL_MinImpellerDia,
-            Me.LBL_MaxImpellerDia)
-        Place(Me.FRM_ImpellerRatio, Me.OPT_ImpellerRatio_RatioAsPercent, Me.OPT_ImpellerRatio_ActualImpeller)
-        Place(Me.FRM_Thermal, Me.OPT_Thermal_Polytropic, Me.OPT_Thermal_Adiabatic, Me.OPT_Thermal_FromEfficiencyData, Me.LBL_ThermalComment,
-            Me.TXT_ThermalPercentage, Me.CMB_ThermalPercentageUnits)
-        Place(Me.FRM_Control, Me.CMB_ControlFlowTypeSlurry, Me.OPT_ControlType_SuctionHead, Me.OPT_ControlType_SuctionPressure,
-            Me.OPT_ControlType_DischargePressure, Me.CMB_ControlSetpointUnits, Me.TXT_ControlSetpoint, Me.OPT_ControlType_DischargeHead,
-            Me.OPT_ControlType_MassFlow, Me.OPT_ControlType_VolumetricFlow, Me.LBL_ControlFlowTypeSlurry, Me.LBL_ControlledSetting)
-        Place(Me.FRM_ControlExceed, Me.OPT_ControlExceed_Always, Me.OPT_ControlExceed_ExceedsSetting, Me.OPT_ControlExceed_BelowSetting)
-        Place(Me.FRM_StagnationControl, Me.OPT_StagnationControl_Static, Me.OPT_StagnationControl_Stagnation)
-        Place(Me.FRM_EffDerating, Me.OPT_EffDerating_EffSameAsHead, Me.OPT_EffDerating_UserSpecified, Me.TXT_EffDerating)
-        Place(Me.TAB_Event, Me.TAB_Event_FirstEvent, Me.TAB_Event_SecondEvent, Me.TAB_Event_InertialData)
-        Place(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_None, Me.OPT_ApplyTransient_Ignore)
-        Place(Me.FRM_ShaftSize, Me.CMB_ShaftSizeUnits, Me.TXT_ShaftSize)
-        Place(Me.FRM_InitialPressure, Me.OPT_InitialPressure_Head, Me.OPT_InitialPressure_Pressure, Me.CMB_InitialPressureUnits, Me.TXT_InitialPressure,
-            Me.LBL_InitialPressure)
-        Place(Me.FRM_Display, Me.CHK_DisplayNumber, Me.CHK_DisplayName)
-        Place(Me.FRM_Icon, Me.CHK_DefaultIconSize, Me.CMB_IconSize, Me.BTN_ChangeIcon, Me.LBL_IconSize, Me.IMG_Icon)
-        Place(Me.FRM_SpecialCondition, Me.OPT_SpecialCondition_None, Me.OPT_SpecialCondition_OffWithFlow, Me.OPT_SpecialCondition_OffNoFlow)
-        Place(Me.FRM_Linking, Me.OPT_Linking_LinkTo, Me.OPT_Linking_LinkBasis, Me.OPT_Linking_NoLink)
-        Place(Me.FRM_Sizing, Me.OPT_Sizing_Off, Me.OPT_Sizing_DischargePressure, Me.OPT_Sizing_Flow, Me.BTN_SizingSummary)
-        Place(Me.FRM_UserDeratingFactors, Me.LBL_UserFlowDerating, Me.LBL_UserEffDerating, Me.LBL_UserHeadDerating, Me.TXT_UserHeadDerating,
-            Me.TXT_UserFlowDerating, Me.TXT_UserEffDerating)
-        Place(Me.FRM_RatedConditions, Me.OPT_RatedConditions_BEP, Me.OPT_RatedConditions_SteadyState, Me.OPT_RatedConditions_FourQuadInSteady)
-        Place(Me.FRM_DeratingMethod, Me.CMB_DeratingMethod)
-        Place(Me._FRM_TabFolder_0, Me.FRM_Type, Me.GRD_Constants, Me.GRD_EfficiencyData, Me.TAB_Curve, Me.LBL_ImpellerTrimUnits, Me.CMB_TorqueUnits,
-            Me.CMB_InertiaUnits, Me.CMB_FourQuadDataSource, Me.LST_Constraints, Me.FRM_Speed,
-            OptionGroup(Me.OPT_Category_PD, Me.OPT_Category_PAT, Me.OPT_Category_Centrifugal, Me.OPT_Category_Fan), Me.CMB_SelectUpstreamJct, Me.LBL_PAT,
-            Me.CMB_InertRotUnits, Me.BTN_Help_PumpBehavior, Me.TRK_4QOP, Me.BTN_Help_TransData, Me.LBL_Status_ConsolData, Me.PNL_PumpDataSpace,
-            Me.TXT_PumpData, Me.CMB_NumHeads, Me.LBL_MCDisableInfo, Me.BTN_CopySet, Me.BTN_CopyImage, Me.LBL_EstDisableInfo, Me.LBL_4QDataSet,
-            Me.LBL_4QDisableInfo, Me.IMG_DiagramReference, Me.LBL_wInertDisableInfo, Me.LBL_Visc_RatedRPM, Me.CMB_RodLengthUnits, Me.TXT_RodLength,
-            Me.LBL_RodLength, Me.CMB_StrokeUnits, Me.TXT_Stroke, Me.LBL_Stroke, Me.TXT_NPSHRefElevation, Me.LBL_NPSHElevation, Me.FRM_Elevation,
-            Me.FRM_Pipes, Me.CHK_PreventBackRotation, Me.FRM_SubmergedPump, Me.FRM_Stagnation, Me.BTN_PumpConfig, Me.LBL_TorqueUnits,
-            Me.FRM_CloseVelocity, Me.FRM_ImpellerRatio, Me.TXT_CloseVelocity, Me.LBL_AssignedFlowPressure, Me.FRM_AssignedFlowPressure,
-            Me.BTN_UpdateGraph_Pump, Me.CMB_BoreUnits, Me.TXT_Bore, Me.LBL_Bore, Me.BTN_Category_PAT_Temp, Me.LBL_MaxAxis_Pump, Me.LBL_MaxAxis_NPSHR,
-            Me.LBL_MaxAxis_Efficiency, Me.BTN_EditLossGrid, Me.LBL_InfoPopup, Me.PNL_4QOP, Me.LBL_PAT_TurbineSpeedRPM,
-            Me.LBL_PAT_TurbineSpeed, Me.TXT_PAT_RatedTurbineSpeed, Me.RenveviaPanel1,
-            OptionGroup(Me.OPT_FixedFlowRate, Me.OPT_ReciprocatingCompressor, Me.OPT_RecipSingleActing, Me.OPT_RecipDoubleActing, Me.OPT_UpstreamJct, Me.OPT_DownstreamJct),
-            Me.CMB_CylinderClearanceUnits, Me.LBL_CylinderClearance, Me.TXT_CylinderClearance, Me.FRM_SuctionValveTiming, Me.FRM_DischargeValveTiming,
-            Me.CMB_CrankEndClearanceUnits, Me.LBL_CrankEndClearance, Me.TXT_CrankEndClearance, Me.CMB_RecipRodDiameterUnits, Me.TXT_RecipRodDiameter,
-            Me.LBL_RecipRodDiameter, Me.LBL_RecipCylinderArrangement, Me.FRM_RecipInitialConditions, Me.LBL_RecipPressureCrankAngleOffset,
-            Me.TXT_RecipPressureInitialCrankAngle, Me.LBL_RecipPressureRatio, Me.TXT_RecipPressureRatio, Me.CMB_RecipCylinderArrangement,
-            Me.BTN_Help_RecipDischargeTiming, Me.BTN_Help_RecipSuctionTiming, Me.BTN_Help_RecipInitialConditions, Me.BTN_Help_RecipCompressorConfig,
-            Me.BTN_ViscCorrectionHelp, Me.LBL_HeadCorrection, Me.TXT_AssignedFlowPressure, Me.CMB_MaxEffFlowRateUnits, Me.TXT_RatedPumpSpeedRPM,
-            Me.LBL_RatedPumpSpeedRPM, Me.CMB_SelectDownstreamJct, Me.BTN_JumpToDischarge, Me.BTN_Help_TakeoffFlow, Me.PIC_MultiStagePump, Me.Label4,
-            Me.Label2, Me.Label1, Me.LBL_InterstagePumpCurve, Me.LBL_ImpellerNotAvailable, Me.LBL_CheckValveNotAvaiable, Me.CMB_AccHead_FluidType,
-            Me.TXT_AccHead_SpeedRPM, Me.LBL_AccHead_PDSpeed, Me.LBL_AccHead_K, Me.TXT_AccHead_K, Me.LBL_PDSpeedUnits, Me.TXT_AccHead_C, Me.LBL_Fan,
-            Me.BTN_Help_Inertia, OptionGroup(Me.OPT_InertRot_Custom, Me.OPT_InertRot_Estimated), Me.TXT_InertRot, Me.PNL_PumpDiagram, Me.FRM_PumpDiagram,
-            Me.BTN_StartStopAnim, Me.FRM_DiagGraph, Me.IMG_4Q, Me.IMG_Diagram, Me.FRM_TurbineCurve, Me.FRM_HydroModel, Me.BTN_Help_4Q, Me.windowSize,
-            Me.LBL_trans_WithoutInert, Me.LBL_trans_WithInert, Me.LBL_trans_wInertSep, Me.LBL_trans_woutInertSep, Me.LBL_trans_vTime,
-            Me.LBL_trans_Startup, Me.LBL_trans_Trip, Me.LBL_trans_None, Me.CMB_PumpConfig_RPM, Me.CMB_PumpConfig_Impeller, Me.LBL_ConfigName,
-            Me.LBL_ConfigNameHeader, Me.LBL_RPM, Me.TXT_MaxAxisValue_Pump, Me.TXT_MaxAxisValue_NPSHR, Me.BTN_UpdateGraph_NPSHR,
-            Me.TXT_MaxAxisValue_Efficiency, Me.BTN_UpdateGraph_Efficiency, Me.LBL_AffinityExponent, Me.LBL_EndofCurve, Me.IMG_Equation,
-            Me.TXT_ImpellerTrim, Me.TXT_ImpellerRatio, Me.TXT_PolytropicConstant, Me.LBL_PolytropicConstant, Me.TXT_DeltaPressure,
-            Me.CMB_DeltaPressureUnits, Me.LBL_CloseVelocity, Me.LBL_DeltaPressure, Me.CMB_FlowTypeSlurry, Me.TXT_NominalNPSH, Me.CMB_NominalNPSHUnits,
-            Me.TXT_NominalEfficiency, Me.CMB_NominalEfficiencyUnits, Me.CMB_FlowPressureUnits, Me.LBL_NominalNPSHOption, Me.LBL_NominalEfficiencyOption,
-            Me.LBL_NominalNPSH, Me.LBL_NominalEfficiency,
-            OptionGroup(Me.OPT_HeatAddedType_PercentOfInefficiency, Me.OPT_HeatAddedType_PercentOfIdeal, Me.OPT_HeatAddedType_UserSpecified),
-            Me.TXT_RatedSpeed, Me.TXT_Inertia, Me.TXT_NumAngleIncr, OptionGroup(Me.OPT_AngleType_A, Me.OPT_AngleType_B), Me.IMG_AngleTypeDisabled_TypeB,
-            Me.IMG_AngleTypeDisabled_TypeA, Me.LBL_RatedSpeed, Me.LBL_RatedSpeedUnits, Me.LBL_Inertia, Me.LBL_NumAngleIncr, Me.LBL_FourQuadDataSource,
-            Me.IMG_AngleTypeEnabled_TypeA, Me.IMG_AngleTypeEnabled_TypeB, Me.TXT_MaxEffFlowRate, Me.CMB_EffPowerUnits, Me.LBL_EffPowerUnits,
-            Me.LBL_OptionalColor, Me.CMB_LinkToPump, OptionGroup(Me.OPT_Optimize_Optimize, Me.OPT_Optimize_DoNotOptimize), Me.LST_PumpList,
-            Me.BTN_SelectConstraint_Invert, Me.BTN_SelectConstraint_All, Me.BTN_SelectConstraint_None, Me.BTN_Constraints, Me.LBL_Constraints,
-            Me.LBL_PumpList, Me.GRA_Curve, Me.BTN_EstimateInertia, Me.FRM_RatedConditions, Me.Label3, Me.FRM_PipingGroup, Me.CMB_PipingGroup,
-            Me.FRM_PumpCurve, Me.LBL_Centrifugal, Me.LBL_PD, Me.FRM_FixedCondition, Me.FRM_PDAccHead, Me.CMB_AccHead_PumpType, Me.LBL_AccHead_C,
-            Me.FRM_InterstageBleedFlow, Me.BTN_JumpToSuction, Me.AftPanel1, Me.LBL_RecipPressureCrankAngleOffsetDegrees, Me.IMG_RecipCylinder,
-            Me.LBL_SuctionValveClosingAngleUnits, Me.TXT_SuctionValveClosingAngle, Me.LBL_SuctionValveClosingAngle, Me.TXT_SuctionValveOpeningAngle,
-            Me.LBL_SuctionValveOpeningAngle, Me.LBL_SuctionValveOpeningAngleUnits, Me.LBL_DischargeValveClosingAngleUnits,
-            Me.TXT_DischargeValveClosingAngle, Me.LBL_DischargeValveClosingAngle, Me.TXT_DischargeValveOpeningAngle,
-            Me.LBL_DischargeValveOpeningAngleUnits, Me.LBL_DischargeValveOpeningAngle, Me.PNL_PDCompressor, Me.BTN_CrankAngles)
-        Place(Me._FRM_TabFolder_4, Me.CMB_TransientModel, Me.FRM_Trans_StartupGridOptions, Me.TXT_Trans_StartupSpeedSyncRPM,
-            Me.LBL_Trans_StartupSpeedSync, Me.OPT_Trans_StartupSpeedSyncMotor, Me.OPT_Trans_StartupSpeedRatedPump, Me.OPT_Trans_StartupSpeedShaft,
-            Me.LBL_Trans_StartupSpeedRPM, Me.LBL_Trans_Startup_RatedSpeed, Me.TAB_TransientData, Me.FRM_TransientData, Me.TAB_Event, Me.FRM_Event,
-            Me.FRM_ApplyTransient, Me.FRM_TransientTab_FirstTransient, Me.FRM_TransientTab_SecondTransient, Me.FRM_Trans_InertialChar,
-            Me.TXT_Inert_PumpSpeed, Me.LBL_Inert_RPM, Me.LBL_Inert_PumpSpeed, Me.OPT_Trans_None, Me.OPT_Trans_vTime, Me.OPT_Trans_Startup,
-            Me.OPT_Trans_Trip, Me.LBL_TransientModel)
-        Place(Me._FRM_TabFolder_6, Me.FRM_Sizing, Me.OPT_IncludeCost_All, Me.OPT_IncludeCost_CostReportOnly, Me.OPT_IncludeCost_DoNotInclude,
-            Me.BTN_SetJctCost, Me.LST_CostsInfo, Me.LBL_CostDBDesc, Me.FRM_PumpSizing)
-        Place(Me._FRM_TabFolder_8, Me.LST_Undefined, Me.LBL_Undefined)
-        Place(Me._FRM_TabFolder_5, Me.FRM_NumParallelPumps, Me.FRM_SpecialCondition, Me.FRM_BEPFlow, Me.FRM_Design, Me.FRM_ShaftSize,
-            Me.TXT_InitialTemperature, Me.CMB_InitialTemperatureUnits, Me.LBL_InitialTemperature, Me.FRM_InitialPressure, Me.FRM_Display, Me.FRM_Icon,
-            Me.FRM_Viscosity, Me.FRM_AddEfficiencyData, Me.FRM_ImpellerDia, Me.FRM_Linking)
-        Place(Me._FRM_DesignAlerts, Me.LST_DesignAlerts, Me.BTN_DAInvert, Me.BTN_DAAll, Me.BTN_DANone, Me.BTN_DAManager)
-        Place(Me._FRM_TabFolder_3, Me.BTN_Help_4CMEfficiencyDerating, Me.FRM_EffDerating, Me.FRM_DeratingMethod, Me.FRM_DeratingData,
-            Me.FRM_UserDeratingFactors)
-        Place(Me._FRM_TabFolder_2, Me.FRM_CompressionThermodynamics, Me.FRM_Thermal)
-        Place(Me._FRM_TabFolder_1, Me.FRM_ControlExceed, Me.FRM_StagnationControl, Me.FRM_Control, Me.LBL_MinSpeed, Me.TXT_MinSpeed)
-        Place(Me._FRM_TabFolder_7, Me.BTN_ClearText, Me.TXT_Notes)
-        Place(Me.TAB_PumpModel, Me._FRM_TabFolder_0)
-        Place(Me.TAB_VariableSpeed, Me._FRM_TabFolder_1)
-        Place(Me.TAB_Thermal, Me._FRM_TabFolder_2)
-        Place(Me.TAB_DeRating, Me._FRM_TabFolder_3)
-        Place(Me.TAB_Transient, Me._FRM_TabFolder_4)
-        Place(Me.TAB_Optional, Me._FRM_TabFolder_5)
-        Place(Me.TAB_Sizing, Me._FRM_TabFolder_6)
-        Place(Me.TAB_Notes, Me._FRM_TabFolder_7)
-        Place(Me.TAB_Status, Me._FRM_TabFolder_8)
-        Place(Me.TAB_DesignAlerts, Me._FRM_DesignAlerts)
+        '
+        'The layout: the number, name and library boxes, the pipes and elevation frames and OK, Cancel,
+        'Jump and Help at the top; below them the specification tabs, each page's frames in its folder
+        'panel, in the places the window's code moves them to and from.
+        '
+        JunctionHeader(Me, 760)
+        Put(Me, Me.FRM_Pipes, 353, 2, 250, 48, Text:="")
+        Put(Me.FRM_Pipes, Me.LBL_UpstreamPipe, 8, 13, Text:="Upstream Pipe:")
+        Put(Me.FRM_Pipes, Me.LBL_ConnectedPipe_Upstream, 112, 13, Text:="")
+        Put(Me.FRM_Pipes, Me.LBL_DownstreamPipe, 8, 29, Text:="Downstream Pipe:")
+        Put(Me.FRM_Pipes, Me.LBL_ConnectedPipe_Downstream, 112, 29, Text:="")
+        Put(Me, Me.FRM_Elevation, 353, 52, 395, 70, "Ele&vation")
+        Put(Me.FRM_Elevation, Me.LBL_ElevationIn, 8, 21, Text:="Inlet:")
+        Put(Me.FRM_Elevation, Me.TXT_Elevation, 55, 18, 63)
+        Put(Me.FRM_Elevation, Me.LBL_ElevationOut, 128, 21, Text:="Outlet:")
+        Put(Me.FRM_Elevation, Me.TXT_ElevationOut, 178, 18, 63)
+        Put(Me.FRM_Elevation, Me.CMB_ElevationUnits, 250, 18, 91)
+        Put(Me.FRM_Elevation, Me.CHK_ElevationSame, 8, 44, Text:="Outlet Same as Inlet")
+        Put(Me.FRM_Elevation, Me.LBL_NPSHElevation, 160, 47, Text:="NPSH Ref. Elevation:")
+        Put(Me.FRM_Elevation, Me.TXT_NPSHRefElevation, 285, 44, 63)
         Place(Me.TAB_Specs, Me.TAB_PumpModel, Me.TAB_VariableSpeed, Me.TAB_Thermal, Me.TAB_DeRating, Me.TAB_Transient, Me.TAB_Optional, Me.TAB_Sizing,
             Me.TAB_Notes, Me.TAB_Status, Me.TAB_DesignAlerts)
-        Place(Me.FLY_InfoPopup, Me.FlyoutPanelControl4)
-        Place(Me, Me.BTN_Jump, Me.TXT_JctNumber, Me.LBL_JctNumber, Me.FLY_InfoPopup, Me.LBL_LayersInfoHelp, Me.CMB_SameAs, Me.CMB_CustomList,
-            Me.CMB_Name, Me.LBL_ReadOnly, Me.LBL_SameAs, Me.LBL_Name, Me.LBL_CustomList, Me.TAB_Specs, Me.BTN_Cancel, Me.BTN_OK, Me.BTN_Help)
+        Put(Me, Me.TAB_Specs, 10, 126, 840, 570)
+        For Each Page In {Tuple.Create(Of Control, Control, String)(Me.TAB_PumpModel, Me._FRM_TabFolder_0, "Pump Mode&l"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_VariableSpeed, Me._FRM_TabFolder_1, "&Variable Speed"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Thermal, Me._FRM_TabFolder_2, "T&hermal"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_DeRating, Me._FRM_TabFolder_3, "De-Rating"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Transient, Me._FRM_TabFolder_4, "T&ransient"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Optional, Me._FRM_TabFolder_5, "O&ptional"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Sizing, Me._FRM_TabFolder_6, "Cost"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Notes, Me._FRM_TabFolder_7, "No&tes"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Status, Me._FRM_TabFolder_8, "S&tatus"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_DesignAlerts, Me._FRM_DesignAlerts, "&Design Alerts")}
+            Page.Item1.Text = Page.Item3
+            Put(Page.Item1, Page.Item2, 0, 0, 830, 542)
+        Next
+        Put(Me, Me.FLY_InfoPopup, 0, 0)
+        Put(Me.FLY_InfoPopup, Me.FlyoutPanelControl4, 0, 0, 265, 34)
+        Put(Me.FlyoutPanelControl4, Me.LBL_InfoPopup, 4, 4, 257, 28, "")
+        CommonPages(Me, Me._FRM_DesignAlerts, Me._FRM_TabFolder_7, Me._FRM_TabFolder_8, 830, 542)
+        '
+        'Pump Model: the category pictures over their names, the hydraulic model, impeller, submerged
+        'pump and check valve frames down the left (stacked as the code stacks them), the type frame
+        'and the sizing frame of the other categories in the same place; at the right the pump curve
+        'frame with its configuration and graphs, and the pump diagram below it.
+        '
+        Dim F0 As Control = Me._FRM_TabFolder_0
+        Put(F0, Me.OPT_Category_Centrifugal, 12, 4, 70, 62, "")
+        Put(F0, Me.OPT_Category_PD, 107, 4, 70, 62, "")
+        Put(F0, Me.OPT_Category_PAT, 206, 4, 70, 62, "")
+        Put(F0, Me.OPT_Category_Fan, 206, 4, 70, 62, "")
+        Put(F0, Me.BTN_Category_PAT_Temp, 206, 4, 70, 62, "")
+        Me.BTN_Category_PAT_Temp.Visible = False
+        Put(F0, Me.LBL_Centrifugal, 2, 68, 90, 30)
+        Put(F0, Me.LBL_PD, 97, 68, 90, 30)
+        Put(F0, Me.LBL_PAT, 196, 68, 90, 30, "Pump as Turbine")
+        Put(F0, Me.LBL_Fan, 196, 68, 90, 30, "Fan")
+        For Each l In {Me.LBL_Centrifugal, Me.LBL_PD, Me.LBL_PAT, Me.LBL_Fan}
+            l.TextAlign = ContentAlignment.TopCenter
+        Next
+        Put(F0, Me.FRM_HydroModel, 12, 109, 296, 75, "Hydraulic Model")
+        Put(Me.FRM_HydroModel, Me.OPT_HydroModel_MC, 10, 16, Text:="Standard Pump Curve")
+        Put(Me.FRM_HydroModel, Me.OPT_HydroModel_4Q, 162, 16, Text:="Four Quadrant")
+        Put(Me.FRM_HydroModel, Me.BTN_Help_4Q, 272, 14, 20, 22, "?")
+        Put(Me.FRM_HydroModel, Me.LBL_MCDisableInfo, 10, 36, 150, 14, "(Why is this Disabled?)")
+        Put(Me.FRM_HydroModel, Me.LBL_4QDisableInfo, 160, 36, 130, 14, "(Why is this Disabled?)")
+        Me.LBL_MCDisableInfo.Visible = False
+        Me.LBL_4QDisableInfo.Visible = False
+        Put(Me.FRM_HydroModel, Me.GroupBox1, 6, 50, 284, 22, "Four Quadrant Data")
+        Put(Me.GroupBox1, Me.OPT_HydroModel_4Q_UserSelected, 10, 24, Text:="User Selected")
+        Put(Me.GroupBox1, Me.OPT_HydroModel_4Q_Automatic, 10, 46, Text:="Automatic")
+        Put(Me.GroupBox1, Me.BTN_HydroModel_4Q, 165, 24, 110, 23, "Four Quadrant...")
+        Put(Me.GroupBox1, Me.LBL_4QDataSet, 10, 70, Text:="")
+        Put(Me.GroupBox1, Me.CHK_PreventBackRotation, 10, 90, Text:="Prevent Reverse Rotation")
+        Put(F0, Me.FRM_TurbineCurve, 12, 109, 296, 75, "Turbine Curve")
+        Put(Me.FRM_TurbineCurve, Me.LBL_PAT_TurbineSpeed, 10, 24, Text:="Rated Turbine Speed:")
+        Put(Me.FRM_TurbineCurve, Me.TXT_PAT_RatedTurbineSpeed, 150, 21, 60)
+        Put(Me.FRM_TurbineCurve, Me.LBL_PAT_TurbineSpeedRPM, 215, 24, Text:="rpm")
+        Put(F0, Me.FRM_Stagnation, 12, 109, 296, 45, "Pressure Basis")
+        Put(Me.FRM_Stagnation, Me.OPT_Stagnation_Stagnation, 12, 18, Text:="Stagnation")
+        Put(Me.FRM_Stagnation, Me.OPT_Stagnation_Static, 150, 18, Text:="Static")
+        Put(F0, Me.FRM_Type, 12, 109, 296, 100, "Pump Type")
+        For Each o In {Tuple.Create(Me.OPT_Type_PumpCurve, 10, 18, "Pump Curve"), Tuple.Create(Me.OPT_Type_VolumetricFlowFixed, 10, 38, "Fixed Volumetric Flow"),
+                       Tuple.Create(Me.OPT_Type_MassFlowFixed, 10, 58, "Fixed Mass Flow"), Tuple.Create(Me.OPT_Type_HeadRiseFixed, 150, 38, "Fixed Head Rise"),
+                       Tuple.Create(Me.OPT_Type_PressureRiseFixed, 150, 58, "Fixed Pressure Rise"),
+                       Tuple.Create(Me.OPT_Type_FixedCompressionRatio, 10, 78, "Fixed Compression Ratio"), Tuple.Create(Me.OPT_Type_Sizing, 150, 18, "Sizing"),
+                       Tuple.Create(Me.OPT_Type_CompressorMap, 150, 78, "Compressor Map")}
+            Put(Me.FRM_Type, o.Item1, o.Item2, o.Item3, Text:=o.Item4)
+        Next
+        Put(F0, Me.FRM_ImpellerRatio, 12, 184, 296, 24)
+        Me.FRM_ImpellerRatio.AFTText = "Trimmed Impeller"
+        Put(Me.FRM_ImpellerRatio, Me.OPT_ImpellerRatio_RatioAsPercent, 12, 26, Text:="Ratio (Percent):")
+        Put(Me.FRM_ImpellerRatio, Me.TXT_ImpellerRatio, 165, 26, 60)
+        Put(Me.FRM_ImpellerRatio, Me.OPT_ImpellerRatio_ActualImpeller, 12, 49, Text:="Actual Diameter:")
+        Put(Me.FRM_ImpellerRatio, Me.TXT_ImpellerTrim, 165, 49, 60)
+        Put(Me.FRM_ImpellerRatio, Me.LBL_ImpellerTrimUnits, 230, 52, Text:="")
+        Put(Me.FRM_ImpellerRatio, Me.LBL_ImpellerNotAvailable, 12, 26, Text:="")
+        Put(F0, Me.FRM_SubmergedPump, 12, 208, 296, 120)
+        Me.FRM_SubmergedPump.AFTText = "Submerged Pump"
+        Put(Me.FRM_SubmergedPump, Me.OPT_SubmergedPressureType_Pressure, 12, 26, Text:="Pressure")
+        Put(Me.FRM_SubmergedPump, Me.OPT_SubmergedPressureType_Head, 92, 26, Text:="Head")
+        Put(Me.FRM_SubmergedPump, Me.OPT_SubmergedPressureType_Surface, 160, 26, Text:="Surface and Depth")
+        Put(Me.FRM_SubmergedPump, Me.LBL_SubmergedPressure, 12, 52, Text:="&Suction Pressure:")
+        Put(Me.FRM_SubmergedPump, Me.TXT_SubmergedPressure, 130, 49, 60)
+        Put(Me.FRM_SubmergedPump, Me.CMB_SubmergedPressureUnits, 195, 49, 90)
+        Put(Me.FRM_SubmergedPump, Me.LBL_SubmergedDepth, 12, 77, Text:="Depth:")
+        Put(Me.FRM_SubmergedPump, Me.TXT_SubmergedDepth, 130, 74, 60)
+        Put(Me.FRM_SubmergedPump, Me.CMB_SubmergedDepthUnits, 195, 74, 90)
+        Put(Me.FRM_SubmergedPump, Me.LBL_SubmergedTemperature, 12, 102, Text:="Temperature:")
+        Put(Me.FRM_SubmergedPump, Me.TXT_SubmergedTemperature, 130, 99, 60)
+        Put(Me.FRM_SubmergedPump, Me.CMB_SubmergedTemperatureUnits, 195, 99, 90)
+        Put(Me.FRM_SubmergedPump, Me.LBL_SubmergedNotAvailable, 12, 26, Text:="Not available with the interstage bleed option")
+        Me.LBL_SubmergedNotAvailable.Visible = False
+        Put(F0, Me.FRM_CloseVelocity, 12, 232, 296, 114)
+        Put(Me.FRM_CloseVelocity, Me.LBL_CloseVelocity, 12, 29, Text:="Close Velocity:")
+        Put(Me.FRM_CloseVelocity, Me.TXT_CloseVelocity, 150, 26, 35)
+        Put(Me.FRM_CloseVelocity, Me.CMB_CloseVelocityUnits, 193, 26, 90)
+        Put(Me.FRM_CloseVelocity, Me.OPT_DeltaPressureType_Pressure, 12, 50, Text:="Pressure")
+        Put(Me.FRM_CloseVelocity, Me.OPT_DeltaPressureType_Head, 100, 50, Text:="Head")
+        Put(Me.FRM_CloseVelocity, Me.LBL_DeltaPressure, 12, 70, Text:="Delta Pressure to Re-Open")
+        Put(Me.FRM_CloseVelocity, Me.TXT_DeltaPressure, 150, 88, 35)
+        Put(Me.FRM_CloseVelocity, Me.CMB_DeltaPressureUnits, 193, 88, 90)
+        Put(Me.FRM_CloseVelocity, Me.LBL_CheckValveNotAvaiable, 12, 26, Text:="")
+        Me.LBL_CheckValveNotAvaiable.Visible = False
+        Put(F0, Me.FRM_InterstageBleedFlow, 12, 346, 296, 164)
+        Me.FRM_InterstageBleedFlow.AFTText = "Interstage Bleed Flow"
+        Put(Me.FRM_InterstageBleedFlow, Me.BTN_Help_TakeoffFlow, 266, 0, 22, 22, "?")
+        Put(Me.FRM_InterstageBleedFlow, Me.OPT_UpstreamJct, 10, 22, 64, 62, "")
+        Put(Me.FRM_InterstageBleedFlow, Me.OPT_DownstreamJct, 10, 90, 64, 62, "")
+        Put(Me.FRM_InterstageBleedFlow, Me.PIC_MultiStagePump, 80, 22, 90, 68)
+        Put(Me.FRM_InterstageBleedFlow, Me.LBL_InterstagePumpCurve, 80, 92, 206, 28, "")
+        Put(Me.FRM_InterstageBleedFlow, Me.CMB_SelectUpstreamJct, 176, 24, 110)
+        Put(Me.FRM_InterstageBleedFlow, Me.BTN_JumpToSuction, 176, 48, 110, 23, "Jump to Suction")
+        Put(Me.FRM_InterstageBleedFlow, Me.CMB_SelectDownstreamJct, 80, 124, 110)
+        Put(Me.FRM_InterstageBleedFlow, Me.BTN_JumpToDischarge, 194, 123, 92, 23, "Jump to Discharge")
+        Put(F0, Me.FRM_PipingGroup, 12, 510, 296, 30, "Piping Group")
+        Put(Me.FRM_PipingGroup, Me.CMB_PipingGroup, 150, 6, 136)
+        Put(F0, Me.FRM_PumpSizing, 321, 0, 355, 228, "Pump Sizing")
+        Put(Me.FRM_PumpSizing, Me.FRM_FixedCondition, 10, 20, 280, 63, "Flow Type")
+        Put(Me.FRM_FixedCondition, Me.OPT_FixedCond_Fixed, 10, 20, Text:="Fixed")
+        Put(Me.FRM_FixedCondition, Me.OPT_FixedCond_Periodic_Simple, 68, 20, Text:="Periodic")
+        Put(Me.FRM_FixedCondition, Me.OPT_FixedCond_Periodic_Detailed, 140, 20, Text:="Detailed Periodic")
+        Put(Me.FRM_FixedCondition, Me.CMB_FixedCond_NomFlowSlurry, 10, 41, 121)
+        Me.CMB_FixedCond_NomFlowSlurry.Visible = False
+        Put(Me.FRM_PumpSizing, Me.FRM_AssignedFlowPressure, 10, 93, 335, 99, "Flow Rate")
+        Put(Me.FRM_AssignedFlowPressure, Me.LBL_NominalEfficiency, 10, 22, Text:="Nominal Efficiency:")
+        Put(Me.FRM_AssignedFlowPressure, Me.TXT_NominalEfficiency, 125, 19, 60)
+        Put(Me.FRM_AssignedFlowPressure, Me.CMB_NominalEfficiencyUnits, 190, 19, 85)
+        Put(Me.FRM_AssignedFlowPressure, Me.LBL_NominalEfficiencyOption, 290, 22, Text:="(Optional)")
+        Put(Me.FRM_AssignedFlowPressure, Me.LBL_NominalNPSH, 10, 46, Text:="Nominal NPSH:")
+        Put(Me.FRM_AssignedFlowPressure, Me.TXT_NominalNPSH, 130, 43, 60)
+        Put(Me.FRM_AssignedFlowPressure, Me.CMB_NominalNPSHUnits, 195, 43, 90)
+        Put(Me.FRM_AssignedFlowPressure, Me.LBL_NominalNPSHOption, 290, 46, Text:="(Optional)")
+        Put(Me.FRM_AssignedFlowPressure, Me.LBL_AssignedFlowPressure, 10, 22, Text:="Steady Flow Rate:")
+        Put(Me.FRM_AssignedFlowPressure, Me.TXT_AssignedFlowPressure, 125, 19, 60)
+        Put(Me.FRM_AssignedFlowPressure, Me.CMB_FlowPressureUnits, 190, 19, 85)
+        Put(Me.FRM_AssignedFlowPressure, Me.CMB_FlowTypeSlurry, 290, 19, 90)
+        Put(Me.FRM_AssignedFlowPressure, Me.PNL_FixedCond_PeriodicControls, 7, 41, 265, 125)
+        Put(Me.PNL_FixedCond_PeriodicControls, Me.LBL_FixedCond_NumHeads, 3, 4, Text:="Number of Heads:")
+        Put(Me.PNL_FixedCond_PeriodicControls, Me.CMB_NumHeads, 107, 1, 60)
+        Put(Me.PNL_FixedCond_PeriodicControls, Me.LBL_FixedCond_PeriodicRPM, 3, 29, Text:="Operating Speed:")
+        Put(Me.PNL_FixedCond_PeriodicControls, Me.TXT_FixedCond_PeriodicRPM, 107, 26, 65)
+        Put(Me.PNL_FixedCond_PeriodicControls, Me.LBL_FixedCond_PeriodicRPMUnits, 177, 29, Text:="rpm")
+        For Each r In {Tuple.Create(Of Control, Control, Control, String, Integer)(Me.LBL_Bore, Me.TXT_Bore, Me.CMB_BoreUnits, "Bore:", 50),
+                       Tuple.Create(Of Control, Control, Control, String, Integer)(Me.LBL_Stroke, Me.TXT_Stroke, Me.CMB_StrokeUnits, "Stroke:", 74),
+                       Tuple.Create(Of Control, Control, Control, String, Integer)(Me.LBL_RodLength, Me.TXT_RodLength, Me.CMB_RodLengthUnits, "Rod Length:", 99)}
+            Put(Me.PNL_FixedCond_PeriodicControls, r.Item1, 3, r.Item5 + 3, Text:=r.Item4)
+            Put(Me.PNL_FixedCond_PeriodicControls, r.Item2, 107, r.Item5, 65)
+            Put(Me.PNL_FixedCond_PeriodicControls, r.Item3, 177, r.Item5, 85)
+        Next
+        Put(Me.FRM_PumpSizing, Me.FRM_PDAccHead, 10, 202, 335, 100)
+        Me.FRM_PDAccHead.AFTText = "Acceleration Head"
+        Put(Me.FRM_PDAccHead, Me.BTN_PDAccHead_Help, 306, 0, 22, 22, "?")
+        Put(Me.FRM_PDAccHead, Me.CMB_AccHead_PumpType, 10, 22, 150)
+        Put(Me.FRM_PDAccHead, Me.CMB_AccHead_FluidType, 170, 22, 150)
+        Put(Me.FRM_PDAccHead, Me.LBL_AccHead_C, 10, 50, Text:="C:")
+        Put(Me.FRM_PDAccHead, Me.TXT_AccHead_C, 30, 47, 50)
+        Put(Me.FRM_PDAccHead, Me.LBL_AccHead_K, 95, 50, Text:="K:")
+        Put(Me.FRM_PDAccHead, Me.TXT_AccHead_K, 115, 47, 50)
+        Put(Me.FRM_PDAccHead, Me.LBL_AccHead_PDSpeed, 10, 75, Text:="Pump Speed:")
+        Put(Me.FRM_PDAccHead, Me.TXT_AccHead_SpeedRPM, 95, 72, 60)
+        Put(Me.FRM_PDAccHead, Me.LBL_PDSpeedUnits, 160, 75, Text:="rpm")
+        Put(F0, Me.PNL_PDCompressor, 321, 0, 500, 340)
+        Put(Me.PNL_PDCompressor, Me.FRM_PDCompressorType, 0, 0, 500, 340, "Compressor")
+        Me.PNL_PDCompressor.Visible = False
+        Dim Recip As Control = Me.FRM_PDCompressorType
+        Put(Recip, OptionGroup(Me.OPT_FixedFlowRate, Me.OPT_ReciprocatingCompressor), 10, 16)
+        Put(Recip, Me.BTN_Help_RecipCompressorConfig, 470, 16, 22, 22, "?")
+        Put(Recip, OptionGroup(Me.OPT_RecipSingleActing, Me.OPT_RecipDoubleActing), 10, 44)
+        Put(Recip, Me.LBL_RecipCylinderArrangement, 10, 78, Text:="Cylinder Arrangement:")
+        Put(Recip, Me.CMB_RecipCylinderArrangement, 170, 75, 120)
+        Put(Recip, Me.BTN_CrankAngles, 300, 74, 120, 23, "Crank Angles...")
+        Put(Recip, Me.LBL_CylinderClearance, 10, 103, Text:="Cylinder Clearance:")
+        Put(Recip, Me.TXT_CylinderClearance, 170, 100, 60)
+        Put(Recip, Me.CMB_CylinderClearanceUnits, 235, 100, 90)
+        Put(Recip, Me.LBL_CrankEndClearance, 10, 128, Text:="Crank End Clearance:")
+        Put(Recip, Me.TXT_CrankEndClearance, 170, 125, 60)
+        Put(Recip, Me.CMB_CrankEndClearanceUnits, 235, 125, 90)
+        Put(Recip, Me.LBL_RecipRodDiameter, 10, 153, Text:="Rod Diameter:")
+        Put(Recip, Me.TXT_RecipRodDiameter, 170, 150, 60)
+        Put(Recip, Me.CMB_RecipRodDiameterUnits, 235, 150, 90)
+        Put(Recip, Me.IMG_RecipCylinder, 340, 100, 150, 75)
+        Put(Recip, Me.FRM_SuctionValveTiming, 10, 180, 235, 70, "Suction Valve Timing")
+        Put(Recip, Me.FRM_DischargeValveTiming, 255, 180, 235, 70, "Discharge Valve Timing")
+        For Each v In {Tuple.Create(Of Control, Control, Control, Control, Control, Control, Control)(Me.FRM_SuctionValveTiming,
+                           Me.LBL_SuctionValveOpeningAngle, Me.TXT_SuctionValveOpeningAngle, Me.LBL_SuctionValveOpeningAngleUnits,
+                           Me.LBL_SuctionValveClosingAngle, Me.TXT_SuctionValveClosingAngle, Me.LBL_SuctionValveClosingAngleUnits),
+                       Tuple.Create(Of Control, Control, Control, Control, Control, Control, Control)(Me.FRM_DischargeValveTiming,
+                           Me.LBL_DischargeValveOpeningAngle, Me.TXT_DischargeValveOpeningAngle, Me.LBL_DischargeValveOpeningAngleUnits,
+                           Me.LBL_DischargeValveClosingAngle, Me.TXT_DischargeValveClosingAngle, Me.LBL_DischargeValveClosingAngleUnits)}
+            Put(v.Item1, v.Item2, 10, 21, Text:="Opening Angle:")
+            Put(v.Item1, v.Item3, 120, 18, 50)
+            Put(v.Item1, v.Item4, 175, 21, Text:="deg")
+            Put(v.Item1, v.Item5, 10, 45, Text:="Closing Angle:")
+            Put(v.Item1, v.Item6, 120, 42, 50)
+            Put(v.Item1, v.Item7, 175, 45, Text:="deg")
+        Next
+        Put(Me.FRM_SuctionValveTiming, Me.BTN_Help_RecipSuctionTiming, 208, 0, 22, 22, "?")
+        Put(Me.FRM_DischargeValveTiming, Me.BTN_Help_RecipDischargeTiming, 208, 0, 22, 22, "?")
+        Put(Recip, Me.FRM_RecipInitialConditions, 10, 255, 480, 75, "Initial Conditions")
+        Put(Me.FRM_RecipInitialConditions, Me.LBL_RecipPressureCrankAngleOffset, 10, 21, Text:="Initial Crank Angle:")
+        Put(Me.FRM_RecipInitialConditions, Me.TXT_RecipPressureInitialCrankAngle, 160, 18, 50)
+        Put(Me.FRM_RecipInitialConditions, Me.LBL_RecipPressureCrankAngleOffsetDegrees, 215, 21, Text:="deg")
+        Put(Me.FRM_RecipInitialConditions, Me.LBL_RecipPressureRatio, 10, 46, Text:="Pressure Ratio:")
+        Put(Me.FRM_RecipInitialConditions, Me.TXT_RecipPressureRatio, 160, 43, 50)
+        Put(Me.FRM_RecipInitialConditions, Me.BTN_Help_RecipInitialConditions, 452, 0, 22, 22, "?")
+        Put(F0, Me.FRM_PeriodicGraph, 321, 0, 500, 340, "Periodic Flow")
+        Put(Me.FRM_PeriodicGraph, Me.GRA_Periodic, 8, 18, 484, 314)
+        Put(F0, Me.FRM_PumpCurve, 321, 0, 500, 317, "Standard Pump Curve")
+        Put(Me.FRM_PumpCurve, Me.BTN_PumpConfig, 10, 18, 130, 40, "Pump Configuration...")
+        Put(Me.FRM_PumpCurve, Me.LBL_Inert_PumpSpeed, 160, 23, Text:="Rated Pump Speed:")
+        Put(Me.FRM_PumpCurve, Me.TXT_Inert_PumpSpeed, 280, 21, 60)
+        Put(Me.FRM_PumpCurve, Me.LBL_Inert_RPM, 345, 23, Text:="RPM")
+        Put(Me.FRM_PumpCurve, Me.LBL_RPM, 160, 48, Text:="Speed:")
+        Put(Me.FRM_PumpCurve, Me.LBL_ImpellerDia, 160, 75, 60, Text:="Impeller:")
+        Put(Me.FRM_PumpCurve, Me.CMB_PumpConfig_RPM, 220, 46, 120)
+        Put(Me.FRM_PumpCurve, Me.CMB_PumpConfig_Impeller, 220, 73, 120)
+        Put(Me.FRM_PumpCurve, Me.LBL_ConfigNameHeader, 343, 49, Text:="Configuration:")
+        Put(Me.FRM_PumpCurve, Me.LBL_ConfigName, 345, 73, 143, 21, "")
+        Put(Me.FRM_PumpCurve, Me.BTN_Help_PumpBehavior, 461, 18, 22, 22, "?")
+        Put(Me.FRM_PumpCurve, Me.TAB_Curve, 6, 66, 488, 245)
+        Place(Me.TAB_Curve, Me.TAB_Curve_PumpGraph, Me.TAB_Curve_NPSHRGraph, Me.TAB_Curve_EfficiencyGraph, Me.TAB_Curve_ParametersAndConstants)
+        Put(Me.FRM_PumpCurve, Me.TAB_Curve, 6, 66, 488, 245)
+        For Each GraphPage In {Tuple.Create(Of Control, Control, Control, Control, Control, Control, String)(Me.TAB_Curve_PumpGraph, Me.pnl_Tab_Curve_PumpGraph,
+                           Me.GRA_Curve, Me.LBL_MaxAxis_Pump, Me.TXT_MaxAxisValue_Pump, Me.BTN_UpdateGraph_Pump, "Pump"),
+                       Tuple.Create(Of Control, Control, Control, Control, Control, Control, String)(Me.TAB_Curve_NPSHRGraph, Me.pnl_TAB_Curve_NPSHRGraph,
+                           Me.GRA_NPSHR, Me.LBL_MaxAxis_NPSHR, Me.TXT_MaxAxisValue_NPSHR, Me.BTN_UpdateGraph_NPSHR, "NPSHR"),
+                       Tuple.Create(Of Control, Control, Control, Control, Control, Control, String)(Me.TAB_Curve_EfficiencyGraph, Me.pnl_TAB_Curve_EfficiencyGraph,
+                           Me.GRA_Efficiency, Me.LBL_MaxAxis_Efficiency, Me.TXT_MaxAxisValue_Efficiency, Me.BTN_UpdateGraph_Efficiency, "Efficiency")}
+            GraphPage.Item1.Text = GraphPage.Item7
+            Put(GraphPage.Item1, GraphPage.Item2, 0, 186, 480, 30)
+            Put(GraphPage.Item1, GraphPage.Item3, 0, 0, 480, 186)
+            Put(GraphPage.Item2, GraphPage.Item4, 4, 7, Text:="Maximum Flow Axis:")
+            Put(GraphPage.Item2, GraphPage.Item5, 130, 4, 60)
+            Put(GraphPage.Item2, GraphPage.Item6, 195, 3, 100, 23, "Update Graph")
+        Next
+        Me.TAB_Curve_ParametersAndConstants.Text = "Parameters"
+        Put(Me.TAB_Curve_ParametersAndConstants, Me.pnl_TAB_Curve_ParametersAndConstants, 0, 0, 480, 216)
+        Put(Me.pnl_TAB_Curve_ParametersAndConstants, Me.IMG_Equation, 6, 6, 300, 40)
+        Put(Me.pnl_TAB_Curve_ParametersAndConstants, Me.GRD_Constants, 6, 50, 300, 160)
+        Put(Me.pnl_TAB_Curve_ParametersAndConstants, Me.LBL_AffinityExponent, 315, 54, Text:="")
+        Put(Me.pnl_TAB_Curve_ParametersAndConstants, Me.LBL_EndofCurve, 315, 78, Text:="")
+        Put(Me.pnl_Tab_Curve_PumpGraph, Me.PNL_4QOP, 300, 0, 175, 30)
+        Put(Me.PNL_4QOP, Me.LBL_4QOP_Sample, 2, 7, Text:="Operating Point:")
+        Put(Me.PNL_4QOP, Me.TXT_4QOP_OP, 110, 4, 47)
+        Me.PNL_4QOP.Visible = False
+        Put(Me.GRA_Curve, Me.TRK_4QOP, 0, 150, 480, 30)
+        Me.TRK_4QOP.Visible = False
+        Put(F0, Me.PNL_PumpDiagram, 319, 345, 505, 195)
+        Put(Me.PNL_PumpDiagram, Me.FRM_PumpDiagram, 0, 0, 500, 195, "Pump Diagram")
+        Put(Me.FRM_PumpDiagram, Me.IMG_Diagram, 8, 16, 306, 123)
+        Put(Me.FRM_PumpDiagram, Me.IMG_DiagramReference, 8, 140, 306, 16)
+        Put(Me.FRM_PumpDiagram, Me.BTN_StartStopAnim, 8, 162, 26, 26, "")
+        Put(Me.FRM_PumpDiagram, Me.FRM_DiagGraph, 320, 16, 170, 111, "Hydraulic Characteristics:")
+        Put(Me.FRM_DiagGraph, Me.IMG_4Q, 10, 18, 150, 86)
+        Put(F0, Me.FRM_AddEfficiencyData, 321, 0, 500, 260, "Motor and VFD Efficiency")
+        Put(Me.FRM_AddEfficiencyData, Me.GRD_EfficiencyData, 10, 20, 360, 180)
+        Put(Me.FRM_AddEfficiencyData, Me.BTN_EditLossGrid, 10, 206, 103, 23, "Edit Table")
+        Put(Me.FRM_AddEfficiencyData, Me.LBL_EffPowerUnits, 380, 23, Text:="Power Units:")
+        Put(Me.FRM_AddEfficiencyData, Me.CMB_EffPowerUnits, 380, 40, 100)
+        Put(Me.FRM_AddEfficiencyData, Me.LBL_OptionalColor, 380, 75, 20, 14, "")
+        '
+        'Variable Speed: fixed or variable speed, the controlled parameter and its setpoint, when the
+        'control applies and the pressure basis.
+        '
+        Dim F1 As Control = Me._FRM_TabFolder_1
+        Put(F1, Me.FRM_Speed, 14, 10, 300, 100, "Pump Speed")
+        Put(Me.FRM_Speed, Me.OPT_Speed_Fixed, 12, 20, Text:="&Fixed Speed")
+        Put(Me.FRM_Speed, Me.OPT_Speed_Variable, 12, 70, Text:="&Controlled (Variable Speed)")
+        Put(Me.FRM_Speed, Me.LBL_Speed, 32, 45, Text:="Percent of Rated Speed:")
+        Put(Me.FRM_Speed, Me.LBL_FixedSpeedDisableInfo, 120, 22, Text:="(Why is this Disabled?)")
+        Me.LBL_FixedSpeedDisableInfo.Visible = False
+        Me.TXT_Speed.Width = 60
+        Put(Me.FRM_Speed, OptionGroup(Me.TXT_Speed), 180, 38)
+        Put(F1, Me.FRM_Control, 14, 118, 300, 230, "Control Parameter")
+        For Each c In {Tuple.Create(Me.OPT_ControlType_SuctionHead, 108, "Suction Head"), Tuple.Create(Me.OPT_ControlType_SuctionPressure, 130, "Suction Pressure"),
+                       Tuple.Create(Me.OPT_ControlType_DischargePressure, 86, "Discharge Pressure"),
+                       Tuple.Create(Me.OPT_ControlType_DischargeHead, 64, "Discharge Head"), Tuple.Create(Me.OPT_ControlType_MassFlow, 42, "Mass Flow Rate"),
+                       Tuple.Create(Me.OPT_ControlType_VolumetricFlow, 20, "Volumetric Flow Rate")}
+            Put(Me.FRM_Control, c.Item1, 12, c.Item2, Text:=c.Item3)
+        Next
+        Put(Me.FRM_Control, Me.LBL_ControlledSetting, 12, 156, Text:="Controlled Setpoint:")
+        Put(Me.FRM_Control, Me.TXT_ControlSetpoint, 130, 153, 60)
+        Put(Me.FRM_Control, Me.CMB_ControlSetpointUnits, 195, 153, 95)
+        Put(Me.FRM_Control, Me.LBL_ControlFlowTypeSlurry, 12, 182, Text:="Slurry Flow Type:")
+        Put(Me.FRM_Control, Me.CMB_ControlFlowTypeSlurry, 130, 179, 160)
+        Put(F1, Me.LBL_MinSpeed, 28, 360, Text:="Minimum Speed (Percent):")
+        Put(F1, Me.TXT_MinSpeed, 194, 357, 60)
+        Put(F1, Me.FRM_ControlExceed, 330, 10, 270, 90, "Control Applies")
+        Put(Me.FRM_ControlExceed, Me.OPT_ControlExceed_Always, 12, 20, Text:="Always")
+        Put(Me.FRM_ControlExceed, Me.OPT_ControlExceed_ExceedsSetting, 12, 42, Text:="Only When Flow Exceeds Setpoint")
+        Put(Me.FRM_ControlExceed, Me.OPT_ControlExceed_BelowSetting, 12, 64, Text:="Only When Flow Is Below Setpoint")
+        Put(F1, Me.FRM_StagnationControl, 330, 110, 270, 68, "Control Pressure Basis")
+        Put(Me.FRM_StagnationControl, Me.OPT_StagnationControl_Static, 12, 20, Text:="Static")
+        Put(Me.FRM_StagnationControl, Me.OPT_StagnationControl_Stagnation, 12, 42, Text:="Stagnation")
+        '
+        'Thermal: the heat the pump adds and, for compressors, the compression thermodynamics.
+        '
+        Dim F2 As Control = Me._FRM_TabFolder_2
+        Put(F2, Me.FRM_Thermal, 14, 10, 340, 115, "Heat Added to Fluid")
+        Put(Me.FRM_Thermal, Me.OPT_HeatAddedType_PercentOfInefficiency, 12, 20, Text:="Percent of Pump Inefficiency")
+        Put(Me.FRM_Thermal, Me.OPT_HeatAddedType_PercentOfIdeal, 12, 42, Text:="Percent of Ideal Power")
+        Put(Me.FRM_Thermal, Me.OPT_HeatAddedType_UserSpecified, 12, 64, Text:="User Specified")
+        Put(Me.FRM_Thermal, Me.TXT_ThermalPercentage, 12, 88, 60)
+        Put(Me.FRM_Thermal, Me.CMB_ThermalPercentageUnits, 77, 88, 95)
+        Put(F2, Me.FRM_CompressionThermodynamics, 14, 135, 340, 150, "Compression Thermodynamics")
+        Put(Me.FRM_CompressionThermodynamics, Me.OPT_Thermal_Polytropic, 12, 20, Text:="Polytropic")
+        Put(Me.FRM_CompressionThermodynamics, Me.OPT_Thermal_Adiabatic, 12, 42, Text:="Adiabatic")
+        Put(Me.FRM_CompressionThermodynamics, Me.OPT_Thermal_FromEfficiencyData, 12, 64, Text:="From Efficiency Data")
+        Put(Me.FRM_CompressionThermodynamics, Me.LBL_PolytropicConstant, 150, 23, Text:="Polytropic Constant:")
+        Put(Me.FRM_CompressionThermodynamics, Me.TXT_PolytropicConstant, 270, 20, 55)
+        Put(Me.FRM_CompressionThermodynamics, Me.LBL_ThermalComment, 12, 92, 316, 50, "")
+        '
+        'De-Rating (settling slurry): the method, its data and the efficiency de-rating.
+        '
+        Dim F3 As Control = Me._FRM_TabFolder_3
+        Put(F3, Me.FRM_DeratingMethod, 14, 10, 340, 50, "De-Rating Method")
+        Put(Me.FRM_DeratingMethod, Me.CMB_DeratingMethod, 12, 18, 316)
+        Put(F3, Me.BTN_Help_4CMEfficiencyDerating, 360, 28, 22, 22, "?")
+        Put(F3, Me.FRM_DeratingData, 14, 68, 340, 120, "De-Rating Data")
+        Put(Me.FRM_DeratingData, Me.OPT_DeratingImpellerLink_LinkToPumpCurve, 12, 20, Text:="Impeller Size from Pump Curve")
+        Put(Me.FRM_DeratingData, Me.OPT_DeratingImpellerLink_Specify, 12, 42, Text:="Specify Impeller Size")
+        Put(Me.FRM_DeratingData, Me.LBL_DerateImpellerSize, 12, 70, Text:="Impeller Size:")
+        Put(Me.FRM_DeratingData, Me.TXT_DerateImpellerSize, 130, 67, 60)
+        Put(Me.FRM_DeratingData, Me.CMB_DerateImpellerSizeUnits, 195, 67, 95)
+        Put(Me.FRM_DeratingData, Me.LBL_DeratePercentFines, 12, 95, Text:="Percent Fines:")
+        Put(Me.FRM_DeratingData, Me.TXT_DeratePercentFines, 130, 92, 60)
+        Put(Me.FRM_DeratingData, Me.LBL_DeratePercentFinesUnits, 195, 95, Text:="%")
+        Put(F3, Me.FRM_UserDeratingFactors, 14, 196, 340, 100, "User De-Rating Factors")
+        For Each d In {Tuple.Create(Of Control, Control, Integer, String)(Me.LBL_UserHeadDerating, Me.TXT_UserHeadDerating, 20, "Head:"),
+                       Tuple.Create(Of Control, Control, Integer, String)(Me.LBL_UserFlowDerating, Me.TXT_UserFlowDerating, 45, "Flow:"),
+                       Tuple.Create(Of Control, Control, Integer, String)(Me.LBL_UserEffDerating, Me.TXT_UserEffDerating, 70, "Efficiency:")}
+            Put(Me.FRM_UserDeratingFactors, d.Item1, 12, d.Item3 + 3, Text:=d.Item4)
+            Put(Me.FRM_UserDeratingFactors, d.Item2, 130, d.Item3, 60)
+        Next
+        Put(F3, Me.FRM_EffDerating, 370, 68, 300, 95, "Efficiency De-Rating")
+        Put(Me.FRM_EffDerating, Me.OPT_EffDerating_EffSameAsHead, 12, 20, Text:="Same as Head De-Rating")
+        Put(Me.FRM_EffDerating, Me.OPT_EffDerating_UserSpecified, 12, 42, Text:="User Specified:")
+        Put(Me.FRM_EffDerating, Me.TXT_EffDerating, 150, 42, 60)
+        '
+        'Transient: the kinds of transient over their names, the special condition and the initiation
+        'of the transient with its events at the left; the inertia and the transient data at the right.
+        '
+        Dim F4 As Control = Me._FRM_TabFolder_4
+        Put(F4, Me.LBL_trans_woutInertSep, 18, 15, 180, 1, "")
+        Put(F4, Me.LBL_trans_wInertSep, 205, 15, 190, 1, "")
+        Me.LBL_trans_woutInertSep.BackColor = Color.Black
+        Me.LBL_trans_wInertSep.BackColor = Color.Black
+        Put(F4, Me.LBL_trans_WithoutInert, 55, 8, Text:="Without Inertia")
+        Put(F4, Me.LBL_trans_WithInert, 250, 8, Text:="With Inertia")
+        Put(F4, Me.OPT_Trans_None, 17, 26, 70, 60, "")
+        Put(F4, Me.OPT_Trans_vTime, 108, 26, 70, 60, "")
+        Put(F4, Me.OPT_Trans_Startup, 204, 26, 70, 60, "")
+        Put(F4, Me.OPT_Trans_Trip, 299, 26, 70, 60, "")
+        Put(F4, Me.LBL_trans_None, 31, 89, Text:="None")
+        Put(F4, Me.LBL_trans_vTime, 97, 89, Text:="Speed vs. Time")
+        Put(F4, Me.LBL_trans_Startup, 213, 89, Text:="Startup")
+        Put(F4, Me.LBL_trans_Trip, 317, 89, Text:="Trip")
+        Put(F4, Me.LBL_wInertDisableInfo, 215, 103, Text:="(Why is this Disabled?)")
+        Me.LBL_wInertDisableInfo.Visible = False
+        Put(F4, Me.LBL_TransientModel, 14, 125, Text:="Transient Model:")
+        Put(F4, Me.CMB_TransientModel, 120, 122, 200)
+        Put(F4, Me.FRM_ApplyTransient, 13, 52, 330, 63, "Transient Special Condition")
+        Put(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_None, 11, 17, Text:="&None")
+        Put(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_Ignore, 11, 36, Text:="I&gnore Transient Data")
+        Put(F4, Me.FRM_Event, 13, 170, 390, 370, "Initiation of Transient")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_Time, 22, 18, Text:="T&ime")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_Single, 22, 38, Text:="&Single Event")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_DualCyclic, 140, 18, Text:="Dual Event C&yclic")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_DualSequential, 140, 38, Text:="Dual Event Se&quential")
+        Place(Me.TAB_Event, Me.TAB_Event_FirstEvent, Me.TAB_Event_SecondEvent, Me.TAB_Event_InertialData)
+        Put(Me.FRM_Event, Me.TAB_Event, 16, 62, 360, 300)
+        Me.TAB_Event_FirstEvent.Text = "First Event"
+        Me.TAB_Event_SecondEvent.Text = "S&econd Event"
+        Me.TAB_Event_InertialData.Text = "Inertial Data"
+        Put(Me.TAB_Event_FirstEvent, Me.FRM_EventTab_FirstEvent, 0, 0)
+        Put(Me.TAB_Event_SecondEvent, Me.FRM_EventTab_SecondEvent, 0, 0)
+        EventFields(Me, "FirstEvent")
+        EventFields(Me, "SecondEvent")
+        Put(Me.TAB_Event_InertialData, Me.FRM_EventTab_InertialData, 0, 0)
+        Me.FRM_EventTab_InertialData.Dock = DockStyle.Fill
+        Dim InertialData As Control = Me.FRM_EventTab_InertialData
+        Put(InertialData, Me.LBL_FourQuadDataSource, 9, 13, Text:="Four Quadrant Data:")
+        Put(InertialData, Me.CMB_FourQuadDataSource, 130, 10, 200)
+        Put(InertialData, Me.LBL_RatedSpeed, 9, 38, Text:="Rated Speed:")
+        Put(InertialData, Me.TXT_RatedSpeed, 130, 35, 60)
+        Put(InertialData, Me.LBL_RatedSpeedUnits, 195, 38, Text:="rpm")
+        Put(InertialData, Me.LBL_Inertia, 9, 63, Text:="Inertia:")
+        Put(InertialData, Me.TXT_Inertia, 130, 60, 60)
+        Put(InertialData, Me.CMB_InertiaUnits, 195, 60, 100)
+        Put(InertialData, Me.LBL_NumAngleIncr, 9, 88, Text:="Angle Increments:")
+        Put(InertialData, Me.TXT_NumAngleIncr, 130, 85, 60)
+        Put(InertialData, Me.FRM_RatedConditions, 9, 112, 330, 90, "Rated Conditions")
+        Put(Me.FRM_RatedConditions, Me.OPT_RatedConditions_BEP, 12, 20, Text:="Best Efficiency Point")
+        Put(Me.FRM_RatedConditions, Me.OPT_RatedConditions_SteadyState, 12, 42, Text:="Steady-State Operating Point")
+        Put(Me.FRM_RatedConditions, Me.OPT_RatedConditions_FourQuadInSteady, 12, 64, Text:="Four Quadrant in Steady State")
+        Dim AngleType As Panel = OptionGroup(Me.OPT_AngleType_A, Me.OPT_AngleType_B, Me.IMG_AngleTypeEnabled_TypeA, Me.IMG_AngleTypeEnabled_TypeB,
+                                             Me.IMG_AngleTypeDisabled_TypeA, Me.IMG_AngleTypeDisabled_TypeB)
+        Me.OPT_AngleType_A.Text = "Angle Type A"
+        Me.OPT_AngleType_B.Text = "Angle Type B"
+        Put(F4, AngleType, 420, 470)
+        AngleType.Visible = False
+        Put(F4, Me.FRM_Trans_InertialChar, 413, 15, 410, 80, "Inertia")
+        Put(Me.FRM_Trans_InertialChar, Me.OPT_InertRot_Custom, 12, 46, Text:="Specified:")
+        Put(Me.FRM_Trans_InertialChar, Me.OPT_InertRot_Estimated, 12, 20, Text:="Estimated")
+        Put(Me.FRM_Trans_InertialChar, Me.TXT_InertRot, 136, 45, 70)
+        Put(Me.FRM_Trans_InertialChar, Me.CMB_InertRotUnits, 224, 45, 85)
+        Put(Me.FRM_Trans_InertialChar, Me.LBL_EstDisableInfo, 100, 23, Text:="(Why is this Disabled?)")
+        Me.LBL_EstDisableInfo.Visible = False
+        Put(Me.FRM_Trans_InertialChar, Me.BTN_Help_Inertia, 380, 14, 22, 22, "?")
+        Put(Me.FRM_Trans_InertialChar, Me.BTN_EstimateInertia, 250, 16, 110, 23, "Estimate...")
+        Me.BTN_EstimateInertia.Visible = False
+        Put(F4, Me.FRM_TransientData, 413, 15, 410, 520, "Transient Data")
+        Put(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Absolute, 25, 16, Text:="Absolute Transient")
+        Put(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Relative, 25, 37, Text:="Relative Transient")
+        Put(Me.FRM_TransientData, Me.BTN_Help_TransData, 343, 14, 22, 22, "?")
+        Put(Me.FRM_TransientData, Me.LBL_TorqueUnits, 25, 18, 130, Text:="Torque Units:")
+        Put(Me.FRM_TransientData, Me.CMB_TorqueUnits, 130, 15, 110)
+        Place(Me.TAB_TransientData, Me.TAB_TransientData_FirstTransient, Me.TAB_TransientData_SecondTransient)
+        Put(Me.FRM_TransientData, Me.TAB_TransientData, 25, 61, 360, 455)
+        Me.TAB_TransientData_FirstTransient.Text = "First Transient"
+        Me.TAB_TransientData_SecondTransient.Text = "Second Transient"
+        Put(Me.TAB_TransientData_FirstTransient, Me.FRM_TransientTab_FirstTransient, 0, 0)
+        Put(Me.TAB_TransientData_SecondTransient, Me.FRM_TransientTab_SecondTransient, 0, 0)
+        TransientDataFields(Me, "FirstTransient", 330, 428)
+        TransientDataFields(Me, "SecondTransient", 330, 428)
+        Me.GRD_TransientData_FirstTransient.Left = 18
+        Me.GRD_TransientData_SecondTransient.Left = 18
+        Put(Me.FRM_TransientData, Me.FRM_Trans_StartupGridOptions, 25, 39, 360, 95, "Start Speed")
+        Put(Me.FRM_Trans_StartupGridOptions, Me.OPT_Trans_StartupSpeedSyncMotor, 12, 18, Text:="Synchronous Motor")
+        Put(Me.FRM_Trans_StartupGridOptions, Me.LBL_Trans_StartupSpeedSync, 150, 21, Text:="Speed:")
+        Put(Me.FRM_Trans_StartupGridOptions, Me.TXT_Trans_StartupSpeedSyncRPM, 200, 17, 60)
+        Put(Me.FRM_Trans_StartupGridOptions, Me.LBL_Trans_StartupSpeedRPM, 265, 20, Text:="rpm")
+        Put(Me.FRM_Trans_StartupGridOptions, Me.OPT_Trans_StartupSpeedRatedPump, 12, 42, Text:="Rated Pump Speed")
+        Put(Me.FRM_Trans_StartupGridOptions, Me.LBL_Trans_Startup_RatedSpeed, 200, 45, Text:="(Undefined)")
+        Put(Me.FRM_Trans_StartupGridOptions, Me.OPT_Trans_StartupSpeedShaft, 12, 66, Text:="Shaft Speed in Transient Data")
+        Me.FRM_Trans_StartupGridOptions.Visible = False
+        Me.TXT_Trans_StartupSpeedSyncRPM.Enabled = False
+        '
+        'Optional: the initial guess, design factor, icon, special condition and display frames, the
+        'number of pumps, the viscosity correction with its best efficiency flow, the shaft and
+        'impeller sizes.
+        '
+        Dim F5 As Control = Me._FRM_TabFolder_5
+        OptionalFrames(Me, F5)
+        Me.FRM_InitialPressure.Height = 87
+        Put(Me.FRM_SpecialCondition, Me.OPT_SpecialCondition_None, 16, 21, Text:="&None")
+        Put(Me.FRM_SpecialCondition, Me.OPT_SpecialCondition_OffWithFlow, 16, 42, Text:="Pump Off, Flow Through")
+        Put(Me.FRM_SpecialCondition, Me.OPT_SpecialCondition_OffNoFlow, 16, 63, Text:="Pump Off, No Flow")
+        Put(F5, Me.FRM_SpecialCondition, 250, 8, 185, 87)
+        Put(F5, Me.FRM_Display, 445, 8, 149, 87)
+        Put(F5, Me.FRM_NumParallelPumps, 605, 8, 215, 87, "Multiple Pumps")
+        Put(Me.FRM_NumParallelPumps, Me.OPT_MultiplePumps_OnePump, 12, 18, Text:="One Pump")
+        Put(Me.FRM_NumParallelPumps, Me.OPT_MultiplePumps_Parallel, 12, 38, Text:="Parallel")
+        Put(Me.FRM_NumParallelPumps, Me.OPT_MultiplePumps_Series, 12, 58, Text:="Series")
+        Put(Me.FRM_NumParallelPumps, Me.LBL_NumPumps, 110, 40, Text:="Number:")
+        Put(Me.FRM_NumParallelPumps, Me.CMB_NumPumps, 162, 37, 45)
+        Put(F5, Me.LBL_LayersInfoHelp, 14, 280, 220, 56)
+        Put(F5, Me.CHK_ViscosityCorrection, 258, 120, Text:="Viscosity Correction (ANSI/HI 9.6.7-2015)")
+        Put(F5, Me.FRM_Viscosity, 250, 142, 290, 195, "")
+        Put(Me.FRM_Viscosity, Me.LBL_HeadCorrection, 12, 14, Text:="Head Correction:")
+        Put(Me.FRM_Viscosity, Me.OPT_HeadCorrection_AssumeFlowAtBEP, 12, 34, Text:="Assume Flow at BEP")
+        Put(Me.FRM_Viscosity, Me.OPT_HeadCorrection_BaseCorrectionOnBEP, 12, 56, Text:="Base Correction on BEP")
+        Put(Me.FRM_Viscosity, Me.OPT_HeadCorrection_WarmanDerating, 12, 78, Text:="Warman De-Rating")
+        Put(Me.FRM_Viscosity, Me.LBL_RatedPumpSpeedRPM, 12, 110, Text:="Rated Pump Speed (rpm):")
+        Put(Me.FRM_Viscosity, Me.LBL_Visc_RatedRPM, 170, 110, Text:="")
+        Put(Me.FRM_Viscosity, Me.TXT_RatedPumpSpeedRPM, 170, 107, 60)
+        Put(Me.FRM_Viscosity, Me.BTN_ViscCorrectionHelp, 260, 10, 22, 22, "?")
+        Put(Me.FRM_Viscosity, Me.LBL_4CMViscosityCorrectionNote, 12, 135, 270, 50, "")
+        Put(F5, Me.FRM_BEPFlow, 550, 142, 270, 95, "Best Efficiency Flow Rate")
+        Put(Me.FRM_BEPFlow, Me.OPT_BEPFlow_Calculated, 12, 20, Text:="Calculated From Curve")
+        Put(Me.FRM_BEPFlow, Me.OPT_BEPFlow_UserSpecified, 12, 42, Text:="User Specified:")
+        Put(Me.FRM_BEPFlow, Me.TXT_MaxEffFlowRate, 30, 66, 70)
+        Put(Me.FRM_BEPFlow, Me.CMB_MaxEffFlowRateUnits, 105, 66, 110)
+        Put(F5, Me.FRM_ShaftSize, 550, 245, 270, 50, "Shaft Size")
+        Put(Me.FRM_ShaftSize, Me.TXT_ShaftSize, 12, 18, 70)
+        Put(Me.FRM_ShaftSize, Me.CMB_ShaftSizeUnits, 90, 18, 110)
+        Put(F5, Me.FRM_ImpellerDia, 550, 300, 270, 75, "Impeller Diameter")
+        Put(Me.FRM_ImpellerDia, Me.LBL_MinImpellerDia, 12, 21, Text:="Minimum:")
+        Put(Me.FRM_ImpellerDia, Me.TXT_MinImpellerDia, 80, 18, 60)
+        Put(Me.FRM_ImpellerDia, Me.LBL_MaxImpellerDia, 12, 46, Text:="Maximum:")
+        Put(Me.FRM_ImpellerDia, Me.TXT_MaxImpellerDia, 80, 43, 60)
+        Put(Me.FRM_ImpellerDia, Me.CMB_ImpellerDiaUnits, 150, 18, 100)
+        Me.FRM_ShaftSize.Visible = False
+        Me.FRM_ImpellerDia.Visible = False
+        '
+        'Cost and sizing: the cost report choice, the sizing choice, the pumps to size, the linking
+        'and the constraint sets.
+        '
+        Dim F6 As Control = Me._FRM_TabFolder_6
+        Put(F6, OptionGroup(Me.OPT_IncludeCost_DoNotInclude, Me.OPT_IncludeCost_CostReportOnly, Me.OPT_IncludeCost_All), 17, 12)
+        Me.OPT_IncludeCost_DoNotInclude.Text = "Do Not Inclu&de Cost in Report"
+        Me.OPT_IncludeCost_CostReportOnly.Text = "Include Cost in &Report"
+        Me.OPT_IncludeCost_All.Text = "&Include in Cost Report and Sizing Calculations"
+        Put(F6, Me.FRM_Sizing, 17, 100, 268, 100, "Sizing")
+        Put(Me.FRM_Sizing, Me.OPT_Sizing_Off, 10, 20)
+        Put(Me.FRM_Sizing, Me.OPT_Sizing_DischargePressure, 10, 42)
+        Put(Me.FRM_Sizing, Me.OPT_Sizing_Flow, 10, 64)
+        Put(Me.FRM_Sizing, Me.BTN_SizingSummary, 146, 64, 116, 23, "Sizing Summar&y...")
+        Put(F6, Me.FRM_Linking, 17, 210, 268, 120, "Linking")
+        Put(Me.FRM_Linking, Me.OPT_Linking_LinkTo, 10, 20, Text:="Link To:")
+        Put(Me.FRM_Linking, Me.CMB_LinkToPump, 100, 18, 150)
+        Put(Me.FRM_Linking, Me.OPT_Linking_LinkBasis, 10, 42, Text:="Link Basis")
+        Put(Me.FRM_Linking, Me.OPT_Linking_NoLink, 10, 64, Text:="No Link")
+        Put(F6, OptionGroup(Me.OPT_Optimize_Optimize, Me.OPT_Optimize_DoNotOptimize), 17, 335)
+        Me.OPT_Optimize_Optimize.Text = "Optimize"
+        Me.OPT_Optimize_DoNotOptimize.Text = "Do Not Optimize"
+        Put(F6, Me.LBL_CostDBDesc, 316, 16, Text:="Cost Information:")
+        Put(F6, Me.LST_CostsInfo, 316, 32, 334, 100)
+        Put(F6, Me.BTN_SetJctCost, 316, 136, 155, 23, "Cost Application...")
+        Put(F6, Me.LBL_PumpList, 316, 166, Text:="Pumps:")
+        Put(F6, Me.LST_PumpList, 316, 182, 334, 80)
+        Put(F6, Me.LBL_Constraints, 316, 270, Text:="Constraint &Sets:")
+        Put(F6, Me.LST_Constraints, 316, 286, 334, 64)
+        Put(F6, Me.BTN_SelectConstraint_All, 316, 355, 42, 23, "All")
+        Put(F6, Me.BTN_SelectConstraint_None, 358, 355, 42, 23, "None")
+        Put(F6, Me.BTN_SelectConstraint_Invert, 400, 355, 42, 23, "Invert")
+        Put(F6, Me.BTN_Constraints, 532, 355, 118, 23, "Sizing &Parameters...")
+        '
+        'Status: the undefined items and, below them, the pump's data summary.
+        '
+        Me.LST_Undefined.Height = 200
+        Put(Me._FRM_TabFolder_8, Me.LBL_Status_ConsolData, 17, 245, Text:="Pump Data Summary:")
+        Put(Me._FRM_TabFolder_8, Me.BTN_CopySet, 740, 240, 26, 23, "")
+        Put(Me._FRM_TabFolder_8, Me.BTN_CopyImage, 770, 240, 26, 23, "")
+        Put(Me._FRM_TabFolder_8, Me.PNL_PumpDataSpace, 20, 266, 790, 262)
+        Put(Me.PNL_PumpDataSpace, Me.TXT_PumpData, 0, 0, 790, 262)
         '
         'The buttons, lists, options, boxes and grids run the form's own handlers
         '
         AddHandler Me.TAB_Curve.SelectedPageChanged, AddressOf GRA_Curve_SelectedTabChanged
+        AddHandler Me.FRM_ImpellerRatio.CheckedChanged, AddressOf FRM_ImpellerRatio_CheckedChanged
+        AddHandler Me.FRM_CloseVelocity.CheckedChanged, AddressOf FRM_CloseVelocity_CheckedChanged
+        AddHandler Me.FRM_InterstageBleedFlow.CheckedChanged, AddressOf FRM_InterstageBleedFlow_CheckedChanged
+        AddHandler Me.FRM_PDAccHead.CheckedChanged, AddressOf FRM_PDAccHead_CheckedChanged
         AddHandler Me.BTN_ChangeIcon.Click, AddressOf BTN_ChangeIcon_Click
         AddHandler Me.TXT_CloseVelocity.TextChanged, AddressOf TXT_CloseVelocity_TextChanged
         AddHandler Me.GRD_TransientData_FirstTransient.BeforeMouseDown, AddressOf GRD_TransientData_FirstTransient_BeforeMouseDown
