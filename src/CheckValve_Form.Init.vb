@@ -265,73 +265,177 @@ Partial Friend Class CheckValve_Form
         Me.LBL_DimensionalSizeCaution = New System.Windows.Forms.Label With {.Name = "LBL_DimensionalSizeCaution", .Text = "Dimensional Size Caution", .AutoSize = True}
         Me.LBL_LayersInfoHelp = New System.Windows.Forms.LinkLabel With {.Name = "LBL_LayersInfoHelp", .Text = "Layers Info Help", .AutoSize = True}
         Me.mEditGrid.Items.AddRange(New ToolStripItem() {Me.mPaste, Me.mClear, Me.mImport, Me.mCopy, Me.mAddTime, Me.mCvVsTime, Me.ToolStripSeparator1, Me.ToolStripSeparator2, Me.mChangeMaxDataPoints})
-        Place(Me.FRM_Elevation, Me.TXT_Elevation, Me.CMB_ElevationUnits, Me.TXT_ElevationOut, Me.CHK_ElevationSame, Me.LBL_ElevationIn,
-            Me.LBL_ElevationOut)
-        Place(Me.FRM_Pipes, Me.LBL_ConnectedPipe_Downstream, Me.LBL_ConnectedPipe_Upstream, Me.LBL_DownstreamPipe, Me.LBL_UpstreamPipe, Me.FRM_PipeSlope)
-        Place(Me.FRM_CloseVelocity, Me.CMB_CloseVelocityUnits)
-        Place(Me.FRM_RestrictedArea, Me.CMB_RestrictedAreaUnits)
-        Place(Me.FRM_DeltaPressure, Me.OPT_DeltaPressureType_Pressure, Me.OPT_DeltaPressureType_Head, Me.CMB_DeltaPressureUnits)
-        Place(Me.FRM_LossModel, Me.OPT_Loss_ResistanceCurve, Me.OPT_Loss_KConstant, Me.OPT_Loss_KvConstant, Me.OPT_Loss_Cv)
-        Place(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_None, Me.OPT_ApplyTransient_Ignore)
-        Place(Me.FRM_SpecialCondition, Me.OPT_SpecialCondition_None, Me.OPT_SpecialCondition_Closed, Me.OPT_SpecialCondition_Open)
-        Place(Me.FRM_Display, Me.CHK_DisplayName, Me.CHK_DisplayNumber)
-        Place(Me.FRM_InitialPressure, Me.OPT_InitialPressure_Head, Me.OPT_InitialPressure_Pressure, Me.TXT_InitialPressure, Me.CMB_InitialPressureUnits,
-            Me.LBL_InitialPressure)
-        Place(Me.FRM_Design, Me.TXT_DesignFactorJct, Me.LBL_DesignFactorJct)
-        Place(Me.FRM_Icon, Me.CHK_DefaultIconSize, Me.CMB_IconSize, Me.BTN_ChangeIcon, Me.LBL_IconSize, Me.IMG_Icon)
-        Place(Me.FRM_Sizing, Me.BTN_SizingSummary)
-        Place(Me.TAB_Curve, Me.TAB_Curve_Graph, Me.TAB_Parameters)
-        Place(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Absolute, Me.OPT_AbsoluteTransient_Relative)
-        Place(Me.FRM_TransientTab_OpeningTransient, Me.BTN_ShowGraph_OpeningTransient, Me.GRD_TransientData_OpeningTransient,
-            Me.BTN_EditTransGrid_OpeningTransient)
-        Place(Me.TAB_TransientData, Me.TAB_OpeningTransient, Me.TAB_ClosingTransient)
-        Place(Me.FRM_TransientTab_ClosingTransient, Me.BTN_ShowGraph_ClosingTransient, Me.GRD_TransientData_ClosingTransient,
-            Me.BTN_EditTransGrid_ClosingTransient)
-        Place(Me._FRM_TabFolder_0, Me.FRM_Elevation, Me.FRM_Pipes, Me.TXT_CloseVelocity, Me.FRM_CloseVelocity, Me.TXT_RestrictedArea,
-            Me.FRM_RestrictedArea, Me.TXT_FD, Me.TXT_FL, Me.TXT_xt, Me.CMB_IDUnits, Me.TXT_ID, Me.BTN_IDInfo, Me.BTN_FDInfo, Me.BTN_FLInfo,
-            Me.BTN_CVGuide, Me.TXT_DeltaPressure, Me.LBL_DeltaPressure, Me.FRM_DeltaPressure, Me.CMB_BaseAreaType, Me.TXT_UserBaseArea,
-            Me.CMB_UserBaseAreaUnits, Me.FRM_BaseAreaType, Me.TXT_Loss, Me.BTN_CVInfo, Me.BTN_Constants, Me.GRA_Curve, Me.TXT_BaseArea,
-            Me.CHK_AllowReopen, Me.Label3,
-            OptionGroup(Me.OPT_ForceBalance, Me.OPT_UserSpecFluidVel, Me.OPT_EstimateFluidVel, Me.RadioButton1, Me.RadioButton2), Me.BTN_ForceBalance_Help,
-            Me.FRM_LossValues, Me.FRM_ValveCvData, Me.BTN_ShowCVThetaGraph, Me.GRD_CvVsTheta, Me.FRM_SwingCheck_Model, Me.BTN_Help_SubmergedWeight,
-            Me.BTN_Help_SwingCheckInertia,
-            OptionGroup(Me.OPT_ValveOrientation_SpecifyAngle, Me.OPT_ValveOrientation_Vertical, Me.OPT_ValveOrientation_Horizontal),
-            Me.CMB_ValveOrientationAngle, Me.PIC_ValveOrientationAngle, Me.LBL_ValveOrientationAngle, Me.CMB_ValveClosedTorqueUnits,
-            Me.PIC_CheckValveDiagram, Me.TXT_FullyClosedAngle, Me.CMB_SpringConstantUnits, Me.LBL_FullyClosedAngle, Me.LBL_SpringConstant,
-            Me.TXT_FullyOpenAngle, Me.TXT_SpringConstant, Me.TXT_ValveClosedTorque, Me.LBL_ValveClosedTorque, Me.CMB_DiskInertiaUnits,
-            Me.CMB_DiskAreaUnits, Me.LBL_DiskInertia, Me.CMB_LengthToCGUnits, Me.TXT_DiskInertia, Me.CMB_DiskWeightUnits, Me.TXT_DiskArea,
-            Me.LBL_DiskArea, Me.TXT_DiskWeight, Me.LST_Constraints, Me.BTN_SelectConstraint_Invert, Me.BTN_SelectConstraint_All,
-            Me.BTN_SelectConstraint_None, Me.BTN_Constraints, Me.LBL_Constraints, Me.TXT_LengthToCG, Me.LBL_DiskWeight, Me.LBL_LengthToCG,
-            Me.LBL_FullyOpenAngle, OptionGroup(Me.OPT_PerfData_Dim, Me.OPT_PerfData_User, Me.OPT_PerfData_NonDim), Me.CMB_DynPerformance, Me.LBL_ValveType,
-            Me.BTN_ValvePerformanceHelp, Me.BTN_UserPerfData, Me.TextBox1, Me.Label1, Me.CMB_MinFullOpenVelocityUnits, Me.LBL_MinFullOpenVelocity,
-            Me.TXT_MinFullOpenVelocity, Me.BTN_ForceBalanceData, Me.FRM_LossModel, Me.LBL_MultiplierDiameterUnits, Me.LBL_OptionalColor,
-            Me.BTN_EditLossGrid, Me.GRD_LossMultiplier, Me.PIC_ButtonImage_EditLossGrid, Me.CMB_MultiplierDiameterUnits, Me.TXT_Check,
-            Me.BTN_ScaleMultiplier, Me.BTN_GetNominalID, Me.LBL_MaxAxisValue, Me.TXT_MaxAxisValue, Me.BTN_UpdateGraph, Me.IMG_Equation, Me.GRD_Constants,
-            Me.TAB_Curve, Me.LBL_FD, Me.LBL_FL, Me.LBL_xt, Me.LBL_ID, Me.LBL_IDOptional, Me.LBL_FDOptional, Me.LBL_FLOptional, Me.LBL_Loss,
-            Me.LBL_EstimateCloseVelocity, Me.LBL_Traditional, Me.LBL_InertiaModel, Me.FRM_PerfDataType, Me.LBL_ThorleyReference, Me.GroupBox2,
-            Me.AftCheckedGroupBox1, Me.AftCheckedGroupBox2, Me.GRA_DynPerformance, Me.btn_GRA_DynPerformanceExpand, Me.TXT_DecelCalcInt,
-            Me.LBL_DecelCalcInt, Me.LBL_DecelCalcIntUnits, Me.LBL_FluidVelValveClosureText, Me.LBL_FluidVelValveClosureBar, Me.LBL_ForwardVelNote,
-            Me.BTN_EditCvThetaGrid, Me.LBL_DimensionalSizeCaution)
-        Place(Me._FRM_DesignAlerts, Me.BTN_DAInvert, Me.BTN_DAAll, Me.BTN_DANone, Me.BTN_DAManager, Me.LST_DesignAlerts)
-        Place(Me._FRM_TabFolder_1, Me.TAB_TransientData, Me.FRM_TransientData, Me.FRM_ApplyTransient, Me.FRM_TransientTab_OpeningTransient,
-            Me.FRM_TransientTab_ClosingTransient)
-        Place(Me._FRM_TabFolder_2, Me.FRM_SpecialCondition, Me.FRM_Display, Me.CMB_InitialTemperatureUnits, Me.TXT_InitialTemperature,
-            Me.LBL_InitialTemperature, Me.FRM_InitialPressure, Me.FRM_Design, Me.FRM_Icon)
-        Place(Me._FRM_TabFolder_3, Me.OPT_IncludeCost_All, Me.OPT_IncludeCost_CostReportOnly, Me.OPT_IncludeCost_DoNotInclude, Me.FRM_Sizing,
-            Me.BTN_SetJctCost, Me.LST_CostsInfo, Me.LBL_CostDBDesc)
-        Place(Me._FRM_TabFolder_4, Me.BTN_ClearText, Me.TXT_Notes)
-        Place(Me._FRM_TabFolder_5, Me.LST_Undefined, Me.LBL_Undefined)
-        Place(Me.TAB_DesignAlerts, Me._FRM_DesignAlerts)
-        Place(Me.TAB_Transient, Me._FRM_TabFolder_1)
-        Place(Me.TAB_Optional, Me._FRM_TabFolder_2)
-        Place(Me.TAB_Sizing, Me._FRM_TabFolder_3)
-        Place(Me.TAB_Notes, Me._FRM_TabFolder_4)
-        Place(Me.TAB_Status, Me._FRM_TabFolder_5)
-        Place(Me.TAB_ValveModel, Me._FRM_TabFolder_0)
+        '
+        'The layout: the number, name and library boxes, the pipes and elevation frames and OK, Cancel,
+        'Jump and Help at the top, the specification tabs below. Valve Model holds the loss model and
+        'its value, the base area, the close velocity and the pressure to reopen in the places the
+        'code stacks them; Loss Multipliers the multiplier table; the inertia model's swing check
+        'data and graphs stay on their own page, which ArrangeForm hides.
+        '
+        Me.ClientSize = New Size(821, 712)
+        JunctionHeader(Me, 725)
+        Put(Me, Me.FRM_Pipes, 353, 2, 250, 48, "")
+        'SetPipeLabels writes the pipes with their captions into the connected pipe labels.
+        Put(Me.FRM_Pipes, Me.LBL_UpstreamPipe, 8, 13, Text:="Upstream Pipe:")
+        Put(Me.FRM_Pipes, Me.LBL_ConnectedPipe_Upstream, 8, 13, 235, 15, "")
+        Put(Me.FRM_Pipes, Me.LBL_DownstreamPipe, 8, 29, Text:="Downstream Pipe:")
+        Put(Me.FRM_Pipes, Me.LBL_ConnectedPipe_Downstream, 8, 29, 235, 15, "")
+        Me.LBL_UpstreamPipe.Visible = False
+        Me.LBL_DownstreamPipe.Visible = False
+        Put(Me, Me.FRM_Elevation, 353, 52, 360, 70, "Ele&vation")
+        Put(Me.FRM_Elevation, Me.LBL_ElevationIn, 8, 21, Text:="Inlet:")
+        Put(Me.FRM_Elevation, Me.TXT_Elevation, 55, 18, 63)
+        Put(Me.FRM_Elevation, Me.LBL_ElevationOut, 128, 21, Text:="Outlet:")
+        Put(Me.FRM_Elevation, Me.TXT_ElevationOut, 178, 18, 63)
+        Put(Me.FRM_Elevation, Me.CMB_ElevationUnits, 250, 18, 91)
+        Put(Me.FRM_Elevation, Me.CHK_ElevationSame, 8, 44, Text:="Outlet Same as Inlet")
         Place(Me.TAB_Specs, Me.TAB_ValveModel, Me.TAB_Transient, Me.TAB_Optional, Me.TAB_Sizing, Me.TAB_Notes, Me.TAB_Status, Me.TAB_InertiaModel,
-            Me.TAB_LossMultipliers, Me.TAB_Parameters, Me.TAB_DesignAlerts)
-        Place(Me, Me.LBL_SameAs, Me.LBL_Name, Me.LBL_CustomList, Me.CMB_SameAs, Me.BTN_Jump, Me.CMB_Name, Me.TXT_JctNumber, Me.CMB_CustomList,
-            Me.LBL_ReadOnly, Me.LBL_JctNumber, Me.LBL_LayersInfoHelp, Me.TAB_Specs, Me.BTN_OK, Me.BTN_Cancel, Me.BTN_Help)
+            Me.TAB_LossMultipliers, Me.TAB_DesignAlerts)
+        Put(Me, Me.TAB_Specs, 10, 126, 801, 580)
+        For Each Page In {Tuple.Create(Of Control, Control, String)(Me.TAB_ValveModel, Me._FRM_TabFolder_0, "Valve Mode&l"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Transient, Me._FRM_TabFolder_1, "T&ransient"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Optional, Me._FRM_TabFolder_2, "O&ptional"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Sizing, Me._FRM_TabFolder_3, "Cost"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Notes, Me._FRM_TabFolder_4, "No&tes"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Status, Me._FRM_TabFolder_5, "S&tatus")}
+            Page.Item1.Text = Page.Item3
+            Put(Page.Item1, Page.Item2, 0, 0, 791, 552)
+        Next
+        Me.TAB_InertiaModel.Text = "Inertia Model"
+        Me.TAB_LossMultipliers.Text = "Loss &Multipliers"
+        Me.TAB_DesignAlerts.Text = "&Design Alerts"
+        Put(Me.TAB_DesignAlerts, Me._FRM_DesignAlerts, 0, 0, 791, 552)
+        CommonPages(Me, Me._FRM_DesignAlerts, Me._FRM_TabFolder_4, Me._FRM_TabFolder_5, 791, 552)
+        '
+        'Valve Model
+        '
+        Dim F0 As Control = Me._FRM_TabFolder_0
+        Put(F0, Me.FRM_LossModel, 10, 10, 250, 77, "Loss Model")
+        Put(Me.FRM_LossModel, Me.OPT_Loss_ResistanceCurve, 130, 18, Text:="Resistance Curve")
+        Put(Me.FRM_LossModel, Me.OPT_Loss_KConstant, 12, 18, Text:="&K Factor")
+        Put(Me.FRM_LossModel, Me.OPT_Loss_KvConstant, 12, 36, Text:="K&v")
+        Put(Me.FRM_LossModel, Me.OPT_Loss_Cv, 12, 54, Text:="C&v")
+        Put(F0, Me.FRM_LossValues, 270, 10, 300, 77, "Loss")
+        Put(Me.FRM_LossValues, Me.LBL_Loss, 10, 23, Text:="Full Open Cv:")
+        Put(Me.FRM_LossValues, Me.TXT_Loss, 95, 20, 70)
+        Put(Me.FRM_LossValues, Me.BTN_Constants, 10, 18, 120, 23, "Curve Constants...")
+        Put(Me.FRM_LossValues, Me.BTN_CVInfo, 180, 18, 24, 23, "?")
+        Put(Me.FRM_LossValues, Me.BTN_CVGuide, 210, 18, 80, 23, "Cv Guide...")
+        Put(Me.FRM_LossValues, Me.BTN_GetNominalID, 10, 46, 150, 23, "Get Nominal ID")
+        Me.BTN_GetNominalID.Visible = False
+        Put(F0, Me.FRM_BaseAreaType, 10, 92, 400, 48, "Base Area")
+        Put(Me.FRM_BaseAreaType, Me.CMB_BaseAreaType, 10, 18, 170)
+        Put(Me.FRM_BaseAreaType, Me.TXT_UserBaseArea, 185, 18, 60)
+        Put(Me.FRM_BaseAreaType, Me.CMB_UserBaseAreaUnits, 250, 18, 90)
+        Put(F0, Me.TXT_BaseArea, 415, 119, 170)
+        Me.TXT_BaseArea.ReadOnly = True
+        Me.TXT_BaseArea.BorderStyle = BorderStyle.None
+        Me.TXT_BaseArea.BackColor = SystemColors.Control
+        Put(F0, Me.FRM_CloseVelocity, 10, 145, 250, 50, "Close Velocity")
+        Put(Me.FRM_CloseVelocity, Me.TXT_CloseVelocity, 10, 20, 60)
+        Put(Me.FRM_CloseVelocity, Me.CMB_CloseVelocityUnits, 75, 20, 90)
+        Put(Me.FRM_CloseVelocity, Me.LBL_ForwardVelNote, 10, 46, 230, 17, "(Forward flow velocity is positive)")
+        Put(F0, Me.FRM_DeltaPressure, 270, 145, 300, 70, "Delta Pressure/Head to Reopen")
+        Put(Me.FRM_DeltaPressure, Me.OPT_DeltaPressureType_Pressure, 10, 18, Text:="Pressure")
+        Put(Me.FRM_DeltaPressure, Me.OPT_DeltaPressureType_Head, 100, 18, Text:="Head")
+        Put(Me.FRM_DeltaPressure, Me.LBL_DeltaPressure, 10, 45, Text:="Delta Pressure:")
+        Put(Me.FRM_DeltaPressure, Me.TXT_DeltaPressure, 110, 42, 60)
+        Put(Me.FRM_DeltaPressure, Me.CMB_DeltaPressureUnits, 175, 42, 90)
+        Put(F0, Me.FRM_RestrictedArea, 10, 240, 560, 100, "Restricted Area")
+        Put(Me.FRM_RestrictedArea, Me.TXT_RestrictedArea, 10, 20, 60)
+        Put(Me.FRM_RestrictedArea, Me.CMB_RestrictedAreaUnits, 75, 20, 90)
+        For Each r In {Tuple.Create(Of Control, Control, Control, Control, Integer, String)(Me.LBL_ID, Me.TXT_ID, Me.BTN_IDInfo, Me.LBL_IDOptional, 46, "ID:"),
+                       Tuple.Create(Of Control, Control, Control, Control, Integer, String)(Me.LBL_FD, Me.TXT_FD, Me.BTN_FDInfo, Me.LBL_FDOptional, 70, "Fd:")}
+            Put(Me.FRM_RestrictedArea, r.Item1, 10, r.Item5 + 3, Text:=r.Item6)
+            Put(Me.FRM_RestrictedArea, r.Item2, 60, r.Item5, 60)
+            Put(Me.FRM_RestrictedArea, r.Item3, 125, r.Item5 - 1, 24, 23, "?")
+            Put(Me.FRM_RestrictedArea, r.Item4, 155, r.Item5 + 3, Text:="(Optional)")
+        Next
+        Put(Me.FRM_RestrictedArea, Me.CMB_IDUnits, 225, 46, 90)
+        Put(Me.FRM_RestrictedArea, Me.LBL_FL, 330, 23, Text:="FL:")
+        Put(Me.FRM_RestrictedArea, Me.TXT_FL, 370, 20, 60)
+        Put(Me.FRM_RestrictedArea, Me.BTN_FLInfo, 435, 19, 24, 23, "?")
+        Put(Me.FRM_RestrictedArea, Me.LBL_FLOptional, 465, 23, Text:="(Optional)")
+        Put(Me.FRM_RestrictedArea, Me.LBL_xt, 330, 49, Text:="xT:")
+        Put(Me.FRM_RestrictedArea, Me.TXT_xt, 370, 46, 60)
+        Put(F0, Me.LBL_DimensionalSizeCaution, 25, 490, 740, 17, "")
+        Put(F0, Me.TXT_Check, 600, 10, 60)
+        Me.TXT_Check.Visible = False
+        '
+        'Loss Multipliers
+        '
+        Dim LM As Control = Me.TAB_LossMultipliers
+        Put(LM, Me.LBL_MultiplierDiameterUnits, 10, 13, Text:="Diameter Units:")
+        Put(LM, Me.CMB_MultiplierDiameterUnits, 110, 10, 90)
+        Put(LM, Me.GRD_LossMultiplier, 10, 40, 420, 300)
+        Put(LM, Me.LBL_OptionalColor, 440, 44, 20, 14, "")
+        Put(LM, Me.BTN_EditLossGrid, 10, 346, 103, 23, "Edit Table")
+        Put(LM, Me.PIC_ButtonImage_EditLossGrid, 120, 346, 20, 20)
+        Me.PIC_ButtonImage_EditLossGrid.Visible = False
+        Put(LM, Me.BTN_ScaleMultiplier, 150, 346, 150, 23, "Scale Multipliers...")
+        '
+        'Inertia Model (hidden by ArrangeForm): the swing check valve's model, geometry and
+        'performance data with their graphs, and the multiplier curve tabs.
+        '
+        Place(Me.TAB_Curve, Me.TAB_Curve_Graph, Me.TAB_Parameters)
+        Me.TAB_Curve_Graph.Text = "Graph"
+        Me.TAB_Parameters.Text = "Parameters"
+        Place(Me.TAB_Curve_Graph, Me.GRA_Curve, Me.LBL_MaxAxisValue, Me.TXT_MaxAxisValue, Me.BTN_UpdateGraph)
+        Place(Me.TAB_Parameters, Me.IMG_Equation, Me.GRD_Constants)
+        Place(Me.FRM_SwingCheck_Model, OptionGroup(Me.OPT_ForceBalance, Me.OPT_UserSpecFluidVel, Me.OPT_EstimateFluidVel), Me.BTN_ForceBalance_Help,
+            Me.BTN_ForceBalanceData)
+        Place(Me.FRM_PerfDataType, OptionGroup(Me.OPT_PerfData_Dim, Me.OPT_PerfData_User, Me.OPT_PerfData_NonDim), Me.BTN_UserPerfData)
+        Place(Me.FRM_ValveCvData, Me.GRD_CvVsTheta, Me.BTN_EditCvThetaGrid, Me.BTN_ShowCVThetaGraph)
+        Place(Me.TAB_InertiaModel, Me.FRM_SwingCheck_Model, Me.FRM_PerfDataType, Me.FRM_ValveCvData, Me.BTN_Help_SubmergedWeight,
+            Me.BTN_Help_SwingCheckInertia, OptionGroup(Me.OPT_ValveOrientation_SpecifyAngle, Me.OPT_ValveOrientation_Vertical, Me.OPT_ValveOrientation_Horizontal),
+            Me.LBL_ValveOrientationAngle, Me.CMB_ValveOrientationAngle, Me.PIC_ValveOrientationAngle, Me.PIC_CheckValveDiagram, Me.LBL_FullyClosedAngle,
+            Me.TXT_FullyClosedAngle, Me.LBL_FullyOpenAngle, Me.TXT_FullyOpenAngle, Me.LBL_SpringConstant, Me.TXT_SpringConstant, Me.CMB_SpringConstantUnits,
+            Me.LBL_ValveClosedTorque, Me.TXT_ValveClosedTorque, Me.CMB_ValveClosedTorqueUnits, Me.LBL_DiskInertia, Me.TXT_DiskInertia, Me.CMB_DiskInertiaUnits,
+            Me.LBL_DiskArea, Me.TXT_DiskArea, Me.CMB_DiskAreaUnits, Me.LBL_DiskWeight, Me.TXT_DiskWeight, Me.CMB_DiskWeightUnits, Me.LBL_LengthToCG,
+            Me.TXT_LengthToCG, Me.CMB_LengthToCGUnits, Me.LBL_MinFullOpenVelocity, Me.TXT_MinFullOpenVelocity, Me.CMB_MinFullOpenVelocityUnits,
+            Me.LBL_DecelCalcInt, Me.TXT_DecelCalcInt, Me.LBL_DecelCalcIntUnits, Me.LBL_ValveType, Me.CMB_DynPerformance, Me.BTN_ValvePerformanceHelp,
+            Me.GRA_DynPerformance, Me.btn_GRA_DynPerformanceExpand, Me.LBL_ThorleyReference, Me.LBL_FluidVelValveClosureText, Me.LBL_FluidVelValveClosureBar,
+            Me.LST_Constraints, Me.LBL_Constraints, Me.BTN_SelectConstraint_All, Me.BTN_SelectConstraint_None, Me.BTN_SelectConstraint_Invert,
+            Me.BTN_Constraints, Me.TAB_Curve)
+        '
+        'Transient (hidden by ArrangeForm): the special condition and the opening and closing
+        'transient data.
+        '
+        Dim F1 As Control = Me._FRM_TabFolder_1
+        Put(F1, Me.FRM_ApplyTransient, 13, 10, 330, 63, "Transient Special Condition")
+        Put(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_None, 11, 17, Text:="&None")
+        Put(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_Ignore, 11, 38, Text:="I&gnore Transient Data")
+        Put(F1, Me.FRM_TransientData, 360, 10, 300, 450, "Transient Data")
+        Put(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Absolute, 16, 18, Text:="Absolute Transient")
+        Put(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Relative, 16, 38, Text:="Relative Transient")
+        Place(Me.TAB_TransientData, Me.TAB_OpeningTransient, Me.TAB_ClosingTransient)
+        Put(Me.FRM_TransientData, Me.TAB_TransientData, 16, 62, 270, 380)
+        Me.TAB_OpeningTransient.Text = "Opening"
+        Me.TAB_ClosingTransient.Text = "Closing"
+        Put(Me.TAB_OpeningTransient, Me.FRM_TransientTab_OpeningTransient, 0, 0)
+        Put(Me.TAB_ClosingTransient, Me.FRM_TransientTab_ClosingTransient, 0, 0)
+        TransientDataFields(Me, "OpeningTransient", 262, 355)
+        TransientDataFields(Me, "ClosingTransient", 262, 355)
+        '
+        'Optional, Cost
+        '
+        Dim F2 As Control = Me._FRM_TabFolder_2
+        OptionalFrames(Me, F2)
+        Put(Me.FRM_SpecialCondition, Me.OPT_SpecialCondition_None, 16, 21, Text:="&None")
+        Put(Me.FRM_SpecialCondition, Me.OPT_SpecialCondition_Closed, 16, 42, Text:="Closed (stays closed)")
+        Put(Me.FRM_SpecialCondition, Me.CHK_AllowReopen, 34, 62, Text:="Allow Reopen")
+        Put(Me.FRM_SpecialCondition, Me.OPT_SpecialCondition_Open, 16, 82, Text:="Open (stays open)")
+        Put(F2, Me.FRM_Display, 450, 8, 149, 72)
+        Dim F3 As Control = Me._FRM_TabFolder_3
+        Put(F3, Me.FRM_Sizing, 17, 100, 268, 60, "Sizing")
+        Put(Me.FRM_Sizing, Me.BTN_SizingSummary, 10, 22, 116, 23, "Sizing Summar&y...")
+        Me.OPT_IncludeCost_DoNotInclude.Text = "Do Not Inclu&de Cost in Report"
+        Me.OPT_IncludeCost_CostReportOnly.Text = "Include Cost in &Report"
+        Me.OPT_IncludeCost_All.Text = "&Include in Cost Report and Sizing Calculations"
+        Put(F3, OptionGroup(Me.OPT_IncludeCost_DoNotInclude, Me.OPT_IncludeCost_CostReportOnly, Me.OPT_IncludeCost_All), 17, 12)
+        Put(F3, Me.LBL_CostDBDesc, 330, 16, Text:="Cost Information:")
+        Put(F3, Me.LST_CostsInfo, 330, 32, 334, 200)
+        Put(F3, Me.BTN_SetJctCost, 330, 240, 155, 23, "Cost Application...")
     End Sub
 
 End Class

@@ -11,6 +11,7 @@ Friend Module DesignerLayout
         For i As Integer = 0 To Children.Length - 1
             Dim c As Control = Children(i)
             c.TabIndex = i
+            FitOption(c)
             If Not TypeOf c Is TabPage Then
                 If x > 6 AndAlso x + c.Width > Room Then x = 6 : y += RowH + 4 : RowH = 0
                 c.Location = New Point(x, y)
@@ -59,15 +60,19 @@ Friend Module DesignerLayout
         If W > 0 Then Ctl.Width = W
         If H > 0 Then Ctl.Height = H
         If Text IsNot Nothing Then Ctl.Text = Text
-        ' An option or check box sized to its text takes the room its text needs, not the default
-        ' size that would cover its neighbours.
+        FitOption(Ctl)
+        Ctl.Location = New Point(X, Y)
+        If Ctl.Parent IsNot Parent Then Ctl.TabIndex = Parent.Controls.Count
+        Parent.Controls.Add(Ctl)
+    End Sub
+
+    ' An option or check box sized to its text takes the room its text needs, not the default
+    ' size that would cover its neighbours.
+    Private Sub FitOption(ByVal Ctl As Control)
         If Ctl.AutoSize AndAlso (TypeOf Ctl Is RadioButton OrElse TypeOf Ctl Is CheckBox) Then
             Ctl.AutoSize = False
             Ctl.Size = New Size(TextRenderer.MeasureText(Ctl.Text, Ctl.Font).Width + 20, 20)
         End If
-        Ctl.Location = New Point(X, Y)
-        If Ctl.Parent IsNot Parent Then Ctl.TabIndex = Parent.Controls.Count
-        Parent.Controls.Add(Ctl)
     End Sub
 
     ' A window's control of that name (its WithEvents property or its field), or Nothing.

@@ -1001,10 +1001,10 @@ Partial Friend Class Pump_Form
         Put(Me.FRM_RatedConditions, Me.OPT_RatedConditions_BEP, 12, 20, Text:="Best Efficiency Point")
         Put(Me.FRM_RatedConditions, Me.OPT_RatedConditions_SteadyState, 12, 42, Text:="Steady-State Operating Point")
         Put(Me.FRM_RatedConditions, Me.OPT_RatedConditions_FourQuadInSteady, 12, 64, Text:="Four Quadrant in Steady State")
-        Dim AngleType As Panel = OptionGroup(Me.OPT_AngleType_A, Me.OPT_AngleType_B, Me.IMG_AngleTypeEnabled_TypeA, Me.IMG_AngleTypeEnabled_TypeB,
-                                             Me.IMG_AngleTypeDisabled_TypeA, Me.IMG_AngleTypeDisabled_TypeB)
         Me.OPT_AngleType_A.Text = "Angle Type A"
         Me.OPT_AngleType_B.Text = "Angle Type B"
+        Dim AngleType As Panel = OptionGroup(Me.OPT_AngleType_A, Me.OPT_AngleType_B, Me.IMG_AngleTypeEnabled_TypeA, Me.IMG_AngleTypeEnabled_TypeB,
+                                             Me.IMG_AngleTypeDisabled_TypeA, Me.IMG_AngleTypeDisabled_TypeB)
         Put(F4, AngleType, 420, 470)
         AngleType.Visible = False
         Put(F4, Me.FRM_Trans_InertialChar, 413, 15, 410, 80, "Inertia")
@@ -1095,10 +1095,10 @@ Partial Friend Class Pump_Form
         'and the constraint sets.
         '
         Dim F6 As Control = Me._FRM_TabFolder_6
-        Put(F6, OptionGroup(Me.OPT_IncludeCost_DoNotInclude, Me.OPT_IncludeCost_CostReportOnly, Me.OPT_IncludeCost_All), 17, 12)
         Me.OPT_IncludeCost_DoNotInclude.Text = "Do Not Inclu&de Cost in Report"
         Me.OPT_IncludeCost_CostReportOnly.Text = "Include Cost in &Report"
         Me.OPT_IncludeCost_All.Text = "&Include in Cost Report and Sizing Calculations"
+        Put(F6, OptionGroup(Me.OPT_IncludeCost_DoNotInclude, Me.OPT_IncludeCost_CostReportOnly, Me.OPT_IncludeCost_All), 17, 12)
         Put(F6, Me.FRM_Sizing, 17, 100, 268, 100, "Sizing")
         Put(Me.FRM_Sizing, Me.OPT_Sizing_Off, 10, 20)
         Put(Me.FRM_Sizing, Me.OPT_Sizing_DischargePressure, 10, 42)
@@ -1109,9 +1109,9 @@ Partial Friend Class Pump_Form
         Put(Me.FRM_Linking, Me.CMB_LinkToPump, 100, 18, 150)
         Put(Me.FRM_Linking, Me.OPT_Linking_LinkBasis, 10, 42, Text:="Link Basis")
         Put(Me.FRM_Linking, Me.OPT_Linking_NoLink, 10, 64, Text:="No Link")
-        Put(F6, OptionGroup(Me.OPT_Optimize_Optimize, Me.OPT_Optimize_DoNotOptimize), 17, 335)
         Me.OPT_Optimize_Optimize.Text = "Optimize"
         Me.OPT_Optimize_DoNotOptimize.Text = "Do Not Optimize"
+        Put(F6, OptionGroup(Me.OPT_Optimize_Optimize, Me.OPT_Optimize_DoNotOptimize), 17, 335)
         Put(F6, Me.LBL_CostDBDesc, 316, 16, Text:="Cost Information:")
         Put(F6, Me.LST_CostsInfo, 316, 32, 334, 100)
         Put(F6, Me.BTN_SetJctCost, 316, 136, 155, 23, "Cost Application...")

@@ -252,78 +252,215 @@ Partial Friend Class Tank_Form
         Me.OPT_TransAcc_Standard = New System.Windows.Forms.RadioButton With {.Name = "OPT_TransAcc_Standard", .Text = "Trans Acc Standard", .AutoSize = True}
         Me.LBL_LayersInfoHelp = New System.Windows.Forms.LinkLabel With {.Name = "LBL_LayersInfoHelp", .Text = "Layers Info Help", .AutoSize = True}
         Me.mEditGrid.Items.AddRange(New ToolStripItem() {Me.mPaste, Me.mClear, Me.mImport, Me.mCopy, Me.mAddTime, Me.ToolStripSeparator1, Me.ToolStripSeparator2, Me.mChangeMaxDataPoints})
-        Place(Me.FRM_EventTab_FirstEvent, Me.CMB_EventParameter_FirstEvent, Me.LBL_EventParameter_FirstEvent, Me.CMB_EventSecondObject_FirstEvent,
-            Me.CMB_EventSecondLocation_FirstEvent, Me.CMB_EventFirstObject_FirstEvent, Me.CMB_EventFirstLocation_FirstEvent,
-            Me.TXT_EventValue_FirstEvent, Me.CMB_EventOperator_FirstEvent, Me.CMB_EventValueUnits_FirstEvent, Me.LBL_Operator_FirstEvent,
-            Me.LBL_EventSecondObject_FirstEvent, Me.LBL_EventFirstObject_FirstEvent, Me.LBL_EventValue_FirstEvent)
-        Place(Me.FRM_EventTab_SecondEvent, Me.CMB_EventParameter_SecondEvent, Me.LBL_EventParameter_SecondEvent, Me.CMB_EventOperator_SecondEvent,
-            Me.CMB_EventFirstLocation_SecondEvent, Me.CMB_EventFirstObject_SecondEvent, Me.CMB_EventSecondLocation_SecondEvent,
-            Me.CMB_EventSecondObject_SecondEvent, Me.TXT_EventValue_SecondEvent, Me.CMB_EventValueUnits_SecondEvent, Me.LBL_EventValue_SecondEvent,
-            Me.LBL_EventFirstObject_SecondEvent, Me.LBL_EventSecondObject_SecondEvent, Me.LBL_Operator_SecondEvent)
-        Place(Me.TAB_Event_FirstEvent, Me.FRM_EventTab_FirstEvent)
-        Place(Me.TAB_Event_SecondEvent, Me.FRM_EventTab_SecondEvent)
-        Place(Me.TAB_TransientData, Me.TAB_TransientData_FirstTransient, Me.TAB_TransientData_SecondTransient)
-        Place(Me.FRM_TransientTab_FirstTransient, Me.GRD_TransientData_FirstTransient, Me.BTN_EditTransGrid_FirstTransient,
-            Me.CHK_RepeatTransient_FirstTransient, Me.BTN_ShowGraph_FirstTransient)
-        Place(Me.FRM_TransientTab_SecondTransient, Me.GRD_TransientData_SecondTransient, Me.BTN_EditTransGrid_SecondTransient,
-            Me.BTN_ShowGraph_SecondTransient, Me.CHK_RepeatTransient_SecondTransient)
-        Place(Me.TAB_Event, Me.TAB_Event_FirstEvent, Me.TAB_Event_SecondEvent)
-        Place(Me.FRM_TankGeometry, Me.OPT_DepthType_Elevation, Me.OPT_DepthType_Depth)
-        Place(Me.FRM_ReservoirModel, Me.OPT_ReservoirModel_InfiniteReservoir, Me.OPT_ReservoirModel_FiniteOpen, Me.OPT_ReservoirModel_FiniteClosed)
-        Place(Me.FRM_LiquidElevation, Me.CMB_LiquidElevationUnits)
-        Place(Me.FRM_TankHeight, Me.CMB_TankHeightUnits)
-        Place(Me.FRM_Elevation, Me.CMB_ElevationUnits, Me.TXT_Elevation)
-        Place(Me.FRM_Icon, Me.CMB_IconSize, Me.CHK_DefaultIconSize, Me.LBL_IconSize, Me.BTN_ChangeIcon, Me.IMG_Icon)
-        Place(Me.FRM_Event, Me.OPT_StartTransient_Time, Me.OPT_StartTransient_Single, Me.OPT_StartTransient_DualCyclic,
-            Me.OPT_StartTransient_DualSequential)
-        Place(Me.FRM_Design, Me.TXT_DesignFactorJct)
-        Place(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_None, Me.OPT_ApplyTransient_Ignore)
-        Place(Me.FRM_PipeDepth, Me.LBL_PipeDepthUnits, Me.CMB_PipeDepthUnits)
-        Place(Me.FRM_LiquidSurfaceBasis, Me.OPT_LiquidSurfaceType_HeightFromBottom, Me.OPT_LiquidSurfaceType_Absolute)
-        Place(Me.FRM_TankArea, Me.CMB_TankAreaUnits, Me.OPT_TankArea_Constant, Me.OPT_TankArea_Variable)
-        Place(Me.SSTab, Me.SSTabPage1)
-        Place(Me.FRM_Display, Me.CHK_DisplayName, Me.CHK_DisplayNumber)
-        Place(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Absolute, Me.OPT_AbsoluteTransient_Relative)
-        Place(Me._FRM_TabFolder_3, Me.TAB_TransientData, Me.TAB_Event, Me.FRM_TransientAccuracy, Me.CMB_TransientModel, Me.LBL_TransientType,
-            Me.FRM_TransientData, Me.FRM_TransientTab_FirstTransient, Me.FRM_TransientTab_SecondTransient, Me.FRM_Event, Me.FRM_ApplyTransient,
-            Me.PNL_TransientTank)
-        Place(Me._FRM_TabFolder_1, Me.TXT_TankBottom, Me.CMB_TankBottomUnits, Me.LBL_TankHeight, Me.FRM_Polytropic, Me.TXT_SurfacePressure,
-            Me.CMB_MinPressureUnits, Me.CMB_SurfacePressureUnits, Me.TXT_MinPressure, Me.CHK_MinPressure, Me.CMB_MaxPressureUnits, Me.TXT_MaxPressure,
-            Me.CHK_MaxPressure, Me.TXT_Polytropic, Me.LBL_Polytropic, Me.LBL_SurfacePressure, Me.FRM_ReservoirModel, Me.FRM_InitialState,
-            Me.LBL_TankBottom, Me.CHK_BalanceReservoirEnergy, Me.LBL_LiquidElevation, Me.FRM_PipeDepth, Me.BTN_PipeDetails, Me.TXT_PipeDepth,
-            Me.CMB_DepthUnits, Me.FRM_LiquidElevation, Me.TXT_LiquidElevation, Me.FRM_TankHeight, Me.TXT_TankHeight, Me.IMG_ReservoirDiagram,
-            Me.CHK_BalanceTankConcentration, Me.FRM_TankConditions, Me.CMB_TankPressureUnits, Me.TXT_TankPressure, Me.TXT_TankTemperature,
-            Me.CMB_TankTemperatureUnits, Me.CMB_TankFluid, Me.LBL_TankPressure, Me.LBL_TankTemperature, Me.LBL_TankFluid, Me.CHK_BalanceTankEnergy,
-            Me.LBL_VariableTankArea_Units_Caption, Me.FRM_ThermodynamicProcess,
-            OptionGroup(Me.OPT_ThermoHeatVol, Me.OPT_ThermoIsothermal, Me.OPT_ThermoAdiabatic), Me.FRM_Elevation, Me.LBL_ZeroDepthMessage, Me.LBL_NeededPipes,
-            Me.CMB_InitialVolumeUnits, Me.CMB_HeatUnits, Me.BTN_TransAccInfo, Me.CMB_Known_Initially, Me.FRM_DepthType,
-            OptionGroup(Me.OPT_TableTab_DepthType_Depth, Me.OPT_TableTab_DepthType_Elevation), Me.BTN_DepthDefault, Me.FRM_VariableTankDiagram,
-            Me.LBL_TankDiagramBottom, Me.LBL_TankVolume, Me.LBL_TankLevel, Me.IMG_VariableTankAreaDiagram, Me.FRM_TankGeometry, Me.BTN_EditAreaGrid,
-            Me.LBL_TankVolumeUnits, Me.CMB_TankVolumeUnits, Me.GRD_TankVolume, Me.BTN_MakePipesSame, Me.GRD_PipeData, Me.CHK_SamePipeElev,
-            Me.LBL_ReferenceElev, Me.FRM_ReservoirData, Me.TXT_LiquidTemperature, Me.CMB_LiquidTemperatureUnits, Me.TXT_LiquidDensity,
-            Me.CMB_LiquidDensityUnits, Me.LBL_LiquidTemperature, Me.LBL_LiquidDensity, Me.FRM_LiquidSurfaceBasis, Me.FRM_TankArea,
-            Me.BTN_VariableTankArea, Me.LBL_CrossSection, Me.TXT_TankArea, Me.CHK_UpdateDensity, Me.FRM_PipeLocationBasis, Me.SSTab, Me.Label3,
-            Me.Label12, Me.LBL_InitialVolume, Me.TXT_InitialVolume, Me.FRM_TankModel, Me.FRM_FiniteTankParameters, Me.FRM_InitialConditions,
-            OptionGroup(Me.OPT_InitialCondition_Known, Me.OPT_InitialCondition_SS), Me.LBL_HeatUnits, OptionGroup(Me.OPT_TransAcc_High, Me.OPT_TransAcc_Standard))
-        Place(Me._FRM_TabFolder_4, Me.OPT_HeatType_Enthalpy, Me.OPT_HeatType_Temperature, Me.FRM_Display, Me.FRM_Design, Me.FRM_Icon)
-        Place(Me._FRM_TabFolder_7, Me.LST_Undefined, Me.LBL_Undefined)
-        Place(Me._FRM_DesignAlerts, Me.LST_DesignAlerts, Me.BTN_DAInvert, Me.BTN_DAAll, Me.BTN_DANone, Me.BTN_DAManager)
-        Place(Me._FRM_TabFolder_6, Me.TXT_Notes, Me.BTN_ClearText)
-        Place(Me._FRM_TabFolder_5, Me.FRM_Sizing, Me.OPT_IncludeCost_All, Me.OPT_IncludeCost_CostReportOnly, Me.OPT_IncludeCost_DoNotInclude,
-            Me.BTN_SetJctCost, Me.LST_CostsInfo, Me.LBL_CostDBDesc)
-        Place(Me.TAB_TankModel, Me._FRM_TabFolder_0)
-        Place(Me.TAB_PipeDepthAndLossCoefficiencts, Me._FRM_TabFolder_2)
-        Place(Me.TAB_ReservoirModel, Me._FRM_TabFolder_1)
-        Place(Me.TAB_Status, Me._FRM_TabFolder_7)
-        Place(Me.TAB_Notes, Me._FRM_TabFolder_6)
-        Place(Me.TAB_Sizing, Me._FRM_TabFolder_5)
-        Place(Me.TAB_DesignAlerts, Me._FRM_DesignAlerts)
-        Place(Me.TAB_Optional, Me._FRM_TabFolder_4)
-        Place(Me.TAB_Transient, Me._FRM_TabFolder_3)
+        '
+        'The layout: the number, name and library boxes and OK, Cancel, Jump and Help at the top, the
+        'specification tabs below. The Reservoir Model page holds the surface pressure, the model and
+        'liquid surface choices, the liquid level, tank height, bottom and area at the left, the
+        'reservoir diagram with the pipe location, pipe depth and closed tank gas frames the code moves
+        'at the right; the Tank Model page (taken out by ArrangeForm) the finite tank's own frames.
+        '
+        Me.ClientSize = New Size(846, 712)
+        JunctionHeader(Me, 740)
+        Put(Me, Me.FRM_Elevation, 353, 52, 203, 47, "Ele&vation")
+        Put(Me.FRM_Elevation, Me.TXT_Elevation, 12, 19, 63)
+        Put(Me.FRM_Elevation, Me.CMB_ElevationUnits, 79, 19, 91)
         Place(Me.TAB_Specs, Me.TAB_ReservoirModel, Me.TAB_TankModel, Me.TAB_PipeDepthAndLossCoefficiencts, Me.TAB_Transient, Me.TAB_Optional,
             Me.TAB_Sizing, Me.TAB_Notes, Me.TAB_Status, Me.TAB_DesignAlerts)
-        Place(Me, Me.CMB_SameAs, Me.BTN_Jump, Me.CMB_Name, Me.TXT_JctNumber, Me.CMB_CustomList, Me.LBL_ReadOnly, Me.LBL_SameAs, Me.LBL_JctNumber,
-            Me.LBL_Name, Me.LBL_CustomList, Me.LBL_LayersInfoHelp, Me.TAB_Specs, Me.BTN_OK, Me.BTN_Cancel, Me.BTN_Help)
+        Put(Me, Me.TAB_Specs, 10, 126, 826, 580)
+        For Each Page In {Tuple.Create(Of Control, Control, String)(Me.TAB_ReservoirModel, Me._FRM_TabFolder_1, "Reservoir Mode&l"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_TankModel, Me._FRM_TabFolder_0, "Tank Model"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_PipeDepthAndLossCoefficiencts, Me._FRM_TabFolder_2, "&Pipe Depth and Loss Coefficients"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Transient, Me._FRM_TabFolder_3, "T&ransient"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Optional, Me._FRM_TabFolder_4, "O&ptional"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Sizing, Me._FRM_TabFolder_5, "Cost"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Notes, Me._FRM_TabFolder_6, "No&tes"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Status, Me._FRM_TabFolder_7, "S&tatus"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_DesignAlerts, Me._FRM_DesignAlerts, "&Design Alerts")}
+            Page.Item1.Text = Page.Item3
+            Put(Page.Item1, Page.Item2, 0, 0, 816, 552)
+        Next
+        CommonPages(Me, Me._FRM_DesignAlerts, Me._FRM_TabFolder_6, Me._FRM_TabFolder_7, 816, 552)
+        '
+        'Reservoir Model
+        '
+        Dim F1 As Control = Me._FRM_TabFolder_1
+        Put(F1, Me.LBL_SurfacePressure, 9, 4, Text:="Surface Pressure:")
+        Put(F1, Me.TXT_SurfacePressure, 9, 21, 67)
+        Put(F1, Me.CMB_SurfacePressureUnits, 81, 21, 90)
+        Put(F1, Me.FRM_ReservoirModel, 4, 50, 200, 80, "Reservoir Model")
+        Put(Me.FRM_ReservoirModel, Me.OPT_ReservoirModel_InfiniteReservoir, 10, 18, Text:="Infinite Reservoir")
+        Put(Me.FRM_ReservoirModel, Me.OPT_ReservoirModel_FiniteOpen, 10, 38, Text:="Finite Open Tank")
+        Put(Me.FRM_ReservoirModel, Me.OPT_ReservoirModel_FiniteClosed, 10, 58, Text:="Finite Closed Tank")
+        Put(F1, Me.CHK_BalanceReservoirEnergy, 188, 88, Text:="Balance Reservoir Energy")
+        Put(F1, Me.FRM_LiquidSurfaceBasis, 4, 112, 300, 24)
+        Put(Me.FRM_LiquidSurfaceBasis, Me.OPT_LiquidSurfaceType_HeightFromBottom, 150, 2, Text:="Height from Tank Bottom")
+        Put(Me.FRM_LiquidSurfaceBasis, Me.OPT_LiquidSurfaceType_Absolute, 4, 2, Text:="Elevation from Datum")
+        Put(F1, Me.FRM_InitialState, 4, 140, 300, 50, "Known Initially")
+        Put(Me.FRM_InitialState, Me.CMB_Known_Initially, 10, 18, 280)
+        Put(F1, Me.LBL_LiquidElevation, 4, 225, Text:="Li&quid Surface Elevation:")
+        Put(F1, Me.TXT_LiquidElevation, 150, 222, 67)
+        Put(F1, Me.CMB_LiquidElevationUnits, 221, 222, 80)
+        Put(F1, Me.LBL_TankHeight, 4, 254, Text:="Tank Height:")
+        Put(F1, Me.FRM_TankHeight, 150, 249, 152, 26)
+        Put(Me.FRM_TankHeight, Me.TXT_TankHeight, 0, 3, 64)
+        Put(Me.FRM_TankHeight, Me.CMB_TankHeightUnits, 68, 3, 80)
+        Put(F1, Me.LBL_TankBottom, 4, 282, Text:="Tank Bottom Elevation:")
+        Put(F1, Me.TXT_TankBottom, 150, 279, 67)
+        Put(F1, Me.CMB_TankBottomUnits, 221, 279, 80)
+        Put(F1, Me.FRM_TankArea, 4, 306, 300, 56)
+        Put(Me.FRM_TankArea, Me.LBL_CrossSection, 0, 0, Text:="Cross-Sectional Area")
+        Put(Me.FRM_TankArea, Me.OPT_TankArea_Constant, 0, 18, Text:="Constant:")
+        Put(Me.FRM_TankArea, Me.TXT_TankArea, 146, 17, 67)
+        Put(Me.FRM_TankArea, Me.CMB_TankAreaUnits, 217, 17, 80)
+        Put(Me.FRM_TankArea, Me.OPT_TankArea_Variable, 0, 38, Text:="Variable")
+        Put(Me.FRM_TankArea, Me.BTN_VariableTankArea, 146, 33, 150, 23, "Variable Area...")
+        Put(F1, Me.FRM_ReservoirData, 4, 372, 300, 80)
+        Put(Me.FRM_ReservoirData, Me.LBL_LiquidTemperature, 0, 4, Text:="Liquid Temperature:")
+        Put(Me.FRM_ReservoirData, Me.TXT_LiquidTemperature, 146, 1, 67)
+        Put(Me.FRM_ReservoirData, Me.CMB_LiquidTemperatureUnits, 217, 1, 80)
+        Put(Me.FRM_ReservoirData, Me.LBL_LiquidDensity, 0, 30, Text:="Liquid Density:")
+        Put(Me.FRM_ReservoirData, Me.TXT_LiquidDensity, 146, 27, 67)
+        Put(Me.FRM_ReservoirData, Me.CMB_LiquidDensityUnits, 217, 27, 80)
+        Put(Me.FRM_ReservoirData, Me.CHK_UpdateDensity, 0, 54, Text:="Update Density from Temperature")
+        Put(F1, Me.CHK_BalanceTankConcentration, 4, 460, Text:="Balance Tank Concentration")
+        Me.CHK_BalanceTankConcentration.Visible = False
+        Put(F1, Me.IMG_ReservoirDiagram, 320, 140, 175, 220)
+        Put(F1, Me.FRM_Polytropic, 360, 5, 358, 125, "Tank Gas Thermodynamics")
+        Me.FRM_Polytropic.Visible = False
+        Put(Me.FRM_Polytropic, Me.CHK_MinPressure, 9, 20, Text:="Minimum Pressure:")
+        Put(Me.FRM_Polytropic, Me.TXT_MinPressure, 177, 18, 67)
+        Put(Me.FRM_Polytropic, Me.CMB_MinPressureUnits, 249, 18, 95)
+        Put(Me.FRM_Polytropic, Me.CHK_MaxPressure, 9, 45, Text:="Maximum Pressure:")
+        Put(Me.FRM_Polytropic, Me.TXT_MaxPressure, 177, 43, 67)
+        Put(Me.FRM_Polytropic, Me.CMB_MaxPressureUnits, 249, 43, 95)
+        Put(Me.FRM_Polytropic, Me.LBL_Polytropic, 9, 73, Text:="Polytropic Constant:")
+        Put(Me.FRM_Polytropic, Me.TXT_Polytropic, 177, 70, 67)
+        Me.OPT_ThermoAdiabatic.Text = "Adiabatic"
+        Me.OPT_ThermoIsothermal.Text = "Isothermal"
+        Me.OPT_ThermoHeatVol.Text = "Heat and Volume"
+        Put(Me.FRM_Polytropic, OptionGroup(Me.OPT_ThermoAdiabatic, Me.OPT_ThermoIsothermal, Me.OPT_ThermoHeatVol), 3, 92)
+        Put(F1, Me.FRM_PipeLocationBasis, 524, 183, 280, 24)
+        Put(Me.FRM_PipeLocationBasis, Me.OPT_DepthType_Depth, 0, 2, Text:="Pipe Depth")
+        Put(Me.FRM_PipeLocationBasis, Me.OPT_DepthType_Elevation, 110, 2, Text:="Pipe Elevation")
+        Put(F1, Me.FRM_PipeDepth, 510, 211, 260, 26)
+        Put(Me.FRM_PipeDepth, Me.BTN_PipeDetails, 2, 1, 22, 23, "...")
+        Put(Me.FRM_PipeDepth, Me.TXT_PipeDepth, 28, 2, 70)
+        Put(Me.FRM_PipeDepth, Me.CMB_DepthUnits, 102, 2, 90)
+        Put(F1, Me.CHK_SamePipeElev, 530, 237, Text:="Same Depth for All Pipes")
+        Put(F1, Me.LBL_ReferenceElev, 570, 370, Text:="Elevation Datum")
+        '
+        'Tank Model (a finite tank's model, parameters and initial conditions)
+        '
+        Dim F0 As Control = Me._FRM_TabFolder_0
+        Put(F0, Me.FRM_TankModel, 10, 10, 380, 50, "Tank Model")
+        Put(Me.FRM_TankModel, Me.CHK_BalanceTankEnergy, 10, 20, Text:="Balance Tank Energy")
+        Put(F0, Me.FRM_FiniteTankParameters, 10, 70, 380, 55, "Finite Tank Parameters")
+        Put(Me.FRM_FiniteTankParameters, Me.LBL_InitialVolume, 10, 24, Text:="Fixed Volume:")
+        Put(Me.FRM_FiniteTankParameters, Me.TXT_InitialVolume, 140, 21, 67)
+        Put(Me.FRM_FiniteTankParameters, Me.CMB_InitialVolumeUnits, 211, 21, 95)
+        Put(F0, Me.FRM_InitialConditions, 10, 135, 380, 50, "Initial Conditions")
+        Put(Me.FRM_InitialConditions, Me.OPT_InitialCondition_Known, 10, 20, Text:="Known")
+        Put(Me.FRM_InitialConditions, Me.OPT_InitialCondition_SS, 150, 20, Text:="From Steady State")
+        Put(F0, Me.FRM_TankConditions, 10, 195, 380, 105, "Initial Conditions")
+        Put(Me.FRM_TankConditions, Me.LBL_TankFluid, 10, 23, Text:="Tank Fluid:")
+        Put(Me.FRM_TankConditions, Me.CMB_TankFluid, 140, 20, 166)
+        Put(Me.FRM_TankConditions, Me.LBL_TankPressure, 10, 49, Text:="Tank Pressure:")
+        Put(Me.FRM_TankConditions, Me.TXT_TankPressure, 140, 46, 67)
+        Put(Me.FRM_TankConditions, Me.CMB_TankPressureUnits, 211, 46, 95)
+        Put(Me.FRM_TankConditions, Me.LBL_TankTemperature, 10, 75, Text:="Tank Temperature:")
+        Put(Me.FRM_TankConditions, Me.TXT_TankTemperature, 140, 72, 67)
+        Put(Me.FRM_TankConditions, Me.CMB_TankTemperatureUnits, 211, 72, 95)
+        '
+        'Pipe Depth: the pipe table with its depth basis and units; the variable area tank's table and
+        'diagram beside it.
+        '
+        Dim F2 As Control = Me._FRM_TabFolder_2
+        Put(F2, Me.FRM_DepthType, 4, 2, 340, 42, "Pipe Location Basis")
+        Me.OPT_TableTab_DepthType_Depth.Text = "Depth"
+        Me.OPT_TableTab_DepthType_Elevation.Text = "Elevation"
+        Put(Me.FRM_DepthType, OptionGroup(Me.OPT_TableTab_DepthType_Depth, Me.OPT_TableTab_DepthType_Elevation), 4, 12)
+        Put(F2, Me.LBL_PipeDepthUnits, 13, 57, Text:="Pipe Depth Units:")
+        Put(F2, Me.CMB_PipeDepthUnits, 150, 45, 95)
+        Put(F2, Me.BTN_DepthDefault, 255, 44, 150, 23, "Default Depths")
+        Put(F2, Me.GRD_PipeData, 4, 80, 500, 260)
+        Put(F2, Me.BTN_MakePipesSame, 4, 346, 220, 23, "Ma&ke All Pipes Same Depth")
+        Put(F2, Me.LBL_ZeroDepthMessage, 4, 378, Text:="")
+        Put(F2, Me.LBL_NeededPipes, 4, 398, Text:="")
+        Put(F2, Me.FRM_TankGeometry, 515, 4, 295, 265, "Tank Geometry")
+        Put(Me.FRM_TankGeometry, Me.LBL_TankVolumeUnits, 10, 20, Text:="Volume Units:")
+        Put(Me.FRM_TankGeometry, Me.CMB_TankVolumeUnits, 10, 37, 95)
+        Put(Me.FRM_TankGeometry, Me.GRD_TankVolume, 10, 64, 275, 160)
+        Put(Me.FRM_TankGeometry, Me.BTN_EditAreaGrid, 10, 230, 103, 23, "Edit Table")
+        Put(F2, Me.FRM_VariableTankDiagram, 515, 275, 295, 270)
+        Put(Me.FRM_VariableTankDiagram, Me.IMG_VariableTankAreaDiagram, 0, 0, 170, 260)
+        Put(Me.FRM_VariableTankDiagram, Me.LBL_TankLevel, 175, 20, Text:="")
+        Put(Me.FRM_VariableTankDiagram, Me.LBL_TankVolume, 175, 60, Text:="")
+        Put(Me.FRM_VariableTankDiagram, Me.LBL_TankDiagramBottom, 175, 240, Text:="Tank Bottom")
+        Put(Me.FRM_VariableTankDiagram, Me.LBL_VariableTankArea_Units_Caption, 175, 100, Text:="")
+        '
+        'Transient: the transient model, special condition and initiation with its events at the left,
+        'the transient data at the right.
+        '
+        Dim F3 As Control = Me._FRM_TabFolder_3
+        Put(F3, Me.LBL_TransientType, 13, 14, Text:="Transient Model:")
+        Put(F3, Me.CMB_TransientModel, 120, 11, 220)
+        With Me.CMB_TransientModel
+            .BindStart()
+            .AFTListAdd("None", 0)
+            .AFTListAdd("Liquid Surface Elevation", 1)
+            .AFTListAdd("Surface Pressure", 2)
+            .BindEnd()
+        End With
+        Put(F3, Me.FRM_ApplyTransient, 13, 31, 330, 63, "Transient Special Condition")
+        Put(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_None, 11, 17, Text:="&None")
+        Put(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_Ignore, 11, 38, Text:="I&gnore Transient Data")
+        Put(F3, Me.FRM_Event, 13, 104, 330, 355, "Initiation of Transient")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_Time, 22, 18, Text:="T&ime")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_Single, 22, 38, Text:="&Single Event")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_DualCyclic, 140, 18, Text:="Dual Event C&yclic")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_DualSequential, 140, 38, Text:="Dual Event Se&quential")
+        Place(Me.TAB_Event, Me.TAB_Event_FirstEvent, Me.TAB_Event_SecondEvent)
+        Put(Me.FRM_Event, Me.TAB_Event, 16, 62, 300, 285)
+        Me.TAB_Event_FirstEvent.Text = "First Event"
+        Me.TAB_Event_SecondEvent.Text = "S&econd Event"
+        Put(Me.TAB_Event_FirstEvent, Me.FRM_EventTab_FirstEvent, 0, 0)
+        Put(Me.TAB_Event_SecondEvent, Me.FRM_EventTab_SecondEvent, 0, 0)
+        EventFields(Me, "FirstEvent")
+        EventFields(Me, "SecondEvent")
+        Put(F3, Me.FRM_TransientData, 360, 31, 300, 450, "Transient Data")
+        Put(Me.FRM_TransientData, Me.LBL_HeatUnits, 10, 25, Text:="Heat Units:")
+        Put(Me.FRM_TransientData, Me.CMB_HeatUnits, 90, 22, 95)
+        Put(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Absolute, 16, 18, Text:="Absolute Transient")
+        Put(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Relative, 16, 38, Text:="Relative Transient")
+        Place(Me.TAB_TransientData, Me.TAB_TransientData_FirstTransient, Me.TAB_TransientData_SecondTransient)
+        Put(Me.FRM_TransientData, Me.TAB_TransientData, 16, 62, 270, 380)
+        Me.TAB_TransientData_FirstTransient.Text = "Transient"
+        Me.TAB_TransientData_SecondTransient.Text = "Second Transient"
+        Put(Me.TAB_TransientData_FirstTransient, Me.FRM_TransientTab_FirstTransient, 0, 0)
+        Put(Me.TAB_TransientData_SecondTransient, Me.FRM_TransientTab_SecondTransient, 0, 0)
+        TransientDataFields(Me, "FirstTransient", 262, 355)
+        TransientDataFields(Me, "SecondTransient", 262, 355)
+        Put(F3, Me.FRM_TransientAccuracy, 13, 470, 330, 50, "Transient Accuracy")
+        Me.OPT_TransAcc_Standard.Text = "Standard"
+        Me.OPT_TransAcc_High.Text = "High"
+        Put(Me.FRM_TransientAccuracy, OptionGroup(Me.OPT_TransAcc_Standard, Me.OPT_TransAcc_High), 6, 14)
+        Put(Me.FRM_TransientAccuracy, Me.BTN_TransAccInfo, 296, 16, 24, 23, "?")
+        Me.FRM_TransientAccuracy.Visible = False
+        '
+        'Optional, Cost
+        '
+        OptionalFrames(Me, Me._FRM_TabFolder_4)
+        Me.OPT_HeatType_Temperature.Text = "Temperature"
+        Me.OPT_HeatType_Enthalpy.Text = "Enthalpy"
+        Put(Me._FRM_TabFolder_4, OptionGroup(Me.OPT_HeatType_Temperature, Me.OPT_HeatType_Enthalpy), 250, 240)
+        Dim F5 As Control = Me._FRM_TabFolder_5
+        Put(F5, Me.FRM_Sizing, 17, 12, 300, 90, "Cost Report")
+        Put(Me.FRM_Sizing, Me.OPT_IncludeCost_DoNotInclude, 10, 20, Text:="Do Not Inclu&de Cost in Report")
+        Put(Me.FRM_Sizing, Me.OPT_IncludeCost_CostReportOnly, 10, 42, Text:="Include Cost in &Report")
+        Put(Me.FRM_Sizing, Me.OPT_IncludeCost_All, 10, 64, Text:="&Include in Cost Report and Sizing Calculations")
+        Put(F5, Me.LBL_CostDBDesc, 330, 16, Text:="Cost Information:")
+        Put(F5, Me.LST_CostsInfo, 330, 32, 334, 200)
+        Put(F5, Me.BTN_SetJctCost, 330, 240, 155, 23, "Cost Application...")
         '
         'The buttons, lists, options, boxes and grids run the form's own handlers
         '
