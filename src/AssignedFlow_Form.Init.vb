@@ -188,62 +188,124 @@ Partial Friend Class AssignedFlow_Form
         Me.OPT_HeatType_Temperature = New System.Windows.Forms.RadioButton With {.Name = "OPT_HeatType_Temperature", .Text = "Heat Type Temperature", .AutoSize = True}
         Me.LBL_LayersInfoHelp = New System.Windows.Forms.LinkLabel With {.Name = "LBL_LayersInfoHelp", .Text = "Layers Info Help", .AutoSize = True}
         Me.mEditGrid.Items.AddRange(New ToolStripItem() {Me.mPaste, Me.mClear, Me.mImport, Me.mCopy, Me.mAddTime, Me.ToolStripSeparator1, Me.ToolStripSeparator2, Me.mChangeMaxDataPoints})
-        Place(Me.FRM_EventTab_FirstEvent, Me.TXT_EventValue_FirstEvent, Me.CMB_EventParameter_FirstEvent, Me.LBL_EventParameter_FirstEvent,
-            Me.CMB_EventOperator_FirstEvent, Me.CMB_EventSecondObject_FirstEvent, Me.CMB_EventSecondLocation_FirstEvent,
-            Me.CMB_EventFirstObject_FirstEvent, Me.CMB_EventFirstLocation_FirstEvent, Me.CMB_EventValueUnits_FirstEvent, Me.LBL_Operator_FirstEvent,
-            Me.LBL_EventSecondObject_FirstEvent, Me.LBL_EventFirstObject_FirstEvent, Me.LBL_EventValue_FirstEvent)
-        Place(Me.FRM_EventTab_SecondEvent, Me.TXT_EventValue_SecondEvent, Me.CMB_EventParameter_SecondEvent, Me.LBL_EventParameter_SecondEvent,
-            Me.CMB_EventOperator_SecondEvent, Me.CMB_EventValueUnits_SecondEvent, Me.CMB_EventFirstLocation_SecondEvent,
-            Me.CMB_EventFirstObject_SecondEvent, Me.CMB_EventSecondLocation_SecondEvent, Me.CMB_EventSecondObject_SecondEvent,
-            Me.LBL_EventValue_SecondEvent, Me.LBL_EventFirstObject_SecondEvent, Me.LBL_EventSecondObject_SecondEvent, Me.LBL_Operator_SecondEvent)
-        Place(Me.TAB_Event_FirstEvent, Me.FRM_EventTab_FirstEvent)
-        Place(Me.TAB_Event_SecondEvent, Me.FRM_EventTab_SecondEvent)
-        Place(Me.FRM_Event, Me.OPT_StartTransient_Time, Me.OPT_StartTransient_Single, Me.OPT_StartTransient_DualCyclic,
-            Me.OPT_StartTransient_DualSequential)
-        Place(Me.FRM_ReferencePressure, Me.CHK_ReferencePressure, Me.TXT_ReferencePressure, Me.CMB_ReferencePressureUnits,
-            Me.OPT_ReferencePressure_Pressure, Me.OPT_ReferencePressure_Head)
-        Place(Me.FRM_Icon, Me.CMB_IconSize, Me.CHK_DefaultIconSize, Me.LBL_IconSize, Me.BTN_ChangeIcon, Me.IMG_Icon)
-        Place(Me.FRM_Design, Me.TXT_DesignFactorJct, Me.LBL_DesignFactorJct)
-        Place(Me.FRM_InitialPressure, Me.CMB_InitialPressureUnits, Me.TXT_InitialPressure, Me.OPT_InitialPressure_Pressure, Me.OPT_InitialPressure_Head,
-            Me.LBL_InitialPressure)
-        Place(Me.FRM_LossFactor, Me.TXT_Loss, Me.LBL_Loss)
-        Place(Me.FRM_TransientTab_SecondTransient, Me.GRD_TransientData_SecondTransient, Me.BTN_ShowGraph_SecondTransient,
-            Me.CHK_RepeatTransient_SecondTransient, Me.BTN_EditTransGrid_SecondTransient)
-        Place(Me.TAB_TransientData, Me.TAB_TransientData_FirstTransient, Me.TAB_TransientData_SecondTransient)
-        Place(Me.TAB_Event, Me.TAB_Event_FirstEvent, Me.TAB_Event_SecondEvent)
-        Place(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_None, Me.OPT_ApplyTransient_NoReflections, Me.OPT_ApplyTransient_Ignore)
-        Place(Me.FRM_Pipes, Me.LBL_UpstreamPipe, Me.LBL_DownstreamPipe, Me.LBL_ConnectedPipe_Upstream, Me.LBL_ConnectedPipe_Downstream)
-        Place(Me.FRM_Elevation, Me.CMB_ElevationUnits, Me.TXT_Elevation)
-        Place(Me.FRM_Flow, Me.CMB_FlowTypeSlurry, Me.CMB_FlowUnits, Me.OPT_Flow_Mass, Me.OPT_Flow_Volumetric, Me.LBL_FlowRate)
-        Place(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Absolute, Me.OPT_AbsoluteTransient_Relative)
-        Place(Me.FRM_TransientTab_FirstTransient, Me.CHK_RepeatTransient_FirstTransient, Me.BTN_ShowGraph_FirstTransient,
-            Me.GRD_TransientData_FirstTransient, Me.BTN_EditTransGrid_FirstTransient)
-        Place(Me.FRM_Display, Me.CHK_DisplayNumber, Me.CHK_DisplayName)
-        Place(Me.FRM_SpecialCondition, Me.OPT_SpecialCondition_None, Me.OPT_SpecialCondition_FlowOff)
-        Place(Me.FRM_HeatType, Me.OPT_HeatType_Enthalpy, Me.OPT_HeatType_Temperature)
-        Place(Me._FRM_TabFolder_1, Me.TAB_TransientData, Me.TAB_Event, Me.FRM_TransientTab_FirstTransient, Me.FRM_TransientTab_SecondTransient,
-            Me.FRM_TransientData, Me.FRM_Event, Me.LBL_InfinitePipe, Me.FRM_ApplyTransient, Me.CHK_Periodic, Me.CMB_AmplitudeUnits, Me.TXT_Amplitude,
-            Me.TXT_Frequency, Me.CHK_ChoppedSine, Me.LBL_Amplitude, Me.LBL_Frequency, Me.FRM_Periodic)
-        Place(Me._FRM_DesignAlerts, Me.LST_DesignAlerts, Me.BTN_DAInvert, Me.BTN_DAAll, Me.BTN_DANone, Me.BTN_DAManager)
-        Place(Me._FRM_TabFolder_0, Me.FRM_Pipes, Me.FRM_Elevation, Me.CMB_Fluid, Me.CMB_TemperatureUnits, Me.TXT_Temperature, Me.LBL_Temperature,
-            Me.LBL_Static, Me.TXT_Flow, Me.LBL_Fluid, Me.FRM_Flow, Me.OPT_Location_Inflow, Me.OPT_Location_Outflow, Me.FRM_Type, Me.FRM_LossFactor,
-            Me.Label3)
-        Place(Me._FRM_TabFolder_2, Me.FRM_ReferencePressure, Me.FRM_Icon, Me.FRM_Design, Me.CMB_InitialTemperatureUnits, Me.TXT_InitialTemperature,
-            Me.LBL_InitialTemperature, Me.FRM_InitialPressure, Me.FRM_Display, Me.FRM_SpecialCondition, Me.FRM_HeatType)
-        Place(Me._FRM_TabFolder_3, Me.LST_CostsInfo, Me.BTN_SetJctCost, Me.OPT_IncludeCost_DoNotInclude, Me.OPT_IncludeCost_CostReportOnly,
-            Me.OPT_IncludeCost_All, Me.FRM_Sizing, Me.LBL_CostDBDesc)
-        Place(Me._FRM_TabFolder_4, Me.BTN_ClearText, Me.TXT_Notes)
-        Place(Me._FRM_TabFolder_5, Me.LST_Undefined, Me.LBL_Undefined)
-        Place(Me.TAB_FlowModel, Me._FRM_TabFolder_0)
-        Place(Me.TAB_Transient, Me._FRM_TabFolder_1)
-        Place(Me.TAB_Optional, Me._FRM_TabFolder_2)
-        Place(Me.TAB_Sizing, Me._FRM_TabFolder_3)
-        Place(Me.TAB_Notes, Me._FRM_TabFolder_4)
-        Place(Me.TAB_Status, Me._FRM_TabFolder_5)
-        Place(Me.TAB_DesignAlerts, Me._FRM_DesignAlerts)
+        '
+        'The layout: the number, name and library boxes, the pipes and elevation frames and OK, Cancel,
+        'Jump and Help at the top, the specification tabs below; Flow Model holds the flow location,
+        'the flow and the loss factor, Transient the special condition, the periodic flow and the
+        'initiation with its events at the left and the transient data at the right.
+        '
+        Me.ClientSize = New Size(835, 712)
+        JunctionHeader(Me, 740)
+        Put(Me, Me.FRM_Pipes, 353, 2, 250, 48, "")
+        Put(Me.FRM_Pipes, Me.LBL_UpstreamPipe, 8, 13, Text:="Upstream Pipe:")
+        Put(Me.FRM_Pipes, Me.LBL_ConnectedPipe_Upstream, 112, 13, Text:="")
+        Put(Me.FRM_Pipes, Me.LBL_DownstreamPipe, 8, 29, Text:="Downstream Pipe:")
+        Put(Me.FRM_Pipes, Me.LBL_ConnectedPipe_Downstream, 112, 29, Text:="")
+        Put(Me, Me.FRM_Elevation, 353, 52, 203, 47, "Ele&vation")
+        Put(Me.FRM_Elevation, Me.TXT_Elevation, 12, 19, 63)
+        Put(Me.FRM_Elevation, Me.CMB_ElevationUnits, 79, 19, 91)
         Place(Me.TAB_Specs, Me.TAB_FlowModel, Me.TAB_Transient, Me.TAB_Optional, Me.TAB_Sizing, Me.TAB_Notes, Me.TAB_Status, Me.TAB_DesignAlerts)
-        Place(Me, Me.CMB_SameAs, Me.BTN_Jump, Me.CMB_Name, Me.TXT_JctNumber, Me.CMB_CustomList, Me.LBL_ReadOnly, Me.LBL_JctNumber, Me.LBL_SameAs,
-            Me.LBL_Name, Me.LBL_CustomList, Me.LBL_LayersInfoHelp, Me.TAB_Specs, Me.BTN_OK, Me.BTN_Cancel, Me.BTN_Help)
+        Put(Me, Me.TAB_Specs, 10, 126, 815, 580)
+        For Each Page In {Tuple.Create(Of Control, Control, String)(Me.TAB_FlowModel, Me._FRM_TabFolder_0, "Flow Mode&l"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Transient, Me._FRM_TabFolder_1, "T&ransient"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Optional, Me._FRM_TabFolder_2, "O&ptional"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Sizing, Me._FRM_TabFolder_3, "Cost"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Notes, Me._FRM_TabFolder_4, "No&tes"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Status, Me._FRM_TabFolder_5, "S&tatus"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_DesignAlerts, Me._FRM_DesignAlerts, "&Design Alerts")}
+            Page.Item1.Text = Page.Item3
+            Put(Page.Item1, Page.Item2, 0, 0, 805, 552)
+        Next
+        CommonPages(Me, Me._FRM_DesignAlerts, Me._FRM_TabFolder_4, Me._FRM_TabFolder_5, 805, 552)
+        '
+        'Flow Model
+        '
+        Dim F0 As Control = Me._FRM_TabFolder_0
+        Put(F0, Me.FRM_Type, 10, 10, 265, 48, "Flow Location")
+        Put(Me.FRM_Type, Me.OPT_Location_Inflow, 10, 20, Text:="Inflow")
+        Put(Me.FRM_Type, Me.OPT_Location_Outflow, 120, 20, Text:="Outflow")
+        Put(F0, Me.FRM_Flow, 10, 65, 265, 93, "Flow")
+        Put(Me.FRM_Flow, Me.OPT_Flow_Volumetric, 10, 20, Text:="Volumetric")
+        Put(Me.FRM_Flow, Me.OPT_Flow_Mass, 120, 20, Text:="Mass")
+        Put(Me.FRM_Flow, Me.LBL_FlowRate, 10, 52, Text:="Flow Rate:")
+        Put(Me.FRM_Flow, Me.TXT_Flow, 90, 49, 70)
+        Put(Me.FRM_Flow, Me.CMB_FlowUnits, 165, 49, 90)
+        Put(Me.FRM_Flow, Me.CMB_FlowTypeSlurry, 261, 49, 100)
+        Put(F0, Me.FRM_LossFactor, 10, 165, 265, 48, "Loss Factor")
+        Put(Me.FRM_LossFactor, Me.LBL_Loss, 10, 22, Text:="K:")
+        Put(Me.FRM_LossFactor, Me.TXT_Loss, 90, 19, 70)
+        Put(F0, Me.LBL_Fluid, 300, 13, Text:="Fluid:")
+        Put(F0, Me.CMB_Fluid, 400, 10, 160)
+        Put(F0, Me.LBL_Temperature, 300, 38, Text:="Temperature:")
+        Put(F0, Me.TXT_Temperature, 400, 35, 70)
+        Put(F0, Me.CMB_TemperatureUnits, 475, 35, 90)
+        Put(F0, Me.LBL_Static, 570, 38, Text:="(Static)")
+        '
+        'Transient
+        '
+        Dim F1 As Control = Me._FRM_TabFolder_1
+        Put(F1, Me.FRM_ApplyTransient, 13, 10, 330, 80, "Transient Special Condition")
+        Put(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_None, 11, 17, Text:="&None")
+        Put(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_NoReflections, 11, 37, Text:="No &Reflections (Infinite Pipe)")
+        Put(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_Ignore, 11, 57, Text:="I&gnore Transient Data")
+        Put(F1, Me.LBL_InfinitePipe, 13, 94, 330, 17, "")
+        Put(F1, Me.CHK_Periodic, 21, 114, Text:="&Periodic Flow")
+        Put(F1, Me.FRM_Periodic, 13, 134, 330, 75, "")
+        Put(Me.FRM_Periodic, Me.LBL_Amplitude, 10, 15, Text:="Amplitude:")
+        Put(Me.FRM_Periodic, Me.TXT_Amplitude, 90, 12, 70)
+        Put(Me.FRM_Periodic, Me.CMB_AmplitudeUnits, 165, 12, 90)
+        Put(Me.FRM_Periodic, Me.LBL_Frequency, 10, 40, Text:="Frequency (Hz):")
+        Put(Me.FRM_Periodic, Me.TXT_Frequency, 110, 37, 70)
+        Put(Me.FRM_Periodic, Me.CHK_ChoppedSine, 190, 38, Text:="Chopped Sine")
+        Put(F1, Me.FRM_Event, 13, 215, 330, 330, "Initiation of Transient")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_Time, 22, 18, Text:="T&ime")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_Single, 22, 38, Text:="&Single Event")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_DualCyclic, 140, 18, Text:="Dual Event C&yclic")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_DualSequential, 140, 38, Text:="Dual Event Se&quential")
+        Place(Me.TAB_Event, Me.TAB_Event_FirstEvent, Me.TAB_Event_SecondEvent)
+        Put(Me.FRM_Event, Me.TAB_Event, 16, 62, 300, 260)
+        Me.TAB_Event_FirstEvent.Text = "First Event"
+        Me.TAB_Event_SecondEvent.Text = "S&econd Event"
+        Put(Me.TAB_Event_FirstEvent, Me.FRM_EventTab_FirstEvent, 0, 0)
+        Put(Me.TAB_Event_SecondEvent, Me.FRM_EventTab_SecondEvent, 0, 0)
+        EventFields(Me, "FirstEvent")
+        EventFields(Me, "SecondEvent")
+        Put(F1, Me.FRM_TransientData, 360, 10, 300, 450, "Transient Data")
+        Put(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Absolute, 16, 18, Text:="Absolute Transient")
+        Put(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Relative, 16, 38, Text:="Relative Transient")
+        Place(Me.TAB_TransientData, Me.TAB_TransientData_FirstTransient, Me.TAB_TransientData_SecondTransient)
+        Put(Me.FRM_TransientData, Me.TAB_TransientData, 16, 62, 270, 380)
+        Me.TAB_TransientData_FirstTransient.Text = "Transient"
+        Me.TAB_TransientData_SecondTransient.Text = "Second Transient"
+        Put(Me.TAB_TransientData_FirstTransient, Me.FRM_TransientTab_FirstTransient, 0, 0)
+        Put(Me.TAB_TransientData_SecondTransient, Me.FRM_TransientTab_SecondTransient, 0, 0)
+        TransientDataFields(Me, "FirstTransient", 262, 355)
+        TransientDataFields(Me, "SecondTransient", 262, 355)
+        '
+        'Optional, Cost
+        '
+        Dim F2 As Control = Me._FRM_TabFolder_2
+        OptionalFrames(Me, F2)
+        Put(F2, Me.LBL_LayersInfoHelp, 14, 300, 234, 56)
+        Put(Me.FRM_SpecialCondition, Me.OPT_SpecialCondition_None, 16, 21, Text:="&None")
+        Put(Me.FRM_SpecialCondition, Me.OPT_SpecialCondition_FlowOff, 16, 42, Text:="Flow Off")
+        Put(F2, Me.FRM_ReferencePressure, 250, 175, 300, 75, "")
+        Put(F2, Me.CHK_ReferencePressure, 258, 153, Text:="Reference Pressure")
+        Put(Me.FRM_ReferencePressure, Me.OPT_ReferencePressure_Head, 16, 18, Text:="Hea&d (HGL)")
+        Put(Me.FRM_ReferencePressure, Me.OPT_ReferencePressure_Pressure, 112, 18, Text:="Pressu&re")
+        Put(Me.FRM_ReferencePressure, Me.TXT_ReferencePressure, 14, 44, 67)
+        Put(Me.FRM_ReferencePressure, Me.CMB_ReferencePressureUnits, 89, 44, 96)
+        Put(F2, Me.FRM_HeatType, 250, 260, 250, 45, "Heat Transfer Basis")
+        Put(Me.FRM_HeatType, Me.OPT_HeatType_Temperature, 16, 18, Text:="Temperature")
+        Put(Me.FRM_HeatType, Me.OPT_HeatType_Enthalpy, 130, 18, Text:="Enthalpy")
+        Dim F3 As Control = Me._FRM_TabFolder_3
+        Put(F3, Me.FRM_Sizing, 17, 12, 300, 90, "Cost Report")
+        Put(Me.FRM_Sizing, Me.OPT_IncludeCost_DoNotInclude, 10, 20, Text:="Do Not Inclu&de Cost in Report")
+        Put(Me.FRM_Sizing, Me.OPT_IncludeCost_CostReportOnly, 10, 42, Text:="Include Cost in &Report")
+        Put(Me.FRM_Sizing, Me.OPT_IncludeCost_All, 10, 64, Text:="&Include in Cost Report and Sizing Calculations")
+        Put(F3, Me.LBL_CostDBDesc, 330, 16, Text:="Cost Information:")
+        Put(F3, Me.LST_CostsInfo, 330, 32, 334, 200)
+        Put(F3, Me.BTN_SetJctCost, 330, 240, 155, 23, "Cost Application...")
     End Sub
 
 End Class

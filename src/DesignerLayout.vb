@@ -87,6 +87,7 @@ Friend Module DesignerLayout
     ' Puts the window's controls named in Specs ("NAME X Y W H Text", W and H 0 to keep the
     ' control's own, no text to keep its own) into Parent; a name the window lacks is passed over.
     Friend Sub Lay(ByVal Frm As Control, ByVal Parent As Control, ByVal ParamArray Specs() As String)
+        If Parent Is Nothing Then Exit Sub
         For Each Spec As String In Specs
             Dim w() As String = Spec.Split(New Char() {" "c}, 6)
             Dim c As Control = Part(Frm, w(0))
@@ -144,6 +145,8 @@ Friend Module DesignerLayout
         Lay(Frm, Part(Frm, "FRM_Display"), "CHK_DisplayNumber 16 20 127 19 Junction Numb&er", "CHK_DisplayName 16 45 127 19 J&unction Name")
         Lay(Frm, Page, "FRM_InitialPressure 14 8 210 110 Initial Guesses", "FRM_Design 14 124 230 45 Design Factor", "FRM_Icon 14 175 230 104 Workspace Icon",
             "FRM_SpecialCondition 250 8 181 72 Special Condition", "FRM_Display 250 91 149 72 Display on Workspace", "LBL_LayersInfoHelp 250 175 234 56")
+        ' The initial guess options name the box, as the windows that hide the caption have it.
+        If Part(Frm, "LBL_InitialPressure") IsNot Nothing Then Part(Frm, "LBL_InitialPressure").Visible = False
         Dim l As Label = TryCast(Part(Frm, "LBL_LayersInfoHelp"), Label)
         If l IsNot Nothing Then
             l.AutoSize = False

@@ -220,68 +220,168 @@ Partial Friend Class SurgeTank_Form
         Me.BTN_EditTransGrid_SecondTransient = New AFTButtonSplit With {.Name = "BTN_EditTransGrid_SecondTransient", .Text = "Edit Trans Grid Second Transient"}
         Me.LBL_LayersInfoHelp = New LinkLabel With {.Name = "LBL_LayersInfoHelp", .Text = "Layers Info Help", .AutoSize = True}
         Me.mEditGrid.Items.AddRange(New ToolStripItem() {Me.mPaste, Me.mClear, Me.mImport, Me.mCopy, Me.mAddTime, Me.ToolStripSeparator1, Me.ToolStripSeparator2, Me.mChangeMaxDataPoints})
-        Place(Me.FRM_EventTab_FirstEvent, Me.CMB_EventParameter_FirstEvent, Me.CMB_EventValueUnits_FirstEvent, Me.TXT_EventValue_FirstEvent,
-            Me.CMB_EventFirstLocation_FirstEvent, Me.CMB_EventFirstObject_FirstEvent, Me.CMB_EventSecondLocation_FirstEvent,
-            Me.CMB_EventSecondObject_FirstEvent, Me.CMB_EventOperator_FirstEvent, Me.LBL_EventParameter_FirstEvent, Me.LBL_EventValue_FirstEvent,
-            Me.LBL_EventFirstObject_FirstEvent, Me.LBL_EventSecondObject_FirstEvent, Me.LBL_Operator_FirstEvent)
-        Place(Me.FRM_EventTab_SecondEvent, Me.CMB_EventOperator_SecondEvent, Me.CMB_EventSecondObject_SecondEvent,
-            Me.CMB_EventSecondLocation_SecondEvent, Me.CMB_EventFirstObject_SecondEvent, Me.CMB_EventFirstLocation_SecondEvent,
-            Me.TXT_EventValue_SecondEvent, Me.CMB_EventValueUnits_SecondEvent, Me.CMB_EventParameter_SecondEvent, Me.LBL_Operator_SecondEvent,
-            Me.LBL_EventSecondObject_SecondEvent, Me.LBL_EventFirstObject_SecondEvent, Me.LBL_EventValue_SecondEvent, Me.LBL_EventParameter_SecondEvent)
-        Place(Me.TAB_Event_FirstEvent, Me.FRM_EventTab_FirstEvent)
-        Place(Me.TAB_Event_SecondEvent, Me.FRM_EventTab_SecondEvent)
-        Place(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Absolute, Me.OPT_AbsoluteTransient_Relative)
-        Place(Me.FRM_TransientTab_FirstTransient, Me.BTN_ShowGraph_FirstTransient, Me.CHK_RepeatTransient_FirstTransient,
-            Me.GRD_TransientData_FirstTransient, Me.BTN_EditTransGrid_FirstTransient)
-        Place(Me.FRM_TransientTab_SecondTransient, Me.CHK_RepeatTransient_SecondTransient, Me.BTN_ShowGraph_SecondTransient,
-            Me.GRD_TransientData_SecondTransient, Me.BTN_EditTransGrid_SecondTransient)
-        Place(Me.FRM_Event, Me.OPT_StartTransient_Time, Me.OPT_StartTransient_Single, Me.OPT_StartTransient_DualCyclic,
-            Me.OPT_StartTransient_DualSequential)
-        Place(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_None, Me.OPT_ApplyTransient_Ignore)
-        Place(Me.FRM_SpecialCondition, Me.OPT_SpecialCondition_None, Me.OPT_SpecialCondition_IgnoreSurgeTank)
-        Place(Me.FRM_Display, Me.CHK_DisplayNumber, Me.CHK_DisplayName)
-        Place(Me.FRM_Icon, Me.CHK_DefaultIconSize, Me.CMB_IconSize, Me.BTN_ChangeIcon, Me.LBL_IconSize, Me.IMG_Icon)
-        Place(Me.FRM_DippingTube, Me.TXT_DippingTubeHeight, Me.CMB_DippingTubeHeightUnits, Me.LBL_DippingTubeHeight)
-        Place(Me.TAB_TransientData, Me.TAB_TransientData_FirstTransient, Me.TAB_TransientData_SecondTransient)
-        Place(Me.TAB_Event, Me.TAB_Event_FirstEvent, Me.TAB_Event_SecondEvent)
-        Place(Me.FRM_CheckValve, Me.FRM_CheckValveLoss, Me.TXT_CheckValveCv)
-        Place(Me.FRM_ShortPipe, Me.LBL_FrictionFactor, Me.TXT_FrictionFactor, Me.LBL_Length, Me.TXT_Length, Me.CMB_LengthUnits, Me.LBL_PipeDiameter,
-            Me.TXT_PipeDiameter, Me.CMB_PipeDiameterUnits, Me.LBL_ElevChange, Me.TXT_ElevChange, Me.CMB_ElevChangeUnits)
-        Place(Me.FRM_FlowRestrictor, Me.LBL_Cd_In, Me.TXT_Cd_In, Me.LBL_Cd_Out, Me.TXT_Cd_Out, Me.TXT_FlowArea, Me.CMB_FlowAreaUnits)
-        Place(Me.FRM_SurgeTankArea, Me.OPT_TankArea_Constant, Me.OPT_TankArea_Variable)
-        Place(Me.FRM_InitialCheckValveState, Me.OPT_InitialCheckValveState_Open, Me.OPT_InitialCheckValveState_Closed)
-        Place(Me.FRM_DeltaPressureType, Me.OPT_DeltaPressureType_Pressure, Me.OPT_DeltaPressureType_Head)
-        Place(Me._FRM_TabFolder_0, Me.LBL_FlowArea, Me.LBL_TankHeight, Me.LBL_SurfacePressure, Me.BTN_MakePipesSame, Me.CMB_ElevDeltaUnits,
-            Me.GRD_PipeData, Me.CMB_ElevationUnits, Me.TXT_Elevation, Me.LBL_NeededPipes, Me.FRM_InitialHead, Me.FRM_DippingTube, Me.TXT_Polytropic,
-            Me.LBL_Polytropic, Me.Label3, Me.LBL_JctElevation, Me.LBL_InitialLiquidHeight, Me.CHK_SpecifyPipeElevChange,
-            Me.FRM_OptionalTab_CrossSectionalArea, OptionGroup(Me.OPT_ChkValveLossType_Cv, Me.OPT_ChkValveLossType_None), Me.FRM_InitialLiquidHeightSel,
-            OptionGroup(Me.OPT_LiquidHeightUnknown), OptionGroup(Me.OPT_LiquidHeightKnown_ZeroFlow, Me.OPT_LiquidHeightKnown_PossibleFlow),
-            Me.BTN_LiquidHeightKnown_FlowPossible_Info, Me.BTN_LiquidHeightKnown_FlowZero_Info, Me.BTN_LiquidHeightUnknown_Info,
-            Me.BTN_VariableTankDetails, Me.CMB_TankVolumeUnits, Me.FRM_SurgeTankArea, Me.CMB_TankAreaUnits, Me.TXT_TankArea, Me.GRD_SurgeTankVolume,
-            Me.FRM_CheckValve, Me.FRM_InitialCheckValveState, Me.FRM_DeltaPressureType, Me.CMB_DeltaPressureUnits, Me.TXT_DeltaPressure,
-            Me.TXT_TankHeight, Me.CMB_TankHeightUnits, Me.CMB_SurfacePressureUnits, Me.TXT_SurfacePressure, Me.FRM_ShortPipe,
-            Me.FRM_FlowRestrictor, Me.IMG_SurgeTankUpper, Me.IMG_TankLower, Me.IMG_SurfacePressureLeader,
-            Me.IMG_DetailView, Me.IMG_CheckValve, Me.IMG_Orifice, Me.IMG_InitialLiquidHeight, Me.IMG_ConstantAreaDippingTube_Highlight,
-            Me.IMG_VariableAreaDippingTube_Highlight, Me.IMG_InitialLiquidHeight_Diagram_Unknown, Me.IMG_InitialLiquidHeight_Diagram_KnownZero,
-            Me.IMG_InitialLiquidHeight_Diagram_KnownPossible, Me.IMG_NoConnector_Mask, Me.LBL_TankDiagramBottom, Me.LBL_TankVolume, Me.LBL_TankLevel,
-            Me.IMG_VariableTankAreaDiagram, Me.LBL_TankVolumeUnits, Me.BTN_EditAreaGrid)
-        Place(Me._FRM_TabFolder_2, Me.FRM_TransientData, Me.FRM_TransientTab_FirstTransient, Me.FRM_TransientTab_SecondTransient, Me.FRM_Event,
-            Me.FRM_ApplyTransient, Me.TAB_TransientData, Me.TAB_Event)
-        Place(Me._FRM_TabFolder_3, Me.FRM_SpecialCondition, Me.FRM_Display, Me.FRM_Icon, Me.TXT_InitialPressure, Me.CMB_InitialPressureUnits,
-            Me.OPT_InitialPressure_Pressure, Me.OPT_InitialPressure_Head, Me.TXT_ReferencePressure, Me.CMB_ReferencePressureUnits)
-        Place(Me._FRM_TabFolder_4, Me.TXT_Notes, Me.BTN_ClearText)
-        Place(Me._FRM_TabFolder_5, Me.LST_Undefined, Me.LBL_Undefined)
-        Place(Me._FRM_DesignAlerts, Me.BTN_DAInvert, Me.BTN_DAAll, Me.BTN_DANone, Me.BTN_DAManager, Me.LST_DesignAlerts)
-        Place(Me.TAB_Pipes, Me._FRM_TabFolder_1)
-        Place(Me.TAB_Transient, Me._FRM_TabFolder_2)
-        Place(Me.TAB_Optional, Me._FRM_TabFolder_3)
-        Place(Me.TAB_Notes, Me._FRM_TabFolder_4)
-        Place(Me.TAB_Status, Me._FRM_TabFolder_5)
-        Place(Me.TAB_DesignAlerts, Me._FRM_DesignAlerts)
-        Place(Me.TAB_TankModel, Me._FRM_TabFolder_0)
+        '
+        'The layout: the number, name and library boxes and OK, Cancel, Jump and Help at the top, the
+        'specification tabs below. Tank Model holds the elevation, surface pressure, height, area,
+        'dipping tube, check valve, flow restrictor and short pipe at the left (the last three stacked
+        'as the code stacks them) and the tank diagram with the initial liquid height choice, whose
+        'diagrams the code places, at the right.
+        '
+        Me.ClientSize = New Size(839, 712)
+        JunctionHeader(Me, 740)
         Place(Me.TAB_Specs, Me.TAB_TankModel, Me.TAB_Pipes, Me.TAB_Transient, Me.TAB_Optional, Me.TAB_Notes, Me.TAB_Status, Me.TAB_DesignAlerts)
-        Place(Me, Me.CMB_SameAs, Me.BTN_Jump, Me.CMB_Name, Me.TXT_JctNumber, Me.CMB_CustomList, Me.LBL_ReadOnly, Me.LBL_JctNumber, Me.LBL_SameAs,
-            Me.LBL_Name, Me.LBL_CustomList, Me.LBL_LayersInfoHelp, Me.TAB_Specs, Me.BTN_OK, Me.BTN_Cancel, Me.BTN_Help)
+        Put(Me, Me.TAB_Specs, 10, 126, 819, 580)
+        For Each Page In {Tuple.Create(Of Control, Control, String)(Me.TAB_TankModel, Me._FRM_TabFolder_0, "Tank Mode&l"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Pipes, Me._FRM_TabFolder_1, "&Pipes"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Transient, Me._FRM_TabFolder_2, "T&ransient"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Optional, Me._FRM_TabFolder_3, "O&ptional"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Notes, Me._FRM_TabFolder_4, "No&tes"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_Status, Me._FRM_TabFolder_5, "S&tatus"),
+                          Tuple.Create(Of Control, Control, String)(Me.TAB_DesignAlerts, Me._FRM_DesignAlerts, "&Design Alerts")}
+            Page.Item1.Text = Page.Item3
+            Put(Page.Item1, Page.Item2, 0, 0, 809, 552)
+        Next
+        CommonPages(Me, Me._FRM_DesignAlerts, Me._FRM_TabFolder_4, Me._FRM_TabFolder_5, 809, 552)
+        '
+        'Tank Model
+        '
+        Dim F0 As Control = Me._FRM_TabFolder_0
+        For Each r In {Tuple.Create(Of Control, Control, Control, Integer, String)(Me.LBL_JctElevation, Me.TXT_Elevation, Me.CMB_ElevationUnits, 10, "Junction Elevation:"),
+                       Tuple.Create(Of Control, Control, Control, Integer, String)(Me.LBL_SurfacePressure, Me.TXT_SurfacePressure, Me.CMB_SurfacePressureUnits, 35, "Surface Pressure:"),
+                       Tuple.Create(Of Control, Control, Control, Integer, String)(Me.LBL_TankHeight, Me.TXT_TankHeight, Me.CMB_TankHeightUnits, 60, "Tank Height (optional):")}
+            Put(F0, r.Item1, 10, r.Item4 + 3, Text:=r.Item5)
+            Put(F0, r.Item2, 170, r.Item4, 67)
+            Put(F0, r.Item3, 241, r.Item4, 90)
+        Next
+        Put(F0, Me.FRM_SurgeTankArea, 10, 86, 380, 70, "Tank Cross-Sectional Area")
+        Put(Me.FRM_SurgeTankArea, Me.OPT_TankArea_Constant, 10, 20, Text:="Constant:")
+        Put(Me.FRM_SurgeTankArea, Me.TXT_TankArea, 160, 19, 67)
+        Put(Me.FRM_SurgeTankArea, Me.CMB_TankAreaUnits, 231, 19, 90)
+        Put(Me.FRM_SurgeTankArea, Me.OPT_TankArea_Variable, 10, 43, Text:="Variable")
+        Put(Me.FRM_SurgeTankArea, Me.BTN_VariableTankDetails, 160, 41, 161, 23, "Variable Area Details...")
+        Put(F0, Me.FRM_DippingTube, 10, 161, 380, 72)
+        Me.FRM_DippingTube.AFTText = "Dipping Tube"
+        Put(Me.FRM_DippingTube, Me.LBL_DippingTubeHeight, 10, 26, Text:="Dipping Tube Height:")
+        Put(Me.FRM_DippingTube, Me.TXT_DippingTubeHeight, 160, 23, 67)
+        Put(Me.FRM_DippingTube, Me.CMB_DippingTubeHeightUnits, 231, 23, 90)
+        Put(Me.FRM_DippingTube, Me.LBL_Polytropic, 10, 50, Text:="Polytropic Constant:")
+        Put(Me.FRM_DippingTube, Me.TXT_Polytropic, 160, 47, 67)
+        Put(F0, Me.FRM_CheckValve, 10, 238, 380, 110)
+        Me.FRM_CheckValve.AFTText = "Check Valve"
+        Put(Me.FRM_CheckValve, Me.FRM_InitialCheckValveState, 10, 20, 150, 42, "Initial State")
+        Put(Me.FRM_InitialCheckValveState, Me.OPT_InitialCheckValveState_Open, 8, 17, Text:="Open")
+        Put(Me.FRM_InitialCheckValveState, Me.OPT_InitialCheckValveState_Closed, 75, 17, Text:="Closed")
+        Put(Me.FRM_CheckValve, Me.FRM_CheckValveLoss, 170, 20, 200, 42, "Loss")
+        Put(Me.FRM_CheckValveLoss, Me.OPT_ChkValveLossType_None, 8, 17, Text:="None")
+        Put(Me.FRM_CheckValveLoss, Me.OPT_ChkValveLossType_Cv, 70, 17, Text:="Cv:")
+        Put(Me.FRM_CheckValveLoss, Me.TXT_CheckValveCv, 125, 16, 65)
+        Put(Me.FRM_CheckValve, Me.FRM_DeltaPressureType, 10, 64, 360, 42, "Delta Pressure to Reopen")
+        Put(Me.FRM_DeltaPressureType, Me.OPT_DeltaPressureType_Pressure, 8, 17, Text:="Pressure")
+        Put(Me.FRM_DeltaPressureType, Me.OPT_DeltaPressureType_Head, 90, 17, Text:="Head")
+        Put(Me.FRM_DeltaPressureType, Me.TXT_DeltaPressure, 170, 15, 67)
+        Put(Me.FRM_DeltaPressureType, Me.CMB_DeltaPressureUnits, 241, 15, 90)
+        Put(F0, Me.FRM_FlowRestrictor, 10, 353, 380, 72)
+        Me.FRM_FlowRestrictor.AFTText = "Flow Restrictor (Orifice)"
+        Put(Me.FRM_FlowRestrictor, Me.LBL_Cd_In, 10, 26, Text:="Cd In:")
+        Put(Me.FRM_FlowRestrictor, Me.TXT_Cd_In, 60, 23, 53)
+        Put(Me.FRM_FlowRestrictor, Me.LBL_Cd_Out, 130, 26, Text:="Cd Out:")
+        Put(Me.FRM_FlowRestrictor, Me.TXT_Cd_Out, 185, 23, 53)
+        Put(Me.FRM_FlowRestrictor, Me.LBL_FlowArea, 10, 50, Text:="Flow Area:")
+        Put(Me.FRM_FlowRestrictor, Me.TXT_FlowArea, 160, 47, 67)
+        Put(Me.FRM_FlowRestrictor, Me.CMB_FlowAreaUnits, 231, 47, 90)
+        Put(F0, Me.FRM_ShortPipe, 10, 430, 380, 118)
+        Me.FRM_ShortPipe.AFTText = "Short Connector Pipe"
+        For Each r In {Tuple.Create(Of Control, Control, Control, Integer, String)(Me.LBL_PipeDiameter, Me.TXT_PipeDiameter, Me.CMB_PipeDiameterUnits, 22, "Diameter:"),
+                       Tuple.Create(Of Control, Control, Control, Integer, String)(Me.LBL_Length, Me.TXT_Length, Me.CMB_LengthUnits, 45, "Length:"),
+                       Tuple.Create(Of Control, Control, Control, Integer, String)(Me.LBL_FrictionFactor, Me.TXT_FrictionFactor, Nothing, 68, "Friction Factor:")}
+            Put(Me.FRM_ShortPipe, r.Item1, 10, r.Item4 + 3, Text:=r.Item5)
+            Put(Me.FRM_ShortPipe, r.Item2, 160, r.Item4, 67)
+            If r.Item3 IsNot Nothing Then Put(Me.FRM_ShortPipe, r.Item3, 231, r.Item4, 90)
+        Next
+        Put(Me.FRM_ShortPipe, Me.CHK_SpecifyPipeElevChange, 10, 93, Text:="Elevation Change:")
+        Put(Me.FRM_ShortPipe, Me.TXT_ElevChange, 160, 91, 67)
+        Put(Me.FRM_ShortPipe, Me.CMB_ElevChangeUnits, 231, 91, 90)
+        Put(Me.FRM_ShortPipe, Me.LBL_ElevChange, 330, 94, Text:="")
+        Put(F0, Me.IMG_DetailView, 400, 10, 390, 185)
+        For Each Layer In {Me.IMG_SurgeTankUpper, Me.IMG_TankLower, Me.IMG_CheckValve, Me.IMG_Orifice, Me.IMG_InitialLiquidHeight, Me.IMG_SurfacePressureLeader,
+                           Me.IMG_ConstantAreaDippingTube_Highlight, Me.IMG_VariableAreaDippingTube_Highlight, Me.IMG_NoConnector_Mask}
+            Put(Me.IMG_DetailView, Layer, 0, 0, 390, 185)
+        Next
+        Put(F0, Me.FRM_InitialLiquidHeightSel, 400, 200, 125, 145, "Initial Liquid Height")
+        Put(Me.FRM_InitialLiquidHeightSel, Me.OPT_LiquidHeightUnknown, 8, 30, Text:="Unknown")
+        Put(Me.FRM_InitialLiquidHeightSel, Me.OPT_LiquidHeightKnown_ZeroFlow, 8, 67, Text:="Known, No Flow")
+        Put(Me.FRM_InitialLiquidHeightSel, Me.OPT_LiquidHeightKnown_PossibleFlow, 8, 106, Text:="Known, Flow")
+        Put(F0, Me.IMG_InitialLiquidHeight_Diagram_Unknown, 529, 223, 40, 35)
+        Put(F0, Me.IMG_InitialLiquidHeight_Diagram_KnownZero, 529, 260, 40, 35)
+        Put(F0, Me.IMG_InitialLiquidHeight_Diagram_KnownPossible, 529, 299, 40, 35)
+        Put(F0, Me.BTN_LiquidHeightUnknown_Info, 575, 228, 24, 23, "?")
+        Put(F0, Me.BTN_LiquidHeightKnown_FlowZero_Info, 575, 265, 24, 23, "?")
+        Put(F0, Me.BTN_LiquidHeightKnown_FlowPossible_Info, 575, 304, 24, 23, "?")
+        Put(F0, Me.LBL_InitialLiquidHeight, 400, 355, Text:="Initial Liquid Height:")
+        Put(F0, Me.TXT_ReferencePressure, 540, 352, 67)
+        Put(F0, Me.CMB_ReferencePressureUnits, 611, 352, 90)
+        '
+        'Pipes: the pipe table with the elevation change units over its column.
+        '
+        Dim F1 As Control = Me._FRM_TabFolder_1
+        Put(F1, Me.CMB_ElevDeltaUnits, 300, 10, 90)
+        Put(F1, Me.GRD_PipeData, 10, 38, 600, 300)
+        Put(F1, Me.BTN_MakePipesSame, 10, 344, 200, 23, "Make All Pipes Same")
+        Put(F1, Me.LBL_NeededPipes, 10, 376, Text:="")
+        '
+        'Transient
+        '
+        Dim F2 As Control = Me._FRM_TabFolder_2
+        Put(F2, Me.FRM_ApplyTransient, 13, 10, 330, 63, "Transient Special Condition")
+        Put(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_None, 11, 17, Text:="&None")
+        Put(Me.FRM_ApplyTransient, Me.OPT_ApplyTransient_Ignore, 11, 38, Text:="I&gnore Transient Data")
+        Put(F2, Me.FRM_Event, 13, 83, 330, 355, "Initiation of Transient")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_Time, 22, 18, Text:="T&ime")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_Single, 22, 38, Text:="&Single Event")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_DualCyclic, 140, 18, Text:="Dual Event C&yclic")
+        Put(Me.FRM_Event, Me.OPT_StartTransient_DualSequential, 140, 38, Text:="Dual Event Se&quential")
+        Place(Me.TAB_Event, Me.TAB_Event_FirstEvent, Me.TAB_Event_SecondEvent)
+        Put(Me.FRM_Event, Me.TAB_Event, 16, 62, 300, 285)
+        Me.TAB_Event_FirstEvent.Text = "First Event"
+        Me.TAB_Event_SecondEvent.Text = "S&econd Event"
+        Put(Me.TAB_Event_FirstEvent, Me.FRM_EventTab_FirstEvent, 0, 0)
+        Put(Me.TAB_Event_SecondEvent, Me.FRM_EventTab_SecondEvent, 0, 0)
+        EventFields(Me, "FirstEvent")
+        EventFields(Me, "SecondEvent")
+        Put(F2, Me.FRM_TransientData, 360, 10, 300, 450, "Transient Data")
+        Put(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Absolute, 16, 18, Text:="Absolute Transient")
+        Put(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Relative, 16, 38, Text:="Relative Transient")
+        Place(Me.TAB_TransientData, Me.TAB_TransientData_FirstTransient, Me.TAB_TransientData_SecondTransient)
+        Put(Me.FRM_TransientData, Me.TAB_TransientData, 16, 62, 270, 380)
+        Me.TAB_TransientData_FirstTransient.Text = "Transient"
+        Me.TAB_TransientData_SecondTransient.Text = "Second Transient"
+        Put(Me.TAB_TransientData_FirstTransient, Me.FRM_TransientTab_FirstTransient, 0, 0)
+        Put(Me.TAB_TransientData_SecondTransient, Me.FRM_TransientTab_SecondTransient, 0, 0)
+        TransientDataFields(Me, "FirstTransient", 262, 355)
+        TransientDataFields(Me, "SecondTransient", 262, 355)
+        '
+        'Optional: the initial guess and the usual frames; the variable area table and diagram.
+        '
+        Dim F3 As Control = Me._FRM_TabFolder_3
+        OptionalFrames(Me, F3)
+        Put(F3, Me.FRM_InitialHead, 14, 8, 210, 72, "Initial Guesses")
+        Put(Me.FRM_InitialHead, Me.OPT_InitialPressure_Head, 16, 16, Text:="Hea&d (HGL)")
+        Put(Me.FRM_InitialHead, Me.OPT_InitialPressure_Pressure, 112, 16, Text:="Pressu&re")
+        Put(Me.FRM_InitialHead, Me.TXT_InitialPressure, 14, 40, 67)
+        Put(Me.FRM_InitialHead, Me.CMB_InitialPressureUnits, 89, 40, 96)
+        Put(Me.FRM_SpecialCondition, Me.OPT_SpecialCondition_None, 16, 21, Text:="&None")
+        Put(Me.FRM_SpecialCondition, Me.OPT_SpecialCondition_IgnoreSurgeTank, 16, 42, Text:="Ignore Surge Tank")
+        Put(F3, Me.FRM_OptionalTab_CrossSectionalArea, 500, 8, 300, 530, "Variable Cross-Sectional Area")
+        Dim Area As Control = Me.FRM_OptionalTab_CrossSectionalArea
+        Put(Area, Me.LBL_TankVolumeUnits, 10, 21, Text:="Volume Units:")
+        Put(Area, Me.CMB_TankVolumeUnits, 100, 18, 95)
+        Put(Area, Me.GRD_SurgeTankVolume, 10, 45, 280, 200)
+        Put(Area, Me.BTN_EditAreaGrid, 10, 250, 103, 23, "Edit Table")
+        Put(Area, Me.IMG_VariableTankAreaDiagram, 10, 280, 170, 240)
+        Put(Area, Me.LBL_TankLevel, 185, 290, Text:="")
+        Put(Area, Me.LBL_TankVolume, 185, 330, Text:="")
+        Put(Area, Me.LBL_TankDiagramBottom, 185, 500, Text:="Tank Bottom")
+        Area.Visible = False
     End Sub
 
 End Class
