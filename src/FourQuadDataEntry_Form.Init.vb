@@ -143,44 +143,190 @@ Partial Public Class FourQuadDataEntry_Form
         Me.PNL_SSOP = New System.Windows.Forms.Panel With {.Name = "PNL_SSOP"}
         Me.TXT_4QOPTestVal = New System.Windows.Forms.TextBox With {.Name = "TXT_4QOPTestVal"}
         Me.mEditGrid.Items.AddRange(New ToolStripItem() {Me.mPaste, Me.mClear, Me.mImport, Me.mCopy})
-        Place(Me.PNL_ImpellerRatio, Me.OPT_Est_RatioLess1, Me.OPT_Est_RatioOf1)
-        Place(Me.FRM_Est_Impeller, Me.CMB_Est_ImpellerDiamUnits, Me.TXT_Est_DiamMax, Me.TXT_Est_DiamAct, Me.LBL_Est_DiamAct, Me.LBL_Est_DiamMax,
-            Me.PNL_ImpellerRatio)
-        Place(Me.FRM_Est_Head, Me.CMB_Est_HeadUnits, Me.TXT_Est_Head, Me.OPT_Est_HeadHGL, Me.OPT_Est_HeadPress)
-        Place(Me.FRM_Est_Flow, Me.CMB_Est_FlowUnits, Me.TXT_Est_Flow, Me.OPT_Est_FlowVol, Me.OPT_Est_FlowMass)
-        Place(Me.PNL_SSOP, Me.LBL_4QOPTestVal, Me.LBL_4QOP_Info, Me.LBL_4QOP_TrackbarInfo, Me.TXT_4QOPTestVal)
-        Place(Me.FRM_4QData, Me.GRD_FourQuad, Me.BTN_EditTransGrid)
-        Place(Me.FRM_4QCurveSource, Me.CMB_FourQuadDataSource, Me.BTN_Help_4QSource, Me.CHK_FilterAverage, Me.LBL_FilterDataSets, Me.CHK_FilterCaution,
-            Me.LBL_Author)
-        Place(Me.FRM_ThetaDef, Me.TXT_NumAngleIncr, Me.OPT_AngleType_A, Me.OPT_AngleType_B, Me.IMG_AngleTypeDisabled_TypeB,
-            Me.IMG_AngleTypeDisabled_TypeA, Me.LBL_NumAngleIncr, Me.IMG_AngleTypeEnabled_TypeA)
-        Place(Me.FRM_TransformMethod, Me.TXT_TransMeth_Head, Me.TXT_TransMeth_Flow, Me.OPT_TransMeth_Custom, Me.OPT_TransMeth_SSOP, Me.OPT_TransMeth_BEP,
-            Me.BTN_Help_TransMeth, Me.LBL_TransMeth_Press, Me.LBL_TransMeth_Flow)
-        Place(Me.TAB_Curve_HeadGraph, Me.GRA_Head, Me.TRK_4QOP, Me.PNL_SSOP)
-        Place(Me.TAB_Curve_EfficiencyGraph, Me.GRA_Efficiency)
-        Place(Me.TAB_Curve_PowerGraph, Me.GRA_Power)
-        Place(Me.TAB_Curve_4QGraph, Me.GRA_4Q)
-        Place(Me.GroupBox1, Me.FRM_Est_Head, Me.FRM_Est_Flow, Me.FRM_Est_Impeller)
-        Place(Me.GroupBox2, Me.LBL_Est_NsMetric, Me.LBL_Est_NsGPM, Me.LSB_EfficiencyResons, Me.LSB_HeadReasons, Me.LSB_PowerReasons,
-            Me.LBL_Ns_SuggestedSet, Me.LBL_Est_NsDimensionless, Me.LBL_SuggestedSetHeader, Me.LBL_NsMetricActual, Me.LBL_NsGPMActual,
-            Me.LBL_NsDimensionlessActual)
-        Place(Me.Panel3, Me.TXT_maxEff, Me.TXT_scaleMax, Me.TXT_scaleMin, Me.LBL_Scale_GraphType, Me.Label2, Me.Label1, Me.BTN_ScaleCANCEL,
-            Me.BTN_ScaleOK, Me.BTN_ScaleAUTO, Me.TXT_maxPow)
-        Place(Me.FlyoutPanelControl1, Me.FRM_TransformMethod, Me.FRM_4QData, Me.FRM_ThetaDef, Me.FRM_4QCurveSource, Me.PNL_FlyoutSpace)
-        Place(Me.FlyoutPanelControl2, Me.BTN_Est_Calc, Me.LBL_Est_RPM, Me.TXT_Est_Speed, Me.LBL_Est_Speed, Me.LBL_Est_NumStages, Me.BTN_Help_EstNs,
-            Me.PNL_EstFlyoutSpace, Me.LBL_Ns, Me.BTN_Est_Cancel, Me.OPT_Est_Custom, Me.OPT_Est_MC, Me.GroupBox1, Me.LBL_Est_Info, Me.BTN_Est_Select,
-            Me.GroupBox2, Me.CMB_Est_NumStages, Me.LBL_Est_Warning)
+        '
+        'The layout: the Show/Hide Four Quadrant Data bar over the curve graphs, the four quadrant data
+        'console (data set, angles, transformation and the data table) beside them while the bar is
+        'open, the model summary below with OK, Cancel, Help and the specific speed estimate at the
+        'right; the specific speed, graph scale and information flyouts hidden until asked for.
+        '
+        Me.ClientSize = New Size(830, 640)
+        Put(Me, Me.PNL_4QData, 10, 8, 450, 25)
+        Me.PNL_4QData.ExpandedHeight = 25
+        Me.PNL_4QData.Caption = "Hide Four Quadrant Data"
+        Put(Me, Me.Panel1, 10, 38, 452, 470)
+        Me.Panel1.AutoSize = True
+        Me.Panel1.AutoSizeMode = AutoSizeMode.GrowAndShrink
         Place(Me.TAB_Curve, Me.TAB_Curve_HeadGraph, Me.TAB_Curve_EfficiencyGraph, Me.TAB_Curve_PowerGraph, Me.TAB_Curve_4QGraph)
-        Place(Me.FlyoutPanelControl3, Me.Panel3)
-        Place(Me.FlyoutPanelControl4, Me.LBL_InfoPopup)
-        Place(Me.Panel1, Me.TAB_Curve, Me.BTN_CopyImage, Me.BTN_CopySet, Me.BTN_AdjustGraph)
-        Place(Me.FLY_4QData, Me.FlyoutPanelControl1)
-        Place(Me.FRM_4QOverview, Me.TXT_4QModel_Info, Me.IMG_RightDownChev, Me.IMG_LeftDownChev, Me.LBL_4QUsed, Me.LBL_MCUsed)
-        Place(Me.FLY_EstNs, Me.FlyoutPanelControl2)
-        Place(Me.FLY_GraphScale, Me.FlyoutPanelControl3)
-        Place(Me.FLY_InfoPopup, Me.FlyoutPanelControl4)
-        Place(Me, Me.FLY_4QData, Me.Panel1, Me.PNL_4QData, Me.BTN_EstNs, Me.FLY_EstNs, Me.FRM_4QOverview, Me.FLY_GraphScale, Me.Label7, Me.Label4,
-            Me.FLY_InfoPopup, Me.BTN_OK, Me.BTN_Cancel, Me.BTN_Help)
+        Put(Me.Panel1, Me.TAB_Curve, 0, 0, 450, 440)
+        For Each Page In {Tuple.Create(Of Control, Control, Control, String)(Me.TAB_Curve_HeadGraph, Me.GRA_Head, Me.LSB_HeadReasons, "Head"),
+                          Tuple.Create(Of Control, Control, Control, String)(Me.TAB_Curve_EfficiencyGraph, Me.GRA_Efficiency, Me.LSB_EfficiencyResons, "Efficiency"),
+                          Tuple.Create(Of Control, Control, Control, String)(Me.TAB_Curve_PowerGraph, Me.GRA_Power, Me.LSB_PowerReasons, "Power"),
+                          Tuple.Create(Of Control, Control, Control, String)(Me.TAB_Curve_4QGraph, Me.GRA_4Q, Nothing, "Four Quadrant Data")}
+            Page.Item1.Text = Page.Item4
+            Put(Page.Item1, Page.Item2, 0, 0, 380, 410)
+            If Page.Item3 IsNot Nothing Then Put(Page.Item1, Page.Item3, 25, 25, 330, 360)
+        Next
+        Put(Me.TAB_Curve_HeadGraph, Me.TRK_4QOP, 20, 280, 340, 30)
+        Put(Me.TAB_Curve_HeadGraph, Me.PNL_SSOP, 20, 250, 170, 24)
+        Put(Me.PNL_SSOP, Me.LBL_4QOPTestVal, 0, 4, Text:="Tested OP:")
+        Put(Me.PNL_SSOP, Me.TXT_4QOPTestVal, 75, 1, 60)
+        Put(Me.Panel1, Me.BTN_CopyImage, 0, 446, 26, 23, "")
+        Put(Me.Panel1, Me.BTN_CopySet, 30, 446, 26, 23, "")
+        Put(Me.Panel1, Me.BTN_AdjustGraph, 60, 446, 120, 23, "Adjust Graph...")
+        Put(Me, Me.FLY_4QData, 470, 38, 350, 470)
+        Me.FLY_4QData.Visible = True
+        Put(Me.FLY_4QData, Me.FlyoutPanelControl1, 0, 0, 350, 470)
+        Dim Console As Control = Me.FlyoutPanelControl1
+        Put(Console, Me.FRM_4QCurveSource, 5, 0, 338, 100, "Four Quadrant Data Set")
+        Put(Me.FRM_4QCurveSource, Me.CMB_FourQuadDataSource, 10, 20, 286)
+        Put(Me.FRM_4QCurveSource, Me.BTN_Help_4QSource, 302, 19, 24, 23, "?")
+        Put(Me.FRM_4QCurveSource, Me.LBL_FilterDataSets, 10, 52, Text:="Show Data Sets:")
+        Put(Me.FRM_4QCurveSource, Me.CHK_FilterAverage, 120, 50, Text:="Average")
+        Put(Me.FRM_4QCurveSource, Me.CHK_FilterCaution, 200, 50, Text:="Use with Caution")
+        Put(Me.FRM_4QCurveSource, Me.LBL_Author, 10, 76, 318, 17, "")
+        Put(Console, Me.FRM_ThetaDef, 5, 104, 338, 70, "Angles")
+        Put(Me.FRM_ThetaDef, Me.LBL_NumAngleIncr, 10, 21, Text:="Number of Angle Increments:")
+        Put(Me.FRM_ThetaDef, Me.TXT_NumAngleIncr, 200, 18, 50)
+        Put(Me.FRM_ThetaDef, Me.OPT_AngleType_A, 10, 44, Text:="Angle Type A")
+        Put(Me.FRM_ThetaDef, Me.OPT_AngleType_B, 130, 44, Text:="Angle Type B")
+        Put(Console, Me.FRM_TransformMethod, 5, 178, 338, 95, "Transformation Method")
+        Put(Me.FRM_TransformMethod, Me.OPT_TransMeth_BEP, 10, 18, Text:="Best Efficiency Point")
+        Put(Me.FRM_TransformMethod, Me.OPT_TransMeth_SSOP, 10, 40, Text:="Steady-State Operating Point")
+        Put(Me.FRM_TransformMethod, Me.OPT_TransMeth_Custom, 10, 64, Text:="Custom")
+        Put(Me.FRM_TransformMethod, Me.LBL_TransMeth_Flow, 80, 66, Text:="Flow:")
+        Put(Me.FRM_TransformMethod, Me.TXT_TransMeth_Flow, 118, 63, 60)
+        Put(Me.FRM_TransformMethod, Me.LBL_TransMeth_Press, 188, 66, Text:="Head:")
+        Put(Me.FRM_TransformMethod, Me.TXT_TransMeth_Head, 228, 63, 60)
+        Put(Me.FRM_TransformMethod, Me.BTN_Help_TransMeth, 302, 14, 24, 23, "?")
+        Put(Console, Me.FRM_4QData, 5, 277, 338, 188, "Four Quadrant Data")
+        Put(Me.FRM_4QData, Me.GRD_FourQuad, 10, 18, 318, 135)
+        Put(Me.FRM_4QData, Me.BTN_EditTransGrid, 10, 158, 103, 23, "Edit Table")
+        Put(Me, Me.FRM_4QOverview, 10, 515, 600, 115, "Model Summary")
+        Put(Me.FRM_4QOverview, Me.TXT_4QModel_Info, 10, 18, 430, 88)
+        Put(Me.FRM_4QOverview, Me.IMG_LeftDownChev, 450, 20, 30, 30)
+        Put(Me.FRM_4QOverview, Me.IMG_RightDownChev, 490, 20, 30, 30)
+        Put(Me.FRM_4QOverview, Me.LBL_4QUsed, 450, 58, Text:="Four Quadrant Model")
+        Put(Me.FRM_4QOverview, Me.LBL_MCUsed, 450, 80, Text:="Standard Pump Curve")
+        Put(Me, Me.BTN_EstNs, 620, 520, 200, 23, "Estimate Specific Speed...")
+        Put(Me, Me.BTN_OK, 620, 555, 95, 27, "&OK")
+        Put(Me, Me.BTN_Cancel, 725, 555, 95, 27, "Cancel")
+        Put(Me, Me.BTN_Help, 620, 590, 95, 27, "&Help")
+        '
+        'The specific speed estimate, over the graphs while it is open
+        '
+        Put(Me, Me.FLY_EstNs, 10, 38, 600, 470)
+        Put(Me.FLY_EstNs, Me.FlyoutPanelControl2, 0, 0, 600, 470)
+        Dim Est As Control = Me.FlyoutPanelControl2
+        Put(Est, Me.LBL_Est_Info, 10, 8, 540, 17, "")
+        Put(Est, Me.BTN_Help_EstNs, 565, 6, 24, 23, "?")
+        Put(Est, Me.OPT_Est_MC, 10, 34, Text:="From the Pump Curve")
+        Put(Est, Me.OPT_Est_Custom, 200, 34, Text:="Custom")
+        Put(Est, Me.GroupBox1, 10, 58, 580, 175, "Best Efficiency Point")
+        Put(Me.GroupBox1, Me.FRM_Est_Flow, 10, 15, 275, 75, "BEP Flow Rate")
+        Put(Me.FRM_Est_Flow, Me.OPT_Est_FlowVol, 10, 18, Text:="Volumetric")
+        Put(Me.FRM_Est_Flow, Me.OPT_Est_FlowMass, 120, 18, Text:="Mass")
+        Put(Me.FRM_Est_Flow, Me.TXT_Est_Flow, 10, 44, 70)
+        Put(Me.FRM_Est_Flow, Me.CMB_Est_FlowUnits, 85, 44, 100)
+        Put(Me.GroupBox1, Me.FRM_Est_Head, 295, 15, 275, 75, "BEP Head")
+        Put(Me.FRM_Est_Head, Me.OPT_Est_HeadHGL, 10, 18, Text:="Head")
+        Put(Me.FRM_Est_Head, Me.OPT_Est_HeadPress, 120, 18, Text:="Pressure")
+        Put(Me.FRM_Est_Head, Me.TXT_Est_Head, 10, 44, 70)
+        Put(Me.FRM_Est_Head, Me.CMB_Est_HeadUnits, 85, 44, 100)
+        Put(Me.GroupBox1, Me.FRM_Est_Impeller, 10, 95, 560, 72, "Impeller")
+        Put(Me.FRM_Est_Impeller, Me.LBL_Est_DiamMax, 10, 22, Text:="Maximum Diameter:")
+        Put(Me.FRM_Est_Impeller, Me.TXT_Est_DiamMax, 130, 19, 60)
+        Put(Me.FRM_Est_Impeller, Me.LBL_Est_DiamAct, 10, 47, Text:="Actual Diameter:")
+        Put(Me.FRM_Est_Impeller, Me.TXT_Est_DiamAct, 130, 44, 60)
+        Put(Me.FRM_Est_Impeller, Me.CMB_Est_ImpellerDiamUnits, 200, 19, 90)
+        Me.OPT_Est_RatioLess1.Text = "Trimmed"
+        Me.OPT_Est_RatioOf1.Text = "Full Size"
+        Put(Me.FRM_Est_Impeller, Me.PNL_ImpellerRatio, 300, 15, 250, 30)
+        Place(Me.PNL_ImpellerRatio, Me.OPT_Est_RatioLess1, Me.OPT_Est_RatioOf1)
+        Put(Est, Me.LBL_Est_Speed, 10, 245, Text:="Pump Speed:")
+        Put(Est, Me.TXT_Est_Speed, 100, 242, 70)
+        Put(Est, Me.LBL_Est_RPM, 175, 245, Text:="rpm")
+        Put(Est, Me.LBL_Est_NumStages, 230, 245, Text:="Number of Stages:")
+        Put(Est, Me.CMB_Est_NumStages, 350, 242, 60)
+        Put(Est, Me.BTN_Est_Calc, 470, 240, 110, 23, "Calculate")
+        Put(Est, Me.GroupBox2, 10, 272, 580, 140, "Specific Speed")
+        For Each r In {Tuple.Create(Of Control, Control, Integer)(Me.LBL_Est_NsGPM, Me.LBL_NsGPMActual, 20),
+                       Tuple.Create(Of Control, Control, Integer)(Me.LBL_Est_NsMetric, Me.LBL_NsMetricActual, 42),
+                       Tuple.Create(Of Control, Control, Integer)(Me.LBL_Est_NsDimensionless, Me.LBL_NsDimensionlessActual, 64)}
+            Put(Me.GroupBox2, r.Item1, 10, r.Item3, 260, 17, "")
+            Put(Me.GroupBox2, r.Item2, 290, r.Item3, 270, 17, "")
+        Next
+        Put(Me.GroupBox2, Me.LBL_SuggestedSetHeader, 10, 92, Text:="Suggested Data Set:")
+        Put(Me.GroupBox2, Me.LBL_Ns_SuggestedSet, 140, 92, 430, 17, "")
+        Put(Me.GroupBox2, Me.LBL_Ns, 10, 114, 560, 17, "")
+        Put(Est, Me.LBL_Est_Warning, 10, 418, 360, 17, "")
+        Me.LBL_Est_Warning.ForeColor = Color.Red
+        Put(Est, Me.BTN_Est_Select, 380, 440, 100, 23, "Select")
+        Put(Est, Me.BTN_Est_Cancel, 490, 440, 100, 23, "Cancel")
+        Me.FLY_EstNs.Visible = False
+        '
+        'The graph scale and the information popups
+        '
+        Put(Me, Me.FLY_GraphScale, 200, 320, 220, 125)
+        Put(Me.FLY_GraphScale, Me.FlyoutPanelControl3, 0, 0, 220, 125)
+        Put(Me.FlyoutPanelControl3, Me.Panel3, 0, 0, 220, 125)
+        Put(Me.Panel3, Me.LBL_Scale_GraphType, 10, 8, Text:="")
+        Put(Me.Panel3, Me.Label1, 10, 35, Text:="Minimum:")
+        Put(Me.Panel3, Me.TXT_scaleMin, 90, 32, 70)
+        Put(Me.Panel3, Me.Label2, 10, 60, Text:="Maximum:")
+        Put(Me.Panel3, Me.TXT_scaleMax, 90, 57, 70)
+        Put(Me.Panel3, Me.BTN_ScaleOK, 10, 92, 60, 23, "OK")
+        Put(Me.Panel3, Me.BTN_ScaleCANCEL, 75, 92, 65, 23, "Cancel")
+        Put(Me.Panel3, Me.BTN_ScaleAUTO, 145, 92, 60, 23, "Auto")
+        Me.FLY_GraphScale.Visible = False
+        Put(Me, Me.FLY_InfoPopup, 0, 0, 265, 34)
+        Put(Me.FLY_InfoPopup, Me.FlyoutPanelControl4, 0, 0, 265, 34)
+        Put(Me.FlyoutPanelControl4, Me.LBL_InfoPopup, 4, 4, 257, 26, "")
+        Me.FLY_InfoPopup.Visible = False
+        '
+        'The buttons, options, boxes, grids, graphs and flyouts run the form's own handlers
+        '
+        AddHandler Me.PNL_4QData.PanelExpanded, AddressOf PNL_4QData_PanelExpanded
+        AddHandler Me.PNL_4QData.PanelContracted, AddressOf PNL_4QData_PanelContracted
+        AddHandler Me.BTN_EstNs.Click, AddressOf BTN_EstNs_Click
+        AddHandler Me.BTN_Est_Calc.Click, AddressOf BTN_Est_Calc_Click
+        AddHandler Me.BTN_Est_Select.Click, AddressOf BTN_Est_Select_Click
+        AddHandler Me.BTN_Est_Cancel.Click, AddressOf BTN_Est_Done_Click
+        AddHandler Me.OPT_Est_MC.CheckedChanged, AddressOf OPT_Est_MC_CheckedChanged
+        AddHandler Me.OPT_Est_Custom.CheckedChanged, AddressOf OPT_Est_Custom_CheckedChanged
+        AddHandler Me.OPT_Est_FlowVol.CheckedChanged, AddressOf OPT_Est_FlowVol_CheckedChanged
+        AddHandler Me.OPT_Est_FlowMass.CheckedChanged, AddressOf OPT_Est_FlowMass_CheckedChanged
+        AddHandler Me.OPT_Est_HeadHGL.CheckedChanged, AddressOf OPT_Est_HeadHGL_CheckedChanged
+        AddHandler Me.OPT_Est_HeadPress.CheckedChanged, AddressOf OPT_Est_HeadPress_CheckedChanged
+        AddHandler Me.OPT_Est_RatioOf1.CheckedChanged, AddressOf OPT_RatioOf1_CheckedChanged
+        AddHandler Me.CMB_Est_NumStages.DropDownClosed, AddressOf CMB_Est_NumStages_DropDownClosed
+        AddHandler Me.FLY_EstNs.Hiding, AddressOf FLY_EstNs_Hiding
+        AddHandler Me.FLY_EstNs.Showing, AddressOf FLY_EstNs_Showing
+        AddHandler Me.FLY_4QData.Hidden, AddressOf FLY_4QData_Hidden
+        AddHandler Me.FLY_4QData.Shown, AddressOf FLY_4QData_Shown
+        AddHandler Me.BTN_EditTransGrid.Click, AddressOf BTN_EditTransGrid_Click
+        AddHandler Me.mEditGrid.ItemClicked, AddressOf mEditGrid_ItemClicked
+        AddHandler Me.TXT_TransMeth_Flow.TextChanged, AddressOf TXT_TransMeth_Flow_TextChanged
+        AddHandler Me.TAB_Curve.SelectedIndexChanged, AddressOf TAB_Curve_SelectedTabChanged
+        AddHandler Me.TRK_4QOP.MouseUp, AddressOf TRK_4QOP_MouseUp
+        AddHandler Me.TRK_4QOP.ValueChanged, AddressOf TRK_4QOP_ValueChanged
+        AddHandler Me.TXT_4QOPTestVal.LostFocus, AddressOf TXT_4QOPTestVal_LostFocus
+        AddHandler Me.GRA_Head.CustomDrawSeries, AddressOf GRA_Head_CustomDrawSeries
+        AddHandler Me.GRA_Head.Paint, AddressOf GRA_Head_Paint
+        AddHandler Me.GRA_Power.Paint, AddressOf GRA_Power_Paint
+        AddHandler Me.GRA_Efficiency.Paint, AddressOf GRA_Efficiency_Paint
+        AddHandler Me.GRA_Efficiency.MouseWheel, AddressOf GRA_Efficiency_MouseWheel
+        AddHandler Me.GRD_FourQuad.MouseWheel, AddressOf GRD_FourQuad_MouseWheel
+        AddHandler Me.BTN_CopyImage.Click, AddressOf BTN_CopyImage_Click
+        AddHandler Me.BTN_CopySet.Click, AddressOf BTN_CopySet_Click
+        AddHandler Me.BTN_AdjustGraph.Click, AddressOf BTN_AdjustGraph_Click
+        AddHandler Me.BTN_ScaleOK.Click, AddressOf BTN_ScaleOK_Click
+        AddHandler Me.BTN_ScaleCANCEL.Click, AddressOf BTN_ScaleCANCEL_Click
+        AddHandler Me.BTN_ScaleAUTO.Click, AddressOf BTN_ScaleAUTO_Click
+        AddHandler Me.BTN_Help_4QSource.Click, AddressOf BTN_Help_4QSource_Click
+        AddHandler Me.BTN_Help_TransMeth.Click, AddressOf BTN_Help_TransMeth_Click
+        AddHandler Me.BTN_Help_EstNs.Click, AddressOf BTN_Help_EstNs_Click
+        AddHandler Me.BTN_Help.Click, AddressOf BTN_Help_Click
+        AddHandler Me.LBL_Ns_SuggestedSet.TextChanged, AddressOf LBL_Ns_SuggestedSet_TextChanged
     End Sub
 
 End Class

@@ -73,6 +73,8 @@ Partial Public Class FourQuadDataEntry_Form
     Private Sub Setup4QGridHeaders()
         Dim NumIncr As Integer = CInt(Val(TXT_NumAngleIncr.Text))
         If NumIncr <= 0 Then NumIncr = FormJctObj.JPump.NumAngleIncr
+        ' A blank box shows the pump's count it opens with.
+        If NumIncr > 0 AndAlso TXT_NumAngleIncr.Text = "" Then TXT_NumAngleIncr.Text = ToSTR(NumIncr)
         Dim Data As RawDataSet = FormJctObj.JPump.FourQuadData
         With GRD_FourQuad
             .Cols = 3
