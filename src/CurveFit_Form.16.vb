@@ -316,27 +316,29 @@ ErrorHandler:
         If LoadFlag = True Then
             Exit Sub
         End If
+        ' The equation takes the number of constants, one more than the curve fit order.
+        Dim NumConsts As Integer = CInteger(CMB_CurveOrder.Text, False) + 1
 
         Select Case mvarFormUsageType
             Case formusageEnum.formusagePump, formusageEnum.formusageFluidProperties, formusageEnum.formusageReliefValve
                 'OK
                 If ColDataType(2) = colDataTypeEnum.colDataTypeKVariable Then
-                    Call LoadEqnImage(FlowType, PressureType, curvefittypeEnums.curvefittypeVariableK, CInteger(CMB_CurveOrder.Text, False), False, Me.IMG_Equation)
+                    Call LoadEqnImage(FlowType, PressureType, curvefittypeEnums.curvefittypeVariableK, NumConsts, False, Me.IMG_Equation)
                 ElseIf ColDataType(2) = colDataTypeEnum.colDataTypeCvVariable Then
                     ' These branches read the selected list item, so an item must be selected
                     ' before this runs.
                     With CType(LST_CurveFitType.SelectedItem, AFTListItem)
                         ' Cv and Kv pass fixed codes in place of FlowType and shift PressureType
                         ' to the first argument.
-                        Call LoadEqnImage(PressureType, 4, .Value, CInteger(CMB_CurveOrder.Text, False), False, Me.IMG_Equation)
+                        Call LoadEqnImage(PressureType, 4, .Value, NumConsts, False, Me.IMG_Equation)
                     End With
                 ElseIf ColDataType(2) = colDataTypeEnum.colDataTypeKvVariable Then
                     With CType(LST_CurveFitType.SelectedItem, AFTListItem)
-                        Call LoadEqnImage(PressureType, 5, .Value, CInteger(CMB_CurveOrder.Text, False), False, Me.IMG_Equation)
+                        Call LoadEqnImage(PressureType, 5, .Value, NumConsts, False, Me.IMG_Equation)
                     End With
                 Else
                     With CType(LST_CurveFitType.SelectedItem, AFTListItem)
-                        Call LoadEqnImage(FlowType, PressureType, .Value, CInteger(CMB_CurveOrder.Text, False), False, Me.IMG_Equation)
+                        Call LoadEqnImage(FlowType, PressureType, .Value, NumConsts, False, Me.IMG_Equation)
                     End With
                 End If
 

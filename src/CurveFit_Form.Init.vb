@@ -296,6 +296,34 @@ Partial Friend Class CurveFit_Form
         Place(Me.PNL_Equation, Me.IMG_Equation)
         Place(Me.PNL_CurveFit, Me.FRM_CurveFitTo, Me.PNL_Equation, Me.GRD_Constants)
         Me._FRM_TabFolder_0.Controls.AddRange(New Control() {Me.GRD_Data, Me.PNL_CurveFit, Me.PNL_RawDataTop})
+        'The raw data grid takes the room the curve fit column leaves, so a pump's flow, head, NPSH
+        'and efficiency columns (60 + 85 + 85 + 80 + 100 wide, SizeGrid) show whole in the single
+        'configuration width (700). Above the grid: the edit and graph buttons, the non-Newtonian
+        'raw data type choice (hidden unless ArrangeForm shows it) and a row for the labels the code
+        'lines up with the grid's columns (the raw data label at its left edge, Create Quadratic at
+        'column 2, the optional color key over the optional columns). At the right, the fit type,
+        'order, components and the button that runs the fit, then the equation and its constants.
+        Me.PNL_RawDataTop.Height = 54
+        Lay(Me, Me.PNL_RawDataTop, "BTN_EditGrid 0 4 70 23", "BTN_GraphXYData 74 4 90 23", "LBL_RawDataType 172 8 86 16 Raw Data Type:",
+            "OPT_ShearRate_TubeFlow 262 5 0 0", "OPT_ShearRate_ShearRheometerData 346 5 0 0", "BTN_RawDataTypeInfo 500 4 24 23",
+            "LBL_RawData 0 34 56 16", "BTN_CreateQuadratic 60 30 110 23", "LBL_OptionalColor 250 33 80 18 Optional")
+        Me.LBL_OptionalColor.TextAlign = ContentAlignment.MiddleCenter
+        Me.LBL_RawDataType.Visible = False : Me.OPT_ShearRate_TubeFlow.Visible = False
+        Me.OPT_ShearRate_ShearRheometerData.Visible = False : Me.BTN_RawDataTypeInfo.Visible = False
+        Me.PNL_CurveFit.Width = 250
+        Lay(Me, Me.FRM_CurveFitTo, "LBL_CurveFitType 8 18 120 16 Curve Fit Type:", "LST_CurveFitType 8 36 224 46", "LBL_CurveOrder 8 89 100 16 Curve Fit Order",
+            "CMB_CurveOrder 112 85 60 21", "LST_CurveFitComponents 8 112 224 60", "BTN_Select_All 8 176 72 23 All", "BTN_Select_None 84 176 72 23 None",
+            "BTN_Select_Invert 160 176 72 23 Invert", "BTN_PerformCurveFit 8 204 224 23")
+        Me.FRM_CurveFitTo.Bounds = New Rectangle(4, 0, 240, 236)
+        Me.PNL_Equation.Bounds = New Rectangle(4, 240, 240, 48)
+        Me.IMG_Equation.Bounds = New Rectangle(4, 4, 232, 40)
+        Me.GRD_Constants.Bounds = New Rectangle(4, 292, 240, 170)
+        'The configurations column of the multiple configuration layout (MultiplePumpFormWidth
+        '900): the tree with Create and Delete, the status the ConfigurationStatus property writes
+        'and Accept, which that property enables with it.
+        Me.PNL_PumpConfigs.Width = 200
+        Lay(Me, Me.PNL_PumpConfigs, "LBL_PumpConfigurations 6 6 188 16", "TVW_PumpConfigs 6 24 188 300", "BTN_Create 6 330 90 23", "BTN_Delete 104 330 90 23",
+            "LBL_ConfigurationStatus 6 360 188 80", "BTN_Accept 6 446 188 23")
         Place(Me.FRM_Optional, Me.LBL_ConfigName, Me.TXT_ConfigName, Me.LBL_RPM, Me.CMB_RPM, Me.LBL_ImpellerDia, Me.CMB_ImpellerDia, Me.CMB_ImpellerDiaUnits)
         Place(Me.FRM_CompressorMap_Configs, Me.LBL_CompressorMap_ConfigName, Me.TXT_CompressorMap_ConfigName, Me.LBL_IGV_Angle, Me.CMB_IGV_Angle, Me.LBL_CompressoreMap_Speed, Me.CMB_CorrectedSpeed)
         Place(Me.FRM_BEP, Me.OPT_BEP_Calculate, Me.OPT_BEP_UserSpecified, Me.TXT_BEP, Me.LBL_BEPUnits)
