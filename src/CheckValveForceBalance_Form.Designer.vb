@@ -39,10 +39,10 @@ Partial Public Class CheckValveForceBalance_Form
         Controls.AddRange({OPT_SwingCheck, OPT_TranslatingNozzlePlug})
 
         ' Disk (or nozzle/plug) properties
-        FRM_SwingCheck_Model = New GroupBox With {.Text = "Disk Properties", .Location = New Point(10, 35), .Size = New Size(420, 215)}
-        LBL_LengthToCG = New Label : TXT_LengthToCG = New TextBox : CMB_LengthToCGUnits = New AFTUnitComboBox
-        LBL_DiskArea = New Label : TXT_DiskArea = New TextBox : CMB_DiskAreaUnits = New AFTUnitComboBox
-        LBL_DiskWeight = New Label : TXT_DiskWeight = New TextBox : CMB_DiskWeightUnits = New AFTUnitComboBox
+        FRM_SwingCheck_Model = New GroupBox With {.Text = "Disk Properties", .Location = New Point(10, 35), .Size = New Size(420, 222)}
+        LBL_LengthToCG = New Label With {.Text = "Distance to CG (L):"} : TXT_LengthToCG = New TextBox : CMB_LengthToCGUnits = New AFTUnitComboBox
+        LBL_DiskArea = New Label With {.Text = "Area (A):"} : TXT_DiskArea = New TextBox : CMB_DiskAreaUnits = New AFTUnitComboBox
+        LBL_DiskWeight = New Label With {.Text = "Weight (submerged, W):"} : TXT_DiskWeight = New TextBox : CMB_DiskWeightUnits = New AFTUnitComboBox
         LBL_DiskInertia = New Label With {.Text = "Inertia (I):"} : TXT_DiskInertia = New TextBox : CMB_DiskInertiaUnits = New AFTUnitComboBox
         AddRow(FRM_SwingCheck_Model, 20, LBL_LengthToCG, TXT_LengthToCG, CMB_LengthToCGUnits)
         AddRow(FRM_SwingCheck_Model, 47, LBL_DiskArea, TXT_DiskArea, CMB_DiskAreaUnits)
@@ -50,25 +50,28 @@ Partial Public Class CheckValveForceBalance_Form
         AddRow(FRM_SwingCheck_Model, 101, LBL_DiskInertia, TXT_DiskInertia, CMB_DiskInertiaUnits)
         BTN_Help_SubmergedWeight = New Button With {.Text = "?", .Location = New Point(390, 73), .Size = New Size(22, 22)}
         BTN_Help_SwingCheckInertia = New Button With {.Text = "?", .Location = New Point(390, 100), .Size = New Size(22, 22)}
-        OPT_FluidMass_Calculated = New RadioButton With {.Text = "Calculated (recommended)", .Location = New Point(10, 132), .AutoSize = True, .Checked = True}
-        OPT_FluidMass_None = New RadioButton With {.Text = "None", .Location = New Point(10, 156), .AutoSize = True}
-        OPT_FluidMass_User = New RadioButton With {.Text = "User Specified Fluid Mass:", .Location = New Point(10, 180), .AutoSize = True}
-        TXT_FluidMass_User = New TextBox With {.Location = New Point(200, 178), .Width = 90, .Enabled = False}
-        CMB_FluidMass_UserUnits = New AFTUnitComboBox With {.Location = New Point(295, 178), .Width = 90, .DropDownStyle = ComboBoxStyle.DropDownList}
-        FRM_SwingCheck_Model.Controls.AddRange({BTN_Help_SubmergedWeight, BTN_Help_SwingCheckInertia, OPT_FluidMass_Calculated, OPT_FluidMass_None,
+        OPT_FluidMass_Calculated = New RadioButton With {.Text = "Calculated (recommended)", .Location = New Point(10, 150), .AutoSize = True, .Checked = True}
+        OPT_FluidMass_None = New RadioButton With {.Text = "None", .Location = New Point(10, 172), .AutoSize = True}
+        OPT_FluidMass_User = New RadioButton With {.Text = "User Specified Fluid Mass:", .Location = New Point(10, 194), .AutoSize = True}
+        TXT_FluidMass_User = New TextBox With {.Location = New Point(200, 192), .Width = 90, .Enabled = False}
+        CMB_FluidMass_UserUnits = New AFTUnitComboBox With {.Location = New Point(295, 192), .Width = 90, .DropDownStyle = ComboBoxStyle.DropDownList}
+        FRM_SwingCheck_Model.Controls.AddRange({New Label With {.Text = "Fluid Mass:", .Location = New Point(10, 132), .AutoSize = True}, BTN_Help_SubmergedWeight, BTN_Help_SwingCheckInertia, OPT_FluidMass_Calculated, OPT_FluidMass_None,
                                                 OPT_FluidMass_User, TXT_FluidMass_User, CMB_FluidMass_UserUnits})
 
-        ' Spring
-        GRP_SpringProperties = New GroupBox With {.Location = New Point(10, 255), .Size = New Size(420, 105)}
-        CHK_SwingIncludeSpring = New CheckBox With {.Text = "Include Spring", .Location = New Point(10, 15), .AutoSize = True}
+        ' Spring, its boxes shown when it is included (84 high, 20 with its check box alone), and
+        ' the orientation 3 below it, as CHK_SwingIncludeSpring_CheckedChanged moves them; the
+        ' counterweight lever (155 high, 24 closed) below the room they take at most
+        GRP_SpringProperties = New GroupBox With {.Location = New Point(10, 262), .Size = New Size(420, 20)}
+        CHK_SwingIncludeSpring = New CheckBox With {.Text = "Include Spring", .Location = New Point(10, 0), .AutoSize = True}
         LBL_SpringConstant = New Label With {.Text = "Spring Constant (k):"} : TXT_SpringConstant = New TextBox : CMB_SpringConstantUnits = New AFTUnitComboBox
-        LBL_ValveClosedTorque = New Label : TXT_ValveClosedTorque = New TextBox : CMB_ValveClosedTorqueUnits = New AFTUnitComboBox
+        LBL_ValveClosedTorque = New Label With {.Text = "Spring Torque with" & ControlChars.NewLine & "Valve Closed (T):"} : TXT_ValveClosedTorque = New TextBox : CMB_ValveClosedTorqueUnits = New AFTUnitComboBox
         GRP_SpringProperties.Controls.Add(CHK_SwingIncludeSpring)
-        AddRow(GRP_SpringProperties, 40, LBL_SpringConstant, TXT_SpringConstant, CMB_SpringConstantUnits)
-        AddRow(GRP_SpringProperties, 67, LBL_ValveClosedTorque, TXT_ValveClosedTorque, CMB_ValveClosedTorqueUnits)
+        AddRow(GRP_SpringProperties, 22, LBL_SpringConstant, TXT_SpringConstant, CMB_SpringConstantUnits)
+        AddRow(GRP_SpringProperties, 49, LBL_ValveClosedTorque, TXT_ValveClosedTorque, CMB_ValveClosedTorqueUnits)
+        HideUnhideGroupBoxControls(GRP_SpringProperties, False)
 
         ' Counterweight lever
-        GRP_CounterweightLever = New GroupBox With {.Location = New Point(10, 365), .Size = New Size(420, 24)}
+        GRP_CounterweightLever = New GroupBox With {.Location = New Point(10, 455), .Size = New Size(420, 24)}
         CHK_SwingEnableCounterweight = New CheckBox With {.Text = "Counterweight Lever", .Location = New Point(10, 0), .AutoSize = True}
         LBL_Counterweight_CG = New Label With {.Text = "Distance to CG:"} : TXT_Counterweight_CG = New TextBox : CMB_Counterweight_CGUnits = New AFTUnitComboBox
         LBL_Counterweight_LeverWeight = New Label With {.Text = "Weight:"} : TXT_Counterweight_LeverWeight = New TextBox : CMB_Counterweight_WeightUnits = New AFTUnitComboBox
@@ -79,9 +82,10 @@ Partial Public Class CheckValveForceBalance_Form
         AddRow(GRP_CounterweightLever, 52, LBL_Counterweight_LeverWeight, TXT_Counterweight_LeverWeight, CMB_Counterweight_WeightUnits)
         AddRow(GRP_CounterweightLever, 79, LBL_Counterweight_LeverInertia, TXT_Counterweight_LeverInertia, CMB_Counterweight_InertiaUnits)
         AddRow(GRP_CounterweightLever, 106, LBL_Counterweight_LeverAngle, TXT_Counterweight_LeverAngle, Nothing)
+        HideUnhideGroupBoxControls(GRP_CounterweightLever, False)
 
         ' Orientation
-        GRP_ValveOrientation = New AFTCheckedGroupBox With {.Location = New Point(10, 560), .Size = New Size(420, 24), .AFTText = "Custom Orientation (Horizontal Default)"}
+        GRP_ValveOrientation = New AFTCheckedGroupBox With {.Location = New Point(10, 285), .Size = New Size(420, 24), .AFTText = "Custom Orientation (Horizontal Default)"}
         OPT_ValveOrientation_Horizontal = New RadioButton With {.Text = "Horizontal", .Location = New Point(10, 25), .AutoSize = True, .Checked = True, .Visible = False}
         OPT_ValveOrientation_Vertical = New RadioButton With {.Text = "Vertical", .Location = New Point(10, 48), .AutoSize = True}
         OPT_ValveOrientation_SpecifyAngle = New RadioButton With {.Text = "Angle (α, deg):", .Location = New Point(10, 71), .AutoSize = True}
