@@ -81,21 +81,28 @@ Public Class SpecWindowTests
     <Fact>
     Public Sub PumpWindowKeepsItsRatedSpeed()
         Dim Main = StartBehindTheGate()
+        ' A message the OK gives is counted and closed: the pump's OK passes with its rated speed
+        ' alone, and again when the defined pump is opened once more.
+        Dim Messages As Integer, T As New Timer With {.Interval = 200}
+        AddHandler T.Tick, Sub()
+                               For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If F.GetType().Name = "MessageBoxForm" Then Messages += 1 : F.Close()
+                               Next
+                           End Sub
         Try
+            T.Start()
             GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
             Dim J = GlobalDeclarations.MaxJctIndex
-            Using Frm = DirectCast(OpenJunction(New Pump_Form, J), Pump_Form)
-                Frm.TXT_Inert_PumpSpeed.Text = "1800"
-                Frm.TXT_MaxEffFlowRate.Text = "100"
-                Frm.TXT_InertRot.Text = "2"
-                Frm.TXT_Trans_StartupSpeedSyncRPM.Text = "1750"
-                Frm.BTN_OK.PerformClick()
-                Assert.Equal(DialogResult.OK, Frm.DialogResult)
-            End Using
-            Using Frm = DirectCast(OpenJunction(New Pump_Form, J), Pump_Form)
-                Assert.Equal("1800", Frm.TXT_Inert_PumpSpeed.Text)
-            End Using
+            For Each Speed In {"1800", ""}
+                Using Frm = DirectCast(OpenJunction(New Pump_Form, J), Pump_Form)
+                    If Speed = "" Then Assert.Equal("1800", Frm.TXT_Inert_PumpSpeed.Text) Else Frm.TXT_Inert_PumpSpeed.Text = Speed
+                    Frm.BTN_OK.PerformClick()
+                    Assert.Equal(DialogResult.OK, Frm.DialogResult)
+                End Using
+            Next
+            Assert.Equal(0, Messages)
         Finally
+            T.Dispose()
             Finish(Main)
         End Try
     End Sub
