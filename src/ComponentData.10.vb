@@ -370,8 +370,8 @@ Partial Module ComponentData
 
         ' With 0, the status is recomputed from every object and CurrentObjDefined is ignored.
         If OneOrAll = 0 Then 'OneorAll's meaning is overrided by statows
-            'check ALL junctions and pipes
-            FORMMDI.MDIFile_MenuItems(3) = AreAllObjDefined()
+            'check ALL junctions and pipes (each by its own check first: a panel's OK may have marked objects undefined)
+            FORMMDI.MDIFile_MenuItems(3) = AutoDefineAll() And AreAllObjDefined()
 
         ElseIf FORMMDI.MDIFile_MenuItems(3) = True Then
             'Model defined, this change so make model undefined
@@ -393,7 +393,9 @@ Partial Module ComponentData
             'Model NOT defined, this change so will not affect model's definition status
             Call ModelChangeEffect(0, False, False)
         End If
-        ' An undefined model is not ready to run: Run Model follows the checklist's pipes and junctions item
+        ' Run Model follows the checklist: with every object checked its marks are set from the
+        ' analysis data, and an undefined model clears the pipes and junctions mark
+        If OneOrAll = 0 Then Call New AnalysisSetup.DataComplete().UpdateChecklistStatus()
         If Not FORMMDI.MDIFile_MenuItems(3) Then FORMMDI(ChecklistEnum.checkListDefinePipesJcts) = False : FORMMDI.UpdateCheckList()
 
     End Sub

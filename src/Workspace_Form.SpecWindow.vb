@@ -31,7 +31,6 @@ Partial Friend Class Workspace_Form
                 PlaceSpecWindow(Frm, X, Y)
                 Frm.ShowDialog(FORMMDI)
             End Using
-            Exit Sub
         End If
         Do While JctIndex > 0 AndAlso JctIndex <= MaxJctIndex AndAlso JctObj(JctIndex) IsNot Nothing
             Dim Window As Junction_Mod.iCommonJunctionForm = NewJunctionWindow(JctObj(JctIndex).JctType)
@@ -55,6 +54,8 @@ Partial Friend Class Workspace_Form
             WorkspaceJctIndex = JctIndex
             X = 0 : Y = 0
         Loop
+        ' As the window closes the model's true defined status is set (Run Model follows it)
+        ComponentData.SetModelDefinedStatus(0, True)
     End Sub
 
     ' A window at X, Y (screen) when they are above 0, else centred on the main window.

@@ -17,16 +17,7 @@ Public Class ModelCheckTests
     ' Two reservoirs (100 ft and 50 ft) dropped from the toolbox and a 1000 ft pipe of 6.065 in
     ' drawn between them, its wave speed in WavespeedUnits ("None" when not given).
     Private Shared Sub DrawModel(ByVal WavespeedUnits As String)
-        Dim W = GlobalDeclarations.FORMWorkspace
-        Dim Button = CType(GetType(Workspace_Form).GetProperty("IMGToolbox02", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(W), ToolStripButton)
-        For Each X In {100, 400}
-            Dim Screen = W.DiagramWS.PointToScreen(New Drawing.Point(X, 100))
-            W.vw_DragDrop(W.DiagramWS, New DragEventArgs(New DataObject("System.Windows.Forms.ToolStripItem", Button), 0, Screen.X, Screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
-        Next
-        GetType(Workspace_Form).GetMethod("ToolboxPipe_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
-        For Each Step1 In {Tuple.Create("Down", 100), Tuple.Create("Move", 250), Tuple.Create("Move", 400), Tuple.Create("Up", 400)}
-            W.DiagramWS.GetType().GetMethod("OnMouse" & Step1.Item1, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(W.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, Step1.Item2, 100, 0)})
-        Next
+        DrawObjects()
         For Each J In {Tuple.Create(1, 100.0!), Tuple.Create(2, 50.0!)}
             With GlobalDeclarations.JctObj(J.Item1).JTank
                 .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig" : .DepthUnits = "feet"
@@ -41,6 +32,21 @@ Public Class ModelCheckTests
             .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
         End With
     End Sub
+
+    ' The two reservoirs dropped from the toolbox and the pipe drawn between them, on the Workspace
+    Private Shared Function DrawObjects() As Workspace_Form
+        Dim W = GlobalDeclarations.FORMWorkspace
+        Dim Button = CType(GetType(Workspace_Form).GetProperty("IMGToolbox02", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(W), ToolStripButton)
+        For Each X In {100, 400}
+            Dim Screen = W.DiagramWS.PointToScreen(New Drawing.Point(X, 100))
+            W.vw_DragDrop(W.DiagramWS, New DragEventArgs(New DataObject("System.Windows.Forms.ToolStripItem", Button), 0, Screen.X, Screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
+        Next
+        GetType(Workspace_Form).GetMethod("ToolboxPipe_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        For Each Step1 In {Tuple.Create("Down", 100), Tuple.Create("Move", 250), Tuple.Create("Move", 400), Tuple.Create("Up", 400)}
+            W.DiagramWS.GetType().GetMethod("OnMouse" & Step1.Item1, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(W.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, Step1.Item2, 100, 0)})
+        Next
+        Return W
+    End Function
 
     ' A transient model whose pipe has no wave speed is stopped by the program's own check: the Pipe
     ' Sectioning panel of the Analysis Setup says why it cannot section and Run Model is off; with
@@ -85,6 +91,60 @@ Public Class ModelCheckTests
         Assert.False(Main.tb_Common_Run.Enabled)
         ReadPanel.Dispose()
         Main.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeSteady
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+    ' A model built in its windows only: the reservoirs (100 ft, 50 ft) and the fluid (62.16 lbm/ft3,
+    ' 0.8 cP, in the Analysis Setup) first, the pipe's window last turns Run Model on; an Analysis
+    ' Setup OK keeps it on, and the pipe's window taking the length out turns it off.
+    <Fact>
+    Public Sub ModelBuiltInItsWindowsTurnsRunModelOn()
+        Dim Main = StartMain()
+        Dim Length As String = "1000"
+        Dim Loaded As New HashSet(Of Form)
+        Dim Windows As New Timer With {.Interval = 200}
+        AddHandler Windows.Tick, Sub()
+                                     For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
+                                         If Not F.Visible Then Continue For
+                                         If TypeOf F Is Tank_Form Then
+                                             CType(F, Tank_Form).TXT_LiquidElevation.Text = If(GlobalDeclarations.FORMWorkspace.WorkspaceJctIndex = 1, "100", "50")
+                                             CType(F, Tank_Form).BTN_OK.PerformClick()
+                                         ElseIf TypeOf F Is Pipe_Form Then
+                                             For Each Entry In {Tuple.Create("Length", Length), Tuple.Create("Inner Diameter", "6.065"), Tuple.Create("Absolute Roughness", "0.0018")}
+                                                 CType(F, Pipe_Form).Fields.Single(Function(Field) Field.Title = Entry.Item1).TXT_Value.Text = Entry.Item2
+                                             Next
+                                             CType(F, Pipe_Form).BTN_OK.PerformClick()
+                                         ElseIf TypeOf F Is AnalysisSetup_Form AndAlso Not Loaded.Add(F) Then ' a tick after it shows, once its panel has loaded
+                                             Dim Fluid = CType(F.Controls.Find("AS_Fluid_LiquidUC", True).Single, AS_Fluid_LiquidUC)
+                                             If Fluid.TXT_Density.Text = "" Then
+                                                 Fluid.OPT_Database_Unspecified.Checked = True
+                                                 Fluid.TXT_Alias.Text = "Water"
+                                                 Fluid.TXT_Density.Text = "62.16"
+                                                 Fluid.TXT_Viscosity.Text = "0.8"
+                                             End If
+                                             CType(F, AnalysisSetup_Form).BTN_OK.PerformClick()
+                                         End If
+                                     Next
+                                 End Sub
+        Windows.Start()
+        Dim W = DrawObjects()
+        Dim Setup = Sub() GetType(MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_SystemProperties, Nothing)})
+        For Each J In {1, 2}
+            W.WorkspaceJctIndex = J
+            W.IMG_Junction_DoubleClick(GlobalDeclarations.JctObj(J).GoJunction)
+        Next
+        Setup()
+        Assert.False(Main.tb_Common_Run.Enabled)
+        W.LIN_Pipe_DblClick(0, 0, 1)
+        Assert.True(Main.tb_Common_Run.Enabled)
+        Setup()
+        Assert.True(Main.tb_Common_Run.Enabled)
+        Length = ""
+        W.LIN_Pipe_DblClick(0, 0, 1)
+        Assert.False(Main.tb_Common_Run.Enabled)
+        Windows.Dispose()
         Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()
