@@ -11,10 +11,11 @@ Imports System.Reflection
 Friend Class AS_FieldEditorUC
     Inherits UserControl
 
-    Private ReadOnly Table As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 2, .AutoScroll = True, .Padding = New Padding(8)}
+    Private ReadOnly Table As New TableLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True, .ColumnCount = 2, .Padding = New Padding(8)}
     Private ReadOnly Editors As New Dictionary(Of String, Control)
 
     Friend Sub New()
+        AutoScroll = True
         Controls.Add(Table)
     End Sub
 

@@ -75,7 +75,7 @@ Partial Public Class AnalysisSetup_Form
         Me.SimpleButton1 = New DevExpress.XtraEditors.SimpleButton With {.Name = "SimpleButton1"}
         Me.Label10 = New Label With {.Name = "Label10"}
         Me.PNL_FooterSeparator = New Panel With {.Name = "PNL_FooterSeparator", .Dock = DockStyle.Bottom, .Height = 1, .BackColor = SystemColors.ControlDark}
-        Me.PNL_Footer = New Panel With {.Name = "PNL_Footer", .Dock = DockStyle.Bottom, .Height = 44}
+        Me.PNL_Footer = New Panel With {.Name = "PNL_Footer", .Dock = DockStyle.Bottom, .Size = New Size(890, 44)}
         Me.BTN_CollapseExpand = New Button With {.Name = "BTN_CollapseExpand", .Text = "Collapse all groups", .Location = New Point(8, 10), .Size = New Size(130, 25)}
         Me.BTN_SameAsParent = New AFTButtonSplit With {.Name = "BTN_SameAsParent", .Text = "Same as Parent", .Location = New Point(146, 10), .Size = New Size(130, 25)}
         Me.CHK_AdvancedOptions = New CheckBox With {.Name = "CHK_AdvancedOptions", .Text = "Advanced", .Location = New Point(284, 13), .AutoSize = True, .Visible = False}

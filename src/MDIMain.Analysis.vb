@@ -20,12 +20,11 @@ Partial Class MDIMain
             Case e.Item Is tb_Common_Pulsation
                 Section = AnalysisSetup.Section.PFA_PulseSetup
             Case e.Item Is tb_Common_SolCtrl, e.Item Is tb_Analysis_SolutionControl, e.Item Is tb_Analysis_Steady
-                Section = AnalysisSetup.Section.SolutionMethod
+                ' the steady solution control's first panel shown here (the window hides Solution Method)
+                Section = AnalysisSetup.Section.Tolerance
             Case e.Item Is MNU_ANALYSIS_Pipes
                 Section = AnalysisSetup.Section.PipeSectioning
-            Case e.Item Is MNU_ANALYSIS_ValveTransient
-                Section = AnalysisSetup.Section.TransientSolverInitiation
-            Case Else
+            Case Else ' the transient items, Valve Transient among them
                 Section = AnalysisSetup.Section.SimulationDuration
         End Select
         Dim AnalysisForm As New AnalysisSetup_Form(Section, False)

@@ -32,7 +32,7 @@ Public Class SolverTests
         Closer.Start()
         For Each Pair In {Tuple.Create(Of Object, CodeBase.AnalysisSetup.Section)(Main.tb_Common_SystemProperties, CodeBase.AnalysisSetup.Section.Fluid),
                           Tuple.Create(Of Object, CodeBase.AnalysisSetup.Section)(Main.tb_Common_MOCTransient, CodeBase.AnalysisSetup.Section.SimulationDuration),
-                          Tuple.Create(Of Object, CodeBase.AnalysisSetup.Section)(Main.tb_Common_SolCtrl, CodeBase.AnalysisSetup.Section.SolutionMethod)}
+                          Tuple.Create(Of Object, CodeBase.AnalysisSetup.Section)(Main.tb_Common_SolCtrl, CodeBase.AnalysisSetup.Section.Tolerance)}
             Opened = CodeBase.AnalysisSetup.Section.ALL_SECTIONS_IN_GROUP
             Click.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Pair.Item1, Nothing)})
             Assert.Equal(Pair.Item2, Opened)
