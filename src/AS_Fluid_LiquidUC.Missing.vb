@@ -4,11 +4,12 @@ Option Explicit On
 ' AS_Fluid_LiquidUC: the fluid type numbers, option values and enums its pieces use.
 Partial Class AS_Fluid_LiquidUC
 
-    ' Fluid types (FluidTypeEnum numbers) and the property sources the form offers for them.
+    ' Fluid types (FluidTypeEnum numbers) and the property sources the form offers for them; a
+    ' library fluid (standard or user library) carries the number GetFluidTypeFromForm gives it.
     Private Const fldtypeUnspecified As Integer = FluidTypeEnum.Unspecified, fldtypeChempak As Integer = FluidTypeEnum.FLUID_TYPE_CHEMPAK
     Private Const fldtypeSteam As Integer = FluidTypeEnum.FLUID_TYPE_ASME, fldtypeBeltetecRMD As Integer = FluidTypeEnum.BayerLiquorFluid
     Private Const fldtypeREFPROP As Integer = FluidTypeEnum.FLUID_TYPE_REFPROP_PURE, fldtypeREFPROPLDB As Integer = FluidTypeEnum.FLUID_TYPE_LDBPURE
-    Private Const fldtypeCustom As Integer = FluidTypeEnum.FLUID_TYPE_CUSTOM, fldtypeDWSIM As Integer = FluidTypeEnum.fluidtypeChempakMixture
+    Private Const fldtypeCustom As Integer = fluidlibrarytypeuserdefined, fldtypeDWSIM As Integer = FluidTypeEnum.fluidtypeChempakMixture
     Private Enum Status
         Database_Unspecified = FluidTypeEnum.Unspecified
         Database_AFTStandard = FluidTypeEnum.AFTStandard

@@ -6,52 +6,61 @@ Partial Class AS_Fluid_LiquidUC
     ' composition, laid out in plain rows.
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponentPart4()
+        ' The property rows as the panel's layout code moves them: pressure and temperature above
+        ' the Calculate button, the rows below it; specific heat and conductivity show only for
+        ' the Bayer liquor (AdjustBayerControls), the optional notes sit under their labels.
         Dim Row As Integer = 0
         For Each r As Object() In New Object()() {
-            New Object() {LBL_Temperature, "&Temperature:", TXT_Temperature, CMB_TemperatureUnits, LBL_TempRange},
-            New Object() {LBL_Pressure, "&Pressure:", TXT_Pressure, CMB_PressureUnits, Nothing},
-            New Object() {LBL_Density, "&Density:", TXT_Density, CMB_DensityUnits, Nothing},
-            New Object() {LBL_Viscosity, "&Viscosity:", TXT_Viscosity, CMB_ViscosityUnits, Nothing},
-            New Object() {LBL_VaporPressure, "Vapor P&ressure:", TXT_VaporPressure, CMB_VaporPressureUnits, LBL_Optional},
-            New Object() {LBL_BulkModulus, "&Bulk Modulus:", TXT_BulkModulus, CMB_BulkModulusUnits, LBL_Optional_BulkModulus},
-            New Object() {LBL_SpecificHeat, "&Specific Heat:", TXT_SpecificHeat, CMB_SpecificHeatUnits, Nothing},
-            New Object() {LBL_ThermalConductivity, "T&hermal Conductivity:", Nothing, CMB_ThermalConductivityUnits, Nothing}}
-            Dim y As Integer = 43 + 24 * Row
-            Place(r(0), 6, y + 3, 100, 17, r(1))
-            If r(2) IsNot Nothing Then Place(r(2), 110, y, 77, 20)
-            Place(r(3), 192, y, 110, 21)
-            If r(4) IsNot Nothing Then Place(r(4), 306, y + 3, 150, 17, If(r(4) Is LBL_TempRange, "", "(Optional)"))
+            New Object() {LBL_Pressure, "&Pressure:", TXT_Pressure, CMB_PressureUnits, 21},
+            New Object() {LBL_Temperature, "&Temperature:", TXT_Temperature, CMB_TemperatureUnits, 45},
+            New Object() {LBL_Density, "&Density:", TXT_Density, CMB_DensityUnits, 115},
+            New Object() {LBL_Viscosity, "&Viscosity:", TXT_Viscosity, CMB_ViscosityUnits, 137},
+            New Object() {LBL_VaporPressure, "Vapor P&ressure:", TXT_VaporPressure, CMB_VaporPressureUnits, 160},
+            New Object() {LBL_BulkModulus, "&Bulk Modulus:", TXT_BulkModulus, CMB_BulkModulusUnits, 182},
+            New Object() {LBL_SpecificHeat, "&Specific Heat:", TXT_SpecificHeat, CMB_SpecificHeatUnits, 197},
+            New Object() {LBL_ThermalConductivity, "T&hermal Conductivity:", TXT_ThermalConductivity, CMB_ThermalConductivityUnits, 219}}
+            Dim y As Integer = CInt(r(4))
+            Place(r(0), 12, y + 4, 96, 17, r(1))
+            Place(r(2), 110, y, 77, 20)
+            Place(r(3), 189, y, 91, 21)
+            If Row >= 6 Then CType(r(0), Control).Visible = False : CType(r(2), Control).Visible = False : CType(r(3), Control).Visible = False
             Row += 1
         Next
-        Place(LBL_PureFluidHeaderAdv, 110, 20, 77, 17, "Pure Fluid")
-        Place(LBL_SlurryHeaderAdv, 189, 226, 110, 17, "Slurry")
-        Place(BTN_Calculate, 110, 43 + 24 * Row, 100, 23, "&Calculate")
+        Place(LBL_TempRange, 25, 68, 255, 15, "")
+        Place(LBL_Optional, 28, 177, 70, 16, "(Optional)")
+        Place(LBL_Optional_BulkModulus, 28, 199, 70, 16, "(Optional)")
+        Place(LBL_PureFluidHeaderAdv, 110, 4, 77, 15, "Pure Fluid")
+        Place(LBL_SlurryHeaderAdv, 189, 4, 91, 15, "Slurry")
+        Place(BTN_Calculate, 69, 85, 136, 23, "&Calculate")
 
+        ' The sources in two rows, the library list above the fluids in the model, the alias below
         Me.PNL_Fluid.Controls.Add(Me.OPT_Database_AFTStandard)
-        Place(OPT_Database_Unspecified, 10, 8, 130, 17, "&Unspecified")
-        Place(OPT_Database_AFTStandard, 140, 8, 130, 17, "&Standard")
-        Place(OPT_Database_Chempak, 270, 8, 130, 17, "C&hempak")
-        Place(OPT_Database_BayerLiquor, 400, 8, 130, 17, "Ba&yer Liquor")
-        Place(LBL_AvailableFluids, 10, 32, 200, 17, "Available Fluids")
-        Place(LVW_AvailableFluids, 10, 50, 220, 200)
-        Place(BTN_Add, 238, 100, 80, 23, "&Add >>")
-        Place(BTN_Remove, 238, 130, 80, 23, "<< &Remove")
-        Place(BTN_CreateMixture, 238, 160, 80, 23, "Create &Mixture...")
-        Place(BTN_EditMixture, 238, 190, 80, 23, "&Edit Mixture...")
-        Place(LBL_ProjectFluids, 326, 32, 200, 17, "Fluids in Project")
-        Place(TVW_ProjectFluids, 326, 50, 220, 200)
-        Place(LBL_Alias, 10, 258, 60, 17, "A&lias:")
-        Place(TXT_Alias, 70, 256, 160, 20)
-        Place(BTN_ResetAlias, 238, 255, 80, 23, "Reset Al&ias")
-        Place(BTN_AddToDatabase, 326, 255, 140, 23, "Add to &Library...")
-        Place(LBL_Looking, 10, 284, 300, 17, "")
-        Place(LBL_PropNote, 10, 304, 540, 30, "")
-        Place(FRM_PropertyAccuracy, 554, 50, 160, 70, "Property Accuracy")
-        Place(FRM_MixFractionBasis, 554, 130, 160, 70, "Mixture Fraction Basis")
-        Place(OPT_PropertyAccuracy_Standard, 10, 20, 140, 17, "S&tandard", FRM_PropertyAccuracy)
-        Place(OPT_PropertyAccuracy_High, 10, 42, 140, 17, "Hi&gh", FRM_PropertyAccuracy)
-        Place(OPT_MixtureFraction_Mass, 10, 20, 140, 17, "Ma&ss", FRM_MixFractionBasis)
-        Place(OPT_MixtureFraction_Mole, 10, 42, 140, 17, "M&ole", FRM_MixFractionBasis)
+        Place(OPT_Database_Unspecified, 3, 3, 105, 17, "&Unspecified")
+        Place(OPT_Database_AFTStandard, 111, 3, 120, 17, "&Standard")
+        Place(OPT_Database_Chempak, 3, 22, 105, 17, "C&hempak")
+        Place(OPT_Database_BayerLiquor, 365, 3, 110, 17, "Ba&yer Liquor")
+        OPT_Database_ASMESteam.Width = 150
+        Place(LBL_AvailableFluids, 1, 52, 200, 15, "Available Fluids")
+        Place(LVW_AvailableFluids, 1, 69, 462, 120)
+        LVW_AvailableFluids.View = View.Details
+        Place(BTN_Add, 1, 194, 119, 23, "&Add >>")
+        Place(BTN_CreateMixture, 125, 194, 165, 23, "Create &Mixture...")
+        Place(LBL_ProjectFluids, 1, 1, 155, 14, "Fluids in Project")
+        Place(TVW_ProjectFluids, 1, 16, 334, 75)
+        Place(BTN_Remove, 357, 14, 110, 23, "<< &Remove")
+        Place(BTN_EditMixture, 357, 42, 110, 23, "&Edit Mixture...")
+        Place(BTN_AddToDatabase, 357, 70, 110, 23, "Add to &Library...")
+        Place(LBL_Alias, 1, 322, 48, 17, "A&lias:")
+        Place(TXT_Alias, 52, 319, 160, 20)
+        Place(BTN_ResetAlias, 217, 318, 80, 23, "Reset Al&ias")
+        Place(LBL_Looking, 250, 42, 181, 19, "")
+        Place(LBL_PropNote, 433, 367, 317, 61, "")
+        Place(FRM_PropertyAccuracy, 1, 345, 141, 60, "Property Accuracy")
+        Place(FRM_MixFractionBasis, 153, 345, 146, 60, "Mixture Fraction Basis")
+        Place(OPT_PropertyAccuracy_Standard, 10, 18, 120, 17, "S&tandard", FRM_PropertyAccuracy)
+        Place(OPT_PropertyAccuracy_High, 10, 37, 120, 17, "Hi&gh", FRM_PropertyAccuracy)
+        Place(OPT_MixtureFraction_Mass, 10, 18, 120, 17, "Ma&ss", FRM_MixFractionBasis)
+        Place(OPT_MixtureFraction_Mole, 10, 37, 120, 17, "M&ole", FRM_MixFractionBasis)
 
         Row = 0
         For Each r As Object() In New Object()() {
