@@ -21,7 +21,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum AFTCurveFitTypeEnum
-        Interpolated = 0
+        Interpolated = 2
         Polynomial = 1
     End Enum
 
@@ -650,13 +650,14 @@ Partial Module GlobalDeclarations
         cftRawData = 0
         curvefittypeNormalCurveFit = 1
         curvefittypeRawDataFileID = 2
-        exponentialCooperCurveFit = 3
-        exponentialCurveFit = 4
-        functionCurveFit = 5
-        INTERPOLATION = 6
-        Polynomial = 7
-        polynomialCurveFit = 8
-        xyCurveFit = 9
+        ' A fluid's fits as Fluid reads them; a solid's as the curve fit list gives them
+        exponentialCooperCurveFit = -6
+        exponentialCurveFit = -5
+        functionCurveFit = -7
+        INTERPOLATION = 2
+        Polynomial = 1
+        polynomialCurveFit = -3
+        xyCurveFit = 2
         datavarCurveWithRawData = 10
     End Enum
 
@@ -1384,14 +1385,14 @@ Partial Module GlobalDeclarations
         fluidPropertyVaporPressure = 9
         fluidPropertyViscosity = 10
         fluidPropertyYieldStress = 11
-        fpBulkModOfElasticity = 12
-        fpDensity = 13
-        fpDynamicViscosity = 14
-        fpRigidityCoef = 15
-        fpSpecificHeat = 16
-        fpThermalConductivity = 17
-        fpVaporPressure = 18
-        fpYieldPoint = 19
+        fpDensity = 0 ' the fluid library window's property numbers (GetFluidPropertyText)
+        fpDynamicViscosity = 1
+        fpSpecificHeat = 2
+        fpThermalConductivity = 3
+        fpVaporPressure = 4
+        fpBulkModOfElasticity = 5
+        fpRigidityCoef = 6
+        fpYieldPoint = 7
         fluidDensity = fluidPropertyDensity
         fluidproperty_DensityTable = fluidPropertyDensityTable
         fluidproperty_EnthalpyTable = 20
@@ -2513,9 +2514,9 @@ Partial Module GlobalDeclarations
         MeshBased = 2
         meshGranulometric = 3
         meshTylerPredefined = 4
-        meshTypeGranulometricSpreadDist = 5
-        meshTypePreDefinedMesh = 6
-        meshTypeUserSpecifiedMesh = 7
+        meshTypeGranulometricSpreadDist = 2 ' the mesh type list's values (the slurry panel's)
+        meshTypePreDefinedMesh = 1
+        meshTypeUserSpecifiedMesh = 0
         meshUserSpecified = 8
         mtASTM = 9
         mtTyler = 10
@@ -2994,14 +2995,16 @@ Partial Module GlobalDeclarations
         PartialClosing = 0
     End Enum
 
+    ' The slots of a solid's properties as its windows number them (GetSolidPropertyText, the
+    ' curve fit window's columns): 0 density, 1 specific heat, 2 conductivity, 7 bulk modulus
     Friend Enum ParticlePropertyEnum
-        pcNotUsed1 = 0
-        pcBulkModulus = 1
-        pcDensity = 2
-        pcSpecificHeat = 3
-        pcThermalConductivity = 4
-        pcNotUsed2 = 0
-        pcNotUsed3 = 0
+        pcDensity = 0
+        pcSpecificHeat = 1
+        pcThermalConductivity = 2
+        pcNotUsed1 = 3
+        pcNotUsed2 = 4
+        pcNotUsed3 = 5
+        pcBulkModulus = 7
     End Enum
 
     Friend Enum PctDependenceEnum
@@ -4007,10 +4010,10 @@ Partial Module GlobalDeclarations
 
     ' The same numbers as ParticlePropertyEnum, which Solid's properties select on
     Friend Enum SolidPropEnum
-        SolidBulkMod = 1
-        SolidDensity = 2
-        SpecificHeat = 3
-        SolidConductivity = 4
+        SolidDensity = 0
+        SpecificHeat = 1
+        SolidConductivity = 2
+        SolidBulkMod = 7
     End Enum
 
     Friend Enum SolidPropertyEnums
