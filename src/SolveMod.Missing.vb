@@ -280,11 +280,13 @@ Partial Module SolveMod
     ' Output values at or below this are special flags, not results.
     Friend ReadOnly SpecialValueBlocker As Single = GetSpecialOutputFlags(0, True)
 
+    ' A junction's ModelStatus holds its state from 0 up (jctstatusEnum, ModelStatusEnum); these
+    ' marks lie apart from them, so an open junction (0) keeps its pressure equation.
     Friend Enum ComponentStatusEnum
-        NoFlowCalc = 0
-        KnownFlow = 1
-        KnownPressure = 2
-        IgnoredComponent = 3
+        NoFlowCalc = -1
+        KnownFlow = -2
+        KnownPressure = -3
+        IgnoredComponent = -4
     End Enum
     Friend Enum OrificeLossTypeEnum
         OrificeLossTypeKIn = 0

@@ -108,4 +108,51 @@ Public Class SolverTests
         Main.Dispose()
     End Sub
 
+    ' A branch fed from a 180 ft reservoir through 600 ft of 4.026 in pipe and draining to reservoirs
+    ' at 120 ft and 100 ft through 500 ft and 700 ft of 3.068 in pipe: the branch gets its pressure
+    ' equation, so the flow in equals the flows out.
+    <Fact>
+    Public Sub BranchFlowsBalance()
+        Dim Main = StartMain()
+        Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+        Dim R1 As New Drawing.Point(100, 100), B As New Drawing.Point(300, 100), R2 As New Drawing.Point(500, 100), R3 As New Drawing.Point(300, 300)
+        Drop(W, 2, R1) : Drop(W, 1, B) : Drop(W, 2, R2) : Drop(W, 2, R3)
+        For Each P In {Tuple.Create(R1, B), Tuple.Create(B, R2), Tuple.Create(B, R3)}
+            GetType(CodeBase.Workspace_Form).GetMethod("ToolboxPipe_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+            Mouse(W, "Down", P.Item1) : Mouse(W, "Move", P.Item2) : Mouse(W, "Up", P.Item2)
+        Next
+        For Each J In {Tuple.Create(1, 180.0!), Tuple.Create(3, 120.0!), Tuple.Create(4, 100.0!)}
+            With CodeBase.GlobalDeclarations.JctObj(J.Item1).JTank
+                .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+            End With
+        Next
+        For Each P In {Tuple.Create(1, 600.0!, 4.026!), Tuple.Create(2, 500.0!, 3.068!), Tuple.Create(3, 700.0!, 3.068!)}
+            With CodeBase.GlobalDeclarations.PipeObj(P.Item1)
+                .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(P.Item2, 0)
+                .ID = P.Item3 : .IDUnits = "inches" : .Roughness = 0.0018 : .RoughnessUnits = "inches"
+            End With
+        Next
+        With CodeBase.ComponentData.SystemData
+            .Density = 62.164 : .DensityUnits = "lbm/ft3" : .Viscosity = 0.799 : .ViscosityUnits = "centipoise"
+        End With
+        CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "SolverTests_branch.imp")
+        Dim Flows(3) As Double
+        Dim Closer As New Timer With {.Interval = 200}
+        AddHandler Closer.Tick, Sub()
+                                    Dim F = CodeBase.GlobalDeclarations.FORMSolutionProgress
+                                    If F IsNot Nothing AndAlso F.Visible AndAlso (F.BTN_ViewWorkspace.Enabled OrElse F.BTN_Cancel.Text = "Close") Then
+                                        For i = 1 To 3 : Flows(i) = CodeBase.GlobalDeclarations.PipeObj(i).OutputFlowPipe : Next
+                                        If F.BTN_ViewWorkspace.Enabled Then F.BTN_ViewWorkspace.PerformClick() Else F.BTN_Cancel.PerformClick()
+                                    End If
+                                End Sub
+        Closer.Start()
+        GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+        Closer.Stop()
+        Assert.True(Flows(1) > 1)
+        Assert.InRange(Flows(2) + Flows(3), Flows(1) * 0.999, Flows(1) * 1.001)
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
