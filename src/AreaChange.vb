@@ -16,6 +16,13 @@ Friend Class AreaChange
         JctHasRestrictedArea = True
     End Sub
 
+    'Its columns of the Model Data table
+    Protected Overrides ReadOnly Property MDFields() As String()
+        Get
+            Return {"102|Loss Value|LossValueUser", "103|Angle|Angle"}
+        End Get
+    End Property
+
     ''' <summary>The loss value, which the solvers read as .JAreaChange(DiaChange).</summary>
     Default Public ReadOnly Property Item(ByVal DiaChange As diaChangeEnum) As Single
         Get

@@ -22,6 +22,13 @@ Friend Class Bend
         JctHasRestrictedArea = True
     End Sub
 
+    'Its columns of the Model Data table
+    Protected Overrides ReadOnly Property MDFields() As String()
+        Get
+            Return {"102|Loss Value|LossValueUser", "103|Radius / Diameter|R_D", "104|Angle|Angle"}
+        End Get
+    End Property
+
     Public Overrides Sub SetupInitialSolverData(ByRef SolverType As GlobalDeclarations.analysisTypeEnum)
         If UnitsExist(EquivLengthUnits) Then EquivLengthSolver = EquivLength * Convert_To_Feet(EquivLengthUnits)
     End Sub

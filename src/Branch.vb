@@ -38,6 +38,13 @@ Friend Class Branch
         JctSupportsTransientData = True
     End Sub
 
+    'Its columns of the Model Data table
+    Protected Overrides ReadOnly Property MDFields() As String()
+        Get
+            Return {"102|Imposed Flow|BoundaryFlow"}
+        End Get
+    End Property
+
     Public Property K_In(ByVal PipeSlot As Integer) As Single
         Get
             Return If(PipeSlot > UBound(mvarK_In), 0, mvarK_In(PipeSlot))

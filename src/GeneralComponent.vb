@@ -16,6 +16,13 @@ Friend Class GeneralComponent
         JctHasRestrictedArea = True
     End Sub
 
+    'Its columns of the Model Data table
+    Protected Overrides ReadOnly Property MDFields() As String()
+        Get
+            Return {"102|Loss Value|LossValueUser"}
+        End Get
+    End Property
+
     'The constant pressure drop in psi
     Public ReadOnly Property DPConstant() As Single
         Get

@@ -159,10 +159,23 @@ Friend MustInherit Class JunctionTypeBase
         End Get
     End Property
 
+    'The type's own MD parameters in list order, each "ID|name|member": the member holds the
+    'value and, where the type has a member of its name and "Units", its units follow it (101,
+    'the special condition, has no member: JunctionCommon shows it)
+    Protected Overridable ReadOnly Property MDFields() As String()
+        Get
+            Return {}
+        End Get
+    End Property
+
     'The type's own MD parameter IDs and names, in list order
     Protected Overridable ReadOnly Property MDItems() As Dictionary(Of Integer, String)
         Get
-            Return New Dictionary(Of Integer, String)
+            Dim Items As New Dictionary(Of Integer, String)
+            For Each Spec As String In MDFields
+                Items.Add(CInt(Spec.Split("|"c)(0)), Spec.Split("|"c)(1))
+            Next
+            Return Items
         End Get
     End Property
 
@@ -243,18 +256,28 @@ Friend MustInherit Class JunctionTypeBase
 
     Public Sub LoadJctTypeMDHeader(ByRef LocalGrid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, ByRef GridCol As Integer, ByRef ParamNum As Integer)
         Dim Name As String = ""
-        If MDItems.TryGetValue(MDParam(ParamNum), Name) Then
-            LocalGrid.TextMatrix(0, GridCol) = Name
+        If MDItems.TryGetValue(ParamNum, Name) Then
             GridCol += 1
+            LocalGrid.TextMatrix(0, GridCol) = Name
         End If
     End Sub
 
     Public Sub FillJctTypeMDGrid(ByRef ParentObj As JunctionCommon, ByRef ParamNum As Integer, ByRef ClipSB As System.Text.StringBuilder)
-        If MDItems.ContainsKey(MDParam(ParamNum)) Then ClipSB.Append(vbTab).Append(GetMDParameterValue(ParentObj, MDParam(ParamNum)))
+        If MDItems.ContainsKey(ParamNum) Then ClipSB.Append(vbTab).Append(GetMDParameterValue(ParentObj, ParamNum))
     End Sub
 
     'The text of one of the type's MD parameters
     Public Overridable Function GetMDParameterValue(ByVal ParentJct As JunctionCommon, ByVal ModelDataID As Integer) As String
+        For Each Spec As String In MDFields
+            Dim Part() As String = Spec.Split("|"c)
+            If CInt(Part(0)) <> ModelDataID Or Part.Length < 3 Then Continue For
+            Dim Value As Single = CallByName(Me, Part(2), CallType.Get)
+            ' A loss of -1 is one not given
+            If Part(2) = "LossValueUser" And Value < 0 Then Return ""
+            If Me.GetType.GetField(Part(2) & "Units") Is Nothing Then Return ToSTR(Value)
+            Dim Units As String = CallByName(Me, Part(2) & "Units", CallType.Get)
+            Return If(UnitsExist(Units), ToSTR(Value) & " " & GetCustomDisplayUnit(Units).Trim, "")
+        Next
         Return ""
     End Function
 

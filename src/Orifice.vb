@@ -26,6 +26,13 @@ Friend Class Orifice
         JctHasRestrictedArea = True
     End Sub
 
+    'Its columns of the Model Data table
+    Protected Overrides ReadOnly Property MDFields() As String()
+        Get
+            Return {"102|Loss Value|LossValueUser", "103|Flow Area|FlowArea"}
+        End Get
+    End Property
+
     Public Overrides Sub SetupInitialSolverData(ByRef SolverType As GlobalDeclarations.analysisTypeEnum)
         FlowAreaSolver = If(UnitsExist(FlowAreaUnits), FlowArea * Convert_To_Feet_Squared(FlowAreaUnits), 0)
         If ExitType <> 0 And ParentJctIndex > 0 Then BackPressureSolver = ConvertExitValueToPressure(ParentJctIndex, BackPressureType, BackPressure, BackPressureUnits, 2)

@@ -15,6 +15,13 @@ Friend Class Screen_Cls
         JctHasRestrictedArea = True
     End Sub
 
+    'Its columns of the Model Data table
+    Protected Overrides ReadOnly Property MDFields() As String()
+        Get
+            Return {"102|Loss Value|LossValueUser", "103|Open Area Ratio|OpenAreaRatio"}
+        End Get
+    End Property
+
     Protected Overrides Function PropertiesOK(ByVal Parent As JunctionCommon) As Boolean
         Return AddPropDef("Loss", LossValueUser >= 0 Or (OpenAreaRatio > 0 And OpenAreaRatio <= 1))
     End Function

@@ -41,6 +41,13 @@ Friend Class Spray
         JctSupportsTransientData = True
     End Sub
 
+    'Its columns of the Model Data table
+    Protected Overrides ReadOnly Property MDFields() As String()
+        Get
+            Return {"102|Loss Value|LossValueUser", "103|Flow Area|FlowArea", "104|Exit Pressure|ExitPressure"}
+        End Get
+    End Property
+
     'Discharge coefficient times area (ft2) of the spray and sprinkler models
     Public ReadOnly Property SprayCdA() As Single
         Get

@@ -59,6 +59,13 @@ Friend Class Valve
         NumTransientOutput = 2 'its Cv and open fraction each time step, as the output file writes them
     End Sub
 
+    'Its columns of the Model Data table
+    Protected Overrides ReadOnly Property MDFields() As String()
+        Get
+            Return {"101|Special Condition", "102|Loss Value|LossValueUser", "103|Exit Pressure|BackPressure"}
+        End Get
+    End Property
+
     'The first (0) and second (1) transient data sets
     Default Public ReadOnly Property Item(ByVal Index As Integer) As RawDataSet
         Get

@@ -15,6 +15,13 @@ Friend Class Venturi
         JctHasRestrictedArea = True
     End Sub
 
+    'Its columns of the Model Data table
+    Protected Overrides ReadOnly Property MDFields() As String()
+        Get
+            Return {"102|Loss Value|LossValueUser", "103|Flow Area|FlowArea"}
+        End Get
+    End Property
+
     Protected Overrides Function PropertiesOK(ByVal Parent As JunctionCommon) As Boolean
         Dim OK As Boolean = AddPropDef("Loss", LossValueUser >= 0)
         If LossType = lossModelEnum.lossModelCD Then OK = AddPropDef("Throat Area", UnitsExist(FlowAreaUnits) And FlowArea > 0) And OK
