@@ -83,7 +83,7 @@ Friend Class ScenarioMgr_Form
 
     Public Sub New()
         Text = "Scenario Manager"
-        ClientSize = New Size(560, 460)
+        ClientSize = New Size(660, 460)
         StartPosition = FormStartPosition.CenterParent
         Dim Buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 36, .FlowDirection = FlowDirection.RightToLeft}
         Buttons.Controls.AddRange(New Control() {BTN_Close, BTN_Load, BTN_DeleteChildren, BTN_Delete, BTN_Rename, BTN_Clone, BTN_Child})
