@@ -104,7 +104,7 @@ Friend Class JunctionSpec_Form
             If F.CMB_Units IsNot Nothing Then CallByName(TypeObj, If(F.Member = "ControlValue", "ControlUnits", F.Member & "Units"), CallType.Let, FieldUnits(F))
         Next
         ' The exit pressure of a valve is used when it is given.
-        If JctType = JctTypeEnum.jctValve Then TypeObj.ExitType = If(UnitsExist(TypeObj.BackPressureUnits), 1, 0)
+        If JctType = JctTypeEnum.jctValve Then TypeObj.ExitType = If(UnitsExist(TypeObj.BackPressureUnits), -1, 0)
         If TransientData IsNot Nothing Then TableToData(TransientData, TransientUnits)
         JctObj(CurrentJctIndex).CopyMeFrom(FormJctObj, 2)
         DoFinalJctSpecXfer(Me, CurrentJctIndex)
