@@ -19,19 +19,21 @@ Friend Class SolutionProgress_Form
     Friend WithEvents PRG_Transient As New ProgressBar With {.Dock = DockStyle.Top, .Maximum = 100}
     Friend WithEvents LBL_PercentComplete As New Label With {.Dock = DockStyle.Left, .Width = 60}
     Friend WithEvents LBL_Time As New Label With {.Text = "Time", .Dock = DockStyle.Left, .Width = 40}
-    Friend WithEvents TXT_Time As New TextBox With {.ReadOnly = True, .Dock = DockStyle.Left, .Width = 90}
+    Friend WithEvents TXT_Time As New TextBox With {.ReadOnly = True, .Dock = DockStyle.Left, .Width = 140}
     Friend WithEvents LBL_EstimatedTimeToDone As New Label With {.Text = "Time to finish", .Dock = DockStyle.Left, .Width = 90}
-    Friend WithEvents TXT_EstimatedTimeToDone As New TextBox With {.ReadOnly = True, .Dock = DockStyle.Left, .Width = 90}
+    Friend WithEvents TXT_EstimatedTimeToDone As New TextBox With {.ReadOnly = True, .Dock = DockStyle.Left, .Width = 120}
     Friend WithEvents IMG_SlowRunWarning As New PictureBox With {.Dock = DockStyle.Left, .Width = 20, .Visible = False}
-    Friend WithEvents LBL_Relaxation As New Label With {.Dock = DockStyle.Top, .Height = 18}
-    Friend WithEvents LBL_Flow As New Label With {.Dock = DockStyle.Top, .Height = 32}
-    Friend WithEvents PNL_Pulse As New Panel With {.Dock = DockStyle.Top, .Height = 24}
-    Friend WithEvents TXT_SSPulseRunNumber As New TextBox With {.ReadOnly = True, .Dock = DockStyle.Left, .Width = 60}
-    Friend WithEvents TXT_SSPulseTolValue As New TextBox With {.ReadOnly = True, .Dock = DockStyle.Left, .Width = 120}
+    Friend WithEvents LBL_Relaxation As New Label With {.AutoSize = True}
+    Friend WithEvents LBL_Flow As New Label With {.AutoSize = True}
+    Friend WithEvents PNL_Pulse As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 28}
+    Friend WithEvents TXT_SSPulseRunNumber As New TextBox With {.ReadOnly = True, .Width = 60}
+    Friend WithEvents TXT_SSPulseTolValue As New TextBox With {.ReadOnly = True, .Width = 120}
+    'The run's maximum iterations, relaxation and the tolerances (flow, pressure) its solution meets
+    Private ReadOnly FRM_Settings As New TableLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True, .ColumnCount = 2}
     'The steady solution: iterations and the largest change of each parameter
-    Friend WithEvents FRM_Steady As New TableLayoutPanel With {.Dock = DockStyle.Top, .Height = 110, .ColumnCount = 4}
+    Friend WithEvents FRM_Steady As New TableLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True, .ColumnCount = 4}
     Friend WithEvents LBL_MaxIter As New Label With {.AutoSize = True}
-    Friend WithEvents LBL_Pressure As New Label With {.Text = "Pressure", .AutoSize = True}
+    Friend WithEvents LBL_Pressure As New Label With {.AutoSize = True}
     Friend WithEvents LBL_TemperatureEnthalpy As New Label With {.Text = "Temperature", .AutoSize = True}
     Friend WithEvents TXT_P_Iter, TXT_Q_Iter, TXT_TH_Iter As TextBox
     Friend WithEvents TXT_P_Out_Abs, TXT_P_Out_Rel, TXT_Q_Out_Abs, TXT_Q_Out_Rel As TextBox
@@ -47,22 +49,28 @@ Friend Class SolutionProgress_Form
 
     Public Sub New()
         Text = "Solution Progress"
-        ClientSize = New Size(520, 380)
+        ClientSize = New Size(560, 560)
         StartPosition = FormStartPosition.CenterParent
         ShowInTaskbar = False
         Dim Box = Function() New TextBox With {.ReadOnly = True, .Width = 110}
         TXT_P_Iter = Box() : TXT_Q_Iter = Box() : TXT_TH_Iter = Box()
         TXT_P_Out_Abs = Box() : TXT_P_Out_Rel = Box() : TXT_Q_Out_Abs = Box() : TXT_Q_Out_Rel = Box()
         TXT_TH_Out_Abs = Box() : TXT_TH_Out_Rel = Box() : TXT_Concentration_Out_Abs = Box() : TXT_Concentration_Out_Rel = Box()
-        FRM_Steady.Controls.AddRange(New Control() {LBL_MaxIter, New Label With {.Text = "Iterations", .AutoSize = True}, New Label With {.Text = "Absolute change", .AutoSize = True}, New Label With {.Text = "Relative change", .AutoSize = True},
-            New Label With {.Text = "Flow", .AutoSize = True}, TXT_Q_Iter, TXT_Q_Out_Abs, TXT_Q_Out_Rel,
-            LBL_Pressure, TXT_P_Iter, TXT_P_Out_Abs, TXT_P_Out_Rel,
+        Dim Caption = Function(Text As String) New Label With {.Text = Text, .AutoSize = True, .Margin = New Padding(3, 6, 3, 0)}
+        FRM_Settings.Controls.AddRange(New Control() {Caption("Maximum Iterations"), LBL_MaxIter, Caption("Relaxation"), LBL_Relaxation,
+            Caption("Flow Rate Tolerance"), LBL_Flow, Caption("Pressure/Head Tolerance"), LBL_Pressure})
+        FRM_Steady.Controls.AddRange(New Control() {New Label, Caption("Iterations"), Caption("Absolute change"), Caption("Relative change"),
+            Caption("Flow"), TXT_Q_Iter, TXT_Q_Out_Abs, TXT_Q_Out_Rel,
+            Caption("Pressure"), TXT_P_Iter, TXT_P_Out_Abs, TXT_P_Out_Rel,
             LBL_TemperatureEnthalpy, TXT_TH_Iter, TXT_TH_Out_Abs, TXT_TH_Out_Rel,
-            New Label With {.Text = "Concentration", .AutoSize = True}, New Label, TXT_Concentration_Out_Abs, TXT_Concentration_Out_Rel})
+            Caption("Concentration"), New Label, TXT_Concentration_Out_Abs, TXT_Concentration_Out_Rel})
+        For Each Value As Label In {LBL_MaxIter, LBL_Relaxation, LBL_Flow, LBL_Pressure, LBL_TemperatureEnthalpy}
+            Value.Margin = New Padding(3, 6, 3, 0)
+        Next
         FRM_Transient.Controls.AddRange(New Control() {IMG_SlowRunWarning, TXT_EstimatedTimeToDone, LBL_EstimatedTimeToDone, TXT_Time, LBL_Time, LBL_PercentComplete, PRG_Transient})
-        PNL_Pulse.Controls.AddRange(New Control() {TXT_SSPulseTolValue, TXT_SSPulseRunNumber})
+        PNL_Pulse.Controls.AddRange(New Control() {Caption("Steady-State Pulsation Run"), TXT_SSPulseRunNumber, Caption("Tolerance"), TXT_SSPulseTolValue})
         PNL_Buttons.Controls.AddRange(New Control() {BTN_Cancel, BTN_Pause, BTN_ViewGraphs, BTN_ViewWorkspace, BTN_ViewOutput})
-        Controls.AddRange(New Control() {LST_Message, FRM_Transient, LBL_Flow, LBL_Relaxation, PNL_Pulse, FRM_Steady, PNL_Buttons})
+        Controls.AddRange(New Control() {LST_Message, FRM_Transient, PNL_Pulse, FRM_Steady, FRM_Settings, PNL_Buttons})
         CancelButton = BTN_Cancel
     End Sub
 
