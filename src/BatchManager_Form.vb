@@ -13,7 +13,7 @@ Friend Class BatchManager_Form
     Friend WithEvents OPT_ProjectFiles As New RadioButton With {.Text = "Model files", .AutoSize = True, .Checked = True}
     Friend WithEvents OPT_Scenarios As New RadioButton With {.Text = "Scenarios of the current model", .AutoSize = True}
     Friend WithEvents LST_Files As New ListBox With {.Dock = DockStyle.Fill, .HorizontalScrollbar = True, .IntegralHeight = False}
-    Friend WithEvents TXT_Entry As New TextBox With {.Width = 300}
+    Friend WithEvents TXT_Entry As New TextBox With {.Width = 210}
     Friend WithEvents BTN_Add As New Button With {.Text = "Add", .Width = 80}
     Friend WithEvents BTN_Browse As New Button With {.Text = "Browse...", .Width = 80}
     Friend WithEvents BTN_Remove As New Button With {.Text = "Remove", .Width = 80}
@@ -31,7 +31,7 @@ Friend Class BatchManager_Form
         Dim RunType As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 28}
         RunType.Controls.AddRange(New Control() {OPT_ProjectFiles, OPT_Scenarios})
         Dim Entry As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 34}
-        Entry.Controls.AddRange(New Control() {TXT_Entry, BTN_Add, BTN_Browse, BTN_Remove})
+        Entry.Controls.AddRange(New Control() {New Label With {.Text = "Model file or directive", .AutoSize = True, .Margin = New Padding(3, 7, 0, 0)}, TXT_Entry, BTN_Add, BTN_Browse, BTN_Remove})
         Dim Buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 36, .FlowDirection = FlowDirection.RightToLeft}
         Buttons.Controls.AddRange(New Control() {BTN_Cancel, BTN_Run, CHK_PDFFile, CHK_File})
         Controls.AddRange(New Control() {LST_Files, RunType, Entry, Buttons})

@@ -19,15 +19,15 @@ Friend Class DesignAlertMgr_Form
     Friend WithEvents BTN_Rename As New Button With {.Text = "Rename...", .Width = 80}
     Friend WithEvents BTN_Delete As New Button With {.Text = "Delete", .Width = 70}
     Friend WithEvents BTN_Close As New Button With {.Text = "Close", .Width = 70, .DialogResult = DialogResult.OK}
-    Friend LST_Params As New AFTListBox With {.Left = 6, .Top = 22, .Width = 300, .Height = 80, .IntegralHeight = False}
-    Friend WithEvents CMB_Param As New AFTComboBox With {.Left = 6, .Top = 108, .Width = 300, .DropDownStyle = ComboBoxStyle.DropDownList}
-    Friend CMB_MaxMin As New ComboBox With {.Left = 6, .Top = 136, .Width = 90, .DropDownStyle = ComboBoxStyle.DropDownList}
-    Friend TXT_Value As New TextBox With {.Left = 100, .Top = 136, .Width = 80}
-    Friend CMB_Units As New AFTUnitComboBox With {.Left = 184, .Top = 136, .Width = 122, .DropDownStyle = ComboBoxStyle.DropDownList}
-    Friend WithEvents BTN_AddParam As New Button With {.Text = "Add Parameter", .Left = 6, .Top = 164, .Width = 110}
-    Friend WithEvents BTN_DeleteParam As New Button With {.Text = "Delete Parameter", .Left = 122, .Top = 164, .Width = 120}
-    Friend WithEvents LST_Objects As New AFTCheckedListBox With {.Left = 6, .Top = 214, .Width = 300, .Height = 100, .IntegralHeight = False, .CheckOnClick = True}
-    Private ReadOnly LBL_Objects As New Label With {.Text = "Applied To", .Left = 6, .Top = 196, .AutoSize = True}
+    Friend LST_Params As New AFTListBox With {.Left = 6, .Top = 22, .Width = 300, .Height = 64, .IntegralHeight = False}
+    Friend WithEvents CMB_Param As New AFTComboBox With {.Left = 6, .Top = 106, .Width = 300, .DropDownStyle = ComboBoxStyle.DropDownList}
+    Friend CMB_MaxMin As New ComboBox With {.Left = 6, .Top = 148, .Width = 90, .DropDownStyle = ComboBoxStyle.DropDownList}
+    Friend TXT_Value As New TextBox With {.Left = 100, .Top = 148, .Width = 80}
+    Friend CMB_Units As New AFTUnitComboBox With {.Left = 184, .Top = 148, .Width = 122, .DropDownStyle = ComboBoxStyle.DropDownList}
+    Friend WithEvents BTN_AddParam As New Button With {.Text = "Add Parameter", .Left = 6, .Top = 176, .Width = 110}
+    Friend WithEvents BTN_DeleteParam As New Button With {.Text = "Delete Parameter", .Left = 122, .Top = 176, .Width = 120}
+    Friend WithEvents LST_Objects As New AFTCheckedListBox With {.Left = 6, .Top = 222, .Width = 300, .Height = 94, .IntegralHeight = False, .CheckOnClick = True}
+    Private ReadOnly LBL_Objects As New Label With {.Text = "Applied To", .Left = 6, .Top = 206, .AutoSize = True}
 
     Friend Sub New()
         Text = "Design Alert Manager"
@@ -39,8 +39,11 @@ Friend Class DesignAlertMgr_Form
         Buttons.Controls.AddRange(New Control() {BTN_NewPipe, BTN_NewJct, BTN_Rename, BTN_Delete, BTN_Close})
         Dim Details As New Panel With {.Dock = DockStyle.Right, .Width = 312}
         Details.Controls.AddRange(New Control() {New Label With {.Text = "Parameters", .Left = 6, .Top = 4, .AutoSize = True}, LST_Params, CMB_Param, CMB_MaxMin, TXT_Value, CMB_Units, BTN_AddParam, BTN_DeleteParam, LBL_Objects, LST_Objects})
+        For Each Caption In {Tuple.Create("Parameter", 6, 90), Tuple.Create("Max/Min", 6, 132), Tuple.Create("Value", 100, 132), Tuple.Create("Units", 184, 132)}
+            Details.Controls.Add(New Label With {.Text = Caption.Item1, .Left = Caption.Item2, .Top = Caption.Item3, .AutoSize = True})
+        Next
         CMB_MaxMin.Items.AddRange(New Object() {"Minimum", "Maximum"})
-        Controls.AddRange(New Control() {LST_Sets, Details, Buttons})
+        Controls.AddRange(New Control() {LST_Sets, New Label With {.Text = "Design Alert Sets", .Dock = DockStyle.Top, .Height = 18}, Details, Buttons})
         CancelButton = BTN_Close
     End Sub
 

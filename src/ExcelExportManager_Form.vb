@@ -11,7 +11,7 @@ Partial Friend Class ExcelExportManager_Form
 
     Friend WithEvents GRD_Items As New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToAddRows = False, .RowHeadersVisible = False, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
     Friend WithEvents CMB_FileLocationType As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Width = 150}
-    Friend WithEvents TXT_WorkBookPathName As New TextBox With {.Width = 250}
+    Friend WithEvents TXT_WorkBookPathName As New TextBox With {.Width = 220}
     Friend WithEvents CHK_AutoExportAfterRun As New CheckBox With {.Text = "Export After Run", .AutoSize = True}
     Friend WithEvents BTN_Export As New Button With {.Text = "Export"}
     Friend WithEvents BTN_OK As New Button With {.Text = "OK", .DialogResult = DialogResult.OK}
@@ -23,7 +23,7 @@ Partial Friend Class ExcelExportManager_Form
         StartPosition = FormStartPosition.CenterParent
         MinimizeBox = False
         ShowInTaskbar = False
-        GRD_Items.Columns.Add(New DataGridViewCheckBoxColumn With {.Name = "Apply", .HeaderText = "Apply To Export", .FillWeight = 40})
+        GRD_Items.Columns.Add(New DataGridViewCheckBoxColumn With {.Name = "Apply", .HeaderText = "Apply To Export", .FillWeight = 60})
         GRD_Items.Columns.Add("Item", "Item")
         GRD_Items.Columns.Add("SheetName", "Worksheet")
         GRD_Items.Columns.Add("StartCell", "Start Cell")
@@ -34,7 +34,7 @@ Partial Friend Class ExcelExportManager_Form
         TXT_WorkBookPathName.Text = ExcelExportMgr.WorkBookPathName
         CHK_AutoExportAfterRun.Checked = ExcelExportMgr.AutoExportAfterRun
         Dim PNL_Bottom As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 64}
-        PNL_Bottom.Controls.AddRange({CMB_FileLocationType, TXT_WorkBookPathName, CHK_AutoExportAfterRun, BTN_Export, BTN_OK, BTN_Cancel})
+        PNL_Bottom.Controls.AddRange({New Label With {.Text = "Workbook", .AutoSize = True, .Margin = New Padding(3, 7, 0, 0)}, CMB_FileLocationType, TXT_WorkBookPathName, CHK_AutoExportAfterRun, BTN_Export, BTN_OK, BTN_Cancel})
         Controls.Add(GRD_Items)
         Controls.Add(PNL_Bottom)
         AcceptButton = BTN_OK
