@@ -37,7 +37,7 @@ Partial Class MDIMain
     Friend WithEvents tb_Workspace_Redo As New AFTBarButtonItem With {.Name = "tb_Workspace_Redo", .Caption = "&Redo"}
     Friend WithEvents tb_Edit_Copy As New AFTBarButtonItem With {.Name = "tb_Edit_Copy", .Caption = "Copy"}
     Friend WithEvents tb_Edit_Delete As New AFTBarButtonItem With {.Name = "tb_Edit_Delete", .Caption = "Delete"}
-    Friend WithEvents tb_Edit_clear As New AFTBarButtonItem With {.Name = "tb_Edit_clear", .Caption = "clear"}
+    Friend WithEvents tb_Edit_clear As New AFTBarButtonItem With {.Name = "tb_Edit_clear", .Caption = "Clear"}
     Friend WithEvents tb_Edit_CreateAnnotation As New AFTBarButtonItem With {.Name = "tb_Edit_CreateAnnotation", .Caption = "Create Annotation"}
     Friend WithEvents tb_Edit_specialconditions As New AFTBarButtonItem With {.Name = "tb_Edit_specialconditions", .Caption = "specialconditions"}
     Friend WithEvents tb_Edit_GlobalPipeEdit As New AFTBarButtonItem With {.Name = "tb_Edit_GlobalPipeEdit", .Caption = "Global Pipe Edit"}
@@ -60,9 +60,9 @@ Partial Class MDIMain
     Friend WithEvents tb_View_SelectGraphData As New AFTBarButtonItem With {.Name = "tb_View_SelectGraphData", .Caption = "Select Graph Data"}
     Friend WithEvents tb_View_ZoomNormal As New AFTBarButtonItem With {.Name = "tb_View_ZoomNormal", .Caption = "Zoom Normal"}
     Friend WithEvents tb_View_ZoomFit As New AFTBarButtonItem With {.Name = "tb_View_ZoomFit", .Caption = "Zoom Fit"}
-    Friend WithEvents tb_View_Zoom75 As New AFTBarButtonItem With {.Name = "tb_View_Zoom75", .Caption = "Zoom75"}
-    Friend WithEvents tb_View_Zoom50 As New AFTBarButtonItem With {.Name = "tb_View_Zoom50", .Caption = "Zoom50"}
-    Friend WithEvents tb_View_Zoom25 As New AFTBarButtonItem With {.Name = "tb_View_Zoom25", .Caption = "Zoom25"}
+    Friend WithEvents tb_View_Zoom75 As New AFTBarButtonItem With {.Name = "tb_View_Zoom75", .Caption = "Zoom 75%"}
+    Friend WithEvents tb_View_Zoom50 As New AFTBarButtonItem With {.Name = "tb_View_Zoom50", .Caption = "Zoom 50%"}
+    Friend WithEvents tb_View_Zoom25 As New AFTBarButtonItem With {.Name = "tb_View_Zoom25", .Caption = "Zoom 25%"}
     Friend WithEvents tb_View_ZoomCustom As New AFTBarButtonItem With {.Name = "tb_View_ZoomCustom", .Caption = "Zoom Custom"}
     Friend WithEvents ts_sm_View_Bookmarks As New AFTBarSubItem With {.Name = "ts_sm_View_Bookmarks", .Caption = "Bookmarks"}
     Friend WithEvents ts_Popup As New AFTBarSubItem With {.Name = "ts_Popup", .Caption = "Popup"}
@@ -73,18 +73,18 @@ Partial Class MDIMain
     Friend WithEvents tb_Options_Highlight As New AFTBarButtonItem With {.Name = "tb_Options_Highlight", .Caption = "Highlight"}
     Friend WithEvents tb_Options_OutputLanguage As New AFTBarButtonItem With {.Name = "tb_Options_OutputLanguage", .Caption = "Output Language"}
     Friend WithEvents ts_sm_Options_Language As New AFTBarSubItem With {.Name = "ts_sm_Options_Language", .Caption = "Language"}
-    Friend WithEvents tb_Arrange_SnaptoGridMenu As New AFTBarSubItem With {.Name = "tb_Arrange_SnaptoGridMenu", .Caption = "Snapto Grid Menu"}
+    Friend WithEvents tb_Arrange_SnaptoGridMenu As New AFTBarSubItem With {.Name = "tb_Arrange_SnaptoGridMenu", .Caption = "Snap to Grid"}
     Friend WithEvents TB_ALIGN As New AFTBarButtonItem With {.Name = "TB_ALIGN", .Caption = "Align"}
     Friend WithEvents ts_sm_Arrange_Primary_Windows As New AFTBarSubItem With {.Name = "ts_sm_Arrange_Primary_Windows", .Caption = "Primary Windows"}
     Friend WithEvents tb_Analysis_SolutionControl As New AFTBarButtonItem With {.Name = "tb_Analysis_SolutionControl", .Caption = "Solution Control"}
-    Friend WithEvents TB_ARRANGE_PRIMARY_SAVEWINDOWPOSITIONSONEXIT As New AFTBarButtonItem With {.Name = "TB_ARRANGE_PRIMARY_SAVEWINDOWPOSITIONSONEXIT", .Caption = "Arrange Primary Savewindowpositionsonexit"}
+    Friend WithEvents TB_ARRANGE_PRIMARY_SAVEWINDOWPOSITIONSONEXIT As New AFTBarButtonItem With {.Name = "TB_ARRANGE_PRIMARY_SAVEWINDOWPOSITIONSONEXIT", .Caption = "Save Window Positions on Exit"}
     Friend WithEvents MNU_ANALYSIS_Pipes As New AFTBarButtonItem With {.Name = "MNU_ANALYSIS_Pipes", .Caption = "Pipes"}
     Friend WithEvents MNU_ANALYSIS_Transients As New AFTBarButtonItem With {.Name = "MNU_ANALYSIS_Transients", .Caption = "Transients"}
     Friend WithEvents MNU_ANALYSIS_ValveTransient As New AFTBarButtonItem With {.Name = "MNU_ANALYSIS_ValveTransient", .Caption = "Valve Transient"}
     Friend WithEvents tb_Analysis_Steady As New AFTBarButtonItem With {.Name = "tb_Analysis_Steady", .Caption = "Steady"}
     Friend WithEvents tb_Analysis_TransientControl As New AFTBarButtonItem With {.Name = "tb_Analysis_TransientControl", .Caption = "Transient Control"}
     Friend WithEvents ts_sm_Analysis_Type As New AFTBarSubItem With {.Name = "ts_sm_Analysis_Type", .Caption = "Type"}
-    Friend WithEvents ts_sm_Analysis_GSC As New AFTBarSubItem With {.Name = "ts_sm_Analysis_GSC", .Caption = "Gsc"}
+    Friend WithEvents ts_sm_Analysis_GSC As New AFTBarSubItem With {.Name = "ts_sm_Analysis_GSC", .Caption = "GSC"}
     Friend WithEvents ts_sm_Analysis_AutoSize As New AFTBarSubItem With {.Name = "ts_sm_Analysis_AutoSize", .Caption = "Auto Size"}
     Friend WithEvents tb_Database_SuggestPump As New AFTBarButtonItem With {.Name = "tb_Database_SuggestPump", .Caption = "Suggest Pump"}
     Friend WithEvents TB_OPENSPEC As New AFTBarButtonItem With {.Name = "TB_OPENSPEC", .Caption = "Openspec"}
@@ -99,7 +99,7 @@ Partial Class MDIMain
     Friend WithEvents tb_Window_Output As New AFTBarButtonItem With {.Name = "tb_Window_Output", .Image = New Bitmap(16, 16), .Caption = "&Output"}
     Friend WithEvents tb_Window_GraphResults As New AFTBarButtonItem With {.Name = "tb_Window_GraphResults", .Image = New Bitmap(16, 16), .Caption = "&Graph Results"}
     Friend WithEvents tb_Window_VisualReport As New AFTBarButtonItem With {.Name = "tb_Window_VisualReport", .Image = New Bitmap(16, 16), .Caption = "&Visual Report"}
-    Friend WithEvents tb_WhatsNew As New AFTBarButtonItem With {.Name = "tb_WhatsNew", .Caption = "Whats New"}
+    Friend WithEvents tb_WhatsNew As New AFTBarButtonItem With {.Name = "tb_WhatsNew", .Caption = "What's New"}
     Friend WithEvents tb_Help_HowtoOrder As New AFTBarButtonItem With {.Name = "tb_Help_HowtoOrder", .Caption = "How to Order"}
     Friend WithEvents tb_Help_ChangeDemoOption As New AFTBarButtonItem With {.Name = "tb_Help_ChangeDemoOption", .Caption = "Change Demo Option"}
     Friend WithEvents ts_File As New AFTBarSubItem With {.Name = "ts_File", .Caption = "&File"}
@@ -129,11 +129,11 @@ Partial Class MDIMain
     Friend WithEvents Search As New AFTBarButtonItem With {.Name = "Search", .Caption = "Search"}
     Friend WithEvents tsbPoint As New AFTBarButtonItem With {.Name = "tsbPoint", .Caption = "Point"}
     Friend WithEvents tsbPan As New AFTBarButtonItem With {.Name = "tsbPan", .Caption = "Pan"}
-    Friend WithEvents TB_ZOOMWS As New AFTBarButtonItem With {.Name = "TB_ZOOMWS", .Caption = "Zoomws"}
+    Friend WithEvents TB_ZOOMWS As New AFTBarButtonItem With {.Name = "TB_ZOOMWS", .Caption = "100%"}
     Friend WithEvents tb_Workspace_Find As New AFTBarButtonItem With {.Name = "tb_Workspace_Find", .Caption = "Find"}
     Friend WithEvents tb_Workspace_LastView As New AFTBarButtonItem With {.Name = "tb_Workspace_LastView", .Caption = "Last View"}
     Friend WithEvents tb_Workspace_ListUndefinedObjects As New AFTBarButtonItem With {.Name = "tb_Workspace_ListUndefinedObjects", .Caption = "List Undefined Objects"}
-    Friend WithEvents tb_Workspace_spec_cond As New AFTBarButtonItem With {.Name = "tb_Workspace_spec_cond", .Caption = "spec cond"}
+    Friend WithEvents tb_Workspace_spec_cond As New AFTBarButtonItem With {.Name = "tb_Workspace_spec_cond", .Caption = "Special Conditions"}
     Friend WithEvents tb_Workspace_ToggleTimeSlider As New AFTBarButtonItem With {.Name = "tb_Workspace_ToggleTimeSlider", .Caption = "Toggle Time Slider"}
     Friend WithEvents tb_Workspace_Magnifier As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier", .Caption = "Magnifier"}
     Friend WithEvents tb_Workspace_Magnifier_EyeSizeSmall As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier_EyeSizeSmall", .Caption = "Magnifier Eye Size Small"}
