@@ -34,7 +34,7 @@ Partial Class WorkspaceLayers_DisplayText_Form
         Me.mDefaults = New ContextMenuStrip
         Me.mDefaults.Items.AddRange(New ToolStripItem() {Me.m_SaveAsUser, Me.ToolStripSeparator4, Me.m_SetToUser, Me.m_SetToApp})
         Me.btn_Defaults = New AFTButtonSplit With {.Name = "btn_Defaults", .Text = "Defaults", .Width = 90, .Dock = DockStyle.Left, .SplitMenuStrip = Me.mDefaults}
-        Me.Panel1 = New Panel With {.Name = "Panel1", .Dock = DockStyle.Left, .Width = 340}
+        Me.Panel1 = New Panel With {.Name = "Panel1", .Dock = DockStyle.Left, .Width = 380}
         Me.Panel2 = New Panel With {.Name = "Panel2", .Dock = DockStyle.Fill}
         Me.GRD_SelectedParameters.ContextMenuStrip = Me.mSelectedParams
         Me.PNL_SelectedParamButtoms.Controls.AddRange(New Control() {Me.BTN_MoveParameter_Up, Me.BTN_MoveParameter_Down, Me.btn_Defaults, Me.BTN_LoadDisplayTextPrefs, Me.BTN_SaveDisplayTextPrefs})

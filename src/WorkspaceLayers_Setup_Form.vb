@@ -12,7 +12,7 @@ Friend Class WorkspaceLayers_Setup_Form
 
     Public Sub New()
         Text = "Layer Settings"
-        ClientSize = New Size(780, 600)
+        ClientSize = New Size(840, 640)
         StartPosition = FormStartPosition.CenterParent
         ShowInTaskbar = False
         Controls.Add(Pages)

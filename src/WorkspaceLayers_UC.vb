@@ -31,7 +31,7 @@ Friend Class WorkspaceLayers_UC
     Public Sub New()
         TreeList_Layer.Columns.AddRange({cl_LayerName, cl_LayerSort})
         TreeList_LayerSet.Columns.AddRange({cl_LayerSnapshotName, cl_LayerSnapshotObj})
-        Controls.AddRange(New Control() {TreeList_Layer, TreeList_LayerSet, LBL_Warning, LBL_ImportInfo})
+        Controls.AddRange(New Control() {TreeList_Layer, New Label With {.Text = "Layer Sets", .Dock = DockStyle.Bottom, .Height = 18}, TreeList_LayerSet, LBL_Warning, LBL_ImportInfo})
         LayerMenu.Items.AddRange(New ToolStripItem() {mnuAddLayer, mnuAddColorMapLayer, mnuLayerSettings, New ToolStripSeparator, mnuSaveLayers, mnuLoadLayers})
         TreeList_Layer.ContextMenuStrip = LayerMenu
     End Sub

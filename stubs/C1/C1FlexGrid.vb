@@ -1117,6 +1117,9 @@ Namespace C1.Win.C1FlexGrid
             VBar.SetBounds(rc.Right - VBar.Width, 0, VBar.Width, rc.Height - If(needH, HBar.Height, 0))
             HBar.SetBounds(0, rc.Bottom - HBar.Height, rc.Width - If(needV, VBar.Width, 0), HBar.Height)
             VBar.Visible = needV : HBar.Visible = needH
+            ' A grid grown (or scrolled while it had no size) keeps no rows or columns scrolled past that now fit
+            mTopRow = Math.Max(TopRowMin, Math.Min(mTopRow, MaxTop()))
+            mLeftCol = Math.Max(mFixedCols, Math.Min(mLeftCol, MaxLeft()))
             SetBar(VBar, TopRowMin, MaxTop(), mTopRow, Math.Max(1, Rows - MaxTop()))
             SetBar(HBar, mFixedCols, MaxLeft(), mLeftCol, Math.Max(1, Cols - MaxLeft()))
         End Sub
@@ -1164,6 +1167,12 @@ Namespace C1.Win.C1FlexGrid
                     If txt <> "" AndAlso ((MergeCells <> MergeSettings.flexMergeNever AndAlso RowList(r).Merge) OrElse
                                           (AllowMergingFixed <> AllowMergingEnum.None AndAlso r < mFixedRows)) Then
                         While j + 1 < cols.Count AndAlso CellText(r, cols(j + 1)(0)) = txt AndAlso (cols(j + 1)(0) < mFixedCols) = (c < mFixedCols)
+                            j += 1 : w += cols(j)(2)
+                        End While
+                    End If
+                    ' An outline's heading row runs on over the empty cells beside its text
+                    If txt <> "" AndAlso MergeCells = MergeSettings.flexMergeOutline AndAlso RowList(r).Subtotal Then
+                        While j + 1 < cols.Count AndAlso CellText(r, cols(j + 1)(0)) = ""
                             j += 1 : w += cols(j)(2)
                         End While
                     End If
