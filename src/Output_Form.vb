@@ -267,6 +267,10 @@ Friend Class Output_Form
 
     Private Sub Output_Form_Activated(sender As Object, e As EventArgs) Handles Me.Activated
         FORMMDI.ActiveContentChanged(Me)
+        'The headings of the steady tables take their lines (the transient tables size theirs)
+        For Each Grid As AFTGrid In New AFTGrid() {GRD_PipeOutput}.Concat(GRDLST_JunctionOutput).Concat(GRDLST_Summary)
+            If Grid.Rows > 0 Then Grid.AutoSizeRow(0)
+        Next
     End Sub
 
     Private Sub Output_Form_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing

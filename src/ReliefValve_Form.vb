@@ -223,7 +223,8 @@ Friend Class ReliefValve_Form
                 Case eLossTypes.VariableCv : OPT_Loss_CvVariable.Checked = True
                 Case Else : OPT_Loss_Cv.Checked = True
             End Select
-            TXT_Loss.Text = ToSTR(.LossValueUser)
+            ' A loss of -1 is one not given
+            TXT_Loss.Text = If(.LossValueUser < 0, "", ToSTR(.LossValueUser))
         End With
         ArrangeForm()
         LoadFlag = False
