@@ -10,10 +10,10 @@ Friend Class ImportFileFormat_Form
 
     Friend WithEvents LBL_Format As New Label With {.Location = New Drawing.Point(12, 10), .Size = New Drawing.Size(420, 32)}
     Friend WithEvents TXT_Preview As New TextBox With {.Location = New Drawing.Point(12, 46), .Size = New Drawing.Size(420, 110), .Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Both, .WordWrap = False}
-    Friend WithEvents OPT_Comma As New RadioButton With {.Text = "Comma", .Location = New Drawing.Point(12, 164), .AutoSize = True, .Checked = True}
-    Friend WithEvents OPT_Tab As New RadioButton With {.Text = "Tab", .Location = New Drawing.Point(100, 164), .AutoSize = True}
-    Friend WithEvents OPT_Space As New RadioButton With {.Text = "Space", .Location = New Drawing.Point(170, 164), .AutoSize = True}
-    Friend WithEvents OPT_Colon As New RadioButton With {.Text = "Colon", .Location = New Drawing.Point(250, 164), .AutoSize = True}
+    Friend WithEvents OPT_Comma As New RadioButton With {.Text = "Comma", .Location = New Drawing.Point(90, 164), .Size = New Drawing.Size(80, 20), .Checked = True}
+    Friend WithEvents OPT_Tab As New RadioButton With {.Text = "Tab", .Location = New Drawing.Point(180, 164), .Size = New Drawing.Size(80, 20)}
+    Friend WithEvents OPT_Space As New RadioButton With {.Text = "Space", .Location = New Drawing.Point(260, 164), .Size = New Drawing.Size(80, 20)}
+    Friend WithEvents OPT_Colon As New RadioButton With {.Text = "Colon", .Location = New Drawing.Point(350, 164), .Size = New Drawing.Size(80, 20)}
     Friend WithEvents CHK_IgnoreFirstLine As New CheckBox With {.Text = "First line holds headings (skip it)", .Location = New Drawing.Point(12, 192), .AutoSize = True}
     Friend WithEvents BTN_OK As New Button With {.Text = "OK", .Location = New Drawing.Point(276, 222), .Width = 75, .DialogResult = DialogResult.OK}
     Friend WithEvents BTN_Cancel As New Button With {.Text = "Cancel", .Location = New Drawing.Point(357, 222), .Width = 75, .DialogResult = DialogResult.Cancel}
@@ -26,7 +26,7 @@ Friend Class ImportFileFormat_Form
         ShowInTaskbar = False
         StartPosition = FormStartPosition.CenterParent
         ClientSize = New Drawing.Size(444, 256)
-        Controls.AddRange(New Control() {LBL_Format, TXT_Preview, OPT_Comma, OPT_Tab, OPT_Space, OPT_Colon, CHK_IgnoreFirstLine, BTN_OK, BTN_Cancel})
+        Controls.AddRange(New Control() {LBL_Format, TXT_Preview, New Label With {.Text = "Separator:", .Location = New Drawing.Point(12, 167), .AutoSize = True}, OPT_Comma, OPT_Tab, OPT_Space, OPT_Colon, CHK_IgnoreFirstLine, BTN_OK, BTN_Cancel})
         AcceptButton = BTN_OK
         CancelButton = BTN_Cancel
     End Sub

@@ -17,7 +17,7 @@ Friend Class SelectSpecial_Form
     Friend WithEvents BTN_Workspace As New Button With {.Text = "Workspace Selection", .Width = 130}
     Friend WithEvents BTN_OK As New Button With {.Text = "OK", .Width = 70, .DialogResult = DialogResult.OK}
     Friend WithEvents BTN_Cancel As New Button With {.Text = "Cancel", .Width = 70, .DialogResult = DialogResult.Cancel}
-    Private Lists As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 2, .RowCount = 1}
+    Private Lists As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 2, .RowCount = 2}
     Private mvarAllowOnlyObjType As Integer
 
     ''' <summary>CheckWorkspaceSelection: start with the objects selected on the workspace checked.</summary>
@@ -29,8 +29,12 @@ Friend Class SelectSpecial_Form
         ShowInTaskbar = False
         Lists.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 50))
         Lists.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 50))
-        Lists.Controls.Add(LST_ShowPipes, 0, 0)
-        Lists.Controls.Add(LST_ShowJcts, 1, 0)
+        Lists.RowStyles.Add(New RowStyle(SizeType.AutoSize))
+        Lists.RowStyles.Add(New RowStyle(SizeType.Percent, 100))
+        Lists.Controls.Add(New Label With {.Text = "Pipes", .AutoSize = True}, 0, 0)
+        Lists.Controls.Add(New Label With {.Text = "Junctions", .AutoSize = True}, 1, 0)
+        Lists.Controls.Add(LST_ShowPipes, 0, 1)
+        Lists.Controls.Add(LST_ShowJcts, 1, 1)
         Dim Buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 34}
         Buttons.Controls.AddRange(New Control() {BTN_All, BTN_None, BTN_Invert, BTN_Workspace, BTN_OK, BTN_Cancel})
         Controls.Add(Lists)
