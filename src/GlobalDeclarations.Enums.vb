@@ -1543,26 +1543,27 @@ Partial Module GlobalDeclarations
 
     ' A force set's type (enumForceSetNodeType numbers): Point (1) has no To pipe, the two exit types (3, 4) an exit area
     Friend Enum ForceSetTypeEnum
-        ConstantForce = 0
+        ConstantForce = 1 ' a Point set: no end pipe (enumForceSetNodeType.NodeTypePoint)
         FORCE_SET_TYPE_BOTTOM_MASS_FLOW = 1
         FORCE_SET_TYPE_INLET_FLOW = 3
         FORCE_SET_TYPE_OUTLET_FLOW = 4
     End Enum
 
+    ' The force summary's parameter numbers (ForceSumOutputParams, Output_Mod)
     Friend Enum ForceSumOutputEnum
-        forcesumoutputAvgForce = 0
+        forcesumoutputAvgForce = 10
         forcesumoutputForceSetName = 1
-        forcesumoutputFromNode = 2
-        forcesumoutputFromNodeStation = 3
-        forcesumoutputMaxAbsForce = 4
-        forcesumoutputMaxAbsForceTime = 5
+        forcesumoutputFromNode = 12
+        forcesumoutputFromNodeStation = 13
+        forcesumoutputMaxAbsForce = 2
+        forcesumoutputMaxAbsForceTime = 3
         forcesumoutputMaxNegativeForce = 6
         forcesumoutputMaxNegativeForceTime = 7
-        forcesumoutputMaxPositiveForce = 8
-        forcesumoutputMaxPositiveForceTime = 9
-        forcesumoutputRMS = 10
-        forcesumoutputToNode = 11
-        forcesumoutputToNodeStation = 12
+        forcesumoutputMaxPositiveForce = 4
+        forcesumoutputMaxPositiveForceTime = 5
+        forcesumoutputRMS = 11
+        forcesumoutputToNode = 14
+        forcesumoutputToNodeStation = 15
     End Enum
 
     Friend Enum FormEnum

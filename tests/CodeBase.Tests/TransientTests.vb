@@ -71,6 +71,10 @@ Public Class TransientTests
         With CodeBase.ComponentData.TransientControl
             .StartTime = 0 : .StopTime = 2 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 2
         End With
+        ' a force set over the pipe
+        With CodeBase.Pipe_Mod.ForceSetManager.Item(CodeBase.Pipe_Mod.ForceSetManager.AddForceSet())
+            .FromPipeTag = 1 : .ToPipeTag = 1 : .ToPipeLength = 2000
+        End With
         CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "TransientTests.imp")
         Dim Click = GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags)
         Dim Messages As New List(Of String)
@@ -98,6 +102,15 @@ Public Class TransientTests
         Dim Joukowsky As Double = P.WavespeedSolver * V / 32.174 * 62.3 / 144
         Dim Rise As Double = P.PStagSecMax(P.NSections) - P.OutputPressureStag(2)
         Assert.InRange(Rise / Joukowsky, 0.9, 1.2)
+        ' The force file holds the set's force at each stored step, the largest the force summary's
+        Dim Values() As Single = Nothing, Points As Long, Forces = CodeBase.Pipe_Mod.ForceSetManager.Item(1)
+        With CodeBase.GlobalDeclarations.TransOutFile
+            .OpenFile()
+            .GetRangeForceValues(Points, False, False, Forces.ForceSetID, Values, 0, 2)
+            .CloseFile()
+        End With
+        Assert.Equal(CodeBase.ComponentData.TransientControl.TotalTimeSteps + 1, Points)
+        Assert.Equal(Math.Max(Forces.MaxForceIncludes(0), -Forces.MinForceIncludes(0)), Values.Max(Function(F) Math.Abs(F)), 0)
         ' a new model leaves no output behind for the windows of later tests
         Main.MNU_FileNew()
         Main.Close()
