@@ -2,10 +2,12 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' The Batch Run window (FormBatchManager): the list RunBatch runs one entry after the other, either
-''' model files or the current model's scenarios. A line of the list may also be a directive that
-''' holds for the entries after it: EXPORT, CONVERT, CHECKPOINTCREATE, CHECKPOINTRUN, or
-''' JSON_EXPORT=folder\ (the compare export, written into that folder). Run fills the batch list
-''' (BatchFiles, NumberOfBatchFiles, BatchRunTypeSelected) and closes with OK; the caller runs it.
+''' model files or the current model's scenarios. In a list of model files a line may also be a
+''' directive that holds for the entries after it: EXPORT, CONVERT, CHECKPOINTCREATE, CHECKPOINTRUN,
+''' or JSON_EXPORT=folder\ (the compare export, written into that folder); RunBatch reads them from
+''' the model-file entries only, so in the scenarios list each line is a scenario. Run fills the
+''' batch list (BatchFiles, NumberOfBatchFiles, BatchRunTypeSelected) and closes with OK; the caller
+''' runs it.
 ''' </summary>
 Friend Class BatchManager_Form
     Inherits Form

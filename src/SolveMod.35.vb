@@ -69,9 +69,9 @@ Partial Module SolveMod
             'This section of code comes from Dialog_Mod>SaveOutputFile.  It determined output file path.  Need to do this
             'Ensure the first test file had a "system" path name, then use that name.
             'note that output file name of "xxx.ism" is same as project name of "xxx.ism."
-            DirMarker = ProjectPathName.LastIndexOf("\")
-            ' Without a backslash in ProjectPathName the directory is empty and the saved path
-            ' starts with "\".
+            DirMarker = ProjectPathName.LastIndexOfAny({"\"c, "/"c})
+            ' Without a folder in ProjectPathName the directory is empty and the saved path
+            ' starts with the separator.
             If DirMarker <> -1 Then
                 OutputDirectory = ProjectPathName.Substring(0, DirMarker)
             Else
@@ -84,7 +84,7 @@ Partial Module SolveMod
                 ' "C:\Proj\Run1.dat".
                 OutputFilePathName = ScenarioMgr.ActiveScenario.ScenarioOutputFileName + "." + FileExt
                 'Set path to save in the project directory
-                OutputFilePathName = OutputDirectory + "\" + OutputFilePathName
+                OutputFilePathName = OutputDirectory + IO.Path.DirectorySeparatorChar + OutputFilePathName
 
                 Dialog_Mod.SaveOutputFile(OutputFilePathName, 3)
 
@@ -100,7 +100,7 @@ Partial Module SolveMod
                 ScenarioMgr.ActiveScenario.ScenarioOutputFileName = FileNameWithoutExtension(OutputFilePathName)
                 OutputFileName = ScenarioMgr.ActiveScenario.ScenarioOutputFileName
                 'Set path to save in the project directory
-                OutputFilePathName = OutputDirectory + "\" + OutputFilePathName
+                OutputFilePathName = OutputDirectory + IO.Path.DirectorySeparatorChar + OutputFilePathName
                 Dialog_Mod.SaveOutputFile(OutputFilePathName, 3)
 
             End If
@@ -114,7 +114,7 @@ Partial Module SolveMod
             FileExt = "pdf"
 
 
-            DirMarker = ProjectPathName.LastIndexOf("\")
+            DirMarker = ProjectPathName.LastIndexOfAny({"\"c, "/"c})
             If DirMarker <> -1 Then
                 OutputDirectory = ProjectPathName.Substring(0, DirMarker)
             Else
@@ -127,7 +127,7 @@ Partial Module SolveMod
             If String.IsNullOrEmpty(ScenarioMgr.ActiveScenario.ScenarioOutputFileName) = False Then
                 OutputPDFFilePathName = ScenarioMgr.ActiveScenario.ScenarioOutputFileName + "." + FileExt
                 'Set path to save in the project directory
-                OutputPDFFilePathName = OutputDirectory + "\" + OutputPDFFilePathName
+                OutputPDFFilePathName = OutputDirectory + IO.Path.DirectorySeparatorChar + OutputPDFFilePathName
 
                 Dialog_Mod.SaveOutputPDFFile(OutputPDFFilePathName)
 
@@ -147,7 +147,7 @@ Partial Module SolveMod
                 ScenarioMgr.ActiveScenario.ScenarioOutputFileName = FileNameWithoutExtension(OutputPDFFilePathName)
                 OutputFileName = ScenarioMgr.ActiveScenario.ScenarioOutputFileName
                 'Set path to save in the project directory
-                OutputPDFFilePathName = OutputDirectory + "\" + OutputPDFFilePathName
+                OutputPDFFilePathName = OutputDirectory + IO.Path.DirectorySeparatorChar + OutputPDFFilePathName
                 Dialog_Mod.SaveOutputPDFFile(OutputPDFFilePathName)
 
             End If

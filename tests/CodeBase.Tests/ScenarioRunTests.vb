@@ -82,12 +82,12 @@ Public Class ScenarioRunTests
         GetType(CodeBase.MDIMain).GetMethod("tb_File_BatchRun_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_BatchRun, Nothing)})
         Closer.Stop()
         Assert.Equal({"895.4", "623.2"}, Flows)
+        ' the output files go beside the model
+        Assert.Equal(2, IO.Directory.GetFiles(Folder, "scen_I?.dat").Length)
         Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()
         IO.Directory.Delete(Folder, True)
-        ' The output files go beside the model by its "\" separator, so here into the test's folder
-        For Each Leftover In IO.Directory.GetFiles(Environment.CurrentDirectory, "*scen_I?.dat") : IO.File.Delete(Leftover) : Next
     End Sub
 
 End Class
