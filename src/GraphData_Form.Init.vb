@@ -41,7 +41,7 @@ Partial Friend Class GraphData_Form
         Me.tab_SlurrySystem = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_SlurrySystem", .Text = "tab Slurry System", .AutoScroll = True}
         Me.cmb_PFAPressureUnits = New AFTUnitComboBox With {.Name = "cmb_PFAPressureUnits"}
         Me.cmb_PFAFlowUnits = New AFTUnitComboBox With {.Name = "cmb_PFAFlowUnits"}
-        Me.lbl_PvSValveStateChanges = New System.Windows.Forms.Label With {.Name = "lbl_PvSValveStateChanges", .Text = "lbl Pv SValve State Changes"}
+        Me.lbl_PvSValveStateChanges = New System.Windows.Forms.Label With {.Name = "lbl_PvSValveStateChanges", .Text = "Allow Valve State Changes", .AutoSize = True}
         Me.txt_PvSFlowEnd = New TextBox With {.Name = "txt_PvSFlowEnd"}
         Me.txt_PvSFlowStart = New TextBox With {.Name = "txt_PvSFlowStart"}
         Me.chk_ProfileDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "chk_ProfileDesignAlerts", .Text = "chk Profile Design Alerts"}
@@ -57,28 +57,28 @@ Partial Friend Class GraphData_Form
         Me.chk_GradelineMin = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineMin", .Text = "chk Gradeline Min"}
         Me.chk_GradelineMax = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineMax", .Text = "chk Gradeline Max"}
         Me.lbl_PFAFlowUnits = New System.Windows.Forms.Label With {.Name = "lbl_PFAFlowUnits"}
-        Me.lbl_PvSShowCompositeEfficiencyCurve = New System.Windows.Forms.Label With {.Name = "lbl_PvSShowCompositeEfficiencyCurve", .Text = "lbl Pv SShow Composite Efficiency Curve"}
-        Me.chk_PvSShowCompositeEfficiencyCurve = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSShowCompositeEfficiencyCurve", .Text = "chk Pv SShow Composite Efficiency Curve"}
-        Me.chk_PVSAOR = New System.Windows.Forms.CheckBox With {.Name = "chk_PVSAOR", .Text = "chk PVSAOR"}
-        Me.chk_PVSPOR = New System.Windows.Forms.CheckBox With {.Name = "chk_PVSPOR", .Text = "chk PVSPOR"}
-        Me.chk_PvSShowCompositePumpCurves = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSShowCompositePumpCurves", .Text = "chk Pv SShow Composite Pump Curves"}
-        Me.btn_PvSCurveGenerationHelp = New System.Windows.Forms.Button With {.Name = "btn_PvSCurveGenerationHelp", .Text = "btn Pv SCurve Generation Help"}
-        Me.chk_PvSShowIndividualPumpCurves = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSShowIndividualPumpCurves", .Text = "chk Pv SShow Individual Pump Curves"}
-        Me.opt_PvSFlowRangeAutomatic = New System.Windows.Forms.RadioButton With {.Name = "opt_PvSFlowRangeAutomatic", .Text = "opt Pv SFlow Range Automatic", .Checked = True}
-        Me.opt_PvSFlowRangeUser = New System.Windows.Forms.RadioButton With {.Name = "opt_PvSFlowRangeUser", .Text = "opt Pv SFlow Range User"}
+        Me.lbl_PvSShowCompositeEfficiencyCurve = New System.Windows.Forms.Label With {.Name = "lbl_PvSShowCompositeEfficiencyCurve", .Text = "Show Composite Efficiency Curve", .AutoSize = True}
+        Me.chk_PvSShowCompositeEfficiencyCurve = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSShowCompositeEfficiencyCurve", .Text = "", .AutoSize = True}
+        Me.chk_PVSAOR = New System.Windows.Forms.CheckBox With {.Name = "chk_PVSAOR", .Text = "AOR", .AutoSize = True}
+        Me.chk_PVSPOR = New System.Windows.Forms.CheckBox With {.Name = "chk_PVSPOR", .Text = "POR", .AutoSize = True}
+        Me.chk_PvSShowCompositePumpCurves = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSShowCompositePumpCurves", .Text = "", .AutoSize = True}
+        Me.btn_PvSCurveGenerationHelp = New System.Windows.Forms.Button With {.Name = "btn_PvSCurveGenerationHelp", .Text = "?"}
+        Me.chk_PvSShowIndividualPumpCurves = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSShowIndividualPumpCurves", .Text = "", .AutoSize = True}
+        Me.opt_PvSFlowRangeAutomatic = New System.Windows.Forms.RadioButton With {.Name = "opt_PvSFlowRangeAutomatic", .Text = "Automatic", .AutoSize = True, .Checked = True}
+        Me.opt_PvSFlowRangeUser = New System.Windows.Forms.RadioButton With {.Name = "opt_PvSFlowRangeUser", .Text = "User Specified", .AutoSize = True}
         Me.lbl_PvSFlowStartUnits = New System.Windows.Forms.Label With {.Name = "lbl_PvSFlowStartUnits"}
         Me.pnl_PvSFlowRange = New System.Windows.Forms.Panel With {.Name = "pnl_PvSFlowRange"}
-        Me.chk_PvSValveStateChanges = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSValveStateChanges", .Text = "chk Pv SValve State Changes"}
-        Me.btn_PvSSelectAllControlValves = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectAllControlValves", .Text = "btn Pv SSelect All Control Valves"}
-        Me.btn_PvSSelectNoneControlValves = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectNoneControlValves", .Text = "btn Pv SSelect None Control Valves"}
+        Me.chk_PvSValveStateChanges = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSValveStateChanges", .Text = "", .AutoSize = True}
+        Me.btn_PvSSelectAllControlValves = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectAllControlValves", .Text = "All"}
+        Me.btn_PvSSelectNoneControlValves = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectNoneControlValves", .Text = "None"}
         Me.chklst_PvSMultiplePumps = New AFTCheckedListBox With {.Name = "chklst_PvSMultiplePumps", .Size = New Size(220, 110)}
         Me.cmb_PvSDataPoints = New AFTComboBox With {.Name = "cmb_PvSDataPoints"}
         Me.chklst_PvSControlValves = New AFTCheckedListBox With {.Name = "chklst_PvSControlValves", .Size = New Size(220, 110)}
-        Me.btn_PvSSelectAllPumps = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectAllPumps", .Text = "btn Pv SSelect All Pumps"}
-        Me.btn_PvSSelectNonePumps = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectNonePumps", .Text = "btn Pv SSelect None Pumps"}
+        Me.btn_PvSSelectAllPumps = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectAllPumps", .Text = "All"}
+        Me.btn_PvSSelectNonePumps = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectNonePumps", .Text = "None"}
         Me.lst_PvSSinglePumps = New AFTListBox With {.Name = "lst_PvSSinglePumps", .Size = New Size(220, 110)}
-        Me.lbl_PvSDataPoints = New System.Windows.Forms.Label With {.Name = "lbl_PvSDataPoints", .Text = "lbl Pv SData Points"}
-        Me.tab_PvS = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_PvS", .Text = "tab Pv S", .AutoScroll = True}
+        Me.lbl_PvSDataPoints = New System.Windows.Forms.Label With {.Name = "lbl_PvSDataPoints", .Text = "Number of Data Points:", .AutoSize = True}
+        Me.tab_PvS = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_PvS", .Text = "Pump vs. System Curve", .AutoScroll = True}
         Me.tab_SystemCurve = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_SystemCurve", .Text = "tab System Curve", .AutoScroll = True}
         Me.cmb_TransientPipeYUnits = New AFTUnitComboBox With {.Name = "cmb_TransientPipeYUnits"}
         Me.cmb_TransientPipeXUnits = New AFTUnitComboBox With {.Name = "cmb_TransientPipeXUnits"}
@@ -207,11 +207,11 @@ Partial Friend Class GraphData_Form
         Me.tt_GraphDat = New System.Windows.Forms.ToolTip(Me.components)
         Me.pnl_GradelineParameters = New System.Windows.Forms.Panel With {.Name = "pnl_GradelineParameters"}
         Me.pnl_ForceGrid = New System.Windows.Forms.Panel With {.Name = "pnl_ForceGrid"}
-        Me.lbl_PvSShowIndividualPumpCurves = New System.Windows.Forms.Label With {.Name = "lbl_PvSShowIndividualPumpCurves", .Text = "lbl Pv SShow Individual Pump Curves"}
-        Me.lbl_PvSGenerationMethod = New System.Windows.Forms.Label With {.Name = "lbl_PvSGenerationMethod", .Text = "lbl Pv SGeneration Method"}
-        Me.lbl_PvSControlValves = New System.Windows.Forms.Label With {.Name = "lbl_PvSControlValves", .Text = "lbl Pv SControl Valves"}
-        Me.lbl_PvSPumps = New System.Windows.Forms.Label With {.Name = "lbl_PvSPumps", .Text = "lbl Pv SPumps"}
-        Me.lbl_PvSFlowRange = New System.Windows.Forms.Label With {.Name = "lbl_PvSFlowRange", .Text = "lbl Pv SFlow Range"}
+        Me.lbl_PvSShowIndividualPumpCurves = New System.Windows.Forms.Label With {.Name = "lbl_PvSShowIndividualPumpCurves", .Text = "Show Individual Pump Curves", .AutoSize = True}
+        Me.lbl_PvSGenerationMethod = New System.Windows.Forms.Label With {.Name = "lbl_PvSGenerationMethod", .Text = "Generation Method:", .AutoSize = True}
+        Me.lbl_PvSControlValves = New System.Windows.Forms.Label With {.Name = "lbl_PvSControlValves", .Text = "Control Valves:", .AutoSize = True}
+        Me.lbl_PvSPumps = New System.Windows.Forms.Label With {.Name = "lbl_PvSPumps", .Text = "Pumps:", .AutoSize = True}
+        Me.lbl_PvSFlowRange = New System.Windows.Forms.Label With {.Name = "lbl_PvSFlowRange", .Text = "Flow Range:", .AutoSize = True}
         Me.pnl_PvSPumpsDDRight = New System.Windows.Forms.Panel With {.Name = "pnl_PvSPumpsDDRight"}
         Me.pnl_PVSPumpsListCommands = New System.Windows.Forms.Panel With {.Name = "pnl_PVSPumpsListCommands"}
         Me.cmb_PvSGenerationMethod = New System.Windows.Forms.ComboBox With {.Name = "cmb_PvSGenerationMethod"}
@@ -341,7 +341,7 @@ Partial Friend Class GraphData_Form
         Me.lbl_ForcesWarningsHeader = New System.Windows.Forms.Label With {.Name = "lbl_ForcesWarningsHeader", .Text = "lbl Forces Warnings Header"}
         Me.lbl_ForcesComponents = New System.Windows.Forms.Label With {.Name = "lbl_ForcesComponents", .Text = "lbl Forces Components"}
         Me.pnl_ForceComponentsChk = New System.Windows.Forms.Panel With {.Name = "pnl_ForceComponentsChk"}
-        Me.lbl_PVSNeglectPressure = New System.Windows.Forms.Label With {.Name = "lbl_PVSNeglectPressure", .Text = "lbl PVSNeglect Pressure"}
+        Me.lbl_PVSNeglectPressure = New System.Windows.Forms.Label With {.Name = "lbl_PVSNeglectPressure", .Visible = False}
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.pnl_TransientPipeY1 = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeY1"}
         Me.pnl_TransientPipeY2 = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeY2"}
@@ -388,7 +388,7 @@ Partial Friend Class GraphData_Form
         Me.mnuGenerateReset = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mnuGenerateReset", .Text = "mnu Generate Reset"}
         Me.mnuGenerate = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mnuGenerate", .Text = "mnu Generate"}
         Me.tl_PvSFlowRateUser = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_PvSFlowRateUser", .AutoSize = True, .ColumnCount = 4}
-        Me.lbl_PvSFlowRateUser = New System.Windows.Forms.Label With {.Name = "lbl_PvSFlowRateUser", .Text = "lbl Pv SFlow Rate User"}
+        Me.lbl_PvSFlowRateUser = New System.Windows.Forms.Label With {.Name = "lbl_PvSFlowRateUser", .Text = "Flow Rate Start/End:", .AutoSize = True}
         Me.pnl_SolutionsParameter = New System.Windows.Forms.Panel With {.Name = "pnl_SolutionsParameter"}
         Me.Panel6 = New System.Windows.Forms.Panel With {.Name = "Panel6"}
         Me.Panel7 = New System.Windows.Forms.Panel With {.Name = "Panel7"}
@@ -425,18 +425,18 @@ Partial Friend Class GraphData_Form
         Me.ToolStripMenuItem3 = New System.Windows.Forms.ToolStripMenuItem With {.Name = "ToolStripMenuItem3", .Text = "Tool Strip Menu Item3"}
         Me.ToolStripMenuItem4 = New System.Windows.Forms.ToolStripMenuItem With {.Name = "ToolStripMenuItem4", .Text = "Tool Strip Menu Item4"}
         Me.Label4 = New System.Windows.Forms.Label With {.Name = "Label4", .Text = "Label4"}
-        Me.lbl_PvSShowCompositePumpCurves = New System.Windows.Forms.Label With {.Name = "lbl_PvSShowCompositePumpCurves", .Text = "lbl Pv SShow Composite Pump Curves"}
+        Me.lbl_PvSShowCompositePumpCurves = New System.Windows.Forms.Label With {.Name = "lbl_PvSShowCompositePumpCurves", .Text = "Show Composite Pump Curve", .AutoSize = True}
         Me.tvw_PVSMultiPump = New GraphDataMultiPump_Form With {.Name = "tvw_PVSMultiPump", .Size = New Size(260, 200)}
         Me.tl_PVSTop = New AFTTableLayout With {.Name = "tl_PVSTop"}
         Me.pnl_PvSXUnits = New System.Windows.Forms.Panel With {.Name = "pnl_PvSXUnits"}
         Me.cmb_PVSFlowType = New System.Windows.Forms.ComboBox With {.Name = "cmb_PVSFlowType"}
         Me.pnl_PvSYUnits = New System.Windows.Forms.Panel With {.Name = "pnl_PvSYUnits"}
         Me.cmb_PvSPressureType = New System.Windows.Forms.ComboBox With {.Name = "cmb_PvSPressureType"}
-        Me.lbl_PvSFlowType = New System.Windows.Forms.Label With {.Name = "lbl_PvSFlowType", .Text = "lbl Pv SFlow Type"}
-        Me.lbl_PvSPressureType = New System.Windows.Forms.Label With {.Name = "lbl_PvSPressureType", .Text = "lbl Pv SPressure Type"}
+        Me.lbl_PvSFlowType = New System.Windows.Forms.Label With {.Name = "lbl_PvSFlowType", .Text = "Flow Type:", .AutoSize = True}
+        Me.lbl_PvSPressureType = New System.Windows.Forms.Label With {.Name = "lbl_PvSPressureType", .Text = "Pressure Type:", .AutoSize = True}
         Me.cmb_PvSCurveType = New System.Windows.Forms.ComboBox With {.Name = "cmb_PvSCurveType"}
-        Me.lbl_PVSCurveType = New System.Windows.Forms.Label With {.Name = "lbl_PVSCurveType", .Text = "lbl PVSCurve Type"}
-        Me.lbl_PVSPORAOR = New System.Windows.Forms.Label With {.Name = "lbl_PVSPORAOR", .Text = "lbl PVSPORAOR"}
+        Me.lbl_PVSCurveType = New System.Windows.Forms.Label With {.Name = "lbl_PVSCurveType", .Text = "Curve Type:", .AutoSize = True}
+        Me.lbl_PVSPORAOR = New System.Windows.Forms.Label With {.Name = "lbl_PVSPORAOR", .Text = "POR / AOR:", .AutoSize = True}
         Me.pnl_PVSPORAORChecks = New System.Windows.Forms.Panel With {.Name = "pnl_PVSPORAORChecks"}
         Me.btn_ProfileScenario = New AFTButtonSplit With {.Name = "btn_ProfileScenario", .Text = "btn Profile Scenario"}
         Me.pnl_TransientPipeScenarios = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeScenarios"}
@@ -488,7 +488,41 @@ Partial Friend Class GraphData_Form
         Place(Me.tl_Slurry, Me.cmb_SlurryXUnits, Me.cmb_SlurryYUnits, Me.cmb_SlurryFlowParameter, Me.lbl_SlurryOperatingPoint, Me.lbl_SlurryVsm, Me.lbl_SlurryInverseTime, Me.chk_SlurryShowWaterCurve, Me.cmb_SlurryPressureParameter, Me.cmb_SlurryDataPoints, Me.lbl_SlurryStartSystemCurve, Me.lbl_SlurryOperatingPointHeader, Me.lbl_SlurryVsmHeader, Me.lbl_DataPointsSlurrySystem, Me.chk_SlurryShowPumpCurve, Me.lbl_SlurryFlowParameter, Me.lbl_SlurryPressureParameter, Me.lbl_SlurryDataPoints, Me.lbl_SlurryPumpCurve, Me.lbl_SlurryWaterSystemCurve, Me.lbl_SlurryError, Me.tl_SlurryRange, Me.tl_SlurryRange)
         Me.pnl_Slurry.Controls.Add(Me.tl_Slurry)
         Me.tab_SlurrySystem.Controls.Add(Me.pnl_Slurry)
-        Place(Me.tl_PvS, Me.cmb_PvSXUnits, Me.cmb_PvSYUnits, Me.lbl_PvSValveStateChanges, Me.lbl_PvSShowCompositeEfficiencyCurve, Me.chk_PvSShowCompositeEfficiencyCurve, Me.chk_PVSAOR, Me.chk_PVSPOR, Me.chk_PvSShowCompositePumpCurves, Me.btn_PvSCurveGenerationHelp, Me.chk_PvSShowIndividualPumpCurves, Me.opt_PvSFlowRangeAutomatic, Me.opt_PvSFlowRangeUser, Me.chk_PvSValveStateChanges, Me.btn_PvSSelectAllControlValves, Me.btn_PvSSelectNoneControlValves, Me.chklst_PvSMultiplePumps, Me.cmb_PvSDataPoints, Me.chklst_PvSControlValves, Me.btn_PvSSelectAllPumps, Me.btn_PvSSelectNonePumps, Me.lst_PvSSinglePumps, Me.lbl_PvSDataPoints, Me.lbl_PvSShowIndividualPumpCurves, Me.lbl_PvSGenerationMethod, Me.lbl_PvSControlValves, Me.lbl_PvSPumps, Me.lbl_PvSFlowRange, Me.cmb_PvSGenerationMethod, Me.lbl_PVSNeglectPressure, Me.tl_PvSFlowRateUser, Me.lbl_PvSShowCompositePumpCurves, Me.tvw_PVSMultiPump, Me.cmb_PVSFlowType, Me.cmb_PvSPressureType, Me.lbl_PvSFlowType, Me.lbl_PvSPressureType, Me.cmb_PvSCurveType, Me.lbl_PVSCurveType, Me.lbl_PVSPORAOR, Me.tl_PvSFlowRateUser)
+        ' The pump vs. system page: each label beside its control in a fixed cell (a hidden pair leaves
+        ' its cells empty); the lists' All/None buttons and the POR/AOR boxes in their panels
+        Place(Me.pnl_PVSPumpsListCommands, Me.btn_PvSSelectAllPumps, Me.btn_PvSSelectNonePumps)
+        Place(Me.pnl_PVSControlValvesListCommands, Me.btn_PvSSelectAllControlValves, Me.btn_PvSSelectNoneControlValves)
+        Place(Me.pnl_PVSPORAORChecks, Me.chk_PVSAOR, Me.chk_PVSPOR)
+        Place(Me.pnl_PvSControlValvesDDLeft, Me.lbl_PvSControlValves)
+        Place(Me.pnl_PVSControlValves, Me.chklst_PvSControlValves)
+        Dim PvSRows As Control()() = {
+            New Control() {Me.lbl_PVSCurveType, Me.cmb_PvSCurveType, Me.lbl_PvSGenerationMethod, Me.cmb_PvSGenerationMethod},
+            New Control() {Me.lbl_PvSFlowType, Me.cmb_PVSFlowType, Me.cmb_PvSXUnits, Me.btn_PvSCurveGenerationHelp},
+            New Control() {Me.lbl_PvSPressureType, Me.cmb_PvSPressureType, Me.cmb_PvSYUnits, Me.lbl_PVSNeglectPressure},
+            New Control() {Me.lbl_PvSPumps, Me.lst_PvSSinglePumps, Nothing, Me.lbl_PVSPORAOR},
+            New Control() {Nothing, Me.chklst_PvSMultiplePumps, Nothing, Me.pnl_PVSPORAORChecks},
+            New Control() {Nothing, Me.pnl_PVSPumpsListCommands},
+            New Control() {Nothing, Me.tvw_PVSMultiPump},
+            New Control() {Me.lbl_PvSFlowRange, Me.opt_PvSFlowRangeAutomatic, Me.opt_PvSFlowRangeUser},
+            New Control() {Nothing, Me.tl_PvSFlowRateUser},
+            New Control() {Me.lbl_PvSDataPoints, Me.cmb_PvSDataPoints},
+            New Control() {Me.chk_PvSShowIndividualPumpCurves, Me.lbl_PvSShowIndividualPumpCurves},
+            New Control() {Me.chk_PvSShowCompositePumpCurves, Me.lbl_PvSShowCompositePumpCurves},
+            New Control() {Me.chk_PvSShowCompositeEfficiencyCurve, Me.lbl_PvSShowCompositeEfficiencyCurve},
+            New Control() {Me.chk_PvSValveStateChanges, Me.lbl_PvSValveStateChanges},
+            New Control() {Me.pnl_PvSControlValvesDDLeft, Me.pnl_PVSControlValves},
+            New Control() {Nothing, Me.pnl_PVSControlValvesListCommands}}
+        For Row As Integer = 0 To PvSRows.Length - 1
+            For Col As Integer = 0 To PvSRows(Row).Length - 1
+                Dim Ctl As Control = PvSRows(Row)(Col)
+                If Ctl Is Nothing Then Continue For
+                Ctl.TabIndex = Row * 4 + Col
+                Me.tl_PvS.Controls.Add(Ctl, Col, Row)
+                ' A check box stands at the right of its column, beside its label, which takes the rest of the row
+                If TypeOf Ctl Is CheckBox Then Ctl.Anchor = AnchorStyles.Right
+                If Col = 1 AndAlso PvSRows(Row).Length = 2 AndAlso Not TypeOf Ctl Is ListBox Then Me.tl_PvS.SetColumnSpan(Ctl, 3)
+            Next
+        Next
         Me.pnl_PVS.Controls.Add(Me.tl_PvS)
         Me.tab_PvS.Controls.Add(Me.pnl_PVS)
         Place(Me.tl_System, Me.cmb_SystemYUnits, Me.cmb_SystemXUnits, Me.chk_SystemValveStateChanges, Me.cmb_SystemDataPoints, Me.LBL_SystemFlowUnits, Me.txt_SystemFlowStart, Me.txt_SystemFlowEnd, Me.lbl_SystemDataPoints, Me.lbl_SystemValveStateChanges, Me.lbl_SystemJunctions, Me.lbl_SystemFlowRate, Me.lbl_SystemPressureType, Me.lbl_SystemFlowType, Me.lbl_SystemSearchMethod, Me.cmb_SystemFlowType, Me.cmb_SystemPressureType, Me.cmb_SystemSearchMethod, Me.cmb_SystemJunctions)

@@ -336,7 +336,8 @@ Partial Class VisualReport_Form
         Me.LinkLBL_HideVisualReport.TabStop = True
         Me.LinkLBL_HideVisualReport.Text = "Click here to hide the Visual Report Window. You can show it again by going to Us" &
     "er Options."
-        Me.LinkLBL_HideVisualReport.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        ' The notice's links start at the left: a centred link label drew its lines with their starts cut off
+        Me.LinkLBL_HideVisualReport.TextAlign = System.Drawing.ContentAlignment.TopLeft
         Me.LinkLBL_HideVisualReport.UseCompatibleTextRendering = True
         '
         'LinkLabel1
@@ -351,7 +352,7 @@ Partial Class VisualReport_Form
         Me.LinkLabel1.TabStop = True
         Me.LinkLabel1.Text = "To learn more about Workspace Layers and how these features evolve Visual Report, " &
     "please see the Workspace Layers Documentation."
-        Me.LinkLabel1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.LinkLabel1.TextAlign = System.Drawing.ContentAlignment.TopLeft
         Me.LinkLabel1.UseCompatibleTextRendering = True
         '
         'LinkLBL_VRLayers
@@ -365,7 +366,7 @@ Partial Class VisualReport_Form
         Me.LinkLBL_VRLayers.TabIndex = 22
         Me.LinkLBL_VRLayers.TabStop = True
         Me.LinkLBL_VRLayers.Text = resources.GetString("LinkLBL_VRLayers.Text")
-        Me.LinkLBL_VRLayers.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.LinkLBL_VRLayers.TextAlign = System.Drawing.ContentAlignment.TopLeft
         Me.LinkLBL_VRLayers.UseCompatibleTextRendering = True
         Me.LinkLBL_VRLayers.Visible = False
         '
@@ -382,7 +383,7 @@ Partial Class VisualReport_Form
         Me.LinkLBL_ViewBaseLayer.Text = "Output Parameters, Color Maps, and other Visual Report features can now be viewed" &
     " directly on the Workspace with Layers. Click here to view Layer Settings for the" &
     " All Objects Layer."
-        Me.LinkLBL_ViewBaseLayer.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.LinkLBL_ViewBaseLayer.TextAlign = System.Drawing.ContentAlignment.TopLeft
         Me.LinkLBL_ViewBaseLayer.UseCompatibleTextRendering = True
         '
         'barDockControlTop
