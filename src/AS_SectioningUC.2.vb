@@ -227,6 +227,8 @@ Partial Class AS_SectioningUC
             If SectioningData.SolutionGridType = 1 And TransientControl.Frequency = 1 Then
                 TransientControl.Frequency = 2
             End If
+            ' The panel's copy takes the step count and frequency back to the setup's working data.
+            TransientData_.SyncInternalData()
 
             ' The INI file is written only when the preference differs from its value when the
             ' panel opened.

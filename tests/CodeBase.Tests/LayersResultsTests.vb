@@ -106,7 +106,7 @@ Public Class LayersResultsTests
         Form.OPT_Animation.Checked = True
         W.TXT_Step.EditValue = 0
         Dim Start = P.GoPipe.ColorBlend.Colors.Last
-        W.TXT_Step.EditValue = 10
+        W.TXT_Step.EditValue = 5 ' the closed end under the closure's pressure rise
         Assert.NotEqual(Start, P.GoPipe.ColorBlend.Colors.Last)
         Layers.frmWorkspaceLayersSetup.Close()
         Main.MNU_FileNew()

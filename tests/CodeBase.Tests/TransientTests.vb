@@ -7,7 +7,7 @@ Public Class TransientTests
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
 
     ' Closes each modal window a run opens: the Waterhammer Assistant's question is answered OK, the
-    ' progress window is left by View Workspace once the run is over, a message box by Cancel.
+    ' progress window is left by View Output once the run is over, a message box by Cancel.
     Private Shared Sub Answer(ByVal Messages As List(Of String))
         For Each F As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
             If Not F.Modal OrElse Not F.Visible Then Continue For
@@ -15,9 +15,9 @@ Public Class TransientTests
                 CType(F, CodeBase.General_Info_Form).BTN_OK.PerformClick()
             ElseIf TypeOf F Is CodeBase.SolutionProgress_Form Then
                 With CType(F, CodeBase.SolutionProgress_Form)
-                    If .BTN_ViewWorkspace.Enabled OrElse .BTN_Cancel.Text = "Close" Then
+                    If .BTN_ViewOutput.Enabled OrElse .BTN_Cancel.Text = "Close" Then
                         For Each M In .LST_Message.Items : Messages.Add(M.ToString) : Next
-                        If .BTN_ViewWorkspace.Enabled Then .BTN_ViewWorkspace.PerformClick() Else .BTN_Cancel.PerformClick()
+                        If .BTN_ViewOutput.Enabled Then .BTN_ViewOutput.PerformClick() Else .BTN_Cancel.PerformClick()
                     End If
                 End With
             ElseIf Not TypeOf F Is CodeBase.AnalysisSetup_Form Then
@@ -28,7 +28,8 @@ Public Class TransientTests
 
     ' A reservoir (100 ft) feeds 2000 ft of 6.065 in pipe to an assigned flow of 100 lbm/s that stops
     ' in 0.5 s, less than 2L/a. Sectioned by the Pipe Sectioning panel and run from Run Model, the
-    ' transient runs to its stop time and the pressure at the closed end rises by about a·ΔV/g.
+    ' transient runs to its stop time and the pressure at the closed end rises by about a·ΔV/g; the
+    ' Output window's Transient Max/Min table shows the solver's maximum, its time and station.
     <Fact>
     Public Sub ClosingFlowRaisesTheJoukowskyPressure()
         Dim App As New CodeBase.My.MyApplication
@@ -93,6 +94,13 @@ Public Class TransientTests
         Closer.Stop()
         Assert.Contains("Running Transient Solver...", Messages)
         Assert.Contains("Calculations complete.", Messages)
+        ' The Output window's Transient Max/Min table: the solver's highest stagnation pressure, its time and station
+        Dim Grid = CodeBase.GlobalDeclarations.FORMOutput.GRD_TransientPipeMaxMin
+        Dim Cell = Function(Head As String) Val(Grid.TextMatrix(1, Enumerable.Range(1, Grid.Cols - 1).First(Function(C) Grid.TextMatrix(0, C).Replace(vbCr, "").Replace(vbLf, " ") = Head)))
+        Dim Station = Enumerable.Range(0, P.NSections + 1).OrderByDescending(Function(S) P.PStagSecMax(S)).First()
+        Assert.InRange(Cell("Max. Stag. Pressure (psia)") / P.PStagSecMax(Station), 0.999, 1.001)
+        Assert.InRange(Cell("Max. Stag. Pressure Time (seconds)") - P.PStagSecMaxTime(Station), -0.005, 0.005)
+        Assert.Equal(Station, Cell("Max. Stag. Pressure Station"))
         ' Joukowsky: a·ΔV/g in feet of liquid, as psi, against the highest pressure at the closed end
         Dim V As Double = 100 / 62.3 / (Math.PI * (6.065 / 12) ^ 2 / 4)
         Dim Joukowsky As Double = P.WavespeedSolver * V / 32.174 * 62.3 / 144
