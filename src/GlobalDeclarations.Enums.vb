@@ -4114,7 +4114,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum SpecConditionEnum
-        SpecCondActive = 0
+        SpecCondActive = 1 ' SPECIAL_CLOSED: the output rows show the closed symbol
         SpecCondForwardActive = 1
         SpecCondReverseActive = 2
     End Enum
@@ -4150,9 +4150,9 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum specialJctCondEnum
-        BackOff = 0
+        BackOff = SpecConditionEnum.SpecCondForwardActive ' no flow on the valve's forward row
         IsClosed = 1
-        NoFlowCondition = 2
+        NoFlowCondition = SpecConditionEnum.SpecCondReverseActive
     End Enum
 
     Friend Enum SpecialOutputFlagsEnum
