@@ -2485,8 +2485,8 @@ Partial Module GlobalDeclarations
     Friend Enum MaxMinEnum
         MaxFlag = 1
         MinFlag = 0
-        MaxOverTime = 2
-        MinOverTime = 3
+        MaxOverTime = 1 ' the transient summary's max and min are over all time
+        MinOverTime = 0
         maxWHValue = 4
         minWHValue = 5
         MaxMinAverage = 6
