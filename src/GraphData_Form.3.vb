@@ -51,7 +51,7 @@ Partial Friend Class GraphData_Form
         ScenarioIDXsExisting.Clear()
     End Sub
 
-    Private Sub BTN_AddJunction_Click(eventSender As Object, eventArgs As EventArgs)
+    Private Sub BTN_AddJunction_Click(eventSender As Object, eventArgs As EventArgs) Handles btn_TransientJunctionsAddJunction.Click
         If lst_TransientJunctionsSelect.SelectedIndex < 0 Then Exit Sub
 
         Dim displayName As String

@@ -354,7 +354,7 @@ Partial Friend Class GraphData_Form
     End Sub
 
 
-    Private Sub BTN_ClearJunctions_Click(eventSender As Object, eventArgs As EventArgs)
+    Private Sub BTN_ClearJunctions_Click(eventSender As Object, eventArgs As EventArgs) Handles btn_TransientJunctionsClearJunctions.Click
         lst_TransientJunctions.AFTList.Clear()
         btn_TransientJunctionsRemoveJunction.Enabled = False
         DirtySet = True
@@ -538,7 +538,7 @@ Partial Friend Class GraphData_Form
     End Sub
 
 
-    Private Sub BTN_RemoveJunction_Click(eventSender As Object, eventArgs As EventArgs)
+    Private Sub BTN_RemoveJunction_Click(eventSender As Object, eventArgs As EventArgs) Handles btn_TransientJunctionsRemoveJunction.Click
         With lst_TransientJunctions
             If (.SelectedIndex >= 0) Then
                 .AFTList.Remove(.SelectedItem)

@@ -323,7 +323,7 @@ Partial Friend Class GraphData_Form
     ''' This acts only while no transient junction has been added yet. Once the list has entries, a
     ''' change in the pick list does nothing here.
     ''' </summary>
-    Private Sub LST_Junctions_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs)
+    Private Sub LST_Junctions_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs) Handles lst_TransientJunctionsSelect.SelectedIndexChanged
         If lst_TransientJunctions.Items.Count = 0 Then
             With lst_TransientJunctionsSelect
                 If .Items.Count > 0 Then
@@ -345,7 +345,7 @@ Partial Friend Class GraphData_Form
             lst_TransientJunctions.SelectedIndex = -1
         End If
     End Sub
-    Private Sub LST_Junctions_DoubleClick(eventSender As Object, eventArgs As EventArgs)
+    Private Sub LST_Junctions_DoubleClick(eventSender As Object, eventArgs As EventArgs) Handles lst_TransientJunctionsSelect.DoubleClick
         ' A double click reuses the Add handler and passes the Add button as sender, so that
         ' handler sees the same sender as a button click.
         Call Me.BTN_AddJunction_Click(btn_TransientJunctionsAddJunction, New EventArgs())
@@ -387,7 +387,7 @@ Partial Friend Class GraphData_Form
     End Sub
 
 
-    Private Sub LST_TransientJunctions_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs)
+    Private Sub LST_TransientJunctions_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs) Handles lst_TransientJunctions.SelectedIndexChanged
         btn_TransientJunctionsRemoveJunction.Enabled = True
     End Sub
 
