@@ -1,12 +1,15 @@
 Imports DevExpress.XtraBars
 
 ' The graph list of the main window (FORMMDI.GraphList): the model's saved graphs in folders, each
-' node's Tag its graph set (Graph_Cls). Double-clicking a graph draws it in the Graph Results
-' window; the batch run exports the listed graphs as pictures.
+' node's Tag its graph set (Graph_Cls). The list's menu adds the graph shown in the Graph Results
+' window; double-clicking a graph draws it there again; the batch run exports the listed graphs as
+' pictures.
 Friend Class GraphList_UC
     Inherits UserControl
 
     Friend WithEvents lst_Current As New TreeView With {.Dock = DockStyle.Fill, .HideSelection = False}
+    Friend WithEvents mnu_List As New ContextMenuStrip
+    Friend WithEvents mnu_AddGraph As New ToolStripMenuItem("Add Current Graph to List...")
     'The graph a multi-scenario batch run exports (none when empty)
     Friend BatchMultiScenarioGraphName As String = ""
     'Pictures of the graphs made during an export, by graph name
@@ -15,6 +18,28 @@ Friend Class GraphList_UC
 
     Public Sub New()
         Controls.Add(lst_Current)
+        mnu_List.Items.Add(mnu_AddGraph)
+        lst_Current.ContextMenuStrip = mnu_List
+    End Sub
+
+    Private Sub mnu_List_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles mnu_List.Opening
+        mnu_AddGraph.Enabled = FORMGraph IsNot Nothing AndAlso FORMGraph.GraphExists
+    End Sub
+
+    Private Sub mnu_AddGraph_Click(sender As Object, e As EventArgs) Handles mnu_AddGraph.Click
+        Dim Name As String = InputBox("Graph name:", "Add Graph to List", If(FORMGraph.GraphGraphset.Name <> "", FORMGraph.GraphGraphset.Name, "Graph " & (CurrentGraphSets.Count + 1).ToString)).Trim
+        If Name <> "" Then AddGraph(Name)
+    End Sub
+
+    'Keeps the graph of the Graph Results window, its selections and format, as the list's graph of
+    'that name (one of the same name is replaced); it is saved with the model
+    Friend Sub AddGraph(ByVal Name As String)
+        Dim GraphSet As New Graph_Cls(FORMGraph.GraphGraphset) With {.Name = Name}
+        GraphSet.Format.SetProperties(FORMGraph)
+        CurrentGraphSets.RemoveAll(Function(g) g.Name = Name)
+        CurrentGraphSets.Add(GraphSet)
+        Graph_Cls.FillGraphList()
+        ModelSavedFlag = ModelSaveFlagEnum.modelNotSavedDoNotEraseOutput
     End Sub
 
     'Draws a graph set in the Graph Results window
