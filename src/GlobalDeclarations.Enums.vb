@@ -2487,8 +2487,8 @@ Partial Module GlobalDeclarations
     Friend Enum MaxMinEnum
         MaxFlag = 1
         MinFlag = 0
-        MaxOverTime = 2
-        MinOverTime = 3
+        MaxOverTime = 1 ' the transient summary's max and min are over all time
+        MinOverTime = 0
         maxWHValue = 4
         minWHValue = 5
         MaxMinAverage = 6
@@ -4118,7 +4118,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum SpecConditionEnum
-        SpecCondActive = 0
+        SpecCondActive = 1 ' SPECIAL_CLOSED: the output rows show the closed symbol
         SpecCondForwardActive = 1
         SpecCondReverseActive = 2
     End Enum
@@ -4154,9 +4154,9 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum specialJctCondEnum
-        BackOff = 0
+        BackOff = SpecConditionEnum.SpecCondForwardActive ' no flow on the valve's forward row
         IsClosed = 1
-        NoFlowCondition = 2
+        NoFlowCondition = SpecConditionEnum.SpecCondReverseActive
     End Enum
 
     Friend Enum SpecialOutputFlagsEnum
