@@ -38,7 +38,7 @@ Friend Class AS_CavitationUC
 
     Friend Sub New(ByVal DataIn As AnalysisSetup.TransientData)
         CavitationData.CopyMeFrom(DataIn, AnalysisSetup.Section.ALL_SECTIONS_IN_GROUP)
-        AddFields(CavitationData.hl, "CavitationModel", "VoidFraction", "VoidFractionReferencePressure", "VoidFractionReferencePressureUnits")
+        AddFields(CavitationData.hl, "CavitationModel", "PSI", "VoidFraction", "VoidFractionReferencePressure")
     End Sub
 
     Friend Sub TransferData()
@@ -54,8 +54,9 @@ Friend Class AS_PFAPDPumpSettingsUC
     Friend Sub New(ByVal DataIn As AnalysisSetup.PulsationData)
         PFAData.CopyMeFrom(DataIn, AnalysisSetup.Section.ALL_SECTIONS_IN_GROUP)
         InitialPFAData.CopyMeFrom(DataIn, AnalysisSetup.Section.ALL_SECTIONS_IN_GROUP)
-        AddFields(PFAData.PFAData, "PFAPumpNumHeads", "PFAPumpSpeed", "PFAPumpSpeedBuffer", "PFAPumpBore", "PFAPumpBoreUnits",
-                  "PFAPumpStroke", "PFAPumpStrokeUnits", "PFAPumpRodLength", "PFAPumpRodLengthUnits", "PFAPumpClearance")
+        ' The pump's heads, speed and speed buffer are the pulse setup's (its cutoff frequency)
+        AddFields(PFAData.PFAData, "PFAPumpMinRPM", "PFAPumpBore", "PFAPumpStroke", "PFAPumpRodLength", "PFAPumpClearance",
+                  "PFAPumpSuctionPress", "PFAPumpDischargePress")
     End Sub
 
     Friend Sub TransferData()
@@ -84,8 +85,8 @@ Friend Class AS_ToleranceUC
 
     Friend Sub New(ByVal DataIn As AnalysisSetup.SolutionControlData)
         ToleranceData.CopyMeFrom(DataIn, AnalysisSetup.Section.ALL_SECTIONS_IN_GROUP)
-        AddFields(ToleranceData.hm, "PressureType", "AbsPressure", "PressureUnits", "RelPressure", "UseExhaustivePressureTolerance",
-                  "FlowType", "AbsFlow", "FlowUnits", "RelFlow")
+        AddFields(ToleranceData.hm, "PressureType", "AbsPressureType", "AbsPressure", "RelPressure", "UseExhaustivePressureTolerance",
+                  "FlowType", "AbsFlowType", "AbsFlow", "RelFlow")
     End Sub
 
     Friend Sub TransferSolutionData(ByVal Block As SolutionControlDataBlock)

@@ -1298,10 +1298,10 @@ Partial Module GlobalDeclarations
     Friend Enum FlowTypeEnum
         AbsFlow = 0
         CorrectedMassFlow = 1
-        FlowAnd = 2
+        FlowAnd = 3
         flowcorrected = 3
         flownondimensional = 4
-        FlowOr = 5
+        FlowOr = 2
         flowvolume = 6
         Mass = 7
         MASS_MODE = 1
@@ -1311,7 +1311,7 @@ Partial Module GlobalDeclarations
         MassNonDimensional = 12
         MF = 13
         NonDimensionalMassFlow = 14
-        RelFlow = 15
+        RelFlow = 1 ' the flow tolerance kinds 0 to 3 as the solver reads SolutionData.FlowType
         Reynolds = 16
         TYPE_8VD = 17
         TYPE_MASSFLOW = 18
@@ -3227,18 +3227,18 @@ Partial Module GlobalDeclarations
         pressTypeInlet = 3
         pressTypeOutlet = 4
         PRESSURE_MODE = 1
-        PressureAnd = 6
+        PressureAnd = 3
         pressurecompressionratio = 7
         pressurecompressionratioISO = 8
         PressureDifferential = 9
         pressuredynamic = 10
-        PressureOr = 11
+        PressureOr = 2
         PressureType_OnlyStag = 12
         PressureType_Stagnation_Available_Static_Available = 13
         PressureType_Static_Only = 14
         ptypeHead = 15
         ptypePressure = 16
-        RelPressure = 17
+        RelPressure = 1 ' the pressure tolerance kinds 0 to 3 as the solver reads SolutionData.PressureType
         SinglePhaseCompressionRatio = 18
         SinglePhasePressure = 19
         SinglePhaseStagnationRatio = 20

@@ -10,7 +10,7 @@ Partial Friend Module Units_Mod
     End Sub
 
     Private Sub GetPreferredUnit(ByVal Family As Integer, ByRef Units As String)
-        If ComponentData.ParameterData.PreferredUnits IsNot Nothing AndAlso Family <= UBound(ComponentData.ParameterData.PreferredUnits) Then Units = ComponentData.ParameterData.PreferredUnits(Family)
+        If ComponentData.ParameterData.PreferredUnits IsNot Nothing AndAlso Family >= 0 AndAlso Family <= UBound(ComponentData.ParameterData.PreferredUnits) Then Units = ComponentData.ParameterData.PreferredUnits(Family)
     End Sub
 
     Private Sub GetSystemPAmbient(ByRef PAmbient As Single)

@@ -58,7 +58,8 @@ Namespace AnalysisSetup
         ''' <summary>Target with the named fields taken from Source. Tables are copied, not shared.</summary>
         Protected Shared Function CopyFields(ByVal Target As T, ByVal Source As T, ByVal Names() As String) As T
             If Names Is Nothing Then Return Target
-            Dim Boxed As Object = Target
+            ' Held as ValueType, the box itself takes the fields (VB hands SetValue a copy of a box held as Object)
+            Dim Boxed As ValueType = Target
             For Each Name In Names
                 Dim Field = GetType(T).GetField(Name)
                 Dim Value = Field.GetValue(Source)

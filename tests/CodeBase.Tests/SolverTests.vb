@@ -54,7 +54,8 @@ Public Class SolverTests
     End Sub
 
     ' The steady run of two reservoirs (100 ft and 50 ft) joined by 1000 ft of 6.065 in pipe, from
-    ' Run Model with its progress window, gives the flow of Darcy-Weisbach for the friction factor it reports.
+    ' Run Model with its progress window, gives the flow of Darcy-Weisbach for the friction factor it
+    ' reports, to the flow tolerance entered in the Tolerance panel.
     <Fact>
     Public Sub SteadyRunOfTwoReservoirsCompletes()
         Dim Main = StartMain()
@@ -78,6 +79,22 @@ Public Class SolverTests
             .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
             .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
         End With
+        ' a relative flow tolerance entered in the Tolerance panel (Analysis > Steady) is the run's
+        Dim Entry As New Timer With {.Interval = 200}
+        AddHandler Entry.Tick, Sub()
+                                   For Each F As Form In Application.OpenForms
+                                       Dim Setup = TryCast(F, CodeBase.AnalysisSetup_Form)
+                                       If Setup Is Nothing OrElse Not Setup.Visible Then Continue For
+                                       Entry.Stop()
+                                       Dim Rel = Setup.PNL_SectionUCSpace.Controls(0).Controls(0).Controls.OfType(Of Label).Last(Function(L) L.Text = "Relative Change:")
+                                       Dim Table = CType(Rel.Parent, TableLayoutPanel)
+                                       Table.GetControlFromPosition(1, Table.GetRow(Rel)).Text = "0.0001"
+                                       Setup.BTN_OK.PerformClick()
+                                       Exit For
+                                   Next
+                               End Sub
+        Entry.Start()
+        GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Analysis_Steady, Nothing)})
         CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "SolverTests_steady.imp")
         Dim Messages As New List(Of String)
         Dim MassFlow, Friction As Double
@@ -99,6 +116,7 @@ Public Class SolverTests
         Assert.Contains("Running Steady-State Solver...", Messages)
         Assert.Contains("Calculations complete.", Messages)
         Assert.Equal(CodeBase.SolveMod.SolverErrorEnum.NO_ERRORS, CodeBase.SolveMod.SolverError)
+        Assert.Equal(0.0001!, CSng(GetType(CodeBase.SolveMod).GetField("RelFlowTolerance", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)))
         ' Darcy-Weisbach with the friction factor the run reports: the 50 ft of head is lost in the pipe
         Dim D As Double = 6.065 / 12, V As Double = MassFlow / 62.3 / (Math.PI * D * D / 4)
         Assert.InRange(Friction * 1000 / D * V * V / (2 * 32.174), 49.9, 50.1)
