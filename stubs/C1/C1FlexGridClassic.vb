@@ -14,6 +14,9 @@ Namespace C1.Win.C1FlexGrid.Classic
         ''' their contents; equal gives them all the widest width.</summary>
         Public Shadows Sub AutoSize(col1 As Integer, Optional col2 As Integer = -1, Optional equal As Boolean = False, Optional extraSpace As Integer = 0)
             If col2 < col1 Then col2 = col1
+            ' Columns past the grid's last are left alone.
+            col2 = Math.Min(col2, Cols - 1)
+            If col1 > col2 Then Return
             AutoSizeCols(col1, col2, extraSpace)
             If Not equal Then Return
             Dim w = 0
