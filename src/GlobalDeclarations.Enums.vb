@@ -4266,10 +4266,11 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum TankTypeEnum
-        Elevation = 0
-        ' Type 0, the infinite reservoir, holds its liquid surface as a boundary condition.
+        ' Type 0, the infinite reservoir, holds its liquid surface as a boundary condition (a
+        ' lagoon, never drained); type 1, the open tank, has a height to overflow (Tank.TankType).
         boundarycondition = 0
-        Lagoon = 1
+        Lagoon = 0
+        Elevation = 1
         TANKTYPE_CYLINDER = 2
     End Enum
 
@@ -4595,8 +4596,9 @@ Partial Module GlobalDeclarations
         transjctoutJctpress = 201
         transjctoutJctsum = 202
         transjctoutPumpBEP = 94
-        transFileTankLiquidHeight = 204
-        transFileSurgeLiquidHeight = 205
+        'the level a tank's and a surge tank's records hold, where GetRangeJunctionWHValues reads it
+        transFileTankLiquidHeight = transJctOutTankLiquidHeight
+        transFileSurgeLiquidHeight = transJctOutSurgeTankLiquidHeight
         transJctOutAirValveGasVolumeTotal = 19
         transJctOutPumpTorqueMotor = 80
         transJctOutPumpTorqueHydraulic = 81

@@ -87,6 +87,9 @@ Public Class TransientTests
                                     If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
                                         Sectioned = True
                                         CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
+                                        ' Output Junctions: Select All, so the reservoir's level is kept and checked
+                                        Setup.ACC_OutputJcts.GetType().GetMethod("OnClick", Flags).Invoke(Setup.ACC_OutputJcts, Nothing)
+                                        CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_OutputJunctionsUC).BTN_Select_All.PerformClick()
                                         Setup.BTN_OK.PerformClick()
                                     End If
                                     Answer(Messages)
@@ -98,6 +101,8 @@ Public Class TransientTests
         Closer.Stop()
         Assert.Contains("Running Transient Solver...", Messages)
         Assert.Contains("Calculations complete.", Messages)
+        ' The infinite reservoir neither drains nor overflows
+        Assert.False(CodeBase.GlobalDeclarations.JctObj(1).JTank.TankDrainedFlag Or CodeBase.GlobalDeclarations.JctObj(1).JTank.TankOverflowFlag)
         ' The Output window's Transient Max/Min table: the solver's highest stagnation pressure, its time and station
         Dim Grid = CodeBase.GlobalDeclarations.FORMOutput.GRD_TransientPipeMaxMin
         Dim Cell = Function(Head As String) Val(Grid.TextMatrix(1, Enumerable.Range(1, Grid.Cols - 1).First(Function(C) Grid.TextMatrix(0, C).Replace(vbCr, "").Replace(vbLf, " ") = Head)))
