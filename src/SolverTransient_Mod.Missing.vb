@@ -120,9 +120,11 @@ Partial Module SolverTransient_Mod
         fConstant = 0
         fRangeAlbertson = 1
     End Enum
+    'A valve's PctDependentValues: 0 its values as they are, 1 a percent of steady; other, its open
+    'percent against time, read through its Cv table (as Solver3.2 reads the three)
     Friend Enum ValveEntryType
-        TimeFunction = 0
         PercentFunction = 1
+        TimeFunction = 2
     End Enum
     Friend Enum spraySpecialLossTypeEnum
         STEADY_CDA = 0
