@@ -154,7 +154,8 @@ Partial Module AFTGraphFunctions
                 ' the title starts directly with the system curve text.
                 If PumpJct > 0 AndAlso GlobalDeclarations.JctObj(PumpJct).JPump.PumpType <= 0 Then
                     Dim TagString$ = ""
-                    If GetAppNumber(TagString) = 1 Then
+                    ' A liquid program (1 or 9) draws a pump, as PumpTypeText names it
+                    If GetAppNumber(TagString) = 1 Or GetAppNumber(TagString) = 9 Then
                         ' Is Pump
                         If MyInstruction.PumpSysCurveType = AFTGraphInstruction_PumpvSystem.PumpSystemCurveTypeEnum.InterstageBleed Then
                             MainTitle = GlobalDeclarations.LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Interstage Bleed Pump Curve")
@@ -168,7 +169,7 @@ Partial Module AFTGraphFunctions
                     MainTitle &= " " & GlobalDeclarations.LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "vs.") & " "
                 End If
                 Dim TagString2$ = ""
-                If GetAppNumber(TagString2) = 1 Then
+                If GetAppNumber(TagString2) = 1 Or GetAppNumber(TagString2) = 9 Then
                     ' Is Pump
                     If MyInstruction.PumpSysCurveType = AFTGraphInstruction_PumpvSystem.PumpSystemCurveTypeEnum.InterstageBleed Then
                         MainTitle &= GlobalDeclarations.LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Flow")
@@ -205,7 +206,7 @@ Partial Module AFTGraphFunctions
                 Next
                 If Not CompositeType Then
                     Dim TagString As String = ""
-                    If GetAppNumber(TagString) = 1 Then
+                    If GetAppNumber(TagString) = 1 Or GetAppNumber(TagString) = 9 Then
                         ' Is Pump
                         MainTitle = GlobalDeclarations.LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Composite Pump Curve")
                     Else
@@ -215,7 +216,7 @@ Partial Module AFTGraphFunctions
                 End If
                 MainTitle &= GlobalDeclarations.LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "System Curve")
                 Dim TagString2$ = ""
-                If GetAppNumber(TagString2) = 1 Then
+                If GetAppNumber(TagString2) = 1 Or GetAppNumber(TagString2) = 9 Then
                     ' The lookup key itself changes with the count: "Pump xxxx" for one joined
                     ' tag, "Pumps xxxx" for more.
                     MainTitle &= " - " & GlobalDeclarations.LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Pump" & If(PumpNumberInTitle, "s", "") & " xxxx", PumpTagString)
@@ -231,7 +232,7 @@ Partial Module AFTGraphFunctions
             Dim MyInstruction = CType(Instruction, AFTGraphInstruction_PumpvSystem)
             MainTitle = ""
             If MyInstruction.SlurryShowPumpCurve Then
-                If GetAppNumber("") = 1 Then
+                If GetAppNumber("") = 1 Or GetAppNumber("") = 9 Then
                     ' Is Pump
                     MainTitle = GlobalDeclarations.LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Pump")
                 Else
