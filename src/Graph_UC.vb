@@ -348,6 +348,11 @@ Friend Class GraphTabber_Form
         Dim Document As New DevExpress.XtraBars.Docking2010.Views.Tabbed.Document With {.Control = GraphTiler, .Caption = "Graph"}
         TabbedView1.Documents.Add(Document)
         GraphMain.docTabMain = Document
+    End Sub
+
+    'The tool bar is taken in when the window first loads, as the Visual Report's is: the window is
+    'made before the main window fills its bars, and a bar taken in empty shows no items
+    Private Sub GraphTabber_Form_Load(sender As Object, e As EventArgs) Handles Me.Load
         AddToolBar(StandaloneBarDockControl1, FORMMenus.tsb_Graph_Results)
     End Sub
 

@@ -40,7 +40,7 @@ Partial Class MDIMain
     Friend WithEvents tb_Edit_Duplicate As New AFTBarButtonItem With {.Name = "tb_Edit_Duplicate", .Caption = "Duplicate"}
     Friend WithEvents tb_Edit_clear As New AFTBarButtonItem With {.Name = "tb_Edit_clear", .Caption = "Clear"}
     Friend WithEvents tb_Edit_CreateAnnotation As New AFTBarButtonItem With {.Name = "tb_Edit_CreateAnnotation", .Caption = "Create Annotation"}
-    Friend WithEvents tb_Edit_specialconditions As New AFTBarButtonItem With {.Name = "tb_Edit_specialconditions", .Caption = "specialconditions"}
+    Friend WithEvents tb_Edit_specialconditions As New AFTBarButtonItem With {.Name = "tb_Edit_specialconditions", .Caption = "Specia&l Conditions"}
     Friend WithEvents tb_Edit_GlobalPipeEdit As New AFTBarButtonItem With {.Name = "tb_Edit_GlobalPipeEdit", .Caption = "Global Pipe Edit"}
     Friend WithEvents tb_Edit_GlobalJunctionEdit As New AFTBarButtonItem With {.Name = "tb_Edit_GlobalJunctionEdit", .Caption = "Global Junction Edit"}
     Friend WithEvents ts_sm_Edit_Global_Junction As New AFTBarSubItem With {.Name = "ts_sm_Edit_Global_Junction", .Caption = "Global Junction"}
@@ -49,8 +49,8 @@ Partial Class MDIMain
     Friend WithEvents ts_sm_Edit_Groups As New AFTBarSubItem With {.Name = "ts_sm_Edit_Groups", .Caption = "Groups"}
     Friend WithEvents ts_sm_Edit_Flow_Path As New AFTBarSubItem With {.Name = "ts_sm_Edit_Flow_Path", .Caption = "Flow Path"}
     Friend WithEvents ts_sm_Renumber As New AFTBarSubItem With {.Name = "ts_sm_Renumber", .Caption = "Renumber"}
-    Friend WithEvents TB_EDIT_GLOBALJCTCOMMON As New AFTBarButtonItem With {.Name = "TB_EDIT_GLOBALJCTCOMMON", .Caption = "Edit Globaljctcommon"}
-    Friend WithEvents TB_EDIT_GLOBALJUNCTIONEDIT_CURRENT As New AFTBarButtonItem With {.Name = "TB_EDIT_GLOBALJUNCTIONEDIT_CURRENT", .Caption = "Edit Globaljunctionedit Current"}
+    Friend WithEvents TB_EDIT_GLOBALJCTCOMMON As New AFTBarButtonItem With {.Name = "TB_EDIT_GLOBALJCTCOMMON", .Caption = "Common Junction Data"}
+    Friend WithEvents TB_EDIT_GLOBALJUNCTIONEDIT_CURRENT As New AFTBarButtonItem With {.Name = "TB_EDIT_GLOBALJUNCTIONEDIT_CURRENT", .Caption = "Current Junction Type"}
     Friend WithEvents ts_View_Select As New AFTBarSubItem With {.Name = "ts_View_Select", .Caption = "Select"}
     Friend WithEvents tb_View_ShowObjectStatus As New AFTBarButtonItem With {.Name = "tb_View_ShowObjectStatus", .Caption = "Show Object Status"}
     Friend WithEvents tb_View_Checklist As New AFTBarButtonItem With {.Name = "tb_View_Checklist", .Caption = "Checklist"}
@@ -88,13 +88,13 @@ Partial Class MDIMain
     Friend WithEvents ts_sm_Analysis_GSC As New AFTBarSubItem With {.Name = "ts_sm_Analysis_GSC", .Caption = "GSC"}
     Friend WithEvents ts_sm_Analysis_AutoSize As New AFTBarSubItem With {.Name = "ts_sm_Analysis_AutoSize", .Caption = "Auto Size"}
     Friend WithEvents tb_Database_SuggestPump As New AFTBarButtonItem With {.Name = "tb_Database_SuggestPump", .Caption = "Suggest Pump"}
-    Friend WithEvents TB_OPENSPEC As New AFTBarButtonItem With {.Name = "TB_OPENSPEC", .Caption = "Openspec"}
+    Friend WithEvents TB_OPENSPEC As New AFTBarButtonItem With {.Name = "TB_OPENSPEC", .Caption = "Open Specifications Window"}
     Friend WithEvents tb_Optimization_ColorLinks As New AFTBarButtonItem With {.Name = "tb_Optimization_ColorLinks", .Caption = "Color Links"}
     Friend WithEvents tb_Developer As New AFTBarButtonItem With {.Name = "tb_Developer", .Caption = "Developer"}
     Friend WithEvents tb_DeveloperAPI As New AFTBarButtonItem With {.Name = "tb_DeveloperAPI", .Caption = "Developer API"}
-    Friend WithEvents TB_DEVELOPER_PRINTINDEXES As New AFTBarButtonItem With {.Name = "TB_DEVELOPER_PRINTINDEXES", .Caption = "Developer Printindexes"}
-    Friend WithEvents TB_DEVELOPER_PRINTLEGS As New AFTBarButtonItem With {.Name = "TB_DEVELOPER_PRINTLEGS", .Caption = "Developer Printlegs"}
-    Friend WithEvents TB_DEVELOPER_PRINTLEGTYPES As New AFTBarButtonItem With {.Name = "TB_DEVELOPER_PRINTLEGTYPES", .Caption = "Developer Printlegtypes"}
+    Friend WithEvents TB_DEVELOPER_PRINTINDEXES As New AFTBarButtonItem With {.Name = "TB_DEVELOPER_PRINTINDEXES", .Caption = "Print Indexes"}
+    Friend WithEvents TB_DEVELOPER_PRINTLEGS As New AFTBarButtonItem With {.Name = "TB_DEVELOPER_PRINTLEGS", .Caption = "Print Legs"}
+    Friend WithEvents TB_DEVELOPER_PRINTLEGTYPES As New AFTBarButtonItem With {.Name = "TB_DEVELOPER_PRINTLEGTYPES", .Caption = "Print Leg Types"}
     Friend WithEvents tb_Window_Workspace As New AFTBarButtonItem With {.Name = "tb_Window_Workspace", .Image = New Bitmap(16, 16), .Caption = "&Workspace"}
     Friend WithEvents tb_Window_ModelData As New AFTBarButtonItem With {.Name = "tb_Window_ModelData", .Image = New Bitmap(16, 16), .Caption = "&Model Data"}
     Friend WithEvents tb_Window_Output As New AFTBarButtonItem With {.Name = "tb_Window_Output", .Image = New Bitmap(16, 16), .Caption = "&Output"}
@@ -115,12 +115,12 @@ Partial Class MDIMain
     Friend WithEvents ts_Window As New AFTBarSubItem With {.Name = "ts_Window", .Caption = "&Window"}
     Friend WithEvents ts_Help As New AFTBarSubItem With {.Name = "ts_Help", .Caption = "&Help"}
     Friend WithEvents tb_Common_SystemProperties As New AFTBarButtonItem With {.Name = "tb_Common_SystemProperties", .Caption = "System Properties"}
-    Friend WithEvents tb_Common_EnvironmentalProps As New AFTBarButtonItem With {.Name = "tb_Common_EnvironmentalProps", .Caption = "Environmental Props"}
+    Friend WithEvents tb_Common_EnvironmentalProps As New AFTBarButtonItem With {.Name = "tb_Common_EnvironmentalProps", .Caption = "Environmental Properties"}
     Friend WithEvents tb_Common_Checklist As New AFTBarButtonItem With {.Name = "tb_Common_Checklist", .Caption = "Checklist"}
-    Friend WithEvents tb_Common_MOCSteady As New AFTBarButtonItem With {.Name = "tb_Common_MOCSteady", .Caption = "MOCSteady"}
-    Friend WithEvents tb_Common_MOCTransient As New AFTBarButtonItem With {.Name = "tb_Common_MOCTransient", .Caption = "MOCTransient"}
-    Friend WithEvents tb_Common_SimMode As New AFTBarButtonItem With {.Name = "tb_Common_SimMode", .Caption = "Sim Mode"}
-    Friend WithEvents tb_Common_SolCtrl As New AFTBarButtonItem With {.Name = "tb_Common_SolCtrl", .Caption = "Sol Ctrl"}
+    Friend WithEvents tb_Common_MOCSteady As New AFTBarButtonItem With {.Name = "tb_Common_MOCSteady", .Caption = "Steady Solution"}
+    Friend WithEvents tb_Common_MOCTransient As New AFTBarButtonItem With {.Name = "tb_Common_MOCTransient", .Caption = "Simulation Mode/Duration"}
+    Friend WithEvents tb_Common_SimMode As New AFTBarButtonItem With {.Name = "tb_Common_SimMode", .Caption = "Simulation Mode"}
+    Friend WithEvents tb_Common_SolCtrl As New AFTBarButtonItem With {.Name = "tb_Common_SolCtrl", .Caption = "Solution Control"}
     Friend WithEvents tb_Common_AdvancedTransient As New AFTBarButtonItem With {.Name = "tb_Common_AdvancedTransient", .Caption = "Advanced Transient"}
     Friend WithEvents tb_Common_Forces As New AFTBarButtonItem With {.Name = "tb_Common_Forces", .Caption = "Forces"}
     Friend WithEvents tb_Common_Pulsation As New AFTBarButtonItem With {.Name = "tb_Common_Pulsation", .Caption = "Pulsation"}
@@ -136,27 +136,27 @@ Partial Class MDIMain
     Friend WithEvents tb_Workspace_ListUndefinedObjects As New AFTBarButtonItem With {.Name = "tb_Workspace_ListUndefinedObjects", .Caption = "List Undefined Objects"}
     Friend WithEvents tb_Workspace_spec_cond As New AFTBarButtonItem With {.Name = "tb_Workspace_spec_cond", .Caption = "Special Conditions"}
     Friend WithEvents tb_Workspace_ToggleTimeSlider As New AFTBarButtonItem With {.Name = "tb_Workspace_ToggleTimeSlider", .Caption = "Toggle Time Slider"}
-    Friend WithEvents tb_Workspace_Magnifier As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier", .Caption = "Magnifier"}
-    Friend WithEvents tb_Workspace_Magnifier_EyeSizeSmall As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier_EyeSizeSmall", .Caption = "Magnifier Eye Size Small"}
-    Friend WithEvents tb_Workspace_Magnifier_EyeSizeMedium As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier_EyeSizeMedium", .Caption = "Magnifier Eye Size Medium"}
-    Friend WithEvents tb_Workspace_Magnifier_EyeSizeLarge As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier_EyeSizeLarge", .Caption = "Magnifier Eye Size Large"}
-    Friend WithEvents tb_Workspace_Magnifier_ZoomSize50 As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier_ZoomSize50", .Caption = "Magnifier Zoom Size50"}
-    Friend WithEvents tb_Workspace_Magnifier_ZoomSize100 As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier_ZoomSize100", .Caption = "Magnifier Zoom Size100"}
-    Friend WithEvents tb_Workspace_Magnifier_ZoomSize200 As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier_ZoomSize200", .Caption = "Magnifier Zoom Size200"}
-    Friend WithEvents tsbPointVR As New AFTBarButtonItem With {.Name = "tsbPointVR", .Caption = "Point VR"}
-    Friend WithEvents tsbPanVR As New AFTBarButtonItem With {.Name = "tsbPanVR", .Caption = "Pan VR"}
-    Friend WithEvents tsbMagnifierVR As New AFTBarButtonItem With {.Name = "tsbMagnifierVR", .Caption = "Magnifier VR"}
-    Friend WithEvents TB_ZOOMHEADER_VR As New AFTBarButtonItem With {.Name = "TB_ZOOMHEADER_VR", .Caption = "Zoomheader Vr"}
+    Friend WithEvents tb_Workspace_Magnifier As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier", .Caption = "Magnifier", .PaintStyle = BarItemPaintStyle.CaptionGlyph}
+    Friend WithEvents tb_Workspace_Magnifier_EyeSizeSmall As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier_EyeSizeSmall", .Caption = "Small Eye"}
+    Friend WithEvents tb_Workspace_Magnifier_EyeSizeMedium As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier_EyeSizeMedium", .Caption = "Medium Eye"}
+    Friend WithEvents tb_Workspace_Magnifier_EyeSizeLarge As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier_EyeSizeLarge", .Caption = "Large Eye"}
+    Friend WithEvents tb_Workspace_Magnifier_ZoomSize50 As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier_ZoomSize50", .Caption = "Magnify 50%"}
+    Friend WithEvents tb_Workspace_Magnifier_ZoomSize100 As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier_ZoomSize100", .Caption = "Magnify 100%"}
+    Friend WithEvents tb_Workspace_Magnifier_ZoomSize200 As New AFTBarButtonItem With {.Name = "tb_Workspace_Magnifier_ZoomSize200", .Caption = "Magnify 200%"}
+    Friend WithEvents tsbPointVR As New AFTBarButtonItem With {.Name = "tsbPointVR", .Caption = "Point"}
+    Friend WithEvents tsbPanVR As New AFTBarButtonItem With {.Name = "tsbPanVR", .Caption = "Pan"}
+    Friend WithEvents tsbMagnifierVR As New AFTBarButtonItem With {.Name = "tsbMagnifierVR", .Caption = "Magnifier", .PaintStyle = BarItemPaintStyle.CaptionGlyph}
+    Friend WithEvents TB_ZOOMHEADER_VR As New AFTBarButtonItem With {.Name = "TB_ZOOMHEADER_VR", .Caption = "Zoom Header"}
     Friend WithEvents tb_VR_Copy As New AFTBarButtonItem With {.Name = "tb_VR_Copy", .Caption = "Copy"}
     Friend WithEvents tb_VR_Create_Annotation As New AFTBarButtonItem With {.Name = "tb_VR_Create_Annotation", .Caption = "Create Annotation"}
     Friend WithEvents TB_VR_FONTS As New AFTBarButtonItem With {.Name = "TB_VR_FONTS", .Caption = "Fonts"}
-    Friend WithEvents TB_VR_FONT_INC As New AFTBarButtonItem With {.Name = "TB_VR_FONT_INC", .Caption = "Font Inc"}
-    Friend WithEvents TB_VR_FONT_DEC As New AFTBarButtonItem With {.Name = "TB_VR_FONT_DEC", .Caption = "Font Dec"}
+    Friend WithEvents TB_VR_FONT_INC As New AFTBarButtonItem With {.Name = "TB_VR_FONT_INC", .Caption = "Larger Font"}
+    Friend WithEvents TB_VR_FONT_DEC As New AFTBarButtonItem With {.Name = "TB_VR_FONT_DEC", .Caption = "Smaller Font"}
     Friend WithEvents TB_VR_LEGEND As New AFTBarButtonItem With {.Name = "TB_VR_LEGEND", .Caption = "Legend"}
-    Friend WithEvents tb_graphAll As New AFTBarButtonItem With {.Name = "tb_graphAll", .Caption = "graph All"}
-    Friend WithEvents tb_gr_GFWProfile As New AFTBarSubItem With {.Name = "tb_gr_GFWProfile", .Caption = "GFWProfile"}
-    Friend WithEvents tb_gr_GFWTransientPipe As New AFTBarSubItem With {.Name = "tb_gr_GFWTransientPipe", .Caption = "GFWTransient Pipe"}
-    Friend WithEvents tb_gr_GFWTransientJunction As New AFTBarSubItem With {.Name = "tb_gr_GFWTransientJunction", .Caption = "GFWTransient Junction"}
+    Friend WithEvents tb_graphAll As New AFTBarButtonItem With {.Name = "tb_graphAll", .Caption = "All Graphs"}
+    Friend WithEvents tb_gr_GFWProfile As New AFTBarSubItem With {.Name = "tb_gr_GFWProfile", .Caption = "Profile from Workspace"}
+    Friend WithEvents tb_gr_GFWTransientPipe As New AFTBarSubItem With {.Name = "tb_gr_GFWTransientPipe", .Caption = "Transient Pipe from Workspace"}
+    Friend WithEvents tb_gr_GFWTransientJunction As New AFTBarSubItem With {.Name = "tb_gr_GFWTransientJunction", .Caption = "Transient Junction from Workspace"}
     Friend WithEvents AlternateIconsToolStripMenuItem As New System.Windows.Forms.ToolStripMenuItem("Alternate Icons") With {.CheckOnClick = True}
 
     'The menus under their old names
