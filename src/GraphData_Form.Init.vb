@@ -38,19 +38,19 @@ Partial Friend Class GraphData_Form
         Me.cmb_YUnits_ForcesY2 = New AFTUnitComboBox With {.Name = "cmb_YUnits_ForcesY2"}
         Me.cmb_PvSXUnits = New AFTUnitComboBox With {.Name = "cmb_PvSXUnits"}
         Me.cmb_PvSYUnits = New AFTUnitComboBox With {.Name = "cmb_PvSYUnits"}
-        Me.tab_SlurrySystem = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_SlurrySystem", .Text = "tab Slurry System", .AutoScroll = True}
+        Me.tab_SlurrySystem = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_SlurrySystem", .Text = "Slurry System Curve", .AutoScroll = True}
         Me.cmb_PFAPressureUnits = New AFTUnitComboBox With {.Name = "cmb_PFAPressureUnits"}
         Me.cmb_PFAFlowUnits = New AFTUnitComboBox With {.Name = "cmb_PFAFlowUnits"}
         Me.lbl_PvSValveStateChanges = New System.Windows.Forms.Label With {.Name = "lbl_PvSValveStateChanges", .Text = "Allow Valve State Changes", .AutoSize = True}
         Me.txt_PvSFlowEnd = New TextBox With {.Name = "txt_PvSFlowEnd"}
         Me.txt_PvSFlowStart = New TextBox With {.Name = "txt_PvSFlowStart"}
-        Me.chk_ProfileDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "chk_ProfileDesignAlerts", .Text = "chk Profile Design Alerts"}
+        Me.chk_ProfileDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "chk_ProfileDesignAlerts", .Text = ""}
         Me.chk_GradelineSteadyState = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineSteadyState", .Text = "chk Gradeline Steady State"}
         Me.chklst_GradelineParameters = New AFTCheckedListBox With {.Name = "chklst_GradelineParameters", .Size = New Size(220, 110)}
-        Me.opt_StartStoptimeForce_AllTimes = New System.Windows.Forms.RadioButton With {.Name = "opt_StartStoptimeForce_AllTimes", .Text = "opt Start Stoptime Force All Times"}
+        Me.opt_StartStoptimeForce_AllTimes = New System.Windows.Forms.RadioButton With {.Name = "opt_StartStoptimeForce_AllTimes", .Text = "All Times"}
         Me.pnl_PvSPumpsDDLeft = New System.Windows.Forms.Panel With {.Name = "pnl_PvSPumpsDDLeft"}
         Me.chklst_GradelinePipes = New AFTCheckedListBox With {.Name = "chklst_GradelinePipes", .Size = New Size(220, 110)}
-        Me.chk_ProfileSteadyState = New System.Windows.Forms.CheckBox With {.Name = "chk_ProfileSteadyState", .Text = "chk Profile Steady State"}
+        Me.chk_ProfileSteadyState = New System.Windows.Forms.CheckBox With {.Name = "chk_ProfileSteadyState", .Text = ""}
         Me.chk_GradelineDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineDesignAlerts", .Text = "chk Gradeline Design Alerts"}
         Me.chk_SystemValveStateChanges = New System.Windows.Forms.CheckBox With {.Name = "chk_SystemValveStateChanges", .Text = "chk System Valve State Changes"}
         Me.cmb_SystemDataPoints = New AFTComboBox With {.Name = "cmb_SystemDataPoints"}
@@ -79,28 +79,28 @@ Partial Friend Class GraphData_Form
         Me.lst_PvSSinglePumps = New AFTListBox With {.Name = "lst_PvSSinglePumps", .Size = New Size(220, 110)}
         Me.lbl_PvSDataPoints = New System.Windows.Forms.Label With {.Name = "lbl_PvSDataPoints", .Text = "Number of Data Points:", .AutoSize = True}
         Me.tab_PvS = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_PvS", .Text = "Pump vs. System Curve", .AutoScroll = True}
-        Me.tab_SystemCurve = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_SystemCurve", .Text = "tab System Curve", .AutoScroll = True}
+        Me.tab_SystemCurve = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_SystemCurve", .Text = "System Curve", .AutoScroll = True}
         Me.cmb_TransientPipeYUnits = New AFTUnitComboBox With {.Name = "cmb_TransientPipeYUnits"}
         Me.cmb_TransientPipeXUnits = New AFTUnitComboBox With {.Name = "cmb_TransientPipeXUnits"}
         Me.lst_TransientPipeSections = New AFTListBox With {.Name = "lst_TransientPipeSections", .Size = New Size(220, 110)}
-        Me.btn_TransientPipeSelectAddPipe = New System.Windows.Forms.Button With {.Name = "btn_TransientPipeSelectAddPipe", .Text = "btn Transient Pipe Select Add Pipe"}
-        Me.btn_TransientPipeSelectRemovePipe = New System.Windows.Forms.Button With {.Name = "btn_TransientPipeSelectRemovePipe", .Text = "btn Transient Pipe Select Remove Pipe"}
-        Me.btn_TransientPipeSelectClearPipes = New System.Windows.Forms.Button With {.Name = "btn_TransientPipeSelectClearPipes", .Text = "btn Transient Pipe Select Clear Pipes"}
+        Me.btn_TransientPipeSelectAddPipe = New System.Windows.Forms.Button With {.Name = "btn_TransientPipeSelectAddPipe", .Text = "Add"}
+        Me.btn_TransientPipeSelectRemovePipe = New System.Windows.Forms.Button With {.Name = "btn_TransientPipeSelectRemovePipe", .Text = "Remove"}
+        Me.btn_TransientPipeSelectClearPipes = New System.Windows.Forms.Button With {.Name = "btn_TransientPipeSelectClearPipes", .Text = "Clear"}
         Me.TVW_TransientPipeSelect = New System.Windows.Forms.TreeView With {.Name = "TVW_TransientPipeSelect", .Size = New Size(220, 110)}
-        Me.lbl_TransientPipePipe = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipePipe", .Text = "lbl Transient Pipe Pipe"}
-        Me.lbl_TransientPipeSection = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeSection", .Text = "lbl Transient Pipe Section"}
-        Me.lbl_TransientPipeSectionHeader = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeSectionHeader", .Text = "lbl Transient Pipe Section Header"}
-        Me.opt_TransientPipeStartStoptimeAllTimes = New System.Windows.Forms.RadioButton With {.Name = "opt_TransientPipeStartStoptimeAllTimes", .Text = "opt Transient Pipe Start Stoptime All Times"}
-        Me.opt_TransientPipeStartStoptimeUserSpecified = New System.Windows.Forms.RadioButton With {.Name = "opt_TransientPipeStartStoptimeUserSpecified", .Text = "opt Transient Pipe Start Stoptime User Specified"}
+        Me.lbl_TransientPipePipe = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipePipe", .Text = "Pipe", .AutoSize = True}
+        Me.lbl_TransientPipeSection = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeSection", .Text = "Station", .AutoSize = True}
+        Me.lbl_TransientPipeSectionHeader = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeSectionHeader", .Text = "Selected Stations:"}
+        Me.opt_TransientPipeStartStoptimeAllTimes = New System.Windows.Forms.RadioButton With {.Name = "opt_TransientPipeStartStoptimeAllTimes", .Text = "All Times"}
+        Me.opt_TransientPipeStartStoptimeUserSpecified = New System.Windows.Forms.RadioButton With {.Name = "opt_TransientPipeStartStoptimeUserSpecified", .Text = "User Specified"}
         Me.txt_TransientPipeStartTime = New System.Windows.Forms.TextBox With {.Name = "txt_TransientPipeStartTime"}
         Me.txt_TransientPipeStoptime = New System.Windows.Forms.TextBox With {.Name = "txt_TransientPipeStoptime"}
-        Me.lbl_TransientPipeTimes = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeTimes", .Text = "lbl Transient Pipe Times"}
+        Me.lbl_TransientPipeTimes = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeTimes", .Text = "Start / Stop Time:"}
         Me.pnl_TransientPipeTimeFrame = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeTimeFrame"}
-        Me.lbl_TransientPipeParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeParameterY2", .Text = "lbl Transient Pipe Parameter Y2"}
-        Me.lbl_TransientPipeXUnits = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeXUnits"}
-        Me.tab_TransientPipe = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_TransientPipe", .Text = "tab Transient Pipe", .AutoScroll = True}
-        Me.opt_TransientJunctionsTimeUserSpecified = New System.Windows.Forms.RadioButton With {.Name = "opt_TransientJunctionsTimeUserSpecified", .Text = "opt Transient Junctions Time User Specified"}
-        Me.opt_TransientJunctionsTimeAllTimes = New System.Windows.Forms.RadioButton With {.Name = "opt_TransientJunctionsTimeAllTimes", .Text = "opt Transient Junctions Time All Times"}
+        Me.lbl_TransientPipeParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeParameterY2", .Text = "Y2 Parameter:"}
+        Me.lbl_TransientPipeXUnits = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeXUnits", .Text = "Time Units:"}
+        Me.tab_TransientPipe = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_TransientPipe", .Text = "Transient Pipe", .AutoScroll = True}
+        Me.opt_TransientJunctionsTimeUserSpecified = New System.Windows.Forms.RadioButton With {.Name = "opt_TransientJunctionsTimeUserSpecified", .Text = "User Specified"}
+        Me.opt_TransientJunctionsTimeAllTimes = New System.Windows.Forms.RadioButton With {.Name = "opt_TransientJunctionsTimeAllTimes", .Text = "All Times"}
         Me.txt_TransientJunctionsStoptime = New System.Windows.Forms.TextBox With {.Name = "txt_TransientJunctionsStoptime"}
         Me.txt_TransientJunctionsStartTime = New System.Windows.Forms.TextBox With {.Name = "txt_TransientJunctionsStartTime"}
         Me.btn_GradelineSelectList_Workspace = New Button With {.Name = "btn_GradelineSelectList_Workspace", .Text = "btn Gradeline Select List Workspace"}
@@ -120,53 +120,53 @@ Partial Friend Class GraphData_Form
         Me.lbl_SlurryInverseTime = New System.Windows.Forms.Label With {.Name = "lbl_SlurryInverseTime", .Text = "lbl Slurry Inverse Time"}
         Me.txt_Stoptimeforce = New System.Windows.Forms.TextBox With {.Name = "txt_Stoptimeforce"}
         Me.txt_StartTimeForce = New System.Windows.Forms.TextBox With {.Name = "txt_StartTimeForce"}
-        Me.opt_StartStoptimeForce_UserSpecified = New System.Windows.Forms.RadioButton With {.Name = "opt_StartStoptimeForce_UserSpecified", .Text = "opt Start Stoptime Force User Specified"}
-        Me.opt_DisplayPairs_ShowApplied = New System.Windows.Forms.RadioButton With {.Name = "opt_DisplayPairs_ShowApplied", .Text = "opt Display Pairs Show Applied"}
-        Me.opt_DisplayPairs_ShowAll = New System.Windows.Forms.RadioButton With {.Name = "opt_DisplayPairs_ShowAll", .Text = "opt Display Pairs Show All"}
+        Me.opt_StartStoptimeForce_UserSpecified = New System.Windows.Forms.RadioButton With {.Name = "opt_StartStoptimeForce_UserSpecified", .Text = "User Specified"}
+        Me.opt_DisplayPairs_ShowApplied = New System.Windows.Forms.RadioButton With {.Name = "opt_DisplayPairs_ShowApplied", .Text = "Show Applied"}
+        Me.opt_DisplayPairs_ShowAll = New System.Windows.Forms.RadioButton With {.Name = "opt_DisplayPairs_ShowAll", .Text = "Show All"}
         Me.LBL_SystemFlowUnits = New System.Windows.Forms.Label With {.Name = "LBL_SystemFlowUnits"}
         Me.cmb_TransientPipeParameters = New CodeBase.AFTComboBox With {.Name = "cmb_TransientPipeParameters"}
-        Me.CHK_TransientPipeDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "CHK_TransientPipeDesignAlerts", .Text = "Transient Pipe Design Alerts"}
-        Me.chk_TransientJunctionsDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "chk_TransientJunctionsDesignAlerts", .Text = "chk Transient Junctions Design Alerts"}
+        Me.CHK_TransientPipeDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "CHK_TransientPipeDesignAlerts", .Text = ""}
+        Me.chk_TransientJunctionsDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "chk_TransientJunctionsDesignAlerts", .Text = ""}
         Me.cmb_TransientPipeParametersY2 = New CodeBase.AFTComboBox With {.Name = "cmb_TransientPipeParametersY2"}
         Me.cmb_TransientPipeYUnitsY2 = New CodeBase.AFTUnitComboBox With {.Name = "cmb_TransientPipeYUnitsY2"}
         Me.cmb_TransientJunctionsY2Units = New CodeBase.AFTUnitComboBox With {.Name = "cmb_TransientJunctionsY2Units"}
         Me.cmb_ProfileY2Units = New CodeBase.AFTUnitComboBox With {.Name = "cmb_ProfileY2Units"}
-        Me.lbl_ForcesTimes = New System.Windows.Forms.Label With {.Name = "lbl_ForcesTimes", .Text = "lbl Forces Times"}
-        Me.btn_TransientJunctionsRemoveJunction = New System.Windows.Forms.Button With {.Name = "btn_TransientJunctionsRemoveJunction", .Text = "btn Transient Junctions Remove Junction"}
+        Me.lbl_ForcesTimes = New System.Windows.Forms.Label With {.Name = "lbl_ForcesTimes", .Text = "Start / Stop Time:"}
+        Me.btn_TransientJunctionsRemoveJunction = New System.Windows.Forms.Button With {.Name = "btn_TransientJunctionsRemoveJunction", .Text = "Remove"}
         Me.lst_TransientJunctions = New AFTListBox With {.Name = "lst_TransientJunctions", .Size = New Size(220, 110), .Tag = ""} ' the junction type listed, none at first
         Me.lst_TransientJunctionsSelect = New AFTListBox With {.Name = "lst_TransientJunctionsSelect", .Size = New Size(220, 110)}
         Me.cmb_TransientJunctionsParameter = New AFTComboBox With {.Name = "cmb_TransientJunctionsParameter"}
         Me.cmb_TransientJunctionsParameterY2 = New AFTComboBox With {.Name = "cmb_TransientJunctionsParameterY2"}
-        Me.btn_TransientJunctionsAddJunction = New Button With {.Name = "btn_TransientJunctionsAddJunction", .Text = "btn Transient Junctions Add Junction"}
-        Me.chk_ForcesComponentsMomentum = New CheckBox With {.Name = "chk_ForcesComponentsMomentum", .Text = "chk Forces Components Momentum"}
-        Me.chk_ForcesComponentsFriction = New CheckBox With {.Name = "chk_ForcesComponentsFriction", .Text = "chk Forces Components Friction"}
-        Me.Button1 = New Button With {.Name = "Button1", .Text = "Button1"}
+        Me.btn_TransientJunctionsAddJunction = New Button With {.Name = "btn_TransientJunctionsAddJunction", .Text = "Add"}
+        Me.chk_ForcesComponentsMomentum = New CheckBox With {.Name = "chk_ForcesComponentsMomentum", .Text = "Momentum"}
+        Me.chk_ForcesComponentsFriction = New CheckBox With {.Name = "chk_ForcesComponentsFriction", .Text = "Friction"}
+        Me.Button1 = New Button With {.Name = "Button1", .Text = "Close"}
         Me.tvw_PFAPipeStationSelect = New TreeView With {.Name = "tvw_PFAPipeStationSelect", .Size = New Size(220, 110)}
         Me.lst_PFAPipeStationSelected = New AFTListBox With {.Name = "lst_PFAPipeStationSelected", .Size = New Size(220, 110)}
         Me.cmb_TransientJunctionsXUnits = New AFTUnitComboBox With {.Name = "cmb_TransientJunctionsXUnits"}
         Me.chklst_ProfilePipes = New AFTCheckedListBox With {.Name = "chklst_ProfilePipes", .Size = New Size(220, 110)}
         Me.lst_ForceWarnings = New AFTListBox With {.Name = "lst_ForceWarnings", .Size = New Size(220, 110)}
-        Me.btn_ForcesWarningHelp = New System.Windows.Forms.Button With {.Name = "btn_ForcesWarningHelp", .Text = "btn Forces Warning Help"}
+        Me.btn_ForcesWarningHelp = New System.Windows.Forms.Button With {.Name = "btn_ForcesWarningHelp", .Text = "?"}
         Me.GRD_ForcesGraphData = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_ForcesGraphData", .Size = New Size(400, 150)}
         Me.GRD_ProfilePipes = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_ProfilePipes", .Size = New Size(400, 150)}
         Me.GRD_GradelinePipes = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_GradelinePipes", .Size = New Size(400, 150)}
         Me.chklst_Forces = New AFTCheckedListBox With {.Name = "chklst_Forces", .Size = New Size(220, 110)}
         Me.pnl_TransientJunctionsTimeFrame = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunctionsTimeFrame"}
-        Me.btn_TransientJunctionsClearJunctions = New System.Windows.Forms.Button With {.Name = "btn_TransientJunctionsClearJunctions", .Text = "btn Transient Junctions Clear Junctions"}
-        Me.lbl_TransientJunctionsXUnits = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsXUnits"}
-        Me.lbl_TransientJunctionsParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsParameterY2", .Text = "lbl Transient Junctions Parameter Y2"}
-        Me.tab_TransientJct = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_TransientJct", .Text = "tab Transient Jct", .AutoScroll = True}
-        Me.btn_ProfilePipesSelectList_Workspace = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_Workspace", .Text = "btn Profile Pipes Select List Workspace"}
-        Me.btn_ProfilePipesSelectList_Invert = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_Invert", .Text = "btn Profile Pipes Select List Invert"}
-        Me.btn_ProfilePipesSelectList_None = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_None", .Text = "btn Profile Pipes Select List None"}
-        Me.btn_ProfilePipesSelectList_All = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_All", .Text = "btn Profile Pipes Select List All"}
-        Me.btn_ProfilePipesSelectList_Special = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_Special", .Text = "btn Profile Pipes Select List Special"}
-        Me.lbl_ProfileParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_ProfileParameterY2", .Text = "lbl Profile Parameter Y2"}
-        Me.tab_Profile = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Profile", .Text = "tab Profile", .AutoScroll = True}
+        Me.btn_TransientJunctionsClearJunctions = New System.Windows.Forms.Button With {.Name = "btn_TransientJunctionsClearJunctions", .Text = "Clear"}
+        Me.lbl_TransientJunctionsXUnits = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsXUnits", .Text = "Time Units:"}
+        Me.lbl_TransientJunctionsParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsParameterY2", .Text = "Y2 Parameter:"}
+        Me.tab_TransientJct = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_TransientJct", .Text = "Transient Junction", .AutoScroll = True}
+        Me.btn_ProfilePipesSelectList_Workspace = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_Workspace", .Text = "Workspace"}
+        Me.btn_ProfilePipesSelectList_Invert = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_Invert", .Text = "Invert"}
+        Me.btn_ProfilePipesSelectList_None = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_None", .Text = "None"}
+        Me.btn_ProfilePipesSelectList_All = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_All", .Text = "All"}
+        Me.btn_ProfilePipesSelectList_Special = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_Special", .Text = "Special..."}
+        Me.lbl_ProfileParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_ProfileParameterY2", .Text = "Y2 Parameter:"}
+        Me.tab_Profile = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Profile", .Text = "Profile", .AutoScroll = True}
         Me.btn_GradelineSelectList_Invert = New System.Windows.Forms.Button With {.Name = "btn_GradelineSelectList_Invert", .Text = "btn Gradeline Select List Invert"}
         Me.btn_GradelineSelectList_All = New System.Windows.Forms.Button With {.Name = "btn_GradelineSelectList_All", .Text = "btn Gradeline Select List All"}
         Me.btn_GradelineSelectList_None = New System.Windows.Forms.Button With {.Name = "btn_GradelineSelectList_None", .Text = "btn Gradeline Select List None"}
-        Me.tab_Gradeline = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Gradeline", .Text = "tab Gradeline", .AutoScroll = True}
+        Me.tab_Gradeline = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Gradeline", .Text = "Gradeline", .AutoScroll = True}
         Me.btn_SolutionsComponentsSelectListSelected_Special = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_Special", .Text = "btn Solutions Components Select List Selected Special"}
         Me.btn_SolutionsComponentsSelectListSelected_All = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_All", .Text = "btn Solutions Components Select List Selected All"}
         Me.btn_SolutionsComponentsSelectListSelected_None = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_None", .Text = "btn Solutions Components Select List Selected None"}
@@ -174,7 +174,7 @@ Partial Friend Class GraphData_Form
         Me.btn_SolutionsComponentsSelectListSelected_Workspace = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_Workspace", .Text = "btn Solutions Components Select List Selected Workspace"}
         Me.lbl_SolutionsXUnits = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsXUnits"}
         Me.lbl_SolutionsYUnits = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsYUnits"}
-        Me.tab_Solutions = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Solutions", .Text = "tab Solutions", .AutoScroll = True}
+        Me.tab_Solutions = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Solutions", .Text = "Solutions", .AutoScroll = True}
         Me.btn_XTSObjects_Special = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_Special", .Text = "btn XTSObjects Special"}
         Me.btn_XTSObjects_All = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_All", .Text = "btn XTSObjects All"}
         Me.btn_XTSObjects_None = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_None", .Text = "btn XTSObjects None"}
@@ -183,7 +183,7 @@ Partial Friend Class GraphData_Form
         Me.lbl_XTSObjects = New System.Windows.Forms.Label With {.Name = "lbl_XTSObjects", .Text = "lbl XTSObjects"}
         Me.lbl_XTSParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_XTSParameterY2", .Text = "lbl XTSParameter Y2"}
         Me.lbl_XTSXUnits = New System.Windows.Forms.Label With {.Name = "lbl_XTSXUnits"}
-        Me.tab_XTS = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_XTS", .Text = "tab XTS", .AutoScroll = True}
+        Me.tab_XTS = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_XTS", .Text = "Extended Time", .AutoScroll = True}
         Me.chk_SlurryShowWaterCurve = New System.Windows.Forms.CheckBox With {.Name = "chk_SlurryShowWaterCurve", .Text = "chk Slurry Show Water Curve"}
         Me.cmb_SlurryPressureParameter = New AFTComboBox With {.Name = "cmb_SlurryPressureParameter"}
         Me.cmb_SlurryDataPoints = New AFTComboBox With {.Name = "cmb_SlurryDataPoints"}
@@ -195,13 +195,13 @@ Partial Friend Class GraphData_Form
         Me.lbl_SlurryFlowParameter = New System.Windows.Forms.Label With {.Name = "lbl_SlurryFlowParameter", .Text = "lbl Slurry Flow Parameter"}
         Me.lbl_SlurryPressureParameter = New System.Windows.Forms.Label With {.Name = "lbl_SlurryPressureParameter", .Text = "lbl Slurry Pressure Parameter"}
         Me.frm_TimeFrameForce = New System.Windows.Forms.Panel With {.Name = "frm_TimeFrameForce"}
-        Me.btn_SelectGridPair_Invert = New System.Windows.Forms.Button With {.Name = "btn_SelectGridPair_Invert", .Text = "btn Select Grid Pair Invert"}
-        Me.btn_SelectGridPair_None = New System.Windows.Forms.Button With {.Name = "btn_SelectGridPair_None", .Text = "btn Select Grid Pair None"}
-        Me.btn_SelectGridPair_All = New System.Windows.Forms.Button With {.Name = "btn_SelectGridPair_All", .Text = "btn Select Grid Pair All"}
-        Me.btn_ForcesComponentsDefault = New System.Windows.Forms.Button With {.Name = "btn_ForcesComponentsDefault", .Text = "btn Forces Components Default"}
-        Me.btn_ForcesComponentsIncludeFrictionHelp = New System.Windows.Forms.Button With {.Name = "btn_ForcesComponentsIncludeFrictionHelp", .Text = "btn Forces Components Include Friction Help"}
-        Me.lbl_ForcesYUnits = New System.Windows.Forms.Label With {.Name = "lbl_ForcesYUnits"}
-        Me.tab_Forces = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Forces", .Text = "tab Forces", .AutoScroll = True}
+        Me.btn_SelectGridPair_Invert = New System.Windows.Forms.Button With {.Name = "btn_SelectGridPair_Invert", .Text = "Invert"}
+        Me.btn_SelectGridPair_None = New System.Windows.Forms.Button With {.Name = "btn_SelectGridPair_None", .Text = "None"}
+        Me.btn_SelectGridPair_All = New System.Windows.Forms.Button With {.Name = "btn_SelectGridPair_All", .Text = "All"}
+        Me.btn_ForcesComponentsDefault = New System.Windows.Forms.Button With {.Name = "btn_ForcesComponentsDefault", .Text = "Set as Default"}
+        Me.btn_ForcesComponentsIncludeFrictionHelp = New System.Windows.Forms.Button With {.Name = "btn_ForcesComponentsIncludeFrictionHelp", .Text = "?"}
+        Me.lbl_ForcesYUnits = New System.Windows.Forms.Label With {.Name = "lbl_ForcesYUnits", .Text = "Force Units:"}
+        Me.tab_Forces = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Forces", .Text = "Forces", .AutoScroll = True}
         Me.Panel2 = New System.Windows.Forms.Panel With {.Name = "Panel2"}
         Me.pnl_PVSControlValvesListCommands = New System.Windows.Forms.Panel With {.Name = "pnl_PVSControlValvesListCommands"}
         Me.tt_GraphDat = New System.Windows.Forms.ToolTip(Me.components)
@@ -216,14 +216,14 @@ Partial Friend Class GraphData_Form
         Me.pnl_PVSPumpsListCommands = New System.Windows.Forms.Panel With {.Name = "pnl_PVSPumpsListCommands"}
         Me.cmb_PvSGenerationMethod = New System.Windows.Forms.ComboBox With {.Name = "cmb_PvSGenerationMethod"}
         Me.btn_Apply = New AFTButtonSplit With {.Name = "btn_Apply", .Text = "Apply"}
-        Me.lbl_ProfileParameter = New AFTTableLayoutLabelWithButton With {.Name = "lbl_ProfileParameter", .Text = "lbl Profile Parameter"}
-        Me.lbl_ProfilePipes = New System.Windows.Forms.Label With {.Name = "lbl_ProfilePipes", .Text = "lbl Profile Pipes"}
-        Me.lbl_ProfilePathType = New System.Windows.Forms.Label With {.Name = "lbl_ProfilePathType", .Text = "lbl Profile Path Type"}
+        Me.lbl_ProfileParameter = New AFTTableLayoutLabelWithButton With {.Name = "lbl_ProfileParameter", .Text = "Parameter:"}
+        Me.lbl_ProfilePipes = New System.Windows.Forms.Label With {.Name = "lbl_ProfilePipes", .Text = "Pipes:"}
+        Me.lbl_ProfilePathType = New System.Windows.Forms.Label With {.Name = "lbl_ProfilePathType", .Text = "Path Type:"}
         Me.pnl_ProfilePipesDDRight = New System.Windows.Forms.Panel With {.Name = "pnl_ProfilePipesDDRight"}
         Me.pnl_ProfilePipeListCommands = New System.Windows.Forms.Panel With {.Name = "pnl_ProfilePipeListCommands"}
-        Me.lbl_ProfileMaxMin = New System.Windows.Forms.Label With {.Name = "lbl_ProfileMaxMin", .Text = "lbl Profile Max Min"}
-        Me.lbl_ProfileAnimate = New System.Windows.Forms.Label With {.Name = "lbl_ProfileAnimate", .Text = "lbl Profile Animate"}
-        Me.lbl_ProfileDesignAlert = New System.Windows.Forms.Label With {.Name = "lbl_ProfileDesignAlert", .Text = "lbl Profile Design Alert"}
+        Me.lbl_ProfileMaxMin = New System.Windows.Forms.Label With {.Name = "lbl_ProfileMaxMin", .Text = "Max/Min:"}
+        Me.lbl_ProfileAnimate = New System.Windows.Forms.Label With {.Name = "lbl_ProfileAnimate", .Text = "Animate:"}
+        Me.lbl_ProfileDesignAlert = New System.Windows.Forms.Label With {.Name = "lbl_ProfileDesignAlert", .Text = "Design Alerts:"}
         Me.cmb_ProfilePathType = New System.Windows.Forms.ComboBox With {.Name = "cmb_ProfilePathType"}
         Me.cmb_ProfileMaxMin = New System.Windows.Forms.ComboBox With {.Name = "cmb_ProfileMaxMin"}
         Me.cmb_ProfilePathType.Items.AddRange({"Pipes", "Sequential Pipe Groups"})
@@ -249,7 +249,7 @@ Partial Friend Class GraphData_Form
         Me.cmb_SolutionsParameter = New System.Windows.Forms.ComboBox With {.Name = "cmb_SolutionsParameter"}
         Me.ErrorProvider1 = New System.Windows.Forms.ErrorProvider(Me.components)
         Me.pnl_PvSControlValvesDDLeft = New System.Windows.Forms.Panel With {.Name = "pnl_PvSControlValvesDDLeft"}
-        Me.lbl_ProfileSteadyState = New System.Windows.Forms.Label With {.Name = "lbl_ProfileSteadyState", .Text = "lbl Profile Steady State"}
+        Me.lbl_ProfileSteadyState = New System.Windows.Forms.Label With {.Name = "lbl_ProfileSteadyState", .Text = "Steady State:"}
         Me.Panel4 = New System.Windows.Forms.Panel With {.Name = "Panel4"}
         Me.lbl_GradelineSteadyState = New System.Windows.Forms.Label With {.Name = "lbl_GradelineSteadyState", .Text = "lbl Gradeline Steady State"}
         Me.pnlBottom = New System.Windows.Forms.Panel With {.Name = "pnlBottom", .Dock = DockStyle.Bottom, .Width = 620}
@@ -306,40 +306,40 @@ Partial Friend Class GraphData_Form
         Me.Panel5 = New System.Windows.Forms.Panel With {.Name = "Panel5"}
         Me.pnl_TransientPipe = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipe", .Dock = DockStyle.Top, .AutoSize = True}
         Me.tl_TransientPipe = New AFTTableLayout With {.Name = "tl_TransientPipe", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
-        Me.lbl_TransientPipeDesignAlerts = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeDesignAlerts", .Text = "lbl Transient Pipe Design Alerts"}
-        Me.lbl_TransientPipeParameterY1 = New AFTTableLayoutLabelWithButton With {.Name = "lbl_TransientPipeParameterY1", .Text = "lbl Transient Pipe Parameter Y1"}
+        Me.lbl_TransientPipeDesignAlerts = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeDesignAlerts", .Text = "Design Alerts:"}
+        Me.lbl_TransientPipeParameterY1 = New AFTTableLayoutLabelWithButton With {.Name = "lbl_TransientPipeParameterY1", .Text = "Parameters:"}
         Me.pnl_TransientPipeSelect = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeSelect"}
         Me.pnl_TransientPipeSelectBtns = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeSelectBtns"}
-        Me.lbl_TransientPipeSelect = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeSelect", .Text = "lbl Transient Pipe Select"}
+        Me.lbl_TransientPipeSelect = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeSelect", .Text = "Pipe Stations:"}
         Me.pnl_TransientPipeSelected = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeSelected"}
         Me.lbl_TransientPipePipeStation = New System.Windows.Forms.Panel With {.Name = "lbl_TransientPipePipeStation"}
-        Me.lbl_TransientPipeTimeFrame = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeTimeFrame", .Text = "lbl Transient Pipe Time Frame"}
+        Me.lbl_TransientPipeTimeFrame = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeTimeFrame", .Text = "Time Frame:"}
         Me.pnl_TransientPipeTimes = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeTimes"}
         Me.pnl_TransientJunction = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunction", .Dock = DockStyle.Top, .AutoSize = True}
         Me.tl_TransientJunctions = New AFTTableLayout With {.Name = "tl_TransientJunctions", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
-        Me.lbl_TransientJunctionsDesignAlerts = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsDesignAlerts", .Text = "lbl Transient Junctions Design Alerts"}
-        Me.lbl_TransientJunctionsParameterY1 = New AFTTableLayoutLabelWithButton With {.Name = "lbl_TransientJunctionsParameterY1", .Text = "lbl Transient Junctions Parameter Y1"}
-        Me.lbl_TransientJunctionsTimeFrame = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsTimeFrame", .Text = "lbl Transient Junctions Time Frame"}
+        Me.lbl_TransientJunctionsDesignAlerts = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsDesignAlerts", .Text = "Design Alerts:"}
+        Me.lbl_TransientJunctionsParameterY1 = New AFTTableLayoutLabelWithButton With {.Name = "lbl_TransientJunctionsParameterY1", .Text = "Parameters:"}
+        Me.lbl_TransientJunctionsTimeFrame = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsTimeFrame", .Text = "Time Frame:"}
         Me.pnl_TransientJunctionsSelect = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunctionsSelect"}
         Me.pnl_TransientJunctionsBtns = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunctionsBtns"}
         Me.pnl_TransientJunctionsSelected = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunctionsSelected"}
         Me.pnl_TransientJunctionsTimeAuto = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunctionsTimeAuto"}
         Me.pnl_ForcesAll = New System.Windows.Forms.Panel With {.Name = "pnl_ForcesAll", .Dock = DockStyle.Top, .AutoSize = True}
         Me.tl_Forces = New AFTTableLayout With {.Name = "tl_Forces", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
-        Me.lbl_ForcesTimeFrame = New System.Windows.Forms.Label With {.Name = "lbl_ForcesTimeFrame", .Text = "lbl Forces Time Frame"}
+        Me.lbl_ForcesTimeFrame = New System.Windows.Forms.Label With {.Name = "lbl_ForcesTimeFrame", .Text = "Time Frame:"}
         Me.Panel28 = New System.Windows.Forms.Panel With {.Name = "Panel28"}
         Me.pnl_ForceSelected = New System.Windows.Forms.Panel With {.Name = "pnl_ForceSelected"}
         Me.pnl_Forces = New System.Windows.Forms.Panel With {.Name = "pnl_Forces"}
-        Me.lbl_ForcesSets = New System.Windows.Forms.Label With {.Name = "lbl_ForcesSets", .Text = "lbl Forces Sets"}
+        Me.lbl_ForcesSets = New System.Windows.Forms.Label With {.Name = "lbl_ForcesSets", .Text = "Force Sets:"}
         Me.pnl_ForcesBtns = New System.Windows.Forms.Panel With {.Name = "pnl_ForcesBtns"}
-        Me.btn_ForcesInvert = New System.Windows.Forms.Button With {.Name = "btn_ForcesInvert", .Text = "btn Forces Invert"}
-        Me.btn_ForcesNone = New System.Windows.Forms.Button With {.Name = "btn_ForcesNone", .Text = "btn Forces None"}
-        Me.btn_ForcesAll = New System.Windows.Forms.Button With {.Name = "btn_ForcesAll", .Text = "btn Forces All"}
-        Me.btn_ForcesDetails = New System.Windows.Forms.Button With {.Name = "btn_ForcesDetails", .Text = "btn Forces Details"}
+        Me.btn_ForcesInvert = New System.Windows.Forms.Button With {.Name = "btn_ForcesInvert", .Text = "Invert"}
+        Me.btn_ForcesNone = New System.Windows.Forms.Button With {.Name = "btn_ForcesNone", .Text = "None"}
+        Me.btn_ForcesAll = New System.Windows.Forms.Button With {.Name = "btn_ForcesAll", .Text = "All"}
+        Me.btn_ForcesDetails = New System.Windows.Forms.Button With {.Name = "btn_ForcesDetails", .Text = "Details..."}
         Me.pnl_ForceWarningsList = New System.Windows.Forms.Panel With {.Name = "pnl_ForceWarningsList"}
         Me.pnl_ForcesWarnings = New System.Windows.Forms.Panel With {.Name = "pnl_ForcesWarnings"}
-        Me.lbl_ForcesWarningsHeader = New System.Windows.Forms.Label With {.Name = "lbl_ForcesWarningsHeader", .Text = "lbl Forces Warnings Header"}
-        Me.lbl_ForcesComponents = New System.Windows.Forms.Label With {.Name = "lbl_ForcesComponents", .Text = "lbl Forces Components"}
+        Me.lbl_ForcesWarningsHeader = New System.Windows.Forms.Label With {.Name = "lbl_ForcesWarningsHeader", .Text = "Warnings:"}
+        Me.lbl_ForcesComponents = New System.Windows.Forms.Label With {.Name = "lbl_ForcesComponents", .Text = "Components:"}
         Me.pnl_ForceComponentsChk = New System.Windows.Forms.Panel With {.Name = "pnl_ForceComponentsChk"}
         Me.lbl_PVSNeglectPressure = New System.Windows.Forms.Label With {.Name = "lbl_PVSNeglectPressure", .Visible = False}
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
@@ -350,19 +350,19 @@ Partial Friend Class GraphData_Form
         Me.pnl_TransientJctY1 = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJctY1"}
         Me.tl_TransientJctTop = New AFTTableLayout With {.Name = "tl_TransientJctTop"}
         Me.Panel11 = New System.Windows.Forms.Panel With {.Name = "Panel11"}
-        Me.lbl_TransientJunctions = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctions", .Text = "lbl Transient Junctions"}
-        Me.lbl_TransientJunctionsSelect = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsSelect", .Text = "lbl Transient Junctions Select"}
+        Me.lbl_TransientJunctions = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctions", .Text = "Selected Junctions:"}
+        Me.lbl_TransientJunctionsSelect = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsSelect", .Text = "Junctions:"}
         Me.pnl_ProfileParameterY2 = New System.Windows.Forms.Panel With {.Name = "pnl_ProfileParameterY2"}
         Me.pnl_ProfileParameterY1 = New System.Windows.Forms.Panel With {.Name = "pnl_ProfileParameterY1"}
         Me.pnl_XTSParameterY2 = New System.Windows.Forms.Panel With {.Name = "pnl_XTSParameterY2"}
         Me.pnl_XTSParameterY = New System.Windows.Forms.Panel With {.Name = "pnl_XTSParameterY"}
-        Me.tvw_TransientPipeParameters = New GraphDataMultiGraph_Form With {.Name = "tvw_TransientPipeParameters", .Size = New Size(260, 200)}
-        Me.tvw_TransientJunctionParameters = New GraphDataMultiGraph_Form With {.Name = "tvw_TransientJunctionParameters", .Size = New Size(260, 200)}
+        Me.tvw_TransientPipeParameters = New GraphDataMultiGraph_Form With {.Name = "tvw_TransientPipeParameters", .Size = New Size(600, 220)}
+        Me.tvw_TransientJunctionParameters = New GraphDataMultiGraph_Form With {.Name = "tvw_TransientJunctionParameters", .Size = New Size(600, 220)}
         Me.pnl_ProfileAnimate = New System.Windows.Forms.Panel With {.Name = "pnl_ProfileAnimate"}
-        Me.Opt_ProfileAnimateSolver = New System.Windows.Forms.RadioButton With {.Name = "Opt_ProfileAnimateSolver", .Text = "Opt Profile Animate Solver"}
-        Me.Opt_ProfileAnimateOutput = New System.Windows.Forms.RadioButton With {.Name = "Opt_ProfileAnimateOutput", .Text = "Opt Profile Animate Output"}
-        Me.opt_ProfileAnimateNone = New System.Windows.Forms.RadioButton With {.Name = "opt_ProfileAnimateNone", .Text = "opt Profile Animate None"}
-        Me.lbl_ProfileAnimationTimeUnits = New System.Windows.Forms.Label With {.Name = "lbl_ProfileAnimationTimeUnits"}
+        Me.Opt_ProfileAnimateSolver = New System.Windows.Forms.RadioButton With {.Name = "Opt_ProfileAnimateSolver", .Text = "Solver"}
+        Me.Opt_ProfileAnimateOutput = New System.Windows.Forms.RadioButton With {.Name = "Opt_ProfileAnimateOutput", .Text = "Output File"}
+        Me.opt_ProfileAnimateNone = New System.Windows.Forms.RadioButton With {.Name = "opt_ProfileAnimateNone", .Text = "None"}
+        Me.lbl_ProfileAnimationTimeUnits = New System.Windows.Forms.Label With {.Name = "lbl_ProfileAnimationTimeUnits", .Text = "Animation Time Units:"}
         Me.cmb_ProfileAnimationTimeUnits = New AFTUnitComboBox With {.Name = "cmb_ProfileAnimationTimeUnits"}
         Me.pnl_GradelineAnimate = New System.Windows.Forms.Panel With {.Name = "pnl_GradelineAnimate"}
         Me.OPT_GradelineAnimateSolver = New System.Windows.Forms.RadioButton With {.Name = "OPT_GradelineAnimateSolver", .Text = "Gradeline Animate Solver"}
@@ -371,22 +371,22 @@ Partial Friend Class GraphData_Form
         Me.pnl_GradelineMaxMin = New System.Windows.Forms.Panel With {.Name = "pnl_GradelineMaxMin"}
         Me.cmb_GradelineAnimationTimeUnits = New AFTUnitComboBox With {.Name = "cmb_GradelineAnimationTimeUnits"}
         Me.lbl_GradelineAnimationTimeUnits = New System.Windows.Forms.Label With {.Name = "lbl_GradelineAnimationTimeUnits"}
-        Me.lbl_TransientPipeSelectPipeStationsHeader = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeSelectPipeStationsHeader", .Text = "lbl Transient Pipe Select Pipe Stations Header"}
+        Me.lbl_TransientPipeSelectPipeStationsHeader = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeSelectPipeStationsHeader", .Text = "Select a station and click Add, or double-click it."}
         Me.tl_TransientPipeTimes = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_TransientPipeTimes", .AutoSize = True, .ColumnCount = 4}
-        Me.lbl_TransientJunctionTimes = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionTimes", .Text = "lbl Transient Junction Times"}
+        Me.lbl_TransientJunctionTimes = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionTimes", .Text = "Start / Stop Time:"}
         Me.tl_TransientJunctionTimes = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_TransientJunctionTimes", .AutoSize = True, .ColumnCount = 4}
-        Me.tvw_ProfileParameters = New GraphDataMultiGraph_Form With {.Name = "tvw_ProfileParameters", .Size = New Size(260, 200)}
+        Me.tvw_ProfileParameters = New GraphDataMultiGraph_Form With {.Name = "tvw_ProfileParameters", .Size = New Size(600, 220)}
         Me.tl_ForcesTimes = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_ForcesTimes", .AutoSize = True, .ColumnCount = 4}
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel With {.Name = "TableLayoutPanel1"}
         Me.TextBox1 = New System.Windows.Forms.TextBox With {.Name = "TextBox1"}
         Me.TextBox2 = New System.Windows.Forms.TextBox With {.Name = "TextBox2"}
-        Me.lbl_ForcesYUnitsY2 = New System.Windows.Forms.Label With {.Name = "lbl_ForcesYUnitsY2"}
+        Me.lbl_ForcesYUnitsY2 = New System.Windows.Forms.Label With {.Name = "lbl_ForcesYUnitsY2", .Text = "Y2 Force Units:"}
         Me.Panel3 = New System.Windows.Forms.Panel With {.Name = "Panel3"}
         Me.Label1 = New System.Windows.Forms.Label With {.Name = "Label1", .Text = "Label1"}
         Me.Label2 = New System.Windows.Forms.Label With {.Name = "Label2", .Text = "Label2"}
         Me.mnu_Generate = New System.Windows.Forms.ContextMenuStrip(Me.components) With {.Name = "mnu_Generate"}
-        Me.mnuGenerateReset = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mnuGenerateReset", .Text = "mnu Generate Reset"}
-        Me.mnuGenerate = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mnuGenerate", .Text = "mnu Generate"}
+        Me.mnuGenerateReset = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mnuGenerateReset", .Text = "Generate (Reset Formatting)"}
+        Me.mnuGenerate = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mnuGenerate", .Text = "Generate"}
         Me.tl_PvSFlowRateUser = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_PvSFlowRateUser", .AutoSize = True, .ColumnCount = 4}
         Me.lbl_PvSFlowRateUser = New System.Windows.Forms.Label With {.Name = "lbl_PvSFlowRateUser", .Text = "Flow Rate Start/End:", .AutoSize = True}
         Me.pnl_SolutionsParameter = New System.Windows.Forms.Panel With {.Name = "pnl_SolutionsParameter"}
@@ -400,7 +400,7 @@ Partial Friend Class GraphData_Form
         Me.lbl_XTSTimes = New System.Windows.Forms.Label With {.Name = "lbl_XTSTimes", .Text = "lbl XTSTimes"}
         Me.tl_XTSTimes = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_XTSTimes", .AutoSize = True, .ColumnCount = 4}
         Me.lbl_Stacked = New System.Windows.Forms.Label With {.Name = "lbl_Stacked", .Text = "lbl Stacked", .Visible = False}
-        Me.tab_PFA = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_PFA", .Text = "tab PFA", .AutoScroll = True}
+        Me.tab_PFA = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_PFA", .Text = "Pulsation", .AutoScroll = True}
         Me.Panel9 = New System.Windows.Forms.Panel With {.Name = "Panel9", .Dock = DockStyle.Top, .AutoSize = True}
         Me.RenveviaTableLayout4 = New AFTTableLayout With {.Name = "RenveviaTableLayout4", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
         Me.lbl_PFAPipeStationSelect = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationSelect", .Text = "lbl PFAPipe Station Select"}
@@ -417,7 +417,7 @@ Partial Friend Class GraphData_Form
         Me.btn_PFAPipeStationSelectAdd = New System.Windows.Forms.Button With {.Name = "btn_PFAPipeStationSelectAdd", .Text = "btn PFAPipe Station Select Add"}
         Me.pnl_PFAPipeStationSelectedList = New System.Windows.Forms.Panel With {.Name = "pnl_PFAPipeStationSelectedList"}
         Me.mnuSeparator = New System.Windows.Forms.ToolStripSeparator With {.Name = "mnuSeparator"}
-        Me.mnuGenerateToCSVFile = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mnuGenerateToCSVFile", .Text = "mnu Generate To CSVFile"}
+        Me.mnuGenerateToCSVFile = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mnuGenerateToCSVFile", .Text = "Generate to CSV File..."}
         Me.btn_PFAPipeStationSelectAddAll = New System.Windows.Forms.Button With {.Name = "btn_PFAPipeStationSelectAddAll", .Text = "btn PFAPipe Station Select Add All"}
         Me.btn_PFA_Group = New System.Windows.Forms.Button With {.Name = "btn_PFA_Group", .Text = "btn PFA Group"}
         Me.cmGroups = New System.Windows.Forms.ContextMenuStrip(Me.components) With {.Name = "cmGroups"}
@@ -438,24 +438,24 @@ Partial Friend Class GraphData_Form
         Me.lbl_PVSCurveType = New System.Windows.Forms.Label With {.Name = "lbl_PVSCurveType", .Text = "Curve Type:", .AutoSize = True}
         Me.lbl_PVSPORAOR = New System.Windows.Forms.Label With {.Name = "lbl_PVSPORAOR", .Text = "POR / AOR:", .AutoSize = True}
         Me.pnl_PVSPORAORChecks = New System.Windows.Forms.Panel With {.Name = "pnl_PVSPORAORChecks"}
-        Me.btn_ProfileScenario = New AFTButtonSplit With {.Name = "btn_ProfileScenario", .Text = "btn Profile Scenario"}
+        Me.btn_ProfileScenario = New AFTButtonSplit With {.Name = "btn_ProfileScenario", .Text = "Scenarios", .Width = 90}
         Me.pnl_TransientPipeScenarios = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeScenarios"}
         Me.pnl_TransientPipeScenario = New System.Windows.Forms.Panel With {.Name = "pnl_TransientPipeScenario"}
-        Me.lbl_TransientPipeScenarios = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeScenarios", .Text = "lbl Transient Pipe Scenarios"}
-        Me.lbl_ProfileScenario = New System.Windows.Forms.Label With {.Name = "lbl_ProfileScenario", .Text = "lbl Profile Scenario"}
+        Me.lbl_TransientPipeScenarios = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeScenarios", .Text = "Current Only"}
+        Me.lbl_ProfileScenario = New System.Windows.Forms.Label With {.Name = "lbl_ProfileScenario", .Text = "Current Only"}
         Me.pnl_TransientJunctionsScenarios = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJunctionsScenarios"}
-        Me.btn_TransientJunctionsScenario = New AFTButtonSplit With {.Name = "btn_TransientJunctionsScenario", .Text = "btn Transient Junctions Scenario"}
+        Me.btn_TransientJunctionsScenario = New AFTButtonSplit With {.Name = "btn_TransientJunctionsScenario", .Text = "Scenarios", .Width = 90}
         Me.pnl_TransientJctScenario = New System.Windows.Forms.Panel With {.Name = "pnl_TransientJctScenario"}
-        Me.lbl_TransientJunctionsScenario = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsScenario", .Text = "lbl Transient Junctions Scenario"}
+        Me.lbl_TransientJunctionsScenario = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionsScenario", .Text = "Current Only"}
         Me.pnl_ForcesScenarios = New System.Windows.Forms.Panel With {.Name = "pnl_ForcesScenarios"}
-        Me.btn_ForcesScenario = New AFTButtonSplit With {.Name = "btn_ForcesScenario", .Text = "btn Forces Scenario"}
+        Me.btn_ForcesScenario = New AFTButtonSplit With {.Name = "btn_ForcesScenario", .Text = "Scenarios", .Width = 90}
         Me.pnl_ForcesScenario = New System.Windows.Forms.Panel With {.Name = "pnl_ForcesScenario"}
-        Me.lbl_ForcesScenario = New System.Windows.Forms.Label With {.Name = "lbl_ForcesScenario", .Text = "lbl Forces Scenario"}
+        Me.lbl_ForcesScenario = New System.Windows.Forms.Label With {.Name = "lbl_ForcesScenario", .Text = "Current Only"}
         Me.pnl_ProfileScenarios = New System.Windows.Forms.Panel With {.Name = "pnl_ProfileScenarios"}
         Me.pnl_ProfileScenario = New System.Windows.Forms.Panel With {.Name = "pnl_ProfileScenario"}
         Me.lbl_SlurryError = New System.Windows.Forms.Label With {.Name = "lbl_SlurryError", .Text = "lbl Slurry Error"}
         Me.tl_SlurryRange = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_SlurryRange", .AutoSize = True, .ColumnCount = 4}
-        Me.btn_TransientPipeScenarios = New AFTButtonSplit With {.Name = "btn_TransientPipeScenarios", .Text = "btn Transient Pipe Scenarios"}
+        Me.btn_TransientPipeScenarios = New AFTButtonSplit With {.Name = "btn_TransientPipeScenarios", .Text = "Scenarios", .Width = 90}
         Me.mnuMultiScenario = New System.Windows.Forms.ContextMenuStrip(Me.components) With {.Name = "mnuMultiScenario"}
         Me.mSelectScenario = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mSelectScenario", .Text = "Select Scenario"}
         Me.mCurrentScenarioOnly = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mCurrentScenarioOnly", .Text = "Current Scenario Only"}
@@ -470,13 +470,79 @@ Partial Friend Class GraphData_Form
         Place(Me.tl_ForcesTimes, Me.txt_StartTimeForce, Me.txt_Stoptimeforce)
         Place(Me.tl_PvSFlowRateUser, Me.lbl_PvSFlowRateUser, Me.txt_PvSFlowStart, Me.txt_PvSFlowEnd, Me.lbl_PvSFlowStartUnits)
         Place(Me.tl_SlurryRange, Me.lbl_SlurryStart, Me.txt_SlurryStart, Me.txt_SlurryEnd)
-        Place(Me.tl_TransientPipe, Me.cmb_TransientPipeYUnits, Me.cmb_TransientPipeXUnits, Me.lst_TransientPipeSections, Me.btn_TransientPipeSelectAddPipe, Me.btn_TransientPipeSelectRemovePipe, Me.btn_TransientPipeSelectClearPipes, Me.TVW_TransientPipeSelect, Me.lbl_TransientPipePipe, Me.lbl_TransientPipeSection, Me.lbl_TransientPipeSectionHeader, Me.opt_TransientPipeStartStoptimeAllTimes, Me.opt_TransientPipeStartStoptimeUserSpecified, Me.lbl_TransientPipeTimes, Me.lbl_TransientPipeParameterY2, Me.lbl_TransientPipeXUnits, Me.cmb_TransientPipeParameters, Me.CHK_TransientPipeDesignAlerts, Me.cmb_TransientPipeParametersY2, Me.cmb_TransientPipeYUnitsY2, Me.lbl_TransientPipeDesignAlerts, Me.lbl_TransientPipeParameterY1, Me.lbl_TransientPipeSelect, Me.lbl_TransientPipeTimeFrame, Me.tvw_TransientPipeParameters, Me.lbl_TransientPipeSelectPipeStationsHeader, Me.tl_TransientPipeTimes, Me.lbl_TransientPipeScenarios, Me.btn_TransientPipeScenarios, Me.tl_TransientPipeTimes)
+        ' The transient pipe, transient junction, profile and forces pages: each label beside its control in
+        ' the page's table (PlaceRows), the lists' buttons and the time frame options in their panels; the
+        ' parameter combos of older graph sets (GraphParamsLoad fills them, the parameter trees draw the
+        ' graphs) stay in their hidden panels, as ReInit hides the profile page's
+        PutButtons(Me.pnl_TransientPipeSelectBtns, Me.btn_TransientPipeSelectAddPipe, Me.btn_TransientPipeSelectRemovePipe, Me.btn_TransientPipeSelectClearPipes)
+        ' the selected stations' list under its Pipe and Station headings
+        Put(Me.lbl_TransientPipePipeStation, Me.lbl_TransientPipePipe, 3, 2)
+        Put(Me.lbl_TransientPipePipeStation, Me.lbl_TransientPipeSection, 52, 2)
+        Put(Me.lbl_TransientPipePipeStation, Me.lst_TransientPipeSections, 0, 20)
+        Me.lbl_TransientPipePipeStation.Size = New Size(222, 130)
+        Place(Me.pnl_TransientPipeTimeFrame, Me.opt_TransientPipeStartStoptimeAllTimes, Me.opt_TransientPipeStartStoptimeUserSpecified)
+        Place(Me.pnl_TransientPipeY1, Me.cmb_TransientPipeParameters, Me.cmb_TransientPipeYUnits, Me.lbl_TransientPipeDesignAlerts, Me.CHK_TransientPipeDesignAlerts)
+        Place(Me.pnl_TransientPipeY2, Me.lbl_TransientPipeParameterY2, Me.cmb_TransientPipeParametersY2, Me.cmb_TransientPipeYUnitsY2)
+        Me.pnl_TransientPipeY1.Visible = False : Me.pnl_TransientPipeY2.Visible = False
+        PlaceRows(Me.tl_TransientPipe, {
+            New Control() {Nothing, Me.lbl_TransientPipeSelect, Nothing, Me.lbl_TransientPipeSectionHeader},
+            New Control() {Nothing, Me.TVW_TransientPipeSelect, Me.pnl_TransientPipeSelectBtns, Me.lbl_TransientPipePipeStation},
+            New Control() {Nothing, Me.lbl_TransientPipeSelectPipeStationsHeader},
+            New Control() {Me.lbl_TransientPipeParameterY1},
+            New Control() {Me.tvw_TransientPipeParameters},
+            New Control() {Me.lbl_TransientPipeXUnits, Me.cmb_TransientPipeXUnits},
+            New Control() {Me.lbl_TransientPipeTimeFrame, Me.pnl_TransientPipeTimeFrame},
+            New Control() {Me.lbl_TransientPipeTimes, Me.tl_TransientPipeTimes},
+            New Control() {Me.pnl_TransientPipeScenario, Me.pnl_TransientPipeScenarios},
+            New Control() {Me.pnl_TransientPipeY1, Me.pnl_TransientPipeY2}})
+        Place(Me.pnl_TransientPipeScenario, Me.btn_TransientPipeScenarios)
+        Place(Me.pnl_TransientPipeScenarios, Me.lbl_TransientPipeScenarios)
         Me.pnl_TransientPipe.Controls.Add(Me.tl_TransientPipe)
         Me.tab_TransientPipe.Controls.Add(Me.pnl_TransientPipe)
-        Place(Me.tl_TransientJunctions, Me.cmb_TransientJunctionsYUnits, Me.opt_TransientJunctionsTimeUserSpecified, Me.opt_TransientJunctionsTimeAllTimes, Me.chk_TransientJunctionsDesignAlerts, Me.cmb_TransientJunctionsY2Units, Me.btn_TransientJunctionsRemoveJunction, Me.lst_TransientJunctions, Me.lst_TransientJunctionsSelect, Me.cmb_TransientJunctionsParameter, Me.cmb_TransientJunctionsParameterY2, Me.btn_TransientJunctionsAddJunction, Me.cmb_TransientJunctionsXUnits, Me.btn_TransientJunctionsClearJunctions, Me.lbl_TransientJunctionsXUnits, Me.lbl_TransientJunctionsParameterY2, Me.lbl_TransientJunctionsDesignAlerts, Me.lbl_TransientJunctionsParameterY1, Me.lbl_TransientJunctionsTimeFrame, Me.lbl_TransientJunctions, Me.lbl_TransientJunctionsSelect, Me.tvw_TransientJunctionParameters, Me.lbl_TransientJunctionTimes, Me.tl_TransientJunctionTimes, Me.btn_TransientJunctionsScenario, Me.lbl_TransientJunctionsScenario, Me.tl_TransientJunctionTimes)
+        PutButtons(Me.pnl_TransientJunctionsBtns, Me.btn_TransientJunctionsAddJunction, Me.btn_TransientJunctionsRemoveJunction, Me.btn_TransientJunctionsClearJunctions)
+        Place(Me.pnl_TransientJunctionsTimeFrame, Me.opt_TransientJunctionsTimeAllTimes, Me.opt_TransientJunctionsTimeUserSpecified)
+        Place(Me.pnl_TransientJctY1, Me.cmb_TransientJunctionsParameter, Me.cmb_TransientJunctionsYUnits, Me.lbl_TransientJunctionsDesignAlerts, Me.chk_TransientJunctionsDesignAlerts)
+        Place(Me.pnl_TransientJctY2, Me.lbl_TransientJunctionsParameterY2, Me.cmb_TransientJunctionsParameterY2, Me.cmb_TransientJunctionsY2Units)
+        Me.pnl_TransientJctY1.Visible = False : Me.pnl_TransientJctY2.Visible = False
+        Place(Me.pnl_TransientJctScenario, Me.btn_TransientJunctionsScenario)
+        Place(Me.pnl_TransientJunctionsScenarios, Me.lbl_TransientJunctionsScenario)
+        PlaceRows(Me.tl_TransientJunctions, {
+            New Control() {Nothing, Me.lbl_TransientJunctionsSelect, Nothing, Me.lbl_TransientJunctions},
+            New Control() {Nothing, Me.lst_TransientJunctionsSelect, Me.pnl_TransientJunctionsBtns, Me.lst_TransientJunctions},
+            New Control() {Me.lbl_TransientJunctionsParameterY1},
+            New Control() {Me.tvw_TransientJunctionParameters},
+            New Control() {Me.lbl_TransientJunctionsXUnits, Me.cmb_TransientJunctionsXUnits},
+            New Control() {Me.lbl_TransientJunctionsTimeFrame, Me.pnl_TransientJunctionsTimeFrame},
+            New Control() {Me.lbl_TransientJunctionTimes, Me.tl_TransientJunctionTimes},
+            New Control() {Me.pnl_TransientJctScenario, Me.pnl_TransientJunctionsScenarios},
+            New Control() {Me.pnl_TransientJctY1, Me.pnl_TransientJctY2}})
         Me.pnl_TransientJunction.Controls.Add(Me.tl_TransientJunctions)
         Me.tab_TransientJct.Controls.Add(Me.pnl_TransientJunction)
-        Place(Me.tl_Forces, Me.opt_DisplayPairs_ShowAll, Me.opt_DisplayPairs_ShowApplied, Me.btn_SelectGridPair_All, Me.btn_SelectGridPair_None, Me.btn_SelectGridPair_Invert, Me.cmb_XUnits_Forces, Me.cmb_YUnits_Forces, Me.lbl_ForcesXUnits, Me.cmb_YUnits_ForcesY2, Me.opt_StartStoptimeForce_AllTimes, Me.opt_StartStoptimeForce_UserSpecified, Me.lbl_ForcesTimes, Me.chk_ForcesComponentsMomentum, Me.chk_ForcesComponentsFriction, Me.lst_ForceWarnings, Me.btn_ForcesWarningHelp, Me.GRD_ForcesGraphData, Me.chklst_Forces, Me.btn_ForcesComponentsDefault, Me.btn_ForcesComponentsIncludeFrictionHelp, Me.lbl_ForcesYUnits, Me.lbl_ForcesTimeFrame, Me.lbl_ForcesSets, Me.btn_ForcesInvert, Me.btn_ForcesNone, Me.btn_ForcesAll, Me.btn_ForcesDetails, Me.lbl_ForcesWarningsHeader, Me.lbl_ForcesComponents, Me.tl_ForcesTimes, Me.lbl_ForcesYUnitsY2, Me.btn_ForcesScenario, Me.lbl_ForcesScenario, Me.tl_ForcesTimes)
+        ' The force pairs' grid and its commands show in a pop-up from Details (Button7_Click), which puts
+        ' the panel back hidden when it closes; the warnings show only when there are some
+        Place(Me.Panel28, Me.opt_DisplayPairs_ShowAll, Me.opt_DisplayPairs_ShowApplied, Me.btn_SelectGridPair_All, Me.btn_SelectGridPair_None, Me.btn_SelectGridPair_Invert, Me.Button1)
+        Me.Panel28.Dock = DockStyle.Top : Me.GRD_ForcesGraphData.Dock = DockStyle.Fill
+        Me.pnl_ForceGrid.Controls.AddRange(New Control() {Me.GRD_ForcesGraphData, Me.Panel28})
+        Me.pnl_ForceGrid.Visible = False : Me.pnl_ForceGrid.Dock = DockStyle.Top
+        Place(Me.pnl_ForcesBtns, Me.btn_ForcesAll, Me.btn_ForcesNone, Me.btn_ForcesInvert, Me.btn_ForcesDetails)
+        Place(Me.pnl_ForceComponentsChk, Me.chk_ForcesComponentsMomentum, Me.chk_ForcesComponentsFriction, Me.btn_ForcesComponentsIncludeFrictionHelp, Me.btn_ForcesComponentsDefault)
+        Place(Me.frm_TimeFrameForce, Me.opt_StartStoptimeForce_AllTimes, Me.opt_StartStoptimeForce_UserSpecified)
+        Place(Me.pnl_ForcesWarnings, Me.lbl_ForcesWarningsHeader, Me.btn_ForcesWarningHelp)
+        Place(Me.pnl_ForceWarningsList, Me.lst_ForceWarnings)
+        Place(Me.pnl_ForcesScenario, Me.btn_ForcesScenario)
+        Place(Me.pnl_ForcesScenarios, Me.lbl_ForcesScenario)
+        PlaceRows(Me.tl_Forces, {
+            New Control() {Me.lbl_ForcesSets, Me.chklst_Forces},
+            New Control() {Nothing, Me.pnl_ForcesBtns},
+            New Control() {Me.lbl_ForcesComponents, Me.pnl_ForceComponentsChk},
+            New Control() {Me.lbl_ForcesXUnits, Me.cmb_XUnits_Forces},
+            New Control() {Me.lbl_ForcesYUnits, Me.cmb_YUnits_Forces},
+            New Control() {Me.lbl_ForcesYUnitsY2, Me.cmb_YUnits_ForcesY2},
+            New Control() {Me.lbl_ForcesTimeFrame, Me.frm_TimeFrameForce},
+            New Control() {Me.lbl_ForcesTimes, Me.tl_ForcesTimes},
+            New Control() {Me.pnl_ForcesWarnings, Me.pnl_ForceWarningsList},
+            New Control() {Me.pnl_ForcesScenario, Me.pnl_ForcesScenarios}})
+        Me.pnl_ForcesAll.Controls.Add(Me.pnl_ForceGrid)
         Me.pnl_ForcesAll.Controls.Add(Me.tl_Forces)
         Me.tab_Forces.Controls.Add(Me.pnl_ForcesAll)
         Place(Me.tl_XTS, Me.cmb_XTSYUnits, Me.chklst_XTSObjects, Me.cmb_XTSTypes, Me.cmb_XTSParameterY, Me.cmb_XTSParameterY2, Me.cmb_XTSY2Units, Me.cmb_XTSXUnits, Me.opt_XTSTimeRange_UserSpecified, Me.opt_XTSTimeRange_AllTimes, Me.chk_XTSDesignAlerts, Me.btn_XTSObjects_Special, Me.btn_XTSObjects_All, Me.btn_XTSObjects_None, Me.btn_XTSObjects_Invert, Me.btn_XTSObjects_Workspace, Me.lbl_XTSObjects, Me.lbl_XTSParameterY2, Me.lbl_XTSXUnits, Me.lbl_XTSParameters, Me.lbl_XTSTypes, Me.lbl_XTSDesignAlerts, Me.lbl_XTSParameterFilter, Me.lbl_XTSTimeRange, Me.cmb_XTSParameterFilter, Me.tvw_XTSParameters, Me.lbl_XTSTimes, Me.tl_XTSTimes, Me.btn_XTSScenario, Me.lbl_XTSScenario, Me.tl_XTSTimes)
@@ -495,7 +561,7 @@ Partial Friend Class GraphData_Form
         Place(Me.pnl_PVSPORAORChecks, Me.chk_PVSAOR, Me.chk_PVSPOR)
         Place(Me.pnl_PvSControlValvesDDLeft, Me.lbl_PvSControlValves)
         Place(Me.pnl_PVSControlValves, Me.chklst_PvSControlValves)
-        Dim PvSRows As Control()() = {
+        PlaceRows(Me.tl_PvS, {
             New Control() {Me.lbl_PVSCurveType, Me.cmb_PvSCurveType, Me.lbl_PvSGenerationMethod, Me.cmb_PvSGenerationMethod},
             New Control() {Me.lbl_PvSFlowType, Me.cmb_PVSFlowType, Me.cmb_PvSXUnits, Me.btn_PvSCurveGenerationHelp},
             New Control() {Me.lbl_PvSPressureType, Me.cmb_PvSPressureType, Me.cmb_PvSYUnits, Me.lbl_PVSNeglectPressure},
@@ -511,19 +577,12 @@ Partial Friend Class GraphData_Form
             New Control() {Me.chk_PvSShowCompositeEfficiencyCurve, Me.lbl_PvSShowCompositeEfficiencyCurve},
             New Control() {Me.chk_PvSValveStateChanges, Me.lbl_PvSValveStateChanges},
             New Control() {Me.pnl_PvSControlValvesDDLeft, Me.pnl_PVSControlValves},
-            New Control() {Nothing, Me.pnl_PVSControlValvesListCommands}}
-        For Row As Integer = 0 To PvSRows.Length - 1
-            For Col As Integer = 0 To PvSRows(Row).Length - 1
-                Dim Ctl As Control = PvSRows(Row)(Col)
-                If Ctl Is Nothing Then Continue For
-                Ctl.TabIndex = Row * 4 + Col
-                Me.tl_PvS.Controls.Add(Ctl, Col, Row)
-                ' A check box stands at the right of its column, beside its label, which takes the rest of the row
-                If TypeOf Ctl Is CheckBox Then Ctl.Anchor = AnchorStyles.Right
-                If Col = 1 AndAlso PvSRows(Row).Length = 2 AndAlso Not TypeOf Ctl Is ListBox Then Me.tl_PvS.SetColumnSpan(Ctl, 3)
-            Next
-        Next
+            New Control() {Nothing, Me.pnl_PVSControlValvesListCommands}})
         Me.pnl_PVS.Controls.Add(Me.tl_PvS)
+        ' ResizeMe lets the bottom panel overlap a page's last 10 pixels: the pages keep them empty
+        For Each Page As Panel In New Panel() {Me.pnl_PVS, Me.pnl_TransientPipe, Me.pnl_TransientJunction, Me.pnl_Profile, Me.pnl_ForcesAll}
+            Page.Padding = New Padding(0, 0, 0, 16)
+        Next
         Me.tab_PvS.Controls.Add(Me.pnl_PVS)
         Place(Me.tl_System, Me.cmb_SystemYUnits, Me.cmb_SystemXUnits, Me.chk_SystemValveStateChanges, Me.cmb_SystemDataPoints, Me.LBL_SystemFlowUnits, Me.txt_SystemFlowStart, Me.txt_SystemFlowEnd, Me.lbl_SystemDataPoints, Me.lbl_SystemValveStateChanges, Me.lbl_SystemJunctions, Me.lbl_SystemFlowRate, Me.lbl_SystemPressureType, Me.lbl_SystemFlowType, Me.lbl_SystemSearchMethod, Me.cmb_SystemFlowType, Me.cmb_SystemPressureType, Me.cmb_SystemSearchMethod, Me.cmb_SystemJunctions)
         Me.pnl_SystemCurve.Controls.Add(Me.tl_System)
@@ -531,7 +590,27 @@ Partial Friend Class GraphData_Form
         Place(Me.tl_Solutions, Me.chklst_SolutionsParameters, Me.cmb_SolutionsXUnits, Me.cmb_SolutionsYUnits, Me.chklst_SolutionsComponents, Me.btn_SolutionsComponentsSelectListSelected_Special, Me.btn_SolutionsComponentsSelectListSelected_All, Me.btn_SolutionsComponentsSelectListSelected_None, Me.btn_SolutionsComponentsSelectListSelected_Invert, Me.btn_SolutionsComponentsSelectListSelected_Workspace, Me.lbl_SolutionsXUnits, Me.lbl_SolutionsYUnits, Me.lbl_SolutionsParameterFilter, Me.lbl_SolutionsComponents, Me.lbl_SolutionsPipesOrJunctions, Me.grd_SolutionsComponents, Me.cmb_SolutionsComponentsFilter, Me.lbl_SolutionsParameters, Me.cmb_SolutionsParameter)
         Me.pnl_Solutions.Controls.Add(Me.tl_Solutions)
         Me.tab_Solutions.Controls.Add(Me.pnl_Solutions)
-        Place(Me.tl_Profile, Me.cmb_ProfileYUnits, Me.cmb_ProfileXUnits, Me.lbl_ProfileXUnits, Me.cmb_ProfileParameters, Me.cmb_ProfileParametersY2, Me.chk_ProfileDesignAlerts, Me.chk_ProfileSteadyState, Me.cmb_ProfileY2Units, Me.chklst_ProfilePipes, Me.GRD_ProfilePipes, Me.btn_ProfilePipesSelectList_Workspace, Me.btn_ProfilePipesSelectList_Invert, Me.btn_ProfilePipesSelectList_None, Me.btn_ProfilePipesSelectList_All, Me.btn_ProfilePipesSelectList_Special, Me.lbl_ProfileParameterY2, Me.lbl_ProfileParameter, Me.lbl_ProfilePipes, Me.lbl_ProfilePathType, Me.lbl_ProfileMaxMin, Me.lbl_ProfileAnimate, Me.lbl_ProfileDesignAlert, Me.cmb_ProfilePathType, Me.cmb_ProfileMaxMin, Me.lbl_ProfileSteadyState, Me.Opt_ProfileAnimateSolver, Me.Opt_ProfileAnimateOutput, Me.opt_ProfileAnimateNone, Me.lbl_ProfileAnimationTimeUnits, Me.cmb_ProfileAnimationTimeUnits, Me.tvw_ProfileParameters, Me.btn_ProfileScenario, Me.lbl_ProfileScenario)
+        Place(Me.pnl_ProfilePipeListCommands, Me.btn_ProfilePipesSelectList_All, Me.btn_ProfilePipesSelectList_None, Me.btn_ProfilePipesSelectList_Invert, Me.btn_ProfilePipesSelectList_Special, Me.btn_ProfilePipesSelectList_Workspace)
+        Place(Me.pnl_ProfileAnimate, Me.opt_ProfileAnimateNone, Me.Opt_ProfileAnimateOutput, Me.Opt_ProfileAnimateSolver)
+        Place(Me.pnl_ProfileParameterY1, Me.cmb_ProfileParameters, Me.cmb_ProfileYUnits)
+        Place(Me.pnl_ProfileParameterY2, Me.cmb_ProfileParametersY2, Me.cmb_ProfileY2Units)
+        Place(Me.pnl_ProfileScenario, Me.btn_ProfileScenario)
+        Place(Me.pnl_ProfileScenarios, Me.lbl_ProfileScenario)
+        PlaceRows(Me.tl_Profile, {
+            New Control() {Me.lbl_ProfilePathType, Me.cmb_ProfilePathType},
+            New Control() {Me.lbl_ProfilePipes, Me.chklst_ProfilePipes},
+            New Control() {Nothing, Me.GRD_ProfilePipes},
+            New Control() {Nothing, Me.pnl_ProfilePipeListCommands},
+            New Control() {Me.lbl_ProfileParameter, Me.pnl_ProfileParameterY1},
+            New Control() {Me.lbl_ProfileParameterY2, Me.pnl_ProfileParameterY2},
+            New Control() {Me.tvw_ProfileParameters},
+            New Control() {Me.lbl_ProfileMaxMin, Me.cmb_ProfileMaxMin},
+            New Control() {Me.lbl_ProfileSteadyState, Me.chk_ProfileSteadyState},
+            New Control() {Me.lbl_ProfileDesignAlert, Me.chk_ProfileDesignAlerts},
+            New Control() {Me.lbl_ProfileXUnits, Me.cmb_ProfileXUnits},
+            New Control() {Me.lbl_ProfileAnimate, Me.pnl_ProfileAnimate},
+            New Control() {Me.lbl_ProfileAnimationTimeUnits, Me.cmb_ProfileAnimationTimeUnits},
+            New Control() {Me.pnl_ProfileScenario, Me.pnl_ProfileScenarios}})
         Me.pnl_Profile.Controls.Add(Me.tl_Profile)
         Me.tab_Profile.Controls.Add(Me.pnl_Profile)
         Place(Me.tl_Gradeline, Me.cmb_GradelineXUnits, Me.cmb_GradelineYUnits, Me.lbl_GradelineXUnits, Me.lbl_GradelineYUnits, Me.chk_GradelineSteadyState, Me.chklst_GradelineParameters, Me.chklst_GradelinePipes, Me.chk_GradelineDesignAlerts, Me.chk_GradelineMin, Me.chk_GradelineMax, Me.btn_GradelineSelectList_Workspace, Me.btn_GradelineSelectList_Special, Me.GRD_GradelinePipes, Me.btn_GradelineSelectList_Invert, Me.btn_GradelineSelectList_All, Me.btn_GradelineSelectList_None, Me.lbl_GradelinePathType, Me.lbl_GradelineMaxMin, Me.lbl_GradelineAnimate, Me.lbl_GradelineDesignAlert, Me.cmb_GradelinePathType, Me.lbl_GradelineParametersDDLeft, Me.lbl_GradelineSteadyState, Me.OPT_GradelineAnimateSolver, Me.OPT_GradelineAnimateOutput, Me.OPT_GradelineAnimateNone, Me.cmb_GradelineAnimationTimeUnits, Me.lbl_GradelineAnimationTimeUnits)
@@ -539,11 +618,21 @@ Partial Friend Class GraphData_Form
         Me.tab_Gradeline.Controls.Add(Me.pnl_Gradeline)
         'The tabs in the order of formusageEnum: ShowGraphTypes takes the selected tab's index as the graph kind
         Me.tab_Specs.TabPages.AddRange(New DevExpress.XtraTab.XtraTabPage() {Me.tab_PvS, Me.tab_SystemCurve, Me.tab_TransientPipe, Me.tab_TransientJct, Me.tab_Profile, Me.tab_Gradeline, Me.tab_Solutions, Me.tab_XTS, Me.tab_SlurrySystem, Me.tab_Forces, Me.tab_PFA})
-        Place(Me.pnlBottom, Me.lbl_Directions, Me.lbl_Error, Me.lbl_Stacked, Me.btn_Apply, Me.btn_Close)
+        ' Apply in its panel (ResizeMe centres it) and Close at the right, above the error text
+        Me.pnl_Apply.Controls.Add(Me.btn_Apply)
+        Me.pnl_Apply.Size = New Size(100, 29)
+        Me.btn_Close.Anchor = AnchorStyles.Top Or AnchorStyles.Right
+        Me.Panel3.Size = New Size(680, 40)
+        Put(Me.Panel3, Me.pnl_Apply, 290, 6)
+        Put(Me.Panel3, Me.btn_Close, 590, 8)
+        Me.Panel3.Dock = DockStyle.Top : Me.Panel3.Height = 40
+        Me.pnlBottom.Controls.AddRange(New Control() {Me.lbl_Error, Me.lbl_Stacked, Me.Panel3})
+        Me.lbl_Directions.Dock = DockStyle.Fill
+        Me.lbl_Directions.Text = "The graph data can be selected once the model has been run."
         Me.mnu_Generate.Items.AddRange(New ToolStripItem() {Me.mnuGenerate, Me.mnuGenerateReset, Me.mnuSeparator, Me.mnuGenerateToCSVFile})
         Me.cmGroups.Items.AddRange(New ToolStripItem() {Me.ToolStripMenuItem2, Me.ToolStripMenuItem3, Me.ToolStripMenuItem4})
         Me.mnuMultiScenario.Items.AddRange(New ToolStripItem() {Me.mSelectScenario, Me.mCurrentScenarioOnly})
-        Me.Controls.AddRange(New Control() {Me.tab_Specs, Me.pnlBottom})
+        Me.Controls.AddRange(New Control() {Me.tab_Specs, Me.pnlBottom, Me.lbl_Directions})
         '
         'The handlers that name their control but carry no Handles clause
         '
@@ -619,10 +708,67 @@ Partial Friend Class GraphData_Form
         AddHandler Me.GRD_ProfilePipes.MouseWheel, AddressOf GRD_ProfilePipes_MouseWheel
         AddHandler Me.chklst_ProfilePipes.ItemCheck, AddressOf chklst_ProfilePipes_ItemCheck
         AddHandler Me.chklst_ProfilePipes.Drawitem, AddressOf chklst_ProfilePipes_Drawitem
-        Me.ClientSize = New Size(640, 620)
+        AddHandler Me.btn_Close.Click, AddressOf btnClose_Click
+        AddHandler Me.btn_ProfilePipesSelectList_All.Click, AddressOf BTN_SelectListProfile_All_Click
+        AddHandler Me.btn_ProfilePipesSelectList_None.Click, AddressOf BTN_SelectListProfile_None_Click
+        AddHandler Me.btn_ProfilePipesSelectList_Invert.Click, AddressOf BTN_SelectListProfile_Invert_Click
+        AddHandler Me.btn_ProfilePipesSelectList_Special.Click, AddressOf BTN_SelectListProfile_Special_Click
+        AddHandler Me.opt_ProfileAnimateNone.CheckedChanged, AddressOf opt_ProfileAnimateCheckChanged
+        AddHandler Me.Opt_ProfileAnimateOutput.CheckedChanged, AddressOf opt_ProfileAnimateCheckChanged
+        AddHandler Me.Opt_ProfileAnimateSolver.CheckedChanged, AddressOf opt_ProfileAnimateCheckChanged
+        AddHandler Me.cmb_ProfileXUnits.SelectedIndexChanged, AddressOf CMB_XUnits_ProfilePath_SelectedIndexChanged
+        AddHandler Me.cmb_TransientJunctionsXUnits.SelectedIndexChanged, AddressOf CMB_XUnits_TransientJct_SelectedIndexChanged
+        AddHandler Me.cmb_TransientJunctionsYUnits.SelectedIndexChanged, AddressOf CMB_YUnits_TransientJct_SelectedIndexChanged
+        ' The forces page: the set list's buttons act on the pairs' grid, which the list mirrors
+        AddHandler Me.btn_ForcesAll.Click, AddressOf Button2_Click
+        AddHandler Me.btn_ForcesNone.Click, AddressOf Button4_Click
+        AddHandler Me.btn_ForcesInvert.Click, AddressOf Button5_Click
+        AddHandler Me.btn_ForcesDetails.Click, AddressOf Button7_Click
+        AddHandler Me.btn_SelectGridPair_All.Click, AddressOf BTN_SelectGridPair_All_Click
+        AddHandler Me.btn_SelectGridPair_None.Click, AddressOf BTN_SelectGridPair_None_Click
+        AddHandler Me.btn_SelectGridPair_Invert.Click, AddressOf BTN_SelectGridPair_Invert_Click
+        AddHandler Me.opt_DisplayPairs_ShowAll.CheckedChanged, AddressOf OPT_DisplayPairs_ShowAll_CheckedChanged
+        AddHandler Me.opt_DisplayPairs_ShowApplied.CheckedChanged, AddressOf OPT_DisplayPairs_ShowApplied_CheckedChanged
+        AddHandler Me.opt_StartStoptimeForce_AllTimes.CheckedChanged, AddressOf OPT_StartStopTimeForce_AllTimes_CheckedChanged
+        AddHandler Me.opt_StartStoptimeForce_UserSpecified.CheckedChanged, AddressOf OPT_StartStopTimeForce_UserSpecified_CheckedChanged
+        AddHandler Me.btn_ForcesComponentsDefault.Click, AddressOf BTN_ForceDefault_Click
+        AddHandler Me.chklst_Forces.ItemCheck, AddressOf AftCheckedListBox1_ItemCheck
+        AddHandler Me.chklst_Forces.MouseLeave, AddressOf AftCheckedListBox1_MouseLeave
+        AddHandler Me.GRD_ForcesGraphData.AfterEdit, AddressOf GRD_ForcePairGraphData_AfterEdit
+        AddHandler Me.cmb_XUnits_Forces.SelectedIndexChanged, AddressOf CMB_XUnits_Forces_SelectedIndexChanged
+        AddHandler Me.cmb_YUnits_Forces.SelectedIndexChanged, AddressOf CMB_YUnits_Forces_SelectedIndexChanged
+        Me.ClientSize = New Size(680, 660)
         Me.Name = "GraphData_Form"
-        Me.Text = "Graph Control"
+        Me.Text = "Select Graph Data"
         Me.ResumeLayout(False)
+    End Sub
+
+    ' Puts a list's buttons one under the other
+    Private Sub PutButtons(ByVal Panel As Panel, ByVal ParamArray Buttons() As Button)
+        For i As Integer = 0 To Buttons.Length - 1
+            Put(Panel, Buttons(i), 3, 3 + 29 * i)
+        Next
+        Panel.Size = New Size(81, 6 + 29 * Buttons.Length)
+    End Sub
+
+    ' Puts each row's controls into the table's cells, left to right (Nothing leaves a cell empty): a
+    ' label takes its text's width; a check box stands at the right of its column, beside its label;
+    ' the second of two controls takes the rest of its row, a control alone the whole row.
+    Private Sub PlaceRows(ByVal Table As TableLayoutPanel, ByVal Rows As Control()())
+        For Row As Integer = 0 To Rows.Length - 1
+            For Col As Integer = 0 To Rows(Row).Length - 1
+                Dim Ctl As Control = Rows(Row)(Col)
+                If Ctl Is Nothing Then Continue For
+                Ctl.TabIndex = Row * 4 + Col
+                Table.Controls.Add(Ctl, Col, Row)
+                If TypeOf Ctl Is Label Then Ctl.AutoSize = True
+                If TypeOf Ctl Is TableLayoutPanel Then CType(Ctl, TableLayoutPanel).AutoSizeMode = AutoSizeMode.GrowAndShrink
+                If TypeOf Ctl Is AFTTableLayoutLabelWithButton Then Ctl.AutoSize = False : Ctl.Height = 26
+                If TypeOf Ctl Is CheckBox AndAlso Col = 0 Then Ctl.Anchor = AnchorStyles.Right
+                If Col = 1 AndAlso Rows(Row).Length = 2 AndAlso Not TypeOf Ctl Is ListBox Then Table.SetColumnSpan(Ctl, 3)
+                If Rows(Row).Length = 1 Then Table.SetColumnSpan(Ctl, 4)
+            Next
+        Next
     End Sub
 
 End Class

@@ -109,10 +109,12 @@ Partial Class MDIMain
         tb_Window_VisualReport.Visible = ComponentData.GeneralPref.ShowVisualReportWindow
     End Sub
 
-    'Closes the helper windows (quick graph, graph data) that belong to the active window
+    'Closes the helper windows (quick graph, overview) that belong to the active window; the graph data
+    'window that generates a graph stays open for the next one (GenerateNewGraph closes it only when it
+    'was shown modally, and shows a failed graph's error in it)
     Friend Sub DeactivateHelperForms(ByVal Activate As Boolean)
         For Each Owned As Form In Me.OwnedForms
-            If Not Activate Then Owned.Hide()
+            If Not Activate AndAlso Owned IsNot FORMGraphData Then Owned.Hide()
         Next
     End Sub
 
