@@ -304,12 +304,14 @@ Partial Module GlobalDeclarations
         cBoolTrue = 0
     End Enum
 
+    ' The check box states of the grids' cells, numbered as the grid's own (C1FlexGrid CheckEnum) that
+    ' they are compared with and written to
     Friend Enum CheckEnum
-        Checked = 0
-        TSChecked = 1
-        TSGrayed = 2
-        TSUnchecked = 3
-        Unchecked = 4
+        Checked = 1
+        Unchecked = 2
+        TSChecked = 3
+        TSUnchecked = 4
+        TSGrayed = 5
     End Enum
 
     Friend Enum ChecklistEnum
