@@ -1835,7 +1835,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum InitialPressTypeEnum
-        pressuretype = 0
+        pressuretype = 1
     End Enum
 
     Friend Enum InputTypePipeEnum

@@ -458,11 +458,12 @@ Friend MustInherit Class JunctionTypeBase
     End Sub
 
     Public Function FillJctTypePopUp(ByVal TypeFlag As Integer, ByRef Parent As JunctionCommon) As String()
-        Dim Lines As New List(Of String)
+        'Lines from index 1, as FillPopUp reads them
+        Dim Lines As New List(Of String) From {""}
         For Each Item As KeyValuePair(Of Integer, String) In MDItems
             Lines.Add(Item.Value & "= " & GetMDParameterValue(Parent, Item.Key))
         Next
-        NumJctTypePopUpLines = Lines.Count
+        NumJctTypePopUpLines = Lines.Count - 1
         Return Lines.ToArray()
     End Function
 

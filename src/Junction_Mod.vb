@@ -457,15 +457,15 @@ Friend Module Junction_Mod
     End Function
 
     ''' <summary>
-    ''' Solver pressure (psia) of an exit or back pressure given as a pressure or as a head above
-    ''' the junction. Use 1 is a submerged pump's surface (type 0 head), 2 an exit pressure (type
-    ''' 1 head).
+    ''' Solver pressure (psia) of an exit or back pressure given as a head (type 0, measured from
+    ''' the datum as SolveMod takes it) or as a pressure (type 1). Use 1 is a submerged pump's
+    ''' surface (inlet), 2 an exit pressure (outlet).
     ''' </summary>
     Friend Function ConvertExitValueToPressure(ByVal JctIndex As Integer, ByVal PressureType As Integer, ByVal Value As Single, ByVal Units As String, ByVal Use As Integer) As Single
-        Dim IsHead As Boolean = If(Use = 1, PressureType = 0, PressureType = 1)
-        If IsHead Then
+        If PressureType = BackPressureTypeHead Then
             Dim PipeIndex As Integer = GetNthPipeIndex(JctIndex, 1)
-            Return SolveMod.HToP(PipeIndex, SolveMod.G, True, False) * Value * Convert_To_Feet(Units) + ConvertPressure(0, "psig", "psia")
+            Dim Elevation As Single = JctObj(JctIndex).JctElevation(1)
+            Return SolveMod.HToP(PipeIndex, SolveMod.G, True, False) * (Value * Convert_To_Feet(Units) - Elevation) + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, Elevation, 0)
         End If
         Return ConvertPressure(Value, Units, "psia")
     End Function

@@ -26,7 +26,7 @@ Public Class ValveExitTests
         Next
     End Sub
 
-    ' A reservoir (100 ft) feeds 1000 ft of 6.065 in pipe to a valve exiting to 0 psig that closes by
+    ' A reservoir (100 ft) feeds 1000 ft of 6.065 in pipe to a valve exiting to 10 psig that closes by
     ' percent in 0.5 s. Run from Run Model, the transient runs to its stop time (the valve summary of
     ' each written step stopped it in MaxMinPipePress, as the valve has no outlet pipe), and the
     ' valve summary's inlet pressure is the pressure at the pipe's valve end.
@@ -52,14 +52,17 @@ Public Class ValveExitTests
             .LiquidElevation = 100 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
             .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
         End With
-        With CodeBase.GlobalDeclarations.JctObj(2).JValve
-            .ExitType = -1 : .BackPressure = 0 : .BackPressureUnits = "psig" : .BackPressureType = 1
-            .LossType = 0 : .LossValueUser = 400 : .PctDependentValues = 1
-            For Each Point In {Tuple.Create(0.0!, 100.0!), Tuple.Create(0.5!, 0.0!), Tuple.Create(3.0!, 0.0!)}
-                .Item(0).AddXYData(Point.Item1, Point.Item2)
+        ' the valve's elevation, loss, exit pressure and percent open typed into its window
+        Using Frm As New CodeBase.JunctionSpec_Form(8) With {.CurrentJctIndex = 2}
+            Frm.SetupFormBeforeLoad()
+            Frm.Show()
+            Frm.Fields(0).TXT_Value.Text = "0" : Frm.Fields(1).TXT_Value.Text = "400"
+            Frm.Fields(2).TXT_Value.Text = "10" : Frm.Fields(2).CMB_Units.Text = "psig"
+            For Each Row In {Tuple.Create(1, "0", "100"), Tuple.Create(2, "0.5", "0"), Tuple.Create(3, "3", "0")}
+                Frm.GRD_Transient.TextMatrix(Row.Item1, 1) = Row.Item2 : Frm.GRD_Transient.TextMatrix(Row.Item1, 2) = Row.Item3
             Next
-            .Item(0).XUnits = "seconds" : .Item(0).YUnits(1) = "Percent"
-        End With
+            Frm.BTN_OK.PerformClick()
+        End Using
         Dim P = CodeBase.GlobalDeclarations.PipeObj(1)
         With P
             .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0)
@@ -98,6 +101,9 @@ Public Class ValveExitTests
         Dim Inlet(1) As Double
         CodeBase.SolveMod.GetValveSumOutputVars(1, {0, 2}, Inlet, CodeBase.SolveMod.sumvarChoices.M_UP_PRES, "psia", 1, False, -1, False)
         Assert.Equal(P.OutputPressureStag(2), Inlet(1), 3)
+        ' the valve exits to the 10 psig it was given, and its closing raises the pressure at it
+        Assert.Equal(CodeBase.Units_Mod.ConvertPressure(10, "psig", "psia"), CodeBase.GlobalDeclarations.JctObj(2).OutputPressureStag, 3)
+        Assert.True(P.PStagSecMax(P.NSections) > P.OutputPressureStag(2) + 100)
         ' a new model leaves no output behind for the windows of later tests
         Main.MNU_FileNew()
         Main.Close()
