@@ -127,6 +127,7 @@ Partial Class MDIMain
         If LST_Properties.Parent Is Nothing Then FORMMDIControls.tbProperties.Controls.AddRange(New Control() {LST_Properties, PRP_Annotation})
         LST_Properties.Items.Clear()
         PRP_Annotation.Visible = TypeOf Obj Is Annotation
+        LST_Properties.Visible = Not PRP_Annotation.Visible
         PRP_Annotation.SelectedObject = If(TypeOf Obj Is Annotation, Obj, Nothing)
         Dim Lines() As String = Nothing, NumLines As Integer
         If TypeOf Obj Is Pipe_Cls Then

@@ -131,14 +131,14 @@ Partial Class Workspace_Form
         Me.tbsepColor = New ToolStripSeparator With {.Name = "tbsepColor"}
         Me.ContextMenuStrip1 = New ContextMenuStrip(Me.components) With {.Name = "ContextMenuStrip1"}
         Me.mShapeRoundedRectangle = New ToolStripMenuItem With {.Name = "mShapeRoundedRectangle", .Text = "Rounded Rectangle"}
-        Me.mShapeEllipse = New ToolStripMenuItem With {.Name = "mShapeEllipse", .Text = "Shape Ellipse"}
-        Me.mShapePentagon = New ToolStripMenuItem With {.Name = "mShapePentagon", .Text = "Shape Pentagon"}
-        Me.mShapeRectangle = New ToolStripMenuItem With {.Name = "mShapeRectangle", .Text = "Shape Rectangle"}
-        Me.mShapeOctagon = New ToolStripMenuItem With {.Name = "mShapeOctagon", .Text = "Shape Octagon"}
-        Me.mShapeLine = New ToolStripMenuItem With {.Name = "mShapeLine", .Text = "Shape Line"}
-        Me.mShapeDiamond = New ToolStripMenuItem With {.Name = "mShapeDiamond", .Text = "Shape Diamond"}
-        Me.mShapeHexagon = New ToolStripMenuItem With {.Name = "mShapeHexagon", .Text = "Shape Hexagon"}
-        Me.mShapeCloud = New ToolStripMenuItem With {.Name = "mShapeCloud", .Text = "Shape Cloud"}
+        Me.mShapeEllipse = New ToolStripMenuItem With {.Name = "mShapeEllipse", .Text = "Ellipse"}
+        Me.mShapePentagon = New ToolStripMenuItem With {.Name = "mShapePentagon", .Text = "Pentagon"}
+        Me.mShapeRectangle = New ToolStripMenuItem With {.Name = "mShapeRectangle", .Text = "Rectangle"}
+        Me.mShapeOctagon = New ToolStripMenuItem With {.Name = "mShapeOctagon", .Text = "Octagon"}
+        Me.mShapeLine = New ToolStripMenuItem With {.Name = "mShapeLine", .Text = "Line"}
+        Me.mShapeDiamond = New ToolStripMenuItem With {.Name = "mShapeDiamond", .Text = "Diamond"}
+        Me.mShapeHexagon = New ToolStripMenuItem With {.Name = "mShapeHexagon", .Text = "Hexagon"}
+        Me.mShapeCloud = New ToolStripMenuItem With {.Name = "mShapeCloud", .Text = "Cloud"}
         Me.BAR_Animation = New DevExpress.XtraBars.Bar With {.BarName = "Animation", .Text = "Animation", .CanDockStyle = DevExpress.XtraBars.BarCanDockStyle.Top, .Visible = False}
         Me.StandaloneBarDockControl2 = New DevExpress.XtraBars.StandaloneBarDockControl With {.Name = "StandaloneBarDockControl2", .Dock = DockStyle.Top, .Height = 26}
         Me.StandaloneBarDockControl3 = New DevExpress.XtraBars.StandaloneBarDockControl With {.Name = "StandaloneBarDockControl3", .Dock = DockStyle.Top, .Height = 0, .Visible = False}
@@ -155,7 +155,7 @@ Partial Class Workspace_Form
         Me.TB_Speed = New DevExpress.XtraBars.BarEditItem With {.Name = "TB_Speed", .Caption = "Speed", .EditWidth = 174}
         Me.RepositoryItemZoomTrackBar3 = New DevExpress.XtraEditors.Repository.RepositoryItemZoomTrackBar With {.Name = "RepositoryItemZoomTrackBar3"}
         Me.WSAnimationWorker = New System.ComponentModel.BackgroundWorker With {.WorkerReportsProgress = True, .WorkerSupportsCancellation = True}
-        Me.mShapeTriangle = New ToolStripMenuItem With {.Name = "mShapeTriangle", .Text = "Shape Triangle"}
+        Me.mShapeTriangle = New ToolStripMenuItem With {.Name = "mShapeTriangle", .Text = "Triangle"}
         Me.tb_PrinterPageSetup = New DevExpress.XtraBars.BarEditItem With {.Name = "tb_PrinterPageSetup", .Caption = "Page Setup", .Alignment = DevExpress.XtraBars.BarItemLinkAlignment.Right}
         Me.RepositoryItemPopupContainerEdit1 = New DevExpress.XtraEditors.Repository.RepositoryItemPopupContainerEdit With {.Name = "RepositoryItemPopupContainerEdit1"}
         Me.pnl_PrinterPageSetup = New DevExpress.XtraEditors.PopupContainerControl With {.Name = "pnl_PrinterPageSetup", .Width = 300, .Visible = False}
