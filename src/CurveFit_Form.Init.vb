@@ -32,7 +32,7 @@ Partial Friend Class CurveFit_Form
         Me.TXT_RefEnthalpy = New System.Windows.Forms.TextBox With {.Name = "TXT_RefEnthalpy"}
         Me.TXT_RefTemp = New System.Windows.Forms.TextBox With {.Name = "TXT_RefTemp"}
         Me.BTN_EnthalpyInfo = New System.Windows.Forms.Button With {.Name = "BTN_EnthalpyInfo", .Text = "?", .Width = 24}
-        Me.GRD_PressEnthalpy = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_PressEnthalpy", .Size = New Size(300, 130)}
+        Me.GRD_PressEnthalpy = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_PressEnthalpy", .Size = New Size(300, 130), .Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse}
         Me.LBL_RefEnthUnits = New System.Windows.Forms.Label With {.Name = "LBL_RefEnthUnits"}
         Me.LBL_RefEnthalpy = New System.Windows.Forms.Label With {.Name = "LBL_RefEnthalpy", .Text = "Ref Enthalpy"}
         Me.LBL_RefTemp = New System.Windows.Forms.Label With {.Name = "LBL_RefTemp", .Text = "Ref Temp"}
@@ -44,7 +44,7 @@ Partial Friend Class CurveFit_Form
         Me.BTN_DensityConversion = New System.Windows.Forms.Button With {.Name = "BTN_DensityConversion", .Text = "Density Conversion"}
         Me.FRM_PipeDensity = New System.Windows.Forms.GroupBox With {.Name = "FRM_PipeDensity", .Text = "Pipe Density"}
         Me.BTN_DensityInfo = New System.Windows.Forms.Button With {.Name = "BTN_DensityInfo", .Text = "?", .Width = 24}
-        Me.GRD_PressDensity = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_PressDensity", .Size = New Size(300, 130)}
+        Me.GRD_PressDensity = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_PressDensity", .Size = New Size(300, 130), .Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse}
         Me.LBL_PressDensityUnits = New System.Windows.Forms.Label With {.Name = "LBL_PressDensityUnits"}
         Me.FRM_DensityPressures = New System.Windows.Forms.GroupBox With {.Name = "FRM_DensityPressures", .Text = "Density Pressures"}
         Me.BTN_FluidConstantsInfo = New System.Windows.Forms.Button With {.Name = "BTN_FluidConstantsInfo", .Text = "?", .Width = 24}
@@ -133,8 +133,8 @@ Partial Friend Class CurveFit_Form
         Me.LBL_CurveOrder = New System.Windows.Forms.Label With {.Name = "LBL_CurveOrder", .Text = "Curve Order"}
         Me.LBL_CurveFitType = New System.Windows.Forms.Label With {.Name = "LBL_CurveFitType", .Text = "Curve Fit Type"}
         Me.FRM_CurveFitTo = New System.Windows.Forms.GroupBox With {.Name = "FRM_CurveFitTo", .Text = "Curve Fit To"}
-        Me.GRD_Constants = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_Constants", .Size = New Size(220, 110)}
-        Me.GRD_Data = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_Data", .Dock = DockStyle.Fill}
+        Me.GRD_Constants = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_Constants", .Size = New Size(220, 110), .Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse}
+        Me.GRD_Data = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_Data", .Dock = DockStyle.Fill, .Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse}
         Me.LBL_OptionalColor = New System.Windows.Forms.Label With {.Name = "LBL_OptionalColor", .Text = "Optional Color"}
         Me.IMG_Equation = New System.Windows.Forms.PictureBox With {.Name = "IMG_Equation", .Size = New Size(220, 40), .SizeMode = PictureBoxSizeMode.Zoom}
         Me.LBL_RawData = New System.Windows.Forms.Label With {.Name = "LBL_RawData", .Text = "Raw Data"}
@@ -144,7 +144,7 @@ Partial Friend Class CurveFit_Form
         Me.TXT_D85 = New System.Windows.Forms.TextBox With {.Name = "TXT_D85"}
         Me.CHK_UseMeshData = New System.Windows.Forms.CheckBox With {.Name = "CHK_UseMeshData", .Text = "Use Mesh Data"}
         Me.TXT_CheckPct = New System.Windows.Forms.TextBox With {.Name = "TXT_CheckPct"}
-        Me.GRD_MeshData = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_MeshData", .Size = New Size(300, 130)}
+        Me.GRD_MeshData = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_MeshData", .Size = New Size(300, 130), .Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse}
         Me.FRM_MeshData = New System.Windows.Forms.GroupBox With {.Name = "FRM_MeshData", .Text = "Mesh Data"}
         Me.LBL_D50 = New System.Windows.Forms.Label With {.Name = "LBL_D50", .Text = "D50"}
         Me.LBL_D85 = New System.Windows.Forms.Label With {.Name = "LBL_D85", .Text = "D85"}
@@ -402,6 +402,8 @@ Partial Friend Class CurveFit_Form
         AddHandler Me.TXT_AORLowFlowMinSpeed.Click, AddressOf TXT_AORLowFlowMinSpeed_Click
         AddHandler Me.mEditGrid.Opening, AddressOf mEditGrid_Opening
         AddHandler Me.CMB_D50_Units.SelectedIndexChanged, AddressOf CMB_D50_Units_SelectedIndexChanged
+        ' With mesh data the d50 and d85 boxes are read-only: they follow the mesh grid as it is edited
+        AddHandler Me.GRD_MeshData.AfterEdit, AddressOf UpdateD50D85FromGrid
         Me.ClientSize = New Size(860, 560)
         Me.Name = "CurveFit_Form"
         Me.Text = "Curve Fit"

@@ -2508,22 +2508,24 @@ Partial Module GlobalDeclarations
         Valve = 6
     End Enum
 
+    ' A solid's mesh data: -1 none, else the mesh type lists' values (the curve fit window's and
+    ' the slurry and fluid panels'), each kept with its points in the solid's record
     Friend Enum MeshTypeEnum
-        meshTypeUndefined = 0
-        MassBased = 1
-        MeshBased = 2
-        meshGranulometric = 3
-        meshTylerPredefined = 4
-        meshTypeGranulometricSpreadDist = 2 ' the mesh type list's values (the slurry panel's)
-        meshTypePreDefinedMesh = 1
+        meshTypeUndefined = -1
+        NoMeshData = -1
         meshTypeUserSpecifiedMesh = 0
-        meshUserSpecified = 8
-        mtASTM = 9
-        mtTyler = 10
-        mtUS = 11
-        NoMeshData = 12
-        Tyler = 13
-        UserDefined = 14
+        meshUserSpecified = 0
+        MassBased = 0
+        mtTyler = 0
+        meshTypePreDefinedMesh = 1
+        meshTylerPredefined = 1
+        MeshBased = 1
+        Tyler = 1
+        mtUS = 1
+        meshTypeGranulometricSpreadDist = 2
+        meshGranulometric = 2
+        UserDefined = 2
+        mtASTM = 2
     End Enum
 
     Friend Enum MetadataEnum

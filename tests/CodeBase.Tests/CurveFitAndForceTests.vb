@@ -64,4 +64,39 @@ Public Class CurveFitAndForceTests
         Main.Dispose()
     End Sub
 
+    ' A solid added with pre-defined Tyler mesh data typed into its curve fit window (as Add Solid
+    ' opens it) keeps the data in its library record, and the window shows them again from it.
+    <Fact>
+    Public Sub SolidMeshDataReadsBackFromItsRecord()
+        Dim Main = StartMain()
+        Dim Kept As New Solid, Read As New Solid
+        Using Fit As New CurveFit_Form
+            Fit.ShowSolidPropertyData(0, False, Nothing)
+            Fit.Show()
+            Fit.TXT_SolidName.Text = "Sand"
+            Fit.CHK_ConstantSolidProps.Checked = True
+            Fit.TXT_SolidDensity.Text = "165" : Fit.TXT_SolidSpecificHeat.Text = "0.19" : Fit.TXT_SolidConductivity.Text = "1.5" : Fit.TXT_SolidBulkMod.Text = "5000000"
+            Fit.CHK_UseMeshData.Checked = True
+            Fit.CMB_MeshDataType.SelectedIndex = Fit.CMB_MeshDataType.AFTListGetIndex(MeshTypeEnum.meshTypePreDefinedMesh)
+            For Row As Integer = 1 To 7
+                Assert.True(Fit.GRD_MeshData.StartEditing(Row, 2))
+                Fit.GRD_MeshData.Editor.Text = {"5", "15", "35", "65", "85", "95", "100"}(Row - 1)
+                Fit.GRD_MeshData.FinishEditing()
+            Next
+            Fit.BTN_OK.PerformClick()
+            Assert.Equal(Windows.Forms.DialogResult.OK, Fit.DialogResult)
+            Fit.XferSolidsDataFromForm(Kept)
+        End Using
+        Read.ParseSolidsString(Kept.BuildSolidsString(), 1)
+        Using Fit As New CurveFit_Form
+            Fit.ShowSolidPropertyData(0, True, Read)
+            Assert.True(Fit.CHK_UseMeshData.Checked)
+            Assert.Equal("Pre-defined Tyler Mesh", Fit.CMB_MeshDataType.Text)
+            Assert.Equal("85", Fit.GRD_MeshData.TextMatrix(5, 2))
+            Assert.Equal(0.00785!, Read.d50, 5)
+        End Using
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
