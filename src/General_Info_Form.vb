@@ -39,6 +39,15 @@ Friend Class General_Info_Form
         CancelButton = BTN_Close
     End Sub
 
+    ' Shown without an owner (ShowDialog()), the window centres on the active window, as Windows takes it for the parent
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        Dim Parent As Form = If(Owner, If(ActiveForm, FORMMDI))
+        If StartPosition = FormStartPosition.CenterParent AndAlso Parent IsNot Nothing AndAlso Parent IsNot Me Then
+            Location = New Drawing.Point(Parent.Left + (Parent.Width - Width) \ 2, Parent.Top + (Parent.Height - Height) \ 2)
+        End If
+        MyBase.OnLoad(e)
+    End Sub
+
     ''' <summary>Places the window (screen X, Y; 0, 0 centres it) and selects the first line.</summary>
     Friend Sub ShowData(ByVal X As Single, ByVal Y As Single, ByVal SelectFirstLine As Boolean)
         If X <> 0 Or Y <> 0 Then

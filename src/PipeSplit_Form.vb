@@ -32,6 +32,15 @@ Friend Class PipeSplit_Form
         CancelButton = BTN_Cancel
     End Sub
 
+    ' Shown without an owner (ShowDialog()), the window centres on the active window, as Windows takes it for the parent
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        Dim Parent As Form = If(Owner, If(ActiveForm, FORMMDI))
+        If StartPosition = FormStartPosition.CenterParent AndAlso Parent IsNot Nothing AndAlso Parent IsNot Me Then
+            Location = New Drawing.Point(Parent.Left + (Parent.Width - Width) \ 2, Parent.Top + (Parent.Height - Height) \ 2)
+        End If
+        MyBase.OnLoad(e)
+    End Sub
+
     Friend Sub Setup_Form(ByVal Length As Single, ByVal LengthUnits As String, ByVal Losses As Single)
         TotalLength = Length
         LBL_Total.Text = "Total pipe length: " & ToSTR(Length) & " " & LengthUnits
