@@ -207,16 +207,10 @@ Partial Friend Module CommonControls
         If Grid.Rows > Grid.FixedRows Then Grid.AutoSizeRow(Grid.Rows - 1)
     End Sub
 
-    ' A data entry grid keeps one blank row below its last filled row for the next entry.
+    ' A data entry grid holds the most data points a table may have (the General Preferences'
+    ' maximum, which Change Maximum Allowed Data Points raises) below its FixedRows heading rows.
     Friend Sub SetGridMaxRows(ByVal Grid As C1FlexGridClassic, Optional ByVal FixedRows As Integer = 1)
-        Dim last As Integer = FixedRows - 1
-        For r As Integer = Grid.Rows - 1 To FixedRows Step -1
-            For c As Integer = 0 To Grid.Cols - 1
-                If Grid.TextMatrix(r, c).Trim <> "" Then last = r : Exit For
-            Next
-            If last = r Then Exit For
-        Next
-        Grid.Rows = last + 2
+        Grid.Rows = FixedRows + ComponentData.GeneralPref.MaxDataPointsInTables
     End Sub
     ' Sizes a data entry grid for NumDataPoints rows of data below FixedRows heading rows, with the
     ' blank entry row when AddBlankRow.

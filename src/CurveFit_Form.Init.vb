@@ -133,8 +133,8 @@ Partial Friend Class CurveFit_Form
         Me.LBL_CurveOrder = New System.Windows.Forms.Label With {.Name = "LBL_CurveOrder", .Text = "Curve Order"}
         Me.LBL_CurveFitType = New System.Windows.Forms.Label With {.Name = "LBL_CurveFitType", .Text = "Curve Fit Type"}
         Me.FRM_CurveFitTo = New System.Windows.Forms.GroupBox With {.Name = "FRM_CurveFitTo", .Text = "Curve Fit To"}
-        Me.GRD_Constants = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_Constants", .Size = New Size(220, 110)}
-        Me.GRD_Data = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_Data", .Dock = DockStyle.Fill}
+        Me.GRD_Constants = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_Constants", .Size = New Size(220, 110), .Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse}
+        Me.GRD_Data = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_Data", .Dock = DockStyle.Fill, .Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse}
         Me.LBL_OptionalColor = New System.Windows.Forms.Label With {.Name = "LBL_OptionalColor", .Text = "Optional Color"}
         Me.IMG_Equation = New System.Windows.Forms.PictureBox With {.Name = "IMG_Equation", .Size = New Size(220, 40), .SizeMode = PictureBoxSizeMode.Zoom}
         Me.LBL_RawData = New System.Windows.Forms.Label With {.Name = "LBL_RawData", .Text = "Raw Data"}

@@ -4854,8 +4854,10 @@ Partial Module GlobalDeclarations
         NoViscosityCorrection = 0
     End Enum
 
+    ' A pump's viscosity correction kind: 0 none (SolveMod and the window's check box read 0 as no
+    ' correction), so the user-defined settling slurry kind is another
     Friend Enum ViscosityCorrectionTypes
-        User_Defined_SSL_Viscosity = 0
+        User_Defined_SSL_Viscosity = 2
     End Enum
 
     Friend Enum ViscosityCorrelationType

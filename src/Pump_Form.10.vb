@@ -159,9 +159,10 @@ Partial Friend Class Pump_Form
 
         End Select
 
+        ' The rated speed may stay blank (the four-quadrant model asks for it when it is used).
         CheckParameterMagnitude(TXT_Inert_PumpSpeed, "Rated Pump Speed", _
                                  0.0!, magnitudeMustBeGreaterThan, _
-                                 0.0!, magnitudeNoMaximum, MagError)
+                                 0.0!, magnitudeNoMaximum, MagError, False)
 
         CheckParameterMagnitude(TXT_InertRot, "Rotating Inertia", _
                                  0.0!, magnitudeMustBeGreaterThan, _

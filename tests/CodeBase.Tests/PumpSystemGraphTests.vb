@@ -5,8 +5,9 @@ Imports Xunit
 
 Public Class PumpSystemGraphTests
 
-    ' A reservoir (10 ft), 100 ft of pipe, a pump (100/90/70 ft at 0/500/1000 gal/min), 1000 ft
-    ' of pipe and a reservoir (50 ft) run steady; the Graph Results bar's Pump vs. System Curve
+    ' A reservoir (10 ft), 100 ft of pipe, a pump (100/90/70 ft at 0/500/1000 gal/min typed into
+    ' its curve fit window, its other boxes left as they are: defined by its OK), 1000 ft of pipe
+    ' and a reservoir (50 ft) run steady; the Graph Results bar's Pump vs. System Curve
     ' opens the graph data window on its page with the pump chosen, and Generate draws the pump's
     ' curve in feet over gal/min up to 120 % of the run's flow, and the system curve from the
     ' solver run with the pump at each flow.
@@ -23,11 +24,12 @@ Public Class PumpSystemGraphTests
                                     For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
                                         If TypeOf F Is CurveFit_Form AndAlso F.Visible Then
                                             Dim C = DirectCast(F, CurveFit_Form)
-                                            C.GRD_Data.Rows = C.GRD_Data.FrozenRows + 4
-                                            For R = 0 To 2
-                                                C.GRD_Data.TextMatrix(C.GRD_Data.FrozenRows + 1 + R, 1) = {"0", "500", "1000"}(R)
-                                                C.GRD_Data.TextMatrix(C.GRD_Data.FrozenRows + 1 + R, 2) = {"100", "90", "70"}(R)
-                                                C.GRD_Data.TextMatrix(C.GRD_Data.FrozenRows + 1 + R, 4) = {"5", "65", "75"}(R)
+                                            For R = 0 To 2 ' typed into the grid's cells
+                                                For Each Cell In {Tuple.Create(1, {"0", "500", "1000"}(R)), Tuple.Create(2, {"100", "90", "70"}(R)), Tuple.Create(4, {"5", "65", "75"}(R))}
+                                                    Assert.True(C.GRD_Data.StartEditing(C.GRD_Data.FrozenRows + 1 + R, Cell.Item1))
+                                                    C.GRD_Data.Editor.Text = Cell.Item2
+                                                    C.GRD_Data.FinishEditing()
+                                                Next
                                             Next
                                             C.BTN_Select_All.PerformClick()
                                             C.BTN_PerformCurveFit.PerformClick()
@@ -72,10 +74,11 @@ Public Class PumpSystemGraphTests
                 .cSetupFormBeforeLoad()
             End With
             Pump.Show()
-            Pump.TXT_Inert_PumpSpeed.Text = "1800" : Pump.TXT_InertRot.Text = "2.5" : Pump.TXT_Trans_StartupSpeedSyncRPM.Text = "1750" : Pump.TXT_MaxEffFlowRate.Text = "800"
+            Pump.TXT_Elevation.Text = "0"
             Pump.BTN_PumpConfig.PerformClick()
             Pump.BTN_OK.PerformClick()
             Pump.Dispose()
+            Assert.True(GlobalDeclarations.JctObj(2).Defined) ' with its curve alone (no rated speed)
             GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "PumpSystemGraphTests.imp")
             GetType(MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
             Dim RunFlow = GlobalDeclarations.PipeObj(1).OutputFlowPipe / GlobalDeclarations.PipeObj(1).rho * 448.83
