@@ -359,7 +359,7 @@ Friend MustInherit Class JunctionTypeBase
 
     ''' <summary>
     ''' The type's data for the model file: each public field in order, each after a comma (the
-    ''' junction's common data comes before it).
+    ''' junction's common data comes before it), then the transient data sets of a type that has them.
     ''' </summary>
     Public Function BuildJctTypeData(Optional ByRef CustomJctDataOnly As Boolean = False) As String
         Dim SB As New System.Text.StringBuilder
@@ -377,6 +377,8 @@ Friend MustInherit Class JunctionTypeBase
         For I As Integer = 0 To NumCurveFitConsts - 1
             SB.Append(",").Append(CDecimalWrite(CDbl(CurveFitConstant(I))))
         Next
+        'then its first and second transient data sets (a valve's table of its window)
+        If JctSupportsTransientData Then SB.Append(",").Append(TransientData(0).BuildDataSetData(True)).Append(",").Append(TransientData(1).BuildDataSetData(True))
         Return SB.ToString()
     End Function
 
@@ -409,6 +411,7 @@ Friend MustInherit Class JunctionTypeBase
             ModelFileRead_Mod.GetSingleData(DataString, IPos, SepType, S, ErrFlag)
             CurveFitConstant(I) = S
         Next
+        If JctSupportsTransientData Then TransientData(0).ParseDataSetData(DataString, IPos, True) : TransientData(1).ParseDataSetData(DataString, IPos, True)
     End Sub
 
     'Copies every field (public data and private state) from another object of the same type

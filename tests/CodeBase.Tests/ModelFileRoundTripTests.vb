@@ -7,8 +7,9 @@ Public Class ModelFileRoundTripTests
 
     ' A model of junctions and pipes with their data and a transient setting, saved with File > Save
     ' and opened again with File > 1 (its recent file), is the same model: the same junction lines
-    ' (the reservoirs' whole, with their type data; the valve's common data and its K, as its base
-    ' area is worked out from its pipes on opening), pipes, values, layers and setting.
+    ' (the reservoirs' whole, with their type data; the valve's common data, its K and its transient
+    ' table, as its base area is worked out from its pipes on opening), pipes, values, layers and
+    ' setting.
     <Fact>
     Public Sub SavedModelOpensAsTheSameModel()
         Dim app As New CodeBase.My.MyApplication
@@ -46,6 +47,7 @@ Public Class ModelFileRoundTripTests
                 GlobalDeclarations.JctObj(i).Name = "J" & i : GlobalDeclarations.JctObj(i).Elevation = 10 * i : GlobalDeclarations.JctObj(i).ElevationUnits = "feet"
             Next
             GlobalDeclarations.JctObj(2).JValve.LossValueUser = 3.2!
+            GlobalDeclarations.JctObj(2).JValve(0).AddXYData(0, 100) : GlobalDeclarations.JctObj(2).JValve(0).AddXYData(0.7!, 0)
             ComponentData.AutoConnectAll(True)
             ComponentData.TransientControl.StopTime = 12.5!
             Dim Line = Function(i As Integer) If(i = 2, GlobalDeclarations.JctObj(i).BuildData().Split({",-999,"}, StringSplitOptions.None)(0), GlobalDeclarations.JctObj(i).BuildData())
@@ -68,6 +70,7 @@ Public Class ModelFileRoundTripTests
                 Assert.Equal(Jcts(i - 1), Line(i))
             Next
             Assert.Equal(3.2!, GlobalDeclarations.JctObj(2).JValve.LossValueUser)
+            Assert.Equal({2.0!, 0.7!, 0.0!}, {GlobalDeclarations.JctObj(2).JValve(0).NumDataPoints, GlobalDeclarations.JctObj(2).JValve(0).XValue(2), GlobalDeclarations.JctObj(2).JValve(0).YValue(2, 1)})
             Assert.Equal(Pipes, Enumerable.Range(1, 2).Select(Function(i) GlobalDeclarations.PipeObj(i)).Select(Function(p) String.Join("|", p.Number, p.Name, p.ID, p.IDUnits, p.Roughness, p.LengthTotal, p.LengthUnits, p.UpstreamJctLabel, p.DownstreamJctLabel)).ToList)
             Assert.Equal(12.5!, ComponentData.TransientControl.StopTime)
             Assert.Equal(1, LayerCount())
