@@ -103,9 +103,10 @@ Friend Class JunctionSpec_Form
             End If
             If F.CMB_Units IsNot Nothing Then CallByName(TypeObj, If(F.Member = "ControlValue", "ControlUnits", F.Member & "Units"), CallType.Let, FieldUnits(F))
         Next
-        ' The exit pressure of a valve is used when it is given; a valve's or spray's is a pressure (1), not a head.
+        ' The exit pressure of a valve is used when it is given and the valve ends the model (a valve
+        ' between two pipes is no exit); a valve's or spray's is a pressure (1), not a head.
         ' A valve's table is in percent (PctDependentValues 1, as DependentValuesArePercents reads it).
-        If JctType = JctTypeEnum.jctValve Then TypeObj.ExitType = If(UnitsExist(TypeObj.BackPressureUnits), -1, 0) : TypeObj.BackPressureType = 1 : TypeObj.PctDependentValues = 1
+        If JctType = JctTypeEnum.jctValve Then TypeObj.ExitType = If(UnitsExist(TypeObj.BackPressureUnits) And JctObj(CurrentJctIndex).NumberOfPipes < 2, -1, 0) : TypeObj.BackPressureType = 1 : TypeObj.PctDependentValues = 1
         If JctType = JctTypeEnum.jctSpray Then TypeObj.ExitPressureType = 1
         If TransientData IsNot Nothing Then TableToData(TransientData, TransientUnits)
         JctObj(CurrentJctIndex).CopyMeFrom(FormJctObj, 2)
