@@ -220,7 +220,9 @@ Partial Class Workspace_Form
 
     Friend Sub vw_SelectionMoved(sender As Object, e As System.EventArgs) Handles DiagramWS.SelectionMoved
         ' Closes the undo transaction for the drag under the name "Move Selection". The print area
-        ' is then recomputed for the new layout.
+        ' is then recomputed for the new layout. The release that follows (vw_MouseUp) takes up the
+        ' moved objects.
+        SelectionMoved = True
         DiagramWS.FinishTransaction("Move Selection")
         DiagramWS.ResetPrintArea()
     End Sub

@@ -70,6 +70,21 @@ Public Class WorkspaceTests
         Main.Dispose()
     End Sub
 
+    ' A junction dragged with the mouse onto the loose end of a drawn pipe connects to it
+    <Fact>
+    Public Sub AJunctionDraggedOntoALoosePipeEndConnects()
+        Dim Main = StartBehindTheGate()
+        Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(100, 150))
+        DrawPipe(New Point(300, 150), New Point(400, 150))
+        Assert.Equal(0, GlobalDeclarations.PipeObj(1).UpstreamJctLabel)
+        For Each Stage In {Tuple.Create("OnMouseDown", 100), Tuple.Create("OnMouseMove", 200), Tuple.Create("OnMouseMove", 300), Tuple.Create("OnMouseUp", 300)}
+            GetType(Control).GetMethod(Stage.Item1, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(GlobalDeclarations.FORMWorkspace.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, Stage.Item2, 150, 0)})
+        Next
+        Assert.Equal(GlobalDeclarations.JctObj(1).Number, GlobalDeclarations.PipeObj(1).UpstreamJctLabel)
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
     <Fact>
     Public Sub EditDeleteTakesThePipeOutOfTheModelAndUndoBringsItBackConnected()
         Dim Main = StartBehindTheGate()
