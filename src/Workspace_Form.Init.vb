@@ -27,8 +27,8 @@ Partial Class Workspace_Form
         Me.pnlUndefined = New System.Windows.Forms.Panel With {.Name = "pnlUndefined", .Dock = DockStyle.Bottom, .Height = 120, .Visible = False}
         Me.pnlDiagram = New AFTPanel With {.Name = "pnlDiagram", .Dock = DockStyle.Fill}
         Me.DiagramRenumber = New Northwoods.Go.GoOverview With {.Name = "DiagramRenumber", .Dock = DockStyle.Fill, .Visible = False}
-        Me.IMGToolbox28 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox28", .Text = "IMGToolbox28", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox29 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox29", .Text = "IMGToolbox29", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox28 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox28", .Text = "IMGToolbox28", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox29 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox29", .Text = "IMGToolbox29", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
         Me.LBL_AlertText = New System.Windows.Forms.Label With {.Name = "LBL_AlertText", .Text = "Alert Text", .Visible = False, .AutoSize = True}
         Me.BarManager1 = New DevExpress.XtraBars.BarManager(Me.components) With {.AllowCustomization = False, .AllowQuickCustomization = False, .AllowShowToolbarsPopup = False}
         Me.StandaloneBarDockControl1 = New DevExpress.XtraBars.StandaloneBarDockControl With {.Name = "StandaloneBarDockControl1", .Dock = DockStyle.Top, .Height = 26}
@@ -91,33 +91,33 @@ Partial Class Workspace_Form
         Me.lblSize = New System.Windows.Forms.Label With {.Name = "lblSize", .Text = "%"}
         Me.tbZoom = New System.Windows.Forms.TrackBar With {.Name = "tbZoom", .Minimum = 10, .Maximum = 400, .Value = 100, .TickStyle = TickStyle.None}
         Me.TooltipTools = New AFTTooltipHTML2
-        Me.IMGToolbox01 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox01", .Text = "IMGToolbox01", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox02 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox02", .Text = "IMGToolbox02", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox03 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox03", .Text = "IMGToolbox03", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox04 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox04", .Text = "IMGToolbox04", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox05 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox05", .Text = "IMGToolbox05", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox06 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox06", .Text = "IMGToolbox06", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox07 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox07", .Text = "IMGToolbox07", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox08 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox08", .Text = "IMGToolbox08", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox09 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox09", .Text = "IMGToolbox09", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox10 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox10", .Text = "IMGToolbox10", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox11 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox11", .Text = "IMGToolbox11", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox12 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox12", .Text = "IMGToolbox12", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox13 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox13", .Text = "IMGToolbox13", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox14 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox14", .Text = "IMGToolbox14", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox15 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox15", .Text = "IMGToolbox15", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox16 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox16", .Text = "IMGToolbox16", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox17 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox17", .Text = "IMGToolbox17", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox18 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox18", .Text = "IMGToolbox18", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox19 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox19", .Text = "IMGToolbox19", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox20 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox20", .Text = "IMGToolbox20", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox21 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox21", .Text = "IMGToolbox21", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox22 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox22", .Text = "IMGToolbox22", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox23 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox23", .Text = "IMGToolbox23", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox24 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox24", .Text = "IMGToolbox24", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox25 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox25", .Text = "IMGToolbox25", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox26 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox26", .Text = "IMGToolbox26", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
-        Me.IMGToolbox27 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox27", .Text = "IMGToolbox27", .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox01 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox01", .Text = "IMGToolbox01", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox02 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox02", .Text = "IMGToolbox02", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox03 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox03", .Text = "IMGToolbox03", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox04 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox04", .Text = "IMGToolbox04", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox05 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox05", .Text = "IMGToolbox05", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox06 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox06", .Text = "IMGToolbox06", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox07 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox07", .Text = "IMGToolbox07", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox08 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox08", .Text = "IMGToolbox08", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox09 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox09", .Text = "IMGToolbox09", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox10 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox10", .Text = "IMGToolbox10", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox11 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox11", .Text = "IMGToolbox11", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox12 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox12", .Text = "IMGToolbox12", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox13 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox13", .Text = "IMGToolbox13", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox14 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox14", .Text = "IMGToolbox14", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox15 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox15", .Text = "IMGToolbox15", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox16 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox16", .Text = "IMGToolbox16", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox17 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox17", .Text = "IMGToolbox17", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox18 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox18", .Text = "IMGToolbox18", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox19 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox19", .Text = "IMGToolbox19", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox20 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox20", .Text = "IMGToolbox20", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox21 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox21", .Text = "IMGToolbox21", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox22 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox22", .Text = "IMGToolbox22", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox23 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox23", .Text = "IMGToolbox23", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox24 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox24", .Text = "IMGToolbox24", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox25 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox25", .Text = "IMGToolbox25", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox26 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox26", .Text = "IMGToolbox26", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
+        Me.IMGToolbox27 = New System.Windows.Forms.ToolStripButton With {.Name = "IMGToolbox27", .Text = "IMGToolbox27", .DisplayStyle = ToolStripItemDisplayStyle.Image, .AutoSize = False, .Size = New Size(34, 34), .Visible = False}
         Me.TooltipLabel = New System.Windows.Forms.ToolStripLabel With {.Name = "TooltipLabel", .Text = ""}
         Me.ToolboxPipe = New System.Windows.Forms.ToolStripButton With {.Name = "ToolboxPipe", .Text = "Pipe", .CheckOnClick = False}
         Me.ToolboxAnnotation = New System.Windows.Forms.ToolStripButton With {.Name = "ToolboxAnnotation", .Text = "Annotation"}
