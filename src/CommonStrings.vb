@@ -41,8 +41,10 @@ Partial Friend Module CommonStrings
         Return Not String.Equals(Units.Trim, "None", StringComparison.OrdinalIgnoreCase)
     End Function
 
+    ''' <summary>True when the text holds nothing: blank, or the "None" that the model file writes
+    ''' for an empty field (a pipe's loss string, a material, units), which its readers take as empty.</summary>
     Friend Function EmptyString(ByVal Text As String) As Boolean
-        Return String.IsNullOrWhiteSpace(Text)
+        Return Not UnitsExist(Text)
     End Function
 
     ''' <summary>"(Text)"; blank text gives "" unless IncludeEmpty is set.</summary>

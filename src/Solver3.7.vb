@@ -585,7 +585,7 @@ Partial Module Solver3
             With thePipe
 
                 ' Pipes with no material (or the default "None") are neither checked nor reported.
-                If CommonStrings.EmptyString(.Material) OrElse .Material = "None" Then Continue For
+                If CommonStrings.EmptyString(.Material) Then Continue For
 
                 Call Pipe_Mod.GetPipeMST(.Material, .Size, .MaterialType, g, d, h)
 
