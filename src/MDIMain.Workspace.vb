@@ -137,8 +137,9 @@ Partial Class MDIMain
         End If
         If Lines Is Nothing Then Exit Sub
         LST_Properties.Items.Add(WorkspaceObjectName(Obj))
+        'a counted line a type leaves empty (a reservoir's unset second event) is not shown
         For i As Integer = 1 To Math.Min(NumLines, Lines.Length - 1)
-            LST_Properties.Items.Add(Lines(i))
+            If Lines(i) IsNot Nothing Then LST_Properties.Items.Add(Lines(i))
         Next
     End Sub
 #End Region
