@@ -18,9 +18,8 @@ Friend Class JunctionSpec_Form
     Public JumpToJctIndex As Integer
     Public JumpToPipeIndex As Integer
     Private Elevation As SpecField
-    ' The first transient table of the type, Nothing without one, and its value's units
+    ' The first transient table of the type, Nothing without one
     Private TransientData As RawDataSet
-    Private TransientUnits As String = ""
 
     Public Sub New(ByVal JctType As Integer)
         MyBase.New()
@@ -34,7 +33,7 @@ Friend Class JunctionSpec_Form
     Private Function TypeFields() As String()
         Select Case JctType
             Case JctTypeEnum.jctBranch : Return {"BoundaryFlow|Mass Flow Into System|5|"}
-            Case JctTypeEnum.JctPresKnown : Return {"Pressure|Pressure|6|", "Temperature|Temperature|7|"}
+            Case JctTypeEnum.JctPresKnown : Return {"Pressure|Pressure|6|"}
             Case JctTypeEnum.jctAreaChange : Return {"LossValueUser|Loss Coefficient (K)|-1|>=", "Angle|Angle (deg)|-1|>="}
             Case JctTypeEnum.jctElbow : Return {"LossValueUser|Loss Coefficient (K)|-1|>=", "R_D|Radius / Diameter|-1|>", "Angle|Angle (deg)|-1|>"}
             Case JctTypeEnum.jctTeeWye : Return {"Angle|Branch Angle (deg)|-1|#"}
@@ -81,7 +80,6 @@ Friend Class JunctionSpec_Form
         Select Case JctType
             Case JctTypeEnum.jctValve, JctTypeEnum.JctPresKnown, JctTypeEnum.jctControlValve
                 TransientData = TypeObj(0)
-                TransientUnits = If(JctType = JctTypeEnum.JctPresKnown, TypeObj.PressureUnits, If(JctType = JctTypeEnum.jctControlValve, TypeObj.ControlUnits, "Percent"))
                 AddTable(TransientData, "Time (" & ParameterData.PreferredUnits(24) & ")", If(JctType = JctTypeEnum.jctValve, "Percent Open", "Value"))
         End Select
         SetupJctName(Me)
@@ -108,7 +106,8 @@ Friend Class JunctionSpec_Form
         ' A valve's table is in percent (PctDependentValues 1, as DependentValuesArePercents reads it).
         If JctType = JctTypeEnum.jctValve Then TypeObj.ExitType = If(UnitsExist(TypeObj.BackPressureUnits) And JctObj(CurrentJctIndex).NumberOfPipes < 2, -1, 0) : TypeObj.BackPressureType = 1 : TypeObj.PctDependentValues = 1
         If JctType = JctTypeEnum.jctSpray Then TypeObj.ExitPressureType = 1
-        If TransientData IsNot Nothing Then TableToData(TransientData, TransientUnits)
+        ' The table's values take the units the window gives the value now (the valve's are percents)
+        If TransientData IsNot Nothing Then TableToData(TransientData, If(JctType = JctTypeEnum.JctPresKnown, TypeObj.PressureUnits, If(JctType = JctTypeEnum.jctControlValve, TypeObj.ControlUnits, "Percent")))
         JctObj(CurrentJctIndex).CopyMeFrom(FormJctObj, 2)
         DoFinalJctSpecXfer(Me, CurrentJctIndex)
         ModelChangeEffect(-1)
