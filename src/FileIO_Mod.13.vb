@@ -25,7 +25,7 @@ Partial Module FileIO_Mod
 		Dim FileDir As String
 		Dim FileName As String
 		Dim FileDrive As String
-		Dim Separator As String = "\"
+		Dim Separator As String = System.IO.Path.DirectorySeparatorChar
 		Dim MaxLen As Integer = 50
 		Dim Drive As String
 		Dim LastFileCnt As Integer = 1
@@ -70,7 +70,7 @@ Partial Module FileIO_Mod
 					FORMMenus.tb_File_Previous1.Text = "&" + ToSTR(LastFileCnt) + " " + FileDisplay
 					FORMMenus.tb_File_Previous1.UserData = "&" + ToSTR(LastFileCnt) + " " + FileDisplay
 					FORMMenus.tb_File_Previous1.Visible = True
-					' The hint holds the folder with a trailing backslash, while the file name
+					' The hint holds the folder with a trailing separator, while the file name
 					' appears only in the text.
 					FORMMenus.tb_File_Previous1.Hint = (FileDir + Separator)
 				Case 2
