@@ -102,7 +102,7 @@ Partial Public Class CheckValveForceBalance_Form
         LBL_FullyClosedAngle = New Label With {.Text = "Θ when Fully Closed:", .Location = New Point(10, 52), .AutoSize = True}
         TXT_FullyClosedAngle = New TextBox With {.Location = New Point(150, 49), .Width = 70}
         LBL_FullyClosedDeg = New Label With {.Text = "deg", .Location = New Point(225, 52), .AutoSize = True}
-        GRD_CvVsTheta = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Location = New Point(10, 80), .Size = New Size(310, 255)}
+        GRD_CvVsTheta = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse, .Location = New Point(10, 80), .Size = New Size(310, 255)}
         BTN_EditCvThetaGrid = New Button With {.Text = "Edit...", .Location = New Point(10, 343), .Width = 80}
         BTN_ShowCVThetaGraph = New Button With {.Text = "Graph...", .Location = New Point(100, 343), .Width = 80}
         FRM_ValveCvData.Controls.AddRange({LBL_FullyOpenAngle, TXT_FullyOpenAngle, LBL_FullyOpenDeg, LBL_FullyClosedAngle, TXT_FullyClosedAngle, LBL_FullyClosedDeg,

@@ -91,7 +91,7 @@ Partial Friend Class CheckValve_Form
         Me.TAB_InertiaModel = New AFTTabPage With {.Name = "TAB_InertiaModel", .Text = "Inertia Model"}
         Me.FRM_ValveCvData = New GroupBox With {.Name = "FRM_ValveCvData", .Text = "Valve Cv Data"}
         Me.BTN_ShowCVThetaGraph = New Button With {.Name = "BTN_ShowCVThetaGraph", .Text = "Show CV Theta Graph"}
-        Me.GRD_CvVsTheta = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_CvVsTheta", .Size = New Size(360, 180)}
+        Me.GRD_CvVsTheta = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse, .Name = "GRD_CvVsTheta", .Size = New Size(360, 180)}
         Me.FRM_SwingCheck_Model = New GroupBox With {.Name = "FRM_SwingCheck_Model", .Text = "Swing Check Model"}
         Me.BTN_Help_SubmergedWeight = New Button With {.Name = "BTN_Help_SubmergedWeight", .Text = "Help Submerged Weight"}
         Me.BTN_Help_SwingCheckInertia = New Button With {.Name = "BTN_Help_SwingCheckInertia", .Text = "Help Swing Check Inertia"}
@@ -208,7 +208,7 @@ Partial Friend Class CheckValve_Form
         Me.LBL_MultiplierDiameterUnits = New Label With {.Name = "LBL_MultiplierDiameterUnits", .Text = "Multiplier Diameter Units", .AutoSize = True}
         Me.LBL_OptionalColor = New Label With {.Name = "LBL_OptionalColor", .Text = "Optional Color", .AutoSize = True}
         Me.BTN_EditLossGrid = New Button With {.Name = "BTN_EditLossGrid", .Text = "Edit Loss Grid"}
-        Me.GRD_LossMultiplier = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_LossMultiplier", .Size = New Size(360, 180)}
+        Me.GRD_LossMultiplier = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse, .Name = "GRD_LossMultiplier", .Size = New Size(360, 180)}
         Me.PIC_ButtonImage_EditLossGrid = New PictureBox With {.Name = "PIC_ButtonImage_EditLossGrid"}
         Me.CMB_MultiplierDiameterUnits = New AFTUnitComboBox With {.Name = "CMB_MultiplierDiameterUnits"}
         Me.TXT_Check = New TextBox With {.Name = "TXT_Check"}
@@ -220,7 +220,7 @@ Partial Friend Class CheckValve_Form
         Me.BTN_UpdateGraph = New Button With {.Name = "BTN_UpdateGraph", .Text = "Update Graph"}
         Me.TAB_Curve_Graph = New AFTTabPage With {.Name = "TAB_Curve_Graph", .Text = "Curve Graph"}
         Me.IMG_Equation = New PictureBox With {.Name = "IMG_Equation"}
-        Me.GRD_Constants = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_Constants", .Size = New Size(360, 180)}
+        Me.GRD_Constants = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse, .Name = "GRD_Constants", .Size = New Size(360, 180)}
         Me.TAB_Parameters = New AFTTabPage With {.Name = "TAB_Parameters", .Text = "Parameters"}
         Me.TAB_Curve = New AFTTab With {.Name = "TAB_Curve"}
         Me.LBL_FD = New Label With {.Name = "LBL_FD", .Text = "FD", .AutoSize = True}
@@ -236,11 +236,11 @@ Partial Friend Class CheckValve_Form
         Me.OPT_AbsoluteTransient_Relative = New System.Windows.Forms.RadioButton With {.Name = "OPT_AbsoluteTransient_Relative", .Text = "Absolute Transient Relative", .AutoSize = True}
         Me.OPT_AbsoluteTransient_Absolute = New System.Windows.Forms.RadioButton With {.Name = "OPT_AbsoluteTransient_Absolute", .Text = "Absolute Transient Absolute", .AutoSize = True}
         Me.BTN_ShowGraph_OpeningTransient = New System.Windows.Forms.Button With {.Name = "BTN_ShowGraph_OpeningTransient", .Text = "Show Graph Opening Transient"}
-        Me.GRD_TransientData_OpeningTransient = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_TransientData_OpeningTransient", .Size = New Size(360, 180)}
+        Me.GRD_TransientData_OpeningTransient = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse, .Name = "GRD_TransientData_OpeningTransient", .Size = New Size(360, 180)}
         Me.FRM_TransientTab_OpeningTransient = New System.Windows.Forms.Panel With {.Name = "FRM_TransientTab_OpeningTransient"}
         Me.TAB_OpeningTransient = New CodeBase.AFTTabPage With {.Name = "TAB_OpeningTransient", .Text = "Opening Transient"}
         Me.BTN_ShowGraph_ClosingTransient = New System.Windows.Forms.Button With {.Name = "BTN_ShowGraph_ClosingTransient", .Text = "Show Graph Closing Transient"}
-        Me.GRD_TransientData_ClosingTransient = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_TransientData_ClosingTransient", .Size = New Size(360, 180)}
+        Me.GRD_TransientData_ClosingTransient = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse, .Name = "GRD_TransientData_ClosingTransient", .Size = New Size(360, 180)}
         Me.FRM_TransientTab_ClosingTransient = New System.Windows.Forms.Panel With {.Name = "FRM_TransientTab_ClosingTransient"}
         Me.TAB_ClosingTransient = New CodeBase.AFTTabPage With {.Name = "TAB_ClosingTransient", .Text = "Closing Transient"}
         Me.LBL_EstimateCloseVelocity = New Global.System.Windows.Forms.Label With {.Name = "LBL_EstimateCloseVelocity", .Text = "Estimate Close Velocity", .AutoSize = True}

@@ -8,7 +8,7 @@ Partial Public Class FourQuadDataEntry_Form
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.Text = "Four Quadrant Data"
-        Me.GRD_FourQuad = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_FourQuad", .Size = New Size(360, 180)}
+        Me.GRD_FourQuad = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse, .Name = "GRD_FourQuad", .Size = New Size(360, 180)}
         Me.CMB_FourQuadDataSource = New AFTComboBox With {.Name = "CMB_FourQuadDataSource"}
         Me.TXT_NumAngleIncr = New System.Windows.Forms.TextBox With {.Name = "TXT_NumAngleIncr"}
         Me.TAB_Curve = New AFTTab With {.Name = "TAB_Curve"}

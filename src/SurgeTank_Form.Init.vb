@@ -14,7 +14,7 @@ Partial Friend Class SurgeTank_Form
         Me._FRM_TabFolder_1 = New System.Windows.Forms.Panel With {.Name = "_FRM_TabFolder_1"}
         Me.BTN_MakePipesSame = New System.Windows.Forms.Button With {.Name = "BTN_MakePipesSame", .Text = "Make Pipes Same"}
         Me.CMB_ElevDeltaUnits = New AFTUnitComboBox With {.Name = "CMB_ElevDeltaUnits"}
-        Me.GRD_PipeData = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_PipeData", .Size = New Size(360, 180)}
+        Me.GRD_PipeData = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse, .Name = "GRD_PipeData", .Size = New Size(360, 180)}
         Me.TAB_Transient = New AFTTabPage With {.Name = "TAB_Transient", .Text = "Transient"}
         Me._FRM_TabFolder_2 = New System.Windows.Forms.Panel With {.Name = "_FRM_TabFolder_2"}
         Me.FRM_TransientData = New System.Windows.Forms.GroupBox With {.Name = "FRM_TransientData", .Text = "Transient Data"}
@@ -23,11 +23,11 @@ Partial Friend Class SurgeTank_Form
         Me.FRM_TransientTab_FirstTransient = New System.Windows.Forms.Panel With {.Name = "FRM_TransientTab_FirstTransient"}
         Me.BTN_ShowGraph_FirstTransient = New System.Windows.Forms.Button With {.Name = "BTN_ShowGraph_FirstTransient", .Text = "Show Graph First Transient"}
         Me.CHK_RepeatTransient_FirstTransient = New System.Windows.Forms.CheckBox With {.Name = "CHK_RepeatTransient_FirstTransient", .Text = "Repeat Transient First Transient", .AutoSize = True}
-        Me.GRD_TransientData_FirstTransient = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_TransientData_FirstTransient", .Size = New Size(360, 180)}
+        Me.GRD_TransientData_FirstTransient = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse, .Name = "GRD_TransientData_FirstTransient", .Size = New Size(360, 180)}
         Me.FRM_TransientTab_SecondTransient = New System.Windows.Forms.Panel With {.Name = "FRM_TransientTab_SecondTransient"}
         Me.CHK_RepeatTransient_SecondTransient = New System.Windows.Forms.CheckBox With {.Name = "CHK_RepeatTransient_SecondTransient", .Text = "Repeat Transient Second Transient", .AutoSize = True}
         Me.BTN_ShowGraph_SecondTransient = New System.Windows.Forms.Button With {.Name = "BTN_ShowGraph_SecondTransient", .Text = "Show Graph Second Transient"}
-        Me.GRD_TransientData_SecondTransient = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_TransientData_SecondTransient", .Size = New Size(360, 180)}
+        Me.GRD_TransientData_SecondTransient = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse, .Name = "GRD_TransientData_SecondTransient", .Size = New Size(360, 180)}
         Me.FRM_Event = New System.Windows.Forms.GroupBox With {.Name = "FRM_Event", .Text = "Event"}
         Me.OPT_StartTransient_DualCyclic = New System.Windows.Forms.RadioButton With {.Name = "OPT_StartTransient_DualCyclic", .Text = "Start Transient Dual Cyclic", .AutoSize = True}
         Me.OPT_StartTransient_Time = New System.Windows.Forms.RadioButton With {.Name = "OPT_StartTransient_Time", .Text = "Start Transient Time", .AutoSize = True}
@@ -158,7 +158,7 @@ Partial Friend Class SurgeTank_Form
         Me.OPT_TankArea_Variable = New System.Windows.Forms.RadioButton With {.Name = "OPT_TankArea_Variable", .Text = "Tank Area Variable", .AutoSize = True}
         Me.CMB_TankAreaUnits = New AFTUnitComboBox With {.Name = "CMB_TankAreaUnits"}
         Me.TXT_TankArea = New System.Windows.Forms.TextBox With {.Name = "TXT_TankArea"}
-        Me.GRD_SurgeTankVolume = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_SurgeTankVolume", .Size = New Size(360, 180)}
+        Me.GRD_SurgeTankVolume = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse, .Name = "GRD_SurgeTankVolume", .Size = New Size(360, 180)}
         Me.FRM_CheckValve = New AFTCheckedGroupBox With {.Name = "FRM_CheckValve", .Text = "Check Valve"}
         Me.FRM_InitialCheckValveState = New System.Windows.Forms.GroupBox With {.Name = "FRM_InitialCheckValveState", .Text = "Initial Check Valve State"}
         Me.OPT_InitialCheckValveState_Open = New System.Windows.Forms.RadioButton With {.Name = "OPT_InitialCheckValveState_Open", .Text = "Initial Check Valve State Open", .AutoSize = True}

@@ -9,9 +9,9 @@ Partial Friend Class Tank_Form
         Me.Text = "Reservoir Properties"
         Me.TAB_TransientData = New AFTTab With {.Name = "TAB_TransientData"}
         Me.TAB_TransientData_FirstTransient = New AFTTabPage With {.Name = "TAB_TransientData_FirstTransient", .Text = "Transient Data First Transient"}
-        Me.GRD_TransientData_FirstTransient = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_TransientData_FirstTransient", .Size = New Size(360, 180)}
+        Me.GRD_TransientData_FirstTransient = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse, .Name = "GRD_TransientData_FirstTransient", .Size = New Size(360, 180)}
         Me.TAB_TransientData_SecondTransient = New AFTTabPage With {.Name = "TAB_TransientData_SecondTransient", .Text = "Transient Data Second Transient"}
-        Me.GRD_TransientData_SecondTransient = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_TransientData_SecondTransient", .Size = New Size(360, 180)}
+        Me.GRD_TransientData_SecondTransient = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse, .Name = "GRD_TransientData_SecondTransient", .Size = New Size(360, 180)}
         Me.TAB_Event = New AFTTab With {.Name = "TAB_Event"}
         Me.TAB_Event_FirstEvent = New AFTTabPage With {.Name = "TAB_Event_FirstEvent", .Text = "Event First Event"}
         Me.FRM_EventTab_FirstEvent = New System.Windows.Forms.Panel With {.Name = "FRM_EventTab_FirstEvent"}
@@ -141,9 +141,9 @@ Partial Friend Class Tank_Form
         Me.BTN_EditAreaGrid = New AFTButtonSplit With {.Name = "BTN_EditAreaGrid", .Text = "Edit Area Grid"}
         Me.LBL_TankVolumeUnits = New System.Windows.Forms.Label With {.Name = "LBL_TankVolumeUnits", .Text = "Tank Volume Units", .AutoSize = True}
         Me.CMB_TankVolumeUnits = New AFTUnitComboBox With {.Name = "CMB_TankVolumeUnits"}
-        Me.GRD_TankVolume = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_TankVolume", .Size = New Size(360, 180)}
+        Me.GRD_TankVolume = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse, .Name = "GRD_TankVolume", .Size = New Size(360, 180)}
         Me.BTN_MakePipesSame = New System.Windows.Forms.Button With {.Name = "BTN_MakePipesSame", .Text = "Make Pipes Same"}
-        Me.GRD_PipeData = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "GRD_PipeData", .Size = New Size(360, 180)}
+        Me.GRD_PipeData = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse, .Name = "GRD_PipeData", .Size = New Size(360, 180)}
         Me.TAB_ReservoirModel = New AFTTabPage With {.Name = "TAB_ReservoirModel", .Text = "Reservoir Model"}
         Me._FRM_TabFolder_0 = New System.Windows.Forms.Panel With {.Name = "_FRM_TabFolder_0"}
         Me.CHK_SamePipeElev = New System.Windows.Forms.CheckBox With {.Name = "CHK_SamePipeElev", .Text = "Same Pipe Elev", .AutoSize = True}
