@@ -38,6 +38,12 @@ Partial Module FileIO_Mod
             Dim ID As Integer = Order(i).ParamID
             If ID < 0 OrElse ID > Params.Length - 1 OrElse Params(ID) Is Nothing Then Continue For
             If JctType > 0 AndAlso Params(ID).JctType > 0 AndAlso Params(ID).JctType <> JctType Then Continue For
+            ' As the transient pipe tables show them: settling slurry parameters only in that mode,
+            ' and in the Max/Min table only the max/min parameters
+            If ObjType = objtypesEnum.objtypePipeTransient OrElse ObjType = objtypesEnum.objtypePipeTransientMaxMin Then
+                If Output_Mod.IsPipeTransParamSSLOnly(ID) AndAlso Not Workspace_Mod.IsSettlingSlurryMode() Then Continue For
+                If ObjType = objtypesEnum.objtypePipeTransientMaxMin AndAlso Not Output_Mod.IsPipeParamMaxMin(ID) Then Continue For
+            End If
             ParamList.Add(ID)
             UnitFamilyList.Add(Params(ID).UnitType)
             UnitsList.Add(If(Order(i).OutputDisplayUnits, ""))

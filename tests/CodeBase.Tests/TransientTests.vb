@@ -110,6 +110,10 @@ Public Class TransientTests
         Assert.InRange(Cell("Max. Stag. Pressure (psia)") / P.PStagSecMax(Station), 0.999, 1.001)
         Assert.InRange(Cell("Max. Stag. Pressure Time (seconds)") - P.PStagSecMaxTime(Station), -0.005, 0.005)
         Assert.Equal(Station, Cell("Max. Stag. Pressure Station"))
+        ' The Excel export of the table writes its parameters, six columns each, and no more
+        Dim Params As New List(Of Integer)
+        CodeBase.FileIO_Mod.GetListOfOutputParams(CodeBase.ComponentData.objtypesEnum.objtypePipeTransientMaxMin, Params, New List(Of Integer), New List(Of String), 0)
+        Assert.Equal(Grid.Cols - 1, Params.Count * 6)
         ' Joukowsky: a·ΔV/g in feet of liquid, as psi, against the highest pressure at the closed end
         Dim V As Double = 100 / 62.3 / (Math.PI * (6.065 / 12) ^ 2 / 4)
         Dim Joukowsky As Double = P.WavespeedSolver * V / 32.174 * 62.3 / 144
