@@ -396,7 +396,7 @@ Partial Friend Module Units_Mod
     Friend Function Convert_To_lbm_s(ByVal Units As String, Optional ByVal MolecularWeight As Single = -1.0!, Optional ByVal JctIndex As Integer = -1) As Single
         Return ToBase(5, Units) * StdFlowScale(Units, MolecularWeight)
     End Function
-    Friend Function Convert_from_lbm_s(ByVal Units As String, Optional ByVal MolecularWeight As Single = -1.0!, Optional ByVal JctIndex As Integer = -1, Optional ByVal PipeIndex As Integer = -1) As Single
+    Friend Function Convert_from_lbm_s(ByVal Units As String, Optional ByVal MolecularWeight As Single = -1.0!, Optional ByVal StdMassFlow As Single = -1.0!, Optional ByVal ActualFlow As Single = -1.0!) As Single
         Return FromBase(5, Units) / StdFlowScale(Units, MolecularWeight)
     End Function
     Private Function StdFlowScale(ByVal Units As String, ByVal MolecularWeight As Single) As Single

@@ -128,6 +128,20 @@ Public Class TransientTests
         End With
         Assert.Equal(CodeBase.ComponentData.TransientControl.TotalTimeSteps + 1, Points)
         Assert.Equal(Math.Max(Forces.MaxForceIncludes(0), -Forces.MinForceIncludes(0)), Values.Max(Function(F) Math.Abs(F)), 0)
+        ' Select Graph Data's transient junction page: the reservoir's inlet mass flow against time
+        GetType(CodeBase.MDIMain).GetMethod("tb_View_SelectGraphData_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_View_SelectGraphData, Nothing)})
+        Dim GraphData = CodeBase.GlobalDeclarations.FORMGraphData
+        GraphData.tab_Specs.SelectedTabPage = GraphData.tab_TransientJct
+        GraphData.lst_TransientJunctionsSelect.SelectedIndex = 0
+        GraphData.btn_TransientJunctionsAddJunction.PerformClick()
+        With GraphData.tvw_TransientJunctionParameters
+            .tvw_Params.FocusedNode = .tvw_Params.Nodes(0)
+            .CMB_Parameter.SelectedIndex = .CMB_Parameter.Items.Cast(Of Object).ToList().FindIndex(Function(O) O.ToString() = "Mass Flow Rate Inlet")
+        End With
+        GetType(CodeBase.GraphData_Form).GetMethod("mnuGenerate_Click", Flags).Invoke(GraphData, {Nothing, EventArgs.Empty})
+        Dim Inflow = CodeBase.GlobalDeclarations.FORMGraph.GRA_Data.Series.Cast(Of DevExpress.XtraCharts.Series)().Single(Function(S) S.Name.StartsWith("Mass Flow Rate Inlet")).Points
+        Assert.Equal(100, Inflow(0).Values(0), 1)
+        GraphData.Hide()
         ' a new model leaves no output behind for the windows of later tests
         Main.MNU_FileNew()
         Main.Close()
