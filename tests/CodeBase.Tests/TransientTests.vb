@@ -110,6 +110,10 @@ Public Class TransientTests
         Assert.InRange(Cell("Max. Stag. Pressure (psia)") / P.PStagSecMax(Station), 0.999, 1.001)
         Assert.InRange(Cell("Max. Stag. Pressure Time (seconds)") - P.PStagSecMaxTime(Station), -0.005, 0.005)
         Assert.Equal(Station, Cell("Max. Stag. Pressure Station"))
+        ' The Excel export of the table writes its parameters, six columns each, and no more
+        Dim Params As New List(Of Integer)
+        CodeBase.FileIO_Mod.GetListOfOutputParams(CodeBase.ComponentData.objtypesEnum.objtypePipeTransientMaxMin, Params, New List(Of Integer), New List(Of String), 0)
+        Assert.Equal(Grid.Cols - 1, Params.Count * 6)
         ' Joukowsky: a·ΔV/g in feet of liquid, as psi, against the highest pressure at the closed end
         Dim V As Double = 100 / 62.3 / (Math.PI * (6.065 / 12) ^ 2 / 4)
         Dim Joukowsky As Double = P.WavespeedSolver * V / 32.174 * 62.3 / 144
@@ -124,6 +128,20 @@ Public Class TransientTests
         End With
         Assert.Equal(CodeBase.ComponentData.TransientControl.TotalTimeSteps + 1, Points)
         Assert.Equal(Math.Max(Forces.MaxForceIncludes(0), -Forces.MinForceIncludes(0)), Values.Max(Function(F) Math.Abs(F)), 0)
+        ' Select Graph Data's transient junction page: the reservoir's inlet mass flow against time
+        GetType(CodeBase.MDIMain).GetMethod("tb_View_SelectGraphData_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_View_SelectGraphData, Nothing)})
+        Dim GraphData = CodeBase.GlobalDeclarations.FORMGraphData
+        GraphData.tab_Specs.SelectedTabPage = GraphData.tab_TransientJct
+        GraphData.lst_TransientJunctionsSelect.SelectedIndex = 0
+        GraphData.btn_TransientJunctionsAddJunction.PerformClick()
+        With GraphData.tvw_TransientJunctionParameters
+            .tvw_Params.FocusedNode = .tvw_Params.Nodes(0)
+            .CMB_Parameter.SelectedIndex = .CMB_Parameter.Items.Cast(Of Object).ToList().FindIndex(Function(O) O.ToString() = "Mass Flow Rate Inlet")
+        End With
+        GetType(CodeBase.GraphData_Form).GetMethod("mnuGenerate_Click", Flags).Invoke(GraphData, {Nothing, EventArgs.Empty})
+        Dim Inflow = CodeBase.GlobalDeclarations.FORMGraph.GRA_Data.Series.Cast(Of DevExpress.XtraCharts.Series)().Single(Function(S) S.Name.StartsWith("Mass Flow Rate Inlet")).Points
+        Assert.Equal(100, Inflow(0).Values(0), 1)
+        GraphData.Hide()
         ' a new model leaves no output behind for the windows of later tests
         Main.MNU_FileNew()
         Main.Close()
