@@ -68,8 +68,9 @@ Partial Module Output_Mod
     'Valve summary
     Private Const ValveSumTYPE As Integer = 1, ValveSumVR As Integer = 2, ValveSumMR As Integer = 3, ValveSumDPSTAGFRIC As Integer = 4
     Private Const ValveSumDHFRIC As Integer = 5, ValveSumPSTATIN As Integer = 6, ValveSumPSTATOUT As Integer = 7, ValveSumCV As Integer = 8
-    Private Const ValveSumKV As Integer = 9, ValveSumK As Integer = 10, ValveSumPCTOPEN As Integer = 11, ValveSumAREAOPEN As Integer = 12
-    Private Const ValveSumSTATUS As Integer = 13, ValveSumNAME As Integer = 14, ValveSumVRACC As Integer = 15, ValveSumMRACC As Integer = 16
+    ' The state and name are 11 and 12, as GetValveSumTextOnlyVars reads them
+    Private Const ValveSumKV As Integer = 9, ValveSumK As Integer = 10, ValveSumPCTOPEN As Integer = 18, ValveSumAREAOPEN As Integer = 19
+    Private Const ValveSumSTATUS As Integer = 11, ValveSumNAME As Integer = 12, ValveSumVRACC As Integer = 15, ValveSumMRACC As Integer = 16
     Private Const ValveSumNumOutputs As Integer = 26 'the transient output file's valve record reads 1 to 26
 
     'Tank summary: 3 to 10 are set up by number

@@ -83,8 +83,8 @@ Partial Module SolveMod
         CVALVE = 8
         KVALVE = 9
         CalcK = 10
-        PercentOpen = 11
-        CalcAreaFromCV = 12
+        PercentOpen = 18
+        CalcAreaFromCV = 19
         CalcAreaFromK = 13
         CalcFlowAccum = 15
         CalcMassAccum = 16
