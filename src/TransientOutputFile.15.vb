@@ -689,6 +689,9 @@ Partial Friend Class TransientOutputFile
                         Next K
                     Next J
                     tempForceSet = Nothing
+                Else
+                    ' A set removed since the run: its values are passed over to the next ID
+                    RecordOffset = RecordOffset + 4 * NumValues
                 End If
             Next I
 
