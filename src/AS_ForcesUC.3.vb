@@ -179,11 +179,12 @@ Partial Public Class AS_ForcesUC
 		FMgr = Nothing
 
 		'------------------------------------------------------------------------------------------------
-		ForcesData.SyncInternalData()
-
 		If ViaTimer = False Then
 			ForceSetManager.CheckForceSetsForProblems(False, True, False, True) ' No messages on user form exits...
 		End If
+
+		' After the check, so the copy holds the stations it finds (as the run left them)
+		ForcesData.SyncInternalData()
 
 
 	End Sub

@@ -2374,16 +2374,14 @@ Friend Class ForceSetManager_Cls
                 .RowData(ForceSetGridRowNum) = ForceSetManager.ForceSetObj(ForceSetIndex).ForceSetID
 
                 .TextMatrix(ForceSetGridRowNum, grdForceSetColEnum.grdForceSetColFixed) = ForceSetGridRowNum  'Put number in fixed column at beginning of each row
-                'check apply box or not
-                If ShowApplyCol Then
-                    If ForceSetManager.ForceSetObj(ForceSetIndex).Apply Then
-                        .Cell(CellPropertySettings.flexcpChecked, ForceSetGridRowNum, grdForceSetColEnum.grdForceSetColApply, ForceSetGridRowNum, grdForceSetColEnum.grdForceSetColApply) = CellCheckedSettings.flexChecked
-                    Else
-                        .Cell(CellPropertySettings.flexcpChecked, ForceSetGridRowNum, grdForceSetColEnum.grdForceSetColApply, ForceSetGridRowNum, grdForceSetColEnum.grdForceSetColApply) = CellCheckedSettings.flexUnchecked
-                    End If
-
-                    .Cell(CellPropertySettings.flexcpPictureAlignment, ForceSetGridRowNum, grdForceSetColEnum.grdForceSetColApply, ForceSetGridRowNum, grdForceSetColEnum.grdForceSetColApply) = PictureAlignmentSettings.flexPicAlignCenterCenter
+                'check apply box or not (also when the column is hidden, so the panel's OK keeps each set's Apply)
+                If ForceSetManager.ForceSetObj(ForceSetIndex).Apply Then
+                    .Cell(CellPropertySettings.flexcpChecked, ForceSetGridRowNum, grdForceSetColEnum.grdForceSetColApply, ForceSetGridRowNum, grdForceSetColEnum.grdForceSetColApply) = CellCheckedSettings.flexChecked
+                Else
+                    .Cell(CellPropertySettings.flexcpChecked, ForceSetGridRowNum, grdForceSetColEnum.grdForceSetColApply, ForceSetGridRowNum, grdForceSetColEnum.grdForceSetColApply) = CellCheckedSettings.flexUnchecked
                 End If
+
+                .Cell(CellPropertySettings.flexcpPictureAlignment, ForceSetGridRowNum, grdForceSetColEnum.grdForceSetColApply, ForceSetGridRowNum, grdForceSetColEnum.grdForceSetColApply) = PictureAlignmentSettings.flexPicAlignCenterCenter
 
                 PipeIndex = PipeIndexFromTag(CInteger(CStr(ForceSetManager.ForceSetObj(ForceSetIndex).FromPipeTag), False))
                 'type column first
