@@ -239,6 +239,8 @@ Partial Friend Class Scenario
         GetInputLine("ForceSetsApplied", LineIndex, InputLine, ErrLocation)
         If (LineIndex = 0) And ExitCode Then Exit Sub
         If LineIndex > 0 Then
+            ' The list is written with colons (BuildDataString(2, ...)); the number readers split at commas.
+            InputLine = InputLine.Replace(":"c, ","c)
             IntDummy1 = 1
             ' The first integer on the line is the count of entries that follow, and the same
             ' IntDummy1 is passed to every read. E.g. "3 2 0 5" gives a count of 3; then 2, 0 and
