@@ -426,7 +426,7 @@ Partial Friend Class GraphData_Form
         Me.ToolStripMenuItem4 = New System.Windows.Forms.ToolStripMenuItem With {.Name = "ToolStripMenuItem4", .Text = "Tool Strip Menu Item4"}
         Me.Label4 = New System.Windows.Forms.Label With {.Name = "Label4", .Text = "Label4"}
         Me.lbl_PvSShowCompositePumpCurves = New System.Windows.Forms.Label With {.Name = "lbl_PvSShowCompositePumpCurves", .Text = "Show Composite Pump Curve", .AutoSize = True}
-        Me.tvw_PVSMultiPump = New GraphDataMultiPump_Form With {.Name = "tvw_PVSMultiPump", .Size = New Size(260, 200)}
+        Me.tvw_PVSMultiPump = New GraphDataMultiPump_Form With {.Name = "tvw_PVSMultiPump", .Size = New Size(420, 200)}
         Me.tl_PVSTop = New AFTTableLayout With {.Name = "tl_PVSTop"}
         Me.pnl_PvSXUnits = New System.Windows.Forms.Panel With {.Name = "pnl_PvSXUnits"}
         Me.cmb_PVSFlowType = New System.Windows.Forms.ComboBox With {.Name = "cmb_PVSFlowType"}
