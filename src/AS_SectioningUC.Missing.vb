@@ -4,9 +4,10 @@ Option Explicit On
 ' AS_SectioningUC: the allowable error options, checklist marks and transient settings it uses.
 Partial Friend Class AS_SectioningUC
 
-    ' Allowable error options (FRM_AllowableError, in tab order) and their preset percentages.
+    ' Allowable error options (FRM_AllowableError, in tab order) and their preset percentages, as
+    ' the options' CheckedChanged handlers set them.
     Private Const gnLowError As Integer = 0, gnDefaultError As Integer = 1, gnHighError As Integer = 2, gnUserError As Integer = 3
-    Private Const gnLowErrorPCT As Single = 1, gnDefaultErrorPCT As Single = 5, gnHighErrorPCT As Single = 10
+    Private Const gnLowErrorPCT As Single = 5, gnDefaultErrorPCT As Single = 10, gnHighErrorPCT As Single = 15
 
     ' Checklist marks of the main window that sectioning changes.
     Private Enum enumReset

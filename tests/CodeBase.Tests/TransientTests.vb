@@ -112,7 +112,7 @@ Public Class TransientTests
         Assert.Equal(Station, Cell("Max. Stag. Pressure Station"))
         ' Joukowsky: a·ΔV/g in feet of liquid, as psi, against the highest pressure at the closed end
         Dim V As Double = 100 / 62.3 / (Math.PI * (6.065 / 12) ^ 2 / 4)
-        Dim Joukowsky As Double = P.WavespeedSolver * V / 32.174 * 62.3 / 144
+        Dim Joukowsky As Double = P.Wavespeed * V / 32.174 * 62.3 / 144
         Dim Rise As Double = P.PStagSecMax(P.NSections) - P.OutputPressureStag(2)
         Assert.InRange(Rise / Joukowsky, 0.9, 1.2)
         ' The force file holds the set's force at each stored step, the largest the force summary's
