@@ -472,28 +472,28 @@ Friend Module CommonControls
         End If
     End Sub
 
-    ' A box the window disables (or makes read-only, as EnableTextBox does), or hides (itself or
-    ' its frame) while it is shown, is not in use; a box hidden only by a tab page not in front
-    ' still is.
+    ' A box the window disables (or makes read-only, as EnableTextBox does), itself or its frame,
+    ' or hides while it is shown, is not in use; a box hidden (or, under Mono, disabled) only by a
+    ' tab page not in front still is.
     Private Function BoxInUse(ByVal Box As Control) As Boolean
-        If Not Box.Enabled OrElse (TypeOf Box Is TextBoxBase AndAlso DirectCast(Box, TextBoxBase).ReadOnly) Then Return False
+        If TypeOf Box Is TextBoxBase AndAlso DirectCast(Box, TextBoxBase).ReadOnly Then Return False
         Dim f As Form = Box.FindForm()
-        If Box.Visible OrElse f Is Nothing OrElse Not f.Visible Then Return True
+        Dim Shown As Boolean = Box.Visible OrElse f Is Nothing OrElse Not f.Visible
         Dim c As Control = Box
         Do While c IsNot Nothing AndAlso c IsNot f
-            If Not TypeOf c Is TabPage AndAlso Not OwnVisible(c) Then Return False
+            If Not TypeOf c Is TabPage AndAlso (Not OwnState(c, "is_enabled", 4) OrElse (Not Shown AndAlso Not OwnState(c, "is_visible", 2))) Then Return False
             c = c.Parent
         Loop
         Return True
     End Function
-    ' A control's own Visible setting, which Visible does not tell while a parent is hidden (Mono
-    ' keeps it in is_visible, the framework in state bit 2).
-    Private Function OwnVisible(ByVal c As Control) As Boolean
+    ' A control's own Enabled or Visible setting, which those do not tell while a parent is off
+    ' (Mono keeps them in is_enabled and is_visible, the framework in state bits 4 and 2).
+    Private Function OwnState(ByVal c As Control, ByVal Field As String, ByVal Bit As Integer) As Boolean
         Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-        Dim Own As Reflection.FieldInfo = GetType(Control).GetField("is_visible", Flags)
+        Dim Own As Reflection.FieldInfo = GetType(Control).GetField(Field, Flags)
         If Own IsNot Nothing Then Return CBool(Own.GetValue(c))
         Dim State As Reflection.MethodInfo = GetType(Control).GetMethod("GetState", Flags, Nothing, {GetType(Integer)}, Nothing)
-        Return If(State Is Nothing, c.Visible, CBool(State.Invoke(c, New Object() {2})))
+        Return If(State Is Nothing, If(Bit = 4, c.Enabled, c.Visible), CBool(State.Invoke(c, New Object() {Bit})))
     End Function
 
     ' The same check for a value (a number or its text); Extra is added to the message.

@@ -596,7 +596,8 @@ Partial Friend Class Pump_Form
             'Load viscosity correction
             LoadingPumpViscosityCorrectionData = True
             If .ViscosityCorrection <> ViscosityCorrectionType.NoViscosityCorrection Then
-                CHK_ViscosityCorrection.Checked = True
+                ' Set by its state: Mono raises CheckStateChanged, which loads the correction, only then.
+                CHK_ViscosityCorrection.CheckState = CheckState.Checked
             Else
                 'No viscosity data loaded, set check box but don't trip correct factor screen to appear
                 CHK_ViscosityCorrection.Checked = False
