@@ -322,8 +322,7 @@ Partial Friend Class CurveFit_Form
         '900): the tree with Create and Delete, the status the ConfigurationStatus property writes
         'and Accept, which that property enables with it.
         Me.PNL_PumpConfigs.Width = 200
-        Lay(Me, Me.PNL_PumpConfigs, "LBL_PumpConfigurations 6 6 188 16", "TVW_PumpConfigs 6 24 188 300", "BTN_Create 6 330 90 23", "BTN_Delete 104 330 90 23",
-            "LBL_ConfigurationStatus 6 360 188 80", "BTN_Accept 6 446 188 23")
+        Lay(Me, Me.PNL_PumpConfigs, "LBL_PumpConfigurations 6 6 188 16")
         Place(Me.FRM_Optional, Me.LBL_ConfigName, Me.TXT_ConfigName, Me.LBL_RPM, Me.CMB_RPM, Me.LBL_ImpellerDia, Me.CMB_ImpellerDia, Me.CMB_ImpellerDiaUnits)
         Place(Me.FRM_CompressorMap_Configs, Me.LBL_CompressorMap_ConfigName, Me.TXT_CompressorMap_ConfigName, Me.LBL_IGV_Angle, Me.CMB_IGV_Angle, Me.LBL_CompressoreMap_Speed, Me.CMB_CorrectedSpeed)
         Place(Me.FRM_BEP, Me.OPT_BEP_Calculate, Me.OPT_BEP_UserSpecified, Me.TXT_BEP, Me.LBL_BEPUnits)
@@ -332,6 +331,52 @@ Partial Friend Class CurveFit_Form
         Place(Me.FRM_POR, Me.OPT_PORNone, Me.OPT_PORHIStandard, Me.LBL_SpecificSpeed, Me.CMB_HIStandard, Me.OPT_PORAPI610, Me.OPT_PORUserSpec, Me.LBL_PORLowEnd, Me.TXT_PORLow, Me.LBL_PORLowBEPQ, Me.LBL_PORHighEnd, Me.TXT_PORHigh, Me.LBL_PORHighBEPQ)
         Place(Me.FRM_AOR, Me.OPT_AORNone, Me.OPT_AORUserSpec, Me.LBL_AORFlowUnits, Me.LBL_AORFullSpeed, Me.TXT_AORLowFlowFullSpeed, Me.LBL_AORFlowUnitsLower, Me.LBL_AORMinSpeed, Me.TXT_AORHighFlowFullSpeed, Me.LBL_AORFlowUnitsUpper, Me.LBL_AORLowFlow, Me.TXT_AORLowFlowMinSpeed, Me.LBL_AORHighFlow, Me.TXT_AORHighFlowMinSpeed)
         Place(Me._FRM_TabFolder_1, Me.FRM_Optional, Me.FRM_CompressorMap_Configs, Me.FRM_BEP, Me.FRM_Runout, Me.FRM_NPSH, Me.FRM_POR, Me.FRM_AOR)
+        'A configuration's name, speed and impeller (a compressor map's name, IGV angle and speed)
+        'sit in the configurations column above its status, as the compressor map layout takes
+        'them (it puts the status under them and Accept 20 higher). The configuration data page
+        'holds the BEP, runout and NPSH frames down the left and POR and AOR beside them where the
+        'pump layout moves them (it closes up POR's HI and API rows and lays out AOR's low and high
+        'ends); for solids, "Other Solids Parameters", the M exponent and terminal velocity frames
+        'at the left and the particle sizes at 242. Each frame shows once its usage's layout shows
+        'it. The solids panel holds the name, the constants (two to a row) and the distribution.
+        Lay(Me, Me.PNL_PumpConfigs, "TVW_PumpConfigs 6 24 188 200", "BTN_Create 6 230 90 23", "BTN_Delete 104 230 90 23", "FRM_Optional 6 258 188 100",
+            "FRM_CompressorMap_Configs 6 258 188 110", "LBL_ConfigurationStatus 6 366 188 40", "BTN_Accept 6 440 188 23")
+        Lay(Me, Me.FRM_Optional, "LBL_ConfigName 8 21 72 16 Config Name", "TXT_ConfigName 82 18 98 20", "LBL_RPM 8 44 72 26 RPM", "CMB_RPM 82 44 98 21",
+            "LBL_ImpellerDia 8 70 72 26 Impeller Dia", "CMB_ImpellerDia 82 70 44 21", "CMB_ImpellerDiaUnits 128 70 52 21")
+        Lay(Me, Me.FRM_CompressorMap_Configs, "LBL_CompressorMap_ConfigName 8 21 72 16 Config Name", "TXT_CompressorMap_ConfigName 82 18 98 20",
+            "LBL_IGV_Angle 8 47 72 16 IGV Angle", "CMB_IGV_Angle 82 44 98 21", "LBL_CompressoreMap_Speed 8 68 172 16 Corrected Speed:", "CMB_CorrectedSpeed 82 84 98 21")
+        Lay(Me, Me._FRM_TabFolder_1, "FRM_BEP 8 8 300 75 BEP Flow Rate", "FRM_Runout 8 89 300 50 Runout Flow", "FRM_NPSH 8 145 300 50 NPSH",
+            "FRM_POR 316 8 360 175 POR", "FRM_AOR 316 191 360 150 AOR", "FRM_MExponent 16 8 220 68 M (Stratification Ratio Exponent)",
+            "FRM_TermVelParam 16 82 220 62 Terminal Velocity Parameter", "FRM_ParticleSize 242 8 240 100 Particle Size")
+        Lay(Me, Me.FRM_BEP, "OPT_BEP_Calculate 10 20 100 20 Calculate", "OPT_BEP_UserSpecified 10 44 110 20 User Specified", "TXT_BEP 130 43 70 20", "LBL_BEPUnits 205 46 90 16")
+        Lay(Me, Me.FRM_Runout, "TXT_RunoutFlowRate 10 20 70 20", "LBL_RunOutUnits 85 23 90 16")
+        Lay(Me, Me.FRM_NPSH, "LBL_NPSH 10 23 110 16 Affinity Exponent:", "TXT_NPSHVarSpeed 125 20 50 20")
+        Lay(Me, Me.FRM_POR, "OPT_PORNone 10 20 100 20 None", "OPT_PORHIStandard 10 44 100 20 HI Standard", "LBL_SpecificSpeed 118 47 128 16 Specific Speed:",
+            "CMB_HIStandard 248 44 104 21", "OPT_PORAPI610 10 70 100 20 API 610", "OPT_PORUserSpec 10 96 110 20 User Specified", "LBL_PORLowEnd 28 125 60 16 Low End:",
+            "TXT_PORLow 90 122 50 20", "LBL_PORLowBEPQ 145 125 100 16 % of BEP Flow", "LBL_PORHighEnd 28 151 60 16 High End:", "TXT_PORHigh 90 148 50 20",
+            "LBL_PORHighBEPQ 145 151 100 16 % of BEP Flow")
+        Lay(Me, Me.FRM_AOR, "OPT_AORNone 10 20 100 20 None", "OPT_AORUserSpec 10 44 110 20 User Specified", "LBL_AORFlowUnits 130 47 220 16", "LBL_AORLowFlow 64 70 58 16 Low Flow",
+            "LBL_AORHighFlow 130 70 58 16 High Flow", "LBL_AORFullSpeed 8 95 56 16 Full Speed", "TXT_AORLowFlowFullSpeed 64 92 58 20", "TXT_AORHighFlowFullSpeed 130 92 58 20",
+            "LBL_AORMinSpeed 8 121 56 16 Min Speed", "TXT_AORLowFlowMinSpeed 64 118 58 20", "TXT_AORHighFlowMinSpeed 130 118 58 20", "LBL_AORFlowUnitsLower 126 95 90 16",
+            "LBL_AORFlowUnitsUpper 126 121 90 16")
+        Lay(Me, Me.FRM_MExponent, "OPT_MCalc_Calculated 10 18 100 20 Calculated", "OPT_MCalc_User 10 42 105 20 User Specified", "BTN_SlurryCalcM 120 14 94 23 M Curve Fit...", "TXT_MValue 120 41 50 20")
+        Lay(Me, Me.FRM_TermVelParam, "OPT_TermVelParam_ShapeFactorK 10 18 125 20 Shape Factor (K)", "OPT_TermVelParam_VtVts 10 38 125 20 Vt / Vts (Xi)", "TXT_SolidTermVelParam 140 28 60 20")
+        Lay(Me, Me.FRM_ParticleSize, "LBL_D50 10 22 40 16 &d50:", "TXT_D50 55 19 70 20", "CMB_D50_Units 130 19 100 21", "LBL_D85 10 48 40 16 &d85:", "TXT_D85 55 45 70 20",
+            "LBL_MaxParticleDiameter 10 74 40 16 &d100:", "TXT_D100 55 71 70 20")
+        For Each c As Control In New Control() {Me.FRM_BEP, Me.FRM_Runout, Me.FRM_NPSH, Me.FRM_POR, Me.FRM_AOR, Me.FRM_MExponent, Me.FRM_TermVelParam, Me.FRM_ParticleSize, Me.FRM_CompressorMap_Configs, Me.LBL_AORFlowUnitsLower, Me.LBL_AORFlowUnitsUpper, Me.LBL_Affinity, Me.TXT_CheckPct}
+            c.Visible = False
+        Next
+        Lay(Me, Me.PNL_SolidProps, "LBL_SolidName 8 9 80 16 Solids Name:", "TXT_SolidName 92 6 200 20", "FRM_SolidConstants 6 32 776 100 Solid Constants",
+            "FRM_MeshData 6 138 520 154 Particle Size Distribution")
+        Lay(Me, Me.FRM_SolidConstants, "CHK_ConstantSolidProps 10 18 140 20 Constant Properties", "LBL_SolidTempUnits 400 21 110 16 Temperature Units:",
+            "CMB_SolidTemperatureUnits 515 18 100 21", "LBL_SolidDensity 10 47 115 16 &Density:", "TXT_SolidDensity 130 44 70 20", "CMB_SolidDensityUnits 205 44 110 21",
+            "LBL_SolidSpecifiHeat 10 73 115 16 Specific &Heat:", "TXT_SolidSpecificHeat 130 70 70 20", "CMB_SolidSpecificHeatUnits 205 70 110 21",
+            "LBL_SolidConductivity 400 47 115 16 Thermal &Conductivity:", "TXT_SolidConductivity 515 44 70 20", "CMB_SolidConductivityUnits 590 44 110 21",
+            "LBL_SolidBulkMod 400 73 115 16 &Bulk Modulus:", "TXT_SolidBulkMod 515 70 70 20", "CMB_SolidBulkModUnits 590 70 110 21",
+            "LBL_PropNote 10 47 600 16 The properties vary with temperature: they are entered on the Solids Property Data page.")
+        Lay(Me, Me.FRM_MeshData, "CHK_UseMeshData 10 18 230 20 Use Particle Size Distribution Table", "LBL_MeshDataType 245 21 62 16 Mesh Type:", "CMB_MeshDataType 310 18 200 21",
+            "GRD_MeshData 10 46 300 100")
+        Me.PNL_SolidProps.Height = 298
         Place(Me.FRM_Enthalpy, Me.LBL_RefTemp, Me.TXT_RefTemp, Me.LBL_RefTempUnits, Me.LBL_RefEnthalpy, Me.TXT_RefEnthalpy, Me.LBL_RefEnthUnits, Me.CMB_RefEnthalpyUnits, Me.BTN_EnthalpyInfo, Me.LBL_EnthPress, Me.LBL_PressEnthUnits, Me.CMB_PressEnthUnits, Me.BTN_EditEnthalpyPressures, Me.GRD_PressEnthalpy)
         Place(Me.FRM_DensityPressures, Me.LBL_PressDensityUnits, Me.CMB_PressDensityUnits, Me.BTN_EditDensityPressures, Me.BTN_DensityInfo, Me.GRD_PressDensity)
         Place(Me.FRM_Constants, Me.BTN_FluidConstantsInfo, Me.GRD_FluidConstants)

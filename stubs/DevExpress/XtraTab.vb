@@ -139,7 +139,12 @@ Namespace DevExpress.XtraTab
                 ElseIf v AndAlso Home IsNot Nothing Then
                     Home.Hidden.Remove(Me)
                     Dim shown = Home.TabPages.All().Take(HomeIndex).Count(Function(p) p.Parent Is Home)
-                    Home.BasePages().Insert(shown, Me) : Home = Nothing
+                    ' The page in front stays in front (Mono kept its index, showing the page put back
+                    ' in the strip as chosen over the page still drawn).
+                    Dim front = Home.SelectedTab
+                    Home.BasePages().Insert(shown, Me)
+                    If front IsNot Nothing Then Home.SelectedTab = front
+                    Home = Nothing
                 End If
             End Set
         End Property
