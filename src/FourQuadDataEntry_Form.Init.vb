@@ -166,8 +166,11 @@ Partial Public Class FourQuadDataEntry_Form
             Put(Page.Item1, Page.Item2, 0, 0, 380, 410)
             If Page.Item3 IsNot Nothing Then Put(Page.Item1, Page.Item3, 25, 25, 330, 360)
         Next
-        Put(Me.TAB_Curve_HeadGraph, Me.TRK_4QOP, 20, 280, 340, 30)
-        Put(Me.TAB_Curve_HeadGraph, Me.PNL_SSOP, 20, 250, 170, 24)
+        ' The operating point slider and its value sit on the graph shown (the tab change moves them
+        ' there), hidden until the steady-state operating point method shows them.
+        Put(Me.GRA_Head, Me.TRK_4QOP, 20, 280, 340, 30)
+        Put(Me.GRA_Head, Me.PNL_SSOP, 20, 250, 170, 24)
+        Me.TRK_4QOP.Visible = False : Me.PNL_SSOP.Visible = False
         Put(Me.PNL_SSOP, Me.LBL_4QOPTestVal, 0, 4, Text:="Tested OP:")
         Put(Me.PNL_SSOP, Me.TXT_4QOPTestVal, 75, 1, 60)
         Put(Me.Panel1, Me.BTN_CopyImage, 0, 446, 26, 23, "")

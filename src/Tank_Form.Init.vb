@@ -452,7 +452,9 @@ Partial Friend Class Tank_Form
         OptionalFrames(Me, Me._FRM_TabFolder_4)
         Me.OPT_HeatType_Temperature.Text = "Temperature"
         Me.OPT_HeatType_Enthalpy.Text = "Enthalpy"
-        Put(Me._FRM_TabFolder_4, OptionGroup(Me.OPT_HeatType_Temperature, Me.OPT_HeatType_Enthalpy), 250, 240)
+        ' The heat type choices have no caption and nothing reads them (their handlers are empty): hidden.
+        Dim HeatType As Panel = OptionGroup(Me.OPT_HeatType_Temperature, Me.OPT_HeatType_Enthalpy)
+        Put(Me._FRM_TabFolder_4, HeatType, 250, 240) : HeatType.Visible = False
         Dim F5 As Control = Me._FRM_TabFolder_5
         Put(F5, Me.FRM_Sizing, 17, 12, 300, 90, "Cost Report")
         Put(Me.FRM_Sizing, Me.OPT_IncludeCost_DoNotInclude, 10, 20, Text:="Do Not Inclu&de Cost in Report")

@@ -787,8 +787,10 @@ Namespace C1.Win.C1FlexGrid
             Return a
         End Function
 
-        Private Function Measure(r As Integer, c As Integer) As Size
-            Dim sz = TextRenderer.MeasureText(CellText(r, c), Font, New Size(Integer.MaxValue, Integer.MaxValue), TextFormatFlags.NoPrefix)
+        Private Function Measure(r As Integer, c As Integer, Optional wrapped As Boolean = False) As Size
+            ' A heading cell wraps its text at the column's width, as DrawCell draws it.
+            Dim sz = If(wrapped, TextRenderer.MeasureText(CellText(r, c), Font, New Size(Math.Max(1, ColW(c) - 5), Integer.MaxValue), TextFormatFlags.NoPrefix Or TextFormatFlags.WordBreak),
+                        TextRenderer.MeasureText(CellText(r, c), Font, New Size(Integer.MaxValue, Integer.MaxValue), TextFormatFlags.NoPrefix))
             Dim cd = GetCell(r, c, False)
             If cd IsNot Nothing AndAlso cd.Check > 0 Then sz.Width += 16
             Return New Size(sz.Width + 6, sz.Height + 4)
@@ -825,7 +827,7 @@ Namespace C1.Win.C1FlexGrid
         Public Sub AutoSizeRow(row As Integer)
             Dim h = DefaultRowHeight
             For c = 0 To Cols - 1
-                If Not ColList(c).Hidden Then h = Math.Max(h, Measure(row, c).Height)
+                If Not ColList(c).Hidden Then h = Math.Max(h, Measure(row, c, row < mFixedRows OrElse c < mFixedCols).Height)
             Next
             RowHeight(row) = h
         End Sub
