@@ -275,13 +275,11 @@ Partial Friend Class CheckValve_Form
         Me.ClientSize = New Size(821, 712)
         JunctionHeader(Me, 725)
         Put(Me, Me.FRM_Pipes, 353, 2, 250, 48, "")
-        'SetPipeLabels writes the pipes with their captions into the connected pipe labels.
+        'SetPipeLabels writes the pipes' numbers beside their captions.
         Put(Me.FRM_Pipes, Me.LBL_UpstreamPipe, 8, 13, Text:="Upstream Pipe:")
-        Put(Me.FRM_Pipes, Me.LBL_ConnectedPipe_Upstream, 8, 13, 235, 15, "")
+        Put(Me.FRM_Pipes, Me.LBL_ConnectedPipe_Upstream, 112, 13, 130, 15, "")
         Put(Me.FRM_Pipes, Me.LBL_DownstreamPipe, 8, 29, Text:="Downstream Pipe:")
-        Put(Me.FRM_Pipes, Me.LBL_ConnectedPipe_Downstream, 8, 29, 235, 15, "")
-        Me.LBL_UpstreamPipe.Visible = False
-        Me.LBL_DownstreamPipe.Visible = False
+        Put(Me.FRM_Pipes, Me.LBL_ConnectedPipe_Downstream, 112, 29, 130, 15, "")
         Put(Me, Me.FRM_Elevation, 353, 52, 360, 70, "Ele&vation")
         Put(Me.FRM_Elevation, Me.LBL_ElevationIn, 8, 21, Text:="Inlet:")
         Put(Me.FRM_Elevation, Me.TXT_Elevation, 55, 18, 63)

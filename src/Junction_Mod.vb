@@ -638,8 +638,10 @@ Friend Module Junction_Mod
     End Sub
 
     ''' <summary>
-    ''' Names the connected pipes on a window: upstream and downstream when the junction has a
-    ''' direction, otherwise just the pipes.
+    ''' Puts the connected pipes' numbers, or None, beside the window's captions: upstream (a pipe
+    ''' number the junction holds positive, as the windows' own SetConnectedPipeLabels read it) and
+    ''' downstream when the junction has a direction, otherwise all its pipes. The windows read the
+    ''' label back as a pipe number (Jump, the pipe's tool tip) or None.
     ''' </summary>
     Friend Sub SetPipeLabels(ByRef Form As iCommonJunctionForm, ByVal Directional As Boolean)
         Dim Jct As JunctionCommon = JctObj(Form.cCurrentJctIndex)
@@ -648,20 +650,15 @@ Friend Module Junction_Mod
         For I As Integer = 1 To Jct.NumberOfPipes
             Dim P As Integer = Jct.PipeIndexSigned(I)
             If P = 0 Then Continue For
-            Dim Text As String = "P" & ToSTR(PipeObj(Math.Abs(P)).Number)
-            If Directional And P > 0 Then
+            Dim Text As String = ToSTR(PipeObj(Math.Abs(P)).Number)
+            If Directional And P < 0 Then
                 Down &= If(Down = "", "", ", ") & Text
             Else
                 Up &= If(Up = "", "", ", ") & Text
             End If
         Next
-        If Directional Then
-            Form.cLBL_ConnectedPipe_Upstream.Text = "Upstream Pipe: " & If(Up = "", "None", Up)
-            Form.cLBL_ConnectedPipe_Downstream.Text = "Downstream Pipe: " & If(Down = "", "None", Down)
-        Else
-            Form.cLBL_ConnectedPipe_Upstream.Text = "Connected Pipes: " & If(Up = "", "None", Up)
-            Form.cLBL_ConnectedPipe_Downstream.Text = ""
-        End If
+        Form.cLBL_ConnectedPipe_Upstream.Text = If(Up = "", "None", Up)
+        Form.cLBL_ConnectedPipe_Downstream.Text = If(Directional, If(Down = "", "None", Down), "")
     End Sub
 
     ''' <summary>

@@ -114,7 +114,8 @@ Friend Class ReliefValve_Form
         AddRow("Initial pressure as", Flow(OPT_InitialPressurePressure, OPT_InitialPressureHead))
         AddRow("Initial pressure", TXT_InitialPressure, CMB_InitialPressureUnits)
         AddRow(LBL_InitialTemperature, TXT_InitialTemperature, CMB_InitialTemperatureUnits)
-        AddRow("Connected pipes", Flow(LBL_ConnectedPipe_Upstream, LBL_ConnectedPipe_Downstream))
+        AddRow("Upstream pipe", LBL_ConnectedPipe_Upstream)
+        AddRow("Downstream pipe", LBL_ConnectedPipe_Downstream)
         TAB_Specs.Controls.Add(Grid)
         TAB_Notes.Controls.Add(TXT_Notes)
         Dim Optional1 As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .FlowDirection = FlowDirection.TopDown}
