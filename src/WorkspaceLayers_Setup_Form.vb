@@ -27,7 +27,12 @@ Friend Class WorkspaceLayers_Setup_Form
             Pages.TabPages(0).Dispose()
         End While
         If Row.LayerCategory = LayerCategoryEnum.ColorResultsAnimations Then
-            AddPage("Colour Map", New WorkspaceLayers_ColorMap_Form(Row.LayerID))
+            Dim ColorMap As New WorkspaceLayers_ColorMap_Form(Row.LayerID)
+            'The third colour option takes the room its caption needs (the designer's 133 pixels
+            'wrapped "Color Pipes and Labels" onto a second, hidden line), its frame with it
+            ColorMap.OPT_ColorBoth.AutoSize = True
+            ColorMap.FRM_MapOptions.Width = Math.Max(ColorMap.FRM_MapOptions.Width, ColorMap.OPT_ColorBoth.Right + 6)
+            AddPage("Colour Map", ColorMap)
         Else
             AddPage("Pipe Text", New WorkspaceLayers_DisplayText_Form With {.Usage = WorkspaceLayers_DisplayText_Form.FormUsage.Pipes})
             AddPage("Junction Text", New WorkspaceLayers_DisplayText_Form With {.Usage = WorkspaceLayers_DisplayText_Form.FormUsage.Jcts})
