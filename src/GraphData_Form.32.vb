@@ -515,6 +515,11 @@ Partial Friend Class GraphData_Form
             frmF.Top = chklst_Forces.PointToScreen(New Point(0, 0)).Y - 160 - 8
             frmF.Left = Me.PointToScreen(Me.Location).X + Me.Width - frmF.Width - 5
         End If
+        ' The pop-up stays on the screen: above a list near the top of a window at the screen's top
+        ' left it was placed off the screen, out of reach.
+        Dim Area As Rectangle = Screen.FromControl(Me).WorkingArea
+        frmF.Left = Math.Max(Area.Left, Math.Min(frmF.Left, Area.Right - frmF.Width))
+        frmF.Top = Math.Max(Area.Top, Math.Min(frmF.Top, Area.Bottom - frmF.Height))
 
         ' The Deactivate handler is removed in frmFLostFocus, so reopening the pop-up attaches it
         ' only once.
