@@ -127,11 +127,25 @@ Partial Friend Class ExcelExportManager
         End If
 
 
+        ' A block of rows for each object, and for a waterhammer run's pipes one for each of its
+        ' transient output stations, as the transient pipe table lists them: {tag, index, station}
+        Dim Blocks As New List(Of Integer())
+        For Each TagIndex As KeyValuePair(Of Integer, Integer) In ObjectTagIndexList
+            If ExportItem.SourceObjectType = ComponentData.objtypesEnum.objtypePipeTransient AndAlso FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeTransientWH Then
+                For Sec As Integer = 1 To PipeObj(TagIndex.Value).NumTransientOutputSections
+                    Blocks.Add({TagIndex.Key, TagIndex.Value, CInt(PipeObj(TagIndex.Value).TransientOutputSection(Sec))})
+                Next
+            Else
+                Blocks.Add({TagIndex.Key, TagIndex.Value, -1})
+            End If
+        Next
+
         If ExportItem.ExcelHeader Then
 
             nTS = 0
 
-            For Each CurSourceObjectIndex In ObjectTagIndexList.Values
+            For Each Block As Integer() In Blocks
+                CurSourceObjectIndex = Block(1)
 
                 ' Runs from 0 to TotalTimeSteps, giving TotalTimeSteps + 1 rows per object, the
                 ' same count as the data loop below.
@@ -158,6 +172,7 @@ Partial Friend Class ExcelExportManager
                             HeaderStr = JctObj(CurSourceObjectIndex).NumberAndName(True, 1, False)
                     End Select
 
+                    If Block(2) >= 0 Then HeaderStr = HeaderStr & " -- " & Block(2)
                     HeaderStr = HeaderStr & " (" & TSindex & ")"
                     ' Example: start row 2 with headers and units on, TotalTimeSteps = 10. Time
                     ' index 3 of the second object (nTS = 1) goes in row 2 + 1 + 1 + 3 + 11 = 18.
@@ -202,13 +217,13 @@ Partial Friend Class ExcelExportManager
             FrequencyBased = CheckExportTextOnlyType(ExportItem.SourceObjectType, ParamCodeList.Item(ParamIDArrayN))
 
             'first get all the data for object(s) of interest over the time range
-            For i As Integer = 0 To (ObjectTagIndexList.Count - 1)
+            For i As Integer = 0 To (Blocks.Count - 1)
                 ' Cleared for each object so that one object's error text does not spill into the
                 ' next object's block.
                 Dim TempString As String = ""
                 If Not FrequencyBased Then
                     'Here we need to get the array of data points for this object and parameter
-                    GetRangeExcelExportValues(TimeStepCount, ExportItem.SourceObjectType, ObjectTagIndexList.Keys(i), ObjectTagIndexList.Values(i), ParamCodeList.Item(ParamIDArrayN), ThisCellData, DataCountN, UnitsList.Item(ParamIDArrayN), False, True)
+                    GetRangeExcelExportValues(TimeStepCount, ExportItem.SourceObjectType, Blocks(i)(0), Blocks(i)(1), ParamCodeList.Item(ParamIDArrayN), ThisCellData, DataCountN, UnitsList.Item(ParamIDArrayN), False, True, Blocks(i)(2))
 
                     ' Both negative counts put the error text in every time-step cell of this
                     ' object.
@@ -244,7 +259,7 @@ Partial Friend Class ExcelExportManager
                         ExcelWorksheet.Cells(k, CellCol).Value2 = TempString
                     Else
                         If FrequencyBased Then
-                            Dim temp As String = GetStringExcelExportValue(ExportItem.SourceObjectType, ObjectTagIndexList.Keys(i), ObjectTagIndexList.Values(i), ParamCodeList.Item(ParamIDArrayN), j)
+                            Dim temp As String = GetStringExcelExportValue(ExportItem.SourceObjectType, Blocks(i)(0), Blocks(i)(1), ParamCodeList.Item(ParamIDArrayN), j)
                             CheckForCellData(ExcelWorkbook.Name, ExcelWorksheet, WhatDataIsOverwritten.Data, ExportItemRow, k, CellCol)
                             ExcelWorksheet.Cells(k, CellCol).Value2 = temp
                         Else
@@ -257,7 +272,7 @@ Partial Friend Class ExcelExportManager
 
                     If ExportItem.ExcelComments Then
                         Dim CommStr As String
-                        CurSourceObjectIndex = ObjectTagIndexList.Values(i)
+                        CurSourceObjectIndex = Blocks(i)(1)
                         Select Case ExportItem.SourceObjectType
                             Case ComponentData.objtypesEnum.objtypePipe, ComponentData.objtypesEnum.objtypeSlurryTransient, ComponentData.objtypesEnum.objtypeSlurryOutput, ComponentData.objtypesEnum.objtypeSlurryOutput, ComponentData.objtypesEnum.objtypeSlurryTransientOut, ComponentData.objtypesEnum.objtypePipeTransient
                                 CommStr = PipeObj(CurSourceObjectIndex).NumberAndName(True, 1, False)

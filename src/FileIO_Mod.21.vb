@@ -448,7 +448,7 @@ ErrHandler:
 
     Friend Sub GetRangeExcelExportValues(ByVal TransFileIndex As Int32, ByVal LocalTableSource As objtypesEnum, ByVal ObjTag As Int32,
                         ByVal ObjIndex As Int32, ByVal OutType As Int32, ByRef RangeValues() As Single, ByRef DataCount As Int32,
-                        ByVal LocalUnits As String, ByVal ReturnInBaseUnits As Boolean, ByVal AllTime As Boolean)
+                        ByVal LocalUnits As String, ByVal ReturnInBaseUnits As Boolean, ByVal AllTime As Boolean, Optional ByVal nSec As Long = -1)
 
         'Inputs:
         '   LocalTableSource = Obj type:  Single-valued plot types for specific objects, for example objtypepipeTransient or
@@ -456,6 +456,7 @@ ErrHandler:
         '   ObjTag = The user's tag for the object to be plotted.
         '       (Must cross-reference Lookup table to set/get the appropriate local index)
         '   OutType = The user's requested output to be plotted for the specified object.
+        '   nSec = For a waterhammer run's pipes, the station whose values are read (-1: none)
         'In Lookup mode, Range values are entered automatically by simply selecting Data in an Excel Range and clicking
         ' on a different Excel Cell.
 
@@ -505,8 +506,13 @@ ErrHandler:
                 LocalStartTime = 0.0
                 TimeIncrOutput = -1.0
             End If
-            ExcelExportTransFile(TransFileIndex).GetRangeValues(ObjTypeIndex, ObjIndexOut, OutType, LocalDataCount, RangeValues, LocalStartTime, TimeIncrOutput,
+            If nSec >= 0 Then
+                ExcelExportTransFile(TransFileIndex).GetRangePipeWHValues(OutType, ObjTag, nSec, LocalDataCount, RangeValues, LocalStartTime, TimeIncrOutput,
                         StartStep, EndStep, LocalUnits, ReturnInBaseUnits, False, Nothing)
+            Else
+                ExcelExportTransFile(TransFileIndex).GetRangeValues(ObjTypeIndex, ObjIndexOut, OutType, LocalDataCount, RangeValues, LocalStartTime, TimeIncrOutput,
+                        StartStep, EndStep, LocalUnits, ReturnInBaseUnits, False, Nothing)
+            End If
             ' DataCount reports LocalDataCount as it stands after GetRangeValues.
             DataCount = LocalDataCount
 
