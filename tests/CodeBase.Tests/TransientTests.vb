@@ -114,6 +114,43 @@ Public Class TransientTests
         Dim Params As New List(Of Integer)
         CodeBase.FileIO_Mod.GetListOfOutputParams(CodeBase.ComponentData.objtypesEnum.objtypePipeTransientMaxMin, Params, New List(Of Integer), New List(Of String), 0)
         Assert.Equal(Grid.Cols - 1, Params.Count * 6)
+        ' The Transient Output table's right-click menu adds it to the Excel Export Manager, whose Export
+        ' writes a block of time steps for each station the table lists: the highest stagnation pressure
+        ' in them is the solver's
+        Dim Book = IO.Path.Combine(IO.Path.GetTempPath(), "TransientTests.xlsx")
+        Using Empty As New ClosedXML.Excel.XLWorkbook
+            Empty.Worksheets.Add("Sheet1")
+            Empty.SaveAs(Book)
+        End Using
+        Dim Exporter As New Timer With {.Interval = 200}, Exported As Boolean
+        AddHandler Exporter.Tick, Sub()
+                                      For Each F As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                                          Dim Manager = TryCast(F, CodeBase.ExcelExportManager_Form)
+                                          If Manager IsNot Nothing AndAlso Not Exported Then
+                                              Exported = True
+                                              Manager.CMB_FileLocationType.SelectedIndex = 1
+                                              Manager.TXT_WorkBookPathName.Text = Book
+                                              Manager.BeginInvoke(Sub() Manager.BTN_Export.PerformClick())
+                                          ElseIf F.Modal AndAlso F.Visible Then
+                                              F.DialogResult = DialogResult.Cancel
+                                          End If
+                                      Next
+                                  End Sub
+        Exporter.Start()
+        Dim Output = CodeBase.GlobalDeclarations.FORMOutput
+        Output.TAB_PipeOutput.SelectedTab = Output.TAB_PipeOutput.TabPageFromKey("Pipe_Transient_Results_Currently_Displayed_Only")
+        Dim Table = Output.GRD_TransientPipeOutput
+        Dim Corner = Table.PointToScreen(New Drawing.Point(Table.GetCellRect(0, 0).Left + 2, Table.GetCellRect(0, 0).Top + 2))
+        GetType(Control).GetMethod("OnMouseDown", Flags).Invoke(Table, {New MouseEventArgs(MouseButtons.Right, 1, Table.PointToClient(Corner).X, Table.PointToClient(Corner).Y, 0)})
+        GetType(Control).GetMethod("WndProc", Flags).Invoke(Table, {Message.Create(Table.Handle, &H7B, Table.Handle, New IntPtr((Corner.Y << 16) Or (Corner.X And &HFFFF)))})
+        Table.ContextMenuStrip.Items(0).PerformClick()
+        Table.ContextMenuStrip.Close()
+        Exporter.Stop()
+        Using Written As New ClosedXML.Excel.XLWorkbook(Book)
+            Dim Cells = Written.Worksheet("Pipe Transient").Column(2).CellsUsed().Skip(2).Select(Function(C) C.GetDouble()).ToList()
+            Assert.Equal(P.NumTransientOutputSections * (CodeBase.ComponentData.TransientControl.TotalTimeSteps + 1), Cells.Count)
+            Assert.InRange(Cells.Max() / P.PStagSecMax(Station), 0.999, 1.001)
+        End Using
         ' Joukowsky: a·ΔV/g in feet of liquid, as psi, against the highest pressure at the closed end
         Dim V As Double = 100 / 62.3 / (Math.PI * (6.065 / 12) ^ 2 / 4)
         Dim Joukowsky As Double = P.Wavespeed * V / 32.174 * 62.3 / 144
