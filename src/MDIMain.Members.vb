@@ -367,8 +367,9 @@ Partial Class MDIMain
         Workspace_Layers_Module.CanShowLayersImportFlyout = False
         WorkspaceLayers.HideImportInfoFlyout()
         ClearModelObjects()
-        'A new model has only its base scenario, as at the start
+        'A new model has only its base scenario and no Excel export items, as at the start
         ScenarioMgr = New ScenarioManager
+        ExcelExportMgr.ClearAllExportItems()
         ScenarioMgr.ActiveScenario.InitializeParentDBConnects()
         ClearOutputWindows(False, False, False, False, False)
         OutputData.IsThereOutput = 0
