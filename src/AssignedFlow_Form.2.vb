@@ -220,7 +220,7 @@ Partial Friend Class AssignedFlow_Form
 
 
 #Region "Combo/Text Box Changes"
-    Private Sub CHK_ReferencePressure_CheckStateChanged(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
+    Private Sub CHK_ReferencePressure_CheckStateChanged(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles CHK_ReferencePressure.CheckStateChanged
         CommonControls.EnableControlsInContainer(Me, FRM_ReferencePressure, CHK_ReferencePressure.CheckState = System.Windows.Forms.CheckState.Checked, False, True)
 
         If CHK_ReferencePressure.CheckState = System.Windows.Forms.CheckState.Checked Then

@@ -58,7 +58,7 @@ Partial Friend Class AssignedFlow_Form
 
     End Sub
 
-    Private Sub OPT_ReferencePressure_Head_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub OPT_ReferencePressure_Head_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles OPT_ReferencePressure_Head.CheckedChanged
 
         ' Errors in loading units are ignored only in EXE_Mode and raised otherwise.
         If EXE_Mode Then On Error Resume Next
@@ -71,7 +71,7 @@ Partial Friend Class AssignedFlow_Form
 
     End Sub
 
-    Private Sub OPT_ReferencePressure_Pressure_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub OPT_ReferencePressure_Pressure_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles OPT_ReferencePressure_Pressure.CheckedChanged
 
         If EXE_Mode Then On Error Resume Next
 
