@@ -73,7 +73,7 @@ Partial Friend Class GraphData_Form
         Me.btn_PvSSelectNoneControlValves = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectNoneControlValves", .Text = "None"}
         Me.chklst_PvSMultiplePumps = New AFTCheckedListBox With {.Name = "chklst_PvSMultiplePumps", .Size = New Size(220, 110)}
         Me.cmb_PvSDataPoints = New AFTComboBox With {.Name = "cmb_PvSDataPoints"}
-        Me.chklst_PvSControlValves = New AFTCheckedListBox With {.Name = "chklst_PvSControlValves", .Size = New Size(220, 110)}
+        Me.chklst_PvSControlValves = New AFTCheckedListBox With {.Name = "chklst_PvSControlValves", .Size = New Size(220, 46)}
         Me.btn_PvSSelectAllPumps = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectAllPumps", .Text = "All"}
         Me.btn_PvSSelectNonePumps = New System.Windows.Forms.Button With {.Name = "btn_PvSSelectNonePumps", .Text = "None"}
         Me.lst_PvSSinglePumps = New AFTListBox With {.Name = "lst_PvSSinglePumps", .Size = New Size(220, 110)}
@@ -214,7 +214,7 @@ Partial Friend Class GraphData_Form
         Me.lbl_PvSFlowRange = New System.Windows.Forms.Label With {.Name = "lbl_PvSFlowRange", .Text = "Flow Range:", .AutoSize = True}
         Me.pnl_PvSPumpsDDRight = New System.Windows.Forms.Panel With {.Name = "pnl_PvSPumpsDDRight"}
         Me.pnl_PVSPumpsListCommands = New System.Windows.Forms.Panel With {.Name = "pnl_PVSPumpsListCommands"}
-        Me.cmb_PvSGenerationMethod = New System.Windows.Forms.ComboBox With {.Name = "cmb_PvSGenerationMethod"}
+        Me.cmb_PvSGenerationMethod = New System.Windows.Forms.ComboBox With {.Name = "cmb_PvSGenerationMethod", .Width = 270}
         Me.btn_Apply = New AFTButtonSplit With {.Name = "btn_Apply", .Text = "Apply"}
         Me.lbl_ProfileParameter = New AFTTableLayoutLabelWithButton With {.Name = "lbl_ProfileParameter", .Text = "Parameter:"}
         Me.lbl_ProfilePipes = New System.Windows.Forms.Label With {.Name = "lbl_ProfilePipes", .Text = "Pipes:"}
@@ -562,7 +562,8 @@ Partial Friend Class GraphData_Form
         Place(Me.pnl_PvSControlValvesDDLeft, Me.lbl_PvSControlValves)
         Place(Me.pnl_PVSControlValves, Me.chklst_PvSControlValves)
         PlaceRows(Me.tl_PvS, {
-            New Control() {Me.lbl_PVSCurveType, Me.cmb_PvSCurveType, Me.lbl_PvSGenerationMethod, Me.cmb_PvSGenerationMethod},
+            New Control() {Me.lbl_PVSCurveType, Me.cmb_PvSCurveType},
+            New Control() {Me.lbl_PvSGenerationMethod, Me.cmb_PvSGenerationMethod},
             New Control() {Me.lbl_PvSFlowType, Me.cmb_PVSFlowType, Me.cmb_PvSXUnits, Me.btn_PvSCurveGenerationHelp},
             New Control() {Me.lbl_PvSPressureType, Me.cmb_PvSPressureType, Me.cmb_PvSYUnits, Me.lbl_PVSNeglectPressure},
             New Control() {Me.lbl_PvSPumps, Me.lst_PvSSinglePumps, Nothing, Me.lbl_PVSPORAOR},
@@ -571,17 +572,18 @@ Partial Friend Class GraphData_Form
             New Control() {Nothing, Me.tvw_PVSMultiPump},
             New Control() {Me.lbl_PvSFlowRange, Me.opt_PvSFlowRangeAutomatic, Me.opt_PvSFlowRangeUser},
             New Control() {Nothing, Me.tl_PvSFlowRateUser},
-            New Control() {Me.lbl_PvSDataPoints, Me.cmb_PvSDataPoints},
-            New Control() {Me.chk_PvSShowIndividualPumpCurves, Me.lbl_PvSShowIndividualPumpCurves},
-            New Control() {Me.chk_PvSShowCompositePumpCurves, Me.lbl_PvSShowCompositePumpCurves},
-            New Control() {Me.chk_PvSShowCompositeEfficiencyCurve, Me.lbl_PvSShowCompositeEfficiencyCurve},
-            New Control() {Me.chk_PvSValveStateChanges, Me.lbl_PvSValveStateChanges},
-            New Control() {Me.pnl_PvSControlValvesDDLeft, Me.pnl_PVSControlValves},
-            New Control() {Nothing, Me.pnl_PVSControlValvesListCommands}})
+            New Control() {Me.lbl_PvSDataPoints, Me.cmb_PvSDataPoints, Me.pnl_PvSControlValvesDDLeft, Me.pnl_PVSControlValvesListCommands},
+            New Control() {Me.chk_PvSShowIndividualPumpCurves, Me.lbl_PvSShowIndividualPumpCurves, Me.pnl_PVSControlValves},
+            New Control() {Me.chk_PvSShowCompositePumpCurves, Me.lbl_PvSShowCompositePumpCurves, Nothing},
+            New Control() {Me.chk_PvSShowCompositeEfficiencyCurve, Me.lbl_PvSShowCompositeEfficiencyCurve, Nothing},
+            New Control() {Me.chk_PvSValveStateChanges, Me.lbl_PvSValveStateChanges, Nothing}})
+        ' The control valves list (three lines high) stands beside the show options, under its caption and All/None
+        Me.tl_PvS.SetRowSpan(Me.pnl_PVSControlValves, 4) : Me.tl_PvS.SetColumnSpan(Me.pnl_PVSControlValves, 2)
         Me.pnl_PVS.Controls.Add(Me.tl_PvS)
-        ' ResizeMe lets the bottom panel overlap a page's last 10 pixels: the pages keep them empty
+        ' ResizeMe lets the bottom panel overlap a page's last 33 pixels (its 10 and the title bar's
+        ' height, which it counts in the form's): the pages keep them empty
         For Each Page As Panel In New Panel() {Me.pnl_PVS, Me.pnl_TransientPipe, Me.pnl_TransientJunction, Me.pnl_Profile, Me.pnl_ForcesAll}
-            Page.Padding = New Padding(0, 0, 0, 16)
+            Page.Padding = New Padding(0, 0, 0, 40)
         Next
         Me.tab_PvS.Controls.Add(Me.pnl_PVS)
         Place(Me.tl_System, Me.cmb_SystemYUnits, Me.cmb_SystemXUnits, Me.chk_SystemValveStateChanges, Me.cmb_SystemDataPoints, Me.LBL_SystemFlowUnits, Me.txt_SystemFlowStart, Me.txt_SystemFlowEnd, Me.lbl_SystemDataPoints, Me.lbl_SystemValveStateChanges, Me.lbl_SystemJunctions, Me.lbl_SystemFlowRate, Me.lbl_SystemPressureType, Me.lbl_SystemFlowType, Me.lbl_SystemSearchMethod, Me.cmb_SystemFlowType, Me.cmb_SystemPressureType, Me.cmb_SystemSearchMethod, Me.cmb_SystemJunctions)
