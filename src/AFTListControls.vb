@@ -119,6 +119,16 @@ Public Class AFTComboBox
     Public Sub BindEnd() Implements AFTListControl.BindEnd
         EndUpdate()
     End Sub
+    ' The selected item's value (-1 when none is selected), as the list box gives it; setting it
+    ' selects the item of that value.
+    Public Shadows Property SelectedValue As Object
+        Get
+            Return Me.AFTListSelectedValue
+        End Get
+        Set(ByVal Value As Object)
+            Me.AFTListSetSelectedItem(CInt(Value))
+        End Set
+    End Property
 End Class
 
 ' A combo box of the units of one family (filled by Units_Mod.LoadUnitsInCombo): each item's name

@@ -4442,10 +4442,12 @@ Partial Module GlobalDeclarations
         TransientEventType_On = 1
     End Enum
 
+    ' The values the Transient Friction panel's list gives (Simple -1, Brunone 1) and the model
+    ' file's VariableResistance stores
     Friend Enum transientFrictionModelEnum
-        TV_Brunone = 0
-        FixedSteady = 1
-        TV_Simple = 2
+        FixedSteady = 0
+        TV_Simple = -1
+        TV_Brunone = 1
     End Enum
 
     Friend Enum TransientModelEnum
