@@ -4786,15 +4786,17 @@ Partial Module GlobalDeclarations
         VaryThickness_All = 1
     End Enum
 
+    ' The viscosity model list's values (Load_ViscModel_Text: Newtonian 0, Duffy 1, BH 2, Power
+    ' Law 3, Bingham 4, Herschel-Bulkley 8, 6), which the Viscosity Model panel selects on
     Friend Enum ViscConstTypeEnum
-        ViscConstBingham = 0
-        ViscConstBlackHawkStock = 1
-        ViscConstDuffyStock = 2
-        ViscConstHerschelBulkLey = 3
-        ViscConstHomogeneousMixture = 4
+        ViscConstWater = 0
+        ViscConstDuffyStock = 1
+        ViscConstBlackHawkStock = 2
+        ViscConstPowerLaw = 3
+        ViscConstBingham = 4
         ViscConstOther = 5
-        ViscConstPowerLaw = 6
-        ViscConstWater = 7
+        ViscConstHomogeneousMixture = 6
+        ViscConstHerschelBulkLey = 8
     End Enum
 
     'Viscosity models as ViscosityModel stores them (GetViscText and the model lists of Pipe_Mod)
