@@ -67,6 +67,7 @@ Namespace DevExpress.XtraBars.Navigation
             AddHandler b.Click, Sub()
                                     If isGroup Then e.Expanded = Not e.Expanded
                                     e.OnClick()
+                                    Relayout() ' draws the colours the click gave the section opened
                                 End Sub
             Controls.Add(b)
             y += b.Height
