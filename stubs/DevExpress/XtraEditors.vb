@@ -35,6 +35,15 @@ Namespace DevExpress.XtraEditors
         Protected Overrides Sub OnSizeChanged(e As EventArgs)
             MyBase.OnSizeChanged(e) : FitHeight()
         End Sub
+        ' With AllowHtmlString the tags (<b>, <color=red>) format the text; the stand-in shows it without them.
+        Public Overrides Property Text As String
+            Get
+                Return MyBase.Text
+            End Get
+            Set(value As String)
+                MyBase.Text = If(AllowHtmlString AndAlso value IsNot Nothing, System.Text.RegularExpressions.Regex.Replace(value, "<[^>]*>", ""), value)
+            End Set
+        End Property
     End Class
     Public Class SimpleButton
         Inherits Button
