@@ -329,9 +329,9 @@ Partial Friend Class AS_SectioningUC
                     ComboSections(c3) = c3
                 Next c3
                 ' Only SectionErrorValue is reordered; ComboSections is carried along with it.
-                ' Afterwards SectionErrorValue(1) is the first sorted value, and SectionErrors and
+                ' Afterwards SectionErrorValue(1) is the smallest variance, and SectionErrors and
                 ' NumSections must be read through ComboSections(1) to stay matched with it.
-                CommonSort.SortSingleArrayWithIntegerDescending(SectionErrorValue, ComboSections, NumberSectionErrors)
+                CommonSort.SortSingleArrayWithIntegerAscending(SectionErrorValue, ComboSections, NumberSectionErrors)
                 GRD_SearchOptions.AddItem(VarianceLowerLimit & vbTab & SectionErrors(ComboSections(1)))
 
                 'Add extra element in array to account for extra element in grid
@@ -475,7 +475,7 @@ Partial Friend Class AS_SectioningUC
                 For c3 = 1 To NumberSectionErrors
                     ComboSections(c3) = c3
                 Next c3
-                CommonSort.SortSingleArrayWithIntegerDescending(SectionErrorValue, ComboSections, NumberSectionErrors)
+                CommonSort.SortSingleArrayWithIntegerAscending(SectionErrorValue, ComboSections, NumberSectionErrors)
 
                 GRD_SearchOptions.AddItem(NumberOfSections & vbTab & SectionErrors(ComboSections(1)))
 

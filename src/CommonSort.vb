@@ -47,6 +47,11 @@ Partial Friend Module CommonSort
         SortRange(Values, Items, Count, True)
     End Sub
 
+    ' The sectioning search's candidates, smallest variance first.
+    Friend Sub SortSingleArrayWithIntegerAscending(ByRef Values() As Single, ByRef Items() As Integer, ByVal Count As Integer)
+        SortRange(Values, Items, Count, False)
+    End Sub
+
     Friend Sub SortStringArrayWithIntegerDescending(ByRef Values() As String, ByRef Items() As Integer, ByVal Count As Integer)
         SortRange(Values, Items, Count, True, StringComparer.InvariantCultureIgnoreCase)
     End Sub
