@@ -32,7 +32,7 @@ Partial Friend Class Pump
         Add(PowerType) : Add(PowerUnits)
         Add(CurrentConfig) : Add(mvarNumConfigs)
         For K = 1 To mvarNumConfigs
-            B.Append(mvarPumpConfig(K).BuildData())
+            B.Append(mvarPumpConfig(K).BuildData(PumpDataVersion))
         Next
         Add(Speed) : Add(PumpState) : Add(CurrentSealDrag) : Add(NumSealDrags)
         For K = 1 To NumSealDrags

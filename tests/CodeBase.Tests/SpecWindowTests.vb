@@ -81,12 +81,22 @@ Public Class SpecWindowTests
     <Fact>
     Public Sub PumpWindowKeepsItsRatedSpeed()
         Dim Main = StartBehindTheGate()
-        ' A message the OK gives is counted and closed: the pump's OK passes with its rated speed
-        ' alone, and again when the defined pump is opened once more.
+        ' A message the OK gives is counted and closed, the curve fit window is given a curve as it
+        ' opens: the pump's OK passes with its curve and rated speed, and again when the defined
+        ' pump is opened once more in the model saved and opened again (File > Save, File > 1).
         Dim Messages As Integer, T As New Timer With {.Interval = 200}
+        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "Pump" & Guid.NewGuid.ToString("N") & ".imp")
         AddHandler T.Tick, Sub()
                                For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
                                    If F.GetType().Name = "MessageBoxForm" Then Messages += 1 : F.Close()
+                                   If TypeOf F Is CurveFit_Form AndAlso F.Visible Then
+                                       Dim C = DirectCast(F, CurveFit_Form)
+                                       For R = 0 To 2
+                                           C.GRD_Data.TextMatrix(C.GRD_Data.FrozenRows + 1 + R, 1) = {"0", "500", "1000"}(R)
+                                           C.GRD_Data.TextMatrix(C.GRD_Data.FrozenRows + 1 + R, 2) = {"100", "90", "70"}(R)
+                                       Next
+                                       C.BTN_Select_All.PerformClick() : C.BTN_PerformCurveFit.PerformClick() : C.BTN_OK.PerformClick()
+                                   End If
                                Next
                            End Sub
         Try
@@ -95,15 +105,25 @@ Public Class SpecWindowTests
             Dim J = GlobalDeclarations.MaxJctIndex
             For Each Speed In {"1800", ""}
                 Using Frm = DirectCast(OpenJunction(New Pump_Form, J), Pump_Form)
-                    If Speed = "" Then Assert.Equal("1800", Frm.TXT_Inert_PumpSpeed.Text) Else Frm.TXT_Inert_PumpSpeed.Text = Speed
+                    If Speed = "" Then Assert.Equal("1800", Frm.TXT_Inert_PumpSpeed.Text) Else Frm.TXT_Inert_PumpSpeed.Text = Speed : Frm.BTN_PumpConfig.PerformClick()
                     Frm.BTN_OK.PerformClick()
                     Assert.Equal(DialogResult.OK, Frm.DialogResult)
                 End Using
+                If Speed = "" Then Exit For
+                GlobalDeclarations.ProjectPathName = Path : GlobalDeclarations.ProjectName = IO.Path.GetFileName(Path)
+                Main.MNU_FileSave()
+                Main.MNU_FileNew()
+                GlobalDeclarations.LastFile(1) = Path
+                GetType(MDIMain).GetMethod("tb_File_Previous_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_Previous1, Nothing)})
             Next
+            Assert.Equal(1, GlobalDeclarations.JctObj(J).JPump.CurrentConfig)
             Assert.Equal(0, Messages)
         Finally
             T.Dispose()
             Finish(Main)
+            For Each F As String In IO.Directory.GetFiles(IO.Path.GetDirectoryName(Path), IO.Path.GetFileNameWithoutExtension(Path) & ".*")
+                IO.File.Delete(F)
+            Next
         End Try
     End Sub
 
