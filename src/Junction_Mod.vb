@@ -315,15 +315,17 @@ Friend Module Junction_Mod
     ''' <summary>
     ''' PressureType 0 is head, 1 stagnation pressure, 2 static pressure, 3 stagnation head, 4
     ''' pressure. Use 0 is a rise (pumps), 1 a drop (losses), 2 the plain quantity. TextType as in
-    ''' FlowParameterText. StaticValue asks for the static variant of a stagnation quantity.
+    ''' FlowParameterText. NPSH asks for the pump's required suction head (NPSHR) or pressure
+    ''' (NPSPR), as the pump's NPSH column, graph and constants are named.
     ''' </summary>
-    Friend Function PressureParameterText(ByVal PressureType As Integer, ByVal Use As Integer, Optional ByVal TextType As Integer = 0, Optional ByVal StaticValue As Boolean = False) As String
+    Friend Function PressureParameterText(ByVal PressureType As Integer, ByVal Use As Integer, Optional ByVal TextType As Integer = 0, Optional ByVal NPSH As Boolean = False) As String
         Dim Quantity As String
+        If NPSH Then Return If(PressureType = 0 Or PressureType = 3, "NPSHR", "NPSPR")
         Select Case PressureType
             Case 0 : Quantity = "Head"
-            Case 1 : Quantity = If(StaticValue, "Static Pressure", "Stagnation Pressure")
+            Case 1 : Quantity = "Stagnation Pressure"
             Case 2 : Quantity = "Static Pressure"
-            Case 3 : Quantity = If(StaticValue, "Static Head", "Stagnation Head")
+            Case 3 : Quantity = "Stagnation Head"
             Case Else : Quantity = "Pressure"
         End Select
         Select Case TextType
