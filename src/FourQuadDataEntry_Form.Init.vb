@@ -190,8 +190,9 @@ Partial Public Class FourQuadDataEntry_Form
         Put(Console, Me.FRM_ThetaDef, 5, 104, 338, 70, "Angles")
         Put(Me.FRM_ThetaDef, Me.LBL_NumAngleIncr, 10, 21, Text:="Number of Angle Increments:")
         Put(Me.FRM_ThetaDef, Me.TXT_NumAngleIncr, 200, 18, 50)
-        Put(Me.FRM_ThetaDef, Me.OPT_AngleType_A, 10, 44, Text:="Angle Type A")
-        Put(Me.FRM_ThetaDef, Me.OPT_AngleType_B, 130, 44, Text:="Angle Type B")
+        'The angle orders as the model data names them (angle type 0 v/alpha, 1 alpha/v).
+        Put(Me.FRM_ThetaDef, Me.OPT_AngleType_A, 10, 44, Text:="v/alpha")
+        Put(Me.FRM_ThetaDef, Me.OPT_AngleType_B, 130, 44, Text:="alpha/v")
         Put(Console, Me.FRM_TransformMethod, 5, 178, 338, 95, "Transformation Method")
         Put(Me.FRM_TransformMethod, Me.OPT_TransMeth_BEP, 10, 18, Text:="Best Efficiency Point")
         Put(Me.FRM_TransformMethod, Me.OPT_TransMeth_SSOP, 10, 40, Text:="Steady-State Operating Point")

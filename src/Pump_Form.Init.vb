@@ -846,7 +846,7 @@ Partial Friend Class Pump_Form
         Put(Me.pnl_TAB_Curve_ParametersAndConstants, Me.IMG_Equation, 6, 6, 300, 40)
         Put(Me.pnl_TAB_Curve_ParametersAndConstants, Me.GRD_Constants, 6, 50, 300, 160)
         Put(Me.pnl_TAB_Curve_ParametersAndConstants, Me.LBL_AffinityExponent, 315, 54, Text:="")
-        Put(Me.pnl_TAB_Curve_ParametersAndConstants, Me.LBL_EndofCurve, 315, 78, Text:="")
+        Put(Me.pnl_TAB_Curve_ParametersAndConstants, Me.LBL_EndofCurve, 315, 94, Text:="")
         Put(Me.pnl_Tab_Curve_PumpGraph, Me.PNL_4QOP, 300, 0, 175, 30)
         Put(Me.PNL_4QOP, Me.LBL_4QOP_Sample, 2, 7, Text:="Operating Point:")
         Put(Me.PNL_4QOP, Me.TXT_4QOP_OP, 110, 4, 47)
@@ -955,6 +955,8 @@ Partial Friend Class Pump_Form
         Me.LBL_trans_wInertSep.BackColor = Color.Black
         Put(F4, Me.LBL_trans_WithoutInert, 55, 8, Text:="Without Inertia")
         Put(F4, Me.LBL_trans_WithInert, 250, 8, Text:="With Inertia")
+        'The captions stand over their lines (the code colours the one of the kind chosen).
+        Me.LBL_trans_WithoutInert.BringToFront() : Me.LBL_trans_WithInert.BringToFront()
         Put(F4, Me.OPT_Trans_None, 17, 26, 70, 60, "")
         Put(F4, Me.OPT_Trans_vTime, 108, 26, 70, 60, "")
         Put(F4, Me.OPT_Trans_Startup, 204, 26, 70, 60, "")

@@ -264,8 +264,9 @@ Partial Friend Class Tank_Form
         Put(Me, Me.FRM_Elevation, 353, 52, 203, 47, "Ele&vation")
         Put(Me.FRM_Elevation, Me.TXT_Elevation, 12, 19, 63)
         Put(Me.FRM_Elevation, Me.CMB_ElevationUnits, 79, 19, 91)
+        'Status is the last page: the page change lists the undefined items when the last is chosen.
         Place(Me.TAB_Specs, Me.TAB_ReservoirModel, Me.TAB_TankModel, Me.TAB_PipeDepthAndLossCoefficiencts, Me.TAB_Transient, Me.TAB_Optional,
-            Me.TAB_Sizing, Me.TAB_Notes, Me.TAB_Status, Me.TAB_DesignAlerts)
+            Me.TAB_Sizing, Me.TAB_Notes, Me.TAB_DesignAlerts, Me.TAB_Status)
         Put(Me, Me.TAB_Specs, 10, 126, 826, 580)
         For Each Page In {Tuple.Create(Of Control, Control, String)(Me.TAB_ReservoirModel, Me._FRM_TabFolder_1, "Reservoir Mode&l"),
                           Tuple.Create(Of Control, Control, String)(Me.TAB_TankModel, Me._FRM_TabFolder_0, "Tank Model"),
@@ -450,6 +451,7 @@ Partial Friend Class Tank_Form
         'Optional, Cost
         '
         OptionalFrames(Me, Me._FRM_TabFolder_4)
+        Put(Me.FRM_Design, Me.Label12, 16, 21, Text:="Junction &Friction Loss:")
         Me.OPT_HeatType_Temperature.Text = "Temperature"
         Me.OPT_HeatType_Enthalpy.Text = "Enthalpy"
         ' The heat type choices have no caption and nothing reads them (their handlers are empty): hidden.
