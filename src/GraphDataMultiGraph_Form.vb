@@ -51,7 +51,9 @@ Friend Class GraphDataMultiGraph_Form
         Dim UnitRows As DataTable = ParametersAndUnits.Tables.Add("Units")
         UnitRows.Columns.Add("Name", GetType(String)) : UnitRows.Columns.Add("ID", GetType(Integer)) : UnitRows.Columns.Add("UnitType", GetType(Integer))
         Dim Editors As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 58}
-        Editors.Controls.AddRange(New Control() {CMB_Parameter, CMB_Units, CHK_Max, CHK_Min, CHK_SS, CHK_DA, BTN_AddGraph, BTN_AddY2, BTN_Remove})
+        'The two boxes edit the selected row's columns; each takes its column's caption
+        Editors.Controls.AddRange(New Control() {New Label With {.Text = clParamText.Caption & ":", .AutoSize = True, .Margin = New Padding(3, 7, 0, 0)}, CMB_Parameter,
+            New Label With {.Text = clUnitsText.Caption & ":", .AutoSize = True, .Margin = New Padding(3, 7, 0, 0)}, CMB_Units, CHK_Max, CHK_Min, CHK_SS, CHK_DA, BTN_AddGraph, BTN_AddY2, BTN_Remove})
         Controls.Add(tvw_Params)
         Controls.Add(Editors)
         Size = New Size(420, 200)
