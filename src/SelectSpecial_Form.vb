@@ -56,10 +56,13 @@ Friend Class SelectSpecial_Form
         End Get
         Set(value As Integer)
             mvarAllowOnlyObjType = value
-            LST_ShowPipes.Visible = value <> ComponentData.objtypesEnum.objtypeJct
-            LST_ShowJcts.Visible = value <> ComponentData.objtypesEnum.objtypePipe
-            Lists.ColumnStyles(0).Width = If(LST_ShowPipes.Visible, 50, 0)
-            Lists.ColumnStyles(1).Width = If(LST_ShowJcts.Visible, 50, 0)
+            'Read from value: a list's Visible stays False until the window shows, which had
+            'given both columns no width; a list's caption goes with it
+            Dim ShowPipes As Boolean = value <> ComponentData.objtypesEnum.objtypeJct, ShowJcts As Boolean = value <> ComponentData.objtypesEnum.objtypePipe
+            LST_ShowPipes.Visible = ShowPipes : Lists.GetControlFromPosition(0, 0).Visible = ShowPipes
+            LST_ShowJcts.Visible = ShowJcts : Lists.GetControlFromPosition(1, 0).Visible = ShowJcts
+            Lists.ColumnStyles(0).Width = If(ShowPipes, 50, 0)
+            Lists.ColumnStyles(1).Width = If(ShowJcts, 50, 0)
         End Set
     End Property
 
