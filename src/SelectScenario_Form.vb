@@ -28,6 +28,8 @@ Friend Class SelectScenario_Form
     End Sub
 
     Private Sub SelectScenario_Form_Load(sender As Object, e As EventArgs) Handles Me.Load
+        'Placed left of a window near the screen's left edge, its list had started off the screen
+        Left = Math.Max(Left, Screen.FromControl(Me).WorkingArea.Left)
         With ComponentData.ScenarioMgr
             Dim Selected As New List(Of Integer)
             For i As Integer = 1 To .NumberOfSelectedScenarios()
