@@ -214,7 +214,7 @@ Partial Friend Class GraphData_Form
         Me.lbl_PvSFlowRange = New System.Windows.Forms.Label With {.Name = "lbl_PvSFlowRange", .Text = "Flow Range:", .AutoSize = True}
         Me.pnl_PvSPumpsDDRight = New System.Windows.Forms.Panel With {.Name = "pnl_PvSPumpsDDRight"}
         Me.pnl_PVSPumpsListCommands = New System.Windows.Forms.Panel With {.Name = "pnl_PVSPumpsListCommands"}
-        Me.cmb_PvSGenerationMethod = New System.Windows.Forms.ComboBox With {.Name = "cmb_PvSGenerationMethod"}
+        Me.cmb_PvSGenerationMethod = New System.Windows.Forms.ComboBox With {.Name = "cmb_PvSGenerationMethod", .Width = 280}
         Me.btn_Apply = New AFTButtonSplit With {.Name = "btn_Apply", .Text = "Apply"}
         Me.lbl_ProfileParameter = New AFTTableLayoutLabelWithButton With {.Name = "lbl_ProfileParameter", .Text = "Parameter:"}
         Me.lbl_ProfilePipes = New System.Windows.Forms.Label With {.Name = "lbl_ProfilePipes", .Text = "Pipes:"}
@@ -562,7 +562,8 @@ Partial Friend Class GraphData_Form
         Place(Me.pnl_PvSControlValvesDDLeft, Me.lbl_PvSControlValves)
         Place(Me.pnl_PVSControlValves, Me.chklst_PvSControlValves)
         PlaceRows(Me.tl_PvS, {
-            New Control() {Me.lbl_PVSCurveType, Me.cmb_PvSCurveType, Me.lbl_PvSGenerationMethod, Me.cmb_PvSGenerationMethod},
+            New Control() {Me.lbl_PVSCurveType, Me.cmb_PvSCurveType},
+            New Control() {Me.lbl_PvSGenerationMethod, Me.cmb_PvSGenerationMethod},
             New Control() {Me.lbl_PvSFlowType, Me.cmb_PVSFlowType, Me.cmb_PvSXUnits, Me.btn_PvSCurveGenerationHelp},
             New Control() {Me.lbl_PvSPressureType, Me.cmb_PvSPressureType, Me.cmb_PvSYUnits, Me.lbl_PVSNeglectPressure},
             New Control() {Me.lbl_PvSPumps, Me.lst_PvSSinglePumps, Nothing, Me.lbl_PVSPORAOR},
@@ -579,9 +580,10 @@ Partial Friend Class GraphData_Form
             New Control() {Me.pnl_PvSControlValvesDDLeft, Me.pnl_PVSControlValves},
             New Control() {Nothing, Me.pnl_PVSControlValvesListCommands}})
         Me.pnl_PVS.Controls.Add(Me.tl_PvS)
-        ' ResizeMe lets the bottom panel overlap a page's last 10 pixels: the pages keep them empty
+        ' ResizeMe lets the bottom panel overlap a page's last 10 pixels and the window's border and
+        ' caption, which its Height counts: the pages keep them empty
         For Each Page As Panel In New Panel() {Me.pnl_PVS, Me.pnl_TransientPipe, Me.pnl_TransientJunction, Me.pnl_Profile, Me.pnl_ForcesAll}
-            Page.Padding = New Padding(0, 0, 0, 16)
+            Page.Padding = New Padding(0, 0, 0, 16 + Me.Height - Me.ClientSize.Height)
         Next
         Me.tab_PvS.Controls.Add(Me.pnl_PVS)
         Place(Me.tl_System, Me.cmb_SystemYUnits, Me.cmb_SystemXUnits, Me.chk_SystemValveStateChanges, Me.cmb_SystemDataPoints, Me.LBL_SystemFlowUnits, Me.txt_SystemFlowStart, Me.txt_SystemFlowEnd, Me.lbl_SystemDataPoints, Me.lbl_SystemValveStateChanges, Me.lbl_SystemJunctions, Me.lbl_SystemFlowRate, Me.lbl_SystemPressureType, Me.lbl_SystemFlowType, Me.lbl_SystemSearchMethod, Me.cmb_SystemFlowType, Me.cmb_SystemPressureType, Me.cmb_SystemSearchMethod, Me.cmb_SystemJunctions)
