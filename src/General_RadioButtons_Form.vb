@@ -47,8 +47,6 @@ Friend Class General_RadioButtons_Form
         MinimizeBox = False
         ShowInTaskbar = False
         StartPosition = FormStartPosition.CenterParent
-        AutoSize = True
-        AutoSizeMode = AutoSizeMode.GrowAndShrink
         MinimumSize = New Drawing.Size(360, 0)
         Layout.Controls.AddRange(New Control() {LBL_GeneralOptions, OPT_GeneralOptions_Option1, OPT_GeneralOptions_Option2, OPT_GeneralOptions_Option3, OPT_GeneralOptions_Option4, CHK_RememberSelection})
         Buttons.Controls.AddRange(New Control() {BTN_Help, BTN_Cancel, BTN_OK})
@@ -91,6 +89,10 @@ Friend Class General_RadioButtons_Form
 
     Private Sub General_RadioButtons_Form_Load(sender As Object, e As EventArgs) Handles Me.Load
         ArrangeForm(False)
+        'The window takes the size of its text and choices, then its buttons' row under them (sized
+        'by itself around its docked rows, it had opened with no width)
+        ClientSize = New Drawing.Size(Layout.PreferredSize.Width, ClientSize.Height)
+        ClientSize = New Drawing.Size(ClientSize.Width, Layout.Height + Buttons.Height)
     End Sub
 
     Private Sub BTN_OK_Click(sender As Object, e As EventArgs) Handles BTN_OK.Click
