@@ -315,6 +315,7 @@ Friend Class GraphTiler_UC
             Height = 28
             Dock = DockStyle.Top
             Controls.Add(sld_AnimateSpeed)
+            Controls.Add(New Label With {.Text = "Animation Speed:", .Dock = DockStyle.Left, .AutoSize = True, .TextAlign = ContentAlignment.MiddleLeft})
         End Sub
     End Class
 
