@@ -214,6 +214,7 @@ Partial Class Workspace_Form
         Me.DockPanel1.Controls.Add(Me.DockPanel1_Container)
         Me.DockPanel2.Controls.Add(Me.DockPanel2_Container)
         Me.pnlUndefined.Controls.Add(Me.UndefinedObjectsForm1)
+        Me.pnlUndefined.Controls.Add(New System.Windows.Forms.Label With {.Text = "Undefined Objects", .Dock = DockStyle.Top, .Height = 16})
         Place(Me.Panel1, Me.BTN_TimeStep_ToBeginning, Me.BTN_TimeStep_BackOne, Me.SLD_TimeStep_WS, Me.BTN_TimeStep_ForwardOne, Me.BTN_TimeStep_ToEnd)
         Place(Me.PIC_TimeStep_WS, Me.LBL_TimeStep_WS, Me.Panel1)
         Place(Me.panelAlign, Me.OPT_JctLabLoc_TopLeft, Me.OPT_JctLabLoc_Top, Me.OPT_JctLabLoc_TopRight, Me.OPT_JctLabLoc_Left, Me.IMG_JctLab, Me.OPT_JctLabLoc_Right, Me.OPT_JctLabLoc_BottomLeft, Me.OPT_JctLabLoc_Bottom, Me.OPT_JctLabLoc_BottomRight)
