@@ -1070,9 +1070,11 @@ Partial Module GlobalDeclarations
         VariableCvOverride = 105
     End Enum
 
+    ' A pump's MaxEfficiencyType as the pump window stores it: its head correction option plus its
+    ' BEP flow option (Calculated From Curve 0, User Specified 1), so a user BEP flow is 2.
     Friend Enum EMaxEffType
-        UserDefinedFlowRate = 0
-        UserDefinedHydraulicPowerAndFlowRate = 1
+        UserDefinedFlowRate = 2
+        UserDefinedHydraulicPowerAndFlowRate = 3
     End Enum
 
     Friend Enum enamForceSetAmbientPressureType
@@ -2476,9 +2478,11 @@ Partial Module GlobalDeclarations
         MoleFraction = 1
     End Enum
 
+    ' The pump window's head correction options number 0 (Assume Flow at BEP), 1 (Base Correction
+    ' on BEP) and 2 (Warman De-Rating); the rated speed option is none of them.
     Friend Enum MaxEfficiencyEnum
         meDataSpecified = 0
-        meRatedSpeed_NonIteratedRatedSpeedVCorr = 1
+        meRatedSpeed_NonIteratedRatedSpeedVCorr = 3
     End Enum
 
     Friend Enum MaxEfficiencyMethodEnum
@@ -3477,11 +3481,13 @@ Partial Module GlobalDeclarations
         NotSet = 0
     End Enum
 
+    ' As EMaxEffType: Assume Flow at BEP 0, Base Correction on BEP with a calculated flow 1 and with
+    ' a user flow 2.
     Friend Enum PumpMaxEfficiencyTypes
-        MaxEfficiencyByCurve = 0
-        NoMaxEfficiency = 1
-        NotYetSet = 2
-        UserMaxEfficiencyByFlow = 3
+        MaxEfficiencyByCurve = 1
+        NoMaxEfficiency = 0
+        NotYetSet = 3
+        UserMaxEfficiencyByFlow = 2
     End Enum
 
     Friend Enum PumpModelCategoryEnum
