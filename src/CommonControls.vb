@@ -383,9 +383,11 @@ Friend Module CommonControls
 
 #Region "Forms and fonts"
 
-    ' Places the window in the middle of its owner, else of the main window, else of the screen.
-    Friend Sub CenterForm(ByVal Form As Form)
-        Dim host As Form = If(Form.Owner, If(Application.OpenForms.Count > 0 AndAlso Application.OpenForms(0) IsNot Form, Application.OpenForms(0), Nothing))
+    ' Places the window in the middle of Over where given, else of its owner, else of the main
+    ' window, else of the screen.
+    Friend Sub CenterForm(ByVal Form As Form, Optional ByVal Over As Form = Nothing)
+        If Over Is Form Then Over = Nothing
+        Dim host As Form = If(Over, If(Form.Owner, If(Application.OpenForms.Count > 0 AndAlso Application.OpenForms(0) IsNot Form, Application.OpenForms(0), Nothing)))
         Dim area As Rectangle = If(host IsNot Nothing AndAlso host.Visible, host.Bounds, Screen.FromControl(Form).WorkingArea)
         Form.StartPosition = FormStartPosition.Manual
         Form.Location = New Point(area.Left + (area.Width - Form.Width) \ 2, area.Top + (area.Height - Form.Height) \ 2)

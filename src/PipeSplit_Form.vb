@@ -34,10 +34,7 @@ Friend Class PipeSplit_Form
 
     ' Shown without an owner (ShowDialog()), the window centres on the active window, as Windows takes it for the parent
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
-        Dim Parent As Form = If(Owner, If(ActiveForm, FORMMDI))
-        If StartPosition = FormStartPosition.CenterParent AndAlso Parent IsNot Nothing AndAlso Parent IsNot Me Then
-            Location = New Drawing.Point(Parent.Left + (Parent.Width - Width) \ 2, Parent.Top + (Parent.Height - Height) \ 2)
-        End If
+        If StartPosition = FormStartPosition.CenterParent Then CenterForm(Me, If(Owner, ActiveForm))
         MyBase.OnLoad(e)
     End Sub
 
