@@ -133,13 +133,14 @@ Partial Friend Class Workspace_Form
                     DiagramWS.Document.Add(GoCurrentPipe)
                     DiagramWS.Document.LinksLayer.MoveBefore(Nothing, GoCurrentPipe)
                     ' All points start at the press location, snapped to the grid when
-                    ' GridSnapDrag is After. Line and Isometric styles get two points and other
-                    ' styles get three. MouseMove moves only the last point, so with three points
-                    ' the middle one stays at the start.
+                    ' GridSnapDrag is After and the press is not on a junction's icon (a pipe
+                    ' drawn from a junction starts on it, wherever it stands). Line and Isometric
+                    ' styles get two points and other styles get three. MouseMove moves only the
+                    ' last point, so with three points the middle one stays at the start.
                     Dim newPoint As PointF = DiagramWS.LastInput.DocPoint
                     Dim newPoint2 As PointF = DiagramWS.LastInput.DocPoint
                     Dim newPoint3 As PointF = DiagramWS.LastInput.DocPoint
-                    If DiagramWS.GridSnapDrag = GoViewSnapStyle.After Then
+                    If DiagramWS.GridSnapDrag = GoViewSnapStyle.After AndAlso Not TypeOf DiagramWS.PickObject(True, True, newPoint, False) Is AFTDiagramImage Then
                         newPoint = DiagramWS.Grid.SnapPoint(newPoint, GoCurrentPipe, DiagramWS)
                         newPoint2 = DiagramWS.Grid.SnapPoint(newPoint2, GoCurrentPipe, DiagramWS)
                         newPoint3 = DiagramWS.Grid.SnapPoint(newPoint3, GoCurrentPipe, DiagramWS)
@@ -470,7 +471,8 @@ donerightmousedown:
                             End If
                         End If
                     End If
-                    If DiagramWS.GridSnapDrag = GoViewSnapStyle.After Then
+                    ' As at the press, an end over a junction's icon stays on it.
+                    If DiagramWS.GridSnapDrag = GoViewSnapStyle.After AndAlso Not TypeOf DiagramWS.PickObject(True, True, newPoint, False) Is AFTDiagramImage Then
                         newPoint = DiagramWS.Grid.SnapPoint(newPoint, GoCurrentPipe, DiagramWS)
                     End If
                     ' Only the last point follows the cursor. Earlier vertices stay where they

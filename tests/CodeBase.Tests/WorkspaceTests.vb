@@ -48,7 +48,9 @@ Public Class WorkspaceTests
     End Sub
 
     ' A pipe drawn between junctions dropped off the grid connects to both, with Snap to Grid off
-    ' (the junctions stay where dropped) and on (they land on the grid, as the pipe's ends do)
+    ' (the junctions stay where dropped) and on (they land on the grid, as the pipe's ends do); so
+    ' does one drawn from a junction dropped with the snap the other way (off, then on: its icon
+    ' lies off the grid)
     <Fact>
     Public Sub PipesDrawnBetweenOffGridJunctionsConnect()
         Dim Main = StartBehindTheGate()
@@ -65,6 +67,10 @@ Public Class WorkspaceTests
                 Assert.Equal(GlobalDeclarations.JctObj(GlobalDeclarations.MaxJctIndex - 1).Number, .UpstreamJctLabel)
                 Assert.Equal(GlobalDeclarations.JctObj(GlobalDeclarations.MaxJctIndex).Number, .DownstreamJctLabel)
             End With
+            If Y = 87 Then Continue For
+            DrawPipe(New Point(73, 87), New Point(73, Y))
+            Assert.Equal(GlobalDeclarations.JctObj(1).Number, GlobalDeclarations.PipeObj(GlobalDeclarations.MaxPipeIndex).UpstreamJctLabel)
+            Assert.Equal(GlobalDeclarations.JctObj(3).Number, GlobalDeclarations.PipeObj(GlobalDeclarations.MaxPipeIndex).DownstreamJctLabel)
         Next
         Main.Close()
         Main.Dispose()
