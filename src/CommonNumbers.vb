@@ -352,12 +352,16 @@ Partial Friend Module CommonNumbers
     ' Arrays (data arrays are used from index 1 up, index 0 is unused)
     ' ---------------------------------------------------------------------------------------
 
-    ''' <summary>Largest and smallest absolute values of Values(1 to Count).</summary>
+    ''' <summary>
+    ''' Largest and smallest absolute values of Values(1 to Count). Special output flags (at or
+    ''' below GetSpecialOutputFlags(0, True)) are not numbers and are passed over.
+    ''' </summary>
     Friend Sub Find_MaxMin_AbsoluteValues_In_Array(ByVal Values As Array, ByVal Count As Integer, ByRef MaxValue As Double, ByRef MinValue As Double)
         Dim First As Boolean = True
         MaxValue = 0 : MinValue = 0
         If Values Is Nothing Then Exit Sub
         For i As Integer = 1 To Math.Min(Count, Values.GetUpperBound(0))
+            If CDbl(Values.GetValue(i)) <= GetSpecialOutputFlags(0, True) Then Continue For
             Dim Magnitude As Double = Math.Abs(CDbl(Values.GetValue(i)))
             If First OrElse Magnitude > MaxValue Then MaxValue = Magnitude
             If First OrElse Magnitude < MinValue Then MinValue = Magnitude

@@ -30,9 +30,12 @@ Public Class ResultsTests
         Main.Dispose()
     End Sub
 
-    ' After the steady run of two reservoirs (100 ft and 50 ft, 1000 ft of 6.065 in pipe), View
-    ' Output shows the general, warnings, pipe and junction pages; the pipe table's flow and
-    ' velocity columns hold the solver's flow in the pipe; its profile graph holds its pressures.
+    ' After the steady run of a reservoir (100 ft) through 1000 ft of 6.065 in pipe to a branch
+    ' and on to two reservoirs (50 ft, 40 ft), View Output shows the general, warnings, pipe and
+    ' junction pages; the pipe table's flow and velocity columns hold the solver's flow in the
+    ' pipe, and the junction table gives the reservoir its flow as the pipe table does (the
+    ' branch's N/A cells leave the column's numbers as they are); its profile graph holds its
+    ' pressures.
     <Fact>
     Public Sub OutputWindowShowsTheSteadyRun()
         Dim app As New CodeBase.My.MyApplication
@@ -42,24 +45,28 @@ Public Class ResultsTests
         CodeBase.GlobalDeclarations.ViewerVersion = False
         Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
         Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-        For Each X In {100, 400}
-            Dim Button = GetType(CodeBase.Workspace_Form).GetProperty("IMGToolbox02", Flags).GetValue(W)
-            Dim Screen = W.DiagramWS.PointToScreen(New Drawing.Point(X, 100))
+        For Each Drop In {Tuple.Create("02", 100, 100), Tuple.Create("02", 400, 100), Tuple.Create("01", 250, 100), Tuple.Create("02", 250, 250)}
+            Dim Button = GetType(CodeBase.Workspace_Form).GetProperty("IMGToolbox" & Drop.Item1, Flags).GetValue(W)
+            Dim Screen = W.DiagramWS.PointToScreen(New Drawing.Point(Drop.Item2, Drop.Item3))
             W.vw_DragDrop(W.DiagramWS, New DragEventArgs(New DataObject("System.Windows.Forms.ToolStripItem", Button), 0, Screen.X, Screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
         Next
-        GetType(CodeBase.Workspace_Form).GetMethod("ToolboxPipe_MouseDown", Flags).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
-        For Each Step1 In {Tuple.Create("Down", 100), Tuple.Create("Move", 250), Tuple.Create("Move", 400), Tuple.Create("Up", 400)}
-            W.DiagramWS.GetType().GetMethod("OnMouse" & Step1.Item1, Flags).Invoke(W.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, Step1.Item2, 100, 0)})
+        For Each Line In {Tuple.Create(100, 100, 250, 100), Tuple.Create(250, 100, 400, 100), Tuple.Create(250, 100, 250, 250)}
+            GetType(CodeBase.Workspace_Form).GetMethod("ToolboxPipe_MouseDown", Flags).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+            For Each Step1 In {Tuple.Create("Down", Line.Item1, Line.Item2), Tuple.Create("Move", Line.Item3, Line.Item4), Tuple.Create("Up", Line.Item3, Line.Item4)}
+                W.DiagramWS.GetType().GetMethod("OnMouse" & Step1.Item1, Flags).Invoke(W.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, Step1.Item2, Step1.Item3, 0)})
+            Next
         Next
-        For Each J In {Tuple.Create(1, 100.0!), Tuple.Create(2, 50.0!)}
+        For Each J In {Tuple.Create(1, 100.0!), Tuple.Create(2, 50.0!), Tuple.Create(4, 40.0!)}
             With CodeBase.GlobalDeclarations.JctObj(J.Item1).JTank
                 .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
             End With
         Next
-        With CodeBase.GlobalDeclarations.PipeObj(1)
-            .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0)
-            .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
-        End With
+        For P = 1 To 3
+            With CodeBase.GlobalDeclarations.PipeObj(P)
+                .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0)
+                .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
+            End With
+        Next
         CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "ResultsTests_steady.imp")
         Dim Closer As New Timer With {.Interval = 200}
         AddHandler Closer.Tick, Sub()
@@ -84,6 +91,10 @@ Public Class ResultsTests
             Assert.InRange(Cell("Vol. Flow") / (Flow / .rho * 448.83), 0.999, 1.001)
             Assert.InRange(Cell("Velocity") / (Flow / .rho / .Area(CodeBase.GlobalDeclarations.diaChangeEnum.diaSolverReduced)), 0.999, 1.001)
         End With
+        ' The junction table gives reservoir J1 the flow of pipe 1 as the pipe table does; the branch has no flow through it
+        Dim Text = Function(Grid As CodeBase.AFTGrid, Row As Integer, Head As String) Grid.TextMatrix(Row, Enumerable.Range(1, Grid.Cols - 1).First(Function(C) Grid.TextMatrix(0, C).StartsWith(Head)))
+        Assert.Equal(Text(Output.GRD_PipeOutput, 1, "Vol. Flow"), Text(Output.GRDLST_JunctionOutput(0), 1, "Vol. Flow"))
+        Assert.Equal("N/A", Text(Output.GRDLST_JunctionOutput(0), 3, "Vol. Flow"))
         ' A double-click on the Velocity heading opens Change Units, and feet/min converts the column
         Dim Before = Cell("Velocity")
         Dim Chooser As New Timer With {.Interval = 100}
