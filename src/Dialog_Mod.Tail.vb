@@ -74,10 +74,12 @@ Partial Friend Module Dialog_Mod
         FORMMDI.Text = My.Application.Info.Title & " - " & ProjectName
     End Sub
 
-    ' The model's settings and the shared pipe and junction data start over before a model is
-    ' read into them.
+    ' The model's settings, the shared pipe and junction data and the registers of the pipe and
+    ' junction numbers start over before a model is read into them.
     Friend Sub InitializeProjectObjects()
         ComponentData.Initialize()
+        ComponentData.PipeTagRegister = New TagRegistry(2)
+        ComponentData.JctTagRegister = New TagRegistry(1)
         GeneralPipeDataObj = New Pipe_Cls
         AllJctTypeObj = New JunctionCommon
         AllJctTypeObj.SetObjWithAllJctTypes()

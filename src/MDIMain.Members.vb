@@ -158,8 +158,10 @@ Partial Class MDIMain
 #Region "Checklist"
     'The analysis checklist marks (ChecklistEnum); the old names reach the same marks
     'Items the Analysis Setup does not require keep their state, so they start complete; the
-    'pipes and junctions item starts open until the Analysis Setup finds them defined
-    Private ReadOnly CheckListMarks() As Boolean = {True, True, True, False, True, True, True, True, True, True, True, True, True}
+    'pipes and junctions item starts open until the Analysis Setup finds them defined. Each new
+    'model starts with these marks (LoadModelDefaults)
+    Private ReadOnly NewModelCheckListMarks() As Boolean = {True, True, True, False, True, True, True, True, True, True, True, True, True}
+    Private ReadOnly CheckListMarks() As Boolean = CType(NewModelCheckListMarks.Clone, Boolean())
     Friend ModelReady As Boolean
 
     Default Friend Property Item(ByVal Index As Integer) As Boolean
@@ -374,6 +376,8 @@ Partial Class MDIMain
         ClearOutputWindows(False, False, False, False, False)
         OutputData.IsThereOutput = 0
         InitializeProjectObjects()
+        'The preferences that clearing emptied come from the preference file, as at the start
+        Read_INI_File(0)
         ProjectName = "Untitled"
         ProjectPathName = ""
         ClearModelStatus(True)

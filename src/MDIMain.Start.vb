@@ -14,8 +14,6 @@ Partial Class MDIMain
         InitializeProjectObjects()
         LoadModuleStartDefaults()
 
-        PipeTagRegister = New TagRegistry(2)
-        JctTagRegister = New TagRegistry(1)
         RawDataManager = New RawDataSetMgr
         AddLossMgr = New CAddLossMgr
         Bookmarks = New Bookmark
@@ -41,6 +39,8 @@ Partial Class MDIMain
     'parent data is loaded), new groups and force sets, the model data columns and the base layer
     Friend Sub LoadModelDefaults()
         ReDim NumberOfComponentTypes(componentID.PayneVesselID)
+        'The fluid's values start unentered as at the start (the defaults set only their units)
+        SystemData = New SystemProperties
         LoadSysDataDefaults(SystemData)
         LoadSolutionCtrlPrefDefaults(SolutionData, False)
         LoadSectioningDefaults(SectioningData)
@@ -58,6 +58,7 @@ Partial Class MDIMain
         Read_INI_ForceSets()
         LoadMDDefaults()
         InitializeLayers(True)
+        NewModelCheckListMarks.CopyTo(CheckListMarks, 0)
         UpdateCheckList()
     End Sub
 

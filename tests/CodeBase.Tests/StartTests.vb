@@ -73,6 +73,36 @@ Public Class StartTests
         Main.Dispose()
     End Sub
 
+    ' A pipe drawn between two reservoirs after File > New is made and connected, as after the
+    ' start (the number register kept the old model's P1, and the new pipe was refused)
+    <Fact>
+    Public Sub APipeDrawnAfterFileNewIsMadeAndConnected()
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim Main = CodeBase.GlobalDeclarations.FORMMDI
+        Main.Show()
+        CodeBase.GlobalDeclarations.ViewerVersion = False
+        Dim CloseRefusal As New Timer With {.Interval = 300}
+        AddHandler CloseRefusal.Tick, Sub()
+                                          For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
+                                              If F IsNot Main AndAlso F.Modal Then F.Close()
+                                          Next
+                                      End Sub
+        CloseRefusal.Start()
+        For Each Model In {"after the start", "after File > New"}
+            WorkspaceTests.Drop(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(100, 150))
+            WorkspaceTests.Drop(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(300, 150))
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 150))
+            Assert.Equal(1, CodeBase.GlobalDeclarations.MaxPipeIndex)
+            Assert.Equal(CodeBase.GlobalDeclarations.JctObj(1).Number, CodeBase.GlobalDeclarations.PipeObj(1).UpstreamJctLabel)
+            Assert.Equal(CodeBase.GlobalDeclarations.JctObj(2).Number, CodeBase.GlobalDeclarations.PipeObj(1).DownstreamJctLabel)
+            GetType(CodeBase.MDIMain).GetMethod("tb_File_New_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_New, Nothing)})
+        Next
+        CloseRefusal.Dispose()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
     ' Read apart from the test's own body: Mono runs a module's initializer when a method that
     ' names it is compiled, before the start has set the preferences it reads.
     Private Shared Function LayerCount() As Integer

@@ -17,14 +17,14 @@ Public Class WorkspaceTests
     End Function
 
     ' A junction dropped from the toolbox at a point of the Workspace
-    Private Shared Sub Drop(ByVal Button As ToolStripButton, ByVal At As Point)
+    Friend Shared Sub Drop(ByVal Button As ToolStripButton, ByVal At As Point)
         Dim View = GlobalDeclarations.FORMWorkspace.DiagramWS
         Dim Screen As Point = View.PointToScreen(At)
         GlobalDeclarations.FORMWorkspace.vw_DragDrop(View, New DragEventArgs(New DataObject("System.Windows.Forms.ToolStripItem", Button), 0, Screen.X, Screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
     End Sub
 
     ' A pipe drawn with the pipe tool from one point of the Workspace to another
-    Private Shared Sub DrawPipe(ByVal A As Point, ByVal B As Point)
+    Friend Shared Sub DrawPipe(ByVal A As Point, ByVal B As Point)
         Dim W = GlobalDeclarations.FORMWorkspace
         GetType(Workspace_Form).GetMethod("ToolboxPipe_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
         For Each Stage In {Tuple.Create("OnMouseDown", A), Tuple.Create("OnMouseMove", B), Tuple.Create("OnMouseUp", B)}
