@@ -978,9 +978,10 @@ Partial Module GlobalDeclarations
         Volumetric = 0
     End Enum
 
+    ' A pump's FlowType: volumetric (0) or mass (1) flow, as Pump.FlowTypeEnum numbers it.
     Friend Enum EFlowTypeEnum
-        MassFlowRate = 0
-        VolumetricFlowRate = 1
+        VolumetricFlowRate = 0
+        MassFlowRate = 1
     End Enum
 
     Friend Enum eFluidType
@@ -2485,8 +2486,10 @@ Partial Module GlobalDeclarations
         meRatedSpeed_NonIteratedRatedSpeedVCorr = 3
     End Enum
 
+    ' A pump's MaxEfficiencyType as its junction type grid reads it: Warman De-Rating is stored as
+    ' -1 (see EMaxEffType).
     Friend Enum MaxEfficiencyMethodEnum
-        WarmanMethod = 0
+        WarmanMethod = -1
         ZeroPointOrAllFlow = 1
     End Enum
 

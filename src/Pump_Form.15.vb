@@ -484,6 +484,9 @@ Partial Class Pump_Form
                 .MaxEfficiencyType = GetOption(FRM_Viscosity, -1)
                 ' This option is stored as type 0, so it goes through the no-flow path below.
                 If .MaxEfficiencyType = MaxEfficiencyEnum.meRatedSpeed_NonIteratedRatedSpeedVCorr Then .MaxEfficiencyType = 0
+                ' Warman De-Rating is stored as -1, as the window's reload and the solver read it; it
+                ' takes no BEP flow.
+                If OPT_HeadCorrection_WarmanDerating.Checked Then .MaxEfficiencyType = -1
                 If .MaxEfficiencyType <= 0 Then
                     .MaxEfficiencyFlow = 0
                     .MaxEfficiencyFlowUnits = "None"

@@ -49,7 +49,7 @@ Partial Friend Class Pump_Form
             CommonControls.EnableControlsInContainer(Me, FRM_BEPFlow, True, False, True)
             ' Mass flow units apply if either the stored flow type or the form's option says mass
             ' flow.
-            If FormJctObj.JPump.FlowType = FlowTypeEnum.MassFlow Or OPT_Type_MassFlowFixed.Checked Then
+            If FormJctObj.JPump.FlowType = EFlowTypeEnum.MassFlowRate Or OPT_Type_MassFlowFixed.Checked Then
                 Units_Mod.Load_MassFlowRate_Units(CMB_MaxEffFlowRateUnits)
             Else
                 Units_Mod.Load_VolumetricFlowRate_Units(CMB_MaxEffFlowRateUnits)

@@ -85,6 +85,48 @@ Public Class ModelFileRoundTripTests
         End Try
     End Sub
 
+    ' A pump's Viscosity Correction set to Warman De-Rating in its window comes back in the window
+    ' of the model saved and opened again (File > Save, File > 1), stored as the solver reads it.
+    <Fact>
+    Public Sub PumpWarmanDeratingComesBackOnReopen()
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim Main = GlobalDeclarations.FORMMDI
+        Main.Show()
+        GlobalDeclarations.ViewerVersion = False
+        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "Warman" & Guid.NewGuid.ToString("N") & ".imp")
+        Dim Window = Function() As Pump_Form
+                         Dim Frm As New Pump_Form With {.cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = 1}
+                         Frm.cSetupFormBeforeLoad()
+                         Frm.Show()
+                         Return Frm
+                     End Function
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm = Window()
+                Frm.CHK_ViscosityCorrection.Checked = True
+                Frm.OPT_HeadCorrection_WarmanDerating.Checked = True
+                Frm.BTN_OK.PerformClick()
+            End Using
+            GlobalDeclarations.ProjectPathName = Path : GlobalDeclarations.ProjectName = IO.Path.GetFileName(Path)
+            Main.MNU_FileSave()
+            Main.MNU_FileNew()
+            GlobalDeclarations.LastFile(1) = Path
+            GetType(MDIMain).GetMethod("tb_File_Previous_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_Previous1, Nothing)})
+            Assert.Equal(-1, GlobalDeclarations.JctObj(1).JPump.MaxEfficiencyType)
+            Using Frm = Window()
+                Assert.True(Frm.OPT_HeadCorrection_WarmanDerating.Checked)
+            End Using
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+            For Each F As String In IO.Directory.GetFiles(IO.Path.GetDirectoryName(Path), IO.Path.GetFileNameWithoutExtension(Path) & ".*")
+                IO.File.Delete(F)
+            Next
+        End Try
+    End Sub
+
     ' Read in a method of its own: the layer module's shared data is made only once the start has
     ' read the workspace preferences it takes its fonts from.
     Private Shared Function LayerCount() As Integer
