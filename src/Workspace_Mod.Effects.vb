@@ -44,6 +44,7 @@ Partial Friend Module Workspace_Mod
         PipeTagRegister.DeleteTag(Pipe.Number, ScenarioMgr.CurrentPathName, False)
         If PipeIndex < MaxPipeIndex Then
             PipeObj(PipeIndex) = PipeObj(MaxPipeIndex)
+            PipeObj(PipeIndex).PipeIndex = PipeIndex
             PipeTagRegister.UpdateTagIndexMap(PipeObj(PipeIndex).Number, PipeIndex)
         End If
         PipeObj(MaxPipeIndex) = Nothing
