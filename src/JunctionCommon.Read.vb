@@ -28,6 +28,8 @@ Partial Friend Class JunctionCommon
             GetIntegerData(DataString, P, Sep, Tag, EF)
             AddPipe(Tag, 0, True, True)
         Next
+        'Room for as many pipes as the type takes, so pipes connected later find a place
+        ReDim Preserve mvarPipeNumber(Math.Max(mvarMaxNumPipes, mvarNumberOfPipes))
         Dim CX, CY As Single
         GetSingleData(DataString, P, Sep, CX, EF)
         GetSingleData(DataString, P, Sep, CY, EF)
