@@ -1,9 +1,10 @@
 ''' <summary>
 ''' Undo and redo of workspace edits. The workspace code records what an edit does as actions:
 ''' objects it added (by type and number) and clip strings of objects it removed (built before
-''' they go). The actions of one edit make an action set; FinalizeUndoSet closes it onto the undo
-''' list. Undoing a set removes the objects it added and pastes back the ones it removed; the
-''' workspace records that as actions in turn, and they become the matching set of the redo list.
+''' they go) and the Workspace diagram's record of the objects it moved. The actions of one edit
+''' make an action set; FinalizeUndoSet closes it onto the undo list. Undoing a set removes the
+''' objects it added, pastes back the ones it removed and moves the moved ones back; the workspace
+''' records that as actions in turn, and they become the matching set of the redo list.
 ''' </summary>
 Friend Class UndoRedoMgr
 
@@ -40,6 +41,8 @@ Friend Class UndoRedoMgr
         Friend ReadOnly Added As New List(Of KeyValuePair(Of actionObjTypeEnum, Integer))
         ''' <summary>The clip strings of the objects removed, in the order they went.</summary>
         Friend ReadOnly Removed As New List(Of String)
+        ''' <summary>The diagram's record of the objects moved (undone, it moves them back; redone, on again).</summary>
+        Friend Moved As Northwoods.Go.IGoUndoableEdit
     End Class
 
     Private ReadOnly UndoSets As New List(Of ActionSet)
@@ -66,6 +69,11 @@ Friend Class UndoRedoMgr
         If Finalize Then FinalizeUndoSet(False)
     End Sub
 
+    ''' <summary>Records the moves of the Workspace diagram's last transaction.</summary>
+    Friend Sub AddAction_WorkspaceMove(ByVal Edit As Northwoods.Go.IGoUndoableEdit, ByVal SetType As ActionSetTypeEnum)
+        If Edit IsNot Nothing Then CurrentSet(SetType).Moved = Edit
+    End Sub
+
     ''' <summary>
     ''' Closes the open action set onto the undo list (the redo list while a set is undone). A new
     ''' edit empties the redo list unless KeepRedo is set.
@@ -73,7 +81,7 @@ Friend Class UndoRedoMgr
     Friend Sub FinalizeUndoSet(ByVal KeepRedo As Boolean)
         Dim Done As ActionSet = OpenSet
         OpenSet = Nothing
-        If Done Is Nothing OrElse (Done.Added.Count = 0 AndAlso Done.Removed.Count = 0) Then Exit Sub
+        If Done Is Nothing OrElse (Done.Added.Count = 0 AndAlso Done.Removed.Count = 0 AndAlso Done.Moved Is Nothing) Then Exit Sub
         ' The layers take in the objects the edit added and let go of those it removed.
         LayerAddOrRemoveItems(False)
         If Replaying <> 0 AndAlso DiscardReplay Then
@@ -129,6 +137,11 @@ Friend Class UndoRedoMgr
                 For i As Integer = TheSet.Removed.Count - 1 To 0 Step -1
                     ProcessClipStr(TheSet.Removed(i), 0, FORMWorkspace.DiagramWS, Workspace_Mod.ProcessClipStrOffsetEnum.none, True, TheSet.SetType)
                 Next
+                If TheSet.Moved IsNot Nothing Then
+                    If TheSet.Moved.CanUndo Then TheSet.Moved.Undo() Else TheSet.Moved.Redo()
+                    AddAction_WorkspaceMove(TheSet.Moved, TheSet.SetType)
+                    AutoConnectAll(True)
+                End If
                 FinalizeUndoSet(True)
             Finally
                 OpenSet = Nothing

@@ -102,9 +102,9 @@ Partial Friend Module Workspace_Mod
             Next
         End Sub
 
-        ' The undo list keeps the objects added and removed (UndoRedoMgr); moves of objects,
-        ' labels, pipe vertices and annotation sizes make no undo step of their own, so these
-        ' mark where a move begins and ends and close the open undo set.
+        ' The undo list keeps the objects added and removed (UndoRedoMgr) and the moves of the
+        ' selection; moves of labels, pipe vertices and annotation sizes make no undo step of
+        ' their own, so these mark where a move begins and ends and close the open undo set.
         Friend Sub BeginLabelMovement(ByVal ObjType As UndoRedoMgr.actionObjTypeEnum, ByVal ObjNumber As Integer, ByVal Location As PointF)
         End Sub
         Friend Sub EndLabelMovement(ByVal Location As PointF)
@@ -121,6 +121,8 @@ Partial Friend Module Workspace_Mod
             UndoRedoManager.FinalizeUndoSet(False)
         End Sub
         Friend Sub SelectionMoved(ByVal SetType As UndoRedoMgr.ActionSetTypeEnum, ByVal Finalize As Boolean, ByVal KeepRedo As Boolean)
+            'The drag's transaction ("Move Selection") is the diagram's last
+            UndoRedoManager.AddAction_WorkspaceMove(FORMWorkspace.DiagramWS.Document.UndoManager.UndoEdit, SetType)
             If Finalize Then UndoRedoManager.FinalizeUndoSet(KeepRedo)
         End Sub
 

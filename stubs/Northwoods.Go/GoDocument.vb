@@ -1,6 +1,6 @@
 ' Stands in for Northwoods GoDiagram (Northwoods.Go) collections and the document model:
 ' GoCollection, GoSelection, GoLayer, GoLayerCollection, their enumerators, GoDocument and
-' GoUndoManager (which can undo the moves made in a transaction).
+' GoUndoManager (which can undo the moves made in a transaction; its edits redo them).
 Imports System.Collections.Generic
 Imports System.Drawing
 
@@ -425,22 +425,76 @@ Namespace Northwoods.Go
         End Function
     End Class
 
+    ''' <summary>A change that can be undone and then redone.</summary>
+    Public Interface IGoUndoableEdit
+        Function CanUndo() As Boolean
+        Sub Undo()
+        Function CanRedo() As Boolean
+        Sub Redo()
+    End Interface
+
+    ''' <summary>The objects changed in one transaction, with how they looked before it (and,
+    ''' once undone, after it, for redoing).</summary>
+    Public Class GoUndoManagerCompoundEdit
+        Implements IGoUndoableEdit
+        Private ReadOnly myManager As GoUndoManager
+        Friend ReadOnly Before As New Dictionary(Of GoObject, Object)
+        Private myAfter As Dictionary(Of GoObject, Object)
+
+        Friend Sub New(manager As GoUndoManager)
+            myManager = manager
+        End Sub
+
+        Public Function CanUndo() As Boolean Implements IGoUndoableEdit.CanUndo
+            Return myAfter Is Nothing
+        End Function
+
+        Public Function CanRedo() As Boolean Implements IGoUndoableEdit.CanRedo
+            Return myAfter IsNot Nothing
+        End Function
+
+        Public Sub Undo() Implements IGoUndoableEdit.Undo
+            If Not CanUndo() Then Return
+            myAfter = New Dictionary(Of GoObject, Object)
+            For Each kv In Before
+                myAfter(kv.Key) = kv.Key.SaveState()
+            Next
+            Restore(Before)
+        End Sub
+
+        Public Sub Redo() Implements IGoUndoableEdit.Redo
+            If Not CanRedo() Then Return
+            Restore(myAfter)
+            myAfter = Nothing
+        End Sub
+
+        Private Sub Restore(states As Dictionary(Of GoObject, Object))
+            myManager.Undoing = True
+            Try
+                For Each kv In states.Reverse()
+                    kv.Key.RestoreState(kv.Value)
+                Next
+            Finally
+                myManager.Undoing = False
+            End Try
+        End Sub
+    End Class
+
     ''' <summary>Keeps, for each finished transaction, how the objects changed in it looked
     ''' before, so the last ones can be undone.</summary>
     Public Class GoUndoManager
-        Private myCurrent As Dictionary(Of GoObject, Object)
-        Private ReadOnly myDone As New Stack(Of Dictionary(Of GoObject, Object))
-        Private myUndoing As Boolean
+        Private myCurrent As GoUndoManagerCompoundEdit
+        Private ReadOnly myDone As New Stack(Of GoUndoManagerCompoundEdit)
 
         Public Function StartTransaction() As Boolean
             If myCurrent IsNot Nothing Then Return False
-            myCurrent = New Dictionary(Of GoObject, Object)
+            myCurrent = New GoUndoManagerCompoundEdit(Me)
             Return True
         End Function
 
         Public Function FinishTransaction(name As String) As Boolean
             If myCurrent Is Nothing Then Return False
-            If myCurrent.Count > 0 Then myDone.Push(myCurrent)
+            If myCurrent.Before.Count > 0 Then myDone.Push(myCurrent)
             myCurrent = Nothing
             Return True
         End Function
@@ -455,28 +509,24 @@ Namespace Northwoods.Go
             myDone.Clear()
         End Sub
 
-        Friend ReadOnly Property Undoing As Boolean
+        ''' <summary>The last finished transaction, the one Undo undoes; Nothing when there is none.</summary>
+        Public ReadOnly Property UndoEdit As IGoUndoableEdit
             Get
-                Return myUndoing
+                Return If(myDone.Count = 0, Nothing, myDone.Peek())
             End Get
         End Property
 
+        Friend Property Undoing As Boolean
+
         Friend Sub Record(obj As GoObject)
-            If myCurrent Is Nothing OrElse myUndoing OrElse myCurrent.ContainsKey(obj) Then Return
-            myCurrent(obj) = obj.SaveState()
+            If myCurrent Is Nothing OrElse Undoing OrElse myCurrent.Before.ContainsKey(obj) Then Return
+            myCurrent.Before(obj) = obj.SaveState()
         End Sub
 
         Public Sub Undo()
             If myCurrent IsNot Nothing Then FinishTransaction("")
             If myDone.Count = 0 Then Return
-            myUndoing = True
-            Try
-                For Each kv In myDone.Pop().Reverse()
-                    kv.Key.RestoreState(kv.Value)
-                Next
-            Finally
-                myUndoing = False
-            End Try
+            myDone.Pop().Undo()
         End Sub
     End Class
 
