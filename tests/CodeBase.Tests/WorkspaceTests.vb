@@ -85,14 +85,10 @@ Public Class WorkspaceTests
         Main.Dispose()
     End Sub
 
-    <Fact>
-    Public Sub EditDeleteTakesThePipeOutOfTheModelAndUndoBringsItBackConnected()
-        Dim Main = StartBehindTheGate()
-        Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(100, 150))
-        Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(300, 150))
-        DrawPipe(New Point(100, 150), New Point(300, 150))
-        GlobalDeclarations.FORMWorkspace.DiagramWS.Selection.Add(GlobalDeclarations.PipeObj(1).GoPipe)
-        ' The question "delete all of the selected objects?" is answered Yes
+    ' Edit > Delete of an object selected on the Workspace, the question "delete all of the
+    ' selected objects?" answered Yes
+    Private Shared Sub EditDelete(ByVal Main As MDIMain, ByVal Obj As Northwoods.Go.GoObject)
+        GlobalDeclarations.FORMWorkspace.DiagramWS.Selection.Add(Obj)
         Dim Answer As New Timer With {.Interval = 200}
         AddHandler Answer.Tick, Sub()
                                     For Each Box As Form In Application.OpenForms
@@ -101,12 +97,55 @@ Public Class WorkspaceTests
                                 End Sub
         Answer.Start()
         GetType(MDIMain).GetMethod("tb_Edit_Delete_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Edit_Delete, Nothing)})
+    End Sub
+
+    <Fact>
+    Public Sub EditDeleteTakesThePipeOutOfTheModelAndUndoBringsItBackConnected()
+        Dim Main = StartBehindTheGate()
+        Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(100, 150))
+        Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(300, 150))
+        DrawPipe(New Point(100, 150), New Point(300, 150))
+        EditDelete(Main, GlobalDeclarations.PipeObj(1).GoPipe)
         Assert.Equal(0, GlobalDeclarations.MaxPipeIndex)
         Assert.Equal(0, GlobalDeclarations.JctObj(1).NumberOfPipes)
         GetType(MDIMain).GetMethod("tb_Workspace_Undo_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Workspace_Undo, Nothing)})
         Assert.Equal(1, GlobalDeclarations.MaxPipeIndex)
         Assert.Equal(GlobalDeclarations.JctObj(2).Number, GlobalDeclarations.PipeObj(1).DownstreamJctLabel)
         Assert.Equal(1, GlobalDeclarations.JctObj(1).NumberOfPipes)
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+    ' Deleting the first of three pipes in a line moves the last pipe into its place, connected as
+    ' it was; the first junction deleted and both deletes undone, the first pipe connects it again;
+    ' Undo of a drag moves the junction back.
+    <Fact>
+    Public Sub DeletingAPipeKeepsTheOtherPipesConnections()
+        Dim Main = StartBehindTheGate()
+        For Each X In {100, 250, 400, 550}
+            Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox01, New Point(X, 150))
+        Next
+        For Each X In {100, 250, 400}
+            DrawPipe(New Point(X, 150), New Point(X + 150, 150))
+        Next
+        EditDelete(Main, GlobalDeclarations.PipeObj(1).GoPipe)
+        Assert.Equal(3, GlobalDeclarations.PipeObj(1).Number)
+        Assert.Equal(GlobalDeclarations.JctObj(3).Number, GlobalDeclarations.PipeObj(1).UpstreamJctLabel)
+        Assert.Equal(GlobalDeclarations.JctObj(4).Number, GlobalDeclarations.PipeObj(1).DownstreamJctLabel)
+        Assert.Equal(3, GlobalDeclarations.JctObj(4).PipeNumber(1))
+        EditDelete(Main, GlobalDeclarations.JctObj(1).GoJunction)
+        Dim Undo = GetType(MDIMain).GetMethod("tb_Workspace_Undo_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Undo.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Workspace_Undo, Nothing)})
+        Undo.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Workspace_Undo, Nothing)})
+        Assert.Equal(1, GlobalDeclarations.PipeObj(3).UpstreamJctLabel)
+        Assert.Equal(-1, GlobalDeclarations.JctObj(GlobalDeclarations.PipeObj(3).UpstreamJctIndex).PipeNumber(1))
+        ' the last junction dragged away and the drag undone stands where it was dropped
+        For Each Stage In {Tuple.Create("OnMouseDown", 550), Tuple.Create("OnMouseMove", 600), Tuple.Create("OnMouseUp", 650)}
+            GetType(Control).GetMethod(Stage.Item1, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(GlobalDeclarations.FORMWorkspace.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, Stage.Item2, 150, 0)})
+        Next
+        Undo.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Workspace_Undo, Nothing)})
+        Assert.Equal(New PointF(550, 150), GlobalDeclarations.JctObj(GlobalDeclarations.PipeObj(1).DownstreamJctIndex).GoJunction.Center)
+        Assert.Equal(3, GlobalDeclarations.MaxPipeIndex)
         Main.Close()
         Main.Dispose()
     End Sub
