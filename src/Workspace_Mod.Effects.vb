@@ -30,9 +30,9 @@ Partial Friend Module Workspace_Mod
     End Sub
 
     ''' <summary>
-    ''' Deletes a pipe: its drawing leaves the Workspace (with RemoveView), its number is freed,
-    ''' and the last pipe takes its index; the junctions' pipe lists are rebuilt. PipeRef is the
-    ''' pipe the caller keeps (its index is not needed here).
+    ''' Deletes a pipe: its drawing leaves the Workspace (with RemoveView), its junctions let go
+    ''' of it, its number is freed, and the last pipe takes its index; the junctions' pipe lists
+    ''' are rebuilt. PipeRef is the pipe the caller keeps (its index is not needed here).
     ''' </summary>
     Friend Sub SwitchAndDelPipe(ByVal PipeIndex As Integer, ByVal PipeRef As Integer, ByVal RemoveView As Boolean)
         If PipeIndex < 1 OrElse PipeIndex > MaxPipeIndex OrElse PipeObj(PipeIndex) Is Nothing Then Exit Sub
@@ -41,6 +41,10 @@ Partial Friend Module Workspace_Mod
             FORMWorkspace?.DiagramWS.Selection.Remove(Pipe.GoPipe)
             Pipe.GoPipe.Document?.Remove(Pipe.GoPipe)
         End If
+        Dim Tag As Integer = Pipe.Number
+        For Each Label As Integer In {Pipe.UpstreamJctLabel, Pipe.DownstreamJctLabel}
+            If JctIndexFromTag(Label) > 0 Then JctObj(JctIndexFromTag(Label)).RemovePipe(Tag)
+        Next
         PipeTagRegister.DeleteTag(Pipe.Number, ScenarioMgr.CurrentPathName, False)
         If PipeIndex < MaxPipeIndex Then
             PipeObj(PipeIndex) = PipeObj(MaxPipeIndex)
