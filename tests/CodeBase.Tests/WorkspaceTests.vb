@@ -118,7 +118,8 @@ Public Class WorkspaceTests
 
     ' Deleting the first of three pipes in a line moves the last pipe into its place, connected as
     ' it was; the first junction deleted and both deletes undone, the first pipe connects it again;
-    ' Undo of a drag moves the junction back.
+    ' Undo of a drag moves the junction back. (A junction that counts a pipe no longer there makes
+    ' SetModelStatus close its leg for ever on the next click.)
     <Fact>
     Public Sub DeletingAPipeKeepsTheOtherPipesConnections()
         Dim Main = StartBehindTheGate()
@@ -133,6 +134,9 @@ Public Class WorkspaceTests
         Assert.Equal(GlobalDeclarations.JctObj(3).Number, GlobalDeclarations.PipeObj(1).UpstreamJctLabel)
         Assert.Equal(GlobalDeclarations.JctObj(4).Number, GlobalDeclarations.PipeObj(1).DownstreamJctLabel)
         Assert.Equal(3, GlobalDeclarations.JctObj(4).PipeNumber(1))
+        ' a pipe drawn without length on the last junction goes again, and the junction lets go of it
+        DrawPipe(New Point(550, 150), New Point(550, 150))
+        Assert.Equal(1, GlobalDeclarations.JctObj(4).NumberOfPipes)
         EditDelete(Main, GlobalDeclarations.JctObj(1).GoJunction)
         Dim Undo = GetType(MDIMain).GetMethod("tb_Workspace_Undo_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic)
         Undo.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Workspace_Undo, Nothing)})
