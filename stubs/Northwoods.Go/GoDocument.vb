@@ -405,7 +405,8 @@ Namespace Northwoods.Go
             Return Nothing
         End Function
 
-        ''' <summary>The top-level objects inside (Contained) or touching (IntersectsBounds) rect.</summary>
+        ''' <summary>The top-level objects inside (Contained) or touching (IntersectsBounds) rect; with
+        ''' SelectableOnly, the selectable parts of a group that is not selectable.</summary>
         Public Function PickObjectsInRectangle(rect As RectangleF, pickstyle As GoPickInRectangleStyle, coll As GoCollection, max As Integer) As GoCollection
             If coll Is Nothing Then coll = New GoCollection
             Dim selectableOnly = (CInt(pickstyle) And 16) <> 0
@@ -415,14 +416,26 @@ Namespace Northwoods.Go
                 If Not l.Visible Then Continue For
                 For i = l.Items.Count - 1 To 0 Step -1
                     If coll.Count >= max Then Return coll
-                    Dim obj = l.Items(i)
-                    If Not obj.CanView() OrElse (selectableOnly AndAlso Not obj.CanSelect()) Then Continue For
-                    Dim b = obj.Bounds
-                    If If(contained, rect.Contains(b), rect.IntersectsWith(b) OrElse rect.Contains(b)) Then coll.Add(obj)
+                    PickInRectangle(l.Items(i), rect, selectableOnly, contained, coll, max)
                 Next
             Next
             Return coll
         End Function
+
+        ' A group that cannot be selected itself (a node) offers its selectable parts instead.
+        Private Shared Sub PickInRectangle(obj As GoObject, rect As RectangleF, selectableOnly As Boolean, contained As Boolean, coll As GoCollection, max As Integer)
+            If Not obj.CanView() OrElse coll.Count >= max Then Return
+            If selectableOnly AndAlso Not obj.CanSelect() Then
+                If TypeOf obj Is GoGroup Then
+                    For Each c In CType(obj, GoGroup).ToList()
+                        PickInRectangle(c, rect, selectableOnly, contained, coll, max)
+                    Next
+                End If
+                Return
+            End If
+            Dim b = obj.Bounds
+            If If(contained, rect.Contains(b), rect.IntersectsWith(b) OrElse rect.Contains(b)) Then coll.Add(obj)
+        End Sub
     End Class
 
     ''' <summary>A change that can be undone and then redone.</summary>
