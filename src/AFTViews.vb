@@ -149,7 +149,8 @@ Friend Class AFTView_Junction
     End Function
 End Class
 
-''' <summary>The stroke of a pipe, drawn by its pipe (colours, thickness, colour maps).</summary>
+''' <summary>The stroke of a pipe, drawn by its pipe (colours, thickness, colour maps); not
+''' selectable itself, so a press on it picks (and drags) its pipe.</summary>
 Friend Class AFTDiagramPipeRealLink
     Inherits GoLink
     ''' <summary>The junction snap point (isometric) preferred for the end being dragged; -1 for none.</summary>
@@ -191,7 +192,7 @@ Friend Class AFTView_Pipe
     Friend Property SectionTriangles As Dictionary(Of Integer, List(Of PointF()))
 
     Public Sub New(labelText As String)
-        myRealLink = New AFTDiagramPipeRealLink With {.Pen = New Pen(Color.Black, 2)}
+        myRealLink = New AFTDiagramPipeRealLink With {.Pen = New Pen(Color.Black, 2), .Selectable = False}
         Add(myRealLink)
         myLabel = New AFTDiagramLabel With {.ParentObj = Me, .Text = labelText}
         Add(myLabel)
