@@ -160,4 +160,42 @@ Public Class WorkspaceTests
         Main.Dispose()
     End Sub
 
+    ' A box dragged on the empty Workspace around the middle junctions of a line selects them (by
+    ' their icons) with the pipe between them: Edit > Delete takes all three and Undo brings them
+    ' back connected. A pipe dragged away lets go of its junctions (moved whole, not its line alone)
+    ' and Undo connects it again.
+    <Fact>
+    Public Sub ABoxSelectsJunctionsWithTheirPipeAndADraggedPipeComesBackConnected()
+        Dim Main = StartBehindTheGate()
+        For Each X In {100, 250, 400, 550}
+            Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox01, New Point(X, 150))
+        Next
+        For Each X In {100, 250, 400}
+            DrawPipe(New Point(X, 150), New Point(X + 150, 150))
+        Next
+        Dim Undo = GetType(MDIMain).GetMethod("tb_Workspace_Undo_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic)
+        ' the box, a click on the empty Workspace (nothing selected), the pipe dragged
+        For Each Drag In {Tuple.Create(New Point(200, 90), New Point(450, 230)), Tuple.Create(New Point(700, 400), New Point(700, 400)), Tuple.Create(New Point(325, 150), New Point(325, 200))}
+            For Each Stage In {Tuple.Create("OnMouseDown", Drag.Item1), Tuple.Create("OnMouseMove", Drag.Item2), Tuple.Create("OnMouseUp", Drag.Item2)}
+                GetType(Control).GetMethod(Stage.Item1, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(GlobalDeclarations.FORMWorkspace.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, Stage.Item2.X, Stage.Item2.Y, 0)})
+            Next
+            If Drag.Item1.X = 700 Then Continue For
+            If Drag.Item1.X = 200 Then
+                EditDelete(Main, Nothing)
+                Assert.Equal(2, GlobalDeclarations.MaxJctIndex)
+                Assert.Equal(2, GlobalDeclarations.MaxPipeIndex)
+            Else
+                Assert.Equal(0, GlobalDeclarations.PipeObj(Workspace_Mod.PipeIndexFromTag(2)).UpstreamJctLabel)
+            End If
+            Undo.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Workspace_Undo, Nothing)})
+            For Each P In {1, 2, 3}
+                With GlobalDeclarations.PipeObj(Workspace_Mod.PipeIndexFromTag(P))
+                    Assert.Equal(Tuple.Create(P, P + 1), Tuple.Create(.UpstreamJctLabel, .DownstreamJctLabel))
+                End With
+            Next
+        Next
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
