@@ -304,9 +304,11 @@ Namespace Northwoods.Go
             Return myDocument.PickObjectsInRectangle(rect, pickstyle, coll, max)
         End Function
 
+        ''' <summary>Selects every selectable object shown (of a group that is not selectable, its
+        ''' selectable parts, as the rubber band does).</summary>
         Public Overridable Sub SelectAll()
-            For Each obj As GoObject In myDocument
-                If obj.CanSelect() AndAlso obj.CanView() Then mySelection.Add(obj)
+            For Each obj As GoObject In PickObjectsInRectangle(True, False, myDocument.Bounds, GoPickInRectangleStyle.SelectableOnlyContained, Nothing, Integer.MaxValue)
+                mySelection.Add(obj)
             Next
             RaiseSelectionFinished(EventArgs.Empty)
         End Sub
