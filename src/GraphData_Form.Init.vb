@@ -56,7 +56,7 @@ Partial Friend Class GraphData_Form
         Me.cmb_SystemDataPoints = New AFTComboBox With {.Name = "cmb_SystemDataPoints"}
         Me.chk_GradelineMin = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineMin", .Text = "chk Gradeline Min"}
         Me.chk_GradelineMax = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineMax", .Text = "chk Gradeline Max"}
-        Me.lbl_PFAFlowUnits = New System.Windows.Forms.Label With {.Name = "lbl_PFAFlowUnits"}
+        Me.lbl_PFAFlowUnits = New System.Windows.Forms.Label With {.Name = "lbl_PFAFlowUnits", .Text = "Flow Units:"}
         Me.lbl_PvSShowCompositeEfficiencyCurve = New System.Windows.Forms.Label With {.Name = "lbl_PvSShowCompositeEfficiencyCurve", .Text = "Show Composite Efficiency Curve", .AutoSize = True}
         Me.chk_PvSShowCompositeEfficiencyCurve = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSShowCompositeEfficiencyCurve", .Text = "", .AutoSize = True}
         Me.chk_PVSAOR = New System.Windows.Forms.CheckBox With {.Name = "chk_PVSAOR", .Text = "AOR", .AutoSize = True}
@@ -403,23 +403,23 @@ Partial Friend Class GraphData_Form
         Me.tab_PFA = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_PFA", .Text = "Pulsation", .AutoScroll = True}
         Me.Panel9 = New System.Windows.Forms.Panel With {.Name = "Panel9", .Dock = DockStyle.Top, .AutoSize = True}
         Me.RenveviaTableLayout4 = New AFTTableLayout With {.Name = "RenveviaTableLayout4", .Dock = DockStyle.Top, .Width = 560, .AutoSize = True, .ColumnCount = 4, .GrowStyle = TableLayoutPanelGrowStyle.AddRows}
-        Me.lbl_PFAPipeStationSelect = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationSelect", .Text = "lbl PFAPipe Station Select"}
+        Me.lbl_PFAPipeStationSelect = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationSelect", .Text = "Pipe Stations:"}
         Me.pnl_PFAPipeStationSelected = New System.Windows.Forms.Panel With {.Name = "pnl_PFAPipeStationSelected"}
-        Me.lbl_PFAPipeStationSelectedStationHeader = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationSelectedStationHeader", .Text = "lbl PFAPipe Station Selected Station Header"}
-        Me.lbl_PFAPipeStationSelectedPipeHeader = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationSelectedPipeHeader", .Text = "lbl PFAPipe Station Selected Pipe Header"}
-        Me.lbl_PFAPressureUnits = New System.Windows.Forms.Label With {.Name = "lbl_PFAPressureUnits"}
-        Me.lbl_PFAPipeStationExisting = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationExisting", .Text = "lbl PFAPipe Station Existing"}
-        Me.lbl_PFAPipeStationSelected = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationSelected", .Text = "lbl PFAPipe Station Selected"}
+        Me.lbl_PFAPipeStationSelectedStationHeader = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationSelectedStationHeader", .Text = "Station", .AutoSize = True}
+        Me.lbl_PFAPipeStationSelectedPipeHeader = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationSelectedPipeHeader", .Text = "Pipe", .AutoSize = True}
+        Me.lbl_PFAPressureUnits = New System.Windows.Forms.Label With {.Name = "lbl_PFAPressureUnits", .Text = "Pressure Units:"}
+        Me.lbl_PFAPipeStationExisting = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationExisting", .Text = "Select a station and click Add, or double-click it."}
+        Me.lbl_PFAPipeStationSelected = New System.Windows.Forms.Label With {.Name = "lbl_PFAPipeStationSelected", .Text = "Selected Stations:"}
         Me.pnl_PFAPipeStationSelect = New System.Windows.Forms.Panel With {.Name = "pnl_PFAPipeStationSelect"}
         Me.pnl_PFAPipeStationSelectCmds = New System.Windows.Forms.Panel With {.Name = "pnl_PFAPipeStationSelectCmds"}
-        Me.btn_PFAPipeStationSelectRemoveAll = New System.Windows.Forms.Button With {.Name = "btn_PFAPipeStationSelectRemoveAll", .Text = "btn PFAPipe Station Select Remove All"}
-        Me.btn_PFAPipeStationSelectRemove = New System.Windows.Forms.Button With {.Name = "btn_PFAPipeStationSelectRemove", .Text = "btn PFAPipe Station Select Remove"}
-        Me.btn_PFAPipeStationSelectAdd = New System.Windows.Forms.Button With {.Name = "btn_PFAPipeStationSelectAdd", .Text = "btn PFAPipe Station Select Add"}
+        Me.btn_PFAPipeStationSelectRemoveAll = New System.Windows.Forms.Button With {.Name = "btn_PFAPipeStationSelectRemoveAll", .Text = "Remove All"}
+        Me.btn_PFAPipeStationSelectRemove = New System.Windows.Forms.Button With {.Name = "btn_PFAPipeStationSelectRemove", .Text = "Remove"}
+        Me.btn_PFAPipeStationSelectAdd = New System.Windows.Forms.Button With {.Name = "btn_PFAPipeStationSelectAdd", .Text = "Add"}
         Me.pnl_PFAPipeStationSelectedList = New System.Windows.Forms.Panel With {.Name = "pnl_PFAPipeStationSelectedList"}
         Me.mnuSeparator = New System.Windows.Forms.ToolStripSeparator With {.Name = "mnuSeparator"}
         Me.mnuGenerateToCSVFile = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mnuGenerateToCSVFile", .Text = "Generate to CSV File..."}
-        Me.btn_PFAPipeStationSelectAddAll = New System.Windows.Forms.Button With {.Name = "btn_PFAPipeStationSelectAddAll", .Text = "btn PFAPipe Station Select Add All"}
-        Me.btn_PFA_Group = New System.Windows.Forms.Button With {.Name = "btn_PFA_Group", .Text = "btn PFA Group"}
+        Me.btn_PFAPipeStationSelectAddAll = New System.Windows.Forms.Button With {.Name = "btn_PFAPipeStationSelectAddAll", .Text = "Add All"}
+        Me.btn_PFA_Group = New System.Windows.Forms.Button With {.Name = "btn_PFA_Group", .Text = "Add Group"}
         Me.cmGroups = New System.Windows.Forms.ContextMenuStrip(Me.components) With {.Name = "cmGroups"}
         Me.ToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem With {.Name = "ToolStripMenuItem2", .Text = "Tool Strip Menu Item2"}
         Me.ToolStripMenuItem3 = New System.Windows.Forms.ToolStripMenuItem With {.Name = "ToolStripMenuItem3", .Text = "Tool Strip Menu Item3"}
@@ -548,7 +548,20 @@ Partial Friend Class GraphData_Form
         Place(Me.tl_XTS, Me.cmb_XTSYUnits, Me.chklst_XTSObjects, Me.cmb_XTSTypes, Me.cmb_XTSParameterY, Me.cmb_XTSParameterY2, Me.cmb_XTSY2Units, Me.cmb_XTSXUnits, Me.opt_XTSTimeRange_UserSpecified, Me.opt_XTSTimeRange_AllTimes, Me.chk_XTSDesignAlerts, Me.btn_XTSObjects_Special, Me.btn_XTSObjects_All, Me.btn_XTSObjects_None, Me.btn_XTSObjects_Invert, Me.btn_XTSObjects_Workspace, Me.lbl_XTSObjects, Me.lbl_XTSParameterY2, Me.lbl_XTSXUnits, Me.lbl_XTSParameters, Me.lbl_XTSTypes, Me.lbl_XTSDesignAlerts, Me.lbl_XTSParameterFilter, Me.lbl_XTSTimeRange, Me.cmb_XTSParameterFilter, Me.tvw_XTSParameters, Me.lbl_XTSTimes, Me.tl_XTSTimes, Me.btn_XTSScenario, Me.lbl_XTSScenario, Me.tl_XTSTimes)
         Me.pnl_XTS.Controls.Add(Me.tl_XTS)
         Me.tab_XTS.Controls.Add(Me.pnl_XTS)
-        Place(Me.RenveviaTableLayout4, Me.cmb_PFAPressureUnits, Me.cmb_PFAFlowUnits, Me.lbl_PFAFlowUnits, Me.tvw_PFAPipeStationSelect, Me.lst_PFAPipeStationSelected, Me.lbl_PFAPipeStationSelect, Me.lbl_PFAPipeStationSelectedStationHeader, Me.lbl_PFAPipeStationSelectedPipeHeader, Me.lbl_PFAPressureUnits, Me.lbl_PFAPipeStationExisting, Me.lbl_PFAPipeStationSelected, Me.btn_PFAPipeStationSelectRemoveAll, Me.btn_PFAPipeStationSelectRemove, Me.btn_PFAPipeStationSelectAdd, Me.btn_PFAPipeStationSelectAddAll, Me.btn_PFA_Group)
+        ' The pulsation page as the transient pipe page: the pipe stations' tree, its buttons (Add All adds
+        ' a pipe's stations, Add Group those of a Workspace group's pipes) and the selected stations' list
+        ' under its Pipe and Station headings, then the units of the amplitude
+        PutButtons(Me.pnl_PFAPipeStationSelectCmds, Me.btn_PFAPipeStationSelectAdd, Me.btn_PFAPipeStationSelectAddAll, Me.btn_PFAPipeStationSelectRemove, Me.btn_PFAPipeStationSelectRemoveAll, Me.btn_PFA_Group)
+        Put(Me.pnl_PFAPipeStationSelectedList, Me.lbl_PFAPipeStationSelectedPipeHeader, 3, 2)
+        Put(Me.pnl_PFAPipeStationSelectedList, Me.lbl_PFAPipeStationSelectedStationHeader, 52, 2)
+        Put(Me.pnl_PFAPipeStationSelectedList, Me.lst_PFAPipeStationSelected, 0, 20)
+        Me.pnl_PFAPipeStationSelectedList.Size = New Size(222, 130)
+        PlaceRows(Me.RenveviaTableLayout4, {
+            New Control() {Nothing, Me.lbl_PFAPipeStationSelect, Nothing, Me.lbl_PFAPipeStationSelected},
+            New Control() {Nothing, Me.tvw_PFAPipeStationSelect, Me.pnl_PFAPipeStationSelectCmds, Me.pnl_PFAPipeStationSelectedList},
+            New Control() {Nothing, Me.lbl_PFAPipeStationExisting},
+            New Control() {Me.lbl_PFAPressureUnits, Me.cmb_PFAPressureUnits},
+            New Control() {Me.lbl_PFAFlowUnits, Me.cmb_PFAFlowUnits}})
         Me.Panel9.Controls.Add(Me.RenveviaTableLayout4)
         Me.tab_PFA.Controls.Add(Me.Panel9)
         Place(Me.tl_Slurry, Me.cmb_SlurryXUnits, Me.cmb_SlurryYUnits, Me.cmb_SlurryFlowParameter, Me.lbl_SlurryOperatingPoint, Me.lbl_SlurryVsm, Me.lbl_SlurryInverseTime, Me.chk_SlurryShowWaterCurve, Me.cmb_SlurryPressureParameter, Me.cmb_SlurryDataPoints, Me.lbl_SlurryStartSystemCurve, Me.lbl_SlurryOperatingPointHeader, Me.lbl_SlurryVsmHeader, Me.lbl_DataPointsSlurrySystem, Me.chk_SlurryShowPumpCurve, Me.lbl_SlurryFlowParameter, Me.lbl_SlurryPressureParameter, Me.lbl_SlurryDataPoints, Me.lbl_SlurryPumpCurve, Me.lbl_SlurryWaterSystemCurve, Me.lbl_SlurryError, Me.tl_SlurryRange, Me.tl_SlurryRange)
@@ -582,7 +595,7 @@ Partial Friend Class GraphData_Form
         Me.pnl_PVS.Controls.Add(Me.tl_PvS)
         ' ResizeMe lets the bottom panel overlap a page's last 33 pixels (its 10 and the title bar's
         ' height, which it counts in the form's): the pages keep them empty
-        For Each Page As Panel In New Panel() {Me.pnl_PVS, Me.pnl_TransientPipe, Me.pnl_TransientJunction, Me.pnl_Profile, Me.pnl_ForcesAll}
+        For Each Page As Panel In New Panel() {Me.pnl_PVS, Me.pnl_TransientPipe, Me.pnl_TransientJunction, Me.pnl_Profile, Me.pnl_ForcesAll, Me.Panel9}
             Page.Padding = New Padding(0, 0, 0, 40)
         Next
         Me.tab_PvS.Controls.Add(Me.pnl_PVS)
