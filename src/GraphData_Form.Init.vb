@@ -45,17 +45,17 @@ Partial Friend Class GraphData_Form
         Me.txt_PvSFlowEnd = New TextBox With {.Name = "txt_PvSFlowEnd"}
         Me.txt_PvSFlowStart = New TextBox With {.Name = "txt_PvSFlowStart"}
         Me.chk_ProfileDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "chk_ProfileDesignAlerts", .Text = ""}
-        Me.chk_GradelineSteadyState = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineSteadyState", .Text = "chk Gradeline Steady State"}
+        Me.chk_GradelineSteadyState = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineSteadyState", .Text = "Steady State"}
         Me.chklst_GradelineParameters = New AFTCheckedListBox With {.Name = "chklst_GradelineParameters", .Size = New Size(220, 110)}
         Me.opt_StartStoptimeForce_AllTimes = New System.Windows.Forms.RadioButton With {.Name = "opt_StartStoptimeForce_AllTimes", .Text = "All Times"}
         Me.pnl_PvSPumpsDDLeft = New System.Windows.Forms.Panel With {.Name = "pnl_PvSPumpsDDLeft"}
         Me.chklst_GradelinePipes = New AFTCheckedListBox With {.Name = "chklst_GradelinePipes", .Size = New Size(220, 110)}
         Me.chk_ProfileSteadyState = New System.Windows.Forms.CheckBox With {.Name = "chk_ProfileSteadyState", .Text = ""}
-        Me.chk_GradelineDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineDesignAlerts", .Text = "chk Gradeline Design Alerts"}
-        Me.chk_SystemValveStateChanges = New System.Windows.Forms.CheckBox With {.Name = "chk_SystemValveStateChanges", .Text = "chk System Valve State Changes"}
+        Me.chk_GradelineDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineDesignAlerts", .Text = "Design Alerts"}
+        Me.chk_SystemValveStateChanges = New System.Windows.Forms.CheckBox With {.Name = "chk_SystemValveStateChanges", .Text = "Allow Valve State Changes"}
         Me.cmb_SystemDataPoints = New AFTComboBox With {.Name = "cmb_SystemDataPoints"}
-        Me.chk_GradelineMin = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineMin", .Text = "chk Gradeline Min"}
-        Me.chk_GradelineMax = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineMax", .Text = "chk Gradeline Max"}
+        Me.chk_GradelineMin = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineMin", .Text = "Minimum"}
+        Me.chk_GradelineMax = New System.Windows.Forms.CheckBox With {.Name = "chk_GradelineMax", .Text = "Maximum"}
         Me.lbl_PFAFlowUnits = New System.Windows.Forms.Label With {.Name = "lbl_PFAFlowUnits", .Text = "Flow Units:"}
         Me.lbl_PvSShowCompositeEfficiencyCurve = New System.Windows.Forms.Label With {.Name = "lbl_PvSShowCompositeEfficiencyCurve", .Text = "Show Composite Efficiency Curve", .AutoSize = True}
         Me.chk_PvSShowCompositeEfficiencyCurve = New System.Windows.Forms.CheckBox With {.Name = "chk_PvSShowCompositeEfficiencyCurve", .Text = "", .AutoSize = True}
@@ -103,21 +103,21 @@ Partial Friend Class GraphData_Form
         Me.opt_TransientJunctionsTimeAllTimes = New System.Windows.Forms.RadioButton With {.Name = "opt_TransientJunctionsTimeAllTimes", .Text = "All Times"}
         Me.txt_TransientJunctionsStoptime = New System.Windows.Forms.TextBox With {.Name = "txt_TransientJunctionsStoptime"}
         Me.txt_TransientJunctionsStartTime = New System.Windows.Forms.TextBox With {.Name = "txt_TransientJunctionsStartTime"}
-        Me.btn_GradelineSelectList_Workspace = New Button With {.Name = "btn_GradelineSelectList_Workspace", .Text = "btn Gradeline Select List Workspace"}
-        Me.btn_GradelineSelectList_Special = New Button With {.Name = "btn_GradelineSelectList_Special", .Text = "btn Gradeline Select List Special"}
-        Me.opt_XTSTimeRange_UserSpecified = New System.Windows.Forms.RadioButton With {.Name = "opt_XTSTimeRange_UserSpecified", .Text = "opt XTSTime Range User Specified"}
-        Me.opt_XTSTimeRange_AllTimes = New System.Windows.Forms.RadioButton With {.Name = "opt_XTSTimeRange_AllTimes", .Text = "opt XTSTime Range All Times"}
+        Me.btn_GradelineSelectList_Workspace = New Button With {.Name = "btn_GradelineSelectList_Workspace", .Text = "Workspace"}
+        Me.btn_GradelineSelectList_Special = New Button With {.Name = "btn_GradelineSelectList_Special", .Text = "Special..."}
+        Me.opt_XTSTimeRange_UserSpecified = New System.Windows.Forms.RadioButton With {.Name = "opt_XTSTimeRange_UserSpecified", .Text = "User Specified"}
+        Me.opt_XTSTimeRange_AllTimes = New System.Windows.Forms.RadioButton With {.Name = "opt_XTSTimeRange_AllTimes", .Text = "All Times"}
         Me.txt_XTSTimeRangeStop = New System.Windows.Forms.TextBox With {.Name = "txt_XTSTimeRangeStop"}
         Me.txt_XTSTimeRangeStart = New System.Windows.Forms.TextBox With {.Name = "txt_XTSTimeRangeStart"}
         Me.chklst_SolutionsComponents = New CodeBase.AFTCheckedListBox With {.Name = "chklst_SolutionsComponents", .Size = New Size(220, 110)}
-        Me.chk_XTSDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "chk_XTSDesignAlerts", .Text = "chk XTSDesign Alerts"}
+        Me.chk_XTSDesignAlerts = New System.Windows.Forms.CheckBox With {.Name = "chk_XTSDesignAlerts", .Text = "Design Alerts"}
         Me.cmb_SlurryFlowParameter = New CodeBase.AFTComboBox With {.Name = "cmb_SlurryFlowParameter"}
         Me.txt_SlurryStart = New System.Windows.Forms.TextBox With {.Name = "txt_SlurryStart"}
         Me.txt_SlurryEnd = New System.Windows.Forms.TextBox With {.Name = "txt_SlurryEnd"}
-        Me.lbl_SlurryStart = New System.Windows.Forms.Label With {.Name = "lbl_SlurryStart", .Text = "lbl Slurry Start"}
-        Me.lbl_SlurryOperatingPoint = New System.Windows.Forms.Label With {.Name = "lbl_SlurryOperatingPoint", .Text = "lbl Slurry Operating Point"}
-        Me.lbl_SlurryVsm = New System.Windows.Forms.Label With {.Name = "lbl_SlurryVsm", .Text = "lbl Slurry Vsm"}
-        Me.lbl_SlurryInverseTime = New System.Windows.Forms.Label With {.Name = "lbl_SlurryInverseTime", .Text = "lbl Slurry Inverse Time"}
+        Me.lbl_SlurryStart = New System.Windows.Forms.Label With {.Name = "lbl_SlurryStart", .Text = ""}
+        Me.lbl_SlurryOperatingPoint = New System.Windows.Forms.Label With {.Name = "lbl_SlurryOperatingPoint", .Text = ""}
+        Me.lbl_SlurryVsm = New System.Windows.Forms.Label With {.Name = "lbl_SlurryVsm", .Text = ""}
+        Me.lbl_SlurryInverseTime = New System.Windows.Forms.Label With {.Name = "lbl_SlurryInverseTime", .Text = "^-1"}
         Me.txt_Stoptimeforce = New System.Windows.Forms.TextBox With {.Name = "txt_Stoptimeforce"}
         Me.txt_StartTimeForce = New System.Windows.Forms.TextBox With {.Name = "txt_StartTimeForce"}
         Me.opt_StartStoptimeForce_UserSpecified = New System.Windows.Forms.RadioButton With {.Name = "opt_StartStoptimeForce_UserSpecified", .Text = "User Specified"}
@@ -163,37 +163,37 @@ Partial Friend Class GraphData_Form
         Me.btn_ProfilePipesSelectList_Special = New System.Windows.Forms.Button With {.Name = "btn_ProfilePipesSelectList_Special", .Text = "Special..."}
         Me.lbl_ProfileParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_ProfileParameterY2", .Text = "Y2 Parameter:"}
         Me.tab_Profile = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Profile", .Text = "Profile", .AutoScroll = True}
-        Me.btn_GradelineSelectList_Invert = New System.Windows.Forms.Button With {.Name = "btn_GradelineSelectList_Invert", .Text = "btn Gradeline Select List Invert"}
-        Me.btn_GradelineSelectList_All = New System.Windows.Forms.Button With {.Name = "btn_GradelineSelectList_All", .Text = "btn Gradeline Select List All"}
-        Me.btn_GradelineSelectList_None = New System.Windows.Forms.Button With {.Name = "btn_GradelineSelectList_None", .Text = "btn Gradeline Select List None"}
+        Me.btn_GradelineSelectList_Invert = New System.Windows.Forms.Button With {.Name = "btn_GradelineSelectList_Invert", .Text = "Invert"}
+        Me.btn_GradelineSelectList_All = New System.Windows.Forms.Button With {.Name = "btn_GradelineSelectList_All", .Text = "All"}
+        Me.btn_GradelineSelectList_None = New System.Windows.Forms.Button With {.Name = "btn_GradelineSelectList_None", .Text = "None"}
         Me.tab_Gradeline = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Gradeline", .Text = "Gradeline", .AutoScroll = True}
-        Me.btn_SolutionsComponentsSelectListSelected_Special = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_Special", .Text = "btn Solutions Components Select List Selected Special"}
-        Me.btn_SolutionsComponentsSelectListSelected_All = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_All", .Text = "btn Solutions Components Select List Selected All"}
-        Me.btn_SolutionsComponentsSelectListSelected_None = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_None", .Text = "btn Solutions Components Select List Selected None"}
-        Me.btn_SolutionsComponentsSelectListSelected_Invert = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_Invert", .Text = "btn Solutions Components Select List Selected Invert"}
-        Me.btn_SolutionsComponentsSelectListSelected_Workspace = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_Workspace", .Text = "btn Solutions Components Select List Selected Workspace"}
+        Me.btn_SolutionsComponentsSelectListSelected_Special = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_Special", .Text = "Special..."}
+        Me.btn_SolutionsComponentsSelectListSelected_All = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_All", .Text = "All"}
+        Me.btn_SolutionsComponentsSelectListSelected_None = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_None", .Text = "None"}
+        Me.btn_SolutionsComponentsSelectListSelected_Invert = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_Invert", .Text = "Invert"}
+        Me.btn_SolutionsComponentsSelectListSelected_Workspace = New System.Windows.Forms.Button With {.Name = "btn_SolutionsComponentsSelectListSelected_Workspace", .Text = "Workspace"}
         Me.lbl_SolutionsXUnits = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsXUnits"}
         Me.lbl_SolutionsYUnits = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsYUnits"}
         Me.tab_Solutions = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_Solutions", .Text = "Solutions", .AutoScroll = True}
-        Me.btn_XTSObjects_Special = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_Special", .Text = "btn XTSObjects Special"}
-        Me.btn_XTSObjects_All = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_All", .Text = "btn XTSObjects All"}
-        Me.btn_XTSObjects_None = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_None", .Text = "btn XTSObjects None"}
-        Me.btn_XTSObjects_Invert = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_Invert", .Text = "btn XTSObjects Invert"}
-        Me.btn_XTSObjects_Workspace = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_Workspace", .Text = "btn XTSObjects Workspace"}
-        Me.lbl_XTSObjects = New System.Windows.Forms.Label With {.Name = "lbl_XTSObjects", .Text = "lbl XTSObjects"}
-        Me.lbl_XTSParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_XTSParameterY2", .Text = "lbl XTSParameter Y2"}
-        Me.lbl_XTSXUnits = New System.Windows.Forms.Label With {.Name = "lbl_XTSXUnits"}
+        Me.btn_XTSObjects_Special = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_Special", .Text = "Special..."}
+        Me.btn_XTSObjects_All = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_All", .Text = "All"}
+        Me.btn_XTSObjects_None = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_None", .Text = "None"}
+        Me.btn_XTSObjects_Invert = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_Invert", .Text = "Invert"}
+        Me.btn_XTSObjects_Workspace = New System.Windows.Forms.Button With {.Name = "btn_XTSObjects_Workspace", .Text = "Workspace"}
+        Me.lbl_XTSObjects = New System.Windows.Forms.Label With {.Name = "lbl_XTSObjects", .Text = "Objects:"}
+        Me.lbl_XTSParameterY2 = New System.Windows.Forms.Label With {.Name = "lbl_XTSParameterY2", .Text = "Y2 Parameter:"}
+        Me.lbl_XTSXUnits = New System.Windows.Forms.Label With {.Name = "lbl_XTSXUnits", .Text = "Time Units:"}
         Me.tab_XTS = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_XTS", .Text = "Extended Time", .AutoScroll = True}
-        Me.chk_SlurryShowWaterCurve = New System.Windows.Forms.CheckBox With {.Name = "chk_SlurryShowWaterCurve", .Text = "chk Slurry Show Water Curve"}
+        Me.chk_SlurryShowWaterCurve = New System.Windows.Forms.CheckBox With {.Name = "chk_SlurryShowWaterCurve", .Text = "Show Water System Curve"}
         Me.cmb_SlurryPressureParameter = New AFTComboBox With {.Name = "cmb_SlurryPressureParameter"}
         Me.cmb_SlurryDataPoints = New AFTComboBox With {.Name = "cmb_SlurryDataPoints"}
-        Me.lbl_SlurryStartSystemCurve = New System.Windows.Forms.Label With {.Name = "lbl_SlurryStartSystemCurve", .Text = "lbl Slurry Start System Curve"}
-        Me.lbl_SlurryOperatingPointHeader = New System.Windows.Forms.Label With {.Name = "lbl_SlurryOperatingPointHeader", .Text = "lbl Slurry Operating Point Header"}
-        Me.lbl_SlurryVsmHeader = New System.Windows.Forms.Label With {.Name = "lbl_SlurryVsmHeader", .Text = "lbl Slurry Vsm Header"}
-        Me.lbl_DataPointsSlurrySystem = New System.Windows.Forms.Label With {.Name = "lbl_DataPointsSlurrySystem", .Text = "lbl Data Points Slurry System"}
-        Me.chk_SlurryShowPumpCurve = New System.Windows.Forms.CheckBox With {.Name = "chk_SlurryShowPumpCurve", .Text = "chk Slurry Show Pump Curve"}
-        Me.lbl_SlurryFlowParameter = New System.Windows.Forms.Label With {.Name = "lbl_SlurryFlowParameter", .Text = "lbl Slurry Flow Parameter"}
-        Me.lbl_SlurryPressureParameter = New System.Windows.Forms.Label With {.Name = "lbl_SlurryPressureParameter", .Text = "lbl Slurry Pressure Parameter"}
+        Me.lbl_SlurryStartSystemCurve = New System.Windows.Forms.Label With {.Name = "lbl_SlurryStartSystemCurve", .Text = "System Curve Start/End:"}
+        Me.lbl_SlurryOperatingPointHeader = New System.Windows.Forms.Label With {.Name = "lbl_SlurryOperatingPointHeader", .Text = "Operating Point:"}
+        Me.lbl_SlurryVsmHeader = New System.Windows.Forms.Label With {.Name = "lbl_SlurryVsmHeader", .Text = "Vsm:"}
+        Me.lbl_DataPointsSlurrySystem = New System.Windows.Forms.Label With {.Name = "lbl_DataPointsSlurrySystem", .Text = "System Curve:"}
+        Me.chk_SlurryShowPumpCurve = New System.Windows.Forms.CheckBox With {.Name = "chk_SlurryShowPumpCurve", .Text = "Show Pump Curve"}
+        Me.lbl_SlurryFlowParameter = New System.Windows.Forms.Label With {.Name = "lbl_SlurryFlowParameter", .Text = "Flow Parameter:"}
+        Me.lbl_SlurryPressureParameter = New System.Windows.Forms.Label With {.Name = "lbl_SlurryPressureParameter", .Text = "Pressure Parameter:"}
         Me.frm_TimeFrameForce = New System.Windows.Forms.Panel With {.Name = "frm_TimeFrameForce"}
         Me.btn_SelectGridPair_Invert = New System.Windows.Forms.Button With {.Name = "btn_SelectGridPair_Invert", .Text = "Invert"}
         Me.btn_SelectGridPair_None = New System.Windows.Forms.Button With {.Name = "btn_SelectGridPair_None", .Text = "None"}
@@ -228,59 +228,59 @@ Partial Friend Class GraphData_Form
         Me.cmb_ProfileMaxMin = New System.Windows.Forms.ComboBox With {.Name = "cmb_ProfileMaxMin"}
         Me.cmb_ProfilePathType.Items.AddRange({"Pipes", "Sequential Pipe Groups"})
         Me.cmb_ProfileMaxMin.Items.AddRange({"None", "Maximum and Minimum", "Maximum", "Minimum"})
-        Me.lbl_GradelinePathType = New System.Windows.Forms.Label With {.Name = "lbl_GradelinePathType", .Text = "lbl Gradeline Path Type"}
+        Me.lbl_GradelinePathType = New System.Windows.Forms.Label With {.Name = "lbl_GradelinePathType", .Text = "Path Type:"}
         Me.pnl_GradelinePipesDDRight = New System.Windows.Forms.Panel With {.Name = "pnl_GradelinePipesDDRight"}
         Me.pnl_GradelinePipesCommands = New System.Windows.Forms.Panel With {.Name = "pnl_GradelinePipesCommands"}
-        Me.lbl_GradelineMaxMin = New System.Windows.Forms.Label With {.Name = "lbl_GradelineMaxMin", .Text = "lbl Gradeline Max Min"}
-        Me.lbl_GradelineAnimate = New System.Windows.Forms.Label With {.Name = "lbl_GradelineAnimate", .Text = "lbl Gradeline Animate"}
-        Me.lbl_GradelineDesignAlert = New System.Windows.Forms.Label With {.Name = "lbl_GradelineDesignAlert", .Text = "lbl Gradeline Design Alert"}
+        Me.lbl_GradelineMaxMin = New System.Windows.Forms.Label With {.Name = "lbl_GradelineMaxMin", .Text = "Max/Min:"}
+        Me.lbl_GradelineAnimate = New System.Windows.Forms.Label With {.Name = "lbl_GradelineAnimate", .Text = "Animate:"}
+        Me.lbl_GradelineDesignAlert = New System.Windows.Forms.Label With {.Name = "lbl_GradelineDesignAlert", .Text = "Design Alerts:"}
         Me.cmb_GradelinePathType = New System.Windows.Forms.ComboBox With {.Name = "cmb_GradelinePathType"}
         Me.cmb_GradelinePathType.Items.AddRange({"Pipes", "Sequential Pipe Groups"})
-        Me.lbl_GradelineParametersDDLeft = New System.Windows.Forms.Label With {.Name = "lbl_GradelineParametersDDLeft", .Text = "lbl Gradeline Parameters DDLeft"}
+        Me.lbl_GradelineParametersDDLeft = New System.Windows.Forms.Label With {.Name = "lbl_GradelineParametersDDLeft", .Text = "Parameters:"}
         Me.pnl_SolutionsParametersSelectedDDRight = New System.Windows.Forms.Panel With {.Name = "pnl_SolutionsParametersSelectedDDRight"}
-        Me.lbl_SolutionsParameterFilter = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsParameterFilter", .Text = "lbl Solutions Parameter Filter"}
-        Me.lbl_SolutionsComponents = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsComponents", .Text = "lbl Solutions Components"}
-        Me.lbl_SolutionsPipesOrJunctions = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsPipesOrJunctions", .Text = "lbl Solutions Pipes Or Junctions"}
+        Me.lbl_SolutionsParameterFilter = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsParameterFilter", .Text = "Parameter Filter:"}
+        Me.lbl_SolutionsComponents = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsComponents", .Text = "Pipes:"}
+        Me.lbl_SolutionsPipesOrJunctions = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsPipesOrJunctions", .Text = "Pipes / Junctions:"}
         Me.pnl_SolutionsComponentsDDRight = New System.Windows.Forms.Panel With {.Name = "pnl_SolutionsComponentsDDRight"}
         Me.grd_SolutionsComponents = New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "grd_SolutionsComponents", .Size = New Size(400, 150)}
         Me.pnl_SolutionsComponentsCommands = New System.Windows.Forms.Panel With {.Name = "pnl_SolutionsComponentsCommands"}
         Me.cmb_SolutionsComponentsFilter = New System.Windows.Forms.ComboBox With {.Name = "cmb_SolutionsComponentsFilter"}
-        Me.lbl_SolutionsParameters = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsParameters", .Text = "lbl Solutions Parameters"}
+        Me.lbl_SolutionsParameters = New System.Windows.Forms.Label With {.Name = "lbl_SolutionsParameters", .Text = "Parameters:"}
         Me.cmb_SolutionsParameter = New System.Windows.Forms.ComboBox With {.Name = "cmb_SolutionsParameter"}
         Me.ErrorProvider1 = New System.Windows.Forms.ErrorProvider(Me.components)
         Me.pnl_PvSControlValvesDDLeft = New System.Windows.Forms.Panel With {.Name = "pnl_PvSControlValvesDDLeft"}
         Me.lbl_ProfileSteadyState = New System.Windows.Forms.Label With {.Name = "lbl_ProfileSteadyState", .Text = "Steady State:"}
         Me.Panel4 = New System.Windows.Forms.Panel With {.Name = "Panel4"}
-        Me.lbl_GradelineSteadyState = New System.Windows.Forms.Label With {.Name = "lbl_GradelineSteadyState", .Text = "lbl Gradeline Steady State"}
+        Me.lbl_GradelineSteadyState = New System.Windows.Forms.Label With {.Name = "lbl_GradelineSteadyState", .Text = "Steady State:"}
         Me.pnlBottom = New System.Windows.Forms.Panel With {.Name = "pnlBottom", .Dock = DockStyle.Bottom, .Width = 620}
         Me.lbl_Directions = New System.Windows.Forms.Label With {.Name = "lbl_Directions", .Text = ""}
         Me.txt_SystemFlowStart = New System.Windows.Forms.TextBox With {.Name = "txt_SystemFlowStart"}
         Me.txt_SystemFlowEnd = New System.Windows.Forms.TextBox With {.Name = "txt_SystemFlowEnd"}
-        Me.lbl_SystemDataPoints = New System.Windows.Forms.Label With {.Name = "lbl_SystemDataPoints", .Text = "lbl System Data Points"}
-        Me.lbl_SystemValveStateChanges = New System.Windows.Forms.Label With {.Name = "lbl_SystemValveStateChanges", .Text = "lbl System Valve State Changes"}
-        Me.lbl_SystemJunctions = New System.Windows.Forms.Label With {.Name = "lbl_SystemJunctions", .Text = "lbl System Junctions"}
-        Me.lbl_SystemFlowRate = New System.Windows.Forms.Label With {.Name = "lbl_SystemFlowRate", .Text = "lbl System Flow Rate"}
-        Me.lbl_SystemPressureType = New System.Windows.Forms.Label With {.Name = "lbl_SystemPressureType", .Text = "lbl System Pressure Type"}
-        Me.lbl_SystemFlowType = New System.Windows.Forms.Label With {.Name = "lbl_SystemFlowType", .Text = "lbl System Flow Type"}
-        Me.lbl_SystemSearchMethod = New System.Windows.Forms.Label With {.Name = "lbl_SystemSearchMethod", .Text = "lbl System Search Method"}
+        Me.lbl_SystemDataPoints = New System.Windows.Forms.Label With {.Name = "lbl_SystemDataPoints", .Text = "Number of Data Points:"}
+        Me.lbl_SystemValveStateChanges = New System.Windows.Forms.Label With {.Name = "lbl_SystemValveStateChanges", .Text = "Valve State Changes:"}
+        Me.lbl_SystemJunctions = New System.Windows.Forms.Label With {.Name = "lbl_SystemJunctions", .Text = "Junction:"}
+        Me.lbl_SystemFlowRate = New System.Windows.Forms.Label With {.Name = "lbl_SystemFlowRate", .Text = "Flow Rate Start/End:"}
+        Me.lbl_SystemPressureType = New System.Windows.Forms.Label With {.Name = "lbl_SystemPressureType", .Text = "Pressure Type:"}
+        Me.lbl_SystemFlowType = New System.Windows.Forms.Label With {.Name = "lbl_SystemFlowType", .Text = "Flow Type:"}
+        Me.lbl_SystemSearchMethod = New System.Windows.Forms.Label With {.Name = "lbl_SystemSearchMethod", .Text = "Search Method:"}
         Me.pnl_SystemFlowRate = New System.Windows.Forms.Panel With {.Name = "pnl_SystemFlowRate"}
         Me.cmb_SystemFlowType = New System.Windows.Forms.ComboBox With {.Name = "cmb_SystemFlowType"}
         Me.cmb_SystemPressureType = New System.Windows.Forms.ComboBox With {.Name = "cmb_SystemPressureType"}
         Me.cmb_SystemSearchMethod = New System.Windows.Forms.ComboBox With {.Name = "cmb_SystemSearchMethod"}
         Me.cmb_SystemJunctions = New AFTComboBox With {.Name = "cmb_SystemJunctions"}
-        Me.lbl_SlurryDataPoints = New System.Windows.Forms.Label With {.Name = "lbl_SlurryDataPoints", .Text = "lbl Slurry Data Points"}
-        Me.lbl_SlurryPumpCurve = New System.Windows.Forms.Label With {.Name = "lbl_SlurryPumpCurve", .Text = "lbl Slurry Pump Curve"}
-        Me.lbl_SlurryWaterSystemCurve = New System.Windows.Forms.Label With {.Name = "lbl_SlurryWaterSystemCurve", .Text = "lbl Slurry Water System Curve"}
-        Me.lbl_XTSParameters = New AFTTableLayoutLabelWithButton With {.Name = "lbl_XTSParameters", .Text = "lbl XTSParameters"}
-        Me.lbl_XTSTypes = New System.Windows.Forms.Label With {.Name = "lbl_XTSTypes", .Text = "lbl XTSTypes"}
+        Me.lbl_SlurryDataPoints = New System.Windows.Forms.Label With {.Name = "lbl_SlurryDataPoints", .Text = "Number of Data Points:"}
+        Me.lbl_SlurryPumpCurve = New System.Windows.Forms.Label With {.Name = "lbl_SlurryPumpCurve", .Text = "Pump Curve:"}
+        Me.lbl_SlurryWaterSystemCurve = New System.Windows.Forms.Label With {.Name = "lbl_SlurryWaterSystemCurve", .Text = "Water System Curve:"}
+        Me.lbl_XTSParameters = New AFTTableLayoutLabelWithButton With {.Name = "lbl_XTSParameters", .Text = "Parameters:"}
+        Me.lbl_XTSTypes = New System.Windows.Forms.Label With {.Name = "lbl_XTSTypes", .Text = "Object Type:"}
         Me.pnl_XTSObjectsRight = New System.Windows.Forms.Panel With {.Name = "pnl_XTSObjectsRight"}
         Me.pnl_XTSObjectsCommands = New System.Windows.Forms.Panel With {.Name = "pnl_XTSObjectsCommands"}
-        Me.lbl_XTSDesignAlerts = New System.Windows.Forms.Label With {.Name = "lbl_XTSDesignAlerts", .Text = "lbl XTSDesign Alerts"}
+        Me.lbl_XTSDesignAlerts = New System.Windows.Forms.Label With {.Name = "lbl_XTSDesignAlerts", .Text = "Design Alerts:"}
         Me.pnl_XTSObjectsLeft = New System.Windows.Forms.Panel With {.Name = "pnl_XTSObjectsLeft"}
         Me.pnl_XTSTimeRange = New System.Windows.Forms.Panel With {.Name = "pnl_XTSTimeRange"}
         Me.pnl_XTSTimeRangeOption = New System.Windows.Forms.Panel With {.Name = "pnl_XTSTimeRangeOption"}
-        Me.lbl_XTSParameterFilter = New System.Windows.Forms.Label With {.Name = "lbl_XTSParameterFilter", .Text = "lbl XTSParameter Filter"}
-        Me.lbl_XTSTimeRange = New System.Windows.Forms.Label With {.Name = "lbl_XTSTimeRange", .Text = "lbl XTSTime Range"}
+        Me.lbl_XTSParameterFilter = New System.Windows.Forms.Label With {.Name = "lbl_XTSParameterFilter", .Text = "Parameter Filter:"}
+        Me.lbl_XTSTimeRange = New System.Windows.Forms.Label With {.Name = "lbl_XTSTimeRange", .Text = "Time Frame:"}
         Me.cmb_XTSParameterFilter = New System.Windows.Forms.ComboBox With {.Name = "cmb_XTSParameterFilter"}
         Me.pnl_ProfilePipes = New System.Windows.Forms.Panel With {.Name = "pnl_ProfilePipes"}
         Me.pnl_GradelinePipes = New System.Windows.Forms.Panel With {.Name = "pnl_GradelinePipes"}
@@ -365,12 +365,12 @@ Partial Friend Class GraphData_Form
         Me.lbl_ProfileAnimationTimeUnits = New System.Windows.Forms.Label With {.Name = "lbl_ProfileAnimationTimeUnits", .Text = "Animation Time Units:"}
         Me.cmb_ProfileAnimationTimeUnits = New AFTUnitComboBox With {.Name = "cmb_ProfileAnimationTimeUnits"}
         Me.pnl_GradelineAnimate = New System.Windows.Forms.Panel With {.Name = "pnl_GradelineAnimate"}
-        Me.OPT_GradelineAnimateSolver = New System.Windows.Forms.RadioButton With {.Name = "OPT_GradelineAnimateSolver", .Text = "Gradeline Animate Solver"}
-        Me.OPT_GradelineAnimateOutput = New System.Windows.Forms.RadioButton With {.Name = "OPT_GradelineAnimateOutput", .Text = "Gradeline Animate Output"}
-        Me.OPT_GradelineAnimateNone = New System.Windows.Forms.RadioButton With {.Name = "OPT_GradelineAnimateNone", .Text = "Gradeline Animate None"}
+        Me.OPT_GradelineAnimateSolver = New System.Windows.Forms.RadioButton With {.Name = "OPT_GradelineAnimateSolver", .Text = "Solver"}
+        Me.OPT_GradelineAnimateOutput = New System.Windows.Forms.RadioButton With {.Name = "OPT_GradelineAnimateOutput", .Text = "Output File"}
+        Me.OPT_GradelineAnimateNone = New System.Windows.Forms.RadioButton With {.Name = "OPT_GradelineAnimateNone", .Text = "None"}
         Me.pnl_GradelineMaxMin = New System.Windows.Forms.Panel With {.Name = "pnl_GradelineMaxMin"}
         Me.cmb_GradelineAnimationTimeUnits = New AFTUnitComboBox With {.Name = "cmb_GradelineAnimationTimeUnits"}
-        Me.lbl_GradelineAnimationTimeUnits = New System.Windows.Forms.Label With {.Name = "lbl_GradelineAnimationTimeUnits"}
+        Me.lbl_GradelineAnimationTimeUnits = New System.Windows.Forms.Label With {.Name = "lbl_GradelineAnimationTimeUnits", .Text = "Animation Time Units:"}
         Me.lbl_TransientPipeSelectPipeStationsHeader = New System.Windows.Forms.Label With {.Name = "lbl_TransientPipeSelectPipeStationsHeader", .Text = "Select a station and click Add, or double-click it."}
         Me.tl_TransientPipeTimes = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_TransientPipeTimes", .AutoSize = True, .ColumnCount = 4}
         Me.lbl_TransientJunctionTimes = New System.Windows.Forms.Label With {.Name = "lbl_TransientJunctionTimes", .Text = "Start / Stop Time:"}
@@ -397,7 +397,7 @@ Partial Friend Class GraphData_Form
         Me.Label3 = New System.Windows.Forms.Label With {.Name = "Label3", .Text = "Label3"}
         Me.Label5 = New System.Windows.Forms.Label With {.Name = "Label5", .Text = "Label5"}
         Me.tvw_XTSParameters = New GraphDataMultiGraph_Form With {.Name = "tvw_XTSParameters", .Size = New Size(260, 200)}
-        Me.lbl_XTSTimes = New System.Windows.Forms.Label With {.Name = "lbl_XTSTimes", .Text = "lbl XTSTimes"}
+        Me.lbl_XTSTimes = New System.Windows.Forms.Label With {.Name = "lbl_XTSTimes", .Text = "Start / Stop Time:"}
         Me.tl_XTSTimes = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_XTSTimes", .AutoSize = True, .ColumnCount = 4}
         Me.lbl_Stacked = New System.Windows.Forms.Label With {.Name = "lbl_Stacked", .Text = "lbl Stacked", .Visible = False}
         Me.tab_PFA = New DevExpress.XtraTab.XtraTabPage With {.Name = "tab_PFA", .Text = "Pulsation", .AutoScroll = True}
@@ -453,16 +453,16 @@ Partial Friend Class GraphData_Form
         Me.lbl_ForcesScenario = New System.Windows.Forms.Label With {.Name = "lbl_ForcesScenario", .Text = "Current Only"}
         Me.pnl_ProfileScenarios = New System.Windows.Forms.Panel With {.Name = "pnl_ProfileScenarios"}
         Me.pnl_ProfileScenario = New System.Windows.Forms.Panel With {.Name = "pnl_ProfileScenario"}
-        Me.lbl_SlurryError = New System.Windows.Forms.Label With {.Name = "lbl_SlurryError", .Text = "lbl Slurry Error"}
+        Me.lbl_SlurryError = New System.Windows.Forms.Label With {.Name = "lbl_SlurryError", .Text = ""}
         Me.tl_SlurryRange = New System.Windows.Forms.TableLayoutPanel With {.Name = "tl_SlurryRange", .AutoSize = True, .ColumnCount = 4}
         Me.btn_TransientPipeScenarios = New AFTButtonSplit With {.Name = "btn_TransientPipeScenarios", .Text = "Scenarios", .Width = 90}
         Me.mnuMultiScenario = New System.Windows.Forms.ContextMenuStrip(Me.components) With {.Name = "mnuMultiScenario"}
         Me.mSelectScenario = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mSelectScenario", .Text = "Select Scenario"}
         Me.mCurrentScenarioOnly = New System.Windows.Forms.ToolStripMenuItem With {.Name = "mCurrentScenarioOnly", .Text = "Current Scenario Only"}
         Me.pnl_XTSScenarios = New System.Windows.Forms.Panel With {.Name = "pnl_XTSScenarios"}
-        Me.btn_XTSScenario = New AFTButtonSplit With {.Name = "btn_XTSScenario", .Text = "btn XTSScenario"}
+        Me.btn_XTSScenario = New AFTButtonSplit With {.Name = "btn_XTSScenario", .Text = "Scenarios"}
         Me.pnl_XTSScenario = New System.Windows.Forms.Panel With {.Name = "pnl_XTSScenario"}
-        Me.lbl_XTSScenario = New System.Windows.Forms.Label With {.Name = "lbl_XTSScenario", .Text = "lbl XTSScenario"}
+        Me.lbl_XTSScenario = New System.Windows.Forms.Label With {.Name = "lbl_XTSScenario", .Text = "Current Only"}
         Me.SuspendLayout()
         Place(Me.tl_XTSTimes, Me.txt_XTSTimeRangeStart, Me.txt_XTSTimeRangeStop)
         Place(Me.tl_TransientPipeTimes, Me.txt_TransientPipeStartTime, Me.txt_TransientPipeStoptime)
