@@ -30,9 +30,10 @@ Partial Module SolveMod
 
 		KFact = 0
 		' These types have no resistance. They exit before PipeCounter, density or area are
-		' evaluated.
+		' evaluated. A pump (17) has its losses in its curve: its JctConstant holds the curve's
+		' constants (the shutoff pressure in 0), not a K.
 		Select Case GlobalDeclarations.JctObj(jct).JctType
-			Case 22, 23, 25
+			Case 17, 22, 23, 25
 				RJct = 0
 				Exit Function
 		End Select

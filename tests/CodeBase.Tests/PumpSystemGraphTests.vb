@@ -7,10 +7,10 @@ Public Class PumpSystemGraphTests
 
     ' A reservoir (10 ft), 100 ft of pipe, a pump (100/90/70 ft at 0/500/1000 gal/min typed into
     ' its curve fit window, its other boxes left as they are: defined by its OK), 1000 ft of pipe
-    ' and a reservoir (50 ft) run steady; the Graph Results bar's Pump vs. System Curve
-    ' opens the graph data window on its page with the pump chosen, and Generate draws the pump's
-    ' curve in feet over gal/min up to 120 % of the run's flow, and the system curve from the
-    ' solver run with the pump at each flow.
+    ' and a reservoir (50 ft) run steady, the pump's rise on its curve at the run's flow; the
+    ' Graph Results bar's Pump vs. System Curve opens the graph data window on its page with the
+    ' pump chosen, and Generate draws the pump's curve in feet over gal/min up to 120 % of the
+    ' run's flow, and the system curve from the solver run with the pump at each flow.
     <Fact>
     Public Sub PumpVsSystemCurveDrawsThePumpAndSystemCurves()
         Dim app As New CodeBase.My.MyApplication
@@ -67,6 +67,9 @@ Public Class PumpSystemGraphTests
                     .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
                 End With
             Next
+            With ComponentData.SystemData ' water
+                .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+            End With
             Dim Pump As New Pump_Form
             With DirectCast(Pump, Junction_Mod.iCommonJunctionForm)
                 .cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal
@@ -82,6 +85,9 @@ Public Class PumpSystemGraphTests
             GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "PumpSystemGraphTests.imp")
             GetType(MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
             Dim RunFlow = GlobalDeclarations.PipeObj(1).OutputFlowPipe / GlobalDeclarations.PipeObj(1).rho * 448.83
+            ' The run's point lies on the pump's curve: its rise between its pipes is the curve's head
+            Dim Rise = (GlobalDeclarations.PipeObj(2).OutputPressureStag(1) - GlobalDeclarations.PipeObj(1).OutputPressureStag(2)) * 144 / GlobalDeclarations.PipeObj(1).rho
+            Assert.InRange(Rise, 100 - 0.01 * RunFlow - 0.00002 * RunFlow ^ 2 - 0.05, 100 - 0.01 * RunFlow - 0.00002 * RunFlow ^ 2 + 0.05)
             ' Window > Graph Results, its bar's Pump vs. System Curve, Generate
             GetType(MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_GraphResults, Nothing)})
             GetType(MDIMain).GetMethod("tb_gr_PumpSystem_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_gr_PumpSystem, Nothing)})
