@@ -43,6 +43,8 @@ Friend Class UndoRedoMgr
         Friend ReadOnly Removed As New List(Of String)
         ''' <summary>The diagram's record of the objects moved (undone, it moves them back; redone, on again).</summary>
         Friend Moved As Northwoods.Go.IGoUndoableEdit
+        ''' <summary>The diagram objects of the junctions and pipes moved, by type and number (one deleted and brought back since is a new object).</summary>
+        Friend MovedObjs As New Dictionary(Of KeyValuePair(Of actionObjTypeEnum, Integer), Northwoods.Go.GoObject)
     End Class
 
     Private ReadOnly UndoSets As New List(Of ActionSet)
@@ -69,9 +71,17 @@ Friend Class UndoRedoMgr
         If Finalize Then FinalizeUndoSet(False)
     End Sub
 
-    ''' <summary>Records the moves of the Workspace diagram's last transaction.</summary>
-    Friend Sub AddAction_WorkspaceMove(ByVal Edit As Northwoods.Go.IGoUndoableEdit, ByVal SetType As ActionSetTypeEnum)
-        If Edit IsNot Nothing Then CurrentSet(SetType).Moved = Edit
+    ''' <summary>Records the moves of the Workspace diagram's last transaction, and the selected junctions and pipes it moved unless MovedObjs are given.</summary>
+    Friend Sub AddAction_WorkspaceMove(ByVal Edit As Northwoods.Go.IGoUndoableEdit, ByVal SetType As ActionSetTypeEnum, Optional ByVal MovedObjs As Dictionary(Of KeyValuePair(Of actionObjTypeEnum, Integer), Northwoods.Go.GoObject) = Nothing)
+        If Edit Is Nothing Then Exit Sub
+        CurrentSet(SetType).Moved = Edit
+        If MovedObjs IsNot Nothing Then OpenSet.MovedObjs = MovedObjs : Exit Sub
+        For Each i As Integer In SelectedObjs.GetSelectedPipes
+            OpenSet.MovedObjs(New KeyValuePair(Of actionObjTypeEnum, Integer)(actionObjTypeEnum.actionObjTypePipe, PipeObj(i).Number)) = PipeObj(i).GoPipe
+        Next
+        For Each j As Integer In SelectedObjs.GetSelectedJcts
+            OpenSet.MovedObjs(New KeyValuePair(Of actionObjTypeEnum, Integer)(actionObjTypeEnum.actionObjTypeJct, JctObj(j).Number)) = JctObj(j).GoJunction
+        Next
     End Sub
 
     ''' <summary>
@@ -138,8 +148,33 @@ Friend Class UndoRedoMgr
                     ProcessClipStr(TheSet.Removed(i), 0, FORMWorkspace.DiagramWS, Workspace_Mod.ProcessClipStrOffsetEnum.none, True, TheSet.SetType)
                 Next
                 If TheSet.Moved IsNot Nothing Then
-                    If TheSet.Moved.CanUndo Then TheSet.Moved.Undo() Else TheSet.Moved.Redo()
-                    AddAction_WorkspaceMove(TheSet.Moved, TheSet.SetType)
+                    Dim Back As Boolean = TheSet.Moved.CanUndo
+                    If Back Then TheSet.Moved.Undo() Else TheSet.Moved.Redo()
+                    ' A moved object deleted and brought back since is a new diagram object, which
+                    ' the record does not move: it goes where the record puts the old one while the
+                    ' record stands undone (its pipes' ends following), and the record is then done
+                    ' (and undone) again to put the rest. A new pipe, placed first, lets go of its
+                    ' junctions so as not to follow them as well; AutoConnectAll connects it again.
+                    Dim Places As New Dictionary(Of Northwoods.Go.GoObject, PointF)
+                    For Each Obj As KeyValuePair(Of KeyValuePair(Of actionObjTypeEnum, Integer), Northwoods.Go.GoObject) In TheSet.MovedObjs
+                        Dim Current As Northwoods.Go.GoObject = Nothing
+                        If Obj.Key.Key = actionObjTypeEnum.actionObjTypePipe Then
+                            If PipeIndexFromTag(Obj.Key.Value) > 0 Then Current = PipeObj(PipeIndexFromTag(Obj.Key.Value)).GoPipe
+                        ElseIf JctIndexFromTag(Obj.Key.Value) > 0 Then
+                            Current = JctObj(JctIndexFromTag(Obj.Key.Value)).GoJunction
+                        End If
+                        If Current IsNot Nothing AndAlso Current IsNot Obj.Value Then Places(Current) = Obj.Value.Location
+                    Next
+                    If Places.Count > 0 Then
+                        If Not Back Then TheSet.Moved.Undo()
+                        For Each Place As KeyValuePair(Of Northwoods.Go.GoObject, PointF) In Places
+                            If TypeOf Place.Key Is AFTView_Pipe Then CType(Place.Key, AFTView_Pipe).FromPort = Nothing : CType(Place.Key, AFTView_Pipe).ToPort = Nothing
+                            Place.Key.Location = Place.Value
+                        Next
+                        TheSet.Moved.Redo()
+                        If Back Then TheSet.Moved.Undo()
+                    End If
+                    AddAction_WorkspaceMove(TheSet.Moved, TheSet.SetType, TheSet.MovedObjs)
                     AutoConnectAll(True)
                 End If
                 FinalizeUndoSet(True)

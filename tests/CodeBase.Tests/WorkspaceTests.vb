@@ -163,7 +163,7 @@ Public Class WorkspaceTests
     ' A box dragged on the empty Workspace around the middle junctions of a line selects them (by
     ' their icons) with the pipe between them: Edit > Delete takes all three and Undo brings them
     ' back connected. A pipe dragged away lets go of its junctions (moved whole, not its line alone)
-    ' and Undo connects it again.
+    ' and Undo connects it again, also when it was deleted and brought back in between.
     <Fact>
     Public Sub ABoxSelectsJunctionsWithTheirPipeAndADraggedPipeComesBackConnected()
         Dim Main = StartBehindTheGate()
@@ -186,6 +186,8 @@ Public Class WorkspaceTests
                 Assert.Equal(2, GlobalDeclarations.MaxPipeIndex)
             Else
                 Assert.Equal(0, GlobalDeclarations.PipeObj(Workspace_Mod.PipeIndexFromTag(2)).UpstreamJctLabel)
+                EditDelete(Main, Nothing)
+                Undo.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Workspace_Undo, Nothing)})
             End If
             Undo.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Workspace_Undo, Nothing)})
             For Each P In {1, 2, 3}
