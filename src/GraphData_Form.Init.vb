@@ -582,7 +582,7 @@ Partial Friend Class GraphData_Form
             New Control() {Me.lbl_PvSPumps, Me.lst_PvSSinglePumps, Nothing, Me.lbl_PVSPORAOR},
             New Control() {Nothing, Me.chklst_PvSMultiplePumps, Nothing, Me.pnl_PVSPORAORChecks},
             New Control() {Nothing, Me.pnl_PVSPumpsListCommands},
-            New Control() {Nothing, Me.tvw_PVSMultiPump},
+            New Control() {New System.Windows.Forms.Label With {.Name = "lbl_PvSMultiPump", .Text = "Curves:", .AutoSize = True}, Me.tvw_PVSMultiPump},
             New Control() {Me.lbl_PvSFlowRange, Me.opt_PvSFlowRangeAutomatic, Me.opt_PvSFlowRangeUser},
             New Control() {Nothing, Me.tl_PvSFlowRateUser},
             New Control() {Me.lbl_PvSDataPoints, Me.cmb_PvSDataPoints, Me.pnl_PvSControlValvesDDLeft, Me.pnl_PVSControlValvesListCommands},
