@@ -122,12 +122,8 @@ Public Class WorkspaceTests
         Main.Dispose()
     End Sub
 
-    ' Deleting the first of three pipes in a line moves the last pipe into its place, connected as
-    ' it was; the first junction deleted and both deletes undone, the first pipe connects it again;
-    ' Undo of a drag moves the junction back. (A junction that counts a pipe no longer there makes
-    ' SetModelStatus close its leg for ever on the next click.)
-    <Fact>
-    Public Sub DeletingAPipeKeepsTheOtherPipesConnections()
+    ' Four branches dropped in a line at y 150 (x 100, 250, 400, 550) and three pipes drawn between them
+    Private Shared Function StartWithALineOfFourBranches() As MDIMain
         Dim Main = StartBehindTheGate()
         For Each X In {100, 250, 400, 550}
             Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox01, New Point(X, 150))
@@ -135,6 +131,16 @@ Public Class WorkspaceTests
         For Each X In {100, 250, 400}
             DrawPipe(New Point(X, 150), New Point(X + 150, 150))
         Next
+        Return Main
+    End Function
+
+    ' Deleting the first of three pipes in a line moves the last pipe into its place, connected as
+    ' it was; the first junction deleted and both deletes undone, the first pipe connects it again;
+    ' Undo of a drag moves the junction back. (A junction that counts a pipe no longer there makes
+    ' SetModelStatus close its leg for ever on the next click.)
+    <Fact>
+    Public Sub DeletingAPipeKeepsTheOtherPipesConnections()
+        Dim Main = StartWithALineOfFourBranches()
         EditDelete(Main, GlobalDeclarations.PipeObj(1).GoPipe)
         Assert.Equal(3, GlobalDeclarations.PipeObj(1).Number)
         Assert.Equal(GlobalDeclarations.JctObj(3).Number, GlobalDeclarations.PipeObj(1).UpstreamJctLabel)
@@ -166,13 +172,7 @@ Public Class WorkspaceTests
     ' and Undo connects it again, also when it was deleted and brought back in between.
     <Fact>
     Public Sub ABoxSelectsJunctionsWithTheirPipeAndADraggedPipeComesBackConnected()
-        Dim Main = StartBehindTheGate()
-        For Each X In {100, 250, 400, 550}
-            Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox01, New Point(X, 150))
-        Next
-        For Each X In {100, 250, 400}
-            DrawPipe(New Point(X, 150), New Point(X + 150, 150))
-        Next
+        Dim Main = StartWithALineOfFourBranches()
         Dim Undo = GetType(MDIMain).GetMethod("tb_Workspace_Undo_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic)
         ' the box, a click on the empty Workspace (nothing selected), the pipe dragged
         For Each Drag In {Tuple.Create(New Point(200, 90), New Point(450, 230)), Tuple.Create(New Point(700, 400), New Point(700, 400)), Tuple.Create(New Point(325, 150), New Point(325, 200))}
