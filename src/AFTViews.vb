@@ -355,16 +355,14 @@ Friend Class AFTView_Pipe
         Return Math.Sign((b.X - a.X) * (p.Y - a.Y) - (b.Y - a.Y) * (p.X - a.X))
     End Function
 
-    ''' <summary>With snapping on (GridSnapDrag After), moves each vertex of the pipe to its nearest
-    ''' grid point; an end connected to a junction, or on a junction's icon (a pipe drawn from or to
-    ''' it), stays on it. A pipe read from a model file (not yet joined to its data) keeps its points
-    ''' as saved, on its junctions wherever they stand.</summary>
+    ''' <summary>With snapping on (GridSnapDrag After), moves each bend of the pipe to its nearest
+    ''' grid point. Its ends stay: on its junctions, where the drawing put them (on the grid or on a
+    ''' junction's icon, vw_MouseDown and vw_MouseMove) or where a deleted junction left them, so
+    ''' that Undo of the delete finds them on its icon again, wherever it stands. A pipe read from a
+    ''' model file (not yet joined to its data) keeps its points as saved.</summary>
     Friend Sub AFTSnapToGrid(view As GoView, actionSet As Integer)
         If view.GridSnapDrag <> GoViewSnapStyle.After OrElse AFTPipe Is Nothing Then Return
-        Dim last = myRealLink.PointsCount - 1
-        For i = 0 To last
-            If AFTPipe IsNot Nothing AndAlso ((i = 0 AndAlso AFTPipe.UpstreamJctIndex > 0) OrElse (i = last AndAlso AFTPipe.DownstreamJctIndex > 0)) Then Continue For
-            If (i = 0 OrElse i = last) AndAlso TypeOf view.PickObject(True, True, myRealLink.GetPoint(i), False) Is AFTDiagramImage Then Continue For
+        For i = 1 To myRealLink.PointsCount - 2
             myRealLink.SetPoint(i, view.Grid.SnapPoint(myRealLink.GetPoint(i), Me, view))
         Next
     End Sub

@@ -122,6 +122,32 @@ Public Class WorkspaceTests
         Main.Dispose()
     End Sub
 
+    ' A branch dropped off the grid (Snap to Grid off) with three pipes drawn to it (snap on),
+    ' deleted and the delete undone, comes back with its pipes: the delete leaves their loose ends
+    ' on its icon (it moved them to the nearest grid point, outside the icon, and Undo found none)
+    <Fact>
+    Public Sub UndoOfAnOffGridJunctionsDeleteReconnectsItsPipes()
+        Dim Main = StartBehindTheGate()
+        Dim Snap = Sub() GetType(MDIMain).GetMethod("tb_Arrange_SnapToGrid_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Arrange_SnapToGrid, Nothing)})
+        If Main.tb_Arrange_SnapToGrid.Checked Then Snap()
+        Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox01, New Point(317, 93))
+        For Each P In {New Point(117, 93), New Point(517, 93), New Point(317, 293)}
+            Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, P)
+        Next
+        Snap()
+        For Each P In {New Point(117, 93), New Point(517, 93), New Point(317, 293)}
+            DrawPipe(New Point(317, 93), P)
+        Next
+        EditDelete(Main, GlobalDeclarations.JctObj(1).GoJunction)
+        GetType(MDIMain).GetMethod("tb_Workspace_Undo_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Workspace_Undo, Nothing)})
+        Assert.Equal(3, GlobalDeclarations.JctObj(GlobalDeclarations.MaxJctIndex).NumberOfPipes)
+        For P = 1 To 3
+            Assert.Equal(GlobalDeclarations.JctObj(GlobalDeclarations.MaxJctIndex).Number, GlobalDeclarations.PipeObj(P).UpstreamJctLabel)
+        Next
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
     ' Four branches dropped in a line at y 150 (x 100, 250, 400, 550) and three pipes drawn between them
     Private Shared Function StartWithALineOfFourBranches() As MDIMain
         Dim Main = StartBehindTheGate()
