@@ -60,7 +60,7 @@ Partial Module ComponentData
         PreferredFlowRate_Mass = UnitTypeEnum.unitsMassFlow
         PreferredPressure_Gage = UnitTypeEnum.unitsPressure
         PreferredPressure_Differential = UnitTypeEnum.unitsPressureLoss
-        PreferredPressure_Absolute = UnitTypeEnum.unitsPressureAbs
+        PreferredPressure_Absolute = UnitTypeEnum.unitsHead ' the HGL (head) kind, PressureType 0 of the Head/Pressure preference and of a pump
     End Enum
 
     'Groups of transient control settings; the numbers are those of TransientControlParameterID

@@ -3237,7 +3237,7 @@ Partial Module GlobalDeclarations
 
     Friend Enum PressureTypeEnum
         AbsPressure = 0
-        Head = 1
+        Head = 0 ' a curve's Head and Pressure as a pump stores its PressureType (HEAD_MODE, PRESSURE_MODE)
         HEAD_MODE = 0
         pressTypeInlet = 3
         pressTypeOutlet = 4
@@ -3255,7 +3255,7 @@ Partial Module GlobalDeclarations
         ptypePressure = 16
         RelPressure = 1 ' the pressure tolerance kinds 0 to 3 as the solver reads SolutionData.PressureType
         SinglePhaseCompressionRatio = 18
-        SinglePhasePressure = 19
+        SinglePhasePressure = 1
         SinglePhaseStagnationRatio = 20
         TotalPressure = 21
         TYPE_HGL = 22

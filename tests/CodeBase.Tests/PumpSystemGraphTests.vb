@@ -13,77 +13,10 @@ Public Class PumpSystemGraphTests
     ' run's flow, and the system curve from the solver run with the pump at each flow.
     <Fact>
     Public Sub PumpVsSystemCurveDrawsThePumpAndSystemCurves()
-        Dim app As New CodeBase.My.MyApplication
-        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
-        Dim Main = GlobalDeclarations.FORMMDI
-        Main.Show()
-        GlobalDeclarations.ViewerVersion = False
-        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
         Dim Answer As New Timer With {.Interval = 200}
-        AddHandler Answer.Tick, Sub()
-                                    For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                        If TypeOf F Is CurveFit_Form AndAlso F.Visible Then
-                                            Dim C = DirectCast(F, CurveFit_Form)
-                                            For R = 0 To 2 ' typed into the grid's cells
-                                                For Each Cell In {Tuple.Create(1, {"0", "500", "1000"}(R)), Tuple.Create(2, {"100", "90", "70"}(R)), Tuple.Create(4, {"5", "65", "75"}(R))}
-                                                    Assert.True(C.GRD_Data.StartEditing(C.GRD_Data.FrozenRows + 1 + R, Cell.Item1))
-                                                    C.GRD_Data.Editor.Text = Cell.Item2
-                                                    C.GRD_Data.FinishEditing()
-                                                Next
-                                            Next
-                                            C.BTN_Select_All.PerformClick()
-                                            C.BTN_PerformCurveFit.PerformClick()
-                                            C.BTN_OK.PerformClick()
-                                        ElseIf F Is GlobalDeclarations.FORMSolutionProgress AndAlso F.Visible AndAlso GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.Enabled Then
-                                            GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.PerformClick()
-                                        ElseIf F.Modal AndAlso F.Visible AndAlso Not TypeOf F Is Pump_Form AndAlso F IsNot GlobalDeclarations.FORMSolutionProgress Then
-                                            F.DialogResult = DialogResult.Cancel
-                                        End If
-                                    Next
-                                End Sub
-        Answer.Start()
+        Dim Main = RunPumpModel(Answer, Nothing)
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
         Try
-            Dim W = GlobalDeclarations.FORMWorkspace
-            For Each Drop In {Tuple.Create(2, 100), Tuple.Create(17, 250), Tuple.Create(2, 450)}
-                Dim Button = GetType(Workspace_Form).GetProperty("IMGToolbox" & Drop.Item1.ToString("00"), Flags).GetValue(W)
-                Dim Screen = W.DiagramWS.PointToScreen(New Drawing.Point(Drop.Item2, 100))
-                W.vw_DragDrop(W.DiagramWS, New DragEventArgs(New DataObject("System.Windows.Forms.ToolStripItem", Button), 0, Screen.X, Screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
-            Next
-            Dim AtJct = Function(J As Integer) New Drawing.Point(CInt((GlobalDeclarations.JctObj(J).GoJunction.Center.X - W.DiagramWS.DocPosition.X) * W.DiagramWS.DocScale), CInt((GlobalDeclarations.JctObj(J).GoJunction.Center.Y - W.DiagramWS.DocPosition.Y) * W.DiagramWS.DocScale))
-            For Each Ends In {Tuple.Create(1, 2), Tuple.Create(2, 3)}
-                GetType(Workspace_Form).GetMethod("ToolboxPipe_MouseDown", Flags).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
-                For Each Step1 In {Tuple.Create("Down", AtJct(Ends.Item1)), Tuple.Create("Move", AtJct(Ends.Item2)), Tuple.Create("Up", AtJct(Ends.Item2))}
-                    W.DiagramWS.GetType().GetMethod("OnMouse" & Step1.Item1, Flags).Invoke(W.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, Step1.Item2.X, Step1.Item2.Y, 0)})
-                Next
-            Next
-            For Each J In {Tuple.Create(1, 10.0!), Tuple.Create(3, 50.0!)}
-                With GlobalDeclarations.JctObj(J.Item1).JTank
-                    .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
-                End With
-            Next
-            For Each P In {Tuple.Create(1, 100.0!), Tuple.Create(2, 1000.0!)}
-                With GlobalDeclarations.PipeObj(P.Item1)
-                    .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(P.Item2, 0)
-                    .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
-                End With
-            Next
-            With ComponentData.SystemData ' water
-                .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
-            End With
-            Dim Pump As New Pump_Form
-            With DirectCast(Pump, Junction_Mod.iCommonJunctionForm)
-                .cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal
-                .cCurrentJctIndex = 2
-                .cSetupFormBeforeLoad()
-            End With
-            Pump.Show()
-            Pump.TXT_Elevation.Text = "0"
-            Pump.BTN_PumpConfig.PerformClick()
-            Pump.BTN_OK.PerformClick()
-            Pump.Dispose()
-            Assert.True(GlobalDeclarations.JctObj(2).Defined) ' with its curve alone (no rated speed)
-            GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "PumpSystemGraphTests.imp")
-            GetType(MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
             Dim RunFlow = GlobalDeclarations.PipeObj(1).OutputFlowPipe / GlobalDeclarations.PipeObj(1).rho * 448.83
             ' The run's point lies on the pump's curve: its rise between its pipes is the curve's head
             Dim Rise = (GlobalDeclarations.PipeObj(2).OutputPressureStag(1) - GlobalDeclarations.PipeObj(1).OutputPressureStag(2)) * 144 / GlobalDeclarations.PipeObj(1).rho
@@ -115,5 +48,113 @@ Public Class PumpSystemGraphTests
             Main.Dispose()
         End Try
     End Sub
+
+    ' A new pump's curve window shows its head column as Head in feet, as the run reads it (it
+    ' showed dP in psia); the column's Parameter picked as Pressure in its list (its Units then
+    ' psid), the curve runs as pressure: the rise between the pump's pipes at the run's flow is the
+    ' curve's, 100 - 0.01 Q - 0.00002 Q² psid (the pick stored a type the run did not know, and
+    ' Head one it read as pressure).
+    <Fact>
+    Public Sub PumpCurveTypedAsPressureRunsAsPressure()
+        Dim Answer As New Timer With {.Interval = 200}
+        Dim Shown As String = Nothing
+        Dim Main = RunPumpModel(Answer, Sub(C)
+                                            Shown = C.GRD_Data.TextMatrix(1, 2) & " " & C.GRD_Data.TextMatrix(2, 2)
+                                            C.GRD_Data.StartEditing(1, 2)
+                                            Dim List = DirectCast(C.GRD_Data.Editor, ComboBox)
+                                            List.SelectedIndex = List.Items.IndexOf("Pressure")
+                                            GetType(ComboBox).GetMethod("OnDropDownClosed", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(List, {EventArgs.Empty})
+                                            C.GRD_Data.FinishEditing()
+                                        End Sub)
+        Try
+            Assert.Equal("Head feet", Shown)
+            Dim Q = GlobalDeclarations.PipeObj(1).OutputFlowPipe / GlobalDeclarations.PipeObj(1).rho * 448.83
+            Dim Rise = GlobalDeclarations.PipeObj(2).OutputPressureStag(1) - GlobalDeclarations.PipeObj(1).OutputPressureStag(2)
+            Assert.InRange(Rise, 100 - 0.01 * Q - 0.00002 * Q ^ 2 - 0.05, 100 - 0.01 * Q - 0.00002 * Q ^ 2 + 0.05)
+        Finally
+            Answer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' Starts the program behind the gate and runs steady a reservoir (10 ft), 100 ft of pipe, a pump
+    ' (100/90/70 at 0/500/1000 gal/min typed into its curve fit window after Pick, if given, has set
+    ' the window: defined by its OK), 1000 ft of pipe and a reservoir (50 ft); Answer answers the
+    ' windows that open.
+    Private Shared Function RunPumpModel(ByVal Answer As Timer, ByVal Pick As Action(Of CurveFit_Form)) As MDIMain
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim Main = GlobalDeclarations.FORMMDI
+        Main.Show()
+        GlobalDeclarations.ViewerVersion = False
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        AddHandler Answer.Tick, Sub()
+                                    For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                        If TypeOf F Is CurveFit_Form AndAlso F.Visible Then
+                                            Dim C = DirectCast(F, CurveFit_Form)
+                                            If Pick IsNot Nothing Then Pick(C) : Pick = Nothing
+                                            For R = 0 To 2 ' typed into the grid's cells
+                                                For Each Cell In {Tuple.Create(1, {"0", "500", "1000"}(R)), Tuple.Create(2, {"100", "90", "70"}(R)), Tuple.Create(4, {"5", "65", "75"}(R))}
+                                                    Assert.True(C.GRD_Data.StartEditing(C.GRD_Data.FrozenRows + 1 + R, Cell.Item1))
+                                                    C.GRD_Data.Editor.Text = Cell.Item2
+                                                    C.GRD_Data.FinishEditing()
+                                                Next
+                                            Next
+                                            C.BTN_Select_All.PerformClick()
+                                            C.BTN_PerformCurveFit.PerformClick()
+                                            C.BTN_OK.PerformClick()
+                                        ElseIf F Is GlobalDeclarations.FORMSolutionProgress AndAlso F.Visible AndAlso GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.Enabled Then
+                                            GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.PerformClick()
+                                        ElseIf F.Modal AndAlso F.Visible AndAlso Not TypeOf F Is Pump_Form AndAlso F IsNot GlobalDeclarations.FORMSolutionProgress Then
+                                            F.DialogResult = DialogResult.Cancel
+                                        End If
+                                    Next
+                                End Sub
+        Answer.Start()
+        Dim W = GlobalDeclarations.FORMWorkspace
+        For Each Drop In {Tuple.Create(2, 100), Tuple.Create(17, 250), Tuple.Create(2, 450)}
+            Dim Button = GetType(Workspace_Form).GetProperty("IMGToolbox" & Drop.Item1.ToString("00"), Flags).GetValue(W)
+            Dim Screen = W.DiagramWS.PointToScreen(New Drawing.Point(Drop.Item2, 100))
+            W.vw_DragDrop(W.DiagramWS, New DragEventArgs(New DataObject("System.Windows.Forms.ToolStripItem", Button), 0, Screen.X, Screen.Y, DragDropEffects.Copy, DragDropEffects.Copy))
+        Next
+        Dim AtJct = Function(J As Integer) New Drawing.Point(CInt((GlobalDeclarations.JctObj(J).GoJunction.Center.X - W.DiagramWS.DocPosition.X) * W.DiagramWS.DocScale), CInt((GlobalDeclarations.JctObj(J).GoJunction.Center.Y - W.DiagramWS.DocPosition.Y) * W.DiagramWS.DocScale))
+        For Each Ends In {Tuple.Create(1, 2), Tuple.Create(2, 3)}
+            GetType(Workspace_Form).GetMethod("ToolboxPipe_MouseDown", Flags).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+            For Each Step1 In {Tuple.Create("Down", AtJct(Ends.Item1)), Tuple.Create("Move", AtJct(Ends.Item2)), Tuple.Create("Up", AtJct(Ends.Item2))}
+                W.DiagramWS.GetType().GetMethod("OnMouse" & Step1.Item1, Flags).Invoke(W.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, Step1.Item2.X, Step1.Item2.Y, 0)})
+            Next
+        Next
+        For Each J In {Tuple.Create(1, 10.0!), Tuple.Create(3, 50.0!)}
+            With GlobalDeclarations.JctObj(J.Item1).JTank
+                .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+            End With
+        Next
+        For Each P In {Tuple.Create(1, 100.0!), Tuple.Create(2, 1000.0!)}
+            With GlobalDeclarations.PipeObj(P.Item1)
+                .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(P.Item2, 0)
+                .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
+            End With
+        Next
+        With ComponentData.SystemData ' water
+            .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+        End With
+        Dim Pump As New Pump_Form
+        With DirectCast(Pump, Junction_Mod.iCommonJunctionForm)
+            .cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal
+            .cCurrentJctIndex = 2
+            .cSetupFormBeforeLoad()
+        End With
+        Pump.Show()
+        Pump.TXT_Elevation.Text = "0"
+        Pump.BTN_PumpConfig.PerformClick()
+        Pump.BTN_OK.PerformClick()
+        Pump.Dispose()
+        Assert.True(GlobalDeclarations.JctObj(2).Defined) ' with its curve alone (no rated speed)
+        GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "PumpSystemGraphTests.imp")
+        GetType(MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+        Return Main
+    End Function
 
 End Class
