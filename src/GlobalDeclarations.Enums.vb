@@ -649,7 +649,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum CurveFitTypeEnum
-        cftRawData = 0
+        cftRawData = 2
         curvefittypeNormalCurveFit = 1
         curvefittypeRawDataFileID = 2
         ' A fluid's fits as Fluid reads them; a solid's as the curve fit list gives them
@@ -676,7 +676,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum CurveFitTypes
-        RawCurveData = 0
+        RawCurveData = 2
     End Enum
 
     Friend Enum CustomDataType
@@ -3439,8 +3439,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum PumpCurveFitTypeEnum
-        FiveETAsConstants = 0
-        RawData = 1
+        FiveETAsConstants = 1
+        RawData = 2
     End Enum
 
     Friend Enum PumpCurveTypeEnum
@@ -3513,9 +3513,9 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum PumpPressureTypeEnum
-        CompressionRatio = 0
-        HeadRise = 1
-        PressureRise = 2
+        CompressionRatio = 8
+        HeadRise = 0
+        PressureRise = 1
         StaticPressure = 3
     End Enum
 
@@ -3660,14 +3660,14 @@ Partial Module GlobalDeclarations
         Compressor = 103
         CompressorCylinder = 104
         Counter = 105
-        EmpiricalCurve = 106
+        EmpiricalCurve = 0
         FHP = 107
-        FixedCompressionRatio = 108
-        FixedDeltaHead = 109
-        FixedDeltaP = 110
-        FixedFlowRate = 111
+        FixedCompressionRatio = 5
+        FixedDeltaHead = 3
+        FixedDeltaP = 4
+        FixedFlowRate = 1
         FixedHeadPump = 112
-        FixedMassFlowRate = 113
+        FixedMassFlowRate = 2
         FixedPressurePump = 114
         FixedSpeed = 115
         HR = 116
@@ -3698,7 +3698,7 @@ Partial Module GlobalDeclarations
         pumpTypeSingleHQ = 135
         PumpTypeVolFlow = 1
         pumpVolumeFlowRate = 136
-        ReciprocatingPD = 137
+        ReciprocatingPD = 6
         SensFlow = 138
         SinglePointPump = 139
         SinglePump = 140

@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Windows.Forms
 Imports CodeBase
 Imports Xunit
 
@@ -27,6 +28,49 @@ Public Class ModelDataTests
             Dim Col = Enumerable.Range(0, Grid.Cols).First(Function(C) Grid.TextMatrix(0, C) = "Loss Value")
             Assert.Equal("2.5", Grid.TextMatrix(1, Col))
         Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' A pump's curve typed into its curve fit window (100/90/70 ft at 0/500/1000 gal/min, fitted)
+    ' shows in the pump table of the Model Data window: its type and its curve's constants.
+    <Fact>
+    Public Sub PumpTableShowsThePumpsCurve()
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim Main = GlobalDeclarations.FORMMDI
+        Main.Show()
+        GlobalDeclarations.ViewerVersion = False
+        Dim T As New Timer With {.Interval = 200}
+        AddHandler T.Tick, Sub()
+                               For Each C In Application.OpenForms.OfType(Of CurveFit_Form).Where(Function(F) F.Visible).ToList()
+                                   For R = 0 To 2
+                                       C.GRD_Data.TextMatrix(C.GRD_Data.FrozenRows + 1 + R, 1) = {"0", "500", "1000"}(R)
+                                       C.GRD_Data.TextMatrix(C.GRD_Data.FrozenRows + 1 + R, 2) = {"100", "90", "70"}(R)
+                                   Next
+                                   C.BTN_Select_All.PerformClick() : C.BTN_PerformCurveFit.PerformClick() : C.BTN_OK.PerformClick()
+                               Next
+                           End Sub
+        Try
+            T.Start()
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm As New Pump_Form With {.cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = GlobalDeclarations.MaxJctIndex}
+                Frm.cSetupFormBeforeLoad()
+                Frm.Show()
+                Frm.TXT_Elevation.Text = "0"
+                Frm.BTN_PumpConfig.PerformClick()
+                Frm.BTN_OK.PerformClick()
+            End Using
+            GetType(MDIMain).GetMethod("tb_Window_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_ModelData, Nothing)})
+            Dim Grid = GlobalDeclarations.FORMInput.GRDLST_JunctionInput(17)
+            Dim Cell = Function(Heading As String) Grid.TextMatrix(1, Enumerable.Range(0, Grid.Cols).First(Function(C) Grid.TextMatrix(0, C).Replace(vbCrLf, " ") = Heading))
+            Assert.Equal("Pump Curve", Cell("Pump Type"))
+            Assert.Equal("Head Rise", Cell("Dependent Variable"))
+            Assert.Equal("100", Cell("Pump Curve Constant a"))
+        Finally
+            T.Dispose()
             Main.MNU_FileNew()
             Main.Close()
             Main.Dispose()
