@@ -369,8 +369,12 @@ Partial Class MDIMain
         Workspace_Layers_Module.CanShowLayersImportFlyout = False
         WorkspaceLayers.HideImportInfoFlyout()
         ClearModelObjects()
-        'A new model has only its base scenario and no Excel export items, as at the start
+        'A new model has only its base scenario, steady, and no Excel export items or graph list, as at the start
         ScenarioMgr = New ScenarioManager
+        AnalysisType = analysisTypeEnum.analysisTypeSteady
+        CurrentGraphGroups.Clear()
+        CurrentGraphSets.Clear()
+        Graph_Cls.FillGraphList()
         ExcelExportMgr.ClearAllExportItems()
         ScenarioMgr.ActiveScenario.InitializeParentDBConnects()
         ClearOutputWindows(False, False, False, False, False)

@@ -151,7 +151,7 @@ Public Class ModelCheckTests
     End Sub
 
     ' Closes the windows a run or an open shows over the main window (the progress window through
-    ' View Workspace once the run is over), keeping the run's mass flow.
+    ' View Workspace once the run is over, or Close once it has stopped), keeping the run's mass flow.
     Private Shared Function Closer(ByVal Main As Form, ByVal MassFlow As Action(Of Double)) As Timer
         Dim T As New Timer With {.Interval = 200}
         AddHandler T.Tick, Sub()
@@ -159,6 +159,8 @@ Public Class ModelCheckTests
                                If F IsNot Nothing AndAlso F.Visible AndAlso F.BTN_ViewWorkspace.Enabled Then
                                    MassFlow(SolveMod.SolverLegObj(1).FlowLeg)
                                    F.BTN_ViewWorkspace.PerformClick()
+                               ElseIf F IsNot Nothing AndAlso F.Visible AndAlso F.BTN_Cancel.Text = "Close" Then
+                                   F.BTN_Cancel.PerformClick()
                                End If
                                For Each Box As Form In Application.OpenForms.Cast(Of Form).ToList
                                    If Box.Modal AndAlso Box IsNot F AndAlso Box IsNot Main AndAlso Box.Visible Then Box.DialogResult = DialogResult.Cancel
@@ -167,6 +169,29 @@ Public Class ModelCheckTests
         T.Start()
         Return T
     End Function
+
+    ' A model built after File > New that follows a transient model with a graph on the Graph List
+    ' runs steady, as after the start, with no graph listed (New kept the transient analysis, and the
+    ' run stopped at the pipes' missing sections)
+    <Fact>
+    Public Sub ModelBuiltAfterFileNewOfATransientModelRunsSteady()
+        Dim Main = StartMain()
+        Dim MassFlow As Double
+        Dim T = Closer(Main, Sub(Flow) MassFlow = Flow)
+        DrawModel("feet/sec")
+        Main.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+        Main.GraphList.AddGraph("Envelope P1-P2")
+        GetType(MDIMain).GetMethod("tb_File_New_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_New, Nothing)})
+        Assert.Empty(GlobalDeclarations.CurrentGraphSets)
+        DrawModel("feet/sec")
+        GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "ModelCheckTests_new.imp")
+        GetType(MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+        Assert.InRange(MassFlow, 124.0, 124.6)
+        T.Dispose()
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
 
     ' A steady run saved with its model and opened again by the Viewer (a plain start) shows the
     ' run's results, the pipe's flow read back from the model file, and Run Model is on.
