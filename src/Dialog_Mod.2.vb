@@ -472,9 +472,11 @@ Partial Module Dialog_Mod
             ErrMsg = "Reading Graph Groups"
             FORMMDI.displayStatus(ErrMsg)
             NEWLoadHeadingData(FileDes, "[GRAPH GROUPS]", xLen)
-            ' Groups are cleared before reading. A file with no graph group section gets one
-            ' default group under the empty key, named "My Graphs".
+            ' Groups and graph sets are cleared before reading (a file with none leaves the list
+            ' empty). A file with no graph group section gets one default group under the empty
+            ' key, named "My Graphs".
             CurrentGraphGroups.Clear()
+            CurrentGraphSets.Clear()
             Dim GraphGroup As CGraphGroup
             If xLen > 0 Then
                 CGraphGroup.ReadAllGraphGroups(FileDes, ErrMsg, AppNum, FileVersionNumber)
@@ -497,6 +499,8 @@ Partial Module Dialog_Mod
                 If String.IsNullOrEmpty(ErrMsg) = False Then
                     DispErrMsg(ErrMsg, appNumbers.appNumberCurrent, CSng(Nothing), xVal)
                 End If
+            Else
+                Graph_Cls.FillGraphList()
             End If
 
             '-Read Force Set Data
