@@ -3029,15 +3029,17 @@ Partial Module GlobalDeclarations
         [ON] = 1
     End Enum
 
+    ' A positive displacement pump's PD_FlowrateType as its window writes it: 0 fixed (steady) flow,
+    ' 1 periodic simple, 2 periodic detailed (from the plunger's bore, stroke and rod length)
     Friend Enum PDFlowrateEnum
-        AverageFlowRatePlungerPump = 0
-        SteadyFlowRate = 1
+        AverageFlowRatePlungerPump = 2
+        SteadyFlowRate = 0
     End Enum
 
     Friend Enum PDFlowrateTypeEnum
-        PeriodicDetailed = 0
+        PeriodicDetailed = 2
         PeriodicSimple = 1
-        Steady = 2
+        Steady = 0
     End Enum
 
     Friend Enum PercentDependentValuesEnum
@@ -3173,9 +3175,9 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum PositiveDisplacementType
-        FlowrateAverage = 0
-        FlowrateDetailed = 1
-        FlowrateFixed = 2
+        FlowrateAverage = 1
+        FlowrateDetailed = 2
+        FlowrateFixed = 0
     End Enum
 
     ' A pump's PowerType as its curve data keeps it (pumptypeeffEnum): 0 efficiency, 1 power

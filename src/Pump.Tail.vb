@@ -42,7 +42,7 @@ Partial Friend Class Pump
     Private Const cngOPERATOR_EQUAL_TO As Integer = 2 'Junction_Mod.GetOperatorText
     'PressureType, PowerType, StartupSpeedType, MaxEfficiencyType
     Private Const cngTRANSIENTSLURRY As Integer = 2, cngPUMP_PWR_CONSTANT As Integer = PowerTypeEnum.Power, cngPUMP_EFF_CURVE As Integer = PowerTypeEnum.Efficiency
-    Private Const cngSPEEDTOSYNCMOTOR As Integer = 1, cngSUCTION_VACUUM_BUBBLE_GEN As Integer = 2, cngSTEADYFLOWCONTROL As Integer = 1
+    Private Const cngSPEEDTOSYNCMOTOR As Integer = 2, cngSUCTION_VACUUM_BUBBLE_GEN As Integer = 2, cngSTEADYFLOWCONTROL As Integer = 0
     Private Const cngKINE_SG_VISC_INPUT As Integer = 3
     Friend Enum SminDeratingMethods
         NormalMLSV_Derating = 1
@@ -53,10 +53,11 @@ Partial Friend Class Pump
     Friend Enum PumpControlTypeEnum
         ControlNone = 0
     End Enum
-    'PD_FlowrateType of a positive displacement pump
+    'PD_FlowrateType of a positive displacement pump: 0 the flow entered, 2 the flow worked out from the
+    'cylinder's bore, stroke and rod length (1 is periodic from the flow entered)
     Friend Enum PumpFlowrateType
         pumpEnterFlow = 0
-        pumpCalculatedFlow = 1
+        pumpCalculatedFlow = 2
     End Enum
     Private Const FlowrateTypeCalculated As Integer = PumpFlowrateType.pumpCalculatedFlow
     Friend Enum StagnationCodes
