@@ -76,21 +76,24 @@ Friend Module CommonControls
 
 #Region "Frames, option buttons and check boxes"
 
-    ' Every control inside Container, at all depths.
-    Private Iterator Function ControlsIn(ByVal Container As Control) As IEnumerable(Of Control)
+    ' Every control inside Container, at all depths; with OwnFrame, none inside a frame (GroupBox)
+    ' nested in it.
+    Private Iterator Function ControlsIn(ByVal Container As Control, Optional ByVal OwnFrame As Boolean = False) As IEnumerable(Of Control)
         If Container Is Nothing Then Return
         For Each c As Control In Container.Controls
             Yield c
-            For Each d As Control In ControlsIn(c)
+            If OwnFrame AndAlso TypeOf c Is GroupBox Then Continue For
+            For Each d As Control In ControlsIn(c, OwnFrame)
                 Yield d
             Next
         Next
     End Function
 
     ' The option buttons of a frame, in option order: the number in each one's Tag, else the tab
-    ' order.
+    ' order. Those of a frame nested in it are a group of their own (the pump window's Start Speed
+    ' frame in its Transient Data frame), as they are to the window.
     Private Function OptionButtons(ByVal Container As Control) As List(Of RadioButton)
-        Dim l As List(Of RadioButton) = ControlsIn(Container).OfType(Of RadioButton)().ToList()
+        Dim l As List(Of RadioButton) = ControlsIn(Container, True).OfType(Of RadioButton)().ToList()
         Return l.OrderBy(Function(r) r.TabIndex).ToList()
     End Function
     Private Function OptionNumber(ByVal Buttons As List(Of RadioButton), ByVal r As RadioButton) As Integer

@@ -95,15 +95,9 @@ Public Class ModelFileRoundTripTests
         Main.Show()
         GlobalDeclarations.ViewerVersion = False
         Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "Warman" & Guid.NewGuid.ToString("N") & ".imp")
-        Dim Window = Function() As Pump_Form
-                         Dim Frm As New Pump_Form With {.cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = 1}
-                         Frm.cSetupFormBeforeLoad()
-                         Frm.Show()
-                         Return Frm
-                     End Function
         Try
             GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
-            Using Frm = Window()
+            Using Frm = PumpWindow(1)
                 Frm.CHK_ViscosityCorrection.Checked = True
                 Frm.OPT_HeadCorrection_WarmanDerating.Checked = True
                 Frm.BTN_OK.PerformClick()
@@ -114,7 +108,7 @@ Public Class ModelFileRoundTripTests
             GlobalDeclarations.LastFile(1) = Path
             GetType(MDIMain).GetMethod("tb_File_Previous_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_Previous1, Nothing)})
             Assert.Equal(-1, GlobalDeclarations.JctObj(1).JPump.MaxEfficiencyType)
-            Using Frm = Window()
+            Using Frm = PumpWindow(1)
                 Assert.True(Frm.OPT_HeadCorrection_WarmanDerating.Checked)
             End Using
         Finally
@@ -126,6 +120,60 @@ Public Class ModelFileRoundTripTests
             Next
         End Try
     End Sub
+
+    ' A positive displacement pump of fixed volumetric flow comes back fixed when its window is
+    ' opened again (it came back periodic, from the cylinder's geometry, and OK asked for the
+    ' speed, bore, stroke and rod length); a pump started to its synchronous motor's speed comes
+    ' back so, with its speed (it came back started to the shaft speed of its data).
+    <Fact>
+    Public Sub FixedFlowPumpComesBackFixedOnReopen()
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim Main = GlobalDeclarations.FORMMDI
+        Main.Show()
+        GlobalDeclarations.ViewerVersion = False
+        Main.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+        Try
+            For i As Integer = 1 To 2
+                GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200 * i, 200, 0, False, Nothing, "")
+            Next
+            Using Frm = PumpWindow(1)
+                Frm.OPT_Category_PD.Checked = True
+                Frm.OPT_Type_VolumetricFlowFixed.Checked = True
+                Frm.OPT_FixedCond_Fixed.Checked = True
+                Frm.TXT_AssignedFlowPressure.Text = "300"
+                Frm.CMB_FlowPressureUnits.Text = "gal/min"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Using Frm = PumpWindow(2)
+                Frm.OPT_Trans_Startup.Checked = True
+                Frm.OPT_Trans_StartupSpeedSyncMotor.Checked = True
+                Frm.TXT_Trans_StartupSpeedSyncRPM.Text = "1800"
+                Frm.TXT_InertRot.Text = "20"
+                Frm.OPT_SpecialCondition_OffWithFlow.Checked = True
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Using Frm = PumpWindow(1)
+                Assert.True(Frm.OPT_FixedCond_Fixed.Checked)
+            End Using
+            Using Frm = PumpWindow(2)
+                Assert.True(Frm.OPT_Trans_StartupSpeedSyncMotor.Checked)
+                Assert.Equal("1800", Frm.TXT_Trans_StartupSpeedSyncRPM.Text)
+            End Using
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' The pump window of the junction of index Index, shown as a double click on it shows it.
+    Private Shared Function PumpWindow(Index As Integer) As Pump_Form
+        Dim Frm As New Pump_Form With {.cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = Index}
+        Frm.cSetupFormBeforeLoad()
+        Frm.Show()
+        Return Frm
+    End Function
 
     ' Read in a method of its own: the layer module's shared data is made only once the start has
     ' read the workspace preferences it takes its fonts from.
