@@ -14,8 +14,9 @@ Partial Friend Class Pump
     Private Const PressureDifferenceDynamicFlow As Integer = PumpTypeEnum.PumpTypeConstantFullSpeedHead, PressureDifferenceCentrifugalDynamicFlow As Integer = PumpTypeEnum.PumpTypeConstantFullSpeedCurve
     'pump types from here on are the fixed full speed ones, known by their curve
     Private Const CNG_PUMPFLAG_CURVES As Integer = PumpTypeEnum.PumpTypeConstantFullSpeedCurve
-    'PumpCategory: 0 standard (fixed speed), 1 variable speed, 2 pump as turbine
-    Private Const PMP_STD As Integer = 0, PMP_VSD As Integer = 1, PMP_TURB As Integer = 2
+    'PumpCategory as the pump window stores it (Pump.DesignType): 0 standard (centrifugal), 2 interstage
+    'bleed (the pumps linked for its takeoff flow), 4 pump as turbine
+    Private Const PMP_STD As Integer = 0, PMP_VSD As Integer = 2, PMP_TURB As Integer = 4
     'a variable speed pump needs two configurations (speeds) at least
     Private Const CFG_MIN As Integer = 2
     'TransientModel (Pump_Mod.GetPumpModelText)

@@ -156,6 +156,8 @@ Public Class ModelFileRoundTripTests
             Using Frm = PumpWindow(1)
                 Assert.True(Frm.OPT_FixedCond_Fixed.Checked)
             End Using
+            ' ... and its data is complete (the interstage bleed's takeoff pumps were asked of it)
+            Assert.True(GlobalDeclarations.JctObj(1).JPump.JctPropertiesOK(GlobalDeclarations.JctObj(1), False))
             Using Frm = PumpWindow(2)
                 Assert.True(Frm.OPT_Trans_StartupSpeedSyncMotor.Checked)
                 Assert.Equal("1800", Frm.TXT_Trans_StartupSpeedSyncRPM.Text)
