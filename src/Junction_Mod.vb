@@ -315,10 +315,10 @@ Friend Module Junction_Mod
     ''' <summary>
     ''' PressureType 0 is head, 1 stagnation pressure, 2 static pressure, 3 stagnation head, 4
     ''' pressure. Use 0 is a rise (pumps), 1 a drop (losses), 2 the plain quantity. TextType as in
-    ''' FlowParameterText; with Use 0 or 1, TextType 2 is the Parameter cell of a curve window,
-    ''' whose PressureType is a pump's or junction's: Head (0) or Pressure. NPSH asks for the
-    ''' pump's required suction head (NPSHR) or pressure (NPSPR), as the pump's NPSH column, graph
-    ''' and constants are named.
+    ''' FlowParameterText; with Use 0 or 1, TextType 2 is the quantity itself, no rise or difference
+    ''' (the Parameter cell of a curve window, whose PressureType is a pump's or junction's: Head (0)
+    ''' or Pressure). NPSH asks for the pump's required suction head (NPSHR) or pressure (NPSPR), as
+    ''' the pump's NPSH column, graph and constants are named.
     ''' </summary>
     Friend Function PressureParameterText(ByVal PressureType As Integer, ByVal Use As Integer, Optional ByVal TextType As Integer = 0, Optional ByVal NPSH As Boolean = False) As String
         Dim Quantity As String
@@ -339,8 +339,8 @@ Friend Module Junction_Mod
                 Quantity = Quantity.Replace(" ", vbNewLine)
         End Select
         Select Case Use
-            Case 0 : Return Quantity & If(TextType = 2, vbNewLine, " ") & "Rise"
-            Case 1 : Return If(TextType = 2, "dP" & vbNewLine, "dP ") & Quantity
+            Case 0 : Return Quantity & " Rise"
+            Case 1 : Return "dP " & Quantity
         End Select
         Return Quantity
     End Function

@@ -38,11 +38,7 @@ Public Class ModelDataTests
     ' shows in the pump table of the Model Data window: its type and its curve's constants.
     <Fact>
     Public Sub PumpTableShowsThePumpsCurve()
-        Dim app As New CodeBase.My.MyApplication
-        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
-        Dim Main = GlobalDeclarations.FORMMDI
-        Main.Show()
-        GlobalDeclarations.ViewerVersion = False
+        Dim Main = WorkspaceTests.StartBehindTheGate()
         Dim T As New Timer With {.Interval = 200}
         AddHandler T.Tick, Sub()
                                For Each C In Application.OpenForms.OfType(Of CurveFit_Form).Where(Function(F) F.Visible).ToList()
@@ -56,9 +52,7 @@ Public Class ModelDataTests
         Try
             T.Start()
             GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
-            Using Frm As New Pump_Form With {.cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = GlobalDeclarations.MaxJctIndex}
-                Frm.cSetupFormBeforeLoad()
-                Frm.Show()
+            Using Frm = ModelFileRoundTripTests.PumpWindow(GlobalDeclarations.MaxJctIndex)
                 Frm.TXT_Elevation.Text = "0"
                 Frm.BTN_PumpConfig.PerformClick()
                 Frm.BTN_OK.PerformClick()

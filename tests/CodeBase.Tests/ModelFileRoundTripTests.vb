@@ -127,11 +127,7 @@ Public Class ModelFileRoundTripTests
     ' back so, with its speed (it came back started to the shaft speed of its data).
     <Fact>
     Public Sub FixedFlowPumpComesBackFixedOnReopen()
-        Dim app As New CodeBase.My.MyApplication
-        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
-        Dim Main = GlobalDeclarations.FORMMDI
-        Main.Show()
-        GlobalDeclarations.ViewerVersion = False
+        Dim Main = WorkspaceTests.StartBehindTheGate()
         Main.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
         Try
             For i As Integer = 1 To 2
@@ -170,7 +166,7 @@ Public Class ModelFileRoundTripTests
     End Sub
 
     ' The pump window of the junction of index Index, shown as a double click on it shows it.
-    Private Shared Function PumpWindow(Index As Integer) As Pump_Form
+    Friend Shared Function PumpWindow(Index As Integer) As Pump_Form
         Dim Frm As New Pump_Form With {.cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = Index}
         Frm.cSetupFormBeforeLoad()
         Frm.Show()

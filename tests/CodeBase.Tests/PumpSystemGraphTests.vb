@@ -84,11 +84,7 @@ Public Class PumpSystemGraphTests
     ' the window: defined by its OK), 1000 ft of pipe and a reservoir (50 ft); Answer answers the
     ' windows that open.
     Private Shared Function RunPumpModel(ByVal Answer As Timer, ByVal Pick As Action(Of CurveFit_Form)) As MDIMain
-        Dim app As New CodeBase.My.MyApplication
-        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
-        Dim Main = GlobalDeclarations.FORMMDI
-        Main.Show()
-        GlobalDeclarations.ViewerVersion = False
+        Dim Main = WorkspaceTests.StartBehindTheGate()
         Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
         AddHandler Answer.Tick, Sub()
                                     For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()

@@ -7,7 +7,7 @@ Imports Xunit
 ' Drawing and editing the network on the Workspace, as a user does it behind the Viewer gate.
 Public Class WorkspaceTests
 
-    Private Shared Function StartBehindTheGate() As MDIMain
+    Friend Shared Function StartBehindTheGate() As MDIMain
         Dim app As New CodeBase.My.MyApplication
         GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
         GlobalDeclarations.FORMMDI.Show()
