@@ -79,15 +79,14 @@ Public Class AFTGraph
     End Sub
 
     Private Function AddLine(ByVal Name As String, ByVal OnY2 As Boolean, ByVal IsOverlay As Boolean) As Series
-        If Not IsOverlay Then Series.Clear()
         Dim s As New Series(If(Name = "", "Series " & (Series.Count + 1), Name), ViewType.Line)
         Series.Add(s)
         If OnY2 Then DirectCast(s.View, LineSeriesView).AxisY = AxisY2
         Return s
     End Function
     ' Draws a fitted curve: NumConstants polynomial constants from XMin to xMax in NumPoints steps,
-    ' stopping at EndOfCurve when that is above 0. An overlay is added to the series already drawn
-    ' and goes on the secondary Y axis; otherwise the graph is cleared first.
+    ' stopping at EndOfCurve when that is above 0, added to the series already drawn (the callers
+    ' clear the graph first). An overlay goes on the secondary Y axis.
     Public Sub DrawCurve(ByVal CurveType As Integer, ByVal NumConstants As Integer, ByVal LocalConst() As Single, ByRef xMax As Single, ByRef XMin As Single, ByRef NumPoints As Integer, Optional ByVal IsOverlay As Boolean = False, Optional ByVal EndOfCurve As Single = 0, Optional ByVal SeriesName As String = "")
         Dim s As Series = AddLine(SeriesName, IsOverlay, IsOverlay)
         Dim n As Integer = Math.Max(NumPoints, 1)

@@ -3697,7 +3697,7 @@ Partial Module GlobalDeclarations
         pumpTypeNoSolve = 133
         pumpTypePowerLawFlowHead = 134
         pumptypePUMPCRVE = 0
-        pumpTypeSingleHQ = 135
+        pumpTypeSingleHQ = 0
         PumpTypeVolFlow = 1
         pumpVolumeFlowRate = 136
         ReciprocatingPD = 6

@@ -72,8 +72,8 @@ Partial Friend Class Pump
             GlobalFixedSpeed = GlobalDeclarations.PumpTypeEnum.PumpTypeCurve
         End Enum
         Friend Enum PumpImpellerVariations
-            ImpellerRatio = 0
-            ImpellerSize = 1
+            ImpellerRatio = 1
+            ImpellerSize = 2
         End Enum
     End Class
     Friend Enum PumpImpellerVariations

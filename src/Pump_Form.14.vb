@@ -57,6 +57,7 @@ Partial Friend Class Pump_Form
         End With
         ' Pump counts run from 1 to 40 in steps of 1.
         CommonControls.FillComboNumbers(CMB_NumPumps, 1, 40, 1, "", True)
+        CMB_NumPumps.SelectedIndex = 0
 
     End Sub
 

@@ -256,7 +256,7 @@ Partial Friend Class Pump_Form
             End If
         End With
 
-        EnterFourQCheck.LoadInfoInto4QInfoObj(FormJctObj, Convert.ToSingle(TXT_Inert_PumpSpeed.Text), FourQuadSSOPOnEntry)
+        EnterFourQCheck.LoadInfoInto4QInfoObj(FormJctObj, If(Not String.IsNullOrEmpty(TXT_Inert_PumpSpeed.Text), CSingle(TXT_Inert_PumpSpeed.Text), -1), FourQuadSSOPOnEntry)
 
         'Store the information in temporary local variables to use with the specific speed calculation
         Try
