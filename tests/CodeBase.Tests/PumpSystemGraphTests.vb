@@ -83,7 +83,7 @@ Public Class PumpSystemGraphTests
     ' (100/90/70 at 0/500/1000 gal/min typed into its curve fit window after Pick, if given, has set
     ' the window: defined by its OK), 1000 ft of pipe and a reservoir (50 ft); Answer answers the
     ' windows that open.
-    Private Shared Function RunPumpModel(ByVal Answer As Timer, ByVal Pick As Action(Of CurveFit_Form)) As MDIMain
+    Friend Shared Function RunPumpModel(ByVal Answer As Timer, ByVal Pick As Action(Of CurveFit_Form)) As MDIMain
         Dim Main = WorkspaceTests.StartBehindTheGate()
         Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
         AddHandler Answer.Tick, Sub()

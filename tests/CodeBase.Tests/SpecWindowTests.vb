@@ -186,4 +186,42 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' A curve pump (1800 rpm, 10 in impeller, run once) offers its trimmed impeller's Actual
+    ' Diameter (it was never offered), and 9 in runs the curve by the affinity laws: the run's
+    ' rise at its flow is 0.81 H(Q / 0.9) of the curve typed, 100 - 0.01 Q - 0.00002 Q² ft.
+    <Fact>
+    Public Sub TrimmedImpellerByActualDiameterRunsTheAffinityCurve()
+        Dim Answer As New Timer With {.Interval = 200}, Again As New Timer With {.Interval = 200}
+        Dim Main = PumpSystemGraphTests.RunPumpModel(Answer, Sub(C)
+                                                                 C.CMB_RPM.Text = "1800" : C.CMB_ImpellerDia.Text = "10"
+                                                                 C.CMB_ImpellerDiaUnits.SelectedIndex = C.CMB_ImpellerDiaUnits.AFTListGetIndex("inches")
+                                                             End Sub)
+        Try
+            Answer.Stop()
+            ' The clearing of the first run's results is confirmed, the run's output viewed
+            AddHandler Again.Tick, Sub()
+                                       For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                           If TypeOf F Is General_RadioButtons_Form AndAlso F.Visible Then F.BeginInvoke(Sub() DirectCast(F, General_RadioButtons_Form).BTN_OK.PerformClick())
+                                           If F Is GlobalDeclarations.FORMSolutionProgress AndAlso F.Visible AndAlso GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.Enabled Then F.BeginInvoke(Sub() GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.PerformClick())
+                                       Next
+                                   End Sub
+            Again.Start()
+            Using Frm = ModelFileRoundTripTests.PumpWindow(2)
+                Frm.FRM_ImpellerRatio.AFTCheckBox.Checked = True
+                Assert.True(Frm.OPT_ImpellerRatio_ActualImpeller.Enabled)
+                Frm.OPT_ImpellerRatio_ActualImpeller.Checked = True
+                Frm.TXT_ImpellerTrim.Text = "9"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            GetType(MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            Dim Q = GlobalDeclarations.PipeObj(1).OutputFlowPipe / GlobalDeclarations.PipeObj(1).rho * 448.83 / 0.9
+            Dim Rise = (GlobalDeclarations.PipeObj(2).OutputPressureStag(1) - GlobalDeclarations.PipeObj(1).OutputPressureStag(2)) * 144 / GlobalDeclarations.PipeObj(1).rho
+            Assert.InRange(Rise, 0.81 * (100 - 0.01 * Q - 0.00002 * Q ^ 2) - 0.05, 0.81 * (100 - 0.01 * Q - 0.00002 * Q ^ 2) + 0.05)
+        Finally
+            Answer.Dispose()
+            Again.Dispose()
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class
