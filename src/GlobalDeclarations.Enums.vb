@@ -147,11 +147,12 @@ Partial Module GlobalDeclarations
         LIQT_FE = 1
     End Enum
 
+    ' The applications as GetAppNumber numbers them (appNumbers)
     Friend Enum applicationTypeEnum
-        appTypeArrow = 0
+        appTypeArrow = 6
         appTypeFathom = 1
-        appTypeImpulse = 2
-        appTypeXStream = 3
+        appTypeImpulse = 9
+        appTypeXStream = 20
     End Enum
 
     Friend Enum AppNumberEnum

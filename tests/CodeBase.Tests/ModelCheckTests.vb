@@ -228,4 +228,35 @@ Public Class ModelCheckTests
         End Try
     End Sub
 
+    ' Join Pipes refuses a branch between pipes of different wave speeds (4000 and 3000 ft/s): its
+    ' check says why, and the window lists nothing to join
+    <Fact>
+    Public Sub JoinRefusesPipesOfDifferentWaveSpeeds()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            Dim W = GlobalDeclarations.FORMWorkspace
+            For Each J In {Tuple.Create(W.IMGToolbox02, 100), Tuple.Create(W.IMGToolbox01, 300), Tuple.Create(W.IMGToolbox02, 500)}
+                WorkspaceTests.Drop(J.Item1, New Drawing.Point(J.Item2, 150))
+            Next
+            For Each P In {Tuple.Create(1, 100, 4000.0!), Tuple.Create(2, 300, 3000.0!)}
+                WorkspaceTests.DrawPipe(New Drawing.Point(P.Item2, 150), New Drawing.Point(P.Item2 + 200, 150))
+                With GlobalDeclarations.PipeObj(P.Item1)
+                    .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(500, 0)
+                    .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.0018 : .RoughnessUnits = "inches" : .Wavespeed = P.Item3 : .WavespeedUnits = "feet/sec"
+                End With
+            Next
+            GlobalDeclarations.JctObj(2).ElevationUnits = "feet"
+            Dim Manager As New JoinPipes.JoinManager
+            Assert.Equal("Pipes must have same wavespeed.", Manager.Data.JoinTable.Cast(Of JoinPipesDataSet.JoinTableRow).Single(Function(R) R.Tag = GlobalDeclarations.JctObj(2).Number)("Details"))
+            Using F As New JoinPipes_Form(Manager, True)
+                F.Show(Main)
+                Assert.Equal(0, F.GRD_Joins.Rows.Count)
+            End Using
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
