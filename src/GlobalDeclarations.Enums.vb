@@ -1321,9 +1321,9 @@ Partial Module GlobalDeclarations
         RelFlow = 1 ' the flow tolerance kinds 0 to 3 as the solver reads SolutionData.FlowType
         Reynolds = 16
         TYPE_8VD = 17
-        TYPE_MASSFLOW = 18
+        TYPE_MASSFLOW = 1
         TYPE_VELOCITY = 19
-        TYPE_VOLFLOW = 20
+        TYPE_VOLFLOW = 0 ' a pump's and a graph's flow kinds as the pump stores them and FlowParameterText reads them
         Velocity = 21
         VF = 22
         Volumetric = 23
@@ -3261,9 +3261,9 @@ Partial Module GlobalDeclarations
         SinglePhasePressure = 1
         SinglePhaseStagnationRatio = 20
         TotalPressure = 21
-        TYPE_HGL = 22
+        TYPE_HGL = 0 ' head and pressure as a pump stores its PressureType
         TYPE_JM = 23
-        TYPE_PRESSURE = 24
+        TYPE_PRESSURE = 1
         TYPE_PRESSURE_GRADIENT = 25
         TYPE_SHEARSTRESS_TAU = 26
         PressureInputElev = 27

@@ -30,6 +30,7 @@ Public Class PumpSystemGraphTests
             Dim Series = GlobalDeclarations.FORMGraph.GRA_Data.Series.Cast(Of DevExpress.XtraCharts.Series)()
             Dim PumpCurve = Series.First(Function(S) S.Name = "Pump Curve (J2)").Points.Cast(Of DevExpress.XtraCharts.SeriesPoint)()
             Dim SystemCurve = Series.First(Function(S) S.Name = "System Curve").Points.Cast(Of DevExpress.XtraCharts.SeriesPoint)()
+            Assert.Equal("Head (feet)", GlobalDeclarations.FORMGraph.GraphAxisY.Title.Text) ' the page's pressure kind, as its axis is titled
             Assert.InRange(CDbl(PumpCurve.Last().Argument) / RunFlow, 1.19, 1.21)
             Assert.InRange(CDbl(SystemCurve.Last().Argument) / RunFlow, 1.19, 1.21)
             ' The point nearest the run's flow lies on the curve typed in: 100 - 0.01 Q - 0.00002 Q² ft
