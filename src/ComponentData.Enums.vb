@@ -201,7 +201,7 @@ Partial Module ComponentData
         constant_Kv = 4
         hazen_williams = 5
         ltRLVCrackPresCdaUserData = 6
-        ltRLVCrackPresCvUserData = 7
+        ltRLVCrackPresCvUserData = 5
         ltRLVCrackPresKvUserData = 8
         ltRLVFullCdaUserData = 9
         ltRLVFullUserData = 10

@@ -2948,7 +2948,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ParameterUnitEnums
-        unitsCvNoDimensions = 0
+        unitsCvNoDimensions = RENVEVIAUnitsEnum.Cv_LossCoeff
         unitsDimensionlessKCoefficient = 1
     End Enum
 
@@ -3203,8 +3203,8 @@ Partial Module GlobalDeclarations
     Friend Enum PressTypeEnum
         HR = 0
         PR = 1
-        pressTypeAbs = 2
-        pressTypeGage = 3
+        pressTypeAbs = 0
+        pressTypeGage = 1
         RS = 4
     End Enum
 

@@ -107,10 +107,11 @@ Partial Friend Class ReliefValve
     Friend Enum FitTypeEnum
         ftUserSpecified = -2
     End Enum
-    'VariableDataType of a variable loss (as the curve fit types).
+    'VariableDataType of a variable loss: 0 a line from the blowdown to the overpressure with one
+    'full open loss value, 1 the loss data table (as the valve's setup and model file read them).
     Friend Enum VariableType
-        Polynomial = 1
-        Tabular = 2
+        Polynomial = 0
+        Tabular = 1
     End Enum
     'CrackPressureType: 0 a head (gauge, a drop over the back pressure), 1 a pressure (absolute,
     'a spring setting).

@@ -206,6 +206,7 @@ Friend Class ReliefValve_Form
             TXT_Notes.Text = .Notes
             OPT_SpecialCondition_Alt1.Checked = .SpecialCondition = 1
             OPT_SpecialCondition_None.Checked = .SpecialCondition <> 1
+            RawDataFileName = .RawDataFileName
             SetPipeLabels(Me, True)
         End With
         With FormJctObj.JReliefValve
@@ -218,7 +219,9 @@ Friend Class ReliefValve_Form
             SetUnits(CMB_CrackPressureUnits, .CrackPressureUnits)
             TXT_BackPressure.Text = ToSTR(.BackPressure)
             SetUnits(CMB_BackPressureUnits, .BackPressureUnits)
-            CHK_ConstantBackpressure.Checked = .ValveType = eReliefValveType.ValveAtExit
+            CHK_ConstantBackpressure.Checked = .Balanced
+            OPT_ApplyTransientIgnore.Checked = .TransientSpecialCondition = ReliefValve.eValveTransientSpecialConditions.ivtIgnore
+            OPT_ApplyTransientNone.Checked = Not OPT_ApplyTransientIgnore.Checked
             Select Case .LossType
                 Case eLossTypes.ConstantK : OPT_Loss_K.Checked = True
                 Case eLossTypes.VariableCv : OPT_Loss_CvVariable.Checked = True
@@ -285,12 +288,23 @@ Friend Class ReliefValve_Form
             .CrackPressureUnits = CMB_CrackPressureUnits.AFTListSelectedNameText
             .BackPressure = CSingle(TXT_BackPressure.Text, False, False)
             .BackPressureUnits = CMB_BackPressureUnits.AFTListSelectedNameText
+            .Balanced = CHK_ConstantBackpressure.Checked
+            .TransientSpecialCondition = If(OPT_ApplyTransientIgnore.Checked, ReliefValve.eValveTransientSpecialConditions.ivtIgnore, ReliefValve.eValveTransientSpecialConditions.ivtNone)
             If OPT_Loss_K.Checked Then
                 .LossType = eLossTypes.ConstantK
             ElseIf OPT_Loss_CvVariable.Checked Then
                 .LossType = eLossTypes.VariableCv
             Else
                 .LossType = eLossTypes.ConstantCv
+            End If
+            ' A Cv curve is the valve's loss data, shut at the crack pressure and full open at the
+            ' curve's last pressure, as the valve takes a variable Cv from a version 3 model file
+            .VariableDataType = If(OPT_Loss_CvVariable.Checked, 1, 0)
+            .BlowdownPressure = .CrackPressure
+            .BlowdownPressureUnits = .CrackPressureUnits
+            If TempRawDataObj IsNot Nothing AndAlso TempRawDataObj.NumDataPoints > 0 Then
+                .OverPressure = TempRawDataObj.XValue(TempRawDataObj.NumDataPoints)
+                .OverPressureUnits = TempRawDataObj.XUnits
             End If
             If TXT_Loss.Enabled Then .LossValueUser = CSingle(TXT_Loss.Text, False, False)
         End With
@@ -299,6 +313,14 @@ Friend Class ReliefValve_Form
     ''' <summary>Checks the window and writes it back to the junction; False keeps the window open.</summary>
     Private Function UnloadJctData() As Boolean
         If Not DataOnCloseOK() Then Return False
+        ' The curve window's points are kept as the valve's raw data set, as the check valve keeps them
+        Dim Overwrite As Integer
+        If TempRawDataObj IsNot Nothing Then CheckRawData(TempRawDataObj, "variable loss raw data set", Overwrite, FormJctObj.Number)
+        If Overwrite = -1 Then Return False
+        If Overwrite > 0 Then
+            SetRawData(TempRawDataObj, Overwrite)
+            RawDataFileName = TempRawDataObj.RefKey
+        End If
         Transfer_ReliefValve_Data()
         If CurrentJctIndex > 0 Then
             JctObj(CurrentJctIndex).CopyMeFrom(FormJctObj, 2)
@@ -340,7 +362,7 @@ Friend Class ReliefValve_Form
         Transfer_ReliefValve_Data()
         Using CurveForm As New CurveFit_Form
             CurveForm.ShowReliefValveData(Me)
-            CurveForm.ShowDialog(Me)
+            If CurveForm.ShowDialog(Me) = DialogResult.OK Then CurveForm.XferJctDataFromForm(Me)
         End Using
     End Sub
 

@@ -110,4 +110,65 @@ Public Class ValveExitTests
         Main.Dispose()
     End Sub
 
+    ' A relief valve's Cv curve typed into its curve window (Enter Curve Data in the valve's window,
+    ' as a double click opens it) stays with the valve: Cv 0 at the 20 psia crack pressure to 28 at
+    ' 60 psia define it for the run, in psia as its constant back pressure asks, and the curve window
+    ' opened again shows the points.
+    <Fact>
+    Public Sub ReliefValveKeepsTheCvCurveEnteredInItsCurveWindow()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+        WorkspaceTests.Drop(W.IMGToolbox21, New Drawing.Point(300, 150))
+        Dim J = CodeBase.GlobalDeclarations.MaxJctIndex
+        Dim Points = {"20", "0", "30", "4", "40", "10", "50", "18", "60", "28"}
+        Dim Shown As New List(Of String)
+        Dim Typing As Boolean = True
+        Dim Answered As New HashSet(Of Form)
+        Dim Answer As Action(Of Form) = Sub(F)
+                                            If TypeOf F Is CodeBase.ReliefValve_Form Then
+                                                With CType(F, CodeBase.ReliefValve_Form)
+                                                    If Typing Then
+                                                        .TXT_CrackPressure.Text = "20" : .CMB_CrackPressureUnits.AFTListSetSelectedItem("psia")
+                                                        .OPT_PressureControlType_Pressure.Checked = True : .CHK_ConstantBackpressure.Checked = True : .OPT_Loss_CvVariable.Checked = True
+                                                    End If
+                                                    .BTN_Constants.PerformClick()
+                                                    If Typing Then .BTN_OK.PerformClick() Else .BTN_Cancel.PerformClick()
+                                                End With
+                                            ElseIf TypeOf F Is CodeBase.CurveFit_Form Then
+                                                With CType(F, CodeBase.CurveFit_Form)
+                                                    For R = 0 To Points.Length - 1
+                                                        If Typing Then .GRD_Data.StartEditing(.GRD_Data.FrozenRows + 1 + R \ 2, 1 + R Mod 2) : .GRD_Data.Editor.Text = Points(R) : .GRD_Data.FinishEditing()
+                                                        Shown.Add(.GRD_Data.TextMatrix(.GRD_Data.FrozenRows + 1 + R \ 2, 1 + R Mod 2))
+                                                    Next
+                                                    Shown.Add(.GRD_Data.TextMatrix(2, 1))
+                                                    If Typing Then .BTN_Select_All.PerformClick() : .BTN_PerformCurveFit.PerformClick() : .BTN_OK.PerformClick() Else .BTN_Cancel.PerformClick()
+                                                End With
+                                            End If
+                                        End Sub
+        Dim T As New Timer With {.Interval = 200}
+        AddHandler T.Tick, Sub()
+                               For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If F.Visible AndAlso F.Modal AndAlso Answered.Add(F) Then F.BeginInvoke(Answer, F)
+                               Next
+                           End Sub
+        T.Start()
+        W.WorkspaceJctIndex = J
+        W.IMG_Junction_DoubleClick(CodeBase.GlobalDeclarations.JctObj(J).GoJunction)
+        With CodeBase.GlobalDeclarations.JctObj(J)
+            Assert.True(.JReliefValve.JctPropertiesOK(CodeBase.GlobalDeclarations.JctObj(J), False))
+            Dim Curve = CodeBase.ComponentData.RawDataManager(CodeBase.ComponentData.RawDataManager.GetDataSetIndex(.RawDataFileName))
+            Assert.Equal({28.0!, 60.0!}, {Curve.YValue(5, 1), Curve.XValue(5)})
+            Assert.Equal("psia", .JReliefValve.PressureUnits)
+        End With
+        Shown.Clear()
+        Typing = False
+        W.WorkspaceJctIndex = J
+        W.IMG_Junction_DoubleClick(CodeBase.GlobalDeclarations.JctObj(J).GoJunction)
+        T.Dispose()
+        Assert.Equal(Points.Concat({"psia"}), Shown)
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
