@@ -813,21 +813,25 @@ Partial Friend Class Pump_Form
         Put(Me.FRM_RecipInitialConditions, Me.BTN_Help_RecipInitialConditions, 452, 0, 22, 22, "?")
         Put(F0, Me.FRM_PeriodicGraph, 321, 0, 500, 340, "Periodic Flow")
         Put(Me.FRM_PeriodicGraph, Me.GRA_Periodic, 8, 18, 484, 314)
-        Put(F0, Me.FRM_PumpCurve, 321, 0, 500, 317, "Standard Pump Curve")
-        Put(Me.FRM_PumpCurve, Me.BTN_PumpConfig, 10, 18, 130, 40, "Pump Configuration...")
+        'The speed and impeller rows and the graph tabs stand where ShowConfigCombos puts them, so the
+        'rated speed that ArrangeForm puts under the configuration button clears them while it does not run.
+        Put(F0, Me.FRM_PumpCurve, 321, 0, 500, 343, "Standard Pump Curve")
+        Put(Me.FRM_PumpCurve, Me.BTN_PumpConfig, 10, 18, 130, 25, "Pump Configuration...")
         Put(Me.FRM_PumpCurve, Me.LBL_Inert_PumpSpeed, 160, 23, Text:="Rated Pump Speed:")
         Put(Me.FRM_PumpCurve, Me.TXT_Inert_PumpSpeed, 280, 21, 60)
         Put(Me.FRM_PumpCurve, Me.LBL_Inert_RPM, 345, 23, Text:="RPM")
-        Put(Me.FRM_PumpCurve, Me.LBL_RPM, 160, 48, Text:="Speed:")
-        Put(Me.FRM_PumpCurve, Me.LBL_ImpellerDia, 160, 75, 60, Text:="Impeller:")
-        Put(Me.FRM_PumpCurve, Me.CMB_PumpConfig_RPM, 220, 46, 120)
-        Put(Me.FRM_PumpCurve, Me.CMB_PumpConfig_Impeller, 220, 73, 120)
-        Put(Me.FRM_PumpCurve, Me.LBL_ConfigNameHeader, 343, 49, Text:="Configuration:")
-        Put(Me.FRM_PumpCurve, Me.LBL_ConfigName, 345, 73, 143, 21, "")
+        Put(Me.FRM_PumpCurve, Me.LBL_RPM, 160, 46, Text:="Speed:")
+        Put(Me.FRM_PumpCurve, Me.LBL_ImpellerDia, 160, 72, 60, Text:="Impeller:")
+        Put(Me.FRM_PumpCurve, Me.CMB_PumpConfig_RPM, 220, 44, 120)
+        Put(Me.FRM_PumpCurve, Me.CMB_PumpConfig_Impeller, 220, 70, 120)
+        Put(Me.FRM_PumpCurve, Me.LBL_ConfigNameHeader, 343, 47, Text:="Configuration:")
+        Put(Me.FRM_PumpCurve, Me.LBL_ConfigName, 345, 70, 143, 21, "")
+        Me.LBL_ConfigName.BorderStyle = BorderStyle.Fixed3D
+        Me.LBL_ConfigName.TextAlign = ContentAlignment.MiddleLeft
         Put(Me.FRM_PumpCurve, Me.BTN_Help_PumpBehavior, 461, 18, 22, 22, "?")
-        Put(Me.FRM_PumpCurve, Me.TAB_Curve, 6, 66, 488, 245)
+        Put(Me.FRM_PumpCurve, Me.TAB_Curve, 6, 96, 488, 240)
         Place(Me.TAB_Curve, Me.TAB_Curve_PumpGraph, Me.TAB_Curve_NPSHRGraph, Me.TAB_Curve_EfficiencyGraph, Me.TAB_Curve_ParametersAndConstants)
-        Put(Me.FRM_PumpCurve, Me.TAB_Curve, 6, 66, 488, 245)
+        Put(Me.FRM_PumpCurve, Me.TAB_Curve, 6, 96, 488, 240)
         For Each GraphPage In {Tuple.Create(Of Control, Control, Control, Control, Control, Control, String)(Me.TAB_Curve_PumpGraph, Me.pnl_Tab_Curve_PumpGraph,
                            Me.GRA_Curve, Me.LBL_MaxAxis_Pump, Me.TXT_MaxAxisValue_Pump, Me.BTN_UpdateGraph_Pump, "Pump"),
                        Tuple.Create(Of Control, Control, Control, Control, Control, Control, String)(Me.TAB_Curve_NPSHRGraph, Me.pnl_TAB_Curve_NPSHRGraph,
@@ -854,7 +858,7 @@ Partial Friend Class Pump_Form
         Put(Me.GRA_Curve, Me.TRK_4QOP, 0, 150, 480, 30)
         Me.TRK_4QOP.Visible = False
         Put(F0, Me.PNL_PumpDiagram, 319, 345, 505, 195)
-        Put(Me.PNL_PumpDiagram, Me.FRM_PumpDiagram, 0, 0, 500, 195, "Pump Diagram")
+        Put(Me.PNL_PumpDiagram, Me.FRM_PumpDiagram, 0, 3, 500, 192, "Pump Diagram")
         Put(Me.FRM_PumpDiagram, Me.IMG_Diagram, 8, 16, 306, 123)
         Put(Me.FRM_PumpDiagram, Me.IMG_DiagramReference, 8, 140, 306, 16)
         Put(Me.FRM_PumpDiagram, Me.BTN_StartStopAnim, 8, 162, 26, 26, "")
@@ -1023,8 +1027,9 @@ Partial Friend Class Pump_Form
         Put(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Absolute, 25, 16, Text:="Absolute Transient")
         Put(Me.FRM_TransientData, Me.OPT_AbsoluteTransient_Relative, 25, 37, Text:="Relative Transient")
         Put(Me.FRM_TransientData, Me.BTN_Help_TransData, 343, 14, 22, 22, "?")
-        Put(Me.FRM_TransientData, Me.LBL_TorqueUnits, 25, 18, 130, Text:="Torque Units:")
-        Put(Me.FRM_TransientData, Me.CMB_TorqueUnits, 130, 15, 110)
+        'The code sets the units box 25 px into the label's width (ArrangeForm): the box goes in front.
+        Put(Me.FRM_TransientData, Me.CMB_TorqueUnits, 105, 15, 110)
+        Put(Me.FRM_TransientData, Me.LBL_TorqueUnits, 25, 18, 105, Text:="Torque Units:")
         Place(Me.TAB_TransientData, Me.TAB_TransientData_FirstTransient, Me.TAB_TransientData_SecondTransient)
         Put(Me.FRM_TransientData, Me.TAB_TransientData, 25, 61, 360, 455)
         Me.TAB_TransientData_FirstTransient.Text = "First Transient"
