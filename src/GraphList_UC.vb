@@ -45,6 +45,8 @@ Friend Class GraphList_UC
     'Draws a graph set in the Graph Results window
     Private Function BuildGraph(ByVal Node As TreeNode) As Boolean
         If Not TypeOf Node.Tag Is Graph_Cls Then Return False
+        FORMGraphData.ReLoad()
+        FORMGraphData.ReInit()
         FORMGraphData.DataGraphSet = New Graph_Cls(CType(Node.Tag, Graph_Cls))
         FORMGraphData.GraphParamsLoad(FORMGraphData.DataGraphSet.GetProperties())
         Return FORMGraphData.BuildGraph(Node.Text)
