@@ -540,6 +540,9 @@ Partial Module Dialog_Mod
             ' was saved with is shown again
             AutoConnectAll(True, True)
             If SetupSolverForUnarchive() = "" Then DisplayArchiveData()
+            ' Select Graph Data lists the opened model and its output
+            FORMGraphData.ReLoad()
+            FORMGraphData.ReInit(True)
             ' The model's run capability is set as it is loaded (the Analysis Setup's checklist)
             Call New AnalysisSetup.DataComplete().UpdateChecklistStatus()
             ' Recovery saves start only once a model has opened without error.

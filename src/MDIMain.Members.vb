@@ -387,6 +387,9 @@ Partial Class MDIMain
         ClearModelStatus(True)
         If FORMWorkspace IsNot Nothing Then FORMWorkspace.DiagramWS.Document.Clear()
         LoadModelDefaults()
+        'Select Graph Data lets go of the last model's graph data, as its list is emptied
+        FORMGraphData.ReLoad()
+        FORMGraphData.ReInit(True)
         ModelSavedFlag = ModelSaveFlagEnum.modelIsSaved
         Me.Text = My.Application.Info.Title & " - " & ProjectName
         ScenarioMgrControl1.initialize()
