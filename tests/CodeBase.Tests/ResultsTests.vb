@@ -125,4 +125,72 @@ Public Class ResultsTests
         Main.Dispose()
     End Sub
 
+    ' A steady run's profile graph (reservoirs of 100 ft and 50 ft, 1000 ft of 6.065 in pipe) put on
+    ' the Graph List and saved with the model draws again in a new session: File > 1 opens the model,
+    ' and a double-click on the listed graph draws its profile, Select Graph Data never opened since
+    ' the start.
+    <Fact>
+    Public Sub ListedGraphDrawsAfterOpenInAFreshSession()
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "ResultsTests" & Guid.NewGuid.ToString("N") & ".imp")
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Closer As New Timer With {.Interval = 200}
+        AddHandler Closer.Tick, Sub()
+                                    Dim F = CodeBase.GlobalDeclarations.FORMSolutionProgress
+                                    If F IsNot Nothing AndAlso F.Visible AndAlso F.BTN_ViewOutput.Enabled Then F.BTN_ViewOutput.PerformClick()
+                                    For Each Box As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                                        If Box.Modal AndAlso Box IsNot F AndAlso Box.Visible Then Box.DialogResult = DialogResult.Cancel
+                                    Next
+                                End Sub
+        Closer.Start()
+        Try
+            WorkspaceTests.Drop(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(100, 100))
+            WorkspaceTests.Drop(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(400, 100))
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 100), New Drawing.Point(400, 100))
+            For Each J In {Tuple.Create(1, 100.0!), Tuple.Create(2, 50.0!)}
+                With CodeBase.GlobalDeclarations.JctObj(J.Item1).JTank
+                    .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig" : .DepthUnits = "feet"
+                End With
+            Next
+            With CodeBase.GlobalDeclarations.PipeObj(1)
+                .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0)
+                .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
+            End With
+            With CodeBase.ComponentData.SystemData
+                .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+            End With
+            CodeBase.GlobalDeclarations.ProjectPathName = Path
+            CodeBase.GlobalDeclarations.ProjectName = IO.Path.GetFileName(Path)
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            GetType(CodeBase.MDIMain).GetMethod("tb_View_SelectGraphData_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_View_SelectGraphData, Nothing)})
+            Dim GraphData = CodeBase.GlobalDeclarations.FORMGraphData
+            GraphData.tab_Specs.SelectedTabPage = GraphData.tab_Profile
+            GraphData.chklst_ProfilePipes.SetItemChecked(0, True)
+            GetType(CodeBase.GraphData_Form).GetMethod("mnuGenerate_Click", Flags).Invoke(GraphData, {Nothing, EventArgs.Empty})
+            Dim Profile = Function() CodeBase.GlobalDeclarations.FORMGraph.GRA_Data.Series.Cast(Of DevExpress.XtraCharts.Series).Select(Function(S) String.Join(" ", S.Points.Cast(Of DevExpress.XtraCharts.SeriesPoint).Select(Function(P) P.Values(0)))).ToList()
+            Dim Drawn = Profile()
+            Assert.NotEmpty(Drawn)
+            GraphData.Hide()
+            Main.GraphList.AddGraph("Profile P1")
+            Main.MNU_FileSave()
+            Main.Close()
+            Main.Dispose()
+            ' the new session: the model opened and the listed graph double-clicked
+            Main = WorkspaceTests.StartBehindTheGate()
+            CodeBase.GlobalDeclarations.LastFile(1) = Path
+            GetType(CodeBase.MDIMain).GetMethod("tb_File_Previous_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_Previous1, Nothing)})
+            Dim Node = Main.GraphList.lst_Current.Nodes(0).Nodes("Profile P1")
+            GetType(TreeView).GetMethod("OnNodeMouseDoubleClick", Flags).Invoke(Main.GraphList.lst_Current, {New TreeNodeMouseClickEventArgs(Node, MouseButtons.Left, 2, 0, 0)})
+            Assert.Equal(Drawn, Profile())
+        Finally
+            Closer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+            For Each F As String In IO.Directory.GetFiles(IO.Path.GetDirectoryName(Path), IO.Path.GetFileNameWithoutExtension(Path) & "*")
+                IO.File.Delete(F)
+            Next
+        End Try
+    End Sub
+
 End Class
