@@ -3366,14 +3366,14 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum PumpCatEnum
-        CompressorMap = 0
+        CompressorMap = 5
         PumpCategoryPD = 1
-        pumpAsTurbine = 2
-        Turbine = 2
+        pumpAsTurbine = 4
+        Turbine = 4
     End Enum
 
     Friend Enum PumpCateogryEnum
-        PUMP_AS_TURBINE = 0
+        PUMP_AS_TURBINE = 4
     End Enum
 
     Friend Enum pumpCompStagType

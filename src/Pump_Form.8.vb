@@ -176,7 +176,7 @@ Partial Friend Class Pump_Form
                             ' are matched.
                             Speed = -1
                         Else
-                            Speed = CommonNumbers.CSingle(CMB_PumpConfig_RPM.Text, False, False)
+                            Speed = Val(CMB_PumpConfig_RPM.Text)
                         End If
                         For n = 1 To .NumConfigs
                             With .PumpConfig(n)
@@ -194,7 +194,7 @@ Partial Friend Class Pump_Form
                         If CMB_PumpConfig_RPM.Text = "Unspecified RPM" Then
                             Speed = -1
                         Else
-                            Speed = CommonNumbers.CSingle(CMB_PumpConfig_RPM.Text, False, False)
+                            Speed = Val(CMB_PumpConfig_RPM.Text)
                         End If
                         For n = 1 To .NumConfigs
                             With .PumpConfig(n)
