@@ -224,4 +224,60 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' Issue 51: a second impeller configuration at the same speed, added in the pump's curve window,
+    ' is offered in the pump window's Impeller list, and picked there it runs its own curve
+    <Fact>
+    Public Sub SecondImpellerConfigurationPickedInTheImpellerListRunsItsCurve()
+        Dim Answer As New Timer With {.Interval = 200}, Again As New Timer With {.Interval = 200}
+        Dim Main = PumpSystemGraphTests.RunPumpModel(Answer, Sub(C)
+                                                                 C.CMB_RPM.Text = "1800" : C.CMB_ImpellerDia.Text = "10"
+                                                                 C.CMB_ImpellerDiaUnits.SelectedIndex = C.CMB_ImpellerDiaUnits.AFTListGetIndex("inches")
+                                                             End Sub)
+        Try
+            Answer.Stop()
+            Dim Entered As Boolean
+            ' 1800 rpm with a 9 in curve (the 10 in one by affinity) added as a second configuration
+            AddHandler Again.Tick, Sub()
+                                       For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                           If TypeOf F Is CurveFit_Form AndAlso F.Visible AndAlso Not Entered Then
+                                               Entered = True
+                                               F.BeginInvoke(Sub()
+                                                                 Dim C = DirectCast(F, CurveFit_Form)
+                                                                 C.OPT_ConfigurationMethod_Multiple.Checked = True
+                                                                 C.BTN_Create.PerformClick()
+                                                                 C.CMB_RPM.Text = "1800" : C.CMB_ImpellerDia.Text = "9"
+                                                                 C.CMB_ImpellerDiaUnits.SelectedIndex = C.CMB_ImpellerDiaUnits.AFTListGetIndex("inches")
+                                                                 For R = 0 To 2
+                                                                     For Each Cell In {Tuple.Create(1, {"0", "450", "900"}(R)), Tuple.Create(2, {"81", "72.9", "56.7"}(R)), Tuple.Create(4, {"5", "65", "75"}(R))}
+                                                                         C.GRD_Data.StartEditing(C.GRD_Data.FrozenRows + 1 + R, Cell.Item1)
+                                                                         C.GRD_Data.Editor.Text = Cell.Item2
+                                                                         C.GRD_Data.FinishEditing()
+                                                                     Next
+                                                                 Next
+                                                                 C.BTN_Select_All.PerformClick() : C.BTN_PerformCurveFit.PerformClick()
+                                                                 C.BTN_Accept.PerformClick() : C.BTN_OK.PerformClick()
+                                                             End Sub)
+                                           End If
+                                           If TypeOf F Is General_RadioButtons_Form AndAlso F.Visible Then F.BeginInvoke(Sub() DirectCast(F, General_RadioButtons_Form).BTN_OK.PerformClick())
+                                           If F Is GlobalDeclarations.FORMSolutionProgress AndAlso F.Visible AndAlso GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.Enabled Then F.BeginInvoke(Sub() GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.PerformClick())
+                                       Next
+                                   End Sub
+            Again.Start()
+            Using Frm = ModelFileRoundTripTests.PumpWindow(2)
+                Frm.BTN_PumpConfig.PerformClick()
+                Assert.True(Frm.CMB_PumpConfig_Impeller.Visible)
+                Frm.CMB_PumpConfig_Impeller.SelectedIndex = Frm.CMB_PumpConfig_Impeller.FindStringExact("9 inches")
+                Frm.BTN_OK.PerformClick()
+            End Using
+            GetType(MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            Dim Q = GlobalDeclarations.PipeObj(1).OutputFlowPipe / GlobalDeclarations.PipeObj(1).rho * 448.83 / 0.9
+            Dim Rise = (GlobalDeclarations.PipeObj(2).OutputPressureStag(1) - GlobalDeclarations.PipeObj(1).OutputPressureStag(2)) * 144 / GlobalDeclarations.PipeObj(1).rho
+            Assert.InRange(Rise, 0.81 * (100 - 0.01 * Q - 0.00002 * Q ^ 2) - 0.05, 0.81 * (100 - 0.01 * Q - 0.00002 * Q ^ 2) + 0.05)
+        Finally
+            Answer.Dispose()
+            Again.Dispose()
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class
