@@ -1973,8 +1973,8 @@ Partial Module GlobalDeclarations
         jctstatusClosing = 5
         jctstatusOpening = 6
         jctstatusRunoutPDF = 7
-        jctstatusReliefOpen = 8
-        jctstatusBlocked = 9
+        jctstatusReliefOpen = 7
+        jctstatusBlocked = 6
     End Enum
 
     Friend Enum JctTransientOutputEnum
