@@ -113,12 +113,15 @@ Public Class ValveExitTests
     ' A relief valve's Cv curve typed into its curve window (Enter Curve Data in the valve's window,
     ' as a double click opens it) stays with the valve: Cv 0 at the 20 psia crack pressure to 28 at
     ' 60 psia define it for the run, in psia as its constant back pressure asks, and the curve window
-    ' opened again shows the points.
+    ' opened again shows the points. Fed by a reservoir 200 ft deep through 1000 ft of pipe, the valve
+    ' exiting to 0 psig opens in the steady run, and the run ends.
     <Fact>
     Public Sub ReliefValveKeepsTheCvCurveEnteredInItsCurveWindow()
         Dim Main = WorkspaceTests.StartBehindTheGate()
         Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+        WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 150))
         WorkspaceTests.Drop(W.IMGToolbox21, New Drawing.Point(300, 150))
+        WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 150))
         Dim J = CodeBase.GlobalDeclarations.MaxJctIndex
         Dim Points = {"20", "0", "30", "4", "40", "10", "50", "18", "60", "28"}
         Dim Shown As New List(Of String)
@@ -130,6 +133,7 @@ Public Class ValveExitTests
                                                     If Typing Then
                                                         .TXT_CrackPressure.Text = "20" : .CMB_CrackPressureUnits.AFTListSetSelectedItem("psia")
                                                         .OPT_PressureControlType_Pressure.Checked = True : .CHK_ConstantBackpressure.Checked = True : .OPT_Loss_CvVariable.Checked = True
+                                                        .OPT_ValveType_Exit.Checked = True : .TXT_BackPressure.Text = "0" : .CMB_BackPressureUnits.AFTListSetSelectedItem("psig")
                                                     End If
                                                     .BTN_Constants.PerformClick()
                                                     If Typing Then .BTN_OK.PerformClick() Else .BTN_Cancel.PerformClick()
@@ -166,6 +170,29 @@ Public Class ValveExitTests
         W.IMG_Junction_DoubleClick(CodeBase.GlobalDeclarations.JctObj(J).GoJunction)
         T.Dispose()
         Assert.Equal(Points.Concat({"psia"}), Shown)
+        With CodeBase.GlobalDeclarations.JctObj(1).JTank
+            .LiquidElevation = 200 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+            .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+        End With
+        With CodeBase.GlobalDeclarations.PipeObj(1)
+            .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0)
+            .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+        End With
+        With CodeBase.ComponentData.SystemData
+            .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+            .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+        End With
+        Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeSteady
+        CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "ValveExitTests.imp")
+        Dim Messages As New List(Of String)
+        Using Closer As New Timer With {.Interval = 200}
+            AddHandler Closer.Tick, Sub() ValveExitTests.Answer(Messages)
+            Closer.Start()
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+        End Using
+        Assert.Contains("Relief valve J" & J & " (Relief Valve) opened", Messages)
+        Assert.Contains("Calculations complete. Check for control/check valve status in General Output", Messages)
+        Assert.Equal(CodeBase.ControlValve.vopenclosedenum.vopen, CType(CodeBase.GlobalDeclarations.JctObj(J).JReliefValve.ValveState, CodeBase.ControlValve.vopenclosedenum))
         Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()
