@@ -159,8 +159,15 @@ Partial Friend Class AssignedFlow_Form
 #Region "Form Data Transfer/Verification Procedures"
 
     Private Sub TransferTransientData()
-
-
+        With FormJctObj.JFlowKnown
+            If OPT_ApplyTransient_None.Checked Then
+                .TransientSpecialCondition = SpecCondEnum.SPECIAL_NONE
+            ElseIf OPT_ApplyTransient_Ignore.Checked Then
+                .TransientSpecialCondition = SpecCondEnum.SPECIAL_CLOSED
+            ElseIf OPT_ApplyTransient_NoReflections.Checked Then
+                .TransientSpecialCondition = SpecCondEnum.SPECIAL_INFINITE
+            End If
+        End With
     End Sub
 
     Private Sub CheckTransientOnTab()

@@ -164,7 +164,7 @@ Partial Friend Class AssignedFlow_Form
     End Property
     Public ReadOnly Property cOPT_ApplyTransientInfinitePipe() As RadioButton Implements iCommonJunctionForm.cOPT_ApplyTransientInfinitePipe
         Get
-            Return New RadioButton
+            Return OPT_ApplyTransient_NoReflections
         End Get
     End Property
     Public ReadOnly Property cOPT_ApplyTransientNone() As RadioButton Implements iCommonJunctionForm.cOPT_ApplyTransientNone
@@ -184,7 +184,7 @@ Partial Friend Class AssignedFlow_Form
     End Property
     Public ReadOnly Property cOPT_SpecialCondition_Alt1() As RadioButton Implements iCommonJunctionForm.cOPT_SpecialCondition_Alt1
         Get
-            Return New RadioButton
+            Return OPT_SpecialCondition_FlowOff
         End Get
     End Property
     Public ReadOnly Property cOPT_SpecialCondition_Alt2() As RadioButton Implements iCommonJunctionForm.cOPT_SpecialCondition_Alt2

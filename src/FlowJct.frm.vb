@@ -203,6 +203,13 @@ Partial Friend Class AssignedFlow_Form
             ClearOptions(FRM_ApplyTransient)
             ClearOptions(FRM_Event)
 
+            'Transient Special Condition
+            Select Case .TransientSpecialCondition
+                Case SpecCondEnum.SPECIAL_NONE : OPT_ApplyTransient_None.Checked = True
+                Case SpecCondEnum.SPECIAL_CLOSED : OPT_ApplyTransient_Ignore.Checked = True
+                Case SpecCondEnum.SPECIAL_INFINITE : OPT_ApplyTransient_NoReflections.Checked = True
+            End Select
+
             'Transient Type
             Select Case .PctDependentValues
                 Case 0

@@ -4127,7 +4127,7 @@ Partial Module GlobalDeclarations
         SPECIAL_OPEN_NEVER_CONTROL = 3
         SPECIAL_IGNORE = 4
         SPECIAL_IGNORE_TRANSIENT = 5
-        SPECIAL_INFINITE = 6
+        SPECIAL_INFINITE = 2
         SPECIAL_INFINITE_PIPE = 7
         SPECIAL_UNDOC1 = 8
     End Enum
@@ -4526,7 +4526,7 @@ Partial Module GlobalDeclarations
         IgnoreTransient = 1
         NormalTransient = 2
         TransientSpecialConditionIgnoreTransientData = 3
-        transientSpecialConditionInfinitePipe = 4
+        transientSpecialConditionInfinitePipe = 2
         TransientSpecialIgnore = 5
         TransientSpecialNone = 0
     End Enum
