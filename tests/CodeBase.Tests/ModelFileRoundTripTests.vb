@@ -165,6 +165,34 @@ Public Class ModelFileRoundTripTests
         End Try
     End Sub
 
+    ' An assigned flow's Special Condition Flow Off and its transient's No Reflections (Infinite
+    ' Pipe) come back ticked when its window is opened again (both came back as None).
+    <Fact>
+    Public Sub AssignedFlowOffComesBackOnReopen()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Main.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+        Try
+            WorkspaceTests.Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox03, New Drawing.Point(200, 200))
+            For Pass As Integer = 1 To 2
+                Using Frm As New AssignedFlow_Form With {.cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = 1}
+                    Frm.cSetupFormBeforeLoad()
+                    Frm.Show()
+                    If Pass = 2 Then
+                        Assert.True(Frm.OPT_SpecialCondition_FlowOff.Checked)
+                        Assert.True(Frm.OPT_ApplyTransient_NoReflections.Checked)
+                    End If
+                    Frm.OPT_SpecialCondition_FlowOff.Checked = True
+                    Frm.OPT_ApplyTransient_NoReflections.Checked = True
+                    Frm.BTN_OK.PerformClick()
+                End Using
+            Next
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' The pump window of the junction of index Index, shown as a double click on it shows it.
     Friend Shared Function PumpWindow(Index As Integer) As Pump_Form
         Dim Frm As New Pump_Form With {.cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = Index}
