@@ -157,6 +157,8 @@ AddLegToJctError:
                 RetVal = CInt(mvarInternalType.ValveState)
             Case GlobalDeclarations.jcttypeenum.jctPump
                 RetVal = CInt(mvarInternalType.PumpState)
+            Case GlobalDeclarations.jcttypeenum.jctReliefValve
+                RetVal = If(mvarInternalType.ValveState = 0, GlobalDeclarations.jctstatusEnum.jctstatusOpen, GlobalDeclarations.jctstatusEnum.jctstatusClosed)
             Case Else
                 ' Junctions other than valves and pumps always report CLOSED_.
                 RetVal = GlobalDeclarations.jctstatusEnum.CLOSED_ 'prevent future compile warnings

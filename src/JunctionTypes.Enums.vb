@@ -47,8 +47,8 @@ Partial Friend Class ControlValve
         PressureRegulator = 3
         'relief valve types (ReliefValve.ValveType) as the state checks name them
         valvetypeRVGT = 1
-        valvetypePVB = 2
-        valvetypeAVB = 3
+        valvetypePVB = 3
+        valvetypeAVB = 2
     End Enum
     Friend Enum ValveStateEnum
         Closed = 1

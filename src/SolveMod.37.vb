@@ -580,8 +580,6 @@ FindValveOrFindK:
 
             Else
                 If .Balanced Then
-                    ' P2 is the pressure at which the line gives Cv X1, used as the reference
-                    ' point of the cubic.
                     P2 = .PrBlowdown - .BackPressureSolver
                     If .VariableDataType = ReliefValve.VariableType.Polynomial Then
                         X1 = 0.0#
@@ -637,12 +635,12 @@ FindValveOrFindK:
                     Cv_ReliefValve = X1
                 Else
                     ' The cubic comes from flow = Cv * Sqrt(dP / Rho) with Cv = X1 + C6 * (dP -
-                    ' P2) along the selected segment; squaring and dividing by C6 ^ 2 gives dP ^ 3
-                    ' + 2 * (X1 / C6 - P2) * dP ^ 2 + (X1 / C6 - P2) ^ 2 * dP - mdotj ^ 2 * Rho /
+                    ' X2) along the selected segment; squaring and dividing by C6 ^ 2 gives dP ^ 3
+                    ' + 2 * (X1 / C6 - X2) * dP ^ 2 + (X1 / C6 - X2) ^ 2 * dP - mdotj ^ 2 * Rho /
                     ' C6 ^ 2 = 0.
                     aux(3) = 1.0#
-                    aux(2) = (2.0# * (X1 - C6 * P2) / C6)
-                    aux(1) = (((X1 - C6 * P2) ^ 2.0#) / (C6 ^ 2.0#))
+                    aux(2) = (2.0# * (X1 - C6 * X2) / C6)
+                    aux(1) = (((X1 - C6 * X2) ^ 2.0#) / (C6 ^ 2.0#))
                     aux(0) = ((-mdotj ^ 2.0#) * Rho / (C6 ^ 2.0#))
 
                     CUBIC(aux(3), aux(2), aux(1), aux(0), Root2, Root3, RootToMath, NREAL1)
@@ -654,7 +652,7 @@ FindValveOrFindK:
                     End If
 
                     ' Cv is capped at the design-reduced maximum; there is no lower cap here.
-                    Cv_ReliefValve = (C6 * (Delp1 - P2) + X1)
+                    Cv_ReliefValve = (C6 * (Delp1 - X2) + X1)
                     If Cv_ReliefValve > .MaxCv / JctObj(JctIndex).DesignFactor ^ 0.5# Then Cv_ReliefValve = .MaxCv / JctObj(JctIndex).DesignFactor ^ 0.5#
                 End If
             End If

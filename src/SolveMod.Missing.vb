@@ -164,7 +164,7 @@ Partial Module SolveMod
         SprayLossTypeCurvefit = 2
     End Enum
     ' Loss model numbers FindKFactor takes.
-    Friend Const CONTROLVALVELOSSMODEL As Integer = 1, ONOFFVALVELOSSMODEL As Integer = 2, CAZONOFFVALVELOSSMODEL As Integer = 3
+    Friend Const CONTROLVALVELOSSMODEL As Integer = 1, ONOFFVALVELOSSMODEL As Integer = 5, CAZONOFFVALVELOSSMODEL As Integer = 8
 
     ' Control valve types and the states a pressure control valve can fail in.
     Friend Enum ValveControlTypeEnum
