@@ -113,8 +113,9 @@ Public Class ValveExitTests
     ' A relief valve's Cv curve typed into its curve window (Enter Curve Data in the valve's window,
     ' as a double click opens it) stays with the valve: Cv 0 at the 20 psia crack pressure to 28 at
     ' 60 psia define it for the run, in psia as its constant back pressure asks, and the curve window
-    ' opened again shows the points. Fed by a reservoir 200 ft deep through 1000 ft of pipe, the valve
-    ' exiting to 0 psig opens in the steady run, and the run ends.
+    ' opened again shows the points. Fed by a reservoir 100 ft deep through 1000 ft of pipe, the valve
+    ' exiting to 0 psig opens in the steady run, the run ends, and the pipe's flow is the curve's Cv
+    ' at the valve's pressure P (18 at 50 psia to 28 at 60 psia) times Sqrt(dP / SG) in gpm.
     <Fact>
     Public Sub ReliefValveKeepsTheCvCurveEnteredInItsCurveWindow()
         Dim Main = WorkspaceTests.StartBehindTheGate()
@@ -171,7 +172,7 @@ Public Class ValveExitTests
         T.Dispose()
         Assert.Equal(Points.Concat({"psia"}), Shown)
         With CodeBase.GlobalDeclarations.JctObj(1).JTank
-            .LiquidElevation = 200 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+            .LiquidElevation = 100 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
             .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
         End With
         With CodeBase.GlobalDeclarations.PipeObj(1)
@@ -193,6 +194,8 @@ Public Class ValveExitTests
         Assert.Contains("Relief valve J" & J & " (Relief Valve) opened", Messages)
         Assert.Contains("Calculations complete. Check for control/check valve status in General Output", Messages)
         Assert.Equal(CodeBase.ControlValve.vopenclosedenum.vopen, CType(CodeBase.GlobalDeclarations.JctObj(J).JReliefValve.ValveState, CodeBase.ControlValve.vopenclosedenum))
+        Dim P = CodeBase.GlobalDeclarations.PipeObj(1).OutputPressureStag(2)
+        Assert.InRange(CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe / ((P - 32) * Math.Sqrt((P - 14.696) * 62.375 / 62.3) * 0.00222801 * 62.3), 0.995, 1.005)
         Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()
