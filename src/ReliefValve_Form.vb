@@ -298,8 +298,11 @@ Friend Class ReliefValve_Form
                 .LossType = eLossTypes.ConstantCv
             End If
             ' A Cv curve is the valve's loss data, shut at the crack pressure and full open at the
-            ' curve's last pressure, as the valve takes a variable Cv from a version 3 model file
+            ' curve's last pressure, opening and closing with the pressure (type 2), as the valve
+            ' takes a variable Cv from a version 3 model file
             .VariableDataType = If(OPT_Loss_CvVariable.Checked, 1, 0)
+            .OpeningType = If(OPT_Loss_CvVariable.Checked, 2, 0)
+            .ClosingType = .OpeningType
             .BlowdownPressure = .CrackPressure
             .BlowdownPressureUnits = .CrackPressureUnits
             If TempRawDataObj IsNot Nothing AndAlso TempRawDataObj.NumDataPoints > 0 Then
