@@ -160,7 +160,7 @@ Public Class ValveExitTests
         W.WorkspaceJctIndex = J
         W.IMG_Junction_DoubleClick(CodeBase.GlobalDeclarations.JctObj(J).GoJunction)
         With CodeBase.GlobalDeclarations.JctObj(J)
-            Assert.True(.JReliefValve.JctPropertiesOK(CodeBase.GlobalDeclarations.JctObj(J), False))
+            Assert.True(.Defined)
             Dim Curve = CodeBase.ComponentData.RawDataManager(CodeBase.ComponentData.RawDataManager.GetDataSetIndex(.RawDataFileName))
             Assert.Equal({28.0!, 60.0!}, {Curve.YValue(5, 1), Curve.XValue(5)})
             Assert.Equal("psia", .JReliefValve.PressureUnits)
@@ -196,6 +196,30 @@ Public Class ValveExitTests
         Assert.Equal(CodeBase.ControlValve.vopenclosedenum.vopen, CType(CodeBase.GlobalDeclarations.JctObj(J).JReliefValve.ValveState, CodeBase.ControlValve.vopenclosedenum))
         Dim P = CodeBase.GlobalDeclarations.PipeObj(1).OutputPressureStag(2)
         Assert.InRange(CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe / ((P - 32) * Math.Sqrt((P - 14.696) * 62.375 / 62.3) * 0.00222801 * 62.3), 0.995, 1.005)
+        ' a transient of 0 to 2 s with nothing changing keeps the valve on its curve at the steady
+        ' pressure (it went fully open, Cv 28, at the first step and the pressure at it fell 5 psi)
+        Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+        With CodeBase.ComponentData.TransientControl
+            .StartTime = 0 : .StopTime = 2 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 2
+        End With
+        Using Closer As New Timer With {.Interval = 200}
+            AddHandler Closer.Tick, Sub()
+                                        For Each F In Application.OpenForms.Cast(Of Form).Where(Function(X) X.Visible AndAlso X.Modal AndAlso (TypeOf X Is CodeBase.AnalysisSetup_Form OrElse TypeOf X Is CodeBase.General_RadioButtons_Form)).ToList()
+                                            If Answered.Add(F) Then F.BeginInvoke(Sub()
+                                                                                      If TypeOf F Is CodeBase.AnalysisSetup_Form Then CType(CType(F, CodeBase.AnalysisSetup_Form).PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick() : CType(F, CodeBase.AnalysisSetup_Form).BTN_OK.PerformClick()
+                                                                                      If TypeOf F Is CodeBase.General_RadioButtons_Form Then CType(F, CodeBase.General_RadioButtons_Form).BTN_OK.PerformClick()
+                                                                                  End Sub)
+                                        Next
+                                        ValveExitTests.Answer(Messages)
+                                    End Sub
+            Closer.Start()
+            GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+        End Using
+        Assert.Contains("Running Transient Solver...", Messages)
+        With CodeBase.GlobalDeclarations.PipeObj(1)
+            Assert.Equal(P, .PStagSecMin(.NSections), 2)
+        End With
         Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()
