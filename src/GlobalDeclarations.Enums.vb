@@ -2915,7 +2915,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum parameterEnumType
-        BooleanMultiCondition = 0
+        BooleanMultiCondition = 31 ' the event list's Multi-Condition (eventEnum.eventMultiCondition)
         Speed = 1
     End Enum
 
@@ -3626,11 +3626,11 @@ Partial Module GlobalDeclarations
 
     Friend Enum pumptransientmodelEnum
         DSFourQuad = 0
-        PumpTransientModelStartFourQuadKnownTorque = 1
-        PumpTransientModelTripInertiaFourQuad = 2
+        PumpTransientModelStartFourQuadKnownTorque = 6 ' the pump window's startup and trip on the four quadrant curve
+        PumpTransientModelTripInertiaFourQuad = 3
         SSWHFourQuad = 3
         ThermalFourQuad = 4
-        PumpTransient3 = 5
+        PumpTransient3 = 3
         PumpTransient6 = 6
         Variable = 7
         Curve_Tripped = 8
@@ -4502,15 +4502,19 @@ Partial Module GlobalDeclarations
         eventtypePIPE_EVENT_TWO = -1
     End Enum
 
+    ' Pump.TransientModel as the pump window stores it (Pump_Mod.GetPumpModelText): 0 none, 1 and 4
+    ' speed vs. time, 2 trip and 5 startup with inertia on the pump curve, 3 trip, 6 startup and 7
+    ' no transient on the four quadrant curve; PumpCalc's cases read a trip as event flag 1 in
+    ' PowerLossWithInertia and PumpCheck, a startup as flag 1 in PowerTwoStage and CheckSimple.
     Friend Enum transientPumpModelEnum
-        TransientModelCheckSimple = 0
-        TransientModelCheckSimpleWithInertia = 1
-        TransientModelPowerGrid = 2
-        TransientModelPowerLossWithInertia = 3
-        TransientModelPowerTwoStage = 4
-        TransientModelPumpCheck = 5
-        TransientModelPumpCheckWithInertia = 6
-        TransientModelTransCurve = 7
+        TransientModelPowerGrid = 0
+        TransientModelTransCurve = 1
+        TransientModelPowerLossWithInertia = 2
+        TransientModelPumpCheckWithInertia = 3
+        TransientModelPumpCheck = 4
+        TransientModelPowerTwoStage = 5
+        TransientModelCheckSimpleWithInertia = 6
+        TransientModelCheckSimple = 7
     End Enum
 
     Friend Enum TransientRepeatEnum
@@ -4541,12 +4545,12 @@ Partial Module GlobalDeclarations
         TransientTypeNormal = 1
         TransientTypeSingleEvent = 1
         TransientTypeDualEventCyclic = 2
-        FixedXChange = 3
+        FixedXChange = 1 ' the pump window's transient types (Pump_Form's currentTransientType): speed vs. time 1,
         HCL = 4
         InertialStart = 5
         InertialTrip = 6
-        Shutdown = 7
-        Startup = 8
+        Shutdown = 3 ' a startup's start data 3,
+        Startup = 2 ' and a trip's restart curve 2
     End Enum
 
     ' Junction parameters of the transient output file, numbered as the junction transient graph table (JctTransGraphOutputParams) that the graphs pass them from (the in/out pairs 65 to 78 run mass flow, volumetric flow, static and stagnation pressure, HGL, EGL, velocity)

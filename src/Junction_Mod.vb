@@ -246,10 +246,11 @@ Friend Module Junction_Mod
     End Function
 
     ''' <summary>
-    ''' Fills an event parameter list; each entry's value is its eventEnum value.
+    ''' Fills an event parameter list; each entry's value is its eventEnum value, Multi-Condition
+    ''' first (the windows' reloads take index 0 for it).
     ''' </summary>
     Friend Sub LoadEventsinCombo(ByRef Combo As AFTComboBox)
-        Dim Events() As eventEnum = {eventEnum.eventTime, eventEnum.eventTimeDiff, eventEnum.eventStaticPressure, eventEnum.eventStagPressure,
+        Dim Events() As eventEnum = {eventEnum.eventMultiCondition, eventEnum.eventTime, eventEnum.eventTimeDiff, eventEnum.eventStaticPressure, eventEnum.eventStagPressure,
             eventEnum.eventHGL, eventEnum.eventEGL, eventEnum.eventVolFlow, eventEnum.eventMassFlow, eventEnum.eventVelocity,
             eventEnum.eventPipeDiffPress, eventEnum.eventPipeDiffStagPress, eventEnum.eventPipeDiffHGL, eventEnum.eventPipeDiffEGL,
             eventEnum.eventJctDiffPress, eventEnum.eventJctDiffStagPress, eventEnum.eventJctDiffHGL, eventEnum.eventJctDiffEGL,
@@ -257,14 +258,16 @@ Friend Module Junction_Mod
             eventEnum.eventValveCv, eventEnum.eventValveKv, eventEnum.eventPumpSpeed, eventEnum.eventSprayOutflow,
             eventEnum.eventReservoirLiquidHeight, eventEnum.eventReservoirLiquidVolume, eventEnum.eventReservoirGradeline,
             eventEnum.eventReservoirSurfacePressure, eventEnum.eventSurgeTankLiquidHeight, eventEnum.eventSurgeTankGradeline,
-            eventEnum.eventGasAccumulatorLiquidHeight, eventEnum.eventMultiCondition}
+            eventEnum.eventGasAccumulatorLiquidHeight}
         With Combo
+            Dim Picked As String = .Text ' a reload keeps the event picked
             .BindStart()
             .AFTList.Clear()
             For Each E As eventEnum In Events
                 .AFTListAdd(GetEventText(E, True), E)
             Next
             .BindEnd()
+            .AFTListSetSelectedItem(Picked)
         End With
     End Sub
 

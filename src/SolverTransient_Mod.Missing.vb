@@ -77,13 +77,16 @@ Partial Module SolverTransient_Mod
         Head_v_Flow = 0
         Efficiency_v_Flow = 1
     End Enum
+    ' The four quadrant models of Pump.TransientModel as PumpCalcInertia takes them: a trip (3) and a
+    ' startup (6) iterate the speed once the pump leaves normal operation, speed vs. time (4) takes the
+    ' control value, no transient (7) the steady speed.
     Friend Enum TransModelNewtInertiaEnum
-        TransModelNewtInertiaHead = 1
-        TransModelNewtInertiaPower = 2
+        TransModelNewtInertiaHead = 3
+        TransModelNewtInertiaPower = 4
     End Enum
     Friend Enum VSDTransModelEnum
-        TransModelVariSpeedInertiaHead = 5
-        TransModelVariSpeedInertiaPower = 6
+        TransModelVariSpeedInertiaHead = 6
+        TransModelVariSpeedInertiaPower = 7
     End Enum
     Friend Enum PumpFourQuadAngleTypeEnum
         DegreesZeroToPlus720 = 0

@@ -185,4 +185,72 @@ Public Class TransientTests
         Main.Dispose()
     End Sub
 
+    ' A pump started to a synchronous motor (Startup, 1800 rpm, 2 lbm-ft2, motor torque 80 lbf-ft over
+    ' the start table) from Off With Flow Through turns from rest and drives the flow forward: its
+    ' start event had no event picked, and the solver took the startup for a trip.
+    <Fact>
+    Public Sub PumpStartedToASynchronousMotorTurnsAndDrivesTheFlowForward()
+        Dim Builder As New Timer With {.Interval = 200}, Closer As New Timer With {.Interval = 200}
+        Dim Main = PumpSystemGraphTests.RunPumpModel(Builder, Nothing)
+        Builder.Stop()
+        Dim Messages As New List(Of String), Sectioned As Boolean
+        AddHandler Closer.Tick, Sub()
+                                    Dim Setup = Application.OpenForms.OfType(Of CodeBase.AnalysisSetup_Form).FirstOrDefault
+                                    If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
+                                        Sectioned = True
+                                        CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
+                                        Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
+                                    End If
+                                    For Each F In Application.OpenForms.OfType(Of CodeBase.General_RadioButtons_Form).Where(Function(R) R.Visible).ToList()
+                                        F.BeginInvoke(Sub() F.BTN_OK.PerformClick())
+                                    Next
+                                    Answer(Messages)
+                                End Sub
+        Closer.Start()
+        Try
+            Using Pump = ModelFileRoundTripTests.PumpWindow(2)
+                Pump.TXT_Inert_PumpSpeed.Text = "1800"
+                Pump.OPT_HydroModel_4Q.Checked = True
+                Pump.OPT_HydroModel_4Q_Automatic.Checked = True
+                Pump.OPT_Trans_Startup.Checked = True
+                Pump.OPT_Trans_StartupSpeedSyncMotor.Checked = True
+                Pump.TXT_Trans_StartupSpeedSyncRPM.Text = "1800"
+                Pump.TXT_InertRot.Text = "2"
+                For Each Cell In {Tuple.Create(1, 1, "0"), Tuple.Create(1, 2, "80"), Tuple.Create(2, 1, "100"), Tuple.Create(2, 2, "80")}
+                    Pump.GRD_TransientData_FirstTransient.StartEditing(Cell.Item1, Cell.Item2)
+                    Pump.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item3
+                    Pump.GRD_TransientData_FirstTransient.FinishEditing()
+                Next
+                Pump.OPT_SpecialCondition_OffWithFlow.Checked = True
+                Pump.BTN_OK.PerformClick()
+            End Using
+            For Each P In {1, 2}
+                With CodeBase.GlobalDeclarations.PipeObj(P)
+                    .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+                End With
+            Next
+            With CodeBase.ComponentData.SystemData
+                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+            End With
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
+            End With
+            GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            Assert.Contains("Calculations complete.", Messages)
+            With CodeBase.GlobalDeclarations.JctObj(2).JPump
+                Assert.Equal(CodeBase.GlobalDeclarations.PumpOperationEnum.PumpOperationStartup, .PumpOperation)
+                Assert.True(.Alpha > 0.5) ' the speed, a ratio of 1800 rpm
+                Assert.True(.V > 0) ' the flow, forward
+            End With
+        Finally
+            Closer.Dispose()
+            Builder.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
