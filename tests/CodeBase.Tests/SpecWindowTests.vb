@@ -192,17 +192,13 @@ Public Class SpecWindowTests
     <Fact>
     Public Sub TrimmedImpellerByActualDiameterRunsTheAffinityCurve()
         Dim Answer As New Timer With {.Interval = 200}, Again As New Timer With {.Interval = 200}
-        Dim Main = PumpSystemGraphTests.RunPumpModel(Answer, Sub(C)
-                                                                 C.CMB_RPM.Text = "1800" : C.CMB_ImpellerDia.Text = "10"
-                                                                 C.CMB_ImpellerDiaUnits.SelectedIndex = C.CMB_ImpellerDiaUnits.AFTListGetIndex("inches")
-                                                             End Sub)
+        Dim Main = PumpSystemGraphTests.RunPumpModel(Answer, TenInchesAt1800)
         Try
             Answer.Stop()
             ' The clearing of the first run's results is confirmed, the run's output viewed
             AddHandler Again.Tick, Sub()
                                        For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                           If TypeOf F Is General_RadioButtons_Form AndAlso F.Visible Then F.BeginInvoke(Sub() DirectCast(F, General_RadioButtons_Form).BTN_OK.PerformClick())
-                                           If F Is GlobalDeclarations.FORMSolutionProgress AndAlso F.Visible AndAlso GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.Enabled Then F.BeginInvoke(Sub() GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.PerformClick())
+                                           AnswerRunWindows(F)
                                        Next
                                    End Sub
             Again.Start()
@@ -213,10 +209,7 @@ Public Class SpecWindowTests
                 Frm.TXT_ImpellerTrim.Text = "9"
                 Frm.BTN_OK.PerformClick()
             End Using
-            GetType(MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
-            Dim Q = GlobalDeclarations.PipeObj(1).OutputFlowPipe / GlobalDeclarations.PipeObj(1).rho * 448.83 / 0.9
-            Dim Rise = (GlobalDeclarations.PipeObj(2).OutputPressureStag(1) - GlobalDeclarations.PipeObj(1).OutputPressureStag(2)) * 144 / GlobalDeclarations.PipeObj(1).rho
-            Assert.InRange(Rise, 0.81 * (100 - 0.01 * Q - 0.00002 * Q ^ 2) - 0.05, 0.81 * (100 - 0.01 * Q - 0.00002 * Q ^ 2) + 0.05)
+            RunsAtNineInches(Main)
         Finally
             Answer.Dispose()
             Again.Dispose()
@@ -229,10 +222,7 @@ Public Class SpecWindowTests
     <Fact>
     Public Sub SecondImpellerConfigurationPickedInTheImpellerListRunsItsCurve()
         Dim Answer As New Timer With {.Interval = 200}, Again As New Timer With {.Interval = 200}
-        Dim Main = PumpSystemGraphTests.RunPumpModel(Answer, Sub(C)
-                                                                 C.CMB_RPM.Text = "1800" : C.CMB_ImpellerDia.Text = "10"
-                                                                 C.CMB_ImpellerDiaUnits.SelectedIndex = C.CMB_ImpellerDiaUnits.AFTListGetIndex("inches")
-                                                             End Sub)
+        Dim Main = PumpSystemGraphTests.RunPumpModel(Answer, TenInchesAt1800)
         Try
             Answer.Stop()
             Dim Entered As Boolean
@@ -258,8 +248,7 @@ Public Class SpecWindowTests
                                                                  C.BTN_Accept.PerformClick() : C.BTN_OK.PerformClick()
                                                              End Sub)
                                            End If
-                                           If TypeOf F Is General_RadioButtons_Form AndAlso F.Visible Then F.BeginInvoke(Sub() DirectCast(F, General_RadioButtons_Form).BTN_OK.PerformClick())
-                                           If F Is GlobalDeclarations.FORMSolutionProgress AndAlso F.Visible AndAlso GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.Enabled Then F.BeginInvoke(Sub() GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.PerformClick())
+                                           AnswerRunWindows(F)
                                        Next
                                    End Sub
             Again.Start()
@@ -269,15 +258,33 @@ Public Class SpecWindowTests
                 Frm.CMB_PumpConfig_Impeller.SelectedIndex = Frm.CMB_PumpConfig_Impeller.FindStringExact("9 inches")
                 Frm.BTN_OK.PerformClick()
             End Using
-            GetType(MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
-            Dim Q = GlobalDeclarations.PipeObj(1).OutputFlowPipe / GlobalDeclarations.PipeObj(1).rho * 448.83 / 0.9
-            Dim Rise = (GlobalDeclarations.PipeObj(2).OutputPressureStag(1) - GlobalDeclarations.PipeObj(1).OutputPressureStag(2)) * 144 / GlobalDeclarations.PipeObj(1).rho
-            Assert.InRange(Rise, 0.81 * (100 - 0.01 * Q - 0.00002 * Q ^ 2) - 0.05, 0.81 * (100 - 0.01 * Q - 0.00002 * Q ^ 2) + 0.05)
+            RunsAtNineInches(Main)
         Finally
             Answer.Dispose()
             Again.Dispose()
             Finish(Main)
         End Try
+    End Sub
+
+    ' The curve window's pump configuration: 1800 rpm, a 10 in impeller
+    Private Shared ReadOnly TenInchesAt1800 As Action(Of CurveFit_Form) = Sub(C)
+                                                                           C.CMB_RPM.Text = "1800" : C.CMB_ImpellerDia.Text = "10"
+                                                                           C.CMB_ImpellerDiaUnits.SelectedIndex = C.CMB_ImpellerDiaUnits.AFTListGetIndex("inches")
+                                                                       End Sub
+
+    ' Confirms the clearing of a run's results and views the run's output
+    Private Shared Sub AnswerRunWindows(ByVal F As Form)
+        If TypeOf F Is General_RadioButtons_Form AndAlso F.Visible Then F.BeginInvoke(Sub() DirectCast(F, General_RadioButtons_Form).BTN_OK.PerformClick())
+        If F Is GlobalDeclarations.FORMSolutionProgress AndAlso F.Visible AndAlso GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.Enabled Then F.BeginInvoke(Sub() GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.PerformClick())
+    End Sub
+
+    ' Run Model: the rise at the run's flow is the 10 in curve by the affinity laws at 9 in,
+    ' 0.81 H(Q / 0.9) of 100 - 0.01 Q - 0.00002 Q² ft
+    Private Shared Sub RunsAtNineInches(ByVal Main As MDIMain)
+        GetType(MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+        Dim Q = GlobalDeclarations.PipeObj(1).OutputFlowPipe / GlobalDeclarations.PipeObj(1).rho * 448.83 / 0.9
+        Dim Rise = (GlobalDeclarations.PipeObj(2).OutputPressureStag(1) - GlobalDeclarations.PipeObj(1).OutputPressureStag(2)) * 144 / GlobalDeclarations.PipeObj(1).rho
+        Assert.InRange(Rise, 0.81 * (100 - 0.01 * Q - 0.00002 * Q ^ 2) - 0.05, 0.81 * (100 - 0.01 * Q - 0.00002 * Q ^ 2) + 0.05)
     End Sub
 
 End Class
