@@ -8,7 +8,7 @@ Public Class ValveExitTests
 
     ' Closes each modal window a run opens: the Waterhammer Assistant's question is answered OK, the
     ' progress window is left by View Workspace once the run is over, a message box by Cancel.
-    Private Shared Sub Answer(ByVal Messages As List(Of String))
+    Friend Shared Sub Answer(ByVal Messages As List(Of String))
         For Each F As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
             If Not F.Modal OrElse Not F.Visible Then Continue For
             If TypeOf F Is CodeBase.General_Info_Form Then
