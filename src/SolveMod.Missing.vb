@@ -408,9 +408,11 @@ Partial Module SolveMod
         End Enum
     End Class
     Friend Class JSpray
+        ' The relief valve type that spills to P_Exit through RSpray while open: the inline exit
+        ' valve (3), as the Jacobian's spray term reads it (CSReliefValveTypeSurge)
         Friend Enum ValveTypeEnum
             Internal = 0
-            ExternalControl = 1
+            ExternalControl = 3
         End Enum
     End Class
     Friend Class CEnthalpy_Mod
