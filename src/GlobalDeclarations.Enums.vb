@@ -4532,7 +4532,7 @@ Partial Module GlobalDeclarations
         NormalTransient = 2
         TransientSpecialConditionIgnoreTransientData = 3
         transientSpecialConditionInfinitePipe = 2
-        TransientSpecialIgnore = 5
+        TransientSpecialIgnore = 1
         TransientSpecialNone = 0
     End Enum
 

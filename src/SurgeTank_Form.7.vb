@@ -246,13 +246,19 @@ Partial Friend Class SurgeTank_Form
             ClearOptions(FRM_TransientData)
             ClearOptions(FRM_ApplyTransient)
             ClearOptions(FRM_Event)
-            ' The option frames were cleared above, so unrecognized PctDependentValues or
-            ' AbsoluteTime values leave no option selected.
+            ' The option frames were cleared above, so unrecognized PctDependentValues, special
+            ' condition or AbsoluteTime values leave no option selected.
             Select Case .PctDependentValues
                 Case 0
                     OPT_AbsoluteTransient_Absolute.Checked = True
                 Case 1
                     OPT_AbsoluteTransient_Relative.Checked = True
+            End Select
+            Select Case .TransientSpecialCondition
+                Case 0
+                    OPT_ApplyTransient_None.Checked = True
+                Case 1
+                    OPT_ApplyTransient_Ignore.Checked = True
             End Select
             Select Case .AbsoluteTime
                 Case 0

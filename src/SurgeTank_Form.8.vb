@@ -440,6 +440,7 @@ Partial Friend Class SurgeTank_Form
 
             Next
             .PctDependentValues = GetOption(FRM_TransientData, -1)
+            .TransientSpecialCondition = GetOption(FRM_ApplyTransient, .TransientSpecialCondition)
 
 
             .AbsoluteTime = GetOption(FRM_Event, -1)

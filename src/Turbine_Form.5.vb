@@ -206,6 +206,12 @@ Partial Friend Class Turbine_Form
 						Next
 					Next
 				End With
+				'The Cost tab's options of OptimizeFlag 0, 2 and 3
+				Select Case .OptimizeFlag
+					Case 0 : OPT_IncludeCost_DoNotInclude.Checked = True
+					Case 2 : OPT_IncludeCost_CostReportOnly.Checked = True
+					Case 3 : OPT_IncludeCost_All.Checked = True
+				End Select
 			End With 'FormJctObj.JTurbine
 		End With
 
@@ -314,6 +320,12 @@ Partial Friend Class Turbine_Form
 			CommonControls.ClearOptions(FRM_TransientData)
 			CommonControls.ClearOptions(FRM_ApplyTransient)
 			CommonControls.ClearOptions(FRM_Event)
+			Select Case .TransientSpecialCondition
+				Case 0
+					OPT_ApplyTransient_None.Checked = True
+				Case 1
+					OPT_ApplyTransient_Ignore.Checked = True
+			End Select
 
 			' Any value outside 0 to 3 leaves every start option unchecked, because the option
 			' frames were cleared just above.

@@ -32,6 +32,7 @@ Partial Friend Class Turbine_Form
     ' when it is 1 or more, the second only when it is 2 or more. Otherwise the junction's
     ' existing event values are left as they were.
     jct.AbsoluteTime = GetOption(FRM_Event, 0)
+    jct.TransientSpecialCondition = GetOption(FRM_ApplyTransient, jct.TransientSpecialCondition)
     ' The Y units of both curves are always set to "Percent", whatever the grid holds.
     jct.TransientData(0).YUnits(1) = "Percent"
     jct.TransientData(1).YUnits(1) = "Percent"
@@ -119,6 +120,15 @@ SkipGlobalEdit:
 
   Private Sub TransferOptimizationData()
     If EXE_Mode Then On Error Resume Next
+    ' The Cost tab's options store 0, 2 (cost report only) and 3 (cost in sizing); with none checked
+    ' OptimizeFlag keeps its value.
+    If OPT_IncludeCost_DoNotInclude.Checked Then
+      FormJctObj.JTurbine.OptimizeFlag = 0
+    ElseIf OPT_IncludeCost_CostReportOnly.Checked Then
+      FormJctObj.JTurbine.OptimizeFlag = 2
+    ElseIf OPT_IncludeCost_All.Checked Then
+      FormJctObj.JTurbine.OptimizeFlag = 3
+    End If
   End Sub
   Private Sub BTN_Constraints_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_Constraints.Click
 
