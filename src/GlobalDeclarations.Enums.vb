@@ -3458,8 +3458,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum PumpExtCurveFittingType
-        PUMP_CONST = 0
-        PUMP_XY_INTERPOLATE = 1
+        PUMP_CONST = 1
+        PUMP_XY_INTERPOLATE = 2
     End Enum
 
     Friend Enum PumpFlowTypeEnum

@@ -368,7 +368,7 @@ Friend Module Junction_Mod
     End Function
 
     ''' <summary>
-    ''' The same line for pop-up information; loss type 3 on a pump is its head/pressure curve.
+    ''' The same line for pop-up information.
     ''' </summary>
     Friend Function PopupCommonString(ByVal LossType As Integer, ByVal PressureType As Integer, ByVal FlowType As Integer, ByVal PressureUnits As String, ByVal FlowUnits As String) As String
         Return "Curve Type= " & If(LossType = 3, "Cv", "K") & " vs. " & FlowParameterText(FlowType, 1) & " (" & FlowUnits.Trim() & "), " & PressureParameterText(PressureType, 1, 1) & " (" & PressureUnits.Trim() & ")"

@@ -116,7 +116,7 @@ Partial Friend Class Pump
                         c = c + 1
                         strPressureType = Units_Mod.GetCustomDisplayUnit(GetPressureUnitFamily(PressureType), PressureUnits)
                         strFlowType = Units_Mod.GetCustomDisplayUnit(GetFlowUnitFamily(FlowType), FlowUnits)
-                        sLoc(c) = Junction_Mod.PopupCommonString(3, PressureType, FlowType, strPressureType, strFlowType)
+                        sLoc(c) = "Curve Type= " & Junction_Mod.PressureParameterText(PressureType, 0, 1) & " (" & strPressureType & ") vs. " & Junction_Mod.FlowParameterText(FlowType, 1) & " (" & strFlowType & ")"
 
                         'Pump Curves and Constants
                         iLoc(c) = 102

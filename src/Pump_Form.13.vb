@@ -576,7 +576,7 @@ Partial Friend Class Pump_Form
                         ClearOptions(FRM_ImpellerRatio)
                         OPT_ImpellerRatio_RatioAsPercent.Checked = True
                         ' The ratio is stored as a fraction, so 0.9 is shown as "90".
-                        TXT_ImpellerRatio.Text = ToSTR(.ImpellerRatio * 100.0#)
+                        TXT_ImpellerRatio.Text = ToSTR(.ImpellerRatio * 100.0!)
 
                     Case 2 'Trim as a size
                         ClearOptions(FRM_ImpellerRatio)
