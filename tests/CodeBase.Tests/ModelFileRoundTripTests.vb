@@ -85,23 +85,62 @@ Public Class ModelFileRoundTripTests
         End Try
     End Sub
 
-    ' A pump's Viscosity Correction set to Warman De-Rating in its window comes back in the window
-    ' of the model saved and opened again (File > Save, File > 1), stored as the solver reads it.
+    ' Picks made in junction windows come back in the windows of the model saved and opened again
+    ' (File > Save, File > 1), stored as the solver reads them: a pump's Viscosity Correction set to
+    ' Warman De-Rating and its impeller trimmed to 85% (it read 85.000002384185791), with its
+    ' polynomial curve named so in the Properties panel (it read X-Y interpolated data, a Cv curve);
+    ' Ignore Transient Data of a reservoir (stored as 5, it came back with neither None nor Ignore
+    ' ticked), a surge tank and a turbine, and the turbine's Include Cost in Report (both cleared).
     <Fact>
-    Public Sub PumpWarmanDeratingComesBackOnReopen()
+    Public Sub WindowPicksComeBackOnReopen()
         Dim app As New CodeBase.My.MyApplication
         GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
         Dim Main = GlobalDeclarations.FORMMDI
         Main.Show()
         GlobalDeclarations.ViewerVersion = False
-        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "Warman" & Guid.NewGuid.ToString("N") & ".imp")
+        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "Picks" & Guid.NewGuid.ToString("N") & ".imp")
+        ' the pump's curve, typed into its curve fit window and fitted
+        Dim Fit As New Timer With {.Interval = 200}
+        AddHandler Fit.Tick, Sub()
+                                 For Each C In Application.OpenForms.OfType(Of CurveFit_Form).Where(Function(F) F.Visible AndAlso F.Tag Is Nothing).ToList()
+                                     C.Tag = "typed"
+                                     C.BeginInvoke(Sub()
+                                                       For R = 0 To 2
+                                                           C.GRD_Data.TextMatrix(C.GRD_Data.FrozenRows + 1 + R, 1) = {"0", "500", "1000"}(R)
+                                                           C.GRD_Data.TextMatrix(C.GRD_Data.FrozenRows + 1 + R, 2) = {"100", "90", "70"}(R)
+                                                       Next
+                                                       C.BTN_Select_All.PerformClick() : C.BTN_PerformCurveFit.PerformClick() : C.BTN_OK.PerformClick()
+                                                   End Sub)
+                                 Next
+                             End Sub
         Try
-            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Fit.Start()
+            For Each J In {Tuple.Create(17, 100), Tuple.Create(2, 200), Tuple.Create(24, 300), Tuple.Create(29, 400)}
+                GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(J.Item1, GlobalDeclarations.JunctionTypeEnum), J.Item2, 200, 0, False, Nothing, "")
+            Next
             Using Frm = PumpWindow(1)
                 Frm.CHK_ViscosityCorrection.Checked = True
                 Frm.OPT_HeadCorrection_WarmanDerating.Checked = True
+                Frm.BTN_PumpConfig.PerformClick()
+                Frm.FRM_ImpellerRatio.AFTCheckBox.Checked = True
+                Frm.OPT_ImpellerRatio_RatioAsPercent.Checked = True
+                Frm.TXT_ImpellerRatio.Text = "85"
                 Frm.BTN_OK.PerformClick()
             End Using
+            ' the reservoir, surge tank (10 ft2, 20 ft high) and turbine, each with a transient to ignore
+            Dim Kinds = {GetType(Tank_Form), GetType(SurgeTank_Form), GetType(Turbine_Form)}
+            For J As Integer = 2 To 4
+                Dim Window = CType(Activator.CreateInstance(Kinds(J - 2)), Junction_Mod.iCommonJunctionTransientform)
+                Using Frm = SpecWindowTests.OpenJunction(Window, J)
+                    With Window.cGRD_TransientData_FirstTransient
+                        .TextMatrix(1, 1) = "0" : .TextMatrix(1, 2) = "0" : .TextMatrix(2, 1) = "1" : .TextMatrix(2, 2) = "10"
+                    End With
+                    Window.cOPT_ApplyTransient_Ignore.Checked = True
+                    If TypeOf Frm Is SurgeTank_Form Then CType(Frm, SurgeTank_Form).TXT_TankArea.Text = "10" : CType(Frm, SurgeTank_Form).TXT_TankHeight.Text = "20"
+                    If TypeOf Frm Is Turbine_Form Then CType(Frm, Turbine_Form).OPT_IncludeCost_CostReportOnly.Checked = True
+                    CType(Frm.Controls.Find("BTN_OK", True)(0), Button).PerformClick()
+                End Using
+            Next
             GlobalDeclarations.ProjectPathName = Path : GlobalDeclarations.ProjectName = IO.Path.GetFileName(Path)
             Main.MNU_FileSave()
             Main.MNU_FileNew()
@@ -110,8 +149,22 @@ Public Class ModelFileRoundTripTests
             Assert.Equal(-1, GlobalDeclarations.JctObj(1).JPump.MaxEfficiencyType)
             Using Frm = PumpWindow(1)
                 Assert.True(Frm.OPT_HeadCorrection_WarmanDerating.Checked)
+                Assert.Equal("85", Frm.TXT_ImpellerRatio.Text)
             End Using
+            GlobalDeclarations.FORMWorkspace.DiagramWS.Selection.Select(GlobalDeclarations.JctObj(1).GoJunction)
+            Main.UpdateStatusBarObjectInfo(False)
+            Dim Panel = Main.LST_Properties.Items.Cast(Of String).ToList
+            Assert.Contains("Curve Type= Head Rise (feet) vs. Vol. Flow (gal/min)", Panel)
+            Assert.Contains(Panel, Function(L) L.StartsWith("Pump Constants= 100"))
+            For J As Integer = 2 To 4
+                Dim Window = CType(Activator.CreateInstance(Kinds(J - 2)), Junction_Mod.iCommonJunctionTransientform)
+                Using Frm = SpecWindowTests.OpenJunction(Window, J)
+                    Assert.True(Window.cOPT_ApplyTransient_Ignore.Checked)
+                    If TypeOf Frm Is Turbine_Form Then Assert.True(CType(Frm, Turbine_Form).OPT_IncludeCost_CostReportOnly.Checked)
+                End Using
+            Next
         Finally
+            Fit.Dispose()
             Main.MNU_FileNew()
             Main.Close()
             Main.Dispose()

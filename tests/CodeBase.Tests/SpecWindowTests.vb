@@ -23,7 +23,7 @@ Public Class SpecWindowTests
     End Sub
 
     ' A junction's window as OpenSpecWindow sets it up, shown
-    Private Shared Function OpenJunction(ByVal Window As Junction_Mod.iCommonJunctionForm, ByVal JctIndex As Integer) As Form
+    Friend Shared Function OpenJunction(ByVal Window As Junction_Mod.iCommonJunctionForm, ByVal JctIndex As Integer) As Form
         Window.cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal
         Window.cCurrentJctIndex = JctIndex
         Window.cSetupFormBeforeLoad()
