@@ -1951,8 +1951,9 @@ Partial Module GlobalDeclarations
         PumpSystemDrive = 1
     End Enum
 
+    ' A pump's special condition as its window stores it: 1 off and closed to flow, 2 off with flow through
     Friend Enum JctSpecConditionEnum
-        Condition2 = 0
+        Condition2 = 2
         CondOpen = 1
     End Enum
 
@@ -3543,63 +3544,66 @@ Partial Module GlobalDeclarations
         Off = 0
     End Enum
 
+    ' The pump summary's output parameters, numbered as Output_Mod's PumpSum ids that the output
+    ' windows store, the transient output file writes (1 to 55) and GetPumpSumOutputVars reads;
+    ' those that are no parameter of the tables follow from 56
     Friend Enum pumpsumOutputEnum
-        eSolvedFlow = 0
-        eSolvedMassFlow = 1
-        FlowRate = 2
-        MassFlowRate = 3
-        P_Flow = 4
-        P_FracModDes = 5
-        P_Head = 6
-        pumpsumAORLower = 7
-        pumpsumAORUpper = 8
-        pumpsumBEP = 9
-        pumpsumCE = 10
-        pumpsumCH = 11
-        pumpsumCQ = 12
-        pumpsumDH = 13
-        pumpsumDP = 14
-        pumpsumEnergyCost = 15
-        pumpsumIdealPower = 16
-        pumpsumIdealPowerAcc = 17
-        pumpsumImpellerInfo = 18
-        pumpsumMassFlow = 19
-        pumpsumMassFlowAcc = 20
-        pumpsumModel = 21
-        pumpsumMotorEff = 22
-        pumpsumMotorPower = 23
-        pumpsumMotorPowerAcc = 24
-        pumpsumName = 25
-        pumpsumNPSHA = 26
-        pumpsumNPSHMarginAbsolute = 27
-        pumpsumNPSHMarginRatio = 28
-        pumpsumNPSHR = 29
-        pumpsumNumPumps = 30
-        pumpsumOverallEff = 31
-        pumpsumOverallPower = 32
-        pumpsumOverallPowerAcc = 33
-        pumpsumPctBEP = 34
-        pumpsumPDAccHead = 35
-        pumpsumPORLower = 36
-        pumpsumPORUpper = 37
-        pumpsumPStagIn = 38
-        pumpsumPStagOut = 39
-        pumpsumPStaticIn = 40
-        pumpsumPStaticOut = 41
-        pumpsumPumpEff = 42
-        pumpsumRFd = 43
-        pumpsumRFq = 44
-        pumpsumRFr = 45
-        pumpsumRFt = 46
-        pumpsumRhoInlet = 47
-        pumpsumShaftPower = 48
-        pumpsumShaftPowerAcc = 49
-        pumpsumSpeed = 50
-        pumpsumSpeedRPM = 51
-        pumpsumSteadyCurveType = 52
-        pumpsumVFDEff = 53
-        pumpsumVolumeFlow = 54
-        pumpsumVolumeFlowAcc = 55
+        pumpsumVolumeFlow = 1
+        pumpsumMassFlow = 2
+        pumpsumDP = 3
+        pumpsumDH = 4
+        pumpsumOverallEff = 5
+        pumpsumSpeed = 6
+        pumpsumOverallPower = 7
+        pumpsumBEP = 8
+        pumpsumPctBEP = 9
+        pumpsumNPSHA = 10
+        pumpsumNPSHR = 11
+        pumpsumCH = 12
+        pumpsumCQ = 13
+        pumpsumCE = 14
+        pumpsumName = 15
+        pumpsumVolumeFlowAcc = 17
+        pumpsumMassFlowAcc = 18
+        pumpsumOverallPowerAcc = 19
+        pumpsumIdealPowerAcc = 20
+        pumpsumShaftPowerAcc = 21
+        pumpsumMotorPowerAcc = 22
+        pumpsumNumPumps = 23
+        pumpsumImpellerInfo = 24
+        pumpsumModel = 25
+        pumpsumPStaticIn = 26
+        pumpsumPStaticOut = 27
+        pumpsumPStagIn = 28
+        pumpsumPStagOut = 29
+        pumpsumPDAccHead = 47
+        pumpsumAORLower = 48
+        pumpsumAORUpper = 49
+        pumpsumPORLower = 50
+        pumpsumPORUpper = 51
+        pumpsumRhoInlet = 52
+        pumpsumSpeedRPM = 53
+        eSolvedFlow = 56
+        eSolvedMassFlow = 57
+        FlowRate = 58
+        MassFlowRate = 59
+        P_Flow = 60
+        P_FracModDes = 61
+        P_Head = 62
+        pumpsumEnergyCost = 63
+        pumpsumIdealPower = 64
+        pumpsumMotorEff = 65
+        pumpsumMotorPower = 66
+        pumpsumNPSHMarginAbsolute = 67
+        pumpsumNPSHMarginRatio = 68
+        pumpsumPumpEff = 69
+        pumpsumRFd = 70
+        pumpsumRFq = 71
+        pumpsumRFr = 72
+        pumpsumRFt = 73
+        pumpsumShaftPower = 74
+        pumpsumSteadyCurveType = 75
+        pumpsumVFDEff = 76
     End Enum
 
     Friend Enum pumptakeoffConfig
@@ -3703,7 +3707,7 @@ Partial Module GlobalDeclarations
         pumpVolumeFlowRate = 136
         ReciprocatingPD = 6
         SensFlow = 138
-        SinglePointPump = 139
+        SinglePointPump = 0 ' the pump with its curve, the one type the pump summary gives a speed, BEP and RPM
         SinglePump = 140
         VF = 141
         pumptypeFIXVOLFLOW = 1

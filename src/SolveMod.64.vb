@@ -114,7 +114,7 @@ Partial Module SolveMod
 
         ' These exits happen before the Pump Summary tab is created, so no tab is added when there
         ' are no pumps or no parameters.
-        If ComponentData.NumberOfComponentTypes(ComponentData.objtypesEnum.objtypePumpSummary) = 0 Then Exit Sub
+        If ComponentData.NumberOfComponentTypes(ComponentData.objtypesEnum.objtypePump) = 0 Then Exit Sub
         If ComponentData.OutputData.NumPumpSumParamsUsed = 0 Then Exit Sub
 
 
