@@ -3218,7 +3218,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum PressureCommon
-        pMinimum = 0
+        pMinimum = 6 ' InOutJctPress's direction that gives the lower of the junction's two sides
     End Enum
 
     Friend Enum PressureDropLossTypeEnum
