@@ -80,6 +80,30 @@ Public Class PumpSystemGraphTests
         End Try
     End Sub
 
+    ' After the pump model's steady run, View Output shows the Pump Summary page (the page was never
+    ' built, and its cells read N/A): the pump's row gives the run's flow, its head rise on the curve
+    ' typed in and its full speed.
+    <Fact>
+    Public Sub PumpSummaryListsThePumpWithTheRunsFlowAndHead()
+        Dim Answer As New Timer With {.Interval = 200}
+        Dim Main = RunPumpModel(Answer, Nothing)
+        Try
+            Dim Output = GlobalDeclarations.FORMOutput
+            Assert.NotNull(Output.TAB_GeneralOutput.TabPageFromKey("Pump_Summary"))
+            Dim Grid = Output.GRDLST_Summary(1)
+            Dim Cell = Function(Head As String) Val(Grid.TextMatrix(1, Enumerable.Range(1, Grid.Cols - 1).First(Function(C) Grid.TextMatrix(0, C).Replace(vbCr, "").Replace(vbLf, " ").StartsWith(Head))))
+            Dim Q = GlobalDeclarations.PipeObj(1).OutputFlowPipe / GlobalDeclarations.PipeObj(1).rho * 448.83
+            Assert.InRange(Cell("Vol. Flow") / Q, 0.999, 1.001)
+            Assert.InRange(Cell("dH"), 100 - 0.01 * Q - 0.00002 * Q ^ 2 - 0.05, 100 - 0.01 * Q - 0.00002 * Q ^ 2 + 0.05)
+            Assert.Equal(100, Cell("Speed"))
+        Finally
+            Answer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' Starts the program behind the gate and runs steady a reservoir (10 ft), 100 ft of pipe, a pump
     ' (100/90/70 at 0/500/1000 gal/min typed into its curve fit window after Pick, if given, has set
     ' the window: defined by its OK), 1000 ft of pipe and a reservoir (50 ft); Answer answers the
