@@ -839,7 +839,7 @@ Partial Friend Class Pump
             End Select
             '***************************************************
             Select Case TransientModel
-                Case PMP_PLANT_TRIP, PMP_PLANT_EMPT_FILL, PMP_SPIN_REVERSE
+                Case PMP_NORMAL_SPIN_DOWN, PMP_SLAVE, PMP_SPIN_REVERSE, PMP_FAULT
                     mvarNumPropDefs = mvarNumPropDefs + 1
                     mvarPropDefString(mvarNumPropDefs) = "Four Quad Data"
                     ' Four-quadrant data needs at least two points. Zero or one point fails.
@@ -853,7 +853,7 @@ Partial Friend Class Pump
             '***************************************************
         End If
 
-        If TransientModel = PMP_PLANT_TRIP Or TransientModel = PMP_SPIN_REVERSE Then
+        If TransientModel = PMP_USER_SPEED_VS_DIS Or TransientModel = PMP_SLAVE Then
             If FORMMDI.AnalysisType <> analysisTypeEnum.analysisTypeSteady Then
                 mvarNumPropDefs = mvarNumPropDefs + 1
                 If PumpCategory = PMP_TURB Then
