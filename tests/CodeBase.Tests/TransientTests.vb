@@ -253,4 +253,64 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' A curve pump tripped with inertia (Trip With Inertia and No Back Flow, 1800 rpm, 2.5 lbm-ft2)
+    ' is defined and coasts down on its curve: the run ends without error, the pump's speed fallen
+    ' below its steady 1.0 but not to rest (its data check asked the standard curve's trip for four
+    ' quadrant data and a speed vs. time table, so it stayed undefined). The trip fires when the
+    ' window's event says: its Single Event, left as it opens, at the transient's start.
+    <Fact>
+    Public Sub CurvePumpTrippedWithInertiaCoastsDown()
+        Dim Builder As New Timer With {.Interval = 200}, Closer As New Timer With {.Interval = 200}
+        Dim Main = PumpSystemGraphTests.RunPumpModel(Builder, Nothing)
+        Builder.Stop()
+        Dim Messages As New List(Of String), Sectioned As Boolean
+        AddHandler Closer.Tick, Sub()
+                                    Dim Setup = Application.OpenForms.OfType(Of CodeBase.AnalysisSetup_Form).FirstOrDefault
+                                    If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
+                                        Sectioned = True
+                                        CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
+                                        Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
+                                    End If
+                                    For Each F In Application.OpenForms.OfType(Of CodeBase.General_RadioButtons_Form).Where(Function(R) R.Visible).ToList()
+                                        F.BeginInvoke(Sub() F.BTN_OK.PerformClick())
+                                    Next
+                                    Answer(Messages)
+                                End Sub
+        Closer.Start()
+        Try
+            Using Pump = ModelFileRoundTripTests.PumpWindow(2)
+                Pump.TXT_Inert_PumpSpeed.Text = "1800"
+                Pump.OPT_Trans_Trip.Checked = True
+                Pump.TXT_InertRot.Text = "2.5"
+                Pump.BTN_OK.PerformClick()
+            End Using
+            Assert.True(CodeBase.GlobalDeclarations.JctObj(2).Defined) ' its data complete
+            For Each P In {1, 2}
+                With CodeBase.GlobalDeclarations.PipeObj(P)
+                    .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+                End With
+            Next
+            With CodeBase.ComponentData.SystemData
+                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+            End With
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 2 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 2
+            End With
+            GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            Assert.Contains("Calculations complete.", Messages)
+            With CodeBase.GlobalDeclarations.JctObj(2).JPump
+                Assert.Equal(CodeBase.GlobalDeclarations.PumpOperationEnum.PumpOperationTripped, .PumpOperation)
+                Assert.InRange(.LastSpeed, 0.01, 0.9) ' the speed, a ratio of 1800 rpm
+            End With
+        Finally
+            Closer.Dispose()
+            Builder.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
