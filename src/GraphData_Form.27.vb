@@ -225,10 +225,11 @@ Partial Friend Class GraphData_Form
         UpdatePumpListBox()
         UpdateControlValveFlowData()
         UpdateControlValveListBox()
-        ' When the flow range panel's option index is 0, the automatic handler is rerun so the
-        ' proposed range follows the new units.
-        If GetOptionGD(pnl_PvSFlowRange) = 0 Then opt_PvSFlowRangeAutomatic_CheckedChanged(opt_PvSFlowRangeAutomatic, New EventArgs)
         lbl_PvSFlowStartUnits.Text = cmb_PvSXUnits.AFTListSelectedNameText
+        ' When the flow range panel's option index is 0, the automatic handler is rerun so the
+        ' proposed range follows the new units; the label is set first, as the new end flow relabels
+        ' the curves' list with it.
+        If GetOptionGD(pnl_PvSFlowRange) = 0 Then opt_PvSFlowRangeAutomatic_CheckedChanged(opt_PvSFlowRangeAutomatic, New EventArgs)
         ValidateMe()
     End Sub
 #End Region

@@ -573,6 +573,12 @@ Partial Friend Class GraphData_Form
         Place(Me.pnl_PVSControlValvesListCommands, Me.btn_PvSSelectAllControlValves, Me.btn_PvSSelectNoneControlValves)
         Place(Me.pnl_PVSPORAORChecks, Me.chk_PVSAOR, Me.chk_PVSPOR)
         Place(Me.pnl_PvSControlValvesDDLeft, Me.lbl_PvSControlValves)
+        ' The flow range options in their panel, from which the window reads the choice, at their text's
+        ' size: User Specified under the flow units, past the column of the 220 wide lists and margins
+        For Each Opt In {Tuple.Create(Me.opt_PvSFlowRangeAutomatic, 0), Tuple.Create(Me.opt_PvSFlowRangeUser, 226)}
+            Put(Me.pnl_PvSFlowRange, Opt.Item1, Opt.Item2, 0, Opt.Item1.PreferredSize.Width, Opt.Item1.PreferredSize.Height)
+        Next
+        Me.pnl_PvSFlowRange.Size = New Size(Me.opt_PvSFlowRangeUser.Right, Me.opt_PvSFlowRangeUser.Bottom)
         Place(Me.pnl_PVSControlValves, Me.chklst_PvSControlValves)
         PlaceRows(Me.tl_PvS, {
             New Control() {Me.lbl_PVSCurveType, Me.cmb_PvSCurveType},
@@ -583,7 +589,7 @@ Partial Friend Class GraphData_Form
             New Control() {Nothing, Me.chklst_PvSMultiplePumps, Nothing, Me.pnl_PVSPORAORChecks},
             New Control() {Nothing, Me.pnl_PVSPumpsListCommands},
             New Control() {New System.Windows.Forms.Label With {.Name = "lbl_PvSMultiPump", .Text = "Curves:", .AutoSize = True}, Me.tvw_PVSMultiPump},
-            New Control() {Me.lbl_PvSFlowRange, Me.opt_PvSFlowRangeAutomatic, Me.opt_PvSFlowRangeUser},
+            New Control() {Me.lbl_PvSFlowRange, Me.pnl_PvSFlowRange},
             New Control() {Nothing, Me.tl_PvSFlowRateUser},
             New Control() {Me.lbl_PvSDataPoints, Me.cmb_PvSDataPoints, Me.pnl_PvSControlValvesDDLeft, Me.pnl_PVSControlValvesListCommands},
             New Control() {Me.chk_PvSShowIndividualPumpCurves, Me.lbl_PvSShowIndividualPumpCurves, Me.pnl_PVSControlValves},

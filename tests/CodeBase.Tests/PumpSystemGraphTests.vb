@@ -50,6 +50,33 @@ Public Class PumpSystemGraphTests
         End Try
     End Sub
 
+    ' The page's Automatic flow range follows a change of the flow units within their kind: in
+    ' gal/hr it runs to 120 % of the run's flow in gal/hr (it stayed at the gal/min number), and
+    ' Generate draws the curves over it, the run's point on the graph.
+    <Fact>
+    Public Sub PumpVsSystemAutomaticFlowRangeFollowsTheFlowUnits()
+        Dim Answer As New Timer With {.Interval = 200}
+        Dim Main = RunPumpModel(Answer, Nothing)
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Try
+            Dim RunFlow = GlobalDeclarations.PipeObj(1).OutputFlowPipe / GlobalDeclarations.PipeObj(1).rho * 448.83 * 60 ' gal/hr
+            GetType(MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_GraphResults, Nothing)})
+            GetType(MDIMain).GetMethod("tb_gr_PumpSystem_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_gr_PumpSystem, Nothing)})
+            Dim GraphData = GlobalDeclarations.FORMGraphData
+            GraphData.cmb_PvSXUnits.AFTListSetSelectedItem("gal/hr")
+            Assert.InRange(CDbl(GraphData.txt_PvSFlowEnd.Text) / RunFlow, 1.19, 1.21)
+            GetType(GraphData_Form).GetMethod("mnuGenerate_Click", Flags).Invoke(GraphData, {Nothing, EventArgs.Empty})
+            Dim PumpCurve = GlobalDeclarations.FORMGraph.GRA_Data.Series.Cast(Of DevExpress.XtraCharts.Series)().First(Function(S) S.Name = "Pump Curve (J2)").Points.Cast(Of DevExpress.XtraCharts.SeriesPoint)()
+            Assert.InRange(CDbl(PumpCurve.Last().Argument) / RunFlow, 1.19, 1.21)
+            GraphData.Hide()
+        Finally
+            Answer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' A new pump's curve window shows its head column as Head in feet, as the run reads it (it
     ' showed dP in psia); the column's Parameter picked as Pressure in its list (its Units then
     ' psid), the curve runs as pressure: the rise between the pump's pipes at the run's flow is the
