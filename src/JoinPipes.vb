@@ -294,8 +294,10 @@ Module JoinPipes
         Private Function GetJunctionEquivalentK(Junction As JunctionCommon, Pipe1 As Pipe_Cls, Pipe2 As Pipe_Cls) As Single
             Dim NewK As Single
             ' Cv, Kv and area ratios use the upstream pipe. The diameter check makes the two pipes
-            ' equivalent for this.
+            ' equivalent for this. Its solver area is taken from its diameter, as a run takes it
+            ' (it is 0 until a run).
             Dim IKOD As Int32 = Pipe1.PipeIndex
+            Pipe1.ResetPipeIDandArea()
             Select Case Junction.JctType
                 Case JunctionTypeEnum.BRANCH
                     ' Only the outlet K of connection 1 and the inlet K of connection 2 are
@@ -306,11 +308,11 @@ Module JoinPipes
                     If Junction.JValve.ValveSource = valveSourceEnum.valveSourceHandbook Then
                         NewK = 0
                     Else
-                        If Junction.JValve.LossType = lossModelEnum.lossModelCV Then
+                        If Junction.JValve.LossType = ValveLossTypeEnum.Cv Then
                             NewK = K_From_Cv_Fathom(IKOD, Junction.JValve.LossValue(diaChangeEnum.diaInput))
-                        ElseIf Junction.JValve.LossType = lossModelEnum.lossModelKV Then
+                        ElseIf Junction.JValve.LossType = ValveLossTypeEnum.Kv Then
                             NewK = K_From_Kv_Fathom(IKOD, Junction.JValve.LossValue(diaChangeEnum.diaInput))
-                        ElseIf Junction.JValve.LossType = lossModelEnum.lossModelK Then
+                        ElseIf Junction.JValve.LossType = ValveLossTypeEnum.K Then
                             NewK = Junction.JValve.LossValue(diaChangeEnum.diaInput)
                         Else
                             NewK = 0

@@ -118,8 +118,9 @@ Friend Class PipeFittingLoss
 
     ''' <summary>
     ''' The pipe's total K: each library item's K (at the pipe, for a flow-dependent one) times its
-    ''' quantity, and the special losses; only the flow-dependent items when DynamicOnly. An entry
-    ''' naming no library item gives UndefinedValue as the total when that is not 0.
+    ''' quantity, and the special losses; when DynamicOnly (the solver's K at the flow, which takes
+    ''' the 3-K items from CalcPipe3KLoss) all but the 3-K items. An entry naming no library item
+    ''' gives UndefinedValue as the total when that is not 0.
     ''' </summary>
     Public Function CalcTotalK(ByVal DynamicOnly As Boolean, ByVal PipeIndex As Integer, ByVal IDFeet As Single, ByVal UndefinedValue As Single) As Single
         Dim Total As Single
@@ -128,11 +129,11 @@ Friend Class PipeFittingLoss
                 Dim L As FittingLossItem = ComponentData.AddLossMgr.AddLossItem(.LossIndex)
                 If L Is Nothing Then
                     If .Category = FittingLossItem.addlossCatEnum.addlossCatSpecial Then
-                        If Not DynamicOnly Then Total += CalcSpecialAddLoss(N)
+                        Total += CalcSpecialAddLoss(N)
                     ElseIf UndefinedValue <> 0 Then
                         Return UndefinedValue
                     End If
-                ElseIf L.IsDynamicK Or Not DynamicOnly Then
+                ElseIf Not (L.IsDynamicK And DynamicOnly) Then
                     Total += .Quantity * L.CalcLossForItem(PipeIndex, IDFeet, 0)
                 End If
             End With

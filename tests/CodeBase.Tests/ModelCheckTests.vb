@@ -259,4 +259,58 @@ Public Class ModelCheckTests
         End Try
     End Sub
 
+    ' Reservoirs at 100 ft and 50 ft, 600 ft of 4.026 in pipe, a valve of Cv 600 typed into its
+    ' window and 400 ft of the same pipe, joined through the valve in the Join Pipes/Junctions
+    ' window: the 1000 ft pipe carries the valve's K (29926318 A² / Cv² = 0.6497) and runs at
+    ' 41.92 lbm/s by hand (Colebrook), not the 42.18 of the pipe alone (the join dropped the Cv
+    ' valve's K, and the run read no constant K of a pipe).
+    <Fact>
+    Public Sub PipeJoinedThroughAValveCarriesTheValvesLoss()
+        Dim Main = StartMain()
+        Dim MassFlow As Double
+        Dim T = Closer(Main, Sub(Flow) MassFlow = Flow)
+        Try
+            Dim W = GlobalDeclarations.FORMWorkspace
+            For Each J In {Tuple.Create(W.IMGToolbox02, 100), Tuple.Create(W.IMGToolbox08, 300), Tuple.Create(W.IMGToolbox02, 500)}
+                WorkspaceTests.Drop(J.Item1, New Drawing.Point(J.Item2, 150))
+            Next
+            For Each P In {Tuple.Create(1, 100, 600.0!), Tuple.Create(2, 300, 400.0!)}
+                WorkspaceTests.DrawPipe(New Drawing.Point(P.Item2, 150), New Drawing.Point(P.Item2 + 200, 150))
+                With GlobalDeclarations.PipeObj(P.Item1)
+                    .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(P.Item3, 0)
+                    .ID = 4.026 : .IDUnits = "inches" : .Roughness = 0.0018 : .RoughnessUnits = "inches" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+                End With
+            Next
+            For Each J In {Tuple.Create(1, 100.0!), Tuple.Create(3, 50.0!)}
+                With GlobalDeclarations.JctObj(J.Item1).JTank
+                    .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+                    .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+                End With
+            Next
+            With ComponentData.SystemData
+                .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+            End With
+            Using Valve As New JunctionSpec_Form(8) With {.CurrentJctIndex = 2}
+                Valve.SetupFormBeforeLoad()
+                Valve.Show()
+                Valve.Fields(0).TXT_Value.Text = "0" : Valve.Fields(1).TXT_Value.Text = "600"
+                Valve.BTN_OK.PerformClick()
+            End Using
+            Using F As New JoinPipes_Form(New JoinPipes.JoinManager, True)
+                F.Show(Main)
+                F.GRD_Joins.Rows(0).Cells("Join").Value = True
+                F.BTN_Join.PerformClick()
+            End Using
+            Assert.Equal(1000.0!, GlobalDeclarations.PipeObj(1).LengthTotal)
+            GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "ModelCheckTests_join.imp")
+            GetType(MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            Assert.InRange(MassFlow, 41.9, 41.95)
+        Finally
+            T.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
