@@ -402,22 +402,30 @@ Partial Friend Class AssignedFlow_Form
 
     End Sub
 
-    Private Sub CMB_EventParameter_FirstEvent_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CMB_EventParameter_FirstEvent_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMB_EventParameter_FirstEvent.SelectedIndexChanged
 
         With CMB_EventParameter_FirstEvent
             If .SelectedIndex < 0 Then Exit Sub
 
             Call LoadFieldsforEvent(CMB_EventParameter_FirstEvent.AFTListSelectedValue, _
                                     FRM_EventTab_FirstEvent, Me, 0)
+            ' The event options show the event type alone; its condition, value and location are
+            ' shown once it is picked (those it does not use disabled).
+            For Each Field As Control In FRM_EventTab_FirstEvent.Controls
+                Field.Visible = True
+            Next
         End With
     End Sub
 
-    Private Sub CMB_EventParameter_SecondEvent_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CMB_EventParameter_SecondEvent_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMB_EventParameter_SecondEvent.SelectedIndexChanged
         With CMB_EventParameter_SecondEvent
             If .SelectedIndex < 0 Then Exit Sub
 
             Call LoadFieldsforEvent(CMB_EventParameter_SecondEvent.AFTListSelectedValue, _
                                     FRM_EventTab_SecondEvent, Me, 1)
+            For Each Field As Control In FRM_EventTab_SecondEvent.Controls
+                Field.Visible = True
+            Next
         End With
     End Sub
 

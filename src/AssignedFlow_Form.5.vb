@@ -83,7 +83,7 @@ Partial Friend Class AssignedFlow_Form
 
     End Sub
 
-    Private Sub OPT_StartTransient_DualCyclic_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub OPT_StartTransient_DualCyclic_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles OPT_StartTransient_DualCyclic.CheckedChanged
 
         ' Reselecting the current mode skips all rebuilding and only refreshes the highlight.
         If PreviousType = 2 Then
@@ -141,7 +141,7 @@ AfterTypeChecks:
 
     End Sub
 
-    Private Sub OPT_StartTransient_DualSequential_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub OPT_StartTransient_DualSequential_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles OPT_StartTransient_DualSequential.CheckedChanged
         If PreviousType = 3 Then
             GoTo AfterTypeChecks
         End If
@@ -194,7 +194,7 @@ AfterTypeChecks:
 
     End Sub
 
-    Private Sub OPT_StartTransient_Single_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub OPT_StartTransient_Single_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles OPT_StartTransient_Single.CheckedChanged
 
         If PreviousType = 1 Then
             GoTo AfterTypeChecks
@@ -229,7 +229,7 @@ AfterTypeChecks:
         If HighlightOn Then ToggleHighlightTwice()
 
     End Sub
-    Private Sub OPT_StartTransient_Time_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub OPT_StartTransient_Time_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles OPT_StartTransient_Time.CheckedChanged
 
 
         ' Time mode hides the whole event tab instead of clearing it. Setting PreviousType to 0
