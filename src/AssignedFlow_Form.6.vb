@@ -47,13 +47,13 @@ Partial Friend Class AssignedFlow_Form
         MajorXTickList.Add(MajorXTick)
         MinorXTickList.Add(MinorXTick)
     End Sub
-    Private Sub OPT_HeatType_Temperature_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub OPT_HeatType_Temperature_CheckedChanged(sender As Object, e As EventArgs) Handles OPT_HeatType_Temperature.CheckedChanged
         If Not OPT_HeatType_Temperature.Checked Then Exit Sub
-
+        FormJctObj.JFlowKnown.HeatType = PHHeatTypeEnum.PHHeatTypeTemperature
     End Sub
-    Private Sub OPT_HeatType_Enthalpy_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub OPT_HeatType_Enthalpy_CheckedChanged(sender As Object, e As EventArgs) Handles OPT_HeatType_Enthalpy.CheckedChanged
         If Not OPT_HeatType_Enthalpy.Checked Then Exit Sub
-
+        FormJctObj.JFlowKnown.HeatType = PHHeatTypeEnum.PHHeatTypeEnthalpy
     End Sub
 
     Private Sub GRD_TransientData_FirstTransient_MouseWheel(sender As Object, e As MouseEventArgs) Handles GRD_TransientData_FirstTransient.MouseWheel

@@ -141,6 +141,13 @@ Partial Friend Class AssignedFlow_Form
             'Loss Coefficient
             TXT_Loss.Text = ToSTR(.LossValue)
 
+            'Heat Transfer Basis
+            ClearOptions(FRM_HeatType)
+            Select Case .HeatType
+                Case PHHeatTypeEnum.PHHeatTypeTemperature : OPT_HeatType_Temperature.Checked = True
+                Case PHHeatTypeEnum.PHHeatTypeEnthalpy : OPT_HeatType_Enthalpy.Checked = True
+            End Select
+
 
             LoadTransientGridHeaders()
 

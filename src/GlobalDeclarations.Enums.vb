@@ -3063,8 +3063,11 @@ Partial Module GlobalDeclarations
         PFAPulseMagnitudeTypeUser = 1
     End Enum
 
+    ' AssignedFlow.HeatType, the assigned flow window's Heat Transfer Basis (none picked, Temperature, Enthalpy)
     Friend Enum PHHeatTypeEnum
         PHHeatTypeNone = 0
+        PHHeatTypeTemperature = 1
+        PHHeatTypeEnthalpy = 2
     End Enum
 
     Friend Enum PhysicalPropertyTypeEnum
