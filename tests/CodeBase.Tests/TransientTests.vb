@@ -253,4 +253,81 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' An assigned flow of 100 lbm/s at the end of 2000 ft of pipe from a reservoir, whose table takes
+    ' it to 0 in 0.5 s once its Single Event, Time >= 1 s, picked in its window, is met: the flow
+    ' stays 100 lbm/s until the event and is 0 after it (the event list was empty, so no event could
+    ' be picked and the flow never changed).
+    <Fact>
+    Public Sub AssignedFlowChangesAtItsEvent()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Closer As New Timer With {.Interval = 200}, Messages As New List(Of String), Sectioned As Boolean
+        Try
+            WorkspaceTests.Drop(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(100, 100))
+            WorkspaceTests.Drop(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox03, New Drawing.Point(400, 100))
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 100), New Drawing.Point(400, 100))
+            With CodeBase.GlobalDeclarations.JctObj(1).JTank
+                .LiquidElevation = 100 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+                .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+            End With
+            With CodeBase.GlobalDeclarations.PipeObj(1)
+                .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(2000, 0)
+                .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+            End With
+            With CodeBase.ComponentData.SystemData
+                .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+            End With
+            Using Frm As New CodeBase.AssignedFlow_Form With {.cFormUsage = CodeBase.GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = 2}
+                Frm.cSetupFormBeforeLoad()
+                Frm.Show()
+                Frm.TXT_Elevation.Text = "0"
+                Frm.OPT_Flow_Mass.Checked = True
+                Frm.TXT_Flow.Text = "100"
+                Frm.CMB_FlowUnits.Text = "lbm/sec"
+                For Each Cell In {Tuple.Create(1, 1, "0"), Tuple.Create(1, 2, "100"), Tuple.Create(2, 1, "0.5"), Tuple.Create(2, 2, "0")}
+                    Frm.GRD_TransientData_FirstTransient.StartEditing(Cell.Item1, Cell.Item2)
+                    Frm.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item3
+                    Frm.GRD_TransientData_FirstTransient.FinishEditing()
+                Next
+                Frm.OPT_StartTransient_Single.Checked = True
+                Frm.CMB_EventParameter_FirstEvent.SelectedIndex = Frm.CMB_EventParameter_FirstEvent.AFTListGetIndex(CodeBase.GlobalDeclarations.eventEnum.eventTime)
+                Frm.CMB_EventOperator_FirstEvent.SelectedIndex = Frm.CMB_EventOperator_FirstEvent.AFTListGetIndex(1) ' Greater Than or Equal To
+                Frm.TXT_EventValue_FirstEvent.Text = "1"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 2 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 2
+            End With
+            CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "TransientTests.imp")
+            AddHandler Closer.Tick, Sub()
+                                        Dim Setup = Application.OpenForms.OfType(Of CodeBase.AnalysisSetup_Form).FirstOrDefault
+                                        If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
+                                            Sectioned = True
+                                            CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
+                                            Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
+                                        End If
+                                        Answer(Messages)
+                                    End Sub
+            Closer.Start()
+            GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            Assert.Contains("Calculations complete.", Messages)
+            ' the mass flow at the pipe's outlet, the assigned flow, at 0.5 s and at 2 s (steps of 0.5 s)
+            Dim Flows() As Single = Nothing, Points As Long
+            With CodeBase.GlobalDeclarations.TransOutFile
+                .OpenFile()
+                .GetRangePipeWHValues(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipeMassFlow, 1, CodeBase.GlobalDeclarations.PipeObj(1).NSections, Points, Flows, 0, 2, , , "lbm/sec")
+                .CloseFile()
+            End With
+            Assert.Equal(100, Flows(2), 1)
+            Assert.Equal(0, Flows(Points), 1)
+        Finally
+            Closer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
