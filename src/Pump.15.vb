@@ -750,7 +750,7 @@ Partial Friend Class Pump
                                     Case Else
                                 End Select
                             Else
-                                ' With constant power type, a trip or an empty/fill start passes
+                                ' With efficiency data, a trip or an empty/fill start passes
                                 ' only in a steady analysis. Every other analysis type fails it
                                 ' and rewrites the label to give the reason.
                                 If TransientModel = PMP_PLANT_TRIP And PowerType = cngPUMP_PWR_CONSTANT Then

@@ -42,7 +42,7 @@ Partial Friend Class Pump
     Private Const cngRELATIVEEVENTTIME As Integer = AbsoluteTimeEnum.AbsoluteTimeSingle, cngABSOLUTEEVENTTIME As Integer = AbsoluteTimeEnum.AbsoluteTimeTime
     Private Const cngOPERATOR_EQUAL_TO As Integer = 2 'Junction_Mod.GetOperatorText
     'PressureType, PowerType, StartupSpeedType, MaxEfficiencyType
-    Private Const cngTRANSIENTSLURRY As Integer = 2, cngPUMP_PWR_CONSTANT As Integer = PowerTypeEnum.Power, cngPUMP_EFF_CURVE As Integer = PowerTypeEnum.Efficiency
+    Private Const cngTRANSIENTSLURRY As Integer = 2, cngPUMP_PWR_CONSTANT As Integer = PowerTypeEnum.Efficiency, cngPUMP_EFF_CURVE As Integer = PowerTypeEnum.Efficiency
     Private Const cngSPEEDTOSYNCMOTOR As Integer = 2, cngSUCTION_VACUUM_BUBBLE_GEN As Integer = 2, cngSTEADYFLOWCONTROL As Integer = 0
     Private Const cngKINE_SG_VISC_INPUT As Integer = 3
     Friend Enum SminDeratingMethods
