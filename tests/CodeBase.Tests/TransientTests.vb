@@ -253,15 +253,22 @@ Public Class TransientTests
         End Try
     End Sub
 
-    ' A curve pump tripped with inertia (Trip With Inertia and No Back Flow, 1800 rpm, 2.5 lbm-ft2)
-    ' is defined and coasts down on its curve: the run ends without error, the pump's speed fallen
-    ' below its steady 1.0 but not to rest (its data check asked the standard curve's trip for four
-    ' quadrant data and a speed vs. time table, so it stayed undefined). The trip fires when the
-    ' window's event says: its Single Event, left as it opens, at the transient's start.
+    ' A curve pump tripped with inertia (Trip With Inertia and No Back Flow, 1800 rpm, 2.5 lbm-ft2),
+    ' its curve window's last column turned to power (5/65/75 hp) as its data check asks of a trip in
+    ' a transient model, is defined and coasts down on its curve: the run ends without error, the
+    ' pump's speed fallen below its steady 1.0 but not to rest (its data check asked the standard
+    ' curve's trip for four quadrant data and a speed vs. time table, and refused power data where
+    ' it means to refuse efficiency data, so it stayed undefined). The trip fires when the window's event
+    ' says: its Single Event, left as it opens, at the transient's start.
     <Fact>
     Public Sub CurvePumpTrippedWithInertiaCoastsDown()
         Dim Builder As New Timer With {.Interval = 200}, Closer As New Timer With {.Interval = 200}
-        Dim Main = PumpSystemGraphTests.RunPumpModel(Builder, Nothing)
+        Dim Main = PumpSystemGraphTests.RunPumpModel(Builder, Sub(C)
+                                                                  C.GRD_Data.StartEditing(1, 4)
+                                                                  CType(C.GRD_Data.Editor, ComboBox).SelectedItem = "Power"
+                                                                  GetType(ComboBox).GetMethod("OnDropDownClosed", Flags).Invoke(C.GRD_Data.Editor, {EventArgs.Empty})
+                                                                  C.GRD_Data.FinishEditing()
+                                                              End Sub)
         Builder.Stop()
         Dim Messages As New List(Of String), Sectioned As Boolean
         AddHandler Closer.Tick, Sub()
@@ -278,6 +285,7 @@ Public Class TransientTests
                                 End Sub
         Closer.Start()
         Try
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
             Using Pump = ModelFileRoundTripTests.PumpWindow(2)
                 Pump.TXT_Inert_PumpSpeed.Text = "1800"
                 Pump.OPT_Trans_Trip.Checked = True
@@ -293,7 +301,6 @@ Public Class TransientTests
             With CodeBase.ComponentData.SystemData
                 .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
             End With
-            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
             With CodeBase.ComponentData.TransientControl
                 .StartTime = 0 : .StopTime = 2 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 2
             End With
@@ -302,7 +309,7 @@ Public Class TransientTests
             Assert.Contains("Calculations complete.", Messages)
             With CodeBase.GlobalDeclarations.JctObj(2).JPump
                 Assert.Equal(CodeBase.GlobalDeclarations.PumpOperationEnum.PumpOperationTripped, .PumpOperation)
-                Assert.InRange(.LastSpeed, 0.01, 0.9) ' the speed, a ratio of 1800 rpm
+                Assert.InRange(.LastOmega / .WR, 0.01, 0.9) ' the speed the run left (rad/s), a ratio of its 1800 rpm
             End With
         Finally
             Closer.Dispose()
