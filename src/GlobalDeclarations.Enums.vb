@@ -3659,7 +3659,7 @@ Partial Module GlobalDeclarations
     Friend Enum PumpTypeEnum
         None = -1
         Centrifugal = 101
-        CentrifugalPump = 102
+        CentrifugalPump = 0
         Compressor = 103
         CompressorCylinder = 104
         Counter = 105
