@@ -3406,8 +3406,8 @@ Partial Module GlobalDeclarations
         cntrlTypeDischargePressure = 4
         cntrlTypeSuctionHead = 5
         cntrlTypeSuctionPressure = 6
-        Flow_Controller = 100
-        Efficiency_Controller = 101
+        Flow_Controller = 1
+        Efficiency_Controller = 2
         One_Way_Check_Valve = 102
         Check_Valve_Controller = 103
         On_Off = 104
