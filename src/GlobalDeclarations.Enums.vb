@@ -3410,8 +3410,8 @@ Partial Module GlobalDeclarations
         cntrlTypeDischargePressure = 4
         cntrlTypeSuctionHead = 5
         cntrlTypeSuctionPressure = 6
-        Flow_Controller = 100
-        Efficiency_Controller = 101
+        Flow_Controller = 1
+        Efficiency_Controller = 2
         One_Way_Check_Valve = 102
         Check_Valve_Controller = 103
         On_Off = 104
@@ -3666,7 +3666,7 @@ Partial Module GlobalDeclarations
     Friend Enum PumpTypeEnum
         None = -1
         Centrifugal = 101
-        CentrifugalPump = 102
+        CentrifugalPump = 0
         Compressor = 103
         CompressorCylinder = 104
         Counter = 105

@@ -397,4 +397,26 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' A curve pump (1800 rpm) run on a speed vs. time table, 100 % until 1 s and 50 % from 2 s, turns
+    ' at the table's speeds: the solver took the curve pump (0) for no centrifugal pump and ran the
+    ' table's 50 % as a flow, the speed staying at 1.
+    <Fact>
+    Public Sub PumpOnASpeedVsTimeTableTurnsAtTheTablesSpeeds()
+        Dim Builder As New Timer With {.Interval = 200}, Closer As New Timer With {.Interval = 200}
+        Dim Main = PumpSystemGraphTests.RunPumpModel(Builder, Nothing)
+        Builder.Stop()
+        Dim Messages As New List(Of String), Sectioned As Boolean
+        AddHandler Closer.Tick, Sub()
+                                    Dim Setup = Application.OpenForms.OfType(Of CodeBase.AnalysisSetup_Form).FirstOrDefault
+                                    If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
+                                        Sectioned = True
+                                        CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
+                                        Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
+                                    End If
+                                    For Each F In Application.OpenForms.OfType(Of CodeBase.General_RadioButtons_Form).Where(Function(R) R.Visible).ToList()
+                                        F.BeginInvoke(Sub() F.BTN_OK.PerformClick())
+                                    Next
+                                    Answer(Messages)
+                                End Sub
+
 End Class
