@@ -1256,10 +1256,12 @@ Partial Module GlobalDeclarations
         SecondEvent = 1
     End Enum
 
+    'Event parameters the event lists do not offer (design alerts, their status, a pump's status), numbered
+    'past eventEnum so that no listed event (Time is 0) is taken for one
     Friend Enum EventParamTypeEnum
-        DAStatus_Type = 0
-        DesignAlert_Type = 1
-        PumpStatus_Type = 2
+        DAStatus_Type = 33
+        DesignAlert_Type = 34
+        PumpStatus_Type = 35
     End Enum
 
     Friend Enum EventStartEnum

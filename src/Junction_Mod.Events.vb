@@ -8,7 +8,8 @@ Partial Friend Module Junction_Mod
     ''' operators (comparisons, or the states of a valve), where the event is looked at (a pipe end,
     ''' two pipe ends, one or two junctions) and the units of its value. The tab's controls are
     ''' found by their names (CMB_EventOperator..., CMB_EventFirstObject..., CMB_EventValueUnits...);
-    ''' those the parameter does not use are disabled and emptied.
+    ''' those the parameter uses are shown (the windows hide them all when the event options change),
+    ''' those it does not use are disabled, hidden and emptied.
     ''' </summary>
     Friend Sub LoadFieldsforEvent(ByVal EventParameter As Integer, ByVal EventTab As Control, ByVal Form As Form, ByVal EventIndex As Integer)
         If EXE_Mode Then On Error Resume Next
@@ -43,6 +44,7 @@ Partial Friend Module Junction_Mod
         Dim Operators As AFTComboBox = FindEventControl(EventTab, "CMB_EventOperator")
         If Operators IsNot Nothing Then
             With Operators
+                Dim Picked As Integer = .AFTListSelectedValue ' a reload of the same event keeps its operator
                 .BindStart()
                 .AFTList.Clear()
                 If ValveStates Then
@@ -56,9 +58,13 @@ Partial Friend Module Junction_Mod
                     Next
                 End If
                 .BindEnd()
+                If Picked >= 0 Then .AFTListSetSelectedItem(Picked)
                 .Enabled = Where >= 0
+                .Visible = .Enabled
             End With
         End If
+        Dim OperatorLabel As Control = FindEventControl(EventTab, "LBL_Operator")
+        If OperatorLabel IsNot Nothing Then OperatorLabel.Visible = Where >= 0
 
         'where the event is looked at
         Dim Pipes As Boolean = Where = 1 OrElse Where = 2, Jcts As Boolean = Where = 3 OrElse Where = 4
@@ -68,12 +74,16 @@ Partial Friend Module Junction_Mod
         SetEventLocationList(FindEventControl(EventTab, "CMB_EventSecondLocation"), Where = 2)
         For Each Name As String In {"LBL_EventFirstObject", "LBL_EventFirstLocation"}
             Dim L As Control = FindEventControl(EventTab, Name)
-            If L IsNot Nothing Then L.Enabled = Pipes OrElse Jcts
+            If L IsNot Nothing Then L.Enabled = Pipes OrElse Jcts : L.Visible = L.Enabled
         Next
         For Each Name As String In {"LBL_EventSecondObject", "LBL_EventSecondLocation"}
             Dim L As Control = FindEventControl(EventTab, Name)
-            If L IsNot Nothing Then L.Enabled = Where = 2 OrElse Where = 4
+            If L IsNot Nothing Then L.Enabled = Where = 2 OrElse Where = 4 : L.Visible = L.Enabled
         Next
+        'the object labels name a pipe or a junction, as the parameter has it
+        Dim FirstLabel As Control = FindEventControl(EventTab, "LBL_EventFirstObject"), SecondLabel As Control = FindEventControl(EventTab, "LBL_EventSecondObject")
+        If FirstLabel IsNot Nothing Then FirstLabel.Text = If(Pipes, "Pipe:", "Junction:")
+        If SecondLabel IsNot Nothing Then SecondLabel.Text = If(Where = 4, "Second Junction:", "Second Pipe:")
 
         'the value and its units; a valve state has none
         Dim Units As AFTUnitComboBox = FindEventControl(EventTab, "CMB_EventValueUnits")
@@ -86,10 +96,11 @@ Partial Friend Module Junction_Mod
                 Units.BindEnd()
             End If
             Units.Enabled = Family >= 0
+            Units.Visible = Units.Enabled
         End If
         For Each Name As String In {"TXT_EventValue", "LBL_EventValue"}
             Dim C As Control = FindEventControl(EventTab, Name)
-            If C IsNot Nothing Then C.Enabled = Where >= 0 AndAlso Not ValveStates
+            If C IsNot Nothing Then C.Enabled = Where >= 0 AndAlso Not ValveStates : C.Visible = C.Enabled
         Next
     End Sub
 
@@ -106,6 +117,7 @@ Partial Friend Module Junction_Mod
     'A pipe list (by number), a junction list (by number, of one type or all), or nothing
     Private Sub SetEventObjectList(ByVal Combo As AFTComboBox, ByVal Pipes As Boolean, ByVal Jcts As Boolean, ByVal JctType As Integer)
         If Combo Is Nothing Then Exit Sub
+        Dim Picked As Integer = Combo.AFTListSelectedValue ' kept when the new list holds it
         If Jcts Then
             LoadJctsIntoCombo(Combo, JctType, False, 0, JctType = 0)
         Else
@@ -114,13 +126,16 @@ Partial Friend Module Junction_Mod
             Combo.BindEnd()
             If Pipes Then LoadPipesIntoCombo(Combo, True)
         End If
+        If Picked >= 0 Then Combo.AFTListSetSelectedItem(Picked)
         Combo.Enabled = Pipes OrElse Jcts
+        Combo.Visible = Combo.Enabled
     End Sub
 
     'The end of the pipe: its inlet (1) or outlet (2)
     Private Sub SetEventLocationList(ByVal Combo As AFTComboBox, ByVal Used As Boolean)
         If Combo Is Nothing Then Exit Sub
         With Combo
+            Dim Picked As Integer = .AFTListSelectedValue
             .BindStart()
             .AFTList.Clear()
             If Used Then
@@ -128,7 +143,9 @@ Partial Friend Module Junction_Mod
                 .AFTListAdd("Outlet", 2)
             End If
             .BindEnd()
+            If Picked >= 0 Then .AFTListSetSelectedItem(Picked)
             .Enabled = Used
+            .Visible = Used
         End With
     End Sub
 

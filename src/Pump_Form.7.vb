@@ -287,8 +287,8 @@ Partial Friend Class Pump_Form
                         .RepeatTransient(k) = False
                         k = k + 1
                     End While
-                    ' With no transient, a single condition is forced whatever the event frame
-                    ' says.
+                    ' With no transient, the start on time alone is forced whatever the event
+                    ' frame says.
                     .AbsoluteTime = JPTranSingleCondition
                 ' The steady four-quadrant model copies both grids but never repeats them.
                 Case JPTransient4Q

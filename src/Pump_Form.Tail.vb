@@ -24,9 +24,9 @@ Partial Friend Class Pump_Form
     Private Const FlowType As Integer = JPTransientXUnitsGroupIndex
     'PctDependentValues: absolute values (0) or percent of steady state (1)
     Private Const JP_FixedConditionValues As Integer = 0, JP_PctDepValues As Integer = 1
-    'AbsoluteTime: on time (0), one event (1), two events (2 and up)
-    Private Const JPTranSingleCondition As Integer = AbsoluteTimeEnum.AbsoluteTimeSingle, JPTranBothConditions As Integer = AbsoluteTimeEnum.AbsoluteTimeDualCyclic
-    Private Const JPTran2Event As Integer = JPTranBothConditions
+    'AbsoluteTime: on time (0, the time alone), one event (1, the time and its event), two events (2 and up)
+    Private Const JPTranSingleCondition As Integer = AbsoluteTimeEnum.AbsoluteTimeTime, JPTranBothConditions As Integer = AbsoluteTimeEnum.AbsoluteTimeSingle
+    Private Const JPTran2Event As Integer = AbsoluteTimeEnum.AbsoluteTimeDualCyclic
     'Event defaults: the end time operator, no location or object
     Private Const PumpTransientEventOperatorEndTime As Integer = 0, PumpTransientEventLocationNone As Integer = -1, PumpTransientEventObjectNone As Integer = -1
     Private Const EventOperatorNone As Integer = -1, EventOperatorEqual As Integer = 2

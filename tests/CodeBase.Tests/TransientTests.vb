@@ -190,6 +190,43 @@ Public Class TransientTests
     ' start event had no event picked, and the solver took the startup for a trip.
     <Fact>
     Public Sub PumpStartedToASynchronousMotorTurnsAndDrivesTheFlowForward()
+        StartPump(Nothing, Sub(Messages)
+                               Assert.Contains("Calculations complete.", Messages)
+                               With CodeBase.GlobalDeclarations.JctObj(2).JPump
+                                   Assert.Equal(CodeBase.GlobalDeclarations.PumpOperationEnum.PumpOperationStartup, .PumpOperation)
+                                   Assert.True(.Alpha > 0.5) ' the speed, a ratio of 1800 rpm
+                                   Assert.True(.V > 0) ' the flow, forward
+                               End With
+                           End Sub)
+    End Sub
+
+    ' The same pump's Start Event typed as Time >= 0.5 s (the Single Event's value shows on the
+    ' Transient tab) comes back on reopen and starts the pump at 0.5 s: the window showed only the
+    ' Event Type and stored the event as Time > 0, with units "None", and the pump started at once.
+    <Fact>
+    Public Sub PumpStartEventTypedAsTimeComesBackAndStartsThePumpAtItsTime()
+        StartPump(Sub(Pump)
+                      Pump.TAB_Specs.SelectedTab = Pump.TAB_Transient
+                      Assert.True(Pump.TXT_EventValue_FirstEvent.Visible)
+                      Pump.TXT_EventValue_FirstEvent.Text = "0.5"
+                  End Sub,
+                  Sub(Messages)
+                      Assert.Contains("Calculations complete.", Messages)
+                      With CodeBase.GlobalDeclarations.JctObj(2)
+                          Assert.Equal(1, .TransEventFlag)
+                          Assert.InRange(.EventStartTime, 0.5!, 0.5! + CodeBase.ComponentData.SectioningData.TimeStep)
+                      End With
+                      Using Pump = ModelFileRoundTripTests.PumpWindow(2)
+                          Assert.Equal("Greater Than or Equal To", Pump.CMB_EventOperator_FirstEvent.Text)
+                          Assert.Equal("0.5", Pump.TXT_EventValue_FirstEvent.Text)
+                          Assert.Equal("seconds", Pump.CMB_EventValueUnits_FirstEvent.Text)
+                      End Using
+                  End Sub)
+    End Sub
+
+    ' The pump of PumpSystemGraphTests.RunPumpModel given its startup in its window (with Typing's
+    ' further input) and run for 1 s; Ran reads the run's messages and the model before it is cleared.
+    Private Shared Sub StartPump(ByVal Typing As Action(Of CodeBase.Pump_Form), ByVal Ran As Action(Of List(Of String)))
         Dim Builder As New Timer With {.Interval = 200}, Closer As New Timer With {.Interval = 200}
         Dim Main = PumpSystemGraphTests.RunPumpModel(Builder, Nothing)
         Builder.Stop()
@@ -222,6 +259,7 @@ Public Class TransientTests
                     Pump.GRD_TransientData_FirstTransient.FinishEditing()
                 Next
                 Pump.OPT_SpecialCondition_OffWithFlow.Checked = True
+                If Typing IsNot Nothing Then Typing(Pump)
                 Pump.BTN_OK.PerformClick()
             End Using
             For Each P In {1, 2}
@@ -238,12 +276,7 @@ Public Class TransientTests
             End With
             GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
             GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
-            Assert.Contains("Calculations complete.", Messages)
-            With CodeBase.GlobalDeclarations.JctObj(2).JPump
-                Assert.Equal(CodeBase.GlobalDeclarations.PumpOperationEnum.PumpOperationStartup, .PumpOperation)
-                Assert.True(.Alpha > 0.5) ' the speed, a ratio of 1800 rpm
-                Assert.True(.V > 0) ' the flow, forward
-            End With
+            Ran(Messages)
         Finally
             Closer.Dispose()
             Builder.Dispose()
