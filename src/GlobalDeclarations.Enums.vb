@@ -1212,40 +1212,41 @@ Partial Module GlobalDeclarations
         VariableBasedOnSetpoints = 1
     End Enum
 
-    'Event parameters as the junction data stores them: 8 and 9 are the check and control valve
-    'states, 10 the relief valve state, 31 a multi-condition event; the rest compare a value
+    'Event parameters as the junction data stores them and the transient solver's event check
+    '(SolverTransient_Mod.StartNewEvents) reads them: 8 to 10 are the check, relief and control
+    'valve states, 31 a multi-condition event; the rest compare a value
     Friend Enum eventEnum
         eventTime = 0
-        eventTimeDiff = 1
-        eventStaticPressure = 2
-        eventStagPressure = 3
-        eventHGL = 4
-        eventEGL = 5
-        eventVolFlow = 6
-        eventMassFlow = 7
+        eventStaticPressure = 1
+        eventStagPressure = 2
+        eventMassFlow = 3
+        eventVolFlow = 4
+        eventHGL = 5
+        eventEGL = 6
+        eventPumpSpeed = 7
         eventCheckValve = 8
-        eventControlValve = 9
-        eventReliefValve = 10
-        eventVelocity = 11
-        eventPipeDiffPress = 12
-        eventPipeDiffStagPress = 13
-        eventPipeDiffHGL = 14
-        eventPipeDiffEGL = 15
-        eventJctDiffPress = 16
-        eventJctDiffStagPress = 17
-        eventJctDiffHGL = 18
-        eventJctDiffEGL = 19
-        eventValvePercentOpen = 20
-        eventValveCv = 21
-        eventValveKv = 22
-        eventPumpSpeed = 23
-        eventSprayOutflow = 24
-        eventReservoirLiquidHeight = 25
-        eventReservoirLiquidVolume = 26
-        eventReservoirGradeline = 27
-        eventReservoirSurfacePressure = 28
-        eventSurgeTankLiquidHeight = 29
-        eventSurgeTankGradeline = 30
+        eventReliefValve = 9
+        eventControlValve = 10
+        eventJctDiffPress = 11
+        eventJctDiffStagPress = 12
+        eventJctDiffHGL = 13
+        eventJctDiffEGL = 14
+        eventPipeDiffPress = 15
+        eventPipeDiffStagPress = 16
+        eventPipeDiffHGL = 17
+        eventPipeDiffEGL = 18
+        eventSprayOutflow = 19
+        eventReservoirGradeline = 20
+        eventReservoirLiquidHeight = 21
+        eventVelocity = 22
+        eventTimeDiff = 23
+        eventReservoirSurfacePressure = 24
+        eventValvePercentOpen = 25
+        eventSurgeTankGradeline = 26
+        eventSurgeTankLiquidHeight = 27
+        eventValveCv = 28
+        eventValveKv = 29
+        eventReservoirLiquidVolume = 30
         eventMultiCondition = 31
         eventGasAccumulatorLiquidHeight = 32
         EvMultiCondition = 31
