@@ -451,5 +451,43 @@ Public Class TransientTests
                                     Next
                                     Answer(Messages)
                                 End Sub
+        Closer.Start()
+        Try
+            Using Pump = ModelFileRoundTripTests.PumpWindow(2)
+                Pump.TXT_Inert_PumpSpeed.Text = "1800"
+                Pump.OPT_Trans_vTime.Checked = True
+                For Each Row In {Tuple.Create(1, "0", "100"), Tuple.Create(2, "1", "100"), Tuple.Create(3, "2", "50"), Tuple.Create(4, "10", "50")}
+                    For Each Cell In {Tuple.Create(1, Row.Item2), Tuple.Create(2, Row.Item3)}
+                        Pump.GRD_TransientData_FirstTransient.StartEditing(Row.Item1, Cell.Item1)
+                        Pump.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item2
+                        Pump.GRD_TransientData_FirstTransient.FinishEditing()
+                    Next
+                Next
+                Pump.BTN_OK.PerformClick()
+            End Using
+            For Each P In {1, 2}
+                With CodeBase.GlobalDeclarations.PipeObj(P)
+                    .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+                End With
+            Next
+            With CodeBase.ComponentData.SystemData
+                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+            End With
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 3 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 3
+            End With
+            GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            Assert.Contains("Calculations complete.", Messages)
+            Assert.InRange(CodeBase.GlobalDeclarations.JctObj(2).JPump.LastSpeed, 0.49, 0.51) ' the speed ratio, 50 % from 2 s
+        Finally
+            Closer.Dispose()
+            Builder.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
 
 End Class
