@@ -409,11 +409,6 @@ Partial Friend Class AssignedFlow_Form
 
             Call LoadFieldsforEvent(CMB_EventParameter_FirstEvent.AFTListSelectedValue, _
                                     FRM_EventTab_FirstEvent, Me, 0)
-            ' The event options show the event type alone; its condition, value and location are
-            ' shown once it is picked (those it does not use disabled).
-            For Each Field As Control In FRM_EventTab_FirstEvent.Controls
-                Field.Visible = True
-            Next
         End With
     End Sub
 
@@ -423,9 +418,6 @@ Partial Friend Class AssignedFlow_Form
 
             Call LoadFieldsforEvent(CMB_EventParameter_SecondEvent.AFTListSelectedValue, _
                                     FRM_EventTab_SecondEvent, Me, 1)
-            For Each Field As Control In FRM_EventTab_SecondEvent.Controls
-                Field.Visible = True
-            Next
         End With
     End Sub
 
