@@ -288,11 +288,12 @@ Public Class TransientTests
 
     ' A curve pump tripped with inertia (Trip With Inertia and No Back Flow, 1800 rpm, 2.5 lbm-ft2),
     ' its curve window's last column turned to power (5/65/75 hp) as its data check asks of a trip in
-    ' a transient model, is defined and coasts down on its curve: the run ends without error, the
-    ' pump's speed fallen below its steady 1.0 but not to rest (its data check asked the standard
+    ' a transient model, is defined and coasts down on its curve once its Single Event, Time >= 0.5 s,
+    ' is met: the run ends without error, and the pump's speed in the transient output is its steady
+    ' 1.0 until 0.5 s and below it, but not at rest, at 2 s (its data check asked the standard
     ' curve's trip for four quadrant data and a speed vs. time table, and refused power data where
-    ' it means to refuse efficiency data, so it stayed undefined). The trip fires when the window's event
-    ' says: its Single Event, left as it opens, at the transient's start.
+    ' it means to refuse efficiency data, so it stayed undefined; the pump's speed was never written
+    ' to the output, a new junction saving no transient data).
     <Fact>
     Public Sub CurvePumpTrippedWithInertiaCoastsDown()
         Dim Builder As New Timer With {.Interval = 200}, Closer As New Timer With {.Interval = 200}
@@ -323,6 +324,8 @@ Public Class TransientTests
                 Pump.TXT_Inert_PumpSpeed.Text = "1800"
                 Pump.OPT_Trans_Trip.Checked = True
                 Pump.TXT_InertRot.Text = "2.5"
+                Pump.TAB_Specs.SelectedTab = Pump.TAB_Transient
+                Pump.TXT_EventValue_FirstEvent.Text = "0.5"
                 Pump.BTN_OK.PerformClick()
             End Using
             Assert.True(CodeBase.GlobalDeclarations.JctObj(2).Defined) ' its data complete
@@ -340,10 +343,11 @@ Public Class TransientTests
             GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
             GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
             Assert.Contains("Calculations complete.", Messages)
-            With CodeBase.GlobalDeclarations.JctObj(2).JPump
-                Assert.Equal(CodeBase.GlobalDeclarations.PumpOperationEnum.PumpOperationTripped, .PumpOperation)
-                Assert.InRange(.LastOmega / .WR, 0.01, 0.9) ' the speed the run left (rad/s), a ratio of its 1800 rpm
-            End With
+            Dim Times() As Single = Nothing, Speeds = PumpSpeeds(Times)
+            For I = 1 To Speeds.Length - 1
+                If Times(I) <= 0.5 Then Assert.Equal(1, Speeds(I), 3) ' its speed held until the trip
+            Next
+            Assert.InRange(Speeds(Speeds.Length - 1), 0.01, 0.9) ' coasting down at 2 s
         Finally
             Closer.Dispose()
             Builder.Dispose()
@@ -352,6 +356,17 @@ Public Class TransientTests
             Main.Dispose()
         End Try
     End Sub
+
+    ' The pump's (junction 2) speed at each time of the run's transient output, as its graph reads it.
+    Private Shared Function PumpSpeeds(ByRef Times() As Single) As Single()
+        Dim Speeds() As Single = Nothing, Points As Long
+        With CodeBase.GlobalDeclarations.TransOutFile
+            .OpenFile()
+            .GetRangeJunctionWHValues(CodeBase.GlobalDeclarations.transJctOutEnum.transJctOutPumpSpeed, CodeBase.GlobalDeclarations.JctObj(2).Number, Points, Speeds, 0, CodeBase.ComponentData.TransientControl.StopTimeSeconds, , , , True, True, Times)
+            .CloseFile()
+        End With
+        Return Speeds
+    End Function
 
     ' An assigned flow of 100 lbm/s at the end of 2000 ft of pipe from a reservoir, whose table takes
     ' it to 0 in 0.5 s once its Single Event, Time >= 1 s, picked in its window, is met: the flow
@@ -431,8 +446,8 @@ Public Class TransientTests
     End Sub
 
     ' A curve pump (1800 rpm) run on a speed vs. time table, 100 % until 1 s and 50 % from 2 s, turns
-    ' at the table's speeds: the solver took the curve pump (0) for no centrifugal pump and ran the
-    ' table's 50 % as a flow, the speed staying at 1.
+    ' at the table's speeds, as its transient output shows them: the solver took the curve pump (0)
+    ' for no centrifugal pump and ran the table's 50 % as a flow, the speed staying at 1.
     <Fact>
     Public Sub PumpOnASpeedVsTimeTableTurnsAtTheTablesSpeeds()
         Dim Builder As New Timer With {.Interval = 200}, Closer As New Timer With {.Interval = 200}
@@ -480,7 +495,11 @@ Public Class TransientTests
             GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
             GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
             Assert.Contains("Calculations complete.", Messages)
-            Assert.InRange(CodeBase.GlobalDeclarations.JctObj(2).JPump.LastSpeed, 0.49, 0.51) ' the speed ratio, 50 % from 2 s
+            Dim Times() As Single = Nothing, Speeds = PumpSpeeds(Times)
+            For I = 1 To Speeds.Length - 1
+                If Times(I) <= 1 Then Assert.Equal(1, Speeds(I), 3)
+                If Times(I) >= 2 Then Assert.Equal(0.5, Speeds(I), 3)
+            Next
         Finally
             Closer.Dispose()
             Builder.Dispose()
