@@ -120,8 +120,6 @@ Partial Friend Class Workspace_Form
         With JctObj(JctIndex)
             .CenterX = X
             .CenterY = Y
-            ' A new junction saves its transient data when the preference says so (branches do not)
-            .TransientOutput = GeneralPref.AlwaysSaveTransientJctData And JctType <> JunctionTypeEnum.BRANCH
         End With
 
         Call LoadAndSetupJctIcon(JctIndex, Me.DiagramWS, True, 0, ctrlkeydown)

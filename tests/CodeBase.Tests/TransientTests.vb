@@ -292,8 +292,7 @@ Public Class TransientTests
     ' is met: the run ends without error, and the pump's speed in the transient output is its steady
     ' 1.0 until 0.5 s and below it, but not at rest, at 2 s (its data check asked the standard
     ' curve's trip for four quadrant data and a speed vs. time table, and refused power data where
-    ' it means to refuse efficiency data, so it stayed undefined; the pump's speed was never written
-    ' to the output, a new junction saving no transient data).
+    ' it means to refuse efficiency data, so it stayed undefined).
     <Fact>
     Public Sub CurvePumpTrippedWithInertiaCoastsDown()
         Dim Builder As New Timer With {.Interval = 200}, Closer As New Timer With {.Interval = 200}
@@ -310,6 +309,7 @@ Public Class TransientTests
                                     If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
                                         Sectioned = True
                                         CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
+                                        SaveAllJunctions(Setup)
                                         Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
                                     End If
                                     For Each F In Application.OpenForms.OfType(Of CodeBase.General_RadioButtons_Form).Where(Function(R) R.Visible).ToList()
@@ -355,6 +355,12 @@ Public Class TransientTests
             Main.Close()
             Main.Dispose()
         End Try
+    End Sub
+
+    ' Analysis Setup's Output Junctions panel: Select All, so the run keeps each junction's transient data
+    Private Shared Sub SaveAllJunctions(ByVal Setup As CodeBase.AnalysisSetup_Form)
+        Setup.ACC_OutputJcts.GetType().GetMethod("OnClick", Flags).Invoke(Setup.ACC_OutputJcts, Nothing)
+        CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_OutputJunctionsUC).BTN_Select_All.PerformClick()
     End Sub
 
     ' The pump's (junction 2) speed at each time of the run's transient output, as its graph reads it.
@@ -459,6 +465,7 @@ Public Class TransientTests
                                     If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
                                         Sectioned = True
                                         CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
+                                        SaveAllJunctions(Setup)
                                         Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
                                     End If
                                     For Each F In Application.OpenForms.OfType(Of CodeBase.General_RadioButtons_Form).Where(Function(R) R.Visible).ToList()
