@@ -1007,6 +1007,12 @@ Partial Friend Class Pump_Form
                 Case 1
                     OPT_AbsoluteTransient_Relative.Checked = True
             End Select
+            Select Case .TransientSpecialCondition
+                Case 0
+                    OPT_ApplyTransient_None.Checked = True
+                Case 1
+                    OPT_ApplyTransient_Ignore.Checked = True
+            End Select
 
             Select Case .TransientModel
                 ' This must run before the start option below is chosen from AbsoluteTime.

@@ -269,6 +269,7 @@ Partial Friend Class Pump_Form
 
             .PctDependentValues = GetOption(FRM_TransientData, JP_FixedConditionValues)
             .AbsoluteTime = GetOption(FRM_Event, JPTranSingleCondition)
+            .TransientSpecialCondition = GetOption(FRM_ApplyTransient, .TransientSpecialCondition)
 
 
             ' Units start as "None" for both sets. Models that set no units below keep "None".

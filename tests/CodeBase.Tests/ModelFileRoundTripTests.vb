@@ -90,7 +90,8 @@ Public Class ModelFileRoundTripTests
     ' Warman De-Rating and its impeller trimmed to 85% (it read 85.000002384185791), with its
     ' polynomial curve named so in the Properties panel (it read X-Y interpolated data, a Cv curve);
     ' Ignore Transient Data of a reservoir (stored as 5, it came back with neither None nor Ignore
-    ' ticked), a surge tank and a turbine, and the turbine's Include Cost in Report (both cleared).
+    ' ticked), a surge tank, a turbine and the pump's startup, and the turbine's Include Cost in
+    ' Report (all cleared).
     <Fact>
     Public Sub WindowPicksComeBackOnReopen()
         Dim app As New CodeBase.My.MyApplication
@@ -125,6 +126,8 @@ Public Class ModelFileRoundTripTests
                 Frm.FRM_ImpellerRatio.AFTCheckBox.Checked = True
                 Frm.OPT_ImpellerRatio_RatioAsPercent.Checked = True
                 Frm.TXT_ImpellerRatio.Text = "85"
+                Frm.OPT_Trans_Startup.Checked = True : Frm.OPT_Trans_StartupSpeedSyncMotor.Checked = True : Frm.TXT_Trans_StartupSpeedSyncRPM.Text = "1800" : Frm.TXT_InertRot.Text = "20"
+                Frm.OPT_ApplyTransient_Ignore.Checked = True
                 Frm.BTN_OK.PerformClick()
             End Using
             ' the reservoir, surge tank (10 ft2, 20 ft high) and turbine, each with a transient to ignore
@@ -150,6 +153,7 @@ Public Class ModelFileRoundTripTests
             Using Frm = PumpWindow(1)
                 Assert.True(Frm.OPT_HeadCorrection_WarmanDerating.Checked)
                 Assert.Equal("85", Frm.TXT_ImpellerRatio.Text)
+                Assert.True(Frm.OPT_ApplyTransient_Ignore.Checked)
             End Using
             GlobalDeclarations.FORMWorkspace.DiagramWS.Selection.Select(GlobalDeclarations.JctObj(1).GoJunction)
             Main.UpdateStatusBarObjectInfo(False)
