@@ -384,11 +384,13 @@ Partial Friend Class GraphData_Form
                 Else
                     pnl_PvSControlValvesDDLeft.Visible = True
                     pnl_PVSControlValves.Visible = True
+                    pnl_PVSControlValvesListCommands.Visible = True
                 End If
             Else
                 If pnl_PvSControlValvesDDLeft.Visible = True Then
                     pnl_PvSControlValvesDDLeft.Visible = False
                     pnl_PVSControlValves.Visible = False
+                    pnl_PVSControlValvesListCommands.Visible = False
                 End If
             End If
 

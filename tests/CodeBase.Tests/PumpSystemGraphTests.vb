@@ -65,6 +65,8 @@ Public Class PumpSystemGraphTests
             Dim GraphData = GlobalDeclarations.FORMGraphData
             GraphData.cmb_PvSXUnits.AFTListSetSelectedItem("gal/hr")
             Assert.InRange(CDbl(GraphData.txt_PvSFlowEnd.Text) / RunFlow, 1.19, 1.21)
+            ' The model has no control valves: their All/None buttons hide with their caption and list
+            Assert.Equal(GraphData.pnl_PVSControlValves.Visible, GraphData.pnl_PVSControlValvesListCommands.Visible)
             GetType(GraphData_Form).GetMethod("mnuGenerate_Click", Flags).Invoke(GraphData, {Nothing, EventArgs.Empty})
             Dim PumpCurve = GlobalDeclarations.FORMGraph.GRA_Data.Series.Cast(Of DevExpress.XtraCharts.Series)().First(Function(S) S.Name = "Pump Curve (J2)").Points.Cast(Of DevExpress.XtraCharts.SeriesPoint)()
             Assert.InRange(CDbl(PumpCurve.Last().Argument) / RunFlow, 1.19, 1.21)
