@@ -23,7 +23,8 @@ Partial Friend Class JunctionCommon
 				 JctTypeEnum.levelvessel, JctTypeEnum.lgasvolbc, JctTypeEnum.lgasmassbc,
 				 JctTypeEnum.lpump, JctTypeEnum.lsurgetankhgl, JctTypeEnum.lgasaccumulator, JctTypeEnum.ccontrolvalve,
 				 JctTypeEnum.lcriticaldepth, JctTypeEnum.ltwophaseboundary,
-				 JctTypeEnum.lorifice, JctTypeEnum.liftingelev, JctTypeEnum.lookupelev, JctTypeEnum.jctVolBalance
+				 JctTypeEnum.lorifice, JctTypeEnum.liftingelev, JctTypeEnum.lookupelev, JctTypeEnum.jctVolBalance,
+				 JctTypeEnum.jctTeeWye, JctTypeEnum.jctLiqAccumulator, JctTypeEnum.jctAirValve, JctTypeEnum.jctWeir, JctTypeEnum.jctTurbine
 				' -1 marks that this junction type has no loss area.
 				PipeAreaForLossSqFt = -1
 
