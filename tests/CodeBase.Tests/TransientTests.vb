@@ -227,8 +227,30 @@ Public Class TransientTests
     ' The pump of PumpSystemGraphTests.RunPumpModel given its startup in its window (with Typing's
     ' further input) and run for 1 s; Ran reads the run's messages and the model before it is cleared.
     Private Shared Sub StartPump(ByVal Typing As Action(Of CodeBase.Pump_Form), ByVal Ran As Action(Of List(Of String)))
+        RunPumpTransient(Nothing, Sub(Pump)
+                                      Pump.OPT_HydroModel_4Q.Checked = True
+                                      Pump.OPT_HydroModel_4Q_Automatic.Checked = True
+                                      Pump.OPT_Trans_Startup.Checked = True
+                                      Pump.OPT_Trans_StartupSpeedSyncMotor.Checked = True
+                                      Pump.TXT_Trans_StartupSpeedSyncRPM.Text = "1800"
+                                      Pump.TXT_InertRot.Text = "2"
+                                      For Each Cell In {Tuple.Create(1, 1, "0"), Tuple.Create(1, 2, "80"), Tuple.Create(2, 1, "100"), Tuple.Create(2, 2, "80")}
+                                          Pump.GRD_TransientData_FirstTransient.StartEditing(Cell.Item1, Cell.Item2)
+                                          Pump.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item3
+                                          Pump.GRD_TransientData_FirstTransient.FinishEditing()
+                                      Next
+                                      Pump.OPT_SpecialCondition_OffWithFlow.Checked = True
+                                      If Typing IsNot Nothing Then Typing(Pump)
+                                  End Sub, 1, Ran)
+    End Sub
+
+    ' The pump of PumpSystemGraphTests.RunPumpModel (Curve: further input in its curve window), at
+    ' 1800 rpm and given its transient in its window by Typing, in a transient model run from 0 to
+    ' StopTime s with the sectioning searched and every junction's output kept; Ran reads the run's
+    ' messages and the model before it is cleared.
+    Private Shared Sub RunPumpTransient(ByVal Curve As Action(Of CodeBase.CurveFit_Form), ByVal Typing As Action(Of CodeBase.Pump_Form), ByVal StopTime As Single, ByVal Ran As Action(Of List(Of String)))
         Dim Builder As New Timer With {.Interval = 200}, Closer As New Timer With {.Interval = 200}
-        Dim Main = PumpSystemGraphTests.RunPumpModel(Builder, Nothing)
+        Dim Main = PumpSystemGraphTests.RunPumpModel(Builder, Curve)
         Builder.Stop()
         Dim Messages As New List(Of String), Sectioned As Boolean
         AddHandler Closer.Tick, Sub()
@@ -236,6 +258,7 @@ Public Class TransientTests
                                     If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
                                         Sectioned = True
                                         CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
+                                        SaveAllJunctions(Setup)
                                         Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
                                     End If
                                     For Each F In Application.OpenForms.OfType(Of CodeBase.General_RadioButtons_Form).Where(Function(R) R.Visible).ToList()
@@ -245,21 +268,10 @@ Public Class TransientTests
                                 End Sub
         Closer.Start()
         Try
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
             Using Pump = ModelFileRoundTripTests.PumpWindow(2)
                 Pump.TXT_Inert_PumpSpeed.Text = "1800"
-                Pump.OPT_HydroModel_4Q.Checked = True
-                Pump.OPT_HydroModel_4Q_Automatic.Checked = True
-                Pump.OPT_Trans_Startup.Checked = True
-                Pump.OPT_Trans_StartupSpeedSyncMotor.Checked = True
-                Pump.TXT_Trans_StartupSpeedSyncRPM.Text = "1800"
-                Pump.TXT_InertRot.Text = "2"
-                For Each Cell In {Tuple.Create(1, 1, "0"), Tuple.Create(1, 2, "80"), Tuple.Create(2, 1, "100"), Tuple.Create(2, 2, "80")}
-                    Pump.GRD_TransientData_FirstTransient.StartEditing(Cell.Item1, Cell.Item2)
-                    Pump.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item3
-                    Pump.GRD_TransientData_FirstTransient.FinishEditing()
-                Next
-                Pump.OPT_SpecialCondition_OffWithFlow.Checked = True
-                If Typing IsNot Nothing Then Typing(Pump)
+                Typing(Pump)
                 Pump.BTN_OK.PerformClick()
             End Using
             For Each P In {1, 2}
@@ -270,9 +282,8 @@ Public Class TransientTests
             With CodeBase.ComponentData.SystemData
                 .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
             End With
-            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
             With CodeBase.ComponentData.TransientControl
-                .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
+                .StartTime = 0 : .StopTime = StopTime : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = StopTime
             End With
             GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
             GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
@@ -295,66 +306,27 @@ Public Class TransientTests
     ' it means to refuse efficiency data, so it stayed undefined).
     <Fact>
     Public Sub CurvePumpTrippedWithInertiaCoastsDown()
-        Dim Builder As New Timer With {.Interval = 200}, Closer As New Timer With {.Interval = 200}
-        Dim Main = PumpSystemGraphTests.RunPumpModel(Builder, Sub(C)
-                                                                  C.GRD_Data.StartEditing(1, 4)
-                                                                  CType(C.GRD_Data.Editor, ComboBox).SelectedItem = "Power"
-                                                                  GetType(ComboBox).GetMethod("OnDropDownClosed", Flags).Invoke(C.GRD_Data.Editor, {EventArgs.Empty})
-                                                                  C.GRD_Data.FinishEditing()
-                                                              End Sub)
-        Builder.Stop()
-        Dim Messages As New List(Of String), Sectioned As Boolean
-        AddHandler Closer.Tick, Sub()
-                                    Dim Setup = Application.OpenForms.OfType(Of CodeBase.AnalysisSetup_Form).FirstOrDefault
-                                    If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
-                                        Sectioned = True
-                                        CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
-                                        SaveAllJunctions(Setup)
-                                        Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
-                                    End If
-                                    For Each F In Application.OpenForms.OfType(Of CodeBase.General_RadioButtons_Form).Where(Function(R) R.Visible).ToList()
-                                        F.BeginInvoke(Sub() F.BTN_OK.PerformClick())
-                                    Next
-                                    Answer(Messages)
-                                End Sub
-        Closer.Start()
-        Try
-            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
-            Using Pump = ModelFileRoundTripTests.PumpWindow(2)
-                Pump.TXT_Inert_PumpSpeed.Text = "1800"
-                Pump.OPT_Trans_Trip.Checked = True
-                Pump.TXT_InertRot.Text = "2.5"
-                Pump.TAB_Specs.SelectedTab = Pump.TAB_Transient
-                Pump.TXT_EventValue_FirstEvent.Text = "0.5"
-                Pump.BTN_OK.PerformClick()
-            End Using
-            Assert.True(CodeBase.GlobalDeclarations.JctObj(2).Defined) ' its data complete
-            For Each P In {1, 2}
-                With CodeBase.GlobalDeclarations.PipeObj(P)
-                    .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
-                End With
-            Next
-            With CodeBase.ComponentData.SystemData
-                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
-            End With
-            With CodeBase.ComponentData.TransientControl
-                .StartTime = 0 : .StopTime = 2 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 2
-            End With
-            GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
-            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
-            Assert.Contains("Calculations complete.", Messages)
-            Dim Times() As Single = Nothing, Speeds = PumpSpeeds(Times)
-            For I = 1 To Speeds.Length - 1
-                If Times(I) <= 0.5 Then Assert.Equal(1, Speeds(I), 3) ' its speed held until the trip
-            Next
-            Assert.InRange(Speeds(Speeds.Length - 1), 0.01, 0.9) ' coasting down at 2 s
-        Finally
-            Closer.Dispose()
-            Builder.Dispose()
-            Main.MNU_FileNew()
-            Main.Close()
-            Main.Dispose()
-        End Try
+        RunPumpTransient(Sub(C)
+                             C.GRD_Data.StartEditing(1, 4)
+                             CType(C.GRD_Data.Editor, ComboBox).SelectedItem = "Power"
+                             GetType(ComboBox).GetMethod("OnDropDownClosed", Flags).Invoke(C.GRD_Data.Editor, {EventArgs.Empty})
+                             C.GRD_Data.FinishEditing()
+                         End Sub,
+                         Sub(Pump)
+                             Pump.OPT_Trans_Trip.Checked = True
+                             Pump.TXT_InertRot.Text = "2.5"
+                             Pump.TAB_Specs.SelectedTab = Pump.TAB_Transient
+                             Pump.TXT_EventValue_FirstEvent.Text = "0.5"
+                         End Sub, 2,
+                         Sub(Messages)
+                             Assert.True(CodeBase.GlobalDeclarations.JctObj(2).Defined) ' its data complete
+                             Assert.Contains("Calculations complete.", Messages)
+                             Dim Times() As Single = Nothing, Speeds = PumpSpeeds(Times)
+                             For I = 1 To Speeds.Length - 1
+                                 If Times(I) <= 0.5 Then Assert.Equal(1, Speeds(I), 3) ' its speed held until the trip
+                             Next
+                             Assert.InRange(Speeds(Speeds.Length - 1), 0.01, 0.9) ' coasting down at 2 s
+                         End Sub)
     End Sub
 
     ' Analysis Setup's Output Junctions panel: Select All, so the run keeps each junction's transient data
@@ -456,64 +428,25 @@ Public Class TransientTests
     ' for no centrifugal pump and ran the table's 50 % as a flow, the speed staying at 1.
     <Fact>
     Public Sub PumpOnASpeedVsTimeTableTurnsAtTheTablesSpeeds()
-        Dim Builder As New Timer With {.Interval = 200}, Closer As New Timer With {.Interval = 200}
-        Dim Main = PumpSystemGraphTests.RunPumpModel(Builder, Nothing)
-        Builder.Stop()
-        Dim Messages As New List(Of String), Sectioned As Boolean
-        AddHandler Closer.Tick, Sub()
-                                    Dim Setup = Application.OpenForms.OfType(Of CodeBase.AnalysisSetup_Form).FirstOrDefault
-                                    If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
-                                        Sectioned = True
-                                        CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
-                                        SaveAllJunctions(Setup)
-                                        Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
-                                    End If
-                                    For Each F In Application.OpenForms.OfType(Of CodeBase.General_RadioButtons_Form).Where(Function(R) R.Visible).ToList()
-                                        F.BeginInvoke(Sub() F.BTN_OK.PerformClick())
-                                    Next
-                                    Answer(Messages)
-                                End Sub
-        Closer.Start()
-        Try
-            Using Pump = ModelFileRoundTripTests.PumpWindow(2)
-                Pump.TXT_Inert_PumpSpeed.Text = "1800"
-                Pump.OPT_Trans_vTime.Checked = True
-                For Each Row In {Tuple.Create(1, "0", "100"), Tuple.Create(2, "1", "100"), Tuple.Create(3, "2", "50"), Tuple.Create(4, "10", "50")}
-                    For Each Cell In {Tuple.Create(1, Row.Item2), Tuple.Create(2, Row.Item3)}
-                        Pump.GRD_TransientData_FirstTransient.StartEditing(Row.Item1, Cell.Item1)
-                        Pump.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item2
-                        Pump.GRD_TransientData_FirstTransient.FinishEditing()
-                    Next
-                Next
-                Pump.BTN_OK.PerformClick()
-            End Using
-            For Each P In {1, 2}
-                With CodeBase.GlobalDeclarations.PipeObj(P)
-                    .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
-                End With
-            Next
-            With CodeBase.ComponentData.SystemData
-                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
-            End With
-            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
-            With CodeBase.ComponentData.TransientControl
-                .StartTime = 0 : .StopTime = 3 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 3
-            End With
-            GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
-            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
-            Assert.Contains("Calculations complete.", Messages)
-            Dim Times() As Single = Nothing, Speeds = PumpSpeeds(Times)
-            For I = 1 To Speeds.Length - 1
-                If Times(I) <= 1 Then Assert.Equal(1, Speeds(I), 3)
-                If Times(I) >= 2 Then Assert.Equal(0.5, Speeds(I), 3)
-            Next
-        Finally
-            Closer.Dispose()
-            Builder.Dispose()
-            Main.MNU_FileNew()
-            Main.Close()
-            Main.Dispose()
-        End Try
+        RunPumpTransient(Nothing,
+                         Sub(Pump)
+                             Pump.OPT_Trans_vTime.Checked = True
+                             For Each Row In {Tuple.Create(1, "0", "100"), Tuple.Create(2, "1", "100"), Tuple.Create(3, "2", "50"), Tuple.Create(4, "10", "50")}
+                                 For Each Cell In {Tuple.Create(1, Row.Item2), Tuple.Create(2, Row.Item3)}
+                                     Pump.GRD_TransientData_FirstTransient.StartEditing(Row.Item1, Cell.Item1)
+                                     Pump.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item2
+                                     Pump.GRD_TransientData_FirstTransient.FinishEditing()
+                                 Next
+                             Next
+                         End Sub, 3,
+                         Sub(Messages)
+                             Assert.Contains("Calculations complete.", Messages)
+                             Dim Times() As Single = Nothing, Speeds = PumpSpeeds(Times)
+                             For I = 1 To Speeds.Length - 1
+                                 If Times(I) <= 1 Then Assert.Equal(1, Speeds(I), 3)
+                                 If Times(I) >= 2 Then Assert.Equal(0.5, Speeds(I), 3)
+                             Next
+                         End Sub)
     End Sub
 
 End Class
