@@ -180,49 +180,12 @@ Public Class SolverTests
     <Fact>
     Public Sub VolumeBalanceModelRuns()
         Dim Main = StartMain()
-        Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
-        Dim Points = {New Drawing.Point(100, 100), New Drawing.Point(300, 100), New Drawing.Point(500, 100)}
-        Drop(W, 2, Points(0)) : Drop(W, 19, Points(1)) : Drop(W, 2, Points(2))
-        For i = 0 To 1
-            GetType(CodeBase.Workspace_Form).GetMethod("ToolboxPipe_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(W, {W.ToolboxPipe, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
-            Mouse(W, "Down", Points(i)) : Mouse(W, "Move", Points(i + 1)) : Mouse(W, "Up", Points(i + 1))
-        Next
-        Dim Closer As New Timer With {.Interval = 200}
-        Dim Messages As New List(Of String)
-        Dim Typed As Boolean
-        AddHandler Closer.Tick, Sub()
-                                    Dim VB = Application.OpenForms.OfType(Of CodeBase.VolumeBalance_Form).FirstOrDefault(Function(F) F.Visible)
-                                    If VB Is Nothing Then
-                                        ValveExitTests.Answer(Messages)
-                                    ElseIf Not Typed Then
-                                        Typed = True
-                                        VB.BeginInvoke(Sub()
-                                                           VB.TXT_Elevation.Text = "0"
-                                                           VB.BTN_OK.PerformClick()
-                                                       End Sub)
-                                    End If
-                                End Sub
-        Closer.Start()
-        W.WorkspaceJctIndex = 2
-        W.IMG_Junction_DoubleClick(CodeBase.GlobalDeclarations.JctObj(2).GoJunction)
+        Dim Messages = ValveExitTests.RunBetweenReservoirs(Of CodeBase.VolumeBalance_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox19,
+                                                                                          Sub(VB)
+                                                                                              VB.TXT_Elevation.Text = "0"
+                                                                                              VB.BTN_OK.PerformClick()
+                                                                                          End Sub, 500)
         Assert.True(CodeBase.GlobalDeclarations.JctObj(2).Defined)
-        For Each J In {Tuple.Create(1, 100.0!), Tuple.Create(3, 0.0!)}
-            With CodeBase.GlobalDeclarations.JctObj(J.Item1).JTank
-                .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
-            End With
-        Next
-        For Each P In {Tuple.Create(1, 1000.0!), Tuple.Create(2, 500.0!)}
-            With CodeBase.GlobalDeclarations.PipeObj(P.Item1)
-                .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(P.Item2, 0)
-                .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
-            End With
-        Next
-        With CodeBase.ComponentData.SystemData
-            .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
-        End With
-        CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "SolverTests_volumebalance.imp")
-        GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
-        Closer.Stop()
         Assert.Contains("Calculations complete.", Messages)
         Dim Flow = CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe
         Assert.True(Flow > 1)

@@ -232,50 +232,14 @@ Public Class ValveExitTests
     <Fact>
     Public Sub InternalReliefValveWithConstantBackPressurePassesItsFlowOn()
         Dim Main = WorkspaceTests.StartBehindTheGate()
-        Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
-        WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 150))
-        WorkspaceTests.Drop(W.IMGToolbox21, New Drawing.Point(300, 150))
-        WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(500, 150))
-        WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 150))
-        WorkspaceTests.DrawPipe(New Drawing.Point(300, 150), New Drawing.Point(500, 150))
-        Dim Messages As New List(Of String)
-        Dim Typed As Boolean
-        Dim T As New Timer With {.Interval = 200}
-        AddHandler T.Tick, Sub()
-                               Dim RV = Application.OpenForms.OfType(Of CodeBase.ReliefValve_Form).FirstOrDefault(Function(F) F.Visible)
-                               If RV Is Nothing Then
-                                   Answer(Messages)
-                               ElseIf Not Typed Then
-                                   Typed = True
-                                   RV.BeginInvoke(Sub()
-                                                      RV.TXT_CrackPressure.Text = "25" : RV.CMB_CrackPressureUnits.AFTListSetSelectedItem("psia")
-                                                      RV.CHK_ConstantBackpressure.Checked = True : RV.TXT_BackPressure.Text = "0" : RV.CMB_BackPressureUnits.AFTListSetSelectedItem("psig")
-                                                      RV.TXT_Loss.Text = "20"
-                                                      RV.BTN_OK.PerformClick()
-                                                  End Sub)
-                               End If
-                           End Sub
-        T.Start()
-        W.WorkspaceJctIndex = 2
-        W.IMG_Junction_DoubleClick(CodeBase.GlobalDeclarations.JctObj(2).GoJunction)
+        Dim Messages = RunBetweenReservoirs(Of CodeBase.ReliefValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox21,
+                                                                         Sub(RV)
+                                                                             RV.TXT_CrackPressure.Text = "25" : RV.CMB_CrackPressureUnits.AFTListSetSelectedItem("psia")
+                                                                             RV.CHK_ConstantBackpressure.Checked = True : RV.TXT_BackPressure.Text = "0" : RV.CMB_BackPressureUnits.AFTListSetSelectedItem("psig")
+                                                                             RV.TXT_Loss.Text = "20"
+                                                                             RV.BTN_OK.PerformClick()
+                                                                         End Sub, 200)
         Assert.True(CodeBase.GlobalDeclarations.JctObj(2).JReliefValve.Balanced)
-        For Each J In {Tuple.Create(1, 100.0!), Tuple.Create(3, 0.0!)}
-            With CodeBase.GlobalDeclarations.JctObj(J.Item1).JTank
-                .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
-            End With
-        Next
-        For Each P In {Tuple.Create(1, 1000.0!), Tuple.Create(2, 200.0!)}
-            With CodeBase.GlobalDeclarations.PipeObj(P.Item1)
-                .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(P.Item2, 0)
-                .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
-            End With
-        Next
-        With CodeBase.ComponentData.SystemData
-            .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
-        End With
-        CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "ValveExitTests.imp")
-        GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
-        T.Dispose()
         Assert.Contains("Relief valve J2 (Relief Valve) opened", Messages)
         Dim Flow = CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe
         Assert.True(Flow > 1)
@@ -284,5 +248,49 @@ Public Class ValveExitTests
         Main.Close()
         Main.Dispose()
     End Sub
+
+    ' A 100 ft reservoir, 1000 ft of 6.065 in pipe, the junction dropped from Tool (its window, of
+    ' type T, opened by a double-click and given its data and OK by Typing), Length ft of pipe and a
+    ' 0 ft reservoir, run steady from Run Model; returns the run's messages.
+    Friend Shared Function RunBetweenReservoirs(Of T As Form)(ByVal Tool As ToolStripButton, ByVal Typing As Action(Of T), ByVal Length As Single) As List(Of String)
+        Dim Main = CodeBase.GlobalDeclarations.FORMMDI, W = CodeBase.GlobalDeclarations.FORMWorkspace
+        WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 150))
+        WorkspaceTests.Drop(Tool, New Drawing.Point(300, 150))
+        WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(500, 150))
+        WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 150))
+        WorkspaceTests.DrawPipe(New Drawing.Point(300, 150), New Drawing.Point(500, 150))
+        Dim Messages As New List(Of String), Typed As Boolean
+        Using Closer As New Timer With {.Interval = 200}
+            AddHandler Closer.Tick, Sub()
+                                        Dim Window = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(F) F.Visible)
+                                        If Window Is Nothing Then
+                                            Answer(Messages)
+                                        ElseIf Not Typed Then
+                                            Typed = True
+                                            Window.BeginInvoke(Sub() Typing(Window))
+                                        End If
+                                    End Sub
+            Closer.Start()
+            W.WorkspaceJctIndex = 2
+            W.IMG_Junction_DoubleClick(CodeBase.GlobalDeclarations.JctObj(2).GoJunction)
+            For Each J In {Tuple.Create(1, 100.0!), Tuple.Create(3, 0.0!)}
+                With CodeBase.GlobalDeclarations.JctObj(J.Item1).JTank
+                    .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+                End With
+            Next
+            For Each P In {Tuple.Create(1, 1000.0!), Tuple.Create(2, Length)}
+                With CodeBase.GlobalDeclarations.PipeObj(P.Item1)
+                    .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(P.Item2, 0)
+                    .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
+                End With
+            Next
+            With CodeBase.ComponentData.SystemData
+                .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+            End With
+            CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), GetType(T).Name & ".imp")
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+        End Using
+        Return Messages
+    End Function
 
 End Class
