@@ -10,7 +10,8 @@ Public Class PumpSystemGraphTests
     ' and a reservoir (50 ft) run steady, the pump's rise on its curve at the run's flow; the
     ' Graph Results bar's Pump vs. System Curve opens the graph data window on its page with the
     ' pump chosen, and Generate draws the pump's curve in feet over gal/min up to 120 % of the
-    ' run's flow, and the system curve from the solver run with the pump at each flow.
+    ' run's flow, and the system curve from the solver run with the pump at each flow; the flow units
+    ' changed to gal/hr, the Automatic range and the curves follow them.
     <Fact>
     Public Sub PumpVsSystemCurveDrawsThePumpAndSystemCurves()
         Dim Answer As New Timer With {.Interval = 200}
@@ -41,35 +42,16 @@ Public Class PumpSystemGraphTests
             ' 40 ft at the least flow, more as the flow grows
             Assert.InRange(SystemCurve.First().Values(0), 39.9, 42.0)
             Assert.True(SystemCurve.Last().Values(0) > SystemCurve.First().Values(0) + 1)
-            GraphData.Hide()
-        Finally
-            Answer.Dispose()
-            Main.MNU_FileNew()
-            Main.Close()
-            Main.Dispose()
-        End Try
-    End Sub
-
-    ' The page's Automatic flow range follows a change of the flow units within their kind: in
-    ' gal/hr it runs to 120 % of the run's flow in gal/hr (it stayed at the gal/min number), and
-    ' Generate draws the curves over it, the run's point on the graph.
-    <Fact>
-    Public Sub PumpVsSystemAutomaticFlowRangeFollowsTheFlowUnits()
-        Dim Answer As New Timer With {.Interval = 200}
-        Dim Main = RunPumpModel(Answer, Nothing)
-        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-        Try
-            Dim RunFlow = GlobalDeclarations.PipeObj(1).OutputFlowPipe / GlobalDeclarations.PipeObj(1).rho * 448.83 * 60 ' gal/hr
-            GetType(MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_GraphResults, Nothing)})
-            GetType(MDIMain).GetMethod("tb_gr_PumpSystem_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_gr_PumpSystem, Nothing)})
-            Dim GraphData = GlobalDeclarations.FORMGraphData
+            ' The Automatic flow range follows a change of the flow units within their kind: in gal/hr
+            ' it runs to 120 % of the run's flow in gal/hr (it stayed at the gal/min number), and
+            ' Generate draws the curves over it, the run's point on the graph
             GraphData.cmb_PvSXUnits.AFTListSetSelectedItem("gal/hr")
-            Assert.InRange(CDbl(GraphData.txt_PvSFlowEnd.Text) / RunFlow, 1.19, 1.21)
+            Assert.InRange(CDbl(GraphData.txt_PvSFlowEnd.Text) / (RunFlow * 60), 1.19, 1.21)
             ' The model has no control valves: their All/None buttons hide with their caption and list
             Assert.Equal(GraphData.pnl_PVSControlValves.Visible, GraphData.pnl_PVSControlValvesListCommands.Visible)
             GetType(GraphData_Form).GetMethod("mnuGenerate_Click", Flags).Invoke(GraphData, {Nothing, EventArgs.Empty})
-            Dim PumpCurve = GlobalDeclarations.FORMGraph.GRA_Data.Series.Cast(Of DevExpress.XtraCharts.Series)().First(Function(S) S.Name = "Pump Curve (J2)").Points.Cast(Of DevExpress.XtraCharts.SeriesPoint)()
-            Assert.InRange(CDbl(PumpCurve.Last().Argument) / RunFlow, 1.19, 1.21)
+            Dim PumpCurveHr = GlobalDeclarations.FORMGraph.GRA_Data.Series.Cast(Of DevExpress.XtraCharts.Series)().First(Function(S) S.Name = "Pump Curve (J2)").Points.Cast(Of DevExpress.XtraCharts.SeriesPoint)()
+            Assert.InRange(CDbl(PumpCurveHr.Last().Argument) / (RunFlow * 60), 1.19, 1.21)
             GraphData.Hide()
         Finally
             Answer.Dispose()
