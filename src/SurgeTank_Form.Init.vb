@@ -229,7 +229,7 @@ Partial Friend Class SurgeTank_Form
         '
         Me.ClientSize = New Size(839, 712)
         JunctionHeader(Me, 740)
-        Place(Me.TAB_Specs, Me.TAB_TankModel, Me.TAB_Pipes, Me.TAB_Transient, Me.TAB_Optional, Me.TAB_Notes, Me.TAB_Status, Me.TAB_DesignAlerts)
+        Place(Me.TAB_Specs, Me.TAB_TankModel, Me.TAB_Pipes, Me.TAB_Transient, Me.TAB_Optional, Me.TAB_Notes, Me.TAB_DesignAlerts, Me.TAB_Status)
         Put(Me, Me.TAB_Specs, 10, 126, 819, 580)
         For Each Page In {Tuple.Create(Of Control, Control, String)(Me.TAB_TankModel, Me._FRM_TabFolder_0, "Tank Mode&l"),
                           Tuple.Create(Of Control, Control, String)(Me.TAB_Pipes, Me._FRM_TabFolder_1, "&Pipes"),

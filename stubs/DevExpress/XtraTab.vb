@@ -35,7 +35,7 @@ Namespace DevExpress.XtraTab
         End Property
         Public Property SelectedTabPage As XtraTabPage
             Get
-                If SelectedIndex >= BasePages().Count Then Return Nothing ' a page was taken out of the strip
+                If MyBase.SelectedIndex >= BasePages().Count Then Return Nothing ' a page was taken out of the strip
                 Return TryCast(SelectedTab, XtraTabPage)
             End Get
             Set(v As XtraTabPage)
@@ -49,6 +49,20 @@ Namespace DevExpress.XtraTab
             End Get
             Set(v As Integer)
                 SelectedTabPage = TabPages(v)
+            End Set
+        End Property
+        ' SelectedIndex counts the hidden pages too, as SelectedTabPageIndex and TabPages do; a hidden
+        ' page is not selected.
+        Public Shadows Property SelectedIndex As Integer
+            Get
+                Return SelectedTabPageIndex
+            End Get
+            Set(v As Integer)
+                If v < 0 OrElse v >= TabPages.Count Then
+                    MyBase.SelectedIndex = v
+                ElseIf TabPages(v).PageVisible Then
+                    SelectedTabPage = TabPages(v)
+                End If
             End Set
         End Property
         Protected Overrides Sub OnSelectedIndexChanged(e As EventArgs)

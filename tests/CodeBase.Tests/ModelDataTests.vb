@@ -71,4 +71,22 @@ Public Class ModelDataTests
         End Try
     End Sub
 
+    ' The weir window hides its Transient page; its Status page, once chosen, names what the new
+    ' weir lacks, its upstream area among them.
+    <Fact>
+    Public Sub WeirStatusListNamesWhatIsMissing()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(28, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm = DirectCast(SpecWindowTests.OpenJunction(New Weir_Form, GlobalDeclarations.MaxJctIndex), Weir_Form)
+                Frm.TAB_Specs.SelectedTab = Frm.TAB_Status
+                Assert.Contains("Upstream Area", String.Join("|", Frm.LST_Undefined.Items.Cast(Of Object)))
+            End Using
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
