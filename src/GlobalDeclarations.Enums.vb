@@ -3797,8 +3797,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ReverseFlowType
-        ReverseFlowTypeUnknown = 0
-        ReverseFlowNotAllowed = 1
+        ReverseFlowTypeUnknown = -1
+        ReverseFlowNotAllowed = 0
     End Enum
 
     Friend Enum RoughnessTypeEnum

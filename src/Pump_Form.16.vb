@@ -329,7 +329,8 @@ SkipRawDataUpdate:
             ElseIf OPT_Category_PD.Checked Then
                 OPT_Trans_Startup.Enabled = False
             ElseIf OPT_Category_Centrifugal.Checked Then
-                If Not OPT_Speed_Variable.Checked Then
+                ' Trip disabled means reverse flow is possible on the Standard Pump Curve: no Startup.
+                If Not OPT_Speed_Variable.Checked And OPT_Trans_Trip.Enabled Then
                     OPT_Trans_Startup.Enabled = True
                 End If
             End If

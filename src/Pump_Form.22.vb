@@ -522,6 +522,7 @@ Partial Friend Class Pump_Form
         Else
             FRM_CloseVelocity.Height = 24
         End If
+        If OPT_Category_Centrifugal.Checked And OPT_HydroModel_MC.Checked Then EnableOrDisableInertialTransientModels(Not ConfigurationAllowsBackflow())
         ' The deadhead image is shown when the frame is unchecked or the close velocity is a
         ' negative number. Empty or non-numeric text shows the normal MC image.
         If FRM_CloseVelocity.AFTChecked = True Then

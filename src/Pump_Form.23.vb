@@ -598,6 +598,7 @@ Partial Friend Class Pump_Form
 
 		SetFourQuadrantModelFrameHeight(True)
 		FRM_DiagGraph.Visible = True
+		EnableOrDisableInertialTransientModels(True)
 
 		' In EXE mode, four-quadrant data runs at fixed speed only, so a Variable selection is
 		' moved to Fixed.
@@ -742,6 +743,9 @@ Partial Friend Class Pump_Form
 		Else
 			ConfigAllowsBackpressure = True
 		End If
+		' Trip and Startup on the Standard Pump Curve need reverse flow prevented (Combined Check
+		' Valve, Close Velocity >= 0), as LBL_wInertDisableInfo tells.
+		If OPT_Category_Centrifugal.Checked Then EnableOrDisableInertialTransientModels(Not ConfigAllowsBackpressure)
 
 		If Not OPT_Category_PAT.Checked Then
 			IMG_4Q.BorderStyle = BorderStyle.FixedSingle

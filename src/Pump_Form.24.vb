@@ -531,6 +531,7 @@ Partial Friend Class Pump_Form
                 TT_PmpfrmImages.SetToolTipImage(OPT_HydroModel_MC, My.Resources.pmpfrm_graphMCDeadhead)
             End If
         End If
+        If OPT_Category_Centrifugal.Checked And OPT_HydroModel_MC.Checked Then EnableOrDisableInertialTransientModels(Not ConfigurationAllowsBackflow())
     End Sub
 
 #End Region

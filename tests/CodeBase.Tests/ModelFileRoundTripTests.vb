@@ -126,6 +126,7 @@ Public Class ModelFileRoundTripTests
                 Frm.FRM_ImpellerRatio.AFTCheckBox.Checked = True
                 Frm.OPT_ImpellerRatio_RatioAsPercent.Checked = True
                 Frm.TXT_ImpellerRatio.Text = "85"
+                Frm.FRM_CloseVelocity.AFTCheckBox.Checked = True ' Startup opens with it
                 Frm.OPT_Trans_Startup.Checked = True : Frm.OPT_Trans_StartupSpeedSyncMotor.Checked = True : Frm.TXT_Trans_StartupSpeedSyncRPM.Text = "1800" : Frm.TXT_InertRot.Text = "20"
                 Frm.OPT_ApplyTransient_Ignore.Checked = True
                 Frm.BTN_OK.PerformClick()
@@ -199,6 +200,7 @@ Public Class ModelFileRoundTripTests
                 Frm.BTN_OK.PerformClick()
             End Using
             Using Frm = PumpWindow(2)
+                Frm.FRM_CloseVelocity.AFTCheckBox.Checked = True
                 Frm.OPT_Trans_Startup.Checked = True
                 Frm.OPT_Trans_StartupSpeedSyncMotor.Checked = True
                 Frm.TXT_Trans_StartupSpeedSyncRPM.Text = "1800"
@@ -243,6 +245,39 @@ Public Class ModelFileRoundTripTests
                     Frm.BTN_OK.PerformClick()
                 End Using
             Next
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' A pump as turbine on Full Load Rejection (stored as a trip, model 2, which allows reverse flow)
+    ' comes back without a Combined Check Valve on reopen (the window ticked it); on the Standard
+    ' Pump Curve, Startup and Trip stay closed while reverse flow is possible and open once the
+    ' Combined Check Valve is ticked (they were always open).
+    <Fact>
+    Public Sub TurbineTripComesBackWithoutCheckValveAndCurvePumpInertiaNeedsIt()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            For i As Integer = 1 To 2
+                GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200 * i, 200, 0, False, Nothing, "")
+            Next
+            Using Frm = PumpWindow(1)
+                Frm.OPT_Category_PAT.Checked = True
+                Frm.OPT_Trans_Trip.Checked = True
+                Frm.TXT_InertRot.Text = "20"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Using Frm = PumpWindow(1)
+                Assert.False(Frm.FRM_CloseVelocity.AFTCheckBox.Checked)
+            End Using
+            Using Frm = PumpWindow(2)
+                Frm.TAB_Specs.SelectedTab = Frm.TAB_Transient
+                Assert.False(Frm.OPT_Trans_Startup.Enabled Or Frm.OPT_Trans_Trip.Enabled)
+                Frm.FRM_CloseVelocity.AFTCheckBox.Checked = True
+                Assert.True(Frm.OPT_Trans_Startup.Enabled And Frm.OPT_Trans_Trip.Enabled)
+            End Using
         Finally
             Main.MNU_FileNew()
             Main.Close()

@@ -297,7 +297,8 @@ Public Class TransientTests
         End Try
     End Sub
 
-    ' A curve pump tripped with inertia (Trip With Inertia and No Back Flow, 1800 rpm, 2.5 lbm-ft2),
+    ' A curve pump tripped with inertia (Trip With Inertia and No Back Flow, which its Combined Check
+    ' Valve opens, 1800 rpm, 2.5 lbm-ft2),
     ' its curve window's last column turned to power (5/65/75 hp) as its data check asks of a trip in
     ' a transient model, is defined and coasts down on its curve once its Single Event, Time >= 0.5 s,
     ' is met: the run ends without error, and the pump's speed in the transient output is its steady
@@ -313,6 +314,7 @@ Public Class TransientTests
                              C.GRD_Data.FinishEditing()
                          End Sub,
                          Sub(Pump)
+                             Pump.FRM_CloseVelocity.AFTCheckBox.Checked = True
                              Pump.OPT_Trans_Trip.Checked = True
                              Pump.TXT_InertRot.Text = "2.5"
                              Pump.TAB_Specs.SelectedTab = Pump.TAB_Transient
