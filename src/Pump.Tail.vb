@@ -19,10 +19,11 @@ Partial Friend Class Pump
     Private Const PMP_STD As Integer = 0, PMP_VSD As Integer = 2, PMP_TURB As Integer = 4
     'a variable speed pump needs two configurations (speeds) at least
     Private Const CFG_MIN As Integer = 2
-    'TransientModel (Pump_Mod.GetPumpModelText)
+    'TransientModel (Pump_Mod.GetPumpModelText); the startups, 5 on the standard curve and 6 on the
+    'four quadrant curve, are each asked for their speed vs. torque table and their events
     Private Const PMP_USER_SPEED_VS_DIS As Integer = 1, PMP_PLANT_TRIP As Integer = 2, PMP_NORMAL_SPIN_DOWN As Integer = 3
-    Private Const PMP_SLAVE As Integer = 4, PMP_PLANT_EMPT_FILL As Integer = 5, PMP_EMPT_FILL As Integer = 6, PMP_SPIN_REVERSE As Integer = 6
-    Private Const PMP_FAULT As Integer = 7, PMP_PLANT_INT_SHUT_OFF As Integer = 7, PMP_PLANT_EMPT_FILL_NEW As Integer = 5
+    Private Const PMP_SLAVE As Integer = 4, PMP_PLANT_EMPT_FILL As Integer = 5, PMP_EMPT_FILL As Integer = 5, PMP_SPIN_REVERSE As Integer = 6
+    Private Const PMP_FAULT As Integer = 7, PMP_PLANT_INT_SHUT_OFF As Integer = 7, PMP_PLANT_EMPT_FILL_NEW As Integer = 6
     Friend NotInheritable Class PumpAndMotorKinetics
         Friend Enum PumpTransientModelEnum
             Speed_Torque_zeroTorque = 1

@@ -449,4 +449,39 @@ Public Class TransientTests
                          End Sub)
     End Sub
 
+    ' A curve pump given the standard curve's startup (Startup With Inertia and No Back Flow or
+    ' Reverse Speed; power data, 2 lbm-ft2, a synchronous motor of 1800 rpm) from Off With Flow
+    ' Through: its Status list asks for the speed vs. torque data, and with the table typed (80
+    ' lbf-ft) the pump turns from rest (only the four quadrant startup was asked for the table, so
+    ' this one was defined without it and stayed at speed 0).
+    <Fact>
+    Public Sub CurvePumpStartedOnItsTorqueTableTurns()
+        RunPumpTransient(Sub(C)
+                             C.GRD_Data.StartEditing(1, 4)
+                             CType(C.GRD_Data.Editor, ComboBox).SelectedItem = "Power"
+                             GetType(ComboBox).GetMethod("OnDropDownClosed", Flags).Invoke(C.GRD_Data.Editor, {EventArgs.Empty})
+                             C.GRD_Data.FinishEditing()
+                         End Sub,
+                         Sub(Pump)
+                             Pump.OPT_Trans_Startup.Checked = True
+                             Pump.OPT_Trans_StartupSpeedSyncMotor.Checked = True
+                             Pump.TXT_Trans_StartupSpeedSyncRPM.Text = "1800"
+                             Pump.TXT_InertRot.Text = "2"
+                             Pump.OPT_SpecialCondition_OffWithFlow.Checked = True
+                             Pump.TAB_Specs.SelectedTab = Pump.TAB_Status
+                             Assert.Contains(Pump.LST_Undefined.Items.Cast(Of Object), Function(Item) Item.ToString.Contains("Speed vs. Torque data"))
+                             For Each Cell In {Tuple.Create(1, 1, "0"), Tuple.Create(1, 2, "80"), Tuple.Create(2, 1, "100"), Tuple.Create(2, 2, "80")}
+                                 Pump.GRD_TransientData_FirstTransient.StartEditing(Cell.Item1, Cell.Item2)
+                                 Pump.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item3
+                                 Pump.GRD_TransientData_FirstTransient.FinishEditing()
+                             Next
+                         End Sub, 1,
+                         Sub(Messages)
+                             Assert.Contains("Calculations complete.", Messages)
+                             Dim Times() As Single = Nothing, Speeds = PumpSpeeds(Times)
+                             Assert.Equal(0, Speeds(1), 3) ' at rest at the start
+                             Assert.True(Speeds(Speeds.Length - 1) > 0.5) ' turning at 1 s
+                         End Sub)
+    End Sub
+
 End Class
