@@ -465,6 +465,7 @@ Public Class TransientTests
                              C.GRD_Data.FinishEditing()
                          End Sub,
                          Sub(Pump)
+                             Pump.FRM_CloseVelocity.AFTCheckBox.Checked = True ' Startup opens with it
                              Pump.OPT_Trans_Startup.Checked = True
                              Pump.OPT_Trans_StartupSpeedSyncMotor.Checked = True
                              Pump.TXT_Trans_StartupSpeedSyncRPM.Text = "1800"
