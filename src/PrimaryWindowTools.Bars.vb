@@ -21,11 +21,18 @@ Partial Module PrimaryWindowTools
         Next
     End Sub
 
-    'Enables or disables every item of a tool bar
+    'The items of each tool bar that AFTBarEnable disabled, to be enabled again
+    Private BarItemsDisabled As New Dictionary(Of Bar, List(Of BarItem))
+
+    'Disables the enabled items of a tool bar, or enables again only those it disabled, so that
+    'the items off before (Run Model with the checklist incomplete) stay off
     Friend Sub AFTBarEnable(ByVal ToolBar As Bar, ByVal Enable As Boolean)
+        If Not BarItemsDisabled.ContainsKey(ToolBar) Then BarItemsDisabled.Add(ToolBar, New List(Of BarItem))
         For Each Link As BarItemLink In ToolBar.ItemLinks
-            Link.Item.Enabled = Enable
+            If Enable AndAlso BarItemsDisabled(ToolBar).Contains(Link.Item) Then Link.Item.Enabled = True
+            If Not Enable AndAlso Link.Item.Enabled Then BarItemsDisabled(ToolBar).Add(Link.Item) : Link.Item.Enabled = False
         Next
+        If Enable Then BarItemsDisabled(ToolBar).Clear()
     End Sub
 
     'Shows the tool bar of the main window's menus inside a primary window's tool bar holder

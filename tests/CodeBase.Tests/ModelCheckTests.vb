@@ -313,4 +313,39 @@ Public Class ModelCheckTests
         End Try
     End Sub
 
+    ' File > Save As of a model whose reservoirs have no data, its name typed into the save dialog:
+    ' Run Model stays off (the save's end turned every item of the Common tool bar on)
+    <Fact>
+    Public Sub RunModelStaysOffAfterSaveAsOfAnUndefinedModel()
+        Dim Main = StartMain()
+        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "ModelCheck" & Guid.NewGuid.ToString("N") & ".imp")
+        Dim Field = Function(Name As String) CType(GetType(FileDialog).GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Main.CMDialogSave), Control)
+        Dim Answer As New Timer With {.Interval = 200}
+        AddHandler Answer.Tick, Sub()
+                                    Dim Box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Visible AndAlso F.Text = "Save As")
+                                    If Box Is Nothing Then Return
+                                    Answer.Stop()
+                                    Box.BeginInvoke(Sub()
+                                                        Field("fileNameComboBox").Text = Path
+                                                        CType(Field("openSaveButton"), Button).PerformClick()
+                                                    End Sub)
+                                End Sub
+        Try
+            DrawObjects()
+            Assert.False(Main.tb_Common_Run.Enabled)
+            Answer.Start()
+            GetType(MDIMain).GetMethod("tb_File_SaveAs_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_SaveAs, Nothing)})
+            Assert.True(IO.File.Exists(Path))
+            Assert.False(Main.tb_Common_Run.Enabled)
+        Finally
+            Answer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+            For Each F As String In IO.Directory.GetFiles(IO.Path.GetDirectoryName(Path), IO.Path.GetFileNameWithoutExtension(Path) & "*")
+                IO.File.Delete(F)
+            Next
+        End Try
+    End Sub
+
 End Class
