@@ -2872,7 +2872,7 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum OutputPageEnum
-        PAGE_VALVE_SUMMARY = 0
+        PAGE_VALVE_SUMMARY = 3
     End Enum
 
     Friend Enum OutputParameterSpecialConditionsEnum

@@ -88,6 +88,7 @@ Friend Class Output_Form
         Next
         For Index As Integer = 0 To 12
             GRDLST_Summary.Add(New SummaryGrid With {.Name = "GRDLST_Summary" & Index, .Tag = GridTagSummary(Index), .Dock = DockStyle.Fill, .Visible = False})
+            AddHandler GRDLST_Summary(Index).DoubleClick, AddressOf GRD_Output_DoubleClick
         Next
         PrintFormat = New PrintFormatProps(Me)
         SetUpExcelExportMenu()
@@ -235,16 +236,25 @@ Friend Class Output_Form
     End Function
 #End Region
 
-    'A double-click on a column heading of the pipe or junction table opens Change Units for that column
+    'A double-click on a column heading of the pipe, junction or summary table opens Change Units for that column
     Private Sub GRD_Output_DoubleClick(sender As Object, e As EventArgs) Handles GRD_PipeOutput.DoubleClick
         Dim Grid As AFTGrid = DirectCast(sender, AFTGrid)
         Dim IsPipe As Boolean = Grid Is GRD_PipeOutput
+        Dim Summary As summarygridEnum = GRDLST_Summary.IndexOf(TryCast(Grid, SummaryGrid))
         Dim Order() As OutputDisplayStruct = If(IsPipe, OutputData.DisplayOrderPipe, OutputData.DisplayOrderJct)
-        If Grid.MouseDownRow <> 0 OrElse Grid.MouseDownCol < 1 Then Return
-        For I As Integer = 1 To If(IsPipe, OutputData.NumPipeParamsUsed, OutputData.NumJctParamsUsed)
-            If Order(I).GridColumn <> Grid.MouseDownCol Then Continue For
-            Dim Param As OutputParameter = If(IsPipe, PipeOutputParams(Order(I).ParamID), JctOutputParams(Order(I).ParamID))
-            Using Form As New ChangeUnits_Form With {.ObjType = If(IsPipe, 2, 1), .OutputParameter = Order(I).ParamID, .DisplayOrderIndex = I, .ChangeColumn = Grid.MouseDownCol, .UsesUnits = Param.UsesUnits}
+        Dim Params() As OutputParameter = If(IsPipe, PipeOutputParams, JctOutputParams)
+        Dim NumUsed As Integer = If(IsPipe, OutputData.NumPipeParamsUsed, OutputData.NumJctParamsUsed)
+        Dim FirstCol As Integer = 1
+        'The pump and valve summaries are the summary tables the output fills; the pump's parameters follow its Results Diagram column
+        Select Case Summary
+            Case summarygridEnum.summarygridPump : Order = OutputData.DisplayOrderPumpSum : Params = PumpSumOutputParams : NumUsed = OutputData.NumPumpSumParamsUsed : FirstCol += OutputData.ShowResultsDiagCol
+            Case summarygridEnum.summarygridValve : Order = OutputData.DisplayOrderValveSum : Params = ValveSumOutputParams : NumUsed = OutputData.NumValveSumParamsUsed
+            Case Is >= 0 : Return
+        End Select
+        If Grid.MouseDownRow <> 0 OrElse Grid.MouseDownCol < FirstCol Then Return
+        For I As Integer = 1 To NumUsed
+            If Order(I).GridColumn + FirstCol - 1 <> Grid.MouseDownCol Then Continue For
+            Using Form As New ChangeUnits_Form With {.ObjType = If(Summary > 0, objtypesEnum.objtypeSummaryTables, If(IsPipe, 2, 1)), .SummaryGridIndex = Summary, .OutputParameter = Order(I).ParamID, .DisplayOrderIndex = I, .ChangeColumn = Grid.MouseDownCol, .UsesUnits = Params(Order(I).ParamID).UsesUnits}
                 Form.ShowDialog(Me)
             End Using
             Return

@@ -189,4 +189,37 @@ Public Class PumpSystemGraphTests
         Return Main
     End Function
 
+    ' A double-click on the Pump Summary's Vol. Flow heading opens Change Units (nothing opened), and
+    ' gal/hr picked there shows the column in gal/hr: its heading and the run's flow times 60.
+    <Fact>
+    Public Sub PumpSummaryFlowColumnTakesTheUnitsPickedInChangeUnits()
+        Dim Answer As New Timer With {.Interval = 200}
+        Dim Main = RunPumpModel(Answer, Nothing)
+        Dim Chooser As New Timer With {.Interval = 100}
+        Try
+            Answer.Stop()
+            Dim Grid = GlobalDeclarations.FORMOutput.GRDLST_Summary(1)
+            Dim Head = Function(C As Integer) Grid.TextMatrix(0, C).Replace(vbCr, "").Replace(vbLf, " ")
+            Grid.MouseDownRow = 0
+            Grid.MouseDownCol = Enumerable.Range(1, Grid.Cols - 1).First(Function(C) Head(C).StartsWith("Vol. Flow"))
+            AddHandler Chooser.Tick, Sub()
+                                         For Each Units In Application.OpenForms.OfType(Of ChangeUnits_Form)().ToList()
+                                             Units.LST_Units.SelectedIndex = Units.LST_Units.FindStringExact("gal/hr")
+                                             Units.BTN_OK.PerformClick()
+                                         Next
+                                     End Sub
+            Chooser.Start()
+            GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Grid, {EventArgs.Empty})
+            Assert.Equal("Vol. Flow (gal/hr)", Head(Grid.MouseDownCol))
+            Dim Q = GlobalDeclarations.PipeObj(1).OutputFlowPipe / GlobalDeclarations.PipeObj(1).rho * 448.83 * 60
+            Assert.InRange(Val(Grid.TextMatrix(1, Grid.MouseDownCol)) / Q, 0.999, 1.001)
+        Finally
+            Chooser.Dispose()
+            Answer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
