@@ -4287,8 +4287,9 @@ Partial Module GlobalDeclarations
         ASME_80_6_F_and_D = 6
     End Enum
 
+    ' The first finite tank type: Tank.TankType 1 (open) and 2 (closed); 0 is the infinite reservoir
     Friend Enum tankFinTankTypeEnum
-        tankFinTankVertical = 0
+        tankFinTankVertical = 1
     End Enum
 
     Friend Enum TankTypeEnum

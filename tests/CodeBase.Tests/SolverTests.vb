@@ -195,4 +195,37 @@ Public Class SolverTests
         Main.Dispose()
     End Sub
 
+    ' The pump of PumpSystemGraphTests.RunPumpModel set in its window to Variable Speed, controlling
+    ' its Discharge Pressure at 30 psig (Always, Static), runs forward with its setpoint at the
+    ' discharge: each reservoir counted as a finite tank, and the tank update moved the suction
+    ' pressure into the pump's node, so the run put 30 psig at the suction and ran backwards.
+    <Fact>
+    Public Sub PumpControllingItsDischargePressureRunsForwardWithItsSetpointAtTheDischarge()
+        Dim Answer As New Timer With {.Interval = 200}, Again As New Timer With {.Interval = 200}
+        Dim Main = PumpSystemGraphTests.RunPumpModel(Answer, Nothing)
+        Try
+            Answer.Stop()
+            AddHandler Again.Tick, Sub() Application.OpenForms.Cast(Of Form).ToList().ForEach(AddressOf SpecWindowTests.AnswerRunWindows)
+            Again.Start()
+            Using Pump = ModelFileRoundTripTests.PumpWindow(2)
+                Pump.OPT_Speed_Variable.Checked = True
+                Pump.OPT_ControlType_DischargePressure.Checked = True
+                Pump.TXT_ControlSetpoint.Text = "30"
+                Pump.CMB_ControlSetpointUnits.AFTListSetSelectedItem("psig")
+                Pump.OPT_ControlExceed_Always.Checked = True
+                Pump.OPT_StagnationControl_Static.Checked = True
+                Pump.BTN_OK.PerformClick()
+            End Using
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            Assert.True(CodeBase.GlobalDeclarations.PipeObj(2).OutputFlowPipe > 1)
+            Assert.InRange(CodeBase.GlobalDeclarations.PipeObj(2).OutputPressureStag(1), 44.65, 44.75) ' 30 psig
+        Finally
+            Answer.Dispose()
+            Again.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class

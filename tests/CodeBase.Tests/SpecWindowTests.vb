@@ -273,7 +273,7 @@ Public Class SpecWindowTests
                                                                        End Sub
 
     ' Confirms the clearing of a run's results and views the run's output
-    Private Shared Sub AnswerRunWindows(ByVal F As Form)
+    Friend Shared Sub AnswerRunWindows(ByVal F As Form)
         If TypeOf F Is General_RadioButtons_Form AndAlso F.Visible Then F.BeginInvoke(Sub() DirectCast(F, General_RadioButtons_Form).BTN_OK.PerformClick())
         If F Is GlobalDeclarations.FORMSolutionProgress AndAlso F.Visible AndAlso GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.Enabled Then F.BeginInvoke(Sub() GlobalDeclarations.FORMSolutionProgress.BTN_ViewOutput.PerformClick())
     End Sub
