@@ -352,8 +352,8 @@ Partial Friend Class Pump_Form
         Me.OPT_ControlType_SuctionHead = New System.Windows.Forms.RadioButton With {.Name = "OPT_ControlType_SuctionHead", .Text = "Control Type Suction Head", .AutoSize = True, .Tag = 5}
         Me.OPT_ControlType_SuctionPressure = New System.Windows.Forms.RadioButton With {.Name = "OPT_ControlType_SuctionPressure", .Text = "Control Type Suction Pressure", .AutoSize = True, .Tag = 6}
         Me.OPT_ControlType_DischargePressure = New System.Windows.Forms.RadioButton With {.Name = "OPT_ControlType_DischargePressure", .Text = "Control Type Discharge Pressure", .AutoSize = True, .Tag = 4}
-        Me.OPT_StagnationControl_Static = New System.Windows.Forms.RadioButton With {.Name = "OPT_StagnationControl_Static", .Text = "Stagnation Control Static", .AutoSize = True}
-        Me.OPT_StagnationControl_Stagnation = New System.Windows.Forms.RadioButton With {.Name = "OPT_StagnationControl_Stagnation", .Text = "Stagnation Control Stagnation", .AutoSize = True}
+        Me.OPT_StagnationControl_Static = New System.Windows.Forms.RadioButton With {.Name = "OPT_StagnationControl_Static", .Text = "Stagnation Control Static", .AutoSize = True, .Tag = 1}
+        Me.OPT_StagnationControl_Stagnation = New System.Windows.Forms.RadioButton With {.Name = "OPT_StagnationControl_Stagnation", .Text = "Stagnation Control Stagnation", .AutoSize = True, .Tag = 0}
         Me.FRM_StagnationControl = New System.Windows.Forms.GroupBox With {.Name = "FRM_StagnationControl", .Text = "Stagnation Control"}
         Me.CMB_ControlSetpointUnits = New AFTUnitComboBox With {.Name = "CMB_ControlSetpointUnits"}
         Me.TXT_ControlSetpoint = New System.Windows.Forms.TextBox With {.Name = "TXT_ControlSetpoint"}

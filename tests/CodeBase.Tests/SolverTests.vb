@@ -198,7 +198,8 @@ Public Class SolverTests
     ' The pump of PumpSystemGraphTests.RunPumpModel set in its window to Variable Speed, controlling
     ' its Discharge Pressure at 30 psig (Always, Static), runs forward with its setpoint at the
     ' discharge: each reservoir counted as a finite tank, and the tank update moved the suction
-    ' pressure into the pump's node, so the run put 30 psig at the suction and ran backwards.
+    ' pressure into the pump's node, so the run put 30 psig at the suction and ran backwards; the
+    ' window stored Static as Stagnation.
     <Fact>
     Public Sub PumpControllingItsDischargePressureRunsForwardWithItsSetpointAtTheDischarge()
         Dim Answer As New Timer With {.Interval = 200}, Again As New Timer With {.Interval = 200}
@@ -218,7 +219,7 @@ Public Class SolverTests
             End Using
             GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
             Assert.True(CodeBase.GlobalDeclarations.PipeObj(2).OutputFlowPipe > 1)
-            Assert.InRange(CodeBase.GlobalDeclarations.PipeObj(2).OutputPressureStag(1), 44.65, 44.75) ' 30 psig
+            Assert.Equal(44.7, CodeBase.GlobalDeclarations.PipeObj(2).OutputPressureStatic(1), 2) ' 30 psig, static as picked
         Finally
             Answer.Dispose()
             Again.Dispose()
