@@ -120,6 +120,9 @@ Partial Friend Class Workspace_Form
         With JctObj(JctIndex)
             .CenterX = X
             .CenterY = Y
+            ' The Output Junctions default: a new junction, except a branch, saves its transient
+            ' data when the preference says so
+            .TransientOutput = GeneralPref.AlwaysSaveTransientJctData And JctType <> JunctionTypeEnum.BRANCH
         End With
 
         Call LoadAndSetupJctIcon(JctIndex, Me.DiagramWS, True, 0, ctrlkeydown)

@@ -193,4 +193,40 @@ Public Class ResultsTests
         End Try
     End Sub
 
+    ' The pump model's reservoirs and pump, dropped from the toolbox, save their transient data as
+    ' the Output Junctions box says by default (its preference was read by nothing, so Select Graph
+    ' Data listed no junction): after the transient run they are listed, and the pump's speed graphs
+    ' at the run's 100 %; the same model then runs steady, its pump's rise on its curve at the flow.
+    <Fact>
+    Public Sub DroppedJunctionsSaveTheirTransientDataByDefault()
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        TransientTests.RunPumpTransient(Nothing, Sub(Pump) Pump.TXT_Elevation.Text = "0", 1,
+            Sub(Messages)
+                Assert.Contains("Calculations complete.", Messages)
+                Dim Main = CodeBase.GlobalDeclarations.FORMMDI
+                GetType(CodeBase.MDIMain).GetMethod("tb_View_SelectGraphData_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_View_SelectGraphData, Nothing)})
+                Dim GraphData = CodeBase.GlobalDeclarations.FORMGraphData
+                GraphData.tab_Specs.SelectedTabPage = GraphData.tab_TransientJct
+                Assert.Equal({"J1 (Reservoir)", "J2 (Pump)", "J3 (Reservoir)"}, GraphData.lst_TransientJunctionsSelect.Items.Cast(Of Object).Select(Function(I) I.ToString()))
+                GraphData.lst_TransientJunctionsSelect.SelectedIndex = 1
+                GraphData.btn_TransientJunctionsAddJunction.PerformClick()
+                With GraphData.tvw_TransientJunctionParameters
+                    .tvw_Params.FocusedNode = .tvw_Params.Nodes(0)
+                    .CMB_Parameter.SelectedIndex = .CMB_Parameter.Items.Cast(Of Object).ToList().FindIndex(Function(O) O.ToString() = "Speed")
+                End With
+                GetType(CodeBase.GraphData_Form).GetMethod("mnuGenerate_Click", Flags).Invoke(GraphData, {Nothing, EventArgs.Empty})
+                Dim Speeds = CodeBase.GlobalDeclarations.FORMGraph.GRA_Data.Series.Cast(Of DevExpress.XtraCharts.Series)().Single(Function(S) S.Name = "Speed - J2").Points
+                Assert.All(Speeds.Cast(Of DevExpress.XtraCharts.SeriesPoint), Sub(P) Assert.Equal(100, P.Values(0), 2))
+                GraphData.Hide()
+                Messages.Clear()
+                Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeSteady
+                GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+                Assert.Contains("Calculations complete.", Messages)
+                With CodeBase.GlobalDeclarations.PipeObj(1)
+                    Dim Q = .OutputFlowPipe / .rho * 448.83, Rise = (CodeBase.GlobalDeclarations.PipeObj(2).OutputPressureStag(1) - .OutputPressureStag(2)) * 144 / .rho
+                    Assert.InRange(Rise, 100 - 0.01 * Q - 0.00002 * Q ^ 2 - 0.05, 100 - 0.01 * Q - 0.00002 * Q ^ 2 + 0.05)
+                End With
+            End Sub, False)
+    End Sub
+
 End Class

@@ -246,9 +246,10 @@ Public Class TransientTests
 
     ' The pump of PumpSystemGraphTests.RunPumpModel (Curve: further input in its curve window), at
     ' 1800 rpm and given its transient in its window by Typing, in a transient model run from 0 to
-    ' StopTime s with the sectioning searched and every junction's output kept; Ran reads the run's
-    ' messages and the model before it is cleared.
-    Private Shared Sub RunPumpTransient(ByVal Curve As Action(Of CodeBase.CurveFit_Form), ByVal Typing As Action(Of CodeBase.Pump_Form), ByVal StopTime As Single, ByVal Ran As Action(Of List(Of String)))
+    ' StopTime s with the sectioning searched and every junction's output kept (by the Output
+    ' Junctions default, and by Select All in its panel unless SelectJunctions is False); Ran reads
+    ' the run's messages and the model before it is cleared.
+    Friend Shared Sub RunPumpTransient(ByVal Curve As Action(Of CodeBase.CurveFit_Form), ByVal Typing As Action(Of CodeBase.Pump_Form), ByVal StopTime As Single, ByVal Ran As Action(Of List(Of String)), Optional ByVal SelectJunctions As Boolean = True)
         Dim Builder As New Timer With {.Interval = 200}, Closer As New Timer With {.Interval = 200}
         Dim Main = PumpSystemGraphTests.RunPumpModel(Builder, Curve)
         Builder.Stop()
@@ -258,7 +259,7 @@ Public Class TransientTests
                                     If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
                                         Sectioned = True
                                         CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
-                                        SaveAllJunctions(Setup)
+                                        If SelectJunctions Then SaveAllJunctions(Setup)
                                         Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
                                     End If
                                     For Each F In Application.OpenForms.OfType(Of CodeBase.General_RadioButtons_Form).Where(Function(R) R.Visible).ToList()
