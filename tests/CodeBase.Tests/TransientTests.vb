@@ -298,6 +298,15 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' The curve window's last column turned to power (5/65/75 hp), as the data check asks of a
+    ' curve pump with inertia in a transient model.
+    Private Shared Sub LastColumnAsPower(ByVal C As CodeBase.CurveFit_Form)
+        C.GRD_Data.StartEditing(1, 4)
+        CType(C.GRD_Data.Editor, ComboBox).SelectedItem = "Power"
+        GetType(ComboBox).GetMethod("OnDropDownClosed", Flags).Invoke(C.GRD_Data.Editor, {EventArgs.Empty})
+        C.GRD_Data.FinishEditing()
+    End Sub
+
     ' A curve pump tripped with inertia (Trip With Inertia and No Back Flow, which its Combined Check
     ' Valve opens, 1800 rpm, 2.5 lbm-ft2),
     ' its curve window's last column turned to power (5/65/75 hp) as its data check asks of a trip in
@@ -308,12 +317,7 @@ Public Class TransientTests
     ' it means to refuse efficiency data, so it stayed undefined).
     <Fact>
     Public Sub CurvePumpTrippedWithInertiaCoastsDown()
-        RunPumpTransient(Sub(C)
-                             C.GRD_Data.StartEditing(1, 4)
-                             CType(C.GRD_Data.Editor, ComboBox).SelectedItem = "Power"
-                             GetType(ComboBox).GetMethod("OnDropDownClosed", Flags).Invoke(C.GRD_Data.Editor, {EventArgs.Empty})
-                             C.GRD_Data.FinishEditing()
-                         End Sub,
+        RunPumpTransient(AddressOf LastColumnAsPower,
                          Sub(Pump)
                              Pump.FRM_CloseVelocity.AFTCheckBox.Checked = True
                              Pump.OPT_Trans_Trip.Checked = True
@@ -459,12 +463,7 @@ Public Class TransientTests
     ' this one was defined without it and stayed at speed 0).
     <Fact>
     Public Sub CurvePumpStartedOnItsTorqueTableTurns()
-        RunPumpTransient(Sub(C)
-                             C.GRD_Data.StartEditing(1, 4)
-                             CType(C.GRD_Data.Editor, ComboBox).SelectedItem = "Power"
-                             GetType(ComboBox).GetMethod("OnDropDownClosed", Flags).Invoke(C.GRD_Data.Editor, {EventArgs.Empty})
-                             C.GRD_Data.FinishEditing()
-                         End Sub,
+        RunPumpTransient(AddressOf LastColumnAsPower,
                          Sub(Pump)
                              Pump.FRM_CloseVelocity.AFTCheckBox.Checked = True ' Startup opens with it
                              Pump.OPT_Trans_Startup.Checked = True
