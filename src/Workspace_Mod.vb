@@ -145,8 +145,9 @@ Friend Module Workspace_Mod
         FORMWorkspace?.DiagramWS.Invalidate()
     End Sub
 
-    ' Empties the model: no pipes, no junctions, nothing on the Workspace.
+    ' Empties the model: no pipes, no junctions, nothing on the Workspace, nothing to undo or redo.
     Friend Sub ClearModelObjects()
+        UndoRedoManager = New UndoRedoMgr
         FORMWorkspace?.DiagramWS.Selection.Clear()
         FORMMDI?.UpdatePropertiesPanel(Nothing)
         For i As Integer = 1 To MaxPipeIndex
@@ -158,6 +159,7 @@ Friend Module Workspace_Mod
         MaxJctIndex = 0
         ReDim PipeObj(0)
         ReDim JctObj(0)
+        UpdateEditMenus()
     End Sub
 
     ' The data tooltip of the pipe (or junction) numbered Number, beside Ctl.

@@ -226,4 +226,50 @@ Public Class WorkspaceTests
         Main.Dispose()
     End Sub
 
+    ' Reservoir - pipe - reservoir drawn, J2 dragged and the model saved; File > Open of it (its
+    ' name typed into the Open dialog) starts with nothing to undo: Undo is off and two Edit > Undo
+    ' leave the opened model as it was (they moved J2 back and took P1, the earlier model's edits)
+    <Fact>
+    Public Sub AfterFileOpenFollowingEditsUndoIsOffAndTheOpenedModelKeepsItsObjects()
+        Dim Main = StartBehindTheGate()
+        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "UndoOpen" & Guid.NewGuid.ToString("N") & ".imp")
+        Dim Field = Function(Name As String) CType(GetType(FileDialog).GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Main.CMDialogOpen), Control)
+        Dim Answer As New Timer With {.Interval = 200}
+        AddHandler Answer.Tick, Sub()
+                                    Dim Box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Visible AndAlso F.Text = "Open Model")
+                                    If Box Is Nothing Then Return
+                                    Answer.Stop()
+                                    Box.BeginInvoke(Sub()
+                                                        Field("fileNameComboBox").Text = Path
+                                                        CType(Field("openSaveButton"), Button).PerformClick()
+                                                    End Sub)
+                                End Sub
+        Try
+            Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(100, 150))
+            Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(300, 150))
+            DrawPipe(New Point(100, 150), New Point(300, 150))
+            For Each Stage In {Tuple.Create("OnMouseDown", 150), Tuple.Create("OnMouseMove", 200), Tuple.Create("OnMouseUp", 250)}
+                GetType(Control).GetMethod(Stage.Item1, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(GlobalDeclarations.FORMWorkspace.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, 300, Stage.Item2, 0)})
+            Next
+            GlobalDeclarations.ProjectPathName = Path
+            GlobalDeclarations.ProjectName = IO.Path.GetFileName(Path)
+            Main.MNU_FileSave()
+            Answer.Start()
+            GetType(MDIMain).GetMethod("tb_File_Open_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_Open, Nothing)})
+            Assert.False(Main.tb_Workspace_Undo.Enabled)
+            For n = 1 To 2
+                GetType(MDIMain).GetMethod("tb_Workspace_Undo_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Workspace_Undo, Nothing)})
+            Next
+            Assert.Equal(Tuple.Create(2, 1, New PointF(300, 250)), Tuple.Create(GlobalDeclarations.MaxJctIndex, GlobalDeclarations.MaxPipeIndex, GlobalDeclarations.JctObj(2).GoJunction.Center))
+        Finally
+            Answer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+            For Each F As String In IO.Directory.GetFiles(IO.Path.GetDirectoryName(Path), IO.Path.GetFileNameWithoutExtension(Path) & "*")
+                IO.File.Delete(F)
+            Next
+        End Try
+    End Sub
+
 End Class
