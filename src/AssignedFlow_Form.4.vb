@@ -281,7 +281,7 @@ Partial Friend Class AssignedFlow_Form
 
     End Sub
 
-    Private Sub TAB_Specs_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub TAB_Specs_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TAB_Specs.SelectedPageChanged
         ' While a spec window is opening, tab changes only pump messages and skip every refresh
         ' below.
         If FORMWorkspace.OpeningSpecWindow Then

@@ -408,7 +408,7 @@ AfterTypeChecks:
     ''' This keeps the two tab sets in step: first with first and second with second. Any other
     ''' selection falls back to the first tabs.
     ''' </summary>
-    Private Sub TAB_Event_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub TAB_Event_Click(sender As System.Object, e As System.EventArgs) Handles TAB_Event.Click
 
         If TAB_Event_FirstEvent.IsSelected Then
             TAB_TransientData.SelectedTab = TAB_TransientData_FirstTransient
@@ -420,7 +420,7 @@ AfterTypeChecks:
 
     End Sub
 
-    Private Sub TAB_TransientData_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub TAB_TransientData_Click(sender As System.Object, e As System.EventArgs) Handles TAB_TransientData.Click
 
         If TAB_TransientData_FirstTransient.IsSelected Then
             TAB_Event.SelectedTab = TAB_Event_FirstEvent

@@ -89,4 +89,26 @@ Public Class ModelDataTests
         End Try
     End Sub
 
+    ' The assigned flow window's Status page, once chosen, names the flow rate while its box is
+    ' empty and no longer once it is typed (the page's list stayed empty).
+    <Fact>
+    Public Sub AssignedFlowStatusListNamesTheMissingFlow()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(3, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm = DirectCast(SpecWindowTests.OpenJunction(New AssignedFlow_Form, GlobalDeclarations.MaxJctIndex), AssignedFlow_Form)
+                Frm.TAB_Specs.SelectedTab = Frm.TAB_Status
+                Assert.Contains("Flow Rate", String.Join("|", Frm.LST_Undefined.Items.Cast(Of Object)))
+                Frm.TAB_Specs.SelectedTab = Frm.TAB_FlowModel
+                Frm.TXT_Flow.Text = "100"
+                Frm.TAB_Specs.SelectedTab = Frm.TAB_Status
+                Assert.DoesNotContain("Flow Rate", String.Join("|", Frm.LST_Undefined.Items.Cast(Of Object)))
+            End Using
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
