@@ -337,6 +337,8 @@ Friend Class ScenarioManager
         Dim Result As String = ActiveScenario.LoadScenario(True)
         ' A load that stopped part way leaves the workspace to be drawn as it is
         If Result <> "" Then FORMWorkspace.DiagramWS.EndUpdate()
+        ' Its junctions know their pipes' indexes, as drawn ones do, for the solver's set-up reads them
+        If Result = "" Then SolveMod.SetSolverObjConnectionIndexes()
         ' The scenario's run capability is set as it is loaded (the Analysis Setup's checklist), as for a model opened
         If Result = "" Then Call New AnalysisSetup.DataComplete().UpdateChecklistStatus()
         ' The layers take in the scenario's objects and show them, with their labels, as they say

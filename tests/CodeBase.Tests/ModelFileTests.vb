@@ -1,4 +1,5 @@
 Imports System.Globalization
+Imports System.Reflection
 Imports System.Threading
 Imports Xunit
 Imports CodeBase
@@ -34,6 +35,40 @@ Public Class ModelFileTests
             Assert.Equal(Elevation, E)
         Finally
             Thread.CurrentThread.CurrentCulture = Saved
+        End Try
+    End Sub
+
+    ' A pump model with its Combined Check Valve, run and saved with its results (File > Save), opens
+    ' again (File > 1) with its results and no new entry in the error log (the opened junctions had no
+    ' pipe indexes, so setting up the results logged a NullReferenceException at the valve's close flow).
+    <Fact>
+    Public Sub SavedCheckValvePumpWithResultsOpensWithoutAnErrorLogged()
+        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "CheckValvePump" & Guid.NewGuid.ToString("N") & ".imp")
+        Dim Log As String = IO.Path.Combine(CommonFiles.UserDataFolder(), "ErrorLog.csv")
+        Dim Entries = Function() If(IO.File.Exists(Log), IO.File.ReadAllLines(Log).Length, 0)
+        Try
+            TransientTests.RunPumpTransient(Nothing, Sub(Pump)
+                                                         Pump.FRM_CloseVelocity.AFTCheckBox.Checked = True
+                                                         For Each J In {1, 3} ' the reservoirs' windows OK'd, as they give them their depth units
+                                                             Using Tank = SpecWindowTests.OpenJunction(New Tank_Form, J) : CType(Tank, Tank_Form).BTN_OK.PerformClick() : End Using
+                                                         Next
+                                                     End Sub, 1,
+                Sub(Messages)
+                    Assert.Contains("Calculations complete.", Messages)
+                    Dim Main = GlobalDeclarations.FORMMDI
+                    GlobalDeclarations.ProjectPathName = Path : GlobalDeclarations.ProjectName = IO.Path.GetFileName(Path)
+                    Main.MNU_FileSave()
+                    Main.MNU_FileNew()
+                    Dim Before As Integer = Entries()
+                    GlobalDeclarations.LastFile(1) = Path
+                    GetType(MDIMain).GetMethod("tb_File_Previous_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_Previous1, Nothing)})
+                    Assert.NotEqual(0, ComponentData.OutputData.IsThereOutput)
+                    Assert.Equal(Before, Entries())
+                End Sub)
+        Finally
+            For Each F As String In IO.Directory.GetFiles(IO.Path.GetDirectoryName(Path), IO.Path.GetFileNameWithoutExtension(Path) & ".*")
+                IO.File.Delete(F)
+            Next
         End Try
     End Sub
 
