@@ -326,8 +326,8 @@ Partial Friend Class Pump_Form
         Me.LBL_PolytropicConstant = New System.Windows.Forms.Label With {.Name = "LBL_PolytropicConstant", .Text = "Polytropic Constant", .AutoSize = True}
         Me.LBL_ThermalComment = New System.Windows.Forms.Label With {.Name = "LBL_ThermalComment", .Text = "Thermal Comment", .AutoSize = True}
         Me.FRM_CompressionThermodynamics = New System.Windows.Forms.GroupBox With {.Name = "FRM_CompressionThermodynamics", .Text = "Compression Thermodynamics"}
-        Me.OPT_DeltaPressureType_Head = New System.Windows.Forms.RadioButton With {.Name = "OPT_DeltaPressureType_Head", .Text = "Delta Pressure Type Head", .AutoSize = True}
-        Me.OPT_DeltaPressureType_Pressure = New System.Windows.Forms.RadioButton With {.Name = "OPT_DeltaPressureType_Pressure", .Text = "Delta Pressure Type Pressure", .AutoSize = True}
+        Me.OPT_DeltaPressureType_Head = New System.Windows.Forms.RadioButton With {.Name = "OPT_DeltaPressureType_Head", .Text = "Delta Pressure Type Head", .AutoSize = True, .Tag = 0}
+        Me.OPT_DeltaPressureType_Pressure = New System.Windows.Forms.RadioButton With {.Name = "OPT_DeltaPressureType_Pressure", .Text = "Delta Pressure Type Pressure", .AutoSize = True, .Tag = 1}
         Me.TXT_DeltaPressure = New System.Windows.Forms.TextBox With {.Name = "TXT_DeltaPressure"}
         Me.CMB_DeltaPressureUnits = New AFTUnitComboBox With {.Name = "CMB_DeltaPressureUnits"}
         Me.LBL_CloseVelocity = New System.Windows.Forms.Label With {.Name = "LBL_CloseVelocity", .Text = "Close Velocity", .AutoSize = True}

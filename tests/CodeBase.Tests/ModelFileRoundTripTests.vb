@@ -285,6 +285,32 @@ Public Class ModelFileRoundTripTests
         End Try
     End Sub
 
+    ' A pump's Combined Check Valve with its Delta Pressure to Re-Open picked as Pressure, 1 psid,
+    ' comes back so when its window is opened again (it came back on Head with 0 feet: OK stored the
+    ' option's place in the frame, 0, which the window's load and the solver read as head).
+    <Fact>
+    Public Sub DeltaPressureToReOpenComesBackAsTyped()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm = PumpWindow(1)
+                Frm.FRM_CloseVelocity.AFTCheckBox.Checked = True
+                Frm.OPT_DeltaPressureType_Pressure.Checked = True
+                Frm.TXT_DeltaPressure.Text = "1"
+                Frm.CMB_DeltaPressureUnits.Text = "psid"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Using Frm = PumpWindow(1)
+                Assert.True(Frm.OPT_DeltaPressureType_Pressure.Checked)
+                Assert.Equal("1", Frm.TXT_DeltaPressure.Text)
+            End Using
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' The pump window of the junction of index Index, shown as a double click on it shows it.
     Friend Shared Function PumpWindow(Index As Integer) As Pump_Form
         Dim Frm As New Pump_Form With {.cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = Index}
