@@ -110,8 +110,8 @@ Partial Friend Class Pump_Form
         Me.CHK_PreventBackRotation = New System.Windows.Forms.CheckBox With {.Name = "CHK_PreventBackRotation", .Text = "Prevent Back Rotation", .AutoSize = True}
         Me.TXT_SubmergedPressure = New System.Windows.Forms.TextBox With {.Name = "TXT_SubmergedPressure"}
         Me.CMB_SubmergedPressureUnits = New AFTUnitComboBox With {.Name = "CMB_SubmergedPressureUnits"}
-        Me.OPT_SubmergedPressureType_Head = New System.Windows.Forms.RadioButton With {.Name = "OPT_SubmergedPressureType_Head", .Text = "Submerged Pressure Type Head", .AutoSize = True}
-        Me.OPT_SubmergedPressureType_Pressure = New System.Windows.Forms.RadioButton With {.Name = "OPT_SubmergedPressureType_Pressure", .Text = "Submerged Pressure Type Pressure", .AutoSize = True}
+        Me.OPT_SubmergedPressureType_Head = New System.Windows.Forms.RadioButton With {.Name = "OPT_SubmergedPressureType_Head", .Text = "Submerged Pressure Type Head", .AutoSize = True, .Tag = 0}
+        Me.OPT_SubmergedPressureType_Pressure = New System.Windows.Forms.RadioButton With {.Name = "OPT_SubmergedPressureType_Pressure", .Text = "Submerged Pressure Type Pressure", .AutoSize = True, .Tag = 1}
         Me.LBL_SubmergedPressure = New System.Windows.Forms.Label With {.Name = "LBL_SubmergedPressure", .Text = "Submerged Pressure", .AutoSize = True}
         Me.FRM_SubmergedPump = New AFTCheckedGroupBox With {.Name = "FRM_SubmergedPump", .Text = "Submerged Pump"}
         Me.OPT_Stagnation_Stagnation = New System.Windows.Forms.RadioButton With {.Name = "OPT_Stagnation_Stagnation", .Text = "Stagnation Stagnation", .AutoSize = True}
@@ -165,7 +165,7 @@ Partial Friend Class Pump_Form
         Me.LBL_PAT_TurbineSpeedRPM = New System.Windows.Forms.Label With {.Name = "LBL_PAT_TurbineSpeedRPM", .Text = "PAT Turbine Speed RPM", .AutoSize = True}
         Me.LBL_PAT_TurbineSpeed = New System.Windows.Forms.Label With {.Name = "LBL_PAT_TurbineSpeed", .Text = "PAT Turbine Speed", .AutoSize = True}
         Me.TXT_PAT_RatedTurbineSpeed = New System.Windows.Forms.TextBox With {.Name = "TXT_PAT_RatedTurbineSpeed"}
-        Me.OPT_SubmergedPressureType_Surface = New System.Windows.Forms.RadioButton With {.Name = "OPT_SubmergedPressureType_Surface", .Text = "Submerged Pressure Type Surface", .AutoSize = True}
+        Me.OPT_SubmergedPressureType_Surface = New System.Windows.Forms.RadioButton With {.Name = "OPT_SubmergedPressureType_Surface", .Text = "Submerged Pressure Type Surface", .AutoSize = True, .Tag = 2}
         Me.TXT_SubmergedDepth = New System.Windows.Forms.TextBox With {.Name = "TXT_SubmergedDepth"}
         Me.CMB_SubmergedDepthUnits = New AFTUnitComboBox With {.Name = "CMB_SubmergedDepthUnits"}
         Me.LBL_SubmergedDepth = New System.Windows.Forms.Label With {.Name = "LBL_SubmergedDepth", .Text = "Submerged Depth", .AutoSize = True}

@@ -41,10 +41,11 @@ Partial Friend Class Pump_Form
     Private Const RotationalInertiaNotSpecified As Integer = 0, RotationalInertiaExact As Integer = 1, InertiaTypeUnknown As Integer = 0
     'PD_FlowrateType: fixed (0), periodic simple (1), periodic from the cylinder geometry (2)
     Private Const RateTypeCylinderGeom As Integer = 2
+    'SubmergedPump: stored -1 for True, as Visual Basic's TriState (UseDefault -2)
     Friend Enum BooleanOption
-        BooleanOptionUnknown = -1
+        BooleanOptionUnknown = -2
         BooleanOptionFalse = 0
-        BooleanOptionTrue = 1
+        BooleanOptionTrue = -1
     End Enum
     'MaxEfficiencyType
     Friend NotInheritable Class JunctionPump
