@@ -166,8 +166,8 @@ Partial Friend Class SurgeTank_Form
         Me.FRM_DeltaPressureType = New System.Windows.Forms.GroupBox With {.Name = "FRM_DeltaPressureType", .Text = "Delta Pressure Type"}
         Me.CMB_DeltaPressureUnits = New AFTUnitComboBox With {.Name = "CMB_DeltaPressureUnits"}
         Me.TXT_DeltaPressure = New System.Windows.Forms.TextBox With {.Name = "TXT_DeltaPressure"}
-        Me.OPT_DeltaPressureType_Pressure = New System.Windows.Forms.RadioButton With {.Name = "OPT_DeltaPressureType_Pressure", .Text = "Delta Pressure Type Pressure", .AutoSize = True}
-        Me.OPT_DeltaPressureType_Head = New System.Windows.Forms.RadioButton With {.Name = "OPT_DeltaPressureType_Head", .Text = "Delta Pressure Type Head", .AutoSize = True}
+        Me.OPT_DeltaPressureType_Pressure = New System.Windows.Forms.RadioButton With {.Name = "OPT_DeltaPressureType_Pressure", .Text = "Delta Pressure Type Pressure", .AutoSize = True, .Tag = 1}
+        Me.OPT_DeltaPressureType_Head = New System.Windows.Forms.RadioButton With {.Name = "OPT_DeltaPressureType_Head", .Text = "Delta Pressure Type Head", .AutoSize = True, .Tag = 0}
         Me.TXT_CheckValveCv = New System.Windows.Forms.TextBox With {.Name = "TXT_CheckValveCv"}
         Me.TXT_TankHeight = New System.Windows.Forms.TextBox With {.Name = "TXT_TankHeight"}
         Me.CMB_TankHeightUnits = New AFTUnitComboBox With {.Name = "CMB_TankHeightUnits"}

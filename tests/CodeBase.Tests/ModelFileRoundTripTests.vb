@@ -311,6 +311,34 @@ Public Class ModelFileRoundTripTests
         End Try
     End Sub
 
+    ' A surge tank's Check Valve with its Delta Pressure to Reopen picked as Pressure, 1 psid, comes
+    ' back so when its window is opened again (it came back on Head with no value: OK stored the
+    ' option's place in the frame, 0, which the window's load and the solver read as head).
+    <Fact>
+    Public Sub SurgeTankDeltaPressureToReopenComesBackAsTyped()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(24, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm = CType(SpecWindowTests.OpenJunction(New SurgeTank_Form, 1), SurgeTank_Form)
+                Frm.TXT_TankArea.Text = "10" : Frm.TXT_TankHeight.Text = "20"
+                Frm.FRM_CheckValve.AFTCheckBox.Checked = True
+                Frm.TXT_CheckValveCv.Text = "500" : Frm.TXT_ReferencePressure.Text = "5"
+                Frm.OPT_DeltaPressureType_Pressure.Checked = True
+                Frm.TXT_DeltaPressure.Text = "1"
+                Frm.CMB_DeltaPressureUnits.Text = "psid"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Using Frm = CType(SpecWindowTests.OpenJunction(New SurgeTank_Form, 1), SurgeTank_Form)
+                Assert.True(Frm.OPT_DeltaPressureType_Pressure.Checked)
+                Assert.Equal("1", Frm.TXT_DeltaPressure.Text)
+            End Using
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' The pump window of the junction of index Index, shown as a double click on it shows it.
     Friend Shared Function PumpWindow(Index As Integer) As Pump_Form
         Dim Frm As New Pump_Form With {.cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = Index}
