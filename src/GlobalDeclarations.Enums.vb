@@ -1972,9 +1972,9 @@ Partial Module GlobalDeclarations
         jctstatusAlwaysControl = 1
         jctstatusAdequate = 2
         jctstatusInadequate = 3
-        jctstatusClosed = 4
-        CLOSED_ = 4
-        jctstatusClosing = 5
+        jctstatusClosed = 5
+        CLOSED_ = 5
+        jctstatusClosing = 4
         jctstatusOpening = 6
         jctstatusRunoutPDF = 7
         jctstatusReliefOpen = 7

@@ -229,4 +229,36 @@ Public Class SolverTests
         End Try
     End Sub
 
+    ' The same pump set in its window to Pump Off, Flow Through with its Combined Check Valve: the
+    ' 50 ft reservoir drives the flow back, the check valve closes, and the re-run holds the pump's
+    ' leg at no flow, each side at its reservoir's static pressure (the closed state was cleared
+    ' before the re-run, which passed -92.67 gal/min back through the pump).
+    <Fact>
+    Public Sub SteadyRunOfAPumpWhoseCheckValveClosesHasNoReverseFlowThroughIt()
+        Dim Answer As New Timer With {.Interval = 200}, Again As New Timer With {.Interval = 200}
+        Dim Main = PumpSystemGraphTests.RunPumpModel(Answer, Nothing)
+        Try
+            Answer.Stop()
+            AddHandler Again.Tick, Sub() Application.OpenForms.Cast(Of Form).ToList().ForEach(AddressOf SpecWindowTests.AnswerRunWindows)
+            Again.Start()
+            Using Pump = ModelFileRoundTripTests.PumpWindow(2)
+                Pump.FRM_CloseVelocity.AFTCheckBox.Checked = True
+                Pump.OPT_SpecialCondition_OffWithFlow.Checked = True
+                Pump.BTN_OK.PerformClick()
+            End Using
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            Assert.True(CodeBase.GlobalDeclarations.JctObj(2).JPump.IntegralCheckValveClosed)
+            For Each P In {Tuple.Create(1, 2, 10.0), Tuple.Create(2, 1, 50.0)} ' pipe, its end at the pump, its reservoir's level
+                Assert.Equal(0, CodeBase.GlobalDeclarations.PipeObj(P.Item1).OutputFlowPipe, 3)
+                Assert.Equal(14.696 + P.Item3 * 62.3 / 144, CodeBase.GlobalDeclarations.PipeObj(P.Item1).OutputPressureStag(P.Item2), 2)
+            Next
+        Finally
+            Answer.Dispose()
+            Again.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
