@@ -182,7 +182,7 @@ Partial Friend Class JunctionCommon
         jPATIsOpenEarly = 10
     End Enum
 
-    'ModelStatus values past the junction states (jctstatusEnum); JunctionClosed is jctstatusClosed.
+    'ModelStatus values past the junction states (jctstatusEnum).
     Friend Enum ModelStatusEnum
         JunctionClosed = 4
         MinorLoss = 10

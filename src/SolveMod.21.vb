@@ -564,7 +564,7 @@ Partial Module SolveMod
                         .ModelStatus = 1
                         .JPump.PumpState = 1 'Active
                     ElseIf .ModelStatus = 5 Then
-                        .JPump.PumpState = jctstatusEnum.jctstatusClosed  'Active
+                        .JPump.PumpState = jctstatusEnum.jctstatusClosed  'Closed by the solver
                     Else
                         .JPump.PumpState = 0
                     End If

@@ -643,7 +643,7 @@ Partial Module SolveMod
                         End Select
 
                         'Check for integral check valves that are closed during steady state
-                        If .IntegralCheckValve And .PumpState = jctstatusEnum.jctstatusClosed Then
+                        If .IntegralCheckValve And (.PumpState = 1 Or .PumpState = jctstatusEnum.jctstatusClosed) Then
                             Dim argColl = New List(Of String)
                             argColl.Add(GlobalDeclarations.JctObj(cPRJunct).NumberAndName)
                             MessageManager.addMessage(MessageMgr.messageTypeEnum.PumpCombinedCheckValveClosedInSteadySt, argColl, GlobalDeclarations.JctObj(cPRJunct).Number)
