@@ -14,7 +14,7 @@ Friend Class Renumber_UC
     Public Sub New()
         Visible = False
         AddOptions(FRM_ObjectRenumber, "Junctions", "Pipes", "Pipes and upstream junctions", "Pipes and downstream junctions")
-        AddOptions(FRM_NumberConflicts, "Skip numbers used in parent scenarios", "Swap with the object using the number")
+        AddOptions(FRM_NumberConflicts, "Swap with the object using the number", "Skip numbers in use")
         Dim Numbers As New TableLayoutPanel With {.Dock = DockStyle.Top, .Height = 56, .ColumnCount = 2}
         Numbers.Controls.AddRange(New Control() {New Label With {.Text = "Next number", .AutoSize = True}, TXT_NextNumber, New Label With {.Text = "Increment", .AutoSize = True}, TXT_RenumberIncrement})
         Controls.AddRange(New Control() {Numbers, FRM_NumberConflicts, FRM_ObjectRenumber})

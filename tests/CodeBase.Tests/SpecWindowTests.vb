@@ -287,4 +287,31 @@ Public Class SpecWindowTests
         Assert.InRange(Rise, 0.81 * (100 - 0.01 * Q - 0.00002 * Q ^ 2) - 0.05, 0.81 * (100 - 0.01 * Q - 0.00002 * Q ^ 2) + 0.05)
     End Sub
 
+    ' Edit > Renumber Wizard, Junctions, next number 1, "Swap with the object using the number":
+    ' the third junction clicked on the renumbering overview takes 1 and the first junction its 3
+    <Fact>
+    Public Sub RenumberSwapOptionSwapsTheNumberInUse()
+        Dim Main = StartBehindTheGate()
+        Try
+            For Each X In {100, 250, 400}
+                GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(2, GlobalDeclarations.JunctionTypeEnum), X, 100, 0, False, Nothing, "")
+            Next
+            GetType(MDIMain).GetMethod("tb_Edit_RenumberWizard_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Edit_RenumberWizard, Nothing)})
+            Main.Renumberer.FRM_ObjectRenumber.Controls.OfType(Of RadioButton).Single(Function(R) R.Text = "Junctions").Checked = True
+            Main.Renumberer.FRM_NumberConflicts.Controls.OfType(Of RadioButton).Single(Function(R) R.Text = "Swap with the object using the number").Checked = True
+            Main.Renumberer.TXT_NextNumber.Text = "1"
+            Dim View = GlobalDeclarations.FORMWorkspace.DiagramRenumber
+            Dim At = GlobalDeclarations.JctObj(3).GoJunction.Center
+            Dim Click As New MouseEventArgs(MouseButtons.Left, 1, CInt((At.X - View.DocPosition.X) * View.DocScale), CInt((At.Y - View.DocPosition.Y) * View.DocScale), 0)
+            For Each Name In {"OnMouseDown", "OnMouseUp"}
+                GetType(Control).GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(View, {Click})
+            Next
+            GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(View, {EventArgs.Empty})
+            Assert.Equal(1, GlobalDeclarations.JctObj(3).Number)
+            Assert.Equal(3, GlobalDeclarations.JctObj(1).Number)
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class
