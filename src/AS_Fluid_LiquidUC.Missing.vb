@@ -30,8 +30,8 @@ Partial Class AS_Fluid_LiquidUC
         HEAT_TRANSFER_PROPERTIES = fluidVariablePropertiesEnum.fluidVariablePropertiesHeatTransfer
         MULTIFLUID_HEAT_TRANSFER_PROPERTIES = fluidVariablePropertiesEnum.fluidVariablePropertiesHeatTransferMultiFluid
     End Enum
-    ' Property accuracy options (InterpolationAccuracy) and the Chempak phase options, in tab order.
-    Private Const INTERP_STANDARD As Integer = 0, INTERP_HIGH As Integer = 1
+    ' Property accuracy options (InterpolationAccuracy, as their Tags) and the Chempak phase options, in tab order.
+    Private Const INTERP_STANDARD As Integer = 2, INTERP_HIGH As Integer = 1
     Private Const LIQUID_PHASE As Integer = 0, GAS_PHASE As Integer = 1
     ' Independent variable type of a property table held at constant pressure.
     Private Const invartypeConstantPress As Integer = 1, invartypeConstantTemp As Integer = 0, invartypeConstantPressandTemp As Integer = 2

@@ -61,6 +61,8 @@ Partial Class AS_Fluid_LiquidUC
         Place(OPT_PropertyAccuracy_High, 10, 37, 120, 17, "Hi&gh", FRM_PropertyAccuracy)
         Place(OPT_MixtureFraction_Mass, 10, 18, 120, 17, "Ma&ss", FRM_MixFractionBasis)
         Place(OPT_MixtureFraction_Mole, 10, 37, 120, 17, "M&ole", FRM_MixFractionBasis)
+        ' The options' numbers as the system data, the solver and Chempak read them (High 1, Standard 2; Mass 1, Mole 2)
+        OPT_PropertyAccuracy_High.Tag = "1" : OPT_PropertyAccuracy_Standard.Tag = "2" : OPT_MixtureFraction_Mass.Tag = "1" : OPT_MixtureFraction_Mole.Tag = "2"
 
         Row = 0
         For Each r As Object() In New Object()() {

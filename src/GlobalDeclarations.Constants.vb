@@ -39,7 +39,7 @@ Partial Module GlobalDeclarations
     'Independent variable of fluid property tables
     Friend Const vartypeTemperature As Integer = 0, vartypeEnthalpy As Integer = 2, vartypeMoleFracGas As Integer = 3
     'Basis of mixture fractions
-    Friend Const FRACTYPE_MASS As Integer = 0, FRACTYPE_MOLE As Integer = 1
+    Friend Const FRACTYPE_MASS As Integer = 1, FRACTYPE_MOLE As Integer = 2
     'Binary mixture property sets, numbered after the fluid types
     Friend Const BINARYMIX_CHEMPAK_SATURATED_LIQUID As Integer = 101, BINARYMIX_CHEMPAK_SUBCOOLED_LIQUID As Integer = 102, BINARYMIX_CUSTOM_STEAM As Integer = 103,
         BINARYMIX_REFPROP_TWO_PHASE As Integer = 104, BINARYMIX_REFPROP_SUBCOOLED_LIQUID As Integer = 105

@@ -314,4 +314,39 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' Analysis Setup's Fluid panel, as Fluid on the toolbar opens it: a new model's Standard accuracy
+    ' and mass basis stay after OK, and Mole picked is stored as 2, the numbers the solver, the
+    ' output and Chempak read (Standard 2, Mass 1, Mole 2)
+    <Fact>
+    Public Sub FluidPanelKeepsAccuracyAndFractionBasis()
+        Dim Main = StartBehindTheGate()
+        Dim Seen As New HashSet(Of Form), Done As New HashSet(Of Form)
+        Dim Pick As Action(Of AS_Fluid_LiquidUC) = Nothing
+        Dim Closer As New Timer With {.Interval = 200}
+        AddHandler Closer.Tick, Sub()
+                                    For Each Window In Application.OpenForms.OfType(Of AnalysisSetup_Form).Where(Function(F) F.Visible AndAlso Not Seen.Add(F) AndAlso Done.Add(F)).ToList()
+                                        Window.BeginInvoke(Sub()
+                                                              If Pick IsNot Nothing Then Pick(CType(Window.PNL_SectionUCSpace.Controls(0), AS_Fluid_LiquidUC))
+                                                              Window.BTN_OK.PerformClick()
+                                                          End Sub)
+                                    Next
+                                End Sub
+        Dim Click = GetType(MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Try
+            Closer.Start()
+            Click.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_SystemProperties, Nothing)})
+            Assert.Equal(2, ComponentData.SystemData.InterpolationAccuracy)
+            Assert.Equal(1, ComponentData.SystemData.FractionUnitsType)
+            Pick = Sub(Fluid)
+                       Fluid.OPT_Database_Chempak.Checked = True
+                       Fluid.OPT_MixtureFraction_Mole.Checked = True
+                   End Sub
+            Click.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_SystemProperties, Nothing)})
+            Assert.Equal(2, ComponentData.SystemData.FractionUnitsType)
+        Finally
+            Closer.Dispose()
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class
