@@ -287,4 +287,66 @@ Public Class SpecWindowTests
         Assert.InRange(Rise, 0.81 * (100 - 0.01 * Q - 0.00002 * Q ^ 2) - 0.05, 0.81 * (100 - 0.01 * Q - 0.00002 * Q ^ 2) + 0.05)
     End Sub
 
+    ' Edit > Renumber Wizard, Junctions, next number 1, "Swap with the object using the number":
+    ' the third junction clicked on the renumbering overview takes 1 and the first junction its 3
+    <Fact>
+    Public Sub RenumberSwapOptionSwapsTheNumberInUse()
+        Dim Main = StartBehindTheGate()
+        Try
+            For Each X In {100, 250, 400}
+                GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(2, GlobalDeclarations.JunctionTypeEnum), X, 100, 0, False, Nothing, "")
+            Next
+            GetType(MDIMain).GetMethod("tb_Edit_RenumberWizard_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Edit_RenumberWizard, Nothing)})
+            Main.Renumberer.FRM_ObjectRenumber.Controls.OfType(Of RadioButton).Single(Function(R) R.Text = "Junctions").Checked = True
+            Main.Renumberer.FRM_NumberConflicts.Controls.OfType(Of RadioButton).Single(Function(R) R.Text = "Swap with the object using the number").Checked = True
+            Main.Renumberer.TXT_NextNumber.Text = "1"
+            Dim View = GlobalDeclarations.FORMWorkspace.DiagramRenumber
+            Dim At = GlobalDeclarations.JctObj(3).GoJunction.Center
+            Dim Click As New MouseEventArgs(MouseButtons.Left, 1, CInt((At.X - View.DocPosition.X) * View.DocScale), CInt((At.Y - View.DocPosition.Y) * View.DocScale), 0)
+            For Each Name In {"OnMouseDown", "OnMouseUp"}
+                GetType(Control).GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(View, {Click})
+            Next
+            GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(View, {EventArgs.Empty})
+            Assert.Equal(1, GlobalDeclarations.JctObj(3).Number)
+            Assert.Equal(3, GlobalDeclarations.JctObj(1).Number)
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
+    ' Analysis Setup's Fluid panel, as Fluid on the toolbar opens it: a new model's Standard accuracy
+    ' and mass basis stay after OK, and Mole picked is stored as 2, the numbers the solver, the
+    ' output and Chempak read (Standard 2, Mass 1, Mole 2)
+    <Fact>
+    Public Sub FluidPanelKeepsAccuracyAndFractionBasis()
+        Dim Main = StartBehindTheGate()
+        Dim Seen As New HashSet(Of Form), Done As New HashSet(Of Form)
+        Dim Pick As Action(Of AS_Fluid_LiquidUC) = Nothing
+        Dim Closer As New Timer With {.Interval = 200}
+        AddHandler Closer.Tick, Sub()
+                                    For Each Window In Application.OpenForms.OfType(Of AnalysisSetup_Form).Where(Function(F) F.Visible AndAlso Not Seen.Add(F) AndAlso Done.Add(F)).ToList()
+                                        Window.BeginInvoke(Sub()
+                                                              If Pick IsNot Nothing Then Pick(CType(Window.PNL_SectionUCSpace.Controls(0), AS_Fluid_LiquidUC))
+                                                              Window.BTN_OK.PerformClick()
+                                                          End Sub)
+                                    Next
+                                End Sub
+        Dim Click = GetType(MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Try
+            Closer.Start()
+            Click.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_SystemProperties, Nothing)})
+            Assert.Equal(2, ComponentData.SystemData.InterpolationAccuracy)
+            Assert.Equal(1, ComponentData.SystemData.FractionUnitsType)
+            Pick = Sub(Fluid)
+                       Fluid.OPT_Database_Chempak.Checked = True
+                       Fluid.OPT_MixtureFraction_Mole.Checked = True
+                   End Sub
+            Click.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_SystemProperties, Nothing)})
+            Assert.Equal(2, ComponentData.SystemData.FractionUnitsType)
+        Finally
+            Closer.Dispose()
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class
