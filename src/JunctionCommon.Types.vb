@@ -199,7 +199,7 @@ Partial Friend Class JunctionCommon
         NoFlow = 1
         FailedOpen = 2
         IgnorePressureStagnation = 3
-        LocalInternalHead = 4
+        LocalInternalHead = 0
         jctSCDistal = 5
     End Enum
 

@@ -249,10 +249,32 @@ Public Class ValveExitTests
         Main.Dispose()
     End Sub
 
-    ' A 100 ft reservoir, 1000 ft of 6.065 in pipe, the junction dropped from Tool (its window, of
-    ' type T, opened by a double-click and given its data and OK by Typing), Length ft of pipe and a
-    ' 0 ft reservoir, run steady from Run Model; returns the run's messages.
-    Friend Shared Function RunBetweenReservoirs(Of T As Form)(ByVal Tool As ToolStripButton, ByVal Typing As Action(Of T), ByVal Length As Single) As List(Of String)
+    ' A check valve (K 1, closing at 0 ft/sec, typed into its window) between a 10 ft reservoir
+    ' upstream (1000 ft of pipe) and a 50 ft reservoir downstream (200 ft of pipe) closes in the steady
+    ' run and passes no flow (before the mend the run never checked its special junctions, and
+    ' -12.86 lbm/s went back through the open check valve).
+    <Fact>
+    Public Sub CheckValveAgainstReverseHeadClosesInTheSteadyRun()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Messages = RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10,
+                                                                        Sub(CV)
+                                                                            CV.OPT_Loss_KConstant.Checked = True : CV.TXT_Loss.Text = "1"
+                                                                            CV.TXT_CloseVelocity.Text = "0" : CV.TXT_DeltaPressure.Text = "1"
+                                                                            CV.BTN_OK.PerformClick()
+                                                                        End Sub, 200, 10, 50)
+        Assert.Contains("Check valve J2 (Check Valve) closed", Messages)
+        Assert.Equal(0, CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe, 3)
+        Assert.Equal(0, CodeBase.GlobalDeclarations.PipeObj(2).OutputFlowPipe, 3)
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+    ' An Upstream ft reservoir (100 unless told), 1000 ft of 6.065 in pipe, the junction dropped from
+    ' Tool (its window, of type T, opened by a double-click and given its data and OK by Typing),
+    ' Length ft of pipe and a Downstream ft reservoir (0 unless told), run steady from Run Model;
+    ' returns the run's messages.
+    Friend Shared Function RunBetweenReservoirs(Of T As Form)(ByVal Tool As ToolStripButton, ByVal Typing As Action(Of T), ByVal Length As Single, Optional ByVal Upstream As Single = 100, Optional ByVal Downstream As Single = 0) As List(Of String)
         Dim Main = CodeBase.GlobalDeclarations.FORMMDI, W = CodeBase.GlobalDeclarations.FORMWorkspace
         WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 150))
         WorkspaceTests.Drop(Tool, New Drawing.Point(300, 150))
@@ -273,7 +295,7 @@ Public Class ValveExitTests
             Closer.Start()
             W.WorkspaceJctIndex = 2
             W.IMG_Junction_DoubleClick(CodeBase.GlobalDeclarations.JctObj(2).GoJunction)
-            For Each J In {Tuple.Create(1, 100.0!), Tuple.Create(3, 0.0!)}
+            For Each J In {Tuple.Create(1, Upstream), Tuple.Create(3, Downstream)}
                 With CodeBase.GlobalDeclarations.JctObj(J.Item1).JTank
                     .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
                 End With
