@@ -211,6 +211,8 @@ Partial Friend Class Pump_Form
         CMB_TorqueUnits.Enabled = True
 
         If OPT_Trans_None.Checked = True Then Exit Sub
+        FRM_Event.Height = 370
+        TAB_Event.Height = 300
 
         ' Every control in the frame is hidden, then only the parameter combo and its label are
         ' shown again.
@@ -400,6 +402,8 @@ Partial Friend Class Pump_Form
         CMB_TorqueUnits.Enabled = True
 
         If OPT_Trans_None.Checked = True Then Exit Sub
+        FRM_Event.Height = 370
+        TAB_Event.Height = 300
 
 
         HideAllControlsinFrame(Me, FRM_EventTab_FirstEvent)

@@ -191,6 +191,7 @@ Partial Friend Class Tank_Form
 					EnableControlsInContainer(Me, FRM_Event, True, True, True)
 					EnableControlsInContainer(Me, FRM_TransientData, True, True, True)
 					EnableControlsInContainer(Me, FRM_TransientTab_FirstTransient, True, True, True)
+					EnableControlsInContainer(Me, TAB_TransientData_SecondTransient, True, True, True)
 					LoadTransientGridHeaders()
 			End Select
 

@@ -127,6 +127,25 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' A reservoir picked to start its transient by Dual Event Sequential takes its Second Transient
+    ' table: the table, hidden while the start was by time, stayed disabled.
+    <Fact>
+    Public Sub ReservoirSecondTransientTableIsOpenForInput()
+        Dim Main = StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(2, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm = DirectCast(OpenJunction(New Tank_Form, GlobalDeclarations.MaxJctIndex), Tank_Form)
+                Frm.TAB_Specs.SelectedTab = Frm.TAB_Transient
+                Frm.OPT_StartTransient_DualSequential.Checked = True
+                Frm.TAB_TransientData.SelectedTab = Frm.TAB_TransientData_SecondTransient
+                Assert.True(Frm.GRD_TransientData_SecondTransient.Enabled)
+                Assert.True(Frm.BTN_EditTransGrid_SecondTransient.Enabled)
+            End Using
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
     ' The four quadrant data typed in its window reaches the pump once the pump has a curve with
     ' efficiencies: the curve fit and the four quadrant window are answered as they open.
     <Fact>
