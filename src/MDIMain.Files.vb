@@ -54,6 +54,7 @@ Partial Class MDIMain
         FORMWorkspace.GISPlaceComponents(Ordered)
         'The junctions were placed without their change effects: the network is joined where its ends lie
         AutoConnectAll(True)
+        UpdateEditMenus()
     End Sub
 
     'A normal exit removes the lock file of the model it leaves

@@ -403,6 +403,7 @@ Partial Class MDIMain
     'Deletes the selected workspace objects
     Friend Sub MNU_EditDelete()
         FORMWorkspace.tb_P_Delete_Click(Me, EventArgs.Empty)
+        UpdateEditMenus()
     End Sub
 
     'Copies the selected workspace objects and places the copies beside them

@@ -42,19 +42,6 @@ Partial Class MDIMain
         MNU_EditUndo(True)
     End Sub
 
-    'The Workspace's keys: Ctrl+Z undo, Ctrl+Y redo, Ctrl+C copy and Ctrl+V paste
-    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
-        If ActiveMdiChild Is FORMWorkspace AndAlso FORMWorkspace IsNot Nothing AndAlso FORMWorkspace.DiagramWS.Focused AndAlso Not ViewerVersion Then
-            Select Case keyData
-                Case Keys.Control Or Keys.Z : MNU_EditUndo(False) : Return True
-                Case Keys.Control Or Keys.Y : MNU_EditUndo(True) : Return True
-                Case Keys.Control Or Keys.C : MNU_EditCopyObjects() : Return True
-                Case Keys.Control Or Keys.V : MNU_EditPaste() : Return True
-            End Select
-        End If
-        Return MyBase.ProcessCmdKey(msg, keyData)
-    End Function
-
     'Places a text annotation where the Workspace is clicked next
     Private Sub tb_Edit_CreateAnnotation_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_Edit_CreateAnnotation.ItemClick
         If PrimaryWindowActive = PrimaryWindowEnum.VISUAL_REPORT_WINDOW Then

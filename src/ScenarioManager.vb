@@ -343,6 +343,8 @@ Friend Class ScenarioManager
         If Result = "" Then Call New AnalysisSetup.DataComplete().UpdateChecklistStatus()
         ' The layers take in the scenario's objects and show them, with their labels, as they say
         If Result = "" Then LayerAddOrRemoveItems(False)
+        ' The Edit menu follows the objects loaded (Clear and the global edits)
+        Workspace_Mod.UpdateEditMenus()
         FORMMDI.displayStatus(CommonStrings.GetTrimmedScenarioName(CurrentPathName, "Scenario: "))
         Return Result
     End Function

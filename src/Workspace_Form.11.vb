@@ -106,6 +106,15 @@ Partial Class Workspace_Form
             Select Case e.KeyCode
                 Case Keys.A
                     DiagramWS.SelectAll()
+                ' Ctrl+Z and Ctrl+Y undo and redo as the Edit menu does (when it can), Ctrl+C copies and Ctrl+V pastes the selected objects
+                Case Keys.Z
+                    If Not ViewerVersion AndAlso FORMMDI.tb_Workspace_Undo.Enabled Then FORMMDI.MNU_EditUndo(False)
+                Case Keys.Y
+                    If Not ViewerVersion AndAlso FORMMDI.tb_Workspace_Redo.Enabled Then FORMMDI.MNU_EditUndo(True)
+                Case Keys.C
+                    If Not ViewerVersion Then FORMMDI.MNU_EditCopyObjects()
+                Case Keys.V
+                    If Not ViewerVersion Then FORMMDI.MNU_EditPaste()
             End Select
         End If
 

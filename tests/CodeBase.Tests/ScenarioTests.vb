@@ -62,6 +62,8 @@ Public Class ScenarioTests
                 F.ScenarioMgrControl1.FindScenarioNode("Base Scenario")
                 F.BTN_Load.PerformClick()
                 Assert.Equal(100.0!, PipeObj(1).LengthTotal)
+                ' the Edit menu follows the loaded model: Clear and the global edits are on
+                Assert.True(Main.tb_Edit_clear.Enabled AndAlso Main.tb_Edit_GlobalPipeEdit.Enabled AndAlso Main.tb_Edit_GlobalJunctionEdit.Enabled)
                 GetType(MDIMain).GetMethod("tb_Common_LastScenario_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_LastScenario, Nothing)})
                 Assert.Equal("Base Scenario,Child A", M.CurrentPathName)
                 Assert.Equal(250.0!, PipeObj(1).LengthTotal)

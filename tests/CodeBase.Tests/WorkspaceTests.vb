@@ -228,7 +228,8 @@ Public Class WorkspaceTests
 
     ' Reservoir - pipe - reservoir drawn, J2 dragged and the model saved; File > Open of it (its
     ' name typed into the Open dialog) starts with nothing to undo: Undo is off and two Edit > Undo
-    ' leave the opened model as it was (they moved J2 back and took P1, the earlier model's edits)
+    ' leave the opened model as it was (they moved J2 back and took P1, the earlier model's edits);
+    ' Edit > Delete of P1 then turns Undo on
     <Fact>
     Public Sub AfterFileOpenFollowingEditsUndoIsOffAndTheOpenedModelKeepsItsObjects()
         Dim Main = StartBehindTheGate()
@@ -261,6 +262,9 @@ Public Class WorkspaceTests
                 GetType(MDIMain).GetMethod("tb_Workspace_Undo_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Workspace_Undo, Nothing)})
             Next
             Assert.Equal(Tuple.Create(2, 1, New PointF(300, 250)), Tuple.Create(GlobalDeclarations.MaxJctIndex, GlobalDeclarations.MaxPipeIndex, GlobalDeclarations.JctObj(2).GoJunction.Center))
+            ' the Edit menu follows a delete: nothing left to delete, the delete to undo
+            EditDelete(Main, GlobalDeclarations.PipeObj(1).GoPipe)
+            Assert.Equal(Tuple.Create(False, True), Tuple.Create(Main.tb_Edit_Delete.Enabled, Main.tb_Workspace_Undo.Enabled))
         Finally
             Answer.Dispose()
             Main.MNU_FileNew()
