@@ -312,9 +312,9 @@ Partial Friend Class AS_Fluid_LiquidUC
             ' rather than in the accuracy frame's slot.
             FRM_MixFractionBasis.Left = 165
             FRM_PropertyAccuracy.Visible = True
-            FRM_PropertyAccuracy.Enabled = True
+            EnableControlsInContainer(Nothing, FRM_PropertyAccuracy)
             FRM_MixFractionBasis.Visible = True
-            FRM_MixFractionBasis.Enabled = True
+            EnableControlsInContainer(Nothing, FRM_MixFractionBasis)
 
             LastDatabaseChoice = 2
             ValidateControlInputs(Nothing, Nothing)

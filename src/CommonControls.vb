@@ -122,12 +122,17 @@ Friend Module CommonControls
     End Sub
 
     ' Turns every control inside the container on or off, text boxes as EnableTextBox does with the
-    ' same flags. The frame itself stays enabled so its caption reads; Form is not needed here.
+    ' same flags. The frame itself stays enabled so its caption reads. A checked frame's own tick is
+    ' left alone and its contents are turned on or off as the tick turns them, so that the tick brings
+    ' them back; Form is not needed here.
     Friend Sub EnableControlsInContainer(ByVal Form As Object, ByVal Container As Control, Optional ByVal Enabled As Boolean = True, Optional ByVal AlwaysDisabled As Boolean = False, Optional ByVal AlwaysEnabled As Boolean = False)
         If Container Is Nothing Then Exit Sub
         If Enabled Then Container.Enabled = True
         For Each c As Control In ControlsIn(Container)
-            If TypeOf c Is TextBoxBase Then
+            Dim CheckedFrame As AFTCheckedGroupBox = TryCast(c.Parent, AFTCheckedGroupBox)
+            If CheckedFrame IsNot Nothing AndAlso c Is CheckedFrame.AFTCheckBox Then
+                Continue For
+            ElseIf TypeOf c Is TextBoxBase AndAlso CheckedFrame Is Nothing Then
                 EnableTextBox(c, Enabled, AlwaysDisabled, AlwaysEnabled)
             Else
                 c.Enabled = Enabled

@@ -146,6 +146,25 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' A pump window, opened as the workspace opens it, takes a click on its Model Combined Check Valve
+    ' and Pump tick, and the tick opens its close velocity for typing and Trip: the window's arrangement
+    ' turned off all in the frame, the tick too, and left the boxes read-only under the tick.
+    <Fact>
+    Public Sub PumpCheckValveTickTakesAClick()
+        Dim Main = StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm = DirectCast(OpenJunction(New Pump_Form, GlobalDeclarations.MaxJctIndex), Pump_Form)
+                Assert.True(Frm.FRM_CloseVelocity.AFTCheckBox.Enabled)
+                Frm.FRM_CloseVelocity.AFTCheckBox.Checked = True
+                Assert.True(Frm.TXT_CloseVelocity.Enabled AndAlso Not Frm.TXT_CloseVelocity.ReadOnly)
+                Assert.True(Frm.OPT_Trans_Trip.Enabled)
+            End Using
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
     ' The four quadrant data typed in its window reaches the pump once the pump has a curve with
     ' efficiencies: the curve fit and the four quadrant window are answered as they open.
     <Fact>
@@ -335,11 +354,12 @@ Public Class SpecWindowTests
 
     ' Analysis Setup's Fluid panel, as Fluid on the toolbar opens it: a new model's Standard accuracy
     ' and mass basis stay after OK, and Mole picked is stored as 2, the numbers the solver, the
-    ' output and Chempak read (Standard 2, Mass 1, Mole 2)
+    ' output and Chempak read (Standard 2, Mass 1, Mole 2); Chempak picked opens its accuracy and basis
+    ' options (they stayed off, as the new model's panel had turned them off)
     <Fact>
     Public Sub FluidPanelKeepsAccuracyAndFractionBasis()
         Dim Main = StartBehindTheGate()
-        Dim Seen As New HashSet(Of Form), Done As New HashSet(Of Form)
+        Dim Seen As New HashSet(Of Form), Done As New HashSet(Of Form), ChempakOptionsOpen As Boolean
         Dim Pick As Action(Of AS_Fluid_LiquidUC) = Nothing
         Dim Closer As New Timer With {.Interval = 200}
         AddHandler Closer.Tick, Sub()
@@ -358,10 +378,12 @@ Public Class SpecWindowTests
             Assert.Equal(1, ComponentData.SystemData.FractionUnitsType)
             Pick = Sub(Fluid)
                        Fluid.OPT_Database_Chempak.Checked = True
+                       ChempakOptionsOpen = Fluid.OPT_PropertyAccuracy_High.Enabled AndAlso Fluid.OPT_MixtureFraction_Mole.Enabled
                        Fluid.OPT_MixtureFraction_Mole.Checked = True
                    End Sub
             Click.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_SystemProperties, Nothing)})
             Assert.Equal(2, ComponentData.SystemData.FractionUnitsType)
+            Assert.True(ChempakOptionsOpen)
         Finally
             Closer.Dispose()
             Finish(Main)
