@@ -157,7 +157,7 @@ AddLegToJctError:
                 RetVal = CInt(mvarInternalType.ValveState)
             Case GlobalDeclarations.jcttypeenum.jctPump
                 RetVal = CInt(mvarInternalType.PumpState)
-            Case GlobalDeclarations.jcttypeenum.jctReliefValve
+            Case GlobalDeclarations.jcttypeenum.jctReliefValve, GlobalDeclarations.jcttypeenum.jctCheckValve
                 RetVal = If(mvarInternalType.ValveState = 0, GlobalDeclarations.jctstatusEnum.jctstatusOpen, GlobalDeclarations.jctstatusEnum.jctstatusClosed)
             Case Else
                 ' Junctions other than valves and pumps always report CLOSED_.

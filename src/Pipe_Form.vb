@@ -64,6 +64,8 @@ Friend Class Pipe_Form
             .RoughnessUnits = FieldUnits(Roughness)
             .Wavespeed = FieldValue(Wavespeed)
             .WavespeedUnits = FieldUnits(Wavespeed)
+            ' The solver's diameter and areas follow the data, as the run and JoinPipes set them.
+            .ResetPipeIDandArea()
             .IsPipeDefined()
             .UpdateLabel(False)
         End With

@@ -256,24 +256,57 @@ Public Class ValveExitTests
     <Fact>
     Public Sub CheckValveAgainstReverseHeadClosesInTheSteadyRun()
         Dim Main = WorkspaceTests.StartBehindTheGate()
-        Dim Messages = RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10,
-                                                                        Sub(CV)
-                                                                            CV.OPT_Loss_KConstant.Checked = True : CV.TXT_Loss.Text = "1"
-                                                                            CV.TXT_CloseVelocity.Text = "0" : CV.TXT_DeltaPressure.Text = "1"
-                                                                            CV.BTN_OK.PerformClick()
-                                                                        End Sub, 200, 10, 50)
+        Dim Messages = RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10, CheckValveClosingAt("0"), 200, 10, 50)
         Assert.Contains("Check valve J2 (Check Valve) closed", Messages)
         Assert.Equal(0, CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe, 3)
+        Assert.Equal(0, CodeBase.GlobalDeclarations.PipeObj(2).OutputFlowPipe, 3)
+        Assert.Single(CodeBase.GlobalDeclarations.MessageManager.GetAllMessages(CodeBase.MessageMgr.messageTypeEnum.ChkValveClosed))
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+    ' The same check valve between a 100 ft reservoir upstream and a 50 ft one downstream stays open,
+    ' and no warning calls it closed (GetJctState read every check valve as closed, and the Warnings
+    ' page said "Check valve 2 is closed" beside its 104.8 gal/min).
+    <Fact>
+    Public Sub OpenCheckValveGivesNoClosedWarning()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10, CheckValveClosingAt("0"), 200, 100, 50)
+        Assert.True(CodeBase.GlobalDeclarations.PipeObj(2).OutputFlowPipe > 1)
+        Assert.Empty(CodeBase.GlobalDeclarations.MessageManager.GetAllMessages(CodeBase.MessageMgr.messageTypeEnum.ChkValveClosed))
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+    ' Closing at 3 ft/sec, the same valve between 100 ft and 50 ft closes in the model's first run, as
+    ' its open flow is slower (before the mend the pipe window left the pipes' solver areas 0 until a
+    ' run had set them, the first run's close flow was 0, and only a second run closed the valve).
+    <Fact>
+    Public Sub FirstRunClosesACheckValveBelowItsCloseVelocity()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Messages = RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10, CheckValveClosingAt("3"), 200, 100, 50)
+        Assert.Contains("Check valve J2 (Check Valve) closed", Messages)
         Assert.Equal(0, CodeBase.GlobalDeclarations.PipeObj(2).OutputFlowPipe, 3)
         Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()
     End Sub
 
+    ' A check valve's window given K 1, the close velocity (ft/sec) and 1 to reopen, then OK
+    Private Shared Function CheckValveClosingAt(ByVal CloseVelocity As String) As Action(Of CodeBase.CheckValve_Form)
+        Return Sub(CV)
+                   CV.OPT_Loss_KConstant.Checked = True : CV.TXT_Loss.Text = "1"
+                   CV.TXT_CloseVelocity.Text = CloseVelocity : CV.TXT_DeltaPressure.Text = "1"
+                   CV.BTN_OK.PerformClick()
+               End Sub
+    End Function
+
     ' An Upstream ft reservoir (100 unless told), 1000 ft of 6.065 in pipe, the junction dropped from
     ' Tool (its window, of type T, opened by a double-click and given its data and OK by Typing),
     ' Length ft of pipe and a Downstream ft reservoir (0 unless told), run steady from Run Model;
-    ' returns the run's messages.
+    ' the pipes typed into their windows; returns the run's messages.
     Friend Shared Function RunBetweenReservoirs(Of T As Form)(ByVal Tool As ToolStripButton, ByVal Typing As Action(Of T), ByVal Length As Single, Optional ByVal Upstream As Single = 100, Optional ByVal Downstream As Single = 0) As List(Of String)
         Dim Main = CodeBase.GlobalDeclarations.FORMMDI, W = CodeBase.GlobalDeclarations.FORMWorkspace
         WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 150))
@@ -281,11 +314,18 @@ Public Class ValveExitTests
         WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(500, 150))
         WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 150))
         WorkspaceTests.DrawPipe(New Drawing.Point(300, 150), New Drawing.Point(500, 150))
-        Dim Messages As New List(Of String), Typed As Boolean
+        Dim Messages As New List(Of String), Typed As Boolean, PipeLength As String = ""
         Using Closer As New Timer With {.Interval = 200}
             AddHandler Closer.Tick, Sub()
                                         Dim Window = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(F) F.Visible)
-                                        If Window Is Nothing Then
+                                        Dim PipeWindow = Application.OpenForms.OfType(Of CodeBase.Pipe_Form)().FirstOrDefault(Function(F) F.Visible)
+                                        If PipeWindow IsNot Nothing AndAlso PipeLength <> "" Then
+                                            For Each Entry In {Tuple.Create("Length", PipeLength), Tuple.Create("Inner Diameter", "6.065"), Tuple.Create("Absolute Roughness", "0.0018")}
+                                                PipeWindow.Fields.Single(Function(Field) Field.Title = Entry.Item1).TXT_Value.Text = Entry.Item2
+                                            Next
+                                            PipeLength = ""
+                                            PipeWindow.BeginInvoke(Sub() PipeWindow.BTN_OK.PerformClick())
+                                        ElseIf Window Is Nothing Then
                                             Answer(Messages)
                                         ElseIf Not Typed Then
                                             Typed = True
@@ -301,10 +341,8 @@ Public Class ValveExitTests
                 End With
             Next
             For Each P In {Tuple.Create(1, 1000.0!), Tuple.Create(2, Length)}
-                With CodeBase.GlobalDeclarations.PipeObj(P.Item1)
-                    .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(P.Item2, 0)
-                    .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
-                End With
+                PipeLength = P.Item2.ToString() : W.WorkspaceJctIndex = 0
+                W.LIN_Pipe_DblClick(0, 0, P.Item1)
             Next
             With CodeBase.ComponentData.SystemData
                 .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
