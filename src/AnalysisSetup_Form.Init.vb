@@ -3,6 +3,16 @@ Imports DevExpress.XtraBars.Navigation
 Partial Public Class AnalysisSetup_Form
     Inherits System.Windows.Forms.Form
 
+    'The timers, tooltips and menus made in components go with the window, so no timer ticks on a
+    'window that is gone.
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then components.Dispose()
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
     'The accordion on the left holds the groups, each with its sections in the order the section
     'enumeration gives them; the section title and the section's control space fill the right; the
     'buttons sit in the footer. The element Tags are set on Load.

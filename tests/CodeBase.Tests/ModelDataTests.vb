@@ -111,4 +111,28 @@ Public Class ModelDataTests
         End Try
     End Sub
 
+    ' Analysis Setup closed with OK takes its timers with it: its status timer ticked on after the
+    ' window was gone and read the disposed window's section panel.
+    <Fact>
+    Public Sub AnalysisSetupTimersStopWhenItClosesWithOK()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Setup As AnalysisSetup_Form = Nothing
+        Dim T As New Timer With {.Interval = 200}
+        AddHandler T.Tick, Sub()
+                               Dim F = Application.OpenForms.OfType(Of AnalysisSetup_Form).FirstOrDefault(Function(Form) Form.Visible)
+                               If F IsNot Nothing Then Setup = F : F.BTN_OK.PerformClick()
+                           End Sub
+        Try
+            T.Start()
+            GetType(MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Analysis_Steady, Nothing)})
+            Assert.True(Setup.IsDisposed)
+            Assert.False(Setup.TIM_RefreshStatus.Enabled Or Setup.TIM_Highlight.Enabled)
+        Finally
+            T.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
