@@ -7,6 +7,8 @@ Partial Class MDIMain
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            'The save timers go with the window, so none ticks on a window that is gone
+            If disposing Then TIM_AutoSave.Dispose() : TIM_Recovery.Dispose()
         Finally
             MyBase.Dispose(disposing)
         End Try
