@@ -282,25 +282,27 @@ Partial Module ComponentData
         ''' </summary>
         objtypeLast = 58
         'Junction kinds of the other programs' data, and the projection report; the pump, valve and tank
-        'kinds here are the junction type numbers whose counts (NumberOfComponentTypes) they read
+        'kinds here are the junction type numbers whose counts (NumberOfComponentTypes) they read. The
+        'valve kinds are this program's valves of the valve summary (8 valve, 9 control valve, 10 check
+        'valve, 21 relief valve, 27 three-way valve), as the output counts them
         objtypePump = 17
         objtypeJctPump = 17
         objtypeVariPump = 62
         objtypeValve = 8
-        objtypeCheckValve = 64
-        objtypeFlowCntl = 65
-        objtypePressReducing = 66
-        objtypePreRelief = 67
+        objtypeCheckValve = 10
+        objtypeFlowCntl = 9
+        objtypePressReducing = 27
+        objtypePreRelief = 21
         objtypeReliefValve = 68
         objtypeHeatExchanger = 69
         objtypeSurgeTank = 70
         ObjTypeTank = 2
         objtypeTank_Pressurized = 72
-        ObjTypeFCV = 73
+        ObjTypeFCV = 27
         objtypeCV_Spear_Manual = 8
-        objtypeCV_Spear_Auto = 75
-        objtypeCV_Needle = 76
-        objtypeCV_ControlPack = 77
+        objtypeCV_Spear_Auto = 9
+        objtypeCV_Needle = 10
+        objtypeCV_ControlPack = 21
         objtypeProjectionReport = 78
         objtypeJctGE = 79
         objtypeJctWQ = 80

@@ -127,7 +127,7 @@ Partial Module ComponentData
         GateValve = 8
         GenComp = 13
         Heat_Exchanger = 15
-        HRMBDCVLV_POS = -1
+        HRMBDCVLV_POS = 27
         HXJCT_MULTIPLEPIPEHT = -1
         jctCONTROLVALVE = 9
         jctPump = 17
@@ -162,10 +162,12 @@ Partial Module ComponentData
         dynamic_flow = 109
         KnownPressureFlow = 4
         HeadControl_Valve = 9
+        ' The valves the output file lists (with the relief valve, 21): valve, control valve, check valve
+        ' and three-way valve, which HRMBDCVLV_POS lists a second time under its negative number
         ONEDVALVE = 8
-        TJUNCTION = -1
-        TJUNCTION_STEAM = -1
-        HoldingTankTJct = -1
+        TJUNCTION = 9
+        TJUNCTION_STEAM = 10
+        HoldingTankTJct = 27
         RESERVOIR_JCT = 2
         TANK_JCT = 2
         GENPUMP_JCT = 17

@@ -473,7 +473,7 @@ Partial Module SolveMod
                 Case objtypesEnum.objtypePumpSummary : Listed = JctObj(JctIndex).JctType = JunctionType.PumpDischargeHead
                 Case objtypesEnum.objtypeValveSummary
                     Select Case JctObj(JctIndex).JctType
-                        Case JunctionType.ONEDVALVE, JunctionType.TJUNCTION, JunctionType.TJUNCTION_STEAM, JunctionType.HoldingTankTJct : Listed = True
+                        Case JunctionType.ONEDVALVE, JunctionType.TJUNCTION, JunctionType.TJUNCTION_STEAM, JunctionType.ReliefValve, JunctionType.HoldingTankTJct : Listed = True
                         Case Else : Listed = False
                     End Select
                 Case objtypesEnum.objtypeHexSummary : Listed = JctObj(JctIndex).JctType = JunctionType.HXJCT_MULTIPLEPIPEHT

@@ -229,4 +229,27 @@ Public Class ResultsTests
             End Sub, False)
     End Sub
 
+    ' A check valve (K 1, closing at 0 ft/sec, typed into its window) between reservoirs of 100 ft and
+    ' 50 ft, run steady: the Output has a Valve Summary page (none before the mend: it was built only
+    ' for junction types no junction has) and it lists the check valve with its flow.
+    <Fact>
+    Public Sub ValveSummaryListsACheckValve()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        ValveExitTests.RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10,
+                                                                       Sub(CV)
+                                                                           CV.TXT_Elevation.Text = "0" : CV.OPT_Loss_KConstant.Checked = True : CV.TXT_Loss.Text = "1"
+                                                                           CV.TXT_CloseVelocity.Text = "0" : CV.TXT_DeltaPressure.Text = "1"
+                                                                           CV.BTN_OK.PerformClick()
+                                                                       End Sub, 200, 100, 50)
+        Dim Output = CodeBase.GlobalDeclarations.FORMOutput
+        Assert.NotNull(Output.TAB_GeneralOutput.TabPageFromKey("Valve_Summary"))
+        Dim Grid = Output.GRDLST_Summary(CodeBase.GlobalDeclarations.OutputPageEnum.PAGE_VALVE_SUMMARY)
+        Dim Text = Function(Head As String) Grid.TextMatrix(1, Enumerable.Range(1, Grid.Cols - 1).First(Function(C) Grid.TextMatrix(0, C).Replace(vbCrLf, " ").StartsWith(Head)))
+        Assert.Equal({"CHECK", "Open"}, {Text("Valve Type"), Text("Valve State")})
+        Assert.Equal(CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe, Val(Text("Mass Flow")), 1)
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
