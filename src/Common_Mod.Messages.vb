@@ -63,14 +63,14 @@ Partial Friend Module Common_Mod
     End Function
 
     ''' <summary>
-    ''' The text shown in place of a special output flag: See General (1), See Losses (2), N/A
-    ''' (3), No Solution (4); other flags show blank.
+    ''' The text shown in place of a special output flag: N/A (0, a value that does not apply, and
+    ''' 3), See General (1), See Losses (2), No Solution (4); other flags show blank.
     ''' </summary>
     Friend Function GetSpecialOutputText(ByVal Value As Double) As String
         Select Case GetSpecialOutputFlagIndex(Value)
             Case 1 : Return LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "See General", "", "", "", "", "", "")
             Case 2 : Return LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "See Losses", "", "", "", "", "", "")
-            Case INVALID_VALUE : Return GetSpecialOutputTextNA()
+            Case 0, INVALID_VALUE : Return GetSpecialOutputTextNA()
             Case 4 : Return LanguageObj.GetLangString(LangGroupEnum.langgroupJCT_STATUS, "No Solution", "", "", "", "", "", "")
             Case Else : Return ""
         End Select

@@ -229,9 +229,11 @@ Public Class ResultsTests
             End Sub, False)
     End Sub
 
-    ' A check valve (K 1, closing at 0 ft/sec, typed into its window) between reservoirs of 100 ft and
+    ' A check valve (K 1, closing at 0 ft/sec, typed into its window) between reservoirs of 10 ft and
     ' 50 ft, run steady: the Output has a Valve Summary page (none before the mend: it was built only
-    ' for junction types no junction has) and it lists the check valve with its flow.
+    ' for junction types no junction has) and it lists the check valve with its flow; the valve
+    ' closes, and its K, which does not apply, reads N/A in the window and in the table's Excel
+    ' export (before the mend blank in the window and -1E+30 in the sheet).
     <Fact>
     Public Sub ValveSummaryListsACheckValve()
         Dim Main = WorkspaceTests.StartBehindTheGate()
@@ -240,13 +242,45 @@ Public Class ResultsTests
                                                                            CV.TXT_Elevation.Text = "0" : CV.OPT_Loss_KConstant.Checked = True : CV.TXT_Loss.Text = "1"
                                                                            CV.TXT_CloseVelocity.Text = "0" : CV.TXT_DeltaPressure.Text = "1"
                                                                            CV.BTN_OK.PerformClick()
-                                                                       End Sub, 200, 100, 50)
+                                                                       End Sub, 200, 10, 50)
         Dim Output = CodeBase.GlobalDeclarations.FORMOutput
         Assert.NotNull(Output.TAB_GeneralOutput.TabPageFromKey("Valve_Summary"))
         Dim Grid = Output.GRDLST_Summary(CodeBase.GlobalDeclarations.OutputPageEnum.PAGE_VALVE_SUMMARY)
         Dim Text = Function(Head As String) Grid.TextMatrix(1, Enumerable.Range(1, Grid.Cols - 1).First(Function(C) Grid.TextMatrix(0, C).Replace(vbCrLf, " ").StartsWith(Head)))
-        Assert.Equal({"CHECK", "Open"}, {Text("Valve Type"), Text("Valve State")})
+        Assert.Equal({"CHECK", "N/A"}, {Text("Valve Type"), Text("K")})
         Assert.Equal(CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe, Val(Text("Mass Flow")), 1)
+        ' The table's right-click Add to Excel Export Manager, and Export into an empty workbook
+        Dim Book = IO.Path.Combine(IO.Path.GetTempPath(), "ValveSummary.xlsx"), Flags = BindingFlags.Instance Or BindingFlags.NonPublic
+        Using Empty As New ClosedXML.Excel.XLWorkbook
+            Empty.Worksheets.Add("Sheet1")
+            Empty.SaveAs(Book)
+        End Using
+        Dim Exported As Boolean
+        Using Exporter As New Timer With {.Interval = 200}
+            AddHandler Exporter.Tick, Sub()
+                                          For Each F As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                                              Dim Manager = TryCast(F, CodeBase.ExcelExportManager_Form)
+                                              If Manager IsNot Nothing AndAlso Not Exported Then
+                                                  Exported = True
+                                                  Manager.CMB_FileLocationType.SelectedIndex = 1 : Manager.TXT_WorkBookPathName.Text = Book
+                                                  Manager.BeginInvoke(Sub() Manager.BTN_Export.PerformClick())
+                                              ElseIf F.Modal AndAlso F.Visible Then
+                                                  F.DialogResult = DialogResult.Cancel
+                                              End If
+                                          Next
+                                      End Sub
+            Exporter.Start()
+            Dim Corner = Grid.PointToScreen(New Drawing.Point(Grid.GetCellRect(0, 0).Left + 2, Grid.GetCellRect(0, 0).Top + 2))
+            GetType(Control).GetMethod("OnMouseDown", Flags).Invoke(Grid, {New MouseEventArgs(MouseButtons.Right, 1, Grid.PointToClient(Corner).X, Grid.PointToClient(Corner).Y, 0)})
+            GetType(Control).GetMethod("WndProc", Flags).Invoke(Grid, {Message.Create(Grid.Handle, &H7B, Grid.Handle, New IntPtr((Corner.Y << 16) Or (Corner.X And &HFFFF)))})
+            Grid.ContextMenuStrip.Items(0).PerformClick()
+            Grid.ContextMenuStrip.Close()
+        End Using
+        Using Written As New ClosedXML.Excel.XLWorkbook(Book)
+            Dim Sheet = Written.Worksheet("Valve Summary")
+            Assert.Equal("N/A", Sheet.Cell(3, Sheet.Row(1).CellsUsed().First(Function(C) C.GetString() = "K").Address.ColumnNumber).GetString())
+        End Using
+        CodeBase.GlobalDeclarations.ExcelExportMgr = New CodeBase.ExcelExportManager
         Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()
