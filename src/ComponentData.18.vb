@@ -293,7 +293,7 @@ Partial Module ComponentData
         objtypeFlowCntl = 9
         objtypePressReducing = 27
         objtypePreRelief = 21
-        objtypeReliefValve = 68
+        objtypeReliefValve = 21
         objtypeHeatExchanger = 69
         objtypeSurgeTank = 70
         ObjTypeTank = 2

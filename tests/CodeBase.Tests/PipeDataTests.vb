@@ -1,4 +1,5 @@
 Imports System.Globalization
+Imports System.Reflection
 Imports System.Threading
 Imports Xunit
 Imports CodeBase
@@ -37,6 +38,33 @@ Public Class PipeDataTests
             Assert.Equal(Copy.BuildData(False), Again.BuildData(False))
         Finally
             Thread.CurrentThread.CurrentCulture = Saved
+        End Try
+    End Sub
+
+    ' A relief valve sensing its pressure at a pipe (as its model file line gives it) senses the
+    ' same pipe after the pipe is renumbered, as the Renumber Wizard renumbers it.
+    <Fact>
+    Public Sub RemoteSensingReliefValveFollowsItsRenumberedPipe()
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim Main = GlobalDeclarations.FORMMDI
+        Main.Show()
+        GlobalDeclarations.ViewerVersion = False
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(JunctionTypeEnum.jctTypeReliefValve, 100, 100, Workspace_Form.CtrlKeyDownEnum.None)
+            GlobalDeclarations.MaxPipeIndex = 1
+            ReDim Preserve GlobalDeclarations.PipeObj(1)
+            Dim Pipe As New Pipe_Cls With {.PipeIndex = 1, .ScenarioName = ComponentData.ScenarioMgr.CurrentPathName, .Number = Workspace_Mod.FindAvailPipeNum()}
+            GlobalDeclarations.PipeObj(1) = Pipe
+            Dim Valve = GlobalDeclarations.JctObj(GlobalDeclarations.MaxJctIndex).JReliefValve
+            Valve.UseRemoteSensing = True
+            Valve.RemotePipeNumber = Pipe.Number
+            Pipe.Number = 11
+            Assert.Equal(11, Valve.RemotePipeNumber)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
         End Try
     End Sub
 
