@@ -590,8 +590,9 @@ OptimizeFlag_Error:
         Dim Degrees2Radians As Single = CSng(Math.PI / 180)
 
 
-        ' The transient starts in the current valve state.
-        TransientState = ValveState
+        ' The transient starts in the valve state the steady run left, as the junction status
+        ' (open or closed) the transient solver reads.
+        TransientState = JctObj(ParentJctIndex).GetJctState()
         TransientStartTime = 0
 
         ' Any special condition of 1 or more suppresses opening and closing transients.

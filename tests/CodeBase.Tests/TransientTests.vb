@@ -487,4 +487,75 @@ Public Class TransientTests
                          End Sub)
     End Sub
 
+    ' A check valve (K 1, closing at 0 ft/sec, typed into its window) between a 10 ft reservoir
+    ' upstream (1000 ft of pipe) and a 50 ft one downstream (100 ft), which the steady run closes,
+    ' starts the transient closed and passes no flow (it started with its steady ValveState 1, a
+    ' status the transient solver has no case for, so it ran open and -2.0 lbm/s went back through it
+    ' at the first step).
+    <Fact>
+    Public Sub CheckValveClosedInTheSteadyRunStaysClosedInTheTransient()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Closer As New Timer With {.Interval = 200}, Messages As New List(Of String), Sectioned As Boolean
+        Try
+            ValveExitTests.RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10,
+                                                                          Sub(CV)
+                                                                              CV.OPT_Loss_KConstant.Checked = True : CV.TXT_Loss.Text = "1"
+                                                                              CV.TXT_CloseVelocity.Text = "0" : CV.OPT_DeltaPressureType_Pressure.Checked = True : CV.TXT_DeltaPressure.Text = "1"
+                                                                              CodeBase.AFTListControlMembers.AFTListSetSelectedItem(CV.CMB_DeltaPressureUnits, "psid", True)
+                                                                              CV.BTN_OK.PerformClick()
+                                                                          End Sub, 100, 10, 50)
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            For Each P In {1, 2}
+                With CodeBase.GlobalDeclarations.PipeObj(P)
+                    .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+                End With
+            Next
+            ' the reservoirs' pipe depths, as their windows give them
+            For Each J In {1, 3}
+                With CodeBase.GlobalDeclarations.JctObj(J).JTank
+                    .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+                End With
+            Next
+            With CodeBase.ComponentData.SystemData
+                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+            End With
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
+            End With
+            AddHandler Closer.Tick, Sub()
+                                        Dim Setup = Application.OpenForms.OfType(Of CodeBase.AnalysisSetup_Form).FirstOrDefault
+                                        If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
+                                            Sectioned = True
+                                            Setup.ACC_Sectioning.GetType().GetMethod("OnClick", Flags).Invoke(Setup.ACC_Sectioning, Nothing)
+                                            CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
+                                            Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
+                                        End If
+                                        For Each F In Application.OpenForms.OfType(Of CodeBase.General_RadioButtons_Form).Where(Function(R) R.Visible).ToList()
+                                            F.BeginInvoke(Sub() F.BTN_OK.PerformClick())
+                                        Next
+                                        Answer(Messages)
+                                    End Sub
+            Closer.Start()
+            GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            Assert.Contains("Calculations complete.", Messages)
+            ' the mass flow at the check valve's inlet, at each written step
+            Dim Flows() As Single = Nothing, Points As Long
+            With CodeBase.GlobalDeclarations.TransOutFile
+                .OpenFile()
+                .GetRangePipeWHValues(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipeMassFlow, 1, CodeBase.GlobalDeclarations.PipeObj(1).NSections, Points, Flows, 0, 1, , , "lbm/sec")
+                .CloseFile()
+            End With
+            Assert.True(Points > 10)
+            For I = 1 To CInt(Points)
+                Assert.Equal(0, Flows(I), 3)
+            Next
+        Finally
+            Closer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
