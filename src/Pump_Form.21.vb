@@ -212,8 +212,8 @@ Partial Friend Class Pump_Form
         End If
         'Subroutine runs on Click & Code Change
 
-        EnableTextBox(TXT_ImpellerRatio, AlwaysDisabled:=False, AlwaysEnabled:=True, Enabled:=True)
-        EnableTextBox(TXT_ImpellerTrim, AlwaysDisabled:=True, AlwaysEnabled:=True, Enabled:=False)
+        EnableTextBox(TXT_ImpellerRatio, Enabled:=False, AlwaysDisabled:=True, AlwaysEnabled:=True)
+        EnableTextBox(TXT_ImpellerTrim, Enabled:=True, AlwaysDisabled:=True, AlwaysEnabled:=False)
         Me.LBL_ImpellerTrimUnits.Enabled = True
 
         If String.IsNullOrEmpty(TXT_ImpellerTrim.Text) Then
@@ -240,14 +240,14 @@ Partial Friend Class Pump_Form
         End If
         'Subroutine runs on Click & Code Change
 
-        EnableTextBox(TXT_ImpellerRatio, AlwaysDisabled:=True, AlwaysEnabled:=True, Enabled:=False)
+        EnableTextBox(TXT_ImpellerRatio, Enabled:=True, AlwaysDisabled:=True, AlwaysEnabled:=False)
         ' Defaults the ratio to 100 only on user changes, so an empty saved value stays empty
         ' while loading.
         If String.IsNullOrEmpty(TXT_ImpellerRatio.Text) And Not LoadFlag Then
             TXT_ImpellerRatio.Text = "100"
         End If
 
-        EnableTextBox(TXT_ImpellerTrim, AlwaysDisabled:=False, AlwaysEnabled:=True, Enabled:=True)
+        EnableTextBox(TXT_ImpellerTrim, Enabled:=False, AlwaysDisabled:=True, AlwaysEnabled:=True)
 
         Me.LBL_ImpellerTrimUnits.Enabled = False
 
@@ -324,7 +324,7 @@ Partial Friend Class Pump_Form
 
             EnableControlsInContainer(Me, FRM_BEPFlow, False, False, True)
             LBL_RatedPumpSpeedRPM.Enabled = True
-            EnableTextBox(TXT_RatedPumpSpeedRPM, AlwaysDisabled:=True, AlwaysEnabled:=False, Enabled:=False)
+            EnableTextBox(TXT_RatedPumpSpeedRPM, Enabled:=True, AlwaysDisabled:=False, AlwaysEnabled:=False)
 
             ToggleHighlightTwice()
         End If
@@ -346,7 +346,7 @@ Partial Friend Class Pump_Form
                 End If
 
                 LBL_RatedPumpSpeedRPM.Enabled = True
-                EnableTextBox(TXT_RatedPumpSpeedRPM, AlwaysDisabled:=True, AlwaysEnabled:=False, Enabled:=False)
+                EnableTextBox(TXT_RatedPumpSpeedRPM, Enabled:=True, AlwaysDisabled:=False, AlwaysEnabled:=False)
 
                 ' While saved viscosity data is loading, the stored maximum-efficiency type is
                 ' restored instead of choosing a default.
@@ -437,7 +437,7 @@ Partial Friend Class Pump_Form
                     OPT_HeadCorrection_WarmanDerating.Checked = True
                     EnableControlsInContainer(Me, FRM_BEPFlow, AlwaysEnabled:=False, Enabled:=False, AlwaysDisabled:=True)
                     LBL_RatedPumpSpeedRPM.Enabled = False
-                    EnableTextBox(TXT_RatedPumpSpeedRPM, AlwaysDisabled:=False, AlwaysEnabled:=True, Enabled:=True)
+                    EnableTextBox(TXT_RatedPumpSpeedRPM, Enabled:=False, AlwaysDisabled:=True, AlwaysEnabled:=True)
 
 
                 End If
@@ -451,12 +451,12 @@ Partial Friend Class Pump_Form
 
         'Control Changes for both OPT_EffDerating_EffSameAsHead.Click
         'and CMB_DeratingMethod.Click
-        EnableTextBox(TXT_EffDerating, AlwaysDisabled:=False, AlwaysEnabled:=True, Enabled:=True)
+        EnableTextBox(TXT_EffDerating, Enabled:=False, AlwaysDisabled:=True, AlwaysEnabled:=True)
         ToggleHighlightTwice()
     End Sub
     Private Sub OPT_EffDerating_UserSpecified_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        EnableTextBox(TXT_EffDerating, AlwaysDisabled:=True, AlwaysEnabled:=False, Enabled:=False)
+        EnableTextBox(TXT_EffDerating, Enabled:=True, AlwaysDisabled:=False, AlwaysEnabled:=False)
 
         With Me.TXT_EffDerating
             If .Visible And .Enabled Then .Focus()
@@ -495,7 +495,7 @@ Partial Friend Class Pump_Form
             'Make some additional changes on top of the control sets
             LBL_DeratePercentFines.Enabled = True
             LBL_DeratePercentFinesUnits.Enabled = True
-            EnableTextBox(TXT_DeratePercentFines, AlwaysDisabled:=True, AlwaysEnabled:=False, Enabled:=False)
+            EnableTextBox(TXT_DeratePercentFines, Enabled:=True, AlwaysDisabled:=False, AlwaysEnabled:=False)
             ' Hydraulic Institute uses the fines percentage, defaulting to 0.
             TXT_DeratePercentFines.Text = "0"
 
@@ -536,7 +536,7 @@ Partial Friend Class Pump_Form
             'Make some additional changes on top of the control sets
             LBL_DeratePercentFines.Enabled = False
             LBL_DeratePercentFinesUnits.Enabled = False
-            EnableTextBox(TXT_DeratePercentFines, AlwaysDisabled:=False, AlwaysEnabled:=True, Enabled:=True)
+            EnableTextBox(TXT_DeratePercentFines, Enabled:=False, AlwaysDisabled:=True, AlwaysEnabled:=True)
 
             '(GFR27699) Users may always select from Derating Impeller Type list. Remove previous
             '           code used to selectively block access to Model List subsetting.
@@ -565,7 +565,7 @@ Partial Friend Class Pump_Form
             EnableControlsInContainer(Me, FRM_UserDeratingFactors, AlwaysEnabled:=False, Enabled:=False, AlwaysDisabled:=True)
             LBL_DeratePercentFines.Enabled = False ' grayed out as per the requirement
             LBL_DeratePercentFinesUnits.Enabled = False
-            EnableTextBox(TXT_DeratePercentFines, AlwaysDisabled:=False, AlwaysEnabled:=True, Enabled:=True)
+            EnableTextBox(TXT_DeratePercentFines, Enabled:=False, AlwaysDisabled:=True, AlwaysEnabled:=True)
 
             '(GFR27699) Users may always select from Derating Impeller Type list. Remove previous
             '           code used to selectively block access to Model List subsetting.
@@ -601,7 +601,7 @@ Partial Friend Class Pump_Form
     End Sub
 
     Private Sub UpdateLinkedSlurryDeratingFields()
-        EnableTextBox(TXT_DerateImpellerSize, AlwaysDisabled:=False, AlwaysEnabled:=False, Enabled:=True)
+        EnableTextBox(TXT_DerateImpellerSize, Enabled:=False, AlwaysDisabled:=False, AlwaysEnabled:=True)
         ' The impeller size is linked only when a configuration exists with a positive
         ' diameter. Otherwise the box is blanked and marked undefined.
         If Me.FormJctObj.JPump.PumpConfig(FormJctObj.JPump.CurrentConfig) IsNot Nothing AndAlso _
@@ -629,7 +629,7 @@ Partial Friend Class Pump_Form
     Private Sub OPT_DeratingImpellerLink_Specify_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If OPT_DeratingImpellerLink_Specify.Checked Then
             LBL_DerateImpellerSize.Enabled = True
-            EnableTextBox(TXT_DerateImpellerSize, AlwaysDisabled:=True, AlwaysEnabled:=False, Enabled:=False)
+            EnableTextBox(TXT_DerateImpellerSize, Enabled:=True, AlwaysDisabled:=False, AlwaysEnabled:=False)
 
             ' In Specify mode the user picks units, and the undefined icon from linked mode is
             ' removed.

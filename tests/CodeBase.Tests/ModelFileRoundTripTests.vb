@@ -339,6 +339,27 @@ Public Class ModelFileRoundTripTests
         End Try
     End Sub
 
+    ' A pump's Trimmed Impeller, ticked, takes its Ratio (Percent) as typed and keeps the Actual
+    ' Diameter box it does not pick read-only (the ratio box came up read-only at 100 and the
+    ' diameter box took typing).
+    <Fact>
+    Public Sub TrimmedImpellerRatioTakesTyping()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm = PumpWindow(1)
+                Frm.FRM_ImpellerRatio.AFTCheckBox.Checked = True
+                Assert.True(Frm.OPT_ImpellerRatio_RatioAsPercent.Checked)
+                Assert.False(Frm.TXT_ImpellerRatio.ReadOnly Or Not Frm.TXT_ImpellerRatio.Enabled)
+                Assert.True(Frm.TXT_ImpellerTrim.ReadOnly Or Not Frm.TXT_ImpellerTrim.Enabled)
+            End Using
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' The pump window of the junction of index Index, shown as a double click on it shows it.
     Friend Shared Function PumpWindow(Index As Integer) As Pump_Form
         Dim Frm As New Pump_Form With {.cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = Index}
