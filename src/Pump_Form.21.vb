@@ -108,7 +108,7 @@ Partial Friend Class Pump_Form
 
             ' The speed frame must be enabled before its options can be cleared and Fixed
             ' checked.
-            EnableControlsInContainer(Me, FRM_Speed, AlwaysEnabled:=True, Enabled:=True, AlwaysDisabled:=True)
+            EnableControlsInContainer(Me, FRM_Speed, Enabled:=True, AlwaysDisabled:=True, AlwaysEnabled:=True)
             LBL_Speed.Enabled = True
 
             CommonControls.ClearOptions(FRM_Speed)
@@ -132,11 +132,11 @@ Partial Friend Class Pump_Form
                 End If
             End With
 
-            ' The speed frame is then locked with Fixed still selected. Variable speed and
-            ' control are also disabled below, so a compressor map always runs at fixed speed.
-            EnableControlsInContainer(Me, FRM_Speed, AlwaysEnabled:=True, Enabled:=False, AlwaysDisabled:=True)
+            ' The speed frame then stays on with Fixed still selected. Variable speed and
+            ' control are disabled below, so a compressor map always runs at fixed speed.
+            EnableControlsInContainer(Me, FRM_Speed, Enabled:=True, AlwaysDisabled:=False, AlwaysEnabled:=True)
 
-            EnableControlsInContainer(Me, FRM_Stagnation, AlwaysEnabled:=True, Enabled:=True, AlwaysDisabled:=True)
+            EnableControlsInContainer(Me, FRM_Stagnation, Enabled:=True, AlwaysDisabled:=True, AlwaysEnabled:=True)
             SetStagnationEnabled()
 
             OPT_Speed_Variable.Enabled = False
@@ -373,7 +373,7 @@ Partial Friend Class Pump_Form
                     End Select
                 Else
 
-                    EnableControlsInContainer(Me, FRM_BEPFlow, AlwaysEnabled:=True, Enabled:=False, AlwaysDisabled:=True)
+                    EnableControlsInContainer(Me, FRM_BEPFlow, Enabled:=True, AlwaysDisabled:=False, AlwaysEnabled:=True)
 
                     ' A calculated BEP flow is offered only for General Centrifugal pumps with
                     ' efficiency data, and only when the viscosity option index is not 9.
@@ -435,7 +435,7 @@ Partial Friend Class Pump_Form
                     ' Setting Checked to its current value raises no event, so this does not
                     ' re-enter the handler.
                     OPT_HeadCorrection_WarmanDerating.Checked = True
-                    EnableControlsInContainer(Me, FRM_BEPFlow, AlwaysEnabled:=False, Enabled:=False, AlwaysDisabled:=True)
+                    EnableControlsInContainer(Me, FRM_BEPFlow, Enabled:=False, AlwaysDisabled:=False, AlwaysEnabled:=True)
                     LBL_RatedPumpSpeedRPM.Enabled = False
                     EnableTextBox(TXT_RatedPumpSpeedRPM, Enabled:=False, AlwaysDisabled:=True, AlwaysEnabled:=True)
 
@@ -531,7 +531,7 @@ Partial Friend Class Pump_Form
             EnableControlsInContainer(Me, FRM_DeratingData, True, True, False)
             ' 4CM Hydraulic Institute does not use user factors, and the fines field is grayed
             ' here.
-            EnableControlsInContainer(Me, FRM_UserDeratingFactors, AlwaysEnabled:=False, Enabled:=False, AlwaysDisabled:=True)
+            EnableControlsInContainer(Me, FRM_UserDeratingFactors, Enabled:=False, AlwaysDisabled:=False, AlwaysEnabled:=True)
 
             'Make some additional changes on top of the control sets
             LBL_DeratePercentFines.Enabled = False
@@ -554,15 +554,15 @@ Partial Friend Class Pump_Form
 
             ' Efficiency derating is enabled without resetting the current choice, and the 4CM
             ' note and help are shown.
-            EnableControlsInContainer(Me, FRM_EffDerating, AlwaysEnabled:=True, Enabled:=True, AlwaysDisabled:=False)
+            EnableControlsInContainer(Me, FRM_EffDerating, Enabled:=True, AlwaysDisabled:=True, AlwaysEnabled:=False)
             LBL_4CMViscosityCorrectionNote.Visible = True
             BTN_Help_4CMEfficiencyDerating.Visible = True
 
         ElseIf cmbD = SlurryDerateMethodEnum.SlurryDerateMethodWarman Then
             ' Warman uses the same impeller link rules as the Hydraulic Institute methods, but
             ' the fines field is grayed.
-            EnableControlsInContainer(Me, FRM_DeratingData, AlwaysEnabled:=True, Enabled:=True, AlwaysDisabled:=False)
-            EnableControlsInContainer(Me, FRM_UserDeratingFactors, AlwaysEnabled:=False, Enabled:=False, AlwaysDisabled:=True)
+            EnableControlsInContainer(Me, FRM_DeratingData, Enabled:=True, AlwaysDisabled:=True, AlwaysEnabled:=False)
+            EnableControlsInContainer(Me, FRM_UserDeratingFactors, Enabled:=False, AlwaysDisabled:=False, AlwaysEnabled:=True)
             LBL_DeratePercentFines.Enabled = False ' grayed out as per the requirement
             LBL_DeratePercentFinesUnits.Enabled = False
             EnableTextBox(TXT_DeratePercentFines, Enabled:=False, AlwaysDisabled:=True, AlwaysEnabled:=True)
@@ -581,7 +581,7 @@ Partial Friend Class Pump_Form
             End If
 
 
-            EnableControlsInContainer(Me, FRM_EffDerating, AlwaysEnabled:=True, Enabled:=True, AlwaysDisabled:=False)
+            EnableControlsInContainer(Me, FRM_EffDerating, Enabled:=True, AlwaysDisabled:=True, AlwaysEnabled:=False)
             OPT_EffDerating_EffSameAsHead.Checked = True
             OPT_EffDerating_EffSameAsHead_CheckedChanged(OPT_EffDerating_EffSameAsHead, New System.EventArgs())
             LBL_4CMViscosityCorrectionNote.Visible = False

@@ -360,6 +360,26 @@ Public Class ModelFileRoundTripTests
         End Try
     End Sub
 
+    ' A pump's Viscosity Correction, ticked, with Base Correction on BEP picked, takes a User Specified
+    ' Best Efficiency Flow Rate from an option the user can click (both BEP flow options came up off).
+    <Fact>
+    Public Sub BaseCorrectionOnBEPLeavesUserSpecifiedFlowOn()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm = PumpWindow(1)
+                Frm.CHK_ViscosityCorrection.Checked = True
+                Frm.OPT_HeadCorrection_BaseCorrectionOnBEP.Checked = True
+                Assert.True(Frm.OPT_BEPFlow_UserSpecified.Checked)
+                Assert.True(Frm.OPT_BEPFlow_UserSpecified.Enabled)
+            End Using
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' The pump window of the junction of index Index, shown as a double click on it shows it.
     Friend Shared Function PumpWindow(Index As Integer) As Pump_Form
         Dim Frm As New Pump_Form With {.cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = Index}
