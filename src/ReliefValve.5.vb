@@ -10,7 +10,9 @@ Partial Friend Class ReliefValve
         'Script for transient.
         'At this point, all of the transient data has been validated.
         ' PIPENET_WARNING: Ensure that the solver doesn't use this until it's calculating the transient.
-        TransientState = ValveState
+        ' The transient starts in the valve state the steady run left, as the junction status
+        ' (open or closed) the transient solver reads.
+        TransientState = JctObj(ParentJctIndex).GetJctState()
         TransientStartTime = 0
         SwitchRVToPressureControl = False
 

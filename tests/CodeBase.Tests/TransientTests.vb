@@ -558,4 +558,105 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' A reservoir (100 ft) feeds 1000 ft of pipe to a branch, 100 ft on to an assigned flow of 10 lbm/s
+    ' that stops in 0.1 s from 0.2 s, and 100 ft to an exit relief valve (crack 65 psia, Cv 20, typed
+    ' into its window), which the steady run leaves closed at 57.8 psia. The closure's wave takes the
+    ' valve over its crack and it opens (it started with its steady ValveState 1, a status the
+    ' transient solver has no case for, so it was never solved, its pipe end held 57.8 psia and no
+    ' flow while the branch reached 86 psia).
+    <Fact>
+    Public Sub ReliefValveClosedInTheSteadyRunOpensInTheTransient()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Closer As New Timer With {.Interval = 200}, Messages As New List(Of String), Sectioned As Boolean
+        Try
+            Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+            WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 100))
+            WorkspaceTests.Drop(W.IMGToolbox01, New Drawing.Point(300, 100))
+            WorkspaceTests.Drop(W.IMGToolbox03, New Drawing.Point(500, 100))
+            WorkspaceTests.Drop(W.IMGToolbox21, New Drawing.Point(300, 300))
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 100), New Drawing.Point(300, 100))
+            WorkspaceTests.DrawPipe(New Drawing.Point(300, 100), New Drawing.Point(500, 100))
+            WorkspaceTests.DrawPipe(New Drawing.Point(300, 100), New Drawing.Point(300, 300))
+            With CodeBase.GlobalDeclarations.JctObj(1).JTank
+                .LiquidElevation = 100 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+                .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+            End With
+            For Each P In {Tuple.Create(1, 1000.0!), Tuple.Create(2, 100.0!), Tuple.Create(3, 100.0!)}
+                With CodeBase.GlobalDeclarations.PipeObj(P.Item1)
+                    .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(P.Item2, 0)
+                    .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+                End With
+            Next
+            With CodeBase.ComponentData.SystemData
+                .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+            End With
+            Using Frm As New CodeBase.JunctionSpec_Form(CodeBase.GlobalDeclarations.JctObj(2).JctType) With {.CurrentJctIndex = 2}
+                Frm.SetupFormBeforeLoad()
+                Frm.Show()
+                Frm.Fields(0).TXT_Value.Text = "0"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Using Frm As New CodeBase.AssignedFlow_Form With {.cFormUsage = CodeBase.GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = 3}
+                Frm.cSetupFormBeforeLoad()
+                Frm.Show()
+                Frm.TXT_Elevation.Text = "0" : Frm.OPT_Flow_Mass.Checked = True : Frm.TXT_Flow.Text = "10" : Frm.CMB_FlowUnits.Text = "lbm/sec"
+                For Each Cell In {Tuple.Create(1, 1, "0"), Tuple.Create(1, 2, "100"), Tuple.Create(2, 1, "0.1"), Tuple.Create(2, 2, "0")}
+                    Frm.GRD_TransientData_FirstTransient.StartEditing(Cell.Item1, Cell.Item2)
+                    Frm.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item3
+                    Frm.GRD_TransientData_FirstTransient.FinishEditing()
+                Next
+                Frm.OPT_StartTransient_Single.Checked = True
+                Frm.CMB_EventParameter_FirstEvent.SelectedIndex = Frm.CMB_EventParameter_FirstEvent.AFTListGetIndex(CodeBase.GlobalDeclarations.eventEnum.eventTime)
+                Frm.CMB_EventOperator_FirstEvent.SelectedIndex = Frm.CMB_EventOperator_FirstEvent.AFTListGetIndex(1) ' Greater Than or Equal To
+                Frm.TXT_EventValue_FirstEvent.Text = "0.2"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Using Frm As New CodeBase.ReliefValve_Form With {.cFormUsage = CodeBase.GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = 4}
+                Frm.cSetupFormBeforeLoad()
+                Frm.Show()
+                Frm.TXT_Elevation.Text = "0" : Frm.OPT_PressureControlType_Pressure.Checked = True
+                Frm.TXT_CrackPressure.Text = "65" : Frm.CMB_CrackPressureUnits.AFTListSetSelectedItem("psia")
+                Frm.OPT_ValveType_Exit.Checked = True : Frm.CHK_ConstantBackpressure.Checked = True
+                Frm.TXT_BackPressure.Text = "0" : Frm.CMB_BackPressureUnits.AFTListSetSelectedItem("psig")
+                Frm.TXT_Loss.Text = "20"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 0.5 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 0.5
+            End With
+            CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "TransientTests.imp")
+            AddHandler Closer.Tick, Sub()
+                                        Dim Setup = Application.OpenForms.OfType(Of CodeBase.AnalysisSetup_Form).FirstOrDefault
+                                        If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
+                                            Sectioned = True
+                                            Setup.ACC_Sectioning.GetType().GetMethod("OnClick", Flags).Invoke(Setup.ACC_Sectioning, Nothing)
+                                            CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
+                                            Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
+                                        End If
+                                        Answer(Messages)
+                                    End Sub
+            Closer.Start()
+            GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            Assert.Contains("Calculations complete.", Messages)
+            Assert.DoesNotContain(Messages, Function(M) M.Contains("Relief valve"))
+            ' the mass flow into the relief valve, at each written step
+            Dim Flows() As Single = Nothing, Points As Long
+            With CodeBase.GlobalDeclarations.TransOutFile
+                .OpenFile()
+                .GetRangePipeWHValues(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipeMassFlow, 3, CodeBase.GlobalDeclarations.PipeObj(3).NSections, Points, Flows, 0, 0.5, , , "lbm/sec")
+                .CloseFile()
+            End With
+            Assert.Equal(0, Flows(1), 3)
+            Assert.True(Flows.Take(CInt(Points) + 1).Max() > 10)
+        Finally
+            Closer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
