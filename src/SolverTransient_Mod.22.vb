@@ -233,12 +233,12 @@ Partial Module SolverTransient_Mod
                     ' Only a Pcheck target sets the value. Otherwise it stays 0 and is
                     ' compared against the threshold.
                     If JctObj(EventJctIndex).JctType = ObjectType.Pcheck Then
-                        CurrentVariableStatus = JctObj(EventJctIndex).JCheckValve.TransientState
-                    End If 'this actually always returns either 0 (closed) or 1 (open) if the event is valid
+                        CurrentVariableStatus = If(JctObj(EventJctIndex).JCheckValve.TransientState = jctstatusEnum.jctstatusClosed, 0, 1)
+                    End If 'TransientState is a jctstatusEnum (CheckValveCalc); the event compares 0 (closed) or 1 (open, opening or closing)
                     CurrentThreshold = .EventValueSolver(NextIndex)
-                    ' The stored operator is ignored for codes 8, 9 and 10. These always test
-                    ' equality with the threshold.
-                    CurrentOperator = CompareOperatorEnum.IsEqualTo
+                    ' The stored operator is ignored for codes 8, 9 and 10. Code 8 tests equality
+                    ' (TestEvent's 2); CompareOperatorEnum.IsEqualTo is 0, which TestEvent reads as greater than.
+                    CurrentOperator = 2
                 Case 9 'relief valve open %
                     EventJctIndex = .EventFirstObjectIndex(NextIndex)
                     If JctObj(EventJctIndex).JctType = ObjectType.PRV Then

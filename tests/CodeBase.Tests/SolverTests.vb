@@ -261,4 +261,89 @@ Public Class SolverTests
         End Try
     End Sub
 
+    ' A reservoir (100 ft) - 1000 ft - check valve (K 1, closing at 0 ft/sec, reopening at 1 psid) -
+    ' 100 ft - assigned flow of 10 lbm/s whose table takes it to 0 in 0.5 s on its Single Event, the
+    ' check valve's state "Valve Opens" (1), picked in its window: the valve is open, so the event
+    ' starts at once and the flow is 0 at 1 s (the event compared the valve's transient status,
+    ' jctstatusOpen 0, by "greater than" 1, CompareOperatorEnum.IsEqualTo being 0, so it never
+    ' started and 10 lbm/s kept on).
+    <Fact>
+    Public Sub TransientStartedWhenACheckValveIsOpenStarts()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Closer As New Timer With {.Interval = 200}, Messages As New List(Of String), Sectioned As Boolean
+        Try
+            AddHandler Closer.Tick, Sub()
+                                        Dim Setup = Application.OpenForms.OfType(Of CodeBase.AnalysisSetup_Form).FirstOrDefault
+                                        If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
+                                            Sectioned = True
+                                            CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
+                                            Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
+                                        End If
+                                        ValveExitTests.Answer(Messages)
+                                    End Sub
+            Closer.Start()
+            Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+            WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 100)) : WorkspaceTests.Drop(W.IMGToolbox10, New Drawing.Point(250, 100)) : WorkspaceTests.Drop(W.IMGToolbox03, New Drawing.Point(400, 100))
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 100), New Drawing.Point(250, 100)) : WorkspaceTests.DrawPipe(New Drawing.Point(250, 100), New Drawing.Point(400, 100))
+            With CodeBase.GlobalDeclarations.JctObj(1).JTank
+                .LiquidElevation = 100 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+                .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+            End With
+            For Each P In {Tuple.Create(1, 1000.0!), Tuple.Create(2, 100.0!)}
+                With CodeBase.GlobalDeclarations.PipeObj(P.Item1)
+                    .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(P.Item2, 0)
+                    .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+                End With
+            Next
+            With CodeBase.ComponentData.SystemData
+                .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+            End With
+            Using CV As New CodeBase.CheckValve_Form With {.cFormUsage = CodeBase.GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = 2}
+                CV.cSetupFormBeforeLoad()
+                CV.Show()
+                CV.TXT_Elevation.Text = "0" : CV.OPT_Loss_KConstant.Checked = True : CV.TXT_Loss.Text = "1" : CV.TXT_CloseVelocity.Text = "0"
+                CV.OPT_DeltaPressureType_Pressure.Checked = True : CV.TXT_DeltaPressure.Text = "1"
+                CodeBase.AFTListControlMembers.AFTListSetSelectedItem(CV.CMB_DeltaPressureUnits, "psid", True)
+                CV.BTN_OK.PerformClick()
+            End Using
+            Using Frm As New CodeBase.AssignedFlow_Form With {.cFormUsage = CodeBase.GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = 3}
+                Frm.cSetupFormBeforeLoad()
+                Frm.Show()
+                Frm.TXT_Elevation.Text = "0" : Frm.OPT_Flow_Mass.Checked = True : Frm.TXT_Flow.Text = "10" : Frm.CMB_FlowUnits.Text = "lbm/sec"
+                For Each Cell In {Tuple.Create(1, 1, "0"), Tuple.Create(1, 2, "100"), Tuple.Create(2, 1, "0.5"), Tuple.Create(2, 2, "0")}
+                    Frm.GRD_TransientData_FirstTransient.StartEditing(Cell.Item1, Cell.Item2)
+                    Frm.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item3
+                    Frm.GRD_TransientData_FirstTransient.FinishEditing()
+                Next
+                Frm.OPT_StartTransient_Single.Checked = True
+                Frm.CMB_EventParameter_FirstEvent.SelectedIndex = Frm.CMB_EventParameter_FirstEvent.AFTListGetIndex(CodeBase.GlobalDeclarations.eventEnum.eventCheckValve)
+                Frm.CMB_EventFirstObject_FirstEvent.SelectedIndex = 0 ' the check valve, junction 2
+                Frm.CMB_EventOperator_FirstEvent.SelectedIndex = Frm.CMB_EventOperator_FirstEvent.AFTListGetIndex(1) ' Valve Opens
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
+            End With
+            CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "SolverTests_event.imp")
+            GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            Assert.Contains("Calculations complete.", Messages)
+            ' the mass flow at the assigned flow at 1 s
+            Dim Flows() As Single = Nothing, Points As Long
+            With CodeBase.GlobalDeclarations.TransOutFile
+                .OpenFile()
+                .GetRangePipeWHValues(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipeMassFlow, 2, CodeBase.GlobalDeclarations.PipeObj(2).NSections, Points, Flows, 0, 1, , , "lbm/sec")
+                .CloseFile()
+            End With
+            Assert.Equal(0, Flows(Points), 1)
+        Finally
+            Closer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
