@@ -270,18 +270,7 @@ Public Class SolverTests
     <Fact>
     Public Sub TransientStartedWhenACheckValveIsOpenStarts()
         Dim Main = WorkspaceTests.StartBehindTheGate()
-        Dim Closer As New Timer With {.Interval = 200}, Messages As New List(Of String), Sectioned As Boolean
         Try
-            AddHandler Closer.Tick, Sub()
-                                        Dim Setup = Application.OpenForms.OfType(Of CodeBase.AnalysisSetup_Form).FirstOrDefault
-                                        If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
-                                            Sectioned = True
-                                            CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
-                                            Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
-                                        End If
-                                        ValveExitTests.Answer(Messages)
-                                    End Sub
-            Closer.Start()
             Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
             WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 100)) : WorkspaceTests.Drop(W.IMGToolbox10, New Drawing.Point(250, 100)) : WorkspaceTests.Drop(W.IMGToolbox03, New Drawing.Point(400, 100))
             WorkspaceTests.DrawPipe(New Drawing.Point(100, 100), New Drawing.Point(250, 100)) : WorkspaceTests.DrawPipe(New Drawing.Point(250, 100), New Drawing.Point(400, 100))
@@ -327,19 +316,11 @@ Public Class SolverTests
                 .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
             End With
             CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "SolverTests_event.imp")
-            GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
-            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
-            Assert.Contains("Calculations complete.", Messages)
+            Assert.Contains("Calculations complete.", TransientTests.RunSectioned(Main))
             ' the mass flow at the assigned flow at 1 s
-            Dim Flows() As Single = Nothing, Points As Long
-            With CodeBase.GlobalDeclarations.TransOutFile
-                .OpenFile()
-                .GetRangePipeWHValues(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipeMassFlow, 2, CodeBase.GlobalDeclarations.PipeObj(2).NSections, Points, Flows, 0, 1, , , "lbm/sec")
-                .CloseFile()
-            End With
+            Dim Points As Long, Flows = TransientTests.OutletFlows(2, 1, Points)
             Assert.Equal(0, Flows(Points), 1)
         Finally
-            Closer.Dispose()
             Main.MNU_FileNew()
             Main.Close()
             Main.Dispose()

@@ -487,6 +487,43 @@ Public Class TransientTests
                          End Sub)
     End Sub
 
+    ' Runs the model's transient as a user does: Analysis Setup opened on Pipe Sectioning, Search and
+    ' OK, then Run Model, each window the run opens answered. Returns the run's messages.
+    Friend Shared Function RunSectioned(ByVal Main As CodeBase.MDIMain) As List(Of String)
+        Dim Messages As New List(Of String), Sectioned As Boolean
+        Using Closer As New Timer With {.Interval = 200}
+            AddHandler Closer.Tick, Sub()
+                                        Dim Setup = Application.OpenForms.OfType(Of CodeBase.AnalysisSetup_Form).FirstOrDefault
+                                        If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
+                                            Sectioned = True
+                                            Setup.ACC_Sectioning.GetType().GetMethod("OnClick", Flags).Invoke(Setup.ACC_Sectioning, Nothing)
+                                            CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
+                                            Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
+                                        End If
+                                        For Each F In Application.OpenForms.OfType(Of CodeBase.General_RadioButtons_Form).Where(Function(R) R.Visible).ToList()
+                                            F.BeginInvoke(Sub() F.BTN_OK.PerformClick())
+                                        Next
+                                        Answer(Messages)
+                                    End Sub
+            Closer.Start()
+            GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+        End Using
+        Return Messages
+    End Function
+
+    ' The mass flow (lbm/sec) at a pipe's outlet at each step the run wrote from 0 to StopTime, from
+    ' index 1; Points is the last index.
+    Friend Shared Function OutletFlows(ByVal Pipe As Integer, ByVal StopTime As Single, ByRef Points As Long) As Single()
+        Dim Flows() As Single = Nothing
+        With CodeBase.GlobalDeclarations.TransOutFile
+            .OpenFile()
+            .GetRangePipeWHValues(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipeMassFlow, Pipe, CodeBase.GlobalDeclarations.PipeObj(Pipe).NSections, Points, Flows, 0, StopTime, , , "lbm/sec")
+            .CloseFile()
+        End With
+        Return Flows
+    End Function
+
     ' A check valve (K 1, closing at 0 ft/sec, typed into its window) between a 10 ft reservoir
     ' upstream (1000 ft of pipe) and a 50 ft one downstream (100 ft), which the steady run closes,
     ' starts the transient closed and passes no flow (it started with its steady ValveState 1, a
@@ -495,7 +532,6 @@ Public Class TransientTests
     <Fact>
     Public Sub CheckValveClosedInTheSteadyRunStaysClosedInTheTransient()
         Dim Main = WorkspaceTests.StartBehindTheGate()
-        Dim Closer As New Timer With {.Interval = 200}, Messages As New List(Of String), Sectioned As Boolean
         Try
             ValveExitTests.RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10,
                                                                           Sub(CV)
@@ -522,36 +558,14 @@ Public Class TransientTests
             With CodeBase.ComponentData.TransientControl
                 .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
             End With
-            AddHandler Closer.Tick, Sub()
-                                        Dim Setup = Application.OpenForms.OfType(Of CodeBase.AnalysisSetup_Form).FirstOrDefault
-                                        If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
-                                            Sectioned = True
-                                            Setup.ACC_Sectioning.GetType().GetMethod("OnClick", Flags).Invoke(Setup.ACC_Sectioning, Nothing)
-                                            CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
-                                            Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
-                                        End If
-                                        For Each F In Application.OpenForms.OfType(Of CodeBase.General_RadioButtons_Form).Where(Function(R) R.Visible).ToList()
-                                            F.BeginInvoke(Sub() F.BTN_OK.PerformClick())
-                                        Next
-                                        Answer(Messages)
-                                    End Sub
-            Closer.Start()
-            GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
-            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
-            Assert.Contains("Calculations complete.", Messages)
+            Assert.Contains("Calculations complete.", RunSectioned(Main))
             ' the mass flow at the check valve's inlet, at each written step
-            Dim Flows() As Single = Nothing, Points As Long
-            With CodeBase.GlobalDeclarations.TransOutFile
-                .OpenFile()
-                .GetRangePipeWHValues(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipeMassFlow, 1, CodeBase.GlobalDeclarations.PipeObj(1).NSections, Points, Flows, 0, 1, , , "lbm/sec")
-                .CloseFile()
-            End With
+            Dim Points As Long, Flows = OutletFlows(1, 1, Points)
             Assert.True(Points > 10)
             For I = 1 To CInt(Points)
                 Assert.Equal(0, Flows(I), 3)
             Next
         Finally
-            Closer.Dispose()
             Main.MNU_FileNew()
             Main.Close()
             Main.Dispose()
@@ -567,7 +581,6 @@ Public Class TransientTests
     <Fact>
     Public Sub ReliefValveClosedInTheSteadyRunOpensInTheTransient()
         Dim Main = WorkspaceTests.StartBehindTheGate()
-        Dim Closer As New Timer With {.Interval = 200}, Messages As New List(Of String), Sectioned As Boolean
         Try
             Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
             WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 100))
@@ -627,32 +640,14 @@ Public Class TransientTests
                 .StartTime = 0 : .StopTime = 0.5 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 0.5
             End With
             CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "TransientTests.imp")
-            AddHandler Closer.Tick, Sub()
-                                        Dim Setup = Application.OpenForms.OfType(Of CodeBase.AnalysisSetup_Form).FirstOrDefault
-                                        If Not Sectioned AndAlso Setup IsNot Nothing AndAlso Setup.Visible Then
-                                            Sectioned = True
-                                            Setup.ACC_Sectioning.GetType().GetMethod("OnClick", Flags).Invoke(Setup.ACC_Sectioning, Nothing)
-                                            CType(Setup.PNL_SectionUCSpace.Controls(0), CodeBase.AS_SectioningUC).BTN_Search.PerformClick()
-                                            Setup.BeginInvoke(Sub() Setup.BTN_OK.PerformClick())
-                                        End If
-                                        Answer(Messages)
-                                    End Sub
-            Closer.Start()
-            GetType(CodeBase.MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
-            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            Dim Messages = RunSectioned(Main)
             Assert.Contains("Calculations complete.", Messages)
             Assert.DoesNotContain(Messages, Function(M) M.Contains("Relief valve"))
             ' the mass flow into the relief valve, at each written step
-            Dim Flows() As Single = Nothing, Points As Long
-            With CodeBase.GlobalDeclarations.TransOutFile
-                .OpenFile()
-                .GetRangePipeWHValues(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipeMassFlow, 3, CodeBase.GlobalDeclarations.PipeObj(3).NSections, Points, Flows, 0, 0.5, , , "lbm/sec")
-                .CloseFile()
-            End With
+            Dim Points As Long, Flows = OutletFlows(3, 0.5, Points)
             Assert.Equal(0, Flows(1), 3)
             Assert.True(Flows.Take(CInt(Points) + 1).Max() > 10)
         Finally
-            Closer.Dispose()
             Main.MNU_FileNew()
             Main.Close()
             Main.Dispose()
