@@ -206,6 +206,16 @@ Namespace C1.Win.C1FlexGrid
         Private mEditor As Control, editRow As Integer, editCol As Integer, inFinish As Boolean
         Private ReadOnly EditBox As New TextBox With {.BorderStyle = Windows.Forms.BorderStyle.None}
         Private ReadOnly EditList As New ComboBox
+        ' The cell button of a "..." ComboList, at the right of the cell being edited: it raises
+        ' CellButtonClick, and takes no focus, so the edit stays open while it is pressed.
+        Private ReadOnly EditButton As New CellButton
+        Private Class CellButton
+            Inherits Button
+            Public Sub New()
+                SetStyle(ControlStyles.Selectable, False)
+                Text = "..." : Visible = False
+            End Sub
+        End Class
         Private hotRow As Integer = -1, hotCol As Integer = -1, sizingCol As Integer = -1, sizingX As Integer
 
         Public Event BeforeEdit As EventHandler(Of RowColEventArgs)
@@ -241,6 +251,8 @@ Namespace C1.Win.C1FlexGrid
             Next
             AddHandler EditList.DropDown, Sub() RaiseEvent ComboDropDown(Me, New RowColEventArgs(editRow, editCol))
             AddHandler EditList.DropDownClosed, Sub() RaiseEvent ComboCloseUp(Me, New RowColEventArgs(editRow, editCol))
+            Controls.Add(EditButton)
+            AddHandler EditButton.Click, Sub() RaiseEvent CellButtonClick(Me, New RowColEventArgs(editRow, editCol))
             Rows = 50 : Cols = 10
         End Sub
 
@@ -1487,6 +1499,7 @@ Namespace C1.Win.C1FlexGrid
             Else
                 EditBox.Text = CellText(row, col)
                 EditBox.Multiline = False
+                EditBox.ReadOnly = ComboList = "..."
                 mEditor = EditBox
             End If
             editRow = row : editCol = col
@@ -1495,6 +1508,11 @@ Namespace C1.Win.C1FlexGrid
             RaiseEvent StartEdit(Me, New RowColEventArgs(row, col))
             RaiseEvent SetupEditor(Me, New RowColEventArgs(row, col))
             If mEditor Is Nothing Then Return False
+            If ComboList = "..." Then
+                mEditor.Width -= rc.Height
+                EditButton.SetBounds(rc.Right - rc.Height, rc.Y, rc.Height, rc.Height)
+                EditButton.Visible = True : EditButton.BringToFront()
+            End If
             mEditor.Visible = True : mEditor.BringToFront() : mEditor.Focus()
             If mEditor Is EditBox Then EditBox.SelectAll()
             Return True
@@ -1520,7 +1538,7 @@ Namespace C1.Win.C1FlexGrid
                 Dim ed = mEditor
                 mEditor = Nothing
                 Dim hadFocus = ed.Focused
-                ed.Visible = False
+                ed.Visible = False : EditButton.Visible = False
                 If hadFocus Then Focus()
                 Invalidate()
                 If Not cancel Then RaiseEvent AfterEdit(Me, New RowColEventArgs(r, c))
