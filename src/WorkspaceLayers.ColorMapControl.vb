@@ -62,7 +62,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
         Return False
     End Function
 
-    Private Sub CHK_Absolute_CheckStateChanged(eventSender As Object, eventArgs As EventArgs)
+    Private Sub CHK_Absolute_CheckStateChanged(eventSender As Object, eventArgs As EventArgs) Handles CHK_Absolute.CheckStateChanged
         ' The flag is stored even during a load; only the min/max refresh and reapplication wait
         ' for LoadFlag to clear.
         LocalColorMapInfo.DisplayAbsValue = CHK_Absolute.CheckState
@@ -73,7 +73,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
             ColorMapConfigurationChanged()
         End If
     End Sub
-    Private Sub CMB_Parameter_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs)
+    Private Sub CMB_Parameter_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs) Handles CMB_Parameter.SelectedIndexChanged
         If CMB_Parameter.SelectedIndex < 0 Then
             Return
         End If
@@ -166,7 +166,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
         End If
         FORMMDI.WorkspaceLayers.UpdateColorMapWarningIcon()
     End Sub
-    Private Sub CMB_Units_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs)
+    Private Sub CMB_Units_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs) Handles CMB_Units.SelectedIndexChanged
         If LoadFlag = False Then
             SetColorMapGridHeading()
 
@@ -275,7 +275,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
 
 #Region "ColorMap Grid"
 
-    Private Sub GRD_ColorMap_BeforeEdit(sender As Object, e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub GRD_ColorMap_BeforeEdit(sender As Object, e As C1.Win.C1FlexGrid.RowColEventArgs) Handles GRD_ColorMap.BeforeEdit
         ' Row 0 is the header; an empty ComboList gives a plain text editor.
         If e.Row = 0 Then
             GRD_ColorMap.ComboList = ""
@@ -294,7 +294,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
                 GRD_ColorMap.ComboList = ""
         End Select
     End Sub
-    Private Sub GRD_ColorMap_ValidateEdit(sender As Object, e As C1.Win.C1FlexGrid.ValidateEditEventArgs)
+    Private Sub GRD_ColorMap_ValidateEdit(sender As Object, e As C1.Win.C1FlexGrid.ValidateEditEventArgs) Handles GRD_ColorMap.ValidateEdit
 
         Dim Value As Single
         Select Case e.Col
@@ -350,7 +350,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
                 Return Nothing
         End Select
     End Function
-    Private Sub BTN_RemoveColor_ClearAll_Click(sender As Object, e As EventArgs)
+    Private Sub BTN_RemoveColor_ClearAll_Click(sender As Object, e As EventArgs) Handles BTN_RemoveColor_ClearAll.Click
         Dim msg As String
         msg = "Are you sure that you want to clear the entire Color Map?"
         Dim response As DialogResult = ShowMessage(msg, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, Me, , MessageBoxDefaultButton.Button2)
@@ -372,7 +372,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
         SetupColorMapGrid()
         EnableOrDisableButtons()
     End Sub
-    Private Sub BTN_RemoveColor_RemoveSetting_Click(sender As Object, e As EventArgs)
+    Private Sub BTN_RemoveColor_RemoveSetting_Click(sender As Object, e As EventArgs) Handles BTN_RemoveColor_RemoveSetting.Click
         'Remove the selected row
         If GRD_ColorMap.Selection.TopRow <= 0 Or GRD_ColorMap.Selection.TopRow >= GRD_ColorMap.Rows Then
             ShowMessage("No row is selected.", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -446,7 +446,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
         End If
     End Sub
 
-    Private Sub ComboBoxNumberofConditions_TextChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBoxNumberofConditions_TextChanged(sender As Object, e As EventArgs) Handles CMB_NumberOfConditions.TextChanged
         If LoadFlag = False Then
             ' IsNumeric accepts decimals, and CInt rounds half to even: "2.5" gives 2, "3.5" gives
             ' 4. The result is clamped to 2..160 with LoadFlag set, so rewriting the text does not
@@ -481,7 +481,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
         EnableOrDisableButtons()
         GRD_ColorMap_LostFocus(Nothing, Nothing)
     End Sub
-    Private Sub BTN_ReverseColorSpread_Click(sender As Object, e As EventArgs)
+    Private Sub BTN_ReverseColorSpread_Click(sender As Object, e As EventArgs) Handles BTN_ReverseColorSpread.Click
         LocalColorMapInfo.UserEditColorMap(UserEditType.ReverseColors, 0, Nothing)
         ColorMapConfigurationChanged()
         LocalColorMapInfo.LoadColorMapIntoGrid(GRD_ColorMap)
@@ -489,14 +489,14 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
         GRD_ColorMap_LostFocus(Nothing, Nothing)
     End Sub
 
-    Private Sub GRD_ColorMap_MouseEnter(sender As Object, e As EventArgs)
+    Private Sub GRD_ColorMap_MouseEnter(sender As Object, e As EventArgs) Handles GRD_ColorMap.MouseEnter
         ' Focus is not taken while a cell editor is open, so an edit in progress is not
         ' interrupted.
         If GRD_ColorMap.Focused = False And GRD_ColorMap.Editor Is Nothing Then
             GRD_ColorMap.Focus()
         End If
     End Sub
-    Private Sub GRD_ColorMap_LostFocus(sender As Object, e As EventArgs)
+    Private Sub GRD_ColorMap_LostFocus(sender As Object, e As EventArgs) Handles GRD_ColorMap.LostFocus
         If GRD_ColorMap.Selection.TopRow <= 0 Then
             Exit Sub
         End If
@@ -504,7 +504,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
         ' colour so the choice stays visible.
         GRD_ColorMap.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, GRD_ColorMap.Selection.TopRow, 0, GRD_ColorMap.Selection.TopRow, 2) = GRD_ColorMap.BackColorSel
     End Sub
-    Private Sub GRD_ColorMap_GotFocus(sender As Object, e As EventArgs)
+    Private Sub GRD_ColorMap_GotFocus(sender As Object, e As EventArgs) Handles GRD_ColorMap.GotFocus
         'Focus the grid selection
         If GRD_ColorMap.Selection.TopRow <= 0 Then
             Exit Sub
@@ -558,7 +558,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
         TTController.HideHint()
     End Sub
 
-    Private Sub BTN_DefaultLocation_Click(sender As Object, e As EventArgs)
+    Private Sub BTN_DefaultLocation_Click(sender As Object, e As EventArgs) Handles BTN_DefaultLocation.Click
         Dim msg As New StringBuilder
         msg.Append("All current text locations will be reset to ").Append(RENVEVIAAppName).AppendLine(" default values.").
             AppendLine("Do you want to continue?")

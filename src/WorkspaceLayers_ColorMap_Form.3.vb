@@ -306,7 +306,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
 	End Sub
 
 
-	Private Sub GRD_ColorMap_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+	Private Sub GRD_ColorMap_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles GRD_ColorMap.AfterEdit
 		With GRD_ColorMap
 			If .Rows >= 1 Then
 				BTN_ReverseColorSpread.Enabled = True
@@ -320,7 +320,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
 	End Sub
 
 
-	Private Sub GRD_ColorMap_CellButtonClick(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+	Private Sub GRD_ColorMap_CellButtonClick(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles GRD_ColorMap.CellButtonClick
 		Dim ThisCtrl As Windows.Forms.ColorDialog = New Windows.Forms.ColorDialog()
 
 		Dim Result As System.Windows.Forms.DialogResult

@@ -25,7 +25,8 @@ Public Class LayersResultsTests
 
     ' The transient of TransientTests (a reservoir, 2000 ft of pipe, a flow stopping in 0.5 s) run
     ' from Run Model; a colour map layer added from the Layers panel colours the pipe by its max
-    ' static pressure (Generate), and as an animation layer the pipe's colours follow the time step.
+    ' static pressure (Generate), its Units list holding the pressure units, and Reverse Colors
+    ' turns its colours end for end; as an animation layer the pipe's colours follow the time step.
     <Fact>
     Public Sub ColourMapLayerShowsTheTransientAndAnimatesIt()
         Dim App As New CodeBase.My.MyApplication
@@ -99,10 +100,16 @@ Public Class LayersResultsTests
                                          End Sub
         Find(Layers.frmWorkspaceLayersSetup)
         Form.CMB_Parameter.SelectedIndex = Form.CMB_Parameter.FindStringExact("Max Pressure Static")
+        Assert.Contains("psig", Form.CMB_Units.Items.Cast(Of Object).Select(Function(I) Form.CMB_Units.GetItemText(I)))
         Form.CMB_NumberOfConditions.Text = "5"
         Form.BTN_GenerateColorMap.PerformClick()
         Assert.True(P.GoPipe.VisibleInLayer)
         Assert.NotEqual(Drawing.Color.Gray, P.GoPipe.LayerColor)
+        Dim Colours = Function() Enumerable.Range(1, Form.GRD_ColorMap.Rows - 1).Select(Function(R) CType(Form.GRD_ColorMap.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, R, 3), Drawing.Color)).ToList()
+        Dim Spread = Colours()
+        Form.BTN_ReverseColorSpread.PerformClick()
+        Spread.Reverse()
+        Assert.Equal(Spread, Colours())
         Form.OPT_Animation.Checked = True
         W.TXT_Step.EditValue = 0
         Dim Start = P.GoPipe.ColorBlend.Colors.Last
