@@ -286,8 +286,9 @@ Namespace DevExpress.XtraEditors.Repository
         Public Event ButtonPressed As ButtonPressedEventHandler
         Public Event MouseDown As MouseEventHandler
         Public Event MouseUp As MouseEventHandler
+        Public Event KeyPress As KeyPressEventHandler
         Public Overridable Function CreateEditor() As Control
-            Dim t As New TextBox With {.BorderStyle = If(BorderStyle = BorderStyles.NoBorder, Windows.Forms.BorderStyle.None, Windows.Forms.BorderStyle.FixedSingle)}
+            Dim t As New TextBoxMaskBox With {.BorderStyle = If(BorderStyle = BorderStyles.NoBorder, Windows.Forms.BorderStyle.None, Windows.Forms.BorderStyle.FixedSingle)}
             If Appearance.TextOptions.HAlignment = HorzAlignment.Far Then t.TextAlign = HorizontalAlignment.Right
             If Appearance.TextOptions.HAlignment = HorzAlignment.Center Then t.TextAlign = HorizontalAlignment.Center
             Return Track(t)
@@ -296,6 +297,7 @@ Namespace DevExpress.XtraEditors.Repository
             Editors.Add(c)
             AddHandler c.MouseDown, Sub(s, e) OnMouseDown(s, e)
             AddHandler c.MouseUp, Sub(s, e) OnMouseUp(s, e)
+            AddHandler c.KeyPress, Sub(s, e) RaiseEvent KeyPress(s, e)
             Return c
         End Function
         Friend Sub OnEditValueChanging(sender As Object, e As ChangingEventArgs)
