@@ -123,7 +123,7 @@ Partial Friend Class VisualReport_Form
 
         End If
     End Sub
-    Private Sub RepositoryItemZoomTrackBar1_ButtonPressed(ByVal sender As System.Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs)
+    Private Sub RepositoryItemZoomTrackBar1_ButtonPressed(ByVal sender As System.Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles RepositoryItemZoomTrackBar1.ButtonPressed
 
         ' Snaps the value down to a multiple of the current step. For example, 37 with SmallChange
         ' 10 becomes 30.
@@ -131,14 +131,14 @@ Partial Friend Class VisualReport_Form
 
     End Sub
 
-    Private Sub tb_Zoom100_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub tb_Zoom100_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tb_Zoom100.ItemClick
 
         FORMMenus.DoZoom(CStr(100), DiagramVR)
 
     End Sub
 
 
-    Private Sub tb_ZoomFit_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub tb_ZoomFit_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles tb_ZoomFit.ItemClick
 
         FORMMenus.DoZoom("Fit", DiagramVR)
 
@@ -232,13 +232,13 @@ Partial Friend Class VisualReport_Form
 
 #Region "Subroutines for Animation of Values."
 
-    Private Sub BTN_TimeStep_ToBeginning_Click(sender As Object, e As EventArgs)
+    Private Sub BTN_TimeStep_ToBeginning_Click(sender As Object, e As EventArgs) Handles BTN_TimeStep_ToBeginning.Click
         With SLD_TimeStep
             .Value = .Minimum
         End With
     End Sub
 
-    Private Sub BTN_TimeStep_BackOne_Click(sender As Object, e As EventArgs)
+    Private Sub BTN_TimeStep_BackOne_Click(sender As Object, e As EventArgs) Handles BTN_TimeStep_BackOne.Click
         With SLD_TimeStep
             If .Value > .Minimum Then
                 .Value -= 1
@@ -246,14 +246,14 @@ Partial Friend Class VisualReport_Form
         End With
     End Sub
 
-    Private Sub BTN_TimeStep_ForwardOne_Click(sender As Object, e As EventArgs)
+    Private Sub BTN_TimeStep_ForwardOne_Click(sender As Object, e As EventArgs) Handles BTN_TimeStep_ForwardOne.Click
         With SLD_TimeStep
             If .Value < .Maximum Then
                 .Value += 1
             End If
         End With
     End Sub
-    Private Sub BTN_TimeStep_ToEnd_Click(sender As Object, e As EventArgs)
+    Private Sub BTN_TimeStep_ToEnd_Click(sender As Object, e As EventArgs) Handles BTN_TimeStep_ToEnd.Click
         With SLD_TimeStep
             .Value = .Maximum
         End With
@@ -456,25 +456,25 @@ Partial Friend Class VisualReport_Form
         If PipeAnimationTimeAnnotation IsNot Nothing Then PipeAnimationTimeAnnotation.Visible = False
     End Sub
 
-    Private Sub BTN_Play_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub BTN_Play_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BTN_Play.ItemClick
 
         PlayPipeAnimation()
 
     End Sub
 
-    Private Sub BTN_Record_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub BTN_Record_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BTN_Record.ItemClick
 
         StartRecordingPipeAnimation()
 
     End Sub
 
-    Private Sub BTN_Pause_ItemPress(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub BTN_Pause_ItemPress(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BTN_Pause.ItemPress
 
         PausePipeAnimation()
 
     End Sub
 
-    Private Sub BTN_Stop_ItemPress(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub BTN_Stop_ItemPress(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BTN_Stop.ItemPress
 
         ' Stop while paused rewinds to step 0 and recalculates but stays paused. From any other
         ' mode it is a full stop.

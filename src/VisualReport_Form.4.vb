@@ -87,7 +87,7 @@ Partial Friend Class VisualReport_Form
 
     End Sub
 
-    Private Sub RepositoryItemZoomTrackBar3_EditValueChanging(sender As Object, e As DevExpress.XtraEditors.Controls.ChangingEventArgs)
+    Private Sub RepositoryItemZoomTrackBar3_EditValueChanging(sender As Object, e As DevExpress.XtraEditors.Controls.ChangingEventArgs) Handles RepositoryItemZoomTrackBar3.EditValueChanging
         Dim tb As DevExpress.XtraEditors.TrackBarControl = TryCast(sender, DevExpress.XtraEditors.TrackBarControl)
         Dim val As Integer = Convert.ToInt32(e.NewValue)
         ' Integer-to-Boolean conversion makes any nonzero remainder cancel the change, so only
@@ -99,12 +99,12 @@ Partial Friend Class VisualReport_Form
     ''' While the thumb is held down, EditValueChanged only tracks the step. The recalculation waits
     ''' until MouseUp.
     ''' </summary>
-    Private Sub RepositoryItemZoomTrackBar3_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub RepositoryItemZoomTrackBar3_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles RepositoryItemZoomTrackBar3.MouseDown
         TBStepMousedown = True
     End Sub
 
 
-    Private Sub TB_Step_EditValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub TB_Step_EditValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TB_Step.EditValueChanged
         ' Skips the recalculation during a drag, so it runs once on release instead of once per
         ' tick.
         If TBStepMousedown Then
@@ -112,7 +112,7 @@ Partial Friend Class VisualReport_Form
         End If
     End Sub
 
-    Private Sub RepositoryItemZoomTrackBar3_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub RepositoryItemZoomTrackBar3_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles RepositoryItemZoomTrackBar3.MouseUp
         TBStepMousedown = False
         PipeAnimationCurrentStep = TB_Step.EditValue
         CalculatePipeValuesAnimate(PipeAnimationCurrentStep)
@@ -392,11 +392,11 @@ Partial Friend Class VisualReport_Form
         End Try
 
     End Sub
-    Private Sub AftLabelPoweredBy1_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub AftLabelPoweredBy1_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles AftLabelPoweredBy1.ItemClick
         Process.Start("https://products.example/PSIM")
     End Sub
 
-    Private Sub BTN_AlertText_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub BTN_AlertText_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BTN_AlertText.ItemClick
         FORMMDI.BTN_AlertText_Click(sender, e)
     End Sub
 
@@ -482,7 +482,7 @@ Partial Friend Class VisualReport_Form
 
     End Sub
 
-    Private Sub txt_Step_EditValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txt_Step_EditValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TXT_Step.EditValueChanged
         ' Typed steps and times are honoured only when the animation is stopped or paused, so
         ' running playback is not overridden.
         If PipeAnimationMode = AnimationModeEnum.AnimationModeStop Or PipeAnimationMode = GlobalDeclarations.AnimationModeEnum.AnimationModePause Then
@@ -502,7 +502,7 @@ Partial Friend Class VisualReport_Form
             End If
         End If
     End Sub
-    Private Sub txt_Time_EditValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txt_Time_EditValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TXT_Time.EditValueChanged
 
         If PipeAnimationMode = AnimationModeEnum.AnimationModeStop Or PipeAnimationMode = GlobalDeclarations.AnimationModeEnum.AnimationModePause Then
 
@@ -548,7 +548,7 @@ Partial Friend Class VisualReport_Form
     ''' Allows digits, minus, period, comma and Backspace. Both separators pass because the decimal
     ''' separator depends on culture. Any other key is swallowed by marking the event handled.
     ''' </summary>
-    Private Sub RepositoryItemTextEdit5_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub RepositoryItemTextEdit5_KeyPress(sender As Object, e As KeyPressEventArgs) Handles RepositoryItemTextEdit5.KeyPress
 
         Dim key As Char
 

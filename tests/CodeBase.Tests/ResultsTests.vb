@@ -286,4 +286,58 @@ Public Class ResultsTests
         Main.Dispose()
     End Sub
 
+    ' Reservoir (100 ft) - 1000 ft - check valve (K 1, typed into its window) - 200 ft - reservoir (0 ft),
+    ' run as a transient; the Visual Report window opened from the Window menu and its pipe animation set
+    ' up by DisplayVisualReport (which nothing calls: the window points to the Workspace layers). The
+    ' animation bar's step track bar dragged to step 4 shows step 4, its time and the pipes' colours at
+    ' that step (the bar's handlers were joined to nothing: the step stayed 0 and no pipe was coloured).
+    <Fact>
+    Public Sub VisualReportAnimationStepsWithItsTrackBar()
+        Dim Main = WorkspaceTests.StartBehindTheGate(), Flags = BindingFlags.Instance Or BindingFlags.NonPublic
+        Try
+            ValveExitTests.RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10,
+                                                                           Sub(CV)
+                                                                               CV.TXT_Elevation.Text = "0" : CV.OPT_Loss_KConstant.Checked = True : CV.TXT_Loss.Text = "1"
+                                                                               CV.TXT_CloseVelocity.Text = "0" : CV.TXT_DeltaPressure.Text = "1"
+                                                                               CV.BTN_OK.PerformClick()
+                                                                           End Sub, 200, 100, 0)
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            For Each P In {1, 2}
+                With CodeBase.GlobalDeclarations.PipeObj(P)
+                    .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+                End With
+            Next
+            For Each J In {1, 3}
+                With CodeBase.GlobalDeclarations.JctObj(J).JTank
+                    .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+                End With
+            Next
+            With CodeBase.ComponentData.SystemData
+                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+            End With
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
+            End With
+            Assert.Contains("Calculations complete.", TransientTests.RunSectioned(Main))
+            GetType(CodeBase.MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_VisualReport, Nothing)})
+            CodeBase.Graphics.VisualOutput.AnimateOn = True
+            CodeBase.Graphics.DisplayVisualReport()
+            Dim V = CodeBase.GlobalDeclarations.FORMVisual
+            Assert.True(V.barAnimate.Visible)
+            Assert.True(CodeBase.ComponentData.TransientControl.TotalTimeSteps >= 4)
+            ' the thumb dragged from step 0 to step 4
+            Dim Bar = CType(GetType(DevExpress.XtraBars.BarItemLink).GetField("Editor", Flags).GetValue(V.TB_Step.Links(0)), TrackBar)
+            GetType(TrackBar).GetMethod("OnMouseDown", Flags).Invoke(Bar, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+            Bar.Value = 4
+            GetType(TrackBar).GetMethod("OnMouseUp", Flags).Invoke(Bar, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+            Assert.Equal("4", CStr(V.TXT_Step.EditValue))
+            Assert.Equal(Format(4 * CodeBase.ComponentData.TransientControl.TimeStepSeconds, "0.0000"), CStr(V.TXT_Time.EditValue))
+            Assert.NotNull(CodeBase.GlobalDeclarations.PipeObj(2).VRObject.ColorBlend)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
