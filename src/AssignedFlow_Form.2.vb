@@ -214,7 +214,7 @@ Partial Friend Class AssignedFlow_Form
     End Sub
 
 
-    Private Sub CHK_Periodic_CheckStateChanged(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
+    Private Sub CHK_Periodic_CheckStateChanged(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles CHK_Periodic.CheckStateChanged
         If CHK_Periodic.CheckState = System.Windows.Forms.CheckState.Unchecked Then
             CommonControls.EnableControlsInContainer(Me, FRM_Periodic, False, False, True)
 

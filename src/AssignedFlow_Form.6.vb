@@ -135,7 +135,7 @@ Partial Friend Class AssignedFlow_Form
         EventOperatorUndefinedCheck()
     End Sub
 
-    Private Sub LBL_LayersInfoHelp_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
+    Private Sub LBL_LayersInfoHelp_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LBL_LayersInfoHelp.LinkClicked
         HelpSource.AFTHelp(HelpSource.HelpEnum.Layers_SettingsMoved).OpenHelpFile()
     End Sub
 End Class

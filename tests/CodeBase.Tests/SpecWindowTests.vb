@@ -146,6 +146,31 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' An assigned flow's Periodic Flow tick, clicked on its Transient page, opens Amplitude and
+    ' Frequency for typing, and OK keeps what is typed: the tick's handler was joined to nothing, so
+    ' both stayed read-only.
+    <Fact>
+    Public Sub AssignedFlowPeriodicTickOpensAmplitudeAndFrequency()
+        Dim Main = StartBehindTheGate()
+        Try
+            WorkspaceTests.Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox03, New Drawing.Point(200, 200))
+            Using Frm = DirectCast(OpenJunction(New AssignedFlow_Form, GlobalDeclarations.MaxJctIndex), AssignedFlow_Form)
+                Frm.TAB_Specs.SelectedTabPage = Frm.TAB_Transient
+                GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Frm.CHK_Periodic, {EventArgs.Empty})
+                Assert.False(Frm.TXT_Amplitude.ReadOnly OrElse Frm.TXT_Frequency.ReadOnly)
+                Frm.TXT_Amplitude.Text = "2" : Frm.CMB_AmplitudeUnits.Text = "lbm/sec" : Frm.TXT_Frequency.Text = "0.25"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            With GlobalDeclarations.JctObj(GlobalDeclarations.MaxJctIndex).JFlowKnown
+                Assert.True(CBool(.Periodic))
+                Assert.Equal(2, .Amplitude, 3)
+                Assert.Equal(0.25, .Frequency, 3)
+            End With
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
     ' A pump window, opened as the workspace opens it, takes a click on its Model Combined Check Valve
     ' and Pump tick, and the tick opens its close velocity for typing and Trip: the window's arrangement
     ' turned off all in the frame, the tick too, and left the boxes read-only under the tick.
