@@ -685,7 +685,7 @@ Partial Friend Class WorkspaceLayers_DisplayText_Form
         ShiftPressed = False
 
     End Sub
-    Private Sub WorkspaceLayers_DisplayText_Form_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub WorkspaceLayers_DisplayText_Form_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
 
 
         CtrlPressed = False
@@ -710,7 +710,7 @@ Partial Friend Class WorkspaceLayers_DisplayText_Form
         MouseRow_Selections = e.Row
 
     End Sub
-    Private Sub WorkspaceLayers_DisplayText_Form_Resize(sender As Object, e As EventArgs)
+    Private Sub WorkspaceLayers_DisplayText_Form_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         ' Centres the button vertically on the grid; with a height of 300 and a button of 23, 150
         ' - 11.5 = 138.5 gives 138.
         BTN_AddParam.Top = Int(GRD_SelectedParameters.Height / 2 - BTN_AddParam.Height / 2)

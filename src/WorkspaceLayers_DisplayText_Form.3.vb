@@ -225,7 +225,7 @@ Partial Friend Class WorkspaceLayers_DisplayText_Form
    End Sub
 
 
-   Private Sub GRD_SelectedParameters_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+   Private Sub GRD_SelectedParameters_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles GRD_SelectedParameters.MouseDown
       If e.Button = Windows.Forms.MouseButtons.Right Then
          RightClick = True
       Else
@@ -323,19 +323,19 @@ Partial Friend Class WorkspaceLayers_DisplayText_Form
 
    End Sub
 
-   Private Sub GRD_SelectedParameters_ComboCloseUp(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+   Private Sub GRD_SelectedParameters_ComboCloseUp(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles GRD_SelectedParameters.ComboCloseUp
       ' The combo value is committed to the cell first, because the rebuild reads TextMatrix.
       GRD_SelectedParameters.FinishEditing()
       SelectedParametersChanged()
 
    End Sub
 
-   Private Sub GRD_AvailableParameters_MouseLeaveCell(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+   Private Sub GRD_AvailableParameters_MouseLeaveCell(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles GRD_AvailableParameters.MouseLeaveCell
       ' Stopping the timer keeps a pending tick from showing a hint after the cursor has left.
       TIM_Tooltip.Stop()
       TTController.HideHint()
    End Sub
-   Private Sub GRD_AvailableParameters_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+   Private Sub GRD_AvailableParameters_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles GRD_AvailableParameters.MouseLeave
       TIM_Tooltip.Stop()
       TTController.HideHint()
    End Sub
