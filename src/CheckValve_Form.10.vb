@@ -506,7 +506,7 @@ Partial Friend Class CheckValve_Form
     ''' <summary>
     ''' Zero inertia is allowed. Only negative values are rejected.
     ''' </summary>
-    Private Sub TXT_DiskInertia_Leave(sender As Object, e As EventArgs)
+    Private Sub TXT_DiskInertia_Leave(sender As Object, e As EventArgs) Handles TXT_DiskInertia.Leave
         If String.IsNullOrEmpty(TXT_DiskInertia.Text) = False Then
             Dim sngNumber As Single
             sngNumber = CSingle(TXT_DiskInertia.Text, False, False)
@@ -527,7 +527,7 @@ Partial Friend Class CheckValve_Form
         End If
     End Sub
 
-    Private Sub TXT_DiskArea_Leave(sender As Object, e As EventArgs)
+    Private Sub TXT_DiskArea_Leave(sender As Object, e As EventArgs) Handles TXT_DiskArea.Leave
         If String.IsNullOrEmpty(TXT_DiskArea.Text) = False Then
             Dim sngNumber As Single
             sngNumber = CSingle(TXT_DiskArea.Text, False, False)
@@ -547,7 +547,7 @@ Partial Friend Class CheckValve_Form
         End If
     End Sub
 
-    Private Sub TXT_DiskWeight_Leave(sender As Object, e As EventArgs)
+    Private Sub TXT_DiskWeight_Leave(sender As Object, e As EventArgs) Handles TXT_DiskWeight.Leave
         If String.IsNullOrEmpty(TXT_DiskWeight.Text) = False Then
             Dim sngNumber As Single
             sngNumber = CSingle(TXT_DiskWeight.Text, False, False)
@@ -567,7 +567,7 @@ Partial Friend Class CheckValve_Form
         End If
     End Sub
 
-    Private Sub TXT_LengthToCG_Leave(sender As Object, e As EventArgs)
+    Private Sub TXT_LengthToCG_Leave(sender As Object, e As EventArgs) Handles TXT_LengthToCG.Leave
         If String.IsNullOrEmpty(TXT_LengthToCG.Text) = False Then
             Dim sngNumber As Single
             sngNumber = CSingle(TXT_LengthToCG.Text, False, False)
@@ -587,7 +587,7 @@ Partial Friend Class CheckValve_Form
         End If
     End Sub
 
-    Private Sub TXT_SpringConstant_Leave(sender As Object, e As EventArgs)
+    Private Sub TXT_SpringConstant_Leave(sender As Object, e As EventArgs) Handles TXT_SpringConstant.Leave
         If String.IsNullOrEmpty(TXT_SpringConstant.Text) = False Then
             Dim sngNumber As Single
             sngNumber = CSingle(TXT_SpringConstant.Text, False, False)

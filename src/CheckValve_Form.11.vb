@@ -6,7 +6,7 @@ Partial Class CheckValve_Form
     Inherits System.Windows.Forms.Form
 
 #Region "Windows Form Designer generated code "
-    Private Sub TXT_ValveClosedTorque_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TXT_ValveClosedTorque_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXT_ValveClosedTorque.Leave
         ' An empty field is left without any checks.
         If String.IsNullOrEmpty(TXT_ValveClosedTorque.Text) Then
             Exit Sub
@@ -47,7 +47,7 @@ Partial Class CheckValve_Form
 
     End Sub
 
-    Private Sub TXT_FullyOpenAngle_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TXT_FullyOpenAngle_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TXT_FullyOpenAngle.Leave
         If Not String.IsNullOrEmpty(TXT_FullyOpenAngle.Text) Then
             ' The allowed range is 0 to 90 inclusive.
             If CSingle(TXT_FullyOpenAngle.Text) < 0 Or CSingle(TXT_FullyOpenAngle.Text) > 90 Then
@@ -78,7 +78,7 @@ Partial Class CheckValve_Form
         End If
     End Sub
 
-    Private Sub TXT_FullyClosedAngle_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TXT_FullyClosedAngle_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXT_FullyClosedAngle.Leave
         If Not String.IsNullOrEmpty(TXT_FullyClosedAngle.Text) Then
             If CSingle(TXT_FullyClosedAngle.Text) < 0 Or CSingle(TXT_FullyClosedAngle.Text) > 90 Then
                 ShowMessage("Angle when fully closed must be greater than or equal to zero, and less than or equal to 90.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Me, HelpEnum.None, MessageBoxDefaultButton.Button1, Nothing, 0)
@@ -410,7 +410,7 @@ Partial Class CheckValve_Form
 
     End Sub
 
-    Private Sub OPT_ValveOrientation_Horizontal_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OPT_ValveOrientation_Horizontal_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OPT_ValveOrientation_Horizontal.CheckedChanged
         ' CheckedChanged fires for the option being unchecked as well. Only the newly checked
         ' option acts, so the handlers do not overwrite each other.
         If OPT_ValveOrientation_Horizontal.Checked = False Then Exit Sub
@@ -418,7 +418,7 @@ Partial Class CheckValve_Form
         CMB_ValveOrientationAngle.Enabled = False
     End Sub
 
-    Private Sub OPT_ValveOrientation_Vertical_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OPT_ValveOrientation_Vertical_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OPT_ValveOrientation_Vertical.CheckedChanged
         If OPT_ValveOrientation_Vertical.Checked = False Then Exit Sub
         CMB_ValveOrientationAngle.Text = ""
         CMB_ValveOrientationAngle.Enabled = False

@@ -264,7 +264,7 @@ ErrHandler:
     End Sub
 
     Private Sub OPT_Thermal_Adiabatic_CheckedChanged(ByVal EventSender As System.Object, _
-                                                     ByVal EventArgs As System.EventArgs)
+                                                     ByVal EventArgs As System.EventArgs) Handles OPT_Thermal_Adiabatic.CheckedChanged
 
         If OPT_Thermal_Adiabatic.Checked = False Then Exit Sub
 
@@ -281,7 +281,7 @@ ErrHandler:
     End Sub
 
     Private Sub OPT_Thermal_FromEfficiencyData_CheckedChanged(ByVal EventSender As System.Object, _
-                                                              ByVal EventArgs As System.EventArgs)
+                                                              ByVal EventArgs As System.EventArgs) Handles OPT_Thermal_FromEfficiencyData.CheckedChanged
 
         If OPT_Thermal_FromEfficiencyData.Checked = False Then Exit Sub
 
@@ -295,7 +295,7 @@ ErrHandler:
     End Sub
 
     Private Sub OPT_Thermal_Polytropic_CheckedChanged(ByVal EventSender As System.Object, _
-                                                      ByVal EventArgs As System.EventArgs)
+                                                      ByVal EventArgs As System.EventArgs) Handles OPT_Thermal_Polytropic.CheckedChanged
 
         If OPT_Thermal_Polytropic.Checked = False Then Exit Sub
 
