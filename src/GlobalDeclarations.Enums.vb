@@ -2021,7 +2021,7 @@ Partial Module GlobalDeclarations
         jctDeadEnd = 11
         jctElbow = 6
         jctENTRANCEHEADLOSS = 107
-        jctExpander = 5
+        jctExpander = 138
         jctFCV = 9
         jctFlowKnown = 3
         jctGasAccumulator = 22
@@ -2050,7 +2050,7 @@ Partial Module GlobalDeclarations
         JctPRVBurstDisk = 21
         jctPump = 17
         jctPumpIndex = 17
-        jctReducer = 5
+        jctReducer = 139
         jctReliefValve = 21
         jctRISERBLOWOFFVALVE = 8
         jctScreen = 14

@@ -15,7 +15,7 @@ Partial Module SolveMod
     ' Junction type numbers (JunctionCommon.JctType, NumberOfComponentTypes index).
     ' JT_ControlValve is the valve whose exit type (JValve.ExitType) the leg and exit checks read.
     Friend Const JT_Branch As Integer = 1, JT_Tank As Integer = 2, JT_FlowKnown As Integer = 3, JT_ControlValve As Integer = 8
-    Friend Const JT_PressureReducingValve As Integer = 9, JT_ExternalBoundary As Integer = 11, JT_Orifice As Integer = 12, JT_Spray As Integer = 16
+    Friend Const JT_PressureReducingValve As Integer = 9, JT_ExternalBoundary As Integer = 4, JT_Orifice As Integer = 12, JT_Spray As Integer = 16
     Friend Const JT_Pump As Integer = 17, JT_ReliefValve As Integer = 21, JT_GasAccumulator As Integer = 22, JT_SurgeTank As Integer = 24, JT_Weir As Integer = 28
     Friend Const JctTypeTank As Integer = 2, JctTypeFlowKnown As Integer = 3, JctTypePressure As Integer = 4, JctTypeValve As Integer = 8
     Friend Const JctTypeControlValve As Integer = 9, JctTypeOrifice As Integer = 12, jcttypeHX As Integer = 15, JctTypeSpray As Integer = 16

@@ -28,7 +28,8 @@ Partial Friend Class TransientOutputFile
             Case "BRANCH" : Return ValueTypeEnum.TypeBranch
             Case "TANK" : Return ValueTypeEnum.TypeTank
             Case "VALVE" : Return ValueTypeEnum.TypeValve
-            Case "CO", "CV" : Return ValueTypeEnum.TypeControlValve
+            Case "CV" : Return ValueTypeEnum.TypeControlValve
+            Case "CO" : Return JctTypeEnum.jctOrifice
             Case "CHECK" : Return ValueTypeEnum.TypeCheckValve
             Case "SPRAYER", "SPRAY" : Return ValueTypeEnum.TypeSpray
             Case "PUMP" : Return ValueTypeEnum.TypePump

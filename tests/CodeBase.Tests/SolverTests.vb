@@ -327,4 +327,71 @@ Public Class SolverTests
         End Try
     End Sub
 
+    ' The junction of Tool between ValveExitTests.RunBetweenReservoirs' reservoirs (100 ft and 0 ft,
+    ' 1000 ft of pipe each side), its values typed into its window (title, value, units), run steady;
+    ' returns the run's messages.
+    Private Shared Function RunJunctionBetweenReservoirs(ByVal Tool As ToolStripButton, ByVal ParamArray Values()() As String) As List(Of String)
+        Return ValveExitTests.RunBetweenReservoirs(Of CodeBase.JunctionSpec_Form)(Tool,
+                                                                                 Sub(W)
+                                                                                     W.Fields(0).TXT_Value.Text = "0"
+                                                                                     For Each V In Values
+                                                                                         Dim Field = W.Fields.Single(Function(F) F.Title = V(0))
+                                                                                         Field.TXT_Value.Text = V(1)
+                                                                                         If V.Length > 2 Then Field.CMB_Units.Change_ComboBox_ListIndex(V(2))
+                                                                                     Next
+                                                                                     W.BTN_OK.PerformClick()
+                                                                                 End Sub, 1000)
+    End Function
+
+    ' An assigned pressure of 30 psig between the reservoirs holds its pressure (44.70 psia): the
+    ' solver's known-pressure checks read it as JT_ExternalBoundary, which was the dead end's 11.
+    <Fact>
+    Public Sub AssignedPressureHoldsItsPressureInASteadyRun()
+        Dim Main = StartMain()
+        Try
+            Assert.Contains("Calculations complete.", RunJunctionBetweenReservoirs(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox04, {"Pressure", "30", "psig"}))
+            Assert.Equal(44.696, CodeBase.GlobalDeclarations.PipeObj(1).OutputPressureStag(2), 2)
+            Assert.Equal(44.696, CodeBase.GlobalDeclarations.PipeObj(2).OutputPressureStag(1), 2)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' An orifice (K 2, flow area 20 in2) between the reservoirs leaves its results: the output file
+    ' wrote an item count for its exit pressure and no value (its writer took "CO" as the control
+    ' valve), so the file read as incomplete and the run had no output.
+    <Fact>
+    Public Sub OrificeRunLeavesItsResults()
+        Dim Main = StartMain()
+        Try
+            Assert.Contains("Calculations complete.", RunJunctionBetweenReservoirs(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox12, {"Loss Coefficient (K)", "2"}, {"Flow Area", "20", "inches2"}))
+            Assert.NotEqual(0, CodeBase.ComponentData.OutputData.IsThereOutput)
+            Assert.Equal(CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe, CodeBase.GlobalDeclarations.PipeObj(2).OutputFlowPipe, 3)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' An area change (K 0.5, angle 180) between the reservoirs runs with no error logged: its pipe
+    ' elevations were read as a reducer's or expander's elevation deltas, which it has not.
+    <Fact>
+    Public Sub AreaChangeRunsWithoutAnErrorLogged()
+        Dim Log As String = IO.Path.Combine(CodeBase.CommonFiles.UserDataFolder(), "ErrorLog.csv")
+        Dim Entries = Function() If(IO.File.Exists(Log), IO.File.ReadAllLines(Log).Length, 0)
+        Dim Main = StartMain()
+        Try
+            Dim Before As Integer = Entries()
+            Assert.Contains("Calculations complete.", RunJunctionBetweenReservoirs(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox05, {"Loss Coefficient (K)", "0.5"}, {"Angle (deg)", "180"}))
+            Assert.Equal(Before, Entries())
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
