@@ -437,7 +437,7 @@ Friend Class AirValve
     ''' exist either in the project fluid (constant properties) or on the first connected pipe
     ''' (variable properties). ErrorMessage is written only on failure.
     ''' </summary>
-    Public Function SteadyTransientConsistent(ByRef ParentObj As JunctionCommon, ByRef ErrorMessage As String) As Boolean
+    Public Function SteadyTransientConsistent(ByRef ParentObj As JunctionCommon, ByRef ErrorMessage As String, Optional ByVal ReturnIssuesOnly As Boolean = False) As Boolean
 
         ' Tells if the fields needed in the branch type are specified in both steady and transient mode
         ' Returns true if no errors, and false if error messages exist (if error then fills errormessage to explain what is wrong)

@@ -2064,7 +2064,7 @@ Partial Module GlobalDeclarations
         jctTeeWye = 7
         jctTreeValve = 68
         JctTurbine = 29
-        jctTypeAccumTank = 23
+        jctTypeAccumTank = 22
         jcttypeActuator = 117
         jcttypeBranchFlow = 1
         jctTypeCheckValve = 10
@@ -2167,7 +2167,7 @@ Partial Module GlobalDeclarations
         JTteewye = 7
         JTvalve = 8
         JTvolumebalance = 19
-        JTdowndrill = 137
+        JTdowndrill = 20
         JTscreen = 14
         JTorifice = 12
         JTweir = 28
@@ -3083,12 +3083,12 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum PipeEndEnum
-        peDownStream = 0
+        peDownStream = 2
         peUpStream = 1
     End Enum
 
     Friend Enum PipeEndType
-        PipeDownStream = 0
+        PipeDownStream = 2
         PipeUpStream = 1
     End Enum
 

@@ -37,7 +37,7 @@ Partial Module SolverTransient_Mod
       Dim v As New List(Of String)
       v.Add(CurrentTime.ToString & " seconds")
       v.Add(CurrentStep.ToString)
-      v.Add("INTERNAL EXCEPTION: """ & ex.Message & """ on line " & linenumber.ToString & " in " & ex.TargetSite.Name & " in " & ex.TargetSite.DeclaringType.FullName)
+      v.Add("INTERNAL EXCEPTION: """ & ex.Message & """ on line " & linenumber.ToString & " in " & ex.TargetSite?.Name & " in " & ex.TargetSite?.DeclaringType.FullName)
       MessageManager.addMessage(MessageMgr.messageTypeEnum.TransientSolverHaltedOnError, v, -1, False)
 
     Finally

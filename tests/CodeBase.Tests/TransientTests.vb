@@ -513,12 +513,12 @@ Public Class TransientTests
     End Function
 
     ' The mass flow (lbm/sec) at a pipe's outlet at each step the run wrote from 0 to StopTime, from
-    ' index 1; Points is the last index.
-    Friend Shared Function OutletFlows(ByVal Pipe As Integer, ByVal StopTime As Single, ByRef Points As Long) As Single()
+    ' index 1; Points is the last index. Section, when given, is the station read instead of the outlet.
+    Friend Shared Function OutletFlows(ByVal Pipe As Integer, ByVal StopTime As Single, ByRef Points As Long, Optional ByVal Section As Integer = -1) As Single()
         Dim Flows() As Single = Nothing
         With CodeBase.GlobalDeclarations.TransOutFile
             .OpenFile()
-            .GetRangePipeWHValues(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipeMassFlow, Pipe, CodeBase.GlobalDeclarations.PipeObj(Pipe).NSections, Points, Flows, 0, StopTime, , , "lbm/sec")
+            .GetRangePipeWHValues(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipeMassFlow, Pipe, If(Section < 0, CodeBase.GlobalDeclarations.PipeObj(Pipe).NSections, Section), Points, Flows, 0, StopTime, , , "lbm/sec")
             .CloseFile()
         End With
         Return Flows
@@ -647,6 +647,165 @@ Public Class TransientTests
             Dim Points As Long, Flows = OutletFlows(3, 0.5, Points)
             Assert.Equal(0, Flows(1), 3)
             Assert.True(Flows.Take(CInt(Points) + 1).Max() > 10)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' The model ValveExitTests.RunBetweenReservoirs built and ran steady, made transient for 1 s (pipes
+    ' of 4000 ft/sec, the reservoirs' pipes at their surface, water of 319000 psia bulk modulus) and
+    ' run from Run Model with sectioning searched; returns the run's messages.
+    Private Shared Function RunOneSecond(ByVal Main As CodeBase.MDIMain) As List(Of String)
+        Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+        For P = 1 To CodeBase.GlobalDeclarations.MaxPipeIndex
+            With CodeBase.GlobalDeclarations.PipeObj(P)
+                .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+            End With
+        Next
+        For Each J In {1, 3}
+            With CodeBase.GlobalDeclarations.JctObj(J).JTank
+                .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+            End With
+        Next
+        With CodeBase.ComponentData.SystemData
+            .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+        End With
+        With CodeBase.ComponentData.TransientControl
+            .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
+        End With
+        Return RunSectioned(Main)
+    End Function
+
+    ' A venturi (K 0.2, throat 15 in2, typed into its window) between a 100 ft and a 50 ft reservoir
+    ' passes the transient's flow on: its two pipe ends carry the same flow, which moves away from
+    ' the steady flow (the solver's dispatch called VenturiCalc for a type number no junction has, so
+    ' both ends kept their steady flow and pressure from 0 to 1 s).
+    <Fact>
+    Public Sub VenturiPassesTheTransientFlowOn()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            ValveExitTests.RunBetweenReservoirs(Of CodeBase.JunctionSpec_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox20,
+                                                                            Sub(F)
+                                                                                F.Fields(0).TXT_Value.Text = "0"
+                                                                                F.Fields.Single(Function(X) X.Title = "Loss Coefficient (K)").TXT_Value.Text = "0.2"
+                                                                                With F.Fields.Single(Function(X) X.Title = "Throat Area")
+                                                                                    .TXT_Value.Text = "15" : .CMB_Units.AFTListSetSelectedItem("inches2")
+                                                                                End With
+                                                                                F.BTN_OK.PerformClick()
+                                                                            End Sub, 1000, 100, 50)
+            Assert.Contains("Calculations complete.", RunOneSecond(Main))
+            Dim Points As Long, Inlet = OutletFlows(1, 1, Points), Outlet = OutletFlows(2, 1, Points, 0)
+            For I = 1 To CInt(Points)
+                Assert.Equal(Inlet(I), Outlet(I), 2)
+            Next
+            Assert.True(Math.Abs(Inlet(CInt(Points)) - Inlet(1)) > 1)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' A liquid accumulator (5 ft3, elasticity 1000, typed into its window) between the reservoirs runs
+    ' its transient (the gas accumulators' volume check took it for a gas accumulator: junction type
+    ' 23 for 22, and the run ended "Calculations terminated in error").
+    <Fact>
+    Public Sub LiquidAccumulatorRunsItsTransient()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            ValveExitTests.RunBetweenReservoirs(Of CodeBase.LiquidAccumulator_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox23,
+                                                                                 Sub(F)
+                                                                                     F.TXT_Elevation.Text = "0" : F.TXT_InitialVolume.Text = "5" : F.TXT_Elasticity.Text = "1000" : F.TXT_InitialPressure.Text = "40"
+                                                                                     F.BTN_OK.PerformClick()
+                                                                                 End Sub, 100, 100, 50)
+            Assert.Contains("Calculations complete.", RunOneSecond(Main))
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' An air valve between two pipes at 70 ft (vacuum breaker and gas release, CdA in 0.02, out 0.005
+    ' ft2, liquid at 60 deg. F, typed into its window) runs its transient, its flow the same in both
+    ' pipes (Run Model threw MissingMemberException: the steady/transient check passes three arguments).
+    <Fact>
+    Public Sub AirValveRunsItsTransient()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            ValveExitTests.RunBetweenReservoirs(Of CodeBase.AirValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox25,
+                                                                        Sub(F)
+                                                                            F.TXT_Elevation.Text = "70" : F.OPT_NumPipes_TwoPipes.Checked = True : F.OPT_ValveType_Dual.Checked = True
+                                                                            F.TXT_InflowCdA.Text = "0.02" : F.CMB_InflowCdAUnits.AFTListSetSelectedItem("feet2")
+                                                                            F.TXT_OutflowCdA.Text = "0.005" : F.CMB_OutflowCdAUnits.AFTListSetSelectedItem("feet2")
+                                                                            F.OPT_LiquidTemperatureType_UserSpecified.Checked = True : F.TXT_LiquidTemperature.Text = "60" : F.CMB_LiquidTemperatureUnits.AFTListSetSelectedItem("deg. F")
+                                                                            F.BTN_OK.PerformClick()
+                                                                        End Sub, 1000, 100, 50)
+            Assert.Contains("Calculations complete.", RunOneSecond(Main))
+            Dim Points As Long, Inlet = OutletFlows(1, 1, Points), Outlet = OutletFlows(2, 1, Points, 0)
+            Assert.Equal(Inlet(CInt(Points)), Outlet(CInt(Points)), 2)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' A weir at 60 ft (notch 78 ft, 2 ft wide, channel 4 ft, both areas constant 20 ft2, typed into its
+    ' window) runs its transient, its downstream tank feeding the downstream pipe (WeirCalc took the
+    ' downstream pipe from pipe slot 0 and threw NullReferenceException at 0 s).
+    <Fact>
+    Public Sub WeirRunsItsTransient()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            ValveExitTests.RunBetweenReservoirs(Of CodeBase.Weir_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox28,
+                                                                    Sub(F)
+                                                                        F.TXT_Elevation.Text = "60" : F.TXT_SurfacePressure.Text = "0" : F.CMB_SurfacePressureUnits.AFTListSetSelectedItem("psig")
+                                                                        F.TXT_UpstreamBottomElevation.Text = "60" : F.TXT_UpstreamWeirHeight.Text = "25" : F.TXT_NotchElevation.Text = "78"
+                                                                        F.TXT_NotchWidth.Text = "2" : F.TXT_ChannelWidth.Text = "4"
+                                                                        F.OPT_UpstreamArea_Constant.Checked = True : F.TXT_UpstreamArea.Text = "20" : F.CMB_UpstreamAreaUnits.AFTListSetSelectedItem("feet2")
+                                                                        F.OPT_DownstreamArea_Constant.Checked = True : F.TXT_DownstreamArea.Text = "20" : F.CMB_DownstreamAreaUnits.AFTListSetSelectedItem("feet2")
+                                                                        F.TXT_DownstreamBottomElevation.Text = "60"
+                                                                        F.BTN_OK.PerformClick()
+                                                                    End Sub, 1000, 100, 50)
+            Assert.Contains("Calculations complete.", RunOneSecond(Main))
+            Dim Points As Long, Outlet = OutletFlows(2, 1, Points, 0)
+            Assert.True(Points > 3)
+            Assert.True(Outlet.Skip(1).Take(CInt(Points)).Min() > 5)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' A turbine (rated 400 gal/min, 20 ft, 1200 rpm, 8.8 lbf-ft, four-quadrant grids typed into its
+    ' window) given no gate table reads an empty table; the run stops with the solver's own report,
+    ' "Calculations terminated in error" (its handler threw NullReferenceException under Mono, where
+    ' the exception has no TargetSite, so Run Model threw).
+    <Fact>
+    Public Sub TurbineRunWithAnInternalErrorEndsWithTheSolversReport()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            ValveExitTests.RunBetweenReservoirs(Of CodeBase.Turbine_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox29,
+                                                                       Sub(F)
+                                                                           F.TXT_Elevation.Text = "0" : F.TXT_RatedFlow.Text = "400" : F.CMB_RatedFlowUnits.AFTListSetSelectedItem("gal/min")
+                                                                           F.TXT_RatedHead.Text = "20" : F.CMB_RatedHeadUnits.AFTListSetSelectedItem("feet") : F.TXT_RatedSpeed.Text = "1200"
+                                                                           F.TXT_RatedTorque.Text = "8.8" : F.CMB_RatedTorqueUnits.AFTListSetSelectedItem("lbf-ft")
+                                                                           F.TXT_Inertia.Text = "2" : F.TXT_InitialSpeed.Text = "1200" : F.TXT_InitialGateOpenPct.Text = "100"
+                                                                           F.TXT_NumAngleIncr.Text = "19" : F.TXT_NumFourQuadGateColumns.Text = "11"
+                                                                           GetType(CodeBase.Turbine_Form).GetMethod("TXT_NumFourQuadGateColumns_Validated", Flags).Invoke(F, {F, EventArgs.Empty})
+                                                                           For R = 1 To 19
+                                                                               For C = 1 To 11
+                                                                                   F.GRD_FH_FourQuadData.TextMatrix(R, C) = (0.2 + 0.08 * (C - 1) + 0.01 * R).ToString()
+                                                                                   F.GRD_FB_FourQuadData.TextMatrix(R, C) = (0.1 + 0.09 * (C - 1) - 0.01 * R).ToString()
+                                                                               Next
+                                                                           Next
+                                                                           F.BTN_OK.PerformClick()
+                                                                       End Sub, 1000, 100, 50)
+            Assert.Contains("Calculations terminated in error. Partial results available.", RunOneSecond(Main))
         Finally
             Main.MNU_FileNew()
             Main.Close()
