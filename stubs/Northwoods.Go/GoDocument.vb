@@ -330,10 +330,16 @@ Namespace Northwoods.Go
             End If
         End Sub
 
-        ' A removed object leaves the selection of every view.
+        ' A removed object leaves the selection of every view, and so do its selected parts.
         Friend Sub Removed(obj As GoObject)
             For Each v In Views
-                v.Selection.Remove(obj)
+                For Each Selected In v.Selection.CopyArray()
+                    Dim Part As GoObject = Selected
+                    While Part IsNot Nothing AndAlso Part IsNot obj
+                        Part = Part.Parent
+                    End While
+                    If Part IsNot Nothing Then v.Selection.Remove(Selected)
+                Next
             Next
         End Sub
 

@@ -105,6 +105,26 @@ Public Class WorkspaceTests
         GetType(MDIMain).GetMethod("tb_Edit_Delete_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Edit_Delete, Nothing)})
     End Sub
 
+    ' A junction clicked on its icon and deleted by Edit > Delete leaves nothing selected: Delete
+    ' and Duplicate are off (its icon stayed selected, so both stayed on, and a second Delete asked
+    ' again and deleted nothing)
+    <Fact>
+    Public Sub AfterEditDeleteOfAClickedJunctionDeleteAndDuplicateAreOff()
+        Dim Main = StartBehindTheGate()
+        Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(100, 150))
+        Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(300, 150))
+        DrawPipe(New Point(100, 150), New Point(300, 150))
+        For Each Stage In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(Stage, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(GlobalDeclarations.FORMWorkspace.DiagramWS, {New MouseEventArgs(MouseButtons.Left, 1, 300, 150, 0)})
+        Next
+        Assert.True(Main.tb_Edit_Delete.Enabled)
+        EditDelete(Main, Nothing)
+        Assert.Equal(1, GlobalDeclarations.MaxJctIndex)
+        Assert.Equal(Tuple.Create(False, False), Tuple.Create(Main.tb_Edit_Delete.Enabled, Main.tb_Edit_Duplicate.Enabled))
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
     <Fact>
     Public Sub EditDeleteTakesThePipeOutOfTheModelAndUndoBringsItBackConnected()
         Dim Main = StartBehindTheGate()
