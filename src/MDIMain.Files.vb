@@ -23,6 +23,7 @@ Partial Class MDIMain
         Using ImportForm As New TransferEPA_Form
             ImportForm.ShowDialog(Me)
         End Using
+        UpdateEditMenus()
     End Sub
 
     'Imports GIS shapefiles onto the Workspace: a layer of lines becomes pipes, a layer of points

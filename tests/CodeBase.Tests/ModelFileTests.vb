@@ -72,4 +72,31 @@ Public Class ModelFileTests
         End Try
     End Sub
 
+    ' File > Import EPANET Model of a small network (two reservoirs, five junctions, seven pipes, its
+    ' file name typed into the import window) turns on Edit > Clear, Global Pipe Edit, Global
+    ' Junction Edit and Undo with the placed model (they stayed grey until a click on the Workspace)
+    <Fact>
+    Public Sub EpanetImportTurnsOnTheEditMenu()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Inp As String = IO.Path.Combine(IO.Path.GetTempPath(), "ModelFileTests.inp")
+        IO.File.WriteAllLines(Inp, {"[JUNCTIONS]", "2 10 5", "3 12 5", "4 8 5", "5 9 5", "6 11 5", "[RESERVOIRS]", "1 120", "7 110",
+                                    "[PIPES]", "1 1 2 1000 12 100", "2 2 3 800 10 100", "3 3 4 600 8 100", "4 2 5 700 8 100", "5 5 6 500 8 100", "6 6 4 400 6 100", "7 4 7 900 10 100",
+                                    "[OPTIONS]", "Units GPM", "Headloss H-W",
+                                    "[COORDINATES]", "1 0 100", "2 100 100", "3 200 100", "4 300 100", "5 100 0", "6 200 0", "7 400 100", "[END]"})
+        Dim Typing As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler Typing.Tick, Sub()
+                                    For Each F In Windows.Forms.Application.OpenForms.OfType(Of TransferEPA_Form).Where(Function(T) T.Visible AndAlso T.TXT_FileName.Text = "").ToList
+                                        F.TXT_FileName.Text = Inp
+                                        F.BeginInvoke(Sub() F.BTN_Import.PerformClick())
+                                    Next
+                                End Sub
+        Typing.Start()
+        GetType(MDIMain).GetMethod("tb_File_Import_EPANET_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_Import_EPANET, Nothing)})
+        Typing.Dispose()
+        Assert.Equal(Tuple.Create(7, 7), Tuple.Create(GlobalDeclarations.MaxPipeIndex, GlobalDeclarations.MaxJctIndex))
+        Assert.Equal({True, True, True, True}, {Main.tb_Edit_clear.Enabled, Main.tb_Edit_GlobalPipeEdit.Enabled, Main.tb_Edit_GlobalJunctionEdit.Enabled, Main.tb_Workspace_Undo.Enabled})
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
