@@ -68,7 +68,7 @@ Partial Class MDIMain
 
     'Clear empties the Workspace for a new model
     Private Sub tb_Edit_clear_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_Edit_clear.ItemClick
-        FORMWorkspace.ClearWorkspaceToolStripMenuItem_Click(Me, EventArgs.Empty)
+        If SaveChangesFirst() Then FORMWorkspace.ClearWorkspaceToolStripMenuItem_Click(Me, EventArgs.Empty)
     End Sub
 
     Private Sub tb_View_SelectAll_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_View_SelectAll.ItemClick

@@ -58,6 +58,30 @@ Partial Class MDIMain
         UpdateEditMenus()
     End Sub
 
+    'Leaving a model with unsaved changes (File > New, Edit > Clear, closing the main window) asks
+    'to save it first, as File > Open does (not in the Viewer): Yes saves it, Cancel (or a canceled
+    'save) keeps it, and the result is False
+    Friend Function SaveChangesFirst() As Boolean
+        If (ModelSavedFlag = ModelSaveFlagEnum.modelNotSavedDoNotEraseOutput Or ModelSavedFlag = ModelSaveFlagEnum.modelNotSavedEraseOutputRequired) _
+                And ViewerVersion = False And DemoType <> DemoEnum.STUDENT_VERSION Then
+            Dim Question As String = "Save changes to '" & ProjectName & "'?"
+            If OutputData.IsThereOutput And ModelSavedFlag = ModelSaveFlagEnum.modelNotSavedEraseOutputRequired Then Question &= ControlChars.NewLine & ControlChars.NewLine & "If the model is not saved the output will be erased."
+            Select Case ShowMessage(Question, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation, , , MessageBoxDefaultButton.Button3)
+                Case DialogResult.Cancel
+                    Return False
+                Case DialogResult.Yes
+                    Dim SaveCanceled As Boolean
+                    SaveProjectDialog(SaveCanceled, True)
+                    Return Not SaveCanceled
+            End Select
+        End If
+        Return True
+    End Function
+
+    Private Sub MDIMain_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If Not SaveChangesFirst() Then e.Cancel = True
+    End Sub
+
     'A normal exit removes the lock file of the model it leaves
     Private Sub MDIMain_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Dim LockFile As String = ProjectPathNameLocked(ProjectPathName)

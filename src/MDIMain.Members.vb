@@ -444,7 +444,7 @@ Partial Class MDIMain
     End Sub
 
     Private Sub tb_File_New_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_File_New.ItemClick
-        MNU_FileNew()
+        If SaveChangesFirst() Then MNU_FileNew()
     End Sub
     Private Sub tb_File_Open_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_File_Open.ItemClick
         OpenProjectDialog()

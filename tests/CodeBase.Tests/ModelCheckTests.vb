@@ -163,7 +163,7 @@ Public Class ModelCheckTests
                                    F.BTN_Cancel.PerformClick()
                                End If
                                For Each Box As Form In Application.OpenForms.Cast(Of Form).ToList
-                                   If Box.Modal AndAlso Box IsNot F AndAlso Box IsNot Main AndAlso Box.Visible Then Box.DialogResult = DialogResult.Cancel
+                                   If Box.Modal AndAlso Box IsNot F AndAlso Box IsNot Main AndAlso Box.Visible AndAlso Not StartTests.SaveChangesAnswer.IsTheQuestion(Box) Then Box.DialogResult = DialogResult.Cancel
                                Next
                            End Sub
         T.Start()

@@ -4,6 +4,10 @@ Imports Xunit
 
 ' The windows tests share the program's global windows, so tests run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+' Leaving a model with unsaved changes (File > New, Edit > Clear, closing the main window) asks
+' "Save changes to '<model>'?"; in every test it is answered No, as by a user who leaves the model
+' without saving it, unless the test answers it itself (StartTests.SaveChangesAnswer.Off).
+<Assembly: StartTests.SaveChangesAnswer>
 
 Public Class StartTests
 
@@ -85,7 +89,7 @@ Public Class StartTests
         Dim CloseRefusal As New Timer With {.Interval = 300}
         AddHandler CloseRefusal.Tick, Sub()
                                           For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
-                                              If F IsNot Main AndAlso F.Modal Then F.Close()
+                                              If F IsNot Main AndAlso F.Modal AndAlso Not SaveChangesAnswer.IsTheQuestion(F) Then F.Close()
                                           Next
                                       End Sub
         CloseRefusal.Start()
@@ -102,6 +106,77 @@ Public Class StartTests
         Main.Close()
         Main.Dispose()
     End Sub
+
+    ' A model with unsaved changes is not dropped without the question "Save changes to '<model>'?"
+    ' (Yes / No / Cancel) as File > Open asks it: Cancel keeps the model on File > New, Edit > Clear
+    ' and the main window's close, No lets it go (they emptied it, and closed, with no question)
+    <Fact>
+    Public Sub LeavingAnUnsavedModelAsksToSaveItAndCancelKeepsIt()
+        SaveChangesAnswer.Off()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Answer = DialogResult.Cancel, Questions As New List(Of String)
+        Dim Answering As New Timer With {.Interval = 100}
+        AddHandler Answering.Tick, Sub()
+                                       For Each Box In Application.OpenForms.Cast(Of Form).Where(AddressOf SaveChangesAnswer.IsTheQuestion).ToList
+                                           If Box.DialogResult <> DialogResult.None Then Continue For
+                                           Questions.Add(SaveChangesAnswer.Text(Box))
+                                           Box.DialogResult = Answer
+                                       Next
+                                   End Sub
+        Answering.Start()
+        WorkspaceTests.Drop(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(100, 150))
+        For Each Item In {Main.tb_File_New, Main.tb_Edit_clear}
+            GetType(CodeBase.MDIMain).GetMethod(If(Item Is Main.tb_File_New, "tb_File_New_ItemClick", "tb_Edit_clear_ItemClick"), BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Item, Nothing)})
+            Assert.Equal(1, CodeBase.GlobalDeclarations.MaxJctIndex)
+        Next
+        Main.Close()
+        Assert.False(Main.IsDisposed)
+        Assert.Equal({"Save changes to 'Untitled'?", "Save changes to 'Untitled'?", "Save changes to 'Untitled'?"}, Questions)
+        Answer = DialogResult.No
+        Main.Close()
+        Assert.True(Main.IsDisposed OrElse Not Main.Visible)
+        Assert.Equal(4, Questions.Count)
+        Answering.Dispose()
+        Main.Dispose()
+    End Sub
+
+    ' Answers the question to save the changes No in every test (a message filter sees each message
+    ' of the question's own loop), unless the test turns it off
+    Public Class SaveChangesAnswer
+        Inherits Xunit.Sdk.BeforeAfterTestAttribute
+        Implements IMessageFilter
+        Private Shared ReadOnly Filter As New SaveChangesAnswer
+        Private Shared Added, Answering As Boolean
+
+        Public Overrides Sub Before(ByVal methodUnderTest As MethodInfo)
+            Answering = True
+            If Not Added Then Application.AddMessageFilter(Filter)
+            Added = True
+        End Sub
+
+        Friend Shared Sub Off()
+            Answering = False
+        End Sub
+
+        ' The text of a message box (Mono draws it and keeps it in a field of its own)
+        Friend Shared Function Text(ByVal Box As Form) As String
+            Dim Field = Box.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+            Return If(Field Is Nothing, "", CStr(Field.GetValue(Box)))
+        End Function
+
+        Friend Shared Function IsTheQuestion(ByVal Box As Form) As Boolean
+            Return Text(Box).StartsWith("Save changes to '")
+        End Function
+
+        Private Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+            If Answering Then
+                For Each Box In Application.OpenForms.Cast(Of Form).Where(AddressOf IsTheQuestion).ToList
+                    Box.DialogResult = DialogResult.No
+                Next
+            End If
+            Return False
+        End Function
+    End Class
 
     ' Read apart from the test's own body: Mono runs a module's initializer when a method that
     ' names it is compiled, before the start has set the preferences it reads.
