@@ -2276,11 +2276,12 @@ Class Turbine
             VOld = V
         End If
 
-        ' A transient special condition of 1 or more switches the transient off for this turbine.
+        ' A transient special condition of 1 or more switches the transient off for this turbine;
+        ' without gate data the gate stays at its initial opening.
         If TransientSpecialCondition >= 1 Then
             TransientExists = False
         Else
-            TransientExists = True
+            TransientExists = mvarTransientData(0).NumDataPoints > 0
         End If
 
     End Sub

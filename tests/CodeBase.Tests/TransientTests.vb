@@ -782,35 +782,63 @@ Public Class TransientTests
     End Sub
 
     ' A turbine (rated 400 gal/min, 20 ft, 1200 rpm, 8.8 lbf-ft, four-quadrant grids typed into its
-    ' window) given no gate table reads an empty table; the run stops with the solver's own report,
-    ' "Calculations terminated in error" (its handler threw NullReferenceException under Mono, where
-    ' the exception has no TargetSite, so Run Model threw).
+    ' window) whose torque grid, high at every angle, races it off the grid's angles; the run stops
+    ' with the solver's own report, "Calculations terminated in error" (its handler threw
+    ' NullReferenceException under Mono, where the exception has no TargetSite, so Run Model threw).
     <Fact>
     Public Sub TurbineRunWithAnInternalErrorEndsWithTheSolversReport()
         Dim Main = WorkspaceTests.StartBehindTheGate()
         Try
-            ValveExitTests.RunBetweenReservoirs(Of CodeBase.Turbine_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox29,
-                                                                       Sub(F)
-                                                                           F.TXT_Elevation.Text = "0" : F.TXT_RatedFlow.Text = "400" : F.CMB_RatedFlowUnits.AFTListSetSelectedItem("gal/min")
-                                                                           F.TXT_RatedHead.Text = "20" : F.CMB_RatedHeadUnits.AFTListSetSelectedItem("feet") : F.TXT_RatedSpeed.Text = "1200"
-                                                                           F.TXT_RatedTorque.Text = "8.8" : F.CMB_RatedTorqueUnits.AFTListSetSelectedItem("lbf-ft")
-                                                                           F.TXT_Inertia.Text = "2" : F.TXT_InitialSpeed.Text = "1200" : F.TXT_InitialGateOpenPct.Text = "100"
-                                                                           F.TXT_NumAngleIncr.Text = "19" : F.TXT_NumFourQuadGateColumns.Text = "11"
-                                                                           GetType(CodeBase.Turbine_Form).GetMethod("TXT_NumFourQuadGateColumns_Validated", Flags).Invoke(F, {F, EventArgs.Empty})
-                                                                           For R = 1 To 19
-                                                                               For C = 1 To 11
-                                                                                   F.GRD_FH_FourQuadData.TextMatrix(R, C) = (0.2 + 0.08 * (C - 1) + 0.01 * R).ToString()
-                                                                                   F.GRD_FB_FourQuadData.TextMatrix(R, C) = (0.1 + 0.09 * (C - 1) - 0.01 * R).ToString()
-                                                                               Next
-                                                                           Next
-                                                                           F.BTN_OK.PerformClick()
-                                                                       End Sub, 1000, 100, 50)
+            RunBetweenReservoirsTurbine(Function(R, C) 0.1 + 0.09 * (C - 1) - 0.01 * R)
             Assert.Contains("Calculations terminated in error. Partial results available.", RunOneSecond(Main))
         Finally
             Main.MNU_FileNew()
             Main.Close()
             Main.Dispose()
         End Try
+    End Sub
+
+    ' The same turbine with a torque grid that falls to 0 at the fifth angle and no gate table runs its
+    ' transient at its initial gate opening, passing the flow on (it read its empty gate table, whose
+    ' "no value" overflowed the four-quadrant lookup at 0 s).
+    <Fact>
+    Public Sub TurbineWithoutAGateTableRunsItsTransient()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            RunBetweenReservoirsTurbine(Function(R, C) (0.1 + 0.09 * (C - 1)) * (R - 5) / 10)
+            Assert.Contains("Calculations complete.", RunOneSecond(Main))
+            Dim Points As Long, Inlet = OutletFlows(1, 1, Points), Outlet = OutletFlows(2, 1, Points, 0)
+            For I = 1 To CInt(Points)
+                Assert.Equal(Inlet(I), Outlet(I), 2)
+            Next
+            Assert.Equal(100.0F, CodeBase.GlobalDeclarations.JctObj(2).JTurbine.GateOpenPercent)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' A turbine typed into its window between the reservoirs of ValveExitTests.RunBetweenReservoirs:
+    ' rated 400 gal/min, 20 ft, 1200 rpm, 8.8 lbf-ft, inertia 2, initial speed 1200 rpm and gate 100 %,
+    ' 19 angles x 11 gate columns, head 0.2 + 0.08 per column + 0.01 per angle, the torque given.
+    Private Shared Sub RunBetweenReservoirsTurbine(ByVal Torque As Func(Of Integer, Integer, Double))
+        ValveExitTests.RunBetweenReservoirs(Of CodeBase.Turbine_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox29,
+                                                                   Sub(F)
+                                                                       F.TXT_Elevation.Text = "0" : F.TXT_RatedFlow.Text = "400" : F.CMB_RatedFlowUnits.AFTListSetSelectedItem("gal/min")
+                                                                       F.TXT_RatedHead.Text = "20" : F.CMB_RatedHeadUnits.AFTListSetSelectedItem("feet") : F.TXT_RatedSpeed.Text = "1200"
+                                                                       F.TXT_RatedTorque.Text = "8.8" : F.CMB_RatedTorqueUnits.AFTListSetSelectedItem("lbf-ft")
+                                                                       F.TXT_Inertia.Text = "2" : F.TXT_InitialSpeed.Text = "1200" : F.TXT_InitialGateOpenPct.Text = "100"
+                                                                       F.TXT_NumAngleIncr.Text = "19" : F.TXT_NumFourQuadGateColumns.Text = "11"
+                                                                       GetType(CodeBase.Turbine_Form).GetMethod("TXT_NumFourQuadGateColumns_Validated", Flags).Invoke(F, {F, EventArgs.Empty})
+                                                                       For R = 1 To 19
+                                                                           For C = 1 To 11
+                                                                               F.GRD_FH_FourQuadData.TextMatrix(R, C) = (0.2 + 0.08 * (C - 1) + 0.01 * R).ToString()
+                                                                               F.GRD_FB_FourQuadData.TextMatrix(R, C) = Torque(R, C).ToString()
+                                                                           Next
+                                                                       Next
+                                                                       F.BTN_OK.PerformClick()
+                                                                   End Sub, 1000, 100, 50)
     End Sub
 
 End Class
