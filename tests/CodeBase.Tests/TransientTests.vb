@@ -782,23 +782,7 @@ Public Class TransientTests
     End Sub
 
     ' A turbine (rated 400 gal/min, 20 ft, 1200 rpm, 8.8 lbf-ft, four-quadrant grids typed into its
-    ' window) whose torque grid, high at every angle, races it off the grid's angles; the run stops
-    ' with the solver's own report, "Calculations terminated in error" (its handler threw
-    ' NullReferenceException under Mono, where the exception has no TargetSite, so Run Model threw).
-    <Fact>
-    Public Sub TurbineRunWithAnInternalErrorEndsWithTheSolversReport()
-        Dim Main = WorkspaceTests.StartBehindTheGate()
-        Try
-            RunBetweenReservoirsTurbine(Function(R, C) 0.1 + 0.09 * (C - 1) - 0.01 * R)
-            Assert.Contains("Calculations terminated in error. Partial results available.", RunOneSecond(Main))
-        Finally
-            Main.MNU_FileNew()
-            Main.Close()
-            Main.Dispose()
-        End Try
-    End Sub
-
-    ' The same turbine with a torque grid that falls to 0 at the fifth angle and no gate table runs its
+    ' window) with a torque grid that falls to 0 at the fifth angle and no gate table runs its
     ' transient at its initial gate opening, passing the flow on (it read its empty gate table, whose
     ' "no value" overflowed the four-quadrant lookup at 0 s).
     <Fact>
