@@ -2927,25 +2927,27 @@ Partial Module GlobalDeclarations
         Time = 0
     End Enum
 
-    ' Event parameters, grouped in the ranges Pipe_Mod.EventParameterType tests
+    ' Event parameters (eventEnum codes), grouped in the ranges Pipe_Mod.EventParameterType tests: 0 time,
+    ' -1 a pipe's value, 1 a junction's value, 2 a difference across a junction, 3 a valve's state (no
+    ' units), -2 a difference between pipes
     Friend Enum ParameterListEnum
         PressureEvent = 0
         PulseWavePeriodEvent = 1
-        SpeedPumpQNEvent = 2
-        DiameterEvent = 3
-        ElasticityEvent = 4
-        SpeedEvent = 5
-        RoughnessEvent = 6
-        DuctAspectRatioEvent = 7
-        VarCdEvent = 8
-        TimeDelayEvent = 9
-        DemandEvent = 10
-        LossCoeffEvent = 11
-        LeakKEvent = 12
-        LeakDiameterEvent = 13
-        ColebrookEvent = 14
-        ColebrookSecondValEvent = 15
-        HazenWillEvent = 16
+        SpeedPumpQNEvent = 6
+        DiameterEvent = 7
+        ElasticityEvent = 24
+        SpeedEvent = 30
+        RoughnessEvent = 19
+        DuctAspectRatioEvent = 20
+        VarCdEvent = 11
+        TimeDelayEvent = 14
+        DemandEvent = 8
+        LossCoeffEvent = 10
+        LeakKEvent = 15
+        LeakDiameterEvent = 18
+        ColebrookEvent = 21
+        ColebrookSecondValEvent = 32
+        HazenWillEvent = 32
     End Enum
 
     Friend Enum ParameterUnitCategoryEnum

@@ -165,6 +165,36 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' An assigned flow whose Single Event is a relief valve's state ("Valve Is Open", picked in its
+    ' window) is defined: its status asked the event value's units, which a valve state has none of,
+    ' as Pipe_Mod.EventParameterType put the relief valve's event code (9) with the differences
+    ' across a junction (ParameterListEnum numbered 0 to 16 in a row).
+    <Fact>
+    Public Sub AssignedFlowOnAReliefValveStateIsDefined()
+        Dim Main = StartBehindTheGate()
+        Try
+            Dim W = GlobalDeclarations.FORMWorkspace
+            WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 100)) : WorkspaceTests.Drop(W.IMGToolbox03, New Drawing.Point(300, 100)) : WorkspaceTests.Drop(W.IMGToolbox21, New Drawing.Point(300, 300))
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 100), New Drawing.Point(300, 100))
+            Using Frm = DirectCast(OpenJunction(New AssignedFlow_Form, 2), AssignedFlow_Form)
+                Frm.TXT_Elevation.Text = "0" : Frm.OPT_Flow_Mass.Checked = True : Frm.TXT_Flow.Text = "1" : Frm.CMB_FlowUnits.Text = "lbm/sec"
+                For Each Cell In {Tuple.Create(1, 1, "0"), Tuple.Create(1, 2, "100"), Tuple.Create(2, 1, "0.1"), Tuple.Create(2, 2, "0")}
+                    Frm.GRD_TransientData_FirstTransient.StartEditing(Cell.Item1, Cell.Item2)
+                    Frm.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item3
+                    Frm.GRD_TransientData_FirstTransient.FinishEditing()
+                Next
+                Frm.OPT_StartTransient_Single.Checked = True
+                Frm.CMB_EventParameter_FirstEvent.SelectedIndex = Frm.CMB_EventParameter_FirstEvent.AFTListGetIndex(GlobalDeclarations.eventEnum.eventReliefValve)
+                Frm.CMB_EventFirstObject_FirstEvent.SelectedIndex = 0 ' the relief valve, junction 3
+                Frm.CMB_EventOperator_FirstEvent.SelectedIndex = Frm.CMB_EventOperator_FirstEvent.AFTListGetIndex(1) ' Valve Is Open
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Assert.True(GlobalDeclarations.JctObj(2).Defined)
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
     ' The four quadrant data typed in its window reaches the pump once the pump has a curve with
     ' efficiencies: the curve fit and the four quadrant window are answered as they open.
     <Fact>
