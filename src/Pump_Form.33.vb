@@ -99,9 +99,9 @@ Partial Friend Class Pump_Form
     ' If the user has chosen item 2 itself, it is kept. Only the undefined check runs.
     If CMB_EventOperator_FirstEvent.SelectedIndex = 2 Then GoTo EndOfSub
     ' Item 2 is removed only while it is still the operator whose name and value match operator 2.
-    ' After one removal the test fails, so the removal happens only once. The list must hold at
-    ' least three items.
-    If CMB_EventOperator_FirstEvent.AFTList(2).Name = GetOperatorText(2) And CMB_EventOperator_FirstEvent.AFTList(2).Value = 2 Then
+    ' After one removal the test fails, so the removal happens only once. A valve state list
+    ' (two items for a check valve) has no item 2 and is left as it is.
+    If CMB_EventOperator_FirstEvent.AFTList.Count > 2 AndAlso (CMB_EventOperator_FirstEvent.AFTList(2).Name = GetOperatorText(2) And CMB_EventOperator_FirstEvent.AFTList(2).Value = 2) Then
       CMB_EventOperator_FirstEvent.AFTList.Remove(CMB_EventOperator_FirstEvent.AFTList(2))
       ' Removing item 2 shifts later items up by one. Decrementing keeps the same operator
       ' selected.
@@ -118,7 +118,7 @@ EndOfSub:
   Private Sub CMB_EventOperator_SecondEvent_SelectedIndexChanged(sender As Object, e As EventArgs)
     If LoadFlag Then Exit Sub
     If CMB_EventOperator_SecondEvent.SelectedIndex = 2 Then GoTo EndOfSub
-    If CMB_EventOperator_SecondEvent.AFTList(2).Name = GetOperatorText(2) And CMB_EventOperator_SecondEvent.AFTList(2).Value = 2 Then
+    If CMB_EventOperator_SecondEvent.AFTList.Count > 2 AndAlso (CMB_EventOperator_SecondEvent.AFTList(2).Name = GetOperatorText(2) And CMB_EventOperator_SecondEvent.AFTList(2).Value = 2) Then
       CMB_EventOperator_SecondEvent.AFTList.Remove(CMB_EventOperator_SecondEvent.AFTList(2))
       If CMB_EventOperator_SecondEvent.SelectedIndex > 2 Then
         CMB_EventOperator_SecondEvent.SelectedIndex -= 1

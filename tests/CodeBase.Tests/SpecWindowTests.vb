@@ -165,6 +165,34 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' A pump window's Single Event picked as a check valve's state takes "Valve Closes", and the pick
+    ' comes back on reopen: the operator list's change dropped its Equal To item from item 2 of a list
+    ' that a check valve's two states do not reach, and threw.
+    <Fact>
+    Public Sub PumpEventOnACheckValveTakesValveCloses()
+        Dim Main = StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(10, GlobalDeclarations.JunctionTypeEnum), 400, 200, 0, False, Nothing, "")
+            Using Frm = DirectCast(OpenJunction(New Pump_Form, 1), Pump_Form)
+                Frm.FRM_CloseVelocity.AFTCheckBox.Checked = True
+                Frm.OPT_Trans_Trip.Checked = True : Frm.TXT_InertRot.Text = "2.5"
+                Frm.TAB_Specs.SelectedTab = Frm.TAB_Transient
+                Frm.OPT_StartTransient_Single.Checked = True
+                Frm.CMB_EventParameter_FirstEvent.SelectedIndex = Frm.CMB_EventParameter_FirstEvent.AFTListGetIndex(GlobalDeclarations.eventEnum.eventCheckValve)
+                Frm.CMB_EventFirstObject_FirstEvent.SelectedIndex = 0 ' the check valve, junction 2
+                Frm.CMB_EventOperator_FirstEvent.SelectedIndex = Frm.CMB_EventOperator_FirstEvent.AFTListGetIndex(1) ' Valve Opens
+                Frm.CMB_EventOperator_FirstEvent.SelectedIndex = Frm.CMB_EventOperator_FirstEvent.AFTListGetIndex(0) ' Valve Closes
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Using Frm = DirectCast(OpenJunction(New Pump_Form, 1), Pump_Form)
+                Assert.Equal("Valve Closes", Frm.CMB_EventOperator_FirstEvent.Text)
+            End Using
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
     ' An assigned flow whose Single Event is a relief valve's state ("Valve Is Open", picked in its
     ' window) is defined: its status asked the event value's units, which a valve state has none of,
     ' as Pipe_Mod.EventParameterType put the relief valve's event code (9) with the differences
