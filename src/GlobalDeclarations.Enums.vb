@@ -3644,12 +3644,12 @@ Partial Module GlobalDeclarations
         ThermalFourQuad = 4
         PumpTransient3 = 3
         PumpTransient6 = 6
-        Variable = 7
-        Curve_Tripped = 8
-        Curve_PowerFail = 9
-        GOOS_HPS = 10
-        GOOS_Static = 11
-        GOOS_Turbine = 12
+        Variable = 1 ' the pump window's speed vs. time, trip (2, 3 four quadrant) and startup (5, 6 four quadrant), as StartNewEvents writes their event messages
+        Curve_Tripped = 2
+        Curve_PowerFail = 3
+        GOOS_HPS = 5
+        GOOS_Static = 6
+        GOOS_Turbine = 6
     End Enum
 
     ' Pump type codes as the pump junction keeps them

@@ -336,6 +336,25 @@ Public Class TransientTests
                          End Sub)
     End Sub
 
+    ' The same pump tripped on its Single Event, Time >= 0.1 s, writes its trip in the event
+    ' messages: the messages were chosen by pumptransientmodelEnum members numbered 7 to 12 in this
+    ' project, while the window stores Trip as 2.
+    <Fact>
+    Public Sub PumpTrippedByItsEventWritesItsTripMessage()
+        RunPumpTransient(AddressOf LastColumnAsPower,
+                         Sub(Pump)
+                             Pump.FRM_CloseVelocity.AFTCheckBox.Checked = True
+                             Pump.OPT_Trans_Trip.Checked = True
+                             Pump.TXT_InertRot.Text = "2.5"
+                             Pump.TAB_Specs.SelectedTab = Pump.TAB_Transient
+                             Pump.TXT_EventValue_FirstEvent.Text = "0.1"
+                         End Sub, 0.2,
+                         Sub(Messages)
+                             Assert.Contains("Calculations complete.", Messages)
+                             Assert.Contains(CodeBase.SolveMod.EventMessagesByTimeList, Function(M) M.StartsWith("Pump Junction 2 tripped at Time: 0.1"))
+                         End Sub)
+    End Sub
+
     ' Analysis Setup's Output Junctions panel: Select All, so the run keeps each junction's transient data
     Private Shared Sub SaveAllJunctions(ByVal Setup As CodeBase.AnalysisSetup_Form)
         Setup.ACC_OutputJcts.GetType().GetMethod("OnClick", Flags).Invoke(Setup.ACC_OutputJcts, Nothing)
