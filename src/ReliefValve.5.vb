@@ -13,6 +13,7 @@ Partial Friend Class ReliefValve
         ' The transient starts in the valve state the steady run left, as the junction status
         ' (open or closed) the transient solver reads.
         TransientState = JctObj(ParentJctIndex).GetJctState()
+        TransientStateLastStep = TransientState
         TransientStartTime = 0
         SwitchRVToPressureControl = False
 

@@ -13,6 +13,7 @@ Partial Friend Class ReliefValve
 	Public OverpressureSolver As Single
 	Public SwitchRVToPressureControl As Boolean
 	Public TransientState As Integer
+	Public TransientStateLastStep As Integer 'TransientState of the step before, when the valve's Opens and Closes events look for the change
 	Public ValveType As Integer
 	Public LossType As Integer
 	Public PressureType As Integer

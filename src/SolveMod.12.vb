@@ -164,7 +164,7 @@ Partial Module SolveMod
                                 '  is the check valve TransientState (0 = closed, 1 = open).  
                                 CurrentIndex = .EventFirstObjectIndex
                                 If JctObj(CurrentIndex).JctType = JctTypeEnum.TCHECKVALVE Then
-                                    CurrentValue = JctObj(CurrentIndex).JCheckValve.TransientState
+                                    CurrentValue = If(JctObj(CurrentIndex).JCheckValve.TransientState = jctstatusEnum.jctstatusClosed, 0, 1) ' a jctstatusEnum, as in StartNewEvents
                                 End If
                                 ThresholdValue = .EventValueSolver
                                 ' Operator 5 compares values rounded to integers, so a state of
@@ -176,27 +176,28 @@ Partial Module SolveMod
                                 CurrentIndex = .EventFirstObjectIndex
                                 If JctObj(CurrentIndex).JctType = JctTypeEnum.TRELIEFVALVE Then
                                     ' A threshold of 3 requests "open". When an opening transient
-                                    ' exists, the actual state is compared. Otherwise a closed
-                                    ' valve (state 0) reports 3 so that it equals the threshold.
+                                    ' exists, the actual state is compared. Otherwise a valve that
+                                    ' opened in the last step (state 1, 0 the step before) reports 3
+                                    ' so that it equals the threshold.
                                     If .EventValueSolver = 3 Then ' open
                                         If JctObj(CurrentIndex).JReliefValve.TransientExistsOpening Then
-                                            CurrentValue = JctObj(CurrentIndex).JReliefValve.TransientState
-                                        ElseIf JctObj(CurrentIndex).JReliefValve.TransientState = 0 Then ' closed
+                                            CurrentValue = ReliefValveEventState(JctObj(CurrentIndex).JReliefValve.TransientState)
+                                        ElseIf ReliefValveEventState(JctObj(CurrentIndex).JReliefValve.TransientState) = 1 And ReliefValveEventState(JctObj(CurrentIndex).JReliefValve.TransientStateLastStep) = 0 Then ' opened
                                             CurrentValue = 3
                                         End If
 
                                     ' A threshold of 4 requests "close". Without a closing
-                                    ' transient, an open valve (state 1) reports 4 so that it
-                                    ' equals the threshold.
+                                    ' transient, a valve that closed in the last step (state 0, 1
+                                    ' the step before) reports 4 so that it equals the threshold.
                                     ElseIf .EventValueSolver = 4 Then ' close
                                         If JctObj(CurrentIndex).JReliefValve.TransientExistsClosing Then
-                                            CurrentValue = JctObj(CurrentIndex).JReliefValve.TransientState
-                                        ElseIf JctObj(CurrentIndex).JReliefValve.TransientState = 1 Then ' open
+                                            CurrentValue = ReliefValveEventState(JctObj(CurrentIndex).JReliefValve.TransientState)
+                                        ElseIf ReliefValveEventState(JctObj(CurrentIndex).JReliefValve.TransientState) = 0 And ReliefValveEventState(JctObj(CurrentIndex).JReliefValve.TransientStateLastStep) = 1 Then ' closed
                                             CurrentValue = 4
                                         End If
 
                                     Else
-                                        CurrentValue = JctObj(CurrentIndex).JReliefValve.TransientState
+                                        CurrentValue = ReliefValveEventState(JctObj(CurrentIndex).JReliefValve.TransientState)
                                     End If
                                 End If
                                 ThresholdValue = .EventValueSolver
@@ -208,7 +209,7 @@ Partial Module SolveMod
                                 '  is the control valve TState (0 = closed, 1 = open).  
                                 CurrentIndex = .EventFirstObjectIndex
                                 If JctObj(CurrentIndex).JctType = JctTypeEnum.TCONTROLVALVE Then
-                                    CurrentValue = JctObj(CurrentIndex).JControlValve.TransientState
+                                    CurrentValue = If(JctObj(CurrentIndex).JControlValve.TransientState = cvStateEnum.cvStateFailedClosed OrElse JctObj(CurrentIndex).JControlValve.TransientState = cvStateEnum.cvStateFailedClosedPermanent, 0, 1) ' a cvStateEnum, as in StartNewEvents
                                 End If
                                 ThresholdValue = .EventValueSolver
                                 CurrentOperator = 5

@@ -236,33 +236,33 @@ Partial Module SolverTransient_Mod
                         CurrentVariableStatus = If(JctObj(EventJctIndex).JCheckValve.TransientState = jctstatusEnum.jctstatusClosed, 0, 1)
                     End If 'TransientState is a jctstatusEnum (CheckValveCalc); the event compares 0 (closed) or 1 (open, opening or closing)
                     CurrentThreshold = .EventValueSolver(NextIndex)
-                    ' The stored operator is ignored for codes 8, 9 and 10. Code 8 tests equality
-                    ' (TestEvent's 2); CompareOperatorEnum.IsEqualTo is 0, which TestEvent reads as greater than.
-                    CurrentOperator = 2
+                    ' The stored operator is ignored for codes 8, 9 and 10. These always test
+                    ' equality with the threshold.
+                    CurrentOperator = CompareOperatorEnum.IsEqualTo
                 Case 9 'relief valve open %
                     EventJctIndex = .EventFirstObjectIndex(NextIndex)
                     If JctObj(EventJctIndex).JctType = ObjectType.PRV Then
                         'redefine as opening or closing point, not just switching from closed to open
                         If .EventValueSolver(NextIndex) = 3 Then 'opening
                             If JctObj(EventJctIndex).JReliefValve.TransientExistsOpening Then
-                                CurrentVariableStatus = JctObj(EventJctIndex).JReliefValve.TransientState
+                                CurrentVariableStatus = ReliefValveEventState(JctObj(EventJctIndex).JReliefValve.TransientState)
                             Else
-                                If JctObj(EventJctIndex).JReliefValve.TransientState = 0 Then
+                                If ReliefValveEventState(JctObj(EventJctIndex).JReliefValve.TransientState) = 1 And ReliefValveEventState(JctObj(EventJctIndex).JReliefValve.TransientStateLastStep) = 0 Then
                                     CurrentVariableStatus = 3
                                 End If
                             End If
                         ElseIf .EventValueSolver(NextIndex) = 4 Then 'closing
                             If JctObj(EventJctIndex).JReliefValve.TransientExistsClosing Then
-                                CurrentVariableStatus = JctObj(EventJctIndex).JReliefValve.TransientState
+                                CurrentVariableStatus = ReliefValveEventState(JctObj(EventJctIndex).JReliefValve.TransientState)
                             Else
-                                If JctObj(EventJctIndex).JReliefValve.TransientState = 1 Then
+                                If ReliefValveEventState(JctObj(EventJctIndex).JReliefValve.TransientState) = 0 And ReliefValveEventState(JctObj(EventJctIndex).JReliefValve.TransientStateLastStep) = 1 Then
                                     CurrentVariableStatus = 4
                                 End If
                             End If
                         Else
-                            ' Any threshold other than 3 or 4 is compared directly with
-                            ' TransientState.
-                            CurrentVariableStatus = JctObj(EventJctIndex).JReliefValve.TransientState
+                            ' Any threshold other than 3 or 4 is compared directly with the
+                            ' state.
+                            CurrentVariableStatus = ReliefValveEventState(JctObj(EventJctIndex).JReliefValve.TransientState)
                         End If
                     End If 'this actually always returns either 0 (closed) or 1 (open) if the event is valid
                     CurrentThreshold = .EventValueSolver(NextIndex)
@@ -271,8 +271,8 @@ Partial Module SolverTransient_Mod
                     EventJctIndex = .EventFirstObjectIndex(NextIndex)
                     ' Only a PCV target sets the value; any other type leaves it at 0.
                     If JctObj(EventJctIndex).JctType = ObjectType.PCV Then
-                        CurrentVariableStatus = JctObj(EventJctIndex).JControlValve.TransientState
-                    End If
+                        CurrentVariableStatus = If(JctObj(EventJctIndex).JControlValve.TransientState = cvStateEnum.cvStateFailedClosed OrElse JctObj(EventJctIndex).JControlValve.TransientState = cvStateEnum.cvStateFailedClosedPermanent, 0, 1)
+                    End If 'TransientState is a cvStateEnum; the event compares 0 (failed closed) or 1 (any other state)
                     CurrentThreshold = .EventValueSolver(NextIndex)
                     CurrentOperator = CompareOperatorEnum.IsEqualTo
                 Case 11 ' pressure drop (psig or ft)
@@ -540,6 +540,19 @@ Partial Module SolverTransient_Mod
             End If
         End With
     End Sub
+
+    ''' <summary>
+    ''' A relief valve's TransientState (a jctstatusEnum, as ReliefValveCalc keeps it) as its state
+    ''' events read it: 0 closed, 1 open, 3 opening, 4 closing.
+    ''' </summary>
+    Friend Function ReliefValveEventState(ByVal TransientState As Integer) As Integer
+        Select Case TransientState
+            Case jctstatusEnum.jctstatusClosed : Return 0
+            Case jctstatusEnum.jctstatusOpening : Return 3
+            Case jctstatusEnum.jctstatusClosing : Return 4
+            Case Else : Return 1
+        End Select
+    End Function
 
     ''' <summary>
     ''' Operator codes: 0 is &gt;, 1 is &gt;=, 2 is exact equality, 3 is &lt;=, 4 is &lt;, and 5

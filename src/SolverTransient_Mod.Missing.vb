@@ -92,10 +92,10 @@ Partial Module SolverTransient_Mod
         DegreesZeroToPlus720 = 0
         DegreesMinusThreeSixtyToPlusThreeSixty = 1
     End Enum
-    Friend Enum CompareOperatorEnum
-        IsEqualTo = 0
-        IsGreaterThan = 1
-        IsLessThan = 2
+    Friend Enum CompareOperatorEnum ' TestEvent's operator codes
+        IsEqualTo = 2
+        IsGreaterThan = 0
+        IsLessThan = 4
     End Enum
     Friend Enum ObjectSubType
         Pump = 0

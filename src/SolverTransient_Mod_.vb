@@ -1017,6 +1017,7 @@ Partial Module SolverTransient_Mod
         ' leaves the status, LastCv and flow for the next call unchanged.
         If UpdateLastStepVals Then
             With GlobalDeclarations.JctObj(jct).JReliefValve
+                .TransientStateLastStep = .TransientState
                 .TransientState = CurrentValveStatus
                 .LastCv = KvCv
                 If .ValveType = 3 Then

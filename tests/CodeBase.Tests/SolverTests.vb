@@ -327,4 +327,85 @@ Public Class SolverTests
         End Try
     End Sub
 
+    ' A reservoir (100 ft) - 1000 ft - branch - 100 ft - assigned flow of 10 lbm/s stopped in 0.1 s
+    ' from 0.2 s, the branch - 100 ft - exit relief valve (crack 65 psia, Cv 20), closed in the steady
+    ' run, and a second assigned flow (1 lbm/s, 100 ft from the reservoir) whose Single Event is the
+    ' relief valve's state "Valve Opens" (3), picked in its window: its event starts at the time the
+    ' relief valve opens (the event compared the valve's transient status, a jctstatusEnum, with 3
+    ' by "greater than", CompareOperatorEnum.IsEqualTo being 0, and its no-opening-data branch read
+    ' jctstatusOpen 0 as closed, so it never started).
+    <Fact>
+    Public Sub TransientStartedWhenAReliefValveOpensStartsAsItOpens()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+            For Each J In {Tuple.Create(W.IMGToolbox02, 100, 100), Tuple.Create(W.IMGToolbox01, 300, 100), Tuple.Create(W.IMGToolbox03, 500, 100), Tuple.Create(W.IMGToolbox21, 300, 300), Tuple.Create(W.IMGToolbox03, 100, 300)}
+                WorkspaceTests.Drop(J.Item1, New Drawing.Point(J.Item2, J.Item3))
+            Next
+            For Each P In {Tuple.Create(100, 100, 300, 100), Tuple.Create(300, 100, 500, 100), Tuple.Create(300, 100, 300, 300), Tuple.Create(100, 100, 100, 300)}
+                WorkspaceTests.DrawPipe(New Drawing.Point(P.Item1, P.Item2), New Drawing.Point(P.Item3, P.Item4))
+            Next
+            With CodeBase.GlobalDeclarations.JctObj(1).JTank
+                .LiquidElevation = 100 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+                .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0 : .PipeDepthElev(2) = 0
+            End With
+            For P = 1 To 4
+                With CodeBase.GlobalDeclarations.PipeObj(P)
+                    .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(If(P = 1, 1000.0!, 100.0!), 0)
+                    .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+                End With
+            Next
+            With CodeBase.ComponentData.SystemData
+                .Density = 62.4 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+                .BulkModulus = 320000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.4 : .VaporPressureUnits = "psia"
+            End With
+            Using Frm As New CodeBase.JunctionSpec_Form(CodeBase.GlobalDeclarations.JctObj(2).JctType) With {.CurrentJctIndex = 2}
+                Frm.SetupFormBeforeLoad()
+                Frm.Show()
+                Frm.Fields(0).TXT_Value.Text = "0"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Using Frm As New CodeBase.ReliefValve_Form With {.cFormUsage = CodeBase.GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = 4}
+                Frm.cSetupFormBeforeLoad()
+                Frm.Show()
+                Frm.TXT_Elevation.Text = "0" : Frm.OPT_PressureControlType_Pressure.Checked = True
+                Frm.TXT_CrackPressure.Text = "65" : Frm.CMB_CrackPressureUnits.AFTListSetSelectedItem("psia")
+                Frm.OPT_ValveType_Exit.Checked = True : Frm.CHK_ConstantBackpressure.Checked = True
+                Frm.TXT_BackPressure.Text = "0" : Frm.CMB_BackPressureUnits.AFTListSetSelectedItem("psig")
+                Frm.TXT_Loss.Text = "20"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            For Each J In {Tuple.Create(3, "10", CodeBase.GlobalDeclarations.eventEnum.eventTime, 1), Tuple.Create(5, "1", CodeBase.GlobalDeclarations.eventEnum.eventReliefValve, 3)}
+                Using Frm As New CodeBase.AssignedFlow_Form With {.cFormUsage = CodeBase.GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = J.Item1}
+                    Frm.cSetupFormBeforeLoad()
+                    Frm.Show()
+                    Frm.TXT_Elevation.Text = "0" : Frm.OPT_Flow_Mass.Checked = True : Frm.TXT_Flow.Text = J.Item2 : Frm.CMB_FlowUnits.Text = "lbm/sec"
+                    For Each Cell In {Tuple.Create(1, 1, "0"), Tuple.Create(1, 2, "100"), Tuple.Create(2, 1, "0.1"), Tuple.Create(2, 2, "0")}
+                        Frm.GRD_TransientData_FirstTransient.StartEditing(Cell.Item1, Cell.Item2)
+                        Frm.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item3
+                        Frm.GRD_TransientData_FirstTransient.FinishEditing()
+                    Next
+                    Frm.OPT_StartTransient_Single.Checked = True
+                    Frm.CMB_EventParameter_FirstEvent.SelectedIndex = Frm.CMB_EventParameter_FirstEvent.AFTListGetIndex(J.Item3)
+                    If J.Item3 = CodeBase.GlobalDeclarations.eventEnum.eventReliefValve Then Frm.CMB_EventFirstObject_FirstEvent.SelectedIndex = 0 ' the relief valve, junction 4
+                    Frm.CMB_EventOperator_FirstEvent.SelectedIndex = Frm.CMB_EventOperator_FirstEvent.AFTListGetIndex(J.Item4) ' Greater Than or Equal To; Valve Opens
+                    If J.Item3 = CodeBase.GlobalDeclarations.eventEnum.eventTime Then Frm.TXT_EventValue_FirstEvent.Text = "0.2"
+                    Frm.BTN_OK.PerformClick()
+                End Using
+            Next
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 0.3 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 0.3
+            End With
+            CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "SolverTests_relief.imp")
+            Assert.Contains("Calculations complete.", TransientTests.RunSectioned(Main))
+            Dim Opened = CodeBase.SolveMod.EventMessagesByTimeList.First(Function(M) M.StartsWith("Relief Valve Junction 4 opened at Time:"))
+            Assert.Contains("Assigned Flow Junction 5 first event started at Time:" & Opened.Substring(Opened.IndexOf(":") + 1), CodeBase.SolveMod.EventMessagesByTimeList)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
