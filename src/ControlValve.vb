@@ -109,6 +109,8 @@ Partial Friend Class ControlValve
     Public NumJctTypePopUpLines As Integer 'default is '0'
 
     Private mvarStoredControlValue As Single
+    'Units of an elevation change across the valve's ends (JunctionCommon.PipeElevationFeet); none is entered for a control valve
+    Public Property ElevationDeltaUnits As String = ""
 
     Public PressureControlSteady As Single 'Factors for use in C-Programs, preloaded with SpecGr  & Temp Factors
     Public FlowControlSteady As Single 'Factors for use in C-Programs, preloaded with SpecGr  & Temp Factors

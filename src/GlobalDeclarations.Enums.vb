@@ -1998,7 +1998,8 @@ Partial Module GlobalDeclarations
         ClosedAllPipesIn = 100
         ClosedbySysCurveJct = 101
         ControlValve = 9
-        CVn = 102
+        'the control valve, as the leg status (SolveMod.61) reads it (JctIsPRV/PSV/FCV, JControlValve)
+        CVn = 9
         CVRV = 103
         CVs = 10
         CVsw = 10
@@ -3082,8 +3083,9 @@ Partial Module GlobalDeclarations
         colPipeStatusCode = 0
     End Enum
 
+    'A junction's pipe by its PipeIndex: 1 the pipe into it, 2 the pipe out (CheckCvBounds)
     Friend Enum PipeEndEnum
-        peDownStream = 0
+        peDownStream = 2
         peUpStream = 1
     End Enum
 
@@ -4755,7 +4757,8 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum ValveTypeEnum
-        flowbalancefcv = 100
+        'the flow control valve, as DP_FCV_or_PumpFlow reads it (ControlValve.ValveType 2)
+        flowbalancefcv = 2
         HCVValve = 101
         ValveTypeFlowControl = 2
         ValveTypePressureDrop = 3

@@ -38,7 +38,7 @@ Friend Class JunctionSpec_Form
             Case JctTypeEnum.jctElbow : Return {"LossValueUser|Loss Coefficient (K)|-1|>=", "R_D|Radius / Diameter|-1|>", "Angle|Angle (deg)|-1|>"}
             Case JctTypeEnum.jctTeeWye : Return {"Angle|Branch Angle (deg)|-1|#"}
             Case JctTypeEnum.jctValve : Return {"LossValueUser|Loss Value (Cv)|-1|>=", "BackPressure|Exit Pressure|6|"}
-            Case JctTypeEnum.jctControlValve : Return {"ControlType|Control Type (1 Flow, 2 Pressure)|-1|#", "ControlValue|Control Setpoint|-1|>=", "FullOpenLoss|Full Open Cv|-1|>"}
+            Case JctTypeEnum.jctControlValve : Return {"ValveType|Valve Type (0 PRV, 1 PSV, 2 FCV, 3 PDCV)|-1|#", "ControlValue|Control Setpoint|-1|>=", "FullOpenLoss|Full Open Cv|-1|>"}
             Case JctTypeEnum.jctOrifice : Return {"LossValueUser|Loss Coefficient (K)|-1|>=", "FlowArea|Flow Area|1|>"}
             Case JctTypeEnum.jctGenComp : Return {"LossValueUser|Loss Coefficient (K)|-1|>="}
             Case JctTypeEnum.jctScreen : Return {"LossValueUser|Loss Coefficient (K)|-1|>=", "OpenAreaRatio|Open Area Ratio|-1|>"}
@@ -65,8 +65,8 @@ Friend Class JunctionSpec_Form
         For Each Spec As String In TypeFields()
             Dim Part() As String = Spec.Split("|"c)
             Dim Family As Integer = CInt(Part(2))
-            ' A control valve's setpoint is a flow for flow control and a pressure otherwise.
-            If Part(0) = "ControlValue" Then Family = If(TypeObj.ControlType = 1, 4, 6)
+            ' A control valve's setpoint is a mass flow for flow control (valve type 2) and a pressure otherwise.
+            If Part(0) = "ControlValue" Then Family = If(TypeObj.ValveType = 2, 5, 6)
             Dim Units As String = If(Family >= 0, CallByName(TypeObj, If(Part(0) = "ControlValue", "ControlUnits", Part(0) & "Units"), CallType.Get), "")
             Dim Value As Single = CallByName(TypeObj, Part(0), CallType.Get)
             ' Blank for a value not given: without its units, or a loss of -1
@@ -77,6 +77,8 @@ Friend Class JunctionSpec_Form
                 .IsInteger = (Part(3) = "#")
             End With
         Next
+        ' The setpoint's units follow the valve type typed
+        If JctType = JctTypeEnum.jctControlValve Then AddHandler Fields(1).TXT_Value.TextChanged, AddressOf ValveTypeChanged
         Select Case JctType
             Case JctTypeEnum.jctValve, JctTypeEnum.JctPresKnown, JctTypeEnum.jctControlValve
                 TransientData = TypeObj(0)
@@ -106,6 +108,8 @@ Friend Class JunctionSpec_Form
         ' A valve's table is in percent (PctDependentValues 1, as DependentValuesArePercents reads it).
         If JctType = JctTypeEnum.jctValve Then TypeObj.ExitType = If(UnitsExist(TypeObj.BackPressureUnits) And JctObj(CurrentJctIndex).NumberOfPipes < 2, -1, 0) : TypeObj.BackPressureType = 1 : TypeObj.PctDependentValues = 1
         If JctType = JctTypeEnum.jctSpray Then TypeObj.ExitPressureType = 1
+        ' A control valve's setpoint is a pressure or a mass flow (ControlType 1) and its loss a Cv (LossType 0)
+        If JctType = JctTypeEnum.jctControlValve Then TypeObj.ControlType = 1 : TypeObj.LossType = 0
         ' The table's values take the units the window gives the value now (the valve's are percents)
         If TransientData IsNot Nothing Then TableToData(TransientData, If(JctType = JctTypeEnum.JctPresKnown, TypeObj.PressureUnits, If(JctType = JctTypeEnum.jctControlValve, TypeObj.ControlUnits, "Percent")))
         JctObj(CurrentJctIndex).CopyMeFrom(FormJctObj, 2)
@@ -113,6 +117,11 @@ Friend Class JunctionSpec_Form
         ModelChangeEffect(-1)
         Return True
     End Function
+
+    Private Sub ValveTypeChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Dim Family As Integer = If(sender.Text.Trim() = "2", UnitFamilyEnum.MassFlow, UnitFamilyEnum.Pressure)
+        If Not IsUnitsInFamily(Family, Fields(2).CMB_Units.AFTListSelectedNameText) Then LoadUnitsInCombo(Fields(2).CMB_Units, Family)
+    End Sub
 
 #Region "iCommonJunctionForm"
 

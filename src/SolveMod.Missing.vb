@@ -422,9 +422,11 @@ Partial Module SolveMod
         End Enum
     End Class
     Friend Class ComponentOutput
+        'A control valve's ControlType as SolveMod.43 reads it: 0 a head or volumetric flow setpoint,
+        '1 a pressure or mass flow (ControlValve.SetupInitialSolverData)
         Friend Enum Control
-            Flow = 0
-            Pressure = 1
+            Pressure = 0
+            Flow = 1
         End Enum
     End Class
     Friend Class PipesNS

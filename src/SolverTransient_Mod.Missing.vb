@@ -4,14 +4,15 @@ Option Explicit On
 ' SolverTransient_Mod: the valve, check valve and pump enums its pieces use under these names.
 Partial Module SolverTransient_Mod
 
-    ' Control valve types (cvvalveEnums numbers): pressure sustaining controls the inlet, pressure
-    ' reducing the outlet.
+    ' Control valve types (cvvalveEnums numbers), named by the pipe end whose pressure the valve
+    ' holds (ControlValveCalc): pressure reducing the inlet of the pipe after it, pressure
+    ' sustaining the outlet of the pipe before it.
     Friend Const cvFCV As Integer = cvvalveEnums.FCVtype, cvPRV As Integer = cvvalveEnums.PRVtype, cvPSV As Integer = cvvalveEnums.PSVtype
     Friend Enum ValveTypes
         FCV = cvvalveEnums.FCVtype
         Internal = cvvalveEnums.PDCVtype
-        Outlet = cvvalveEnums.PRVtype
-        Inlet = cvvalveEnums.PSVtype
+        Outlet = cvvalveEnums.PSVtype
+        Inlet = cvvalveEnums.PRVtype
     End Enum
     Friend Enum JunctionControlValve
         VLV_CNTRL_FLOW = cvvalveEnums.FCVtype

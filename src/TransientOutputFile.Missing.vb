@@ -11,6 +11,7 @@ Partial Friend Class TransientOutputFile
         TypeValve = 8
         TypeControlValve = 9
         TypeCheckValve = 10
+        TypeOrifice = 12
         TypeSpray = 16
         TypePump = 17
         TypeRelief = 21
@@ -28,7 +29,7 @@ Partial Friend Class TransientOutputFile
             Case "BRANCH" : Return ValueTypeEnum.TypeBranch
             Case "TANK" : Return ValueTypeEnum.TypeTank
             Case "VALVE" : Return ValueTypeEnum.TypeValve
-            Case "CO", "CV" : Return ValueTypeEnum.TypeControlValve
+            Case "CO" : Return ValueTypeEnum.TypeOrifice ' the control orifice, whose back pressure the junction input data writes
             Case "CHECK" : Return ValueTypeEnum.TypeCheckValve
             Case "SPRAYER", "SPRAY" : Return ValueTypeEnum.TypeSpray
             Case "PUMP" : Return ValueTypeEnum.TypePump

@@ -327,4 +327,36 @@ Public Class SolverTests
         End Try
     End Sub
 
+    ' A control valve (toolbox type 9) typed into its window as a pressure reducing valve (valve
+    ' type 0) holding 20 psia at its outlet, full open Cv 500, between a 100 ft reservoir (1000 ft
+    ' of pipe) and a 0 ft one (2000 ft): the steady run holds the set point after the valve and
+    ' passes the same flow through both pipes (before the mend the run logged ElevationDeltaUnits
+    ' missing on ControlValve, the leg into the valve was not made dependent, so the valve "could
+    ' not control" and the run ended with no flow).
+    <Fact>
+    Public Sub ControlValveHoldsItsOutletPressureInTheSteadyRun()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            Dim Messages = ValveExitTests.RunBetweenReservoirs(Of CodeBase.JunctionSpec_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox09,
+                                                                                           Sub(CV)
+                                                                                               For Each Entry In {Tuple.Create(0, "0"), Tuple.Create(1, "0"), Tuple.Create(2, "20"), Tuple.Create(3, "500")}
+                                                                                                   CV.Fields(Entry.Item1).TXT_Value.Text = Entry.Item2
+                                                                                               Next
+                                                                                               CV.Fields(2).CMB_Units.AFTListSetSelectedItem("psia")
+                                                                                               CV.BTN_OK.PerformClick()
+                                                                                           End Sub, 2000)
+            Assert.Contains("Calculations complete.", Messages)
+            Assert.DoesNotContain(Messages, Function(M) M.Contains("could Not control"))
+            With CodeBase.GlobalDeclarations.PipeObj(2)
+                Assert.Equal(20, .OutputPressureStatic(1), 3)
+                Assert.True(.OutputFlowPipe > 1)
+                Assert.Equal(CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe, .OutputFlowPipe, 3)
+            End With
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
