@@ -38,7 +38,7 @@ Friend Class JunctionSpec_Form
             Case JctTypeEnum.jctElbow : Return {"LossValueUser|Loss Coefficient (K)|-1|>=", "R_D|Radius / Diameter|-1|>", "Angle|Angle (deg)|-1|>"}
             Case JctTypeEnum.jctTeeWye : Return {"Angle|Branch Angle (deg)|-1|#"}
             Case JctTypeEnum.jctValve : Return {"LossValueUser|Loss Value (Cv)|-1|>=", "BackPressure|Exit Pressure|6|"}
-            Case JctTypeEnum.jctControlValve : Return {"ValveType|Valve Type (0 PRV, 1 PSV, 2 FCV, 3 PDCV)|-1|#", "ControlValue|Control Setpoint|-1|>=", "FullOpenLoss|Full Open Cv|-1|>"}
+            Case JctTypeEnum.jctControlValve : Return {"ValveType|Valve (0 PRV,1 PSV,2 FCV,3 PDCV)|-1|#", "ControlValue|Control Setpoint|-1|>=", "FullOpenLoss|Full Open Cv|-1|>"}
             Case JctTypeEnum.jctOrifice : Return {"LossValueUser|Loss Coefficient (K)|-1|>=", "FlowArea|Flow Area|1|>"}
             Case JctTypeEnum.jctGenComp : Return {"LossValueUser|Loss Coefficient (K)|-1|>="}
             Case JctTypeEnum.jctScreen : Return {"LossValueUser|Loss Coefficient (K)|-1|>=", "OpenAreaRatio|Open Area Ratio|-1|>"}
