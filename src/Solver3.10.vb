@@ -288,7 +288,7 @@ Partial Module Solver3
                 DPElevPSF = ((JctObj(JctIndex).JWeir.LiquidDownElevationFt - JctObj(JctIndex).JWeir.PipeElevFt(2, False)) * .JWeir.TankDensity * SolveMod.G * 0.0002158399718807119)
                 If LegDownIndex > 0 Then
                     With SolverLegObj(LegDownIndex)
-                        PressDropToJctPSF = .RLeg * .FlowLeg ^ 2
+                        PressDropToJctPSF = .RLeg * FlowRateFt3Sec ^ 2
                         PressDropFromJctPSF = JctObj(.LastJctIndex).OutputPressureStag - .LegDP_Hydro
 
                         GPM_MetersBQ3 = PressDropToJctPSF + PressDropFromJctPSF + DPElevPSF - JctObj(JctIndex).JWeir.SurfacePressureSolver

@@ -394,6 +394,32 @@ Public Class SolverTests
         End Try
     End Sub
 
+    ' A weir at 60 ft (notch 78 ft, 2 ft wide, channel 4 ft, both areas constant 20 ft2, typed into its
+    ' window) between the reservoirs, the downstream one at 70 ft: its downstream basin settles where
+    ' the downstream pipe carries what the weir passes (the basin level was worked out from the
+    ' downstream pipe's own flow, which left it where it stood and the junction out of balance).
+    <Fact>
+    Public Sub WeirDownstreamPipeCarriesTheWeirsFlowInTheSteadyRun()
+        Dim Main = StartMain()
+        Try
+            Assert.Contains("Calculations complete.", ValveExitTests.RunBetweenReservoirs(Of CodeBase.Weir_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox28,
+                                                                    Sub(F)
+                                                                        F.TXT_Elevation.Text = "60" : F.TXT_SurfacePressure.Text = "0" : F.CMB_SurfacePressureUnits.AFTListSetSelectedItem("psig")
+                                                                        F.TXT_UpstreamBottomElevation.Text = "60" : F.TXT_UpstreamWeirHeight.Text = "25" : F.TXT_NotchElevation.Text = "78"
+                                                                        F.TXT_NotchWidth.Text = "2" : F.TXT_ChannelWidth.Text = "4"
+                                                                        F.OPT_UpstreamArea_Constant.Checked = True : F.TXT_UpstreamArea.Text = "20" : F.CMB_UpstreamAreaUnits.AFTListSetSelectedItem("feet2")
+                                                                        F.OPT_DownstreamArea_Constant.Checked = True : F.TXT_DownstreamArea.Text = "20" : F.CMB_DownstreamAreaUnits.AFTListSetSelectedItem("feet2")
+                                                                        F.TXT_DownstreamBottomElevation.Text = "60"
+                                                                        F.BTN_OK.PerformClick()
+                                                                    End Sub, 1000, 100, 70))
+            Assert.Equal(CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe, CodeBase.GlobalDeclarations.PipeObj(2).OutputFlowPipe, 3)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' A reservoir (100 ft) - 1000 ft - branch - 100 ft - assigned flow of 10 lbm/s stopped in 0.1 s
     ' from 0.2 s, the branch - 100 ft - exit relief valve (crack 65 psia, Cv 20), closed in the steady
     ' run, and a second assigned flow (1 lbm/s, 100 ft from the reservoir) whose Single Event is the
