@@ -488,7 +488,7 @@ Partial Friend Class SurgeTank_Form
 			' is gone the next pass finds another operator there and leaves the list alone. The
 			' removal lasts for the life of this combo box, and choosing position 2 itself keeps
 			' it.
-			If CMB_EventOperator_FirstEvent.AFTList(2).Name = GetOperatorText(OperatorEnum.EqualTo) And CMB_EventOperator_FirstEvent.AFTList(2).Value = OperatorEnum.EqualTo Then
+			If CMB_EventOperator_FirstEvent.AFTList.Count > 2 AndAlso (CMB_EventOperator_FirstEvent.AFTList(2).Name = GetOperatorText(OperatorEnum.EqualTo) And CMB_EventOperator_FirstEvent.AFTList(2).Value = OperatorEnum.EqualTo) Then
 				CMB_EventOperator_FirstEvent.AFTList.Remove(CMB_EventOperator_FirstEvent.AFTList(2))
 				' Operators after position 2 move down one place on removal, so a selection past 2
 				' is stepped down by one to follow them.
@@ -507,7 +507,7 @@ Partial Friend Class SurgeTank_Form
 		If CMB_EventOperator_SecondEvent.SelectedIndex <> 2 Then
 			' Same one-way Equal To removal as the first event, applied to the second event's
 			' list.
-			If CMB_EventOperator_SecondEvent.AFTList(2).Name = GetOperatorText(OperatorEnum.EqualTo) And CMB_EventOperator_SecondEvent.AFTList(2).Value = OperatorEnum.EqualTo Then
+			If CMB_EventOperator_SecondEvent.AFTList.Count > 2 AndAlso (CMB_EventOperator_SecondEvent.AFTList(2).Name = GetOperatorText(OperatorEnum.EqualTo) And CMB_EventOperator_SecondEvent.AFTList(2).Value = OperatorEnum.EqualTo) Then
 				CMB_EventOperator_SecondEvent.AFTList.Remove(CMB_EventOperator_SecondEvent.AFTList(2))
 				If CMB_EventOperator_SecondEvent.SelectedIndex > 2 Then
 					CMB_EventOperator_SecondEvent.SelectedIndex -= 1

@@ -523,7 +523,7 @@ Partial Friend Class Tank_Form
             If Not .CMB_EventOperator_FirstEvent.SelectedIndex = 2 Then
                 ' Entry 2 is treated as "Equal To" only if both its text and its value 2 match.
                 ' Once removed, this check no longer matches.
-                If .CMB_EventOperator_FirstEvent.AFTList.Item(2).Name = GetOperatorText(2) And .CMB_EventOperator_FirstEvent.AFTList.Item(2).Value = 2 Then
+                If .CMB_EventOperator_FirstEvent.AFTList.Count > 2 AndAlso (.CMB_EventOperator_FirstEvent.AFTList.Item(2).Name = GetOperatorText(2) And .CMB_EventOperator_FirstEvent.AFTList.Item(2).Value = 2) Then
                     'remove "Equal To" in list, if present and not the selected item
                     .CMB_EventOperator_FirstEvent.AFTList.Remove(.CMB_EventOperator_FirstEvent.AFTList.Item(2))
                     'and decrement selected index when above "Equal To"

@@ -26,7 +26,7 @@ Partial Class Tank_Form
         If CMB_EventOperator_SecondEvent.SelectedIndex <> 2 Then
             ' Remove only while slot 2 still holds operator 2, so an already-pruned list loses
             ' nothing more.
-            If CMB_EventOperator_SecondEvent.AFTList(2).Name = GetOperatorText(2) And CMB_EventOperator_SecondEvent.AFTList(2).Value = 2 Then
+            If CMB_EventOperator_SecondEvent.AFTList.Count > 2 AndAlso (CMB_EventOperator_SecondEvent.AFTList(2).Name = GetOperatorText(2) And CMB_EventOperator_SecondEvent.AFTList(2).Value = 2) Then
                 CMB_EventOperator_SecondEvent.AFTList.Remove(CMB_EventOperator_SecondEvent.AFTList(2))
                 ' Removing entry 2 shifts later entries down one, so this keeps the same operator
                 ' selected.

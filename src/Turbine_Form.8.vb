@@ -517,7 +517,7 @@ Partial Friend Class Turbine_Form
         ' Any choice other than position 2 removes the entry at position 2, but only if that entry
         ' still carries operator value 2 and its text. After removal it can't be picked again.
         If Not (CMB_EventOperator_FirstEvent.SelectedIndex = 2) Then
-            If CMB_EventOperator_FirstEvent.AFTList(2).Name = GetOperatorText(2) And CMB_EventOperator_FirstEvent.AFTList(2).Value = 2 Then
+            If CMB_EventOperator_FirstEvent.AFTList.Count > 2 AndAlso (CMB_EventOperator_FirstEvent.AFTList(2).Name = GetOperatorText(2) And CMB_EventOperator_FirstEvent.AFTList(2).Value = 2) Then
                 CMB_EventOperator_FirstEvent.AFTList.Remove(CMB_EventOperator_FirstEvent.AFTList(2))
                 ' Removing position 2 moves later entries up by one, so the index is lowered to
                 ' keep the same operator selected. For example, selection 4 becomes 3.
@@ -533,7 +533,7 @@ Partial Friend Class Turbine_Form
                           ) Handles CMB_EventOperator_SecondEvent.SelectedIndexChanged
         If LoadFlag Then Exit Sub
         If Not (CMB_EventOperator_SecondEvent.SelectedIndex = 2) Then
-            If CMB_EventOperator_SecondEvent.AFTList(2).Name = GetOperatorText(2) And CMB_EventOperator_SecondEvent.AFTList(2).Value = 2 Then
+            If CMB_EventOperator_SecondEvent.AFTList.Count > 2 AndAlso (CMB_EventOperator_SecondEvent.AFTList(2).Name = GetOperatorText(2) And CMB_EventOperator_SecondEvent.AFTList(2).Value = 2) Then
                 CMB_EventOperator_SecondEvent.AFTList.Remove(CMB_EventOperator_SecondEvent.AFTList(2))
                 If CMB_EventOperator_SecondEvent.SelectedIndex > 2 Then CMB_EventOperator_SecondEvent.SelectedIndex -= 1
             End If

@@ -218,6 +218,28 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' The reservoir window's Single Event on a check valve's state takes "Valve Closes" as the pump's
+    ' does: its operator list's change read item 2 of the check valve's two states, and threw.
+    <Fact>
+    Public Sub ReservoirEventOnACheckValveTakesValveCloses()
+        Dim Main = StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(2, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(10, GlobalDeclarations.JunctionTypeEnum), 400, 200, 0, False, Nothing, "")
+            Using Frm = DirectCast(OpenJunction(New Tank_Form, 1), Tank_Form)
+                Frm.TAB_Specs.SelectedTab = Frm.TAB_Transient
+                Frm.OPT_StartTransient_Single.Checked = True
+                Frm.CMB_EventParameter_FirstEvent.SelectedIndex = Frm.CMB_EventParameter_FirstEvent.AFTListGetIndex(GlobalDeclarations.eventEnum.eventCheckValve)
+                Frm.CMB_EventFirstObject_FirstEvent.SelectedIndex = 0 ' the check valve, junction 2
+                Frm.CMB_EventOperator_FirstEvent.SelectedIndex = Frm.CMB_EventOperator_FirstEvent.AFTListGetIndex(1) ' Valve Opens
+                Frm.CMB_EventOperator_FirstEvent.SelectedIndex = Frm.CMB_EventOperator_FirstEvent.AFTListGetIndex(0) ' Valve Closes
+                Assert.Equal("Valve Closes", Frm.CMB_EventOperator_FirstEvent.Text)
+            End Using
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
     ' An assigned flow whose Single Event is a relief valve's state ("Valve Is Open", picked in its
     ' window) is defined: its status asked the event value's units, which a valve state has none of,
     ' as Pipe_Mod.EventParameterType put the relief valve's event code (9) with the differences
