@@ -1970,8 +1970,8 @@ Partial Module GlobalDeclarations
     Friend Enum jctstatusEnum
         jctstatusOpen = 0
         jctstatusAlwaysControl = 1
-        jctstatusAdequate = 2
-        jctstatusInadequate = 3
+        jctstatusAdequate = 3
+        jctstatusInadequate = 2
         jctstatusClosed = 5
         CLOSED_ = 5
         jctstatusClosing = 4

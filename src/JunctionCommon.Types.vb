@@ -203,9 +203,10 @@ Partial Friend Class JunctionCommon
         jctSCDistal = 5
     End Enum
 
-    'SpecialConditionSolver: the condition the solver puts on a junction; 1 is closed.
+    'SpecialConditionSolver: the condition the solver puts on a junction; 1 is closed, 2 failed open
+    '(a control valve that could not control and opened: its full open loss).
     Friend Enum specialconditionsolverEnum
-        specialconditionNoFlow = 1
+        specialconditionNoFlow = 2
         specialconditionNoFlows = 1
     End Enum
 

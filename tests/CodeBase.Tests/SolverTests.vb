@@ -507,4 +507,33 @@ Public Class SolverTests
         End Try
     End Sub
 
+    ' The same valve set to 80 psia, more than the 100 ft reservoir gives: the steady run says it
+    ' could not control and opened, and the valve passes the flow at its full open Cv, a loss (before
+    ' the mend the opened valve was taken as closed, no flow; then as a source holding 80 psia).
+    <Fact>
+    Public Sub ControlValveThatCannotReachItsSetPointOpens()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            Dim Messages = ValveExitTests.RunBetweenReservoirs(Of CodeBase.JunctionSpec_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox09,
+                                                                                           Sub(CV)
+                                                                                               For Each Entry In {Tuple.Create(0, "0"), Tuple.Create(1, "0"), Tuple.Create(2, "80"), Tuple.Create(3, "500")}
+                                                                                                   CV.Fields(Entry.Item1).TXT_Value.Text = Entry.Item2
+                                                                                               Next
+                                                                                               CV.Fields(2).CMB_Units.AFTListSetSelectedItem("psia")
+                                                                                               CV.BTN_OK.PerformClick()
+                                                                                           End Sub, 2000)
+            Assert.Contains("Calculations complete.", Messages)
+            Assert.Contains(Messages, Function(M) M.Contains("could Not control pressure And opened"))
+            With CodeBase.GlobalDeclarations.PipeObj(2)
+                Assert.True(.OutputFlowPipe > 1)
+                Assert.Equal(CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe, .OutputFlowPipe, 3)
+                Assert.True(.OutputPressureStatic(1) < CodeBase.GlobalDeclarations.PipeObj(1).OutputPressureStatic(2))
+            End With
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
