@@ -22,11 +22,11 @@ Partial Friend Class ControlValve
     End Enum
 
     'ModelStatus the steady solver leaves on the valve (SolveMod): 1 set by the special condition,
-    '3 and 4 closed by a closed element up or down stream (GetStatusFromClosedBy), 5 controlling,
-    '6 and 7 held at the flow it matches
+    '3 and 4 closed by a closed element up or down stream (GetStatusFromClosedBy), 0 controlling
+    '(SetModelStatus leaves 0 on a valve that holds its set point), 6 and 7 held at the flow it matches
     Private Const modelstatusSpecialCondition As Integer = 1, modelstatusSpecialConditionOutlet As Integer = 2
     Private Const modelstatusClosed As Integer = 3, modelstatusClosedOutlet As Integer = 4
-    Private Const modelstatusActiveInlet As Integer = 5
+    Private Const modelstatusActiveInlet As Integer = 0
     Private Const modelstatusFlowMatchInlet As Integer = 6, modelstatusFlowMatchOutlet As Integer = 7
 
 End Class

@@ -697,6 +697,103 @@ Public Class TransientTests
         Return RunSectioned(Main)
     End Function
 
+    ' A reservoir (100 ft) - 100 ft - pressure reducing control valve (30 psia after it, full open
+    ' Cv 500) - 1000 ft - valve (Cv 800, its table closing it from 100 % at 0 s to 0 % at 0.5 s) -
+    ' 1000 ft - reservoir (0 ft), typed into the windows, run 1 s: the control valve holds 30 psia
+    ' after it until the closure's wave comes back to it, then opens fully and the Event Messages
+    ' say it could not maintain control (it started the transient in none of the states the solver
+    ' runs it through, so it opened with no state and no message).
+    <Fact>
+    Public Sub ControlValveThatLosesControlInTheTransientSaysSo()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+            For Each J In {Tuple.Create(W.IMGToolbox02, 100), Tuple.Create(W.IMGToolbox09, 250), Tuple.Create(W.IMGToolbox08, 400), Tuple.Create(W.IMGToolbox02, 550)}
+                WorkspaceTests.Drop(J.Item1, New Drawing.Point(J.Item2, 150))
+            Next
+            For X = 100 To 400 Step 150
+                WorkspaceTests.DrawPipe(New Drawing.Point(X, 150), New Drawing.Point(X + 150, 150))
+            Next
+            Dim Typing As Action(Of CodeBase.JunctionSpec_Form) = Nothing
+            Using Typist As New Timer With {.Interval = 200}
+                AddHandler Typist.Tick, Sub()
+                                            Dim Window = Application.OpenForms.OfType(Of CodeBase.JunctionSpec_Form)().FirstOrDefault(Function(F) F.Visible)
+                                            If Window IsNot Nothing AndAlso Typing IsNot Nothing Then
+                                                Dim Typed = Typing
+                                                Typing = Nothing
+                                                Window.BeginInvoke(Sub() Typed(Window))
+                                            End If
+                                        End Sub
+                Typist.Start()
+                Typing = Sub(CV)
+                             For Each Entry In {Tuple.Create(0, "0"), Tuple.Create(1, "0"), Tuple.Create(2, "30"), Tuple.Create(3, "500")}
+                                 CV.Fields(Entry.Item1).TXT_Value.Text = Entry.Item2
+                             Next
+                             CV.Fields(2).CMB_Units.AFTListSetSelectedItem("psia")
+                             CV.BTN_OK.PerformClick()
+                         End Sub
+                W.WorkspaceJctIndex = 2
+                W.IMG_Junction_DoubleClick(CodeBase.GlobalDeclarations.JctObj(2).GoJunction)
+                Typing = Sub(V)
+                             V.Fields.Single(Function(F) F.Title = "Elevation").TXT_Value.Text = "0"
+                             V.Fields.Single(Function(F) F.Title = "Loss Value (Cv)").TXT_Value.Text = "800"
+                             For Each Row In {Tuple.Create(1, "0", "100"), Tuple.Create(2, "0.5", "0"), Tuple.Create(3, "2", "0")}
+                                 For Each Cell In {Tuple.Create(1, Row.Item2), Tuple.Create(2, Row.Item3)}
+                                     V.GRD_Transient.StartEditing(Row.Item1, Cell.Item1)
+                                     V.GRD_Transient.Editor.Text = Cell.Item2
+                                     V.GRD_Transient.FinishEditing()
+                                 Next
+                             Next
+                             V.BTN_OK.PerformClick()
+                         End Sub
+                W.WorkspaceJctIndex = 3
+                W.IMG_Junction_DoubleClick(CodeBase.GlobalDeclarations.JctObj(3).GoJunction)
+            End Using
+            For Each J In {Tuple.Create(1, 100), Tuple.Create(4, 0)}
+                With CodeBase.GlobalDeclarations.JctObj(J.Item1).JTank
+                    .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+                    .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+                End With
+            Next
+            For Each P In {Tuple.Create(1, 100), Tuple.Create(2, 1000), Tuple.Create(3, 1000)}
+                With CodeBase.GlobalDeclarations.PipeObj(P.Item1)
+                    .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(P.Item2, 0)
+                    .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.0018 : .RoughnessUnits = "inches" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+                End With
+            Next
+            With CodeBase.ComponentData.SystemData
+                .Density = 62.4 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+            End With
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
+            End With
+            CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "ControlValveTransient.imp")
+            Assert.Contains("Calculations complete.", RunSectioned(Main))
+            Dim Points As Long, Inlet() As Single = Nothing, Outlet() As Single = Nothing
+            With CodeBase.GlobalDeclarations.TransOutFile
+                .OpenFile()
+                .GetRangePipeWHValues(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipePressureStatic, 1, CodeBase.GlobalDeclarations.PipeObj(1).NSections, Points, Inlet, 0, 1, , , "psia")
+                .GetRangePipeWHValues(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipePressureStatic, 2, 0, Points, Outlet, 0, 1, , , "psia")
+                .CloseFile()
+            End With
+            ' 0 to 0.7 s: 30 psia after the valve; from 0.8 s the wave has opened it (no drop across it)
+            For I = 1 To 29
+                Assert.InRange(Outlet(I), 29.99, 30.01)
+            Next
+            For I = 33 To CInt(Points)
+                Assert.InRange(Outlet(I) - Inlet(I), -0.5, 0.5)
+            Next
+            Assert.Contains("Control Valve Junction 2 could not maintain control at Time: 0.7500 seconds", CodeBase.SolveMod.EventMessagesByTimeList)
+            Assert.Equal(CInt(CodeBase.GlobalDeclarations.cvStateEnum.cvStateFailedOpen), CodeBase.GlobalDeclarations.JctObj(2).JControlValve.TransientState)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' A venturi (K 0.2, throat 15 in2, typed into its window) between a 100 ft and a 50 ft reservoir
     ' passes the transient's flow on: its two pipe ends carry the same flow, which moves away from
     ' the steady flow (the solver's dispatch called VenturiCalc for a type number no junction has, so
