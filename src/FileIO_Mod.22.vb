@@ -47,7 +47,11 @@ Partial Module FileIO_Mod
         Dim ValveIndexes(1) As Integer
         ValveIndexes(1) = ObjIndex
         Dim ValveValues(1) As String
+        ' A transient's valve state is read from the output file, which the Output window closed.
+        Dim OpenedFile As Boolean = GlobalDeclarations.FORMMDI.AnalysisType <> GlobalDeclarations.analysisTypeEnum.analysisTypeSteady AndAlso Not GlobalDeclarations.TransOutFile.FileIsOpen
+        If OpenedFile Then GlobalDeclarations.TransOutFile.OpenFile(False, -1, False, False)
         SolveMod.GetValveSumTextOnlyVars(1, ValveIndexes, ValveValues, OutType, 1, -1)
+        If OpenedFile Then GlobalDeclarations.TransOutFile.CloseFile(False)
         ValueText = ValveValues(1)
 
       Case ComponentData.objtypesEnum.objtypeHexSummary

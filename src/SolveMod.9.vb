@@ -20,6 +20,7 @@ Partial Module SolveMod
         Dim CurrentSCADAValveStatus As Integer
         Dim ValveSpecCon As Integer
         Dim VForm As Double
+        Dim Row As Integer
 
         ' A steady analysis always reads step 0. In a transient run, a localTimeStep of 0 or more
         ' overrides the step shown in FORMOutput.
@@ -105,10 +106,13 @@ Partial Module SolveMod
                         ValveStatus = JctObj(C).ModelStatus
                         CurrentSCADAValveStatus = JctObj(C).GetJctState()
                     Else
-                        CurrentType = JctObj(MSValveSumOutput.CurrentScenarioObjIndex(I)).JctType
-                        ValveSpecCon = GetSpecCondAndStatus(objtypesEnum.objtypeValveSummary, I, 61, currentIndex)
-                        ValveStatus = GetSpecCondAndStatus(objtypesEnum.objtypeValveSummary, I, 59, currentIndex)
-                        CurrentSCADAValveStatus = GetSpecCondAndStatus(objtypesEnum.objtypeValveSummary, I, 62, currentIndex)
+                        ' Outside the total case I is the place in RowValveIndex, not a row of the
+                        ' multi-scenario output, so the valve's own row is looked up.
+                        Row = If(Index = -1, I, GetOutputRowForObjIndex(objtypesEnum.objtypeValveSummary, Math.Abs(RowValveIndex(I)), ScenarioMgr.CurrentNumber))
+                        CurrentType = JctObj(MSValveSumOutput.CurrentScenarioObjIndex(Row)).JctType
+                        ValveSpecCon = GetSpecCondAndStatus(objtypesEnum.objtypeValveSummary, Row, 61, currentIndex)
+                        ValveStatus = GetSpecCondAndStatus(objtypesEnum.objtypeValveSummary, Row, 59, currentIndex)
+                        CurrentSCADAValveStatus = GetSpecCondAndStatus(objtypesEnum.objtypeValveSummary, Row, 62, currentIndex)
                     End If
                     ' The label is reset to Open for every row. Any valve type or status
                     ' combination not matched below therefore shows Open, not the previous row's

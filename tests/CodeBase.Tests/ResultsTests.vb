@@ -249,7 +249,20 @@ Public Class ResultsTests
         Dim Text = Function(Head As String) Grid.TextMatrix(1, Enumerable.Range(1, Grid.Cols - 1).First(Function(C) Grid.TextMatrix(0, C).Replace(vbCrLf, " ").StartsWith(Head)))
         Assert.Equal({"CHECK", "N/A"}, {Text("Valve Type"), Text("K")})
         Assert.Equal(CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe, Val(Text("Mass Flow")), 1)
-        ' The table's right-click Add to Excel Export Manager, and Export into an empty workbook
+        Dim Book = ExportValveSummary(Grid)
+        Using Written As New ClosedXML.Excel.XLWorkbook(Book)
+            Dim Sheet = Written.Worksheet("Valve Summary")
+            Assert.Equal("N/A", Sheet.Cell(3, Sheet.Row(1).CellsUsed().First(Function(C) C.GetString() = "K").Address.ColumnNumber).GetString())
+        End Using
+        CodeBase.GlobalDeclarations.ExcelExportMgr = New CodeBase.ExcelExportManager
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+    ' The Valve Summary table's right-click Add to Excel Export Manager, and Export into an empty
+    ' workbook; returns the workbook's path.
+    Private Shared Function ExportValveSummary(ByVal Grid As C1.Win.C1FlexGrid.C1FlexGrid) As String
         Dim Book = IO.Path.Combine(IO.Path.GetTempPath(), "ValveSummary.xlsx"), Flags = BindingFlags.Instance Or BindingFlags.NonPublic
         Using Empty As New ClosedXML.Excel.XLWorkbook
             Empty.Worksheets.Add("Sheet1")
@@ -276,14 +289,79 @@ Public Class ResultsTests
             Grid.ContextMenuStrip.Items(0).PerformClick()
             Grid.ContextMenuStrip.Close()
         End Using
-        Using Written As New ClosedXML.Excel.XLWorkbook(Book)
-            Dim Sheet = Written.Worksheet("Valve Summary")
-            Assert.Equal("N/A", Sheet.Cell(3, Sheet.Row(1).CellsUsed().First(Function(C) C.GetString() = "K").Address.ColumnNumber).GetString())
-        End Using
-        CodeBase.GlobalDeclarations.ExcelExportMgr = New CodeBase.ExcelExportManager
-        Main.MNU_FileNew()
-        Main.Close()
-        Main.Dispose()
+        Return Book
+    End Function
+
+    ' The check valve of ValveSummaryListsACheckValve between a 10 ft and a 50 ft reservoir, which the
+    ' steady run closes, and a valve (Cv 400, typed into its window) from the 10 ft reservoir to a 0 ft
+    ' one, run as a transient: the Valve Summary's Excel export writes each valve's state as the window
+    ' shows it, Failed Closed and Open (before the mend Open and Open: the output file the transient's
+    ' state is read from was closed, and each cell read the state of the table's first row).
+    <Fact>
+    Public Sub TransientValveSummaryExportsEachValvesState()
+        Dim Main = WorkspaceTests.StartBehindTheGate(), W = CodeBase.GlobalDeclarations.FORMWorkspace
+        Try
+            ValveExitTests.RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(W.IMGToolbox10,
+                                                                           Sub(CV)
+                                                                               CV.TXT_Elevation.Text = "0" : CV.OPT_Loss_KConstant.Checked = True : CV.TXT_Loss.Text = "1"
+                                                                               CV.TXT_CloseVelocity.Text = "0" : CV.TXT_DeltaPressure.Text = "1"
+                                                                               CV.BTN_OK.PerformClick()
+                                                                           End Sub, 100, 10, 50)
+            ' the Confirmation that the steady results are cleared answered OK
+            Using Closer As New Timer With {.Interval = 200}
+                AddHandler Closer.Tick, Sub()
+                                            For Each F In Application.OpenForms.Cast(Of Form)().Where(Function(M) M.Modal AndAlso M.Visible).ToList()
+                                                F.DialogResult = DialogResult.OK
+                                            Next
+                                        End Sub
+                Closer.Start()
+                WorkspaceTests.Drop(W.IMGToolbox08, New Drawing.Point(300, 350))
+                WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(500, 350))
+                WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 350))
+                WorkspaceTests.DrawPipe(New Drawing.Point(300, 350), New Drawing.Point(500, 350))
+            End Using
+            Using Frm As New CodeBase.JunctionSpec_Form(8) With {.CurrentJctIndex = 4}
+                Frm.SetupFormBeforeLoad()
+                Frm.Show()
+                Frm.Fields(0).TXT_Value.Text = "0" : Frm.Fields(1).TXT_Value.Text = "400"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            For P = 1 To 4
+                With CodeBase.GlobalDeclarations.PipeObj(P)
+                    If P > 2 Then .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(100, 0) : .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.0018 : .RoughnessUnits = "inches"
+                    .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+                End With
+            Next
+            With CodeBase.GlobalDeclarations.JctObj(5).JTank
+                .LiquidElevation = 0 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+            End With
+            For Each J In {Tuple.Create(1, 2), Tuple.Create(3, 1), Tuple.Create(5, 1)}
+                With CodeBase.GlobalDeclarations.JctObj(J.Item1).JTank
+                    .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0 : .PipeDepthElev(J.Item2) = 0
+                End With
+            Next
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            With CodeBase.ComponentData.SystemData
+                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+            End With
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 0.1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 0.1
+            End With
+            Assert.Contains("Calculations complete.", TransientTests.RunSectioned(Main))
+            Dim Grid = CodeBase.GlobalDeclarations.FORMOutput.GRDLST_Summary(CodeBase.GlobalDeclarations.OutputPageEnum.PAGE_VALVE_SUMMARY)
+            Dim StateColumn = Enumerable.Range(1, Grid.Cols - 1).First(Function(C) Grid.TextMatrix(0, C).Replace(vbCrLf, " ").Trim = "Valve State")
+            Dim Window = Enumerable.Range(1, Grid.Rows - 1).Select(Function(R) Grid.TextMatrix(R, StateColumn).Trim).ToList()
+            Assert.Equal({"Failed Closed", "Open"}, Window)
+            Using Written As New ClosedXML.Excel.XLWorkbook(ExportValveSummary(Grid))
+                Dim Sheet = Written.Worksheet("Valve Summary"), Column = Sheet.Row(1).CellsUsed().First(Function(C) C.GetString() = "Valve State").Address.ColumnNumber
+                Assert.Equal(Window, {3, 4}.Select(Function(R) Sheet.Cell(R, Column).GetString()).ToList())
+            End Using
+        Finally
+            CodeBase.GlobalDeclarations.ExcelExportMgr = New CodeBase.ExcelExportManager
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
     End Sub
 
     ' Reservoir (100 ft) - 1000 ft - check valve (K 1, typed into its window) - 200 ft - reservoir (0 ft),
