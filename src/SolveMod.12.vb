@@ -209,7 +209,7 @@ Partial Module SolveMod
                                 '  is the control valve TState (0 = closed, 1 = open).  
                                 CurrentIndex = .EventFirstObjectIndex
                                 If JctObj(CurrentIndex).JctType = JctTypeEnum.TCONTROLVALVE Then
-                                    CurrentValue = If(JctObj(CurrentIndex).JControlValve.TransientState = cvStateEnum.cvStateFailedClosed OrElse JctObj(CurrentIndex).JControlValve.TransientState = cvStateEnum.cvStateFailedClosedPermanent, 0, 1) ' a cvStateEnum, as in StartNewEvents
+                                    CurrentValue = ControlValveEventState(JctObj(CurrentIndex).JControlValve.TransientState) ' as in StartNewEvents
                                 End If
                                 ThresholdValue = .EventValueSolver
                                 CurrentOperator = 5

@@ -271,8 +271,8 @@ Partial Module SolverTransient_Mod
                     EventJctIndex = .EventFirstObjectIndex(NextIndex)
                     ' Only a PCV target sets the value; any other type leaves it at 0.
                     If JctObj(EventJctIndex).JctType = ObjectType.PCV Then
-                        CurrentVariableStatus = If(JctObj(EventJctIndex).JControlValve.TransientState = cvStateEnum.cvStateFailedClosed OrElse JctObj(EventJctIndex).JControlValve.TransientState = cvStateEnum.cvStateFailedClosedPermanent, 0, 1)
-                    End If 'TransientState is a cvStateEnum; the event compares 0 (failed closed) or 1 (any other state)
+                        CurrentVariableStatus = ControlValveEventState(JctObj(EventJctIndex).JControlValve.TransientState)
+                    End If
                     CurrentThreshold = .EventValueSolver(NextIndex)
                     CurrentOperator = CompareOperatorEnum.IsEqualTo
                 Case 11 ' pressure drop (psig or ft)
@@ -540,6 +540,14 @@ Partial Module SolverTransient_Mod
             End If
         End With
     End Sub
+
+    ''' <summary>
+    ''' A control valve's TransientState (a cvStateEnum) as its state events read it: 0 failed
+    ''' closed, 1 any other state.
+    ''' </summary>
+    Friend Function ControlValveEventState(ByVal TransientState As Integer) As Integer
+        Return If(TransientState = cvStateEnum.cvStateFailedClosed OrElse TransientState = cvStateEnum.cvStateFailedClosedPermanent, 0, 1)
+    End Function
 
     ''' <summary>
     ''' A relief valve's TransientState (a jctstatusEnum, as ReliefValveCalc keeps it) as its state
