@@ -50,7 +50,7 @@ Partial Friend Module Junction_Mod
                 If ValveStates Then
                     Dim IsRelief As Boolean = EventParameter = eventEnum.eventReliefValve
                     For Each Op As Integer In If(IsRelief, {0, 1, 3, 4}, {0, 1})
-                        .AFTListAdd(GetValveStateText(Op, IsRelief), Op)
+                        .AFTListAdd(GetValveStateText(Op, EventParameter <> eventEnum.eventCheckValve), Op) ' a control valve's texts as the junctions' own give them
                     Next
                 ElseIf Where >= 0 Then
                     For Op As Integer = 0 To 4

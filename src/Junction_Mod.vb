@@ -288,7 +288,8 @@ Friend Module Junction_Mod
 
     ''' <summary>
     ''' Text of a valve-state event: the operator holds the state (0 closed, 1 open). Relief valves
-    ''' also have 3 (opens) and 4 (closes) for their opening and closing transients.
+    ''' also have 3 (opens) and 4 (closes) for their opening and closing transients. A control valve
+    ''' takes the relief valve's texts, as the junctions' own texts (GetTransientTextData) pass True for it.
     ''' </summary>
     Friend Function GetValveStateText(ByVal EventOperator As Integer, Optional ByVal IsReliefValve As Boolean = False) As String
         Select Case EventOperator

@@ -179,9 +179,9 @@ Friend Module TransientEventMod
                 Text &= " at Junction " & ToSTR(FirstObject)
         End Select
         Select Case Parameter
-            Case eventEnum.eventCheckValve, eventEnum.eventControlValve
+            Case eventEnum.eventCheckValve
                 Return Text & " " & Junction_Mod.GetValveStateText(Oper, False)
-            Case eventEnum.eventReliefValve
+            Case eventEnum.eventReliefValve, eventEnum.eventControlValve
                 Return Text & " " & Junction_Mod.GetValveStateText(Oper, True)
             Case Else
                 Return Text & " " & Junction_Mod.GetOperatorText(Oper) & " " & ToSTR(Value) & " " & Units

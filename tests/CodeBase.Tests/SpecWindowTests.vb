@@ -270,6 +270,37 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' An assigned flow's Single Event on a control valve's state, picked in its window, reads the
+    ' same in the window, in the junction's transient data (Model Data) and in its Workspace popup
+    ' (the window and popup said "Valve Opens" where the junction's own text says "Valve Is Open").
+    <Fact>
+    Public Sub AssignedFlowOnAControlValveStateReadsAsItsData()
+        Dim Main = StartBehindTheGate()
+        Try
+            Dim W = GlobalDeclarations.FORMWorkspace, Picked As String
+            WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 100)) : WorkspaceTests.Drop(W.IMGToolbox03, New Drawing.Point(300, 100)) : WorkspaceTests.Drop(W.IMGToolbox09, New Drawing.Point(300, 300))
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 100), New Drawing.Point(300, 100))
+            Using Frm = DirectCast(OpenJunction(New AssignedFlow_Form, 2), AssignedFlow_Form)
+                Frm.TXT_Elevation.Text = "0" : Frm.OPT_Flow_Mass.Checked = True : Frm.TXT_Flow.Text = "1" : Frm.CMB_FlowUnits.Text = "lbm/sec"
+                For Each Cell In {Tuple.Create(1, 1, "0"), Tuple.Create(1, 2, "100"), Tuple.Create(2, 1, "0.1"), Tuple.Create(2, 2, "0")}
+                    Frm.GRD_TransientData_FirstTransient.StartEditing(Cell.Item1, Cell.Item2)
+                    Frm.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item3
+                    Frm.GRD_TransientData_FirstTransient.FinishEditing()
+                Next
+                Frm.OPT_StartTransient_Single.Checked = True
+                Frm.CMB_EventParameter_FirstEvent.SelectedIndex = Frm.CMB_EventParameter_FirstEvent.AFTListGetIndex(GlobalDeclarations.eventEnum.eventControlValve)
+                Frm.CMB_EventFirstObject_FirstEvent.SelectedIndex = 0 ' the control valve, junction 3
+                Frm.CMB_EventOperator_FirstEvent.SelectedIndex = Frm.CMB_EventOperator_FirstEvent.AFTListGetIndex(1)
+                Picked = Frm.CMB_EventOperator_FirstEvent.Text
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Assert.Contains("Event Criteria: " & Picked, GlobalDeclarations.JctObj(2).JFlowKnown.GetTransientTextData())
+            Assert.Contains("First Event = Control Valve at Junction 3 " & Picked, CType(GlobalDeclarations.JctObj(2).FillPopUp(GlobalDeclarations.PopUpConstants.popupAllData), String()))
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
     ' The four quadrant data typed in its window reaches the pump once the pump has a curve with
     ' efficiencies: the curve fit and the four quadrant window are answered as they open.
     <Fact>
