@@ -567,7 +567,7 @@ ZeroLengthConnectorHadCavitation|W|Zero-length connectors cavitated:
     Friend Sub AddEvent(ByVal JctIndex As Integer, ByVal Time As Single, ByVal ShortMessage As String)
         Dim Jct = JctObj(JctIndex)
         Events.Add(New EventItem With {.JctNumber = Jct.Number, .Time = Time, .Text = LangText("xxxx Junction yyyy " & ShortMessage & " at Time: zzzz seconds",
-            LangGroupEnum.langgroupEVENT_MESSAGES, JunctionTypeText(Jct.JctType), Jct.NumberAndName(False, 1, True), CStr(Time))})
+            LangGroupEnum.langgroupEVENT_MESSAGES, JunctionTypeText(Jct.JctType), Jct.NumberAndName(False, 1, True), FormattedNumber(Time, Time, Time, OutputData.Digits))}) ' the time as the run's message (SolverTransient_Mod.BuildEventMessage) gives it
     End Sub
 
     ''' <summary>Replaces the events with the last archive set of event texts and their junction numbers.</summary>

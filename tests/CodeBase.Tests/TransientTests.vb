@@ -786,6 +786,9 @@ Public Class TransientTests
                 Assert.InRange(Outlet(I) - Inlet(I), -0.5, 0.5)
             Next
             Assert.Contains("Control Valve Junction 2 could not maintain control at Time: 0.7500 seconds", CodeBase.SolveMod.EventMessagesByTimeList)
+            Dim Page As New DevExpress.XtraTreeList.TreeList ' the Output window's Event Messages page, as SolveMod.23 fills it
+            CodeBase.GlobalDeclarations.MessageManager.displayEventMessagesByTime(Page)
+            Assert.Contains("Control Valve Junction 2 could not maintain control at Time: 0.7500 seconds", CType(Page, TreeView).Nodes.Cast(Of TreeNode).Select(Function(N) N.Text))
             Assert.Equal(CInt(CodeBase.GlobalDeclarations.cvStateEnum.cvStateFailedOpen), CodeBase.GlobalDeclarations.JctObj(2).JControlValve.TransientState)
         Finally
             Main.MNU_FileNew()
