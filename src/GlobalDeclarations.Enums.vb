@@ -3646,7 +3646,8 @@ Partial Module GlobalDeclarations
         ThermalFourQuad = 4
         PumpTransient3 = 3
         PumpTransient6 = 6
-        Variable = 1 ' the pump window's speed vs. time, trip (2, 3 four quadrant) and startup (5, 6 four quadrant), as StartNewEvents writes their event messages
+        Variable = 1 ' the pump window's speed vs. time (1, 4 four quadrant), trip (2, 3 four quadrant) and startup (5, 6 four quadrant), as StartNewEvents writes their event messages
+        VariableFourQuad = 4
         Curve_Tripped = 2
         Curve_PowerFail = 3
         GOOS_HPS = 5

@@ -85,7 +85,7 @@ Partial Module SolverTransient_Mod
                                 EventMessage = BuildEventMessage(JctIndex, CurrentTime, "first event started")
                             Else
                                 Select Case .JPump.TransientModel
-                                    Case PumpTransientModelEnum.Variable
+                                    Case PumpTransientModelEnum.Variable, PumpTransientModelEnum.VariableFourQuad
                                         EventMessage = BuildEventMessage(JctIndex, CurrentTime, "first event started")
                                     Case PumpTransientModelEnum.Curve_Tripped, PumpTransientModelEnum.Curve_PowerFail
                                         ' A PRT in a curve model does not trip; its first
@@ -104,7 +104,7 @@ Partial Module SolverTransient_Mod
                                 EventMessage = BuildEventMessage(JctIndex, CurrentTime, "second event started")
                             Else
                                 Select Case .JPump.TransientModel
-                                    Case PumpTransientModelEnum.Variable
+                                    Case PumpTransientModelEnum.Variable, PumpTransientModelEnum.VariableFourQuad
                                         EventMessage = BuildEventMessage(JctIndex, CurrentTime, "second event started")
                                     Case PumpTransientModelEnum.Curve_Tripped, PumpTransientModelEnum.Curve_PowerFail
                                         EventMessage = BuildEventMessage(JctIndex, CurrentTime, "restarted")
@@ -510,7 +510,7 @@ Partial Module SolverTransient_Mod
                         EventMessage = BuildEventMessage(JctIndex, CurrentTime, "first event started")
                     Else
                         Select Case .JPump.TransientModel
-                            Case PumpTransientModelEnum.Variable
+                            Case PumpTransientModelEnum.Variable, PumpTransientModelEnum.VariableFourQuad
                                 EventMessage = BuildEventMessage(JctIndex, CurrentTime, "first event started")
                             Case PumpTransientModelEnum.Curve_Tripped, PumpTransientModelEnum.Curve_PowerFail
                                 If .JPump.PumpCategory = ObjectSubType.PRT Then
@@ -527,7 +527,7 @@ Partial Module SolverTransient_Mod
                         EventMessage = BuildEventMessage(JctIndex, CurrentTime, "second event started")
                     Else
                         Select Case .JPump.TransientModel
-                            Case PumpTransientModelEnum.Variable
+                            Case PumpTransientModelEnum.Variable, PumpTransientModelEnum.VariableFourQuad
                                 EventMessage = BuildEventMessage(JctIndex, CurrentTime, "second event started")
                             Case PumpTransientModelEnum.Curve_Tripped, PumpTransientModelEnum.Curve_PowerFail
                                 EventMessage = BuildEventMessage(JctIndex, CurrentTime, "restarted")

@@ -355,6 +355,32 @@ Public Class TransientTests
                          End Sub)
     End Sub
 
+    ' The pump on its four quadrant curve, Speed vs. Time (100 to 50 % in 0.1 s) on its Single Event,
+    ' Time >= 0.1 s, writes the speed vs. time message: the window stores it as 4, which no
+    ' pumptransientmodelEnum member of StartNewEvents' cases took, so it wrote none.
+    <Fact>
+    Public Sub FourQuadrantSpeedVsTimePumpWritesItsFirstEventMessage()
+        RunPumpTransient(Nothing,
+                         Sub(Pump)
+                             Pump.OPT_HydroModel_4Q.Checked = True
+                             Pump.TAB_Specs.SelectedTab = Pump.TAB_Transient
+                             Pump.OPT_Trans_vTime.Checked = True
+                             For Each Cell In {Tuple.Create(1, 1, "0"), Tuple.Create(1, 2, "100"), Tuple.Create(2, 1, "0.1"), Tuple.Create(2, 2, "50")}
+                                 Pump.GRD_TransientData_FirstTransient.StartEditing(Cell.Item1, Cell.Item2)
+                                 Pump.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item3
+                                 Pump.GRD_TransientData_FirstTransient.FinishEditing()
+                             Next
+                             Pump.OPT_StartTransient_Single.Checked = True
+                             Pump.CMB_EventParameter_FirstEvent.SelectedIndex = Pump.CMB_EventParameter_FirstEvent.AFTListGetIndex(CodeBase.GlobalDeclarations.eventEnum.eventTime)
+                             Pump.CMB_EventOperator_FirstEvent.SelectedIndex = Pump.CMB_EventOperator_FirstEvent.AFTListGetIndex(1) ' Greater Than or Equal To
+                             Pump.TXT_EventValue_FirstEvent.Text = "0.1"
+                         End Sub, 0.2,
+                         Sub(Messages)
+                             Assert.Equal(4, CodeBase.GlobalDeclarations.JctObj(2).JPump.TransientModel)
+                             Assert.Contains(CodeBase.SolveMod.EventMessagesByTimeList, Function(M) M.StartsWith("Pump Junction 2 first event started at Time: 0.1"))
+                         End Sub, False)
+    End Sub
+
     ' Analysis Setup's Output Junctions panel: Select All, so the run keeps each junction's transient data
     Private Shared Sub SaveAllJunctions(ByVal Setup As CodeBase.AnalysisSetup_Form)
         Setup.ACC_OutputJcts.GetType().GetMethod("OnClick", Flags).Invoke(Setup.ACC_OutputJcts, Nothing)
