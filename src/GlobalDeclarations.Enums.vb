@@ -2782,7 +2782,7 @@ Partial Module GlobalDeclarations
 
     Friend Enum operatorEnum
         EqualTo = 0
-        operatorEqualTo = 1
+        operatorEqualTo = 2 ' an event's Equal To (TestEvent's 2), which the multi-condition checks refuse
         operatorStateClosed = 2
     End Enum
 

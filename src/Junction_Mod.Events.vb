@@ -42,6 +42,12 @@ Partial Friend Module Junction_Mod
         End Select
 
         Dim Operators As AFTComboBox = FindEventControl(EventTab, "CMB_EventOperator")
+        'a multi-condition event's own control, kept in the tab's Tag where the windows read the event picked
+        If EventParameter = eventEnum.eventMultiCondition AndAlso Not TypeOf EventTab.Tag Is TransEventMultiCondition_UC Then
+            EventTab.Tag = New TransEventMultiCondition_UC With {.Location = If(Operators Is Nothing, New Drawing.Point(0, 0), Operators.Location)}
+            EventTab.Controls.Add(DirectCast(EventTab.Tag, Control))
+        End If
+        If TypeOf EventTab.Tag Is TransEventMultiCondition_UC Then DirectCast(EventTab.Tag, Control).Visible = EventParameter = eventEnum.eventMultiCondition
         If Operators IsNot Nothing Then
             With Operators
                 Dim Picked As Integer = .AFTListSelectedValue ' a reload of the same event keeps its operator

@@ -270,6 +270,42 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' An assigned flow whose Single Event is the model's multi-condition event M001 (the relief valve
+    ' "Valve Is Open" and Time >= 0.3 s, as a model file's event lists give them), picked in its
+    ' window, is defined: the window showed no multi-condition picker (its OK read one from the
+    ' event tab's Tag, which nothing set), and the status refused the time condition's "Greater Than
+    ' or Equal To" (1) as an Equal To, operatorEnum.operatorEqualTo being 1, not TestEvent's 2.
+    <Fact>
+    Public Sub AssignedFlowOnAMultiConditionEventIsDefined()
+        Dim Main = StartBehindTheGate()
+        Try
+            Dim W = GlobalDeclarations.FORMWorkspace
+            WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 100)) : WorkspaceTests.Drop(W.IMGToolbox03, New Drawing.Point(300, 100)) : WorkspaceTests.Drop(W.IMGToolbox21, New Drawing.Point(300, 300))
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 100), New Drawing.Point(300, 100))
+            For Each Line In {"S001|9|1|0||0|3|-1|-1", "S002|0|1|0.3|seconds|0|0|-1|-1"}
+                TransientEventMod.TransientEventSimpleList.Add(Line.Substring(0, 4), New TransientEventSimple(Line))
+            Next
+            TransientEventMod.TransientEventMultiConditionList.Add("M001", New TransientEventMultiCondition("M001|0|S001|S002"))
+            Using Frm = DirectCast(OpenJunction(New AssignedFlow_Form, 2), AssignedFlow_Form)
+                Frm.TXT_Elevation.Text = "0" : Frm.OPT_Flow_Mass.Checked = True : Frm.TXT_Flow.Text = "1" : Frm.CMB_FlowUnits.Text = "lbm/sec"
+                For Each Cell In {Tuple.Create(1, 1, "0"), Tuple.Create(1, 2, "1"), Tuple.Create(2, 1, "0.1"), Tuple.Create(2, 2, "0")}
+                    Frm.GRD_TransientData_FirstTransient.StartEditing(Cell.Item1, Cell.Item2)
+                    Frm.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item3
+                    Frm.GRD_TransientData_FirstTransient.FinishEditing()
+                Next
+                Frm.OPT_StartTransient_Single.Checked = True
+                Frm.CMB_EventParameter_FirstEvent.SelectedIndex = Frm.CMB_EventParameter_FirstEvent.AFTListGetIndex(GlobalDeclarations.eventEnum.eventMultiCondition)
+                Frm.FRM_EventTab_FirstEvent.Controls.OfType(Of TransEventMultiCondition_UC).Single().CMB_MultiCondition.SelectedItem = "M001"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Assert.True(GlobalDeclarations.JctObj(2).Defined)
+        Finally
+            TransientEventMod.TransientEventSimpleList.Clear()
+            TransientEventMod.TransientEventMultiConditionList.Clear()
+            Finish(Main)
+        End Try
+    End Sub
+
     ' The four quadrant data typed in its window reaches the pump once the pump has a curve with
     ' efficiencies: the curve fit and the four quadrant window are answered as they open.
     <Fact>
