@@ -489,6 +489,11 @@ ZeroLengthConnectorHadCavitation|W|Zero-length connectors cavitated:
         Events.Clear()
     End Sub
 
+    ''' <summary>Clears the transient events, as the run's time-ordered event lists are cleared.</summary>
+    Friend Sub ClearEvents()
+        Events.Clear()
+    End Sub
+
     Friend Sub CopyMeFrom(ByVal Other As MessageMgr)
         Messages = Other.Messages.ToList
         Events = Other.Events.ToList

@@ -290,6 +290,7 @@ Partial Module SolverTransient_Mod
             If (ClearMessagesFlag = True) Then
 
                 ClearTransientMessagesByTime()
+                MessageManager.ClearEvents()
 
             End If
 

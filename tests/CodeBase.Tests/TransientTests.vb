@@ -601,71 +601,96 @@ Public Class TransientTests
     Public Sub ReliefValveClosedInTheSteadyRunOpensInTheTransient()
         Dim Main = WorkspaceTests.StartBehindTheGate()
         Try
-            Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
-            WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 100))
-            WorkspaceTests.Drop(W.IMGToolbox01, New Drawing.Point(300, 100))
-            WorkspaceTests.Drop(W.IMGToolbox03, New Drawing.Point(500, 100))
-            WorkspaceTests.Drop(W.IMGToolbox21, New Drawing.Point(300, 300))
-            WorkspaceTests.DrawPipe(New Drawing.Point(100, 100), New Drawing.Point(300, 100))
-            WorkspaceTests.DrawPipe(New Drawing.Point(300, 100), New Drawing.Point(500, 100))
-            WorkspaceTests.DrawPipe(New Drawing.Point(300, 100), New Drawing.Point(300, 300))
-            With CodeBase.GlobalDeclarations.JctObj(1).JTank
-                .LiquidElevation = 100 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
-                .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
-            End With
-            For Each P In {Tuple.Create(1, 1000.0!), Tuple.Create(2, 100.0!), Tuple.Create(3, 100.0!)}
-                With CodeBase.GlobalDeclarations.PipeObj(P.Item1)
-                    .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(P.Item2, 0)
-                    .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
-                End With
-            Next
-            With CodeBase.ComponentData.SystemData
-                .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
-                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
-            End With
-            Using Frm As New CodeBase.JunctionSpec_Form(CodeBase.GlobalDeclarations.JctObj(2).JctType) With {.CurrentJctIndex = 2}
-                Frm.SetupFormBeforeLoad()
-                Frm.Show()
-                Frm.Fields(0).TXT_Value.Text = "0"
-                Frm.BTN_OK.PerformClick()
-            End Using
-            Using Frm As New CodeBase.AssignedFlow_Form With {.cFormUsage = CodeBase.GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = 3}
-                Frm.cSetupFormBeforeLoad()
-                Frm.Show()
-                Frm.TXT_Elevation.Text = "0" : Frm.OPT_Flow_Mass.Checked = True : Frm.TXT_Flow.Text = "10" : Frm.CMB_FlowUnits.Text = "lbm/sec"
-                For Each Cell In {Tuple.Create(1, 1, "0"), Tuple.Create(1, 2, "100"), Tuple.Create(2, 1, "0.1"), Tuple.Create(2, 2, "0")}
-                    Frm.GRD_TransientData_FirstTransient.StartEditing(Cell.Item1, Cell.Item2)
-                    Frm.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item3
-                    Frm.GRD_TransientData_FirstTransient.FinishEditing()
-                Next
-                Frm.OPT_StartTransient_Single.Checked = True
-                Frm.CMB_EventParameter_FirstEvent.SelectedIndex = Frm.CMB_EventParameter_FirstEvent.AFTListGetIndex(CodeBase.GlobalDeclarations.eventEnum.eventTime)
-                Frm.CMB_EventOperator_FirstEvent.SelectedIndex = Frm.CMB_EventOperator_FirstEvent.AFTListGetIndex(1) ' Greater Than or Equal To
-                Frm.TXT_EventValue_FirstEvent.Text = "0.2"
-                Frm.BTN_OK.PerformClick()
-            End Using
-            Using Frm As New CodeBase.ReliefValve_Form With {.cFormUsage = CodeBase.GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = 4}
-                Frm.cSetupFormBeforeLoad()
-                Frm.Show()
-                Frm.TXT_Elevation.Text = "0" : Frm.OPT_PressureControlType_Pressure.Checked = True
-                Frm.TXT_CrackPressure.Text = "65" : Frm.CMB_CrackPressureUnits.AFTListSetSelectedItem("psia")
-                Frm.OPT_ValveType_Exit.Checked = True : Frm.CHK_ConstantBackpressure.Checked = True
-                Frm.TXT_BackPressure.Text = "0" : Frm.CMB_BackPressureUnits.AFTListSetSelectedItem("psig")
-                Frm.TXT_Loss.Text = "20"
-                Frm.BTN_OK.PerformClick()
-            End Using
-            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
-            With CodeBase.ComponentData.TransientControl
-                .StartTime = 0 : .StopTime = 0.5 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 0.5
-            End With
-            CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "TransientTests.imp")
-            Dim Messages = RunSectioned(Main)
+            Dim Messages = RunExitReliefValve(Main, "65")
             Assert.Contains("Calculations complete.", Messages)
             Assert.DoesNotContain(Messages, Function(M) M.Contains("Relief valve"))
             ' the mass flow into the relief valve, at each written step
             Dim Points As Long, Flows = OutletFlows(3, 0.5, Points)
             Assert.Equal(0, Flows(1), 3)
             Assert.True(Flows.Take(CInt(Points) + 1).Max() > 10)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' The model above with the relief valve's crack pressure typed as Crack (psia), run 0.5 s; returns
+    ' the run's messages.
+    Private Shared Function RunExitReliefValve(ByVal Main As CodeBase.MDIMain, ByVal Crack As String) As List(Of String)
+        Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+        WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 100))
+        WorkspaceTests.Drop(W.IMGToolbox01, New Drawing.Point(300, 100))
+        WorkspaceTests.Drop(W.IMGToolbox03, New Drawing.Point(500, 100))
+        WorkspaceTests.Drop(W.IMGToolbox21, New Drawing.Point(300, 300))
+        WorkspaceTests.DrawPipe(New Drawing.Point(100, 100), New Drawing.Point(300, 100))
+        WorkspaceTests.DrawPipe(New Drawing.Point(300, 100), New Drawing.Point(500, 100))
+        WorkspaceTests.DrawPipe(New Drawing.Point(300, 100), New Drawing.Point(300, 300))
+        With CodeBase.GlobalDeclarations.JctObj(1).JTank
+            .LiquidElevation = 100 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+            .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+        End With
+        For Each P In {Tuple.Create(1, 1000.0!), Tuple.Create(2, 100.0!), Tuple.Create(3, 100.0!)}
+            With CodeBase.GlobalDeclarations.PipeObj(P.Item1)
+                .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(P.Item2, 0)
+                .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+            End With
+        Next
+        With CodeBase.ComponentData.SystemData
+            .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+            .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+        End With
+        Using Frm As New CodeBase.JunctionSpec_Form(CodeBase.GlobalDeclarations.JctObj(2).JctType) With {.CurrentJctIndex = 2}
+            Frm.SetupFormBeforeLoad()
+            Frm.Show()
+            Frm.Fields(0).TXT_Value.Text = "0"
+            Frm.BTN_OK.PerformClick()
+        End Using
+        Using Frm As New CodeBase.AssignedFlow_Form With {.cFormUsage = CodeBase.GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = 3}
+            Frm.cSetupFormBeforeLoad()
+            Frm.Show()
+            Frm.TXT_Elevation.Text = "0" : Frm.OPT_Flow_Mass.Checked = True : Frm.TXT_Flow.Text = "10" : Frm.CMB_FlowUnits.Text = "lbm/sec"
+            For Each Cell In {Tuple.Create(1, 1, "0"), Tuple.Create(1, 2, "100"), Tuple.Create(2, 1, "0.1"), Tuple.Create(2, 2, "0")}
+                Frm.GRD_TransientData_FirstTransient.StartEditing(Cell.Item1, Cell.Item2)
+                Frm.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item3
+                Frm.GRD_TransientData_FirstTransient.FinishEditing()
+            Next
+            Frm.OPT_StartTransient_Single.Checked = True
+            Frm.CMB_EventParameter_FirstEvent.SelectedIndex = Frm.CMB_EventParameter_FirstEvent.AFTListGetIndex(CodeBase.GlobalDeclarations.eventEnum.eventTime)
+            Frm.CMB_EventOperator_FirstEvent.SelectedIndex = Frm.CMB_EventOperator_FirstEvent.AFTListGetIndex(1) ' Greater Than or Equal To
+            Frm.TXT_EventValue_FirstEvent.Text = "0.2"
+            Frm.BTN_OK.PerformClick()
+        End Using
+        Using Frm As New CodeBase.ReliefValve_Form With {.cFormUsage = CodeBase.GlobalDeclarations.specwinUsageEnum.specwinUsageNormal, .cCurrentJctIndex = 4}
+            Frm.cSetupFormBeforeLoad()
+            Frm.Show()
+            Frm.TXT_Elevation.Text = "0" : Frm.OPT_PressureControlType_Pressure.Checked = True
+            Frm.TXT_CrackPressure.Text = Crack : Frm.CMB_CrackPressureUnits.AFTListSetSelectedItem("psia")
+            Frm.OPT_ValveType_Exit.Checked = True : Frm.CHK_ConstantBackpressure.Checked = True
+            Frm.TXT_BackPressure.Text = "0" : Frm.CMB_BackPressureUnits.AFTListSetSelectedItem("psig")
+            Frm.TXT_Loss.Text = "20"
+            Frm.BTN_OK.PerformClick()
+        End Using
+        Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+        With CodeBase.ComponentData.TransientControl
+            .StartTime = 0 : .StopTime = 0.5 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 0.5
+        End With
+        CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "TransientTests.imp")
+        Return RunSectioned(Main)
+    End Function
+
+    ' The same model with the crack at 55 psia: the steady run leaves the valve passing flow, and the
+    ' transient closes it at its first step (0.025 s). The Event Messages page began with "closed at
+    ' Time: 0 seconds" as well: the step-zero solve made only for the artificial transient check
+    ' recorded it, and the transient's setup then cleared the run's messages but not the page's events.
+    <Fact>
+    Public Sub ReliefValveOpenInTheSteadyRunClosesOnlyAtItsFirstStep()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            Assert.Contains("Calculations complete.", RunExitReliefValve(Main, "55"))
+            Dim Events = CodeBase.GlobalDeclarations.FORMOutput.TREE_EventsByTime.Nodes.Cast(Of DevExpress.XtraTreeList.Nodes.TreeListNode)().Select(Function(N) CStr(N.GetValue(0))).ToList()
+            Assert.StartsWith("Relief Valve Junction 4 closed at Time: 0.025", Events(0))
+            Assert.DoesNotContain("Relief Valve Junction 4 closed at Time: 0 seconds", Events)
         Finally
             Main.MNU_FileNew()
             Main.Close()
