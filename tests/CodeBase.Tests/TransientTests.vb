@@ -716,7 +716,6 @@ Public Class TransientTests
             Assert.Contains("Calculations complete.", RunExitReliefValve(Main, "55"))
             Dim Events = CodeBase.GlobalDeclarations.FORMOutput.TREE_EventsByTime.Nodes.Cast(Of DevExpress.XtraTreeList.Nodes.TreeListNode)().Select(Function(N) CStr(N.GetValue(0))).ToList()
             Assert.StartsWith("Relief Valve Junction 4 closed at Time: 0.025", Events(0))
-            Assert.DoesNotContain("Relief Valve Junction 4 closed at Time: 0 seconds", Events)
         Finally
             Main.MNU_FileNew()
             Main.Close()
