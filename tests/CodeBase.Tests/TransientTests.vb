@@ -705,6 +705,11 @@ Public Class TransientTests
         Return RunSectioned(Main)
     End Function
 
+    ' The Output window's Event Messages page (sorted by time), as the run left it
+    Private Shared Function EventMessagesPage() As List(Of String)
+        Return CodeBase.GlobalDeclarations.FORMOutput.TREE_EventsByTime.Nodes.Cast(Of DevExpress.XtraTreeList.Nodes.TreeListNode)().Select(Function(N) CStr(N.GetValue(0))).ToList()
+    End Function
+
     ' The same model with the crack at 55 psia: the steady run leaves the valve passing flow, and the
     ' transient closes it at its first step (0.025 s). The Event Messages page began with "closed at
     ' Time: 0 seconds" as well: the step-zero solve made only for the artificial transient check
@@ -714,8 +719,7 @@ Public Class TransientTests
         Dim Main = WorkspaceTests.StartBehindTheGate()
         Try
             Assert.Contains("Calculations complete.", RunExitReliefValve(Main, "55"))
-            Dim Events = CodeBase.GlobalDeclarations.FORMOutput.TREE_EventsByTime.Nodes.Cast(Of DevExpress.XtraTreeList.Nodes.TreeListNode)().Select(Function(N) CStr(N.GetValue(0))).ToList()
-            Assert.StartsWith("Relief Valve Junction 4 closed at Time: 0.025", Events(0))
+            Assert.StartsWith("Relief Valve Junction 4 closed at Time: 0.025", EventMessagesPage()(0))
         Finally
             Main.MNU_FileNew()
             Main.Close()
@@ -836,9 +840,7 @@ Public Class TransientTests
                 Assert.InRange(Outlet(I) - Inlet(I), -0.5, 0.5)
             Next
             Assert.Contains("Control Valve Junction 2 could not maintain control at Time: 0.7500 seconds", CodeBase.SolveMod.EventMessagesByTimeList)
-            Dim Page As New DevExpress.XtraTreeList.TreeList ' the Output window's Event Messages page, as SolveMod.23 fills it
-            CodeBase.GlobalDeclarations.MessageManager.displayEventMessagesByTime(Page)
-            Assert.Contains("Control Valve Junction 2 could not maintain control at Time: 0.7500 seconds", CType(Page, TreeView).Nodes.Cast(Of TreeNode).Select(Function(N) N.Text))
+            Assert.Contains("Control Valve Junction 2 could not maintain control at Time: 0.7500 seconds", EventMessagesPage()) ' the Output window's page
             Assert.Equal(CInt(CodeBase.GlobalDeclarations.cvStateEnum.cvStateFailedOpen), CodeBase.GlobalDeclarations.JctObj(2).JControlValve.TransientState)
         Finally
             Main.MNU_FileNew()
