@@ -25,7 +25,7 @@ Partial Friend Module Workspace_Mod
         Next
         If ClearSelection Then SelectedObjs.ClearAllSelections()
         AutoConnectAll(True)
-        ModelSavedFlag = False
+        ModelSavedFlag = ModelSaveFlagEnum.modelNotSavedEraseOutputRequired
     End Sub
 
     ''' <summary>
@@ -94,7 +94,7 @@ Partial Friend Module Workspace_Mod
         End If
         AutoConnectAll(True)
         SetSolverObjConnectionIndexes(ComponentData.objtypesEnum.objtypeJct, 0)
-        ModelSavedFlag = False
+        ModelSavedFlag = ModelSaveFlagEnum.modelNotSavedEraseOutputRequired
     End Sub
 
 End Module

@@ -296,4 +296,50 @@ Public Class WorkspaceTests
         End Try
     End Sub
 
+    ' Reservoir - pipe - reservoir drawn and saved; Edit > Delete of the pipe, then (saved again)
+    ' Edit > Duplicate of J1: File > New asks "Save changes to '<model>'?" after each, and Cancel
+    ' keeps the model (both marked it with a flag that no save question reads, and New cleared it)
+    <Fact>
+    Public Sub AfterEditDeleteOrDuplicateFileNewAsksToSaveTheChange()
+        StartTests.SaveChangesAnswer.Off()
+        Dim Main = StartBehindTheGate()
+        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "DeleteSave" & Guid.NewGuid.ToString("N") & ".imp")
+        Dim Questions As New List(Of String)
+        Dim Answering As New Timer With {.Interval = 100}
+        AddHandler Answering.Tick, Sub()
+                                       For Each Box In Application.OpenForms.Cast(Of Form).Where(AddressOf StartTests.SaveChangesAnswer.IsTheQuestion).ToList
+                                           If Box.DialogResult <> DialogResult.None Then Continue For
+                                           Questions.Add(StartTests.SaveChangesAnswer.Text(Box))
+                                           Box.DialogResult = DialogResult.Cancel
+                                       Next
+                                   End Sub
+        Dim FileNew = Sub() GetType(MDIMain).GetMethod("tb_File_New_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_New, Nothing)})
+        Try
+            Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(100, 150))
+            Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(300, 150))
+            DrawPipe(New Point(100, 150), New Point(300, 150))
+            GlobalDeclarations.ProjectPathName = Path
+            GlobalDeclarations.ProjectName = IO.Path.GetFileName(Path)
+            Main.MNU_FileSave()
+            Answering.Start()
+            EditDelete(Main, GlobalDeclarations.PipeObj(1).GoPipe)
+            FileNew()
+            Assert.Equal(Tuple.Create(2, 0), Tuple.Create(GlobalDeclarations.MaxJctIndex, GlobalDeclarations.MaxPipeIndex))
+            Main.MNU_FileSave()
+            GlobalDeclarations.FORMWorkspace.DiagramWS.Selection.Add(GlobalDeclarations.JctObj(1).GoJunction)
+            GetType(MDIMain).GetMethod("tb_Edit_Duplicate_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Edit_Duplicate, Nothing)})
+            FileNew()
+            Assert.Equal(3, GlobalDeclarations.MaxJctIndex)
+            Assert.Equal({"Save changes to '" & IO.Path.GetFileName(Path) & "'?", "Save changes to '" & IO.Path.GetFileName(Path) & "'?"}, Questions)
+        Finally
+            Answering.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+            For Each F As String In IO.Directory.GetFiles(IO.Path.GetDirectoryName(Path), IO.Path.GetFileNameWithoutExtension(Path) & "*")
+                IO.File.Delete(F)
+            Next
+        End Try
+    End Sub
+
 End Class
