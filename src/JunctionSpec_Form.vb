@@ -28,7 +28,8 @@ Friend Class JunctionSpec_Form
 
     ''' <summary>
     ''' The type's values: member, title, unit family (-1 none; the units are the member's name and
-    ''' "Units") and its least value (">" above 0, ">=" 0 or above, "#" a whole number, "" any).
+    ''' "Units") and its least value (">" above 0, ">=" 0 or above, "#" a whole number, "#3" one of
+    ''' the codes 0 to 3, "" any).
     ''' </summary>
     Private Function TypeFields() As String()
         Select Case JctType
@@ -38,7 +39,7 @@ Friend Class JunctionSpec_Form
             Case JctTypeEnum.jctElbow : Return {"LossValueUser|Loss Coefficient (K)|-1|>=", "R_D|Radius / Diameter|-1|>", "Angle|Angle (deg)|-1|>"}
             Case JctTypeEnum.jctTeeWye : Return {"Angle|Branch Angle (deg)|-1|#"}
             Case JctTypeEnum.jctValve : Return {"LossValueUser|Loss Value (Cv)|-1|>=", "BackPressure|Exit Pressure|6|"}
-            Case JctTypeEnum.jctControlValve : Return {"ValveType|Valve (0 PRV,1 PSV,2 FCV,3 PDCV)|-1|#", "ControlValue|Control Setpoint|-1|>=", "FullOpenLoss|Full Open Cv|-1|>"}
+            Case JctTypeEnum.jctControlValve : Return {"ValveType|Valve (0 PRV,1 PSV,2 FCV,3 PDCV)|-1|#3", "ControlValue|Control Setpoint|-1|>=", "FullOpenLoss|Full Open Cv|-1|>"}
             Case JctTypeEnum.jctOrifice : Return {"LossValueUser|Loss Coefficient (K)|-1|>=", "FlowArea|Flow Area|1|>"}
             Case JctTypeEnum.jctGenComp : Return {"LossValueUser|Loss Coefficient (K)|-1|>="}
             Case JctTypeEnum.jctScreen : Return {"LossValueUser|Loss Coefficient (K)|-1|>=", "OpenAreaRatio|Open Area Ratio|-1|>"}
@@ -74,7 +75,8 @@ Friend Class JunctionSpec_Form
             With AddField(Part(0), Part(1), Shown, Family, Units)
                 .NoMin = (Part(3) = "" Or Part(3) = "#")
                 .MinExclusive = (Part(3) = ">")
-                .IsInteger = (Part(3) = "#")
+                .IsInteger = Part(3).StartsWith("#")
+                .MaxCode = Val(Mid(Part(3), 2))
             End With
         Next
         ' The setpoint's units follow the valve type typed

@@ -19,8 +19,9 @@ Friend Class SpecWindow_Form
         ' The least value it takes (exclusive when MinExclusive); no check when NoMin
         Friend NoMin As Boolean = True
         Friend MinExclusive As Boolean
-        ' A whole number (a type or a count)
+        ' A whole number (a type or a count); a type's highest code listed (0 none)
         Friend IsInteger As Boolean
+        Friend MaxCode As Integer
     End Class
 
     Friend ReadOnly Fields As New List(Of SpecField)
@@ -145,14 +146,16 @@ Friend Class SpecWindow_Form
     End Function
 
     ''' <summary>
-    ''' Checks each filled box for a number within its least value, with the program's own message
-    ''' for the first one that is not; True when all are good.
+    ''' Checks each filled box for a number (a whole one where asked) within its least value and
+    ''' highest code, with the program's own message for the first one that is not; True when all
+    ''' are good.
     ''' </summary>
     Friend Function FieldsOK() As Boolean
         Dim ErrorFlag As Boolean
         For Each F As SpecField In Fields
             If String.IsNullOrWhiteSpace(F.TXT_Value.Text) Then Continue For
-            CheckParameterMagnitude(F.TXT_Value, F.Title, 0, If(F.NoMin, magnitudeValueTypeEnum.magnitudeNoLimit, If(F.MinExclusive, magnitudeValueTypeEnum.magnitudeExclusive, magnitudeValueTypeEnum.magnitudeInclusive)), 0, magnitudeValueTypeEnum.magnitudeNoLimit, ErrorFlag)
+            CheckParameterMagnitude(F.TXT_Value, F.Title, 0, If(F.NoMin, magnitudeValueTypeEnum.magnitudeNoLimit, If(F.MinExclusive, magnitudeValueTypeEnum.magnitudeExclusive, magnitudeValueTypeEnum.magnitudeInclusive)), F.MaxCode, magnitudeValueTypeEnum.magnitudeInclusive, ErrorFlag)
+            If Not ErrorFlag AndAlso F.IsInteger AndAlso FieldValue(F) <> Int(FieldValue(F)) Then ErrorFlag = True : MessageBox.Show(F.Title & " must be a whole number.", Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation) : F.TXT_Value.Focus()
             If ErrorFlag Then Return False
         Next
         Return True

@@ -562,4 +562,33 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' The control valve's Valve box takes one of the codes it lists, a whole number from 0 to 3,
+    ' and says so otherwise: 1.5 was stored as 2 (a flow control valve) and 7 as 7.
+    <Fact>
+    Public Sub ControlValveTypeTakesOnlyTheCodesListed()
+        Dim Main = StartBehindTheGate()
+        Dim Messages As New HashSet(Of Form), T As New Timer With {.Interval = 200}
+        AddHandler T.Tick, Sub()
+                               For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If F.GetType().Name = "MessageBoxForm" AndAlso Messages.Add(F) Then F.BeginInvoke(Sub() F.Close())
+                               Next
+                           End Sub
+        Try
+            T.Start()
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(9, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Dim J = GlobalDeclarations.MaxJctIndex
+            For Each Typed In {"1.5", "7", "1"}
+                Using Frm = DirectCast(OpenJunction(New JunctionSpec_Form(9), J), JunctionSpec_Form)
+                    Frm.Fields(1).TXT_Value.Text = Typed : Frm.Fields(3).TXT_Value.Text = "500"
+                    Frm.BTN_OK.PerformClick()
+                End Using
+                Assert.Equal(If(Typed = "1", 1, 0), GlobalDeclarations.JctObj(J).JControlValve.ValveType)
+            Next
+            Assert.Equal(2, Messages.Count)
+        Finally
+            T.Dispose()
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class
