@@ -66,7 +66,7 @@ Partial Friend Module Junction_Mod
                 .BindEnd()
                 If Picked >= 0 Then .AFTListSetSelectedItem(Picked)
                 .Enabled = Where >= 0
-                .Visible = .Enabled
+                .Visible = Where >= 0
             End With
         End If
         Dim OperatorLabel As Control = FindEventControl(EventTab, "LBL_Operator")
@@ -80,11 +80,11 @@ Partial Friend Module Junction_Mod
         SetEventLocationList(FindEventControl(EventTab, "CMB_EventSecondLocation"), Where = 2)
         For Each Name As String In {"LBL_EventFirstObject", "LBL_EventFirstLocation"}
             Dim L As Control = FindEventControl(EventTab, Name)
-            If L IsNot Nothing Then L.Enabled = Pipes OrElse Jcts : L.Visible = L.Enabled
+            If L IsNot Nothing Then L.Enabled = Pipes OrElse Jcts : L.Visible = Pipes OrElse Jcts
         Next
         For Each Name As String In {"LBL_EventSecondObject", "LBL_EventSecondLocation"}
             Dim L As Control = FindEventControl(EventTab, Name)
-            If L IsNot Nothing Then L.Enabled = Where = 2 OrElse Where = 4 : L.Visible = L.Enabled
+            If L IsNot Nothing Then L.Enabled = Where = 2 OrElse Where = 4 : L.Visible = Where = 2 OrElse Where = 4
         Next
         'the object labels name a pipe or a junction, as the parameter has it
         Dim FirstLabel As Control = FindEventControl(EventTab, "LBL_EventFirstObject"), SecondLabel As Control = FindEventControl(EventTab, "LBL_EventSecondObject")
@@ -102,11 +102,11 @@ Partial Friend Module Junction_Mod
                 Units.BindEnd()
             End If
             Units.Enabled = Family >= 0
-            Units.Visible = Units.Enabled
+            Units.Visible = Family >= 0
         End If
         For Each Name As String In {"TXT_EventValue", "LBL_EventValue"}
             Dim C As Control = FindEventControl(EventTab, Name)
-            If C IsNot Nothing Then C.Enabled = Where >= 0 AndAlso Not ValveStates : C.Visible = C.Enabled
+            If C IsNot Nothing Then C.Enabled = Where >= 0 AndAlso Not ValveStates : C.Visible = Where >= 0 AndAlso Not ValveStates
         Next
     End Sub
 
@@ -134,7 +134,7 @@ Partial Friend Module Junction_Mod
         End If
         If Picked >= 0 Then Combo.AFTListSetSelectedItem(Picked)
         Combo.Enabled = Pipes OrElse Jcts
-        Combo.Visible = Combo.Enabled
+        Combo.Visible = Pipes OrElse Jcts
     End Sub
 
     'The end of the pipe: its inlet (1) or outlet (2)

@@ -562,4 +562,30 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' A reservoir's Single Event on a relief valve's state, with no transient table, comes back with
+    ' its Condition and Junction lists shown: the load read their visibility from the event frame,
+    ' which a reservoir with no transient model holds disabled until its Transient tab shows.
+    <Fact>
+    Public Sub ReservoirEventOnAReliefValveComesBackShown()
+        Dim Main = StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(2, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(21, GlobalDeclarations.JunctionTypeEnum), 400, 200, 0, False, Nothing, "")
+            Using Frm = DirectCast(OpenJunction(New Tank_Form, 1), Tank_Form)
+                Frm.TAB_Specs.SelectedTab = Frm.TAB_Transient
+                Frm.OPT_StartTransient_Single.Checked = True
+                Frm.CMB_EventParameter_FirstEvent.SelectedIndex = Frm.CMB_EventParameter_FirstEvent.AFTListGetIndex(GlobalDeclarations.eventEnum.eventReliefValve)
+                Frm.CMB_EventFirstObject_FirstEvent.SelectedIndex = 0 ' the relief valve, junction 2
+                Frm.CMB_EventOperator_FirstEvent.SelectedIndex = Frm.CMB_EventOperator_FirstEvent.AFTListGetIndex(1) ' Valve Is Open
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Using Frm = DirectCast(OpenJunction(New Tank_Form, 1), Tank_Form)
+                Frm.TAB_Specs.SelectedTab = Frm.TAB_Transient
+                Assert.True(Frm.CMB_EventOperator_FirstEvent.Visible AndAlso Frm.CMB_EventFirstObject_FirstEvent.Visible)
+            End Using
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class
