@@ -355,12 +355,11 @@ Partial Friend Class Turbine_Form
 							If i >= 0 Then
 								CMB_EventParameter_FirstEvent.SelectedIndex = i
 							End If
-							' When the parameter matches the first list entry, the stored operator
-							' is passed as the current ID to the multi-condition control kept in
-							' the tab frame's Tag. That Tag must hold a
-							' TransEventMultiCondition_UC.
-							If i = 0 Then
-								CType(FRM_EventTab_FirstEvent.Tag, TransEventMultiCondition_UC).EventMultiConditionCurrentID = .EventOperator(tran)
+							' For a multi-condition event (the list is sorted, so not always its
+							' first entry), the stored operator is passed as the current ID to the
+							' multi-condition control kept in the tab frame's Tag.
+							If .EventParameter(tran) = eventEnum.eventMultiCondition Then
+								CType(FRM_EventTab_FirstEvent.Tag, TransEventMultiCondition_UC).EventMultiConditionCurrentID = "M" & Format(.EventOperator(tran), "000")
 							End If
 							i = CMB_EventOperator_FirstEvent.AFTListGetIndex(.EventOperator(tran))
 							Dim eventparamID As Integer = .EventParameter(tran)
@@ -412,8 +411,8 @@ Partial Friend Class Turbine_Form
 							If i >= 0 Then
 								CMB_EventParameter_SecondEvent.SelectedIndex = i
 							End If
-							If i = 0 Then
-								CType(FRM_EventTab_SecondEvent.Tag, TransEventMultiCondition_UC).EventMultiConditionCurrentID = .EventOperator(tran)
+							If .EventParameter(tran) = eventEnum.eventMultiCondition Then
+								CType(FRM_EventTab_SecondEvent.Tag, TransEventMultiCondition_UC).EventMultiConditionCurrentID = "M" & Format(.EventOperator(tran), "000")
 							End If
 							i = CMB_EventOperator_SecondEvent.AFTListGetIndex(.EventOperator(tran))
 							Dim eventparamID As Integer = .EventParameter(tran)

@@ -588,4 +588,30 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' A turbine's Single Event on a check valve's state comes back with its state and junction
+    ' picked: the sorted event list puts "Check Valve State" first, where the load took the
+    ' multi-condition entry and stopped.
+    <Fact>
+    Public Sub TurbineEventOnACheckValveComesBackPicked()
+        Dim Main = StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(29, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(10, GlobalDeclarations.JunctionTypeEnum), 400, 200, 0, False, Nothing, "")
+            Using Frm = DirectCast(OpenJunction(New Turbine_Form, 1), Turbine_Form)
+                Frm.TAB_Specs.SelectedTab = Frm.TAB_Transient
+                Frm.OPT_StartTransient_Single.Checked = True
+                Frm.CMB_EventParameter_FirstEvent.SelectedIndex = Frm.CMB_EventParameter_FirstEvent.AFTListGetIndex(GlobalDeclarations.eventEnum.eventCheckValve)
+                Frm.CMB_EventFirstObject_FirstEvent.SelectedIndex = 0 ' the check valve, junction 2
+                Frm.CMB_EventOperator_FirstEvent.SelectedIndex = Frm.CMB_EventOperator_FirstEvent.AFTListGetIndex(0) ' Valve Closes
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Using Frm = DirectCast(OpenJunction(New Turbine_Form, 1), Turbine_Form)
+                Assert.Equal("Valve Closes", Frm.CMB_EventOperator_FirstEvent.Text)
+                Assert.Equal("2 (Check Valve)", Frm.CMB_EventFirstObject_FirstEvent.Text)
+            End Using
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class
