@@ -70,10 +70,13 @@ Partial Module GlobalDeclarations
         Name = 2
     End Enum
 
+    ' An air valve's ValveType as its window stores it (0 dual, 1 vacuum breaker, 2 gas release, 3 three
+    ' stage) under the names the transient solver gives them: a vacuum breaker lets no gas out, a gas
+    ' release lets none in
     Friend Enum AirValveEnum
-        airInletValve = 0
-        airIntermediateValve = 1
-        gasAccumulatorValve = 2
+        airInletValve = 2
+        airIntermediateValve = 3
+        gasAccumulatorValve = 1
     End Enum
 
     Friend Enum AlignObjectsEnum

@@ -996,4 +996,37 @@ Public Class TransientTests
                                                                    End Sub, 1000, 100, 50)
     End Sub
 
+    ' An air valve at 100 ft between the reservoirs, left at the window's Dual (crack 0 psig, CdA in
+    ' 0.02, out 0.005 ft2), lets air in below its crack pressure and holds the pipe end at 14.7 psia
+    ' (the solver took Dual, ValveType 0, for a valve that opens only above its crack pressure: no
+    ' air went in and the pressure fell to 3.9 psia at 0.25 s).
+    <Fact>
+    Public Sub DualAirValveLetsAirInBelowItsCrackPressure()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            ValveExitTests.RunBetweenReservoirs(Of CodeBase.AirValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox25,
+                                                                        Sub(F)
+                                                                            F.TXT_Elevation.Text = "100" : F.OPT_NumPipes_TwoPipes.Checked = True : F.OPT_ValveType_Dual.Checked = True
+                                                                            F.OPT_CrackPressureType_Pressure.Checked = True : F.TXT_CrackPressure.Text = "0" : F.CMB_CrackPressureUnits.AFTListSetSelectedItem("psig")
+                                                                            F.TXT_InflowCdA.Text = "0.02" : F.CMB_InflowCdAUnits.AFTListSetSelectedItem("feet2")
+                                                                            F.TXT_OutflowCdA.Text = "0.005" : F.CMB_OutflowCdAUnits.AFTListSetSelectedItem("feet2")
+                                                                            F.OPT_LiquidTemperatureType_UserSpecified.Checked = True : F.TXT_LiquidTemperature.Text = "60" : F.CMB_LiquidTemperatureUnits.AFTListSetSelectedItem("deg. F")
+                                                                            F.BTN_OK.PerformClick()
+                                                                        End Sub, 1000, 100, 50)
+            Assert.Contains("Calculations complete.", RunOneSecond(Main))
+            Assert.Contains("Air Valve Junction 2 opened at Time: 0.2500 seconds", CodeBase.SolveMod.EventMessagesByTimeList)
+            Dim Points As Long, Pressures() As Single = Nothing
+            With CodeBase.GlobalDeclarations.TransOutFile
+                .OpenFile()
+                .GetRangePipeWHValues(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipePressureStatic, 1, CodeBase.GlobalDeclarations.PipeObj(1).NSections, Points, Pressures, 0, 1, , , "psia")
+                .CloseFile()
+            End With
+            Assert.Equal(14.696, Pressures(2), 1)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
