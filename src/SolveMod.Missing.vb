@@ -161,7 +161,7 @@ Partial Module SolveMod
     Friend Enum SprayLossTypeEnum
         SprayLossTypeSprayCdA = 0
         SprayLossTypeSprinklerCdA = 1
-        SprayLossTypeCurvefit = 2
+        SprayLossTypeCurvefit = 3
     End Enum
     ' Loss model numbers FindKFactor takes.
     Friend Const CONTROLVALVELOSSMODEL As Integer = 1, ONOFFVALVELOSSMODEL As Integer = 5, CAZONOFFVALVELOSSMODEL As Integer = 8

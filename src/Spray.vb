@@ -3,11 +3,18 @@ Option Explicit On
 
 ''' <summary>
 ''' A spray discharge (nozzle, sprinkler or sparger): flow leaves the system through its orifice
-''' (a K, a Cd on its flow area, a K factor or a variable curve) to the exit pressure. The solver
+''' (a K on its flow area, a K factor or a variable curve) to the exit pressure. The solver
 ''' keeps the resistance of the discharge, dP = RSpray * Q^2, in RSpray (-1 when closed).
 ''' </summary>
 Friend Class Spray
     Inherits JunctionTypeBase
+
+    'The spray's loss types as its readers number them: a K on the flow area (0), a K factor (1), a curve (3)
+    Friend Shadows Enum LossTypeEnum
+        cgModified = 0
+        cgEvolvingClarks = 1
+        cgVariable = 3
+    End Enum
 
     Public SprayType As Integer
     Public FlowArea As Single
@@ -77,7 +84,7 @@ Friend Class Spray
     Public Overrides Sub SetupInitialSolverData(ByRef SolverType As GlobalDeclarations.analysisTypeEnum)
         If ParentJctIndex > 0 Then ExitPressureSolver = ConvertExitValueToPressure(ParentJctIndex, ExitPressureType, ExitPressure, ExitPressureUnits, 2)
         Dim Area As Single = If(UnitsExist(FlowAreaUnits), FlowArea * Convert_To_Feet_Squared(FlowAreaUnits), 0)
-        CdASolver = If(LossType = LossTypeEnum.cgModified, LossValueUser * Area, Area)
+        CdASolver = If(LossType = LossTypeEnum.cgModified, Area / CSng(Math.Sqrt(LossValueUser)), Area)
         SpargerHolesSolver = Math.Max(1, SpargerHoles)
         KFireSolver = If(UnitsExist(KFireUnits), KFire * Convert_To_CFS(KFireUnits), KFire)
         SteadyCdA = CdASolver

@@ -1029,4 +1029,59 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' A reservoir (100 ft) - 1000 ft of pipe - spray discharge (K 2, flow area 10 in2, exit 0 psig,
+    ' typed into its window): its flow is what K 2 on 10 in2 passes at the drop across it, by hand
+    ' m = A/sqrt(K)*sqrt(2*gc*rho*dP), 143.6 lbm/s at 14.8 psi, and the transient keeps it (the K did
+    ' nothing: the spray passed 158.2 lbm/s at 8.97 psi, one velocity head, as with K 1).
+    <Fact>
+    Public Sub SprayDischargePassesTheFlowOfItsK()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+            WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 150))
+            WorkspaceTests.Drop(W.IMGToolbox16, New Drawing.Point(300, 150))
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 150))
+            With CodeBase.GlobalDeclarations.JctObj(1).JTank
+                .LiquidElevation = 100 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+                .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+            End With
+            With CodeBase.GlobalDeclarations.PipeObj(1)
+                .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0)
+                .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+            End With
+            With CodeBase.ComponentData.SystemData
+                .Density = 62.4 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+                .BulkModulus = 320000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.4 : .VaporPressureUnits = "psia"
+            End With
+            Using Frm As New CodeBase.JunctionSpec_Form(CodeBase.GlobalDeclarations.JctObj(2).JctType) With {.CurrentJctIndex = 2}
+                Frm.SetupFormBeforeLoad()
+                Frm.Show()
+                Frm.Fields(0).TXT_Value.Text = "0"
+                Frm.Fields.Single(Function(X) X.Title = "Loss Coefficient (K)").TXT_Value.Text = "2"
+                With Frm.Fields.Single(Function(X) X.Title = "Flow Area")
+                    .TXT_Value.Text = "10" : .CMB_Units.AFTListSetSelectedItem("inches2")
+                End With
+                With Frm.Fields.Single(Function(X) X.Title = "Exit Pressure")
+                    .TXT_Value.Text = "0" : .CMB_Units.AFTListSetSelectedItem("psig")
+                End With
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
+            End With
+            CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "SprayTransient.imp")
+            Assert.Contains("Calculations complete.", RunSectioned(Main))
+            Dim Flow As Single = CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe
+            Dim Drop As Double = CodeBase.GlobalDeclarations.PipeObj(1).OutputPressureStag(2) - CodeBase.GlobalDeclarations.JctObj(2).JSpray.ExitPressureSolver
+            Assert.Equal(10 / 144 / Math.Sqrt(2) * Math.Sqrt(2 * 32.174 * 62.4 * 144 * Drop), Flow, 1)
+            Dim Points As Long, Flows = OutletFlows(1, 1, Points)
+            Assert.Equal(Flow, Flows(CInt(Points)), 1)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
