@@ -4767,7 +4767,9 @@ Partial Module GlobalDeclarations
         ValveTypePressureDrop = 3
         ValveTypeSustainInlet = 1
         ValveTypeSustainOutlet = 102
-        ValveTypePressure = 0
+        'a type whose control value SetJctLossData keeps in JctConstant; none of the control valve's four
+        '(0 PRV ... 3 PDCV: set points in PrSet / PressureControlSolver, JctConstant their full open loss)
+        ValveTypePressure = 104
         valveHCV = 103
         valvePRCV = 0
         valveFCV = 2

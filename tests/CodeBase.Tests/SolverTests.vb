@@ -562,4 +562,31 @@ Public Class SolverTests
         End Try
     End Sub
 
+    ' The valve of ControlValveThatCannotReachItsSetPointOpens, opened, loses across it what its full
+    ' open Cv 500 gives at its flow, (gal/min / 500)^2 psi, as an opened flow control valve does (before
+    ' the mend the opened pressure reducing valve took its set pressure, 80, as its K: 1.3 psi at
+    ' 142 gal/min, where Cv 500 gives 0.08).
+    <Fact>
+    Public Sub OpenedPressureReducingValveLosesItsFullOpenCvDrop()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            Dim Messages = ValveExitTests.RunBetweenReservoirs(Of CodeBase.JunctionSpec_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox09,
+                                                                                           Sub(CV)
+                                                                                               For Each Entry In {Tuple.Create(0, "0"), Tuple.Create(1, "0"), Tuple.Create(2, "80"), Tuple.Create(3, "500")}
+                                                                                                   CV.Fields(Entry.Item1).TXT_Value.Text = Entry.Item2
+                                                                                               Next
+                                                                                               CV.Fields(2).CMB_Units.AFTListSetSelectedItem("psia")
+                                                                                               CV.BTN_OK.PerformClick()
+                                                                                           End Sub, 2000)
+            Assert.Contains(Messages, Function(M) M.Contains("could Not control pressure And opened"))
+            Dim Up = CodeBase.GlobalDeclarations.PipeObj(1), Down = CodeBase.GlobalDeclarations.PipeObj(2)
+            Dim GalPerMin = Down.OutputFlowPipe / 62.3 * 448.83
+            Assert.InRange((Up.OutputPressureStag(2) - Down.OutputPressureStag(1)) / ((GalPerMin / 500) ^ 2 * 62.3 / 62.4), 0.98, 1.02)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
