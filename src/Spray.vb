@@ -9,11 +9,11 @@ Option Explicit On
 Friend Class Spray
     Inherits JunctionTypeBase
 
-    'The spray's loss types as its readers number them: a K on the flow area (0), a K factor (1), a curve (3)
+    'The spray's loss types as its readers number them (SolveMod's SprayLossTypeEnum): a K on the flow area, a K factor, a curve
     Friend Shadows Enum LossTypeEnum
-        cgModified = 0
-        cgEvolvingClarks = 1
-        cgVariable = 3
+        cgModified = SprayLossTypeEnum.SprayLossTypeSprayCdA
+        cgEvolvingClarks = SprayLossTypeEnum.SprayLossTypeSprinklerCdA
+        cgVariable = SprayLossTypeEnum.SprayLossTypeCurvefit
     End Enum
 
     Public SprayType As Integer
