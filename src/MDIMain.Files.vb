@@ -4,9 +4,12 @@ Imports DevExpress.XtraBars
 ' imports, and the model file's lock at exit.
 Partial Class MDIMain
 
-    'Opens the recent file of the item (File > 1-4 is LastFile(1-4)) as File > Open opens a chosen one
+    'Opens the recent file of the item (File > 1-4 is LastFile(1-4)) as File > Open opens a chosen one,
+    'asking first to save unsaved changes (a Save As of them moves the list, so the file is read first)
     Private Sub tb_File_Previous_ItemClick(sender As Object, e As ItemClickEventArgs) Handles tb_File_Previous1.ItemClick, tb_File_Previous2.ItemClick, tb_File_Previous3.ItemClick, tb_File_Previous4.ItemClick
-        ProjectName = LastFile(CInt(Val(e.Item.Name.Substring("tb_File_Previous".Length))))
+        Dim Previous As String = LastFile(CInt(Val(e.Item.Name.Substring("tb_File_Previous".Length))))
+        If Not SaveChangesFirst() Then Exit Sub
+        ProjectName = Previous
         OldProject()
         FORMWorkspace.SaveLastWorkspaceView(False)
         FORMWorkspace.UndefinedObjectsForm1.FillList()
@@ -58,7 +61,7 @@ Partial Class MDIMain
         UpdateEditMenus()
     End Sub
 
-    'Leaving a model with unsaved changes (File > New, Edit > Clear, closing the main window) asks
+    'Leaving a model with unsaved changes (File > New, File > 1-4, Edit > Clear, closing the main window) asks
     'to save it first, as File > Open does (not in the Viewer): Yes saves it, Cancel (or a canceled
     'save) keeps it, and the result is False
     Friend Function SaveChangesFirst() As Boolean

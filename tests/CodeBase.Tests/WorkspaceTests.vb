@@ -342,4 +342,48 @@ Public Class WorkspaceTests
         End Try
     End Sub
 
+    ' Reservoir - pipe - reservoir saved, then Edit > Duplicate of the pipe: File > 1 (the saved
+    ' model) asks "Save changes to '<model>'?"; Cancel keeps the 2 pipes unsaved, Yes saves them and
+    ' opens the file with its 2 (it opened the file with no question, and the duplicate was lost)
+    <Fact>
+    Public Sub FilePreviousAsksToSaveTheChangeFirst()
+        StartTests.SaveChangesAnswer.Off()
+        Dim Main = StartBehindTheGate()
+        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "PreviousSave" & Guid.NewGuid.ToString("N") & ".imp")
+        Dim Answer = DialogResult.Cancel, Questions As New List(Of String)
+        Dim Answering As New Timer With {.Interval = 100}
+        AddHandler Answering.Tick, Sub()
+                                       For Each Box In Application.OpenForms.Cast(Of Form).Where(AddressOf StartTests.SaveChangesAnswer.IsTheQuestion).ToList
+                                           If Box.DialogResult <> DialogResult.None Then Continue For
+                                           Questions.Add(StartTests.SaveChangesAnswer.Text(Box))
+                                           Box.DialogResult = Answer
+                                       Next
+                                   End Sub
+        Try
+            Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(100, 150))
+            Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Point(300, 150))
+            DrawPipe(New Point(100, 150), New Point(300, 150))
+            GlobalDeclarations.ProjectPathName = Path
+            GlobalDeclarations.ProjectName = IO.Path.GetFileName(Path)
+            Main.MNU_FileSave()
+            GlobalDeclarations.LastFile(1) = Path
+            GlobalDeclarations.FORMWorkspace.DiagramWS.Selection.Add(GlobalDeclarations.PipeObj(1).GoPipe)
+            GetType(MDIMain).GetMethod("tb_Edit_Duplicate_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Edit_Duplicate, Nothing)})
+            Answering.Start()
+            For Each Answer In {DialogResult.Cancel, DialogResult.Yes}
+                GetType(MDIMain).GetMethod("tb_File_Previous_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_Previous1, Nothing)})
+                Assert.Equal(Tuple.Create(2, Answer = DialogResult.Yes), Tuple.Create(GlobalDeclarations.MaxPipeIndex, GlobalDeclarations.ModelSavedFlag = GlobalDeclarations.ModelSaveFlagEnum.modelIsSaved))
+            Next
+            Assert.Equal(2, Questions.Count)
+        Finally
+            Answering.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+            For Each F As String In IO.Directory.GetFiles(IO.Path.GetDirectoryName(Path), IO.Path.GetFileNameWithoutExtension(Path) & "*")
+                IO.File.Delete(F)
+            Next
+        End Try
+    End Sub
+
 End Class
