@@ -517,7 +517,7 @@ Friend Module CommonControls
         End If
         If msg = "" Then Exit Sub
         If Not warn Then ErrorFlag = True
-        If ShowMessage Then MessageBox.Show(msg & If(String.IsNullOrEmpty(Extra), "", " " & Extra), Application.ProductName, MessageBoxButtons.OK, If(warn, MessageBoxIcon.Information, MessageBoxIcon.Exclamation))
+        If ShowMessage Then Common_Mod.ShowMessage(msg & If(String.IsNullOrEmpty(Extra), "", " " & Extra), MessageBoxButtons.OK, If(warn, MessageBoxIcon.Information, MessageBoxIcon.Exclamation))
     End Sub
 
 #End Region

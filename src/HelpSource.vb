@@ -153,8 +153,7 @@ Friend Module HelpSource
             ElseIf IO.File.Exists(HelpFile) Then
                 Help.ShowHelp(Nothing, HelpFile, HelpNavigator.TopicId, CStr(CInt(Topic)))
             Else
-                MessageBox.Show("The help topic '" & Topic.ToString.Replace("_", " ") & "' is in the help file " & HelpFile & ", which is not installed.",
-                                Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                ShowMessage("The help topic '" & Topic.ToString.Replace("_", " ") & "' is in the help file " & HelpFile & ", which is not installed.", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         End Sub
     End Class

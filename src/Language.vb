@@ -95,8 +95,7 @@ Friend Class Language
             Return True
         Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is UnauthorizedAccessException Or TypeOf ex Is ArgumentException
             If Not Quiet Then
-                MessageBox.Show("The language file " & UserFileName & " could not be read (" & ex.Message & "). English is used.",
-                                Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                ShowMessage("The language file " & UserFileName & " could not be read (" & ex.Message & "). English is used.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If
             Return False
         End Try

@@ -155,7 +155,7 @@ Friend Class SpecWindow_Form
         For Each F As SpecField In Fields
             If String.IsNullOrWhiteSpace(F.TXT_Value.Text) Then Continue For
             CheckParameterMagnitude(F.TXT_Value, F.Title, 0, If(F.NoMin, magnitudeValueTypeEnum.magnitudeNoLimit, If(F.MinExclusive, magnitudeValueTypeEnum.magnitudeExclusive, magnitudeValueTypeEnum.magnitudeInclusive)), F.MaxCode, magnitudeValueTypeEnum.magnitudeInclusive, ErrorFlag)
-            If Not ErrorFlag AndAlso F.IsInteger AndAlso FieldValue(F) <> Int(FieldValue(F)) Then ErrorFlag = True : MessageBox.Show(F.Title & " must be a whole number.", Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation) : F.TXT_Value.Focus()
+            If Not ErrorFlag AndAlso F.IsInteger AndAlso FieldValue(F) <> Int(FieldValue(F)) Then ErrorFlag = True : ShowMessage(F.Title & " must be a whole number.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation) : F.TXT_Value.Focus()
             If ErrorFlag Then Return False
         Next
         Return True

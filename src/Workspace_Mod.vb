@@ -221,7 +221,7 @@ Friend Module Workspace_Mod
         For i As Integer = 1 To MaxJctIndex
             If what = "" AndAlso JctObj(i).IsJctDefined(False, False) = 0 Then what = "Junction J" & JctObj(i).Number
         Next
-        If what <> "" AndAlso ShowMessage Then MessageBox.Show(what & " is not fully defined.", Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        If what <> "" AndAlso ShowMessage Then Common_Mod.ShowMessage(what & " is not fully defined.", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Return what = ""
     End Function
 
