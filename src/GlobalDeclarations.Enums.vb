@@ -4773,7 +4773,9 @@ Partial Module GlobalDeclarations
         'a type whose control value SetJctLossData keeps in JctConstant; none of the control valve's four
         '(0 PRV ... 3 PDCV: set points in PrSet / PressureControlSolver, JctConstant their full open loss)
         ValveTypePressure = 104
-        valveHCV = 103
+        'the pressure sustaining valve (ControlValve.ValveType 1): with valvePRCV and valveFCV the third type
+        'the transient sends to ControlValveCalc (ValveTypes.Outlet), as valvePDCV is the fourth
+        valveHCV = 1
         valvePRCV = 0
         valveFCV = 2
         valvePDCV = 3

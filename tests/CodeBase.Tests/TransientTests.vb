@@ -1084,4 +1084,64 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' A pressure sustaining valve (valve 1, 40 psia, full open Cv 50, typed into its window) between a
+    ' 100 ft reservoir, its table raising it to 130 ft at 0.1 s, and a 50 ft one (1000 ft pipes) is
+    ' opened by the steady run; in the transient its flow rises with the reservoir and it loses what
+    ' Cv 50 gives, (gal/min / 50)^2 psi, at each step, as the pressure reducing valve does (the
+    ' transient's dispatch took no valve type 1: both pipe ends at it kept their steady 72 gal/min).
+    <Fact>
+    Public Sub OpenedPressureSustainingValveFollowsTheTransient()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            ValveExitTests.RunBetweenReservoirs(Of CodeBase.JunctionSpec_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox09,
+                                                                            Sub(CV)
+                                                                                For Each Entry In {Tuple.Create(0, "0"), Tuple.Create(1, "1"), Tuple.Create(2, "40"), Tuple.Create(3, "50")}
+                                                                                    CV.Fields(Entry.Item1).TXT_Value.Text = Entry.Item2
+                                                                                Next
+                                                                                CV.Fields(2).CMB_Units.AFTListSetSelectedItem("psia")
+                                                                                CV.BTN_OK.PerformClick()
+                                                                            End Sub, 1000, 100, 50)
+            ' the reservoir's table, typed into its window; its OK asks to clear the steady results: OK
+            Using Confirm As New Timer With {.Interval = 200}
+                AddHandler Confirm.Tick, Sub()
+                                             For Each F In Application.OpenForms.OfType(Of CodeBase.General_RadioButtons_Form).Where(Function(R) R.Visible).ToList()
+                                                 F.BeginInvoke(Sub() F.BTN_OK.PerformClick())
+                                             Next
+                                         End Sub
+                Confirm.Start()
+                Using Frm = DirectCast(SpecWindowTests.OpenJunction(New CodeBase.Tank_Form, 1), CodeBase.Tank_Form)
+                    Frm.TAB_Specs.SelectedTab = Frm.TAB_Transient
+                    Frm.CMB_TransientModel.SelectedIndex = 1 ' Liquid Surface Elevation
+                    Frm.OPT_AbsoluteTransient_Absolute.Checked = True
+                    For Each Row In {Tuple.Create(1, "0", "100"), Tuple.Create(2, "0.1", "130"), Tuple.Create(3, "10", "130")}
+                        For Each Cell In {Tuple.Create(1, Row.Item2), Tuple.Create(2, Row.Item3)}
+                            Frm.GRD_TransientData_FirstTransient.StartEditing(Row.Item1, Cell.Item1)
+                            Frm.GRD_TransientData_FirstTransient.Editor.Text = Cell.Item2
+                            Frm.GRD_TransientData_FirstTransient.FinishEditing()
+                        Next
+                    Next
+                    Frm.BTN_OK.PerformClick()
+                End Using
+            End Using
+            Assert.Contains("Calculations complete.", RunOneSecond(Main))
+            Dim Points As Long, Up() As Single = Nothing, Down() As Single = Nothing
+            Dim Flows = OutletFlows(1, 1, Points), Onward = OutletFlows(2, 1, Points, 0)
+            With CodeBase.GlobalDeclarations.TransOutFile
+                .OpenFile()
+                .GetRangePipeWHValues(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipePressureStag, 1, CodeBase.GlobalDeclarations.PipeObj(1).NSections, Points, Up, 0, 1, , , "psia")
+                .GetRangePipeWHValues(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipePressureStag, 2, 0, Points, Down, 0, 1, , , "psia")
+                .CloseFile()
+            End With
+            Assert.True(Flows(CInt(Points)) > 1.5 * Flows(1))
+            For I = 1 To CInt(Points)
+                Assert.Equal(Flows(I), Onward(I), 2)
+                Assert.InRange((Up(I) - Down(I)) / ((Flows(I) / 62.3 * 448.83 / 50) ^ 2 * 62.3 / 62.4), 0.99, 1.01)
+            Next
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
