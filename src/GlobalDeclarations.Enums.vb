@@ -4770,9 +4770,10 @@ Partial Module GlobalDeclarations
         ValveTypePressureDrop = 3
         ValveTypeSustainInlet = 1
         ValveTypeSustainOutlet = 102
-        'a type whose control value SetJctLossData keeps in JctConstant; none of the control valve's four
-        '(0 PRV ... 3 PDCV: set points in PrSet / PressureControlSolver, JctConstant their full open loss)
-        ValveTypePressure = 104
+        'the type whose control value SetJctLossData keeps in JctConstant: the PDCV (ControlValve.ValveType 3),
+        'its set drop, which RJct turns into its loss (SolveMods, CONTROLVALVE_ONOFF); the PRV, PSV and FCV
+        '(set points in PrSet / PressureControlSolver) keep their full open loss there
+        ValveTypePressure = 3
         valveHCV = 103
         valvePRCV = 0
         valveFCV = 2

@@ -163,8 +163,8 @@ Partial Module SolveMod
         SprayLossTypeSprinklerCdA = 1
         SprayLossTypeCurvefit = 3
     End Enum
-    ' Loss model numbers FindKFactor takes.
-    Friend Const CONTROLVALVELOSSMODEL As Integer = 1, ONOFFVALVELOSSMODEL As Integer = 5, CAZONOFFVALVELOSSMODEL As Integer = 8
+    ' Loss model numbers FindKFactor takes; a control valve's is a pressure drop curve (its C0 the set drop).
+    Friend Const CONTROLVALVELOSSMODEL As Integer = 3, ONOFFVALVELOSSMODEL As Integer = 5, CAZONOFFVALVELOSSMODEL As Integer = 8
 
     ' Control valve types and the states a pressure control valve can fail in.
     Friend Enum ValveControlTypeEnum
@@ -556,7 +556,10 @@ Partial Module SolveMod
 
     ' Special conditions, loss models and positions SolveMods reads.
     Friend Const SpecialCondition_controlValveSpecified As Integer = 1, SpecialCondition_reliefValveBreaksSpecified As Integer = 2
-    Friend Const CONTROLVALVE_ONOFF As Integer = 4
+    ' The control valve type whose loss RJct takes from FindKFactor (which exempts a PDCV from the
+    ' non-Newtonian correction): the pressure drop control valve, ControlValve.ValveType 3, its set drop
+    ' kept in JctConstant (SetJctLossData, ValveTypePressure); none of the four types is another.
+    Friend Const CONTROLVALVE_ONOFF As Integer = 3
     ' The valve loss types of the catalog (3-K) and equivalent length methods: apart from the Cv (0), K (1) and Kv (7) types.
     ' UNSPECIFIED is the ExitType of a valve or orifice that ends the model (-1, its back pressure given; 0 between two pipes).
     Friend Const ELBOW_CATALOG As Integer = 14, VALVE_EQUIV As Integer = 15, UNSPECIFIED As Integer = -1

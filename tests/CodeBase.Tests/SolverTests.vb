@@ -589,4 +589,36 @@ Public Class SolverTests
         End Try
     End Sub
 
+    ' A pressure drop control valve (valve type 3) set in its window to a drop of 5 psid, full open Cv 50,
+    ' between a 100 ft and a 50 ft reservoir (1000 ft of pipe each side): the window offers its set point
+    ' as a pressure difference and the steady run holds 5 psi across the valve, the same flow through
+    ' both pipes (before the mend the run took no drop at all, 0 psi: RJct's branch that makes the set
+    ' drop the valve's loss was tied to a valve type 4, which none has, and read a K, while SetJctLossData
+    ' kept the full open loss where the set drop belongs; and the window offered pressures only).
+    <Fact>
+    Public Sub PressureDropControlValveHoldsItsDropInTheSteadyRun()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            Dim Offered As Boolean
+            Dim Messages = ValveExitTests.RunBetweenReservoirs(Of CodeBase.JunctionSpec_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox09,
+                                                                                           Sub(CV)
+                                                                                               For Each Entry In {Tuple.Create(0, "0"), Tuple.Create(1, "3"), Tuple.Create(2, "5"), Tuple.Create(3, "50")}
+                                                                                                   CV.Fields(Entry.Item1).TXT_Value.Text = Entry.Item2
+                                                                                               Next
+                                                                                               Offered = CV.Fields(2).CMB_Units.AFTListGetIndex("psid") >= 0
+                                                                                               CV.Fields(2).CMB_Units.AFTListSetSelectedItem("psid")
+                                                                                               CV.BTN_OK.PerformClick()
+                                                                                           End Sub, 1000, 100, 50)
+            Assert.Contains("Calculations complete.", Messages)
+            Dim Up = CodeBase.GlobalDeclarations.PipeObj(1), Down = CodeBase.GlobalDeclarations.PipeObj(2)
+            Assert.Equal(5, Up.OutputPressureStag(2) - Down.OutputPressureStag(1), 2)
+            Assert.Equal(Up.OutputFlowPipe, Down.OutputFlowPipe, 3)
+            Assert.True(Offered)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
