@@ -66,9 +66,7 @@ Friend Class JunctionSpec_Form
         For Each Spec As String In TypeFields()
             Dim Part() As String = Spec.Split("|"c)
             Dim Family As Integer = CInt(Part(2))
-            ' A control valve's setpoint is a mass flow for flow control (valve type 2), a pressure difference
-            ' for pressure drop control (3, which ControlValve converts as a drop) and a pressure otherwise.
-            If Part(0) = "ControlValue" Then Family = If(TypeObj.ValveType = 2, 5, If(TypeObj.ValveType = 3, 11, 6))
+            If Part(0) = "ControlValue" Then Family = SetpointFamily(CStr(TypeObj.ValveType))
             Dim Units As String = If(Family >= 0, CallByName(TypeObj, If(Part(0) = "ControlValue", "ControlUnits", Part(0) & "Units"), CallType.Get), "")
             Dim Value As Single = CallByName(TypeObj, Part(0), CallType.Get)
             ' Blank for a value not given: without its units, or a loss of -1
@@ -121,8 +119,14 @@ Friend Class JunctionSpec_Form
         Return True
     End Function
 
+    ' A control valve's setpoint is a mass flow for flow control (valve type 2), a pressure difference
+    ' for pressure drop control (3, which ControlValve converts as a drop) and a pressure otherwise.
+    Private Shared Function SetpointFamily(ByVal ValveType As String) As Integer
+        Return If(ValveType = "2", UnitFamilyEnum.MassFlow, If(ValveType = "3", UnitFamilyEnum.DeltaPressure, UnitFamilyEnum.Pressure))
+    End Function
+
     Private Sub ValveTypeChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Dim Family As Integer = If(sender.Text.Trim() = "2", UnitFamilyEnum.MassFlow, If(sender.Text.Trim() = "3", UnitFamilyEnum.DeltaPressure, UnitFamilyEnum.Pressure))
+        Dim Family As Integer = SetpointFamily(sender.Text.Trim())
         If Not IsUnitsInFamily(Family, Fields(2).CMB_Units.AFTListSelectedNameText) Then LoadUnitsInCombo(Fields(2).CMB_Units, Family)
     End Sub
 
