@@ -43,6 +43,17 @@ Partial Module AFTGraphFunctions
 
         End Function
 
+        ''' <summary>Returns True when at least one plotted series has a proper solution somewhere.</summary>
+        Private Function AnyPlottedSeriesHasData() As Boolean
+            For Each GraphSeries In Series
+                If Not GraphSeries.PlotSeries Then Continue For
+                For Each DataVal In GraphSeries.YData
+                    If DataVal > GetSpecialOutputFlags(4, False) Then Return True
+                Next
+            Next
+            Return False
+        End Function
+
         ''' <summary>Plots the current graph on the specified graph control.</summary>
         Friend Sub Plot(ByRef GraphForm As Graph_UC, Optional ByVal AnimationRedraw As Boolean = False, Optional ByVal MultiGraph As Boolean = False)
 
@@ -76,7 +87,7 @@ Partial Module AFTGraphFunctions
 
                 If Not String.IsNullOrEmpty(SeriesNoData) Then
                     Dim NoDataLabel As New Label
-                    If Series.Count > 0 Then
+                    If AnyPlottedSeriesHasData() Then
                         NoDataLabel.Text = "The following series are not displayed, as they have no solution:" & vbCrLf & SeriesNoData
                     Else
                         NoDataLabel.Text = "The specified graph has no solution for any of the selected objects. No graph can be displayed."
@@ -109,6 +120,7 @@ Partial Module AFTGraphFunctions
 
                     If AnimationRedraw Then
                         'Only needs the series' updated data points
+                        GraphSeriesString = Nothing
                         For Each CurrentSeries As DevExpress.XtraCharts.Series In GRA_Graph.Series
                             If CurrentSeries.ArgumentDataMember = GraphSeries.Name & AddParen(GraphSeries.ParameterInfo.YUnits, False) & GraphSeries.ScenarioIndex Then
                                 GraphSeriesString = CurrentSeries
