@@ -112,11 +112,12 @@ Partial Module AFTGraphFunctions
                 Dim dValDn As Double    'down surge pressure
                 Dim InletPipeOutputType As Integer = PipeProfileParameters(CType(ParamID, Integer)).InletPipeOutputType
                 Dim OutletPipeOutputType As Integer = PipeProfileParameters(CType(ParamID, Integer)).OutletPipeOutputType
-                ' Pressures, HGL, EGL and VolFlowUp get plain interpolation, and the mass flows
-                ' get interpolation plus an elevation correction. Any other parameter jumps to
-                ' PipeSecFinish with pVal still 0.
+                ' Pressures, HGL, EGL, VolFlowUp, MassFlowDown and the up and down velocities get
+                ' plain interpolation, and the mass flows get interpolation plus an elevation
+                ' correction. Any other parameter jumps to PipeSecFinish with pVal still 0.
                 Select Case ParamID
-                    Case transFilePipePressureStag, transFilePipePressureStatic, transFilePipeHGL, transFilePipeVolFlowUp, transFilePipeEGL
+                    Case transFilePipePressureStag, transFilePipePressureStatic, transFilePipeHGL, transFilePipeVolFlowUp, transFilePipeEGL,
+                         transFilePipeMassFlowDown, transFilePipeVelocityUp, transFilePipeVelocityDown
                     'pOK
                     Case transFilePipeMassFlow, transFilePipeMassFlowUp
                         'pOK -- make sure special value is taken into account
@@ -284,7 +285,7 @@ PipeSecFinish:
                                 ' the value.
                                 Dim frictionFt As Single = po2 * TransOutFile.GetSingleValue(TransObjTypeEnum.TransObjTypePipe, FilePipeIndex, 52, 0, -1) *
                                     ComponentData.SystemData.Gravity * 0.0069444438888889
-                                frictionFt = Offset + Factor * frictionFt
+                                frictionFt = Factor * frictionFt
                                 'offset and factor already applied
                                 UpAndDown = False
 
