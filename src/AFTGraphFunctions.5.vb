@@ -378,8 +378,10 @@ Partial Module AFTGraphFunctions
                      ' slack for single-precision sums, and only up to the pump's end-of-curve
                      ' flow.
                      If .FlowPoint(NSteps) <= ((FlowStep * (Points - 1)) + 0.01) And (.FlowPoint(NSteps) <= PumpInfo.FlowEndOfCurve) Then
-                        differenceseries.XData.Add(.FlowPoint(NSteps))
-                        differenceseries.YData.Add(.PipingdH(NSteps) * APCompWeightFactor)
+                        If PlotUncorrectedCurve Then
+                           differenceseries.XData.Add(.FlowPoint(NSteps))
+                           differenceseries.YData.Add(.PipingdH(NSteps) * APCompWeightFactor)
+                        End If
                         If PipingFlow = PumpInfo.FlowEndOfCurve Then
                            '----------- adding a point directly at end of curve here# --------------------------------------------------------
                            UseOperatingPoint = True
