@@ -161,7 +161,7 @@ Partial Module AFTGraphFunctions
             Next Tag
             ' The curves are compared at the average inlet-pipe flow of all the pumps.
             Dim AveragePumpFlow As Double = TotalPumpFlows / NumPumps
-            CheckPumpCurvesIdentical = True
+            If Not CheckPumpCurvesIdentical Then Return False
             For Each Tag As Integer In Instruction.PumpCurveSetByTag.Keys
                 Dim Index As Integer = JctIndexFromTag(Tag)
                 For Each Tag2 As Integer In Instruction.PumpCurveSetByTag.Keys
