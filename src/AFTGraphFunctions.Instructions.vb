@@ -406,8 +406,6 @@ Partial Module AFTGraphFunctions
                         End If
                         If ShowCorrected Then returnObj(returnObj.Count - 1).Add(PlotType.Corrected)
                         If ShowCorrection Then returnObj(returnObj.Count - 1).Add(PlotType.Correction)
-                        If ShowAOR Then returnObj(returnObj.Count - 1).Add(PlotType.AOR)
-                        If ShowPOR Then returnObj(returnObj.Count - 1).Add(PlotType.POR)
                     End If
                     If ShowMinCurve Then
                         returnObj.Add(returnObj.Count, New List(Of PlotType))
