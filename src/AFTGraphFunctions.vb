@@ -187,6 +187,7 @@ Partial Module AFTGraphFunctions
 
                 Catch ex As Exception
                     WriteLog(ex)
+                    CloseMSOutputFiles()
                 End Try
 
             Next
