@@ -131,7 +131,7 @@ Partial Module AFTGraphFunctions
                 CurvePointsPump_Corrected = New Generic.List(Of Single)
                 CurvePointsHeadPump_Corrected = New Generic.List(Of Single)
 
-                Dim RunoutFlowLocal_Corrected As Single
+                Dim RunoutFlowLocal_Corrected As Single = 0
 
                 Select Case CurvePlotType
 
@@ -142,7 +142,7 @@ Partial Module AFTGraphFunctions
                         ' Runout flow is converted to graph flow units, then scaled by speed and
                         ' impeller ratio. Example: runout 500 with factor 1, speed 0.8 and
                         ' impeller ratio 0.9 gives a limit of 360.
-                        RunoutFlowLocal_Corrected = RunoutFlowLocal / FlowConvFactorPump * PumpSpeedFactorLocal * JctObj(JctIndex).JPump.ImpellerRatio
+                        If FlowConvFactorPump <> 0 Then RunoutFlowLocal_Corrected = RunoutFlowLocal / FlowConvFactorPump * PumpSpeedFactorLocal * JctObj(JctIndex).JPump.ImpellerRatio
 
                     Case AFTGraphInstruction_PumpvSystem.PlotType.CurveAtMin
                         ' A minimum speed is used only when strictly between 0 and 1; any other
@@ -154,7 +154,7 @@ Partial Module AFTGraphFunctions
                         End If
                         PumpSpeedSetting = Graph.AORPORProcessor.PumpSpeedEnum.MinSpeed
                         RunoutFlowLocal = JctObj(JctIndex).JPump.PumpConfig(JctObj(JctIndex).JPump.CurrentConfig).RunoutFlow
-                        RunoutFlowLocal_Corrected = RunoutFlowLocal / FlowConvFactorPump * PumpSpeedFactorLocal * JctObj(JctIndex).JPump.ImpellerRatio
+                        If FlowConvFactorPump <> 0 Then RunoutFlowLocal_Corrected = RunoutFlowLocal / FlowConvFactorPump * PumpSpeedFactorLocal * JctObj(JctIndex).JPump.ImpellerRatio
 
                     Case Else
 
@@ -395,7 +395,7 @@ Partial Module AFTGraphFunctions
 
         For i = 1 To PointCount
 
-            Dim PumpFlow_in_CFS As Single = (i - 1) / PointCount * (FlowHigh - FlowLow) + FlowLow
+            Dim PumpFlow_in_CFS As Single = (i - 1) / (PointCount - 1) * (FlowHigh - FlowLow) + FlowLow
             ' Efficiency is scaled to percent, and negative values are clamped to zero so the
             ' curve never drops below the axis.
             Dim PumpEfficiency As Single = JctObj(JctIndex).JPump.GetPumpEfficiency(PumpFlow_in_CFS * FlowConvFactorAll, True) * 100
