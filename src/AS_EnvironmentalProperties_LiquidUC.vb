@@ -17,6 +17,10 @@ Partial Public Class AS_EnvironmentalProperties_LiquidUC
     ''' it is set.
     ''' </summary>
     Private LoadFlag As Boolean = True
+    ''' <summary>
+    ''' True when the variable-G dialog has returned OK since the last TransferEnvironmentalData.
+    ''' </summary>
+    Private mvarVariableGAccepted As Boolean = False
 
 
     ''' <summary>
@@ -209,13 +213,14 @@ Partial Public Class AS_EnvironmentalProperties_LiquidUC
                 If .ProjectFluid(1).FluidType <> GlobalDeclarations.FluidSourceType.GasFluid Then
                     ' Density is reset to -1 only when at least one fluid exists, fluid 1 is not a
                     ' gas, and some value differs from the snapshot taken before the controls were
-                    ' read.
-                    If Not EnvironmentalPropData.IsEquivalentTo(Old_EnvironmentalProps, AnalysisSetup.Section.ALL_SECTIONS_IN_GROUP) Then
+                    ' read or the variable-G table was accepted from its dialog.
+                    If mvarVariableGAccepted OrElse Not EnvironmentalPropData.IsEquivalentTo(Old_EnvironmentalProps, AnalysisSetup.Section.ALL_SECTIONS_IN_GROUP) Then
                         .Density = -1
                     End If
                 End If
             End If
         End With 'AnalysisInfo.EnvironmentalProps
+        mvarVariableGAccepted = False
 
         'Transfers any data to AnalysisInfo and other global structures (GeometricProperties, etc.).
         EnvironmentalPropData.TransferDataToExternalObjects(AnalysisSetup.Section.ALL_SECTIONS_IN_GROUP)
@@ -262,7 +267,7 @@ Partial Public Class AS_EnvironmentalProperties_LiquidUC
     End Sub
 
     Private Sub BTN_PAmbientTable_Click(sender As Object, e As EventArgs) Handles BTN_PAmbientTable.Click
-        Dim InputTableForm As New General_Table_Form
+        Using InputTableForm As New General_Table_Form
         InputTableForm.ShowPAmbientTable(mvarLocalPAmbientTable)
         Dim formResult As DialogResult = InputTableForm.ShowDialog()
 
@@ -270,11 +275,12 @@ Partial Public Class AS_EnvironmentalProperties_LiquidUC
             ' The local table changes only when the dialog returns OK.
             InputTableForm.XferGridRawData(mvarLocalPAmbientTable, 1, -1)
         End If
+        End Using
     End Sub
 
     Private Sub BTN_VariableG_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles BTN_VariableG.Click
 
-        Dim InputTableForm As New General_Table_Form
+        Using InputTableForm As New General_Table_Form
         InputTableForm.ShowVariableG(EnvironmentalPropData.hn.VariableGTable)
         Dim formResult As DialogResult = InputTableForm.ShowDialog()
 
@@ -282,7 +288,9 @@ Partial Public Class AS_EnvironmentalProperties_LiquidUC
             ' The variable-G table is edited in place in the working copy, not through a local
             ' table. Cancel leaves it unchanged.
             InputTableForm.XferGridRawData(EnvironmentalPropData.hn.VariableGTable, 1, 1)
+            mvarVariableGAccepted = True
         End If
+        End Using
     End Sub
 
     Private Sub ValidateControlInputs(ByVal Sender As System.Object, ByVal EventArg As System.EventArgs) _
