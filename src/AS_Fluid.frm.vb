@@ -124,8 +124,10 @@ Partial Friend Class AS_Fluid_LiquidUC
                 bATKFInTurbulent = ComponentData.SystemData.UseATKFInTurbulent
                 iATKFMethod = ComponentData.SystemData.ATKFMethod
 
+                Try
                 TransferATKFInfo()
                 Write_INI_SystemDataPreferences()
+                Finally
 
                 ComponentData.SystemData.KCorrectForNonnewtonian = lKCorrectNNDefault
                 ComponentData.SystemData.KCorrectForNonnewtonianMethod = iNonNewtonianKMethod
@@ -134,6 +136,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                 ComponentData.SystemData.ATKFMethod = iATKFMethod
 
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+                End Try
                 If (BTN_OK.Visible = True And BTN_OK.Enabled = True) Then BTN_OK.Focus()
 
             End If
