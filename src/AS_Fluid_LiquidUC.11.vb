@@ -50,7 +50,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                 Case solidsourceEnum.solidsourceNone
                     ' ********* CASE #1 - solid properties have not been defined *********
                     OPT_SolidSource_NoSolids.Checked = True
-                    CMB_VSMCalcMethod.SelectedItem = 0
+                    CMB_VSMCalcMethod.SelectedIndex = 0
 
                     ' A concentration type missing from the list gives -1, and the current
                     ' selection is then left unchanged.
@@ -299,7 +299,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                     Else
                         CHK_SolidD100Override.Checked = False
                         If (TempSolid.d100 > 0.0!) Then TXT_SolidD100.Text = ToSTR(TempSolid.d100)
-                        Call Change_ComboBox_ListIndex(CMB_SolidD100Units, TempSolid.d50d85Units, False, False, False)
+                        Call Change_ComboBox_ListIndex(CMB_SolidD100Units, TempSolid.d100Units, False, False, False)
                     End If
 
 
