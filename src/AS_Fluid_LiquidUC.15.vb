@@ -368,7 +368,7 @@ Partial Friend Class AS_Fluid_LiquidUC
         Dim newNode As TreeNode
         Dim noFluidInProject As Boolean
 
-        Dim prompt As General_Textbox_Form = New General_Textbox_Form
+        Using prompt As General_Textbox_Form = New General_Textbox_Form
 
         ' With an empty tree, the fluid comes straight from the fluid library rather than from the
         ' project.
@@ -546,6 +546,8 @@ Partial Friend Class AS_Fluid_LiquidUC
             Cursor.Current = System.Windows.Forms.Cursors.Default
 
         End If
+
+        End Using
 
     End Sub
 
