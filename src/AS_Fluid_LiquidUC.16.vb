@@ -100,11 +100,12 @@ Partial Class AS_Fluid_LiquidUC
                     If String.IsNullOrEmpty(TXT_Temperature.Text) Then
                         ErrorMessage = "First enter a " & FluidIndVarText(CurrentFluidObj.IndependentVariableType, False, 0) & "."
                         If ShowMessages Then
+                            ShowMessage(ErrorMessage, MessageBoxButtons.OK, WinForms.MessageBoxIcon.Exclamation, Me)
                             With TXT_Temperature
                                 If .Enabled And .Visible Then .Focus()
                             End With
                         End If
-                        Return True
+                        Return False
                     End If
                     If OutOfTemperatureRange() = 1 Then  'below min
                         ErrorMessage = "Temperature is below Freezing Point."
@@ -376,7 +377,7 @@ Partial Class AS_Fluid_LiquidUC
                 TXT_SlurryVaporPressureAdv.Text = TXT_VaporPressure.Text
                 CalcBulkModulus = CurrentFluidObj.GetSolidEffect(fluidPropertyTypeEnum.fluidPropertyBulkModulus, Convert.ToDouble(TXT_BulkModulus.Text), CMB_BulkModulusUnits.Text, Convert.ToDouble(TXT_Temperature.Text), CMB_TemperatureUnits.Text)
                 If CalcBulkModulus > 0 And CMB_BulkModulusUnits.Text <> "" Then
-                    CalcBulkModulus = CSng(ConvertPressure(CalcBulkModulus, "psia", CMB_BulkModulusUnits.Text, -1).ToString)
+                    CalcBulkModulus = CSng(ConvertPressure(CalcBulkModulus, CMB_BulkModulusUnits.Text, CMB_BulkModulusUnits.Text, -1).ToString)
                     If CalcBulkModulus < 0.001 Or CalcBulkModulus >= 10000 Then
                         TXT_SlurryBulkModulusAdv.Text = Format$(CalcBulkModulus, "0.0000e+00")
                     Else
