@@ -74,6 +74,7 @@ Partial Class AS_Fluid_LiquidUC
         ' library manager.
         TFluidLibrary = New LibraryMgr_Form(LibraryMgr_Form.LibrarySection.Fluids)
         TFluidLibrary.ShowDialog(Me)
+        TFluidLibrary.Dispose()
 
 
         'Update the fluid constant data for the selected project fluid.
@@ -100,8 +101,12 @@ Partial Class AS_Fluid_LiquidUC
                 ErrMessage = "Previously specified custom fluid '" & tStoredFluidname & "' is no longer in the library."
                 ShowMessage(ErrMessage, MessageBoxButtons.OK, MessageBoxIcon.Warning, Me)
 
-                ' Only slot 1 is reset here, whatever mode the form is in.
-                SystemData.ProjectFluid(1).FluidName = "None"
+                ' Slot 1 is reset for a model fluid; otherwise the pipe or group fluid's slot is reset.
+                If mvarFormUsageType = 1 Then
+                    SystemData.ProjectFluid(1).FluidName = "None"
+                Else
+                    SystemData.ProjectFluid(PipeFluidObjectIndex).FluidName = "None"
+                End If
 
                 TVW_ProjectFluids.Nodes.Clear()
 
