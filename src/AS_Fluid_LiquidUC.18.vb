@@ -508,11 +508,11 @@ Partial Friend Class AS_Fluid_LiquidUC
                     TXT_Alias.Text = GetAliasName(.FluidNameAlias)
 
                 ' A type 0 fluid gets "User Specified" as its name when the name is empty or the
-                ' alias is "None". It also gets "User Specified" as its alias when the alias is
+                ' name is "None". It also gets "User Specified" as its alias when the alias is
                 ' empty or "None".
                 ElseIf .FluidType = 0 Then
 
-                    If String.IsNullOrEmpty(.FluidName) Or .FluidNameAlias = "None" Then
+                    If String.IsNullOrEmpty(.FluidName) Or .FluidName = "None" Then
                         .FluidName = "User Specified"
                     End If
 
