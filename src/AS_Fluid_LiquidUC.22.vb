@@ -76,6 +76,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                     ErrorMsg = ""
                     ChempakError(ChompakStatus, ErrorMsg, ShowMessages)
             End Select
+            SystemData.InterpolationAccuracy = SaveAccuracy
             System.Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
             Exit Sub
         End If
