@@ -948,11 +948,14 @@ Partial Friend Class AS_Fluid_LiquidUC
                                     Dim RemoveFluidIndex As Integer = FindProjectFluidIndex(SaveSystemData, SaveSystemData.ProjectFluid(PipeFluidObjectIndex).FluidName, SaveSystemData.ProjectFluid(PipeFluidObjectIndex).FluidType) 'fluid that is now only used for other pipes
                                     ' The last slot is moved into the freed position and the count
                                     ' drops by one. Example: 5 fluids, removing slot 2 copies slot
-                                    ' 5 into 2 and leaves 4. Any pipe that pointed at the old last
-                                    ' slot now holds a stale index, which is why the index is
-                                    ' looked up again by name below.
+                                    ' 5 into 2 and leaves 4. Pipes that pointed at the old last
+                                    ' slot are moved to the freed position, and this pipe's index
+                                    ' is looked up again by name below.
                                     If RemoveFluidIndex < .NumberOfProjectFluids Then
                                         .ProjectFluid(RemoveFluidIndex) = .ProjectFluid(.NumberOfProjectFluids)
+                                        For i = 1 To MaxPipeIndex
+                                            If PipeObj(i).FluidIndex = .NumberOfProjectFluids Then PipeObj(i).FluidIndex = RemoveFluidIndex
+                                        Next i
                                     End If
                                     .NumberOfProjectFluids = .NumberOfProjectFluids - 1
                                     ' When the count reaches zero the array is not resized and
@@ -969,6 +972,8 @@ Partial Friend Class AS_Fluid_LiquidUC
                                     'Determine if this is a new fluid object not previously in project fluid array
                                     FluidIndex = FindProjectFluidIndex(ComponentData.SystemData, LocalPipeObj.FluidName, LocalPipeObj.FluidType)
                                     If FluidIndex > 1 Then
+                                        PipeFluidObjectIndex = FluidIndex
+                                        LocalPipeObj.FluidIndex = PipeFluidObjectIndex
                                     ElseIf PipeFluidObjectIndex = 1 Then
                                         ' A pipe on slot 1 that switches to a fluid not yet in the
                                         ' array gets an appended slot, so slot 1 stays as it is.

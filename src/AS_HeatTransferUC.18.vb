@@ -966,9 +966,10 @@ Partial Friend Class AS_HeatTransferUC
                                         Dim fileIndex = FindProjectFluidIndex(ComponentData.SystemData, LocalPipeObj.FluidName, LocalPipeObj.FluidType)
 
                                         ' An existing non-system fluid with this name is left as
-                                        ' it is, and the pipe keeps its current index.
+                                        ' it is, and the pipe is pointed at it.
                                         If fileIndex > 1 Then
-                                            'So what do we do?
+                                            PipeFluidObjectIndex = fileIndex
+                                            LocalPipeObj.FluidIndex = PipeFluidObjectIndex
                                         Else
                                             'this name was not in the list.....so 
                                             'if mvarpipefluidobjectindex = 1 then this is a first time pipe filling in data
