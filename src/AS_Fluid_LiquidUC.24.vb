@@ -560,7 +560,7 @@ ErrHandler:
         If ChempakInitializedFlag = False Then UpdateChempak()
 
         ' The project interpolation accuracy is swapped for the form's accuracy option during
-        ' these lookups and put back once they succeed.
+        ' these lookups and put back once they finish.
         savPropAcc = ComponentData.SystemData.InterpolationAccuracy
         ComponentData.SystemData.InterpolationAccuracy = GetOption(FRM_PropertyAccuracy, -1)
 
@@ -590,6 +590,7 @@ ErrHandler:
 
         If ErrorFlag > 0 Then
             ' Error
+            ComponentData.SystemData.InterpolationAccuracy = savPropAcc
             Dim strParm As String
 
             Select Case ErrorFlag
