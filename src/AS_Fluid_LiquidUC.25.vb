@@ -439,7 +439,7 @@ Partial Friend Class AS_Fluid_LiquidUC
                     LBL_SimpleTempRange.Visible = True
                 Case 0
                     'If text of combobox is empty use the preferred units.
-                    If CMB_TemperatureUnits.Text <> "" And CMB_TemperatureUnits.Text <> "Percent" Then
+                    If CMB_SimpleTemperatureUnits.Text <> "" And CMB_SimpleTemperatureUnits.Text <> "Percent" Then
                         MinTemp = ConvertTemperature(.MinTemp, .TemperatureUnits, CMB_SimpleTemperatureUnits.Text)
                         MaxTemp = ConvertTemperature(.MaxTemp, .TemperatureUnits, CMB_SimpleTemperatureUnits.Text)
                         Units = CMB_SimpleTemperatureUnits.Text
