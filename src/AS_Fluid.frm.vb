@@ -586,7 +586,7 @@ Partial Friend Class AS_Fluid_LiquidUC
 
             ' CheckedChanged fires for the option being cleared too. Only the newly checked one
             ' does the work.
-            If Not OPT_Database_UserLib.Checked Then Exit Sub
+            If Not OPT_Database_UserLib.Checked Or mblnRestoringLibrary Then Exit Sub
 
             If SlurryMode = slurrymodeEnum.slurrymodeJalbelia And LoadFlag = False Then
 
@@ -610,12 +610,11 @@ Partial Friend Class AS_Fluid_LiquidUC
                 Msg = "If you switch libraries the mixture information will be lost. Do you still want to change libraries?"
                 Response = ShowMessage(Msg, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, Me, , MessageBoxDefaultButton.Button2, Nothing, 0)
 
-                ' Rechecking Chempak returns the library choice, and the early exit leaves
-                ' LastDatabaseChoice unchanged.
+                ' Rechecking the last library returns the library choice, and the early exit
+                ' leaves LastDatabaseChoice unchanged.
                 If Response = System.Windows.Forms.DialogResult.No Then
                     'We will revert back and not convert the fluids, the user gets what they asked for!
-                    OPT_Database_Chempak.Checked = True
-                    If OPT_Database_Chempak.Enabled = True And OPT_Database_Chempak.Visible = True Then OPT_Database_Chempak.Focus()
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -657,8 +656,9 @@ Partial Friend Class AS_Fluid_LiquidUC
                 ItemToFind.EnsureVisible()
             End If
 
-            ' Set only once the switch has gone through.
-            LastDatabaseChoice = fluidlibrarytypeuserdefined
+            ' Set only once the switch has gone through. 7 keeps the user library apart from the
+            ' standard one (1), so a declined switch restores this option.
+            LastDatabaseChoice = 7
 
             ValidateControlInputs(Nothing, Nothing)
         Catch exc As Exception

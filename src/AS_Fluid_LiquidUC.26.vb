@@ -1,6 +1,9 @@
 Partial Friend Class AS_Fluid_LiquidUC
     Inherits System.Windows.Forms.UserControl
 
+    ' Set while a library option is checked from code, so the library handlers stay idle.
+    Private mblnRestoringLibrary As Boolean
+
 #Region "Event Handlers"
     '   Handles the CheckedChanged event of the OPT_CorrectionFactor_Automatic control.
     Private Sub OPT_CorrectionFactor_Automatic_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OPT_CorrectionFactor_Automatic.CheckedChanged
@@ -26,7 +29,7 @@ Partial Friend Class AS_Fluid_LiquidUC
         Dim Response As DialogResult
         Try
             '   If form is being loaded automatically, do not initiate the click event.
-            If Not OPT_Database_AFTStandard.Checked Then Exit Sub
+            If Not OPT_Database_AFTStandard.Checked Or mblnRestoringLibrary Then Exit Sub
 
 
             '   If the form has already been loaded, make necessary changes in the form to accomodate the program.
@@ -48,7 +51,7 @@ Partial Friend Class AS_Fluid_LiquidUC
             '   If there are other fluids in the list, then check if fluids from other properties can be used in the current property.
             If TVW_ProjectFluids.Nodes.Count > 1 And Not LoadFlag Then
 
-                '   If user choice is No, then reset the option to Chempak property.
+                '   If user choice is No, then reset the option to the last library.
                 strResponse = "If you switch libraries the mixture information will be lost. Do you still want to change libraries?"
                 ' The prompt is reached only when the tree holds two or more nodes, so a lone
                 ' default fluid is discarded without asking. Button2 makes No the default answer,
@@ -56,13 +59,10 @@ Partial Friend Class AS_Fluid_LiquidUC
                 Response = ShowMessage(strResponse, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, Me, CType(-1, HelpSource.HelpEnum), MessageBoxDefaultButton.Button2, Nothing, CType(0, MessageBoxOptions))
 
                 If Response = System.Windows.Forms.DialogResult.No Then
-                    ' Checking Chempak raises the Chempak handler, which applies its own checks
-                    ' and reset. Exit Sub then stops this handler from clearing the mixture the
-                    ' user chose to keep.
-                    OPT_Database_Chempak.Checked = True
-                    With OPT_Database_Chempak
-                        If .Enabled And .Visible Then .Focus()
-                    End With
+                    ' The last library's option is checked again with its handler idle, so the
+                    ' user is not asked again. Exit Sub then stops this handler from clearing the
+                    ' mixture the user chose to keep.
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -122,7 +122,7 @@ Partial Friend Class AS_Fluid_LiquidUC
         Dim Response As DialogResult
         Try
             '   If form is being loaded automatically, do not initiate the click event.
-            If Not OPT_Database_ASMESteam.Checked Then Exit Sub
+            If Not OPT_Database_ASMESteam.Checked Or mblnRestoringLibrary Then Exit Sub
             '   If the form has already been loaded, make necessary changes in the form to accomodate this property database.
             If SlurryMode() = slurrymodeEnum.slurrymodeJalbelia And Not LoadFlag Then
                 '   Disable the other options frame, because selection of an option in this frame has disabled the other frames.
@@ -138,15 +138,12 @@ Partial Friend Class AS_Fluid_LiquidUC
 
                 '    1) ASME '97 Water fluid
 
-                '   If user choice is No, then reset the option to Chempak property.
+                '   If user choice is No, then reset the option to the last library.
                 strResponse = "If you switch databases the mixture information will be lost. Do you still want to change libraries?"
                 Response = ShowMessage(strResponse, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, Me, CType(-1, HelpSource.HelpEnum), MessageBoxDefaultButton.Button2, Nothing, CType(0, MessageBoxOptions))
 
                 If Response = System.Windows.Forms.DialogResult.No Then
-                    OPT_Database_Chempak.Checked = True
-                    With OPT_Database_Chempak
-                        If .Enabled And .Visible Then .Focus()
-                    End With
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -209,7 +206,7 @@ Partial Friend Class AS_Fluid_LiquidUC
         Dim Response As DialogResult
         Try
             '   If form is being loaded automatically, do not initiate the click event.
-            If Not OPT_Database_BayerLiquor.Checked Then Exit Sub
+            If Not OPT_Database_BayerLiquor.Checked Or mblnRestoringLibrary Then Exit Sub
             '   If the form has already been loaded, make necessary changes in the form to accomodate this property database.
 
             '   If there are other fluids in the list, then check if fluids from other properties can be used in the current property.
@@ -219,14 +216,11 @@ Partial Friend Class AS_Fluid_LiquidUC
                 '    2) AFT fluid
                 '    3) REFPROP fluid
 
-                '   If user choice is No, then reset the option to Chempak property.
+                '   If user choice is No, then reset the option to the last library.
                 strResponse = "If you switch libraries the mixture information will be lost. Do you still want to change libraries?"
                 Response = ShowMessage(strResponse, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, Me, CType(-1, HelpSource.HelpEnum), MessageBoxDefaultButton.Button2, Nothing, CType(0, MessageBoxOptions))
                 If Response = System.Windows.Forms.DialogResult.No Then
-                    OPT_Database_Chempak.Checked = True
-                    With OPT_Database_Chempak
-                        If .Enabled And .Visible Then .Focus()
-                    End With
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -262,7 +256,7 @@ Partial Friend Class AS_Fluid_LiquidUC
         Dim Response As DialogResult
         Try
             '   If the form is currently being loaded, abort the function.
-            If Not OPT_Database_Chempak.Checked Then Exit Sub
+            If Not OPT_Database_Chempak.Checked Or mblnRestoringLibrary Then Exit Sub
             '   If the form has already been loaded, make necessary changes in the form to accomodate the program.
             If SlurryMode() = slurrymodeEnum.slurrymodeJalbelia And Not LoadFlag Then
                 '   Disable the other options frame, because selection of an option in this frame has disabled the other frames.
@@ -285,10 +279,7 @@ Partial Friend Class AS_Fluid_LiquidUC
 
 
                 If Response = System.Windows.Forms.DialogResult.No Then
-                    OPT_Database_Chempak.Checked = True
-                    With OPT_Database_Chempak
-                        If .Enabled And .Visible Then .Focus()
-                    End With
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -324,6 +315,24 @@ Partial Friend Class AS_Fluid_LiquidUC
         End Try
     End Sub
 
+    '   Re-checks the option of the last applied library without running its handler.
+    Private Sub RestoreLastDatabaseOption()
+        mblnRestoringLibrary = True
+        Try
+            Select Case LastDatabaseChoice
+                Case 0 : OPT_Database_Unspecified.Checked = True
+                Case 1 : OPT_Database_AFTStandard.Checked = True
+                Case 2 : OPT_Database_Chempak.Checked = True
+                Case 4 : OPT_Database_ASMESteam.Checked = True
+                Case 5 : OPT_Database_BayerLiquor.Checked = True
+                Case 6 : OPT_Database_RefProp.Checked = True
+                Case 7 : OPT_Database_UserLib.Checked = True
+            End Select
+        Finally
+            mblnRestoringLibrary = False
+        End Try
+    End Sub
+
     '   Handles the CheckedChanged event of the OPT_Database_Unspecified control.
     Private Sub OPT_Database_Unspecified_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OPT_Database_Unspecified.CheckedChanged
         Dim strResponse As String
@@ -340,7 +349,7 @@ Partial Friend Class AS_Fluid_LiquidUC
         Dim Response As DialogResult
         Try
             '   If form is being loaded automatically, do not initiate the click event.
-            If Not OPT_Database_Unspecified.Checked Then Exit Sub
+            If Not OPT_Database_Unspecified.Checked Or mblnRestoringLibrary Then Exit Sub
             '   If the form has already been loaded, make necessary changes in the form to accomodate this property database.
             If SlurryMode() = slurrymodeEnum.slurrymodeJalbelia And Not LoadFlag Then
                 '   Disable the other options frame, because selection of an option in this frame has disabled the other frames.
@@ -354,16 +363,13 @@ Partial Friend Class AS_Fluid_LiquidUC
             '   If there are other fluids in the list, then check if fluids from other properties can be used in the current property.
             If TVW_ProjectFluids.Nodes.Count > 1 And Not LoadFlag Then
 
-                '   If user choice is No, then reset the option to Chempak property.
+                '   If user choice is No, then reset the option to the last library.
                 strResponse = "If you switch libraries the mixture information will be lost. Do you still want to change libraries?"
                 Response = ShowMessage(strResponse, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, Me, CType(-1, HelpSource.HelpEnum), MessageBoxDefaultButton.Button2, Nothing, CType(0, MessageBoxOptions))
 
 
                 If Response = System.Windows.Forms.DialogResult.No Then
-                    OPT_Database_Chempak.Checked = True
-                    With OPT_Database_Chempak
-                        If .Enabled And .Visible Then .Focus()
-                    End With
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -476,7 +482,7 @@ Partial Friend Class AS_Fluid_LiquidUC
         Try
 
             '   If form is being loaded automatically, do not initiate the click event.
-            If Not OPT_Database_RefProp.Checked Then Exit Sub
+            If Not OPT_Database_RefProp.Checked Or mblnRestoringLibrary Then Exit Sub
 
             '   If the form has already been loaded, make necessary changes in the form to accomodate the program.
             If SlurryMode() = slurrymodeEnum.slurrymodeJalbelia And Not LoadFlag Then
@@ -491,15 +497,12 @@ Partial Friend Class AS_Fluid_LiquidUC
             '   If there are other fluids in the list, then check if fluids from other properties can be used in the current property.
             If TVW_ProjectFluids.Nodes.Count > 1 And Not LoadFlag Then
 
-                '   If user choice is No, then reset the option to Chempak property.
+                '   If user choice is No, then reset the option to the last library.
                 strResponse = "If you switch libraries the mixture information will be lost. Do you still want to change libraries?"
                 Response = ShowMessage(strResponse, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, Me, CType(-1, HelpSource.HelpEnum), MessageBoxDefaultButton.Button2, Nothing, CType(0, MessageBoxOptions))
 
                 If Response = System.Windows.Forms.DialogResult.No Then
-                    OPT_Database_Chempak.Checked = True
-                    With OPT_Database_Chempak
-                        If .Enabled And .Visible Then .Focus()
-                    End With
+                    RestoreLastDatabaseOption()
 
                     Exit Sub
                 End If
