@@ -325,7 +325,7 @@ Partial Friend Class AS_Fluid_LiquidUC
         Select Case e.ClickedItem.Name
             Case mFluidData.Name()
                 ' Each menu item restores one section of the current scenario from its parent. The
-                ' fluid and all-data items also replace CurrentFluidObj with the project fluid so
+                ' fluid, slurry and all-data items also replace CurrentFluidObj with the project fluid so
                 ' the form reloads that fluid.
                 ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(Scenario.SysPropSameAsParentSection.Fluid)
                 Me.CurrentFluidObj = Nothing
@@ -335,9 +335,11 @@ Partial Friend Class AS_Fluid_LiquidUC
             Case mSystemData.Name()
                 ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(Scenario.SysPropSameAsParentSection.LaminarNonNewtonianCorrections)
             Case mSlurryData.Name()
-                ' The slurry item restores the ALL section, but it does not reset CurrentFluidObj
-                ' the way the all-data item does.
+                ' The slurry item restores the ALL section, and resets CurrentFluidObj the same
+                ' way the all-data item does.
                 ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(Scenario.SysPropSameAsParentSection.ALL)
+                Me.CurrentFluidObj = Nothing
+                Me.CurrentFluidObj = ComponentData.SystemData.ProjectFluid(Fluids.prjProjectFluid)
             Case mAllData.Name()
                 ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(Scenario.SysPropSameAsParentSection.ALL)
                 Me.CurrentFluidObj = Nothing
@@ -561,6 +563,7 @@ Partial Friend Class AS_Fluid_LiquidUC
         If Result = DialogResult.OK Then
             NewGridTable.XferGridRawData(mvarLocalPAmbientTable, 1, -1)
         End If
+        NewGridTable.Dispose()
     End Sub
     Private Sub BTN_ATKFInfo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BTN_ATKFInfo.Click
         AFTHelp(HelpEnum.System_Properties_ATKF_Info).OpenHelpFile()

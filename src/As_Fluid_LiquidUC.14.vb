@@ -157,6 +157,7 @@ Partial Friend Class AS_Fluid_LiquidUC
 			' The variable-g table is written back only when the user confirms with OK.
 			myForm.XferGridRawData(ComponentData.SystemData.VariableGTable, 1, 1)
 		End If
+		myForm.Dispose()
 
 	End Sub
 
