@@ -168,9 +168,9 @@ Partial Friend Class AS_Fluid_LiquidUC
 		TotalVolumeFracOfSolidParticles = CalculateVolumetricConcentration
 		PassingData = New RawDataSet
 		With GRD_MeshData
-			' Rows 1 and 2 of column 1 must both hold numbers, because CSng throws on blank text.
+			' Rows 1 and 2 of column 1 are read through CommonNumbers.CSingle, so blank text does not throw.
 			' The order of the two sizes decides which end of the grid the points are read from.
-			If CSng(.TextMatrix(1, 1)) > CSng(.TextMatrix(2, 1)) Then
+			If CommonNumbers.CSingle(.TextMatrix(1, 1), False, False) > CommonNumbers.CSingle(.TextMatrix(2, 1), False, False) Then
 				'Smaller mesh numbers are at the top of the Grid
 				For iPoint = 1 To .Rows - 1
 					' Walks from the bottom row up, so the data set is filled from the smallest
@@ -200,6 +200,7 @@ Partial Friend Class AS_Fluid_LiquidUC
 				Next iPoint
 			End If
 		End With
+		Get4CMFinesViscosityEffect = Viscosity_lbm_p_sec_ft
 		If PassingData.NumDataPoints > 0 Then
 			' The percent passing at the cut size is divided by 100 to give a fraction. Zero or
 			' below means there are no fines, and the viscosity is left alone.
