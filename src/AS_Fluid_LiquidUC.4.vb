@@ -30,8 +30,8 @@ Partial Friend Class AS_Fluid_LiquidUC
         Dim slurryType As slurrymodeEnum
         slurryType = SlurryMode()
 
-        ' OK is hidden and Cancel reads Close whatever the read-only flag; the read-only block
-        ' below sets the same values.
+        ' OK is hidden (Analysis Setup's own OK stores the panel) and Cancel reads Close whatever
+        ' the read-only flag; the read-only label shows only in the read-only block below.
         With BTN_OK
             .Enabled = False
             .Visible = False
@@ -41,7 +41,7 @@ Partial Friend Class AS_Fluid_LiquidUC
         'Clear Any "styles" (font/ color settings ) on this form
         Call CommonControls.SetFormStyles(Me, 0)
 
-        LBL_ReadOnly.Visible = True
+        LBL_ReadOnly.Visible = False
 
         ' Any flag above zero counts as read-only.
         If ComponentData.ScenarioMgr.ActiveScenario.ReadOnlyScenarioFlag > 0 Then
@@ -394,8 +394,8 @@ Partial Friend Class AS_Fluid_LiquidUC
                 ' The frame ends 8 below the Variable option, which is the lowest visible row
                 ' here.
                 FRM_Constant.Height = OPT_PropertyVariation_Variable.Top + OPT_PropertyVariation_Variable.Height + 8
-                ' The note is placed from the frame height before the later 50 is taken off, so it
-                ' ends 60 below the frame's final bottom, not 10.
+                ' The note is placed from the frame height, so it ends 10 below the frame's
+                ' bottom.
                 LBL_PropNote.Top = FRM_Constant.Top + FRM_Constant.Height + 10
 
                 'Make Text Boxes Visible
@@ -604,12 +604,6 @@ Partial Friend Class AS_Fluid_LiquidUC
             FRM_Transition.Visible = False
             FRM_NSLFittings.Visible = False
         End If
-
-        ' This runs on every path after all the height calculations above, so FRM_Constant always
-        ' ends 50 smaller than whatever the branch or the complexity block set.
-        With FRM_Constant
-            .Height = .Height - 50
-        End With
 
         BTN_NonNewtonianAppDefault.Text = AppName.Trim() & " Default"
 

@@ -17,7 +17,8 @@ Partial Friend Class AS_HeatTransferUC
 
         SetFormStyles(Me, 0)
 
-        'Default to Read Only mode.
+        ' OK is hidden (Analysis Setup's own OK stores the panel); the read-only label shows only
+        ' in the read-only block below.
         With BTN_OK
             .Enabled = False
             .Visible = False
@@ -25,7 +26,7 @@ Partial Friend Class AS_HeatTransferUC
 
         BTN_Cancel.Text = "Close"
 
-        LBL_ReadOnly.Visible = True
+        LBL_ReadOnly.Visible = False
 
         'Default to Read Only mode.
         If ScenarioMgr.ActiveScenario.ReadOnlyScenarioFlag > 0 Then
