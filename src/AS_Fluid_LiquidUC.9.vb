@@ -473,8 +473,7 @@ Partial Friend Class AS_Fluid_LiquidUC
 		CHK_SolidD85Override_CheckStateChanged(CHK_SolidD85Override, New System.EventArgs())
 
 		' Remove overrides
-		CHK_SolidDensityOverride.CheckState = CheckState.Unchecked
-		CHK_SolidDensityOverride_CheckStateChanged(CHK_SolidDensityOverride, New System.EventArgs())
+		CHK_SolidBulkModulusOverride.CheckState = CheckState.Unchecked
 
 		CHK_SolidTermVelParamOverride.CheckState = CheckState.Unchecked
 		CHK_SolidTermVelParamOverride_CheckStateChanged(CHK_SolidTermVelParamOverride, New System.EventArgs())
