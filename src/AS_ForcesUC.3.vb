@@ -264,7 +264,7 @@ Partial Public Class AS_ForcesUC
 	End Function
 
 	Private Sub SetForceSetGridColors(ByRef Row As Integer)
-		Dim GrayColor As Color = ColorTranslator.FromOle(RGB(1, 1, 1))
+		Dim GrayColor As Color = Color.LightGray
 
 		With GRD_ForcePairs
 			' Negative RowData marks an object-copy row, which is shown in the Control colour.
@@ -375,8 +375,10 @@ Partial Public Class AS_ForcesUC
 
 		End With
 
-		BTN_SwapNodes.Enabled = False
-		BTN_SetToEndLength.Enabled = False
+		If GRD_ForcePairs.Rows <= 1 Then
+			BTN_SwapNodes.Enabled = False
+			BTN_SetToEndLength.Enabled = False
+		End If
 		LBL_ForceSetCount.Text = BuildSelectedItemCountDescriptionForGrids(GRD_ForcePairs, 1, GRD_ForcePairs.Rows - 1, "Selected:")
 	End Sub
 	Private Sub BTN_DeleteForcePair_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_DeleteForcePair.Click

@@ -2553,7 +2553,7 @@ Friend Class ForceSetManager_Cls
     ''' </summary>
     Private Sub SetForceSetGridColors(ByRef LocalGrid As AFTGrid, ByRef Row As Integer)
 
-        Dim RGBWhite As System.Drawing.Color = System.Drawing.ColorTranslator.FromOle(RGB(1, 1, 1))
+        Dim RGBWhite As System.Drawing.Color = System.Drawing.Color.LightGray
 
         With LocalGrid
 
