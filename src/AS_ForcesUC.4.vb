@@ -14,7 +14,7 @@ Partial Public Class AS_ForcesUC
         Dim AmbientPressureReference As ForceSetAmbientPressureRefEnum = ForceSetAmbientPressureRefEnum.ATMOSPHERIC_PRESSURE
 
         With GRD_ForcePairs
-            If .Row < 1 Then Exit Sub
+            If .Row < 0 And .Rows > 1 Then Exit Sub
             If .Rows = 1 Then
                 ShowMessage("There are no Force Sets to duplicate.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Me)
                 Exit Sub
@@ -82,6 +82,8 @@ Partial Public Class AS_ForcesUC
         Dim PipeIndex As Integer
         Dim LengthToEndOfPipe As Single
         Dim LengthDisplay As Single
+        Dim PipeStation As Integer
+        Dim StationLength As Single
 
         With GRD_ForcePairs
             If Not .Rows > 1 Then Exit Sub
@@ -101,12 +103,16 @@ Partial Public Class AS_ForcesUC
                     ' 100 feet shown in meters becomes 30.48.
                     LengthDisplay = LengthToEndOfPipe * GetConversionFactor(eUnitAddin.Length, "feet", CMB_LengthUnits.Text)
                     .TextMatrix(.Row, .Col) = LengthDisplay
+                    Call FindClosestPipeStation(PipeIndex, LengthToEndOfPipe, PipeStation, StationLength)
+                    .TextMatrix(.Row, 6) = PipeStation & " (" & FormatStandard(CStr(StationLength * GetConversionFactor(eUnitAddin.Length, "feet", CMB_LengthUnits.Text))) & ")"
 
                 Case 8
                     PipeIndex = PipeIndexFromTag(CInteger(.TextMatrix(.Row, 7)))
                     LengthToEndOfPipe = PipeObj(PipeIndex).LengthTotalFeet
                     LengthDisplay = LengthToEndOfPipe * GetConversionFactor(eUnitAddin.Length, "feet", CMB_LengthUnits.Text)
                     .TextMatrix(.Row, .Col) = LengthDisplay
+                    Call FindClosestPipeStation(PipeIndex, LengthToEndOfPipe, PipeStation, StationLength)
+                    .TextMatrix(.Row, 9) = PipeStation & " (" & FormatStandard(CStr(StationLength * GetConversionFactor(eUnitAddin.Length, "feet", CMB_LengthUnits.Text))) & ")"
             End Select
 
             .Focus()
@@ -168,7 +174,7 @@ Partial Public Class AS_ForcesUC
             ' pipe's full length.
             .TextMatrix(NewRow, 5) = "0"
 
-            Call FindClosestPipeStation(1, 0, PipeIndex, LengthFeet)
+            Call FindClosestPipeStation(TwoPipes(1), 0, PipeIndex, LengthFeet)
             LengthDisplay = LengthFeet * GetConversionFactor(eUnitAddin.Length, "feet", CMB_LengthUnits.Text)
             ' Station cells read "station (length)". For example, station 3 at 12.5 units reads "3
             ' (12.5)".
@@ -336,7 +342,7 @@ Partial Public Class AS_ForcesUC
                     SngLength = CSingle(StrLength)
 
                     Lngcode = PipeIndexFromTag(CInteger(.TextMatrix(I, 7)))
-                    SngLengthElem = SngLength * GetConversionFactor(eUnitAddin.Length, StrOldUnits, "feet")
+                    SngLengthElem = SngLength * GetConversionFactor(eUnitAddin.Length, StrNewUnits, "feet")
 
                     Call FindClosestPipeStation(Lngcode, SngLengthElem, StartStation, StartStationLength)
 
