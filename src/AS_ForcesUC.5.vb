@@ -221,6 +221,8 @@ Partial Public Class AS_ForcesUC
                     Case Else
                         ' no action 
                 End Select
+            Else
+                PreviousPipe = -1
             End If
         End With
     End Sub    ' GRD_ForcePairs_ComboDropDown
@@ -344,7 +346,8 @@ Partial Public Class AS_ForcesUC
                         e.Cancel = True
                         Exit Sub
 
-                    ElseIf e.Col = 8 Then
+                    End If
+                    If e.Col = 8 Then
                         ' This check runs only when the start and end pipe numbers are the same.
                         ' For Difference and Point types, the end length may not be below the
                         ' start length. Equal lengths pass, and a blank length counts as 0.
