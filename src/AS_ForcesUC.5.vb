@@ -248,7 +248,7 @@ Partial Public Class AS_ForcesUC
             ' handle enabling and disabling move buttons
             If R = 1 Then
                 BTN_MoveForceSet_Up.Enabled = False
-                BTN_MoveForceSet_Down.Enabled = True
+                BTN_MoveForceSet_Down.Enabled = (R < .Rows - 1)
             ElseIf R = .Rows - 1 Then
                 BTN_MoveForceSet_Up.Enabled = True
                 BTN_MoveForceSet_Down.Enabled = False

@@ -168,7 +168,7 @@ Partial Public Class AS_ForcesUC
         'update Up/Down buttons for the cursor row position
         If GridForcePairs.Row = 1 Then
             BTN_MoveForceSet_Up.Enabled = False
-            BTN_MoveForceSet_Down.Enabled = True
+            BTN_MoveForceSet_Down.Enabled = (GridForcePairs.Row < GridForcePairs.Rows - 1)
         ElseIf GridForcePairs.Row = GridForcePairs.Rows - 1 Then
             BTN_MoveForceSet_Up.Enabled = True
             BTN_MoveForceSet_Down.Enabled = False

@@ -165,7 +165,7 @@ Partial Class AS_ForcesUC
             '** Check and Set Button State.
             If (.Row = 1) Then
                 BTN_MoveForceSet_Up.Enabled = False
-                BTN_MoveForceSet_Down.Enabled = True
+                BTN_MoveForceSet_Down.Enabled = (.Row < .Rows - 1)
             ElseIf (.Row = .Rows - 1) Then
                 BTN_MoveForceSet_Up.Enabled = True
                 BTN_MoveForceSet_Down.Enabled = False
