@@ -375,6 +375,7 @@ Partial Class AS_ForcesUC
 
 
         End If
+        MyForcesImportOptionsForm.Dispose()
 
 
     End Sub
