@@ -73,15 +73,20 @@ Partial Public Class AS_ForcesUC
 
             ' Standardize the force type name.
             Dim ForceType As String = ForceSet(0).ToLower()
-            ' The match ignores case, and the "(3+ pipes)" spellings fold into their base names.
-            ' After this step, field 0 holds only "Point", "Difference" or "Difference Exit".
+            ' The match ignores case.
+            ' After this step, field 0 holds only "Point", "Difference", "Difference (3+ Pipes)",
+            ' "Difference Exit" or "Difference Exit (3+ Pipes)".
             Select Case ForceType
                 Case "point"
                     ForceSet(0) = "Point"
-                Case "difference", "difference (3+ pipes)"
+                Case "difference"
                     ForceSet(0) = "Difference"
-                Case "difference exit", "difference exit (3+ pipes)"
+                Case "difference (3+ pipes)"
+                    ForceSet(0) = "Difference (3+ Pipes)"
+                Case "difference exit"
                     ForceSet(0) = "Difference Exit"
+                Case "difference exit (3+ pipes)"
+                    ForceSet(0) = "Difference Exit (3+ Pipes)"
                 Case Else
                     ' An unknown type is reported here and never reaches the field checks.
                     Errors.Add(ForceImport_GetErrorString(FileLineNumber, ForceSet(0) & " is not a valid Force Type."))
@@ -135,7 +140,8 @@ Partial Public Class AS_ForcesUC
                 ErrorsArray(i) = [Error]
                 i += 1
             Next
-            With New General_Info_Form()
+            Using ErrorForm As New General_Info_Form()
+            With ErrorForm
                 .HideHelp()
                 .Text = "Import Error(s)"
                 .LBL_Header.Text = "Import Error(s):"
@@ -144,6 +150,7 @@ Partial Public Class AS_ForcesUC
                 ' The dialog is modal, so the grid is not touched until the user closes it.
                 .ShowDialog(ParentForm)
             End With
+            End Using
         End If
 
         ' Existing rows are cleared only after validation and the error dialog. Only valid sets
