@@ -286,6 +286,8 @@ Partial Public Class AS_ForcesUC
                     If aJctNum = 0 Then Continue For
                     aStartNodeName = JctObj(aJctNum).Name
                     aPipeNeighborJctNum = "J" & CStr(JctObj(aJctNum).Number)
+                Else
+                    Continue For
                 End If
 
                 'Set ending node of start pipe
