@@ -131,6 +131,7 @@ Partial Friend Class AS_HeatTransferUC
 		Dim TheNode As System.Windows.Forms.TreeNode
 		Dim TVW_Empty As Boolean
 		Dim GeneralTextBoxForm As New General_Textbox_Form
+		Try
 
 		'20070919 condensed add button to one call because process of building a fluid object is now standard
 
@@ -297,6 +298,9 @@ Partial Friend Class AS_HeatTransferUC
 
 		Exit Sub
 
+		Finally
+			GeneralTextBoxForm.Dispose()
+		End Try
 	End Sub
 
 	Private Sub BTN_Calculate_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_Calculate.Click
