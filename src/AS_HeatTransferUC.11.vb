@@ -99,8 +99,8 @@ Partial Friend Class AS_HeatTransferUC
             'since we don't display slurry density or viscosity for the
             'Adv Slurry case, must recompute the fluid density and viscosity to reflect the solids effect
             'for use in TXT_SlurryDensityAdv.Text and TXT_SlurryViscosityAdv.Text
-            DensitySI = CurrentFluidObj.GetSolidEffect(GlobalDeclarations.fluidPropertyTypeEnum.fluidPropertyDensity, DensitySI, "lbm/ft3", TemperatureSI, "deg. R")
-            ViscositySI = CurrentFluidObj.GetSolidEffect(GlobalDeclarations.fluidPropertyTypeEnum.fluidPropertyViscosity, ViscositySI, "lbm/s-ft", TemperatureSI, "deg. R")
+            DensitySI = CurrentFluidObj.GetSolidEffect(GlobalDeclarations.fluidPropertyTypeEnum.fluidPropertyDensity, DensitySI / Units_Mod.Convert_From_lbm_ft3(DensityUnits), "lbm/ft3", TemperatureSI, "deg. R")
+            ViscositySI = CurrentFluidObj.GetSolidEffect(GlobalDeclarations.fluidPropertyTypeEnum.fluidPropertyViscosity, ViscositySI / Units_Mod.Convert_From_lbm_p_sec_ft(ViscosityUnits), "lbm/s-ft", TemperatureSI, "deg. R")
 
             TXT_SlurryDensityAdv.Text = CommonStrings.ToSTR(DensitySI * Units_Mod.Convert_From_lbm_ft3(CMB_DensityUnits.Text))
             TXT_SlurryViscosityAdv.Text = CommonStrings.ToSTR(ViscositySI * Units_Mod.Convert_From_lbm_p_sec_ft(CMB_ViscosityUnits.Text))
@@ -237,12 +237,14 @@ Partial Friend Class AS_HeatTransferUC
                 Case 6, 7
                     index = 0 : ProjectFluidExists = True
                     For Each refpropfluid As Long In RefProp.FluidIRsNotFound
+                        For index = 0 To TVW_ProjectFluids.Nodes.Count - 1
                         If TVW_ProjectFluids.Nodes(index).Name.Contains(CStr(refpropfluid)) Then
                             errorString = AFTAppName & " cannot find the fluid """ & TVW_ProjectFluids.Nodes(index).Text & """ in the REFPROP fluid directory. " &
                             "Either the fluid file is corrupt, missing, or the data in the file has changed. Please remove and reselect the fluids."
                             ShowMessage(errorString, MessageBoxButtons.OK, MessageBoxIcon.Error, Me, HelpSource.HelpEnum.NONE, MessageBoxDefaultButton.Button1, Nothing, 0)
                             ProjectFluidExists = False
                         End If
+                        Next index
                     Next
                     If ProjectFluidExists = False Then Exit Sub
             End Select
