@@ -133,8 +133,8 @@ Partial Friend Class AS_HeatTransferUC
         Dim MessageToDisplay As String
         Dim Response As DialogResult
 
-        selectedNode = TVW_ProjectFluids.SelectedNode.Index()
-        If Err.Number > 0 Then
+        If TVW_ProjectFluids.SelectedNode IsNot Nothing Then selectedNode = TVW_ProjectFluids.SelectedNode.Index()
+        If TVW_ProjectFluids.SelectedNode Is Nothing OrElse Err.Number > 0 Then
 
             'No fluids are selected to be removed
             MessageToDisplay = "No fluid is selected. Cannot remove."
