@@ -386,7 +386,7 @@ Partial Friend Class AS_HeatTransferUC
             ElseIf CurrentFluidObj.FluidType = GlobalDeclarations.fltPropertyDatabaseEnum.fltUnknownDatabase Then
                 ' An unknown-database fluid is given "User Specified" as its name and alias when
                 ' they are empty or "None".
-                If String.IsNullOrEmpty(CurrentFluidObj.FluidName) = True Or CurrentFluidObj.FluidNameAlias = "None" Then CurrentFluidObj.FluidName = "User Specified"
+                If String.IsNullOrEmpty(CurrentFluidObj.FluidName) = True Or CurrentFluidObj.FluidName = "None" Then CurrentFluidObj.FluidName = "User Specified"
                 If String.IsNullOrEmpty(CurrentFluidObj.FluidNameAlias) = True Or CurrentFluidObj.FluidNameAlias = "None" Then CurrentFluidObj.FluidNameAlias = "User Specified"
                 SetAliasName(CurrentFluidObj.FluidName, CurrentFluidObj.FluidNameAlias)
                 TXT_Alias.Text = GetAliasName(CurrentFluidObj.FluidName)
@@ -572,9 +572,9 @@ Partial Friend Class AS_HeatTransferUC
                                     TXT_ViscModelValue_n.Text = ToSTR(.ViscModelValue(viscModelConsts.viscHerschelBulkley_N))
                                 End If
                             End If
-                            ' The HB value is looked up with the second constant's units.
-                            If UnitsExist(.ViscosityConstantUnits(2)) Then
-                                If CMB_ViscModelUnits_HB.Change_ComboBox_ListIndex(.ViscosityConstantUnits(2)) Then
+                            ' The HB value is looked up with the third constant's units.
+                            If UnitsExist(.ViscosityConstantUnits(3)) Then
+                                If CMB_ViscModelUnits_HB.Change_ComboBox_ListIndex(.ViscosityConstantUnits(3)) Then
                                     TXT_ViscModelValue_HB.Text = ToSTR(.ViscModelValue(viscModelConsts.viscHerschelBulkley_HB))
                                 End If
                             End If
