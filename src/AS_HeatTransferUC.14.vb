@@ -67,6 +67,9 @@ Partial Friend Class AS_HeatTransferUC
     LBL_Optional.visible = False
     LBL_PlasticViscosity.visible = False
     BTN_EnterScaledData.visible = False
+    LBL_ViscModelValue_HB.visible = False
+    TXT_ViscModelValue_HB.visible = False
+    CMB_ViscModelUnits_HB.visible = False
 
     ' Rheological calculation starts disabled. Only power law and Bingham enable it again. The
     ' calculation button stays disabled for every model here.
