@@ -62,6 +62,8 @@ Partial Friend Class AS_HeatTransferUC
         TAbsDbl = ConvertTemperature(TSingle, CMB_TemperatureUnits.Text)
         If Not IsLDBFluid() Then
             PabsDbl = ConvertPressure(PmpaSingle, CMB_PressureUnits.Text)
+        Else
+            PabsDbl = PmpaSingle
         End If
 
         ' The Chempak fluid is saved first. If that leaves no project fluids, there is nothing to
