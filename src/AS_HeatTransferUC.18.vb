@@ -855,16 +855,18 @@ Partial Friend Class AS_HeatTransferUC
                                                 Cursor.Current = Cursors.Default
                                                 resp = .ShowDialog
                                             End With
+                                            Dim chosenOption = OptionForm.OptChosen
+                                            OptionForm.Dispose()
 
                                             ' OptChosen is zero-based: 0 updates this pipe only, 1
                                             ' updates all pipes, 2 cancels. Cancel and option 3
                                             ' set CancelXfer and leave before
                                             ' HTData.SyncInternalData and before LocalPipeObj is
                                             ' cleared.
-                                            If resp = Windows.Forms.DialogResult.Cancel Or OptionForm.OptChosen = 2 Then
+                                            If resp = Windows.Forms.DialogResult.Cancel Or chosenOption = 2 Then
                                                 CancelXfer = True
                                                 Exit Sub
-                                            ElseIf OptionForm.OptChosen = 0 Then
+                                            ElseIf chosenOption = 0 Then
                                                 ShowMessage("Please enter a new mixture name.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Me)
 
                                                 Dim newName As String
@@ -881,10 +883,12 @@ Partial Friend Class AS_HeatTransferUC
 
                                                     If resp2 = Windows.Forms.DialogResult.Cancel Then
                                                         BTN_Cancel_Click(BTN_Cancel, New System.EventArgs())
+                                                        GeneralTextForm.Dispose()
                                                         Exit Sub
                                                     End If
                                                     newName = GeneralTextForm.TXT_Name.Text.Trim
                                                 Loop While String.IsNullOrEmpty(newName)
+                                                GeneralTextForm.Dispose()
 
                                                 ' The alias follows the rename only when it equalled
                                                 ' the old name, so an alias the user set separately
@@ -900,7 +904,7 @@ Partial Friend Class AS_HeatTransferUC
                                                 .ProjectFluid(.NumberOfProjectFluids) = CurrentFluidObj
                                                 PipeFluidObjectIndex = .NumberOfProjectFluids
 
-                                            ElseIf OptionForm.OptChosen = 1 Then
+                                            ElseIf chosenOption = 1 Then
                                                 ' Replacing the shared slot in place makes every
                                                 ' pipe that uses this index see the new mixture.
                                                 .ProjectFluid(PipeFluidObjectIndex) = CurrentFluidObj
@@ -945,6 +949,11 @@ Partial Friend Class AS_HeatTransferUC
                                             ' example, with a count of 5 and tmpIndex 3, slot 3
                                             ' receives fluid 5 and the count drops to 4.
                                             .ProjectFluid(tmpIndex) = .ProjectFluid(.NumberOfProjectFluids)
+                                            For PipeInd = 1 To MaxPipeIndex
+                                                If PipeObj(PipeInd).FluidIndex = .NumberOfProjectFluids Then
+                                                    PipeObj(PipeInd).FluidIndex = tmpIndex
+                                                End If
+                                            Next PipeInd
                                         End If
 
                                         .NumberOfProjectFluids -= 1
