@@ -133,6 +133,7 @@ Partial Class AS_HeatTransferUC
     Private Sub CalcChempakTempLimits()
 
         Dim ErrorCode As Integer
+        Dim MaxErrorCode As Integer
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         Dim PressureInCompUnits As Single
         Dim PressureInSIUnits As Double
@@ -161,8 +162,8 @@ Partial Class AS_HeatTransferUC
         SystemData.InterpolationAccuracy = GetOption(FRM_PropertyAccuracy)
 
         If IsLDBFluid() Then
-            ' ErrorCode is one variable shared by the max and min lookups, so the test below sees
-            ' whatever the last call left in it.
+            ' ErrorCode is shared by the max and min lookups; the max lookup's code is kept
+            ' separately and used when the min lookup reports none.
             TempMaxTemperature = AFTGetChempakPropertyPT(1, PressureInSIUnits, 0, 1, ErrorCode, 0)
         Else
 
@@ -174,12 +175,15 @@ Partial Class AS_HeatTransferUC
 
         End If
 
+        MaxErrorCode = ErrorCode
         If Phase = 0 Then
             TempMinTemperature = AFTGetChempakPropertyPT(1, PressureInSIUnits, 0, 2, ErrorCode, Phase)
         ElseIf Phase = 1 Then
             TempMinTemperature = AFTGetChempakPropertyPT(1, PressureInSIUnits, 0, -1, ErrorCode, Phase)
         End If
+        If ErrorCode = 0 Then ErrorCode = MaxErrorCode
 
+        SystemData.InterpolationAccuracy = oldPropertyAccuracy
         If ErrorCode > 0 Then
             ChempakError(ErrorCode)
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -196,7 +200,6 @@ Partial Class AS_HeatTransferUC
                     End With
             End Select
         Else
-            SystemData.InterpolationAccuracy = oldPropertyAccuracy
             TempMaxTemperature = ConvertTemperature(TempMaxTemperature, "", PreferredUnits(7))
             TempMinTemperature = ConvertTemperature(TempMinTemperature, "", PreferredUnits(7))
             UpdateTemperatureRange()
