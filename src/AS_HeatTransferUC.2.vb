@@ -293,7 +293,7 @@ Partial Friend Class AS_HeatTransferUC
                     TXT_Viscosity.Top = 137
                     CMB_ViscosityUnits.Top = 137
 
-                    LBL_VaporPressure.Top = 172
+                    LBL_VaporPressure.Top = 181
                     TXT_VaporPressure.Top = 176
                     CMB_VaporPressureUnits.Top = 176
 
