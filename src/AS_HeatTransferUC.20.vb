@@ -56,9 +56,8 @@ Partial Friend Class AS_HeatTransferUC
             Case fluidtypeEnum.fluidtypeHTFMixture
                 'Use cached max ranges, which are static per Mix.
                 If ConvertTemperature(TempMaxTemperature, ParameterData.PreferredUnits(UnitsEnum.UnitsTemperature), "") > 0 Then
-                    ' This test has no Math.Abs, so any minimum at or below 0.05, negative ones
-                    ' included, is shown as 0.0.
-                    If TempMinTemperature > 0.05 Then
+                    ' A minimum within 0.05 of zero is shown as 0.0.
+                    If Math.Abs(TempMinTemperature) > 0.05 Then
                         LBL_TempRange.Text = "Range: " & Format(TempMinTemperature, "#####.##").Trim & " to " & Format(TempMaxTemperature, "#####.##").Trim & " " & ParameterData.PreferredUnits(UnitsEnum.UnitsTemperature)
                     Else
                         LBL_TempRange.Text = "Range: 0.0 to " & Format(TempMaxTemperature, "#####.##").Trim & " " & ParameterData.PreferredUnits(UnitsEnum.UnitsTemperature)
@@ -272,7 +271,6 @@ Partial Friend Class AS_HeatTransferUC
 
                     End If
                 End If
-                TXT_ViscModelValue_n.Text = ToSTR(do_N_Single)
             End If
         End If
 
