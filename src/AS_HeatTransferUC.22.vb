@@ -193,7 +193,10 @@ Partial Friend Class AS_HeatTransferUC
 
         With ScaledDataForm
             .SetupFormBeforeLoad()
-            .ShowDialog()
+            If .ShowDialog() <> Windows.Forms.DialogResult.OK Then
+                .Dispose()
+                Exit Sub
+            End If
 
         End With
 
@@ -231,6 +234,8 @@ Partial Friend Class AS_HeatTransferUC
             CurrentFluidObj.NSLScaleSize = "None"
             CurrentFluidObj.NSLScaleMaterialType = "None"
         End If
+
+        ScaledDataForm.Dispose()
 
     End Sub
 
@@ -518,6 +523,7 @@ Partial Friend Class AS_HeatTransferUC
         If PAmbientTableRawData = Windows.Forms.DialogResult.OK Then
             PAmbientTable.XferGridRawData(mvarLocalPAmbientTable, 1, -1)
         End If
+        PAmbientTable.Dispose()
     End Sub
 
     Private Sub BTN_ATKFInfo_Click(sender As Object, e As EventArgs) Handles BTN_ATKFInfo.Click
