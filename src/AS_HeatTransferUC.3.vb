@@ -387,7 +387,7 @@ Partial Friend Class AS_HeatTransferUC
                 LBL_Optional_BulkModulus.Visible = False
                 BTN_VariableG.Visible = False
                 SSTab.SelectedIndex = 0
-                OPT_Database_BayerLiquor.Visible = False
+                OPT_Database_BayerLiquor.Visible = EnableJalbeliaFeatures
                 FRM_BayerLiquor.Visible = False
 
                 OPT_PropertyVariation_HT.Visible = False
