@@ -362,7 +362,7 @@ Partial Class AS_HeatTransferUC
       Else
         OPT_SolidMCalc_User.Checked = True
         If OPT_SlurryCalcMethod_Minimal.Checked = False Then
-          OPT_SolidMCalc_Calculated.Enabled = True
+          OPT_SolidMCalc_User.Enabled = True
         End If
 
         TXT_SolidM.Text = SolidObj.MExponent.ToSTR()
