@@ -40,7 +40,7 @@ Partial Friend Class AS_HeatTransferUC
 
                 Case solidsourceEnum.solidsourceNone
                     OPT_SolidSource_NoSolids.Checked = True
-                    CMB_VSMCalcMethod.SelectedItem = 0
+                    CMB_VSMCalcMethod.SelectedIndex = 0
 
                 Case solidsourceEnum.solidsourceUser
                     With .FluidSolid
