@@ -212,10 +212,10 @@ Partial Friend Class AS_HeatTransferUC
                 .SetSolidFractions(Pressure, Temperature)
 
                 'Set viscosity overrides
-                If FormDisplayMode = formmodeEnum.formmodeSimpleSlurry Then
+                If FormDisplayMode = formmodeEnum.formmodeSimpleSlurry Or SlurryMode() = slurrymodeEnum.slurrymodeJalbelia Then
                     ' The override needs both the box checked and a value above zero. An empty or
-                    ' zero entry sends no override. Simple-slurry mode reads the simple fields,
-                    ' and every other mode reads the advanced fields.
+                    ' zero entry sends no override. Simple-slurry mode and Jalbelia mode read the
+                    ' simple fields, and every other mode reads the advanced fields.
                     If CHK_SlurryViscosityOverride.CheckState = System.Windows.Forms.CheckState.Checked And CSingle(TXT_SlurryViscosity.Text, False, False) > 0 Then
                         .OverrideViscosity = -1
                         .NewViscosity = CSingle(TXT_SlurryViscosity.Text, False, False)
@@ -619,9 +619,13 @@ Partial Friend Class AS_HeatTransferUC
         ans = myfrm.ShowDialog
         ' Any other result leaves SystemData.VariableGTable unchanged, because the grid is copied
         ' back only on OK.
-        If ans <> Windows.Forms.DialogResult.OK Then Exit Sub
+        If ans <> Windows.Forms.DialogResult.OK Then
+            myfrm.Dispose()
+            Exit Sub
+        End If
 
         myfrm.XferGridRawData(SystemData.VariableGTable, 1, 1)
+        myfrm.Dispose()
 
     End Sub
 
