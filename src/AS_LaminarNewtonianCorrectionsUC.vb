@@ -212,6 +212,7 @@ Public Class AS_LaminarNewtonianCorrectionsUC
         Dim OldBandsUsed As Integer
         Dim OldATRF As Boolean
         Dim OldATRFMethod As Integer
+        Dim OldApplied As Boolean
 
         Try
             ' Button2 (No) is the default, so pressing Enter does not overwrite the user defaults.
@@ -229,6 +230,7 @@ Public Class AS_LaminarNewtonianCorrectionsUC
                     OldBandsUsed = .KCorrectForNonnewtonianJctsUsed
                     OldATRF = .UseATKFInTurbulent
                     OldATRFMethod = .ATKFMethod
+                    OldApplied = .KCorrectForNonnewtonianApplied
                 End With
 
                 TransferATKFInfo()
@@ -240,6 +242,7 @@ Public Class AS_LaminarNewtonianCorrectionsUC
                     .KCorrectForNonnewtonianJctsUsed = OldBandsUsed
                     .UseATKFInTurbulent = OldATRF
                     .ATKFMethod = OldATRFMethod
+                    .KCorrectForNonnewtonianApplied = OldApplied
                 End With
 
                 Cursor.Current = Cursors.Default
