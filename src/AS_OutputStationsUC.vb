@@ -157,6 +157,7 @@ Public Class AS_OutputStationsUC
                     FindClosestPipeStation(TempPip(2), TempStnDist, TempStn(2), ClosestStationDist)
                     SetType = 2
                 End If
+                MatchStart = False
                 If SetType > 1 Then
                     ' MatchStart is True when both ends of the force set lie on the same pipe. The
                     ' branches below then output that pipe's far boundary too.
@@ -288,13 +289,13 @@ Public Class AS_OutputStationsUC
                                 'Add the station if it is not there
                                 IX = 3
                                 Match = False
+                                Dim matchZero As Boolean = False
+                                Dim matchNS As Boolean = False
                                 ' Walks station columns 3 to 7. It stops at a column already
                                 ' holding the station, or after the station is written into a None
                                 ' cell.
                                 While IX <= 7 And Not Match
                                     If MatchStart Then
-                                        Dim matchZero As Boolean = False
-                                        Dim matchNS As Boolean = False
                                         'Change to most general if one of the stations matches
                                         If .TextMatrix(Row, IX) = NoneString Then
                                             If Not matchZero Then
@@ -343,8 +344,8 @@ Public Class AS_OutputStationsUC
                                     Incr(IX)
                                 End While
                                 If IX > 7 Then
-                                    'Add to column 1
-                                    .TextMatrix(Row, 1) = GetPipeSectionOutfileText(Section.CUSTOM)
+                                    'Add to column 2
+                                    .TextMatrix(Row, 2) = GetPipeSectionOutfileText(Section.CUSTOM)
                                 End If
                             Case Else
                                 Continue For
@@ -650,6 +651,7 @@ Public Class AS_OutputStationsUC
         SpecialFormCancelled = FormWasCancelled(SpecialForm)
         If SpecialFormCancelled Then
             'The Cancel button was pressed, Do not alter selections
+            SpecialForm.Dispose()
             Exit Sub
         End If
         With GRD_PipeSections
@@ -662,6 +664,7 @@ Public Class AS_OutputStationsUC
                 End If
             Next Row
         End With
+        SpecialForm.Dispose()
         UpdateFileSizeEstimation()
     End Sub
 
