@@ -191,7 +191,7 @@ Public Class AS_PFAPulsationSetupUC
                     TXT_FilterRippleAllowed.Text = ""
                 End If
             Else
-                CHK_Filtering.Checked = False
+                CHK_Filtering.Checked = Not ShowPFAFilterOption
                 CHK_Filtering_CheckedChanged(CHK_Filtering, Nothing)
             End If
             ' The order is selected even when filtering is off, so turning filtering on shows the
@@ -331,7 +331,7 @@ Public Class AS_PFAPulsationSetupUC
             End If
 
             'Get the filtering data
-            If CHK_Filtering.Checked Or ShowPFAFilterOption Then
+            If CHK_Filtering.Checked Or Not ShowPFAFilterOption Then
                 .PFAUseFiltering = True
                 .PFAFilterType = CMB_FilterType.AFTListSelectedValue
                 .PFAFilterOrder = CMB_FilterOrder.AFTListSelectedValue
@@ -473,7 +473,7 @@ Public Class AS_PFAPulsationSetupUC
     Private Sub TXT_CutoffFreqPDPumpNumHeads_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXT_CutoffFreqPDPumpNumHeads.Leave
         ' Only a change in head count sets ChangeHarmonicHeaders. Leaving the box with the same
         ' value does not.
-        If TXT_CutoffFreqPDPumpNumHeads.Text.Length > 0 AndAlso CDbl(TXT_CutoffFreqPDPumpNumHeads.Text) <>
+        If TXT_CutoffFreqPDPumpNumHeads.Text.Length > 0 AndAlso IsNumeric(TXT_CutoffFreqPDPumpNumHeads.Text) AndAlso CDbl(TXT_CutoffFreqPDPumpNumHeads.Text) <>
             PFAParameters.PFAPumpNumHeads Then
             'reset the flag for harmonic headers
             ChangeHarmonicHeaders = True
@@ -651,7 +651,7 @@ Public Class AS_PFAPulsationSetupUC
             End If
         Else
             PIC_StopTimeUndefined.Visible = False
-            PIC_PulseJctUndefined.Visible = False
+            PIC_PulseJctUndefined.Visible = (CMB_PulseLocation.Items.Count = 0)
             ' The upper limit is the stop time converted into the units chosen for the start time.
             ' For example, with a conversion factor of 60, a stop time of 2 allows start times up
             ' to 120.
