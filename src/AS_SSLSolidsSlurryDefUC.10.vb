@@ -43,7 +43,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 
                     OPT_SolidSource_NoSolids.Checked = True
 
-                    CMB_VSMCalcMethod.SelectedItem = 0
+                    CMB_VSMCalcMethod.SelectedIndex = 0
 
                     Dim ConcTypeIndex As Integer
 
@@ -337,7 +337,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
                     Else
                         CHK_SolidD100Override.Checked = False
                         If TempSolid.d100 > 0.0# Then TXT_SolidD100.Text = ToSTR(TempSolid.d100)
-                        SolidUnitsOK = Change_ComboBox_ListIndex(CMB_SolidD100Units, TempSolid.d50d85Units, False, False, False)
+                        SolidUnitsOK = Change_ComboBox_ListIndex(CMB_SolidD100Units, TempSolid.d100Units, False, False, False)
                     End If
 
                     Select Case TempSolid.MeshType
