@@ -130,7 +130,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
                         End With
                     Else
                         .OverrideD85 = 0
-                        .NewD50Value = 0.0#
+                        .NewD85Value = 0.0#
                         With .FluidSolid
                             .d85 = 0.0#
                             .OverrideD85 = 0
