@@ -171,8 +171,8 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
         ElseIf FormDisplayMode = formmodeEnum.formmodeAdvancedSlurry Then
             ChangingProperties = True
             Call TransferSolidsInfo(CSng(RefPropPres), CSng(RefPropTemp))
-            Density = CSng(CurrentFluidObj.GetSolidEffect(fluidPropertyTypeEnum.fluidPropertyDensity, Density, "lbm/ft3", RefPropTemp, "deg. R"))
-            Viscosity = CSng(CurrentFluidObj.GetSolidEffect(fluidPropertyTypeEnum.fluidPropertyViscosity, Viscosity, "lbm/s-ft", RefPropTemp, "deg. R"))
+            Density = CSng(CurrentFluidObj.GetSolidEffect(fluidPropertyTypeEnum.fluidPropertyDensity, Density / Units_Mod.Convert_From_lbm_ft3(DensUnits), "lbm/ft3", RefPropTemp, "deg. R"))
+            Viscosity = CSng(CurrentFluidObj.GetSolidEffect(fluidPropertyTypeEnum.fluidPropertyViscosity, Viscosity / Units_Mod.Convert_From_lbm_p_sec_ft(ViscUnits), "lbm/s-ft", RefPropTemp, "deg. R"))
             TXT_SlurryDensityAdv.Text = CommonStrings.ToSTR(Density * Units_Mod.Convert_From_lbm_ft3(CMB_DensityUnits.Text))
             TXT_SlurryViscosityAdv.Text = CommonStrings.ToSTR(Viscosity * Units_Mod.Convert_From_lbm_p_sec_ft(CMB_ViscosityUnits.Text))
             TXT_SlurryVaporPressureAdv.Text = TXT_VaporPressure.Text
