@@ -512,7 +512,7 @@ Partial Class AS_Fluid_LiquidUC
             ' down.
             While (.SelectedNode.Nodes.Count <> 0)
                 FullFluidName = .SelectedNode.Nodes.Item(0).Text
-                RemoveAlias(FullFluidName)
+                RemoveAlias(RemoveEndParentheticalString(FullFluidName))
                 .SelectedNode.Nodes.Item(0).Text = FullFluidName
                 .Nodes.Remove(.SelectedNode.Nodes(0))
             End While

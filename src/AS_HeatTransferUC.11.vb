@@ -660,7 +660,7 @@ Partial Friend Class AS_HeatTransferUC
             ' Children go before the parent so each component alias is released.
             While .SelectedNode.Nodes.Count
                 Dim ChildNode As TreeNode = .SelectedNode.Nodes(0)
-                RemoveAlias(ChildNode.Text)
+                RemoveAlias(CommonStrings.RemoveEndParentheticalString(ChildNode.Text))
                 .Nodes.Remove(.SelectedNode.Nodes(0))
             End While
             Dim SelectedNode As TreeNode = .SelectedNode

@@ -128,7 +128,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 			'UPGRADE_WARNING: Couldn't resolve default property of object .SelectedNode.Nodes.Item().Text. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 			Do While .SelectedNode.Nodes.Count <> 0
 				' Each alias is dropped before its node goes, so no alias outlives its fluid.
-				RemoveAlias(.SelectedNode.Nodes.Item(0).Text)
+				RemoveAlias(RemoveEndParentheticalString(.SelectedNode.Nodes.Item(0).Text))
 				.Nodes.Remove(.SelectedNode.Nodes.Item(0))
 			Loop 
 			RemoveAlias(.SelectedNode.Text)
@@ -274,6 +274,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 		Dim sel_nd As Integer
 		
 		
+		On Error Resume Next
 		sel_nd = TVW_ProjectFluids.SelectedNode.Index
 		
 		If Err.Number > 0 Then
@@ -282,6 +283,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 			ShowMessage(Msg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Me)
 			Exit Sub
 		End If
+		On Error GoTo 0
 		
 		If EXE_Mode = True Then
 			On Error Resume Next
