@@ -328,7 +328,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 				TXT_Alias.Text = GetAliasName(.FluidNameAlias)
 			ElseIf .FluidType = 0 Then 
 				'specified fluids...
-				If String.IsNullOrEmpty(.FluidName) Or .FluidNameAlias = "None" Then .FluidName = "User Specified"
+				If String.IsNullOrEmpty(.FluidName) Or .FluidName = "None" Then .FluidName = "User Specified"
 				If String.IsNullOrEmpty(.FluidNameAlias) Or .FluidNameAlias = "None" Then .FluidNameAlias = "User Specified"
 				Call SetAliasName(.FluidName, .FluidNameAlias)
 				TXT_Alias.Text = GetAliasName(.FluidName)
