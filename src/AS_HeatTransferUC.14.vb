@@ -479,7 +479,7 @@ Partial Friend Class AS_HeatTransferUC
               MyItem = New System.Windows.Forms.ListViewItem
               MyItem.Text = .FluidName
               MyItem.Tag = .DBSourceNum
-              MyItem.Tag = "n" & CommonStrings.ToSTR(LocalListView.Items.Count - 1)
+              MyItem.Tag = "n" & CommonStrings.ToSTR(LocalListView.Items.Count)
               LocalListView.Items.Add(MyItem)
             End If
 

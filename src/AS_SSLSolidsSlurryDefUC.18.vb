@@ -359,7 +359,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
                             L = New System.Windows.Forms.ListViewItem
                             L.Text = .FluidName
                             L.Tag = .DBSourceNum
-                            L.Tag = "n" & CommonStrings.ToSTR(LocalListView.Items.Count - 1)
+                            L.Tag = "n" & CommonStrings.ToSTR(LocalListView.Items.Count)
                             'UPGRADE_WARNING: Couldn't resolve default property of object LocalListView.Items.Add(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                             LocalListView.Items.Add(L)
                         End If

@@ -394,7 +394,7 @@ Partial Class AS_Fluid_LiquidUC
                             'SAVE THE CUSTOM FLUID NAME AS THE TAG PROPERTY
                             'SO IT WILL BE EASY TO GET IT BACK LATER WHEN
                             '(IF NEEDED).
-                            NewListItem.Tag = "n" & ToSTR(LocalListView.Items.Count - 1)
+                            NewListItem.Tag = "n" & ToSTR(LocalListView.Items.Count)
 
                             LocalListView.Items.Add(NewListItem)
                         End If
