@@ -142,6 +142,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
         ' shown while the user works in it.
         Cursor.Current = Cursors.Default
         CreateFrm.ShowDialog()
+        CreateFrm.Dispose()
 
         ' After the dialog closes, the first fluid is selected and NodeClick is replayed so that
         ' the button states match the new tree. With an empty tree, only Create stays available
@@ -186,6 +187,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
         Cursor.Current = Cursors.Default
 
         EditMixtureFrm.ShowDialog()
+        EditMixtureFrm.Dispose()
         EditMixtureFrm = Nothing
 
         ' Reset change of properties flag
