@@ -210,7 +210,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
                     LBL_Viscosity.Top = 144
                     TXT_Viscosity.Top = 137
                     CMB_ViscosityUnits.Top = 137
-                    LBL_VaporPressure.Top = 172
+                    LBL_VaporPressure.Top = 181
                     TXT_VaporPressure.Top = 176
                     CMB_VaporPressureUnits.Top = 176
                     TXT_SlurryDensityAdv.Top = TXT_Density.Top
