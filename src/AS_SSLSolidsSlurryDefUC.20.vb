@@ -137,6 +137,8 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 
 		If IsLDBFluid = False Then
 			P1 = ConvertPressure(P, CMB_PressureUnits.Text)
+		Else
+			P1 = P
 		End If
 
 		' Call Chempak procedures
@@ -172,6 +174,8 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 		If ierror > 0 Then
 			message = ""
 			Call ChempakError(ierror, message, True)
+			ChangingProperties = False
+			ComponentData.SystemData.InterpolationAccuracy = Accuracy
 			' Restore Cursor to standard pointer
 			GoTo ExitSub
 		End If
