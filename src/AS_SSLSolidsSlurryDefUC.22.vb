@@ -327,6 +327,7 @@ Private Sub ShowSteamCalcTempLimits()
 		End If
 
 		If ObjError > 0 Then
+			SYSTEMDATA.InterpolationAccuracy = TmpInterpAcc
 			ChempakError(ObjError)
 			Cursor.Current = Cursors.Default
 
