@@ -351,7 +351,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 
             Case 4
                 If ConvertTemperature(TempMaxTemperature, ParameterData.PreferredUnits(7), "") > 0 Then
-                    If TempMinTemperature > 0.05 Then
+                    If Math.Abs(TempMinTemperature) > 0.05 Then
                         LBL_TempRange.Text = "Range: " & Format(TempMinTemperature, "#####.##").Trim & " to " & Format(TempMaxTemperature, "#####.##").Trim & _
                         " " & ParameterData.PreferredUnits(7)
                     Else
@@ -561,7 +561,6 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
                     End If
                 End If
             End If
-            TXT_ViscModelValue_n.Text = ToSTR(conv)
 
         End If
 
