@@ -138,6 +138,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
             ' The grid is written back to SystemData.VariableGTable only on OK.
             VariableGTableForm.XferGridRawData(SystemData.VariableGTable, 1, 1)
         End If
+        VariableGTableForm.Dispose()
     End Sub
 
     Private Sub CHK_SlurryViscosityOverride_CheckStateChanged(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles CHK_SlurryViscosityOverride.CheckStateChanged

@@ -615,6 +615,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
         If MsgAnswer = System.Windows.Forms.DialogResult.OK Then
             Call CallerForm.XferGridRawData(mvarLocalPAmbientTable, 1, -1)
         End If
+        CallerForm.Dispose()
     End Sub
 
     Private Sub BTN_ATKFInfo_Click(eventSender As Object, eventArgs As EventArgs) Handles BTN_ATKFInfo.Click
