@@ -168,9 +168,10 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
         Dim JctsUsedDeck As Integer
         Dim TurbulentDeck As Boolean
         Dim ATKFMethodDeck As Integer
+        Dim AppliedDeck As Boolean
 
         Try
-            ' The current model's five non-Newtonian fields are copied aside, the form values are
+            ' The current model's six non-Newtonian fields are copied aside, the form values are
             ' pushed into SystemData so the preferences writer sees them, and then the copies are
             ' put back. Saving defaults therefore leaves this model's settings as they were until
             ' OK is pressed.
@@ -185,18 +186,23 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
                     JctsUsedDeck = .KCorrectForNonnewtonianJctsUsed
                     TurbulentDeck = .UseATKFInTurbulent
                     ATKFMethodDeck = .ATKFMethod
+                    AppliedDeck = .KCorrectForNonnewtonianApplied
                     ' TransferATKFInfo only writes when mvarFormUsageType is 1; in any other usage
                     ' the preferences are written from the model's existing values.
-                    Call TransferATKFInfo()
-                    Call Write_INI_SystemDataPreferences()
-                    ' Only these five fields are restored; anything else TransferATKFInfo touches,
-                    ' such as KCorrectForNonnewtonianApplied, keeps the form's value.
-                    .KCorrectForNonnewtonian = ATKFDeck
-                    .KCorrectForNonnewtonianMethod = MethodDeck
-                    .KCorrectForNonnewtonianJctsUsed = JctsUsedDeck
-                    .UseATKFInTurbulent = TurbulentDeck
-                    .ATKFMethod = ATKFMethodDeck
-                    System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+                    Try
+                        Call TransferATKFInfo()
+                        Call Write_INI_SystemDataPreferences()
+                    Finally
+                        ' These six fields, including KCorrectForNonnewtonianApplied, are restored
+                        ' even when writing the preferences does not complete.
+                        .KCorrectForNonnewtonian = ATKFDeck
+                        .KCorrectForNonnewtonianMethod = MethodDeck
+                        .KCorrectForNonnewtonianJctsUsed = JctsUsedDeck
+                        .UseATKFInTurbulent = TurbulentDeck
+                        .ATKFMethod = ATKFMethodDeck
+                        .KCorrectForNonnewtonianApplied = AppliedDeck
+                        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+                    End Try
                 End With
                 With BTN_OK
                     If .Visible And .enabled Then .Focus()
@@ -215,6 +221,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
         Dim ATKFMethodDeck As Integer
         On Error GoTo ErrHandler
         Dim Status As Integer
+        Dim DecksSaved As Boolean = False
         ' In EXE_Mode errors are stepped over rather than sent to ErrHandler, so a failed read
         ' still runs the restore lines below.
         If EXE_Mode Then On Error Resume Next
@@ -232,6 +239,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
         JctsUsedDeck = ComponentData.SystemData.KCorrectForNonnewtonianJctsUsed
         TurbulentDeck = ComponentData.SystemData.UseATKFInTurbulent
         ATKFMethodDeck = ComponentData.SystemData.ATKFMethod
+        DecksSaved = True
         Call Read_INI_SystemDataPreferences(ComponentData.SystemData)
         Call LoadATKFInfo()
         ComponentData.SystemData.KCorrectForNonnewtonian = ATKFDeck
@@ -247,6 +255,15 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
         Exit Sub
 
 ErrHandler:
+        If DecksSaved Then
+            ComponentData.SystemData.KCorrectForNonnewtonian = ATKFDeck
+            ComponentData.SystemData.KCorrectForNonnewtonianMethod = MethodDeck
+            ComponentData.SystemData.KCorrectForNonnewtonianJctsUsed = JctsUsedDeck
+            ComponentData.SystemData.UseATKFInTurbulent = TurbulentDeck
+            ComponentData.SystemData.ATKFMethod = ATKFMethodDeck
+        End If
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+        Call ShowMessage(Err.GetException(), Me)
 
     End Sub
 
