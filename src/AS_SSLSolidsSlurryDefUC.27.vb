@@ -120,8 +120,8 @@ Partial Class AS_SSLSolidsSlurryDefUC : Inherits System.Windows.Forms.UserContro
                         End If
                     Else
                         ' A calculated M under Simplified is flagged on the M field itself. In the
-                        ' user branch this applies under any slurry model.
-                        If OPT_SolidMCalc_Calculated.Checked And Calculationsource = slurrycalcEnum.slurrycalcSimplified Then
+                        ' user branch this applies only for Wilson-Addie-Clift.
+                        If OPT_SolidMCalc_Calculated.Checked And Calculationsource = slurrycalcEnum.slurrycalcSimplified And (CMB_SlurryModel.SelectedValue = viscModelConsts.viscWilsonAddieClift) Then
                             Graphics.ShowControlUndefinedIcon(TXT_SolidM, ArrowDirection.Right, ToolTip1, "The Simplified slurry model requires a User Specified M Value.")
                         Else
                             Graphics.HideControlUndefinedIcon(TXT_SolidM)
