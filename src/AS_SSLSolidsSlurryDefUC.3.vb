@@ -12,14 +12,6 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
         Call SetFormStyles(Me, 0)
 
 
-        With BTN_OK
-            .Enabled = False
-            .Visible = False
-        End With
-
-        BTN_Cancel.Text = "Close"
-        LBL_ReadOnly.Visible = True
-
         If ScenarioMgr.ActiveScenario.ReadOnlyScenarioFlag > 0 Then
             With BTN_OK
                 .Enabled = False
