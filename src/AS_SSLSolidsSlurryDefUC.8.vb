@@ -294,8 +294,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 		CHK_SolidD50Override_CheckStateChanged(CHK_SolidD50Override, New System.EventArgs())
 		CHK_SolidD85Override.CheckState = System.Windows.Forms.CheckState.Unchecked
 		CHK_SolidD85Override_CheckStateChanged(CHK_SolidD85Override, New System.EventArgs())
-		CHK_SolidDensityOverride.CheckState = System.Windows.Forms.CheckState.Unchecked
-		CHK_SolidDensityOverride_CheckStateChanged(CHK_SolidDensityOverride, New System.EventArgs())
+		CHK_SolidBulkModulusOverride.CheckState = System.Windows.Forms.CheckState.Unchecked
 		
 		CHK_SolidTermVelParamOverride.CheckState = System.Windows.Forms.CheckState.Unchecked
 		CHK_SolidTermVelParamOverride_CheckStateChanged(CHK_SolidTermVelParamOverride, New System.EventArgs())
