@@ -279,7 +279,7 @@ Partial Class AS_SectioningUC
         Catch ex As Exception
             ShowMessage(ex, Nothing, "")
         End Try
-        Return True
+        Return False
     End Function
 
 
