@@ -312,6 +312,8 @@ Partial Friend Class AS_SectioningUC
                 ' stay in the grid, but no row is selected.
                 If NumberSectionErrors = 0 Then
                     Cursor.Current = System.Windows.Forms.Cursors.Default
+                    FormCancelGlobal.Close()
+                    InButtonSearch = False
                     If Not LoadFlag Then
                         Message = "Could not find any sectioning combinations which satisfy the search criteria. Please change the search criteria and try again."
                         ShowMessage(Message, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Me, HelpSource.HelpEnum.None, MessageBoxDefaultButton.Button1, Nothing, 0)
@@ -464,6 +466,8 @@ Partial Friend Class AS_SectioningUC
                     If PFAEnabled Then
                         SimulationDuration_UC1.Sectioning = False
                     End If
+                    FormCancelGlobal.Close()
+                    InButtonSearch = False
 
                     Exit Sub
                 End If
