@@ -248,7 +248,7 @@ Partial Friend Class AS_SectioningUC
 
                         If OPT_GridType_Staggered.Checked Then
                             'ensure number of sections for pipe is even #
-                            NumSections = NearLong(TimeofPipe, True) + 1
+                            NumSections = NearLong(TimeofPipe, True)
                             If IsEvenNumber(NumSections) = False Then CurrError = AllowableError * 10 'Set error=allowable error to kick out of combination.
                         End If
 
@@ -262,13 +262,13 @@ Partial Friend Class AS_SectioningUC
                     End If
 
                     AvgError += CurrError
+                    NumPipes += 1
 
                 End If
             End If
 
         Next PipeNum
 
-        NumPipes = MaxPipeIndex
         AvgError = 100 * AvgError / NumPipes
         MaxError *= 100
 
