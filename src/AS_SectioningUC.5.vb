@@ -445,6 +445,7 @@ Partial Friend Class AS_SectioningUC
     Private Sub OPT_GridType_Rectangular_CheckedChanged(sender As Object, e As EventArgs) Handles OPT_GridType_Rectangular.CheckedChanged
 
         If LoadFlag = True Then Exit Sub
+        If OPT_GridType_Rectangular.Checked = False Then Exit Sub
         BTN_Search.Enabled = True
         If LoadFlag = False Then ButtonFlash(True)
 
@@ -460,6 +461,7 @@ Partial Friend Class AS_SectioningUC
     Private Sub OPT_GridType_Staggered_CheckedChanged(sender As Object, e As EventArgs) Handles OPT_GridType_Staggered.CheckedChanged
 
         If LoadFlag = True Then Exit Sub
+        If OPT_GridType_Staggered.Checked = False Then Exit Sub
         BTN_Search.Enabled = True
         If LoadFlag = False Then ButtonFlash(True)
 
@@ -497,7 +499,7 @@ Partial Friend Class AS_SectioningUC
         GRD_Sectioning.Rows = 1
         LBL_NumSections.Text = ""
         LBL_TimeStep.Text = ""
-        If LoadFlag = False Then ButtonFlash(True)
+        If LoadFlag = False And TIM_ButtonFlash.Enabled = False Then ButtonFlash(True)
 
     End Sub
 
