@@ -346,9 +346,8 @@ Partial Friend Class AS_SectioningUC
         Else
 
             ShowPulse = True : ShowPulseFFT = True
-            ' The LPF graphs need filtering on and a positive ripple. A cutoff of zero still
-            ' passes this check.
-            If PFAParameters.PFAUseFiltering And PFAParameters.PFACutoffFrequency >= 0 And PFAParameters.PFAFilterRipple > 0 Then ShowLPF = True : ShowLPFFFT = True
+            ' The LPF graphs need filtering on, a positive cutoff and a positive ripple.
+            If PFAParameters.PFAUseFiltering And PFAParameters.PFACutoffFrequency > 0 And PFAParameters.PFAFilterRipple > 0 Then ShowLPF = True : ShowLPFFFT = True
 
             Dim RangeT As New Single
             RangeT = CSingle(Convert_From_seconds(TransientControl.TimeUnits), False, False)

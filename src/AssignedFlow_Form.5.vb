@@ -571,10 +571,10 @@ AfterTypeChecks:
             PlotPulse = True
             PlotPulseFFT = True
 
-            ' Filtered graphs are added only when filtering is on, the cutoff is not negative and
+            ' Filtered graphs are added only when filtering is on, the cutoff is positive and
             ' the ripple is positive. Otherwise only the pulse, normalized pulse and pulse
             ' spectrum are shown.
-            If ComponentData.PFAParameters.PFAUseFiltering And ComponentData.PFAParameters.PFACutoffFrequency >= 0 And ComponentData.PFAParameters.PFAFilterRipple > 0 Then
+            If ComponentData.PFAParameters.PFAUseFiltering And ComponentData.PFAParameters.PFACutoffFrequency > 0 And ComponentData.PFAParameters.PFAFilterRipple > 0 Then
                 PlotFilteredPulse = True
                 PlotFilteredPulseFFT = True
 
