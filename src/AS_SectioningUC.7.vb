@@ -348,7 +348,7 @@ Partial Class AS_SectioningUC
         If LoadFlag = True Then Exit Sub
 
         If OPT_OutFileFrequency_Selected.Checked = True Then
-            TransientControl.Frequency = DecimationFactor
+            If DecimationFactor > 0 Then TransientControl.Frequency = DecimationFactor Else TransientControl.Frequency = 1
         End If
     End Sub
     Private Sub GRD_Sectioning_MouseEnterCell(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles GRD_Sectioning.MouseEnterCell
