@@ -22,7 +22,7 @@ Public Class AS_SlurryModelUC
 
     Private Sub LoadSlurryMethodData()
 
-        With SystemData
+        With SlurryMethodData.LocalFluidData
 
             ' There is no Case Else, so a value outside the three methods leaves every method
             ' button unchecked.
