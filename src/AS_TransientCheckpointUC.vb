@@ -69,9 +69,9 @@ Public Class AS_TransientCheckpointUC
         CMB_PeriodicSteps.SelectedIndex = 0
         CMB_FinalSteps.SelectedIndex = 0
 
-        ' Values come from ComponentData.TransientControl, the same object TransferData writes
-        ' back to.
-        With ComponentData.TransientControl
+        ' Values come from CheckpointData. TransferData writes ComponentData.TransientControl and
+        ' then resyncs this copy from it.
+        With CheckpointData.hl
             CHK_CheckpointWriteAtEndOfRun.Checked = .CheckpointWriteAtEndOfRun
             TXT_CheckpointOnErrorFileLimit.Text = .CheckpointOnErrorFileLimit.ToString
 
