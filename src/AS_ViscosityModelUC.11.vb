@@ -87,8 +87,8 @@ Partial Friend Class AS_ViscosityModelUC
         ElseIf FormDisplayMode = formmodeEnum.formmodeAdvancedSlurry Then
             ' The solids routines receive the state in deg. R and psia, narrowed to Single.
             TransferSolidsInfo(CSng(dPressValue), CSng(dTempValue))
-            bDensity = CSng(CurrentFluidObj.GetSolidEffect(fluidPropertyTypeEnum.fluidPropertyDensity, bDensity, "lbm/ft3", dTempValue, "deg. R"))
-            bViscosity = CSng(CurrentFluidObj.GetSolidEffect(fluidPropertyTypeEnum.fluidPropertyViscosity, bViscosity, "lbm/s-ft", dTempValue, "deg. R"))
+            bDensity = CSng(CurrentFluidObj.GetSolidEffect(fluidPropertyTypeEnum.fluidPropertyDensity, bDensity / Convert_From_lbm_ft3(sDensUnits), "lbm/ft3", dTempValue, "deg. R"))
+            bViscosity = CSng(CurrentFluidObj.GetSolidEffect(fluidPropertyTypeEnum.fluidPropertyViscosity, bViscosity / Convert_From_lbm_p_sec_ft(sViscUnits), "lbm/s-ft", dTempValue, "deg. R"))
             TXT_SlurryDensityAdv.Text = ToSTR(bDensity * Convert_From_lbm_ft3(CMB_DensityUnits.Text))
             TXT_SlurryViscosityAdv.Text = ToSTR(bViscosity * Convert_From_lbm_p_sec_ft(CMB_ViscosityUnits.Text))
             ' The slurry vapor pressure mirrors the pure-fluid field, including the blank left
@@ -154,15 +154,16 @@ Partial Friend Class AS_ViscosityModelUC
 
         FLDForm = New DBManage_Fluid_Form()
         FLDForm.ShowDialog(Me)
+        FLDForm.Dispose()
 
 
         If GetFluidTypeFromForm() = 1 And TVW_ProjectFluids.Nodes.Count > 0 Then
             LoadFluidsIntoList(1, LVW_AvailableFluids, True)
 
-            ' FindItemWithText matches an item whose text begins with NodeText,
-            ' case-insensitively. A longer library name with the same prefix therefore counts as
+            ' FindItemWithText matches an item whose whole text equals NodeText,
+            ' case-insensitively. A longer library name with the same prefix does not count as
             ' found.
-            LVWItem = LVW_AvailableFluids.FindItemWithText(NodeText)
+            LVWItem = LVW_AvailableFluids.FindItemWithText(NodeText, True, 0, False)
             If LVWItem Is Nothing Then
                 msg = "Previously specified custom fluid '" & NodeText & "' is no longer in the library."
                 ShowMessage(msg, MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation, Me)
@@ -222,6 +223,7 @@ Partial Friend Class AS_ViscosityModelUC
                 Case 6, 7 'Ref Prop fluid 
                     I = 0
                     For Each IRno In RefProp.FluidIRsNotFound
+                        For I = 0 To TVW_ProjectFluids.Nodes.Count - 1
                         If TVW_ProjectFluids.Nodes(I).Name.Contains(IRno) Then
                             msg = AFTAppName & " cannot find the fluid " & QUOTE & TVW_ProjectFluids.Nodes(I).Text & QUOTE & " in the REFPROP fluid directory. " & _
                                 "Either the fluid file is corrupt, missing, " & _
@@ -230,6 +232,7 @@ Partial Friend Class AS_ViscosityModelUC
                             ShowMessage(msg, MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error, Me)
                             Invalid = True
                         End If
+                        Next I
                     Next
 
                     ' Closing is blocked only after every not-found message has been shown.
@@ -271,7 +274,7 @@ Partial Friend Class AS_ViscosityModelUC
                         System.Windows.Forms.MessageBoxDefaultButton.Button2)
                         If result = System.Windows.Forms.DialogResult.No Then
                             ' See which has the problem and set focus to that control
-                            If String.IsNullOrEmpty(TXT_Pressure.Text) Then
+                            If String.IsNullOrEmpty(TXT_Pressure.Text) And Not IsLDBFluid() Then
                                 With TXT_Pressure
                                     If .Enabled And .Visible Then .Focus()
                                 End With
