@@ -143,8 +143,8 @@ Partial Friend Class AS_ViscosityModelUC
 		Dim node_index As Integer
 		Dim ans As System.Windows.Forms.DialogResult
 		
-		node_index = TVW_ProjectFluids.SelectedNode.Index
-		If Err.Number > 0 Then
+		If TVW_ProjectFluids.SelectedNode IsNot Nothing Then node_index = TVW_ProjectFluids.SelectedNode.Index
+		If TVW_ProjectFluids.SelectedNode Is Nothing OrElse Err.Number > 0 Then
 			MsgString = "No fluid is selected. Cannot remove."
 			ShowMessage(MsgString, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation, Me, -1, System.Windows.Forms.MessageBoxDefaultButton.Button1, Nothing, 0)
 			Exit Sub
