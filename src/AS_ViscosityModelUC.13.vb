@@ -400,9 +400,9 @@ Partial Class AS_ViscosityModelUC
                     TXT_Alias.Text = GetAliasName(.FluidNameAlias)
                     'retain Alias Name when user exits w/o saving and enters back using FAD manager
                 ElseIf .FluidType = FluidTypeEnum.Unspecified Then
-                    ' An empty name, or an alias of "None", gives the name "User Specified". An
+                    ' An empty name, or a name of "None", gives the name "User Specified". An
                     ' empty alias, or one of "None", becomes "User Specified" too.
-                    If String.IsNullOrEmpty(.FluidName) Or .FluidNameAlias = "None" Then .FluidName = "User Specified"
+                    If String.IsNullOrEmpty(.FluidName) Or .FluidName = "None" Then .FluidName = "User Specified"
                     If String.IsNullOrEmpty(.FluidNameAlias) Or .FluidNameAlias = "None" Then .FluidNameAlias = "User Specified"
                     Call SetAliasName(.FluidName, .FluidNameAlias)
                     TXT_Alias.Text = GetAliasName(.FluidName)
@@ -590,8 +590,8 @@ Partial Class AS_ViscosityModelUC
                                         TXT_ViscModelValue_n.Text = ToSTR(.ViscosityConstant(2))
                                     End If
                                 End If
-                                If UnitsExist(.ViscosityConstantUnits(2)) Then
-                                    ChangedFlag = Change_ComboBox_ListIndex(CMB_ViscModelUnits_HB, .ViscosityConstantUnits(2), False, False, False)
+                                If UnitsExist(.ViscosityConstantUnits(3)) Then
+                                    ChangedFlag = Change_ComboBox_ListIndex(CMB_ViscModelUnits_HB, .ViscosityConstantUnits(3), False, False, False)
                                     If ChangedFlag Then
                                         TXT_ViscModelValue_HB.Text = ToSTR(.ViscosityConstant(3))
                                     End If
