@@ -80,7 +80,7 @@ Partial Friend Class AS_ViscosityModelUC
 
                 XMax = CSng(mvarLocalRheologicalData.GetMaxXValue)
                 XMin = CSng(mvarLocalRheologicalData.GetMinXValue)
-                If XMax <= 0 Or XMax > 1.0E+20 Then
+                If XMax > 0 And XMax <= 1.0E+20 Then
                     If XMax < 10000 Then
                         XMax = CSng(RoundNumber(XMax, 1, 1))
                     Else : XMax = CSng(RoundNumber(XMax, 1, 2))
@@ -664,7 +664,7 @@ Partial Friend Class AS_ViscosityModelUC
                         LocalListItem.Tag = LocalFluid.DBSourceNum
 
                         'unique ID key used for IFluid property, since fluids can be custom/duplicates
-                        LocalListItem.Tag = "n" & ToSTR(LocalListView.Items.Count - 1)
+                        LocalListItem.Tag = "n" & ToSTR(LocalListView.Items.Count)
 
                         LocalListView.Items.Add(LocalListItem)
                     End If
