@@ -355,6 +355,7 @@ Partial Friend Class AS_ViscosityModelUC
         Cursor.Current = Cursors.Default
 
         MixtureForm.ShowDialog()
+        MixtureForm.Dispose()
 
         ' The dialog may or may not have added a fluid. An empty tree re-enables Create; otherwise
         ' the first node is selected and refreshed.
@@ -402,6 +403,7 @@ Partial Friend Class AS_ViscosityModelUC
             Cursor.Current = Cursors.Default
             .ShowDialog()
         End With
+        MixtureForm.Dispose()
 
         ChempakInitializedFlag = False
 
