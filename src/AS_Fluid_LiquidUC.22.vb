@@ -33,6 +33,7 @@ Partial Friend Class AS_Fluid_LiquidUC
         If IsLDBFluid() = True Then Pressure = 500.0#
         ChempakTemperature = ConvertTemperature(Temp, CMB_TemperatureUnits.Text)
         If IsLDBFluid() = False Then ChempakPressure = ConvertPressure(Pressure, CMB_PressureUnits.Text)
+        If IsLDBFluid() = True Then ChempakPressure = Pressure
 
         ' The fluid is saved before the count check, so the selection is stored even when no
         ' calculation follows.

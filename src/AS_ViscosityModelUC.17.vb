@@ -38,6 +38,8 @@ Partial Friend Class AS_ViscosityModelUC
         CalcTR = ConvertTemperature(CalcT, CMB_TemperatureUnits.Text, "")
         If Not IsLDBFluid() Then
             CalcPR = ConvertPressure(CalcP, CMB_PressureUnits.Text, "", -1)
+        Else
+            CalcPR = CalcP
         End If
 
         '* Save current fluid data in project fluid array.
