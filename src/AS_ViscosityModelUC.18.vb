@@ -727,6 +727,8 @@ TRANSFERRESET:
                                                     If (resp = DialogResult.Cancel) Or (rdoOptions.OptChosen = 2) Then
                                                         'Clean up before exiting
                                                         CancelXfer = True
+                                                        rdoOptions.Dispose()
+                                                        frmTextEdit.Dispose()
                                                         Exit Sub
                                                     ElseIf rdoOptions.OptChosen = 0 Then
 
@@ -746,6 +748,8 @@ TryAgain:
                                                             ' the caller still sees False on this path.
                                                             If .ShowDialog() = Windows.Forms.DialogResult.Cancel Then
                                                                 BTN_Cancel_Click(BTN_Cancel, New System.EventArgs())
+                                                                rdoOptions.Dispose()
+                                                                frmTextEdit.Dispose()
                                                                 Exit Sub
                                                             Else
                                                                 FluidText = .TXT_Name.Text.Trim()
@@ -781,6 +785,7 @@ TryAgain:
                                                         ' mixture.
                                                         .ProjectFluid(PipeFluidObjectIndex) = CurrentFluidObj
                                                     End If
+                                                    rdoOptions.Dispose()
                                                 Else
                                                     .ProjectFluid(PipeFluidObjectIndex) = CurrentFluidObj
                                                 End If
@@ -956,6 +961,7 @@ TryAgain:
 
         'Do model sync... do not overwrite non-newtonian parameters as that info is taken care of
         ViscData.SyncInternalData()
+        frmTextEdit.Dispose()
 
     End Sub
 

@@ -435,6 +435,7 @@ Partial Friend Class AS_ViscosityModelUC
     DialogRes = PAmbientTableForm.ShowDialog()
     If DialogRes = System.Windows.Forms.DialogResult.OK Then PAmbientTableForm.XferGridRawData(mvarLocalPAmbientTable, eGridDataDirection.ToGrid, -1)
 
+    PAmbientTableForm.Dispose()
   End Sub
 
   Private Sub BTN_ATKFInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTN_ATKFInfo.Click
