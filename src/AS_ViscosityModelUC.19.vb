@@ -241,7 +241,7 @@ Partial Class AS_ViscosityModelUC
         PressureSI = Units_Mod.ConvertPressure(Pressure, _
                     CMB_PressureUnits.Text, "", -1)
         PressureRefPropSI = Units_Mod.ConvertPressure(Pressure, _
-                    CMB_PressureUnits.Text, "", -1)
+                    CMB_PressureUnits.Text, "psia", -1)
 
         'If user's mixture composition is not yet saved as a current fluid,
         'then do so now
@@ -444,7 +444,7 @@ Partial Class AS_ViscosityModelUC
         Select Case Index
 
             ' The property accuracy options appear only for index 3.
-            Case 0, 1, 4, 5, 6
+            Case 0, 1, 2, 4, 5, 6, 7
                 FRM_PropertyAccuracy.Visible = False
 
             Case 3
