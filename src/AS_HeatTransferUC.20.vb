@@ -321,7 +321,7 @@ Partial Friend Class AS_HeatTransferUC
 
             ' CheckedChanged fires for the button being unchecked as well, so the work runs only
             ' for the newly checked one.
-            If Not OPT_Database_AFTStandard.Checked Then Exit Sub
+            If Not OPT_Database_AFTStandard.Checked Or mblnRestoringLibrary Then Exit Sub
 
             If SlurryMode() = slurrymodeEnum.slurrymodeJalbelia Then
                 EnableControlsInContainer(Nothing, FRM_BayerLiquor, False, False, True)
@@ -346,9 +346,9 @@ Partial Friend Class AS_HeatTransferUC
                     Case solidsourceEnum.solidsourceNoSolids
                         OPT_SolidSource_NoSolids_CheckedChanged(OPT_SolidSource_NoSolids, New System.EventArgs())
                     Case solidsourceEnum.solidsourceUserDefinedMass
-                        OPT_SolidMCalc_User_CheckedChanged(OPT_SolidMCalc_User, New System.EventArgs())
+                        OPT_SolidSource_User_CheckedChanged(OPT_SolidSource_User, New System.EventArgs())
                     Case solidsourceEnum.solidsourceCalculateMass
-                        OPT_SolidMCalc_Calculated_CheckedChanged(OPT_SolidMCalc_Calculated, New System.EventArgs())
+                        OPT_SolidSource_Database_CheckedChanged(OPT_SolidSource_Database, New System.EventArgs())
                 End Select
 
             End If
@@ -363,12 +363,9 @@ Partial Friend Class AS_HeatTransferUC
                 ' and No is the default button.
                 Response = ShowMessage(msgTxt, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, Me, CType(-1, HelpSource.HelpEnum), System.Windows.Forms.MessageBoxDefaultButton.Button2, Nothing, CType(0, MessageBoxOptions))
                 If Response = DialogResult.No Then
-                    ' Declining reselects Chempak and leaves before the lists are cleared. The
-                    ' mixture and LastDatabaseChoice are kept.
-                    OPT_Database_Chempak.Checked = True
-                    With OPT_Database_Chempak
-                        If .Enabled And .Visible Then .Focus()
-                    End With
+                    ' Declining reselects the previous library and leaves before the lists are
+                    ' cleared. The mixture and LastDatabaseChoice are kept.
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -414,7 +411,7 @@ Partial Friend Class AS_HeatTransferUC
 
             ' Set last, so it records only a completed switch. A declined prompt or an exception
             ' leaves the previous value.
-            LastDatabaseChoice = DatabaseEnum.AFTStandard_Database
+            LastDatabaseChoice = 1
 
         Catch ex As Exception
             ShowMessage(ex, Me, "")
@@ -427,7 +424,7 @@ Partial Friend Class AS_HeatTransferUC
 
         Try
 
-            If Not OPT_Database_ASMESteam.Checked Then Exit Sub
+            If Not OPT_Database_ASMESteam.Checked Or mblnRestoringLibrary Then Exit Sub
 
             If SlurryMode() = slurrymodeEnum.slurrymodeJalbelia Then
                 EnableControlsInContainer(Nothing, FRM_BayerLiquor, False, False, True)
@@ -448,9 +445,9 @@ Partial Friend Class AS_HeatTransferUC
                     Case solidsourceEnum.solidsourceNoSolids
                         OPT_SolidSource_NoSolids_CheckedChanged(OPT_SolidSource_NoSolids, New System.EventArgs())
                     Case solidsourceEnum.solidsourceUserDefinedMass
-                        OPT_SolidMCalc_User_CheckedChanged(OPT_SolidMCalc_User, New System.EventArgs())
+                        OPT_SolidSource_User_CheckedChanged(OPT_SolidSource_User, New System.EventArgs())
                     Case solidsourceEnum.solidsourceCalculateMass
-                        OPT_SolidMCalc_Calculated_CheckedChanged(OPT_SolidMCalc_Calculated, New System.EventArgs())
+                        OPT_SolidSource_Database_CheckedChanged(OPT_SolidSource_Database, New System.EventArgs())
                 End Select
 
             End If
@@ -465,12 +462,9 @@ Partial Friend Class AS_HeatTransferUC
                 ' No as the default.
                 Response = ShowMessage(msgTxt, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, Me, CType(-1, HelpSource.HelpEnum), System.Windows.Forms.MessageBoxDefaultButton.Button2, Nothing, CType(0, MessageBoxOptions))
                 If Response = DialogResult.No Then
-                    ' Declining reselects Chempak before anything is cleared, keeping the mixture
-                    ' and LastDatabaseChoice.
-                    OPT_Database_Chempak.Checked = True
-                    With OPT_Database_Chempak
-                        If .Enabled And .Visible Then .Focus()
-                    End With
+                    ' Declining reselects the previous library before anything is cleared,
+                    ' keeping the mixture and LastDatabaseChoice.
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -513,7 +507,7 @@ Partial Friend Class AS_HeatTransferUC
             End With
 
             ' Reached only when every step above succeeded.
-            LastDatabaseChoice = DatabaseEnum.ASMESteam_Database
+            LastDatabaseChoice = 4
         Catch ex As Exception
             ShowMessage(ex, Me, "")
         End Try
@@ -526,7 +520,7 @@ Partial Friend Class AS_HeatTransferUC
 
 
         Try
-            If Not OPT_Database_BayerLiquor.Checked Then Exit Sub
+            If Not OPT_Database_BayerLiquor.Checked Or mblnRestoringLibrary Then Exit Sub
 
             'If we are switching libraries, need to change to Fluid mode.
             'This is to avoid replacing a fluid with a non-solid fluid.
@@ -534,12 +528,9 @@ Partial Friend Class AS_HeatTransferUC
                 strMsg = "If you switch libraries the mixture information will be lost. Do you still want to change libraries?"
                 Response = ShowMessage(strMsg, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, Me, CType(-1, HelpSource.HelpEnum), System.Windows.Forms.MessageBoxDefaultButton.Button2, Nothing, CType(0, MessageBoxOptions))
                 If Response = DialogResult.No Then
-                    ' Declining reselects Chempak and leaves the tree and LastDatabaseChoice as
-                    ' they were.
-                    OPT_Database_Chempak.Checked = True
-                    With OPT_Database_Chempak
-                        If .Enabled And .Visible Then .Focus()
-                    End With
+                    ' Declining reselects the previous library and leaves the tree and
+                    ' LastDatabaseChoice as they were.
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -564,9 +555,26 @@ Partial Friend Class AS_HeatTransferUC
             FRM_PropertyAccuracy.Visible = False
             ' The available list is cleared and not reloaded in this handler, so it stays empty
             ' here.
-            LastDatabaseChoice = DatabaseEnum.BayerLiquor_Database
+            LastDatabaseChoice = 5
         Catch ex As Exception
             ShowMessage(ex, Me, "")
+        End Try
+    End Sub
+
+    ' Re-checks the option of the last applied library without running its handler.
+    Private Sub RestoreLastDatabaseOption()
+        mblnRestoringLibrary = True
+        Try
+            Select Case LastDatabaseChoice
+                Case 0 : OPT_Database_Unspecified.Checked = True
+                Case 1 : OPT_Database_AFTStandard.Checked = True
+                Case 2 : OPT_Database_Chempak.Checked = True
+                Case 4 : OPT_Database_ASMESteam.Checked = True
+                Case 5 : OPT_Database_BayerLiquor.Checked = True
+                Case 6 : OPT_Database_RefProp.Checked = True
+            End Select
+        Finally
+            mblnRestoringLibrary = False
         End Try
     End Sub
 End Class

@@ -26,7 +26,7 @@ Partial Class AS_HeatTransferUC
             ' A radio button raises CheckedChanged both when it loses the check and when it gains
             ' it. Exiting on the unchecked side means the library switch runs only once, for the
             ' newly chosen button.
-            If OPT_Database_Chempak.Checked = False Then Exit Sub
+            If OPT_Database_Chempak.Checked = False Or mblnRestoringLibrary Then Exit Sub
 
             'If in jalbelia mode, most database choices other than chempak are disabled.
             If SlurryMode() = slurrymodeEnum.slurrymodeJalbelia Then
@@ -71,8 +71,7 @@ Partial Class AS_HeatTransferUC
                 ' library.
                 Dim f As DialogResult = ShowMessage(S, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, Me, HelpSource.HelpEnum.NoHelp, MessageBoxDefaultButton.Button2, Nothing, 0)
                 If f = Windows.Forms.DialogResult.No Then
-                    OPT_Database_Chempak.Checked = True
-                    If OPT_Database_Chempak.Enabled And OPT_Database_Chempak.Visible Then OPT_Database_Chempak.Focus()
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -126,7 +125,7 @@ Partial Class AS_HeatTransferUC
 
         Try
 
-            If OPT_Database_Unspecified.Checked = False Then Exit Sub
+            If OPT_Database_Unspecified.Checked = False Or mblnRestoringLibrary Then Exit Sub
 
             'If in jalbelia mode, most database choices other than chempak are disabled.
             If SlurryMode() = slurrymodeEnum.slurrymodeJalbelia Then
@@ -162,8 +161,7 @@ Partial Class AS_HeatTransferUC
                 S = "If you switch libraries the mixture information will be lost. Do you still want to change libraries?"
                 Dim f As DialogResult = ShowMessage(S, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, Me, HelpSource.HelpEnum.NoHelp, MessageBoxDefaultButton.Button2, Nothing, 0)
                 If f = Windows.Forms.DialogResult.No Then
-                    OPT_Database_Chempak.Checked = True
-                    If OPT_Database_Chempak.Enabled And OPT_Database_Chempak.Visible Then OPT_Database_Chempak.Focus()
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -314,7 +312,7 @@ Partial Class AS_HeatTransferUC
 
         Try
 
-            If OPT_Database_RefProp.Checked = False Then Exit Sub
+            If OPT_Database_RefProp.Checked = False Or mblnRestoringLibrary Then Exit Sub
 
             'If in jalbelia mode, most database choices other than chempak are disabled.
             If SlurryMode() = slurrymodeEnum.slurrymodeJalbelia Then
@@ -348,8 +346,7 @@ Partial Class AS_HeatTransferUC
                 S = "If you switch libraries the mixture information will be lost. Do you still want to change libraries?"
                 Dim f As DialogResult = ShowMessage(S, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, Me, HelpSource.HelpEnum.NoHelp, MessageBoxDefaultButton.Button2, Nothing, 0)
                 If f = Windows.Forms.DialogResult.No Then
-                    OPT_Database_Chempak.Checked = True
-                    If OPT_Database_Chempak.Enabled And OPT_Database_Chempak.Visible Then OPT_Database_Chempak.Focus()
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If

@@ -56,6 +56,8 @@ Partial Friend Class AS_HeatTransferUC
     ''' </summary>
     Private DemoChempakFluids() As String
     Private LastDatabaseChoice As Integer
+    ' Set while a library option is checked from code, so the library handlers stay idle.
+    Private mblnRestoringLibrary As Boolean
     Private ChempakInitializedFlag As Boolean
 
     ''' <summary>

@@ -32,7 +32,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
 
             ' Unchecking the previous radio button also raises CheckedChanged, so the reset runs
             ' only for the option that became checked.
-            If Not OPT_Database_RENVEVIAStandard.Checked Then Exit Sub
+            If Not OPT_Database_RENVEVIAStandard.Checked Or mblnRestoringLibrary Then Exit Sub
 
             If SlurryMode() = slurrymodeEnum.slurrymodeJalbelia And LoadFlag = False Then
                 EnableControlsInContainer(Nothing, FRM_BayerLiquor, False, False, True)
@@ -57,9 +57,9 @@ Partial Class AS_SSLSolidsSlurryDefUC
                     Case 0
                         OPT_SolidSource_NoSolids_CheckedChanged(OPT_SolidSource_NoSolids, New System.EventArgs)
                     Case 1
-                        OPT_SolidMCalc_User_CheckedChanged(OPT_SolidMCalc_User, New System.EventArgs)
+                        OPT_SolidSource_User_CheckedChanged(OPT_SolidSource_User, New System.EventArgs)
                     Case 2
-                        OPT_SolidMCalc_Calculated_CheckedChanged(OPT_SolidMCalc_Calculated, New System.EventArgs)
+                        OPT_SolidSource_Database_CheckedChanged(OPT_SolidSource_Database, New System.EventArgs)
                 End Select
 
             End If
@@ -71,14 +71,10 @@ Partial Class AS_SSLSolidsSlurryDefUC
                 msg = "If you switch libraries the mixture information will be lost. Do you still want to change libraries?"
                 answer = ShowMessage(msg, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, Me, , MessageBoxDefaultButton.Button2)
 
-                ' Declining selects the Chempak option rather than the option that was active
-                ' before. LastDatabaseChoice keeps its old value because the method exits before
-                ' it is set.
+                ' Declining reselects the option that was active before. LastDatabaseChoice keeps
+                ' its old value because the method exits before it is set.
                 If answer = Windows.Forms.DialogResult.No Then
-                    OPT_Database_Chempak.Checked = True
-                    With OPT_Database_Chempak
-                        If .Enabled And .Visible Then .Focus()
-                    End With
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -153,7 +149,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
             Dim node As TreeNode
             Dim item As ListViewItem
 
-            If Not OPT_Database_ASMESteam.Checked Then Exit Sub
+            If Not OPT_Database_ASMESteam.Checked Or mblnRestoringLibrary Then Exit Sub
 
             If SlurryMode() = slurrymodeEnum.slurrymodeJalbelia And LoadFlag = False Then
                 EnableControlsInContainer(Nothing, FRM_BayerLiquor, False, False, True)
@@ -171,9 +167,9 @@ Partial Class AS_SSLSolidsSlurryDefUC
                     Case 0
                         OPT_SolidSource_NoSolids_CheckedChanged(OPT_SolidSource_NoSolids, New System.EventArgs)
                     Case 1
-                        OPT_SolidMCalc_User_CheckedChanged(OPT_SolidMCalc_User, New System.EventArgs)
+                        OPT_SolidSource_User_CheckedChanged(OPT_SolidSource_User, New System.EventArgs)
                     Case 2
-                        OPT_SolidMCalc_Calculated_CheckedChanged(OPT_SolidMCalc_Calculated, New System.EventArgs)
+                        OPT_SolidSource_Database_CheckedChanged(OPT_SolidSource_Database, New System.EventArgs)
                 End Select
 
             End If
@@ -184,10 +180,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
                 answer = ShowMessage(msg, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, Me, , MessageBoxDefaultButton.Button2)
 
                 If answer = Windows.Forms.DialogResult.No Then
-                    OPT_Database_Chempak.Checked = True
-                    With OPT_Database_Chempak
-                        If .Enabled And .Visible Then .Focus()
-                    End With
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -262,7 +255,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
 
             ' This handler has no Jalbelia or advanced-slurry step and loads no fluids, so the
             ' available list stays empty after it is cleared.
-            If OPT_Database_BayerLiquor.Checked = False Then Exit Sub
+            If OPT_Database_BayerLiquor.Checked = False Or mblnRestoringLibrary Then Exit Sub
 
 
             If TVW_ProjectFluids.Nodes.Count > 1 And LoadFlag = False Then
@@ -270,10 +263,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
                 answer = ShowMessage(msg, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, Me, , MessageBoxDefaultButton.Button2)
 
                 If answer = Windows.Forms.DialogResult.No Then
-                    OPT_Database_Chempak.Checked = True
-                    With OPT_Database_Chempak
-                        If .Enabled And .Visible Then .Focus()
-                    End With
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -325,7 +315,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
             Dim node As TreeNode
             Dim item As ListViewItem
 
-            If OPT_Database_Chempak.Checked = False Then Exit Sub
+            If OPT_Database_Chempak.Checked = False Or mblnRestoringLibrary Then Exit Sub
 
             If SlurryMode() = slurrymodeEnum.slurrymodeJalbelia And LoadFlag = False Then
 
@@ -357,12 +347,9 @@ Partial Class AS_SSLSolidsSlurryDefUC
                 answer = ShowMessage(msg, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, Me, , MessageBoxDefaultButton.Button2)
 
                 If answer = Windows.Forms.DialogResult.No Then
-                    ' Chempak is already checked here, so setting it again raises no event.
-                    ' Declining leaves the mixture in the tree and just exits.
-                    OPT_Database_Chempak.Checked = True
-                    With OPT_Database_Chempak
-                        If .Enabled And .Visible Then .Focus()
-                    End With
+                    ' Declining reselects the previous library, leaves the mixture in the tree and
+                    ' exits.
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -433,7 +420,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
             Dim ExistingColor As Color
             Dim ChangeColor As Color
 
-            If OPT_Database_Unspecified.Checked = False Then Exit Sub
+            If OPT_Database_Unspecified.Checked = False Or mblnRestoringLibrary Then Exit Sub
 
             If SlurryMode() = slurrymodeEnum.slurrymodeJalbelia And LoadFlag = False Then
                 EnableControlsInContainer(Nothing, FRM_BayerLiquor, False, False, True)
@@ -462,10 +449,7 @@ Partial Class AS_SSLSolidsSlurryDefUC
                 answer = ShowMessage(msg, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, Me, , MessageBoxDefaultButton.Button2)
 
                 If answer = Windows.Forms.DialogResult.No Then
-                    OPT_Database_Chempak.Checked = True
-                    With OPT_Database_Chempak
-                        If .Enabled And .Visible Then .Focus()
-                    End With
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If
@@ -592,5 +576,21 @@ Partial Class AS_SSLSolidsSlurryDefUC
 
     End Sub
 
+    ' Re-checks the option of the last applied library without running its handler.
+    Private Sub RestoreLastDatabaseOption()
+        mblnRestoringLibrary = True
+        Try
+            Select Case LastDatabaseChoice
+                Case 0 : OPT_Database_Unspecified.Checked = True
+                Case 1 : OPT_Database_RENVEVIAStandard.Checked = True
+                Case 2 : OPT_Database_Chempak.Checked = True
+                Case 4 : OPT_Database_ASMESteam.Checked = True
+                Case 5 : OPT_Database_BayerLiquor.Checked = True
+                Case 6 : OPT_Database_RefProp.Checked = True
+            End Select
+        Finally
+            mblnRestoringLibrary = False
+        End Try
+    End Sub
 
 End Class

@@ -23,7 +23,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
         Try
             ' CheckedChanged also fires when the option is unchecked, so all the library setup
             ' below runs only for the option that became checked.
-            If OPT_Database_RefProp.Checked = False Then Exit Sub
+            If OPT_Database_RefProp.Checked = False Or mblnRestoringLibrary Then Exit Sub
             Dim msg As String
 
             ' In Jalbelia slurry mode this library clears out the solids. The step is skipped
@@ -62,13 +62,10 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
                 msg = "If you switch libraries the mixture information will be lost. Do you still want to change libraries?"
                 MsgAnswer = ShowMessage(msg, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, Me, -1,
                                         Windows.Forms.MessageBoxDefaultButton.Button2, Nothing, 0)
-                ' On No the selection goes back to the Chempak option and the rest of the switch
-                ' is skipped, so the mixture tree keeps its nodes.
+                ' On No the selection goes back to the previous library and the rest of the
+                ' switch is skipped, so the mixture tree keeps its nodes.
                 If MsgAnswer = vbNo Then
-                    OPT_Database_Chempak.Checked = True
-                    With OPT_Database_Chempak
-                        If .Enabled = True And .Visible = True Then .Focus()
-                    End With
+                    RestoreLastDatabaseOption()
                     Exit Sub
                 End If
             End If

@@ -64,6 +64,8 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
     Private DemoChempakFluids() As String
 
     Private LastDatabaseChoice As Integer
+    ' Set while a library option is checked from code, so the library handlers stay idle.
+    Private mblnRestoringLibrary As Boolean
     Private ChempakInitializedFlag As Boolean
     Private mvarFormUsageType As Integer
     ''' <summary>

@@ -33,6 +33,7 @@ Partial Friend Class AS_ViscosityModelUC
         ElseIf OPT_NSLConstantCalculation_Rheological.Checked Then
             ' Only the Bingham model's value goes through the pressure conversion. Power-law and
             ' Herschel-Bulkley values pass through this branch unconverted.
+            fStrength = CSingle(TXT_ViscModelValue_n.Text, bWarning, bErr)
             Select Case CMB_ViscModel.SelectedItem.Value
                 Case viscModelConsts.viscPowerLaw, viscModelConsts.viscBingham, viscModelConsts.viscHerschelBulkley
                     fValue = CSingle(TXT_ViscModelValue_n.Text, bWarning, bErr)
@@ -111,9 +112,9 @@ Partial Friend Class AS_ViscosityModelUC
                         Case 0
                             Call OPT_SolidSource_NoSolids_CheckedChanged(OPT_SolidSource_NoSolids, New System.EventArgs())
                         Case 1
-                            Call OPT_SolidMCalc_User_CheckedChanged(OPT_SolidMCalc_User, New System.EventArgs())
+                            Call OPT_SolidSource_User_CheckedChanged(OPT_SolidSource_User, New System.EventArgs())
                         Case 2
-                            Call OPT_SolidMCalc_Calculated_CheckedChanged(OPT_SolidMCalc_Calculated, New System.EventArgs())
+                            Call OPT_SolidSource_Database_CheckedChanged(OPT_SolidSource_Database, New System.EventArgs())
                     End Select
                 End If
                 ' More than one project node means a mixture would be discarded. The prompt is
@@ -123,13 +124,10 @@ Partial Friend Class AS_ViscosityModelUC
                     ButtonSet = MessageBoxButtons.YesNo
                     IconType = MessageBoxIcon.Exclamation
                     UserInput = ShowMessage(reply, ButtonSet, IconType, Me, , MessageBoxDefaultButton.Button2)
-                    ' Declining checks the Chempak option and leaves before any list or layout
+                    ' Declining reselects the previous library and leaves before any list or layout
                     ' change.
                     If UserInput = System.Windows.Forms.DialogResult.No Then
-                        OPT_Database_Chempak.Checked = True
-                        With OPT_Database_Chempak
-                            If .Enabled And .Visible Then .Focus()
-                        End With
+                        Call RestorePreviousLibrary()
                         Exit Sub
                     End If
                 End If
@@ -202,9 +200,9 @@ Partial Friend Class AS_ViscosityModelUC
                         Case 0
                             Call OPT_SolidSource_NoSolids_CheckedChanged(OPT_SolidSource_NoSolids, New System.EventArgs())
                         Case 1
-                            Call OPT_SolidMCalc_User_CheckedChanged(OPT_SolidMCalc_User, New System.EventArgs())
+                            Call OPT_SolidSource_User_CheckedChanged(OPT_SolidSource_User, New System.EventArgs())
                         Case 2
-                            Call OPT_SolidMCalc_Calculated_CheckedChanged(OPT_SolidMCalc_Calculated, New System.EventArgs())
+                            Call OPT_SolidSource_Database_CheckedChanged(OPT_SolidSource_Database, New System.EventArgs())
                     End Select
                 End If
                 ' Same mixture-loss confirmation as the other libraries, run before anything is
@@ -215,10 +213,7 @@ Partial Friend Class AS_ViscosityModelUC
                     IconType = MessageBoxIcon.Exclamation
                     UserInput = ShowMessage(reply, ButtonSet, IconType, Me, , MessageBoxDefaultButton.Button2)
                     If UserInput = System.Windows.Forms.DialogResult.No Then
-                        OPT_Database_Chempak.Checked = True
-                        With OPT_Database_Chempak
-                            If .Enabled And .Visible Then .Focus()
-                        End With
+                        Call RestorePreviousLibrary()
                         Exit Sub
                     End If
                 End If
@@ -280,10 +275,7 @@ Partial Friend Class AS_ViscosityModelUC
                     IconType = MessageBoxIcon.Exclamation
                     UserInput = ShowMessage(reply, ButtonSet, IconType, Me, , MessageBoxDefaultButton.Button2)
                     If UserInput = System.Windows.Forms.DialogResult.No Then
-                        OPT_Database_Chempak.Checked = True
-                        With OPT_Database_Chempak
-                            If .Enabled And .Visible Then .Focus()
-                        End With
+                        Call RestorePreviousLibrary()
                         Exit Sub
                     End If
                 End If
@@ -310,7 +302,7 @@ Partial Friend Class AS_ViscosityModelUC
 
     ''' <summary>
     ''' Switches to the Chempak library. In advanced slurry mode it reruns the solid-source
-    ''' handlers, not the solid-mass handlers the other libraries call.
+    ''' handlers, as the other libraries do.
     ''' </summary>
     Private Sub OPT_Database_Chempak_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles OPT_Database_Chempak.CheckedChanged
         Dim reply As String
@@ -347,10 +339,7 @@ Partial Friend Class AS_ViscosityModelUC
                     IconType = MessageBoxIcon.Exclamation
                     UserInput = ShowMessage(reply, ButtonSet, IconType, Me, , MessageBoxDefaultButton.Button2)
                     If UserInput = System.Windows.Forms.DialogResult.No Then
-                        OPT_Database_Chempak.Checked = True
-                        With OPT_Database_Chempak
-                            If .Enabled And .Visible Then .Focus()
-                        End With
+                        Call RestorePreviousLibrary()
                         Exit Sub
                     End If
                 End If
@@ -379,6 +368,43 @@ Partial Friend Class AS_ViscosityModelUC
             End If
         Catch Ex As Exception
             Call ShowMessage(Ex, Me, "")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Reselects the library recorded in LastDatabaseChoice without running the library handlers,
+    ''' so the current lists and layout stay as they are.
+    ''' </summary>
+    Private Sub RestorePreviousLibrary()
+        RemoveHandler OPT_Database_RENVEVIAStandard.CheckedChanged, AddressOf OPT_Database_RENVEVIAStandard_CheckedChanged
+        RemoveHandler OPT_Database_Chempak.CheckedChanged, AddressOf OPT_Database_Chempak_CheckedChanged
+        RemoveHandler OPT_Database_ASMESteam.CheckedChanged, AddressOf OPT_Database_ASMESteam_CheckedChanged
+        RemoveHandler OPT_Database_BayerLiquor.CheckedChanged, AddressOf OPT_Database_BayerLiquor_CheckedChanged
+        RemoveHandler OPT_Database_RefProp.CheckedChanged, AddressOf OPT_Database_RefProp_CheckedChanged
+        Try
+            Select Case LastDatabaseChoice
+                Case LookupListEnum.LookupList_RefProp
+                    OPT_Database_RefProp.Checked = True
+                    If OPT_Database_RefProp.Enabled And OPT_Database_RefProp.Visible Then OPT_Database_RefProp.Focus()
+                Case 1
+                    OPT_Database_RENVEVIAStandard.Checked = True
+                    If OPT_Database_RENVEVIAStandard.Enabled And OPT_Database_RENVEVIAStandard.Visible Then OPT_Database_RENVEVIAStandard.Focus()
+                Case 2
+                    OPT_Database_Chempak.Checked = True
+                    If OPT_Database_Chempak.Enabled And OPT_Database_Chempak.Visible Then OPT_Database_Chempak.Focus()
+                Case 4
+                    OPT_Database_ASMESteam.Checked = True
+                    If OPT_Database_ASMESteam.Enabled And OPT_Database_ASMESteam.Visible Then OPT_Database_ASMESteam.Focus()
+                Case 5
+                    OPT_Database_BayerLiquor.Checked = True
+                    If OPT_Database_BayerLiquor.Enabled And OPT_Database_BayerLiquor.Visible Then OPT_Database_BayerLiquor.Focus()
+            End Select
+        Finally
+            AddHandler OPT_Database_RENVEVIAStandard.CheckedChanged, AddressOf OPT_Database_RENVEVIAStandard_CheckedChanged
+            AddHandler OPT_Database_Chempak.CheckedChanged, AddressOf OPT_Database_Chempak_CheckedChanged
+            AddHandler OPT_Database_ASMESteam.CheckedChanged, AddressOf OPT_Database_ASMESteam_CheckedChanged
+            AddHandler OPT_Database_BayerLiquor.CheckedChanged, AddressOf OPT_Database_BayerLiquor_CheckedChanged
+            AddHandler OPT_Database_RefProp.CheckedChanged, AddressOf OPT_Database_RefProp_CheckedChanged
         End Try
     End Sub
 

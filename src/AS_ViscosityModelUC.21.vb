@@ -60,16 +60,10 @@ Partial Friend Class AS_ViscosityModelUC
                 'Ask the user if they want to save their mixture information that has already been entered
                 ReturnValue = ShowMessage("If you switch libraries the mixture information will be lost. Do you still want to change libraries?", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, Me, defaultbutton:=MessageBoxDefaultButton.Button2)
 
-                ' On No, checking the Chempak option moves the selection away from this one. The
-                ' handler leaves before any list, tree, field or alias is cleared, so the entered
-                ' mixture is kept.
+                ' On No, the previous library is reselected. The handler leaves before any list,
+                ' tree, field or alias is cleared, so the entered mixture is kept.
                 If ReturnValue = System.Windows.Forms.DialogResult.No Then
-                    OPT_Database_Chempak.Checked = True
-                    Dim ocntrol = OPT_Database_Chempak
-                    If ocntrol.Enabled = True And ocntrol.Visible = True Then
-                        ocntrol.Focus()
-                    End If
-                    ocntrol = Nothing
+                    Call RestorePreviousLibrary()
                     Exit Sub
                 End If
             End If
