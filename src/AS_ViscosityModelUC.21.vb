@@ -614,7 +614,7 @@ Partial Friend Class AS_ViscosityModelUC
                 CHK_SolidD85Override.Enabled = True
                 If CHK_SolidD85Override.CheckState = CheckState.Checked Then
                     LBL_SolidD85.Enabled = True
-                    EnableTextBox(TXT_SolidD85, AlwaysEnabled:=True, AlwaysDisabled:=True)
+                    EnableTextBox(TXT_SolidD85, AlwaysEnabled:=True)
                     CMB_SolidD85Units.Enabled = True
                 Else
                     LBL_SolidD85.Enabled = True
