@@ -288,7 +288,6 @@ Partial Friend Class AS_ViscosityModelUC
                       CMB_ViscModelUnits_HB.Text)
                     TXT_ViscModelValue_HB.Text = ToSTR(dblSourceValueConverted)
                 End If
-                TXT_ViscModelValue_HB.Text = ToSTR(dblSourceValueConverted)
             End If
         End If
 
