@@ -30,7 +30,7 @@ Partial Friend Class AS_ViscosityModelUC
             .Visible = False
         End With
         BTN_Cancel.Text = "Close"
-        LBL_ReadOnly.Visible = True
+        LBL_ReadOnly.Visible = False
 
         ' Begin setting form layout
         If ScenarioMgr.ActiveScenario.ReadOnlyScenarioFlag > 0 Then
