@@ -352,7 +352,7 @@ Partial Friend Class AS_ViscosityModelUC
                     Else
                         OPT_SolidMCalc_User.Checked = True
                         If OPT_SlurryCalcMethod_Minimal.Checked = False Then
-                            OPT_SolidMCalc_Calculated.Enabled = True
+                            OPT_SolidMCalc_User.Enabled = True
                         End If
                         TXT_SolidM.Text = ToSTR(.MExponent)
                     End If
