@@ -33,7 +33,7 @@ Partial Class AS_ViscosityModelUC
             Select Case .FluidSolidSource
                 Case solidsourceEnum.solidsourceNone
                     OPT_SolidSource_NoSolids.Checked = True
-                    CMB_VSMCalcMethod.SelectedItem = 0  ' shouldn't be necessary
+                    CMB_VSMCalcMethod.SelectedIndex = 0  ' shouldn't be necessary
                 Case solidsourceEnum.solidsourceUser
                     With .FluidSolid
                         OPT_SolidSource_User.Checked = True
