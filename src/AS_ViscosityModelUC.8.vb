@@ -112,7 +112,7 @@ Partial Friend Class AS_ViscosityModelUC
                         End With
                     Else
                         .OverrideD85 = 0
-                        .NewD50Value = 0
+                        .NewD85Value = 0
                         With .FluidSolid
                             .d85 = 0
                             .OverrideD85 = 0
@@ -181,7 +181,7 @@ Partial Friend Class AS_ViscosityModelUC
                 ' before the viscosity, Vsm and bed settings are written.
                 .SetSolidFractions(Pressure, Temperature)
 
-                If FormDisplayMode = formmodeEnum.formmodeSimpleSlurry Then
+                If FormDisplayMode = formmodeEnum.formmodeSimpleSlurry Or SlurryMode() = slurrymodeEnum.slurrymodeJalbelia Then
                     ' An override needs both the box checked and a value above 0. Otherwise only
                     ' the flag and units are cleared, and NewViscosity keeps its old number.
                     If CHK_SlurryViscosityOverride.CheckState = System.Windows.Forms.CheckState.Checked And CSingle(TXT_SlurryViscosity.Text, False, False) > 0 Then
@@ -394,7 +394,7 @@ Partial Friend Class AS_ViscosityModelUC
                     .SetSolidFractions(Pressure, Temperature)
 
                     ' Jalbelia mode uses the simple viscosity controls even on the advanced form.
-                    ' The user-source branch checks only the simple display mode.
+                    ' The user-source branch applies the same rule.
                     If FormDisplayMode = formmodeEnum.formmodeSimpleSlurry Or SlurryMode() = slurrymodeEnum.slurrymodeJalbelia Then
                         If CHK_SlurryViscosityOverride.CheckState = System.Windows.Forms.CheckState.Checked And CSingle(TXT_SlurryViscosity.Text, False, False) > 0 Then
                             .OverrideViscosity = -1
@@ -468,6 +468,7 @@ Partial Friend Class AS_ViscosityModelUC
 
         With New DBManage_Solids_Form
             .ShowDialog(Me)
+            .Dispose()
         End With
 
         'Repopulate in case changes to database
@@ -560,6 +561,7 @@ Partial Friend Class AS_ViscosityModelUC
                 End If
                 TXT_SolidM.Text = FormattedNumber(.SolidM, .SolidM, .SolidM, 3)
             End If
+            .Dispose()
         End With
 
     End Sub
@@ -583,6 +585,7 @@ Partial Friend Class AS_ViscosityModelUC
                     .XferGridRawData(SystemData.VariableGTable, 1, 1)
                 End With
             End If
+            .Dispose()
         End With
     End Sub
     Private Sub CHK_SlurryViscosityOverride_CheckStateChanged(eventSender As Object, eventArgs As EventArgs) Handles CHK_SlurryViscosityOverride.CheckStateChanged
