@@ -385,7 +385,7 @@ Friend Class AirValve
             ReturnVal = AddCheckBoxGridRow(GEGrid, "Gas Pressure", NAString, 0, jctVacValvelistItems.jctVacValvelistGasExternalPressure, "", False, "")
         End If
         If UnitsExist(GasExternalTemperatureUnits) Then
-            ReturnVal = AddCheckBoxGridRow(GEGrid, "Gas Temperature", CStr(GasExternalTemperature & " " & Units_Mod.GetCustomDisplayUnit(26, GasExternalTemperatureUnits)), 0, jctVacValvelistItems.jctVacValvelistGasExternalTemperature, "", False, "")
+            ReturnVal = AddCheckBoxGridRow(GEGrid, "Gas Temperature", CStr(GasExternalTemperature & " " & Units_Mod.GetCustomDisplayUnit(7, GasExternalTemperatureUnits)), 0, jctVacValvelistItems.jctVacValvelistGasExternalTemperature, "", False, "")
         Else
             ReturnVal = AddCheckBoxGridRow(GEGrid, "Gas Temperature", NAString, 0, jctVacValvelistItems.jctVacValvelistGasExternalTemperature, "", False, "")
         End If
@@ -2131,8 +2131,8 @@ Friend Class AirValve
                 IntParam = ValveType
                 ChangeSingleValue(ChangeCode, NewIntParam, IntParam, ErrorReturn)
                 If ErrorReturn = ComponentData.ChangeObjErrorEnum.chngerrNone Then
-                    ' Only a positive result is stored.
-                    If IntParam > 0 Then
+                    ' Only a result of zero or more is stored.
+                    If IntParam >= 0 Then
                         ValveType = IntParam
                     Else
                         ErrorReturn = ComponentData.ChangeObjErrorEnum.chngerrParamValueInvalid
@@ -2344,7 +2344,7 @@ Friend Class AirValve
                         If SinParam > 0 Then
                             IntermediateOrificeTrigger = SinParam
                         Else
-                            If IntermediateOrificeTriggerType = 1 Then
+                            If IntermediateOrificeTriggerType = 0 Then
                                 NewValue = ConvertPressure(SinParam, IntermediateOrificeTriggerUnits, "psia", -1)
                                 If NewValue > 0 Then
                                     IntermediateOrificeTrigger = SinParam
