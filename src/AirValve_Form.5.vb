@@ -119,7 +119,7 @@ Partial Friend Class AirValve_Form
 
                 If Change_ComboBox_ListIndex(CMB_IntermediateOutflowCdAUnits, .CdA_Intermediate_OutUnits, False, False, False) And .CdA_Intermediate_Out > 0 Then
                     TXT_IntermediateOutflowCdA.Text = CStr(.CdA_Intermediate_Out)
-                Else
+                End If
                     Select Case ComponentData.SystemData.AmbientPressureVariation
                         Case AmbientPressureVariationEnum.ConstantPressure
                             If Change_ComboBox_ListIndex(CMB_GasPressureUnits, Units_Mod.GetGagePressureUnits(ComponentData.ParameterData.PreferredUnits(6)), False, False, False) Then
@@ -131,7 +131,6 @@ Partial Friend Class AirValve_Form
                             TXT_GasPressure.Text = ""
                     End Select
 
-                End If
 
 
                 ' This runs after the defaults above, so stored gas pressure units replace the
