@@ -292,6 +292,7 @@ Partial Friend Class AirValve_Form
 				If listidx >= 0 Then Call LST_DesignAlerts.SetItemChecked(listidx, True)
 			Next
 		End If
+		frmDAMgr.Dispose()
 		frmDAMgr = Nothing
 		Call CheckDesignAlertsOnTab()
 	End Sub
@@ -309,7 +310,7 @@ Partial Friend Class AirValve_Form
 		EnableFlag = CBool(e.NewValue)
 		daIdx = DesignAlertMgr.GetDAIndexFromSetID(setID)
 		' Only alerts found in the manager are recorded on the junction.
-		If daIdx > 0 Then Call JctObj(CurrentJctIndex).UpdateDesignAlertUsage(daIdx, EnableFlag)
+		If daIdx > 0 AndAlso CurrentJctIndex > 0 Then Call JctObj(CurrentJctIndex).UpdateDesignAlertUsage(daIdx, EnableFlag)
 		Call CheckDesignAlertsOnTab()
 
 	End Sub
