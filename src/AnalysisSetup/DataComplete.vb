@@ -542,7 +542,7 @@ Namespace AnalysisSetup
 				CalcOutputFileSize.Size = CInt(DiskEstimate) & " kB"
 			ElseIf DiskEstimate < 1000000.0 Then
 				DiskEstimate /= 1000			'Disk Estimate in megabytes
-				CalcOutputFileSize.Size = Format(CInt(DiskEstimate), "###.0") & " MB"
+				CalcOutputFileSize.Size = Format(DiskEstimate, "###.0") & " MB"
 			Else
 				DiskEstimate /= 1000			'Disk Estimate in megabytes
 				CalcOutputFileSize.Size = CInt(DiskEstimate) & " MB"
