@@ -40,11 +40,11 @@ Friend Class FluidPropertiesData
                     If LocalFluidData.NumberOfProjectFluids <> .LocalFluidData.NumberOfProjectFluids Then Return False
                     For ii As Integer = 1 To LocalFluidData.NumberOfProjectFluids
                         If LocalFluidData.ProjectFluid(ii).FluidName <> .LocalFluidData.ProjectFluid(ii).FluidName Then Return False
-                        If (LocalFluidData.Temperature <> .LocalFluidData.Temperature) Or (LocalFluidData.TemperatureUnits <> .LocalFluidData.TemperatureUnits) Then Return False
-                        If (LocalFluidData.Density <> .LocalFluidData.Density) Or (LocalFluidData.DensityUnits <> .LocalFluidData.DensityUnits) Then Return False
-                        If (LocalFluidData.Viscosity <> .LocalFluidData.Viscosity) Or (LocalFluidData.ViscosityUnits <> .LocalFluidData.ViscosityUnits) Then Return False
-                        If (LocalFluidData.VaporPressure <> .LocalFluidData.VaporPressure) Or (LocalFluidData.VaporPressureUnits <> .LocalFluidData.VaporPressureUnits) Then Return False
                     Next
+                    If (LocalFluidData.Temperature <> .LocalFluidData.Temperature) Or (LocalFluidData.TemperatureUnits <> .LocalFluidData.TemperatureUnits) Then Return False
+                    If (LocalFluidData.Density <> .LocalFluidData.Density) Or (LocalFluidData.DensityUnits <> .LocalFluidData.DensityUnits) Then Return False
+                    If (LocalFluidData.Viscosity <> .LocalFluidData.Viscosity) Or (LocalFluidData.ViscosityUnits <> .LocalFluidData.ViscosityUnits) Then Return False
+                    If (LocalFluidData.VaporPressure <> .LocalFluidData.VaporPressure) Or (LocalFluidData.VaporPressureUnits <> .LocalFluidData.VaporPressureUnits) Then Return False
                     If LocalFluidData.GammaSource <> .LocalFluidData.GammaSource Then Return False
                     ' GammaSource is already known to match at this point. The user value only
                     ' matters when it is actually in use, so a stale value under a library source
@@ -563,7 +563,8 @@ Friend Class FluidPropertiesData
                         ElseIf ViscModw = viscModelConsts.viscWASPMethod Then
                             If .ProjectFluid(FluidIndex).FluidSolid.MeshType <> 2 Then Return Status.Undefined
                             If .ProjectFluid(FluidIndex).FluidSolid.DensityConstant <= 0 Then Return Status.Undefined
-                            If .ProjectFluid(FluidIndex).FluidSolid.NumMeshPoints <= 0 Then
+                            If .ProjectFluid(FluidIndex).FluidSolid.NumMeshPoints <= 0 Then Return Status.Undefined
+                            If .ProjectFluid(FluidIndex).FluidSolid.NumMeshPoints > 0 Then
                                 Dim TotalPercent As Single = 0
                                 For ii As Integer = 0 To .ProjectFluid(FluidIndex).FluidSolid.NumMeshPoints
                                     If .ProjectFluid(FluidIndex).FluidSolid.MeshPct(ii) > 0 Then TotalPercent += .ProjectFluid(FluidIndex).FluidSolid.MeshPct(ii)
@@ -577,7 +578,7 @@ Friend Class FluidPropertiesData
             End If
             With LocalFluidData
                 If .NumberOfProjectFluids > 0 Then
-                    If .ProjectFluid(1).FluidSolidSource <> 0 Then Return Status.OptionalUserDefined
+                    If .ProjectFluid(FluidIndex).FluidSolidSource <> 0 Then Return Status.OptionalUserDefined
                 End If
             End With
             With LocalFluidData
