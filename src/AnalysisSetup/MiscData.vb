@@ -253,10 +253,10 @@ Namespace AnalysisSetup
                     ' Units are checked first. Unknown units make the subsection Undefined,
                     ' whatever the other values are.
                     If Not CommonStrings.UnitsExist(Me.ArtificialTransientMinFlowCriteriaUnits) Then Return AnalysisSetup.Status.Undefined
+                    If Me.ArtificialTransientCriteria < 0.0 Then Return AnalysisSetup.Status.Undefined
                     ' The default needs a flow of exactly 0 and the units text exactly "gal/min".
                     ' For example, 0 with "L/s" counts as user-defined.
                     If Not Me.ArtificialTransientIgnoreFlowString = "0 gal/min" Then Return AnalysisSetup.Status.OptionalUserDefined
-                    If Me.ArtificialTransientCriteria < 0.0 Then Return AnalysisSetup.Status.Undefined
                     ' Defaults for this subsection are a criteria of 0.5, stopping on an
                     ' artificial transient, and an ignored flow of 0 gal/min.
                     If Me.ArtificialTransientCriteria <> 0.5 Then Return AnalysisSetup.Status.OptionalUserDefined
