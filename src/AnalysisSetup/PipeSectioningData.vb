@@ -92,9 +92,9 @@ Namespace AnalysisSetup
                 PipeOutputStations.Clear()
                 JctOutputStations.Clear()
                 For Each item In SectioningData.PipeOutputStations
-                    ' Only the tuple reference is stored, so both objects share the same section
+                    ' Each section list is copied, so the two objects keep separate section
                     ' lists afterward.
-                    PipeOutputStations.Add(item.Key, item.Value)
+                    PipeOutputStations.Add(item.Key, Tuple.Create(Of Integer, List(Of Integer))(item.Value.Item1, New List(Of Integer)(item.Value.Item2)))
                 Next item
 
                 For Each item In SectioningData.JctOutputStations
