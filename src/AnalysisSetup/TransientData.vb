@@ -137,7 +137,7 @@ Friend Class TransientData
                         OutString.AppendLine(GetDifferenceStringForInput("Initial Void Fraction", CStr(.hl.VoidFraction), CStr(hl.VoidFraction)))
                     End If
                     If .VoidReferenceString <> VoidReferenceString() Then
-                        OutString.AppendLine(GetDifferenceStringForInput("Cavitation Model", .VoidReferenceString(), VoidReferenceString()))
+                        OutString.AppendLine(GetDifferenceStringForInput("Void Fraction Reference Pressure", .VoidReferenceString(), VoidReferenceString()))
                     End If
                 End If
                 'FRICTION
