@@ -189,7 +189,6 @@ Partial Public Class AnalysisSetup_Form
         If Not GlobalDeclarations.EXE_Mode Then PNL_AutoTransfer.Visible = True
 
         TIM_Highlight.Start()
-        TIM_RefreshStatus.Start()
         If Not (GlobalDeclarations.SSLEnabled And ViewingPipeProperties) Then TIM_RefreshStatus.Start()
     End Sub
 
@@ -273,7 +272,10 @@ Partial Public Class AnalysisSetup_Form
         ' open still removes its highlight.
         HighlightSection(CType(sender, AccordionControlElement)) = False
 
-        If PreviousSection = sender.Tag Then Return
+        If PreviousSection = sender.Tag Then
+            If Not (GlobalDeclarations.SSLEnabled And ViewingPipeProperties) Then TIM_RefreshStatus.Start()
+            Return
+        End If
 
         Dim PreviousElement As AccordionControlElement = CType(AccordionControl.Tag, AccordionControlElement)
         ' The open section's control is read back before switching. If the transfer fails,
