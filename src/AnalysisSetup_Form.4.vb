@@ -313,6 +313,7 @@ Partial Public Class AnalysisSetup_Form
                 Dim Error_BadEntry As Boolean
                 If Viscosity_LiquidUC IsNot Nothing Then
                     Viscosity_LiquidUC.TransferSystemData(Error_BadEntry)
+                    If Error_BadEntry Then Return False
                     WorkingAnalysisData.FluidData.CopyMeFrom(Viscosity_LiquidUC.ViscData, AnalysisSetup.Section.ALL_SECTIONS_IN_GROUP)
                 Else
                     Return False
@@ -364,6 +365,7 @@ Partial Public Class AnalysisSetup_Form
                 Dim Error_BadEntry As Boolean
                 If SolidSlurryForm IsNot Nothing Then
                     SolidSlurryForm.TransferSystemData(Error_BadEntry)
+                    If Error_BadEntry Then Return False
                     WorkingAnalysisData.FluidData.CopyMeFrom(SolidSlurryForm.FluidData, AnalysisSetup.Section.ALL_SECTIONS_IN_GROUP)
                 Else
                     Return False
@@ -374,6 +376,7 @@ Partial Public Class AnalysisSetup_Form
                 Dim Error_BadEntry As Boolean
                 If SolidSlurryForm IsNot Nothing Then
                     SolidSlurryForm.TransferSystemData(Error_BadEntry)
+                    If Error_BadEntry Then Return False
                     WorkingAnalysisData.FluidData.CopyMeFrom(SolidSlurryForm.FluidData, AnalysisSetup.Section.ALL_SECTIONS_IN_GROUP)
                 Else
                     Return False
