@@ -120,6 +120,7 @@ Partial Public Class AnalysisSetup_Form
             Case AnalysisSetup.Status.OptionalDefault 'Nothing to decoreate, the group already is defined
         End Select
 
+        GraphicsSurface.Dispose()
         Return Target
     End Function
 
@@ -143,6 +144,7 @@ Partial Public Class AnalysisSetup_Form
                 End If
         End Select
 
+        GraphicsSurface.Dispose()
         Return Target
     End Function
 
