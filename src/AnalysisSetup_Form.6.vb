@@ -92,7 +92,7 @@ Partial Public Class AnalysisSetup_Form
                     ACC_SlurrySolids.Visible = False 'this is a new button for the SSL input - Will be set to "False" by default
                     'Slurry Definition was added for a Jalbelia modification, 
                     If EnableJalbeliaFeatures Then
-                        ACC_SlurryModel.Text = "Slurry Data"
+                        ACC_SlurryDefinition.Text = "Slurry Data"
                         GRP_FluidProperties.Elements.Remove(ACC_SlurryDefinition)
                         ' Same remove-then-insert pattern, placing ACC_SlurryDefinition directly
                         ' after ACC_Fluid.
