@@ -102,9 +102,9 @@ Partial Public Class AnalysisSetup_Form
                 ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSolutionControlSettingsSameAsParent(Scenario.SolutionControlSameAsParentSection.SolutionMethod, WorkingAnalysisData.SolutionControlData)
             Case AnalysisSetup.Section.Tolerance
                 ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSolutionControlSettingsSameAsParent(Scenario.SolutionControlSameAsParentSection.Tolerance, WorkingAnalysisData.SolutionControlData)
-            ' Resetting Relaxation also resets Iterations. There is no separate Iterations case,
-            ' so an Iterations section falls through to Case Else.
-            Case AnalysisSetup.Section.Relaxation
+            ' Relaxation and Iterations share one reset, so resetting either section also
+            ' resets the other.
+            Case AnalysisSetup.Section.Relaxation, AnalysisSetup.Section.Iterations
                 ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSolutionControlSettingsSameAsParent(Scenario.SolutionControlSameAsParentSection.Relaxation, WorkingAnalysisData.SolutionControlData)
                 ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSolutionControlSettingsSameAsParent(Scenario.SolutionControlSameAsParentSection.Iterations, WorkingAnalysisData.SolutionControlData)
             Case AnalysisSetup.Section.TemperaturePressureLimits
