@@ -33,6 +33,7 @@ Partial Class AS_Fluid_LiquidUC
         ' Everything model-specific is hidden or disabled here first. Each case below turns on
         ' only what its model uses, so a new case must re-show the vapor pressure inputs itself.
         IMG_PowerLaw.Visible = False : IMG_Bingham.Visible = False
+        LBL_ViscModelValue_HB.Visible = False : TXT_ViscModelValue_HB.Visible = False : CMB_ViscModelUnits_HB.Visible = False
         LBL_VaporPressure.Visible = False : TXT_VaporPressure.Visible = False
         CMB_VaporPressureUnits.Visible = False : LBL_Optional.Visible = False
         LBL_PlasticViscosity.Visible = False
