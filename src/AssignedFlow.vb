@@ -515,7 +515,7 @@ Friend Class AssignedFlow
         With GEGrid
             ' A grid holding both Inlet and Outlet Elevation rows is reduced to a single Elevation
             ' row.
-            For Row = 0 To .Rows - 1
+            For Row = .Rows - 1 To 0 Step -1
                 If .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, Row, 3) = "Inlet Elevation" Then
                     .TextMatrix(Row, 3) = "Elevation"
                 ElseIf .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, Row, 3) = "Outlet Elevation" Then
@@ -724,6 +724,9 @@ Friend Class AssignedFlow
                         If FlowType = 1 Then
                             SolverValue = CSng(FlowSolver)
                             GetSolverValueInUserUnits = SolverValue * Convert_from_lbm_s(FlowUnits, -1, -1, -1)
+                        ElseIf FlowType = 0 Then
+                            SolverValue = CSng(FlowSolver / JctObj(ParentJctIndex).rho)
+                            GetSolverValueInUserUnits = SolverValue * Convert_From_CFS(FlowUnits)
                         End If
                         ReturnUnits = FlowUnits
                     Case solverGSCValueTypeEnum.solverGSCTemp
@@ -1027,10 +1030,10 @@ Friend Class AssignedFlow
             FirstFinalT = TransientData(0).YValue(TransientData(0).NumDataPoints, 2)
             SecondOrig = TransientData(1).YValue(1, 1)
             SecondX0 = TransientData(1).GetInterpolatedValue(InitialTime, 1, True, False, 0)
-            SecondFinal = TransientData(1).YValue(TransientData(0).NumDataPoints, 1)
+            SecondFinal = TransientData(1).YValue(TransientData(1).NumDataPoints, 1)
             SecondOriginalT = TransientData(1).YValue(1, 2)
             SecondX0T = TransientData(1).GetInterpolatedValue(InitialTime, 2, True, False, 0)
-            SecondFinalT = TransientData(1).YValue(TransientData(0).NumDataPoints, 2)
+            SecondFinalT = TransientData(1).YValue(TransientData(1).NumDataPoints, 2)
             Dim DataMatches As Boolean
             If ParentObj.SpecialCondition = SpecCondEnum.SPECIAL_CLOSED Then
                 ' Flow Off with percent data is refused outright. With absolute data, only the
@@ -1488,7 +1491,7 @@ Friend Class AssignedFlow
                             Exit For
                         End If
                     Else
-                        If Counter = mvarNumPropDefs Then
+                        If Counter = mvarNumPropDefs And PrevLineNumber >= 0 Then
                             PrevLineNumber = 0
                             DefinedString = ""
                         End If

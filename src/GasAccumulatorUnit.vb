@@ -522,7 +522,7 @@ Partial Friend Class GasAccumulator
                             Exit For
                         End If
                     Else
-                        If I = mvarNumPropDefs Then
+                        If I = mvarNumPropDefs And PrevLineNumber >= 0 Then
                             PrevLineNumber = 0
                             DefinedString = ""
                         End If

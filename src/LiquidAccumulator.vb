@@ -138,7 +138,7 @@ Friend Class LiquidAccumulator
 
         'NOTE:  the two junctions share this code to fill the grid, so all junctions must support all variables in this code:
         With GEGrid
-            For i = 0 To .Rows - 1
+            For i = .Rows - 1 To 0 Step -1
                 ' The common code fills both inlet and outlet elevation rows. This type shows
                 ' one, relabeled as Elevation, and drops the outlet row.
                 If .Cell(CellPropertySettings.flexcpText, i, 3, 0, 0) = "Inlet Elevation" Then
@@ -328,7 +328,7 @@ Friend Class LiquidAccumulator
                             Exit For
                         End If
                     Else
-                        If k = mvarNumPropDefs Then
+                        If k = mvarNumPropDefs And PrevLineNumber >= 0 Then
                             PrevLineNumber = 0
                             DefinedString = ""
                         End If

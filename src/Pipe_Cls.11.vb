@@ -748,7 +748,7 @@ Partial Friend Class Pipe_Cls
                     Exit Sub
                 End If
             Else
-                If Kount = mvarNumPropDefs Then
+                If Kount = mvarNumPropDefs And PrevLineNumber >= 0 Then
                     PrevLineNumber = 0
                     DefinedString = ""
                 End If

@@ -458,8 +458,7 @@ Partial Friend Class Pump
                     TransientControlData2Value = TransientData(0).YValue(TransientData(0).NumDataPoints, 1)
                     TransientSpeedData1Value = TransientData(1).YValue(1, 1)
                     TransientSpeedData1SolveValue = TransientData(1).GetInterpolatedValue(TransientStartTime, 1, True, False, 0)
-                    ' The second data set is read at the first data set's last index.
-                    TransientSpeedData2Value = TransientData(1).YValue(TransientData(0).NumDataPoints, 1)
+                    TransientSpeedData2Value = TransientData(1).YValue(TransientData(1).NumDataPoints, 1)
                     If ParentObj.SpecialCondition = 1 Then 'Special condition is off (no flow)
                         If RelativeToSteady Then
                             Issues.Add("The transient is specified as Relative to Steady-State, and the special condition is set to No Flow. This combination is not meaningful and is not allowed.")

@@ -417,15 +417,14 @@ Partial Friend Class Pump
                             Exit For
                         End If
                     Else
-                        If i_Renamed = mvarNumPropDefs Then
+                        If i_Renamed = mvarNumPropDefs And PrevLineNumber >= 0 Then
                             'We are done but nothing defined satisfies our return Status type
                             PrevLineNumber = 0
                             DefinedString = ""
                         End If
                     End If
                 Next i_Renamed
-                ' PrevLineNumber is still negative here only when counting, and only if the last
-                ' entry matched. Otherwise the walk has already set it to 0.
+                ' PrevLineNumber is still negative here only when counting.
                 If PrevLineNumber < 0 Then
                     PrevLineNumber = j_Renamed
                     DefinedString = ""

@@ -48,7 +48,7 @@ Partial Friend Class ReliefValve
             ' "Elevation" and the "Outlet Elevation" row is removed, matched by the text in column
             ' 3.
             If ValveType = eReliefValveType.ValveAtExit Then
-                For index = 0 To .Rows - 1
+                For index = .Rows - 1 To 0 Step -1
                     If .Cell(CellPropertySettings.flexcpText, index, 3) = "Inlet Elevation" Then
                         .TextMatrix(index, 3) = "Elevation"
                     ElseIf .Cell(CellPropertySettings.flexcpText, index, 3) = "Outlet Elevation" Then

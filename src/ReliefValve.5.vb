@@ -614,7 +614,7 @@ Partial Friend Class ReliefValve
                     PrevLineNumber = LineCnt
                     Exit For
                 End If
-            ElseIf LineCnt = mvarNumPropDefs Then
+            ElseIf LineCnt = mvarNumPropDefs And PrevLineNumber >= 0 Then
                 ' Found the last line
                 PrevLineNumber = 0 ' Clear the listbox on the next pass
                 DefinedString = ""

@@ -34,7 +34,7 @@ Partial Friend Class SurgeTank
         ' Column 3 holds the row caption. The inlet elevation row is relabelled "Elevation" and
         ' the outlet elevation row is dropped, so only one elevation row remains.
         With GEGrid
-            For Row = 0 To .Rows - 1
+            For Row = .Rows - 1 To 0 Step -1
                 If .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, Row, 3) = "Inlet Elevation" Then
                     .TextMatrix(Row, 3) = "Elevation"
                 ElseIf .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, Row, 3) = "Outlet Elevation" Then

@@ -561,7 +561,7 @@ Friend Partial Class SurgeTank
                             Exit For
                         End If
                     Else
-                        If i = mvarNumPropDefs Then
+                        If i = mvarNumPropDefs And PrevLineNumber >= 0 Then
                             'There are no lines with this flag left
                             PrevLineNumber = 0
                             DefinedString = ""

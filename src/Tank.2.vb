@@ -144,10 +144,10 @@ Partial Friend Class Tank
 
         Series2DS1Value1 = Me.TransientData(1).YValue(1, 1)
         Series2TValue = Me.TransientData(1).GetInterpolatedValue(TransTimeValue1, 1, True, False, 0)
-        Series2DS1Value_Final = Me.TransientData(1).YValue(Me.TransientData(0).NumDataPoints, 1)
+        Series2DS1Value_Final = Me.TransientData(1).YValue(Me.TransientData(1).NumDataPoints, 1)
         Series2DS2Value1 = Me.TransientData(1).YValue(1, 2)
         Series2TValue_Check_Value1 = Me.TransientData(1).GetInterpolatedValue(TransTimeValue1, 2, True, False, 0)
-        Series2DS2Value_Final = Me.TransientData(1).YValue(Me.TransientData(0).NumDataPoints, 2)
+        Series2DS2Value_Final = Me.TransientData(1).YValue(Me.TransientData(1).NumDataPoints, 2)
 
         If PctModel Then
             'the percent model is selected

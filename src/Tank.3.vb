@@ -668,7 +668,7 @@ Partial Friend Class Tank
                 End If
             Else
                 'wanted one but not found any, must be none matching this status for the item passed
-                If ChmArrayIndex = mvarNumPropDefs Then
+                If ChmArrayIndex = mvarNumPropDefs And PrevLineNumber >= 0 Then
                     PrevLineNumber = 0
                     DefinedString = ""
                 End If

@@ -145,7 +145,7 @@ Friend Class TeeWye
         With GEGrid
             ' The grid keeps a single elevation row: the inlet row is renamed and the outlet row
             ' removed.
-            For I = 0 To .Rows - 1
+            For I = .Rows - 1 To 0 Step -1
                 If .Cell(CellPropertySettings.flexcpText, I, 3) = "Inlet Elevation" Then
                     .TextMatrix(I, 3) = "Elevation"
                 ElseIf .Cell(CellPropertySettings.flexcpText, I, 3) = "Outlet Elevation" Then
@@ -341,7 +341,7 @@ Friend Class TeeWye
                     Else
                         ' Reaching the last entry without a match also ends the listing with 0 and
                         ' an empty string.
-                        If I = mvarNumPropDefs Then  'last time through loop
+                        If I = mvarNumPropDefs And PrevLineNumber >= 0 Then  'last time through loop
                             PrevLineNumber = 0
                             DefinedString = ""
                         End If

@@ -764,7 +764,7 @@ Class Turbine
                 Else
                     ' Reaching the last entry without a match sets PrevLineNumber to 0, which
                     ' tells the caller the list is finished.
-                    If i = mvarNumPropDefs Then
+                    If i = mvarNumPropDefs And PrevLineNumber >= 0 Then
                         PrevLineNumber = 0
                         DefinedString = ""
                     End If

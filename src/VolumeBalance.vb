@@ -175,7 +175,7 @@ Friend Class VolumeBalance
                             Exit For
                         End If
                     Else
-                        If R = mvarNumPropDefs Then
+                        If R = mvarNumPropDefs And PrevLineNumber >= 0 Then
                             'We are going to quit - no more defined lines
                             PrevLineNumber = 0
                             DefinedString = ""
@@ -661,7 +661,7 @@ Friend Class VolumeBalance
         TempDesc = "Unspecified"
 
         With GEGrid
-            For R = 0 To .Rows - 1
+            For R = .Rows - 1 To 0 Step -1
                 ' The grid labels are in column 3. The inlet elevation row is relabelled as plain
                 ' Elevation, and the outlet elevation row is removed, so the grid shows a single
                 ' elevation.

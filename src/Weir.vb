@@ -425,7 +425,7 @@ Friend Class Weir
         End If
         Unspecified = "Unspecified"
         With GEGrid
-            For RowNum = 0 To .Rows - 1
+            For RowNum = .Rows - 1 To 0 Step -1
                 If .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, RowNum, 3) = "Inlet Elevation" Then
                     .TextMatrix(RowNum, 3) = "Elevation"
                 ElseIf .Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpText, RowNum, 3) = "Outlet Elevation" Then
@@ -883,7 +883,7 @@ Friend Class Weir
                     PrevLineNumber = LineIndex
                     Exit For
                 End If
-            ElseIf LineIndex = mvarNumPropDefs Then
+            ElseIf LineIndex = mvarNumPropDefs And PrevLineNumber >= 0 Then
                 'There are no items in the propdef string not returned-what is left to return?
                 PrevLineNumber = 0
                 DefinedString = ""
