@@ -592,6 +592,7 @@ Partial Friend Class AirValve_Form
             Me.Close()
         End If
 
+        JumpForm.Dispose()
     End Sub
 
     Private Sub BTN_OK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_OK.Click

@@ -660,6 +660,7 @@ Partial Friend Class AssignedFlow_Form
             ' Cancel is disabled.
             JumpToPipeIndex = 0
             JumpToJctIndex = 0
+            JumpForm.Dispose()
             Exit Sub
 
         End If
@@ -707,6 +708,7 @@ Partial Friend Class AssignedFlow_Form
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
         End If
+        JumpForm.Dispose()
 
     End Sub
 

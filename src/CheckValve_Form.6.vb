@@ -74,6 +74,7 @@ Partial Friend Class CheckValve_Form
             BTN_Cancel.Enabled = False
             JumpToPipeIndex = 0
             JumpToJctIndex = 0
+            JumpDlg.Dispose()
             Return
         End If
 
@@ -110,6 +111,7 @@ Partial Friend Class CheckValve_Form
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
         End If
+        JumpDlg.Dispose()
     End Sub
     Private Sub BTN_ChangeIcon_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_ChangeIcon.Click
         Call ChangeJctIcon(Me.IMG_Icon, FormJctObj)

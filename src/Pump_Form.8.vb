@@ -583,6 +583,7 @@ SkipVariableDensity:
                 BTN_Cancel.Enabled = False
                 JumpToPipeIndex = 0
                 JumpToJctIndex = 0
+                FindObjForm.Dispose()
                 Exit Sub
             Else
                 If FindObjForm.JumpToJctIndex > 0 Then
@@ -597,6 +598,7 @@ SkipVariableDensity:
                         New_JctLoad()
                         JumpToPipeIndex = 0
                         JumpToJctIndex = 0
+                        FindObjForm.Dispose()
                         Exit Sub
                     Else
                         ' A junction of another type closes this form with OK and leaves the
@@ -620,6 +622,7 @@ SkipVariableDensity:
             End If
         End If
 
+        FindObjForm.Dispose()
     End Sub
     Private Sub BTN_OK_Click(eventSender As Object, eventArgs As EventArgs)
 

@@ -347,8 +347,8 @@ Friend Class ReliefValve_Form
         If Not UnloadJctData() Then Exit Sub
         Dim JumpDlg As New FindWkspcObjects_Form
         JumpDlg.ShowJump(Me)
-        If JumpDlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
-        If JumpDlg.JumpToJctIndex = CurrentJctIndex Then Exit Sub
+        If JumpDlg.ShowDialog(Me) <> DialogResult.OK Then JumpDlg.Dispose() : Exit Sub
+        If JumpDlg.JumpToJctIndex = CurrentJctIndex Then JumpDlg.Dispose() : Exit Sub
         If JumpDlg.JumpToJctIndex > 0 AndAlso JctObj(JumpDlg.JumpToJctIndex).JctType = JctTypeReliefValve Then
             SetupFormBeforeLoad()
             CurrentJctIndex = JumpDlg.JumpToJctIndex
@@ -358,6 +358,7 @@ Friend Class ReliefValve_Form
             JumpToPipeIndex = JumpDlg.JumpToPipeIndex
             DialogResult = DialogResult.OK
         End If
+        JumpDlg.Dispose()
     End Sub
 
     ''' <summary>Opens the curve-fit window on the valve's Cv or Kv curve.</summary>

@@ -307,6 +307,7 @@ Partial Friend Class SurgeTank_Form
 
         End If
 
+        frmJump.Dispose()
     End Sub
 
     Private Sub BTN_ChangeIcon_Click(sender As System.Object, e As System.EventArgs) Handles BTN_ChangeIcon.Click

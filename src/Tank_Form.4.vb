@@ -168,6 +168,7 @@ Partial Friend Class Tank_Form
             JumpToPipeIndex = 0
             JumpToJctIndex = 0
 
+            FindWkspcObjects_DLG.Dispose()
             Exit Sub
         End If
         If FindWkspcObjects_DLG.JumpToJctIndex > 0 Then
@@ -200,6 +201,7 @@ Partial Friend Class Tank_Form
             Me.Close()
         End If
 
+        FindWkspcObjects_DLG.Dispose()
     End Sub
 
     Private Sub BTN_ChangeIcon_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)

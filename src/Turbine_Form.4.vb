@@ -95,6 +95,7 @@ Partial Friend Class Turbine_Form
                 Me.Close()
             End If
         End If
+        f.Dispose()
     End Sub
 #End Region
 #Region "Data acceptance"

@@ -510,6 +510,7 @@ Partial Friend Class VolumeBalance_Form
 			End If
 		End If
 
+		frmFindJunction.Dispose()
 	End Sub
 
 	Private Sub BTN_ChangeIcon_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_ChangeIcon.Click
