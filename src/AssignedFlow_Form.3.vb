@@ -176,7 +176,7 @@ Partial Friend Class AssignedFlow_Form
         'Check reference pressure
         If TXT_ReferencePressure.Enabled Then
             If OPT_ReferencePressure_Pressure.Checked Then
-                Junction_Mod.ChkSpecWinPress(TXT_ReferencePressure, CMB_ReferencePressureUnits, "Initial Pressure", DataError, True)
+                Junction_Mod.ChkSpecWinPress(TXT_ReferencePressure, CMB_ReferencePressureUnits, "Reference Pressure", DataError, True)
             End If
         End If
 
