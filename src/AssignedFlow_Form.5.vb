@@ -560,7 +560,7 @@ AfterTypeChecks:
         Dim GraphGroupNumber As Integer
 
 
-        If ComponentData.PFAParameters.PFAPulseMagnitudeValue = -1 And 0 Then
+        If ComponentData.PFAParameters.PFAPulseMagnitudeValue = -1 Then
 
             GraphTitle = "No Graphs Available. You must define the Pulsation Setup group in Analysis Setup first."
             Common_Mod.ShowMessage(GraphTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Me, HelpSource.HelpEnum.None, MessageBoxDefaultButton.Button1, Nothing, 0)
@@ -731,6 +731,7 @@ AfterTypeChecks:
         End If
 
         ' Create event data
+        If PlotFilteredPulse Then
         EventData = New RawDataSet
 
         With EventData
@@ -767,6 +768,7 @@ AfterTypeChecks:
         GraphGroupNumber = 0
 
         AddQuickGraphDataToArray(EventData, RawDataSetList, XGridData, YGridData, LegendItem, GraphNumber, GraphType, FFTMIN, FFTMAX, FFTLOGLINEAR, F1X, F1Y, F2X, F2Y, XScaleMin, GraphTitle, GraphXLabel, GraphYLabel, GraphPrimaryDataLegend, GraphGroupNumber, "", "", "", 1, -1, 100000, -1, -1)
+        End If
 
 
         'Plot filtered pulse FFT
