@@ -290,7 +290,7 @@ Friend Class AssignedPressure
 
         With GEGrid
             'Correct any ITS variable names that were mislabeled - enhancement 8/8/05
-            For i = 0 To .Rows - 1
+            For i = .Rows - 1 To 0 Step -1
                 If .Cell(CellPropertySettings.flexcpText, i, 3) = "Inlet Elevation" Then
                     .TextMatrix(i, 3) = "Elevation"
                 ElseIf .Cell(CellPropertySettings.flexcpText, i, 3) = "Outlet Elevation" Then
@@ -898,11 +898,11 @@ Friend Class AssignedPressure
 
             Dim tPressureValue2_1 As Single = Me.TransientData(1).YValue(1, 1)
             Dim tPressureValueLast_2 As Single = Me.TransientData(1).GetInterpolatedValue(x0, 1, True, False, 0)
-            Dim tPressureValue2_2 As Single = Me.TransientData(1).YValue(Me.TransientData(0).NumDataPoints, 1)
+            Dim tPressureValue2_2 As Single = Me.TransientData(1).YValue(Me.TransientData(1).NumDataPoints, 1)
 
             Dim tTemperatureValue2_1 As Single = Me.TransientData(1).YValue(1, 2)
             Dim tTemperatureValueLast_2 As Single = Me.TransientData(1).GetInterpolatedValue(x0, 2, True, False, 0)
-            Dim tTemperatureValue2_2 As Single = Me.TransientData(1).YValue(Me.TransientData(0).NumDataPoints, 2)
+            Dim tTemperatureValue2_2 As Single = Me.TransientData(1).YValue(Me.TransientData(1).NumDataPoints, 2)
 
             'Checking starts here
             'Is Relative Transient
@@ -1353,6 +1353,7 @@ Friend Class AssignedPressure
                 Exit Function
             Case ChangeParamsEnum.prmJctPresKnownPressureSet
                 WrkSingle = Me.Pressure
+                Dim OldPressureUnits As String = Me.PressureUnits
                 ' When no units are passed, or "None" is passed, the current units are kept.
                 ' Solver units are used only when none are set yet.
                 If NewUnitsParam Is Nothing Or NewUnitsParam = "None" Then
@@ -1377,8 +1378,10 @@ Friend Class AssignedPressure
                         End If
                     End If
                 End If
+                If ChangeJctSpecificParams <> ChangeObjErrorEnum.chngerrNone Then Me.PressureUnits = OldPressureUnits
                 Exit Function
             Case ChangeParamsEnum.prmJctPresKnownTemp
+                Dim OldTemperatureUnits As String = Me.TemperatureUnits
                 If NewUnitsParam Is Nothing Or NewUnitsParam = "None" Then
                     If Not (UnitsExist(Me.TemperatureUnits)) Then Me.TemperatureUnits = GlobalDeclarations.SolverUnits(7)
                 Else
@@ -1405,6 +1408,7 @@ Friend Class AssignedPressure
                 Else
                     ChangeJctSpecificParams = ChangeObjErrorEnum.chngerrParamConflict
                 End If
+                If ChangeJctSpecificParams <> ChangeObjErrorEnum.chngerrNone Then Me.TemperatureUnits = OldTemperatureUnits
                 Exit Function
             Case Else
                 ChangeJctSpecificParams = ChangeObjErrorEnum.chngerrInvalidParamID
@@ -1520,7 +1524,7 @@ Friend Class AssignedPressure
                             Exit For
                         End If
                     Else
-                        If i = mvarNumPropDefs Then
+                        If i = mvarNumPropDefs And PrevLineNumber >= 0 Then
                             PrevLineNumber = 0
                             DefinedString = ""
                         End If
@@ -1702,6 +1706,8 @@ Friend Class AssignedPressure
                             ClipSB.Append(ControlChars.Tab & "None")
                         Case 1
                             ClipSB.Append(ControlChars.Tab & "Ignore Transient")
+                        Case 2
+                            ClipSB.Append(ControlChars.Tab & "Infinite Pipe")
                     End Select
                 End If
             Case JctTypeListParamID.ItemRepeatTransient
@@ -1833,7 +1839,7 @@ Friend Class AssignedPressure
                         TempMultiString = "(P" & ToSTR(System.Math.Abs(ParentJct.PipeNumber(i))) & ")"
                         TempMultiString = TempMultiString & " " & ToSTR(mvarK_In(i))
                         TempMultiString = TempMultiString & ", " & ToSTR(mvarK_Out(i))
-                        TempString = TempMultiString
+                        TempString = TempString & If(TempString = "", "", "; ") & TempMultiString
                     End If
                 Next i
                 If TempString = "" Then TempString = "Undefined"
@@ -1844,7 +1850,7 @@ Friend Class AssignedPressure
                     If i <= ParentJct.NumberOfPipes() Then
                         TempMultiString = "(P" & ToSTR(System.Math.Abs(ParentJct.PipeNumber(i))) & ")"
                         TempMultiString = TempMultiString & " " & ToSTR(mvarElevationDelta(i))
-                        TempString = TempMultiString
+                        TempString = TempString & If(TempString = "", "", "; ") & TempMultiString
                     End If
                 Next i
                 If UnitsExist(ElevationDeltaUnits) Then TempString = TempString & " " & ElevationDeltaUnits.Trim()
