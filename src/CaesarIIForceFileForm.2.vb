@@ -121,6 +121,7 @@ Partial Friend Class CaesarIIForceFileForm
         PrintLine(fileNumber, "Force Units : " & TempStr)
         ' Output interval is TimeStep * Frequency * ForceFileOutputFrequency. For example, 0.001 *
         ' 5 * 2 gives 1.000000e-02.
+        FirstOutputTimeSeconds = GetNearestTimeStep(StartTimeSeconds, False) * SectioningData.TimeStep * GetConversionFactor(24, "seconds", CMB_OutputTimeUnits.Text)
         PrintLine(fileNumber, "Output interval : " & Format((SectioningData.TimeStep * TransientControl.Frequency * ForceFileOutputFrequency), "0.000000e+00") & "    Impulse Simulation Time at Start : " & Format(FirstOutputTimeSeconds, "0.0000e+00") & " " & Me.CMB_OutputTimeUnits.Text)
         PrintLine(fileNumber, "Number of forces tabulated : " & CStr(CInt(ForceSetsSelectedInGrid)))
         PrintLine(fileNumber, "Number of points per table : " & CStr(DisplayPoints))
@@ -205,9 +206,9 @@ Partial Friend Class CaesarIIForceFileForm
                                                 End If
                                         End Select
 
-                                        ' CStr formats with the current culture's decimal
-                                        ' separator.
-                                        ForceString = "(" & CStr(X_value) & ", " & CStr(Y_value) & ", " & CStr(Z_value) & ")"
+                                        ' The components are formatted with the invariant
+                                        ' culture's decimal separator.
+                                        ForceString = "(" & X_value.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & Y_value.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & Z_value.ToString(System.Globalization.CultureInfo.InvariantCulture) & ")"
 
                                         PrintLine(fileNumber, forceType & "  : " & ChosenForceName & " : " & ForceString)
                                     Else
