@@ -249,7 +249,7 @@ Partial Friend Class CaesarIIForceFileForm
 
     Public Sub FormatForceSetGrid()
         Dim RowCounter As Integer
-        Dim WhiteBG As System.Drawing.Color = System.Drawing.ColorTranslator.FromOle(RGB(1, 1, 1))
+        Dim WhiteBG As System.Drawing.Color = System.Drawing.ColorTranslator.FromOle(RGB(255, 255, 255))
         FormatForceSetAlignment()
 
         With GRD_ForcePairData
@@ -271,7 +271,7 @@ Partial Friend Class CaesarIIForceFileForm
                     ElseIf .TextMatrix(RowCounter, 2) = "Point" Then
                         CommonControls.SetGridCellColor(GRD_ForcePairData, WhiteBG, RowCounter, 6, RowCounter, 8)
                         ' Point sets have no end pipe but do have an ambient pressure, so here
-                        ' columns 6 to 8 are shaded and column 9 gets the window colour.
+                        ' columns 6 to 8 are painted white and column 9 gets the window colour.
                         CommonControls.SetGridCellColor(GRD_ForcePairData, SystemColors.Window, RowCounter, 9, RowCounter, 9)
                     ElseIf .TextMatrix(RowCounter, 2) = "Difference Exit" Then
                         CommonControls.SetGridCellColor(GRD_ForcePairData, EndNodeColorLight, RowCounter, 6, RowCounter, 8)

@@ -27,9 +27,8 @@ Partial Class GraphData_Form
 
     Public Sub FormatForceSetGraphGrid()
         Dim rowidx As Integer
-        ' RGB(1,1,1) is a near-black colour, not Color.Black. It is given to the cells that the
-        ' row rules below leave uncoloured.
-        Dim cleardif = Drawing.ColorTranslator.FromOle(RGB(1, 1, 1))
+        ' White is given to the cells that the row rules below leave uncoloured.
+        Dim cleardif = Drawing.ColorTranslator.FromOle(RGB(255, 255, 255))
         FormatForceSetGraphAlignment()
 
         'Colors the two End Node Columns and three sum columns
