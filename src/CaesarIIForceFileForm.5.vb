@@ -225,6 +225,9 @@ Partial Friend Class CaesarIIForceFileForm
         PrintLine(FileNum, "Force Units : " & OutputForceString)
 
 
+        FirstTime = GetNearestTimeStep(StartTimeSeconds, False) * SectioningData.TimeStep * _
+                    GetConversionFactor(24, "seconds", CMB_OutputTimeUnits.Text)
+
         ' Interval = TimeStep * Frequency * ForceFileOutputFrequency, so 0.001 * 2 * 5 writes
         ' 1.000000e-02.
         PrintLine(FileNum, "Output interval : " & _
@@ -328,11 +331,11 @@ Partial Friend Class CaesarIIForceFileForm
                                             End If
                                         End If
                                 End Select
-                                ' Concatenating a Double uses the current culture, so the decimal
-                                ' separator follows the system settings.
-                                ForceSetEndPointsText = "(" & XComp &
-                                                        ", " & YComp &
-                                                        ", " & ZComp & ")"
+                                ' Components use the invariant culture, so the decimal separator
+                                ' is always a point.
+                                ForceSetEndPointsText = "(" & XComp.ToString(System.Globalization.CultureInfo.InvariantCulture) &
+                                                        ", " & YComp.ToString(System.Globalization.CultureInfo.InvariantCulture) &
+                                                        ", " & ZComp.ToString(System.Globalization.CultureInfo.InvariantCulture) & ")"
                                 PrintLine(FileNum, ForcePairIdent & "  : " & CurForceSetName & " : " & ForceSetEndPointsText)
                             Else
                                 PrintLine(FileNum, ForcePairIdent & "  : " & CurForceSetName)
