@@ -128,6 +128,8 @@ Friend Class ChangeUnits_Form
             Case 31
                 ChangePipeTransientGrid_Impulse()
             Case 32
+            Case 38
+                ChangePipeSlurryTransientGrid()
             Case 20
                 ChangeSummaryGrid()
             Case 27
@@ -936,11 +938,13 @@ Friend Class ChangeUnits_Form
         ' By this point the Select above has already stored NewUnits in the display order. These
         ' two exits only skip the grid refresh.
         If EmptyString(OldUnits) Then
+            If TransientDataExists = True Then CloseMSOutputFiles()
             Exit Sub
 
         End If
 
         If OldUnits = NewUnits Then
+            If TransientDataExists = True Then CloseMSOutputFiles()
             Exit Sub
         End If
 
@@ -1797,7 +1801,7 @@ Friend Class ChangeUnits_Form
                     Case Output_Form.summarygridEnum.summarygridPump
                         LocalOutputObj = ComponentData.PumpSumOutputParams(OutputParameter)
                     Case Output_Form.summarygridEnum.summarygridPumpTrans
-                        LocalOutputObj = ComponentData.ValveSumOutputParams(OutputParameter)
+                        LocalOutputObj = ComponentData.PumpTransSumOutputParams(OutputParameter)
                     Case Else
                         Exit Sub
                 End Select
