@@ -54,6 +54,7 @@ Partial Friend Class CheckValve
 					RefDensityType = OtherChkVlv.RefDensityType
 					RefDensityUserValue = OtherChkVlv.RefDensityUserValue
 					RefDensityUserUnits = OtherChkVlv.RefDensityUserUnits
+					LoadFlag = SaveLoadFlag
 					Exit Sub
 				Else
 					ValveInertiaModel = OtherChkVlv.ValveInertiaModel

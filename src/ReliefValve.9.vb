@@ -499,6 +499,7 @@ Partial Friend Class ReliefValve
                 RefDensityUserValue = OtherValve.RefDensityUserValue
                 RefDensityUserUnits = OtherValve.RefDensityUserUnits
 
+                LoadFlag = SaveLoadFlag
                 Exit Sub
             End If
 
