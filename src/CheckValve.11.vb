@@ -532,7 +532,7 @@ Partial Class CheckValve
                 Case 2
                     JctPopUpInfo(InfoLine) = "Base Area= " & CommonStrings.ToSTR(mvarBaseAreaValue) & " " & Units_Mod.GetCustomDisplayUnit(1, mvarBaseAreaUnits)
                 Case 3
-                    JctPopUpInfo(InfoLine) = "Base Diameter= " & CommonStrings.ToSTR(mvarBaseAreaValue) & " " & Units_Mod.GetCustomDisplayUnit(1, mvarBaseAreaUnits)
+                    JctPopUpInfo(InfoLine) = "Base Diameter= " & CommonStrings.ToSTR(mvarBaseAreaValue) & " " & Units_Mod.GetCustomDisplayUnit(0, mvarBaseAreaUnits)
                 Case 0
                     If TypeFlag = 2 Then
                         JctPopUpInfo(InfoLine) = "Base Area= Upstream Pipe Area"

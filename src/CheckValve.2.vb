@@ -130,19 +130,19 @@ Partial Friend Class CheckValve
             RowOK = CommonControls.AddCheckBoxGridRow(GEGrid, "Loss Multipliers", "Losses Change with Diameter", 0, 109, "")
         End If
         Select Case mvarBaseAreaType
-            Case basearealocationEnum.Upstream
+            Case BaseAreaTypeEnum.baseareaUpstream
                 RowOK = CommonControls.AddCheckBoxGridRow(GEGrid, "Base Area", "Upstream Pipe Area", 0, 107, "")
-            Case basearealocationEnum.Downstream
+            Case BaseAreaTypeEnum.baseareaDownstream
                 RowOK = CommonControls.AddCheckBoxGridRow(GEGrid, "Base Area", "Downstream Pipe Area", 0, 107, "")
-            Case basearealocationEnum.userarea
+            Case BaseAreaTypeEnum.baseareaUserArea
                 RowOK = CommonControls.AddCheckBoxGridRow(GEGrid, "Base Area", CommonStrings.ToSTR(mvarBaseAreaValue) & " " & GetCustomDisplayUnit(1, mvarBaseAreaUnits), 0, 107, "")
             ' This case shows the same stored value under the label "Base Diameter", keeping the
             ' row number used by the base area rows.
-            Case basearealocationEnum.UserDiameter
-                RowOK = CommonControls.AddCheckBoxGridRow(GEGrid, "Base Diameter", CommonStrings.ToSTR(mvarBaseAreaValue) & " " & GetCustomDisplayUnit(1, mvarBaseAreaUnits), 0, 107, "")
-            Case basearealocationEnum.UPSTREAM_REDUCED_AREA
+            Case BaseAreaTypeEnum.baseareaUserDiameter
+                RowOK = CommonControls.AddCheckBoxGridRow(GEGrid, "Base Diameter", CommonStrings.ToSTR(mvarBaseAreaValue) & " " & GetCustomDisplayUnit(0, mvarBaseAreaUnits), 0, 107, "")
+            Case BaseAreaTypeEnum.baseareaUpstreamReduced
                 RowOK = CommonControls.AddCheckBoxGridRow(GEGrid, "Base Area", "Upstream Pipe Area Reduced", 0, 107, "")
-            Case basearealocationEnum.DOWNSTREAM_REDUCED_AREA
+            Case BaseAreaTypeEnum.baseareaDownstreamReduced
                 RowOK = CommonControls.AddCheckBoxGridRow(GEGrid, "Base Area", "Downstream Pipe Area Reduced", 0, 107, "")
         End Select
 

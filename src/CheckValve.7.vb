@@ -223,8 +223,8 @@ Partial Friend Class CheckValve
 						' 2 - User Specified Base Area
 						ClipSB.Append(vbTab & ToSTR(mvarBaseAreaValue) & vbTab & Units_Mod.GetCustomDisplayUnit(1, mvarBaseAreaUnits).Trim())
 					Case 3
-						' 3 - User Specified Area
-						ClipSB.Append(vbTab & ToSTR(mvarBaseAreaValue) & vbTab & Units_Mod.GetCustomDisplayUnit(1, mvarBaseAreaUnits).Trim())
+						' 3 - User Specified Diameter
+						ClipSB.Append(vbTab & ToSTR(mvarBaseAreaValue) & vbTab & Units_Mod.GetCustomDisplayUnit(0, mvarBaseAreaUnits).Trim())
 					Case 4
 						ClipSB.Append(vbTab & "Upstream Pipe Reduced" & vbTab)
 					Case 5

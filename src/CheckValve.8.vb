@@ -168,7 +168,7 @@ Partial Friend Class CheckValve
                 End If
 
             Case 107
-                ' Base area codes run from 0 to 5. Codes 2 and 3 print the same value and unit.
+                ' Base area codes run from 0 to 5. Code 2 prints an area and code 3 a diameter.
                 ' Any other code returns Nothing.
                 Select Case mvarBaseAreaType
                     Case 0
@@ -178,7 +178,7 @@ Partial Friend Class CheckValve
                     Case 2
                         Return CommonStrings.ToSTR(mvarBaseAreaValue) & " " & GetCustomDisplayUnit(Units.unitsArea, mvarBaseAreaUnits).Trim
                     Case 3
-                        Return CommonStrings.ToSTR(mvarBaseAreaValue) & " " & GetCustomDisplayUnit(Units.unitsArea, mvarBaseAreaUnits).Trim
+                        Return CommonStrings.ToSTR(mvarBaseAreaValue) & " " & GetCustomDisplayUnit(Units.unitsLength, mvarBaseAreaUnits).Trim
                     Case 4
                         Return "Upstream Pipe Reduced"
                     Case 5

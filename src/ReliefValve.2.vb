@@ -266,10 +266,9 @@ Partial Friend Class ReliefValve
                                                                    " " & GetCustomDisplayUnit(UnitsFamilies.eAreaFamily, BaseAreaUnits), 0, _
                                                                    SS.LossModelBaseArea, "")
             Case eBaseAreaTypes.UserSpecifiedDiameter
-                ' This case reuses the stored base area value and its units, labeled as a
-                ' diameter.
+                ' This case shows the stored base value as a diameter, in length units.
                 SectionApplied = CommonControls.AddCheckBoxGridRow(GEGrid, "Base Diameter", ToSTR(mvarBaseAreaValue) & _
-                                                                   " " & GetCustomDisplayUnit(UnitsFamilies.eAreaFamily, BaseAreaUnits), 0, _
+                                                                   " " & GetCustomDisplayUnit(UnitFamEnum.FF_Length, BaseAreaUnits), 0, _
                                                                    SS.LossModelBaseArea, "")
             Case eBaseAreaTypes.UpstreamPipeReducedArea
                 SectionApplied = CommonControls.AddCheckBoxGridRow(GEGrid, "Base Area", "Upstream Pipe Area Reduced", 0, SS.LossModelBaseArea, "")

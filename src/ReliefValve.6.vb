@@ -344,9 +344,9 @@ Partial Friend Class ReliefValve
 					Case 1
 						ClipSB.Append(vbTab & "Downstream Pipe" & vbTab)
 					Case 2, 3
-						' Only types 2 and 3 carry a numeric area with units. The other types
-						' write a label followed by an empty units cell.
-						ClipSB.Append(vbTab & ToSTR(mvarBaseAreaValue) & vbTab & GetCustomDisplayUnit(tUnitGroup.tugArea, BaseAreaUnits).Trim)
+						' Only types 2 and 3 carry a numeric area (2) or diameter (3) with units. The
+						' other types write a label followed by an empty units cell.
+						ClipSB.Append(vbTab & ToSTR(mvarBaseAreaValue) & vbTab & GetCustomDisplayUnit(If(BaseAreaType = 3, tUnitGroup.tugLinDimension, tUnitGroup.tugArea), BaseAreaUnits).Trim)
 					Case 4
 						ClipSB.Append(vbTab & "Upstream Pipe Reduced" & vbTab)
 					Case 5

@@ -393,7 +393,7 @@ Partial Friend Class ReliefValve
                     & " " & Units_Mod.GetCustomDisplayUnit(1, BaseAreaUnits)
                 Case 3
                     MiscLabels(LineCount) = "Base Diameter= " & ToSTR(mvarBaseAreaValue) _
-                    & " " & Units_Mod.GetCustomDisplayUnit(1, BaseAreaUnits)
+                    & " " & Units_Mod.GetCustomDisplayUnit(0, BaseAreaUnits)
                 Case 0
                     If TypeFlag = 2 Then
                         MiscLabels(LineCount) = "Base Area= Upstream Pipe Area"

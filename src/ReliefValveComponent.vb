@@ -238,10 +238,9 @@ Partial Friend Class ReliefValve
                         GetMDParameterValue = "Downstream Pipe"
                     Case baseareaUserDefined
                         GetMDParameterValue = ToSTR(mvarBaseAreaValue) & " " & GetCustomDisplayUnit(basUnitArea, BaseAreaUnits).Trim
-                    ' User-defined and per-DP areas print the same text, so they can't be told
-                    ' apart here.
+                    ' A user diameter prints in length units.
                     Case baseareaUserDefinedPerDP
-                        GetMDParameterValue = ToSTR(mvarBaseAreaValue) & " " & GetCustomDisplayUnit(basUnitArea, BaseAreaUnits).Trim
+                        GetMDParameterValue = ToSTR(mvarBaseAreaValue) & " " & GetCustomDisplayUnit(basUnitLength, BaseAreaUnits).Trim
                     Case baseareaUpstreamReduced
                         GetMDParameterValue = "Upstream Pipe Reduced"
                     Case baseareaDownstreamReduce
