@@ -608,6 +608,8 @@ OptimizeFlag_Error:
             TransientExistsClosing = TransientData(1).YDataVaries(1)
             If TransientExistsOpening = True Or TransientExistsClosing = True Then
                 TransientExists = True
+            Else
+                TransientExists = False
             End If
         End If
 
