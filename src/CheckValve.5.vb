@@ -815,7 +815,7 @@ Partial Friend Class CheckValve
                     Exit For
                 End If
             Else
-                If CurLine = mvarNumPropDefs Then
+                If CurLine = mvarNumPropDefs And PrevLineNumber >= 0 Then
                     PrevLineNumber = 0
                     DefinedString = ""
                 End If
