@@ -462,7 +462,7 @@ Partial Friend Class CheckValve
 					If (LeverAngle >= -180) And (LeverAngle <= 180) Then
 						ClipSB.Append(vbTab & CStr(LeverAngle) & Units_Mod.GetCustomDisplayUnit(37, "deg"))
 					Else
-						ClipSB.Append(vbTab & vbTab)
+						ClipSB.Append(vbTab)
 					End If
 					If CommonStrings.UnitsExist(SpringConstantUserUnits) Then
 						ClipSB.Append(vbTab & CStr(SpringConstantUser) & vbTab & Units_Mod.GetCustomDisplayUnit(42, SpringConstantUserUnits).Trim())
@@ -479,7 +479,7 @@ Partial Friend Class CheckValve
 					If (ThetaMin >= 0) Then
 						ClipSB.Append(vbTab & CStr(ThetaMin) & "deg")
 					Else
-						ClipSB.Append(vbTab & vbTab)
+						ClipSB.Append(vbTab)
 					End If
 
 					If (ThetaMax >= 0) Then
