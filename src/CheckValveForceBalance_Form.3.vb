@@ -152,7 +152,7 @@ Partial Public Class CheckValveForceBalance_Form
 
         'Check full open angle parameter
         If OPT_SwingCheck.Checked AndAlso TXT_FullyOpenAngle.Text.Length > 0 Then
-            Call CheckParameterMagnitude(TXT_FullyOpenAngle, LBL_FullyOpenAngle.Text.Replace(":", ""), 0, magnitudeValueTypeEnum.GreaterOrEqualTo, 90, magnitudeValueTypeEnum.GreaterOrEqualTo, vWarn, False)
+            Call CheckParameterMagnitude(TXT_FullyOpenAngle, LBL_FullyOpenAngle.Text.Replace(":", ""), 0, magnitudeValueTypeEnum.GreaterOrEqualTo, 90, magnitudeValueTypeEnum.LessOrEqualTo, vWarn, False)
             If vWarn Then
                 TXT_FullyOpenAngle.Select()
                 Return False
@@ -161,7 +161,7 @@ Partial Public Class CheckValveForceBalance_Form
 
         'Check full closed angle parameter
         If OPT_SwingCheck.Checked AndAlso TXT_FullyClosedAngle.Text.Length > 0 Then
-            Call CheckParameterMagnitude(TXT_FullyClosedAngle, LBL_FullyClosedAngle.Text.Replace(":", ""), 0, magnitudeValueTypeEnum.GreaterOrEqualTo, 90, magnitudeValueTypeEnum.GreaterOrEqualTo, vWarn, False)
+            Call CheckParameterMagnitude(TXT_FullyClosedAngle, LBL_FullyClosedAngle.Text.Replace(":", ""), 0, magnitudeValueTypeEnum.GreaterOrEqualTo, 90, magnitudeValueTypeEnum.LessOrEqualTo, vWarn, False)
             If vWarn Then
                 TXT_FullyClosedAngle.Select()
                 Return False
@@ -216,6 +216,9 @@ Partial Public Class CheckValveForceBalance_Form
                     End If
                 End If
             Next vRow
+            If vLastValueRow < 0 Then
+                vLastValueRow = .Rows - 1
+            End If
         End With
 
         ' If neither valve type is selected, vMsg3 stays Nothing and appears as empty text in the
@@ -228,8 +231,7 @@ Partial Public Class CheckValveForceBalance_Form
         End If
         With GRD_CvVsTheta
             ' 2 or more means at least two complete rows, so the first and last rows are checked.
-            ' 1 means zero or one row and is always rejected for either valve type. -1 skips both
-            ' branches.
+            ' 1 means zero or one row and is always rejected for either valve type.
             Select Case vLastValueRow
                 Case Is >= 2
                     Select Case True
@@ -493,6 +495,8 @@ Partial Public Class CheckValveForceBalance_Form
         ElseIf AlphaActive And CMB_ValveOrientationAngle.Text <> "90" And CMB_ValveOrientationAngle.Text <> "0" Then
             g.DrawImage(DiagAlpha, origin)
         End If
+
+        g.Dispose()
 
         ' The picture box is given the same base bitmap that was drawn on, after all the layers
         ' have been added.
