@@ -634,7 +634,7 @@ Partial Class CheckValveForceBalance_Form
         If OPT_SwingCheck.Checked Then
 
             With FormJctObj.JCheckValve
-                Data_Rows = GRD_CvVsTheta.Rows - 1
+                Data_Rows = .ValveLossVsTheta.NumDataPoints
 
                 For I = 1 To Data_Rows
                     If CBool(.ValveLossVsTheta.YValue(I, 2) < GetSpecialOutputFlags(0, True)) Then
