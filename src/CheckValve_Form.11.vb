@@ -12,9 +12,9 @@ Partial Class CheckValve_Form
             Exit Sub
         End If
 
-        ' Any value at or below 1e-6, negatives included, is rewritten as "0.0". For example, "-5"
-        ' becomes "0.0" before the checks below run.
-        If CSingle(TXT_ValveClosedTorque.Text) <= 0.000001 Then
+        ' Any value from zero up to 1e-6 is rewritten as "0.0". Negative values are left as
+        ' entered for the checks below.
+        If CSingle(TXT_ValveClosedTorque.Text) >= 0 And CSingle(TXT_ValveClosedTorque.Text) <= 0.000001 Then
             TXT_ValveClosedTorque.Text = "0.0"
         End If
 
@@ -336,14 +336,16 @@ Partial Class CheckValve_Form
                     tmp = SeriesList(CMB_DynPerformance.AFTListSelectedNameText)
                 End If
 
-                With DirectCast(tmp.Series.View, LineSeriesView)
-                    .LineStyle.Thickness = 3
-                    .LineStyle.DashStyle = DevExpress.XtraCharts.DashStyle.Solid
+                If tmp.Series IsNot Nothing Then
+                    With DirectCast(tmp.Series.View, LineSeriesView)
+                        .LineStyle.Thickness = 3
+                        .LineStyle.DashStyle = DevExpress.XtraCharts.DashStyle.Solid
 
-                    DirectCast(tmp.Series.Tag, TextAnnotation).TextColor = Color.Red
-                    .Color = Color.Red
+                        DirectCast(tmp.Series.Tag, TextAnnotation).TextColor = Color.Red
+                        .Color = Color.Red
 
-                End With
+                    End With
+                End If
 
             End If
 
