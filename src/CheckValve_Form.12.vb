@@ -218,6 +218,7 @@ Partial Friend Class CheckValve_Form
 
         '   Show the form and wait for model return (OK or Cancel)
         CheckValveForceBalance_FormObj.ShowDialog(Me)
+        CheckValveForceBalance_FormObj.Dispose()
 
         ' Re-read once the modal dialog closes.
         HighlightOn = CheckHighlight()
@@ -292,6 +293,7 @@ Partial Friend Class CheckValve_Form
 
         ' On Cancel the junction keeps its previous curve fit and raw data.
         If Response <> Windows.Forms.DialogResult.OK Then
+            DisposeControls(CurveFitForm)
             Exit Sub
         End If
 
