@@ -484,8 +484,7 @@ Partial Friend Class CheckValve_Form
 
         If EXE_Mode Then On Error Resume Next
 
-        ' Every path that returns False leaves JctObj untouched. The only exception is the path
-        ' after CopyMeFrom, which has already written the junction.
+        ' Every path that returns False leaves JctObj untouched.
         If DataOnCloseOK() = False Then
             UnloadJctData = False
             Exit Function
@@ -528,6 +527,18 @@ Partial Friend Class CheckValve_Form
             End If
         End If
 
+        'Get outputSaveFlag that would result from change in junction data
+        If FormUsage = specwinUsageEnum.specwinUsageNormal Then
+            ModelSavedStateAfterClose = FormJctObj.GetSaveStateAndCheckForClearOutput_JunctionPropertyChanges(OutputDependentBuildStringUponEntry, FullBuildStringUponFormEntry)
+            'Return if cancel
+            If ModelSavedStateAfterClose = -999 Then
+                ModelSavedStateAfterClose = ModelSavedFlag
+                UnloadJctData = False
+                Exit Function
+            End If
+
+        End If
+
         With JctObj(CurrentJctIndex)
             OldRawDataFileName = .RawDataFileName
 
@@ -541,18 +552,6 @@ Partial Friend Class CheckValve_Form
 
         If FormJctObj.ImageSize <> JctObj(CurrentJctIndex).ImageSize And JctObj(CurrentJctIndex).Selected = True Then
             GraphicsChange = True
-        End If
-
-        'Get outputSaveFlag that would result from change in junction data
-        If FormUsage = specwinUsageEnum.specwinUsageNormal Then
-            ModelSavedStateAfterClose = FormJctObj.GetSaveStateAndCheckForClearOutput_JunctionPropertyChanges(OutputDependentBuildStringUponEntry, FullBuildStringUponFormEntry)
-            'Return if cancel
-            If ModelSavedStateAfterClose = -999 Then
-                ModelSavedStateAfterClose = ModelSavedFlag
-                UnloadJctData = False
-                Exit Function
-            End If
-
         End If
 
         'Allow unlock after unloading form data
@@ -740,6 +739,8 @@ Partial Friend Class CheckValve_Form
                         TempRawDataObj = Nothing
                     End If
                 End With
+
+                DisposeControls(CurveFitFormObj)
         End Select
 
     End Sub
