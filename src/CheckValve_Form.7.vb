@@ -59,7 +59,7 @@ Partial Friend Class CheckValve_Form
 				' the Control colour.
 				OnBackColor = System.Drawing.SystemColors.Window
 				OffBackColor = System.Drawing.SystemColors.Control
-				Select Case GetOption(FRM_LossModel, -1)
+				Select Case True
 					Case (OPT_Loss_Cv.Checked Or OPT_Loss_KvConstant.Checked)
 						TXT_xt.BackColor = OnBackColor
 					Case Else
@@ -190,7 +190,7 @@ Partial Friend Class CheckValve_Form
 			If i >= 0 Then
 				.SelectedItem = .AFTList.Item(i)
 			Else
-				i = .AFTListGetIndex(UnitFamily(33).Item(ParameterData.UnitSystem))
+				i = .AFTListGetIndex(UnitFamily(33).Item(ParameterData.UnitSystem) & "/deg")
 				If i >= 0 Then
 					.SelectedItem = .AFTList.Item(i)
 				Else
