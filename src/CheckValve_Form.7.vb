@@ -377,9 +377,8 @@ Partial Friend Class CheckValve_Form
 			End With
 			
 			CMB_BaseAreaType.SelectedIndex = CMB_BaseAreaType.AFTListGetIndex(FormJctObj.JCheckValve.BaseAreaType)
-			' Base area types 2 and up carry a user area, matching the highlight rule for types 2
-			' and 3.
-			If FormJctObj.JCheckValve.BaseAreaType >= 2 Then
+			' Only base area types 2 and 3 carry a user area, matching the highlight rule.
+			If FormJctObj.JCheckValve.BaseAreaType = 2 Or FormJctObj.JCheckValve.BaseAreaType = 3 Then
 				If UnitsExist(FormJctObj.JCheckValve.BaseAreaUnits) Then
 					CMB_UserBaseAreaUnits.SelectedIndex = CMB_UserBaseAreaUnits.AFTListGetIndex(FormJctObj.JCheckValve.BaseAreaUnits)
 					If CMB_UserBaseAreaUnits.SelectedIndex >= 0 Then
