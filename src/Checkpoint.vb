@@ -89,12 +89,12 @@ Public Class Checkpoint
             If OrigModelNameFullPath <> "Untitled" And OrigModelNameFullPath <> "" Then
                 Dim fileNameWithoutExtension As String = Path.GetFileNameWithoutExtension(OrigModelNameFullPath)
                 Dim directoryWithoutFileName As String = Path.GetDirectoryName(OrigModelNameFullPath)
-                ' Matches a full path where the escaped model name is followed by "_" and the name
+                ' Matches a file name that starts with the escaped model name followed by "_" and
                 ' ends in ".checkpoint". Escape keeps dots or brackets in the model name literal.
                 ' Only names with an underscore right after the model name qualify, and
                 ' GenerateCheckpointFileScenarioName adds one only for app numbers 9 and 20.
-                Dim regex As New System.Text.RegularExpressions.Regex(".*(?=(" + System.Text.RegularExpressions.Regex.Escape(fileNameWithoutExtension) + ")_.*\.checkpoint$)")
-                Dim scenarioFileNames = Directory.GetFiles(directoryWithoutFileName).Where(Function(s) regex.Match(s).Success).ToList()
+                Dim regex As New System.Text.RegularExpressions.Regex("^(" + System.Text.RegularExpressions.Regex.Escape(fileNameWithoutExtension) + ")_.*\.checkpoint$")
+                Dim scenarioFileNames = Directory.GetFiles(directoryWithoutFileName).Where(Function(s) regex.Match(Path.GetFileName(s)).Success).ToList()
                 For Each filename In scenarioFileNames
                     ' This pattern matches from the first position with no underscore after it, so
                     ' it captures everything after the last underscore. For
@@ -256,10 +256,9 @@ Public Class Checkpoint
             Return Nothing
         Else
             Dim totalRows As Integer = jaggedArray.GetLength(0)
-            ' The width is taken from row 0 alone. An input with no rows throws
-            ' IndexOutOfRangeException here. A later, shorter row throws in the copy loop, and a
-            ' longer row is cut to this width.
-            Dim totalColumns As Integer = CType(jaggedArray(0).GetLength(0), Integer)
+            ' The width is taken from row 0 alone. An input with no rows gives zero columns. A
+            ' later, shorter row throws in the copy loop, and a longer row is cut to this width.
+            Dim totalColumns As Integer = If(totalRows = 0, 0, CType(jaggedArray(0).GetLength(0), Integer))
             Dim multiDimArray = New T(totalRows - 1, totalColumns - 1) {}
             For i As Integer = 0 To totalRows - 1
                 For j As Integer = 0 To totalColumns - 1
