@@ -147,11 +147,11 @@ Public Class CheckpointForm
                     TimeAdded = StopTimeInSeconds - StartTimes(LST_Checkpoints.SelectedIndex)
                     Try
                         ' CInt rounds to the nearest step, and a quotient too large for Integer is
-                        ' clamped to Integer.MaxValue. For example, a stop of 10 s from a 2.5 s
-                        ' start with a 0.01 s step gives 750 steps.
+                        ' clamped to Integer.MaxValue, or to Integer.MinValue when negative. For
+                        ' example, a stop of 10 s from a 2.5 s start with a 0.01 s step gives 750 steps.
                         StepsAdded = CInt(TimeAdded / ComponentData.TransientControl.TimeStepSeconds)
                     Catch ex As OverflowException
-                        StepsAdded = Integer.MaxValue
+                        StepsAdded = If(TimeAdded < 0, Integer.MinValue, Integer.MaxValue)
                     End Try
                     ' The added time is recomputed from whole steps, so the displayed time is
                     ' always a multiple of the time step.
@@ -170,11 +170,11 @@ Public Class CheckpointForm
                         Me.LayoutControlItem11.Visibility = Global.DevExpress.XtraLayout.Utils.LayoutVisibility.Always
                         LBL_SimContinueFromTime.Text = "Simulation will continue from: " & ContinueTime & "."
                         LBL_BlueNote.Text = "Ready to continue. Total simulation time added: " & TimeAddedString
-                        Me.ResumeLayout()
                     End If
                 End If
             End If
         End If
+        Me.ResumeLayout()
     End Sub
     Private Sub BTN_ContinueRun_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BTN_ContinueRun.Click
         LoadCheckpoint()
