@@ -526,9 +526,8 @@ Partial Module Chempak
         If (PureFluidIR(1) <= 600) Or (PureFluidIR(1) > 755) Then 'Is the first fluid in the list a pure fluid?
             JDBM = 2
             JMIXUNIT = 1
-            ' JMIXMAX here still holds the count from before this call; it is reassigned two lines
-            ' below.
-            If JMIXMAX > 1 Then JMIXUNIT = ComponentData.SystemData.FractionUnitsType
+            ' The new component count decides the units; JMIXMAX is reassigned two lines below.
+            If NumPureFluids > 1 Then JMIXUNIT = ComponentData.SystemData.FractionUnitsType
             IRFMX = 1
             JMIXMAX = NumPureFluids
             CpExFmxDefine()
