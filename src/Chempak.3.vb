@@ -87,8 +87,9 @@ Partial Module Chempak
         Dim I, II As Short
         PB = 101325 ' atm (101325 Pa) pressure for Tb determination
         LP = Math.Log(PB / PC)
-        ' Below the first table point no bracket exists, and TB is set to the 999 flag.
+        ' Below the first or above the last table point no bracket exists, and TB is set to the 999 flag.
         If LP < MXPVPF(1) Then TB = 999 : Exit Sub
+        If LP > MXPVPF(11) Then TB = 999 : Exit Sub
         For I = 1 To 10  ' this block locates and brackets the input data value
             If MXPVPF(I) <= LP And LP <= MXPVPF(I + 1) Then
                 II = I
@@ -382,6 +383,7 @@ Partial Module Chempak
         For I = 1 To JMIXMAX
             Sum = Sum + PERMIX(I)
         Next I
+        If Sum = 0 Then JMIXERR = 4 : Exit Sub
         ' Fractions are scaled to sum to 1. For example, inputs 2 and 3 become 0.4 and 0.6.
         For I = 1 To JMIXMAX
             PERMIX(I) = PERMIX(I) / Sum
