@@ -453,11 +453,13 @@ Partial Module Chempak
     Private Sub EosInterpSetUp()
         Dim ILL, IU, JU, JLL, K, I1, J1, K1, L1 As Short
         'FIND LOWER LEFT COORDINATE FOR TR AND PR; IZERO & JZERO FOR INTERP
+        ITab = JNT - 1
         For K = 1 To JNT
-            ' TTAB must be ascending. If TR is not below any entry, ITab keeps its previous value,
+            ' TTAB must be ascending. If TR is not below any entry, ITab stays on the last interval,
             ' and JTab behaves the same way for PR.
             If TR < TTAB(K) Then ITab = K - 1 : Exit For
         Next K
+        JTab = JNP - 1
         For K = 1 To JNP
             If PR < PTAB(K) Then JTab = K - 1 : Exit For
         Next K
