@@ -567,7 +567,7 @@ Partial Friend Module Chempak
             PZERO = 100.0!
             ' PZERO stays 100 only when TZERO is at or above TC. Below TC it becomes the
             ' saturation pressure, and P is set only in that case.
-            If T < TC Then PSatCalc() : P = PSat : PZERO = PSat
+            If T < TC Then TR = TZERO / TC : PSatCalc() : P = PSat : PZERO = PSat
 
             TR = TZERO / TC
             PR = PZERO / PC
@@ -596,7 +596,7 @@ Partial Friend Module Chempak
             For i = 0 To JNP - 1
                 xp = PTAB(i)
                 If (i = 1) Then
-                    xp = PTAB(i + 1)
+                    xp = PTAB(i)
                 End If
                 RENVEVIA_PS_CORRECTION_TABLE(IT, i) = CSng(R * Log(PC * xp / PZERO))         '<--Correction addition step to add correction to tab
             Next i
