@@ -658,6 +658,24 @@ Partial Module ComponentData
                     Next JctTypeIndex
                     JctVenturi = Nothing
 
+                Case eComponentType.cieThreeWayValve
+                    For JctTypeIndex = CreatedComponents0 To 1 Step -1
+                        JctThreeWayValve(JctTypeIndex) = Nothing
+                    Next JctTypeIndex
+                    JctThreeWayValve = Nothing
+
+                Case eComponentType.cieVolumeBal
+                    For JctTypeIndex = CreatedComponents0 To 1 Step -1
+                        JctVolBal(JctTypeIndex) = Nothing
+                    Next JctTypeIndex
+                    JctVolBal = Nothing
+
+                Case eComponentType.cieWeir
+                    For JctTypeIndex = CreatedComponents0 To 1 Step -1
+                        JctWeir(JctTypeIndex) = Nothing
+                    Next JctTypeIndex
+                    JctWeir = Nothing
+
             End Select
             'Reset Created Component Counter
             NumberOfComponentTypes(JctType) = 0
