@@ -225,6 +225,7 @@ ErrHandler:
                             Else
                                 OverwriteOption = -1
                             End If
+                            OptionForm.Dispose()
 
                         End If
                     End If
@@ -436,6 +437,7 @@ ErrHandler:
                 End If
             End If
         End If
+        OptionForm.Dispose()
 
 
     End Sub
