@@ -255,6 +255,7 @@ Partial Module ComponentData
             ShowIncludePipe = OtherSectioningProperties.ShowIncludePipe
             MaxTempEst = OtherSectioningProperties.MaxTempEst
             MaxtempEst_Units = OtherSectioningProperties.MaxtempEst_Units
+            RadialNodesPerLayer = OtherSectioningProperties.RadialNodesPerLayer
 
         End Sub
         Friend Function GetSectioningParamDictionary() As Dictionary(Of Integer, String)
