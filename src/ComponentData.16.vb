@@ -425,6 +425,9 @@ Partial Module ComponentData
             ''Results fromt he analysis, contains all the scenarios results.
             PFAScenarioRPM = OtherPFAParamStruct.PFAScenarioRPM
             PFAScenarioFreq = OtherPFAParamStruct.PFAScenarioFreq
+            MinNumFequencySamples = OtherPFAParamStruct.MinNumFequencySamples
+            MaxSimulationTime = OtherPFAParamStruct.MaxSimulationTime
+            MaxSimulationTimeUnits = OtherPFAParamStruct.MaxSimulationTimeUnits
             ' InitializeDataTable has just made this table non-Nothing, so only the source
             ' decides. When the source has no table, this structure keeps an empty table with the
             ' eight standard columns rather than Nothing.
@@ -471,7 +474,7 @@ Partial Module ComponentData
                         'Automatic
                         strPulseVal = strPulseVal & vbNewLine & "Magnitude = Automatic"
                     Else
-                        strPulseVal = strPulseVal & vbNewLine & "Magnitude = " & If(PFAUserPulseMagnitudeValue > 0, PFAUserPulseMagnitudeValue & " m3/hr", "Undefined")
+                        strPulseVal = strPulseVal & vbNewLine & "Magnitude = " & If(PFAUserPulseMagnitudeValue > 0, PFAUserPulseMagnitudeValue & " " & PFAPulseMagnitudeUnits, "Undefined")
                     End If
                     ParameterValue = strPulseVal
                 Case PulsationParamID.FrequencyAnalysis
