@@ -669,22 +669,24 @@ Partial Module ComponentData
 
         Select Case ObjType
             Case ObjectType.PipeObj
-                StartIndex = 1
-            Case ObjectType.JctObj
                 StartIndex = 0
+            Case ObjectType.JctObj
+                StartIndex = 1
             Case Else
                 'exit routine if Obj type is not Pipe or Jct
                 Exit Sub
         End Select
 
-        ' With SepTypeNone, everything before the first separator is replaced by NewTag and the
-        ' separator and rest are kept. Example: "12,Pipe A,..." with NewTag 40 becomes "40,Pipe
-        ' A,...". StartIndex is not used.
-        EndIndex = DataString.IndexOf(GetSepTypeCharacter(sepType))
+        ' With SepTypeNone, the tag field (the second field for junctions, after their type, the
+        ' first for pipes) is replaced by NewTag and the separators and other fields are kept.
+        ' Example: "12,Pipe A,..." as a pipe line with NewTag 40 becomes "40,Pipe A,...".
+        Dim TagStart As Integer = 0
+        If StartIndex > 0 Then TagStart = DataString.IndexOf(GetSepTypeCharacter(sepType)) + 1
+        EndIndex = DataString.IndexOf(GetSepTypeCharacter(sepType), TagStart)
 
         ' If no separator is found, IndexOf returns -1 and Substring raises an error. In EXE_Mode
         ' the error is skipped and DataString stays unchanged.
-        DataString = NewTag.ToString & DataString.Substring(EndIndex)
+        DataString = DataString.Substring(0, TagStart) & NewTag.ToString & DataString.Substring(EndIndex)
 
     End Sub
 
