@@ -147,6 +147,7 @@ Partial Module ComponentData
             SNGChngValue = 0.0F
             StringChngValue = ""
             ChngScenario = ""
+            ContainsText = False
             TempStr = GetCellTextFromWorksheet(XL_WorkSheetAFT_Chng, ChngLine, 2)
             ' Column 2 is the include flag. Blank, N or NO skips the row, and any other text
             ' processes it. The table ends when both column 2 and column 3 are blank.
@@ -183,6 +184,7 @@ Partial Module ComponentData
                     If TempStr.Trim.Length = 0 Then
                         endoftable = True
                         objtypeTemp = objtypesEnum.objtypeBoth
+                        Exit Do
                     Else
                         ' A numeric object type is used as the enum value directly. Text is looked
                         ' up as "Pipe" or a junction type name.
@@ -293,6 +295,11 @@ Partial Module ComponentData
                                         Err.Clear()
                                     Else
                                         IntChagneValue = CInt(TempStr)
+                                        If Err.Number > 0 Then
+                                            ChngError = ChangeObjErrorEnum.chngerrExcelDataInvalid
+                                            ErrStringText = "Change Value in row = " & ChngLine.ToString() & ", col = " & CStr(7).ToString() & " is invalid"
+                                            Err.Clear()
+                                        End If
                                     End If
                                     ' The raw cell text is kept so the log shows the value exactly
                                     ' as typed.
@@ -412,6 +419,7 @@ Partial Module ComponentData
                         End If
 
                         ' Read and convert the value(s)...
+                        If ChngError = ChangeObjErrorEnum.chngerrNone Then
                         Select Case jj
                             Case 2  ' Integer
                                 TempStr = GetCellTextFromWorksheet(XL_WorkSheetAFT_Chng, ChngLine, 7)
@@ -421,6 +429,11 @@ Partial Module ComponentData
                                     Err.Clear()
                                 Else
                                     IntChagneValue = CInt(TempStr)
+                                    If Err.Number > 0 Then
+                                        ChngError = ChangeObjErrorEnum.chngerrExcelDataInvalid
+                                        ErrStringText = "Change Value in row = " & ChngLine.ToString() & ", col = " & CStr(7).ToString() & " is invalid"
+                                        Err.Clear()
+                                    End If
                                 End If
                                 ChangeValueAsString = TempStr
                             Case 3  'string
@@ -448,6 +461,7 @@ Partial Module ComponentData
                                 End If
                                 ChangeValueAsString = TempStr
                         End Select
+                        End If
 
                         If ChngError = ChangeObjErrorEnum.chngerrNone Then
                             TempStr = GetCellTextFromWorksheet(XL_WorkSheetAFT_Chng, ChngLine, 8)
@@ -697,7 +711,7 @@ Partial Module ComponentData
                             If numbadchanges > 0 Then
                                 numbadchanges = numbadchanges + 1
                                 ReDim Preserve badchangestring(numbadchanges)
-                                badchangestring(numbadchanges - 1) = ""
+                                badchangestring(numbadchanges) = ""
                             End If
                             numbadchanges = numbadchanges + 1
                             ReDim Preserve badchangestring(numbadchanges)
