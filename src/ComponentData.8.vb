@@ -1741,7 +1741,7 @@ Partial Module ComponentData
                 ParamInfo.ChangeParamEquivalentID = prmJctSprayLossValue
                 ParamInfo.Name = GetChangeParamText(objtypePipe, prmJctSprayLossValue)
                 If ValidObject = True Then
-                    With JctObj(ObjInfo.Index).JScreen
+                    With JctObj(ObjInfo.Index).JSpray
                         If .LossType = 0 Or .LossType = 1 Then
                             ParamInfo.Value = .LossValue(diaChangeEnum.diaInput)
                             ParamInfo.Units = "None"
@@ -2063,7 +2063,7 @@ Partial Module ComponentData
                 ParamInfo.ChangeParamEquivalentID = prmJctVenturiLossValue
                 ParamInfo.Name = GetChangeParamText(objtypePipe, prmJctVenturiLossValue)
                 If ValidObject = True Then
-                    With JctObj(ObjInfo.Index).JValve
+                    With JctObj(ObjInfo.Index).JVenturi
                         Select Case .LossType
                             Case 0, 1
                                 ParamInfo.Value = .LossValueUser
