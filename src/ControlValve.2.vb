@@ -113,7 +113,7 @@ Partial Friend Class ControlValve
                     OK = AddCheckBoxGridRow(GEGrid, "Override Function", "High Outlet Pressure = " & ToSTR(OverrideValue) & " " & GetCustomDisplayUnit(GetContolUnitFamily(ValveType), OverrideUnits), 0, 135, "", False, "")
 
                 Case GlobalDeclarations.cvoverrideFunctionEnum.cvoverrideFunctionHighFlow
-                    OK = AddCheckBoxGridRow(GEGrid, "Override Function", "High Flowrate = " & ToSTR(OverrideValue) & " " & GetCustomDisplayUnit(GetContolUnitFamily(ValveType), OverrideUnits), 0, 135, "", False, "")
+                    OK = AddCheckBoxGridRow(GEGrid, "Override Function", "High Flowrate = " & ToSTR(OverrideValue) & " " & GetCustomDisplayUnit(eUnitFamily.Flow, OverrideUnits), 0, 135, "", False, "")
 
             End Select
         End If
