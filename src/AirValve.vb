@@ -746,17 +746,17 @@ Friend Class AirValve
                             Exit For
                         End If
                     Else
-                        ' Reaching the last entry without a match ends the scan with the not-found
-                        ' values.
-                        If LoopCount = mvarNumPropDefs Then
+                        ' Reaching the last entry without a match ends a search (not a count) with
+                        ' the not-found values.
+                        If LoopCount = mvarNumPropDefs And PrevLineNumber >= 0 Then
                             ' Not found any of appropriate type (ran through entire array)
                             PrevLineNumber = 0
                             DefinedString = ""
                         End If
                     End If
                 Next LoopCount
-                ' A value that is still negative means the counting pass ran without a not-found
-                ' reset; the count is returned in PrevLineNumber.
+                ' A value that is still negative means a counting pass; the count is returned in
+                ' PrevLineNumber.
                 If PrevLineNumber < 0 Then
                     PrevLineNumber = TrueLineCount
                     DefinedString = ""

@@ -314,7 +314,7 @@ Partial Friend Class ControlValve
                         End If
                     Else
                         'undefined value not found
-                        If I = mvarNumPropDefs Then
+                        If I = mvarNumPropDefs And PrevLineNumber >= 0 Then
                             'found everything there is to find
                             PrevLineNumber = 0 'so form will know to stop asking
                             DefinedString = ""
