@@ -305,17 +305,27 @@ Partial Friend Class ControlValve
                                                               FirstEventString, _
                                                               SecondEventString)
         If ComponentData.ShowTransientFeatures Then
-            ' Outside the full listing, the event line appears only for event-based timing when at
+            ' Outside the full listing, the event lines appear only for event-based timing when at
             ' least one event parameter is set (0 or above).
             If TypeFlag = 2 Or _
                     (AbsoluteTime >= 1 And (mvarEventParameter(0) >= 0 Or mvarEventParameter(1) >= 0)) Then
-                TotalLines += 1
                 If mvarEventParameter(0) < 0 Then
                     If TypeFlag = 2 Then
+                        TotalLines += 1
                         StringArray(TotalLines) = "First Event = Unspecified"
                     End If
                 Else
+                    TotalLines += 1
                     StringArray(TotalLines) = "First Event = " & FirstEventString
+                End If
+                If mvarEventParameter(1) < 0 Then
+                    If TypeFlag = 2 Then
+                        TotalLines += 1
+                        StringArray(TotalLines) = "Second Event = Unspecified"
+                    End If
+                Else
+                    TotalLines += 1
+                    StringArray(TotalLines) = "Second Event = " & SecondEventString
                 End If
             End If
             ' Index 0 is the opening transient, 1 the closing one, and 2 the control one. The
