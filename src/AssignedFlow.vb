@@ -2853,6 +2853,7 @@ Friend Class AssignedFlow
                         If TransientEventSimpleList(simpleConditionName).Data.EventOperator = operatorEnum.operatorEqualTo Then
                             TempOK = False
                             mvarPropDefStatus(mvarNumPropDefs) = 0
+                            Exit For
                         Else
                             mvarPropDefStatus(mvarNumPropDefs) = 1
                         End If
@@ -2871,6 +2872,7 @@ Friend Class AssignedFlow
                         If TransientEventSimpleList(simpleConditionName).Data.EventOperator = operatorEnum.operatorEqualTo Then
                             TempOK = False
                             mvarPropDefStatus(mvarNumPropDefs) = 0
+                            Exit For
                         Else
                             mvarPropDefStatus(mvarNumPropDefs) = 1
                         End If

@@ -3089,6 +3089,7 @@ Friend Class AssignedPressure
                             'While the operatorNotEqualTo could also be used, equalTo is deemed more intuitive for the end user.
                             JctPropertiesOK = False
                             mvarPropDefStatus(mvarNumPropDefs) = 0
+                            Exit For
                         Else
                             mvarPropDefStatus(mvarNumPropDefs) = 1
                         End If
@@ -3107,6 +3108,7 @@ Friend Class AssignedPressure
                         If TransientEventMod.TransientEventSimpleList(thisEvent).Data.EventOperator = operatorEnum.operatorEqualTo Then
                             JctPropertiesOK = False
                             mvarPropDefStatus(mvarNumPropDefs) = 0
+                            Exit For
                         Else
                             mvarPropDefStatus(mvarNumPropDefs) = 1
                         End If

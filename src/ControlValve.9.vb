@@ -151,6 +151,7 @@ Partial Friend Class ControlValve
                             If TransientEventSimpleList(SimpleEvent).Data.EventOperator = GlobalDeclarations.operatorEnum.operatorEqualTo Then
                                 OK = False
                                 mvarPropDefStatus(mvarNumPropDefs) = 0
+                                Exit For
                             Else
                                 mvarPropDefStatus(mvarNumPropDefs) = 1
                             End If
@@ -170,6 +171,7 @@ Partial Friend Class ControlValve
                             If TransientEventSimpleList(SimpleEvent).Data.EventOperator = GlobalDeclarations.operatorEnum.operatorEqualTo Then
                                 OK = False
                                 mvarPropDefStatus(mvarNumPropDefs) = 0
+                                Exit For
                             Else
                                 mvarPropDefStatus(mvarNumPropDefs) = 1
                             End If
@@ -450,6 +452,7 @@ Partial Friend Class ControlValve
 
         ' This variable-length block occupies the slot between fields 69 and 71 and uses the
         ' Counter set at field 69.
+        Pos = 970
         Call CompareVariableDataString(ActionType, 1, Pos, 4, NewString, Counter, IPos, ScenarioString, ScenarioDataSize, ParentPos, ParentString, SepType, JctTypeDataSource, ScenarioName, CurrentSizeSource, False, -999)
 
         For i As Integer = 71 To 72

@@ -574,14 +574,14 @@ Partial Friend Class Pump
 
                             Dim multiCondition As TransientEventMultiCondition = TransientEventMod.TransientEventMultiConditionList.Item($"M{Format(Me.EventOperator(GlobalDeclarations.eventNumberEnumType.FirstEvent), "000")}")
 
-                            ' Every event in the multi-condition overwrites the same row's status,
-                            ' so the row shows the result for the last event only. The return
-                            ' value stays False if any event uses the equal-to operator.
+                            ' The first event that uses the equal-to operator marks the row
+                            ' invalid and ends the walk, and the return value is then False.
                             For Each anEvent As String In multiCondition.Events
 
                                 If TransientEventMod.TransientEventSimpleList.Item(anEvent).Data.EventOperator = operatorEnum.operatorEqualTo Then
                                     JctPropertiesOK = False
                                     mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_INVALID
+                                    Exit For
                                 Else
                                     mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_VALID
                                 End If
@@ -612,6 +612,7 @@ Partial Friend Class Pump
                                 If TransientEventMod.TransientEventSimpleList.Item(anEvent).Data.EventOperator = operatorEnum.operatorEqualTo Then
                                     JctPropertiesOK = False
                                     mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_INVALID
+                                    Exit For
                                 Else
                                     mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_VALID
                                 End If

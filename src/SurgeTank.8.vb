@@ -264,6 +264,7 @@ Partial Friend Class SurgeTank
                         If TransientEventMod.TransientEventSimpleList(MultiKey).Data.EventOperator = operatorEnum.operatorEqualTo Then
                             PropsOK = False
                             mvarPropDefStatus(mvarNumPropDefs) = 0
+                            Exit For
                         Else
                             mvarPropDefStatus(mvarNumPropDefs) = 1
                         End If
@@ -283,6 +284,7 @@ Partial Friend Class SurgeTank
                         If TransientEventMod.TransientEventSimpleList(MultiKey).Data.EventOperator = operatorEnum.operatorEqualTo Then
                             PropsOK = False
                             mvarPropDefStatus(mvarNumPropDefs) = 0
+                            Exit For
                         Else
                             mvarPropDefStatus(mvarNumPropDefs) = 1
                         End If

@@ -388,6 +388,7 @@ Partial Friend Class Tank
 							'invalid transient event condition
                             JctPropertiesOK = False
 							mvarPropDefStatus(mvarNumPropDefs) = 0
+							Exit For
 						Else
 							mvarPropDefStatus(mvarNumPropDefs) = 1
 						End If
@@ -406,6 +407,7 @@ Partial Friend Class Tank
 							'invalid transient event condition
                             JctPropertiesOK = False
 							mvarPropDefStatus(mvarNumPropDefs) = 0
+							Exit For
 						Else
 							mvarPropDefStatus(mvarNumPropDefs) = 1
 						End If
