@@ -222,13 +222,17 @@ Partial Friend Class ControlValve
 				End If
 			Case 127
                 If ShowTransientFeatures() Then
-                    ' The grid form handles only None and Ignore. Any other condition writes no
-                    ' cell, while the value form also maps InfinitePipe and NA.
+                    ' The grid form maps None, Ignore, InfinitePipe and NA, as the value form does.
+                    ' Any other condition writes no cell.
                     Select Case Me.TransientSpecialCondition
                         Case SpecialConditionEnums.SpecialCondition_None
                             ClipSB.Append(vbTab & "None")
                         Case SpecialConditionEnums.SpecialCondition_Ignore
                             ClipSB.Append(vbTab & "Ignore Transient")
+                        Case SpecialConditionEnums.SpecialCondition_InfinitePipe
+                            ClipSB.Append(vbTab & "Infinite Pipe")
+                        Case SpecialConditionEnums.SpecialCondition_NA
+                            ClipSB.Append(vbTab & "N/A")
                     End Select
                 End If
 			Case 128
