@@ -105,7 +105,18 @@ Public Class CreateForceSet_Form
         End If
 
         ' Set the force set name option buttons.
-        OPT_UseJctNames.Checked = True
+        Select Case ForceSetManager.Session_CreateForceSetUserOptions.ForceSetNameType
+            Case "Junction Number"
+                OPT_UseJctNumbers.Checked = True
+            Case "Pipe Information"
+                OPT_UsePipeInfo.Checked = True
+
+                ' Reload the saved checkbox choices, which the option button handler overrides.
+                CHK_IncludePipeName.Checked = PipeIndexWithNameForExample <> -1 AndAlso ForceSetManager.Session_CreateForceSetUserOptions.IncludePipeName = cCreateForceSetUserOptions.IncludePipeNameSetting.Yes
+                CHK_IncludeAppendedText.Checked = ForceSetManager.Session_CreateForceSetUserOptions.IncludeAppendedText
+            Case Else
+                OPT_UseJctNames.Checked = True
+        End Select
 
         ' Load prior values in unit vector text box.
         If ForceSetManager.Session_CreateForceSetUserOptions.XUnitVectorValue = 0 Then
@@ -953,13 +964,14 @@ Public Class CreateForceSet_Form
             OPT_UseJctNumbers.Checked = False
 
             ' Changing this to True raises CHK_IncludePipeName_CheckedChanged, which writes the
-            ' preview text. This option has no getExample call of its own. The junction options
-            ' always leave the box unchecked, so switching from them always raises the event.
-            CHK_IncludePipeName.Checked = True
+            ' preview text. This option has no getExample call of its own. When no selected pipe
+            ' has a name the box stays unchecked, so the handler is called directly.
+            CHK_IncludePipeName.Checked = PipeIndexWithNameForExample <> -1
             CHK_IncludeAppendedText.Checked = True
 
-            CHK_IncludePipeName.Enabled = True
+            CHK_IncludePipeName.Enabled = PipeIndexWithNameForExample <> -1
             CHK_IncludeAppendedText.Enabled = True
+            If PipeIndexWithNameForExample = -1 Then CHK_IncludePipeName_CheckedChanged(CHK_IncludePipeName, EventArgs.Empty)
         End If
     End Sub
 
