@@ -452,14 +452,14 @@ Partial Friend Class SurgeTank_Form
 
 	''' <summary>
 	''' A SelectedIndex of -1 is shown as undefined with the Equal To message, since a selection
-	''' that fell outside the trimmed list leaves nothing selected. With no transient applied,
-	''' neither event needs an operator and any existing icons are left as they are.
+	''' that fell outside the trimmed list leaves nothing selected. With the transient data
+	''' ignored, neither event needs an operator and any existing icons are left as they are.
 	''' </summary>
 	Private Sub EventOperatorUndefinedCheck()
-		'If NO TRANSIENT is selected for the tank, no operator connectors will be required, therefore exit the check rating
-		If OPT_ApplyTransient_None.Checked = True Then Exit Sub
+		'If the tank's transient data are ignored (not None), no operator connectors will be required, therefore exit the check rating
+		If OPT_ApplyTransient_None.Checked = False Then Exit Sub
 
-		'Else a transient has been selected, check first input
+		'Else the transient applies, check first input
 		If CMB_EventOperator_FirstEvent.SelectedIndex = -1 Then 'Check is the first input is selected, if selected index -1, Nothing has been selected
 			'Display icon and text for first input
 			ShowControlUndefinedIcon(TXT_EventValue_FirstEvent, ArrowDirection.Right, ToolTip1, "Equal To is no longer available as an Event Condition") 'Display icon next to first input
