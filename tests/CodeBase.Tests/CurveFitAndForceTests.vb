@@ -99,4 +99,44 @@ Public Class CurveFitAndForceTests
         Main.Dispose()
     End Sub
 
+    ' A force file line of type Difference (3+ Pipes) with the seven fields that type takes is
+    ' imported into the Forces panel as a new set across its two pipes (it was read as a plain
+    ' Difference, which takes six, and refused).
+    <Fact>
+    Public Sub ImportTakesADifferenceOfThreeOrMorePipes()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim W = GlobalDeclarations.FORMWorkspace
+        WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 150))
+        WorkspaceTests.Drop(W.IMGToolbox01, New Drawing.Point(300, 150))
+        WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(500, 150))
+        WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 150))
+        WorkspaceTests.DrawPipe(New Drawing.Point(300, 150), New Drawing.Point(500, 150))
+        For P = 1 To 2
+            With GlobalDeclarations.PipeObj(P)
+                .LengthUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(100.0!, 0)
+            End With
+        Next
+        Dim File = IO.Path.Combine(IO.Path.GetTempPath(), "ImportTakesADifferenceOfThreeOrMorePipes.csv")
+        IO.File.WriteAllText(File, "Difference (3+ Pipes),Bend," & GlobalDeclarations.PipeObj(1).Number & ",10," & GlobalDeclarations.PipeObj(2).Number & ",50,Group" & vbCrLf)
+        Dim Panel As New AS_ForcesUC(New AnalysisSetup.ForcesData)
+        Dim Answer As New Windows.Forms.Timer With {.Interval = 200} ' closes the import error list, if one shows
+        AddHandler Answer.Tick, Sub()
+                                    For Each F In Windows.Forms.Application.OpenForms.OfType(Of General_Info_Form)().ToList()
+                                        F.Close()
+                                    Next
+                                End Sub
+        Answer.Start()
+        Try
+            Panel.ForceImport_ReadForceSetsFromCSVFile(False, File, Panel.BTN_Import, EventArgs.Empty)
+            Assert.Equal(2, Panel.GRD_ForcePairs.Rows)
+            Assert.Equal("Bend", Panel.GRD_ForcePairs.TextMatrix(1, 2))
+        Finally
+            Answer.Dispose()
+            Panel.Dispose()
+            IO.File.Delete(File)
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class

@@ -348,4 +348,61 @@ Public Class ModelCheckTests
         End Try
     End Sub
 
+    ' The staggered grid of the Pipe Sectioning panel (shown by a preference) wants an even number of
+    ' sections in each pipe: its search, on the 1000 ft pipe (0.25 s) of the two reservoirs, and OK
+    ' section the pipe evenly.
+    <Fact>
+    Public Sub StaggeredGridSearchSectionsThePipeEvenly()
+        Dim Main = StartMain()
+        Dim Search As New Timer With {.Interval = 200}
+        AddHandler Search.Tick, Sub()
+                                    Dim F = Application.OpenForms.OfType(Of AnalysisSetup_Form).FirstOrDefault(Function(S) S.Visible)
+                                    If F Is Nothing Then Return
+                                    Search.Stop()
+                                    Dim Panel = CType(F.Controls.Find("AS_SectioningUC", True).Single, AS_SectioningUC)
+                                    Panel.OPT_GridType_Staggered.PerformClick()
+                                    Panel.BTN_Search.PerformClick()
+                                    F.BTN_OK.PerformClick()
+                                End Sub
+        Try
+            FileIO_Mod.ShowStaggeredGrid = True ' as the preference file's ShowStaggeredGrid=True gives it
+            DrawModel("feet/sec")
+            Main.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            ComponentData.TransientControl.StopTime = 2 : ComponentData.TransientControl.StopTimeSeconds = 2
+            Search.Start()
+            GetType(MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.MNU_ANALYSIS_Pipes, Nothing)})
+            Assert.Equal(1, ComponentData.SectioningData.SolutionGridType)
+            Assert.True(GlobalDeclarations.PipeObj(1).NSections > 0)
+            Assert.Equal(0, GlobalDeclarations.PipeObj(1).NSections Mod 2)
+        Finally
+            Search.Dispose()
+            FileIO_Mod.ShowStaggeredGrid = False
+            Main.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeSteady
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' A pipe's user output section changed in the Analysis Setup's working copy is seen as a change
+    ' and leaves the copy it was filled from as it was (both shared one section list, so the edit
+    ' went into the saved copy too and OK found nothing changed).
+    <Fact>
+    Public Sub OutputSectionEditedInTheWorkingCopyIsAChange()
+        Dim Main = StartMain()
+        Try
+            DrawObjects()
+            Dim Saved As New AnalysisSetup.PipeSectioningData, Working As New AnalysisSetup.PipeSectioningData
+            Working.CopyMeFrom(Saved)
+            Dim Before = Saved.PipeOutputStations(1).Item2(0)
+            Working.PipeOutputStations(1).Item2(0) = Before + 3
+            Assert.Equal(Before, Saved.PipeOutputStations(1).Item2(0))
+            Assert.False(Working.IsEquivalentTo(Saved, AnalysisSetup.Section.OutputStations))
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class

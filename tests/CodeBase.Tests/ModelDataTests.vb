@@ -135,4 +135,23 @@ Public Class ModelDataTests
         End Try
     End Sub
 
+    ' An air valve set back to type 0 (separate inflow and outflow) by a model change, as the
+    ' Excel change import sends it row by row, takes the type; type 0 was refused as invalid.
+    <Fact>
+    Public Sub AirValveTypeChangesBackToZero()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(25, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Dim Valve = GlobalDeclarations.JctObj(GlobalDeclarations.MaxJctIndex)
+            For Each ValveType In {3, 0}
+                Assert.Equal(ComponentData.ChangeObjErrorEnum.chngerrNone, ComponentData.ChangeObjectParams(ComponentData.objtypesEnum.objtypeJct, Valve.Number, ComponentData.ChangeParamsEnum.prmJctAirValveType, ComponentData.ChangeCodeEnum.chngSetIntegerTo, 0, ValveType, ""))
+            Next
+            Assert.Equal(0, Valve.JAirValve.ValveType)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class

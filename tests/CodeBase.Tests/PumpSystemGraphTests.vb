@@ -222,4 +222,32 @@ Public Class PumpSystemGraphTests
         End Try
     End Sub
 
+    ' The pump model's Pump vs. System Curve with its efficiency curve shown: the efficiency curve
+    ' (from the efficiencies typed into the curve fit window) runs over the same flows as the pump
+    ' curve, its last point at the range's end (it stopped one step short).
+    <Fact>
+    Public Sub PumpEfficiencyCurveRunsOverTheWholeFlowRange()
+        Dim Answer As New Timer With {.Interval = 200}
+        Dim Main = RunPumpModel(Answer, Nothing)
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Try
+            GetType(MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_GraphResults, Nothing)})
+            GetType(MDIMain).GetMethod("tb_gr_PumpSystem_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_gr_PumpSystem, Nothing)})
+            Dim GraphData = GlobalDeclarations.FORMGraphData
+            GraphData.chk_PvSShowCompositeEfficiencyCurve.Checked = True
+            GetType(GraphData_Form).GetMethod("mnuGenerate_Click", Flags).Invoke(GraphData, {Nothing, EventArgs.Empty})
+            Dim Series = GlobalDeclarations.FORMGraph.GRA_Data.Series.Cast(Of DevExpress.XtraCharts.Series)()
+            Dim PumpCurve = Series.First(Function(S) S.Name = "Pump Curve (J2)").Points.Cast(Of DevExpress.XtraCharts.SeriesPoint)()
+            Dim Efficiency = Series.First(Function(S) S.Name.StartsWith("Efficiency")).Points.Cast(Of DevExpress.XtraCharts.SeriesPoint)()
+            Assert.Equal(PumpCurve.Count(), Efficiency.Count())
+            Assert.InRange(CDbl(Efficiency.Last().Argument) / CDbl(PumpCurve.Last().Argument), 0.999, 1.001)
+            GraphData.Hide()
+        Finally
+            Answer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class

@@ -111,4 +111,17 @@ Public Class ScenarioTests
         End Try
     End Sub
 
+    ' A duplicate tag renumbered on a junction's data line (a junction's type, then its tag) takes
+    ' the place of the tag and the type stays; on a pipe's line (its tag first) the tag is replaced.
+    <Fact>
+    Public Sub RenumberedDuplicateTagReplacesTheTagField()
+        Dim JctLine As String = "9,3,Control Valve,0"
+        ComponentData.ChangeObjTagOnString(ObjectType.JctObj, JctLine, 4)
+        Assert.Equal(9, ComponentData.GetObjJctType(JctLine))
+        Assert.Equal(4, ComponentData.GetObjTag(ObjectType.JctObj, JctLine))
+        Dim PipeLine As String = "3,Pipe A,100"
+        ComponentData.ChangeObjTagOnString(ObjectType.PipeObj, PipeLine, 4)
+        Assert.Equal("4,Pipe A,100", PipeLine)
+    End Sub
+
 End Class

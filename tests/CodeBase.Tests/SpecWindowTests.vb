@@ -643,4 +643,73 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' With the filter option hidden (as a new install has it), the pulsation panel forces
+    ' low-pass filtering on: a model stored with filtering off was kept off, with no box to
+    ' turn it on.
+    <Fact>
+    Public Sub PulsationPanelForcesFilteringOnWhenItsOptionIsHidden()
+        Dim Main = StartBehindTheGate()
+        Try
+            Assert.False(FileIO_Mod.ShowPFAFilterOption)
+            ComponentData.PFAParameters.PFAUseFiltering = False
+            Using Panel As New AS_PFAPulsationSetupUC(New AnalysisSetup.PulsationData, 10, "seconds")
+                Panel.TransferData()
+            End Using
+            Assert.True(ComponentData.PFAParameters.PFAUseFiltering)
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
+    ' A control valve timed by two events whose first is unset and second set (as a model file gives
+    ' it) shows its second event in its Workspace popup, with no blank line for the first (the line
+    ' was counted and left empty, and the second event was never shown).
+    <Fact>
+    Public Sub ControlValvePopupShowsItsSecondEvent()
+        Dim Main = StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(9, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Dim Jct = GlobalDeclarations.JctObj(GlobalDeclarations.MaxJctIndex)
+            With Jct.JControlValve
+                .AbsoluteTime = 2
+                .EventParameter(1) = 0 : .EventOperator(1) = 1 : .EventValue(1) = 0.3! : .EventValueUnits(1) = "seconds"
+            End With
+            Dim Lines = CType(Jct.FillPopUp(GlobalDeclarations.PopUpConstants.popupAllData), String()).Skip(1).Take(Jct.NumPopUpLines).ToList()
+            Assert.DoesNotContain(Lines, Function(L) String.IsNullOrEmpty(L))
+            Assert.Contains(Lines, Function(L) L.StartsWith("Second Event = ") AndAlso L.Length > "Second Event = ".Length)
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
+    ' Analysis Setup's Fluid panel shows its Constant and Variable Fluid Properties options whole:
+    ' the layout took 50 off the Fluid Properties frame after sizing it to them, so the frame cut
+    ' off the Variable option.
+    <Fact>
+    Public Sub FluidPanelShowsThePropertyVariationOptions()
+        Dim Main = StartBehindTheGate()
+        Dim Seen As New HashSet(Of Form), FrameHeight As Integer, OptionBottom As Integer
+        Dim Closer As New Timer With {.Interval = 200}
+        AddHandler Closer.Tick, Sub()
+                                    For Each Window In Application.OpenForms.OfType(Of AnalysisSetup_Form).Where(Function(F) F.Visible AndAlso Seen.Add(F)).ToList()
+                                        Window.BeginInvoke(Sub()
+                                                              Dim Fluid = CType(Window.PNL_SectionUCSpace.Controls(0), AS_Fluid_LiquidUC)
+                                                              FrameHeight = Fluid.FRM_Constant.Height
+                                                              OptionBottom = Fluid.OPT_PropertyVariation_Variable.Bottom
+                                                              Window.BTN_OK.PerformClick()
+                                                          End Sub)
+                                    Next
+                                End Sub
+        Dim Click = GetType(MDIMain).GetMethod("tb_AnalysisSetup_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Try
+            Closer.Start()
+            Click.Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_SystemProperties, Nothing)})
+            Assert.True(OptionBottom > 0)
+            Assert.True(FrameHeight > OptionBottom, $"frame {FrameHeight}, Variable option's bottom {OptionBottom}")
+        Finally
+            Closer.Dispose()
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class

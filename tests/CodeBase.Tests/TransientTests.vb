@@ -1144,4 +1144,31 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' An assigned flow whose first transient has three points and whose second, set to repeat, has
+    ' two (80 lbm/sec at both ends) passes the steady/transient check: the second set's final value
+    ' was read at the first set's point count, past its end, and the repeat was called inconsistent.
+    <Fact>
+    Public Sub AssignedFlowSecondRepeatingTransientOfFewerPointsIsConsistent()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            WorkspaceTests.Drop(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox03, New Drawing.Point(100, 100))
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            With CodeBase.GlobalDeclarations.JctObj(1).JFlowKnown
+                .FlowType = 1 : .Flow = 100 : .FlowUnits = "lbm/sec" : .AbsoluteTime = 2 : .RepeatTransient(1) = True
+                For Each Point In {Tuple.Create(0.0!, 100.0!), Tuple.Create(1.0!, 50.0!), Tuple.Create(2.0!, 100.0!)}
+                    .TransientData(0).AddXYData(Point.Item1, Point.Item2)
+                Next
+                .TransientData(1).AddXYData(0, 80) : .TransientData(1).AddXYData(1, 80)
+                .TransientData(0).XUnits = "seconds" : .TransientData(0).YUnits(1) = "lbm/sec"
+                Dim Message As String = ""
+                Assert.True(.SteadyTransientConsistent(CodeBase.GlobalDeclarations.JctObj(1), Message), Message)
+            End With
+        Finally
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeSteady
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class

@@ -353,4 +353,42 @@ Public Class ValveExitTests
         Return Messages
     End Function
 
+    ' After a run, K 2 is typed into the open check valve's window over its K 1 and OK pressed; the
+    ' user declines clearing the results and then cancels the window, so the valve keeps K 1 (before
+    ' the mend the junction had already taken K 2 when the prompt was declined).
+    <Fact>
+    Public Sub DecliningToClearResultsLeavesTheCheckValveAsItWas()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10, CheckValveClosingAt("0"), 200, 100, 50)
+        Assert.NotEqual(0, CodeBase.ComponentData.OutputData.IsThereOutput)
+        Dim W = CodeBase.GlobalDeclarations.FORMWorkspace, Stage As Integer
+        Using Closer As New Timer With {.Interval = 200}
+            AddHandler Closer.Tick, Sub()
+                                        Dim Prompt = Application.OpenForms.OfType(Of CodeBase.General_RadioButtons_Form)().FirstOrDefault(Function(F) F.Visible)
+                                        Dim Window = Application.OpenForms.OfType(Of CodeBase.CheckValve_Form)().FirstOrDefault(Function(F) F.Visible)
+                                        If Prompt IsNot Nothing AndAlso Stage = 1 Then
+                                            Stage = 2
+                                            Prompt.BeginInvoke(Sub() Prompt.BTN_Cancel.PerformClick())
+                                        ElseIf Window IsNot Nothing AndAlso Stage = 0 Then
+                                            Stage = 1
+                                            Window.BeginInvoke(Sub()
+                                                                   Window.TXT_Loss.Text = "2"
+                                                                   Window.BTN_OK.PerformClick()
+                                                               End Sub)
+                                        ElseIf Window IsNot Nothing AndAlso Prompt Is Nothing AndAlso Stage = 2 Then
+                                            Stage = 3
+                                            Window.BeginInvoke(Sub() Window.BTN_Cancel.PerformClick())
+                                        End If
+                                    End Sub
+            Closer.Start()
+            W.WorkspaceJctIndex = 2
+            W.IMG_Junction_DoubleClick(CodeBase.GlobalDeclarations.JctObj(2).GoJunction)
+        End Using
+        Assert.Equal(3, Stage)
+        Assert.Equal(1, CodeBase.GlobalDeclarations.JctObj(2).JCheckValve.LossValueUser, 3)
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
