@@ -163,7 +163,7 @@ Partial Friend Class CurveFit_Form
             Case formusageEnum.formusageReliefValve
                 If (Not (RawDataObj Is Nothing)) Then
                     With RawDataObj
-                        .XUnits = GetRENVEVIAInternalUnit(ColUnitFamily(YIndex), GRD_Data.Cell(CellPropertySettings.flexcpText, 2, GetGridColForDataType(colDataTypeEnum.colDataTypeHeadPressure)))
+                        .XUnits = GetRENVEVIAInternalUnit(ColUnitFamily(GetGridColForDataType(colDataTypeEnum.colDataTypeHeadPressure)), GRD_Data.Cell(CellPropertySettings.flexcpText, 2, GetGridColForDataType(colDataTypeEnum.colDataTypeHeadPressure)))
                         ' The Y series is unitless.
                         .YUnits(1) = "None"
                     End With
