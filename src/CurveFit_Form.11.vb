@@ -233,10 +233,14 @@ Partial Friend Class CurveFit_Form
         ImportRaw_Form.ShowPumpFormat(FileName, FileFormatStr)
 
         DialogResult = ImportRaw_Form.ShowDialog(Me)
-        If DialogResult <> System.Windows.Forms.DialogResult.OK Then Exit Sub
+        If DialogResult <> System.Windows.Forms.DialogResult.OK Then
+            ImportRaw_Form.Dispose()
+            Exit Sub
+        End If
 
         SepType = ImportRaw_Form.Separator
         ignFlag = ImportRaw_Form.IgnoreFirstLine
+        ImportRaw_Form.Dispose()
         ' Starts at -1. If it is still -1 after the import, the remembered file name is cleared
         ' below.
         RowWithHeaders = -1

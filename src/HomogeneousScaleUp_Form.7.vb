@@ -419,11 +419,13 @@ ErrHandler:
 
             ' Show form to get the data point characteristics for importing this file
             If ResponseFromImportFileFormatForm = Windows.Forms.DialogResult.Cancel Then
+                ImportFileFormatForm.Dispose()
                 Exit Sub
             End If
 
             Separator = ImportFileFormatForm.Separator
             Headings = ImportFileFormatForm.IgnoreFirstLine
+            ImportFileFormatForm.Dispose()
 
             'Call the import routine to get the data
             ErrCode = -1

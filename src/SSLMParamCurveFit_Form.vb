@@ -326,9 +326,13 @@ Friend Class SSLMParamCurveFit_Form
         frmImportFileFormat = New ImportFileFormat_Form
         frmImportFileFormat.ShowResistanceFormat(AFTFileName, ExampleMessage)
         dialogRes = frmImportFileFormat.ShowDialog
-        If dialogRes <> DialogResult.OK Then Return
+        If dialogRes <> DialogResult.OK Then
+            frmImportFileFormat.Dispose()
+            Return
+        End If
         sepType = frmImportFileFormat.Separator
         IgnoreFirstLine = frmImportFileFormat.IgnoreFirstLine
+        frmImportFileFormat.Dispose()
 
         Cancel = -1
         ImportRawDataFromFile(GRD_Data, AFTFileName, file_single, sepType, IgnoreFirstLine, Cancel, 2, -1, 2, 2, False)
