@@ -79,13 +79,14 @@ Partial Friend Class CurveFit_Form
                 Dim TempVal As Single
                 ' Row 3, column 1 holds the temperature. When it is empty the fit stops and the
                 ' user is sent to the first tab.
-                TempVal = CSingle(GRD_Data.TextMatrix(3, 1))
-                If EmptyString(TempVal) Then
+                If EmptyString(GRD_Data.TextMatrix(3, 1)) Then
+                    System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
                     msg = "Please enter a temperature value. If the properties are all constant you may enter room temperature for the value"
                     ValDone = ShowMessage(msg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Me)
                     TAB_Data.SelectedIndex = 0
                     Exit Sub
                 End If
+                TempVal = CSingle(GRD_Data.TextMatrix(3, 1))
         End Select
 
         ' Start well below any expected X so the first column with data sets the maximum. If no
@@ -414,7 +415,7 @@ Partial Friend Class CurveFit_Form
                 For Index = 0 To NumDataCharts - 1
                     If (DataChartDefinition(Index).DoesChartHaveData) Then
                         'Use the chart order trick here. The first chart visible still has chart order zero but it always follows
-                        ' the four tabs that are always visible (see form preparation).
+                        ' the three tabs that are always visible (see form preparation).
                         'Turn on the chart tab and make it the active tab.
                         ListNdx = 3 + DataChartDefinition(Index).ChartOrder
                         'Make the tab visible
