@@ -141,6 +141,9 @@ Partial Friend Class CurveFit_Form
                                 If (mvarMaxGraphX <= 0) Or (mvarMaxGraphX > 1.0E+20) Then       'Get the mvarMaxGraphX variable
                                     mvarMaxGraphX = GetMaxXAxisValue(.ConstVal, .NumConstants, False)    'Fill in the global variable=mvarMaxGraphX
                                     MyTextBox.Text = mvarMaxGraphX
+                                    If mvarFormUsageType = formusageEnum.formusageNSLHerschelBulkley Then
+                                        mvarMaxGraphX = RoundNumber((mvarMaxGraphX ^ nPowerLaw), 1, 1)
+                                    End If
                                 End If
                                 ' Unlike the maximum, the minimum is recomputed for every
                                 ' column with data, so the last such column on the chart sets
@@ -149,9 +152,9 @@ Partial Friend Class CurveFit_Form
 
                                 If mvarFormUsageType = formusageEnum.formusageNSLHerschelBulkley Then
                                     ' Both X limits are mapped through the power-law exponent
-                                    ' before drawing. For example, a maximum of 400 with
+                                    ' before drawing; the maximum only when it was just
+                                    ' recomputed above. For example, a maximum of 400 with
                                     ' nPowerLaw 0.5 becomes 20 before rounding.
-                                    mvarMaxGraphX = RoundNumber((mvarMaxGraphX ^ nPowerLaw), 1, 1)
                                     mvarMinGraphX = RoundNumber((mvarMinGraphX ^ nPowerLaw), 1, 1)
                                 End If
 
@@ -166,6 +169,7 @@ Partial Friend Class CurveFit_Form
                                         ' On the secondary axis only polynomial and
                                         ' XY-interpolation fits are drawn; other fit types add
                                         ' no series here.
+                                        CountOfDataSeries = ThisChart.Series.Count
                                         Select Case .CurveFitType
                                             Case curvefittypeEnums.curvefittypePolynomialFluid, curvefittypeEnums.curvefittypePolynomial
                                                 'place data on secondary axis
@@ -190,21 +194,23 @@ Partial Friend Class CurveFit_Form
                                             colNum = 0
                                         End If
 
-                                        CountOfDataSeries = ThisChart.Series.Count
                                         ' Colour is the column position plus the chart offset.
                                         ' For example, ChartOrder 2 gives offset 1, so the
                                         ' second column lands on 3 and is drawn green; sums
                                         ' past 3 fall to black.
-                                        Select Case YColPlace + colNum
-                                            Case 1
-                                                ThisChart(CountOfDataSeries - 1).Color = Blue
-                                            Case 2
-                                                ThisChart(CountOfDataSeries - 1).Color = Red
-                                            Case 3
-                                                ThisChart(CountOfDataSeries - 1).Color = Green
-                                            Case Else
-                                                ThisChart(CountOfDataSeries - 1).Color = Black
-                                        End Select
+                                        If ThisChart.Series.Count > CountOfDataSeries Then
+                                            CountOfDataSeries = ThisChart.Series.Count
+                                            Select Case YColPlace + colNum
+                                                Case 1
+                                                    ThisChart(CountOfDataSeries - 1).Color = Blue
+                                                Case 2
+                                                    ThisChart(CountOfDataSeries - 1).Color = Red
+                                                Case 3
+                                                    ThisChart(CountOfDataSeries - 1).Color = Green
+                                                Case Else
+                                                    ThisChart(CountOfDataSeries - 1).Color = Black
+                                            End Select
+                                        End If
                                     Else
                                         Select Case .CurveFitType
                                             Case curvefittypeEnums.curvefittypePolynomialFluid, curvefittypeEnums.curvefittypePolynomial
