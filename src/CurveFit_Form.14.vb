@@ -17,6 +17,7 @@ Partial Friend Class CurveFit_Form
     Inherits System.Windows.Forms.Form
 
     Public WithEvents LBL_RefDensityAllConfigs As System.Windows.Forms.Label
+    Private mvarRefDensityLabelBaseTop As Integer? = Nothing
 
     Private Sub BTN_PrintGraph_Click(ByVal gra As AFTGraph)
         Dim oldcolor As System.Drawing.Color
@@ -453,7 +454,8 @@ Partial Friend Class CurveFit_Form
                     If PumpCompType = pumpcomptypeEnum.pumpcomptypeCompressorMap Then
                         LBL_RefDensityAllConfigs.BringToFront()
                         LBL_RefDensityAllConfigs.Left = 200
-                        LBL_RefDensityAllConfigs.Top = LBL_RefDensityAllConfigs.Top - 10
+                        If Not mvarRefDensityLabelBaseTop.HasValue Then mvarRefDensityLabelBaseTop = LBL_RefDensityAllConfigs.Top
+                        LBL_RefDensityAllConfigs.Top = mvarRefDensityLabelBaseTop.Value - 10
                         LBL_RefDensityAllConfigs.Width = 240
                         LBL_RefDensityAllConfigs.Height = 15
                     End If
