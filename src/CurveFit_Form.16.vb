@@ -164,6 +164,7 @@ ErrorHandler:
 
                     'in case the curve fit was not successful dont accept data
                     If PumpConfigDataStatus = ConfigStatus.statusEditing Then
+                        mvarDontShowGraph = False
                         Exit Sub
                     Else
                         BTN_Accept_Click(BTN_Accept, New System.EventArgs())
@@ -226,6 +227,7 @@ ErrorHandler:
 
                         'ifthe curvefit not successful dont attempt to accept...
                         If PumpConfigDataStatus = ConfigStatus.statusEditing Then
+                            mvarDontShowGraph = False
                             Exit Sub
                         Else
                             BTN_Accept_Click(BTN_Accept, New System.EventArgs())
