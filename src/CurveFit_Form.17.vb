@@ -191,17 +191,17 @@ Partial Friend Class CurveFit_Form
 			End If
 			
 			LCtr2 = 2
-			' This replaces the family set from the Cv/Kv option above, so column 2 takes its
-			' units from the Cv family here.
-			ColUnitFamily(LCtr2) = ParameterUnitEnums.unitsCvNoDimensions
+			' This matches the family set from the Cv/Kv option above, so column 2 takes its
+			' units from the Cv or Kv family here.
+			ColUnitFamily(LCtr2) = If(SourceForm.OPT_Loss_CvVariable.Checked, ParameterUnitEnums.unitsCvNoDimensions, ParameterUnitEnums.unitsDimensionlessKCoefficient)
 			GRD_Data.Cell(CellPropertySettings.flexcpText, 1, LCtr2) = "Loss Factor"
 			ValveRawData2 = RawDataObj.YUnits(1)
 			If UnitsExist(ValveRawData2) Then
-				GRD_Data.Cell(CellPropertySettings.flexcpText, 2, LCtr2) = GetCustomDisplayUnit(ParameterUnitEnums.unitsCvNoDimensions, ValveRawData2)
+				GRD_Data.Cell(CellPropertySettings.flexcpText, 2, LCtr2) = GetCustomDisplayUnit(ColUnitFamily(LCtr2), ValveRawData2)
 				ColUnits(LCtr2) = ValveRawData2
 			Else
 				ValveRawData2 = ParameterData.PreferredUnits(ColUnitFamily(LCtr2))
-				GRD_Data.Cell(CellPropertySettings.flexcpText, 2, LCtr2) = GetCustomDisplayUnit(ParameterUnitEnums.unitsCvNoDimensions, ValveRawData2)
+				GRD_Data.Cell(CellPropertySettings.flexcpText, 2, LCtr2) = GetCustomDisplayUnit(ColUnitFamily(LCtr2), ValveRawData2)
 				ColUnits(LCtr2) = ValveRawData2
 			End If
 		End With
