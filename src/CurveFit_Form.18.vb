@@ -423,7 +423,7 @@ Partial Friend Class CurveFit_Form
 
 
             'Set the correct header for the pressure chart
-            TAB_Data.TabPages(3 + GetGraphIndexForType(colDataTypeEnum.colDataTypeNPSH)).Text = "  " & PressureParameterText(PressureType, 1, 1, True) & " Graph  "
+            TAB_Data.TabPages(3 + GetGraphIndexForType(colDataTypeEnum.colDataTypeHeadPressure)).Text = "  " & PressureParameterText(PressureType, 1, 1, True) & " Graph  "
 
             'Set the >>correct<< power/efficiency type for all cases
             If PumpCompType = pumpcomptypeEnum.pumpcomptypePAT Then
