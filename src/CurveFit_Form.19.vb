@@ -91,7 +91,7 @@ Partial Friend Class CurveFit_Form
 
         ColDataType(Col) = colDataTypeEnum.colDataTypeLogShearRate
         ColEditType(Col) = colEditTypeEnum.colEditHidden
-        If (mvarFormUsageType = formusageEnum.formusageNSLBinghamPlastic) Or 13 Then
+        If (mvarFormUsageType = formusageEnum.formusageNSLBinghamPlastic) Or (mvarFormUsageType = formusageEnum.formusageNSLHerschelBulkley) Then
             ColUnitFamily(Col) = 39
         Else
             ColUnitFamily(Col) = -1
@@ -108,7 +108,7 @@ Partial Friend Class CurveFit_Form
             ColDataType(Col) = colDataTypeEnum.colDataTypeShearStress
         End If
         ColEditType(Col) = colEditTypeEnum.colEditHidden
-        If (mvarFormUsageType = formusageEnum.formusageNSLBinghamPlastic) Or 13 Then
+        If (mvarFormUsageType = formusageEnum.formusageNSLBinghamPlastic) Or (mvarFormUsageType = formusageEnum.formusageNSLHerschelBulkley) Then
             ColUnitFamily(Col) = 12
         Else
             ColUnitFamily(Col) = -1
@@ -200,8 +200,8 @@ Partial Friend Class CurveFit_Form
         With SourceForm.LocalRheologicalData
             Col = 1
             GRD_Data.Cell(CType(0, C1.Win.C1FlexGrid.Classic.CellPropertySettings), 1, Col) = GetColDataTypeStringForCol(Col, False)
-            XUnits = .XUnits
-            If UnitsExist(XUnits) Then
+            XUnits = If(SourceForm.LocalRheologicalData IsNot Nothing, .XUnits, "")
+            If SourceForm.LocalRheologicalData IsNot Nothing AndAlso UnitsExist(XUnits) Then
                 GRD_Data.Cell(CType(0, C1.Win.C1FlexGrid.Classic.CellPropertySettings), 2, Col) = GetCustomDisplayUnit(ColUnitFamily(Col), XUnits)
                 ColUnits(Col) = XUnits
                 ParamWasFound = True
@@ -222,8 +222,8 @@ Partial Friend Class CurveFit_Form
             'shear stress
             Col = 2
             GRD_Data.Cell(CType(0, C1.Win.C1FlexGrid.Classic.CellPropertySettings), 1, Col) = GetColDataTypeStringForCol(Col, False)
-            XUnits = .YUnits(1)
-            If UnitsExist(XUnits) Then
+            XUnits = If(SourceForm.LocalRheologicalData IsNot Nothing, .YUnits(1), "")
+            If SourceForm.LocalRheologicalData IsNot Nothing AndAlso UnitsExist(XUnits) Then
                 GRD_Data.Cell(CType(0, C1.Win.C1FlexGrid.Classic.CellPropertySettings), 2, Col) = GetCustomDisplayUnit(ColUnitFamily(Col), XUnits)
                 ColUnits(Col) = XUnits
                 YParamWasFound = True
