@@ -297,7 +297,7 @@ Partial Friend Class CurveFit_Form
 
         With RawDataObj
             ' When the solid has stored raw data, this empty set is replaced by the copy below.
-            .ResetNumYGroups(3)
+            .ResetNumYGroups(4)
         End With
 
         If mvarSolidObj.RawDataSet IsNot Nothing And mvarSolidObj.NumRawDataSets > 0 Then
@@ -467,6 +467,8 @@ Partial Friend Class CurveFit_Form
         UpdateEqn()
         SetConstantGridHeaders()
         ColorDataGridOptionalColumns()
+
+        System.Windows.Forms.Cursor.Current = Cursors.Default
 
     End Sub
 
