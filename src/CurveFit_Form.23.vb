@@ -47,7 +47,7 @@ ErrorHandler:
 		Dim j As Integer
 		With LST_CurveFitComponents
 			j = .AFTListGetIndex(Parameter)
-			.SetItemChecked(j, True)
+			ItemIsChecked = .GetItemChecked(j)
 		End With
 	End Function
 
@@ -151,7 +151,7 @@ ErrorHandler:
 		RawDataObj = Nothing
 		RawDataObj = New RawDataSet
 
-		If Not SourceFluidObj.RawDataSet Is Nothing And SourceFluidObj.NumRawDataSets > 0 Then
+		If Not SourceFluidObj Is Nothing AndAlso Not SourceFluidObj.RawDataSet Is Nothing AndAlso SourceFluidObj.NumRawDataSets > 0 Then
 			With SourceFluidObj.RawDataSet
 				'Fill the top of the raw data table with data
 				For Row = 1 To .NumDataPoints
@@ -270,6 +270,8 @@ ErrorHandler:
 		System.Windows.Forms.Cursor.Current = Cursors.Default
 		UpdateEqn()
 ErrorHandler:
+		LoadFlag = False
+		System.Windows.Forms.Cursor.Current = Cursors.Default
 	End Sub
 
 	Private Sub SetupPressDensityGrid()
