@@ -182,7 +182,7 @@ Partial Friend Class CurveFit_Form
         '------------------------------------------------------------------------------------
         Me.PumpConfigDataStatus = ConfigStatus.statusNONE
         Me.Text = "Pipe Physical Properties"
-        If SourceMaterialObj.Geometry <> 0 Then
+        If SourceMaterialObj IsNot Nothing AndAlso SourceMaterialObj.Geometry <> 0 Then
             Me.BTN_DensityConversion.Enabled = False
         End If
 
@@ -192,12 +192,12 @@ Partial Friend Class CurveFit_Form
 
         ' A source with stored temperature units is loaded as an existing material. Otherwise only
         ' the name is carried over and the name box is disabled.
-        If CommonStrings.UnitsExist(SourceMaterialObj.TemperatureUnits) Then
+        If SourceMaterialObj IsNot Nothing AndAlso CommonStrings.UnitsExist(SourceMaterialObj.TemperatureUnits) Then
             mvarMaterialObj.CopyMeFromPhysicalProperties(SourceMaterialObj)
             mvarMaterialObj.Name = SourceMaterialObj.Name
             LoadEditPipeData()
         Else
-            mvarMaterialObj.Name = SourceMaterialObj.Name
+            If SourceMaterialObj IsNot Nothing Then mvarMaterialObj.Name = SourceMaterialObj.Name
             Me.TXT_Name.Text = mvarMaterialObj.Name
             EnableTextBox(TXT_Name, False, False, False)
         End If
@@ -208,7 +208,7 @@ Partial Friend Class CurveFit_Form
         '--- load up the data entry grid with raw data
         '   This applies for fluid properties, pipe properties, insulation 
         With SourceMaterialObj
-            If Not SourceMaterialObj.RawDataSet Is Nothing And SourceMaterialObj.NumRawDataSets > 0 Then
+            If SourceMaterialObj IsNot Nothing AndAlso (Not SourceMaterialObj.RawDataSet Is Nothing And SourceMaterialObj.NumRawDataSets > 0) Then
                 With SourceMaterialObj.RawDataSet
                     NumDataPoints = .NumDataPoints
                     For i = 1 To NumDataPoints
