@@ -587,7 +587,10 @@ Partial Friend Class AS_HeatTransferUC
         ans = myfrm.ShowDialog
 
         ' Cancelling keeps the earlier raw data and the M text unchanged.
-        If ans <> Windows.Forms.DialogResult.OK Then Exit Sub
+        If ans <> Windows.Forms.DialogResult.OK Then
+            myfrm.Dispose()
+            Exit Sub
+        End If
 
         mvarLocalSlurryMRawData.CopyMeFrom(myfrm.RawDataObj)
         ' A fit counts as raw data only with at least two points. With fewer, the flag stays 0,
@@ -599,6 +602,7 @@ Partial Friend Class AS_HeatTransferUC
         End If
 
         TXT_SolidM.Text = FormattedNumber(myfrm.SolidM, myfrm.SolidM, myfrm.SolidM, 3)
+        myfrm.Dispose()
 
     End Sub
 

@@ -119,6 +119,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
             TXT_SolidM.Text = FormattedNumber(SlurryMRawCurveFitObj.SolidM, SlurryMRawCurveFitObj.SolidM, SlurryMRawCurveFitObj.SolidM, 3)
 
         End If
+        SlurryMRawCurveFitObj.Dispose()
     End Sub
 
     Private Sub BTN_SlurryResetAlias_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles BTN_SlurryResetAlias.Click

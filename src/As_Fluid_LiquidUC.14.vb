@@ -134,6 +134,7 @@ Partial Friend Class AS_Fluid_LiquidUC
 
 			TXT_SolidM.Text = FormattedNumber(myForm.SolidM, myForm.SolidM, myForm.SolidM, 3)
 		End If
+		myForm.Dispose()
 
 	End Sub
 

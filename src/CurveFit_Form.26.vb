@@ -200,6 +200,7 @@ Partial Class CurveFit_Form
         ' they were.
         If ResultCalcM <> DialogResult.OK Then
             Cursor.Current = Cursors.Default
+            SSLMForm.Dispose()
             Exit Sub
         End If
         mvarLocalSlurryMRawData.CopyMeFrom(SSLMForm.RawDataObj)
@@ -215,6 +216,7 @@ Partial Class CurveFit_Form
 
         ' SolidM is shown with 3 significant figures, e.g. 0.123456 is displayed as 0.123.
         TXT_MValue.Text = FormattedNumber(SSLMForm.SolidM, SSLMForm.SolidM, SSLMForm.SolidM, 3)
+        SSLMForm.Dispose()
 
     End Sub
 
@@ -253,7 +255,7 @@ Partial Class CurveFit_Form
                 Cursor.Current = Cursors.Default
                 ' Import is allowed for the main data grid, and for the mesh grid unless the
                 ' pre-defined Tyler list is selected. Every other grid only gets a message.
-                If (CurrentEditGrid = EditGridEnum.editgridData) Or ((CurrentEditGrid = EditGridEnum.editgridMeshData) And (CMB_MeshDataType.SelectedIndex <> AFTComboBox.ListIndexes.MeshPreDefTyler)) Then
+                If (CurrentEditGrid = EditGridEnum.editgridData) Or ((CurrentEditGrid = EditGridEnum.editgridMeshData) And (CMB_MeshDataType.SelectedIndex <> CMB_MeshDataType.AFTListGetIndex(AFTComboBox.ListIndexes.MeshPreDefTyler))) Then
                     ImportFile()
                 ElseIf CurrentEditGrid = EditGridEnum.editgridMeshData Then
                     ShowMessage("Cannot import to the grid when Pre-defined Tyler Mesh is selected.", vbOKOnly, vbExclamation, Me)
