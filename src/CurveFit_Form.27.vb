@@ -208,6 +208,8 @@ Partial Friend Class CurveFit_Form
             ' properties 6 and 7 rather than to specific heat and thermal conductivity as in the
             ' case above.
             Case 2
+                FirstEnthalpyCol = 0
+                FirstDensityCol = 0
                 'watercut
                 colLoop = colLoop + 1
                 ColDataType(colLoop) = colDataTypeEnum.colDataTypeSolidRatio
