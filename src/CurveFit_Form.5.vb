@@ -106,14 +106,15 @@ Partial Friend Class CurveFit_Form
 			End Select
 		End With
 
-		' Only a pristine configuration is promoted to Editing; any other status is left as it is,
-		' so changing the fit type never overwrites a later status.
+		' A pristine configuration is promoted to Editing; during load any other status is left as it is,
+		' while a fit type change after load returns the status to Editing.
 		If mvarPumpConfigDataStatus = ConfigStatus.statusNONE Then mvarPumpConfigDataStatus = ConfigStatus.statusEditing
 
 		' During load the stored constants must survive. After load, a fit type change clears the
 		' graphs and sets the constant count to zero on each Y column, because constants from the
 		' previous fit type no longer apply.
 		If Not LoadFlag Then
+			PumpConfigDataStatus = ConfigStatus.statusEditing
 			Call ClearGraphs()
 			For ColIndex = 1 To NumDataCols
 				If ColDependantType(ColIndex) = colDependantTypeEnum.colDependantY Then
