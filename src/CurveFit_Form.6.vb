@@ -139,11 +139,11 @@ Partial Friend Class CurveFit_Form
                             FRM_POR.Visible = False
                             FRM_AOR.Visible = False
                         Else
-                            ' Only compressors keep the HI standard and API 610 options. Every
+                            ' Only pumps keep the HI standard and API 610 options. Every
                             ' other type reaching here has those rows hidden and the space closed
                             ' up.
                             Select Case PumpCompType
-                                Case pumpcomptypeEnum.pumpcomptypeCompressor
+                                Case pumpcomptypeEnum.pumpcomptypePump
                                 Case Else
 
                                     OPT_PORHIStandard.Visible = False
