@@ -38,9 +38,9 @@ Partial Friend Class CurveFit_Form
 
         Dim dummyLng As Integer = 2
         Dim dummyStr As Integer = 0
-        ' The parsed copy lands in slot ConfigNum, not in the slot just added. Slot 0 of each
+        ' The parsed copy lands in the slot just added. Slot 0 of each
         ' array is never filled, so configs are numbered from 1.
-        mvarPumpConfig(ConfigNum).ParseData(ConfigData, dummyLng, dummyStr, FormJctObj.JPump.JctTypeVerNum, 0)
+        mvarPumpConfig(mvarNumPumpConfigs).ParseData(ConfigData, dummyLng, dummyStr, FormJctObj.JPump.JctTypeVerNum, 0)
 
         ' These three arrays grow together. Slot n of each belongs to the same local config n.
         ReDim Preserve mvarOriginalConfigIndex(mvarNumPumpConfigs)
@@ -483,7 +483,7 @@ ExitSub:
                     If ColDependantType(i) = colDependantTypeEnum.colDependantY Then
                         .AddItem(vbTab & CommonStrings.ToUpperAFT(PressureParameterText(PressureType, 0, 1, True)))
 
-                        .RowData(0) = -j
+                        .RowData(.Rows - 1) = -j
 
                         SetGridCellColor(GRD_Constants, System.Drawing.SystemColors.ButtonFace, .Rows - 1, .Cols - 1)
 
@@ -503,7 +503,7 @@ ExitSub:
 
                     j = colDataTypeEnum.colEff
                     i = GetGridColForDataType(j)
-                    .RowData(0) = -j
+                    .RowData(.Rows - 1) = -j
 
                     SetGridCellColor(GRD_Constants, System.Drawing.SystemColors.ButtonFace, .Rows - 1, .Cols - 1)
 
