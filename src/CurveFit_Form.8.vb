@@ -317,14 +317,14 @@ Partial Friend Class CurveFit_Form
             RawDataObj = mvarConfigRawData(mvarCurrentConfig)
             With GRD_Data
                 'Modify number of exsisting rows to match NumDataPoints in RawDataObj
-                If RawDataObj.NumDataPoints < (.Rows - FirstDataRowOffset) Then
+                If RawDataObj.NumDataPoints < (.Rows - FirstDataRowOffset - 1) Then
                 Else
                     X = .Rows  'From where to delete
                     ' The grid is only ever grown here, never shrunk. It grows to one row past the
                     ' last data point, so at least one blank row always follows the data. Example:
-                    ' FirstDataRowOffset 1, Rows 6, NumDataPoints 5 gives Rows 7, with row 6
+                    ' FirstDataRowOffset 1, Rows 6, NumDataPoints 5 gives Rows 8, with row 6
                     ' numbered 5 and row 7 left blank for entry.
-                    .Rows = RawDataObj.NumDataPoints + FirstDataRowOffset + 1
+                    .Rows = RawDataObj.NumDataPoints + FirstDataRowOffset + 2
                     For J = (X - FirstDataRowOffset) To (.Rows - FirstDataRowOffset - 1)
                         'Set values with current row index (1st column)
                         .TextMatrix(J + FirstDataRowOffset, 0) = CStr(J)
