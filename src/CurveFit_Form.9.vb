@@ -331,9 +331,10 @@ Partial Friend Class CurveFit_Form
                 ' every data column.
                 .Cell(CellPropertySettings.flexcpAlignment, 1, C) = AlignmentSettings.flexAlignLeftCenter
                 .Cell(CellPropertySettings.flexcpAlignment, 2, C) = AlignmentSettings.flexAlignLeftCenter
+                StartWidth = StartWidth + .ColWidth(C)
             Next
-            ' Width comes from column 0 alone: 60 + 21 = 81, and it is cut back to the width the
-            ' grid had on entry if that is smaller.
+            ' Width comes from column 0 plus every data column plus 21, and it is cut back to the
+            ' width the grid had on entry if that is smaller.
             .Width = CInt(StartWidth + FutureWidthToAdd)
             If .Width > frmw Then
                 .Width = CInt(frmw)
