@@ -107,8 +107,14 @@ Partial Friend Class CurveFit_Form
                     ' A row counts toward the total only when both the size and the fraction cells
                     ' are filled and above zero. Blank or zero rows are ignored.
                     If Not String.IsNullOrEmpty(GRD_MeshData.TextMatrix(i, 2)) And Not String.IsNullOrEmpty(GRD_MeshData.TextMatrix(i, 1)) Then
-                        If CSng(GRD_MeshData.TextMatrix(i, 2)) > 0.0 And CSng(GRD_MeshData.TextMatrix(i, 1)) > 0.0 Then
-                            TotalFraction += GRD_MeshData.TextMatrix(i, 2)
+                        Dim FractionValue As Single
+                        Dim SizeValue As Single
+                        If Not Single.TryParse(GRD_MeshData.TextMatrix(i, 2), FractionValue) Or Not Single.TryParse(GRD_MeshData.TextMatrix(i, 1), SizeValue) Then
+                            ShowMessage("Please enter numeric values for the mesh size and solid fraction.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Me, HelpSource.HelpEnum.None, MessageBoxDefaultButton.Button1, Nothing, Nothing)
+                            Return False
+                        End If
+                        If FractionValue > 0.0 And SizeValue > 0.0 Then
+                            TotalFraction += FractionValue
                         End If
                     End If
                 Next
