@@ -92,6 +92,7 @@ Friend Class DBManage_Fluid_Form
                     ' This path leaves by Exit Sub and skips the cursor reset at the end, so it
                     ' resets the cursor here.
                     Cursor.Current = System.Windows.Forms.Cursors.Default
+                    Frm.Dispose()
                     Exit Sub
 
                 ElseIf Not String.IsNullOrWhiteSpace(Frm.TXT_Name.Text) Then
@@ -115,6 +116,7 @@ Friend Class DBManage_Fluid_Form
                     Cursor.Current = System.Windows.Forms.Cursors.Default
                 End If
         End Select
+        Frm.Dispose()
         Frm = Nothing
         
         Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -854,6 +856,7 @@ Friend Class DBManage_Fluid_Form
 			
 			svTxt = "Could not find fluid in library."
 			ShowMessage(svTxt, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Me, -1, MessageBoxDefaultButton.Button1, Nothing, 0)
+			LST_Properties.BindEnd()
 			
 			Exit Sub
 		End If

@@ -215,6 +215,7 @@ Friend Class DBManage_Solids_Form
                     End If
                 End If
             End With
+            Form_General_Textbox_Obj.Dispose()
 
         End If
 
