@@ -316,6 +316,11 @@ Friend Class DBManage_Solids_Form
             TXT_MaxTemp.Text = ToSTR(Xmax)
         End If
 
+        ' An empty range has nothing to plot, so the graph is left as it was.
+        If Xmin = Xmax Then
+            Exit Sub
+        End If
+
         ' This is the 0 to 9 property index stored as the item value in LoadPhysicalPropertyTypes.
         thisPropNum = CMB_GraphPropertyTypes.AFTListSelectedValue()
 
@@ -357,7 +362,7 @@ Friend Class DBManage_Solids_Form
                     .LBL_Text_1.Text = "X-Y Interpolated Data, " & GetSolidPropertyText(thisPropNum, True) & " (" & CurrentSolidObj(thisPropNum) & ") vs. " & XLabel
                     Story_RawData_Set = CurrentSolidObj.RawDataSet
 
-                    InterpCol = thisPropNum
+                    InterpCol = CurrentSolidObj.InterpolatedColumn(thisPropNum)
             End Select
 
             With .GRA_Curve
