@@ -748,6 +748,7 @@ Partial Module Dialog_Mod
                 FORMMDI.ScenarioMgrControl1.FindScenarioNode(Scen_Name)
 
                 If String.IsNullOrEmpty(ErrMsg) = False Then
+                    SuppressApplyDisplayText = False
                     GoTo End_Reading_Before_Scenario_Layer_Conversion_To_Version_13_Error
                 End If
             Else
@@ -758,7 +759,7 @@ Partial Module Dialog_Mod
             'Check for user defined reference file(s)
             ErrMsg = "Reference Data"
             LoadReference(FileDes, ErrorFlag)
-            If boxA = -1 Then
+            If ErrorFlag = -1 Then
                 GoTo End_Reading_Before_Scenario_Layer_Conversion_To_Version_13_Error
             End If
 
