@@ -380,6 +380,8 @@ Partial Module Dialog_Mod
                 ' clear data and return
                 'cannot fix then this is in the join window
                 ClearModelObjects()
+                ShowMessage(ErrorString, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                FileClose(FileNum)
                 ErrorFlag = ERROR_Renamed
                 Exit Sub
 
@@ -601,9 +603,15 @@ NextStep:
             ' Waits half a second after the dialog closes before the graph is copied.
             Delay(0.5)
             FORMMDI.MNU_EditCopyGraphics()
-            ' The image is always encoded as JPEG whatever filter is chosen. It is read from the
-            ' clipboard after the copy command.
-            My.Computer.Clipboard.GetImage.Save(FORMMDI.CMDialogSave.FileName, Imaging.ImageFormat.Jpeg)
+            ' The image is encoded in the format matching the chosen file extension, JPEG otherwise.
+            ' It is read from the clipboard after the copy command.
+            Dim ImgFormat As Imaging.ImageFormat = Imaging.ImageFormat.Jpeg
+            Select Case Path.GetExtension(FORMMDI.CMDialogSave.FileName).ToLowerInvariant()
+                Case ".bmp" : ImgFormat = Imaging.ImageFormat.Bmp
+                Case ".gif" : ImgFormat = Imaging.ImageFormat.Gif
+                Case ".wmf" : ImgFormat = Imaging.ImageFormat.Wmf
+            End Select
+            My.Computer.Clipboard.GetImage.Save(FORMMDI.CMDialogSave.FileName, ImgFormat)
 
         End If
     End Sub
