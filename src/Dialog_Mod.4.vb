@@ -426,10 +426,10 @@ ExitSave:
         'call them something different.  Check PrimaryWindowActive to see which window is open
         ' for the current activation of a menu item.
 
-        If Not String.IsNullOrEmpty(OutputFilePathName) Then 'not empty string 
+        If Not String.IsNullOrEmpty(OutputFilePathName) AndAlso FORMMDI.PrimaryWindowActive = PrimaryWindowEnum.OUTPUT_WINDOW Then 'not empty string 
             Cursor.Current = Cursors.WaitCursor
-            ' The remembered path comes only from output saves, so this save always uses the
-            ' output window flag, whichever window is active.
+            ' The remembered path comes only from output saves, so it is reused only while the
+            ' output window is active, with the output window flag.
             SaveOutputFile(OutputFilePathName, PrimaryWindowEnum.OUTPUT_WINDOW) 'change the input flag to 3 rep output window
             Cursor.Current = Cursors.Default
         Else
