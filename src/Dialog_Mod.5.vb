@@ -308,11 +308,11 @@ Partial Module Dialog_Mod
 
 
         StreamWriter.Write("marginBottom=0,")
-        StreamWriter.Write(CStr(PrintPageConfigs(1).marginBottom) & ",")
-        StreamWriter.Write(CStr(PrintPageConfigs(2).marginBottom) & ",")
-        StreamWriter.Write(CStr(PrintPageConfigs(3).marginBottom) & ",")
-        StreamWriter.Write(CStr(PrintPageConfigs(4).marginBottom) & ",")
-        StreamWriter.Write(PrintPageConfigs(5).marginBottom)
+        StreamWriter.Write(CDecimalWrite(PrintPageConfigs(1).marginBottom) & ",")
+        StreamWriter.Write(CDecimalWrite(PrintPageConfigs(2).marginBottom) & ",")
+        StreamWriter.Write(CDecimalWrite(PrintPageConfigs(3).marginBottom) & ",")
+        StreamWriter.Write(CDecimalWrite(PrintPageConfigs(4).marginBottom) & ",")
+        StreamWriter.Write(CDecimalWrite(PrintPageConfigs(5).marginBottom))
         StreamWriter.WriteLine()
 
         StreamWriter.Write("marginLeft=0,")
