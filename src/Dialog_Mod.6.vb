@@ -420,8 +420,10 @@ Partial Module Dialog_Mod
         F = FORMMDI.CMDialogSave.FileName
         '
         lclDummy = FreeFile()
+        FileOpen(lclDummy, F, OpenMode.Output)
         '
         PrintLine(lclDummy, ToUpperAFT(GetAppVersionString(6)) & " SUPERFILE")
+        FileClose(lclDummy)
         '
     End Sub
 
