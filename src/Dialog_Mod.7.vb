@@ -248,7 +248,8 @@ ExitOpenProject:
             System.Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
 
         Catch ex As Exception
-
+            System.Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
+            Call ShowMessage("The following error occurred while printing the workspace:" & ControlChars.NewLine & ControlChars.NewLine & ex.Message)
         End Try
 
     End Sub
