@@ -182,6 +182,7 @@ Partial Module Dialog_Mod
                 ' WkspGroups for saving, and copied back right after SaveAllGroups, so the save
                 ' does not leave the workspace showing another scenario's groups.
                 GroupMgrOrig.CopyMeFrom(WkspGroups) 'copies workspace groups
+                Try
 
                 'this code forces the 0-Save As to work correctly 
                 If StartingScenarioIndex = 0 Then 'Save All Scenarios being saved
@@ -199,7 +200,9 @@ Partial Module Dialog_Mod
                 End If
 
                 WkspGroups.SaveAllGroups(SaveFile)
+                Finally
                 WkspGroups.CopyMeFrom(GroupMgrOrig) 'restores workspace groups without changing hierarchies...
+                End Try
 
                 If ThreadedSaveStatus >= 2 Then
                     ThreadedSaveStatus = ThreadedSaveState.DesignAlertsAndEvents
@@ -458,7 +461,7 @@ Partial Module Dialog_Mod
                 End If
                 ' CSng parses with the current culture. A value that cannot be converted throws
                 ' before any series has been added to the chart.
-                For i = 1 To vals.Length - 1
+                For i = 1 To Math.Min(vals.Length - 1, series_init.Count)
                     FORMGraph.GraphSeriesAddPoint(series_init(i - 1), CSng(vals(0)), CSng(vals(i)), True)
                 Next
             Next
