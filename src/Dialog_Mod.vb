@@ -114,6 +114,8 @@ Partial Friend Module Dialog_Mod
 
                 If .ShowDialog() = DialogResult.OK Then
                     LocalFont = .Font
+                Else
+                    CancelOp = True
                 End If
             End With
         Catch ex As Exception
@@ -525,7 +527,7 @@ Partial Friend Module Dialog_Mod
 							Dim formtext As String
 							' Takes the text after the last "User: " entry. A DOMAIN\name value is
 							' cut to name below.
-							Dim persontext = FileText.Substring(FileText.LastIndexOf("User: ") + 7)
+							Dim persontext = FileText.Substring(FileText.LastIndexOf("User: ") + 6)
 							If persontext.Contains("\") Then persontext = persontext.Substring(persontext.LastIndexOf("\") + 1)
 							persontext = persontext.Trim
 
