@@ -336,6 +336,7 @@ Partial Friend Class ExcelExportManager
                         DataColOffset + ForceSetIndexColStart + SpecOptionsForComment).Value2 = CommentString
                     ExcelWorksheet.Cells(DataRowOffset + TagListIndex,
                         DataColOffset + ForceSetIndexColStart + SpecOptionsForComment).NumberFormat = EXCELNUMBERFORMAT
+                    If ComponentData.ForceSumOutputParams(ParameterIDList(JJ)).SpecialOptions = 1 Then SpecOptionsForComment += 1
                 ElseIf TextOnlyOutput Then
                     CheckForCellData(ExcelWorkbook.Name,
                                      ExcelWorksheet,
