@@ -44,8 +44,8 @@ Partial Friend Class ExcelExportManager
         ' The progress form is centred horizontally and placed a quarter of the way down the
         ' screen holding SendingForm. For example, on a 1920x1080 screen with a 400x150 form, posX
         ' = 960 - 200 = 760 and posY = 270 - 75 = 195.
-        Dim posX As Single = CSng((screenWidth / 2) - (progressBarForm.Width / 2))
-        Dim posY As Single = CSng((screenHeight / 4) - (progressBarForm.Height / 2))
+        Dim posX As Single = CSng(currentScreen.Bounds.Left + (screenWidth / 2) - (progressBarForm.Width / 2))
+        Dim posY As Single = CSng(currentScreen.Bounds.Top + (screenHeight / 4) - (progressBarForm.Height / 2))
 
         progressBarForm.Location = New System.Drawing.Point(CInt(posX), CInt(posY))
 
@@ -741,7 +741,7 @@ BatchModePastMsgBox:
                     If ExcelWorksheet Is Nothing Then
                         AddError("The Worksheet """ & ExcelExportItemList.Item(ExcelExportItemIndex).SheetName & """ could not be found for exporting """ & ExcelExportItemList.Item(ExcelExportItemIndex).GraphListName & """. Please check previous error messages to see if the Workbook """ & ExcelWorkbook.Name & """ has too many Worksheets.  Could not export row " & ExcelExportItemIndex + 1 & ".")
                     Else
-                        ProcessExcelExportItemGraph(ExcelWorksheet, ExcelExportItemList(ExcelExportItemIndex), ErrorCtr + 1)
+                        ProcessExcelExportItemGraph(ExcelWorksheet, ExcelExportItemList(ExcelExportItemIndex), ExcelExportItemIndex + 1)
                         AddCompletedTask("Exported row " & ExcelExportItemIndex + 1 & ", """ & ExcelExportItemList.Item(ExcelExportItemIndex).GraphListName & _
                                          """ to Workbook """ & ExcelWorkbook.Name & """, Worksheet """ & _
                                          ExcelWorksheet.Name & """, cells """ & ExcelExportItemList.Item(ExcelExportItemIndex).StartCell & """ to """ & _
