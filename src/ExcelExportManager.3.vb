@@ -108,7 +108,9 @@ Partial Friend Class ExcelExportManager
     Private Sub ExitExcelIfNeeded()
 
         If IsNewInstanceOfExcel And (ExcelApp IsNot Nothing) Then
-            ExcelWorkbook.Close(False)
+            If ExcelWorkbook IsNot Nothing Then
+                ExcelWorkbook.Close(False)
+            End If
 
             ExcelApp.Quit()
         ElseIf IsNewWorkbook Then
@@ -165,6 +167,8 @@ Partial Friend Class ExcelExportManager
                 AddError(AFTAppName & " could not find a workbook to write to. Please try again.")
                 Exit Sub
             End If
+
+            Exit Sub
 
         End If
 
