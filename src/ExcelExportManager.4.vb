@@ -377,7 +377,8 @@ Partial Friend Class ExcelExportManager
                             Case "Operation Costs"
                                 costType = optobjCostTypeEnum.optobjCostTypeOperation
                             Case "Subtotal of Recurring Costs"
-                                costType = optobjCostTypeEnum.optobjCostTypeMaintenance
+                                'get the maintenance, downtime and operation costs and add them
+                                calculatedValue = GetSingleExcelExportValue(calcGivenStartTime, ExportItem.SourceObjectType, ExcelItemsList.Keys.Item(tagCnt), ExcelItemsList.Values.Item(tagCnt), optobjCostTypeEnum.optobjCostTypeMaintenance, whichTimeStep) + GetSingleExcelExportValue(calcGivenStartTime, ExportItem.SourceObjectType, ExcelItemsList.Keys.Item(tagCnt), ExcelItemsList.Values.Item(tagCnt), optobjCostTypeEnum.optobjCostTypeDowntime, whichTimeStep) + GetSingleExcelExportValue(calcGivenStartTime, ExportItem.SourceObjectType, ExcelItemsList.Keys.Item(tagCnt), ExcelItemsList.Values.Item(tagCnt), optobjCostTypeEnum.optobjCostTypeOperation, whichTimeStep)
                             Case "Total Cost for Object"  ' Total cost thisis deined as all of the costs for this object added together
                                 calculatedValue = GetSingleExcelExportValue(calcGivenStartTime, ExportItem.SourceObjectType, ExcelItemsList.Keys.Item(tagCnt), ExcelItemsList.Values.Item(tagCnt), 1, whichTimeStep) + GetSingleExcelExportValue(calcGivenStartTime, ExportItem.SourceObjectType, ExcelItemsList.Keys.Item(tagCnt), ExcelItemsList.Values.Item(tagCnt), 2, whichTimeStep) + GetSingleExcelExportValue(calcGivenStartTime, ExportItem.SourceObjectType, ExcelItemsList.Keys.Item(tagCnt), ExcelItemsList.Values.Item(tagCnt), 3, whichTimeStep)
                             Case "Total Flow Volume"
@@ -393,7 +394,7 @@ Partial Friend Class ExcelExportManager
                         ' For every other name, the costType chosen above is fetched as a single
                         ' value.
                         Select Case ComponentData.CostReportOutputParams(ExcelParameterList.Item(pCnt)).OutputCtrlName
-                            Case "Subtotal of Non-Recurring Costs", "Total Cost for Object"  ' Total cost thisis deined as all of the costs for this object added together
+                            Case "Subtotal of Non-Recurring Costs", "Subtotal of Recurring Costs", "Total Cost for Object"  ' Total cost thisis deined as all of the costs for this object added together
                             Case Else
 
                                 calculatedValue = GetSingleExcelExportValue(calcGivenStartTime, ExportItem.SourceObjectType, ExcelItemsList.Keys.Item(tagCnt), ExcelItemsList.Values.Item(tagCnt), costType, whichTimeStep)
@@ -404,9 +405,8 @@ Partial Friend Class ExcelExportManager
                     'check and fix for special output flags: if they exist
                     If Not (calculatedValue > GetSpecialOutputFlags(0, True)) Then
                         'get the value (if not already got - have to do because could be for additional params!)
-                        If CalculateSingleExcelExportValue(ExportItem.SourceObjectType, ExcelItemsList.Values.Item(tagCnt), ExcelParameterList.Item(pCnt), ExcelOutputUnitList.Item(pCnt), whichTimeStep, calculatedValue) Then
-                            calculatedValue *= unitConversionfactor
-                        Else
+                        'a recalculated value comes back already in the output units
+                        If Not CalculateSingleExcelExportValue(ExportItem.SourceObjectType, ExcelItemsList.Values.Item(tagCnt), ExcelParameterList.Item(pCnt), ExcelOutputUnitList.Item(pCnt), whichTimeStep, calculatedValue) Then
                             'if the value is a special flag
                             parameterValue = GetSpecialOutputText(calculatedValue)
                         End If
