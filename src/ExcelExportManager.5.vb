@@ -106,14 +106,16 @@ Partial Friend Class ExcelExportManager
             For Each sGraphSeries As Graph.GraphExportSeries In GraphResult.Series
 
                 If ColumnsOverlap = True Then
+                    If DoesListContainXValue AndAlso sGraphSeries.GetSeriesValues.Count <> UsedXAxisValues.Count Then ColumnsOverlap = False
                     For Each Series As KeyValuePair(Of Integer, PointF) In sGraphSeries
                         'Get the X value
                         Dim idx As Integer = Series.Key
                         Dim GraphPoints As PointF = Series.Value
 
                         ' The first series only fills UsedXAxisValues. Each later series is
-                        ' checked against it, and ColumnsOverlap turns False at the first X value
-                        ' not found there. Once False, no further series are scanned.
+                        ' checked against it, and ColumnsOverlap turns False when its point count
+                        ' differs or at the first X value not found there. Once False, no further
+                        ' series are scanned.
                         If DoesListContainXValue Then
                             If Not UsedXAxisValues.Contains(GraphPoints.X) Then
                                 ColumnsOverlap = False
