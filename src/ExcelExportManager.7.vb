@@ -159,7 +159,7 @@ Partial Friend Class ExcelExportManager
 
                                 ' For a two-valve link, the sign of the tag chooses which of the
                                 ' link's two pipes is named.
-                                If ExportItem.ObjectTag < 0 Then
+                                If ObjectTagIndexList.Keys(nTS) < 0 Then
                                     PipeNumberString = " " & AddBrackets("P" & ToSTR(Math.Abs(JctObj(CurSourceObjectIndex).PipeNumber(3))), False)
                                 Else
                                     PipeNumberString = " " & AddBrackets("P" & ToSTR(Math.Abs(JctObj(CurSourceObjectIndex).PipeNumber(2))), False)
@@ -249,14 +249,15 @@ Partial Friend Class ExcelExportManager
                     ' frequency-based parameters. AndAlso then skips reading it.
                     AllTextFlag = Not FrequencyBased AndAlso ThisCellData(j) <= Common_Mod.GetSpecialOutputFlags(0, True)
 
+                    Dim CellText As String = TempString
                     If AllTextFlag Then
-                        TempString = GetSpecialOutputText(ThisCellData(j))
+                        CellText = GetSpecialOutputText(ThisCellData(j))
                     End If
-                    If TempString.Length > 0 Then
+                    If CellText.Length > 0 Then
                         ' Every write is preceded by the overwrite check, so the user can be
                         ' warned before existing cell data is replaced.
                         CheckForCellData(ExcelWorkbook.Name, ExcelWorksheet, WhatDataIsOverwritten.Data, ExportItemRow, k, CellCol)
-                        ExcelWorksheet.Cells(k, CellCol).Value2 = TempString
+                        ExcelWorksheet.Cells(k, CellCol).Value2 = CellText
                     Else
                         If FrequencyBased Then
                             Dim temp As String = GetStringExcelExportValue(ExportItem.SourceObjectType, Blocks(i)(0), Blocks(i)(1), ParamCodeList.Item(ParamIDArrayN), j)
@@ -280,7 +281,7 @@ Partial Friend Class ExcelExportManager
                                 CommStr = JctObj(CurSourceObjectIndex).NumberAndName(True, 1, False)
                                 Dim PipeNumberString As String
                                 If ExportItem.SourceObjectType = ComponentData.objtypesEnum.objtypeValveTransient And JctObj(CurSourceObjectIndex).JctType = JunctionCommon.JunctionTypes.TwoValveLink Then
-                                    If ExportItem.ObjectTag < 0 Then
+                                    If ObjectTagIndexList.Keys(i) < 0 Then
                                         PipeNumberString = " " & AddBrackets("P" & ToSTR(Math.Abs(JctObj(CurSourceObjectIndex).PipeNumber(3))), False)
                                     Else
                                         PipeNumberString = " " & AddBrackets("P" & ToSTR(Math.Abs(JctObj(CurSourceObjectIndex).PipeNumber(2))), False)
@@ -292,8 +293,8 @@ Partial Friend Class ExcelExportManager
                         End Select
 
                         CommStr = CommStr & " " & GetParameterHeaderNoUnits(ExportItem.SourceObjectType, ParamCodeList.Item(ParamIDArrayN))
-                        ' Example: j = 3 with a time step of 0.01 s gives "(3) (0.03 s)".
-                        CommStr = CommStr & " (" & j & ")" + " (" & j * ComponentData.TransientControl.TimeStep & " " & ComponentData.TransientControl.TimeStepUnits & ")"
+                        ' Example: TSindex = 3 with a time step of 0.01 s gives "(3) (0.03 s)".
+                        CommStr = CommStr & " (" & TSindex & ")" + " (" & TSindex * ComponentData.TransientControl.TimeStep & " " & ComponentData.TransientControl.TimeStepUnits & ")"
 
                         ' The units string is passed along with the comment text.
                         ProcessComments(ExcelWorksheet, ExportItemRow, k, CellCol, CommStr, UnitsList(ParamIDArrayN))
