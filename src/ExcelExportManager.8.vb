@@ -111,6 +111,7 @@ Partial Class ExcelExportManager
         If ExportItem.ExcelHeader Then
             i = 0
             For Each Pipeindex In TagIndexList.Values
+                If PipeObj(Pipeindex).ShowInOutput = 0 Then Continue For
                 IntegerArray = PipeObj(Pipeindex).NumberAndName(True, 1, False)
 
                 CheckForCellData(ExcelWorkbook.Name, ExcelWorksheet, WhatDataIsOverwritten.Header, ExportItemRow + i, Row + HeaderRowInt + UnitsRowInt + i, Col)
@@ -187,16 +188,17 @@ Partial Class ExcelExportManager
 
             For tmp = 0 To ParameterIDList.Count - 1
                 'how to handle exceed diameter, exceed cross sect area, etc.? units "None"?
+                If Not IsPipeParamMaxMin(ParameterIDList(tmp)) OrElse (IsPipeTransParamSSLOnly(ParameterIDList(tmp)) AndAlso Not IsSettlingSlurryMode()) Then GoTo ProcessNextUnits
 
                 Select Case UnitsList(tmp)
-                    ' These unit names get no units cell, and their columns are not counted here.
-                    Case "None", "N/A", "ALL" : GoTo ProcessNextUnits
+                    ' These unit names get no units cell, but their columns are still counted here.
+                    Case "None", "N/A", "ALL" : ColumnOffset += 6 : GoTo ProcessNextUnits
                     Case Else
                 End Select
 
                 For tmp3 = 1 To 2
                     ' Parameter 14 gets a units cell over its Max value only.
-                    If tmp3 = 2 AndAlso ParameterIDList(tmp) = 14 Then Exit For
+                    If tmp3 = 2 AndAlso ParameterIDList(tmp) = 14 Then ColumnOffset += 3 : Exit For
 
                     CheckForCellData(ExcelWorkbook.Name, ExcelWorksheet, WhatDataIsOverwritten.Units, ExportItemRow, Row + HeaderRowInt, Col + HeaderColInt + ColumnOffset)
                     ExcelWorksheet.Cells(Row + HeaderRowInt, Col + HeaderColInt + ColumnOffset).Value2 = UnitsList(tmp)
@@ -227,6 +229,7 @@ ProcessNextUnits:
         ColumnOffset = 0
 
             For Parameter = 0 To ParameterIDList.Count - 1
+                If Not IsPipeParamMaxMin(ParameterIDList(Parameter)) OrElse (IsPipeTransParamSSLOnly(ParameterIDList(Parameter)) AndAlso Not IsSettlingSlurryMode()) Then Continue For
 
                 Select Case ParameterIDList(Parameter)
                     ' Parameters 31 to 33 are written in exponent format below.
@@ -334,6 +337,7 @@ ProcessNextUnits:
                     ColumnOffset = RowOffset
                     For Each PipeTagIndex In TagIndexList.Values 'go through 
 
+                        If PipeObj(PipeTagIndex).ShowInOutput = 0 Then Continue For
                         For WriteLine As Integer = 1 To 3
                             ValueString = ""
                             IntegerArray = ""
@@ -341,7 +345,7 @@ ProcessNextUnits:
                                 If IsPressParameter Then
                                     'for pressure write format in exponents since end up with length > max cell length otherwise
                                     ValueString = "0." & New String("0"c, ComponentData.OutputData.Digits - 1) & "E+00"
-                                    IntegerArray = Format(MaxMinSummaryValueArray(UseTagIndex), ValueString) & vbTab
+                                    IntegerArray = Format(MaxMinSummaryValueArray(UseTagIndex), ValueString)
                                 Else
                                     IntegerArray = FormattedNumber(MaxMinSummaryValueArray(UseTagIndex), MaxFoundx, MinFoundx, ComponentData.OutputData.Digits)
                                 End If
