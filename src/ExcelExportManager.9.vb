@@ -220,6 +220,7 @@ Partial Friend Class ExcelExportManager
                 UnitsName = UnitsList(p)
                 Select Case UnitsName
                     Case "None", "N/A", "ALL"
+                        NumCols = NumCols + 4
                         Continue For
                 End Select
 
@@ -230,6 +231,7 @@ Partial Friend Class ExcelExportManager
 
                     If UnitIndex = 2 Then
                         If ParamIDList(p) = 14 Then
+                            NumCols = NumCols + 2
                             Exit For
                         End If
                     End If
@@ -311,6 +313,7 @@ Partial Friend Class ExcelExportManager
 
                 If ((ParamIDList(p) = 14) And (MaxOrMin = 2)) Then
                     PctFlg = True
+                    ConvFactor = 1.0!
                     ' The second pass of parameter 14 reads the maximum array again and later
                     ' turns it into a percentage, which is why its header and cell comment say
                     ' "Max. Pct." instead of "Min.".
@@ -327,8 +330,8 @@ Partial Friend Class ExcelExportManager
                         With PipeObj(workingindex)
 
 
+                            Index = Index + 1
                             If .ShowInOutput <> 0 Then
-                                Index = Index + 1
 
                                 DataArray(Index) = CDbl(GetMaxMinDetailedExcelValues(ParamTime, ParamIDList(p), workingindex, SocketIndex, MaxMinFlag))
 
@@ -379,6 +382,9 @@ Partial Friend Class ExcelExportManager
                                 End If
 
 
+                            Else
+                                DataArray(Index) = 0
+                                TimeArray(Index) = 0
                             End If
                         End With
                     Next SocketIndex
@@ -434,6 +440,10 @@ Partial Friend Class ExcelExportManager
                                 Else
                                     NumStr = GetSpecialOutputText(DataArray(RowCount))
                                 End If
+                            End If
+
+                            If PipeObj(PipeIndex).ShowInOutput = 0 Then
+                                NumStr = ""
                             End If
 
                             CheckForCellData(ExcelWorkbook.Name, ExcelWorksheet, WhatDataIsOverwritten.Data, ExportItemRow, Row + ColHdrRow + UnitsRowOffset + RowCount - 1, Col + RowHdrCol + UnitsColOffset + NumCols)
