@@ -227,6 +227,7 @@ Partial Friend Class ExcelExportManager
         If UnitsSelected = CStr(-1) Then LocalUnits = NONE_STRING
         If UnitsSelected = CStr(NA_VALUE) Then LocalUnits = NA_STRING
         If UnitsSelected = CStr(ALL_VALUE) Then LocalUnits = ALL_STRING
+        If LocatedExportItemID Is Nothing Then LocatedExportItemID = New List(Of Integer)
         For Each theExportItem As ExcelExportItem In ExcelExportItemList
             Select Case ObjectType
                 Case objtypesEnum.objtypePipe
@@ -451,8 +452,8 @@ Partial Friend Class ExcelExportManager
                         nextTransMaxMinGridCol = DDStruct(CountNextTransCol).TransMaxMinGridCol
                         If nextTransMaxMinGridCol > 0 Then Exit For
                     Next
-                    ' A later entry holding 0 leaves the range open up to Integer.MaxValue.
-                    If nextTransMaxMinGridCol = 0 Then nextTransMaxMinGridCol = Integer.MaxValue
+                    ' A later entry holding 0, or no later entry, leaves the range open up to Integer.MaxValue.
+                    If nextTransMaxMinGridCol = 0 Or nextTransMaxMinGridCol = Integer.MinValue Then nextTransMaxMinGridCol = Integer.MaxValue
                     ' The clicked column counts for this entry when it falls between this entry's
                     ' first grid column and the next entry's first grid column. For example, if
                     ' this entry starts at 5 and the next at 8, clicks on 5, 6 or 7 map to this
