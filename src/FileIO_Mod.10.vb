@@ -364,7 +364,7 @@ Partial Module FileIO_Mod
         ' Only a found key changes GraphMaxTotalPoints; otherwise its current value is kept.
         If ErrType > 0 Then
             Dim GraphPoints As Integer
-            GraphPoints = Convert.ToInt32(TestStr)
+            GraphPoints = CInteger(TestStr, False)
             'Make sure not too small or large
             If GraphPoints < 10000 Then
                 GraphMaxTotalPoints = 500000
@@ -683,32 +683,32 @@ Read_INI_ForceSets_Error:
             ' '='; for example, "1=C:\a.mdl" gives "C:\a.mdl". A slot is read only when the
             ' current line carries its digit, so entries must appear in ascending order. An entry
             ' out of order stops the remaining checks.
-            If TempStr.Substring(0, 1) = "1" Then
+            If TempStr.StartsWith("1") Then
                 'This should be the first file
                 TempStr = TempStr.Substring(2) 'Get just the filename after '='
                 LastFile(1) = TempStr
-                TempStr = LineInput(INI_FileNum)
+                If EOF(INI_FileNum) Then TempStr = "" Else TempStr = LineInput(INI_FileNum)
                 TempStr = TempStr.Trim()
             End If
-            If TempStr.Substring(0, 1) = "2" Then
+            If TempStr.StartsWith("2") Then
                 'This should be the second file
                 TempStr = TempStr.Substring(2) 'Get just the filename after '='
                 LastFile(2) = TempStr
-                TempStr = LineInput(INI_FileNum)
+                If EOF(INI_FileNum) Then TempStr = "" Else TempStr = LineInput(INI_FileNum)
                 TempStr = TempStr.Trim()
             End If
-            If TempStr.Substring(0, 1) = "3" Then
+            If TempStr.StartsWith("3") Then
                 'This should be the third file
                 TempStr = TempStr.Substring(2) 'Get just the filename after '='
                 LastFile(3) = TempStr
-                TempStr = LineInput(INI_FileNum)
+                If EOF(INI_FileNum) Then TempStr = "" Else TempStr = LineInput(INI_FileNum)
                 TempStr = TempStr.Trim()
             End If
-            If TempStr.Substring(0, 1) = "4" Then
+            If TempStr.StartsWith("4") Then
                 'This should be the fourth file
                 TempStr = TempStr.Substring(2) 'Get just the filename after '='
                 LastFile(4) = TempStr
-                TempStr = LineInput(INI_FileNum)
+                If EOF(INI_FileNum) Then TempStr = "" Else TempStr = LineInput(INI_FileNum)
                 TempStr = TempStr.Trim()
             End If
         End If
