@@ -388,8 +388,9 @@ ReadErrorHandler:
                 Msg &= ControlChars.NewLine & LineBuf
             End If
             Call ShowMessage(Msg)
-            ' Toolbox defaults are not reloaded on error; only the toolbox layout is rearranged,
-            ' and only when the warning is shown.
+            ' Toolbox defaults are reloaded and the toolbox layout is rearranged, only when the
+            ' warning is shown.
+            LoadToolboxPrefDefaults(Color.Empty)
             Call ArrangeWorkspaceToolbox()
         End If
 
