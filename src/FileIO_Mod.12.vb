@@ -75,9 +75,10 @@ startagain:
         ErrorFound = 0
         LoopCount = -1
         SearchStr = ""
+        RetStr = ""
         BuildVRControlData(LoopCount, LocalOutputUDT, SearchStr, RetStr)
 
-        If RetStr <> "" And ErrorFound Then
+        If RetStr <> "" Then
         Else
             ' This path keeps the values BuildVRControlData stored. Only the Cleanup path
             ' resets them.
@@ -110,7 +111,13 @@ Cleanup:
 
 
         'Write out the data
-        StreamWriter.WriteLine("Number of Databases= " & ComponentData.NumDatabases - ComponentData.NumStaticDatabases)
+        index = 0
+        For k = NumStaticDatabases + 1 To ComponentData.NumDatabases
+            If ComponentData.DatabaseObj(k).DBCategory = DatabaseObject.DBCategoryEnum.UserDB Then
+                index = index + 1
+            End If
+        Next k
+        StreamWriter.WriteLine("Number of Databases= " & index)
         index = 0
         ' Entries up to NumStaticDatabases are never written, and of the rest only user
         ' databases are. They are renumbered from 1, so Database2 need not be
