@@ -295,7 +295,7 @@ Partial Module FileIO_Mod
 		End If
 		If (Num > 0) Then WorkspacePref.UndefinedColor = System.Drawing.ColorTranslator.FromOle(CInteger((InStr2), False))
 		GetInputLine("ClosedJctColor", Num, InStr2, ErrLocation)
-		If (Num = 0) Then Exit Sub
+		If ((Num = 0) And AllRequired) Then Exit Sub
 		If (Num > 0) Then WorkspacePref.ClosedJctColor = System.Drawing.ColorTranslator.FromOle(CInteger((InStr2), False))
 		GetInputLine("GridSize", Num, InStr2, ErrLocation)
 		If ((Num = 0) And AllRequired) Then
