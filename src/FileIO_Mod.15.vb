@@ -42,7 +42,7 @@ Partial Module FileIO_Mod
 
             ' If the header was never found, the section is appended at the end of the file after
             ' a blank line.
-            If tempRead.EndOfStream Then
+            If tempRead.EndOfStream AndAlso Line1 <> "[General Preferences]" Then
                 tempWrite.WriteLine()
                 tempWrite.WriteLine("[General Preferences]")
             End If
@@ -153,7 +153,7 @@ Partial Module FileIO_Mod
 
             ' The header that ended the skip is written first, and every line after it is then
             ' copied trimmed.
-            If Not tempRead.EndOfStream Then
+            If Not String.IsNullOrEmpty(Line1) AndAlso Line1.Substring(0, 1) = "[" Then
                 tempWrite.WriteLine(Line1)
 
                 Line1 =
@@ -180,12 +180,14 @@ Partial Module FileIO_Mod
 
         Catch ex As Exception
 
-            ' If the reader was never opened, an empty INI file is created so a later run finds
-            ' one. The preferences themselves are not saved on this pass.
+            ' If the reader was never opened and no INI file exists, an empty one is created so a
+            ' later run finds one. The preferences themselves are not saved on this pass.
             If tempRead Is Nothing Then
                 'file doesn't exist - create it
-                Dim WriteFile As New StreamWriter(INI_FileName, False, System.Text.Encoding.Default)
-                WriteFile.Close()
+                If Not FileExists(INI_FileName) Then
+                    Dim WriteFile As New StreamWriter(INI_FileName, False, System.Text.Encoding.Default)
+                    WriteFile.Close()
+                End If
             Else
                 tempRead.Close()
             End If
@@ -193,7 +195,7 @@ Partial Module FileIO_Mod
                 "Error updating initialization file general preferences. User updates not made. Error #" +
                 ToSTR(Err.Number) + ": " + Err.Description
             ShowMessage(SectionHeader, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            tempWrite.Close()
+            If tempWrite IsNot Nothing Then tempWrite.Close()
             ' The temporary file is removed so a failed save leaves no stray copy behind.
             If FileExists(TempFile) Then Kill(TempFile)
         End Try
@@ -229,7 +231,7 @@ Partial Module FileIO_Mod
                     Line1)
             Loop
 
-            If tempRead.EndOfStream Then
+            If Line1 <> "[Guide Settings]" Then
                 tempWrite.WriteLine()
                 tempWrite.WriteLine("[Guide Settings]")
             End If
@@ -254,7 +256,7 @@ Partial Module FileIO_Mod
                     tempRead.ReadLine
             Loop
 
-            If Not tempRead.EndOfStream Then
+            If Not String.IsNullOrEmpty(Line1) AndAlso Line1.Substring(0, 1) = "[" Then
                 tempWrite.WriteLine(Line1)
 
                 Line1 =
@@ -280,8 +282,10 @@ Partial Module FileIO_Mod
 
             If tempRead Is Nothing Then
                 'file doesn't exist - create it
-                Dim WriteFile As New StreamWriter(INI_FileName, False, System.Text.Encoding.Default)
-                WriteFile.Close()
+                If Not FileExists(INI_FileName) Then
+                    Dim WriteFile As New StreamWriter(INI_FileName, False, System.Text.Encoding.Default)
+                    WriteFile.Close()
+                End If
             Else
                 tempRead.Close()
             End If
@@ -289,7 +293,7 @@ Partial Module FileIO_Mod
                 "Error updating initialization file guide settings. User updates not made. Error #" +
                 ToSTR(Err.Number) + ": " + Err.Description
             ShowMessage(SectionHeader, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            tempWrite.Close()
+            If tempWrite IsNot Nothing Then tempWrite.Close()
             If FileExists(TempFile) Then Kill(TempFile)
         End Try
     End Sub
@@ -297,7 +301,7 @@ Partial Module FileIO_Mod
 
     ''' <summary>
     ''' Rewrites the [Force Set Preferences] section. There is no error handling here, so a missing
-    ''' INI file or an I/O failure goes to the caller and the temporary file stays.
+    ''' INI file or an I/O failure goes to the caller after the temporary file is removed.
     ''' </summary>
     Friend Sub Write_INI_ForceSets()
         Dim Line1 As String
@@ -306,6 +310,7 @@ Partial Module FileIO_Mod
         Dim tempRead As StreamReader
 
         TempFile = GetTempFileName(FilePathObj.pathtypeEnum.pathtypeINIFile)
+        Try
         tempWrite = New StreamWriter(TempFile, False, System.Text.Encoding.Default)
         tempRead = New StreamReader(INI_FileName, System.Text.Encoding.Default)
 
@@ -319,7 +324,7 @@ Partial Module FileIO_Mod
             tempWrite.WriteLine(Line1)
         Loop
 
-        If tempRead.EndOfStream Then
+        If Line1 <> "[Force Set Preferences]" Then
             tempWrite.WriteLine()
             tempWrite.WriteLine("[Force Set Preferences]")
         End If
@@ -336,7 +341,7 @@ Partial Module FileIO_Mod
                 tempRead.ReadLine
         Loop
 
-        If Not tempRead.EndOfStream Then
+        If Not String.IsNullOrEmpty(Line1) AndAlso Line1.Substring(0, 1) = "[" Then
             tempWrite.WriteLine(Line1)
 
             Line1 =
@@ -357,6 +362,11 @@ Partial Module FileIO_Mod
         Kill(TempFile)
 
         BackupFile(FilePathObj.pathtypeEnum.pathtypeINIFile)
+        Finally
+            If tempWrite IsNot Nothing Then tempWrite.Close()
+            If tempRead IsNot Nothing Then tempRead.Close()
+            If FileExists(TempFile) Then Kill(TempFile)
+        End Try
     End Sub
 
 
@@ -370,6 +380,7 @@ Partial Module FileIO_Mod
         Dim tempRead As StreamReader
 
         TempFile = GetTempFileName(FilePathObj.pathtypeEnum.pathtypeINIFile)
+        Try
         tempWrite = New StreamWriter(TempFile, False, System.Text.Encoding.Default)
         tempRead = New StreamReader(INI_FileName, System.Text.Encoding.Default)
 
@@ -385,7 +396,7 @@ Partial Module FileIO_Mod
                 Line1)
         Loop
 
-        If tempRead.EndOfStream Then
+        If Line1 <> "[Last Files]" Then
             tempWrite.WriteLine()
             tempWrite.WriteLine("[Last Files]")
         End If
@@ -408,7 +419,7 @@ Partial Module FileIO_Mod
                 tempRead.ReadLine
         Loop
 
-        If Not tempRead.EndOfStream Then
+        If Not String.IsNullOrEmpty(Line1) AndAlso Line1.Substring(0, 1) = "[" Then
             tempWrite.WriteLine(Line1)
 
             Line1 =
@@ -429,6 +440,11 @@ Partial Module FileIO_Mod
         Kill(TempFile)
 
         BackupFile(FilePathObj.pathtypeEnum.pathtypeINIFile)
+        Finally
+            If tempWrite IsNot Nothing Then tempWrite.Close()
+            If tempRead IsNot Nothing Then tempRead.Close()
+            If FileExists(TempFile) Then Kill(TempFile)
+        End Try
     End Sub
 
 
@@ -457,7 +473,7 @@ Partial Module FileIO_Mod
                 tempWrite.WriteLine(Line1)
             Loop
 
-            If tempRead.EndOfStream Then
+            If Line1 <> "[Recent Fluids]" Then
                 tempWrite.WriteLine()
                 tempWrite.WriteLine("[Recent Fluids]")
             End If
@@ -499,7 +515,7 @@ Partial Module FileIO_Mod
                 Line1 = tempRead.ReadLine
             Loop
 
-            If Not tempRead.EndOfStream Then
+            If Not String.IsNullOrEmpty(Line1) AndAlso Line1.Substring(0, 1) = "[" Then
                 tempWrite.WriteLine(Line1)
                 Line1 = ""
                 Do While Not tempRead.EndOfStream
@@ -519,8 +535,10 @@ Partial Module FileIO_Mod
 
         Catch ex As Exception
             If tempRead Is Nothing Then
-                Dim WriteFile As New StreamWriter(INI_FileName, False, System.Text.Encoding.Default)
-                WriteFile.Close()
+                If Not FileExists(INI_FileName) Then
+                    Dim WriteFile As New StreamWriter(INI_FileName, False, System.Text.Encoding.Default)
+                    WriteFile.Close()
+                End If
             Else
                 tempRead.Close()
             End If
@@ -532,7 +550,7 @@ Partial Module FileIO_Mod
                 WriteDebugLineToFile("INI File path: " & INI_FileName)
             End If
             ShowMessage(SectionHeader, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            tempWrite.Close()
+            If tempWrite IsNot Nothing Then tempWrite.Close()
             ' Clears the Err object so later checks of Err.Number do not see this failure.
             Err.Clear()
             If FileExists(TempFile) Then Kill(TempFile)
@@ -553,6 +571,7 @@ Partial Module FileIO_Mod
         Dim SectionHeader As String
 
         TempFile = GetTempFileName(FilePathObj.pathtypeEnum.pathtypeINIFile)
+        Try
         tempWrite = New StreamWriter(TempFile, False, System.Text.Encoding.Default)
         tempRead = New StreamReader(INI_FileName, System.Text.Encoding.Default)
 
@@ -565,7 +584,7 @@ Partial Module FileIO_Mod
             tempWrite.WriteLine(Line1)
         Loop
 
-        If tempRead.EndOfStream Then
+        If ToUpperRENVEVIA(Line1) <> SectionHeader Then
             tempWrite.WriteLine()
             tempWrite.WriteLine(SectionHeader)
         End If
@@ -578,7 +597,7 @@ Partial Module FileIO_Mod
             Line1 = tempRead.ReadLine
         Loop
 
-        If Not tempRead.EndOfStream Then
+        If Not String.IsNullOrEmpty(Line1) AndAlso Line1.Substring(0, 1) = "[" Then
             tempWrite.WriteLine(Line1)
             Line1 = ""
             Do While Not tempRead.EndOfStream
@@ -594,6 +613,11 @@ Partial Module FileIO_Mod
         Kill(TempFile)
 
         BackupFile(FilePathObj.pathtypeEnum.pathtypeINIFile)
+        Finally
+            If tempWrite IsNot Nothing Then tempWrite.Close()
+            If tempRead IsNot Nothing Then tempRead.Close()
+            If FileExists(TempFile) Then Kill(TempFile)
+        End Try
     End Sub
 
 
@@ -617,6 +641,7 @@ Partial Module FileIO_Mod
 
 
         TempFile = GetTempFileName(FilePathObj.pathtypeEnum.pathtypeINIFile)
+        Try
         tempWrite = New StreamWriter(TempFile, False, System.Text.Encoding.Default)
         tempRead = New StreamReader(INI_FileName, System.Text.Encoding.Default)
 
@@ -629,7 +654,7 @@ Partial Module FileIO_Mod
             tempWrite.WriteLine(Line1)
         Loop
 
-        If tempRead.EndOfStream Then
+        If ToUpperRENVEVIA(Line1) <> SectionHeader Then
             tempWrite.WriteLine()
             tempWrite.WriteLine(SectionHeader)
         End If
@@ -642,7 +667,7 @@ Partial Module FileIO_Mod
             Line1 = tempRead.ReadLine
         Loop
 
-        If Not tempRead.EndOfStream Then
+        If Not String.IsNullOrEmpty(Line1) AndAlso Line1.Substring(0, 1) = "[" Then
             tempWrite.WriteLine(Line1)
             Line1 = ""
             Do While Not tempRead.EndOfStream
@@ -658,6 +683,11 @@ Partial Module FileIO_Mod
         Kill(TempFile)
 
         BackupFile(FilePathObj.pathtypeEnum.pathtypeINIFile)
+        Finally
+            If tempWrite IsNot Nothing Then tempWrite.Close()
+            If tempRead IsNot Nothing Then tempRead.Close()
+            If FileExists(TempFile) Then Kill(TempFile)
+        End Try
     End Sub
 
 #End Region
