@@ -23,6 +23,7 @@ Partial Module FileIO_Mod
         TempFileName = GetTempFileName(FilePathObj.pathtypeEnum.pathtypeINIFile)
 
         'copy ini file to temp file, changing D1 info [D1 information]
+        Try
         sw = New StreamWriter(TempFileName, False, System.Text.Encoding.Default)
         ' Reader and writer both use Encoding.Default, so copied lines keep the same system code
         ' page.
@@ -38,9 +39,8 @@ Partial Module FileIO_Mod
             OutStr = OutStr.Trim
             sw.WriteLine(OutStr)
         Loop
-        ' Reaching end of file here means no header matched, so a new section is appended at the
-        ' end of the file.
-        If sr.EndOfStream Then
+        ' When no header matched, a new section is appended at the end of the file.
+        If ToUpperAFT(OutStr) <> INISectionHeader Then
             'Didn't find header, ad one
             sw.WriteLine()
             sw.WriteLine(INISectionHeader)
@@ -57,7 +57,7 @@ Partial Module FileIO_Mod
         Do Until (Not String.IsNullOrEmpty(OutStr) AndAlso OutStr.Substring(0, 1) = "[") Or sr.EndOfStream
             OutStr = sr.ReadLine
         Loop
-        If Not sr.EndOfStream Then
+        If Not String.IsNullOrEmpty(OutStr) AndAlso OutStr.Substring(0, 1) = "[" Then
             ' The line that ended the skip is the next section header; it is written as read,
             ' untrimmed.
             sw.WriteLine(OutStr)
@@ -70,8 +70,10 @@ Partial Module FileIO_Mod
         End If
         ' Both streams must be closed before FileCopy, because the reader still holds the INI file
         ' that the copy overwrites.
-        sw.Close()
-        sr.Close()
+        Finally
+            If sw IsNot Nothing Then sw.Close()
+            If sr IsNot Nothing Then sr.Close()
+        End Try
         FileCopy(TempFileName, INI_FileName)
         Kill(TempFileName)
 
@@ -96,6 +98,7 @@ Partial Module FileIO_Mod
         TempFileName = GetTempFileName(FilePathObj.pathtypeEnum.pathtypeINIFile)
 
         'copy ini file to temp file, changing GRAPH info [GRAPH information]
+        Try
         sw = New StreamWriter(TempFileName, False, System.Text.Encoding.Default)
         sr = New StreamReader(INI_FileName, System.Text.Encoding.Default)
         OutStr = ""
@@ -105,7 +108,7 @@ Partial Module FileIO_Mod
             OutStr = OutStr.Trim
             sw.WriteLine(OutStr)
         Loop
-        If sr.EndOfStream Then
+        If ToUpperAFT(OutStr) <> INISectionHeader Then
             'Didn't find header, ad one
             sw.WriteLine()
             sw.WriteLine(INISectionHeader)
@@ -119,7 +122,7 @@ Partial Module FileIO_Mod
         Do Until (Not String.IsNullOrEmpty(OutStr) AndAlso OutStr.Substring(0, 1) = "[") Or sr.EndOfStream
             OutStr = sr.ReadLine
         Loop
-        If Not sr.EndOfStream Then
+        If Not String.IsNullOrEmpty(OutStr) AndAlso OutStr.Substring(0, 1) = "[" Then
             sw.WriteLine(OutStr)
             OutStr = ""
             Do Until sr.EndOfStream
@@ -128,8 +131,10 @@ Partial Module FileIO_Mod
                 sw.WriteLine(OutStr)
             Loop
         End If
-        sw.Close()
-        sr.Close()
+        Finally
+            If sw IsNot Nothing Then sw.Close()
+            If sr IsNot Nothing Then sr.Close()
+        End Try
         FileCopy(TempFileName, INI_FileName)
         Kill(TempFileName)
 
@@ -151,6 +156,7 @@ Partial Module FileIO_Mod
 
         TempFileName = GetTempFileName(FilePathObj.pathtypeEnum.pathtypeINIFile)
 
+        Try
         sw = New StreamWriter(TempFileName, False, System.Text.Encoding.Default)
         sr = New StreamReader(INI_FileName, System.Text.Encoding.Default)
         OutStr = ""
@@ -160,7 +166,7 @@ Partial Module FileIO_Mod
             OutStr = OutStr.Trim
             sw.WriteLine(OutStr)
         Loop
-        If sr.EndOfStream Then
+        If ToUpperAFT(OutStr) <> INISectionHeader Then
             'Didn't find header, ad one
             sw.WriteLine()
             sw.WriteLine(INISectionHeader)
@@ -173,7 +179,7 @@ Partial Module FileIO_Mod
         Do Until (Not String.IsNullOrEmpty(OutStr) AndAlso OutStr.Substring(0, 1) = "[") Or sr.EndOfStream
             OutStr = sr.ReadLine
         Loop
-        If Not sr.EndOfStream Then
+        If Not String.IsNullOrEmpty(OutStr) AndAlso OutStr.Substring(0, 1) = "[" Then
             sw.WriteLine(OutStr)
             OutStr = ""
             Do Until sr.EndOfStream
@@ -182,8 +188,10 @@ Partial Module FileIO_Mod
                 sw.WriteLine(OutStr)
             Loop
         End If
-        sw.Close()
-        sr.Close()
+        Finally
+            If sw IsNot Nothing Then sw.Close()
+            If sr IsNot Nothing Then sr.Close()
+        End Try
         FileCopy(TempFileName, INI_FileName)
         Kill(TempFileName)
 
@@ -206,6 +214,7 @@ Partial Module FileIO_Mod
         TempFileName = GetTempFileName(FilePathObj.pathtypeEnum.pathtypeINIFile)
 
         'copy ini file to temp file, changing U1 info [U1 information]
+        Try
         sw = New StreamWriter(TempFileName, False, System.Text.Encoding.Default)
         sr = New StreamReader(INI_FileName, System.Text.Encoding.Default)
         OutStr = ""
@@ -215,7 +224,7 @@ Partial Module FileIO_Mod
             OutStr = OutStr.Trim
             sw.WriteLine(OutStr)
         Loop
-        If sr.EndOfStream Then
+        If ToUpperAFT(OutStr) <> INISectionHeader Then
             'Didn't find header, ad one
             sw.WriteLine()
             sw.WriteLine(INISectionHeader)
@@ -229,7 +238,7 @@ Partial Module FileIO_Mod
         Do Until (Not String.IsNullOrEmpty(OutStr) AndAlso OutStr.Substring(0, 1) = "[") Or sr.EndOfStream
             OutStr = sr.ReadLine
         Loop
-        If Not sr.EndOfStream Then
+        If Not String.IsNullOrEmpty(OutStr) AndAlso OutStr.Substring(0, 1) = "[" Then
             sw.WriteLine(OutStr)
             OutStr = ""
             Do Until sr.EndOfStream
@@ -238,8 +247,10 @@ Partial Module FileIO_Mod
                 sw.WriteLine(OutStr)
             Loop
         End If
-        sw.Close()
-        sr.Close()
+        Finally
+            If sw IsNot Nothing Then sw.Close()
+            If sr IsNot Nothing Then sr.Close()
+        End Try
         FileCopy(TempFileName, INI_FileName)
         Kill(TempFileName)
 
@@ -262,6 +273,7 @@ Partial Module FileIO_Mod
         'Save the columns stuff to the control file
         TempFileName = GetTempFileName(FilePathObj.pathtypeEnum.pathtypeINIFile)
         'copy ini file to temp file, changing V1 info [U1 information]
+        Try
         sw = New StreamWriter(TempFileName, False, System.Text.Encoding.Default)
         sr = New StreamReader(INI_FileName, System.Text.Encoding.Default)
         OutStr = ""
@@ -272,7 +284,7 @@ Partial Module FileIO_Mod
             OutStr = OutStr.Trim
             sw.WriteLine(OutStr)
         Loop
-        If sr.EndOfStream Then
+        If ToUpperAFT(OutStr) <> ToUpperAFT(INISectionHeader) Then
             'Didn't find header, ad one
             sw.WriteLine(INISectionHeader)
         End If
@@ -285,7 +297,7 @@ Partial Module FileIO_Mod
         Do Until (Not String.IsNullOrEmpty(OutStr) AndAlso OutStr.Substring(0, 1) = "[") Or sr.EndOfStream
             OutStr = sr.ReadLine
         Loop
-        If Not sr.EndOfStream Then
+        If Not String.IsNullOrEmpty(OutStr) AndAlso OutStr.Substring(0, 1) = "[" Then
             sw.WriteLine(OutStr)
             OutStr = ""
             Do Until sr.EndOfStream
@@ -294,8 +306,10 @@ Partial Module FileIO_Mod
                 sw.WriteLine(OutStr)
             Loop
         End If
-        sw.Close()
-        sr.Close()
+        Finally
+            If sw IsNot Nothing Then sw.Close()
+            If sr IsNot Nothing Then sr.Close()
+        End Try
         FileCopy(TempFileName, INI_FileName)
         Kill(TempFileName)
 
@@ -318,6 +332,7 @@ Partial Module FileIO_Mod
         TempFileName = GetTempFileName(FilePathObj.pathtypeEnum.pathtypeINIFile)
 
         'copy ini file to temp file, changing U1 info [U1 information]
+        Try
         sw = New StreamWriter(TempFileName, False, System.Text.Encoding.Default)
         sr = New StreamReader(INI_FileName, System.Text.Encoding.Default)
         OutStr = ""
@@ -327,7 +342,7 @@ Partial Module FileIO_Mod
             OutStr = OutStr.Trim
             sw.WriteLine(OutStr)
         Loop
-        If sr.EndOfStream Then
+        If ToUpperAFT(OutStr) <> INISectionHeader Then
             'Didn't find header, ad one
             sw.WriteLine()
             sw.WriteLine(INISectionHeader)
@@ -344,7 +359,7 @@ Partial Module FileIO_Mod
         Do Until (Not String.IsNullOrEmpty(OutStr) AndAlso OutStr.Substring(0, 1) = "[") Or sr.EndOfStream
             OutStr = sr.ReadLine
         Loop
-        If Not sr.EndOfStream Then
+        If Not String.IsNullOrEmpty(OutStr) AndAlso OutStr.Substring(0, 1) = "[" Then
             sw.WriteLine(OutStr)
             OutStr = ""
             Do Until sr.EndOfStream
@@ -353,8 +368,10 @@ Partial Module FileIO_Mod
                 sw.WriteLine(OutStr)
             Loop
         End If
-        sw.Close()
-        sr.Close()
+        Finally
+            If sw IsNot Nothing Then sw.Close()
+            If sr IsNot Nothing Then sr.Close()
+        End Try
         FileCopy(TempFileName, INI_FileName)
         Kill(TempFileName)
 
@@ -382,7 +399,7 @@ Partial Module FileIO_Mod
                 OutStr = OutStr.Trim
                 sw.WriteLine(OutStr)
             Loop
-            If sr.EndOfStream Then
+            If OutStr <> "[Tab Style Preferences]" Then
                 'Didn't find header, ad one
                 sw.WriteLine()
                 sw.WriteLine("[Tab Style Preferences]")
@@ -396,7 +413,7 @@ Partial Module FileIO_Mod
             Do Until (Not String.IsNullOrEmpty(OutStr) AndAlso OutStr.Substring(0, 1) = "[") Or sr.EndOfStream
                 OutStr = sr.ReadLine
             Loop
-            If Not sr.EndOfStream Then
+            If Not String.IsNullOrEmpty(OutStr) AndAlso OutStr.Substring(0, 1) = "[" Then
                 sw.WriteLine(OutStr)
                 OutStr = ""
                 Do Until sr.EndOfStream
@@ -416,14 +433,15 @@ Partial Module FileIO_Mod
             ' file is then created, so later reads and rewrites have a file to open.
             If sr Is Nothing Then
                 'Create file if it doesn't exist
-                Dim sw1 As New StreamWriter(INI_FileName, False, System.Text.Encoding.Default)
+                Dim sw1 As New StreamWriter(INI_FileName, True, System.Text.Encoding.Default)
                 sw1.Close()
             End If
             ' Inside a Catch, Err.Number and Err.Description reflect the caught exception. The INI
             ' file is left as it was before this call.
             s = "Error updating initialization file general preferences. User updates not made. Error #" & ToSTR(Err.Number) & ": " & Err.Description
             ShowMessage(s, MessageBoxButtons.OK, MessageBoxIcon.Error, Nothing, HelpSource.HelpEnum.None, MessageBoxDefaultButton.Button1, Nothing, 0)
-            sw.Close()
+            If sw IsNot Nothing Then sw.Close()
+            If sr IsNot Nothing Then sr.Close()
             ' Removes the partial temp file so the next rewrite starts from a fresh copy.
             If FileExists(TempFileName) Then Kill(TempFileName)
         End Try
