@@ -565,16 +565,14 @@ Partial Module FileIO_Mod
             ErrLocation = "General Section Options"
             GetIntArray(OutData, 1, Count, CheckArray, EndOfList, ErrLocation, True)
             If Count >= 8 Then LocalOutputUDT.BalanceDetail = CheckArray(8)
-            ' Once the stored array reaches position 9, all five valve switches are set to -1. The
-            ' values at positions 9 to 12 and 15 are not copied into them.
-            If Count >= 9 Then
-                LocalOutputUDT.ShowControlValves = -1
-                LocalOutputUDT.ShowReliefValves = -1
-                LocalOutputUDT.ShowCheckValves = -1
-                LocalOutputUDT.ShowRegularValves = -1
-                LocalOutputUDT.ShowThreeWayValves = -1
-            End If
+            ' Each valve switch is taken from positions 9 to 12 and 15 once the stored array
+            ' reaches that position.
+            If Count >= 9 Then LocalOutputUDT.ShowControlValves = CheckArray(9)
+            If Count >= 10 Then LocalOutputUDT.ShowReliefValves = CheckArray(10)
+            If Count >= 11 Then LocalOutputUDT.ShowCheckValves = CheckArray(11)
+            If Count >= 12 Then LocalOutputUDT.ShowRegularValves = CheckArray(12)
             If Count >= 13 Then LocalOutputUDT.DetailedOptControls = CheckArray(13)
+            If Count >= 15 Then LocalOutputUDT.ShowThreeWayValves = CheckArray(15)
         End If
 
         'WrapHeaders
