@@ -21,6 +21,7 @@ Partial Module FileIO_Mod
             Dim MissingDirList As String
             Dim d As String
 
+            On Error Resume Next
             ' Clears any earlier error so the first location is not taken as failed.
             Err.Clear()
 
@@ -38,27 +39,28 @@ Partial Module FileIO_Mod
 
                     If Err.Number > 0 Then
                         If String.IsNullOrEmpty(MissingDirList) Then
-                            MissingDirList = .DatabaseLocations(J)
+                            MissingDirList = .BackupLocations(J)
                         Else
-                            MissingDirList = MissingDirList & vbNewLine & .DatabaseLocations(J)
+                            MissingDirList = MissingDirList & vbNewLine & .BackupLocations(J)
                         End If
 
                         ' Moves the failed entry to the end so shrinking the array drops it and
                         ' keeps the order of the rest otherwise intact.
-                        SwapStrings(.DatabaseLocations(.NumBackupLocations), .DatabaseLocations(J))
+                        SwapStrings(.BackupLocations(.NumBackupLocations), .BackupLocations(J))
                         .NumBackupLocations = .NumBackupLocations - 1
                         ' With no locations left the array is erased, not resized to a single
                         ' element.
                         If .NumBackupLocations = 0 Then
-                            Erase .DatabaseLocations
+                            Erase .BackupLocations
                         Else
-                            ReDim Preserve .DatabaseLocations(.NumBackupLocations)
+                            ReDim Preserve .BackupLocations(.NumBackupLocations)
                         End If
                         ' Clears the error so the next location starts clean.
                         Err.Clear()
                     End If
                 Next J
             End With
+            On Error GoTo 0
             ' The message is shown only when at least one location was removed.
             If String.IsNullOrEmpty(MissingDirList) = False Then
                 Dim Msg As New StringBuilder
@@ -220,8 +222,8 @@ LabelErr:
                 NewINIFile.WriteLine(ThisLine)
             Loop
 
-            ' Reaching the end of the old file appends a blank line and a new heading.
-            If OldINIFile.EndOfStream Then
+            ' A missing heading is appended after a blank line.
+            If ThisLine <> "[Module Startup]" Then
                 NewINIFile.WriteLine()
                 NewINIFile.WriteLine("[Module Startup]")
             End If
@@ -244,7 +246,7 @@ LabelErr:
             Loop
 
             'Write Terminating Lines and next section of ini file
-            If OldINIFile.EndOfStream = False Then
+            If String.IsNullOrEmpty(ThisLine) = False AndAlso ThisLine.Substring(0, 1) = "[" Then
                 NewINIFile.WriteLine(ThisLine)
                 ThisLine = ""
                 Do Until OldINIFile.EndOfStream
