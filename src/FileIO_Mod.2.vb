@@ -185,10 +185,10 @@ Partial Module FileIO_Mod
 		Dim ProjectPathNameNoExtension As String
 		Dim ImpIndex As Integer
 		ProjectPathNameNoExtension = ProjectPathName
-		' Cuts at the first ".imp", so "C:\m\pipe.imp" gives "C:\m\pipe". A match at index 0
+		' Cuts at the last ".imp" in the file name, so "C:\m\pipe.imp" gives "C:\m\pipe". A match at index 0
 		' leaves the path unchanged.
-		ImpIndex = ProjectPathNameNoExtension.IndexOf(".imp")
-		If ImpIndex > 0 Then
+		ImpIndex = ProjectPathNameNoExtension.LastIndexOf(".imp")
+		If ImpIndex > 0 AndAlso ImpIndex > ProjectPathNameNoExtension.LastIndexOf("\"c) Then
 			ProjectPathNameNoExt = ProjectPathNameNoExtension.Substring(0, ImpIndex)
 		Else
 			ProjectPathNameNoExt = ProjectPathNameNoExtension
