@@ -234,9 +234,9 @@ Partial Module FileIO_Mod
                 line = line.Trim()
                 fp.WriteLine(line)
             Loop
-            ' When the whole file has been read, the header is written here so the new section
+            ' When the header was not found, it is written here so the new section
             ' still has a heading.
-            If rl.EndOfStream = True Then
+            If line <> "[PrintPageConfig]" Then
                 fp.WriteLine()
                 fp.WriteLine("[PrintPageConfig]")
             End If
@@ -251,7 +251,7 @@ Partial Module FileIO_Mod
             Loop
 
 
-            If rl.EndOfStream = False Then
+            If line <> "" AndAlso line.Substring(0, 1) = "[" Then
                 ' The skip loop consumed the next section's header, so it must be written back
                 ' before the rest is copied.
                 fp.WriteLine(line)
@@ -273,15 +273,17 @@ Partial Module FileIO_Mod
         Catch ex As Exception
             Dim emptyFile As System.IO.StreamWriter
             If rl Is Nothing Then
-                emptyFile = New System.IO.StreamWriter(INI_FileName, False, System.Text.Encoding.Default)
-                emptyFile.Close()
+                If Not CommonFiles.FileExists(INI_FileName) Then
+                    emptyFile = New System.IO.StreamWriter(INI_FileName, False, System.Text.Encoding.Default)
+                    emptyFile.Close()
+                End If
             Else
                 rl.Close()
             End If
             ' Err.Number and Err.Description reflect the exception caught here.
             EndString = "Error updating initialization page configration. User updates not made. Error #" & CommonStrings.ToSTR(Err.Number) & ": " & Err.Description
             ShowMessage(EndString, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Nothing, HelpSource.HelpEnum.NoHelp, MessageBoxDefaultButton.Button1, Nothing, CType(0, MessageBoxOptions))
-            fp.Close()
+            If fp IsNot Nothing Then fp.Close()
             ' Removes a partly written temporary file so a failed save leaves nothing behind.
             If CommonFiles.FileExists(temp_FileName) Then Kill(temp_FileName)
         End Try
