@@ -208,8 +208,8 @@ ErrHandler:
         Dim Last2 As String
 
         S = My.Computer.FileSystem.ReadAllText(FileName)
-        ' The file must hold at least two characters; a shorter file makes Substring throw.
-        Last2 = S.Substring(S.Length - 2)
+        ' A file shorter than two characters cannot end in CRLF, so a line end is appended.
+        If S.Length >= 2 Then Last2 = S.Substring(S.Length - 2) Else Last2 = S
         If Last2 = vbCrLf Then
             'No change is needed.
         Else
@@ -483,6 +483,7 @@ ErrHandler:
                 ObjTypeIndex = TransObjTypeEnum.TransObjTypeSlurry
             Case Else
                 DataCount = -1
+                Exit Sub
         End Select
 
         Dim ObjIndexOut As Int32
