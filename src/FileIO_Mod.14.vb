@@ -371,9 +371,9 @@ Partial Module FileIO_Mod
 
         Catch ex As Exception
             ' D1 is Nothing when the settings file could not be opened. A StreamWriter with append
-            ' False then creates the file, or empties one that exists.
+            ' True then creates the file, and leaves one that exists unchanged.
             If D1 Is Nothing Then
-                Dim Writer As New IO.StreamWriter(INI_FileName, False, System.Text.Encoding.Default)
+                Dim Writer As New IO.StreamWriter(INI_FileName, True, System.Text.Encoding.Default)
                 Writer.Close()
             Else
                 D1.Close()
@@ -382,7 +382,7 @@ Partial Module FileIO_Mod
             ' Err.Number and Err.Description are filled from the exception just caught.
             message = "Error updating initialization file general preferences. User updates not made. Error #" & ToSTR(Err.Number) & ": " & Err.Description
             ShowMessage(message, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            D2.Close()
+            If D2 IsNot Nothing Then D2.Close()
             ' The temp file is removed only if it was created, so the settings file keeps its
             ' earlier contents.
             If FileExists(LocalFilePath) Then
@@ -441,9 +441,9 @@ Partial Module FileIO_Mod
 
         Catch ex As Exception
             ' D1 is Nothing when the settings file could not be opened. A StreamWriter with append
-            ' False then creates the file, or empties one that exists.
+            ' True then creates the file, and leaves one that exists unchanged.
             If D1 Is Nothing Then
-                Dim Writer As New IO.StreamWriter(INI_FileName, False, System.Text.Encoding.Default)
+                Dim Writer As New IO.StreamWriter(INI_FileName, True, System.Text.Encoding.Default)
                 Writer.Close()
             Else
                 D1.Close()
@@ -451,7 +451,7 @@ Partial Module FileIO_Mod
 
             message = "Error updating initialization file general preferences. User updates not made. Error #" & ToSTR(Err.Number) & ": " & Err.Description
             ShowMessage(message, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            D2.Close()
+            If D2 IsNot Nothing Then D2.Close()
             If FileExists(LocalFilePath) Then
                 Kill(LocalFilePath)
             End If

@@ -461,6 +461,7 @@ ErrHandler:
         Section = "[Solution Preferences]"
 
         ' Open Files for Loop Thru
+        Try
         StreamWriter = New StreamWriter(FileName, False, System.Text.Encoding.Default)
         ' Both streams use Encoding.Default, the system ANSI code page, so characters in other
         ' sections pass through the rewrite unchanged.
@@ -478,7 +479,7 @@ ErrHandler:
         Loop
 
         ' If Section has not been found then Add it at the end of the File
-        If StreamReader.EndOfStream Then
+        If locInputLine <> Section Then
             StreamWriter.WriteLine()
             StreamWriter.WriteLine(Section)
         End If
@@ -498,7 +499,7 @@ ErrHandler:
         Loop
 
         ' Copy the Rest of the Data
-        If Not StreamReader.EndOfStream Then
+        If Not String.IsNullOrEmpty(locInputLine) AndAlso locInputLine.Substring(0, 1) = "[" Then
             ' This is the heading that ended the skip. It is written back before the remaining
             ' sections are copied.
             StreamWriter.WriteLine(locInputLine)
@@ -510,10 +511,12 @@ ErrHandler:
             Loop
         End If
 
+        Finally
         ' Both streams are closed before FileCopy, so the temporary file is complete and the INI
         ' file is no longer held open by the reader.
-        StreamWriter.Close()
-        StreamReader.Close()
+            If StreamWriter IsNot Nothing Then StreamWriter.Close()
+            If StreamReader IsNot Nothing Then StreamReader.Close()
+        End Try
 
         ' Copy Completed to Original File using FileCopy Command.
         FileCopy(FileName, INI_FileName)
@@ -559,6 +562,7 @@ ErrHandler:
         Section = "[System Data Preferences]"
 
         ' Open Files for Loop Thru
+        Try
         StreamWriter = New StreamWriter(FileName, False, System.Text.Encoding.Default)
         StreamReader = New StreamReader(INI_FileName, System.Text.Encoding.Default)
 
@@ -572,7 +576,7 @@ ErrHandler:
         Loop
 
         ' If Section has not been found then Add it at the end of the File
-        If StreamReader.EndOfStream Then
+        If locInputLine <> Section Then
             StreamWriter.WriteLine()
             StreamWriter.WriteLine(Section)
         End If
@@ -589,7 +593,7 @@ ErrHandler:
         Loop
 
         ' Copy the Rest of the Data
-        If Not StreamReader.EndOfStream Then
+        If Not String.IsNullOrEmpty(locInputLine) AndAlso locInputLine.Substring(0, 1) = "[" Then
             StreamWriter.WriteLine(locInputLine)
             locInputLine = ""
             Do Until StreamReader.EndOfStream
@@ -599,8 +603,10 @@ ErrHandler:
             Loop
         End If
 
-        StreamWriter.Close()
-        StreamReader.Close()
+        Finally
+            If StreamWriter IsNot Nothing Then StreamWriter.Close()
+            If StreamReader IsNot Nothing Then StreamReader.Close()
+        End Try
 
         ' Copy Completed to Original File using FileCopy Command.
         FileCopy(FileName, INI_FileName)
@@ -635,6 +641,7 @@ ErrHandler:
         FileName = GetTempFileName(locPathType)
 
         ' Open Files for Loop Thru
+        Try
         StreamWriter = New StreamWriter(FileName, False, System.Text.Encoding.Default)
         StreamReader = New StreamReader(INI_FileName, System.Text.Encoding.Default)
 
@@ -650,7 +657,7 @@ ErrHandler:
         Loop
 
         ' If Section has not been found then Add it at the end of the File
-        If StreamReader.EndOfStream Then
+        If locInputLine <> Section Then
             StreamWriter.WriteLine()
             StreamWriter.WriteLine(Section)
         End If
@@ -680,7 +687,7 @@ ErrHandler:
         Loop
 
         ' Copy the Rest of the Data
-        If Not StreamReader.EndOfStream Then
+        If Not String.IsNullOrEmpty(locInputLine) AndAlso locInputLine.Substring(0, 1) = "[" Then
             StreamWriter.WriteLine(locInputLine)
             locInputLine = ""
             Do Until StreamReader.EndOfStream
@@ -689,8 +696,10 @@ ErrHandler:
                 StreamWriter.WriteLine(locInputLine)
             Loop
         End If
-        StreamWriter.Close()
-        StreamReader.Close()
+        Finally
+            If StreamWriter IsNot Nothing Then StreamWriter.Close()
+            If StreamReader IsNot Nothing Then StreamReader.Close()
+        End Try
 
         ' Copy Completed to Original File using FileCopy Command.
         FileCopy(FileName, INI_FileName)
@@ -728,6 +737,7 @@ ErrHandler:
         Section = "[Runtime Estimates]"
 
         ' Open Files for Loop Thru
+        Try
         StreamWriter = New StreamWriter(FileName, False, System.Text.Encoding.Default)
         StreamReader = New StreamReader(INI_FileName, System.Text.Encoding.Default)
 
@@ -741,7 +751,7 @@ ErrHandler:
         Loop
 
         ' If Section has not been found then Add it at the end of the File
-        If StreamReader.EndOfStream Then
+        If locInputLine <> Section Then
             StreamWriter.WriteLine()
             StreamWriter.WriteLine(Section)
         End If
@@ -760,7 +770,7 @@ ErrHandler:
         Loop
 
         ' Copy the Rest of the Data
-        If Not StreamReader.EndOfStream Then
+        If Not String.IsNullOrEmpty(locInputLine) AndAlso locInputLine.Substring(0, 1) = "[" Then
             StreamWriter.WriteLine(locInputLine)
             locInputLine = ""
             Do Until StreamReader.EndOfStream
@@ -770,8 +780,10 @@ ErrHandler:
             Loop
         End If
 
-        StreamWriter.Close()
-        StreamReader.Close()
+        Finally
+            If StreamWriter IsNot Nothing Then StreamWriter.Close()
+            If StreamReader IsNot Nothing Then StreamReader.Close()
+        End Try
 
         ' Copy Completed to Original File using FileCopy Command.
         FileCopy(FileName, INI_FileName)
@@ -884,6 +896,7 @@ ErrHandler:
         Section = "[Advanced Solution Parameters]"
 
         ' Open Files for Loop Thru
+        Try
         StreamWriter = New StreamWriter(FileName, False, System.Text.Encoding.Default)
         StreamReader = New StreamReader(INI_FileName, System.Text.Encoding.Default)
 
@@ -897,7 +910,7 @@ ErrHandler:
         Loop
 
         ' If Section has not been found then Add it at the end of the File
-        If StreamReader.EndOfStream Then
+        If locInputLine <> Section Then
             StreamWriter.WriteLine()
             StreamWriter.WriteLine(Section)
         End If
@@ -914,7 +927,7 @@ ErrHandler:
         Loop
 
         ' Copy the Rest of the Data
-        If Not StreamReader.EndOfStream Then
+        If Not String.IsNullOrEmpty(locInputLine) AndAlso locInputLine.Substring(0, 1) = "[" Then
             StreamWriter.WriteLine(locInputLine)
             locInputLine = ""
             Do Until StreamReader.EndOfStream
@@ -924,8 +937,10 @@ ErrHandler:
             Loop
         End If
 
-        StreamWriter.Close()
-        StreamReader.Close()
+        Finally
+            If StreamWriter IsNot Nothing Then StreamWriter.Close()
+            If StreamReader IsNot Nothing Then StreamReader.Close()
+        End Try
 
         ' Copy Completed to Original File using FileCopy Command.
         FileCopy(FileName, INI_FileName)

@@ -306,6 +306,7 @@ Partial Module FileIO_Mod
         Dim sr As System.IO.StreamReader
 
         TempFileName = GetTempFileName(FilePathObj.pathtypeEnum.pathtypeINIFile)
+        Try
         ss = New System.IO.StreamWriter(TempFileName, False, System.Text.Encoding.Default)
         sr = New System.IO.StreamReader(GlobalDeclarations.INI_FileName, System.Text.Encoding.Default)
         FileName = ""
@@ -348,8 +349,10 @@ Partial Module FileIO_Mod
 
         ' Both streams are closed before the copy so the temp file is flushed and the INI file is
         ' not held open.
-        ss.Close()
-        sr.Close()
+        Finally
+            If ss IsNot Nothing Then ss.Close()
+            If sr IsNot Nothing Then sr.Close()
+        End Try
 
         ' The original is overwritten only after the whole temp file has been written, and the
         ' temp file is then deleted.

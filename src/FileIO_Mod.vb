@@ -510,6 +510,7 @@ NoLocation:
 
         ' The new INI is built in a temp file using the system default encoding, the same
         ' encoding used to read the original.
+        Try
         OutFile = New IO.StreamWriter(TempFile, False, System.Text.Encoding.Default)
         InFile = New IO.StreamReader(INI_FileName, System.Text.Encoding.Default)
         CurrentLine = ""
@@ -552,8 +553,10 @@ NoLocation:
             End While
         End If
 
-        OutFile.Close()
-        InFile.Close()
+        Finally
+            If OutFile IsNot Nothing Then OutFile.Close()
+            If InFile IsNot Nothing Then InFile.Close()
+        End Try
 
         ' The INI is replaced only after both streams are closed, so a failure while building
         ' the temp file leaves the INI unchanged.
