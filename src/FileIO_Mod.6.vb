@@ -13,6 +13,7 @@ Partial Module FileIO_Mod
         Dim LastLine, S As String
         Dim TopLine, MDIStyle, i As Integer
         Dim Variable As String
+        Dim Opened As Boolean
 
         ' Any exception here is swallowed. MDIStyle then keeps its 0, so the code below falls back
         ' to defaults.
@@ -20,6 +21,7 @@ Partial Module FileIO_Mod
             LastLine = "Opening " & INI_FileName
             TopLine = FreeFile()
             FileOpen(TopLine, INI_FileName, OpenMode.Input, OpenAccess.Default, OpenShare.Shared)
+            Opened = True
             S = "[Tab Style Preferences]"
             LoadHeadingData(TopLine, S, MDIStyle, False, False)
         Catch ex As Exception
@@ -42,7 +44,7 @@ Partial Module FileIO_Mod
             End If
             ' This point is reached when the style section was absent or rejected. The user is
             ' warned only if unread lines remain in the file.
-            If Not EOF(TopLine) Then
+            If Opened AndAlso Not EOF(TopLine) Then
                 Variable = "Error reading " & INI_FileName & " Visual Preferences. "
                 Variable = Variable & AppName & " default preferences were used."
                 If Not String.IsNullOrEmpty(LastLine) Then Variable = Variable & vbNewLine & LastLine
@@ -166,10 +168,11 @@ Partial Module FileIO_Mod
         Dim FormTypeX As Integer
         Dim Frm As Form
         Dim oWrite As StreamWriter
-        Dim oRead As StreamReader
+        Dim oRead As StreamReader = Nothing
 
         TempFile = GetTempFileName(FilePathObj.pathtypeEnum.pathtypeINIFile)
         oWrite = New StreamWriter(TempFile, False, System.Text.Encoding.Default)
+        Try
         oRead = New StreamReader(INI_FileName, System.Text.Encoding.Default)
 
         InputLine = ""
@@ -181,7 +184,7 @@ Partial Module FileIO_Mod
         End While
 
         ' If the heading was never found, it is appended at the end of the copied file.
-        If oRead.EndOfStream() Then oWrite.WriteLine("[Layout]")
+        If InputLine <> "[Layout]" Then oWrite.WriteLine("[Layout]")
 
         With FORMMDI
             ' The main window is stored in pixels, but the working windows below are stored in
@@ -224,7 +227,7 @@ Partial Module FileIO_Mod
 
         ' When no later section exists, nothing more is copied. The new section then ends the
         ' file.
-        If Not oRead.EndOfStream Then
+        If Not String.IsNullOrEmpty(InputLine) AndAlso InputLine.Substring(0, 1) = "[" Then
             oWrite.WriteLine(InputLine)
 
             'return to the rest of the file
@@ -239,8 +242,10 @@ Partial Module FileIO_Mod
 
         ' Both streams must be closed before the copy, because the reader still holds the INI file
         ' open.
-        oWrite.Close()
-        oRead.Close()
+        Finally
+            oWrite.Close()
+            If oRead IsNot Nothing Then oRead.Close()
+        End Try
 
         ' The original is overwritten only after the temp file is complete, and the backup is
         ' taken from the new content.
@@ -256,9 +261,10 @@ Partial Module FileIO_Mod
         Dim Index As Integer
         Dim TempFile As String
         Dim oWrite As StreamWriter
-        Dim oRead As StreamReader
+        Dim oRead As StreamReader = Nothing
         TempFile = GetTempFileName(FilePathObj.pathtypeEnum.pathtypeINIFile)
         oWrite = New StreamWriter(TempFile, False, System.Text.Encoding.Default)
+        Try
         oRead = New StreamReader(INI_FileName, System.Text.Encoding.Default)
 
         Dim InputLine As String
@@ -273,7 +279,7 @@ Partial Module FileIO_Mod
         End While
 
         ' If [Primary] is missing, the section is added at the end of the file.
-        If oRead.EndOfStream() Then oWrite.WriteLine("[Primary]")
+        If InputLine <> "[Primary]" Then oWrite.WriteLine("[Primary]")
 
         '********** SINGLE ITEM PREFERENCES
         With FORMMDI
@@ -320,7 +326,7 @@ Partial Module FileIO_Mod
             InputLine = oRead.ReadLine
         End While
 
-        If Not oRead.EndOfStream Then
+        If Not String.IsNullOrEmpty(InputLine) AndAlso InputLine.Substring(0, 1) = "[" Then
             oWrite.WriteLine(InputLine)
 
             'return to the rest of the file
@@ -333,8 +339,10 @@ Partial Module FileIO_Mod
 
         End If
 
-        oWrite.Close()
-        oRead.Close()
+        Finally
+            oWrite.Close()
+            If oRead IsNot Nothing Then oRead.Close()
+        End Try
 
         ' This runs after the streams close and before the INI file is replaced.
         ChangeVisibleToolbars()
@@ -364,6 +372,7 @@ Partial Module FileIO_Mod
         TempFile = GetTempFileName(FilePathObj.pathtypeEnum.pathtypeINIFile)
         FileNum = FreeFile()
         FileOpen(FileNum, TempFile, OpenMode.Output, OpenAccess.Default, OpenShare.Default)
+        On Error GoTo ErrHandler
         FileNum2 = FreeFile()
         FileOpen(FileNum2, INI_FileName, OpenMode.Input, OpenAccess.Default, OpenShare.Shared)
 
@@ -388,7 +397,7 @@ Partial Module FileIO_Mod
         End While
 
         'now write the remaining lines from the input file
-        If Not EOF(FileNum2) Then
+        If Not String.IsNullOrEmpty(InputLine) AndAlso InputLine.Substring(0, 1) = "[" Then
             ' The next heading is written as read, while the lines after it are trimmed.
             PrintLine(FileNum, InputLine)
 
@@ -409,6 +418,7 @@ Partial Module FileIO_Mod
 
         Exit Sub
 
+ErrHandler:
         FileClose(FileNum2)
         If Err.Number = 53 Then
             FileOpen(FileNum2, INI_FileName, OpenMode.Output, OpenAccess.Default, OpenShare.Default)
