@@ -209,6 +209,7 @@ Partial Module FileIO_Mod
                         ' A cost library whose parent resolved to "None" is reported and then
                         ' dropped by taking back the slot just filled.
                         If DatabaseObj(NumDatabases).DBCategory = DatabaseObject.dbcategoryEnum.dbcategoryCost And DatabaseObj(NumDatabases).DBParentFileName = "None" Then
+                            SB.Clear()
                             SB.AppendLine("Could not connect to library.")
                             SB.AppendLine()
                             SB.Append(dbObj.Description).AppendLine(" cost library does not have an available engineering library.")
@@ -267,6 +268,7 @@ Partial Module FileIO_Mod
                 Call DispFrm.ShowDialog()
             Else
             End If
+            DispFrm.Dispose()
         End If
 
 
