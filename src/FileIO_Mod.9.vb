@@ -278,9 +278,9 @@ Partial Module FileIO_Mod
 			'Read and format the first line
 			LineText = LineInput(INIFile_Handle)
 			LineText = LineText.Trim()
-			' The line after the heading must be at least 8 characters long. If it does not start
-			' with AnnotDef, control falls through and the function returns Nothing.
-			If LineText.Substring(0, 8) = "AnnotDef" Then
+			' If the line after the heading is 8 characters or shorter, or does not start with
+			' AnnotDef, control falls through and the function returns Nothing.
+			If Len(LineText) > 8 AndAlso LineText.Substring(0, 8) = "AnnotDef" Then
 				' This skips "AnnotDef" and one separator character. For example, "AnnotDef= Pipe
 				' ID" gives " Pipe ID", which is trimmed to "Pipe ID".
 				LineText = LineText.Substring(9)
@@ -382,8 +382,8 @@ SetParamsToDefault:
                 If FlagValue > 0 Then
                     GlobalDeclarations.LanguageObj = New Language(GlobalDeclarations.languageNames.UserSpecified, False, InputString)
                 Else
-                    GlobalDeclarations.LanguageObj.UserFileName = ""
                     GlobalDeclarations.LanguageObj = New Language(GlobalDeclarations.languageNames.English, False, "")
+                    GlobalDeclarations.LanguageObj.UserFileName = ""
                 End If
             Else
                 GlobalDeclarations.LanguageObj = New Language(CInteger(InputString, False), False, "")
@@ -515,7 +515,7 @@ SetLanguageToDefault:
 
 
             ' If the heading is never found, a new section is appended at the end of the file.
-            If InStream.EndOfStream Then
+            If LineText <> "[Global Layer Preferences]" Then
                 OutStream.WriteLine()
                 OutStream.WriteLine("[Global Layer Preferences]")
             End If
@@ -549,7 +549,7 @@ SetLanguageToDefault:
             Do Until (Not String.IsNullOrEmpty(LineText) AndAlso LineText.Substring(0, 1) = "[") Or InStream.EndOfStream
                 LineText = InStream.ReadLine()
             Loop
-            If Not InStream.EndOfStream Then
+            If Not String.IsNullOrEmpty(LineText) AndAlso LineText.Substring(0, 1) = "[" Then
                 ' The skip loop has already read the next heading, so it is written here before
                 ' the rest of the file.
                 OutStream.WriteLine(LineText)
@@ -572,18 +572,20 @@ SetLanguageToDefault:
 
         Catch
             Dim NewINIStream As IO.StreamWriter
-            ' If the INI file could not be opened for reading, an empty INI file is created in its
-            ' place.
+            ' If the INI file was not opened for reading and does not exist, an empty INI file is
+            ' created in its place.
             If InStream Is Nothing Then
-                NewINIStream = New IO.StreamWriter(GlobalDeclarations.INI_FileName, False, System.Text.Encoding.Default)
-                NewINIStream.Close()
+                If Not CommonFiles.FileExists(GlobalDeclarations.INI_FileName) Then
+                    NewINIStream = New IO.StreamWriter(GlobalDeclarations.INI_FileName, False, System.Text.Encoding.Default)
+                    NewINIStream.Close()
+                End If
             Else
                 InStream.Close()
             End If
             ErrorToReport = "Error updating initialization file general preferences. User updates not made. Error #" _
              & ToSTR(Err.Number) & ": " & Err.Description
             ShowMessage(ErrorToReport, MessageBoxButtons.OK, MessageBoxIcon.Error, Nothing, CType(-1, HelpSource.HelpEnum), MessageBoxDefaultButton.Button1, Nothing, Nothing)
-            OutStream.Close()
+            If OutStream IsNot Nothing Then OutStream.Close()
             If CommonFiles.FileExists(TempFileName) Then Kill(TempFileName)
 
         End Try
