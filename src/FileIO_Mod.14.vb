@@ -34,9 +34,8 @@ Partial Module FileIO_Mod
             DataString = DataString.Trim
             D2.WriteLine(DataString)
         Loop
-        ' A reader exhausted here means the header was not found, so a new section is appended at
-        ' the end of the copy.
-        If D1.EndOfStream Then
+        ' When the header was not found, a new section is appended at the end of the copy.
+        If DataString <> "[Database Connections]" Then
             D2.WriteLine()
             D2.WriteLine("[Database Connections]")
         End If
@@ -56,7 +55,7 @@ Partial Module FileIO_Mod
         Loop
         ' When no later header exists, nothing is copied after the section. Otherwise the found
         ' header is written and the rest of the file follows, trimmed.
-        If Not D1.EndOfStream Then
+        If Not String.IsNullOrEmpty(DataString) AndAlso DataString.Substring(0, 1) = "[" Then
             D2.WriteLine(DataString)
             DataString = ""
             Do Until D1.EndOfStream
@@ -192,7 +191,7 @@ Partial Module FileIO_Mod
             DataString1 = D1.ReadLine
             D2.WriteLine(DataString1.Trim)
         Loop
-        If D1.EndOfStream Then
+        If DataString1 <> "[Annotation Defaults]" Then
             D2.WriteLine()
             D2.WriteLine("[Annotation Defaults]")
         End If
@@ -207,7 +206,7 @@ Partial Module FileIO_Mod
         Do Until (Not String.IsNullOrEmpty(DataString1) AndAlso DataString1.Substring(0, 1) = "[") Or D1.EndOfStream
             DataString1 = D1.ReadLine
         Loop
-        If Not D1.EndOfStream Then
+        If Not String.IsNullOrEmpty(DataString1) AndAlso DataString1.Substring(0, 1) = "[" Then
             D2.WriteLine(DataString1)
             DataString1 = ""
             Do Until D1.EndOfStream
@@ -239,7 +238,7 @@ Partial Module FileIO_Mod
             DataString = DataString.Trim
             D2.WriteLine(DataString)
         Loop
-        If D1.EndOfStream Then
+        If DataString <> "[Additional Loss Defaults]" Then
             D2.WriteLine()
             D2.WriteLine("[Additional Loss Defaults]")
         End If
@@ -254,7 +253,7 @@ Partial Module FileIO_Mod
         Do Until (Not String.IsNullOrEmpty(DataString) AndAlso DataString.Substring(0, 1) = "[") Or D1.EndOfStream
             DataString = D1.ReadLine
         Loop
-        If Not D1.EndOfStream Then
+        If Not String.IsNullOrEmpty(DataString) AndAlso DataString.Substring(0, 1) = "[" Then
             D2.WriteLine(DataString)
             DataString = ""
             Do Until D1.EndOfStream
@@ -284,7 +283,7 @@ Partial Module FileIO_Mod
             DataString = DataString.Trim
             D2.WriteLine(DataString)
         Loop
-        If D1.EndOfStream Then
+        If DataString <> "[Language Preferences]" Then
             D2.WriteLine()
             D2.WriteLine("[Language Preferences]")
         End If
@@ -301,7 +300,7 @@ Partial Module FileIO_Mod
         Do Until (Not String.IsNullOrEmpty(DataString) AndAlso DataString.Substring(0, 1) = "[") Or D1.EndOfStream
             DataString = D1.ReadLine
         Loop
-        If Not D1.EndOfStream Then
+        If Not String.IsNullOrEmpty(DataString) AndAlso DataString.Substring(0, 1) = "[" Then
             D2.WriteLine(DataString)
             DataString = ""
             Do Until D1.EndOfStream
@@ -338,7 +337,7 @@ Partial Module FileIO_Mod
                 DataString = DataString.Trim
                 D2.WriteLine(DataString)
             Loop
-            If D1.EndOfStream Then
+            If DataString <> "[Display Text Pipe Defaults]" Then
                 D2.WriteLine()
                 D2.WriteLine("[Display Text Pipe Defaults]")
             End If
@@ -352,7 +351,7 @@ Partial Module FileIO_Mod
             Do Until (Not String.IsNullOrEmpty(DataString) AndAlso DataString.Substring(0, 1) = "[") Or D1.EndOfStream
                 DataString = D1.ReadLine
             Loop
-            If Not D1.EndOfStream Then
+            If Not String.IsNullOrEmpty(DataString) AndAlso DataString.Substring(0, 1) = "[" Then
                 D2.WriteLine(DataString)
                 DataString = ""
                 Do Until D1.EndOfStream
@@ -410,7 +409,7 @@ Partial Module FileIO_Mod
                 DataString = DataString.Trim
                 D2.WriteLine(DataString)
             Loop
-            If D1.EndOfStream Then
+            If DataString <> "[Display Text Junction Defaults]" Then
                 D2.WriteLine()
                 D2.WriteLine("[Display Text Junction Defaults]")
             End If
@@ -422,7 +421,7 @@ Partial Module FileIO_Mod
             Do Until (Not String.IsNullOrEmpty(DataString) AndAlso DataString.Substring(0, 1) = "[") Or D1.EndOfStream
                 DataString = D1.ReadLine
             Loop
-            If Not D1.EndOfStream Then
+            If Not String.IsNullOrEmpty(DataString) AndAlso DataString.Substring(0, 1) = "[" Then
                 D2.WriteLine(DataString)
                 DataString = ""
                 Do Until D1.EndOfStream

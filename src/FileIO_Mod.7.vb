@@ -321,7 +321,7 @@ Partial Module FileIO_Mod
 
         ' A missing header is appended at the end so the preferences still land in a named
         ' section.
-        If sr.EndOfStream Then          'Just in case, the heading was not founbd in the list
+        If FileName <> ComponentData.DatabaseObj(1).GetDBSectionHeader(6, False) Then          'Just in case, the heading was not founbd in the list
             ss.WriteLine()
             ss.WriteLine(ComponentData.DatabaseObj(1).GetDBSectionHeader(6, False))
         End If
@@ -337,7 +337,7 @@ Partial Module FileIO_Mod
         Do Until ((String.IsNullOrEmpty(FileName) = False AndAlso FileName.Substring(0, 1) = "[") Or sr.EndOfStream)
             FileName = sr.ReadLine
         Loop
-        If sr.EndOfStream = False Then
+        If Not String.IsNullOrEmpty(FileName) AndAlso FileName.Substring(0, 1) = "[" Then
             ss.WriteLine(FileName)
             FileName = ""
             Do Until sr.EndOfStream

@@ -524,9 +524,9 @@ NoLocation:
             OutFile.WriteLine(CurrentLine)
         End While
 
-        ' Reaching the end here is taken to mean the graph header was never found, so a blank
-        ' line and a new header are appended before the settings.
-        If InFile.EndOfStream() Then
+        ' When the graph header was never found, a blank line and a new header are appended
+        ' before the settings.
+        If ToUpperAFT(CurrentLine) <> FileHeader Then
             OutFile.WriteLine()
             OutFile.WriteLine(FileHeader)
         End If
@@ -543,7 +543,7 @@ NoLocation:
 
         ' The heading that ended the skip has already been consumed, so it is written first,
         ' then the rest of the file is copied with each line trimmed.
-        If InFile.EndOfStream() = False Then
+        If String.IsNullOrEmpty(CurrentLine) = False AndAlso CurrentLine.Substring(0, 1) = "[" Then
             OutFile.WriteLine(CurrentLine)
             CurrentLine = ""
             While InFile.EndOfStream() = False
