@@ -68,8 +68,8 @@ Partial Friend Class Fluid
                     ' viscosity from an earlier call. This branch uses the composition of
                     ' ProjectFluid(1), not this fluid's own.
                     If Workspace_Mod.SlurryMode() = slurrymodeEnum.slurrymodeSettling Then
-                        DensityPureFluid = RefProp.GetProperty_FromPT(RefProp.DynamicPropertyEnum.Density, InputPressureDouble, InputTemperatureDouble, ComponentData.SystemData.ProjectFluid(1).RefPropComposition, ComponentData.SystemData.ChempakPhase, False, False, "")
-                        ViscosityPureFluid = RefProp.GetProperty_FromPT(RefProp.DynamicPropertyEnum.Viscosity, InputPressureDouble, InputTemperatureDouble, ComponentData.SystemData.ProjectFluid(1).RefPropComposition, ComponentData.SystemData.ChempakPhase, False, False, "")
+                        DensityPureFluid = RefProp.GetProperty_FromPT(RefProp.DynamicPropertyEnum.Density, InputPressureDouble, InputTemperatureDouble, ComponentData.SystemData.ProjectFluid(1).RefPropComposition, ComponentData.SystemData.ChempakPhase, False, False, "") / 0.06242796548856326
+                        ViscosityPureFluid = RefProp.GetProperty_FromPT(RefProp.DynamicPropertyEnum.Viscosity, InputPressureDouble, InputTemperatureDouble, ComponentData.SystemData.ProjectFluid(1).RefPropComposition, ComponentData.SystemData.ChempakPhase, False, False, "") * Convert_From_lbm_p_sec_ft("Pa-sec")
                     End If
 			End Select
 			
