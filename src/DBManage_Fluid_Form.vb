@@ -1253,11 +1253,12 @@ Friend Class DBManage_Fluid_Form
                                 End If
                         End Select
 
-                    ' The rigidity and yield stress headers are written only when a polynomial fit
-                    ' with data exists.
                     Case sepIndepVarType.SolubilitySodiumOxalateIndepVar
 						'Rigidity
 						
+						LST_Properties.AFTListAdd(" ")
+						LST_Properties.AFTListAdd("================================")
+						LST_Properties.AFTListAdd("Rigidity Coefficient:")
 						Select Case .RigidityCoefCurveFitType
 							Case curveFitTypeEnum.polynomialCurveFit
 								
@@ -1273,11 +1274,6 @@ Friend Class DBManage_Fluid_Form
 									'No data exists
 									LST_Properties.AFTListAdd("Not defined")
 								Else
-									LST_Properties.AFTListAdd(" ")
-
-                                    LST_Properties.AFTListAdd("================================")
-                                    LST_Properties.AFTListAdd("Rigidity Coefficient:")
-
                                     LST_Properties.AFTListAdd("Rc (" & .RigidityCoefUnits & ") vs. " & svIVUnit)
 									LST_Properties.AFTListAdd("Rc(" & svYvsXText & ") = a + b" & svYvsXText & " + c" & svYvsXText & "^2 + d" & svYvsXText & "^3 + e" & svYvsXText & "^4")
 									For Ctr = 0 To .NumRigidityCoefCurveFitConstants - 1
@@ -1304,6 +1300,9 @@ Friend Class DBManage_Fluid_Form
                         End Select
 
                         'Yield Stress
+                        LST_Properties.AFTListAdd(" ")
+                        LST_Properties.AFTListAdd("================================")
+                        LST_Properties.AFTListAdd("Yield Stress:")
                         Select Case .YieldStressCurveFitType
                             Case curveFitTypeEnum.polynomialCurveFit
 
@@ -1319,11 +1318,6 @@ Friend Class DBManage_Fluid_Form
                                     'No data exists
                                     LST_Properties.AFTListAdd("Not defined")
                                 Else
-                                    LST_Properties.AFTListAdd(" ")
-
-                                    LST_Properties.AFTListAdd("================================")
-                                    LST_Properties.AFTListAdd("Yield Stress:")
-
                                     LST_Properties.AFTListAdd("YS (" & .YieldStressUnits & ") vs. " & svIVUnit)
                                     LST_Properties.AFTListAdd("YS(" & svYvsXText & ") = a + b" & svYvsXText & " + c" & svYvsXText & "^2 + d" & svYvsXText & "^3 + e" & svYvsXText & "^4")
                                     For Ctr = 0 To .NumYieldStressCurveFitConstants - 1

@@ -408,6 +408,9 @@ End_BulkModulus:
 					End Select
 				Case FluidIndVarEnum.fluidIndVarQuality
 					'Rigidity Coefficient
+					ListBox.Items.Add(" ")
+					ListBox.Items.Add("================================")
+					ListBox.Items.Add("Rigidity Coefficient:")
 					Select Case Me.RigidityCoefCurveFitType
 						Case -3
 							PointsExist = False
@@ -421,9 +424,6 @@ End_BulkModulus:
 								ListBox.Items.Add("Not defined")
 								GoTo End_RigidityCoef
 							End If
-							ListBox.Items.Add(" ")
-							ListBox.Items.Add("================================")
-							ListBox.Items.Add("Rigidity Coefficient:")
 							ListBox.Items.Add("Rc (" & Me.RigidityCoefUnits & ") vs. " & IndVariable)
 							ListBox.Items.Add("Rc(" & ivar & ") = a + b" & ivar & " + c" & ivar & "^2 + d" & ivar & "^3 + e" & ivar & "^4")
 							For I = 0 To NumRigidityCoefCurveFitConstants - 1
@@ -444,6 +444,9 @@ End_BulkModulus:
 					End Select
 End_RigidityCoef:
 					'Yield Stress
+					ListBox.Items.Add(" ")
+					ListBox.Items.Add("================================")
+					ListBox.Items.Add("Yield Stress:")
 					Select Case Me.YieldStressCurveFitType
 						Case -3
 							PointsExist = False
@@ -457,9 +460,6 @@ End_RigidityCoef:
 								ListBox.Items.Add("Not defined")
 								GoTo End_YieldStress
 							End If
-							ListBox.Items.Add(" ")
-							ListBox.Items.Add("================================")
-							ListBox.Items.Add("Yield Stress:")
 							ListBox.Items.Add("YS (" & Me.YieldStressUnits & ") vs. " & IndVariable)
 							ListBox.Items.Add("YS(" & ivar & ") = a + b" & ivar & " + c" & ivar & "^2 + d" & ivar & "^3 + e" & ivar & "^4")
 							For I = 0 To NumYieldStressCurveFitConstants - 1
