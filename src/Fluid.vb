@@ -110,6 +110,8 @@ Partial Friend Class Fluid
                         'solid with a zero bulk modulus does not affect fluid bulk modulus
                         GetSolidEffect = NoSolidPropertyValue
                     End If
+                Else
+                    GetSolidEffect = NoSolidPropertyValue
                 End If
             Case Else
                 GetSolidEffect = NoSolidPropertyValue 'use this case until solids effects are modelled
