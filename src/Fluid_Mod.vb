@@ -843,12 +843,12 @@ Friend Module Fluid_Mod
 
         Else
             ' Index 1 is never removed in either branch. The descending order keeps the slot-swap
-            ' removal from skipping fluids. No RemoveIndex is passed here, so the first fluid with
-            ' this name and type is removed and pipe indexes are not rewired.
+            ' removal from skipping fluids. The index is passed here, so exactly this fluid is
+            ' removed and pipe indexes are rewired.
             For i = SystemData.NumberOfProjectFluids To 2 Step -1
                 With SystemData.ProjectFluid(i)
                     If IsFluidUsedInOtherPipes(SystemData.ProjectFluid(i), 0) = False Then
-                        RemoveFluidFromProject(.FluidName, .FluidType)
+                        RemoveFluidFromProject(.FluidName, .FluidType, i)
                     End If
                 End With
             Next
@@ -931,6 +931,7 @@ Friend Module Fluid_Mod
         If GeneralDebugFlag = gendebugEnum.gendebugCPLoad Then WriteDebugLineToFile("Opening CPFluidInfoFilename = " & CPFluidInfoFilename, 0, "")
         'OPEN RANDOM INFO STRING FILE
         locSysPropFilenum = FreeFile()
+        On Error Resume Next
         FileOpen(locSysPropFilenum, CPFluidInfoFilename, OpenMode.Random, , , 40)
         If Err.Number > 0 Then
             LocalMessage = "Cannot find Chempak data file " & CPFluidInfoFilename & ". Chempak fluids cannot be loaded."
@@ -949,6 +950,7 @@ Friend Module Fluid_Mod
             NumChempakFluids = 0
             Exit Sub
         End If
+        On Error GoTo 0
 
 
         ' The info file has 40-byte records, five per fluid. The constants file has 2-byte
