@@ -91,6 +91,7 @@ Friend Class ForceSetsImportOptions_Form
             Me.DialogResult = DialogResult.OK
             Me.Close()
         End If
+        FileSelect.Dispose()
 
     End Sub
 
