@@ -220,6 +220,7 @@ Partial Public Class FourQuadDataEntry_Form
         Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp)
             br = New SolidBrush(e.LegendDrawOptions.Color)
             g.FillRectangle(br, rect)
+            br.Dispose()
         End Using
         ' The chart takes ownership of the bitmap and disposes it, so it is not disposed here.
         e.LegendMarkerImage = bmp
