@@ -50,10 +50,12 @@ Partial Public Class FourQuadDataEntry_Form
 				' returned by GetSpecialOutputFlags(0, False); otherwise the previous range is
 				' kept.
 				If MinX > GetSpecialOutputFlags(0, False) And newmax > GetSpecialOutputFlags(0, False) Then
-					' Minimum is set before Maximum, and each is clamped against the other's
+					' Maximum is first raised above MinX when needed, then Minimum is set before
+					' Maximum, and each is clamped against the other's
 					' current value so the range stays at least one unit wide. For example, MinX
 					' 12.7 and axis max 480.3 with a current Maximum of 100 give Minimum 12 and
 					' then Maximum 480.
+					If Math.Floor(MinX) >= TRK_4QOP.Maximum Then TRK_4QOP.Maximum = Math.Floor(MinX) + 1
 					TRK_4QOP.Minimum = If(Math.Floor(MinX) < TRK_4QOP.Maximum, Math.Floor(MinX), TRK_4QOP.Maximum - 1)
 					TRK_4QOP.Maximum = If(Math.Floor(newmax) > TRK_4QOP.Minimum, Math.Floor(newmax), TRK_4QOP.Minimum + 1)
 				End If
@@ -137,14 +139,14 @@ Partial Public Class FourQuadDataEntry_Form
 			' point is used instead, or the midpoint if none was stored.
 			If Convert.ToDouble(SSFlowHeadEtaValues(1)) < 1 Then
 				If _4QOPTestPoint > 0 Then
-					TRK_4QOP.Value = _4QOPTestPoint
+					TRK_4QOP.Value = Math.Max(TRK_4QOP.Minimum, Math.Min(TRK_4QOP.Maximum, _4QOPTestPoint))
 				Else
 					TRK_4QOP.Value = CInt(Math.Floor(TRK_4QOP.Maximum / 2))
 				End If
 			Else
 				' FormatNumber returns text rounded to 2 decimals. The implicit conversion to the
-				' Integer Value must still land inside the trackbar range.
-				TRK_4QOP.Value = FormatNumber(SSFlowHeadEtaValues(1), 2)
+				' Integer Value is clamped to the trackbar range.
+				TRK_4QOP.Value = Math.Max(TRK_4QOP.Minimum, Math.Min(TRK_4QOP.Maximum, CInt(FormatNumber(SSFlowHeadEtaValues(1), 2))))
 			End If
 		Else
 			' A stored point above the current Maximum is reset to the midpoint, and the text and
@@ -154,8 +156,8 @@ Partial Public Class FourQuadDataEntry_Form
 				TXT_4QOPTestVal.Text = Math.Floor(TRK_4QOP.Maximum / 2)
 				_4QOPTestPoint = CInt(Math.Floor(TRK_4QOP.Maximum / 2))
 			Else
-				TRK_4QOP.Value = _4QOPTestPoint
-				TXT_4QOPTestVal.Text = _4QOPTestPoint
+				TRK_4QOP.Value = Math.Max(TRK_4QOP.Minimum, _4QOPTestPoint)
+				TXT_4QOPTestVal.Text = TRK_4QOP.Value
 			End If
 
 
@@ -248,14 +250,14 @@ Partial Public Class FourQuadDataEntry_Form
 			End If
 
 			' The text is assigned to numeric properties through implicit conversion under Option
-			' Strict Off, so non-numeric text raises InvalidCastException. Units are stored only
+			' Strict Off, so only numeric text is assigned. Units are stored only
 			' when a value is given.
-			If Not String.IsNullOrEmpty(TXT_Est_Flow.Text) Then
+			If IsNumeric(TXT_Est_Flow.Text) Then
 				.InertiaEstimate_RatedFlow = TXT_Est_Flow.Text 'SINGLE
 				.InertiaEstimate_RatedFlowUnits = CMB_Est_FlowUnits.SelectedItem.ToString 'STRING 
 			End If
 
-			If Not String.IsNullOrEmpty(TXT_Est_Head.Text) Then
+			If IsNumeric(TXT_Est_Head.Text) Then
 				.InertiaEstimate_RatedHead = TXT_Est_Head.Text 'SINGLE
 				.InertiaEstimate_RatedHeadUnits = CMB_Est_HeadUnits.SelectedItem.ToString 'STRING
 			End If
@@ -263,13 +265,13 @@ Partial Public Class FourQuadDataEntry_Form
 			' NullReferenceException.
 			.InertiaEstimate_NumStages = CMB_Est_NumStages.SelectedItem.ToString 'INTEGER
 
-			If Not String.IsNullOrEmpty(TXT_Est_Speed.Text) Then
+			If IsNumeric(TXT_Est_Speed.Text) Then
 				.InertiaEstimate_RatedSpeed = TXT_Est_Speed.Text 'SINGLE
 			End If
 
-			' Both diameters are needed. If either is blank, the units become "None" and the
+			' Both diameters are needed. If either is blank or non-numeric, the units become "None" and the
 			' earlier diameters stay on the pump.
-			If Not String.IsNullOrEmpty(TXT_Est_DiamMax.Text) And Not String.IsNullOrEmpty(TXT_Est_DiamAct.Text) Then
+			If IsNumeric(TXT_Est_DiamMax.Text) And IsNumeric(TXT_Est_DiamAct.Text) Then
 				.InertiaEstimate_ImpellerMax = TXT_Est_DiamMax.Text 'SINGLE
 				.InertiaEstimate_ImpellerActual = TXT_Est_DiamAct.Text 'SINGLE
 				.InertiaEstimate_ImpellerUnits = CMB_Est_ImpellerDiamUnits.SelectedItem.ToString 'STRING
