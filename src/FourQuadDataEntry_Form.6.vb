@@ -101,7 +101,7 @@ Partial Public Class FourQuadDataEntry_Form
     ''' </summary>
     Private Sub ShowPopupMessage(ByVal Message As String, ByVal Control As System.Windows.Forms.Control, ByVal AnchorType As DevExpress.Utils.Win.PopupToolWindowAnchor)
         FLY_InfoPopup.OwnerControl = Control
-        FLY_InfoPopup.Options.AnchorType = DevExpress.Utils.Win.PopupToolWindowAnchor.Left
+        FLY_InfoPopup.Options.AnchorType = AnchorType
         LBL_InfoPopup.Text = Message
         FLY_InfoPopup.Width = 220
         FLY_InfoPopup.Height = 50
