@@ -41,6 +41,7 @@ ReSetFunction:
             ' Only the checked state of column 1 counts. Rows with any other state, such as
             ' unchecked or no box, are skipped.
             If GEGrid.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpChecked, cntr, 1) = C1.Win.C1FlexGrid.Classic.CellCheckedSettings.flexChecked Then
+                SomethingIsChecked = True
                 With SourceAccumulator
 
                     ' Each row's RowData holds the list item it stands for, so the grid text plays
@@ -168,6 +169,7 @@ ReSetFunction:
                                 Me.CalculatedTankDimension = .CalculatedTankDimension
                             End If
                             Me.TankVolume = .TankVolume
+                            UpdatedTankDimension = True
                             Me.TankVolumeUnits = .TankVolumeUnits
                         Case jctgasaccumlistItems.jctgasaccumlistTankDiameter
                             If Me.TankGeometry = tankGeometryType.unspecified Or Me.TankGeometry = tankGeometryType.variableGeometry Then
@@ -175,6 +177,7 @@ ReSetFunction:
                                 Me.TankCaps = .TankCaps
                             End If
                             Me.TankDiameter = .TankDiameter
+                            UpdatedTankDimension = True
                             Me.TankDiameterUnits = .TankDiameterUnits
                         Case jctgasaccumlistItems.jctgasaccumlistTankLength
                             If Me.TankGeometry = tankGeometryType.unspecified Or Me.TankGeometry = tankGeometryType.variableGeometry Then
@@ -182,6 +185,7 @@ ReSetFunction:
                                 Me.TankCaps = .TankCaps
                             End If
                             Me.TankHeightOrLength = .TankHeightOrLength
+                            UpdatedTankDimension = True
                             Me.TankHeightOrLengthUnits = .TankHeightOrLengthUnits
                         Case jctgasaccumlistItems.jctgasaccumlistTankVariableGeometry
                             ' The variable geometry item always overwrites the geometry type,
@@ -214,6 +218,7 @@ ReSetFunction:
 
 
         SourceAccumulator = Nothing
+        CopyJctTypeDataFromGrid = SomethingIsChecked
 
 
 ExitFunction:
@@ -224,8 +229,8 @@ ErrorHandler:
 
         ' Chr(13) puts the error text on its own line.
         If MsgBox("The following error was encountered trying to copy information to the junction" & Chr(13) _
-                  & Err.Description, MsgBoxStyle.AbortRetryIgnore, "Error updating some junction data") = MsgBoxResult.Ignore Then
-            GoTo ReSetFunction
+                  & Err.Description, MsgBoxStyle.AbortRetryIgnore, "Error updating some junction data") = MsgBoxResult.Retry Then
+            Resume ReSetFunction
         Else
             GoTo ExitFunction
         End If
