@@ -129,7 +129,7 @@ Partial Friend Class GasAccumulator
                     GridCol = GridCol + 1
                     .Col = GridCol
                     .Text = "Cd" & vbCrLf & "Outflow"
-                    Call SetGridColAlignment(LocalGrid, C1.Win.C1FlexGrid.TextAlignEnum.LeftBottom, GridCol, 1, C1.Win.C1FlexGrid.TextAlignEnum.CenterTop)
+                    Call SetGridColAlignment(LocalGrid, C1.Win.C1FlexGrid.TextAlignEnum.RightBottom, GridCol, 1, C1.Win.C1FlexGrid.TextAlignEnum.CenterTop)
 
                 ' This code takes two columns: the area value and its units.
                 Case 110 'Orifice Area
