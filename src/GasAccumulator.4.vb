@@ -92,9 +92,9 @@ Partial Class GasAccumulator
             Case 107
                 Select Case GasVolumeType
                     Case steadyStateGasVolumeCalculationType.gasVolumeKnown
-                        ClipSB.Append(vbTab & vbTab)
+                        ClipSB.Append(vbTab & vbTab & vbTab)
                     Case steadyStateGasVolumeCalculationType.isothermal
-                        ClipSB.Append(vbTab & vbTab)
+                        ClipSB.Append(vbTab & vbTab & vbTab)
                     Case steadyStateGasVolumeCalculationType.nonIsothermal
                         ' When the liquid temperature is not user specified, the label says it
                         ' comes from fluid properties and the value and unit cells stay blank.
@@ -377,19 +377,19 @@ Partial Class GasAccumulator
                 End If
                 GetMDParameterValue = Temp
             Case 118
-                ' The whole entry is N/A when InitialVolumeUnits are not set. Within it, a limit
+                ' The whole entry is N/A when MaxMinGasVolumeUnits are not set. Within it, a limit
                 ' of zero or below prints as N/A.
-                If UnitsExist(InitialVolumeUnits) Then
+                If UnitsExist(MaxMinGasVolumeUnits) Then
                     Dim Temp As String = ""
                     Temp &= "Max = "
                     If MaxVolume > 0! Then
-                        Temp &= MaxVolume & " " & GetCustomDisplayUnit(2, InitialVolumeUnits).Trim & ", "
+                        Temp &= MaxVolume & " " & GetCustomDisplayUnit(2, MaxMinGasVolumeUnits).Trim & ", "
                     Else
                         Temp &= "N/A, "
                     End If
                     Temp &= "Min = "
                     If MinVolume > 0! Then
-                        Temp &= MinVolume & " " & GetCustomDisplayUnit(2, InitialVolumeUnits).Trim
+                        Temp &= MinVolume & " " & GetCustomDisplayUnit(2, MaxMinGasVolumeUnits).Trim
                     Else
                         Temp &= "N/A"
                     End If
