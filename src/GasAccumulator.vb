@@ -465,7 +465,7 @@ Partial Friend Class GasAccumulator
                     TankVolume = throwawayVariable * Convert_From_Feet_Cubed(TankVolumeUnits)
                 End If
             Case tankDimension.height, tankDimension.length
-                If Not (UnitsExist(TankDiameter) And UnitsExist(TankVolume)) Then
+                If Not (UnitsExist(TankDiameterUnits) And UnitsExist(TankVolumeUnits)) Then
                     TankHeightOrLength = 0
                     TankHeightOrLengthUnits = ""
                 End If
@@ -481,7 +481,7 @@ Partial Friend Class GasAccumulator
                     TankHeightOrLength = throwawayVariable * Convert_From_Feet(TankHeightOrLengthUnits)
                 End If
             Case tankDimension.diameter
-                If Not (UnitsExist(TankHeightOrLength) And UnitsExist(TankVolume)) Then
+                If Not (UnitsExist(TankHeightOrLengthUnits) And UnitsExist(TankVolumeUnits)) Then
                     TankDiameter = 0
                     TankDiameterUnits = ""
                 End If
@@ -563,9 +563,10 @@ Partial Friend Class GasAccumulator
                     C = 0
                     CUBIC(A, B, C, -volume, root(0), root(1), root(2), num)
                     Select Case num
-                        ' A single real root is returned as is, without the cap-fit or volume
-                        ' checks applied below.
+                        ' A single real root is returned as is unless negative, without the
+                        ' cap-fit or volume checks applied below.
                         Case 1
+                            If root(0) < 0 Then Return noRootCode
                             diameter = root(0)
                             Return diameter       'Exit sub early because there are no other roots
                         Case 2, 3
