@@ -512,6 +512,7 @@ ErrorHandler:
         If UnloadJctData() = False Then
             JumpToJctIndex = 0
             JumpToPipeIndex = 0
+            JumpDialog.Dispose()
             Exit Sub
         End If
 
@@ -540,6 +541,7 @@ ErrorHandler:
         If JumpDialog.DialogResult = System.Windows.Forms.DialogResult.Cancel Or JumpDialog.JumpToJctIndex = CurrentJctIndex_Dummy Then
             BTN_Cancel.Enabled = False
             JumpToPipeIndex = 0 : JumpToJctIndex = 0
+            JumpDialog.Dispose()
             Exit Sub
         End If
 
@@ -562,6 +564,7 @@ ErrorHandler:
                 Call SelectObjectGraphics(JumpToJctIndex, False)   'SELECT coloring
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
                 Me.Close()
+                JumpDialog.Dispose()
                 Exit Sub
             End If
         Else        'PIPE JUMP -- defined by negative number
@@ -572,10 +575,13 @@ ErrorHandler:
             Call SelectObjectGraphics(-JumpToPipeIndex, False)   'SELECT coloring
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
+            JumpDialog.Dispose()
             Exit Sub
         End If
+        JumpDialog.Dispose()
         Exit Sub
 ErrorHandler:
+        JumpDialog.Dispose()
     End Sub
 
 
@@ -694,7 +700,7 @@ ErrorHandler:
 
         Return True
 ErrorHandler:
-        Stop
+        Return False
     End Function
 #End Region
 End Class
