@@ -445,7 +445,7 @@ Partial Friend Class GasAccumulator_Form
 
 		With GRD_PipeData
 			GridResize = False
-			For col = 0 To .Cols
+			For col = 0 To .Cols - 1
 				' Returns True at the first column whose width differs from the stored user width.
 				If .ColWidth(col) <> GridWidth(col) Then
 					GridResize = True

@@ -911,7 +911,7 @@ Friend Class LiquidAccumulator_Form
         Dim i As Integer
         With GRD_PipeData
             GridResize = False
-            For i = 0 To .Cols Step 1
+            For i = 0 To .Cols - 1 Step 1
                 If Not .ColWidth(i) = GridWidth(i) Then
                     GridResize = True
                     Exit Function

@@ -219,7 +219,7 @@ Partial Friend Class SurgeTank_Form
         With GRD_PipeData
             GridResize = False
 
-            For I = 0 To .Cols
+            For I = 0 To .Cols - 1
                 If .ColWidth(I) <> GridWidth(I) Then
                     GridResize = True
                     Exit Function
