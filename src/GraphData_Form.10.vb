@@ -172,7 +172,7 @@ Partial Friend Class GraphData_Form
                 ' flow-range error until a junction is chosen.
                 If HasError Then
                 Else
-                    If Val(txt_SystemFlowEnd.Text) <= Val(txt_SystemFlowStart.Text) Then ErrorProvider1SetError(txt_SystemFlowEnd, "Value must be greater than Start Flow") : HasError = True
+                    If CDbl(txt_SystemFlowEnd.Text) <= CDbl(txt_SystemFlowStart.Text) Then ErrorProvider1SetError(txt_SystemFlowEnd, "Value must be greater than Start Flow") : HasError = True
                 End If
 
             Case tab_Specs.SelectedTabPage Is tab_SlurrySystem
