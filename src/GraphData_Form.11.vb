@@ -437,7 +437,7 @@ Partial Friend Class GraphData_Form
           chk_PvSShowIndividualPumpCurves.CheckState = CheckState.Unchecked
         End If
 
-        If chklst_PvSMultiplePumps.SelectedItems.Count > 2 And chk_PvSShowIndividualPumpCurves.CheckState = CheckState.Checked Then
+        If chklst_PvSMultiplePumps.CheckedItems.Count > 2 And chk_PvSShowIndividualPumpCurves.CheckState = CheckState.Checked Then
           If CheckPumpCurvesIdentical() Then
             Call chk_PvSShowCompositePumpCurvesEnabled(True)
           End If
@@ -676,10 +676,13 @@ Partial Friend Class GraphData_Form
       UnitSel = JctTransGraphOutputParams(j).UnitType
       If UnitSel = pfaXYNoUnits Then
         objcombYUnits.BindStart()
+        objcombYUnits.SelectedIndex = -1
+        objcombYUnits.AFTList.Clear()
+        objcombYUnits.BindEnd()
       Else
         UnitSel = JctTransGraphOutputParams(j).UnitType
         LoadJctTransientComboBox(objcombYUnits, j, UnitSel)
-        ret = Change_ComboBox_ListIndex(objcomb, UnitsText, False, False, False)
+        ret = Change_ComboBox_ListIndex(objcombYUnits, UnitsText, False, False, False)
         DirtySet = True
       End If
     End With
