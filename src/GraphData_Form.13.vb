@@ -356,6 +356,7 @@ Partial Friend Class GraphData_Form
 
         'load this transient output file
         TransOutFile.OpenFile(False, idx, False, False)
+        Try
         ' The tables and lists are copied into new collections. That way the stored info does not
         ' depend on TransOutFile after it is closed or opened for another idx.
         FORMGraph.GraphGrTransObj.TransOutInfoPipes.Add(idx, New Dictionary(Of Integer, Integer)(TransOutFile.PipeTagTable))
@@ -377,17 +378,21 @@ Partial Friend Class GraphData_Form
 
         ' The file is opened, read and closed within this call, so every Get above must run
         ' between OpenFile and CloseFile.
-        TransOutFile.CloseFile(False)
+        Finally
+            TransOutFile.CloseFile(False)
+        End Try
     End Sub
 
     ''' <summary>
-    ''' This removes only the pipe, compute-section and junction entries for idx. The output-type
-    ''' and transient-info entries are left in place.
+    ''' This removes the pipe, compute-section, junction, output-type and transient-info entries
+    ''' for idx, so that scenario can be added again.
     ''' </summary>
     Public Sub TranOutInfoClear(ByVal idx As Integer)
         If FORMGraph.GraphGrTransObj.TransOutInfoPipes.ContainsKey(idx) Then FORMGraph.GraphGrTransObj.TransOutInfoPipes.Remove(idx)
         If FORMGraph.GraphGrTransObj.PipeNumComputeSec.ContainsKey(idx) Then FORMGraph.GraphGrTransObj.PipeNumComputeSec.Remove(idx)
         If FORMGraph.GraphGrTransObj.TransOutInfoJcts.ContainsKey(idx) Then FORMGraph.GraphGrTransObj.TransOutInfoJcts.Remove(idx)
+        If FORMGraph.GraphGrTransObj.TransOutInfoPipeTransWHOutType.ContainsKey(idx) Then FORMGraph.GraphGrTransObj.TransOutInfoPipeTransWHOutType.Remove(idx)
+        If FORMGraph.GraphGrTransObj.TransOutInfoTransientInfo.ContainsKey(idx) Then FORMGraph.GraphGrTransObj.TransOutInfoTransientInfo.Remove(idx)
     End Sub
 
     ''' <summary>
@@ -421,8 +426,8 @@ Partial Friend Class GraphData_Form
                 ' The tag table copied from the output file maps a pipe tag to that pipe's
                 ' position in the file's per-pipe lists. That position, not the tag, indexes the
                 ' output-type and compute-section lists below. A tag or scenario missing from
-                ' these dictionaries throws, and the empty Catch then makes the function return
-                ' Nothing instead of a string.
+                ' these dictionaries throws, and the Catch then makes the function return
+                ' "Error" instead of a list of pipes.
                 currentNumComputeSec = FORMGraph.GraphGrTransObj.TransOutInfoPipes(ScenarioIDX)(pipeTag)
                 ' In inlet/outlet-only mode, sections are not compared. A pipe is listed only when
                 ' its stored output type is 4 or 5.
@@ -454,7 +459,7 @@ Partial Friend Class GraphData_Form
 
             Return retStr
         Catch ex As Exception
-
+            Return "Error"
         End Try
     End Function
 
@@ -495,7 +500,7 @@ Partial Friend Class GraphData_Form
 
             For Each objTag As Integer In checklist
                 ' A tag missing from the scenario's table is listed, for example "J3, J8". A
-                ' scenario that was never added throws, so the function returns Nothing.
+                ' scenario that was never added throws, so the function returns "Error".
                 If dict(ScenarioIDX).ContainsKey(objTag) Then 'ok
                 Else
                     retStr &= shapeRef & objTag & ", "
@@ -506,7 +511,7 @@ Partial Friend Class GraphData_Form
 
             Return retStr
         Catch ex As Exception
-
+            Return "Error"
         End Try
     End Function
 #End Region
