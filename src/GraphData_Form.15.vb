@@ -524,6 +524,13 @@ Partial Class GraphData_Form
             JctIdx = JctIndexFromTag(CVData(rowidx).Number)
 
             With JctObj(JctIdx).JControlValve
+                If cmb_PvSXUnits.SelectedIndex >= 0 Then
+                    UnitLabel = cmb_PvSXUnits.AFTListSelectedNameText()
+                Else
+                    UnitLabel = ParameterData.PreferredUnits(5)
+                End If
+
+                Call GetJctOutputVars(JctData, If(cmb_PvSXUnits.SelectedIndex >= 0 And cmb_PVSFlowType.SelectedIndex = 0, 30, 29), UnitLabel, JctIdx, vbTrue, -1, vbFalse, , vbTrue)
                 pfnvar = JctData(JctIdx)
 
                 'Load the control valve data structure
