@@ -231,7 +231,7 @@ Partial Class GraphData_Form
                         If String.IsNullOrEmpty(MaxGroup) = False Then Me.TempGraphTitle = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, MaxGroup, "", "", "", "", "", "") & " "
                         If String.IsNullOrEmpty(MinGroup) = False Then
                             If String.IsNullOrEmpty(Me.TempGraphTitle) Then
-                                Me.TempGraphTitle = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, MinGroup, "", "", "", "", "", "")
+                                Me.TempGraphTitle = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, MinGroup, "", "", "", "", "", "") & " "
                             Else
                                 Me.TempGraphTitle = Me.TempGraphTitle & "/ " & LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, MinGroup, "", "", "", "", "", "") & " "
                             End If
@@ -375,7 +375,7 @@ Partial Class GraphData_Form
                         If String.IsNullOrEmpty(MaxGroup) = False Then Me.TempGraphTitle = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, MaxGroup, "", "", "", "", "", "") & " "
                         If String.IsNullOrEmpty(MinGroup) = False Then
                             If String.IsNullOrEmpty(Me.TempGraphTitle) Then
-                                Me.TempGraphTitle = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, MinGroup, "", "", "", "", "", "")
+                                Me.TempGraphTitle = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, MinGroup, "", "", "", "", "", "") & " "
                             Else
                                 Me.TempGraphTitle = Me.TempGraphTitle & "/ " & LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, MinGroup, "", "", "", "", "", "") & " "
                             End If
