@@ -492,9 +492,9 @@ Partial Class GraphData_Form
                 ' min alerts on an axis share the same element.
                 Dim destMaxBool As Boolean() = chk_XTSDesignAlerts.Tag
                 Dim destAlertUnits As AFTComboBox
-                destAlertUnits = cmb_XTSParameterY
 
                 For Each scenID In ScenarioIDXsExisting
+                    destAlertUnits = cmb_XTSParameterY
                     With chklst_XTSObjects
                         For PromptID = 0 To .CheckedItems.Count - 1
                             ' PrompNum runs on across scenarios and both axes, so each scenario's
