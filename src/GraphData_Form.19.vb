@@ -355,7 +355,7 @@ Partial Friend Class GraphData_Form
                             ElseIf (ToUpperRENVEVIA(Item.Name).Contains("OUTLET")) Then
                                 SectionStr = ", Sta. " + NumSections.ToString + " (Outlet)"
                             Else
-                                SectionStr = ", Sta. " + Item.Name.Substring(Item.Name.IndexOf(Chr(9)) + 2)
+                                SectionStr = ", Sta. " + Item.Name.Substring(Item.Name.IndexOf(Chr(9)) + 1)
                             End If
 
                             Graphics.NumSetTitles(ColIndex) = PipeTransOutputParams(cmb_TransientPipeParametersY2.AFTListSelectedValue).HeaderNoUnits _
@@ -376,18 +376,20 @@ Partial Friend Class GraphData_Form
                             FORMGraph.GRA_Data.Series.Item(ColIndex - 1).Visible = TransientPipeColors(1)
                             FORMGraph.GRA_Data.Series.Item(ColIndex).Visible = TransientPipeColors(1)
 
-                            ColIndex = ColIndex + 1
+                            ColIndex = ColIndex + 2
 
                         Else
 
                             If MaxDesignAlertExistsY2 Then
                                 Graphics.NumSetTitles(ColIndex) = MaxDesignAlertDescriptionY2
                                 FORMGraph.GRA_Data.Series.Item(ColIndex - 1).Visible = TransientPipeColors(1)
+                                ColIndex = ColIndex + 1
                             End If
 
                             If MinDesignAlertExistsY2 Then
                                 Graphics.NumSetTitles(ColIndex) = MinDesignAlertDescriptionY2
                                 FORMGraph.GRA_Data.Series.Item(ColIndex - 1).Visible = TransientPipeColors(1)
+                                ColIndex = ColIndex + 1
                             End If
 
                         End If
