@@ -392,18 +392,14 @@ Partial Friend Class GraphData_Form
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.HGLMax)
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.HGLMin)
                 End If
-            End If
-
-            If chk_GradelineMax.Checked Then
+            ElseIf chk_GradelineMax.Checked Then
                 If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.EGLMax)
                 End If
                 If chklst_GradelineParameters.AFTListItemDataIsChecked(HGLPrm) Then
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.HGLMax)
                 End If
-            End If
-
-            If chk_GradelineMin.Checked Then
+            ElseIf chk_GradelineMin.Checked Then
                 If chklst_GradelineParameters.AFTListItemDataIsChecked(EGLPrm) Then
                     .GraphGrTransObj.GradelinePlots.Add(paramValGradelineEnum.EGLMin)
                 End If
@@ -435,12 +431,13 @@ Partial Friend Class GraphData_Form
                 errmsg = "You need to select a Parameter (Max/Min, Animation, Steady-State) to show a graph."
                 MsgBoxtoErrorMsg(errmsg, MsgBoxStyle.Exclamation, RENVEVIAAppName)
                 If Not CalcNumPlotsOnly Then GoTo ExitRoutine
+                TransOutFile.CloseFile(False)
                 Exit Sub
             End If
 
             ' Plot count mode ends here, after the list and count are set and before legend and
             ' label setup.
-            If CalcNumPlotsOnly Then Exit Sub
+            If CalcNumPlotsOnly Then GoTo ExitRoutine
 
             SetDefaultLegend(ErrorFlag)
 
