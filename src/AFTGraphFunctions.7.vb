@@ -248,7 +248,7 @@ Partial Module AFTGraphFunctions
                         End If
                         dDPdFlow = (DP1 - DP2) / (Flow1 - Flow2)
                     End If
-                    If NearRealNumbers(dDPdFlow, 0.0, 0.99999) Then
+                    If NearRealNumbers(dDPdFlow, 0.0, 0.99999) And Not ErrFlag Then
                         ShowMessage("Error calculating composite " & PumpTypeText & " curve for " & JctObj(JctIndex).NumberAndName(True, 1, True) & ". The " & PumpTypeText & " head curve has a region that is flat which cannot be solved with this graphing method. If you change the " & PumpTypeText & " data slghtly to make it sloped it may resolve this error.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Nothing, CType(-1, HelpSource.HelpEnum), MessageBoxDefaultButton.Button1, Nothing, CType(0, MessageBoxOptions))
                         ErrFlag = True
                     End If

@@ -120,7 +120,7 @@ Partial Friend Class GraphData_Form
                     ' If the slope is still flat after every retry, the error is reported and
                     ' ErrFlag is set, but the iteration does not stop here. The doubling below
                     ' still runs.
-                    If NearRealNumbers(DPDerivative, 0.0#, 0.99999) Then
+                    If NearRealNumbers(DPDerivative, 0.0#, 0.99999) And Not ErrFlag Then
                         Dim ErrorMessage As String = "Error calculating composite pump curve for " + JctObj(JctIndex).NumberAndName(True, 1, True) + "."
                         ErrorMessage = ErrorMessage + " The pump head curve has a region that is flat which cannot be solved with this graphing method."
                         ErrorMessage = ErrorMessage + " If you change the pump data slghtly to make it sloped it may resolve this error."
@@ -502,14 +502,14 @@ Partial Friend Class GraphData_Form
                             txt_PvSFlowEnd.Enabled = False
                             Exit Sub
                         End If
-                    ' jc follows list position, so the nth list entry reads PumpData(n). With
+                    ' jc is the PumpData index found from each list entry's pump tag. With
                     ' pumps ending at 500 and 700 both checked, the end flow is 1200.
                     Case 1 'multiple pumps, same curve
                         FlowTemp = 0.0#
                         Dim jc As Integer = 0
                         With chklst_PvSMultiplePumps
                             For i As Integer = 0 To .Items.Count - 1
-                                jc = jc + 1
+                                jc = GetPumpDataIndexFromJctTag(.Items(i).Value)
                                 If .GetItemChecked(i) Then FlowTemp = FlowTemp + PumpData(jc).FlowEndOfCurve
                             Next i
                         End With
@@ -520,8 +520,8 @@ Partial Friend Class GraphData_Form
                         Dim jc As Integer = 0
                         With chklst_PvSMultiplePumps
                             For i As Integer = 0 To .Items.Count - 1
-                                jc = jc + 1
                                 If .GetItemChecked(i) Then
+                                    jc = GetPumpDataIndexFromJctTag(.Items(i).Value)
                                     FlowTemp = FlowTemp + PumpData(jc).FlowEndOfCurve
                                     Exit For
                                 End If
