@@ -77,7 +77,7 @@ Partial Friend Class GraphData_Form
                         ' A pipe number outside the array throws here. The exception is swallowed,
                         ' so that pipe's check is simply not carried over.
                         Try
-                            If PipesBefore.Length > chklst_ProfilePipes.Items(i).Value Then
+                            If PipesBefore.Length > chklst_GradelinePipes.Items(i).Value Then
                                 PipesBefore(chklst_GradelinePipes.Items(i).Value) = .GetItemChecked(i)
                             End If
                         Catch ex As Exception
