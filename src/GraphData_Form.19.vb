@@ -499,7 +499,7 @@ Partial Friend Class GraphData_Form
                     Next Itm
 
                     'Modify the series' title for design alerts.
-                    TransientJctColors = CHK_TransientPipeDesignAlerts.Tag
+                    TransientJctColors = chk_TransientJunctionsDesignAlerts.Tag
 
                     ' Here the max and min alerts are handled independently, and each one advances
                     ' ColIndex on its own.

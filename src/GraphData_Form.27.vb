@@ -527,7 +527,7 @@ Partial Friend Class GraphData_Form
         chk_TransientJunctionsDesignAlerts.Checked = param.Y1DesignAlerts Or param.Y2DesignAlerts
         ' Checked shows the OR of both axes, while Tag keeps the two flags separately as a
         ' two-element Boolean array.
-        CHK_TransientPipeDesignAlerts.Tag = {param.Y1DesignAlerts, param.Y2DesignAlerts}
+        chk_TransientJunctionsDesignAlerts.Tag = {param.Y1DesignAlerts, param.Y2DesignAlerts}
     End Sub
 
     Public Sub SetComboBoxesTransientPipe(param As GraphMultiParms)
