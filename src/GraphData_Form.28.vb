@@ -140,12 +140,12 @@ Partial Friend Class GraphData_Form
                     smallgraphuc.docTabMain = SmallTabMain
 
                     smallgraphuc.Dock = DockStyle.Top
-                    smallgraphuc.BringToFront()
                     ' Child graphs are docked to the top at a fixed 100 px height and share the
                     ' main graph's tiler, tab and scenario list.
                     smallgraphuc.Height = 100
                     smallgraphuc.ScenarioIDXsExisting.AddRange(FORMGraph.ScenarioIDXsExisting)
                     GraphControl.pnlMultiGraph.Controls.Add(smallgraphuc)
+                    smallgraphuc.BringToFront()
 
 
                     ' The key is the current count, so children get 1, 2, 3... after the main
