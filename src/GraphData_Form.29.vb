@@ -21,7 +21,7 @@ Partial Friend Class GraphData_Form
     ''' returns its saved string.
     ''' </summary>
     Public Function GraphParamsSave() As String
-        ' All errors are ignored, so a failed conversion or a missing selection skips only that
+        ' All errors are ignored, so a failed statement or a missing selection skips only that
         ' statement. The property then keeps whatever value it held before, because only the lists
         ' are cleared below and scalar properties are never reset.
         On Error Resume Next
@@ -159,11 +159,11 @@ Partial Friend Class GraphData_Form
 
             Case formusageEnum.formusageGraphSlurrySystemCurve
                 DataGraphSet.GraphType = formusageEnum.formusageGraphSlurrySystemCurve
-                DataGraphSet.FlowRateStart = CSng(txt_SlurryStart.Text)
-                DataGraphSet.FlowRateEnd = CSng(txt_SlurryEnd.Text)
+                DataGraphSet.FlowRateStart = If(IsNumeric(txt_SlurryStart.Text), CSng(txt_SlurryStart.Text), 0)
+                DataGraphSet.FlowRateEnd = If(IsNumeric(txt_SlurryEnd.Text), CSng(txt_SlurryEnd.Text), 0)
                 ' Here the data point count is parsed from the combo text. The system curve case
                 ' stores the combo's SelectedIndex into the same property instead.
-                DataGraphSet.DataPointPerCurve = CInt(cmb_SlurryDataPoints.Text)
+                DataGraphSet.DataPointPerCurve = If(IsNumeric(cmb_SlurryDataPoints.Text), CInt(cmb_SlurryDataPoints.Text), 0)
                 DataGraphSet.ShowIndividualPumpCurves = chk_SlurryShowWaterCurve.Checked
                 DataGraphSet.ShowEfficiencyCurve = chk_SlurryShowPumpCurve.Checked
                 ' SelectedItem is late-bound here. With nothing selected this line fails and is
@@ -196,8 +196,8 @@ Partial Friend Class GraphData_Form
                 DataGraphSet.PressureType = cmb_SystemPressureType.SelectedIndex
 
                 DataGraphSet.SearchMethod = cmb_SystemSearchMethod.SelectedIndex
-                DataGraphSet.FlowRateStart = CSng(txt_SystemFlowStart.Text)
-                DataGraphSet.FlowRateEnd = CSng(txt_SystemFlowEnd.Text)
+                DataGraphSet.FlowRateStart = If(IsNumeric(txt_SystemFlowStart.Text), CSng(txt_SystemFlowStart.Text), 0)
+                DataGraphSet.FlowRateEnd = If(IsNumeric(txt_SystemFlowEnd.Text), CSng(txt_SystemFlowEnd.Text), 0)
 
                 DataGraphSet.List1.Add(cmb_SystemJunctions.SelectedItem.value)
 
@@ -224,12 +224,12 @@ Partial Friend Class GraphData_Form
                 ' the typed range is saved even in automatic mode.
                 If opt_PvSFlowRangeAutomatic.Checked Then
                     DataGraphSet.FlowRateAuto = True
-                    DataGraphSet.FlowRateStart = CSng(txt_PvSFlowStart.Text)
-                    DataGraphSet.FlowRateEnd = CSng(txt_PvSFlowEnd.Text)
+                    DataGraphSet.FlowRateStart = If(IsNumeric(txt_PvSFlowStart.Text), CSng(txt_PvSFlowStart.Text), 0)
+                    DataGraphSet.FlowRateEnd = If(IsNumeric(txt_PvSFlowEnd.Text), CSng(txt_PvSFlowEnd.Text), 0)
                 Else
                     DataGraphSet.FlowRateAuto = False
-                    DataGraphSet.FlowRateStart = CSng(txt_PvSFlowStart.Text)
-                    DataGraphSet.FlowRateEnd = CSng(txt_PvSFlowEnd.Text)
+                    DataGraphSet.FlowRateStart = If(IsNumeric(txt_PvSFlowStart.Text), CSng(txt_PvSFlowStart.Text), 0)
+                    DataGraphSet.FlowRateEnd = If(IsNumeric(txt_PvSFlowEnd.Text), CSng(txt_PvSFlowEnd.Text), 0)
 
                 End If
                 'Pressure Tab
@@ -258,7 +258,7 @@ Partial Friend Class GraphData_Form
                 DataGraphSet.ShowIndividualPumpCurves = chk_PvSShowIndividualPumpCurves.Checked
                 DataGraphSet.ShowAllCompositeCombinations = chk_PvSShowCompositePumpCurves.Checked
                 DataGraphSet.ShowEfficiencyCurve = chk_PvSShowCompositeEfficiencyCurve.Checked 'EfficiencyCurve
-                DataGraphSet.DataPointPerCurve = CInt(cmb_PvSDataPoints.Text)
+                DataGraphSet.DataPointPerCurve = If(IsNumeric(cmb_PvSDataPoints.Text), CInt(cmb_PvSDataPoints.Text), 0)
                 DataGraphSet.XUnits = cmb_PvSXUnits.AFTListSelectedNameText
                 DataGraphSet.YUnits = cmb_PvSYUnits.AFTListSelectedNameText
                 DataGraphSet.MultiPumps.Clear()
@@ -422,9 +422,9 @@ Partial Friend Class GraphData_Form
                 Else
                     DataGraphSet.FlowRateAuto = False
                     ' For a manual range CSng is used instead of Val. Text that cannot be
-                    ' converted leaves the previous start or end value in place.
-                    DataGraphSet.FlowRateStart = CSng(txt_XTSTimeRangeStart.Text)
-                    DataGraphSet.FlowRateEnd = CSng(txt_XTSTimeRangeStop.Text)
+                    ' converted is saved as 0.
+                    DataGraphSet.FlowRateStart = If(IsNumeric(txt_XTSTimeRangeStart.Text), CSng(txt_XTSTimeRangeStart.Text), 0)
+                    DataGraphSet.FlowRateEnd = If(IsNumeric(txt_XTSTimeRangeStop.Text), CSng(txt_XTSTimeRangeStop.Text), 0)
                 End If
 
                 DataGraphSet.ParameterFilter = cmb_XTSParameterFilter.SelectedIndex
