@@ -138,13 +138,13 @@ Partial Friend Class GraphData_Form
                         If sValue.Contains("^") Then		'&&&&&&& if that means we have multipumps, we need to set the data for the multipump too!!
                             Dim arr() As String = sValue.Split("^")
                             PumpData(GetPumpDataIndexFromJctTag(arr(0))).GroupSelected = arr(1)
-                            ' An index of -1 is skipped here; the bare-tag branch below checks the
-                            ' item without this test.
+                            ' An index of -1 is skipped here.
                             Dim index As Integer = chklst_PvSMultiplePumps.AFTListGetIndex(CInt(Val(arr(0))))
                             If index > -1 Then chklst_PvSMultiplePumps.SetItemChecked(index, True)
                             If bSinglePumpMoreThanOne Then SetMultiPumpItem(arr(0))
                         Else
-                            chklst_PvSMultiplePumps.SetItemChecked(chklst_PvSMultiplePumps.AFTListGetIndex(CInt(Val(sValue))), True)
+                            Dim index As Integer = chklst_PvSMultiplePumps.AFTListGetIndex(CInt(Val(sValue)))
+                            If index > -1 Then chklst_PvSMultiplePumps.SetItemChecked(index, True)
                         End If
                     Next
                     If DataGraphSet.CurveType > 0 And DataGraphSet.CurveType < 3 And bSinglePumpMoreThanOne Then SetMultiPumpItem(0)
@@ -790,9 +790,8 @@ Partial Friend Class GraphData_Form
                         chklst_XTSObjects.SetItemChecked(i, False)			' deselect all items
                     Next i
                     For Each sValue As String In DataGraphSet.List1
-                        ' There is no per-item Try, so an unknown or non-numeric object ends the
-                        ' restore.
-                        chklst_XTSObjects.SetItemChecked(chklst_XTSObjects.AFTListGetIndex(CInt(sValue)), True)
+                        Dim index As Integer = chklst_XTSObjects.AFTListGetIndex(CInt(sValue))
+                        If index > -1 Then chklst_XTSObjects.SetItemChecked(index, True)
                     Next
 
                     If DataGraphSet.FlowRateAuto Then
