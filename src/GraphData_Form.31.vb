@@ -613,7 +613,7 @@ Partial Friend Class GraphData_Form
 
         If Modal = True Then
             ' A modal dialog always shows plain control color, whatever the graph state.
-            e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), e.Graphics.ClipBounds)
+            e.Graphics.FillRectangle(SystemBrushes.Control, e.Graphics.ClipBounds)
             For Each obj As Windows.Forms.Control In Ctl.Controls
                 If TypeOf obj Is Panel Then
                     If obj.BackColor.Equals(SystemColors.Control) Then Continue For
