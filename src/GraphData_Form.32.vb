@@ -138,7 +138,7 @@ Partial Friend Class GraphData_Form
                 Dim heightTab As Integer
                 If SpecDetailsPanel Is Nothing Then
 
-                    widthTab = Me.pnlBottom.Top
+                    widthTab = Me.Width + 6
                     heightTab = Me.Height - 42 + 2
                     Me.pnlBottom.Height = 42
                     If Not Me.Enabled Then
@@ -604,7 +604,7 @@ Partial Friend Class GraphData_Form
 
         lbl_XTSParameters.UpdateText()
         cmb_XTSParameterY.Invalidate()
-        cmb_XTSParameterY.Invalidate()
+        cmb_XTSParameterY2.Invalidate()
         cmb_XTSYUnits.Invalidate()
         cmb_XTSY2Units.Invalidate()
     End Sub
