@@ -94,7 +94,7 @@ Partial Friend Class GraphData_Form
         lst_PFAPipeStationSelected.SelectedIndex = -1
 
         If e.Node.Tag.Substring(0, 2) = "px" Then
-            btn_TransientPipeSelectAddPipe.Enabled = False
+            btn_PFAPipeStationSelectAdd.Enabled = False
         Else
 
             ' Tags starting "po" with six characters or fewer cannot be added.
@@ -418,8 +418,8 @@ Partial Friend Class GraphData_Form
                 If chk_PvSShowIndividualPumpCurves.Enabled Then
                     If chk_PvSShowIndividualPumpCurves.Visible Then
                     Else
-                        chk_PvSShowIndividualPumpCurves.Visible = False
-                        lbl_PvSShowIndividualPumpCurves.Visible = False
+                        chk_PvSShowIndividualPumpCurves.Visible = True
+                        lbl_PvSShowIndividualPumpCurves.Visible = True
                     End If
                 Else
                     If chk_PvSShowIndividualPumpCurves.Visible Then
