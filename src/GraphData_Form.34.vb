@@ -134,13 +134,13 @@ Partial Class GraphData_Form
         f.DisableCurrent = True
 
         ' When modeless, the dialog's top is aligned with this form's client top, and its right
-        ' edge is placed at the screen X of PointToScreen(Location).
+        ' edge is placed at this form's client left edge on screen.
         If Modal = True Then
             f.StartPosition = FormStartPosition.CenterScreen
         Else
             f.StartPosition = FormStartPosition.Manual
             f.Top = PointToScreen(New System.Drawing.Point(0, 0)).Y
-            f.Left = PointToScreen(Location).X - f.Width
+            f.Left = PointToScreen(New System.Drawing.Point(0, 0)).X - f.Width
         End If
 
         'now show the form
@@ -153,6 +153,7 @@ Partial Class GraphData_Form
                 ScenarioIDXsSelected(FormUsageType).Add((ComponentData.ScenarioMgr.Item(i)))
             Next i
         End If
+        f.Dispose()
 
         ' More than one scenario shows "N Scenarios", for example 3 selected gives "3 Scenarios".
         ' One or none shows "Current Only".
