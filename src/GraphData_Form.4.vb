@@ -600,7 +600,7 @@ Partial Friend Class GraphData_Form
                     ' The label for this entry comes from PipeProfileParameters(1), but its value
                     ' is 15, an index into the transient output table. Label and value must be
                     ' changed together.
-                    ParamName = LanguageObj.GetLangString(LangGroupEnum.langgroupPIPE_TRANS_INFO, Graphics.PipeProfileParameters(1).Description, "", "", "", "", "", "")
+                    ParamName = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, Graphics.PipeProfileParameters(1).Description, "", "", "", "", "", "")
                     .AFTListAdd(ParamName, 15)
 
                 Else
