@@ -121,9 +121,9 @@ Partial Friend Class GraphData_Form
                 ' The fixed six-digit width is what AddNode slices with Substring(2, 6). Pipe
                 ' indexes must fit in six digits for that parsing to hold.
                 NodeTagP = "px" & Format(Pnum, "000000")
-                ' A type-5 pipe with no user sections gets no top-level node. Its inlet and outlet
-                ' nodes reuse whatever PipeNode already holds.
-                If (PipeObj(Pnum).TransientOutputType = 5) And (PipeObj(Pnum).NumTransientOutputSections = 0) Then
+                ' A type-5 pipe with no user sections and no inlet or outlet output gets no
+                ' top-level node.
+                If (PipeObj(Pnum).TransientOutputType = 5) And (PipeObj(Pnum).NumTransientOutputSections = 0) And Not PipeObj(Pnum).IsSectionInOutput(0) And Not PipeObj(Pnum).IsSectionInOutput(PipeObj(Pnum).NSections) Then
                 Else
                     'at the top level, use the top level name as the NodeText for the top level nodes.
                     PipeNode = AddNodeToTreeView(tvw_PFAPipeStationSelect, "", NodeTagP, PipeObj(Pnum).NumberAndName(False, 1, False), -1, Nothing)
@@ -209,7 +209,7 @@ Partial Friend Class GraphData_Form
                 NodeTagP = "px" & Format(Pnum, "000000")
                 ' Same structure and tag scheme as LoadPipeSectionsIntoPFATree, but built into the
                 ' transient pipe tree.
-                If (PipeObj(Pnum).TransientOutputType = 5) And (PipeObj(Pnum).NumTransientOutputSections = 0) Then
+                If (PipeObj(Pnum).TransientOutputType = 5) And (PipeObj(Pnum).NumTransientOutputSections = 0) And Not PipeObj(Pnum).IsSectionInOutput(0) And Not PipeObj(Pnum).IsSectionInOutput(PipeObj(Pnum).NSections) Then
                 Else
                     'at the top level, use the top level name as the NodeText for the top level nodes.
                     PipeNode = AddNodeToTreeView(TVW_TransientPipeSelect, "", NodeTagP, PipeObj(Pnum).NumberAndName(False, 1, False), -1, Nothing)
@@ -436,6 +436,7 @@ Partial Friend Class GraphData_Form
                         If (.ShowDialog() = DialogResult.OK) Then
                             'OK button pressed
                             List1.Visible = False
+                            List1.SelectedIndex = -1
                             ' Junction lists use row selection, while the pipe branch below uses
                             ' check marks. A Cancel in the picker leaves List1 untouched.
                             For JctCount = 0 To .LST_ShowJcts.Items.Count - 1
@@ -453,7 +454,6 @@ Partial Friend Class GraphData_Form
                                     End If
                                 End If
                             Next JctCount
-                            List1.SelectedIndex = -1
                             List1.Visible = True
                         End If
                     End With
@@ -514,8 +514,7 @@ Partial Friend Class GraphData_Form
     Private Sub BTN_Info_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
         Dim TextString As String
         Select Case mFormUsageType
-            Case formusageEnum.formusagePumpSystemCurve
-            Case formusageEnum.formusageGraphSystemCurve
+            Case formusageEnum.formusagePumpSystemCurve, formusageEnum.formusageGraphSystemCurve
                 TextString = "System curves for a single junction connected to a single pipe. To create the system curve, the selected junction flow rate is varied over the specified range. See Help for more information."
             Case formusageEnum.formusageTransientWHPipeData
                 TextString = "Plots the data for selected pipe stations as it varies with time. Select the pipe stations you want to plot and add them to the list. The pipe stations available are those selected in the Transient Control window."

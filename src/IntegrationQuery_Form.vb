@@ -186,8 +186,8 @@ Friend Class IntegrationQuery_Form
                 If Not (PipeObj(Pipe).TransientOutputType = 4) Then
                     'Select node to acts as the original tree location for the new tree nodes
                     PipeNodeString = "px" & Format(Pipe, "0000")
-                    ' A pipe set to type 5 with no user stations gets no heading node of its own.
-                    If PipeObj(Pipe).TransientOutputType = 5 And PipeObj(Pipe).NumTransientOutputSections = 0 Then
+                    ' A pipe set to type 5 with no user stations and no inlet or outlet output gets no heading node.
+                    If PipeObj(Pipe).TransientOutputType = 5 And PipeObj(Pipe).NumTransientOutputSections = 0 And Not PipeObj(Pipe).IsSectionInOutput(0) And Not PipeObj(Pipe).IsSectionInOutput(PipeObj(Pipe).NSections) Then
                         'This pipe is not set up with any user-defined transient output points
                     Else
                         node = .Nodes.Add(PipeNodeString, PipeObj(Pipe).NumberAndName(False, 1, False))
