@@ -388,7 +388,7 @@ Partial Friend Class GraphData_Form
 
 
     Private Sub LST_TransientJunctions_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs) Handles lst_TransientJunctions.SelectedIndexChanged
-        btn_TransientJunctionsRemoveJunction.Enabled = True
+        btn_TransientJunctionsRemoveJunction.Enabled = (lst_TransientJunctions.SelectedIndex >= 0)
     End Sub
 
     Private Sub LST_TransientPipeSections_SelectedIndexChanged(eventSender As Object, eventArgs As EventArgs) Handles lst_TransientPipeSections.SelectedIndexChanged
