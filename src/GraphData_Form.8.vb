@@ -211,9 +211,9 @@ SkipThisItem:
                 'Only allow quantities with the same graph unit to be graphed togther
                 With List1
                     'Get the base unit
-                    pipeTag = List1.CheckedItems(List1.CheckedItems.Count - 1).Value
-                    ' Here the unit comes from the last entry of CheckedItems, while the loop
-                    ' skips the selected index.
+                    pipeTag = List1.Items(.SelectedIndex).Value
+                    ' Here the unit comes from the selected item, which the loop
+                    ' skips.
                     BaseUnit = ComponentData.PipeOutputParams(Graphics.PipeProfileParameters(pipeTag).InletPipeOutputType).UnitType
 
                     'Remove those other selected parameters if they have different unit
@@ -521,7 +521,7 @@ SkipThisItemProfileProperty:
 
             'verify the direction of flow through the pipes is in the correct direction
             'verify the numbers of pipes connecting at each junction on the paths
-            If PipeObj(PipeIndex).UpstreamJctLabel = JctList.Item(0) And MinPipeVel1 > 0 And PipeObj(PipeIndex2).UpstreamJctLabel = JctList.Item(1) And MinPipeVel2 > 0 Then
+            If (PipeObj(PipeIndex).UpstreamJctLabel = JctList.Item(0) And MinPipeVel1 > 0 And PipeObj(PipeIndex2).UpstreamJctLabel = JctList.Item(1) And MinPipeVel2 > 0) Or (PipeObj(PipeIndex).DownstreamJctLabel = JctList.Item(0) And MinPipeVel1 < 0 And PipeObj(PipeIndex2).DownstreamJctLabel = JctList.Item(1) And MinPipeVel2 < 0) Then
                 'flow is coming into the first junctions and flowing outward into the junctions 2
                 'this is not resolvable, so cannot create graph
                 ReturnMessage = "The selected pipes form a continuous path, but"
@@ -531,7 +531,7 @@ SkipThisItemProfileProperty:
                 ReturnMessage = ReturnMessage & " The proper flow direction cannot be resolved so the"
                 ReturnMessage = ReturnMessage & " graph cannot be created."
 
-            ElseIf PipeObj(PipeIndex).DownstreamJctLabel = JctList.Item(0) And MinPipeVel1 > 0 And PipeObj(PipeIndex2).DownstreamJctLabel = JctList.Item(1) And MinPipeVel2 > 0 Then
+            ElseIf (PipeObj(PipeIndex).DownstreamJctLabel = JctList.Item(0) And MinPipeVel1 > 0 And PipeObj(PipeIndex2).DownstreamJctLabel = JctList.Item(1) And MinPipeVel2 > 0) Or (PipeObj(PipeIndex).UpstreamJctLabel = JctList.Item(0) And MinPipeVel1 < 0 And PipeObj(PipeIndex2).UpstreamJctLabel = JctList.Item(1) And MinPipeVel2 < 0) Then
                 'flow is coming into the first junctions and flowing outward into the junctions 2
                 'this is not resolvable, so cannot create graph
                 ReturnMessage = "The selected pipes form a continuous path, but"
@@ -540,7 +540,7 @@ SkipThisItemProfileProperty:
                 ReturnMessage = ReturnMessage & ")."
                 ReturnMessage = ReturnMessage & " The proper flow direction cannot be resolved so the"
                 ReturnMessage = ReturnMessage & " graph cannot be created."
-            ElseIf PipeObj(PipeIndex).UpstreamJctLabel = JctList.Item(0) And MinPipeVel1 < 0 And PipeObj(PipeIndex2).DownstreamJctLabel = JctList.Item(1) And MinPipeVel2 > 0 Then
+            ElseIf (PipeObj(PipeIndex).UpstreamJctLabel = JctList.Item(0) And MinPipeVel1 < 0 And PipeObj(PipeIndex2).DownstreamJctLabel = JctList.Item(1) And MinPipeVel2 > 0) Or (PipeObj(PipeIndex).DownstreamJctLabel = JctList.Item(0) And MinPipeVel1 > 0 And PipeObj(PipeIndex2).UpstreamJctLabel = JctList.Item(1) And MinPipeVel2 < 0) Then
                 'flow is coming into the first junctions and flowing outward into the junctions 2
                 'this is not resolvable, so cannot create graph
                 ReturnMessage = "The selected pipes form a continuous path, but"
@@ -549,7 +549,7 @@ SkipThisItemProfileProperty:
                 ReturnMessage = ReturnMessage & ")."
                 ReturnMessage = ReturnMessage & " The proper flow direction cannot be resolved so the"
                 ReturnMessage = ReturnMessage & " graph cannot be created."
-            ElseIf PipeObj(PipeIndex).DownstreamJctLabel = JctList.Item(0) And MinPipeVel1 < 0 And PipeObj(PipeIndex2).UpstreamJctLabel = JctList.Item(1) And MinPipeVel2 > 0 Then
+            ElseIf (PipeObj(PipeIndex).DownstreamJctLabel = JctList.Item(0) And MinPipeVel1 < 0 And PipeObj(PipeIndex2).UpstreamJctLabel = JctList.Item(1) And MinPipeVel2 > 0) Or (PipeObj(PipeIndex).UpstreamJctLabel = JctList.Item(0) And MinPipeVel1 > 0 And PipeObj(PipeIndex2).DownstreamJctLabel = JctList.Item(1) And MinPipeVel2 < 0) Then
                 'flow is coming into the first junctions and flowing outward into the junctions 2
                 'this is not resolvable, so cannot create graph
                 ReturnMessage = "The selected pipes form a continuous path, but"
@@ -619,17 +619,17 @@ SkipThisItemProfileProperty:
                         JctLabel2 = PipeObj(PipeIndex2).DownstreamJctLabel
                     Else 'not sure which pipe has where outflows and inflows here so just give a guess that won't be broken, one of them is a guess
                         ' Neither end pipe has its upstream end on its end junction. Pipe 1 is
-                        ' taken as the start with direction 1 as a fixed choice.
+                        ' taken as the start, entered at its downstream end, so its direction is -1.
                         PipePathTagsOrdered.Item(1) = PipeList.Item(0)
                         PipePathTagsOrdered.Item(SelectedPipeTags.Count) = PipeList.Item(1)
 
                         JctPathTagsOrdered.Item(1) = JctList.Item(0)
                         JctPathTagsOrdered.Item(SelectedPipeTags.Count + 1) = JctList.Item(1)
 
-                        PipeFlowDirections.Item(1) = (1)
+                        PipeFlowDirections.Item(1) = (-1)
 
                         'opposite direction is opposite of PipeIndex2 (the last pipe)
-                        JctLabel2 = PipeObj(PipeIndex).DownstreamJctLabel
+                        JctLabel2 = PipeObj(PipeIndex).UpstreamJctLabel
                     End If
 
                     ' normal cases where one of the flows is zero based on the zero flow pipe's valid flow direction
