@@ -718,14 +718,14 @@ Friend Class GraphTransient
                                                 Select Case OutputParameterTemp
 
                                                     Case transFilePipeEnum.transFilePipeHGL, transFilePipeEnum.transFilePipeEGL, transFilePipeEnum.transFilePipePressureStag
-                                                        If PipeObj(Pipe).NumLengthSegments > 1 Then
-                                                            ' For head and stagnation pressure on pipes with
+                                                        If PipeObj(Pipe).NumLengthSegments > 1 And OutputParameterTemp = transFilePipeEnum.transFilePipePressureStag Then
+                                                            ' For stagnation pressure on pipes with
                                                             ' more than one length segment, the linear value is
                                                             ' corrected by the gap between the section's
                                                             ' elevation and the straight line joining the pipe's
                                                             ' end elevations. A section below that line gets a
-                                                            ' higher value. With a single length segment the
-                                                            ' correction is taken as 0.
+                                                            ' higher value. With a single length segment, or for
+                                                            ' head, the correction is taken as 0.
                                                             XSeg = PipeObj(Pipe).LengthTotalFeet * localdzdx / PipeObj(Pipe).NSections
                                                             ' XSeg is the distance of this section along the
                                                             ' pipe. Example: length 200 ft, 10 sections, section
@@ -1497,7 +1497,7 @@ NextGradeline:
                         For K = 1 To NumProfilePlots
                             Index2 = ProfileFlowPathIndexForPlot(K)
 
-                            If Index2 <> PipeIndex And ProfileFlowPaths(Index2).FlowPathLengthFeetOffSet < 0 Then
+                            If Index2 >= 0 AndAlso Index2 <> PipeIndex AndAlso ProfileFlowPaths(Index2).FlowPathLengthFeetOffSet < 0 Then
 
                                 If .PipeIndexCommon = ProfileFlowPaths(Index2).PipeIndexCommon Then
                                     ON_Problem = True
@@ -1532,7 +1532,7 @@ NextGradeline:
                         ' the same pass, so they are not measured again.
                         For K = 1 To NumProfilePlots
                             Index2 = ProfileFlowPathIndexForPlot(K)
-                            If Index2 <> PipeIndex And ProfileFlowPaths(Index2).FlowPathLengthFeetOffSet < 0 Then
+                            If Index2 >= 0 AndAlso Index2 <> PipeIndex AndAlso ProfileFlowPaths(Index2).FlowPathLengthFeetOffSet < 0 Then
 
                                 If .PipeIndexCommon = ProfileFlowPaths(Index2).PipeIndexCommon Then
                                     If MaY_OffSet > 0 Then
@@ -1774,6 +1774,7 @@ NextPointProfile:
             Case 1
                 For Y = 1 To NumGradelinePlots
                     PipeTag = GradelineFlowPathIndexForPlot(Y)
+                    If PipeTag < 0 Then GoTo NextPointGradeline
                     GradelineParameter = CType(GradelineParameterForPlot(Y), transFilePipeEnum)
                     With GradelineFlowPaths(PipeTag)
                         For R = 1 To .NumPipes
@@ -1796,7 +1797,7 @@ NextPointProfile:
 
                         Next R
                     End With
-
+NextPointGradeline:
                 Next Y
 
         End Select
@@ -2379,8 +2380,8 @@ NextPointProfile:
             End If
 
             With Graph1
-                ' A start at 0 or above divides the span into sig ticks.
-                If mstart >= 0 Then
+                ' A start at 0 or above, or an end at 0 or below, divides the span into sig ticks.
+                If mstart >= 0 Or mend <= 0 Then
                     rng = (mend - mstart) / sig
                     ticCount = mend
                     ticMin = mstart
@@ -2461,8 +2462,8 @@ NextPointProfile:
                         OffSetTemp = OffSetY
 
                     Else
-                        StartPlot = NumProfilePlots + 1
-                        EndLoop = NumProfilePlots * 2
+                        StartPlot = 1
+                        EndLoop = NumProfilePlots
                         OutputParameterTemp = OutputParameterY2
                         FactorYTemp = mvarFactorYY2
                         OffSetTemp = mvarOffSetYY2
@@ -2557,6 +2558,8 @@ NextPointProfile:
 
                             Next R
                         End With
+                        YMax = Max
+                        YMin = Min
 
                     Next Y
 
