@@ -281,11 +281,14 @@ Partial Module Graphics
             Common_Mod.ShowMessage("You cannot copy graphs to clipboard in Demo Option 1.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Nothing, -1, MessageBoxDefaultButton.Button1, Nothing, 0)
 
         Else
-            ' The stream is not disposed here, since an image made with Image.FromStream needs
-            ' its stream to stay open while the image is in use.
-            Dim MyStream As New System.IO.MemoryStream
-            LocalGraph.ExportToImage(MyStream, ImageFormat.Bmp)
-            Clipboard.SetImage(System.Drawing.Image.FromStream(MyStream))
+            ' The stream is disposed only after the image, since an image made with Image.FromStream
+            ' needs its stream to stay open while the image is in use.
+            Using MyStream As New System.IO.MemoryStream
+                LocalGraph.ExportToImage(MyStream, ImageFormat.Bmp)
+                Using ClipImage As System.Drawing.Image = System.Drawing.Image.FromStream(MyStream)
+                    Clipboard.SetImage(ClipImage)
+                End Using
+            End Using
         End If
 
     End Sub
@@ -470,7 +473,7 @@ Partial Module Graphics
 
                 ' Without colour mapping, the pipe's own colour (or the workspace default) is
                 ' used, and a link colour overrides both.
-                If GetBit(1, VisualOutput.VRColorMapOptions) = 0 Or VisualOutput.VRColorMaps(VisualOutput.CurrentVRImage) = 0 Then
+                If GetBit(1, VisualOutput.VRColorMapOptions) = 0 OrElse VisualOutput.CurrentVRImage = -1 OrElse VisualOutput.VRColorMaps(VisualOutput.CurrentVRImage) = 0 Then
 
                     If WspacePipe.PipeColor.IsEmpty Then
                         CopiedPipe.ColorMapColor = ComponentData.WorkspacePref.PipeColor

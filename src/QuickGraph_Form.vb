@@ -88,6 +88,8 @@ Friend Class QuickGraph_Form
         Tmp.ExportToImage(ms, ImageFormat.Bmp)
         Dim bm As Bitmap = Image.FromStream(ms)
         Clipboard.SetImage(bm)
+        bm.Dispose()
+        ms.Dispose()
 
     End Sub
 
