@@ -255,7 +255,7 @@ Partial Module Graphics
                     NewX = PipeCenterX - (1 - 1.41 * Math.Sin(AngleX)) * LabelWidth / 2   '''' do not understand 1.41
                     NewY = NewY - 1.41 * Math.Sin(AngleX) * LabelHeight
                 End If
-            ElseIf CurPipe.Xwksp(1) < CurPipe.PointEnd.X And CurPipe.Ywksp(1) < CurPipe.PointEnd.Y Then
+            ElseIf CurPipe.Xwksp(1) > CurPipe.PointEnd.X And CurPipe.Ywksp(1) < CurPipe.PointEnd.Y Then
                 If AngleX > 15 * Math.PI / 180 Then  '''' >15 degree
                     NewX = PipeCenterX - LabelWidth
                 Else
