@@ -136,7 +136,7 @@ Partial Module Graphics
                     ' Values were fetched in Units; from here on Units holds the display unit
                     ' shown in the label.
                     If OutputParams(Math.Abs(ID)).UsesUnits Then Units = GetCustomDisplayUnit(OutputParams(Math.Abs(ID)).UnitType, Units)
-                    If ID = PipeHTParameters.ConvergeTime Then
+                    If ParamGroup = OutputParamGroupEnum.paramGroupPipeHT AndAlso ID = PipeHTParameters.ConvergeTime Then
                             ' Scientific notation with NumDigits significant figures, e.g.
                             ' NumDigits = 3 gives "0.00E+00" and 12345 shows as "1.23E+04".
                             ' NumDigits below 1 makes New String throw, and the label is
