@@ -141,7 +141,7 @@ Partial Module Graphics
         If TypeOf Control Is TextBox Then
             IconPadding = New Size(4, 4)
         Else
-            Return
+            IconPadding = New Size(0, 0)
         End If
         ' Example: a TextBox 100 wide and 20 high with a 16 by 16 icon gives X = 100 - 16 - 4 = 80
         ' and Y = 10 - 8 - 2 = 0 for Right or Down; Left or Up gives X = 2.
@@ -379,6 +379,8 @@ Partial Module Graphics
             ShowTime = OtherVisualOpt.ShowTime
             ' Fonts are reference types, so both instances point at the same Font objects
             ' afterwards.
+            TitleFont.Dispose()
+            LegendFont.Dispose()
             Font = OtherVisualOpt.Font
             TitleFont = OtherVisualOpt.TitleFont
             LegendFont = OtherVisualOpt.LegendFont
@@ -468,6 +470,8 @@ Partial Module Graphics
                     ReservoirUnits(ModeTest, i) = OtherVisualOpt.ReservoirUnits(ModeTest, i)
                 Next
             Next
+            If OtherVisualOpt.HTParameters IsNot Nothing Then HTParameters = CType(OtherVisualOpt.HTParameters.Clone, Integer(,))
+            If OtherVisualOpt.HTUnits IsNot Nothing Then HTUnits = CType(OtherVisualOpt.HTUnits.Clone, String(,))
 
             MaxVRImages = OtherVisualOpt.MaxVRImages
             NumVRImages = OtherVisualOpt.NumVRImages
@@ -495,6 +499,7 @@ Partial Module Graphics
             AnimateJunctionSize = OtherVisualOpt.AnimateJunctionSize
             VRBackColor = OtherVisualOpt.VRBackColor
             AnimateUseInvertedScale = OtherVisualOpt.AnimateUseInvertedScale
+            ShowLegend = OtherVisualOpt.ShowLegend
 
         End Sub
 
