@@ -229,8 +229,8 @@ Partial Module Graphics
                 Dim P As Point = New Point(Me.Location.X, Me.Location.Y)
 
                 Dim WSLFont As Font = GlobalLayerSettings.LegendFont
-                Dim HeaderFont As Font = New Font(WSLFont, WSLFont.Style Or FontStyle.Bold)
-                Dim Brush1 As New SolidBrush(Color.Black)
+                Using HeaderFont As Font = New Font(WSLFont, WSLFont.Style Or FontStyle.Bold)
+                Dim Brush1 As Brush = Brushes.Black
 
                 'Change: anytime user selects a new layerID this function will run.
                 Dim SelectedLayerID As Integer = FORMMDI.WorkspaceLayers.CurrentColorMapLayerID()
@@ -270,7 +270,7 @@ Partial Module Graphics
                     Dim HeaderFontHeight = HeaderSize.Height
                     ' Scale labels use a font 2 points smaller than the legend font.
                     ' LegendTextSize is measured only for its line height.
-                    Dim TextFont = New Font(WSLFont.FontFamily.Name, WSLFont.SizeInPoints - 2, WSLFont.Style)
+                    Using TextFont As Font = New Font(WSLFont.FontFamily.Name, WSLFont.SizeInPoints - 2, WSLFont.Style)
                     Dim LegendTextSize = g.MeasureString(HeaderString, TextFont)
                     Dim LegendFontHeight = LegendTextSize.Height
 
@@ -298,18 +298,22 @@ Partial Module Graphics
                     ' drops below 150.
                     Width = Math.Max(150, HeaderSize.Width + 12)
 
-                    g.FillRectangle(New SolidBrush(Color.White), Bounds)
+                    g.FillRectangle(Brushes.White, Bounds)
                     g.DrawString(HeaderString, HeaderFont, Brush1, P.X + 6, P.Y + 8)
                     g.DrawString(DataTypeString, WSLFont, Brush1, P.X + 6, P.Y + HeaderFontHeight + 8)
-                    g.DrawImage(My.Resources.HeatMap, ScaleRect)
+                    Using HeatMapImage As Image = My.Resources.HeatMap
+                        g.DrawImage(HeatMapImage, ScaleRect)
+                    End Using
                     g.DrawRectangle(Pens.Black, ScaleRect)
                     For i As Integer = 0 To ScaleStrings.Length - 1
                         g.DrawString(ScaleStrings(i), TextFont, Brush1, LegendTextPoint)
                         LegendTextPoint.Y += LegendFontHeight
                     Next
                     ' Width - 1 and Height - 1 keep the 1 px border inside the node's bounds.
-                    g.DrawRectangle(New Pen(Color.Black, 1), Me.Left, Me.Top, Me.Width - 1, Me.Height - 1)
+                    g.DrawRectangle(Pens.Black, Me.Left, Me.Top, Me.Width - 1, Me.Height - 1)
+                    End Using
                 End If
+                End Using
             Catch ex As Exception
             End Try
         End Sub
@@ -373,7 +377,7 @@ Partial Module Graphics
         ''' </summary>
         Public Overrides Sub Paint(ByVal g As System.Drawing.Graphics, ByVal view As GoView)
             Try
-                Dim Brush1 As New SolidBrush(Color.Black)
+                Dim Brush1 As Brush = Brushes.Black
                 Dim P As Point = New Point(Me.Location.X, Me.Location.Y)
                 Dim MeasuredString = g.MeasureString(timeText, GlobalLayerSettings.LegendFont)
                 Dim StrWidth As Integer = MeasuredString.Width
@@ -383,7 +387,7 @@ Partial Module Graphics
                 Me.Height = StrHeight + 10
 
                 g.DrawString(timeText, GlobalLayerSettings.LegendFont, Brush1, New PointF(P.X + 5, P.Y + 5))
-                g.DrawRectangle(New Pen(Color.Black, 1), Me.Left, Me.Top, Me.Width - 1, Me.Height - 1)
+                g.DrawRectangle(Pens.Black, Me.Left, Me.Top, Me.Width - 1, Me.Height - 1)
             Catch ex As Exception
             End Try
         End Sub
