@@ -350,12 +350,11 @@ ErrHandler:
                     Next GraphForm
                     StackedGraphData.CollectUniqueX()
                     ' Batch and interactive output pass different arguments to UniqueSetToText.
-                    ' Both separate columns with tabs and end rows with CR LF, regardless of
-                    ' Separator.
+                    ' Both separate columns with Separator and end rows with CR LF.
                     If BatchMode Then
-                        Return StackedGraphData.UniqueSetToText(False, "0", 0, vbTab, vbCrLf)
+                        Return StackedGraphData.UniqueSetToText(False, "0", 0, Separator, vbCrLf)
                     Else
-                        Return StackedGraphData.UniqueSetToText(True, "", 1, vbTab, vbCrLf)
+                        Return StackedGraphData.UniqueSetToText(True, "", 1, Separator, vbCrLf)
                     End If
                 End If
                 ' Graphs are walked from last to first. The first one processed creates the rows
@@ -442,6 +441,7 @@ ErrHandler:
 
         Dim Header1 As System.Text.StringBuilder = New Text.StringBuilder
         Dim HeaderParams As System.Text.StringBuilder = New Text.StringBuilder
+        Dim StackedHeaders As Boolean = IncludeHeaders
 
         ' The work is done on a clone, so removing hidden series below leaves the chart on screen
         ' untouched.
@@ -546,6 +546,7 @@ ErrHandler:
             ReDim OrigYData(PointsAverage)
 
             NumLines = Series.Points.Count
+            NumPointsperseries(0) = NumLines
 
             For jj = 1 To CType(NumLines, Integer)
                 YData(1, jj) = Series.Points(jj - 1).NumericalArgument 'gets argument value (X) from graph for series
@@ -570,7 +571,7 @@ ErrHandler:
             ReDim SecondYDataCompare(PointsAverage)
             With LocalCopy
                 For ii = 2 To NumSeries
-                    For jj = 1 To NumLines
+                    For jj = 1 To PointsAverage
                         XDataComp(jj) = YData(ii - 1, jj)
                         SecondYDataCompare(jj) = YData(ii, jj)
                     Next jj
@@ -631,32 +632,38 @@ ErrHandler:
         'Send 1 scenario at a time
         If IncludeHeaders = True Then
             ' Row 0 of datalines holds the axis titles. Row 1 holds the legend names, and only
-            ' when there is more than one trace. Later graphs append to the same rows after three
-            ' separators.
+            ' when there is more than one trace or the caller asked for headers. Later graphs
+            ' append to the same rows after three separators.
             If AfterFirstGraph = True Then
                 datalines.Item(0).Append(Separator & Separator & Separator & Header1.ToString)
-                If Parameters.Count > 1 Then datalines.Item(1).Append(Separator & Separator & Separator & HeaderParams.ToString)
+                If Parameters.Count > 1 OrElse StackedHeaders Then datalines.Item(1).Append(Separator & Separator & Separator & HeaderParams.ToString)
             Else
                 datalines.Add(Header1)
-                If Parameters.Count > 1 Then datalines.Add(HeaderParams)
+                If Parameters.Count > 1 OrElse StackedHeaders Then datalines.Add(HeaderParams)
             End If
         End If
 
         Dim WriteStart As Integer = 0
         ' WriteStart is the index of the first data row, past the header rows just written.
         If IncludeHeaders = True Then
-            If Parameters.Count > 1 Then
+            If Parameters.Count > 1 OrElse StackedHeaders Then
                 WriteStart = 2
             Else
                 WriteStart = 1
             End If
+        End If
+        If AfterFirstGraph AndAlso datalines.Count < WriteStart + PointsAverage Then
+            Dim PadCount As Integer = (datalines.Item(WriteStart).Length - datalines.Item(WriteStart).ToString.Replace(Separator, "").Length) \ Separator.Length
+            Do While datalines.Count < WriteStart + PointsAverage
+                datalines.Add(New Text.StringBuilder().Insert(0, Separator, PadCount))
+            Loop
         End If
         'Loop is set up for copying data to clipboard
 
         For jj = 1 To PointsAverage 'use max # of points for the X-axis
             ' One text row is built per point index, up to the longest trace. The first graph's
             ' first trace creates each row, and the other traces and later graphs append to rows
-            ' that must already exist. With the header example, a data row reads
+            ' that exist, a longer later graph adding its extra rows first. With the header example, a data row reads
             ' "0<tab>5<tab><tab>0.5<tab>7".
             Dim Signleoutput As System.Text.StringBuilder = New Text.StringBuilder
             For ii = 1 To NumSeries
