@@ -518,6 +518,7 @@ Partial Module Graphics
                     ReturnValue = True
                 End If
             End With
+            dlg.Dispose()
         End If
 
         Return ReturnValue
@@ -628,6 +629,7 @@ Partial Module Graphics
                 graph.DrawImage(FirstImage, New Point(0, 0))
                 graph.DrawImage(SecondImage, New Point(FirstImage.Width + 1 + AdditionalBuffer, 0))
         End Select
+        graph.Dispose()
         Return combined
     End Function
     ''' <summary>
