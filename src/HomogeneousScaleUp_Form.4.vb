@@ -69,7 +69,7 @@ Partial Class HomogeneousScaleUp_Form
                 ' If there are no sizes or no types, the choice falls back to (User Specified) so
                 ' the diameter can be entered by hand.
                 If LocalResult = -1 Then
-                    CMB_Material.SelectedItem = CMB_Material.AFTListGetIndex("(User Specified)")
+                    CMB_Material.SelectedItem = CMB_Material.AFTList.Item(CMB_Material.AFTListGetIndex("(User Specified)"))
                 End If
             End If 'If CMB_Material.Text = "(User Specified)" Then
         End If
@@ -134,7 +134,7 @@ ERROR_HANDLER:
                     LocalResult = -1
                 End If
                 If LocalResult = -1 Then
-                    CMB_GraphPipeMaterial.SelectedItem = CMB_GraphPipeMaterial.AFTListGetIndex("(User Specified)")
+                    CMB_GraphPipeMaterial.SelectedItem = CMB_GraphPipeMaterial.AFTList.Item(CMB_GraphPipeMaterial.AFTListGetIndex("(User Specified)"))
                 End If
             End If ' If CMB_GraphPipeMaterial.Text = "(User Specified)" Then
         End If
