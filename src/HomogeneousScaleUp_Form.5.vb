@@ -352,9 +352,9 @@ Partial Friend Class HomogeneousScaleUp_Form
             ' 1.
             Dim NewSeriesIndex As Integer = .Series.Count - 1
             'LABEL (NAME) THE LAMINAR CROSS PLOT
-            If OPT_CrossPlotCorrelation_Power.Checked = True Then
+            If CHK_CrossPlotCorrelation.Checked = True And OPT_CrossPlotCorrelation_Power.Checked = True Then
                 .Series(NewSeriesIndex).Name = "Power Law"
-            ElseIf OPT_CrossPlotCorrelation_Bingham.Checked = True Then
+            ElseIf CHK_CrossPlotCorrelation.Checked = True And OPT_CrossPlotCorrelation_Bingham.Checked = True Then
                 CalculateBinghamPlasticGraphPoints(NumCrossPlotPoints, XData, YData)
 
                 .Series(NewSeriesIndex).Name = "Bingham Plastic"
@@ -433,7 +433,7 @@ Partial Friend Class HomogeneousScaleUp_Form
         For IndexPipe = 1 To MaxPipeIndex
             Found = False
             PipeDiameter = PipeObj(IndexPipe).IDFeet(diaChangeEnum.diaSolverReduced)
-            If PipeObj(IndexPipe).IDFeet(diaChangeEnum.diaSolverReduced) > 0 And NearRealNumbers(PipeObj(IndexPipe).IDFeet(diaChangeEnum.diaSolverReduced), UnscaledPipeID) Then
+            If PipeObj(IndexPipe).IDFeet(diaChangeEnum.diaSolverReduced) <= 0 Or NearRealNumbers(PipeObj(IndexPipe).IDFeet(diaChangeEnum.diaSolverReduced), UnscaledPipeID) Then
                 Found = True
             Else
                 For IndexDiameter = 1 To NumUniqueDiameters
