@@ -54,13 +54,13 @@ Partial Friend Class HomogeneousScaleUp_Form
                 ReDim Preserve Regime(NumPoints)
                 ReDim Preserve Velocity(NumPoints)
                 ReDim Preserve Jm(NumPoints)
-                'sort the data by flow - make sure to start with a high flow
+                'sort the data by flow - start with the lowest flow
                 Dim Indx(NumPoints) As Integer
                 Dim LoopCounter As Integer
                 For LoopCounter = 1 To NumPoints
                     Indx(LoopCounter) = LoopCounter
                 Next LoopCounter
-                CommonSort.SortSingleArrayWithIntegerDescending(x, Indx, NumPoints)
+                CommonSort.SortSingleArrayWithIntegerAscending(x, Indx, NumPoints)
                 Dim TempArray(NumPoints) As Single
                 For LoopCounter = 1 To NumPoints
                     TempArray(LoopCounter) = Velocity(Indx(LoopCounter))
