@@ -29,7 +29,7 @@ Partial Class HomogeneousScaleUp_Form
                 ' A value of 0 in the second Y column marks a laminar point.
                 If CInt(.NSLScaleData.YValue(DataPointIndex, 2)) = 0 Then
                     GRD_Data.set_TextMatrix(TableRowIndex, 3, "Laminar")
-                ElseIf CInt(.NSLScaleData.YValue(Flag, DataPointIndex)) = 0 Then
+                ElseIf CInt(.NSLScaleData.YValue(DataPointIndex, 2)) <> 0 Then
                     GRD_Data.set_TextMatrix(TableRowIndex, 3, "Turbulent")
                 End If
             Next DataPointIndex
@@ -500,6 +500,7 @@ ErrHandler:
 
         'open file and read off headings
         ImportFileHandle = FreeFile()
+        On Error GoTo ErrHandler
         FileOpen(ImportFileHandle, ImportFileName, OpenMode.Input, , OpenShare.Shared)
 
         If IgnoreFirstLine = True Then HeadingStr = LineInput(ImportFileHandle)
