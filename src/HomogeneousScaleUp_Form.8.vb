@@ -31,7 +31,7 @@ Partial Friend Class HomogeneousScaleUp_Form
             Exit Sub
         End If
         With CMB_GraphIDUnits
-            If Not String.IsNullOrEmpty(TXT_InnerDiameter.Text) Then
+            If Not String.IsNullOrEmpty(TXT_GraphID.Text) Then
                 If IsMSTSelected(CMB_GraphIDUnits) Then
                     LOC_NewUnits = .Text
                     LOC_OldUnits = CStr(.Tag)
