@@ -33,6 +33,11 @@ Friend Class IntegrationQuery_Form
                 ' NSections.
                 SectionIndex = PipeObj(PipeIndex).NSections
             Case "po"
+                ' The "Other Stations" heading has no station suffix and gives no total.
+                If Len(CStr(TVW_PipeSections.SelectedNode.Tag)) <= 7 Then
+                    TXT_Results.Text = ""
+                    Exit Sub
+                End If
                 SectionIndex = CShort(RightX(CStr(TVW_PipeSections.SelectedNode.Tag), 7))
         End Select
 		
@@ -225,13 +230,12 @@ Friend Class IntegrationQuery_Form
                             locNodeString = "po" & Format(Pipe, "0000")
                             node = AddNodeToTreeView(TVW_PipeSections, PipeNodeString, locNodeString, "Other Stations", -1, Nothing)
                             node.Tag = locNodeString
-                            ' For user-listed stations, the tag suffix is the position sub_i in
-                            ' the user list, while the label shows the station number stored at
-                            ' that position.
+                            ' For user-listed stations, both the tag suffix and the label show the
+                            ' station number stored at position sub_i in the user list.
                             For sub_i = 1 To PipeObj(Pipe).NumTransientOutputSections
                                 ' User stations outside 0..NSections get no node.
                                 If PipeObj(Pipe).TransientOutputSectionsUser(sub_i) >= 0 And PipeObj(Pipe).TransientOutputSectionsUser(sub_i) <= PipeObj(Pipe).NSections Then
-                                    SectionNodeString = locNodeString & "s" & sub_i
+                                    SectionNodeString = locNodeString & "s" & CStr(PipeObj(Pipe).TransientOutputSectionsUser(sub_i))
                                     node = AddNodeToTreeView(TVW_PipeSections, locNodeString, SectionNodeString, "Station " & CStr(PipeObj(Pipe).TransientOutputSectionsUser(sub_i)), -1, Nothing)
                                     node.Tag = SectionNodeString
                                 End If
@@ -249,6 +253,7 @@ Friend Class IntegrationQuery_Form
                 node.Tag = PipeNodeString
                 PipeNodeString = "px0001"
                 node = .Nodes.Add(PipeNodeString, "  (See Pipe Sectioning and")
+                node.Tag = PipeNodeString
                 node = .Nodes.Add(PipeNodeString, "   Output in Analysis Setup)")
                 node.Tag = PipeNodeString
             End If
