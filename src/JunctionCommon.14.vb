@@ -399,6 +399,7 @@ Partial Friend Class JunctionCommon
         ReDim Preserve mvarErrorArray(mvarNumErrorArray)
         'UPGRADE_WARNING: Couldn't resolve default property of object NewErrorString. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
         mvarErrorArray(mvarNumErrorArray) = NewErrorString
+        ReturnString = mvarErrorArray(mvarNumErrorArray)
 
         Return ReturnString
     End Function
@@ -557,10 +558,10 @@ Partial Friend Class JunctionCommon
                 RemoveAllPipes()
 
 
-                ' For type 7 all three slots are copied. Since JctType was just copied and the
+                ' For types 7 and 27 all three slots are copied. Since JctType was just copied and the
                 ' slots were cleared, an empty slot's 0 tag matches an empty slot here, and
                 ' AddPipe returns 1 without adding it.
-                If .JctType = 7 Then
+                If .JctType = 7 Or .JctType = 27 Then
                     pipeStartIdx = 1
                     pipeEndIdx = 3
                 Else
