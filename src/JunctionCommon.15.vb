@@ -447,7 +447,7 @@ Partial Friend Class JunctionCommon
         ReDim mvarPropDefString(mvarNumPropDefs)
         ReDim mvarPropDefStatus(mvarNumPropDefs)
 
-        Call mvarInternalType.GetPropertyDefinedString(-2, 0, False, "")
+        If Not mvarInternalType Is Nothing Then Call mvarInternalType.GetPropertyDefinedString(-2, 0, False, "")
 
         If Not JctType = GlobalDeclarations.JctTypeEnum.JctTank Then
             'OK.  Add elevation first for JT components
