@@ -49,8 +49,8 @@ Partial Friend Class JunctionCommon
                             Case transJctOutEnum.transJctOutPumpSpeed '         = 46 'Pump
                                 ' ObjType is not tested here. On a pump, any record with code 6
                                 ' matches, whether it came from a pump summary or a junction
-                                ' record. The same holds for the other pump cases and for the
-                                ' valve Cv, Kv and K cases that follow.
+                                ' record. The same holds for the pump DH case and the valve Kv and K
+                                ' cases that follow.
                                 If (.Parameter = 6) And JctType = ctPump Then  'DA_PARAM_PumpSpeed = 6 : Both type pump summary And type junction
                                     mvarMatch = True
                                     mvarValue = .Value * Convert_To_Decimal(.Units)
@@ -58,7 +58,7 @@ Partial Friend Class JunctionCommon
                             ' Both pump DP graphs, friction and total, take the same code 3 limit,
                             ' so a pump DP limit shows on each of them.
                             Case transJctOutEnum.transJctOutPumpDPFriction, transJctOutEnum.transJctOutPumpDPTotal '= 47  'Pump
-                                If (.Parameter = 3) And JctType = ctPump Then ' pumps has DP total but not type=friction 
+                                If .ObjType = objtypesEnum.objtypePumpSummary AndAlso (.Parameter = 3) And JctType = ctPump Then ' pumps has DP total but not type=friction 
                                     mvarMatch = True
                                     mvarValue = .Value * Convert_To_psid(.Units)
                                 End If
@@ -68,24 +68,24 @@ Partial Friend Class JunctionCommon
                                     mvarValue = .Value * Convert_To_Feet(.Units)
                                 End If
                             Case transJctOutEnum.transJctOutValveCv '            = 49    'Valve
-                                If .Parameter = 7 And JctType = ctValve Then
+                                If .ObjType = objtypesEnum.objtypeValveSummary AndAlso .Parameter = 7 And JctType = ctValve Then
                                     mvarMatch = True
                                     ' Cv limits are listed as entered, with no unit conversion.
                                     ' The same holds for the other three valve Cv cases.
                                     mvarValue = .Value
                                 End If
                             Case transJctOutEnum.transJctOutControlValveCv '     = 50    'ControlValve
-                                If .Parameter = 7 And JctType = ctControlValve Then
+                                If .ObjType = objtypesEnum.objtypeValveSummary AndAlso .Parameter = 7 And JctType = ctControlValve Then
                                     mvarMatch = True
                                     mvarValue = .Value
                                 End If
                             Case transJctOutEnum.transJctOutCheckValveCv '       = 51    'CheckValue
-                                If .Parameter = 7 And JctType = ctCheckValve Then
+                                If .ObjType = objtypesEnum.objtypeValveSummary AndAlso .Parameter = 7 And JctType = ctCheckValve Then
                                     mvarMatch = True
                                     mvarValue = .Value
                                 End If
                             Case transJctOutEnum.transJctOutReliefValveCv '      = 52
-                                If .Parameter = 7 And JctType = ctReliefValve Then
+                                If .ObjType = objtypesEnum.objtypeValveSummary AndAlso .Parameter = 7 And JctType = ctReliefValve Then
                                     mvarMatch = True
                                     mvarValue = .Value
                                 End If
