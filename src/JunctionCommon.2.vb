@@ -405,6 +405,7 @@ Partial Friend Class JunctionCommon
                 Next PipeIndex
 
                 'update all assoc, elev, and assign elev' tags
+                Cmp2Index = mvarNumber
                 For JunctionIndex = 1 To MaxJctIndex
                     With JctObj(JunctionIndex).SpecificJunctionType
                         If .JctHasEvents Then
