@@ -102,6 +102,7 @@ Partial Friend Class JunctionCommon
 			.AutoSizeCols(2, 2, 20)
 			.AutoSizeCols(3, .Cols - 1, 5)
 		End With
+		FillEditGrid = True
 		
 	End Function
 	
