@@ -145,7 +145,7 @@ Partial Friend Class JunctionCommon
 											' The ratio is only updated when the pipe's diaInput
 											' scaling factor is nonzero. Valves and regulators
 											' always keep 1.
-											If PipeObj(pipeIndex).ScalingFactor(diaChangeEnum.diaInput) Then JctAreaToPipeArea = PipeObj(pipeIndex).Area(diaChangeEnum.diaSolverReduced) / PipeArea
+											If PipeObj(pipeIndex).ScalingFactor(diaChangeEnum.diaInput) Then JctAreaToPipeArea = PipeObj(pipeIndex).Area(diaChangeEnum.diaSolver) / PipeArea
 									End Select
 								End If
 
