@@ -570,6 +570,8 @@ Partial Friend Class AirValve_Form
                 JumpForm.Close()
                 SelectObjectGraphics(CurrentJctIndex, False)
                 New_JctLoad()
+                FullBuildStringUponFormEntry = FormJctObj.BuildData(False, False)
+                OutputDependentBuildStringUponEntry = FormJctObj.BuildData(False, True)
                 JumpToPipeIndex = 0
                 JumpToJctIndex = 0
             Else

@@ -682,6 +682,8 @@ Partial Friend Class AssignedFlow_Form
                 'Deals with Copy a Jct to Final or local transient editing form
 
                 Call New_JctLoad()
+                FullBuildStringUponFormEntry = FormJctObj.BuildData(False, False)
+                OutputDependentBuildStringUponEntry = FormJctObj.BuildData(False, True)
                 JumpToPipeIndex = 0
                 JumpToJctIndex = 0
             Else

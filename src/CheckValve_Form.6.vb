@@ -89,6 +89,8 @@ Partial Friend Class CheckValve_Form
                 FORMInput.JumpToJctIndex = CurrentJctIndex
                 SelectObjectGraphics(CurrentJctIndex)
                 Call New_JctLoad()
+                FullBuildStringUponFormEntry = FormJctObj.BuildData(False, False)
+                OutputDependentBuildStringUponEntry = FormJctObj.BuildData(False, True)
                 JumpToPipeIndex = 0
                 JumpToJctIndex = 0
             Else

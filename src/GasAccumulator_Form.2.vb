@@ -557,6 +557,8 @@ ErrorHandler:
                 FORMInput.JumpToJctIndex = CurrentJctIndex
                 Call SelectObjectGraphics(CurrentJctIndex, False)
                 Call New_JctLoad()
+                FullBuildStringUponFormEntry = FormJctObj.BuildData(False, False)
+                OutputDependentBuildStringUponEntry = FormJctObj.BuildData(False, True)
                 JumpToPipeIndex = 0 : JumpToJctIndex = 0 'Reset
             Else
                 JumpToJctIndex = JumpDialog.JumpToJctIndex : JumpToPipeIndex = JumpDialog.JumpToPipeIndex        'Pick up Values for OtherType JumpDialog 

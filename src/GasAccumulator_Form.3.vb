@@ -281,9 +281,8 @@ Partial Friend Class GasAccumulator_Form
 
 				ColorChoice = GetHighlightColor()
 				ColorChoiceLabel = ColorChoice
-				' The needed-pipes label shows only for an existing junction with fewer than two
-				' pipe grid rows.
-				If GRD_PipeData.Rows < 2 And CurrentJctIndex > 0 Then LBL_NeededPipes.Visible = True
+				' The needed-pipes label shows only for an existing junction with no connected pipes.
+				If FormJctObj.NumberOfPipes < 1 And CurrentJctIndex > 0 Then LBL_NeededPipes.Visible = True
 
 				If OPT_KnownGasPressure.Checked Then TXT_KnownInitialPressure.BackColor = ColorChoice
 				If OPT_GasVolume_ActualInitial.Checked Then

@@ -480,6 +480,7 @@ Partial Friend Class GasAccumulator_Form
         ' from the junction's own alert list, which is indexed from 1.
         frmDAMgr = New DesignAlertMgr_Form With {.HideObjectList = True}
         frmDAMgr.ShowDialog(Me)
+        frmDAMgr.Dispose()
         DesignAlertMgr.FillDesignAlertCheckedList(LST_DesignAlerts, 1, False)
         ' When CurrentJctIndex is 0 or below there is no junction to read from, and the list is
         ' left unchecked.

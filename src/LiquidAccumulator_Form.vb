@@ -515,7 +515,7 @@ Friend Class LiquidAccumulator_Form
         TXT_Notes.Text = ""
         Call CheckNotesOnTab(TAB_Notes, TXT_Notes.Text)
     End Sub
-    Private Sub TXT_Notes_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TXT_Notes.Click
+    Private Sub TXT_Notes_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TXT_Notes.Leave
         Call CheckNotesOnTab(TAB_Notes, TXT_Notes.Text)
     End Sub
     Private Sub BTN_Help_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles BTN_Help.Click
@@ -533,6 +533,7 @@ Friend Class LiquidAccumulator_Form
         If Not UnloadJctData() Then
             JumpToJctIndex = 0
             JumpToPipeIndex = 0
+            FindObjForm.Dispose()
             Exit Sub
         End If
         OldJctIndex = CurrentJctIndex
@@ -568,6 +569,8 @@ Friend Class LiquidAccumulator_Form
                 FORMInput.JumpToJctIndex = CurrentJctIndex
                 Call SelectObjectGraphics(CurrentJctIndex, False)
                 Call New_JctLoad()
+                FullBuildStringUponFormEntry = FormJctObj.BuildData(False, False)
+                OutputDependentBuildStringUponEntry = FormJctObj.BuildData(False, True)
                 JumpToPipeIndex = 0
                 JumpToJctIndex = 0
             Else
@@ -588,6 +591,7 @@ Friend Class LiquidAccumulator_Form
             DialogResult = DialogResult.OK
             Me.Close()
         End If
+        FindObjForm.Dispose()
 
     End Sub
 
@@ -628,7 +632,7 @@ Friend Class LiquidAccumulator_Form
         If Not LoadFlag And CMB_CustomList.Text = "What is this?" Then
             AFTHelp(HelpEnum.Adding_Custom_Junction_Data_to_the_Component_Database).OpenHelpFile()
             LoadFlag = True
-            Call LoadCustomData(CMB_CustomList, 5)
+            Call LoadCustomData(CMB_CustomList, 23)
             LoadFlag = False
             Exit Sub
         End If
@@ -833,9 +837,9 @@ Friend Class LiquidAccumulator_Form
                 HighlightColor = GetHighlightColor()
                 HighlightControlColor = HighlightColor
                 'highlight on
-                If GRD_PipeData.Rows < 2 And CurrentJctIndex > 0 Then
-                    ' The missing-pipe warning shows only for a real junction whose grid has no
-                    ' data row.
+                If FormJctObj.NumberOfPipes < 1 And CurrentJctIndex > 0 Then
+                    ' The missing-pipe warning shows only for a real junction with no connected
+                    ' pipes.
                     LBL_NeededPipes.Visible = True
                 End If
             Else
@@ -1294,6 +1298,7 @@ Friend Class LiquidAccumulator_Form
         DAMgr = New DesignAlertMgr_Form
         DAMgr.HideObjectList = True
         DAMgr.ShowDialog(Me)
+        DAMgr.Dispose()
         DesignAlertMgr.FillDesignAlertCheckedList(LST_DesignAlerts, 1, False)
         'check the boxes in the list control that were checked at start of show dialog
         If CurrentJctIndex > 0 Then

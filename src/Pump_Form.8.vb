@@ -596,6 +596,8 @@ SkipVariableDensity:
                         FORMInput.JumpToJctIndex = CurrentJctIndex
                         SelectObjectGraphics(CurrentJctIndex, False)
                         New_JctLoad()
+                        FullBuildStringUponFormEntry = FormJctObj.BuildData(False, False)
+                        OutputDependentBuildStringUponEntry = FormJctObj.BuildData(False, True)
                         JumpToPipeIndex = 0
                         JumpToJctIndex = 0
                         FindObjForm.Dispose()

@@ -281,6 +281,8 @@ Partial Friend Class SurgeTank_Form
                     FORMInput.JumpToJctIndex = CurrentJctIndex
                     SelectObjectGraphics(CurrentJctIndex)
                     New_JctLoad()
+                    FullBuildStringUponFormEntry = FormJctObj.BuildData(False, False)
+                    OutputDependentBuildStringUponEntry = FormJctObj.BuildData(False, True)
                     JumpToPipeIndex = 0
                     JumpToJctIndex = 0
                 Else

@@ -65,9 +65,9 @@ Partial Friend Class SurgeTank_Form
             If HighlightOn Then
                 Ctrl1 = GetHighlightColor()
                 Ctrl2 = Ctrl1
-                ' The needed-pipes note appears only when the pipe grid has fewer than two rows
+                ' The needed-pipes note appears only when the junction has no connected pipes
                 ' and the form holds a junction index above zero.
-                If GRD_PipeData.Rows < 2 And CurrentJctIndex > 0 Then
+                If FormJctObj.NumberOfPipes < 1 And CurrentJctIndex > 0 Then
                     LBL_NeededPipes.Visible = True
                 End If
             Else

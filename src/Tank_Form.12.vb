@@ -489,7 +489,7 @@ Partial Friend Class Tank_Form
         ' End of fix for defect 559
 
         SuppressClearOutput = True
-        ' Both build strings are captured once, on entry, as the baseline for detecting later
+        ' Both build strings are captured on entry and on a jump, as the baseline for detecting later
         ' changes. The second one leaves out parts such as transients that do not affect output.
         FullBuildStringUponFormEntry = FormJctObj.BuildData(, False)
         OutputDependentBuildStringUponEntry = FormJctObj.BuildData(, True) ' The build string, except for certain parts like transients, that is needed to see if there is a change in the output data.

@@ -180,6 +180,8 @@ Partial Friend Class Tank_Form
                 FORMInput.JumpToJctIndex = CurrentJctIndex
                 SelectObjectGraphics(CurrentJctIndex, (False))
                 New_JctLoad()
+                FullBuildStringUponFormEntry = FormJctObj.BuildData(False, False)
+                OutputDependentBuildStringUponEntry = FormJctObj.BuildData(False, True)
                 JumpToPipeIndex = 0
                 JumpToJctIndex = 0
             Else

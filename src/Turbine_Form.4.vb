@@ -75,6 +75,8 @@ Partial Friend Class Turbine_Form
                     CurrentJctIndex = f.JumpToJctIndex : FORMInput.JumpToJctIndex = CurrentJctIndex
                     SelectObjectGraphics(CurrentJctIndex, False)
                     New_JctLoad()
+                    FullBuildStringUponFormEntry = FormJctObj.BuildData(False, False)
+                    OutputDependentBuildStringUponEntry = FormJctObj.BuildData(False, True)
                     JumpToPipeIndex = 0 : JumpToJctIndex = 0
                 Else
                     JumpToJctIndex = f.JumpToJctIndex

@@ -482,6 +482,8 @@ Partial Friend Class VolumeBalance_Form
 					GlobalDeclarations.FORMInput.JumpToJctIndex = CurrentJctIndex
 					Call Workspace_Mod.SelectObjectGraphics(CurrentJctIndex, IconJump)
 					Call New_JctLoad()
+					FullBuildStringUponFormEntry = FormJctObj.BuildData(False, False)
+					OutputDependentBuildStringUponEntry = FormJctObj.BuildData(False, True)
 					JumpToPipeIndex = 0
 					JumpToJctIndex = 0
 				Else
