@@ -57,6 +57,7 @@ Partial Module ModelData_Mod
           .BackColor = System.Drawing.SystemColors.Control
         End With
         FORMInput.TAB_MDPipes.TabPages.Add(TempTabPage)
+        PipeInputTabExists = True
         FORMInput.GRD_PipeElevation.Visible = True
       ElseIf Not MDPref.PipeElevStyle = CommonConstants.dontshowElev And PipeInputTabExists Then
         FORMInput.GRD_PipeElevation.Visible = True
@@ -71,7 +72,6 @@ Partial Module ModelData_Mod
       .InitAFTGrid(FORMInput.Name, True)
 
       'Fill or hide pipe elevations
-      If EXE_Mode Then Exit Sub
 
       For PipeIndex = 1 To MaxPipeIndex
         ' The sorted list is zero-based and must hold at least MaxPipeIndex entries.
@@ -258,7 +258,7 @@ Partial Module ModelData_Mod
           PipeIndex2 = PipeIndexFromTag(System.Math.Abs(.PipeNumber(2)))
           If .PipeNumber(1) < 0 And .PipeNumber(2) > 0 Then 'allows direction from 1 to 2
             PipeIndex1 = PipeIndexFromTag(System.Math.Abs(.PipeNumber(2)))
-            PipeIndex2 = PipeIndexFromTag(.PipeNumber(1))
+            PipeIndex2 = PipeIndexFromTag(System.Math.Abs(.PipeNumber(1)))
           Else
             PipeIndex1 = PipeIndexFromTag(.PipeNumber(1))
             PipeIndex2 = PipeIndexFromTag(System.Math.Abs(.PipeNumber(2)))
