@@ -95,8 +95,8 @@ Partial Module ModelData_Mod
             For iType = StartingType To EndingType
                 If (IsJctTypeValidForApp(iType)) Then
                     If (IsAtleastOneShown(iType, 2)) Then
-                        ' A grid with one column or fewer holds no data, so its tab is dropped.
-                        If FORMInput.GRDLST_JunctionInput(iType).Cols > 1 Then
+                        ' A grid with one column or fewer, or no data rows, holds no data, so its tab is dropped.
+                        If FORMInput.GRDLST_JunctionInput(iType).Cols > 1 And FORMInput.GRDLST_JunctionInput(iType).Rows > 1 Then
                             If MDPref.DataChangeType > 0 And MDPref.MDDisplayType = ComponentData.MDDisplayTypeEnum.mddisplaytypeAncentors Then
                                 ShowDataChangesOnGrid(FORMInput.GRDLST_JunctionInput(iType), 0, Nothing)
                             End If
@@ -292,10 +292,12 @@ Partial Module ModelData_Mod
                                 ' lookups are A, then A+sep+B, then A+sep+B+sep+C.
                                 ScenarioValue = ScenarioValue & ScenarioMgr.ScenarioPathSeparator & StringFieldData
                             Loop
-                            LocalGrid.RowData(NumComponents) = CurJct
-                            LocalGrid.Select(NumComponents, 0, NumComponents, LocalGrid.Cols - 1)
+                            If ObjThereInScenario Then
+                                LocalGrid.RowData(NumComponents) = CurJct
+                                LocalGrid.Select(NumComponents, 0, NumComponents, LocalGrid.Cols - 1)
 
-                            LocalGrid.DrawBottomBorder(NumComponents, 0, NumComponents, LocalGrid.Cols - 1, 1)
+                                LocalGrid.DrawBottomBorder(NumComponents, 0, NumComponents, LocalGrid.Cols - 1, 1)
+                            End If
                     End Select
                 End If
             End If
