@@ -225,7 +225,7 @@ Partial Module ModelData_Mod
                     Case "Valve_Summary"
                         .GRDLST_Summary(3).Visible = True
                     Case "Steady_Solution_Balance_Summary"
-                        .GRDLST_Summary(3).Visible = True
+                        .GRDLST_Summary(5).Visible = True
                     Case "Reservoir_Summary"
                         .GRDLST_Summary(7).Visible = True
                     Case "Junction_Deltas"
@@ -312,8 +312,8 @@ Partial Module ModelData_Mod
         ' JctType 0 means autosize the grid of every junction tab, each found through its page
         ' Tag. Otherwise JctType is used as the grid number itself.
         If JctType = 0 Then
-            JType = 1
-            LastJType = FORMInput.TAB_MDJunctions.TabPages.Count
+            JType = 0
+            LastJType = FORMInput.TAB_MDJunctions.TabPages.Count - 1
         Else
             JType = JctType
             LastJType = JctType
