@@ -95,7 +95,7 @@ Partial Module ModelData_Mod
 		Next j
 
 		Call Sort_String_Array(PipeInfo, MaxPipeIndex)
-		Call SortStringArrayWithIntegerDescending(ChangedPipeStr, PipeID, MaxPipeIndex)
+		Array.Sort(ChangedPipeStr, PipeID, 1, MaxPipeIndex)
 
 		'Get rid of duplicate strings
 		For i = MaxPipeIndex To 2 Step -1
@@ -103,7 +103,7 @@ Partial Module ModelData_Mod
 			If (ChangedPipeStr(i) = ChangedPipeStr(i - 1)) Then ChangedPipeStr(i) = "zzzzzzzzzzz"
 		Next i
 		Call Sort_String_Array(PipeInfo, MaxPipeIndex)
-		Call SortStringArrayWithIntegerDescending(ChangedPipeStr, PipeID, MaxPipeIndex)
+		Array.Sort(ChangedPipeStr, PipeID, 1, MaxPipeIndex)
 
 		'First Get the total number of pipe types and total number of changed pipe id's
 		i = 1
@@ -128,15 +128,15 @@ Partial Module ModelData_Mod
 		' j and k advance together, so PipeID(k) is the pipe behind ChangedPipeStr(j).
 		Do While (ChangedPipeStr(j) <> "zzzzzzzzzzz")
 			k = k + 1
-			If (j >= MaxPipeIndex) Then
-				j = MaxPipeIndex + 1
-				GoTo 5555
-			End If
 			m = PipeID(k)
 			ChangedPipeIndex(j) = m
 			' IDFeet times 12 gives inches. The value is only used as a sort key for the
 			' diameter groups.
 			PipeDiaFt(j) = PipeObj(m).IDFeet(diaChangeEnum.diaInput) * 12
+			If (j >= MaxPipeIndex) Then
+				j = MaxPipeIndex + 1
+				GoTo 5555
+			End If
 			j = j + 1
 		Loop
 5555:
@@ -218,7 +218,7 @@ Partial Module ModelData_Mod
 				For i = 1 To MaxPipeIndex
 
 					m = Temp(i)
-					If (ChangedPipeStr(j) = ToSTR(PipeObj(m).ID) & " " & PipeObj(m).IDUnits) Then
+					If (PipeObj(m).Material = "None" AndAlso ChangedPipeStr(j) = ToSTR(PipeObj(m).ID) & " " & PipeObj(m).IDUnits) Then
 
 						k = k + 1
 						SortedPipeStr(k) = ToSTR(PipeObj(m).LengthTotal) & " " & PipeObj(m).LengthUnits
