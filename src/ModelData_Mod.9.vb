@@ -31,7 +31,7 @@ Partial Module ModelData_Mod
 			If String.IsNullOrEmpty(InfoString(i)) Then
 				LocalList.Items.Add(" ")
 				Count = 1
-			ElseIf InfoString(i) = InfoString(i + 1) Then 
+			ElseIf i < InfoIndex AndAlso InfoString(i) = InfoString(i + 1) Then 
 				Count = Count + 1
 			Else 
 				LocalList.Items.Add(vbTab & InfoString(i) & vbTab & Str(Count).Trim)
