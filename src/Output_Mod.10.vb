@@ -411,6 +411,7 @@ Partial Module Output_Mod
 
         ' True means the dialog was accepted and every group was processed without an exception.
         ' It says nothing about the value of CheckResult.
+        UnitsForm.Dispose()
         Return AllOK
     End Function
 
@@ -560,7 +561,7 @@ Partial Module Output_Mod
                 .HeaderTextENGLISH = "Cost/Value"
                 .VRTextENGLISH = "Cost="
                 .DescriptionTextENGLISH = "Cost or value of the pipe. Preferred units will be used."
-                .OutputGroup = OutputParamGroupEnum.OutParmGroupFracLiquid
+                .OutputGroup = OutputParamGroupEnum.OutParmGroupCostValue
             End With
 
             With PipeOutputParams(169)
