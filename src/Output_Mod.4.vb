@@ -190,7 +190,7 @@ Partial Module Output_Mod
 
         T2 = LocalTab
         With T2
-            For i = 1 To .TabPages.Count
+            For i = 0 To .TabPages.Count - 1
                 If Not String.IsNullOrEmpty(TabKey) Then
                     ' Option Compare Text makes this comparison case-insensitive.
                     If .TabPages(i).Text = TabKey Then
