@@ -525,7 +525,8 @@ ErrHand:
                 ' The sign of UpJct and DownJct carries the in/out side, so only the magnitude is
                 ' replaced and the sign is kept.
                 JctDeltas(d).UpJct = NewTagValue * System.Math.Sign(JctDeltas(d).UpJct)
-            ElseIf System.Math.Abs(JctDeltas(d).DownJct) = OldTagValue Then 
+            End If
+            If System.Math.Abs(JctDeltas(d).DownJct) = OldTagValue Then
                 JctDeltas(d).DownJct = NewTagValue * System.Math.Sign(JctDeltas(d).DownJct)
             End If
         Next 'd

@@ -79,12 +79,12 @@ Partial Friend Class Scenario
 
         For JctIndex = 1 To Me.NumScenarioJctDeltas
             ' The sign of UpJct or DownJct is kept and only its magnitude is matched. For example,
-            ' -12 with an old tag of 12 and a new tag of 40 becomes -40. Because of ElseIf,
-            ' DownJct is not checked for a delta whose UpJct matched.
+            ' -12 with an old tag of 12 and a new tag of 40 becomes -40.
             If System.Math.Abs(Me.ScenarioJctDeltas(JctIndex).UpJct) = OldTagValue Then
                 Me.ScenarioJctDeltas(JctIndex).UpJct = NewTagValue * System.Math.Sign(Me.ScenarioJctDeltas(JctIndex).UpJct)
 
-            ElseIf System.Math.Abs(Me.ScenarioJctDeltas(JctIndex).DownJct) = OldTagValue Then
+            End If
+            If System.Math.Abs(Me.ScenarioJctDeltas(JctIndex).DownJct) = OldTagValue Then
                 Me.ScenarioJctDeltas(JctIndex).DownJct = NewTagValue * System.Math.Sign(Me.ScenarioJctDeltas(JctIndex).DownJct)
 
             End If
