@@ -40,6 +40,8 @@ Partial Module Output_Mod
         If EXE_Mode = True Then
             'ignore the error
             On Error Resume Next
+        Else
+            On Error GoTo ExportOutputError
         End If
 
         ActiveFormType = FORMMDI.PrimaryWindowActive
@@ -309,6 +311,12 @@ Skip1:          'the Warnings tab is skipped when there are no warnings
         TabListBox = Nothing 'Release
 
         FileClose(TempFile)
+        Exit Sub
+
+ExportOutputError:
+        Dim ExportError As Exception = Err.GetException()
+        FileClose(TempFile)
+        Throw ExportError
 
     End Sub
 
@@ -623,7 +631,10 @@ Skip1:          'the Warnings tab is skipped when there are no warnings
         Dim TempStruct As OutputParameter = PipeOutputParams(Index)
         ' UnitType -1 marks a parameter without a unit list, and then nothing is loaded into the
         ' combo.
-        If TempStruct.UnitType = -1 Then Exit Sub
+        If TempStruct.UnitType = -1 Then
+            Combo.BindEnd()
+            Exit Sub
+        End If
         LoadUnitsInCombo(Combo, TempStruct.UnitType)
 
         Combo.BindEnd()
@@ -670,7 +681,10 @@ Skip1:          'the Warnings tab is skipped when there are no warnings
 
         Dim TempStruct As OutputParameter = PipeTransOutputParams(Index)
         ' UnitType -1 marks a transient parameter without a unit list, and then nothing is loaded.
-        If TempStruct.UnitType = -1 Then Exit Sub
+        If TempStruct.UnitType = -1 Then
+            Combo.BindEnd()
+            Exit Sub
+        End If
         LoadUnitsInCombo(Combo, TempStruct.UnitType)
 
         Combo.BindEnd()
@@ -695,7 +709,10 @@ Skip1:          'the Warnings tab is skipped when there are no warnings
         Combo.BindStart()
 
         Dim TempStruct As OutputParameter = JctOutputParams(Index)
-        If TempStruct.UnitType = -1 Then Exit Sub
+        If TempStruct.UnitType = -1 Then
+            Combo.BindEnd()
+            Exit Sub
+        End If
         LoadUnitsInCombo(Combo, TempStruct.UnitType)
 
         ' Here the selection is made before BindEnd, whereas the pipe loaders make it after.
