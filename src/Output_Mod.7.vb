@@ -4034,7 +4034,7 @@ LoopTopS1:
                         .VRText = "Cv = "
                         .Description = "Volumetric concentration of slurry in the pipe"
                         .UnitType = UnitTypeEnum.unitsFraction
-                        .AppDefault = 2
+                        .AppDefault = 0
 
                     Case SlurryCON.SCMASS
                         .OutputCtrlName = "Concentration Mass"
@@ -4642,7 +4642,7 @@ LoopTopS1:
                         .OutputCtrlName = "Density Homogeneous"
                         TempString = "Rho Hom."
                         .SetHeaderText(TempString)
-                        .VRText = "Rho Het. = "
+                        .VRText = "Rho Hom. = "
                         .Description = "For Wasp-Durand only. Density for homogeneous component slurry only."
                         .UsesUnits = True
                         .UnitType = UnitTypeEnum.unitsDensity
