@@ -246,6 +246,12 @@ Partial Module Output_Mod
             Case objtypesEnum.objtypePipeInternal
                 ii = GetOutputParameterOrder(objtypesEnum.objtypePipeInternal, CheckParamID)
                 If ii > 0 Then GetOutputUnitsForType = OutputData.DisplayOrderPipeInternal(ii).OutputDisplayUnits
+            Case objtypesEnum.objtypeSlurryOutput
+                ii = GetOutputParameterOrder(objtypesEnum.objtypeSlurryOutput, CheckParamID)
+                If ii > 0 Then GetOutputUnitsForType = OutputData.DisplayOrderSlurry(ii).OutputDisplayUnits
+            Case objtypesEnum.objtypeSlurryTransient
+                ii = GetOutputParameterOrder(objtypesEnum.objtypeSlurryTransient, CheckParamID)
+                If ii > 0 Then GetOutputUnitsForType = OutputData.DisplayOrderSlurryTrans(ii).OutputDisplayUnits
             Case objtypesEnum.objtypeForceSet
                 ii = GetOutputParameterOrder(objtypesEnum.objtypeForceSet, CheckParamID)
                 If ii > 0 Then GetOutputUnitsForType = OutputData.DisplayOrderForceSum(ii).OutputDisplayUnits
