@@ -514,6 +514,9 @@ Public Class PFAPanel_UC
         ' Indices 1..N match the array layout filled above.
         For I = 1 To ScenarioCreated
 
+            ' Return to the parent so each child is created directly under it
+            If I > 1 Then Call ScenarioMgr.LoadNewScenario(ParentScenarioName, False, False)
+
             Select Case JctObj(ModelJunctionIndex).JctType
                 Case JunctionType.branch
                     ' Each pass starts from an empty curve that keeps the original units and has a
