@@ -958,6 +958,7 @@ Module PFA_Mod
 
         GlobalDeclarations.TransOutFile.OpenFile(False, -1, False, False)
 
+        Try
         For myPipeIndex As Integer = 0 To myPipeList.Count - 1
 
             Dim id As Integer = PipeIndexFromTag(myPipeList(myPipeIndex))
@@ -1099,7 +1100,9 @@ Module PFA_Mod
 
         Next
 
-        GlobalDeclarations.TransOutFile.CloseFile(False)
+        Finally
+            GlobalDeclarations.TransOutFile.CloseFile(False)
+        End Try
 
         If ComponentData.PFAParameters.PFAPulseSource = ComponentData.PFAPulseSourceEnum.PFAPulseSourcePDPump Then
 
@@ -2020,8 +2023,11 @@ Module PFA_Mod
                 If highestPressureAPIViolationForASection.violatedAPILimitation = True Then
                     numViolations = numViolations + 1
                     ' The list is keyed by percentage of the limit, so it runs from mildest to
-                    ' worst. Two sections with exactly the same percentage make Add throw.
-                    maxPressureDataListOrderedByMostServereViolation.Add(highestPressureAPIViolationForASection.maxPercentOfLimit, highestPressureAPIViolationForASection)
+                    ' worst. A section with exactly the same percentage as one already listed is
+                    ' counted but not listed.
+                    If Not maxPressureDataListOrderedByMostServereViolation.ContainsKey(highestPressureAPIViolationForASection.maxPercentOfLimit) Then
+                        maxPressureDataListOrderedByMostServereViolation.Add(highestPressureAPIViolationForASection.maxPercentOfLimit, highestPressureAPIViolationForASection)
+                    End If
                 End If
 
             Next k
@@ -2179,7 +2185,7 @@ Module PFA_Mod
             PressureAmpLimit = Tlim / Math.Sqrt(d2)
             ' The limit is computed in psia and scaled by the size of one psia in the target
             ' units.
-            PressureAmpLimit = PressureAmpLimit * Units_Mod.ConvertPressure(1, "psia", units, -1)
+            PressureAmpLimit = PressureAmpLimit * (Units_Mod.ConvertPressure(1, "psia", units, -1) - Units_Mod.ConvertPressure(0, "psia", units, -1))
             freq.Add(speed)
             PressureLimit.Add(PressureAmpLimit)
 
