@@ -108,9 +108,11 @@ Friend Class LiquidAccumulator
                         Case jctliqaccumlistItems.jctliqaccumlistElasticity
                             Elasticity = .Elasticity
                             ElasticityUnits = .ElasticityUnits
+                            CopyJctTypeDataFromGrid = True
                         Case jctliqaccumlistItems.jctliqaccumlistInitialVolume
                             InitialVolume = .InitialVolume
                             InitialVolumeUnits = .InitialVolumeUnits
+                            CopyJctTypeDataFromGrid = True
                     End Select
                 End If
             Next i
