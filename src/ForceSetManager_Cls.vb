@@ -1002,9 +1002,9 @@ Friend Class ForceSetManager_Cls
         BigR = (A1 / 3.1415927) ^ 0.5
         LittleR = (A2 / 3.1415927) ^ 0.5
 
-        ' The closed form reads P1Arg and P2Arg as passed, not the reordered P1 and P2.
+        ' The closed form uses the reordered P1 and P2.
         If IntegrationMethod = 0 Then
-            Return (3.1415927 * P2Arg * (BigR ^ 2 - LittleR ^ 2) + 0.8377580533333333 * (P1Arg - P2Arg) * (3 * BigR + 2 * LittleR) * (BigR - LittleR)) / 0.0069444438888889
+            Return (3.1415927 * P2 * (BigR ^ 2 - LittleR ^ 2) + 0.8377580533333333 * (P1 - P2) * (3 * BigR + 2 * LittleR) * (BigR - LittleR)) / 0.0069444438888889
         End If
 
         CurrentP = P1
