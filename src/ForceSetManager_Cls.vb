@@ -1523,7 +1523,7 @@ Friend Class ForceSetManager_Cls
                                                 If ComponentData.TransientControl.TransientFrictionModel = transientFrictionModelEnum.FixedSteady Then
                                                     CurrentFlowPathPipeArray(k).FrictiondPArray(i) = CurrentFlowPathPipeArray(k).FrictiondPArray(i) - ToPipeFudgeFactor * CurrentFlowPathPipeArray(k).PipeResistance(CurrentPipeSectionIndex) * CurrentMomentumArray(i) * Math.Abs(CurrentMomentumArray(i))
                                                     If WriteToForceCalcFile Then
-                                                        WriteDetails(i) = WriteDetails(i) & ",mdot" & CurrentPipeSectionIndex.ToString & "=" & CurrentMomentumArray(i).ToString & ",R=" & CurrentFlowPathPipeArray(k).PipeResistance(CurrentPipeSectionIndex + 1).ToString
+                                                        WriteDetails(i) = WriteDetails(i) & ",mdot" & CurrentPipeSectionIndex.ToString & "=" & CurrentMomentumArray(i).ToString & ",R=" & CurrentFlowPathPipeArray(k).PipeResistance(CurrentPipeSectionIndex).ToString
                                                     End If
                                                 Else
                                                     If UseSolverValues Then
