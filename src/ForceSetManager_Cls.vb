@@ -1715,9 +1715,6 @@ Friend Class ForceSetManager_Cls
                             Next TransientTimePointIndex
                         End With
                     Else 'NO pressure or velocity calcs necessary
-                        For TransientTimePointIndex = 1 To NumPoints
-                            JunctionForceArray(TransientTimePointIndex) = 0
-                        Next TransientTimePointIndex
                         JunctionAreaForce = 0
                     End If
                 Next CurrentJctIndex
