@@ -139,4 +139,30 @@ Public Class CurveFitAndForceTests
         End Try
     End Sub
 
+    ' A pump's curve window offers the HI Standard and API 610 operating range options (they were
+    ' hidden for pumps and kept for compressors).
+    <Fact>
+    Public Sub PumpCurveWindowOffersTheHIStandard()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+        Using Pump = DirectCast(SpecWindowTests.OpenJunction(New Pump_Form, GlobalDeclarations.MaxJctIndex), Pump_Form), Fit As New CurveFit_Form
+            Fit.PumpCompType = CurveFit_Form.pumpcomptypeEnum.pumpcomptypePump
+            Fit.ShowPumpData(Pump.FormJctObj, Pump)
+            Fit.Show()
+            Fit.TAB_Data.SelectedTab = Fit.TAB_ConfigData
+            Assert.True(Fit.OPT_PORHIStandard.Visible)
+            Assert.True(Fit.OPT_PORAPI610.Visible)
+        End Using
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+    ' A slurry whose solid has no bulk modulus data keeps its liquid's bulk modulus (it was 0).
+    <Fact>
+    Public Sub SlurryKeepsTheLiquidsBulkModulusWhenItsSolidHasNone()
+        Dim Slurry As New Fluid With {.NumSolidsAdded = 1, .SolidMassFraction = 0.2!, .SolidVolFraction = 0.1!, .FluidSolid = New Solid}
+        Assert.Equal(300000.0, Slurry.GetSolidEffect(GlobalDeclarations.fluidPropertyTypeEnum.fluidPropertyBulkModulus, 300000.0, "psia", 530.0))
+    End Sub
+
 End Class

@@ -80,4 +80,49 @@ Public Class ExcelExportTests
         Main.Dispose()
     End Sub
 
+    ' A check valve (K 1) between reservoirs of 10 ft and 50 ft run steady, the pipe table added to
+    ' the Excel Export Manager and exported to a workbook that does not exist, the offer of a new
+    ' workbook declined: the export ends with its message that it was cancelled (before the mend
+    ' closing the Excel it had started closed the workbook that never opened, and the export stopped
+    ' on a NullReferenceException with no message).
+    <Fact>
+    Public Sub DecliningANewWorkbookCancelsTheExport()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        ValveExitTests.RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10,
+                                                                       Sub(CV)
+                                                                           CV.TXT_Elevation.Text = "0" : CV.OPT_Loss_KConstant.Checked = True : CV.TXT_Loss.Text = "1"
+                                                                           CV.TXT_CloseVelocity.Text = "0" : CV.TXT_DeltaPressure.Text = "1"
+                                                                           CV.BTN_OK.PerformClick()
+                                                                       End Sub, 200, 10, 50)
+        Dim Grid = CodeBase.GlobalDeclarations.FORMOutput.GRD_PipeOutput, Flags = BindingFlags.Instance Or BindingFlags.NonPublic
+        Dim Messages As New List(Of String), Exported As Boolean
+        Using Exporter As New Timer With {.Interval = 200}
+            AddHandler Exporter.Tick, Sub()
+                                          For Each F As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                                              Dim Manager = TryCast(F, CodeBase.ExcelExportManager_Form)
+                                              If Manager IsNot Nothing AndAlso Not Exported Then
+                                                  Exported = True
+                                                  Manager.CMB_FileLocationType.SelectedIndex = 1
+                                                  Manager.TXT_WorkBookPathName.Text = IO.Path.Combine(IO.Path.GetTempPath(), "NoSuchBook.xlsx")
+                                                  Manager.BeginInvoke(Sub() Manager.BTN_Export.PerformClick())
+                                              ElseIf F.Modal AndAlso F.Visible Then
+                                                  Messages.Add(StartTests.SaveChangesAnswer.Text(F))
+                                                  F.DialogResult = DialogResult.Cancel
+                                              End If
+                                          Next
+                                      End Sub
+            Exporter.Start()
+            Dim Corner = Grid.PointToScreen(New Drawing.Point(Grid.GetCellRect(0, 0).Left + 2, Grid.GetCellRect(0, 0).Top + 2))
+            GetType(Control).GetMethod("OnMouseDown", Flags).Invoke(Grid, {New MouseEventArgs(MouseButtons.Right, 1, Grid.PointToClient(Corner).X, Grid.PointToClient(Corner).Y, 0)})
+            GetType(Control).GetMethod("WndProc", Flags).Invoke(Grid, {Message.Create(Grid.Handle, &H7B, Grid.Handle, New IntPtr((Corner.Y << 16) Or (Corner.X And &HFFFF)))})
+            Grid.ContextMenuStrip.Items(0).PerformClick()
+            Grid.ContextMenuStrip.Close()
+        End Using
+        Assert.Contains(Messages, Function(M) M.Contains("The export was cancelled."))
+        CodeBase.GlobalDeclarations.ExcelExportMgr = New CodeBase.ExcelExportManager
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class

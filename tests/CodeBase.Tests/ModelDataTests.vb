@@ -154,4 +154,49 @@ Public Class ModelDataTests
         End Try
     End Sub
 
+    ' With the pipe elevation table chosen for all pipes, a drawn pipe is listed in the Model Data
+    ' window (its begin row and one row per segment); the table stayed empty outside the debugger.
+    <Fact>
+    Public Sub PipeElevationTableListsADrawnPipe()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            WorkspaceTests.Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(100, 150))
+            WorkspaceTests.Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(300, 150))
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 150))
+            ComponentData.MDPref.PipeElevStyle = CommonConstants.showallPipeElev
+            GetType(MDIMain).GetMethod("tb_Window_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_ModelData, Nothing)})
+            Assert.Equal(2 + GlobalDeclarations.PipeObj(1).NumLengthSegments, GlobalDeclarations.FORMInput.GRD_PipeElevation.Rows - 1)
+        Finally
+            ComponentData.MDPref.PipeElevStyle = CommonConstants.dontshowElev
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' With properties varying by pipe (3), removing an unused fluid moves the last fluid into its
+    ' slot, and a pipe using that fluid follows it (it kept the old index, past the list's end).
+    <Fact>
+    Public Sub PipeFollowsItsFluidWhenAnUnusedOneIsRemoved()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            WorkspaceTests.Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(100, 150))
+            WorkspaceTests.Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(300, 150))
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 150))
+            ComponentData.SystemData.VariableProperties = 3
+            ReDim Preserve ComponentData.SystemData.ProjectFluid(3)
+            ComponentData.SystemData.ProjectFluid(2) = New Fluid With {.FluidName = "Unused", .FluidType = 1}
+            ComponentData.SystemData.ProjectFluid(3) = New Fluid With {.FluidName = "Used", .FluidType = 1}
+            ComponentData.SystemData.NumberOfProjectFluids = 3
+            With GlobalDeclarations.PipeObj(1) : .FluidName = "Used" : .FluidType = 1 : .FluidIndex = 3 : End With
+            Fluid_Mod.RemoveUnusedProjectFluids()
+            Assert.Equal(2, GlobalDeclarations.PipeObj(1).FluidIndex)
+        Finally
+            ComponentData.SystemData.VariableProperties = 0
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class

@@ -394,4 +394,30 @@ Public Class ModelFileRoundTripTests
         Return Workspace_Layers_Module.WorkspaceLayersDS.Layer.Rows.Count
     End Function
 
+    ' A model file without the ClosedJctColor line (as files written before that key) opens with the
+    ' workspace settings stored after it, such as Pipe Thickness (the read stopped at the missing key).
+    <Fact>
+    Public Sub ModelWithoutClosedJunctionColorOpensWithLaterWorkspaceSettings()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "NoClosedColor" & Guid.NewGuid.ToString("N") & ".imp")
+        Try
+            WorkspaceTests.Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(200, 200))
+            GlobalDeclarations.ProjectPathName = Path : GlobalDeclarations.ProjectName = IO.Path.GetFileName(Path)
+            Main.MNU_FileSave()
+            Main.MNU_FileNew()
+            Dim Thickness As Integer = ComponentData.WorkspacePref.PipeLineThickness + 2
+            IO.File.WriteAllLines(Path, IO.File.ReadAllLines(Path, System.Text.Encoding.Default).Where(Function(L) Not L.StartsWith("ClosedJctColor=")).Select(Function(L) If(L.StartsWith("Pipe Thickness="), "Pipe Thickness=" & Thickness, L)), System.Text.Encoding.Default)
+            GlobalDeclarations.LastFile(1) = Path
+            GetType(MDIMain).GetMethod("tb_File_Previous_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_Previous1, Nothing)})
+            Assert.Equal(Thickness, ComponentData.WorkspacePref.PipeLineThickness)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+            For Each F As String In IO.Directory.GetFiles(IO.Path.GetDirectoryName(Path), IO.Path.GetFileNameWithoutExtension(Path) & ".*")
+                IO.File.Delete(F)
+            Next
+        End Try
+    End Sub
+
 End Class

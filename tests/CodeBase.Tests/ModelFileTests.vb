@@ -99,4 +99,29 @@ Public Class ModelFileTests
         Main.Dispose()
     End Sub
 
+    ' A model saved again (File > Save) in a folder whose name holds ".imp" keeps its backup beside
+    ' it, named after the model (the name was cut at the folder's ".imp", so it went to the folder above).
+    <Fact>
+    Public Sub SavedAgainInImpFolderKeepsBackupBesideIt()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "Models.imported" & Guid.NewGuid.ToString("N"))
+        Dim Path As String = IO.Path.Combine(Folder, "Pipe.imp")
+        Try
+            IO.Directory.CreateDirectory(Folder)
+            WorkspaceTests.Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(200, 200))
+            GlobalDeclarations.ProjectPathName = Path : GlobalDeclarations.ProjectName = IO.Path.GetFileName(Path)
+            Main.MNU_FileSave()
+            Main.MNU_FileSave()
+            Assert.True(IO.File.Exists(IO.Path.Combine(Folder, "Pipe.bakI-001")))
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+            IO.Directory.Delete(Folder, True)
+            For Each F As String In IO.Directory.GetFiles(IO.Path.GetTempPath(), "Models.bakI-*")
+                IO.File.Delete(F)
+            Next
+        End Try
+    End Sub
+
 End Class

@@ -250,4 +250,87 @@ Public Class PumpSystemGraphTests
         End Try
     End Sub
 
+    ' A control valve holding 20 psia at its outlet between reservoirs of 100 ft and 0 ft, run
+    ' steady: the Pump vs. System page lists it with the run's flow in the gal/min picked as its
+    ' flow units (it showed 0 and no units).
+    <Fact>
+    Public Sub PumpVsSystemListsTheControlValveWithItsFlow()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Try
+            ValveExitTests.RunBetweenReservoirs(Of JunctionSpec_Form)(GlobalDeclarations.FORMWorkspace.IMGToolbox09,
+                                                                      Sub(CV)
+                                                                          For Each Entry In {Tuple.Create(0, "0"), Tuple.Create(1, "0"), Tuple.Create(2, "20"), Tuple.Create(3, "500")}
+                                                                              CV.Fields(Entry.Item1).TXT_Value.Text = Entry.Item2
+                                                                          Next
+                                                                          CV.Fields(2).CMB_Units.AFTListSetSelectedItem("psia")
+                                                                          CV.BTN_OK.PerformClick()
+                                                                      End Sub, 2000)
+            GetType(MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_GraphResults, Nothing)})
+            GetType(MDIMain).GetMethod("tb_gr_PumpSystem_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_gr_PumpSystem, Nothing)})
+            Dim GraphData = GlobalDeclarations.FORMGraphData
+            GraphData.cmb_PvSXUnits.AFTListSetSelectedItem("gal/min")
+            Dim Text = CType(GraphData.chklst_PvSControlValves.Items(0), AFTListItem).Name
+            Assert.EndsWith(" gal/min)", Text)
+            Dim Q = GlobalDeclarations.PipeObj(1).OutputFlowPipe / GlobalDeclarations.PipeObj(1).rho * 448.83
+            Assert.InRange(Val(Text.Substring(Text.LastIndexOf("(") + 1)) / Q, 0.99, 1.01)
+            GraphData.Hide()
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' A saved Pump vs. System Curve whose multiple-pump list still names, bare as older lists
+    ' kept it, a pump no longer in the model (J9): the rest of it is restored, its efficiency curve
+    ' shown (the missing pump's check threw and ended the restore).
+    <Fact>
+    Public Sub SavedGraphWithAMissingPumpRestoresTheRest()
+        Dim Answer As New Timer With {.Interval = 200}
+        Dim Main = RunPumpModel(Answer, Nothing)
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Try
+            GetType(MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_GraphResults, Nothing)})
+            GetType(MDIMain).GetMethod("tb_gr_PumpSystem_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_gr_PumpSystem, Nothing)})
+            Dim GraphData = GlobalDeclarations.FORMGraphData
+            GraphData.chk_PvSShowCompositeEfficiencyCurve.Checked = True
+            Dim Saved As New Graph_Cls
+            Saved.SetProperties(GraphData.GraphParamsSave())
+            Saved.List2.Add("9")
+            GraphData.chk_PvSShowCompositeEfficiencyCurve.Checked = False
+            GraphData.GraphParamsLoad(Saved.GetProperties())
+            Assert.True(GraphData.chk_PvSShowCompositeEfficiencyCurve.Checked)
+            GraphData.Hide()
+        Finally
+            Answer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' The pump model's Pump vs. System Curve data taken for a CSV file has its columns separated
+    ' by commas (they came separated by tabs).
+    <Fact>
+    Public Sub PumpVsSystemCurveDataForCsvIsCommaSeparated()
+        Dim Answer As New Timer With {.Interval = 200}
+        Dim Main = RunPumpModel(Answer, Nothing)
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Try
+            GetType(MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_GraphResults, Nothing)})
+            GetType(MDIMain).GetMethod("tb_gr_PumpSystem_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_gr_PumpSystem, Nothing)})
+            GetType(GraphData_Form).GetMethod("mnuGenerate_Click", Flags).Invoke(GlobalDeclarations.FORMGraphData, {Nothing, EventArgs.Empty})
+            Dim Data = CStr(CodeBase.Graphics.CopyGraphDataToStr(, , ","))
+            Assert.DoesNotContain(vbTab, Data)
+            Assert.Contains(",", Data.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Last())
+            GlobalDeclarations.FORMGraphData.Hide()
+        Finally
+            Answer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class

@@ -418,4 +418,87 @@ Public Class ResultsTests
         End Try
     End Sub
 
+    ' Two 1000 ft pipes drawn outward from a branch to reservoirs of 50 ft each, run steady (no
+    ' flow): the profile of both pipes runs over their 2000 ft (it was refused as not continuous).
+    <Fact>
+    Public Sub ProfileOfTwoPipesWithNoFlowRunsOverBoth()
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Closer As New Timer With {.Interval = 200}
+        AddHandler Closer.Tick, Sub()
+                                    Dim F = CodeBase.GlobalDeclarations.FORMSolutionProgress
+                                    If F IsNot Nothing AndAlso F.Visible AndAlso F.BTN_ViewOutput.Enabled Then F.BTN_ViewOutput.PerformClick()
+                                    For Each Box As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                                        If Box.Modal AndAlso Box IsNot F AndAlso Box.Visible Then Box.DialogResult = DialogResult.Cancel
+                                    Next
+                                End Sub
+        Closer.Start()
+        Try
+            Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+            WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 100))
+            WorkspaceTests.Drop(W.IMGToolbox01, New Drawing.Point(250, 100))
+            WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(400, 100))
+            WorkspaceTests.DrawPipe(New Drawing.Point(250, 100), New Drawing.Point(100, 100))
+            WorkspaceTests.DrawPipe(New Drawing.Point(250, 100), New Drawing.Point(400, 100))
+            For Each J In {1, 3}
+                With CodeBase.GlobalDeclarations.JctObj(J).JTank
+                    .LiquidElevation = 50 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+                End With
+            Next
+            For P = 1 To 2
+                With CodeBase.GlobalDeclarations.PipeObj(P)
+                    .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0)
+                    .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
+                End With
+            Next
+            With CodeBase.ComponentData.SystemData
+                .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+            End With
+            CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "ResultsTests_noflow.imp")
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+            GetType(CodeBase.MDIMain).GetMethod("tb_View_SelectGraphData_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_View_SelectGraphData, Nothing)})
+            Dim GraphData = CodeBase.GlobalDeclarations.FORMGraphData
+            GraphData.tab_Specs.SelectedTabPage = GraphData.tab_Profile
+            GraphData.chklst_ProfilePipes.SetItemChecked(0, True)
+            GraphData.chklst_ProfilePipes.SetItemChecked(1, True)
+            GetType(CodeBase.GraphData_Form).GetMethod("mnuGenerate_Click", Flags).Invoke(GraphData, {Nothing, EventArgs.Empty})
+            Dim Points = CodeBase.GlobalDeclarations.FORMGraph.GRA_Data.Series(0).Points.Cast(Of DevExpress.XtraCharts.SeriesPoint)()
+            Assert.InRange(Points.Max(Function(Pt) CDbl(Pt.Argument)), 1999, 2001)
+            GraphData.Hide()
+        Finally
+            Closer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
+    ' The pump's transient run graphed in Select Graph Data's Junctions page with three graphs
+    ' (Add Graph): the first draws in the main graph and the other two stack under it in the order
+    ' built, the first of them on top (it went under the next).
+    <Fact>
+    Public Sub StackedGraphsFollowTheOrderBuilt()
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        TransientTests.RunPumpTransient(Nothing, Sub(Pump) Pump.TXT_Elevation.Text = "0", 1,
+            Sub(Messages)
+                Dim Main = CodeBase.GlobalDeclarations.FORMMDI
+                GetType(CodeBase.MDIMain).GetMethod("tb_View_SelectGraphData_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_View_SelectGraphData, Nothing)})
+                Dim GraphData = CodeBase.GlobalDeclarations.FORMGraphData
+                GraphData.tab_Specs.SelectedTabPage = GraphData.tab_TransientJct
+                GraphData.lst_TransientJunctionsSelect.SelectedIndex = 1
+                GraphData.btn_TransientJunctionsAddJunction.PerformClick()
+                With GraphData.tvw_TransientJunctionParameters
+                    For Each Name In {"Head Rise", "Power"}
+                        .BTN_AddGraph.PerformClick()
+                        .CMB_Parameter.SelectedIndex = .CMB_Parameter.Items.Cast(Of Object).ToList().FindIndex(Function(O) O.ToString() = Name)
+                    Next
+                End With
+                GetType(CodeBase.GraphData_Form).GetMethod("mnuGenerate_Click", Flags).Invoke(GraphData, {Nothing, EventArgs.Empty})
+                Dim Stacked = CodeBase.GlobalDeclarations.FORMGraph.docGraphTiler.GraphsAndChildren
+                Assert.Equal(3, Stacked.Count)
+                Assert.True(Stacked(1).Top < Stacked(2).Top)
+                GraphData.Hide()
+            End Sub, False)
+    End Sub
+
 End Class

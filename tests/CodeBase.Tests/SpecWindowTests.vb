@@ -712,4 +712,92 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' A gas accumulator's window asked for the diameter of a tank 1 ft long holding 100 ft3 (more than
+    ' any diameter holds between its ASME F&D caps) says N/A (it showed the cubic's lone negative root).
+    <Fact>
+    Public Sub GasAccumulatorTankTooFullForItsLengthHasNoDiameter()
+        Dim Main = StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(22, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm = DirectCast(OpenJunction(New GasAccumulator_Form, GlobalDeclarations.MaxJctIndex), GasAccumulator_Form)
+                Frm.OPT_Diameter.Checked = True
+                Frm.TXT_TankHeightOrLength.Text = "1" : Frm.CMB_TankHeightOrLengthUnits.AFTListSetSelectedItem("feet")
+                Frm.TXT_TankVolume.Text = "100" : Frm.CMB_TankVolumeUnits.AFTListSetSelectedItem("feet3")
+                Frm.CMB_CapType.AFTListSetSelectedItem("ASME F&D")
+                Assert.Equal("N/A", Frm.TXT_TankDiameter.Text)
+            End Using
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
+    ' A reservoir whose Single Event is junction 2's check valve state follows the valve when the
+    ' valve's window renumbers it 7 (the event kept 2: the renumbering looked for tag 0).
+    <Fact>
+    Public Sub ReservoirEventFollowsItsRenumberedCheckValve()
+        Dim Main = StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(2, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(10, GlobalDeclarations.JunctionTypeEnum), 400, 200, 0, False, Nothing, "")
+            Using Frm = DirectCast(OpenJunction(New Tank_Form, 1), Tank_Form)
+                Frm.TAB_Specs.SelectedTab = Frm.TAB_Transient
+                Frm.OPT_StartTransient_Single.Checked = True
+                Frm.CMB_EventParameter_FirstEvent.SelectedIndex = Frm.CMB_EventParameter_FirstEvent.AFTListGetIndex(GlobalDeclarations.eventEnum.eventCheckValve)
+                Frm.CMB_EventFirstObject_FirstEvent.SelectedIndex = 0 ' the check valve, junction 2
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Assert.Equal(2, GlobalDeclarations.JctObj(1).JTank.EventFirstObject(0))
+            Using Frm = DirectCast(OpenJunction(New CheckValve_Form, 2), CheckValve_Form)
+                Frm.TXT_JctNumber.Text = "7" : Frm.TXT_Loss.Text = "1" : Frm.TXT_DeltaPressure.Text = "1"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Assert.Equal(7, GlobalDeclarations.JctObj(2).Number)
+            Assert.Equal(7, GlobalDeclarations.JctObj(1).JTank.EventFirstObject(0))
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
+    ' Of two liquid accumulators (elasticity 1000 and 2000, typed), saved, the first one's window jumps
+    ' (Jump, junction 2 picked) to the second, and OK with nothing changed leaves the model saved (it
+    ' compared junction 2 with junction 1's data as loaded, found a change, and, after a run, asked
+    ' to clear the results).
+    <Fact>
+    Public Sub OKAfterJumpingToAnotherLiquidAccumulatorChangesNothing()
+        Dim Main = StartBehindTheGate()
+        Dim Picker As New Timer With {.Interval = 200}
+        AddHandler Picker.Tick, Sub()
+                                    For Each Find In Application.OpenForms.OfType(Of FindWkspcObjects_Form).Where(Function(F) F.Visible).ToList()
+                                        Find.BeginInvoke(Sub()
+                                                             Find.LST_Objects.SelectedIndex = Find.LST_Objects.AFTListGetIndex(2)
+                                                             Find.BTN_OK.PerformClick()
+                                                         End Sub)
+                                    Next
+                                End Sub
+        Try
+            For Each X In {200, 400}
+                GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(23, GlobalDeclarations.JunctionTypeEnum), X, 200, 0, False, Nothing, "")
+            Next
+            For Each J In {1, 2}
+                Using Frm = DirectCast(OpenJunction(New LiquidAccumulator_Form, J), LiquidAccumulator_Form)
+                    Frm.TXT_Elasticity.Text = (1000 * J).ToString()
+                    Frm.BTN_OK.PerformClick()
+                End Using
+            Next
+            GlobalDeclarations.ProjectPathName = IO.Path.Combine(IO.Path.GetTempPath(), "Jump" & Guid.NewGuid.ToString("N") & ".imp")
+            GlobalDeclarations.ProjectName = IO.Path.GetFileName(GlobalDeclarations.ProjectPathName)
+            Main.MNU_FileSave()
+            Using Frm = DirectCast(OpenJunction(New LiquidAccumulator_Form, 1), LiquidAccumulator_Form)
+                Picker.Start()
+                Frm.BTN_Jump.PerformClick()
+                Assert.Equal(2, Frm.cCurrentJctIndex)
+                Frm.BTN_OK.PerformClick()
+                Assert.Equal(GlobalDeclarations.ModelSaveFlagEnum.modelIsSaved, Frm.ModelSavedStateAfterClose)
+            End Using
+        Finally
+            Picker.Dispose()
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class
