@@ -1029,7 +1029,7 @@ Partial Friend Class Pipe_Cls
                 Else
 
                     EndFullArea = 0
-                    mvarIDFeet = 0
+                    ID = 0
 
                 End If
 
