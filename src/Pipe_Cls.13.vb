@@ -210,6 +210,7 @@ Partial Friend Class Pipe_Cls
                     Case MetadataEnum.Heat_Transfer
                         Select Case HeatTransferModel
                             Case HT.Adiabatic
+                                TextStr.Append(vbTab & "Adiabatic")
                             Case HT.Isothermal
                                 TextStr.Append(vbTab & "Isothermal")
                             Case HT.HeatFlux
@@ -637,7 +638,7 @@ Partial Friend Class Pipe_Cls
                     Case MetadataEnum.HT_Num_Turns_PerLen
                         If HeatTransferModel = HT.Convection_HeatTrace Then
                             If UnitsExist(NumTurnsPerLenUnits) Then
-                                TextStr.Append(vbTab & NumTurnsPerLen & vbTab & "turns/" & GetCustomDisplayUnit(diaUnitBasis.HeatFlux, NumTurnsPerLenUnits))
+                                TextStr.Append(vbTab & NumTurnsPerLen & vbTab & "turns/" & GetCustomDisplayUnit(diaUnitBasis.Length, NumTurnsPerLenUnits))
                             Else
                                 TextStr.Append(vbTab & vbTab)
                             End If
@@ -654,7 +655,7 @@ Partial Friend Class Pipe_Cls
                     Case MetadataEnum.ModulusElasticity
                         If UnitsExist(ModulusElasticityUnits) Then
                             TextStr.Append(vbTab & ToSTR(ModulusElasticity))
-                            TextStr.Append(vbTab & GetCustomDisplayUnit(diaUnitBasis.Diameter, ModulusElasticityUnits))
+                            TextStr.Append(vbTab & GetCustomDisplayUnit(diaUnitBasis.Pressure, ModulusElasticityUnits))
                         Else
                             TextStr.Append(vbTab & vbTab)
                         End If
@@ -696,7 +697,6 @@ Partial Friend Class Pipe_Cls
                                 TextStr.Append(vbTab)
                             End If
                         Else
-                            TextStr.Append(vbTab & "N/A")
                             TextStr.Append(vbTab & "N/A")
                         End If
                     Case MetadataEnum.ReferencePressure
