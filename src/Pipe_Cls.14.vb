@@ -49,9 +49,9 @@ Partial Friend Class Pipe_Cls
             For FieldIndex = 1 To mvarNumMDParameters
 
                 'Test for available column space and add more if needed
-                If CurrentCol >= .Cols - 3 Then
+                If CurrentCol >= .Cols - 4 Then
                     ' Capacity is checked only here, once per selected field and before that field
-                    ' writes anything, so the margin of 3 limits how many columns one case can add
+                    ' writes anything, so the margin of 4 limits how many columns one case can add
                     ' without another check. Growing in blocks of 35 means most fields need no
                     ' resize. For example, with 40 columns and CurrentCol at 37 the grid grows to
                     ' 75 columns. The spare columns are trimmed after the loop.
