@@ -731,7 +731,7 @@ Partial Class Pipe_Cls
             Case mdid_NumTurnsPerLen
                 If HeatTransferModel = HT.Convection_HeatTrace Then
                     If UnitsExist(NumTurnsPerLenUnits) Then
-                        GetMDParameterValue = NumTurnsPerLen & " turns/" & GetCustomDisplayUnit(UnitFamilyIndexes.HEAT_FLUX_UNIT_FAMILY, NumTurnsPerLenUnits)
+                        GetMDParameterValue = NumTurnsPerLen & " turns/" & GetCustomDisplayUnit(UnitFamilyIndexes.LENGTH_UNIT_FAMILY, NumTurnsPerLenUnits)
                     Else
                         GetMDParameterValue = "Undefined"
                     End If
@@ -753,7 +753,7 @@ Partial Class Pipe_Cls
 
             Case mdid_ModulusElasticity
                 If UnitsExist(ModulusElasticityUnits) Then
-                    GetMDParameterValue = ToSTR(ModulusElasticity) & " " & GetCustomDisplayUnit(UnitFamilyIndexes.D_UNIT_FAMILY, ModulusElasticityUnits)
+                    GetMDParameterValue = ToSTR(ModulusElasticity) & " " & GetCustomDisplayUnit(UnitFamilyIndexes.ABSOLUTE_PRESSURE_UNIT_FAMILY, ModulusElasticityUnits)
                 Else
                     GetMDParameterValue = "Undefined"
                 End If
