@@ -455,6 +455,10 @@ Partial Friend Class Pipe_Cls
                         UseSavedValueForResistance = True
                     ElseIf i > 0 AndAlso mvarFlowDnSecOld(i - 1) = mvarFlowUpSecOld(i + 1) Then
                         UseSavedValueForResistance = True
+                        If NoPointsInMixture = False Then
+                            mvarRSec(i + 1) = mvarRSec(i - 1)
+                            SavedResistanceMassFlow(i + 1) = SavedResistanceMassFlow(i - 1)
+                        End If
                     Else
                         UseSavedValueForResistance = False
                     End If
