@@ -216,7 +216,7 @@ Partial Friend Class Pipe_Cls
         Next i
 
         If OutputDependentDataOnly = False Then
-            StringOut.Append("," & CDecimalWrite(ToSTR(Notes.Length)))
+            StringOut.Append("," & CDecimalWrite(ToSTR(Notes.Trim.Length)))
             StringOut.Append("," & Notes.Trim)
         End If
 
