@@ -476,7 +476,7 @@ Partial Friend Class Pipe_Cls
     End Sub
 
     ''' <summary>
-    ''' Initialization runs inside a handler that discards any exception, so New never throws.
+    ''' Initialization runs inside a handler that logs any exception, so New never throws.
     ''' Outside EXE mode, the first failing statement ends Class_Initialize_Renamed, and every field
     ''' after it keeps its type default (0, False, Nothing) rather than the value set below.
     ''' </summary>
@@ -484,6 +484,7 @@ Partial Friend Class Pipe_Cls
         Try
             Class_Initialize_Renamed()
         Catch e As System.Exception
+            WriteLog(e)
         End Try
     End Sub
 End Class
