@@ -337,6 +337,7 @@ Partial Friend Class Pipe_Cls
                     LabelY = CSng(0.5 * (mvarY(1) + mvarY(mGoPipe.RealLink.PointsCount)) - labelHeight)
                 Else
                     If mvarX(PointOnLine) < mvarX(1) Then
+                        LabelX = mvarX(PointOnLine)
                         LabelY = mvarY(PointOnLine) - labelHeight
                     Else
                         'not + labelwidth here since want nice edge
