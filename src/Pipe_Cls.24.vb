@@ -547,7 +547,7 @@ Partial Friend Class Pipe_Cls
                     'Modulus of elasticity
                     If UnitsExist(ModulusElasticityUnits) Then
                         NumCount = NumCount + 1
-                        PopString(NumCount) = "Modulus of Elasticity= " & ToSTR(ModulusElasticity) & " " & GetCustomDisplayUnit(localDimensionType, ModulusElasticityUnits)
+                        PopString(NumCount) = "Modulus of Elasticity= " & ToSTR(ModulusElasticity) & " " & GetCustomDisplayUnit(UnitType.utFluidPressure, ModulusElasticityUnits)
                         ListItemData(NumCount) = 131
                     Else
                         NumCount = NumCount + 1
