@@ -59,6 +59,9 @@ Partial Friend Class Pipe_Cls
             mvarX(I) = mvarX(I + 1)
             mvarY(I) = mvarY(I + 1)
             mvarZ(I) = mvarZ(I + 1)
+            mvarXactual(I) = mvarXactual(I + 1)
+            mvarYactual(I) = mvarYactual(I + 1)
+            mvarZactual(I) = mvarZactual(I + 1)
         Next I
         ' The actual-coordinate arrays are trimmed to the point count, dropping the last slot.
         ReDim Preserve mvarXactual(mGoPipe.RealLink.PointsCount)
@@ -343,6 +346,9 @@ Partial Friend Class Pipe_Cls
                             Next I
                         Next SS
                     Else
+                        For SS = 1 To LoadedPipeTag * mvarMaxNumConstParams
+                            Call GetIntegerData(ArchiveString, I1, sepTypeEnum.cComma, Intg, Dummy)
+                        Next SS
                         Call ResetContinousConstraintStatus(0)
                     End If
 
