@@ -136,7 +136,7 @@ Partial Friend Class Pipe_Cls
         End If
         If MDUnitsString <> ModulusElasticityUnits Then
             If UnitsExist(MDUnitsString) And UnitsExist(ModulusElasticityUnits) Then
-                ModulusElasticity = ConvertPressure(MD, MDUnitsString, ComponentData.ParameterData.PreferredUnits(12), -1)
+                ModulusElasticity = ConvertPressure(MD, MDUnitsString, ModulusElasticityUnits, -1)
             Else
                 ' If either units string is unknown, the table units and value are adopted without
                 ' conversion.
