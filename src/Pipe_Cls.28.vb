@@ -211,7 +211,9 @@ Partial Friend Class Pipe_Cls
 
         With ComponentData.SystemData.ProjectFluid(FluidIndex)
             ' The nomograph takes the pipe diameter in metres and d50 in millimetres.
-            SLROutput_VsmNomograph = GetVSMFromNomograph(IDMeters, .FluidSolid.d50Meters * 1000, SLROutput_Ss)
+            If Not .FluidSolid Is Nothing Then
+                SLROutput_VsmNomograph = GetVSMFromNomograph(IDMeters, .FluidSolid.d50Meters * 1000, SLROutput_Ss)
+            End If
         End With
 
         ' The four regime fractions must be computed in this order. Each helper subtracts the
@@ -328,7 +330,7 @@ Partial Friend Class Pipe_Cls
                 RDS.AddXYData(.maxParticleDiameter_micrometers, 100, 1)
             Else
                 For i As Integer = 1 To .NumMeshPoints
-                    RDS.AddXYData(.MeshSize(i), 100 - .MeshPct(i), 1)
+                    RDS.AddXYData(.MeshSize(i), .MeshPct(i), 1)
                 Next i
             End If
         End With
