@@ -335,8 +335,8 @@ Partial Class Pipe_Cls
                                 mvareps = Me.epsSolver
                                 Me.mvarRoughnessDB = "None"
                                 ' Millimeters roughness is converted from eps with
-                                ' Convert_To_s2_ft5, not with a length conversion.
-                                Me.mvarRoughness = Me.epsSolver * Units_Mod.Convert_To_s2_ft5(Me.mvarSolverRoughnessUnits)
+                                ' Convert_From_s2_ft5, not with a length conversion.
+                                Me.mvarRoughness = Me.epsSolver * Units_Mod.Convert_From_s2_ft5(Me.mvarSolverRoughnessUnits)
                                 Me.mvarSolverRoughness = Me.mvarRoughness
 
                             Case RoughnessTypeEnum.Roughness_Colebrook ' added for DA7408
