@@ -398,7 +398,7 @@ Partial Friend Class Pipe_Cls
                 If CommonNumbers.NearRealNumbers(LocalUpstreamElev, LocalDownstreamElev, 0.99999) And (PipeOrientation = pipeorientationEnum.pipeorientationHorizontal Or nSeg = 1) Then
                     PipeOrientation = pipeorientationEnum.pipeorientationHorizontal
                 Else
-                    If CommonNumbers.NearRealNumbers(Math.Abs(LocalUpstreamElev - LocalDownstreamElev), mvarLengthSegmentLengthFeet(1), 0.99999) And (PipeOrientation = pipeorientationEnum.pipeorientationVertical Or nSeg = 1) Then
+                    If CommonNumbers.NearRealNumbers(Math.Abs(LocalUpstreamElev - LocalDownstreamElev), mvarLengthSegmentLengthFeet(nSeg), 0.99999) And (PipeOrientation = pipeorientationEnum.pipeorientationVertical Or nSeg = 1) Then
                         PipeOrientation = pipeorientationEnum.pipeorientationVertical
                     Else
                         If PipeOrientation = pipeorientationEnum.pipeorientationAngled Or nSeg = 1 Then
