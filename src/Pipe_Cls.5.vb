@@ -105,7 +105,7 @@ Partial Friend Class Pipe_Cls
         End Get
         Set(ByVal Value As HeatTransferResistance)
             If EXE_Mode Then On Error Resume Next
-            mvarHTResistance(Index) = Nothing
+            mvarHTResistance(Index) = Value
         End Set
     End Property
 
