@@ -74,6 +74,9 @@ Partial Friend Class Pipe_Cls
         NewPipe = New Pipe_Cls
         NewPipe.CopyMeFromMST(Me, False)
 
+        OldNumberOfSegments = NumLengthSegments
+        OldLengthTotalFeet = LengthTotalFeet
+
         CheckMaterial = False
         CheckRoughness = False
         WetPerimFlag = False
@@ -884,7 +887,7 @@ Partial Friend Class Pipe_Cls
         Call UpdatePipeOnMSTAndIDChange(False)
 
         'Number of segments will be set to 1 so any sectioning will need to be redone
-        If NearRealNumbers(OldNumberOfSegments, B, 0.99999) = False Or NearRealNumbers(OldLengthTotalFeet, LengthTotalFeet, 0.99999) = False Then
+        If NearRealNumbers(OldNumberOfSegments, NumLengthSegments, 0.99999) = False Or NearRealNumbers(OldLengthTotalFeet, LengthTotalFeet, 0.99999) = False Then
             SectioningChange = True
         Else
             SectioningChange = False
