@@ -234,12 +234,12 @@ Partial Friend Class Pipe_Cls
 							OldIntParam = CurSizeIndex
 							ChangeIntegerValue(ChangeCode, NewIntParam, OldIntParam, ChangeError)
 							' The resulting index must lie between 1 and the material's NumSizes.
-							If OldIntParam > 0 And OldIntParam <= PipeMaterialList(TypeIndex).NumSizes Then
+							If ChangeError = ComponentData.ChangeObjErrorEnum.chngerrNone AndAlso (OldIntParam > 0 And OldIntParam <= PipeMaterialList(TypeIndex).NumSizes) Then
 								Size = PipeMaterialList(TypeIndex).PipeSize(OldIntParam).Name
 								Call IDChange()
 								Call CalcPipeArea(diaChangeEnum.diaInput, False)
 								SectioningChange = True
-							Else
+							ElseIf ChangeError = ComponentData.ChangeObjErrorEnum.chngerrNone Then
 								ChangeError = ComponentData.ChangeObjErrorEnum.chngerrParamValueInvalid
 							End If
 						Else
@@ -418,11 +418,11 @@ Partial Friend Class Pipe_Cls
 							If FlagIndex = 2 Then
 								PipeLossString = ""
 							Else
-								PipeLossString = ToSTR(800) & ":" & "1:" & CDecimalWrite(ToSTR(NewSingleParam)) & ":-1"
+								PipeLossString = ToSTR(800) & ":" & "1:" & CDecimalWrite(ToSTR(OldSingleParam)) & ":-1"
 							End If
 							' Reparsed so that AddLossObj matches the string just stored.
 							AddLossObj.ParseLossString(PipeLossString, False)
-							Losses = NewSingleParam
+							Losses = OldSingleParam
 						Else
 							ChangeError = ComponentData.ChangeObjErrorEnum.chngerrParamValueInvalid
 						End If
@@ -799,9 +799,9 @@ Partial Friend Class Pipe_Cls
 
 			Case (ComponentData.ChangeParamsEnum.prmPipeAnnularID)
 				If (NewUnitsParam Is Nothing) Or (NewUnitsParam = "None") Then
-					If Not UnitsExist(NonCylinderDimension2Units) Then NonCylinderDimension2Units = SolverUnits(10)
+					If Not UnitsExist(NonCylinderDimension1Units) Then NonCylinderDimension1Units = SolverUnits(10)
 				Else
-					NonCylinderDimension2Units = NewUnitsParam
+					NonCylinderDimension1Units = NewUnitsParam
 				End If
 				If Geometry = PipeGeomEnum.Annulus Then
 					OldSingleParam = NonCylinderDimension1
