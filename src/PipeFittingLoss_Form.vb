@@ -1,5 +1,5 @@
 ''' <summary>
-''' The pipe fittings and losses window. Pipe_Mod sets the tab order of its tabs (TAB_Losses)
+''' The pipe fittings and losses window. Pipe_Mod selects its tab (TAB_Losses)
 ''' from the kind of loss being edited.
 ''' </summary>
 Friend Class PipeFittingLoss_Form

@@ -161,10 +161,11 @@ Module Pipe_Mod
                         If (.SLROutput_X_FullyStratified > 0) Then
                             SeparatedMaxVsm = Math.Max(.SLROutput_Vsm_FullyStratified + GetSlurryDeltaD_4CM(LocalAngle) * (19.62 * (.SLROutput_Ss / .SLROutput_Sf - 1) * .IDMeters) ^ (1 / 2), SeparatedMaxVsm)
                         End If
+                        Exit For
                     ElseIf NearRealNumbers(StationDistance, PipeObj(PipeIndex).LengthCumulative(SegIndex), 0.99999) And (SegIndex <> PipeObj(PipeIndex).NumLengthSegments) Then
                         'If the station lies exactly on the cumulative value of the max segment and it is not the last segment, then takes the maximum values of desired parameters.
                         For IterationIndex As Integer = SegIndex To SegIndex + 1
-                            .GetPipeAngleValues(SegIndex, LocalAngle, Dist, LineLossConversionRatio)
+                            .GetPipeAngleValues(IterationIndex, LocalAngle, Dist, LineLossConversionRatio)
                             LocalAngle = LocalAngle * 3.1415927 / 180
                             If (.SLROutput_X_Heterogenous > 0) Then
                                 HomogenousMaxVsm = Math.Max(.SLROutput_Vsm_Heterogenous + GetSlurryDeltaD_4CM(LocalAngle) * (19.62 * (.SLROutput_Ss / .SLROutput_Sf - 1) * .IDMeters) ^ (1 / 2), HomogenousMaxVsm)
@@ -173,6 +174,7 @@ Module Pipe_Mod
                                 SeparatedMaxVsm = Math.Max(.SLROutput_Vsm_FullyStratified + GetSlurryDeltaD_4CM(LocalAngle) * (19.62 * (.SLROutput_Ss / .SLROutput_Sf - 1) * .IDMeters) ^ (1 / 2), SeparatedMaxVsm)
                             End If
                         Next
+                        Exit For
                     ElseIf SegIndex = PipeObj(PipeIndex).NumLengthSegments Then
                         .GetPipeAngleValues(SegIndex, LocalAngle, Dist, LineLossConversionRatio)
                         LocalAngle = LocalAngle * 3.1415927 / 180
@@ -640,7 +642,7 @@ Module Pipe_Mod
     End Function
 
     ''' <summary>
-    ''' Example: "Angle=45 AR=0.5 " gives 0.5; the value must be followed by a space or tab.
+    ''' Example: "Angle=45 AR=0.5 " gives 0.5; the value ends at the first space or tab, or at the end of the string.
     ''' </summary>
     Public Function GetARInStr(ByVal InString As String) As Single
         Dim StartLoc As Integer
@@ -656,6 +658,7 @@ Module Pipe_Mod
         StartLoc = InString.IndexOf(" ")
         If StartLoc = -1 Then
             StartLoc = InString.IndexOf(vbTab)
+            If StartLoc = -1 Then StartLoc = InString.Length
         End If
 
         InString = InString.Substring(0, StartLoc).Trim()
@@ -1572,7 +1575,7 @@ NoQuantity:
             LengthUnitsText = PipeObj(PipeIndex).EquivLengthUnits
 
 
-            INDEX1 = LossIndex + 1
+            INDEX1 = ArraySize + 1
             ArraySize = INDEX1
             ReDim Preserve PrintString(ArraySize)
             If PipeObj(PipeIndex).NumberOfEquivLengthTypes = 0 Then
@@ -1711,7 +1714,7 @@ NoQuantity:
                 TabIndex = 7
         End Select
 
-        PipeFittingLoss_Form.TAB_Losses.TabIndex = TabIndex
+        PipeFittingLoss_Form.TAB_Losses.SelectedIndex = TabIndex
 
     End Sub
 
@@ -2602,7 +2605,7 @@ NoQuantity:
 
         ' Homogeneous rows to the right of the splice velocity are dropped; row 1 is always kept.
         If Not NoHeterogeneous Then
-            For PointIndex = 1 To ScaledDataSet.NumDataPoints
+            For PointIndex = ScaledDataSet.NumDataPoints To 1 Step -1
                 If CInt(ScaledDataSet.YValue(PointIndex, 2)) = 0 Then
                     If ScaledDataSet.XValue(PointIndex) > IntersectX And PointIndex > 1 Then
                         ScaledDataSet.RemoveRow(PointIndex)
@@ -2614,7 +2617,7 @@ NoQuantity:
         ' When shrinking the diameter, heterogeneous rows left of the splice are dropped, except
         ' the final row.
         If ScaledDiameter < BaseDiameter And Not NoHomogeneous Then
-            For PointIndex = 1 To ScaledDataSet.NumDataPoints
+            For PointIndex = ScaledDataSet.NumDataPoints To 1 Step -1
                 Select Case CInt(ScaledDataSet.YValue(PointIndex, 2))
                     Case 1
                         If ScaledDataSet.XValue(PointIndex) < IntersectX And PointIndex < ScaledDataSet.NumDataPoints Then
