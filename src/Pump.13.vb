@@ -396,6 +396,7 @@ Partial Friend Class Pump
         ElseIf TypeFlag = 2 Then
             c = c + 1
             iLoc(c) = 107
+            sLoc(c) = "Pump Control= " & s
         End If
 
         ' Operating range limits come from the current configuration and are listed only in the
@@ -447,7 +448,7 @@ Partial Friend Class Pump
                     If TypeFlag = 2 And MinPumpSpeed > 0 Then
                         c = c + 1
                         iLoc(c) = 182
-                        If Me.Speed > 0 Then
+                        If Me.MinPumpSpeed > 0 Then
                             ' MinPumpSpeed is a fraction. For example, 0.3 shows "Minimum Speed=
                             ' 30%".
                             sLoc(c) = "Minimum Speed= " & CommonStrings.ToSTR(100 * Me.MinPumpSpeed) & "%"
@@ -683,7 +684,7 @@ Partial Friend Class Pump
             sLoc(c) = "Rated Speed= " & CommonStrings.ToSTR(Me.RatedSpeed) & " rpm"
         ElseIf TypeFlag = 2 Then
             c = c + 1
-            iLoc(c) = 161
+            iLoc(c) = 162
             sLoc(c) = "Rated Speed= " & s
         End If
 
