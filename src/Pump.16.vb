@@ -115,7 +115,7 @@ Partial Class Pump
                 ' scenario.
                 BuildJctTypeScenarioData = BuildJctTypeScenarioData.Substring(0, StorePos) & ToSTR(CopyParentPumps)
                 IPos = tipos
-                For i = 1 To CopyParentPumps
+                For i = 1 To Math.Abs(CopyParentPumps)
                     PComp.ParseData(ScenarioString, IPos, SepType, ScenarioDataVer, PipeCounters)
                     BuildJctTypeScenarioData &= PComp.BuildData(CurrentBuildVer)
                 Next
