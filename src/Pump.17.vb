@@ -377,11 +377,11 @@ Partial Friend Class Pump
                         End If
                 End Select
 
-                ' Only PressureType 0 is rescaled, and it needs a nonzero Density. Other types
+                ' Only PressureType 0 is rescaled, by Density/144. Other types
                 ' return the curve value unchanged.
                 Select Case Me.PressureType
                     Case 0
-                        Characteristic = Characteristic / (Density * 0.0069444438888889)
+                        Characteristic = Characteristic * Density * 0.0069444438888889
                 End Select
             End With
         End If
