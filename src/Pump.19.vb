@@ -92,6 +92,7 @@ Partial Friend Class Pump
                         ReturnUnits = "Percent"
                     Case GlobalDeclarations.GSCEnum.Head
                         If PumpType = GlobalDeclarations.pumpTypeEnum.pumpTypePowerLawFlowHead Then
+                            SolverValue = PumpFlowSolver / getDensity()
                             GetSolverValueInUserUnits = SolverValue * Convert_From_CFS(DesignFlowHeadUnits)
                         ElseIf PumpType = GlobalDeclarations.pumpTypeEnum.pumpTypeFlatPowerLawFlowHead Then
                             SolverValue = PumpFlowSolver
@@ -104,6 +105,7 @@ Partial Friend Class Pump
                         ReturnUnits = ControlUnits
                         Select Case ControlType
                             Case GlobalDeclarations.PumpControlType.cntrlTypeVolumeFlow
+                                SolverValue = PumpFlowSolver / getDensity()
                                 GetSolverValueInUserUnits = SolverValue * Convert_From_CFS(ControlUnits)
                             Case GlobalDeclarations.PumpControlType.cntrlTypeMassFlow
                                 SolverValue = PumpFlowSolver
