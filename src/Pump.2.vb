@@ -111,6 +111,7 @@ Partial Friend Class Pump
         mvarConstraintName(i) = ""
         mvarNumConstraints = mvarNumConstraints - 1
         ReDim Preserve mvarConstraintName(mvarNumConstraints)
+        RemoveConstraint = (Not EXE_Mode) OrElse (Err.Number = 0)
 
     End Function
     Public Function GetSpeedRatio() As Single
