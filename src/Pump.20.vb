@@ -667,7 +667,7 @@ Partial Friend Class Pump
                 If mvarPumpConfigAdjusted(LowerBound).CurveFitType = 1 Then
                     With mvarPumpConfigAdjusted(LowerBound)
                         NPSHLo = 0.0!
-                        For i = 0 To .NumNPSHCurveFitConsts
+                        For i = 0 To .NumNPSHCurveFitConsts - 1
                             NPSHLo += .NPSHCurveFitConstantSolver(i) * VolFlowPerPump ^ i
                         Next i
 
@@ -680,7 +680,7 @@ Partial Friend Class Pump
                     With mvarPumpConfigAdjusted(UpperBound)
                         NPSHHi = 0.0!
 
-                        For i = 0 To .NumNPSHCurveFitConsts
+                        For i = 0 To .NumNPSHCurveFitConsts - 1
                             NPSHHi += .NPSHCurveFitConstantSolver(i) * VolFlowPerPump ^ i
                         Next i
 
@@ -846,7 +846,7 @@ Partial Friend Class Pump
                         Eff1 = 0.0!
 
 
-                        For k = 0 To .NumEffCurveFitConsts
+                        For k = 0 To .NumEffCurveFitConsts - 1
                             Eff1 += .EffCurveFitConstantSolver(k) * VolFlowPerPump ^ k
                         Next k
 
@@ -859,7 +859,7 @@ Partial Friend Class Pump
                     With mvarPumpConfigAdjusted(UpperBound)
                         Eff2 = 0.0!
 
-                        For k = 0 To .NumEffCurveFitConsts
+                        For k = 0 To .NumEffCurveFitConsts - 1
                             Eff2 += .EffCurveFitConstantSolver(k) * VolFlowPerPump ^ k
                         Next k
 
