@@ -45,7 +45,7 @@ Partial Friend Class Pump
 
             ' Pressure rise is split evenly across the series stages before it is converted to
             ' power.
-            Power = PressureRiseSolver / NumberSeriesPumps * GetHtoP() * mdotPerPump * 0.00128506746
+            Power = PressureRiseSolver / NumberSeriesPumps / GetHtoP() * mdotPerPump * 0.00128506746
             GetPumpPower = CSng(Power)
 
             'Apply efficiency if it exists (0 result probably means error occurred in math lib)
@@ -114,12 +114,12 @@ Partial Friend Class Pump
                     End If
                 Else
 
-                    ' The search stops at the first configuration whose diameter does not exceed
+                    ' The search stops at the last configuration whose diameter does not exceed
                     ' ImpellerSizeSolver. iLeft is that configuration and iRight is the next one,
                     ' so iRight must not go past NumImpellersAtRPM.
                     lidx = 1
                     Do
-                        If ImpellerSizeSolver >= mvarPumpConfigAdjusted(lidx).ImpellerDiaSolver Then
+                        If ImpellerSizeSolver < mvarPumpConfigAdjusted(lidx + 1).ImpellerDiaSolver Then
                             Exit Do
                         End If
                         lidx = lidx + 1
@@ -132,7 +132,7 @@ Partial Friend Class Pump
                         'CurveFit
                         HeadFirstImp = 0
                         With mvarPumpConfigAdjusted(iLeft)
-                            For lidx = 0 To .NumEffCurveFitConsts
+                            For lidx = 0 To .NumEffCurveFitConsts - 1
                                 HeadFirstImp = HeadFirstImp + .EffCurveFitConstantSolver(lidx) * (mdotPerPump ^ lidx)
                             Next lidx
                         End With
@@ -145,7 +145,7 @@ Partial Friend Class Pump
                         'CurveFit
                         HeadSecondImp = 0
                         With mvarPumpConfigAdjusted(iRight)
-                            For lidx = 0 To .NumEffCurveFitConsts
+                            For lidx = 0 To .NumEffCurveFitConsts - 1
                                 HeadSecondImp = HeadSecondImp + .EffCurveFitConstantSolver(lidx) * (mdotPerPump ^ lidx)
                             Next lidx
                         End With
@@ -548,7 +548,7 @@ Partial Friend Class Pump
     ''' <summary>
     ''' Picks the standard four-quadrant data set (indices 1 to 26) whose specific speed is nearest
     ''' Ns. With ApplyFilter off, only Preferred and Average sets are candidates. The result is
-    ''' never 0, because key 0 belongs to Ns itself.
+    ''' 0 only when no data set passes the filter; otherwise key 0 belongs to Ns itself.
     ''' </summary>
     Friend Function GetSuggested4QDataSetIndex(ByVal Ns As Single, ByVal ApplyFilter As Boolean) As Integer
 
@@ -576,11 +576,14 @@ Partial Friend Class Pump
             End If
         Next idx
 
+        If ClosestSolns.Count = 0 Then Return 0
+        If ClosestSolns.ContainsKey(Ns) Then Return ClosestSolns(Ns)
+
         'Then add input value to solution set
         ClosestSolns.Add(Ns, 0)
 
         'Find the index below or above it and select the one whose specific speed is closest to the parameter value
-        'NOTE: No structure for cases when Ns is outside or on range of solutions in SortedList; Also exact matches
+        'NOTE: Exact matches and an empty solution set are returned before Ns is added
         If ClosestSolns.IndexOfKey(Ns) = 0 Then
             'Use next higher value
             Return ClosestSolns.Values(ClosestSolns.IndexOfKey(Ns) + 1)
