@@ -736,11 +736,6 @@ Partial Friend Class Pump
                             End If
 
                         Case jctpumplistItems.jctpumplistFourQuadData
-                            FourQuadSource = .FourQuadSource
-                            NumAngleIncr = .NumAngleIncr
-                            FourQuadDataAngleType = .FourQuadDataAngleType
-                            FourQuadData.CopyMeFrom(.FourQuadData)
-
                             ' Automatic four-quadrant selection is copied whatever the pump type.
                             FourQuadAutomaticSelection = .FourQuadAutomaticSelection
                             ' A different pump type sets the failure flags, which produce the
@@ -811,7 +806,7 @@ Partial Friend Class Pump
 
         ' Only one summary block is added per call, and the pump model message takes precedence.
         ' Rows copied before or after the failing row stay applied.
-        If sourceSpecialCondition Then
+        If sourceSpecialCondition And Not samePumpType Then
             JctObj(ParentJctIndex).AddStringToErrorArray("Junction J" & JctObj(ParentJctIndex).Number & " - The basis for the new transient pump data is a pump model (" & PumpTypeText(SourceJct.JPump.PumpType) & ")")
             JctObj(ParentJctIndex).AddStringToErrorArray("     which is different from the previously specified pump model (" & PumpTypeText(PumpType) & ").")
             JctObj(ParentJctIndex).AddStringToErrorArray("  -- The data was not applied.")
