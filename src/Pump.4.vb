@@ -29,6 +29,7 @@ Partial Friend Class Pump
         If CurrentConfig > 0 Then 'Check curve fit form
             With PumpConfig(CurrentConfig)
                 If .NPSHCurveFitType = 2 Then
+                    indx = ComponentData.RawDataManager.GetDataSetIndex(.RawDataFileName)
                     If ComponentData.RawDataManager(indx) IsNot Nothing Then
                         ' At least two valid points are required, not just one.
                         If ComponentData.RawDataManager(indx).NumValidYDataPoints(2) > 1 Then NPSHDataExists = True
