@@ -3624,15 +3624,16 @@ Partial Module GlobalDeclarations
         UpstreamOfTakeoff = 1
     End Enum
 
+    ' The pump's TransientModel numbers (Pump_Mod.GetPumpModelText, Pump.GetTransientTypeText)
     Friend Enum PumpTransientMethodEnum
         NoTransientModeling = 0
-        QuasiSteadyFC = 1
-        QuasiSteadyOC = 2
-        UseForceTransient = 3
-        UseFourQuadrantCurve = 4
-        UseInterpolatedTripCurve = 5
-        UsePerformanceCurve = 6
-        UseTripCurve = 7
+        QuasiSteadyFC = 7
+        QuasiSteadyOC = 6
+        UseForceTransient = 1
+        UseFourQuadrantCurve = 5
+        UseInterpolatedTripCurve = 3
+        UsePerformanceCurve = 4
+        UseTripCurve = 2
     End Enum
 
     Friend Enum PumpTransientModeEnum

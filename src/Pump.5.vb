@@ -35,8 +35,8 @@ Partial Friend Class Pump
         Select Case PumpType
             Case GlobalDeclarations.PumpTypeEnum.SinglePump
                 ' Only a positive CurrentConfig is read as a selected configuration, and zero or
-                ' below reports that none are defined. The impeller size row further down treats
-                ' zero as a valid index.
+                ' below reports that none are defined. The impeller size row further down follows
+                ' the same rule.
                 If CurrentConfig > 0 Then
                     With mvarPumpConfig(CurrentConfig)
                         ' For FromVFD models the row carries no configuration name or number, even
@@ -266,7 +266,7 @@ Partial Friend Class Pump
 
         If (PumpType = GlobalDeclarations.PumpTypeEnum.SinglePump) Then
             Select Case TransientModel
-                ' UseFourQuadrantCurve is grouped with the standard-curve models here, so it is
+                ' UseFourQuadrantCurve is model 5, the startup on the standard curve, so it is
                 ' reported with the standard curve. Every model not listed falls to the four
                 ' quadrant curve.
                 Case PumpTransientMethodEnum.NoTransientModeling, PumpTransientMethodEnum.UseForceTransient, PumpTransientMethodEnum.UseTripCurve, PumpTransientMethodEnum.UseFourQuadrantCurve
@@ -300,8 +300,8 @@ Partial Friend Class Pump
                     vGridExists = CommonControls.AddCheckBoxGridRow(GEGrid, "Closure Velocity", UnspecifiedText, 0, 150, "", False, "")
                 End If
                 If UnitsExist(DeltaPressureUnits) Then
-                    ' DeltaPressureType picks the unit family: nonzero formats the value as force,
-                    ' zero as length.
+                    ' DeltaPressureType picks the unit family: nonzero formats the value as a
+                    ' pressure difference (cus_Force), zero as length.
                     vGridExists = CommonControls.AddCheckBoxGridRow(GEGrid, "Delta Pressure to Re-Open", ToSTR(DeltaPressure) & " " & GetCustomDisplayUnit(If(DeltaPressureType <> 0, cus_Force, cus_Length), DeltaPressureUnits), 0, 150, "", False, "")
                 Else
                     vGridExists = CommonControls.AddCheckBoxGridRow(GEGrid, "Delta Pressure to Re-Open", UnspecifiedText, 0, 150, "", False, "")
@@ -328,10 +328,9 @@ Partial Friend Class Pump
                 ' as "95 percent".
                 vGridExists = CommonControls.AddCheckBoxGridRow(GEGrid, "Impeller Ratio", ToSTR(100 * ImpellerRatio) & " percent", 0, 141, "", False, "")
             Case GlobalDeclarations.ImpellerSizeRatioEnum.ImpellerSize
-                ' Only a negative CurrentConfig skips the lookup, and zero is used as an index
-                ' into PumpConfig like any other value. When the lookup is skipped, the size is
-                ' still shown, followed by the unspecified text in place of a unit.
-                If CurrentConfig >= 0 Then
+                ' Only a positive CurrentConfig is used as an index into PumpConfig. When the
+                ' lookup is skipped, the size is still shown, followed by the unspecified text.
+                If CurrentConfig > 0 Then
                     vGridExists = CommonControls.AddCheckBoxGridRow(GEGrid, "Impeller Size", ToSTR(ImpellerSize) & " " & GetCustomDisplayUnit(10, PumpConfig(CurrentConfig).ImpellerDiaUnits), 0, 141, "", False, "")
                 Else
                     vGridExists = CommonControls.AddCheckBoxGridRow(GEGrid, "Impeller Size", ToSTR(ImpellerSize) & " " & UnspecifiedText, 0, 141, "", False, "")
@@ -643,11 +642,10 @@ Partial Friend Class Pump
             vGridExists = CommonControls.AddCheckBoxGridRow(GEGrid, "Viscosity Correction", "Off", 0, 108, "", False, "")
         End If
 
-        ' NumPumps chooses both the label and the count. 0 or 1 shows NumberParallelPumps under
-        ' "Number of Pumps", and above 1 under "Number of Parallel Pumps". Below -1 it shows
-        ' NumberSeriesPumps instead. Exactly -1 matches no branch, so no pump-count row is added
-        ' at all.
-        If NumPumps = 0 Or NumPumps = 1 Then
+        ' NumPumps chooses both the label and the count. -1 to 1 is one pump, shown under
+        ' "Number of Pumps", above 1 under "Number of Parallel Pumps". Below -1 it shows
+        ' NumberSeriesPumps instead.
+        If NumPumps >= -1 And NumPumps <= 1 Then
             vGridExists = CommonControls.AddCheckBoxGridRow(GEGrid, "Number of Pumps", ToSTR(NumberParallelPumps), 0, 140, "", False, "")
         ElseIf NumPumps > 1 Then
             vGridExists = CommonControls.AddCheckBoxGridRow(GEGrid, "Number of Parallel Pumps", ToSTR(NumberParallelPumps), 0, 140, "", False, "")
