@@ -610,7 +610,7 @@ Partial Friend Class Pump
 					
 				Case ChangeParamsEnum.prmJctPumpImpellerRatioPct
 					If .ImpellerVariationType = PumpImpellerVariations.ImpellerRatio Then
-						WorkingSingle = .ImpellerData
+						WorkingSingle = .ImpellerData * 100
 						Call ChangeSingleValue(ChangeCode, NewSingleParam, WorkingSingle, ChangeJctSpecificParams)
 						If ChangeJctSpecificParams = ChangeObjErrorEnum.chngerrNone Then
 							If WorkingSingle > 0 Then
