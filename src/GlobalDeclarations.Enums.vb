@@ -4976,10 +4976,11 @@ Partial Module GlobalDeclarations
         None = 0
     End Enum
 
+    ' 0 is No; Pump.ControlIfExceeded takes 1 above and 2 below (Pump.FillJctTypePopUp)
     Friend Enum yesnoEnum
-        AboveCurve = 0
-        BelowCurve = 1
-        No = 2
+        AboveCurve = 1
+        BelowCurve = 2
+        No = 0
     End Enum
 
 End Module

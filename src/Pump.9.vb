@@ -271,7 +271,7 @@ Partial Friend Class Pump
 							pRawDataSet.CurveType = GlobalDeclarations.curvefittypeEnums.curvefittypePolynomial
 							Return New Tuple(Of String, RawDataSet)(SendList, pRawDataSet)
 						End If
-					ElseIf CurveFit.CurveFitType = GlobalDeclarations.curvefittypeEnums.curvefittypeXYInterpolation Then 
+					ElseIf CurveFit.NPSHCurveFitType = GlobalDeclarations.curvefittypeEnums.curvefittypeXYInterpolation Then 
 						Dim pRawDataSet As RawDataSet = ComponentData.RawDataManager(ComponentData.RawDataManager.GetDataSetIndex(PumpConfig(CurrentConfig).RawDataFileName))
 						Dim bUseDefaultVal As Boolean = (pRawDataSet Is Nothing)
 						If bUseDefaultVal Then
@@ -320,7 +320,7 @@ Partial Friend Class Pump
 							pRawDataSet.CurveType = GlobalDeclarations.curvefittypeEnums.curvefittypePolynomial
 							Return New Tuple(Of String, RawDataSet)(SendList, pRawDataSet)
 						End If
-					ElseIf CurveFit.CurveFitType = GlobalDeclarations.curvefittypeEnums.curvefittypeXYInterpolation Then 
+					ElseIf CurveFit.EffCurveFitType = GlobalDeclarations.curvefittypeEnums.curvefittypeXYInterpolation Then 
 						Dim pRawDataSet As RawDataSet = ComponentData.RawDataManager(ComponentData.RawDataManager.GetDataSetIndex(PumpConfig(CurrentConfig).RawDataFileName))
 						Dim bUseDefaultVal As Boolean = (pRawDataSet Is Nothing)
 						If bUseDefaultVal Then
@@ -472,9 +472,9 @@ Partial Friend Class Pump
 			Case ModelDataParamUnits.mdpumpPctDepend
 				If ComponentData.ShowTransientFeatures Then
 					If PctDependentValues = GlobalDeclarations.yesnoEnum.No Then
-						Return "Yes"
-					Else
 						Return "No"
+					Else
+						Return "Yes"
 					End If
 				Else
 					Return "N/A"
