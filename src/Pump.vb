@@ -510,7 +510,7 @@ ErrHandler:
         ElseIf PumpTypeIn = PumpTypeEnum.PumpTypeVolFlow Then
             TempRef = 4
         ElseIf PumpTypeIn = PumpTypeEnum.PumpTypeMassFlow Then
-            TempRef = 28
+            TempRef = 5
         ElseIf PumpTypeIn = PumpTypeEnum.PumpTypeFixedHeadRise Then
             TempRef = 0
         ElseIf PumpTypeIn = PumpTypeEnum.PumpTypeFixedPressureRise Then
