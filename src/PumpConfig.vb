@@ -815,12 +815,12 @@ Friend Class PumpConfig
 
         ReDim Me.mvarNPSHCurveFitConstantSolver(NumNPSHCurveFitConsts)
         For i = 0 To NumNPSHCurveFitConsts - 1
-            Me.mvarNPSHCurveFitConstantSolver(i) = Me.NPSHCurveFitConstantSolver(i)
+            Me.mvarNPSHCurveFitConstantSolver(i) = Me.mvarNPSHCurveFitConstant(i)
         Next
 
         ReDim Me.mvarEffCurveFitConstantSolver(NumEffCurveFitConsts)
         For i = 0 To NumEffCurveFitConsts - 1
-            Me.mvarEffCurveFitConstantSolver(i) = Me.EffCurveFitConstantSolver(i)
+            Me.mvarEffCurveFitConstantSolver(i) = Me.mvarEffCurveFitConstant(i)
         Next
         ' The volumetric branches use this density in the flow factor and require it to be
         ' positive. Mass-mode branches use RefDensityRatio instead and do not check it.
