@@ -465,11 +465,11 @@ Partial Friend Class CheckValve_Form
 		' Each cost option passes its own argument pair. With none checked, the tab is not
 		' updated.
 		If OPT_IncludeCost_DoNotInclude.Checked = True Then
-			CheckOptimizationOnTab(TAB_Sizing, -1, 0, LST_Constraints.SelectedItems.Count())
+			CheckOptimizationOnTab(TAB_Sizing, -1, 0, LST_Constraints.CheckedItems.Count())
 		ElseIf OPT_IncludeCost_CostReportOnly.Checked = True Then 
-			CheckOptimizationOnTab(TAB_Sizing, 0, 1, LST_Constraints.SelectedItems.Count())
+			CheckOptimizationOnTab(TAB_Sizing, 0, 1, LST_Constraints.CheckedItems.Count())
 		ElseIf OPT_IncludeCost_All.Checked = True Then 
-			CheckOptimizationOnTab(TAB_Sizing, 1, 2, LST_Constraints.SelectedItems.Count())
+			CheckOptimizationOnTab(TAB_Sizing, 1, 2, LST_Constraints.CheckedItems.Count())
 		End If
 		
 	End Sub

@@ -530,17 +530,17 @@ Partial Friend Class CheckValve_Form
     Private Sub BTN_SelectConstraint_None_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTN_SelectConstraint_None.Click
 
         ' The argument selects none (0), all (-1) or invert (1). The tab mark is refreshed from
-        ' the new selection count.
+        ' the new checked count.
         Call ListSelect(0, LST_Constraints, True)
 
         ' Each cost option passes its own argument pair. If no option is checked, the tab is not
         ' refreshed.
         If OPT_IncludeCost_DoNotInclude.Checked Then
-            Call CheckOptimizationOnTab(TAB_Sizing, -1, 0, LST_Constraints.SelectedItems.Count)
+            Call CheckOptimizationOnTab(TAB_Sizing, -1, 0, LST_Constraints.CheckedItems.Count)
         ElseIf OPT_IncludeCost_CostReportOnly.Checked Then
-            Call CheckOptimizationOnTab(TAB_Sizing, 0, 1, LST_Constraints.SelectedItems.Count)
+            Call CheckOptimizationOnTab(TAB_Sizing, 0, 1, LST_Constraints.CheckedItems.Count)
         ElseIf OPT_IncludeCost_All.Checked Then 
-            Call CheckOptimizationOnTab(TAB_Sizing, 1, 2, LST_Constraints.SelectedItems.Count)
+            Call CheckOptimizationOnTab(TAB_Sizing, 1, 2, LST_Constraints.CheckedItems.Count)
         End If
 
     End Sub
@@ -566,11 +566,11 @@ Partial Friend Class CheckValve_Form
         Call ListSelect(-1, LST_Constraints, True)
 
         If OPT_IncludeCost_DoNotInclude.Checked Then
-            Call CheckOptimizationOnTab(TAB_Sizing, -1, 0, LST_Constraints.SelectedItems.Count)
+            Call CheckOptimizationOnTab(TAB_Sizing, -1, 0, LST_Constraints.CheckedItems.Count)
         ElseIf OPT_IncludeCost_CostReportOnly.Checked Then 
-            Call CheckOptimizationOnTab(TAB_Sizing, 0, 1, LST_Constraints.SelectedItems.Count)
+            Call CheckOptimizationOnTab(TAB_Sizing, 0, 1, LST_Constraints.CheckedItems.Count)
         ElseIf OPT_IncludeCost_All.Checked Then 
-            Call CheckOptimizationOnTab(TAB_Sizing, 1, 2, LST_Constraints.SelectedItems.Count)
+            Call CheckOptimizationOnTab(TAB_Sizing, 1, 2, LST_Constraints.CheckedItems.Count)
         End If 
     End Sub
 
@@ -579,11 +579,11 @@ Partial Friend Class CheckValve_Form
         Call ListSelect(1, LST_Constraints, True)
 
         If OPT_IncludeCost_DoNotInclude.Checked Then
-            Call CheckOptimizationOnTab(TAB_Sizing, -1, 0, LST_Constraints.SelectedItems.Count)
+            Call CheckOptimizationOnTab(TAB_Sizing, -1, 0, LST_Constraints.CheckedItems.Count)
         ElseIf OPT_IncludeCost_CostReportOnly.Checked Then 
-            Call CheckOptimizationOnTab(TAB_Sizing, 0, 1, LST_Constraints.SelectedItems.Count)
+            Call CheckOptimizationOnTab(TAB_Sizing, 0, 1, LST_Constraints.CheckedItems.Count)
         ElseIf OPT_IncludeCost_All.Checked Then 
-            Call CheckOptimizationOnTab(TAB_Sizing, 1, 2, LST_Constraints.SelectedItems.Count)
+            Call CheckOptimizationOnTab(TAB_Sizing, 1, 2, LST_Constraints.CheckedItems.Count)
         End If
 
     End Sub

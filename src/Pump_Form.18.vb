@@ -604,20 +604,20 @@ Partial Friend Class Pump_Form
     Private Sub BTN_SelectConstraint_All_Click(sender As Object, e As EventArgs)
 
         ListSelect(-1, LST_Constraints, True)
-        ' After the selection changes, the tab icon is refreshed with the new selected count.
-        CheckOptimizationOnTab(TAB_Sizing, GetOption(FRM_Sizing, -1) - 1, GetOption(FRM_Sizing, -1), LST_Constraints.SelectedItems.Count)
+        ' After the selection changes, the tab icon is refreshed with the new checked count.
+        CheckOptimizationOnTab(TAB_Sizing, GetOption(FRM_Sizing, -1) - 1, GetOption(FRM_Sizing, -1), LST_Constraints.CheckedItems.Count)
 
     End Sub
     Private Sub BTN_SelectConstraint_Invert_Click(sender As Object, e As EventArgs)
 
         ListSelect(1, LST_Constraints, True)
-        CheckOptimizationOnTab(TAB_Sizing, GetOption(FRM_Sizing, -1) - 1, GetOption(FRM_Sizing, -1), LST_Constraints.SelectedItems.Count)
+        CheckOptimizationOnTab(TAB_Sizing, GetOption(FRM_Sizing, -1) - 1, GetOption(FRM_Sizing, -1), LST_Constraints.CheckedItems.Count)
 
     End Sub
     Private Sub BTN_SelectConstraint_None_Click(sender As Object, e As EventArgs)
 
         ListSelect(0, LST_Constraints, True)
-        CheckOptimizationOnTab(TAB_Sizing, GetOption(FRM_Sizing, -1) - 1, GetOption(FRM_Sizing, -1), LST_Constraints.SelectedItems.Count)
+        CheckOptimizationOnTab(TAB_Sizing, GetOption(FRM_Sizing, -1) - 1, GetOption(FRM_Sizing, -1), LST_Constraints.CheckedItems.Count)
 
     End Sub
 
