@@ -175,8 +175,8 @@ Partial Class Pump_Form
             If .FlowUnits = "None" Then .FlowUnits = GetPreferredFlowUnits(FlowType)
             PreferredFlowUnits = .FlowUnits
             'Unit Type DESIRED BY USER AND CURRENTLY DISPLAYED ON INTERFACE
-            PreferredPressUnits = .PressureUnits
             If .PressureUnits = "None" Then .PressureUnits = GetPreferredPressureUnits(PressType, True)
+            PreferredPressUnits = .PressureUnits
             '
             'DERIVE THE POWER/EFFICIENCY PARAMETER STRING
             '
@@ -346,6 +346,7 @@ Partial Class Pump_Form
                             EffModified = True
                         End If
                         If Not FormJctObj.JPump.PumpCE = 1 Then EffModified = True
+                        If Not FormJctObj.JPump.PumpCH = 1 Then CurveFitModified = True
                     Else
 
                         With FormJctObj.JPump
@@ -355,6 +356,7 @@ Partial Class Pump_Form
                                     'Get the current Pump object curve fit constants[base constants]
                                     NumConsts = .PumpConfig(.CurrentConfig).NumCurveFitConsts
                                     CurveFitModified = False
+                                    FunctionType = .PumpConfig(.CurrentConfig).CurveFitType
                                     For I_pump = 0 To NumConsts - 1
                                         Crv(I_pump) = .PumpConfig(.CurrentConfig).CurveFitConstant(I_pump)
                                         'Get the modified solver curve fit constants
@@ -366,6 +368,7 @@ Partial Class Pump_Form
                                     'Get the current Pump object curve fit constants[base constants]
                                     NumConsts = .PumpConfig(.CurrentConfig).NumNPSHCurveFitConsts
                                     NPSHRModified = False
+                                    FunctionType = .PumpConfig(.CurrentConfig).NPSHCurveFitType
                                     For I_pump = 0 To NumConsts - 1
                                         Crv(I_pump) = .PumpConfig(.CurrentConfig).NPSHCurveFitConstant(I_pump)
                                         'Get the modified solver curve fit constants
@@ -377,6 +380,7 @@ Partial Class Pump_Form
                                     'Get the current Pump object curve fit constants[base constants]
                                     NumConsts = .PumpConfig(.CurrentConfig).NumEffCurveFitConsts
                                     EffModified = False
+                                    FunctionType = .PumpConfig(.CurrentConfig).EffCurveFitType
                                     For I_pump = 0 To NumConsts - 1
                                         Crv(I_pump) = .PumpConfig(.CurrentConfig).EffCurveFitConstant(I_pump)
                                         'Get the modified solver curve fit constants
