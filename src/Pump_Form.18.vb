@@ -467,7 +467,7 @@ Partial Friend Class Pump_Form
             If .CurrentConfig > 0 Then
                 ' One MaxGraphX serves all three graphs, so after redrawing, all three update
                 ' buttons are disabled together.
-                .PumpConfig(.CurrentConfig).MaxGraphX = TXT_MaxAxisValue_Efficiency.Text
+                If IsNumeric(TXT_MaxAxisValue_Efficiency.Text) Then .PumpConfig(.CurrentConfig).MaxGraphX = TXT_MaxAxisValue_Efficiency.Text
             End If
         End With
 
@@ -481,7 +481,7 @@ Partial Friend Class Pump_Form
 
         With FormJctObj.JPump
             If .CurrentConfig > 0 Then
-                .PumpConfig(.CurrentConfig).MaxGraphX = TXT_MaxAxisValue_NPSHR.Text
+                If IsNumeric(TXT_MaxAxisValue_NPSHR.Text) Then .PumpConfig(.CurrentConfig).MaxGraphX = TXT_MaxAxisValue_NPSHR.Text
             End If
         End With
 
@@ -495,7 +495,7 @@ Partial Friend Class Pump_Form
 
         With FormJctObj.JPump
             If .CurrentConfig > 0 Then
-                .PumpConfig(.CurrentConfig).MaxGraphX = TXT_MaxAxisValue_Pump.Text
+                If IsNumeric(TXT_MaxAxisValue_Pump.Text) Then .PumpConfig(.CurrentConfig).MaxGraphX = TXT_MaxAxisValue_Pump.Text
             End If
         End With
 
