@@ -230,6 +230,7 @@ Partial Friend Class Pump_Form
         ' The dialog is modal, so the list is refilled only after the manager closes. Refilling
         ' clears the check marks, which are then restored from the current junction's set IDs.
         DAmgr.ShowDialog(Me)
+        DAmgr.Dispose()
         DAmgr = Nothing
 
         'Fill the DA listbox with active alerts
