@@ -163,7 +163,7 @@ Partial Friend Class Pump_Form
 				End If
 				FRM_InterstageBleedFlow.Visible = False
 				
-				SkipImpellerDiameter = True
+				SkipImpellerDiameter = False
 				
 				' Interstage bleed rules out impeller trimming and submersion. Both frames are
 				' unchecked and collapsed to 45 px so that only the "not available" label shows.
@@ -447,7 +447,7 @@ Partial Friend Class Pump_Form
 		' unchecked or disabled those frames.
 		Call FRM_ImpellerRatio_CheckedChanged()
 		Call FRM_SubmergedPump_CheckedChanged()
-		CHK_PreventBackRotation.Visible = True
+		CHK_PreventBackRotation.Visible = Not OPT_Category_PD.Checked
 		
 		Call ArrangePumpModelCheckboxFrames()
 		
