@@ -200,10 +200,10 @@ Partial Friend Class Pump_Form
             OPT_Trans_vTime.Top = 15
             OPT_Trans_Startup.Top = 15
             OPT_Trans_Trip.Top = 15
-            LBL_trans_None.Top = 76
-            LBL_trans_vTime.Top = 76
-            LBL_trans_Startup.Top = 76
-            LBL_trans_Trip.Top = 76
+            LBL_trans_None.Top = 78
+            LBL_trans_vTime.Top = 78
+            LBL_trans_Startup.Top = 78
+            LBL_trans_Trip.Top = 78
             _FRM_TabFolder_0.Visible = True
         End If
     End Sub
