@@ -496,7 +496,7 @@ Partial Class Pump_Form
                 'counterflow frames
             End If
 
-            If animStepRot = 20 Then animStepRot = 0
+            If animStepRot >= 20 Then animStepRot = 0
 
             If isAscArr And animDurArrowShowHide = 0 Then
                 animStepArrowFade += 10
