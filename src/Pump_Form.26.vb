@@ -29,6 +29,8 @@ Partial Class Pump_Form
 
         ' The depth markers are fresh clones of the flipped images, taken on every call, so they
         ' point the opposite way to the inlet markers.
+        refDepthSub?.Dispose()
+        refDepthSubActive?.Dispose()
         refDepthSub = CType(refUpperSubIn.Clone, Bitmap)
         refDepthSubActive = CType(refUpperSubInActive.Clone, Bitmap)
 
@@ -55,32 +57,33 @@ Partial Class Pump_Form
             Dim quadLLBox As New Rectangle(New Point(14, 46), boxSize)
             Dim quadLMBox As New Rectangle(New Point(43, 46), New Size(New Point(10, boxSize.Height)))
             Dim quadLRBox As New Rectangle(New Point(53, 46), boxSize)
+            Dim greyBrush As New SolidBrush(Color.FromArgb(200, SystemColors.Control))
 
             ' Inactive quadrants are covered with the control colour at alpha 200, which greys
             ' them out while leaving the graph faintly visible.
-            If Not ur Then gGraph.FillRectangle(New SolidBrush(Color.FromArgb(200, SystemColors.Control)), quadURBox)
+            If Not ur Then gGraph.FillRectangle(greyBrush, quadURBox)
             If Not ul And Not u Then
-                gGraph.FillRectangle(New SolidBrush(Color.FromArgb(200, SystemColors.Control)), quadULBox)
+                gGraph.FillRectangle(greyBrush, quadULBox)
             ElseIf Not ul And u Then
                 ' Trimming 9 pixels leaves the box at width 29 (x 14..43), so the greyed area
                 ' stops where the active middle strip begins.
                 quadULBox.Width -= 9
-                gGraph.FillRectangle(New SolidBrush(Color.FromArgb(200, SystemColors.Control)), quadULBox)
+                gGraph.FillRectangle(greyBrush, quadULBox)
             End If
             If Not lr Then
-                gGraph.FillRectangle(New SolidBrush(Color.FromArgb(200, SystemColors.Control)), quadLLBox)
+                gGraph.FillRectangle(greyBrush, quadLLBox)
             Else
                 If u Then
                     quadLLBox.Width -= 9
-                    gGraph.FillRectangle(New SolidBrush(Color.FromArgb(200, SystemColors.Control)), quadLLBox)
+                    gGraph.FillRectangle(greyBrush, quadLLBox)
                 End If
             End If
-            If Not ll Then gGraph.FillRectangle(New SolidBrush(Color.FromArgb(200, SystemColors.Control)), quadLRBox)
+            If Not ll Then gGraph.FillRectangle(greyBrush, quadLRBox)
 
             ' Color.FromArgb accepts alpha only in 0..255 and throws outside that range. An alpha
             ' of 0 makes the dashed outline invisible.
             Dim redAlpha As Integer = _4qRedBoxHilite
-            Dim penRed As New Pen(New SolidBrush(Color.FromArgb(redAlpha, Color.Red)), 1.0F)
+            Dim penRed As New Pen(Color.FromArgb(redAlpha, Color.Red), 1.0F)
             penRed.DashStyle = Drawing2D.DashStyle.Dash
             ' The rectangle stays 0 x 0 at the origin when no branch below matches.
             Dim drawRect As New Rectangle(New Point(0, 0), New Size(0, 0))
@@ -107,8 +110,13 @@ Partial Class Pump_Form
                 drawRect.Size = New Size(38, 35)
             End If
             gGraph.DrawRectangle(penRed, drawRect)
+            penRed.Dispose()
+            greyBrush.Dispose()
+            gGraph.Dispose()
 
+            Dim oldGraph As Image = IMG_4Q.Image
             IMG_4Q.Image = pump4QGraph
+            If oldGraph IsNot manuCurveGraph AndAlso oldGraph IsNot FourQuadGraph AndAlso oldGraph IsNot PATCurveGraph Then oldGraph?.Dispose()
 
             'MC graph showing only forward rotation
         ElseIf OPT_HydroModel_MC.Checked And OPT_Category_PAT.Checked = False Then
@@ -116,7 +124,9 @@ Partial Class Pump_Form
                 FRM_DiagGraph.Visible = True
 
                 'Default Manufacturer Curve
+                Dim oldGraph As Image = IMG_4Q.Image
                 IMG_4Q.Image = My.Resources.pmpfrm_graphMCDeadhead
+                If oldGraph IsNot manuCurveGraph AndAlso oldGraph IsNot FourQuadGraph AndAlso oldGraph IsNot PATCurveGraph Then oldGraph?.Dispose()
                 ' The picture box is sized from manuCurveGraph, not from the image it now shows.
                 IMG_4Q.Size = manuCurveGraph.Size
             Else
@@ -156,6 +166,7 @@ Partial Class Pump_Form
                 If hoverTank = False And FRM_SubmergedPump.AFTChecked = False Then
                     Dim gBackInfo As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(baseImage)
                     DrawPumpDiagramComponent(gBackInfo, pumpDiagramItem.pumpDiagramImpeller, boolSubmerged, False)
+                    gBackInfo.Dispose()
                     DrawPumpDiagramComponent(g, pumpDiagramItem.pumpDiagramImpellerCover, boolSubmerged, False)
                 End If
             End If
@@ -184,8 +195,8 @@ Partial Class Pump_Form
                 DrawPumpDiagramComponent(g, pumpDiagramItem.pumpDiagramRotForward, boolSubmerged, False)
             End If
 
-            ' Reverse rotation is shown only when both lr and ll are active.
-            If lr And ll Then
+            ' Reverse rotation is shown when either lr or ll is active.
+            If lr Or ll Then
                 If renderAnim Then
                     If isRotForward Then
                         DrawPumpDiagramComponent(g, pumpDiagramItem.pumpDiagramRotForward, boolSubmerged, True)
@@ -205,6 +216,7 @@ Partial Class Pump_Form
         If OPT_Category_PAT.Checked Then
             Dim gBackInfo As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(baseImage)
             DrawPumpDiagramComponent(gBackInfo, pumpDiagramItem.pumpDiagramImpeller, False, False)
+            gBackInfo.Dispose()
             DrawPumpDiagramComponent(g, pumpDiagramItem.pumpDiagramImpellerCover, False, False)
             DrawPumpDiagramComponent(g, pumpDiagramItem.pumpDiagramFlowBack, False, False)
             DrawPumpDiagramComponent(g, pumpDiagramItem.pumpDiagramRotBack, False, False)
@@ -305,8 +317,15 @@ Partial Class Pump_Form
             End If
         End If
 
+        g.Dispose()
+        gg.Dispose()
+        gref.Dispose()
+        Dim oldDiagram As Image = IMG_Diagram.Image
+        Dim oldReference As Image = IMG_DiagramReference.Image
         IMG_Diagram.Image = baseImage
         IMG_DiagramReference.Image = refImage
+        oldDiagram?.Dispose()
+        If oldReference IsNot reference Then oldReference?.Dispose()
     End Sub
 
     Public WithEvents FRM_CloseVelocity As AFTCheckedGroupBox
