@@ -119,9 +119,10 @@ Partial Friend Class Pump_Form
                 ' just as when the pump is submerged.
                 If Not Submerged And Not hoverTank Then
                     'Set holding image
-                    Dim bp As New System.Drawing.Bitmap(My.Resources.pmpfrm_diagramImpellerCover)
-                    'Draw to panel
-                    g.DrawImage(bp, New Point(0, 0))
+                    Using bp As System.Drawing.Bitmap = My.Resources.pmpfrm_diagramImpellerCover
+                        'Draw to panel
+                        g.DrawImage(bp, New Point(0, 0))
+                    End Using
                 End If
 
             Case pumpDiagramItem.pumpDiagramFlowForward
@@ -229,20 +230,20 @@ Partial Friend Class Pump_Form
                     ' 180 degrees, clockwise in screen coordinates) is drawn again on top, so the
                     ' loop appears to wrap around the shaft. Keep this order: the shaft bitmaps
                     ' must sit between the two arc calls.
-                    g.DrawArc(New Pen(New LinearGradientBrush(New Rectangle(New Point(88, 15), New Size(60, 20)), Color.Green, Color.LimeGreen, LinearGradientMode.Horizontal), 3), New Rectangle(New Point(91, 15), New Size(50, 20)), 180, 360)
+                    DrawGradientArc(g, New Rectangle(New Point(88, 15), New Size(60, 20)), Color.Green, Color.LimeGreen, New Rectangle(New Point(91, 15), New Size(50, 20)), 180, 360)
                     ' draw up arrow
                     g.DrawImage(SubShaft, 0, 0)
                     ' The rotation overlay starts 6 px left and slides right as
                     ' animStepSubShaftRot grows. The reverse case slides left from 0.
                     g.DrawImage(SubShaftRot, -6 + animStepSubShaftRot, 0)
-                    g.DrawArc(New Pen(New LinearGradientBrush(New Rectangle(New Point(88, 15), New Size(60, 20)), Color.Green, Color.LimeGreen, LinearGradientMode.Horizontal), 3), New Rectangle(New Point(91, 15), New Size(50, 20)), 0, 180)
+                    DrawGradientArc(g, New Rectangle(New Point(88, 15), New Size(60, 20)), Color.Green, Color.LimeGreen, New Rectangle(New Point(91, 15), New Size(50, 20)), 0, 180)
                     ' draw down arrow
                     vertices(0) = New Point(CInt(IIf(renderAnim, 100 + animStepRotTranslate, 113)), 30)
                     vertices(1) = New Point(CInt(IIf(renderAnim, 106 + animStepRotTranslate, 120)), 36)
                     vertices(2) = New Point(CInt(IIf(renderAnim, 100 + animStepRotTranslate, 113)), 42)
                     ' This fill uses animStepSubRotFade rather than Alpha, so it fades even when
                     ' Fade is False.
-                    g.FillPolygon(New SolidBrush(System.Drawing.Color.FromArgb(animStepSubRotFade, Color.LimeGreen)), vertices)
+                    FillSolidPolygon(g, System.Drawing.Color.FromArgb(animStepSubRotFade, Color.LimeGreen), vertices)
                 Else
                     'Draw appropriate rotational arrow
                     arrow.SetArrowType(GraphicsArrow.ArrowTypeEnum.arrowTypeCircle)
@@ -264,16 +265,16 @@ Partial Friend Class Pump_Form
 
             Case pumpDiagramItem.pumpDiagramRotBack
                 If Submerged Or hoverTank Then
-                    g.DrawArc(New Pen(New LinearGradientBrush(New Rectangle(New Point(88, 15), New Size(60, 20)), Color.Orange, Color.Coral, LinearGradientMode.Horizontal), 3), New Rectangle(New Point(91, 15), New Size(50, 20)), 180, 360)
+                    DrawGradientArc(g, New Rectangle(New Point(88, 15), New Size(60, 20)), Color.Orange, Color.Coral, New Rectangle(New Point(91, 15), New Size(50, 20)), 180, 360)
                     ' draw up arrow
                     g.DrawImage(SubShaft, 0, 0)
                     g.DrawImage(SubShaftRot, -animStepSubShaftRot, 0)
-                    g.DrawArc(New Pen(New LinearGradientBrush(New Rectangle(New Point(88, 15), New Size(60, 20)), Color.Orange, Color.Coral, LinearGradientMode.Horizontal), 3), New Rectangle(New Point(91, 15), New Size(50, 20)), 0, 180)
+                    DrawGradientArc(g, New Rectangle(New Point(88, 15), New Size(60, 20)), Color.Orange, Color.Coral, New Rectangle(New Point(91, 15), New Size(50, 20)), 0, 180)
                     ' draw down arrow
-                    vertices(0) = New Point(CInt(IIf(renderAnim, 132 - animStepRotTranslate, 113)), 30)
-                    vertices(1) = New Point(CInt(IIf(renderAnim, 126 - animStepRotTranslate, 120)), 36)
-                    vertices(2) = New Point(CInt(IIf(renderAnim, 132 - animStepRotTranslate, 113)), 42)
-                    g.FillPolygon(New SolidBrush(System.Drawing.Color.FromArgb(animStepSubRotFade, Color.Orange)), vertices)
+                    vertices(0) = New Point(CInt(IIf(renderAnim, 132 - animStepRotTranslate, 120)), 30)
+                    vertices(1) = New Point(CInt(IIf(renderAnim, 126 - animStepRotTranslate, 113)), 36)
+                    vertices(2) = New Point(CInt(IIf(renderAnim, 132 - animStepRotTranslate, 120)), 42)
+                    FillSolidPolygon(g, System.Drawing.Color.FromArgb(animStepSubRotFade, Color.Orange), vertices)
                 Else
                     'Draw appropriate rotational arrow
                     arrow.SetArrowType(GraphicsArrow.ArrowTypeEnum.arrowTypeCircle)
@@ -294,23 +295,23 @@ Partial Friend Class Pump_Form
                 End If
             Case pumpDiagramItem.PumpDiagramRotBoth
                 If Submerged Or hoverTank Then
-                    g.DrawArc(New Pen(New LinearGradientBrush(New Rectangle(New Point(88, 15), New Size(60, 20)), Color.Green, Color.LimeGreen, LinearGradientMode.Horizontal), 3), New Rectangle(New Point(91, 15), New Size(50, 20)), 180, 360)
-                    g.DrawArc(New Pen(New LinearGradientBrush(New Rectangle(New Point(88, 40), New Size(60, 20)), Color.Orange, Color.Coral, LinearGradientMode.Horizontal), 3), New Rectangle(New Point(91, 40), New Size(50, 20)), 180, 360)
+                    DrawGradientArc(g, New Rectangle(New Point(88, 15), New Size(60, 20)), Color.Green, Color.LimeGreen, New Rectangle(New Point(91, 15), New Size(50, 20)), 180, 360)
+                    DrawGradientArc(g, New Rectangle(New Point(88, 40), New Size(60, 20)), Color.Orange, Color.Coral, New Rectangle(New Point(91, 40), New Size(50, 20)), 180, 360)
                     ' draw up arrow
                     g.DrawImage(SubShaft, 0, 0)
-                    g.DrawArc(New Pen(New LinearGradientBrush(New Rectangle(New Point(88, 15), New Size(60, 20)), Color.Green, Color.LimeGreen, LinearGradientMode.Horizontal), 3), New Rectangle(New Point(91, 15), New Size(50, 20)), 0, 180)
-                    g.DrawArc(New Pen(New LinearGradientBrush(New Rectangle(New Point(88, 40), New Size(60, 20)), Color.Orange, Color.Coral, LinearGradientMode.Horizontal), 3), New Rectangle(New Point(91, 40), New Size(50, 20)), 0, 180)
+                    DrawGradientArc(g, New Rectangle(New Point(88, 15), New Size(60, 20)), Color.Green, Color.LimeGreen, New Rectangle(New Point(91, 15), New Size(50, 20)), 0, 180)
+                    DrawGradientArc(g, New Rectangle(New Point(88, 40), New Size(60, 20)), Color.Orange, Color.Coral, New Rectangle(New Point(91, 40), New Size(50, 20)), 0, 180)
 
                     ' draw down arrow 1
                     vertices(0) = New Point(112, 30)
                     vertices(1) = New Point(120, 36)
                     vertices(2) = New Point(112, 42)
-                    g.FillPolygon(New SolidBrush(Color.LimeGreen), vertices)
+                    FillSolidPolygon(g, Color.LimeGreen, vertices)
                     ' draw down arrow 2
                     vertices(0) = New Point(120, 54)
                     vertices(1) = New Point(112, 60)
                     vertices(2) = New Point(120, 66)
-                    g.FillPolygon(New SolidBrush(Color.Orange), vertices)
+                    FillSolidPolygon(g, Color.Orange, vertices)
                 Else
                     ' This recursion passes Fade as False, so the forward loop is always fully
                     ' opaque here. pumpDiagramRotForward must never route back to
@@ -353,6 +354,18 @@ Partial Friend Class Pump_Form
                     End If
                 End If
         End Select
+    End Sub
+
+    Private Sub DrawGradientArc(ByVal g As System.Drawing.Graphics, ByVal gradRect As Rectangle, ByVal c1 As Color, ByVal c2 As Color, ByVal arcRect As Rectangle, ByVal startAngle As Single, ByVal sweepAngle As Single)
+        Using br As New LinearGradientBrush(gradRect, c1, c2, LinearGradientMode.Horizontal), p As New Pen(br, 3)
+            g.DrawArc(p, arcRect, startAngle, sweepAngle)
+        End Using
+    End Sub
+
+    Private Sub FillSolidPolygon(ByVal g As System.Drawing.Graphics, ByVal c As Color, ByVal pts() As Point)
+        Using br As New SolidBrush(c)
+            g.FillPolygon(br, pts)
+        End Using
     End Sub
 
     ''' <summary>
@@ -534,7 +547,9 @@ Partial Friend Class Pump_Form
         TXT_AssignedFlowPressure.ReadOnly = False
         LBL_AssignedFlowPressure.Text = "Steady Flow Rate:"
         'Change transient radio buttons
+        Dim oldTransImage As Image = OPT_Trans_vTime.Image
         OPT_Trans_vTime.Image = New Bitmap((My.Resources.pmpfrm_transTimeFlow))
+        If oldTransImage IsNot Nothing Then oldTransImage.Dispose()
         LBL_trans_vTime.Text = "Flow vs. Time"
         LBL_trans_vTime.Left = 102
         FRM_PeriodicGraph.Visible = False
