@@ -305,6 +305,7 @@ Partial Friend Class Pump_Form
                                 End With
                             Else
                                 ShowMessage("At least one connecting pipe is required to enter 4Q data with variable fluid properties.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Me)
+                                Exit Sub
                             End If
                         Else
                             With SystemData
