@@ -20,6 +20,7 @@ Partial Friend Class Pump_Form
             Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(ReturnImage)
                 Dim brush As Brush = New SolidBrush(e.LegendDrawOptions.Color)
                 g.FillRectangle(brush, ImageSize)
+                brush.Dispose()
             End Using
             e.LegendMarkerImage = ReturnImage
             ' This hands the bitmap to the chart, which disposes it after drawing. It must not be
@@ -210,7 +211,7 @@ Partial Friend Class Pump_Form
             'Check variables which can be checked
             If iPumpHeads < 0 Then
                 bInputDataOK = False
-            ElseIf fPumpRotationSpeed < 0 Then
+            ElseIf fPumpRotationSpeed <= 0 Then
                 bInputDataOK = False
             ElseIf fSpeedFraction < 0 Then
                 bInputDataOK = False
@@ -484,6 +485,7 @@ Partial Friend Class Pump_Form
 
                 Else
                     msg = msg & vbNewLine & iCount.ToString & ". An upstream pipe must be attached to this pump junction."
+                    iCount = iCount + 1
                 End If
             Else
                 'SYSTEM DENSITY NOT DEFINED
