@@ -265,7 +265,7 @@ Partial Friend Class Pump_Form
             'Gather the variables to use the calculation
             PumpSpeed = CSingle(TXT_Inert_PumpSpeed.Text, False, False)
             Grav = Density
-            DiameterRatio = 1
+            DiameterRatio = DiameterTrimRatio
             Dflow = BEPFlow
             ' Head is split evenly across stages, so a 3-stage pump with 90 feet at BEP uses 30
             ' feet here.
