@@ -317,6 +317,7 @@ EndOfSub:
       End If
       arrColorAlpha = alphaIn
       gradient = False
+      If fillBrush IsNot Nothing Then fillBrush.Dispose()
       fillBrush = New SolidBrush(Color.FromArgb(alphaIn, arrColor))
     End Sub
     Public Sub SetArrowColor(ByVal color1In As Color, ByVal color2In As Color, ByVal gradientType As System.Drawing.Drawing2D.LinearGradientMode, ByVal gradientorientation As ArrowGradientOrientationEnum, Optional ByVal alphaIn As Integer = 255)
@@ -339,7 +340,9 @@ EndOfSub:
       ' overload, or the gradient will not line up with the tail. For the default tail (0,5,10,3)
       ' the rectangle is (-2,3) with size 15 x 8.
       Dim gradientRect As New Rectangle(New Point(arrTail.X - scaleFac, arrTail.Y - scaleFac), New Size(arrTail.Width + scaleFac + 3, arrTail.Height + scaleFac + 3))
+      If gradBrush IsNot Nothing Then gradBrush.Dispose()
       gradBrush = New Drawing2D.LinearGradientBrush(gradientRect, color1In, color2In, gradientType)
+      If fillBrush IsNot Nothing Then fillBrush.Dispose()
       fillBrush = New SolidBrush(Color.FromArgb(alphaIn, arrColor))
     End Sub
     Public Sub SetArrowTail(ByVal tailIn As Rectangle)
@@ -427,13 +430,15 @@ EndOfSub:
         ' (0,0) it is (5,5).
         Dim xCenter As Single = CSng(Math.Floor(arrTail.Width / 2) + arrTail.X)
         Dim yCenter As Single = CSng(Math.Floor(arrTail.Height / 2) + arrTail.Y)
+        Dim savedState As Drawing2D.GraphicsState = graphicsObj.Save()
         graphicsObj.TranslateTransform(xCenter, yCenter)
         ' The rotation is three degrees per unit of rotationDegree, so the default of 1 turns the
         ' circle by 3 degrees about its centre.
         graphicsObj.RotateTransform(rotationDegree * 3)
         graphicsObj.TranslateTransform(-xCenter, -yCenter)
         graphicsObj.DrawEllipse(drawPen, arrTail)
-        graphicsObj.RotateTransform(rotationDegree * -3)
+        graphicsObj.Restore(savedState)
+        drawPen.Dispose()
       End If
 
     End Sub
