@@ -174,7 +174,7 @@ Partial Friend Class Pump_Form
             If LoadingCustomJct = False Then
                 ' Rated speed text must parse as a number. A zero or negative entry is stored as
                 ' 0.
-                If OPT_Category_PAT.Checked AndAlso CSingle(TXT_PAT_RatedTurbineSpeed.Text) > 0 Then
+                If OPT_Category_PAT.Checked Then
                     If CSingle(TXT_PAT_RatedTurbineSpeed.Text) > 0 Then
                         .RatedSpeed = CSingle(TXT_PAT_RatedTurbineSpeed.Text)
                     Else
