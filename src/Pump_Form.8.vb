@@ -389,7 +389,7 @@ SkipVariableDensity:
                     End If
                     If OPT_Type_CompressorMap.Checked OrElse (FormJctObj.JPump.PumpCategory = 5) Then
                         If .IGV_Angle < 0 Then
-                            ComboText = "Unspecified IGV Angle"
+                            ComboText = "Unspecified IGV Angle."
                         Else
                             ComboText = ToSTR(.IGV_Angle)
                         End If
@@ -665,7 +665,10 @@ SkipVariableDensity:
         ' The form is brought to the front again because focus can stay with the closed dialog.
         Me.BringToFront()
 
-        If AnswerValue <> System.Windows.Forms.DialogResult.OK Then Exit Sub
+        If AnswerValue <> System.Windows.Forms.DialogResult.OK Then
+            PumpConfig_Form.Dispose()
+            Exit Sub
+        End If
 
         PumpConfig_Form.XferPumpDataFromForm(FormJctObj)                                     'Actual configs
 
@@ -709,6 +712,7 @@ SkipVariableDensity:
         If FormJctObj.JPump.NumConfigs = 1 Then FormJctObj.JPump.CurrentConfig = 1
         SetCurrentConfigCombos()
         PumpConfig_Form.Close()
+        PumpConfig_Form.Dispose()
 
         FormJctObj.JPump.PumpType = GetOption(FRM_Type, -1)
         ' Actual-impeller trim is offered only when the pump allows trim. Otherwise the trim check
