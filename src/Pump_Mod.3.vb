@@ -608,7 +608,7 @@ Partial Module Pump_Mod
             .FH(44) = CSng(0.73)
             .FH(45) = CSng(0.69)
             ' Index 45 (220 degrees) is the last valid point. FH is held at 0.69 through index 55,
-            ' then ramps down about 0.06 per step to index 73.
+            ' then ramps down about 0.06 per step to index 72, and index 73 repeats index 1.
             .FH(46) = CSng(0.69)
             .FH(47) = CSng(0.69)
             .FH(48) = CSng(0.69)
@@ -636,7 +636,7 @@ Partial Module Pump_Mod
             .FH(70) = CSng(-0.19)
             .FH(71) = CSng(-0.25)
             .FH(72) = CSng(-0.31)
-            .FH(73) = CSng(-0.37)
+            .FH(73) = CSng(-0.44)
             ' This case's FB fill below 45 degrees differs from slots 4, 8 and 9. It rises about
             ' 0.09 per step from -0.34 to the measured 0.5 at index 10, and index 73 repeats
             ' -0.34.
