@@ -344,7 +344,10 @@ Partial Module Pump_Mod
                             Dim RootHi As Single = 0
                             ' Find the other root
                             Root2 = FindAnotherRoot(Constants, CurveOrder, Slope, RootHi, 1)
-                            If Root2 = rootEnum.rootNone Then PumpCurveOK = False
+                            If Root2 = rootEnum.rootNone Then
+                                PumpCurveOK = False
+                                Exit Select
+                            End If
                         End If
                         Slope = GetPolyFirstDerivative(Slope, Constants, CurveOrder)
                         If Slope <= 0.0 Then
@@ -374,7 +377,7 @@ Partial Module Pump_Mod
             ' The cursor is reset before the modal box opens, so that a busy cursor is not left
             ' over it.
             Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-            Call ShowMessage(Msg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Nothing, HelpSource.HelpEnum.None, MessageBoxDefaultButton.Button1, Nothing, 0)
+            If JctIndex > 0 Then Call ShowMessage(Msg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Nothing, HelpSource.HelpEnum.None, MessageBoxDefaultButton.Button1, Nothing, 0)
 
         End If  'displaywarning
 
