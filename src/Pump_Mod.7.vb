@@ -344,8 +344,8 @@ Partial Module Pump_Mod
     Friend Function GetCE(ByRef ViscousFlow As Single) As Single
         Dim LowValue As Integer, HighValue As Integer, ViscLog As Single, DataIndex As Integer
 
-        'if no viscous flow, then return one
-        If ViscousFlow = 0 Then Return 1
+        'if no viscous flow, then return 100 (no correction)
+        If ViscousFlow = 0 Then Return 100
 
         'using log graph, interpolate to get visc flow -> CE
         ViscLog = log10(ViscousFlow)
