@@ -88,7 +88,7 @@ Partial Module Pump_Mod
         If ff < 0 Then ff = 0.0
         If ff > 100 Then ff = 100.0
         ' A NaN ff fails every comparison above and here, so it lands on the 1.0 branch.
-        If ff < 100.0 Then
+        If ff <= 100.0 Then
             Return 1 - ff / 100
         Else
             Return 1.0
