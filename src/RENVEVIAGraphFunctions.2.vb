@@ -142,9 +142,9 @@ Partial Module AFTGraphFunctions
                 jctpss.InitializeJctType(GJDgraphGO.jcttype.jctTank)
                 jctpss.ThisIsATempObj = True
                 jctpss.CopyMeFrom(GlobalDeclarations.JctObj(jctIndex), GJDgraphGO.CopyType.copyBASIC)
-                ' jctSCDistal is set on the copy, not on the live tank. The copy is what gets
+                ' jctSCDistal is set on the live tank, not on the copy. The copy is what gets
                 ' written back to JctObj during restore.
-                jctpss.SpecialCondition = JunctionCommon.specialconditionEnum.jctSCDistal
+                JctObj(jctIndex).SpecialCondition = JunctionCommon.specialconditionEnum.jctSCDistal
             End If
         Next
 
@@ -617,8 +617,8 @@ Partial Module AFTGraphFunctions
         Next
 
         'Set the solver settings back to their original values.
-        If systemCurvePumpFlow > 0 And dblKnownFlowrateRateFixed > 0 Then
-            ' The original flow is written back only when it was above zero.
+        If systemCurvePumpFlow > 0 Then
+            ' The original flow is written back whenever a fixed flowpoint was swept.
             JctObj(systemCurvePumpFlow).JFlowKnown.Flow = dblKnownFlowrateRateFixed
         End If
 
