@@ -60,6 +60,7 @@ Friend Class RawDataSet
             For J = 1 To mvarNumDataPoints
                 mvarYValue(I - 1, J) = mvarYValue(I, J)
             Next J
+            mvarYUnits(I - 1) = mvarYUnits(I)
         Next I
         mvarNumYGroups = mvarNumYGroups - 1
     End Sub
