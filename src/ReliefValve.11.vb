@@ -174,6 +174,7 @@ Public Function BuildJctTypeScenarioData(ByRef ActionType As Integer, ByRef IPos
     Next Row
 
 	'Extra data object
+	ScenarioNumber = 2154
     CommonStrings.CompareVariableDataString(ActionType, 1, ScenarioNumber, 4, TempString, IPosInJctGroup, IPos, ScenarioString, NumInGroup, ParentPos, ParentString, SepType, JctTypeDataSource, ScenarioName, CounterLongVal, False, -999)
 
 	If ActionType <> 3 Then
