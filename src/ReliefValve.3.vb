@@ -77,10 +77,10 @@ ExceptionHandlerPlaceHolder = ErrorExceptionThrown(Err.Description, "Class Relie
 
                     Case jctreliefvalvelistItems.jctreliefvalvelistApplyRateLimits
                         If OpeningType <> OpeningTypes.ValveTieSymetric Then
-                            RV.ApplyOpeningRate = False
+                            ApplyOpeningRate = False
                         End If
                         If ClosingType <> ValveClosingTypes.tieSymetric Then
-                            RV.ApplyClosingRate = False
+                            ApplyClosingRate = False
                         End If
                         NumberofRateDataPoints = RV.NumberofRateDataPoints
                         ' ReDim without Preserve discards the old rate tables. Slots 1 to
@@ -95,8 +95,8 @@ ExceptionHandlerPlaceHolder = ErrorExceptionThrown(Err.Description, "Class Relie
                             MaxUserClosingRate(I) = RV.MaxUserClosingRate(I)
                             MaxUserOpeningRate(I) = RV.MaxUserOpeningRate(I)
                         Next I
-                        ApplyClosingRate = RV.ApplyClosingRate
-                        ApplyOpeningRate = RV.ApplyOpeningRate
+                        ApplyClosingRate = RV.ApplyClosingRate And (ClosingType = ValveClosingTypes.tieSymetric)
+                        ApplyOpeningRate = RV.ApplyOpeningRate And (OpeningType = OpeningTypes.ValveTieSymetric)
 
                     ' Ticking any one of these six rows copies the whole loss model block: types,
                     ' units, curve fit and loss value. Several ticked rows repeat the same copy.
