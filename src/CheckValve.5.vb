@@ -563,8 +563,9 @@ Partial Friend Class CheckValve
         Dim i As Integer
         Dim LDataSetIndex As Integer
 
-        'Get necessary solver variables
-        ReDim JctConstant(MaxJctIndex, 4)
+        'Get necessary solver variables; the table is allocated only when missing or resized, so other
+        ' junctions' constants are kept
+        If JctConstant Is Nothing OrElse JctConstant.GetUpperBound(0) <> MaxJctIndex Then ReDim JctConstant(MaxJctIndex, 4)
 
         GetEquivalentK = 0.0#
 

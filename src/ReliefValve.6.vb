@@ -40,10 +40,12 @@ Partial Friend Class ReliefValve
 		Dim UpPI As Integer
 
 
-		' ReDim without Preserve reallocates the shared constant table on every call, so earlier
-		' values for every junction are cleared before this valve's five constants (0 to 4) are
-		' set up.
-		ReDim SolveMod.JctConstant(GlobalDeclarations.MaxJctIndex, 4)
+		' The shared constant table is allocated only when missing or sized for a different
+		' junction count, so values already set for other junctions are kept before this valve's
+		' five constants (0 to 4) are set up.
+		If SolveMod.JctConstant Is Nothing OrElse SolveMod.JctConstant.GetUpperBound(0) <> GlobalDeclarations.MaxJctIndex Then
+			ReDim SolveMod.JctConstant(GlobalDeclarations.MaxJctIndex, 4)
+		End If
 
 		Kfact = 0
 
