@@ -416,6 +416,8 @@ Partial Friend Class ReliefValve
         If UnitsExist(RestrictedAreaUnits) Then
             LineCount = LineCount + 1
             MiscColors(LineCount) = 109
+            MiscLabels(LineCount) = "Restricted Area= " _
+                & ToSTR(RestrictedArea) & " " & Units_Mod.GetCustomDisplayUnit(1, RestrictedAreaUnits)
         End If
 
 
