@@ -290,7 +290,7 @@ Partial Friend Class ReliefValve
                     GetMDParameterValue = "N/A"
                 End If
             Case mdPctDependentFlows ' 118
-                If PctDependentValues = 0 Then GetMDParameterValue = "Yes" Else GetMDParameterValue = "No"
+                If PctDependentValues = 0 Then GetMDParameterValue = "No" Else GetMDParameterValue = "Yes"
             Case mdTransientSpecialCondition ' 119
                 ' With transient features hidden, this setting returns Nothing and is not shown.
                 If ComponentData.ShowTransientFeatures() = False Then
