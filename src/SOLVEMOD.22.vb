@@ -542,6 +542,7 @@ Err_Renamed:
         Dim PumpDPValue As Double
         For dwa = 1 To NumToppingJcts
             JctIndex = ToppingJctIndex(dwa)
+            pres_JContinuityConst = 0
 
             PipeIndex = JctObj(JctIndex).PipeIndex(1)
 
