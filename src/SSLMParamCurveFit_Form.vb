@@ -371,11 +371,11 @@ Friend Class SSLMParamCurveFit_Form
             ' the velocity and head-term columns only.
             If Ncols >= (.Cols - 1) Then
                 StartCopyCol = SlurryMColumns.colVelocity : EndCopyCol = .Cols - 1
-            ElseIf Ncols > 0 And .Col + Ncols + 1 <= (.Cols - 1) Then
+            ElseIf Ncols > 0 And .Col + Ncols - 1 <= (.Cols - 1) Then
                 StartCopyCol = .Col : EndCopyCol = .Col + Ncols - 1
             ElseIf Ncols > 0 Then
                 ' Pastes that do not fit from the current column are anchored at the velocity
-                ' column. With four grid columns, a two-column paste started from column 1 or 2
+                ' column. With four grid columns, a two-column paste started from column 3
                 ' lands here.
                 StartCopyCol = SlurryMColumns.colVelocity : EndCopyCol = SlurryMColumns.colVelocity + Ncols - 1
             Else
@@ -550,7 +550,7 @@ Friend Class SSLMParamCurveFit_Form
 
             ' Let's draw some lines
 
-            SolidM = (-(Cly(1) - Cly(NumUsed)) / (Clx(1) - Clx(NumUsed)))
+            SolidM = -Coef(1)
             GRA_Curve.Titles(0).Text = "M = " & CommonNumbers.FormattedNumber(SolidM, SolidM, SolidM, 3)
             GRA_Curve.Titles(0).Font = New Font("Arial", 16, FontStyle.Bold)
             GRA_Curve.Titles(0).Visible = True
@@ -867,7 +867,7 @@ Friend Class SSLMParamCurveFit_Form
 
             .Cols = 4
             .RowHeight(0) = 45
-            For r1 = 0 To (.Rows - 1)
+            For r1 = 1 To (.Rows - 1)
                 .RowHeight(r1) = 17
             Next r1
 
