@@ -329,7 +329,7 @@ Partial Friend Class Scenario
             If (.PFAPumpDischargePressUnits <> mvarParentPFAParameters.PFAPumpDischargePressUnits) Or FullBuildFlag Then _
                 mvarPFAParameterData.Add("PFAPumpDischargePressUnits", .PFAPumpDischargePressUnits)
             If (.PFAPhaseLag <> mvarParentPFAParameters.PFAPhaseLag) Or FullBuildFlag Then _
-                mvarPFAParameterData.Add("PFAPhaseLag", "")
+                mvarPFAParameterData.Add("PFAPhaseLag", CDecimalWrite(ToSTR(.PFAPhaseLag)))
             If (.PFASteadyStatePulsationTolerance <> mvarParentPFAParameters.PFASteadyStatePulsationTolerance) Or FullBuildFlag Then _
                 mvarPFAParameterData.Add("PFASteadyStatePulsationTolerance", CDecimalWrite(ToSTR(.PFASteadyStatePulsationTolerance)))
             If (.PFAStepsToEliminateWHTransients <> mvarParentPFAParameters.PFAStepsToEliminateWHTransients) Or FullBuildFlag Then _
