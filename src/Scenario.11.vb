@@ -692,6 +692,7 @@ ExitProc:
         ScenarioMgr.ProcessingUnarchive = False '  base model does not load anything directly
         MessageManager.loadMsgs(mvarMsgMgrArchiveLines)
         GlobalDeclarations.MessageManager.loadEvents(mvarTransientMessageArchiveJctTag, mvarTransientMessageArchive)
+        ScenarioMgr.ProcessingUnarchive = PreviousSetting
     End Sub
 	
 End Class
