@@ -577,11 +577,15 @@ Partial Class Scenario
          ReDim mvarRunCompletionInfo(mvarNumArchiveSets)
 
          ReDim mvarTransientMessageArchiveNumber(mvarNumArchiveSets)
-         ' The message dimension is sized from the last set's message count, with a minimum of 1.
+         ' The message dimension is sized from the largest message count of any set, with a minimum of 1.
          ' The copy loop below indexes each set up to that set's own count.
-         If .TransientMessageArchiveNumber(mvarNumArchiveSets) > 0 Then
-            ReDim mvarTransientMessageArchive(mvarNumArchiveSets, .TransientMessageArchiveNumber(mvarNumArchiveSets))
-            ReDim mvarTransientMessageArchiveJctTag(mvarNumArchiveSets, .TransientMessageArchiveNumber(mvarNumArchiveSets))
+         Dim MaxMsgs As Integer = 0
+         For SetNum = 1 To mvarNumArchiveSets
+            MaxMsgs = Max(MaxMsgs, .TransientMessageArchiveNumber(SetNum))
+         Next SetNum
+         If MaxMsgs > 0 Then
+            ReDim mvarTransientMessageArchive(mvarNumArchiveSets, MaxMsgs)
+            ReDim mvarTransientMessageArchiveJctTag(mvarNumArchiveSets, MaxMsgs)
          Else
             ReDim mvarTransientMessageArchive(mvarNumArchiveSets, 1)
             ReDim mvarTransientMessageArchiveJctTag(mvarNumArchiveSets, 1)
@@ -780,7 +784,7 @@ Partial Class Scenario
 
          'Copy overall data first
          ClearScenarioGroupDataLines()
-         For GroupDataLineNumber = 1 To NumScenarioGroupDataLines
+         For GroupDataLineNumber = 0 To .NumScenarioGroupDataLines - 1
             mvarScenarioGroupDataLineTitle.Add(.ScenarioGroupDataLineTitle(GroupDataLineNumber))
             mvarScenarioGroupDataLine.Add(.ScenarioGroupDataLine(GroupDataLineNumber))
             mvarScenarioGroupDataOperation.Add(.ScenarioGroupDataOperation(GroupDataLineNumber))
