@@ -376,6 +376,7 @@ Partial Friend Class Scenario
                 Case FluidTypeEnum.fluidTypeRef7, FluidTypeEnum.fluidTypeRef9
                     If RefProp.FluidIRsNotFound.Contains(SystemData.ProjectFluid(j).CPFluid_IR) Then
                         FORMMDI.ISChecklist(ChecklistSelections.FLUID) = False
+                        Exit For
                     Else
                         FORMMDI.ISChecklist(ChecklistSelections.FLUID) = IsFluidAllDefined()
                     End If
