@@ -52,7 +52,7 @@ Partial Friend Class Scenario
                 Next row
                 For row = .NumPipeSlurryParams(InOutFlag) + 1 To 88
                     .PipeSlurryParameters(InOutFlag, row) = 0
-                    .PipeSlurryUnits(InOutFlag, row) = mvarParentVRData.PipeSlurryUnits(InOutFlag, row)
+                    .PipeSlurryUnits(InOutFlag, row) = "None"
                 Next row
             End If
 
