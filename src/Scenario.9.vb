@@ -268,7 +268,9 @@ Partial Friend Class Scenario
                     TempStr = TempStr.Replace("xFalse!", False.ToString)
                     Dim ArrayValues() As Object = TempStr.Split(":"c)
                     For j As Integer = 0 To ArrayValues.Length - 1
-                        If TypeOf ArrayValues(j) Is Boolean Then
+                        Dim BoolValue As Boolean
+                        If Boolean.TryParse(CStr(ArrayValues(j)), BoolValue) Then
+                            ArrayValues(j) = BoolValue
                             Continue For
                         End If
                         ArrayValues(j) = CDecimalRead(CStr(ArrayValues(j)))
@@ -525,7 +527,7 @@ Partial Friend Class Scenario
 
 
             'Advanced Transient Options (Checkpoint/Restart Data Level:
-            If CopyLevel = 1 Or CopyLevel = 11 Then
+            If CopyLevel = 0 Or CopyLevel = 1 Or CopyLevel = 11 Then
                 'Checkpoint Restart data - hydraulics
                 .CheckpointWriteAtEndOfRun = mvarParentTransientControlData.CheckpointWriteAtEndOfRun
                 .CheckpointOnErrorFileLimit = mvarParentTransientControlData.CheckpointOnErrorFileLimit
