@@ -396,14 +396,14 @@ Partial Friend Class Scenario
 				ReDim Preserve mvarGeneralDataArchive(mvarNumArchiveSets)
 				ReDim Preserve mvarSpecialValveChange(mvarNumArchiveSets)
 				ReDim Preserve mvarRunCompletionInfo(mvarNumArchiveSets)
-				ReDim Preserve mvarTransientMessageArchive(mvarNumArchiveSets, NumMessagesLocal)
-				ReDim Preserve mvarTransientMessageArchiveJctTag(1, NumMessagesLocal)
+				mvarTransientMessageArchive = ResizeArchive2D(mvarTransientMessageArchive, mvarNumArchiveSets, NumMessagesLocal)
+				mvarTransientMessageArchiveJctTag = ResizeArchive2D(mvarTransientMessageArchiveJctTag, mvarNumArchiveSets, NumMessagesLocal)
 				ReDim Preserve mvarTransientMessageArchiveNumber(mvarNumArchiveSets)
 				ReDim Preserve mvarArtificialTransientArchive(mvarNumArchiveSets)
 				ReDim Preserve mvarTransientJctExtrapolation(mvarNumArchiveSets)
 				If IsAutomatedSizingUsedAny() Then
-					ReDim mvarOptJctArchiveData(MaxJctIndex, mvarNumArchiveSets)
-					ReDim mvarOptPipeArchiveData(MaxPipeIndex, mvarNumArchiveSets)
+					ReDim Preserve mvarOptJctArchiveData(MaxJctIndex, mvarNumArchiveSets)
+					ReDim Preserve mvarOptPipeArchiveData(MaxPipeIndex, mvarNumArchiveSets)
 				End If
 			Else
 				' With CreateNewSet False, no slot is added and the current run overwrites the
@@ -413,14 +413,14 @@ Partial Friend Class Scenario
 				ReDim Preserve mvarGeneralDataArchive(mvarNumArchiveSets)
 				ReDim Preserve mvarSpecialValveChange(mvarNumArchiveSets)
 				ReDim Preserve mvarRunCompletionInfo(mvarNumArchiveSets)
-				ReDim Preserve mvarTransientMessageArchive(mvarNumArchiveSets, NumMessagesLocal)
-				ReDim Preserve mvarTransientMessageArchiveJctTag(1, NumMessagesLocal)
+				mvarTransientMessageArchive = ResizeArchive2D(mvarTransientMessageArchive, mvarNumArchiveSets, NumMessagesLocal)
+				mvarTransientMessageArchiveJctTag = ResizeArchive2D(mvarTransientMessageArchiveJctTag, mvarNumArchiveSets, NumMessagesLocal)
 				ReDim Preserve mvarTransientMessageArchiveNumber(mvarNumArchiveSets)
 				ReDim Preserve mvarArtificialTransientArchive(mvarNumArchiveSets)
 				ReDim Preserve mvarTransientJctExtrapolation(mvarNumArchiveSets)
 				If IsAutomatedSizingUsedAny() Then
-					ReDim mvarOptJctArchiveData(MaxJctIndex, mvarNumArchiveSets)
-					ReDim mvarOptPipeArchiveData(MaxPipeIndex, mvarNumArchiveSets)
+					ReDim Preserve mvarOptJctArchiveData(MaxJctIndex, mvarNumArchiveSets)
+					ReDim Preserve mvarOptPipeArchiveData(MaxPipeIndex, mvarNumArchiveSets)
 				End If
 			End If
 		End If
@@ -470,6 +470,20 @@ Partial Friend Class Scenario
 		Next JctPointer
 
 	End Sub
+
+	Private Shared Function ResizeArchive2D(Of T)(ByVal Source As T(,), ByVal Bound0 As Integer, ByVal Bound1 As Integer) As T(,)
+		' Earlier sets keep all their messages, so the message bound never shrinks.
+		If Source IsNot Nothing Then Bound1 = Math.Max(Bound1, Source.GetUpperBound(1))
+		Dim Result(Bound0, Bound1) As T
+		If Source IsNot Nothing Then
+			For I As Integer = 0 To Math.Min(Source.GetUpperBound(0), Bound0)
+				For J As Integer = 0 To Math.Min(Source.GetUpperBound(1), Bound1)
+					Result(I, J) = Source(I, J)
+				Next J
+			Next I
+		End If
+		Return Result
+	End Function
 	''' <summary>
 	''' Clears before saving, so the archive holds only the latest message manager lines.
 	''' </summary>
