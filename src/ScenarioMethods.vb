@@ -391,8 +391,8 @@ Partial Friend Class Scenario
 					sortString(mvarTransientMessageArchiveNumber(TNum)) = inputstring
 				Loop
 
-				ReDim mvarTransientMessageArchive(mvarNumArchiveSets, mvarTransientMessageArchiveNumber(TNum))
-				ReDim mvarTransientMessageArchiveJctTag(mvarNumArchiveSets, mvarTransientMessageArchiveNumber(TNum))
+				ReDim Preserve mvarTransientMessageArchive(mvarNumArchiveSets, Math.Max(mvarTransientMessageArchive.GetUpperBound(1), mvarTransientMessageArchiveNumber(TNum)))
+				ReDim Preserve mvarTransientMessageArchiveJctTag(mvarNumArchiveSets, Math.Max(mvarTransientMessageArchiveJctTag.GetUpperBound(1), mvarTransientMessageArchiveNumber(TNum)))
 
 				'Sort information into messageArchive arrays
 				Call SortSingleArrayAscendingWithStringAndIntegerData(sortDble, sortString, sortInt, mvarTransientMessageArchiveNumber(TNum))
@@ -453,7 +453,6 @@ Partial Friend Class Scenario
 		Dim ErrLocation As String
 		Dim AllData As String
 		Dim DisplayVal As Single
-		Dim RcrdNum As Integer
 		Dim NumInScenario As Integer
 		Dim NextPos As Integer
 		Dim Sep As Integer = 0
@@ -469,26 +468,21 @@ Partial Friend Class Scenario
 			Call NEWReadNumberOfItemsLong(FileNum, "NumberOfMessages", mvarTransientMessageArchiveNumber(mvarNumArchiveSets), NumInScenario)
 			If NumInScenario <> 0 Then GoTo CantReadInput
 
-			If mvarTransientMessageArchiveNumber(mvarNumArchiveSets) > 0 Then
-				ReDim mvarTransientMessageArchive(mvarNumArchiveSets, mvarTransientMessageArchiveNumber(mvarNumArchiveSets))
-				ReDim mvarTransientMessageArchiveJctTag(mvarNumArchiveSets, mvarTransientMessageArchiveNumber(mvarNumArchiveSets))
-			Else
-				ReDim mvarTransientMessageArchive(mvarNumArchiveSets, 1)
-				ReDim mvarTransientMessageArchiveJctTag(mvarNumArchiveSets, 1)
-			End If
+			' The sets read from the archive info keep their messages.
+			ReDim Preserve mvarTransientMessageArchive(mvarNumArchiveSets, Math.Max(mvarTransientMessageArchive.GetUpperBound(1), mvarTransientMessageArchiveNumber(mvarNumArchiveSets)))
+			ReDim Preserve mvarTransientMessageArchiveJctTag(mvarNumArchiveSets, Math.Max(mvarTransientMessageArchiveJctTag.GetUpperBound(1), mvarTransientMessageArchiveNumber(mvarNumArchiveSets)))
 
-			For RcrdNum = 1 To mvarNumArchiveSets
-				Dim i As Integer
-				For i = 1 To mvarTransientMessageArchiveNumber(mvarNumArchiveSets)
-					AllData = NewLineInput(FileNum)
+			' Only the last set's messages are written (WriteScenarioArchiveTransientMessage).
+			Dim i As Integer
+			For i = 1 To mvarTransientMessageArchiveNumber(mvarNumArchiveSets)
+				AllData = NewLineInput(FileNum)
 
-					NextPos = 1
-					GetIntegerData(AllData, NextPos, Sep, mvarTransientMessageArchiveJctTag(mvarNumArchiveSets, i), NumInScenario)
-					' NextPos is a 1-based position just past the tag and Substring is 0-based,
-					' hence the -1.
-					mvarTransientMessageArchive(mvarNumArchiveSets, i) = AllData.Substring(NextPos - 1)
-				Next i
-			Next RcrdNum
+				NextPos = 1
+				GetIntegerData(AllData, NextPos, Sep, mvarTransientMessageArchiveJctTag(mvarNumArchiveSets, i), NumInScenario)
+				' NextPos is a 1-based position just past the tag and Substring is 0-based,
+				' hence the -1.
+				mvarTransientMessageArchive(mvarNumArchiveSets, i) = AllData.Substring(NextPos - 1)
+			Next i
 		End If
 
 		Exit Function
