@@ -252,14 +252,14 @@ Partial Friend Class Scenario
                         And ComponentData.ScenarioMgr.Scenario(ScenarioIndex).DisconnectedFlag = False Then
 
                     ComponentData.ScenarioMgr.Scenario(ScenarioIndex).DeleteScenarioGroup(GroupName, GroupType, DeleteScenarioChangeLines)
-                    ComponentData.GroupMasterRegistry.Item(GroupRegistryIndex).RemoveScenario(ScenarioIndex)
+                    If GroupRegistryIndex > 0 Then ComponentData.GroupMasterRegistry.Item(GroupRegistryIndex).RemoveScenario(ScenarioIndex)
                 End If
             Next ScenarioIndex
         End If
 
         ' The registry entry is removed only when no scenario uses it and it is not flagged for
         ' all scenarios.
-        If ComponentData.GroupMasterRegistry.Item(GroupRegistryIndex).NumScenarios() = 0 And ComponentData.GroupMasterRegistry.Item(GroupRegistryIndex).IsUsedInAllScenarios = False Then
+        If GroupRegistryIndex > 0 AndAlso (ComponentData.GroupMasterRegistry.Item(GroupRegistryIndex).NumScenarios() = 0 And ComponentData.GroupMasterRegistry.Item(GroupRegistryIndex).IsUsedInAllScenarios = False) Then
             ComponentData.GroupMasterRegistry.DeleteGroup(GroupName, GroupType)
         End If
     End Function
@@ -315,7 +315,7 @@ Partial Friend Class Scenario
                 mvarScenarioGroupDataLine(GroupArrayIndex) = mvarScenarioGroupDataLine(GroupArrayIndex) & "," _
                         & CStr(mvarScenarioGroupDataGroupType(GroupArrayIndex))
                 mvarScenarioGroupDataLine(GroupArrayIndex) = mvarScenarioGroupDataLine(GroupArrayIndex) & "," _
-                        & mvarScenarioGroup(GroupArrayIndex).BuildData
+                        & mvarScenarioGroup(GetScenarioGroupIndex(NewGroupName, GroupType)).BuildData
 
             Else ' change group name in data line.
                 Dim TokenWords() As String = Nothing
