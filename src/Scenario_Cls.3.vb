@@ -327,6 +327,7 @@ Partial Friend Class Scenario
                 For i = 1 To .NumberOfProjectFluids
                     ProjFluid = .ProjectFluid(i)
                     ActiveVaporPressureConstants = False
+                    SolidsFound = False
                     CustomIndexArray(i) = 0
                     If ProjFluid.FluidType = FluidTypeEnum.Liquid Then
 
@@ -678,6 +679,7 @@ Partial Friend Class Scenario
                         End Select
 
                     End If
+                    GenRadioForm.Dispose()
 
                     If FormMessageVisibleFlag Then
                         FormGlobalMesssage.Visible = True
