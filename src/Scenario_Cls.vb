@@ -161,9 +161,8 @@ Partial Class Scenario
 			SectionHead = "[GROUP SETTINGS]"
 			NEWLoadHeadingData(FileNum, SectionHead, LinesRead, False, False, Sectionfound)
 
-			' The fallback is decided by the stored group line count, not by LinesRead as in the
-			' other readers.
-			If Me.NumScenarioGroupDataLines = 0 Then
+			' The fallback is decided by LinesRead, as in the other readers.
+			If LinesRead = 0 Then
 				SectionHead = "[GROUP SETTINGS -- SCENARIO #" & ToSTR(ScenarioNum) & " -- " & Me.Name & "]"
 				NEWLoadHeadingData(FileNum, SectionHead, LinesRead, False, False, Sectionfound)
 			End If
@@ -295,7 +294,7 @@ Partial Class Scenario
 
 
 	Friend Function ConvertScenarioVRColorMapToColorMapLayer() As ColorMapInfo
-		' Presence is tested ignoring case, but the Select Case below matches keys exactly.
+		' Presence is tested ignoring case, and the Select Case below also ignores case.
 		If (mvarVRData.Keys.Where(Function(n) n.ToUpper = "VRCOLORMAPPARAM1").Any) Then
 
 			Dim vrdata = mvarVRData
@@ -306,7 +305,7 @@ Partial Class Scenario
 			Dim resultConditionColors As New List(Of Integer)
 
 			For Each VRParamName As String In vrdata.Keys
-				Select Case VRParamName
+				Select Case VRParamName.ToUpper
 					Case "VRCOLORMAPPARAM1"
 						' A value such as "12, psia" gives ParamID 12 and Units "psia".
 						resultColorMapInfo.ParamID = CInt(vrdata(VRParamName).Replace(" ", "").Split(CChar(","))(0))
@@ -572,10 +571,12 @@ Partial Class Scenario
 	End Sub
 
 	''' <summary>
-	''' Returns False for keys whose module is not available. Comparisons are case-sensitive against
-	''' upper-case names.
+	''' Returns False for keys whose module is not available. The key is upper-cased before it is
+	''' compared against upper-case names.
 	''' </summary>
 	Private Function CheckActiveModulesForVRParam(ByVal FileKey As String, ByVal OrigFileAppNum As appNumbers) As Boolean
+
+		FileKey = FileKey.ToUpper
 
 		If OrigFileAppNum = appNumbers.appNumberFathom Or OrigFileAppNum = appNumbers.appNumberArrow Then
 			If Not XTSEnabled Then
