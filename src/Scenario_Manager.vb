@@ -295,7 +295,10 @@ Partial Friend Class Scenario
             HourglassOn()
             ' Cancel returns -1 at once, so the handbook valve check below never runs and nothing
             ' in the model is changed.
-            If ResponseIndex = System.Windows.Forms.DialogResult.Cancel Then Return -1
+            If ResponseIndex = System.Windows.Forms.DialogResult.Cancel Then
+                If ResumeTimer Then FormGlobalMesssage.Visible = True
+                Return -1
+            End If
             If ResponseIndex = System.Windows.Forms.DialogResult.Yes Then
                 For pipeindex = 1 To MaxPipeIndex Step 1
                     With PipeObj(pipeindex)
@@ -420,13 +423,16 @@ Partial Friend Class Scenario
                 ResponseIndex = .ResponseYesorNo
             End With
             HourglassOn()
-            If ResponseIndex = System.Windows.Forms.DialogResult.Cancel Then Return -1
+            If ResponseIndex = System.Windows.Forms.DialogResult.Cancel Then
+                If ResumeTimer Then FormGlobalMesssage.Visible = True
+                Return -1
+            End If
             If ResponseIndex = System.Windows.Forms.DialogResult.Yes Then
                 For JctIndex = 1 To MaxJctIndex Step 1
                     With JctObj(JctIndex)
                         If .JctType = JunctionCommon.eJctType.JValve Then
                             With .JValve
-                                If (.ValveSource = valveSourceEnum.valveSourceHandbook) Then
+                                If (.ValveSource = valveSourceEnum.valveSourceHandbook) And (.LossType = 1) Then
                                     LossIsTrue = ComponentData.AddLossMgr.GetAddLossIndex(.AddLossID)
                                     If LossIsTrue = 0 And .ValveSource = valveSourceEnum.valveSourceHandbook Then
                                         ' Yes turns each undefined handbook valve into a
