@@ -330,8 +330,8 @@ Friend Class Solid
             If Value <> mvarD100 Then
                 mvarD100 = Value
                 If OverrideD100 Then
-                    If UnitsExist(OverrideD100Units) And UnitsExist(d50d85Units) Then
-                        mvarD100 = mvarD100 * Convert_To_Feet(OverrideD100Units) * Convert_From_Feet(d50d85Units)
+                    If UnitsExist(OverrideD100Units) And UnitsExist(d100Units) Then
+                        mvarD100 = mvarD100 * Convert_To_Feet(OverrideD100Units) * Convert_From_Feet(d100Units)
                     End If
                 End If
                 SetD100Units()
@@ -1028,7 +1028,7 @@ Friend Class Solid
         'Version 2 of data file - d50,VoVs,BETA,meshdata post update
         If SolidsVersion >= 2 Then
             ' Assigned to the field directly, bypassing the d50d85Units setter. d50Meters and
-            ' d85Meters are recomputed only by the d50 and d85 setters below.
+            ' d85Meters are recomputed after d50 and d85 are read below.
             GetStringData(DataString, IPos, CShort(sepGeneral), mvarD50D85Units, readErr, True)
             GetSingleData(DataString, IPos, CShort(sepGeneral), stemp, readErr)
             ' Goes through the d50 setter. An active OverrideD50 therefore converts the value read
@@ -1037,6 +1037,7 @@ Friend Class Solid
             d50 = stemp
             GetSingleData(DataString, IPos, CShort(sepGeneral), stemp, readErr)
             d85 = stemp
+            SetD50D85Units()
             GetSingleData(DataString, IPos, CShort(sepGeneral), VoVs, readErr)
         End If
 		
@@ -1135,6 +1136,7 @@ Friend Class Solid
             GetStringData(DataString, IPos, CShort(sepGeneral), mvarD100Units, readErr, True)
             GetSingleData(DataString, IPos, CShort(sepGeneral), stemp, readErr)
             d100 = stemp
+            SetD100Units()
         End If
 
     End Sub
