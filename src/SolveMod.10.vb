@@ -97,7 +97,7 @@ Partial Module SolveMod
                                             TempStrArray(Counter) = Format(.ImpellerRatioSolver * 100, "####.#") & "% of " & TempStrArray(Counter)
                                         Else
                                             If .ImpellerRatioSolver <> 1 Then
-                                                TempStrArray(Counter) = Format(.ImpellerRatio * 100, "####.#") & "% of " & TempStrArray(Counter)
+                                                TempStrArray(Counter) = Format(.ImpellerRatioSolver * 100, "####.#") & "% of " & TempStrArray(Counter)
                                             End If
                                         End If
                                     Else
