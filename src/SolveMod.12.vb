@@ -53,6 +53,7 @@ Partial Module SolveMod
                         TimeEventSimple = TransientEventSimpleList(EventCheck)
                     Else
                         Results.Add(False)
+                        Continue For
                     End If
 
                     With TimeEventSimple.Data   ' TransientEvent
