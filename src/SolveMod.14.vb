@@ -380,12 +380,11 @@ Partial Module SolveMod
                                             FoundDA = False
                                             Select Case MinMaxVal
                                                 Case MaxMinEnum.MinFlag
-                                                    ' The step value is tested against the limit, but
-                                                    ' the special-flag test uses the run's extreme (HPAH
-                                                    ' or MaxPAH) rather than this step's value.
-                                                    If (TimeRng(lTime) < .Value) And (HPAH > GetSpecialOutputFlags(0, True)) Then FoundDA = True
+                                                    ' The step value is tested against the limit and
+                                                    ' against the special output flag.
+                                                    If (TimeRng(lTime) < .Value) And (TimeRng(lTime) > GetSpecialOutputFlags(0, True)) Then FoundDA = True
                                                 Case MaxMinEnum.MaxFlag
-                                                    If (TimeRng(lTime) > .Value) And (MaxPAH > GetSpecialOutputFlags(0, True)) Then FoundDA = True
+                                                    If (TimeRng(lTime) > .Value) And (TimeRng(lTime) > GetSpecialOutputFlags(0, True)) Then FoundDA = True
                                             End Select
                                             If FoundDA Then
                                                 If NumParams >= 0 Then 'Is Pipe Param

@@ -313,14 +313,13 @@ Partial Module SolveMod
                                                 Dim StepLimitExceeded As Boolean = False
                                                 Select Case MaxMin
                                                     Case MaxMinEnum.MinFlag 'MinFlag
-                                                        ' Each step value is compared with the limit. The
-                                                        ' flag test uses the whole-run extreme, not the step
-                                                        ' value.
-                                                        If CrntValues(TimeIndex) < .Value And MinValueInData > GetSpecialOutputFlags(0, True) Then
+                                                        ' Each step value is compared with the limit and
+                                                        ' with the special output flag.
+                                                        If CrntValues(TimeIndex) < .Value And CrntValues(TimeIndex) > GetSpecialOutputFlags(0, True) Then
                                                             StepLimitExceeded = True
                                                         End If
                                                     Case MaxMinEnum.MaxFlag 'MaxFlag
-                                                        If CrntValues(TimeIndex) > .Value And MaxValueInData > GetSpecialOutputFlags(0, True) Then
+                                                        If CrntValues(TimeIndex) > .Value And CrntValues(TimeIndex) > GetSpecialOutputFlags(0, True) Then
                                                             StepLimitExceeded = True
                                                         End If
                                                 End Select

@@ -364,13 +364,13 @@ Partial Module SolveMod
 
                                                 Case MaxMinEnum.MinFlag
                                                     ' Each time point beyond the limit is coloured,
-                                                    ' provided the overall extreme is a real result and
-                                                    ' not a special flag value.
-                                                    If ExtTimeArray(TimeIdx) < .Value And TransValMin > GetSpecialOutputFlags() Then
+                                                    ' provided it is a real result and not a special
+                                                    ' flag value.
+                                                    If ExtTimeArray(TimeIdx) < .Value And ExtTimeArray(TimeIdx) > GetSpecialOutputFlags() Then
                                                         AlarmsInParam = True
                                                     End If
                                                 Case MaxMinEnum.MaxFlag
-                                                    If ExtTimeArray(TimeIdx) > .Value And TransValMax > GetSpecialOutputFlags() Then
+                                                    If ExtTimeArray(TimeIdx) > .Value And ExtTimeArray(TimeIdx) > GetSpecialOutputFlags() Then
                                                         AlarmsInParam = True
                                                     End If
                                             End Select

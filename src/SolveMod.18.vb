@@ -357,14 +357,13 @@ Partial Module SolveMod
                                                 ValInArray = False
                                                 Select Case MinMax
                                                     Case MaxMinEnum.MinFlag
-                                                        ' The flag test uses the range extreme, not the step
-                                                        ' value. A step is marked whenever its own value
-                                                        ' passes the limit.
-                                                        If TransParam(JctRow) < .Value And MinParam > Common_Mod.GetSpecialOutputFlags(0, True) Then
+                                                        ' A step is marked when its own value passes the
+                                                        ' limit and is not a special flag value.
+                                                        If TransParam(JctRow) < .Value And TransParam(JctRow) > Common_Mod.GetSpecialOutputFlags(0, True) Then
                                                             ValInArray = True
                                                         End If
                                                     Case MaxMinEnum.MaxFlag
-                                                        If TransParam(JctRow) > .Value And MaxParam > Common_Mod.GetSpecialOutputFlags(0, True) Then
+                                                        If TransParam(JctRow) > .Value And TransParam(JctRow) > Common_Mod.GetSpecialOutputFlags(0, True) Then
                                                             ValInArray = True
                                                         End If
                                                 End Select

@@ -281,12 +281,11 @@ Partial Module SolveMod
                                                 FoundAlert = False
                                                 Select Case MaxMin
                                                     Case MaxMinEnum.MinFlag
-                                                        ' Each row value is compared with the limit, but the
-                                                        ' special-flag test uses the peak, not the row
-                                                        ' value.
-                                                        If UseJctValues(TimeIndex) < .Value And PeakMinValue > GetSpecialOutputFlags(0, True) Then FoundAlert = True
+                                                        ' Each row value is compared with the limit and
+                                                        ' with the special flag.
+                                                        If UseJctValues(TimeIndex) < .Value And UseJctValues(TimeIndex) > GetSpecialOutputFlags(0, True) Then FoundAlert = True
                                                     Case MaxMinEnum.MaxFlag
-                                                        If UseJctValues(TimeIndex) > .Value And PeakMaxValue > GetSpecialOutputFlags(0, True) Then FoundAlert = True
+                                                        If UseJctValues(TimeIndex) > .Value And UseJctValues(TimeIndex) > GetSpecialOutputFlags(0, True) Then FoundAlert = True
                                                 End Select
                                                 If FoundAlert Then
 
