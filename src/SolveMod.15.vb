@@ -63,8 +63,8 @@ Partial Module SolveMod
             If TransOutFile.FileIsOpen = False Then GoTo DispJctDesignAlerts_Exit
         End If
 
-        For DAJct = 1 To MaxJctIndex
-            JctIndex = JctIndexFromRow(DAJct)
+        For DAJct = 1 To NumDAJcts
+            JctIndex = DAJctIndexFromRow(DAJct)
             ' The array is sized so that index JctIndex is valid. ReDim without Preserve clears it
             ' to zeros for each junction that has alerts.
             If JctObj(JctIndex).NumDesignAlerts > 0 Then
@@ -143,6 +143,15 @@ Partial Module SolveMod
                                             CurrentValue = JctArray(JctIndex)
                                             MaxValueInData = CurrentValue
                                             MinValueInData = CurrentValue
+                                            If SetupOutput = True Then
+                                                Call GetJctOutputVarsTimeRangeSingleJunction(CrntValues, numTimeSteps, ID1, Units, JctIndex, True)
+                                                Select Case MaxMin
+                                                    Case MaxMinEnum.MinFlag
+                                                        CommonNumbers.FindMaxMinLimitInArrayD(CrntValues, numTimeSteps, 0, MaxMinEnum.MinFlag, MinValueInData, DummyInt, 1, TimeNameMin, True, .Value)
+                                                    Case MaxMinEnum.MaxFlag
+                                                        CommonNumbers.FindMaxMinLimitInArrayD(CrntValues, numTimeSteps, 0, MaxMinEnum.MaxFlag, MaxValueInData, DummyInt, 1, TimeName, True, .Value)
+                                                End Select
+                                            End If
                                     End Select
 
                                     'if a regular limit exceeded, then prt data and add to DAList
