@@ -172,7 +172,7 @@ Partial Module SolveMod
                                         listOfMessageParameters.Add(tmp)
                                         listOfMessageParameters.Add(ForceSetManager(fs).ForceSetName)    'parameter is the force set name
                                         If TstarFound Then
-                                            TimeString = TimeString & " " & AddParen(TStar & " " & Units_Mod.GetCustomDisplayUnit(Units_Mod.UnitsParameterEnum.TransTimeDisp, "seconds"), False)
+                                            TimeString = " " & AddParen(TStar & " " & Units_Mod.GetCustomDisplayUnit(Units_Mod.UnitsParameterEnum.TransTimeDisp, "seconds"), False)
                                             listOfMessageParameters.Add(TimeString)
                                         End If
                                         Dim MessageTypeChoice As MessageMgr.messageTypeEnum = MessageMgr.messageTypeEnum.DAForceMaxWH
@@ -204,6 +204,7 @@ Partial Module SolveMod
                                     End If
                                 End If
                             End If
+                            ParameterFound = True
 NextOutputParam:
                         Next i
                     End With
