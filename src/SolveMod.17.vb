@@ -192,6 +192,15 @@ Partial Module SolveMod
                                         TempNum = tempValue(1)
                                         TransValMax = TempNum
                                         TransValMin = TempNum
+                                        If SetupOutput Then
+                                            GetPumpOutputVarsTimeRangeSinglePump(ExtTimeArray, LoopEnd, pindex, Units, J, , ViscousCorrectionsExist)
+                                            Select Case MaxMin
+                                                Case MaxMinEnum.MinFlag
+                                                    FindMaxMinLimitInArrayD(ExtTimeArray, LoopEnd, 0, MaxMinEnum.MinFlag, TransValMin, TempMaxMinTime, 1, TransTimeMin, , .Value)
+                                                Case MaxMinEnum.MaxFlag
+                                                    FindMaxMinLimitInArrayD(ExtTimeArray, LoopEnd, 0, MaxMinEnum.MaxFlag, TransValMax, TempMaxMinTime, 1, TransTimeMax, , .Value)
+                                            End Select
+                                        End If
                                 End Select
 
 
