@@ -208,9 +208,9 @@ Partial Module SolveMod
                                             Call GetValveSumOutputVars(1, New Integer() {Nothing, JctList(Count)}, NumTransparams, LoadType, UnitString, 1, True, TimeStep, True)
                                             Val = NumTransparams(1)
                                         Case analysisTypeEnum.analysisTypeTransientWH
-                                            ' Unlike the other cases this passes the unsigned
-                                            ' junction index.
-                                            Call GetValveSumOutputVars(1, New Integer() {Nothing, JctIndex}, NumTransparams, LoadType, UnitString, 1, True, TimeStep, UseOutputFileOnly)
+                                            ' Like the other cases this passes the signed
+                                            ' junction entry.
+                                            Call GetValveSumOutputVars(1, New Integer() {Nothing, JctList(Count)}, NumTransparams, LoadType, UnitString, 1, True, TimeStep, UseOutputFileOnly)
                                             Val = NumTransparams(1)
                                             MaxParam = Val
                                             MinParam = Val
