@@ -799,7 +799,7 @@ Partial Module SolveMod
 
             ' A loop with no junction leading to a pressure boundary is NoPressure. With exactly
             ' one such junction, it is SetPressure when exactly one branch of the loop reached any
-            ' boundary, otherwise CalcPressure. Two such junctions make it NotIsolated.
+            ' boundary, otherwise CalcPressure. Two or more such junctions make it NotIsolated.
             If LoopPressJctCount = 0 Then
                 SolverLoopObj(Loop_Count).LoopType = Loop_Cls.LoopTypeEnum.looptypeNoPressure
             ElseIf LoopPressJctCount = 1 Then
@@ -808,7 +808,7 @@ Partial Module SolveMod
                 Else
                     SolverLoopObj(Loop_Count).LoopType = Loop_Cls.LoopTypeEnum.looptypeCalcPressure
                 End If
-            ElseIf LoopPressJctCount = 2 Then
+            ElseIf LoopPressJctCount >= 2 Then
                 SolverLoopObj(Loop_Count).LoopType = Loop_Cls.LoopTypeEnum.looptypeNotIsolated
             End If
         Next Loop_Count
