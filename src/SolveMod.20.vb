@@ -217,6 +217,10 @@ Partial Module SolveMod
         End If
         ChkConfig(False)
 
+        If FatalSolverErrorExists() Then
+            Return SolnString
+        End If
+
         '*****************Capture equations setup to run******************
         ModelString = "Setting the equations"
         If GeneralDebugFlag = gendebugEnum.gendebugStatup Then
