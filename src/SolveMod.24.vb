@@ -207,7 +207,7 @@ Partial Module SolveMod
                     ' model.
                     If ReClearFluid > 0 Then
                         Dim fend = 64.0F / ComponentData.SystemData.ReTransLam
-                        Dim ftrans = f_factor(iCopy.PipeIndex, iCopy.TransTurbulent_MassFlow, -1, True, -1, False, -1)
+                        Dim ftrans = f_factor(iCopy.PipeIndex, iCopy.TransTurbulent_MassFlow, -1, True, -1, False, -1) / iCopy.DesignFactor(diaChangeEnum.diaSolver)
                         Dim slp = (ftrans - fend) / (iCopy.TransTurbulent_MassFlow - iCopy.TransLaminar_MassFlow)
                         Dim yintcpt = fend - slp * iCopy.TransLaminar_MassFlow
                         f_factor = CType(yintcpt + slp * mdot, Single)
@@ -311,7 +311,7 @@ Partial Module SolveMod
                 ' The coil geometry correction applies only above the laminar limit; a worked
                 ' number is given at the matching step in the iterative path.
                 If PipeObj(ipipe).Geometry = 3 And mdot > PipeObj(ipipe).TransLaminar_MassFlow Then
-                    f_factor = CType(f_factor * (mdot * PipeObj(ipipe).ReynoldsConstant * (PipeObj(ipipe).Coil_D_Ratio) ^ 2) ^ 0.05, Single)
+                    f_factor = CType(f_factor * (mdot / PipeObj(ipipe).ReynoldsConstant * (PipeObj(ipipe).Coil_D_Ratio) ^ 2) ^ 0.05, Single)
                 End If
                 Return f_factor * PipeObj(ipipe).DesignFactor(diaChangeEnum.diaSolver)
             End If
