@@ -496,11 +496,10 @@ Partial Module SolveMod
                         OutFlow = .FlowDnSecNew(.NSections)
                     End If
                 End With
-                ' In this path Mdot2 keeps OutFlow's sign, unlike the steady value taken as an
-                ' absolute value above.
+                ' In this path Mdot2 is taken as an absolute value, like the steady value above.
                 If Math.Abs(DirPipeIndex) = PipeIndex Then
                     'Overwrite mdot2 value with the pipe output flow
-                    Mdot2 = OutFlow
+                    Mdot2 = Math.Abs(OutFlow)
                 End If
 
                 ' This sums absolute flows over all three branches. For example, 10, 6 and 4 give
