@@ -24,7 +24,6 @@ Partial Module SolveMod
         Dim TempVal As Double
         Dim PipeStatus As Integer
         Dim DiscreteFlag As Boolean
-        TimeStep = 0
         ' Index > 0 fills only slot Index. Index = -1 walks the rows of MSPipeOutput. Any other
         ' value, including 0, walks every pipe up to GlobalDeclarations.MaxPipeIndex.
         If Index > 0 Then
