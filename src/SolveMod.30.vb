@@ -1743,10 +1743,10 @@ Partial Module SolveMod
                     GetPipeIndexOrValueFromOutFile(Index, PipeNumber, OutType, TimeStep, UseOutputFileTemp, PipeIndex, ValueFromOutputFile)
                     If PipeIndex > 0 Then
                         With GlobalDeclarations.PipeObj(PipeIndex)
-                            If Not (.OutputFlowPipe = 0.0) Then
+                            If Not (.OutputFlowPipe = 0.0) AndAlso .WavespeedSolver > 0.0 Then
                                 ' This is the round-trip wave travel time 2L/a. For example, a
-                                ' 1000 ft pipe at 4000 ft/s gives 0.5 s. The gate is on flow, so
-                                ' zero flow gives 0.
+                                ' 1000 ft pipe at 4000 ft/s gives 0.5 s. The gate is on flow and
+                                ' solver wave speed, so zero flow or no wave speed gives 0.
                                 TempArray(PipeNumber) = ConvFactor * 2.0F * .LengthTotalFeet / .WavespeedSolver
                             Else
                                 TempArray(PipeNumber) = 0.0
