@@ -512,7 +512,7 @@ Partial Module SolveMod
                         rho = Rho_Array(PipeIndex)
                     End If
 
-                    If Abs(Flow) > MaxFlow Then
+                    If (FlowType = 0 AndAlso Abs(Flow) / rho > MaxFlow) OrElse (FlowType <> 0 AndAlso Abs(Flow) > MaxFlow) Then
                         ' FlowType 0 divides the flow by the pipe density. Any other value returns
                         ' the flow magnitude as stored.
                         If FlowType = 0 Then
@@ -724,8 +724,8 @@ Partial Module SolveMod
                                                     Tmp = CommonNumbers.Interpolate_Y(0.0#, .YValueSolverUnits(J - 1, 1), .YValueSolverUnits(J, 1), .XValueSolverUnits(J - 1), .XValueSolverUnits(J))
                                                     If JctObj(JctIndex).JPump.FlowType = 0 Then
                                                         Tmp *= PipeObj(PipeIndex).rho
-                                                        Exit Function
                                                     End If
+                                                    Return Tmp
                                                 End If
                                             Next J
 
@@ -734,15 +734,15 @@ Partial Module SolveMod
                                                     Tmp = CommonNumbers.Interpolate_Y(0.0#, .YValueSolverUnits(.NumDataPoints - 1, 1), .YValueSolverUnits(.NumDataPoints, 1), .XValueSolverUnits(.NumDataPoints - 1), .XValueSolverUnits(.NumDataPoints))
                                                     If JctObj(JctIndex).JPump.FlowType = 0 Then
                                                         Tmp *= PipeObj(PipeIndex).rho
-                                                        Exit Function
                                                     End If
+                                                    Return Tmp
                                                 End If
                                             End If
                                             Tmp = 10.0F * .XValueSolverUnits(.NumDataPoints)
                                             If JctObj(JctIndex).JPump.FlowType = 0 Then
                                                 Tmp *= PipeObj(PipeIndex).rho
-                                                Exit Function
                                             End If
+                                            Return Tmp
                                         End With
                                     Else
                                         Return 0.0#
