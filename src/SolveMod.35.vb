@@ -121,8 +121,9 @@ Partial Module SolveMod
                 OutputDirectory = ""
             End If
 
-            ' No Err.Clear precedes the PDF fallback test, so an error still set from the print or
-            ' data-file steps also selects the default-name branch.
+            ' Cleared here so the PDF fallback test reflects only the PDF save, not an error left
+            ' from the print or data-file steps.
+            Err.Clear()
             OutputPDFFilePathName = ""
             If String.IsNullOrEmpty(ScenarioMgr.ActiveScenario.ScenarioOutputFileName) = False Then
                 OutputPDFFilePathName = ScenarioMgr.ActiveScenario.ScenarioOutputFileName + "." + FileExt
@@ -311,7 +312,7 @@ Partial Module SolveMod
             'first heading
             For LegCounter = 1 To NumSolverLegObjs
                 If FilePrint Then Print(FileNumb, "Leg=" & CStr(LegCounter) & ", Junctions: ")
-                If FilePrint Then PrintLine(FileNumb, CStr(JctObj(SolverLegObj(LegCounter).FirstJctIndex).Number) & CStr(JctObj(SolverLegObj(LegCounter).LastJctIndex).Number))
+                If FilePrint Then PrintLine(FileNumb, CStr(JctObj(SolverLegObj(LegCounter).FirstJctIndex).Number) & ", " & CStr(JctObj(SolverLegObj(LegCounter).LastJctIndex).Number))
             Next LegCounter
             If FilePrint Then PrintLine(FileNumb, " ")
 
@@ -769,6 +770,9 @@ EndTurbineDP:
 
             'Get Data
             GetPumpDischargePressure = PipeObj(PipeP).OutputPressureStag(1)
+            If ReturnStaticPressure = True Then
+                GetPumpDischargePressure = GetPumpDischargePressure - DynPressureInPipe_Fathom(PipeObj(PipeP).OutputFlowPipe, PipeP)
+            End If
 
 
         End With
