@@ -202,6 +202,7 @@ L3400:
                     End If
                     ' Returns 0 and leaves the Cv, Kv and theta stored from the previous call
                     ' unchanged.
+                    SolverError = SolverErrorEnum.CHKVLV_SWINGCHK_ITERATION_ERROR
                     Exit Function
                 End If
             Else
@@ -219,7 +220,7 @@ L3400:
                 Else
                     'this is the normal case of having run the iteration and found the valve's theta -
                     'store the theta, then get the theta-line-based Cv and K factor for pipe solving
-                    JctObj(JctIndex).JCheckValve.GetCvThetaLineConstants(JctIndex, ThetaNew, a1, b1, c1, d1)
+                    JctObj(JctIndex).JCheckValve.GetCvThetaLineConstants(JctIndex, ThetaNewDegrees, a1, b1, c1, d1)
                     JctObj(JctIndex).JCheckValve.SteadyTheta = ThetaNewDegrees
                     ' Cv is read off the line at the solved angle, for example a1 2, b1 0.5 and
                     ' theta 20 degrees give 12.
@@ -366,7 +367,7 @@ L3400:
                 JctObj(JctIndex).JCheckValve.GetCvLengthLineConstants(JctIndex, XNew, a1, b1)
                 'Compute the error function and the slope
                 Error_Renamed = DiskWeightLbf * Sin(ValveOrientationAngle * DegToRadians) + SpringConstant * (ZeroForceLengthFt - XNew) - CMParameterK * mdot * Abs(mdot) / (b1 * XNew + a1) ^ 2.0#
-                Slope = (CMParameterK * b1 * mdot ^ 2.0#) / (a1 + b1 * XNew) ^ 3 - SpringConstant
+                Slope = 2.0# * (CMParameterK * b1 * mdot ^ 2.0#) / (a1 + b1 * XNew) ^ 3 - SpringConstant
 
                 'use the new value of X and the new error and slope for the next iteration
                 ZInit = XNew
@@ -431,7 +432,7 @@ FindValveOrFindK:
                 Else
                     'the normal case found the valve at the correct position, so lookup Cv-X
                     'store X, Cv, K, etc in the object
-                    JctObj(JctIndex).JCheckValve.GetCvLengthLineConstants(JctIndex, XNew, a1, b1)
+                    JctObj(JctIndex).JCheckValve.GetCvLengthLineConstants(JctIndex, LastXPosition, a1, b1)
                     JctObj(JctIndex).JCheckValve.SteadyXPos = LastXPosition
                     Cv_Translating = b1 * LastXPosition + a1
                 End If
@@ -522,11 +523,12 @@ FindValveOrFindK:
                 Exit Function
             End If
 
-            ' Returns before the BaseAreaRatio scaling and the LastCv store below.
+            ' Returns before the LastCv store below.
             If JctObj(JctIndex).SpecialCondition = 2 Then 'fully open
                 ' Dividing by Sqrt(DesignFactor): MaxCv 10 with DesignFactor 4 gives Cv 5.
                 Cv_ReliefValve = .MaxCv / JctObj(JctIndex).DesignFactor ^ 0.5#
                 Kp_ReliefValve = K_From_Cv_Fathom(PipeIndex, Cv_ReliefValve)
+                Kp_ReliefValve = Kp_ReliefValve / JctObj(JctIndex).BaseAreaRatio() ^ 2.0#
                 FindKFactorReliefValve = Kp_ReliefValve
                 Exit Function
             End If
