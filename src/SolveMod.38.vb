@@ -37,6 +37,7 @@ Partial Module SolveMod
         Dim ScenarioNum As Integer
         Dim Success As Boolean
 
+        SaveCursor = System.Windows.Forms.Cursor.Current
         BatchMode = True 'Tells many programs module not to run
 
         ReDim BatchErrorArray(1)
@@ -312,6 +313,7 @@ NextScenario:
         Next i
 
 BatchFinished:
+        If Err.Number <> 0 Then BatchErrorFound = True
         If ErrorTrap Then
             ' From here on, further errors are skipped so that cleanup, the JSON file and the
             ' status dialog still happen.
