@@ -362,6 +362,7 @@ StartNewRun:
         ' CleanUp and the final messages.
         If RunSolverFlag = runsolverEnum.runsolverArchive Then
             ReadArchiveDataIntoSolver()
+            TransOutFile.CloseFile(False)
             GoTo ExitSub
         End If
 
