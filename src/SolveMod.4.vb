@@ -1740,7 +1740,7 @@ Partial Module SolveMod
                                         ' IDMeters = 0.5, (19.62 × 1.65 × 0.5)^0.5 ≈ 4.02. That is
                                         ' multiplied by GetSlurryDeltaD_4CM for the segment angle
                                         ' and added to SLROutput_Vsm_Heterogenous.
-                                        TempArray(L) = Math.Max(.SLROutput_Vsm_Heterogenous + GetSlurryDeltaD_4CM(LocalAngleRad) * (19.62 * (.SLROutput_Ss / .SLROutput_Sf - 1) * .IDMeters) ^ 0.5, TempArray(L))
+                                        TempArray(L) = Math.Max(.SLROutput_Vsm_Heterogenous + GetSlurryDeltaD_4CM(LocalAngleRad) * (19.62 * (.SLROutput_Ss / .SLROutput_Sf - 1) * .IDMeters) ^ 0.5, If(INode = 1, Double.MinValue, TempArray(L)))
                                     Next
                                 Else
                                     TempArray(L) = GetSpecialOutputFlags(INVALID_VALUE, False)
@@ -1785,7 +1785,7 @@ Partial Module SolveMod
                                         ' This is the same per-segment maximum as the
                                         ' heterogeneous case, but built on
                                         ' SLROutput_Vsm_FullyStratified.
-                                        TempArray(L) = Math.Max(.SLROutput_Vsm_FullyStratified + GetSlurryDeltaD_4CM(LocalAngleRad) * (19.62 * (.SLROutput_Ss / .SLROutput_Sf - 1) * .IDMeters) ^ 0.5, TempArray(L))
+                                        TempArray(L) = Math.Max(.SLROutput_Vsm_FullyStratified + GetSlurryDeltaD_4CM(LocalAngleRad) * (19.62 * (.SLROutput_Ss / .SLROutput_Sf - 1) * .IDMeters) ^ 0.5, If(INode = 1, Double.MinValue, TempArray(L)))
                                     Next
                                 Else
                                     TempArray(L) = GetSpecialOutputFlags(INVALID_VALUE, False)
@@ -2176,9 +2176,9 @@ Partial Module SolveMod
                             If ConvertUnits Then TempArray(L) = ConvertPressure(CSng(TempArray(L)), CP_PRESSURE_UNITS, Units, -1)
                         End If
                     Else
-                        If mysinglevar > GetSpecialOutputFlags(TYPICAL_VALUE, True) Then
-                            ' In the file branch, ConvertPressure runs whenever the value is above
-                            ' the threshold.
+                        If ConvertUnits AndAlso mysinglevar > GetSpecialOutputFlags(TYPICAL_VALUE, True) Then
+                            ' In the file branch, ConvertPressure runs when ConvertUnits is set and
+                            ' the value is above the threshold.
                             TempArray(L) = ConvertPressure(CSng(mysinglevar), CP_PRESSURE_UNITS, Units, -1)
                         Else
                             TempArray(L) = mysinglevar
