@@ -348,13 +348,13 @@ Partial Module SolveMod
         SetSolverObjConnectionIndexes(ComponentData.objtypesEnum.objtypeBoth)
         '  Find the legs
         DetermineLegsNew(True)
-        If NumSolverLegObjs = 0 Then Exit Sub
         '  Restore the outputs
         If OutputData.IsThereOutput = OptionOnOff_Enum.on_TW Then
             For myJct = 1 To MaxJctIndex
                 JctObj(myJct).PutJctState(jctstate(myJct))
             Next myJct
         End If
+        If NumSolverLegObjs = 0 Then Exit Sub
         '  Deselect all the pipes currently selected
         FORMWorkspace.DiagramWS.Selection.Clear()
 
