@@ -350,11 +350,12 @@ Partial Module SolveMod
                     End If
                 Case 12 'Orifice
                     With JctObj(J).JOrifice
-                        ' Only the stagnation temperature is seeded here; the static temperature
-                        ' is not set.
+                        ' The stagnation temperature is seeded here; the static value starts
+                        ' equal to stagnation.
                         If IsHeatTransferModeled() = True And Is_Exit_Type(J) = True And SetPressureTemperature = True Then
                             JctObj(J).OutputTemperatureStag = ConvertTemperature(.BackTemperature, .BackTemperatureUnits, "")
                             JctObj(J).OutputTemperatureStag = TemperatureLimit(JctObj(J).OutputTemperatureStag)
+                            JctObj(J).OutputTemperatureStatic = JctObj(J).OutputTemperatureStag
                         End If
                     End With
 
