@@ -726,8 +726,8 @@ EndOfFlowLoopCheck:
             End If
         Loop While Not chSingular
 
-        ' Uses >=, so a run that used exactly maxIter flow iterations also takes this branch.
-        If FlowIterations >= maxIter Then 'Warn user of convergence failure
+        ' FlowIterations exceeds maxIter only when the loop stopped on the limit rather than on convergence.
+        If FlowIterations > maxIter Then 'Warn user of convergence failure
             'If false then solver failed to converge flow solution
 
             If RunSolverFlag = runsolverEnum.runsolverGraph Or (FORMMDI.gscAccess = gscAccessEnum.gscAccessUse) And (TotalOptimizationCalls > 0) Or (CurrentOptimizationStatus >= 1) Then
