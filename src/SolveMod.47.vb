@@ -358,6 +358,7 @@ Partial Module SolveMod
                                             ' Snap-full opening puts the valve at full spray
                                             ' immediately rather than leaving it partly open.
                                             If JctObj(jct).JReliefValve.OpeningType = OpeningEnum.Snap_Full_11 Then .RSpray = 1.0!
+                                            Dim StatusBeforeOpen As Boolean = SpecialJctStatus
                                             SpecialJctStatus = False
                                             SpecialJctsChanged = SpecialJctsChanged + 1
                                             ReDim Preserve ClosedLegsList(SpecialJctsChanged)
@@ -383,10 +384,10 @@ Partial Module SolveMod
                                                     JctObj(jct).ModelStatus = jctstatusEnum.jctstatusBlocked
                                                     ' A balanced remote-sensing valve that opens has no
                                                     ' unique steady-state solution. It is marked Blocked
-                                                    ' and the result is forced back to True instead of
-                                                    ' asking for a re-solve. A later junction in this
-                                                    ' loop can still set the result to False.
-                                                    SpecialJctStatus = True
+                                                    ' and the result is restored to its value from before
+                                                    ' this valve instead of asking for a re-solve. A later
+                                                    ' junction in this loop can still set the result to False.
+                                                    SpecialJctStatus = StatusBeforeOpen
                                                     ' This second slot puts the warning header at
                                                     ' NumSpecialValveChange - 1 and the detail at
                                                     ' NumSpecialValveChange. Only RemoteLocationType 1
@@ -471,6 +472,7 @@ Partial Module SolveMod
                                             ' The pressure is set here, before the re-solve that
                                             ' the False result below requests.
                                             JctObj(jct).OutputPressureStag = P_Exit(jct)
+                                            Dim StatusBeforeOpen As Boolean = SpecialJctStatus
                                             SpecialJctStatus = False
                                             SpecialJctsChanged = SpecialJctsChanged + 1
                                             ReDim Preserve ClosedLegsList(SpecialJctsChanged)
@@ -488,7 +490,7 @@ Partial Module SolveMod
                                             Else
                                                 If .UseRemoteSensing Then
                                                     JctObj(jct).ModelStatus = jctstatusEnum.jctstatusBlocked
-                                                    SpecialJctStatus = True 'moved here for loop over all junctions
+                                                    SpecialJctStatus = StatusBeforeOpen 'moved here for loop over all junctions
                                                     NumSpecialValveChange += 1
                                                     ReDim Preserve SpecialValveChange(NumSpecialValveChange)
                                                     If .UseSurgeAnticipation Then
