@@ -230,10 +230,10 @@ Partial Module SolveMod
             ' Example: CurrentTime 25, EventStartTime 5 and offset 0 give a local time of 20.
             GetLocalTransientTime = CurrentTime - EventStartTime + EventStartTimeOffset
             'for repeated transients go back to start of time and remove excess t when solution time is beyond the last transient point
-            If CurrentTime > .MaxXSolver - .MinXSolver And RepeatTransient Then
-                ' The wrap test uses CurrentTime, not the shifted local time. Example: MinXSolver
+            If GetLocalTransientTime > .MaxXSolver And RepeatTransient Then
+                ' The wrap test uses the shifted local time, not CurrentTime. Example: MinXSolver
                 ' 0, MaxXSolver 10 and local time 20 give the remainder of 20 over 10, plus 0.
-                GetLocalTransientTime = CSng(CommonNumbers.Remainder(GetLocalTransientTime, .MaxXSolver - .MinXSolver) + .MinXSolver)
+                GetLocalTransientTime = CSng(CommonNumbers.Remainder(GetLocalTransientTime - .MinXSolver, .MaxXSolver - .MinXSolver) + .MinXSolver)
             End If
         End With
     End Function
