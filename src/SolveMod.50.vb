@@ -696,7 +696,7 @@ Partial Module SolveMod
                     KI = CInteger(MessageText, False)
                     If KI > 0 Then
                         JctIndex = JctIndexFromTag(KI)
-                        JctObj(JctIndex).TransientDataExtrapolated = True
+                        If JctIndex > 0 Then JctObj(JctIndex).TransientDataExtrapolated = True
                     End If
                 Loop
             Case 7
