@@ -325,12 +325,13 @@ Partial Module SolveMod
                                     End If
 
                                     'find the dp for either the pump or the fixed flow link
+                                    SlurryCH = 1.0F
+                                    slurryCE = 1.0F
+                                    SlurryCQ = 1.0F
                                     If SolverLegObj(SolverLegIndex).FlowLeg > 0.0F Then
                                         ' This is reached only when the leg flow is positive.
-                                        ' Otherwise SlurryCH, SlurryCQ and slurryCE keep whatever
-                                        ' they held before. They are procedure-level locals, so
-                                        ' they carry over from earlier pumps in this loop, or are
-                                        ' 0 on the first pass.
+                                        ' Otherwise SlurryCH, SlurryCQ and slurryCE keep the 1.0
+                                        ' set just above.
                                         If .IsFixedFlowPump Or ForceFixedFlow Or .PumpType = PumpTypeEnum.Counter Or .PumpType = PumpTypeEnum.SensFlow Then  'this is to cover counter pumps and sensitivity pumps which are modeled as control flow or slow pumps
                                             ' Fixed-flow, counter and sensitivity pumps take the
                                             ' derivative from the fixed-flow link's pressure drop,
