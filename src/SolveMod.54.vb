@@ -417,7 +417,7 @@ Partial Module SolveMod
             ' Vessel data or an active animation switches to the vessel image.
             If (VisualOutput.NumTotalParams(2) > 0) Or VisualOutput.AnimateOn Then 'vrVessel
                 'If XTS or WH model then display vessel operational profile
-                If (FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeTransientWH) Then
+                If (FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeTransientWH) Or (XTSEnabled And (FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeTransientXTS)) Then
                     VisualOutput.CurrentVRImage = 2
                 Else
                     VisualOutput.CurrentVRImage = 1
@@ -633,6 +633,7 @@ SetUpOutputFailed:
                         Else
                             ' On a two-pipe junction the only other pipe is taken; its signed
                             ' number at the junction sets the direction, without checking flow.
+                            NextPipeIndex = PumpPipeIndex
                             For j = 1 To JctObj(NextJctIndex).NumberOfPipes
                                 If (JctObj(NextJctIndex).PipeIndex(j) <> PumpPipeIndex) Then
                                     NextPipeIndex = JctObj(NextJctIndex).PipeIndex(j)
@@ -644,6 +645,7 @@ SetUpOutputFailed:
                                     End If
                                 End If
                             Next j
+                            If NextPipeIndex = PumpPipeIndex Then Throw New InvalidOperationException("No further pipe on the suction flow path.")
                             PumpPipeIndex = NextPipeIndex
                             PumpPipeNumber = NextPipeNumber
                         End If
@@ -707,14 +709,14 @@ SetUpOutputFailed:
     Friend Sub CloseMSOutputFiles()
         Dim I As Integer
 
-        Try
-            For I = 1 To MSOutputNumScenarios
+        For I = 1 To MSOutputNumScenarios
+            Try
                 MSOutputTransFile(I).CloseFile()
-            Next I
-        Catch ex As Exception
-            'this can occur when a scenario transient file is moved, when the multi-scenario
-            'file is still open but not in focus
-        End Try
+            Catch ex As Exception
+                'this can occur when a scenario transient file is moved, when the multi-scenario
+                'file is still open but not in focus
+            End Try
+        Next I
     End Sub
 
 End Module
