@@ -367,7 +367,7 @@ Partial Module SolveMod
             pipe2 = GetNthPipeIndex(JctIndex, i, False)
             ' Non-positive indices from GetNthPipeIndex are skipped.
             If pipe2 > 0 Then
-                leg2 = PipeObj(pipe2).PipeInWhichLeg
+                leg2 = Abs(PipeObj(pipe2).PipeInWhichLeg)
                 If leg2 <> LegIndex And Not closedLeg(leg2) Then
                     p = SolverLegObj(leg2).PipeIndex(1)
                     tag = PipeObj(p).PipeClosedBy
@@ -394,9 +394,9 @@ Partial Module SolveMod
                             SubTag = tag.Substring(0, u1)
                             tag = tag.Substring(u1)
                         End If
-                        ' The containment test is a plain substring search on the accumulated
+                        ' The containment test looks for the whole piece in the accumulated
                         ' string.
-                        If ClosedByTag.IndexOf(SubTag) = -1 Then
+                        If Not TagPieceFound(ClosedByTag, SubTag) Then
                             ClosedByTag = System.String.Concat(ClosedByTag, SubTag)
                             Changed = -1
                         End If
@@ -405,6 +405,16 @@ Partial Module SolveMod
             End If
         Next
     End Sub
+    Private Function TagPieceFound(ByVal AllTags As String, ByVal Piece As String) As Boolean
+        Dim pos As Integer = AllTags.IndexOf(Piece)
+        While pos <> -1
+            Dim after As Integer = pos + Piece.Length
+            If after >= AllTags.Length OrElse AllTags(after) = "J"c OrElse AllTags(after) = "P"c Then Return True
+            pos = AllTags.IndexOf(Piece, pos + 1)
+        End While
+        Return False
+    End Function
+
     Private Function CalcTRef(ByRef jct As Integer) As Single
         Dim tref_Renamed As Single
 
