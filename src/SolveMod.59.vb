@@ -343,7 +343,7 @@ Partial Module SolveMod
                                             Dim argColl = New List(Of String)
                                             argColl.Add(GlobalDeclarations.JctObj(cPRJunct).NumberAndName(False))
                                             argColl.Add(FormattedNumber(cPRflow, cPRflow, cPRflow, OutputData.Digits) & " " & .AORFlowUnits)
-                                            argColl.Add(FormattedNumber(.AORLowFlowFullSpeed, .AORLowFlowFullSpeed, .AORLowFlowFullSpeed, OutputData.Digits) & " " & .AORFlowUnits)
+                                            argColl.Add(FormattedNumber(.AORHighFlowFullSpeed, .AORHighFlowFullSpeed, .AORHighFlowFullSpeed, OutputData.Digits) & " " & .AORFlowUnits)
                                             MessageManager.addMessage(MessageMgr.messageTypeEnum.JctFlowAboveAORRange, argColl, GlobalDeclarations.JctObj(cPRJunct).Number)
                                         End If
                                     End If
@@ -369,7 +369,7 @@ Partial Module SolveMod
                                             Dim argColl = New List(Of String)
                                             argColl.Add(GlobalDeclarations.JctObj(cPRJunct).NumberAndName(False))
                                             argColl.Add(FormattedNumber(cPRflow, cPRflow, cPRflow, OutputData.Digits) & " " & .AORFlowUnits)
-                                            argColl.Add(FormattedNumber(.AORLowFlowFullSpeed, .AORLowFlowFullSpeed, .AORLowFlowFullSpeed, OutputData.Digits) & " " & .AORFlowUnits)
+                                            argColl.Add(FormattedNumber(.AORHighFlowFullSpeed, .AORHighFlowFullSpeed, .AORHighFlowFullSpeed, OutputData.Digits) & " " & .AORFlowUnits)
                                             MessageManager.addMessage(MessageMgr.messageTypeEnum.JctFlowAboveAORRangeSteadySt, argColl, GlobalDeclarations.JctObj(cPRJunct).Number)
                                         End If
                                     End If
@@ -434,7 +434,7 @@ Partial Module SolveMod
                                                     Dim argTooltip = True
                                                     argColl.Add(GlobalDeclarations.JctObj(cPRJunct).NumberAndName(False))
                                                     argColl.Add(FormattedNumber(cPRAORTotalHead, Math.Abs(cPRAORTotalHead), Math.Abs(cPRAORTotalHead), OutputData.Digits) & " " & .AORFlowUnits)
-                                                    argColl.Add(FormattedNumber(cPRAORFlowLower, Math.Abs(cPRAORFlowLower), Math.Abs(cPRAORFlowLower), OutputData.Digits) & " " & .AORFlowUnits)
+                                                    argColl.Add(FormattedNumber(.AORHighFlowFullSpeed, Math.Abs(.AORHighFlowFullSpeed), Math.Abs(.AORHighFlowFullSpeed), OutputData.Digits) & " " & .AORFlowUnits)
                                                     argColl.Add(AddParen(cPRTime & " " & GetCustomDisplayUnit(24, OutputData.TimeFormat)))
                                                     MessageManager.addMessage(MessageMgr.messageTypeEnum.JctFlowAboveAORRange, argColl, GlobalDeclarations.JctObj(cPRJunct).Number, argTooltip)
                                                     Exit For
