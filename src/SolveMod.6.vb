@@ -289,6 +289,8 @@ Partial Module SolveMod
                             ' When converting, a stored head takes only the length factor, without
                             ' PToH.
                             ConvFactor = Units_Mod.Convert_From_Feet(Units)
+                        Else
+                            ConvFactor = 1.0!
                         End If
 
                         'Head change value
