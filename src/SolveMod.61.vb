@@ -52,8 +52,8 @@ Partial Module SolveMod
                 If .FluidType <> FluidTypeEnum.ftGas Then Continue For  'There are no temp carryovers, so if Volume Independent skip this model
                 If .IndependentVariableType <> indvartype.h_p Then Continue For
                 '***only report this if pipe temps are > max and < min temp of fluid
-                If .MaxTemp > 0 Then FLDmaxtemp = ConvertTemperature(.MaxTemp, .TemperatureUnits, "")
-                If .MinTemp > 0 Then FLDmintemp = ConvertTemperature(.MinTemp, .TemperatureUnits, "")
+                If .MaxTemp > 0 Then FLDmaxtemp = ConvertTemperature(.MaxTemp, .TemperatureUnits, "") Else FLDmaxtemp = 0
+                If .MinTemp > 0 Then FLDmintemp = ConvertTemperature(.MinTemp, .TemperatureUnits, "") Else FLDmintemp = 0
             End With
             TestTMax = FLDmaxtemp
             TestTMin = FLDmintemp
@@ -557,10 +557,10 @@ Partial Module SolveMod
                     For J = 1 To JctObj(JctIndex).NumLegsAtJct
                         'Get leg numbers and store
                         LeoInd = JctObj(JctIndex).LegsAtJct(J)
-                        ' This test reads the current leg's type, not that of LeoInd. When this
-                        ' leg is not closed, any other leg here gives status 0. When it is closed,
-                        ' the junction gets ClosedLegTag.
-                        If LegNum <> LeoInd And Not SolverLegObj(LegNum).LegType = SolverLegObject.legtypeEnum.legtypeClosed Then
+                        ' This test reads the type of LeoInd. Any other leg here that is not
+                        ' closed gives status 0. When all other legs are closed, the junction
+                        ' gets ClosedLegTag.
+                        If LegNum <> LeoInd And Not SolverLegObj(LeoInd).LegType = SolverLegObject.legtypeEnum.legtypeClosed Then
                             TerminateLoop = 0
                             Exit For 'out of leg cycling loop, leg connected to open leg
                         End If
