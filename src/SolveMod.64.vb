@@ -304,6 +304,7 @@ Partial Module SolveMod
             If .Rows = 1 Then
                 'no valid pump components to display
                 RemoveTabFromTabStrip(FORMOutput.TAB_GeneralOutput, "Pump_Summary")
+                .ResumeLayout()
                 Exit Sub
             Else
                 .Row = 0
@@ -385,6 +386,7 @@ Partial Module SolveMod
             .TopRow = 1
             .LeftCol = 1
             .Visible = True
+            .ResumeLayout()
         End With
 
     End Sub
