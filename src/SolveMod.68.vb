@@ -290,6 +290,10 @@ Partial Module SolveMod
                 CommonControls.RemoveTabFromTabStrip(FORMOutput.TAB_JunctionOutput, "Multiple_Loss_Table")
             Else
 
+                If SetupOutput Then
+                    .Visible = True
+                End If
+
                 ' List the different pipe for each junction
                 .Row = 0
                 .Col = 0
