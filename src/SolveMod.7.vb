@@ -312,7 +312,11 @@ Partial Module SolveMod
                         If FlowOut > GetSpecialOutputFlags(0, True) Then
                             ' Stored head values are in feet, so only the feet-to-units factor
                             ' applies.
-                            Multiplier = Convert_From_Feet(Units)
+                            If ConvertUnits Then
+                                Multiplier = Convert_From_Feet(Units)
+                            Else
+                                Multiplier = 1
+                            End If
                             TempArray(Row) = Multiplier * FlowOut
                         Else
                             TempArray(Row) = FlowOut
