@@ -278,7 +278,7 @@ Partial Module SolveMod
                         End If
                         FirstPass = False
                     End If
-                    If GlobalDeclarations.FORMMDI.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeSteady Then
+                    If GlobalDeclarations.FORMMDI.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeSteady Or GlobalDeclarations.FORMMDI.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH Then
                         JctPressure = CSng(JctPressures(JctIndex))
                     End If
                     ' Vapor pressure is taken from pipe 1 at its end touching this junction, or
@@ -429,6 +429,7 @@ Partial Module SolveMod
                 ' Cancel sets CancelFlag, and any other answer leaves the caller's value as it
                 ' was. In batch mode nothing is shown and the flag is not touched.
                 If InvalidForm.DialogResult = DialogResult.Cancel Then CancelFlag = True
+                InvalidForm.Dispose()
             End If
         End If
     End Sub
@@ -449,7 +450,7 @@ Partial Module SolveMod
                     ' With VariableProperties 1, a non-submerged pump takes the fluid of its
                     ' upstream pipe. Otherwise fluid 1 is used for every pump.
                     If ComponentData.SystemData.VariableProperties = 1 Then
-                        If Not GlobalDeclarations.JctObj(JctIndex).JPump.SubmergedPump Then FluidIndex = GlobalDeclarations.PipeObj(GlobalDeclarations.JctObj(JctIndex).GetUpstreamPipeIndex(False)).FluidIndex
+                        If Not GlobalDeclarations.JctObj(JctIndex).JPump.SubmergedPump Then FluidIndex = GlobalDeclarations.PipeObj(GlobalDeclarations.JctObj(JctIndex).GetUpstreamPipeIndex(False)).FluidIndex Else FluidIndex = GlobalDeclarations.JctObj(JctIndex).FluidIndex
                     Else
                         FluidIndex = 1
                     End If
