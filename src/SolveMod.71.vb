@@ -392,7 +392,7 @@ Partial Module SolveMod
                     ZetaTotal = GetCtrlVlvKValue(JctIndex, False)
                     If ZetaTotal < .JControlValve.FullyOpenK(JctIndex, FlowPipe) * KCorrect _
                             And .JControlValve.ValveState = 0 Then
-                        ValveFailedFlag = 2
+                        ValveFailedFlag = 1
                         ValveStateChange = True
                         SolverFailureState = CVFailedCause.CVFailedInletAddPressureNeeded
                         PressureDeficit = PdifOpenMinusAvailable
@@ -448,7 +448,7 @@ Partial Module SolveMod
         Dim PipeAEnd As Integer, PipeBEnd As Integer, JctIndex As Integer
         Dim k As Integer
         Dim AvailableHead As Single
-        Dim kLowPipeIndex As Integer, LowPipeElev As Integer
+        Dim kLowPipeIndex As Integer, LowPipeElev As Single
         'No action is taken if the junction is not a tank.
 
         If LocalJctIndex > 0 Then
@@ -468,8 +468,8 @@ Partial Module SolveMod
                         'Find the minimum elevation connected piped from  the tank
                         PipeAEnd = JctObj(JctIndex).PipeIndex(1)
                         kLowPipeIndex = PipeAEnd
-                        ' LowPipeElev is an Integer, so each pipe elevation is rounded to whole
-                        ' feet before it is compared and used in the level and head below.
+                        ' LowPipeElev keeps each pipe elevation in feet, including fractions, for
+                        ' the comparison and for the level and head below.
                         LowPipeElev = .PipeElevFt(1, -1, False)
                         'Find the lowest elevation tie-in
                         For k = 2 To JctObj(JctIndex).NumberOfPipes
@@ -648,6 +648,7 @@ Partial Module SolveMod
             End If
         End If
 
+        DisplayForm1.Dispose()
         Return Success
     End Function
     Private Sub UpdatePumpData(ByRef ForceUpdate As Boolean)
