@@ -32,6 +32,7 @@ Partial Module SolveMod
 
         ' Shared access lets other processes keep the file open for reading or writing meanwhile.
         FileOpen(FileHandle, FileName, OpenMode.Input, OpenAccess.Default, OpenShare.Shared)
+        Try
 
 
         Dim s As String
@@ -84,7 +85,9 @@ Partial Module SolveMod
                 .rho = CommonNumbers.CDouble(s, False, False)
             End With
         Next
-        FileClose(FileHandle)
+        Finally
+            FileClose(FileHandle)
+        End Try
     End Sub
     Private Sub DbgPrintOutput()
         Dim I As Integer
