@@ -339,7 +339,7 @@ Partial Module SolveMod
 								If InList = 0 Then
 									NumSpecifiedPressure = NumSpecifiedPressure + 1
 									ReDim Preserve PressureList(NumSpecifiedPressure)
-									PressureList(NumSpecifiedPressure) = PipeLocation
+									PressureList(NumSpecifiedPressure) = US
 								End If
 							End If
 							DS = J
