@@ -139,7 +139,7 @@ Partial Module SolveMod
                                 JctObj(UpJctIndex).OutputPressureStag = PipeObj(PInowJ).OutputPressureStag(DSOutletPipeKey) + DP_JctHydro(UpJctIndex)
                                 JctPressure = JctObj(UpJctIndex).OutputPressureStag
                             Else
-                                JctObj(UpJctIndex).OutputPressureStag = PipeObj(PInowJ).OutputPressureStag(DSPipeIndex) - HToP(PInowJ, G, True, False) * (JctObj(UpJctIndex).PipeElevationFeet(PipeObj(PInowJ).Number) - JctObj(UpJctIndex).JctElevation(1))
+                                JctObj(UpJctIndex).OutputPressureStag = PipeObj(PInowJ).OutputPressureStag(DSOutletPipeKey) - HToP(PInowJ, G, True, False) * (JctObj(UpJctIndex).PipeElevationFeet(PipeObj(PInowJ).Number) - JctObj(UpJctIndex).JctElevation(1))
                                 JctPressure = JctObj(UpJctIndex).OutputPressureStag
                             End If
                         End If
