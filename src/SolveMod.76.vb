@@ -98,6 +98,10 @@ Partial Module SolveMod
         ' EndTime 0.95 and 16 cycles. The times are built by repeated Single addition, so the
         ' quotient is not exactly whole before NearInteger.
         NumCycles = CommonNumbers.NearInteger((EndTime - StartTime) * 1000 / GlobalDeclarations.AutoVaryCurrentCycleTime_ms, True)
+        If NumCycles < 1 Then
+            GlobalDeclarations.TransOutFile.CloseFile(False)
+            Exit Sub
+        End If
 
         ''Average of the peak flows of each cycle
         AvgMaxFlow = 0
@@ -249,7 +253,7 @@ Partial Module SolveMod
                             ' reports 0 at time 0.
                             If Math.Abs(ForceValues(StepNum)) > Math.Abs(MaxForce) Then
                                 MaxForce = ForceValues(StepNum)
-                                MaxForceTime = StepNum * ComponentData.TransientControl.TimeStepSeconds + ComponentData.TransientControl.StartTimeSeconds
+                                MaxForceTime = (StepNum - 1) * ComponentData.TransientControl.Frequency * ComponentData.TransientControl.TimeStepSeconds + ComponentData.TransientControl.StartTimeSeconds
                             End If
                         Next StepNum
                         OutputLine.Append(vbTab & CommonNumbers.FormattedNumber(MaxForce, MaxForce, MaxForce, NumDigits))
