@@ -488,6 +488,11 @@ SkipPipe:
 
         Next PumpJctIndex
 
+        If InletC.Count = 0 Then
+            ErrorFlag = 4
+            Exit Sub
+        End If
+
         ' Every pump's inlet is compared with the first one found.
         InletJctIndex = InletC.Item(0)
         For i = 1 To InletC.Count - 1
