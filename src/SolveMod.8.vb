@@ -347,8 +347,8 @@ Partial Module SolveMod
                 ' TransientValue is filled only here, for junctions up to MaxJctIndex. That
                 ' happens only for XTS model reads at a non-initial step with Index >= 0. Junction
                 ' variable 56 supplies the volume change.
+                ReDim TransientValue(MaxJctIndex)
                 If Not GetDataFromTransientFile And FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeTransientXTS And TimeStep <> 0 And Index >= 0 Then
-                    ReDim TransientValue(MaxJctIndex)
                     GetJctOutputVars(TransientValue, 56, "", Index, False, -1, False, 3, True)
                 End If
                 For i = StartIndex To EndIndex 'Tank number
@@ -362,8 +362,10 @@ Partial Module SolveMod
                             TempArray(i) = 0.0#
                         Else
                             If JctIndex > 0 Then
-                                If TempArray(i) > GetSpecialOutputFlags(0, True) Then
+                                If TransientValue(JctIndex) > GetSpecialOutputFlags(0, True) Then
                                     TempArray(i) = Multiplier * TransientValue(JctIndex)
+                                Else
+                                    TempArray(i) = TransientValue(JctIndex)
                                 End If
                             Else
                                 If TransValue > GetSpecialOutputFlags(0, True) Then
@@ -379,8 +381,8 @@ Partial Module SolveMod
                 If ConvertUnits Then Multiplier = Convert_From_lbm(Units)
                 ' Same conditions as volume change, using junction variable 55 for the mass
                 ' change.
+                ReDim TransientValue(MaxJctIndex)
                 If Not GetDataFromTransientFile And FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeTransientXTS And TimeStep <> 0 And Index >= 0 Then
-                    ReDim TransientValue(MaxJctIndex)
                     GetJctOutputVars(TransientValue, 55, "", Index, False, -1, False, 3, True)
                 End If
                 For i = StartIndex To EndIndex 'Tank number
@@ -392,8 +394,10 @@ Partial Module SolveMod
                             TempArray(i) = 0.0#
                         Else
                             If JctIndex > 0 Then
-                                If TempArray(i) > GetSpecialOutputFlags(0, True) Then
+                                If TransientValue(JctIndex) > GetSpecialOutputFlags(0, True) Then
                                     TempArray(i) = Multiplier * TransientValue(JctIndex)
+                                Else
+                                    TempArray(i) = TransientValue(JctIndex)
                                 End If
                             Else
                                 If TransValue > GetSpecialOutputFlags(0, True) Then
