@@ -218,10 +218,10 @@ Partial Module Solver3
                                     DischargeHeadM = (VelMPerMS / .JWeir.DischargeCoeff / .JWeir.NotchWidthFt) ^ (2 / 3)
                                 Else
                                     ' The contracted Francis formula Q = C(L - 0.1nH)H^1.5 peaks
-                                    ' at H = 6L/n, where Q = 0.4·C·L·(6L/n)^1.5. 1.332 is 0.4 ×
-                                    ' 3.33, so larger flows have no head solution and are reported
+                                    ' at H = 6L/n, where Q = 0.4·C·L·(6L/n)^1.5, so larger flows
+                                    ' have no head solution and are reported
                                     ' as a weir iteration error.
-                                    DeltaU = 1.332 * .JWeir.NotchWidthFt * (6 * .JWeir.NotchWidthFt / .JWeir.NumContractions) ^ 1.5
+                                    DeltaU = 0.4 * .JWeir.DischargeCoeff * .JWeir.NotchWidthFt * (6 * .JWeir.NotchWidthFt / .JWeir.NumContractions) ^ 1.5
                                     If VelMPerMS > DeltaU Then
                                         SolverError = SolverErrorEnum.WEIR_ITERATION_ERROR
                                         Exit Sub
