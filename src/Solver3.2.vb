@@ -290,7 +290,7 @@ Partial Module Solver3
                         If .JPump.PctDependentValues = False Then
                             If .JPump.PumpType = ePumpType.PositiveDisplacement Then If .JPump.PD_FlowrateType = 0 Then DependAdd /= .rho
                         Else
-                            DependAdd /= .JPump.SteadyFlowCombinedPump
+                            If .JPump.PD_FlowrateType = 0 Then DependAdd /= .JPump.SteadyFlowCombinedPump Else DependAdd /= .JPump.SteadySpeed
                         End If
                     End If
 
@@ -452,8 +452,8 @@ Partial Module Solver3
                             'When headsolver is changed, pstagreq doesnt change until next time step. instead we use
                             'the elevation at the surface, which is constant, so PStagReq and the pump discharge pressure are consistent
                             PStagReq = GlobalDeclarations.PipeObj(UpPipeIndex).PStagSecNew(NumUpPipeSecs) - (.SubmergedPressureSolver - GlobalDeclarations.JctObj(JctIndex).JctElevation(1) * GlobalDeclarations.PipeObj(UpPipeIndex).HToP _
-                                       + GetPAmbientAt(GlobalDeclarations.PressureAmbientLocationEnum.UseElevation, 0, 0, GlobalDeclarations.JctObj(JctIndex).JctElevation(1), 0) _
-                                       + DP_JctHydro(JctIndex))
+                                       + GetPAmbientAt(GlobalDeclarations.PressureAmbientLocationEnum.UseElevation, 0, 0, GlobalDeclarations.JctObj(JctIndex).JctElevation(1), 0)) _
+                                       + DP_JctHydro(JctIndex)
                         End If
                     End If
                 End If
