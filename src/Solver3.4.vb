@@ -633,9 +633,9 @@ Partial Module Solver3
 
             'estimate the friction factor of the mixture using the Colebrook-White equation
             If PipeObj(PipeIndex).RoughnessTypeSelect(diaChangeEnum.diaSolver) = 4 Then
-                fclean = PipeObj(PipeIndex).DesignFactor(diaChangeEnum.diaInput) * PipeObj(PipeIndex).RoughnessSelect(diaChangeEnum.diaSolver)
-            ElseIf Workspace_Mod.SlurryMode = slurrymodeEnum.slurrymodeSettling Then
-                ' fclean stays 0 when the roughness type is not 4 and the mode is not Settling.
+                fclean = PipeObj(PipeIndex).DesignFactor(diaChangeEnum.diaSolver) * PipeObj(PipeIndex).RoughnessSelect(diaChangeEnum.diaSolver)
+            Else
+                ' Other roughness types use f_factor with Reynowf as the Reynolds number.
                 fclean = f_factor(PipeIndex, mdot, -1#, True, Reynowf, False, -1.0!)
             End If
 
