@@ -258,6 +258,8 @@ Partial Module Solver3
                     End If
                 End If
 
+                i_m_fines_or_pseudo_or_het = 0
+                i_m_fines_or_pseudo_or_het_or_strat = 0
                 'Calculate hydraulic gradient for heterogeneous component
                 If Not CommonNumbers.NearRealNumbers(Math.Abs(localRef), 1, 0.99999) Then
                     ' The heterogeneous term needs a maximum particle diameter of at least 200
@@ -265,6 +267,7 @@ Partial Module Solver3
                     If 200 <= maxParticleDiameter_micrometers And X_Heterogenous > 0 Then
                         LocalVs50 = 44.1 * d_s ^ 0.35 * (SolidsSG - EmulsionSG_phP) / 1.65 * VelS50 ^ -0.25
                         LocalV50 = 44.1 * d_h ^ 0.35 * (SolidsSG - EmulsionSG_phP) / 1.65 * VelS50 ^ -0.25
+                        If Not (106 / SolidsSG <= maxParticleDiameter_micrometers And X_Pseudohomogenous > 0) Then A_doublePrime = 1 - (X_Fines + (1.0 / 2.0) * X_Pseudohomogenous)
                         localv100s = FourComponentModel_V100s(LocalVs50, d_s, SolidsSG, EmulsionSG_phmP, EmulsionSG_phP, _
                                                           localCosine, localAngle, V_smh, localIDm, LocalEps, mu_mod, A_doublePrime, slidingFrictionCoeff)
 
