@@ -148,7 +148,8 @@ Partial Module Solver3
                 ' This is the friction velocity V·√(f/8). PipeArea holds the mean mixture velocity
                 ' in m/s, since it is kg/s divided by kg/m3 × m2. Example: V 2 m/s and f 0.02 give
                 ' 2 × 0.05 = 0.1 m/s.
-                HeterogeneousVelocity = PipeArea * (HomogeneousDarcyWeisbachFriction / 8) ^ 0.5
+                HomogeneousVelocity = PipeArea * (HomogeneousDarcyWeisbachFriction / 8) ^ 0.5
+                HeterogeneousVelocity = HomogeneousVelocity
 
                 HomogeneousVelocityDistribution = SettlingVelocityProfile.Select(Function(SettlingVelocity) HomogeneousVelocity - SettlingVelocity).ToList
 
@@ -156,7 +157,7 @@ Partial Module Solver3
                 ' velocities, band fractions and particle diameters must therefore share order and
                 ' length, or the extra bands are silently dropped.
                 HomogeneousGradientList = HomogeneousVelocityDistribution.Zip(SolidDistributionBandDecimal, Function(HomogeneousVelocity_i, BandDecimal_i) HomogeneousVelocity_i * BandDecimal_i).ToList
-                HeterogeneousGradientList = HomogeneousVelocityDistribution.Zip(SolidDistributionBandDecimal, Function(HomogeneousVelocity_i, BandFraction) HomogeneousVelocity_i * BandFraction * (1 - BandFraction / 100)).ToList
+                HeterogeneousGradientList = HomogeneousVelocityDistribution.Zip(SolidDistributionBandDecimal, Function(HomogeneousVelocity_i, BandFraction) HomogeneousVelocity_i * BandFraction * (1 - BandFraction)).ToList
 
 
                 HomogeneousGradient = HomogeneousGradientList.Select(Function(HomogeneousGradient_i) HomogeneousGradient_i).Sum
@@ -239,10 +240,9 @@ Partial Module Solver3
 
         With PipeObj(pipeIndex)
             .SLROutput_if = iValueHomogeneous
-            ' im holds only the last segment's TotalGradient, while if holds the length-weighted
-            ' mean over all segments.
-            .SLROutput_im = TotalGradient
-            .SLROutput_jm = TotalGradient / .SLROutput_Sm
+            ' im and if both hold length-weighted means over all segments.
+            .SLROutput_im = iValueHomogeneous + iValueHeterogeneous
+            .SLROutput_jm = .SLROutput_im / .SLROutput_Sm
             ' im and if must be assigned before this line. If Sm equals Sf, Double division gives
             ' Infinity or NaN rather than an exception, and a zero Sm does the same to jm.
             .SLROutput_imif_SmSf = (.SLROutput_im - .SLROutput_if) / (.SLROutput_Sm - .SLROutput_Sf)
