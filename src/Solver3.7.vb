@@ -388,7 +388,7 @@ Partial Module Solver3
         Dim Ustar As Double = (22 * (1 + 0.00352 * Hedstrom / (1 + 0.000504 * Hedstrom) ^ 2))
         Dim X As Double = (R_guess - Rc) / ((2 ^ (3 / 2)) * Ustar)
         Dim Omega As Double = Exp(-X * (1 - Epsilon))
-        Dim G As Double = (Epsilon - Epsilon0) / (1 + (1 + 0.5 * (0.36 * R_guess) ^ 2 * (Epsilon - Epsilon0) * (1 - Epsilon) ^ 2) ^ 0.5)
+        Dim G As Double = (Epsilon - Epsilon0) / (1 + (1 + 0.5 * (0.36 * R_guess) ^ 2 * (Epsilon - Epsilon0) * (1 - Epsilon) ^ 2 * (1 - Omega) ^ 2) ^ 0.5)
 
         ' G is zero at Epsilon = Epsilon0, so the integrand starts at zero at the lower limit.
         Return G * Epsilon ^ 2
