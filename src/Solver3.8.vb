@@ -436,7 +436,7 @@ Partial Module Solver3
 
                 ' Add check for bulk modulus is > 0 for cases 1, 2, and 3
 
-                If (SystemData.ProjectFluid(1).NumSolidsAdded > 0) Then
+                If (SystemData.ProjectFluid(1).NumSolidsAdded > 0) AndAlso (SystemData.ProjectFluid(1).FluidSolid IsNot Nothing) Then
                     If (Not (UnitsExist(SystemData.ProjectFluid(1).FluidSolid.BulkModulusUnits))) Then
 
                         ErrorFlag = ndxBulkModulusNotSpecified
@@ -589,6 +589,9 @@ Partial Module Solver3
             Dim ErrorNames As String
             ErrorNames = ""
 
+            Dim WarmanFailed As Boolean
+            WarmanFailed = False
+
             For JP = 1 To NumberOfComponentTypes(ComponentTypeIndexEnum.iJPump)
 
                 ' Find the index of this pump junction.
@@ -636,6 +639,7 @@ Partial Module Solver3
                             ' Failing pumps are collected into one list so a single message covers
                             ' them all.
                             CountPumps = CountPumps + 1
+                            If .JPump.MaxEfficiencyType = -1 Then WarmanFailed = True
                             ErrorNames = ErrorNames & vbCrLf
                             If ErrorFlag = ndxD50IsZero Then
                                 ErrorNames = ErrorNames & JctObj(JctIndex).NumberAndName(True, 1, True) & " -- No d50 particle size"
@@ -653,7 +657,7 @@ Partial Module Solver3
 
             If CountPumps > 0 Then
 
-                If JctObj(JctIndex).JPump.MaxEfficiencyType = -1 Then
+                If WarmanFailed Then
                     ErrorMessage = "The following pump(s) are using the Warman pump derating method but there is inadequate information for the solids."
                     ErrorMessage &= vbCrLf & "Please change the Viscocity Correction option on the Optional tab of the Pump Properties window."
                 Else
