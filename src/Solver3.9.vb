@@ -515,7 +515,7 @@ Partial Module Solver3
                 Try
                     HBLam_Renamed = 16.0# * (2.0# * NHeHB) ^ (n / (2 - n)) * (n / (3 * n + 1)) ^ (2 * n / (2 - n)) / (XA * NReHB ^ (2 / (2 - n))) 'Dupire et al. 2011, JNNFM, Eq. (38a) and (39a) on page 757
                     HBTur5 = 0.45 - 2.75 / n + 1.97 * Math.Log(1.0# - HBLam_Renamed) / n + 1.97 * Math.Log(NReHB * ((3 * n + 1) / (4 * n)) ^ n * XA ^ (1 - n / 2)) / n  'From Eqs. (49) & (39a)
-                    HBTransP = -2.0# * HBTur5 ^ -3.0# * (1.97 / n) * ((1.0# - HBLam_Renamed) ^ -1.0# * (16.0# * (2.0# * NHeHB) ^ (n / (2 - n)) * (n / (3 * n + 1)) ^ (2 * n / (2 - n)) / NReHB ^ (2 / (2 - n))) / XA ^ 2.0# + (1.0# - n / 2 / XA)) - 1.0#
+                    HBTransP = -2.0# * HBTur5 ^ -3.0# * (1.97 / n) * ((1.0# - HBLam_Renamed) ^ -1.0# * (16.0# * (2.0# * NHeHB) ^ (n / (2 - n)) * (n / (3 * n + 1)) ^ (2 * n / (2 - n)) / NReHB ^ (2 / (2 - n))) / XA ^ 2.0# + (1.0# - n / 2) / XA) - 1.0#
                     ' The residual is zero when XA equals 1/HBTur5^2, so HBTur5 plays the role of
                     ' 1/sqrt(f). The trailing -1.0 in HBTransP is the derivative of the -XA term.
                     Friction = HBTur5 ^ -2.0# - XA
@@ -543,7 +543,7 @@ Partial Module Solver3
                     Try
                         HBLam_Renamed = 16.0# * (2.0# * NHeHB) ^ (n / (2 - n)) * (n / (3 * n + 1)) ^ (2 * n / (2 - n)) / (XA * NReHB ^ (2 / (2 - n))) 'Dupire et al. 2011, JNNFM, Eq. (38a) and (39a) on page 757
                         HBTur5 = 0.45 - 2.75 / n + 1.97 * Math.Log(1.0# - HBLam_Renamed) / n + 1.97 * Math.Log(NReHB * ((3 * n + 1) / (4 * n)) ^ n * XA ^ (1 - n / 2)) / n 'From Eqs. (49) & (39a)
-                        HBTransP = -2.0# * HBTur5 ^ -3.0# * (1.97 / n) * ((1.0# - HBLam_Renamed) ^ -1.0# * (16.0# * (2.0# * NHeHB) ^ (n / (2 - n)) * (n / (3 * n + 1)) ^ (2 * n / (2 - n)) / NReHB ^ (2 / (2 - n))) / XA ^ 2.0# + (1.0# - n / 2 / XA)) - 1.0# 'Dimensionless form of Eq. (47)
+                        HBTransP = -2.0# * HBTur5 ^ -3.0# * (1.97 / n) * ((1.0# - HBLam_Renamed) ^ -1.0# * (16.0# * (2.0# * NHeHB) ^ (n / (2 - n)) * (n / (3 * n + 1)) ^ (2 * n / (2 - n)) / NReHB ^ (2 / (2 - n))) / XA ^ 2.0# + (1.0# - n / 2) / XA) - 1.0# 'Dimensionless form of Eq. (47)
                         Friction = HBTur5 ^ -2.0# - XA
                         retrySolver.AddEvaluation(XA, Friction, HBTransP)
 
