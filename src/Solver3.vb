@@ -227,7 +227,7 @@ Partial Module Solver3
                     LineCount = (PipeLine - 1) * NumTimeGridLines + 1 + T \ TransientControl.Frequency
                     HeaderText = FORMOutput.CurrentTimeText(T, False)
 
-                    tempspeccond = GetSpecCondAndStatus(objtypesEnum.objtypePipe, PipeLine, SpecCondEnum.SPECIAL_CLOSED, T)
+                    tempspeccond = GetSpecCondAndStatus(objtypesEnum.objtypePipe, PipeIndexFromTag(OutputColDefs(PipeLine)), SpecCondEnum.SPECIAL_CLOSED, T)
                     If tempspeccond = SpecCondEnum.SPECIAL_CLOSED Then
                         tdelim = ComponentData.WorkspacePref.ClosedPipeSymbol.ToString.Trim
                     Else
