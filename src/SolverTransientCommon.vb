@@ -940,7 +940,7 @@ L2:
             Next PipeLoop
 
             ' Find the overall max and min values in the given row
-            Call CommonNumbers.Find_MaxMin_AbsoluteValues_In_Array(MaxWHOverall, RowCount, MinWHAll, MaxWHAll)
+            Call CommonNumbers.Find_MaxMin_AbsoluteValues_In_Array(MaxWHOverall, RowCount - 1, MinWHAll, MaxWHAll)
 
             ' Go through as many strings as needed for the given pipe to report the MaxWH values
             RowIndex = 0
