@@ -438,6 +438,7 @@ LOOP1:
             Do
                 IterNRCounter += 1
                 NRLoopCount = 0
+                NRConverged = False
 
                 Do
                     NRLoopCount += 1
@@ -809,7 +810,7 @@ LOOP1:
                     GlobalDeclarations.PipeObj(jctdwnpipe).FlowUpSecNew(jctdwnnode) = Rsq * .MR * .NumberParallelPumps
                 Else
                     Call JctCalcLosslessDGCM(jct, True, 1)
-                    Rsq = GlobalDeclarations.PipeObj(jctdwnpipe).FlowUpSecNew(jctdwnnode) / .MR
+                    Rsq = GlobalDeclarations.PipeObj(jctdwnpipe).FlowUpSecNew(jctdwnnode) / (.MR * .NumberParallelPumps)
                 End If
             End If
 
