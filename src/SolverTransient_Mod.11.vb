@@ -257,6 +257,11 @@ Partial Module SolverTransient_Mod
             .VOld = .V
             .V = Y
 
+            J_Upper = J_Incr + 1
+            If (J_Upper > .WH.NumDataPoints) Then
+                J_Upper = .WH.NumDataPoints
+                J_Incr = J_Upper - 1
+            End If
             TorCoeff_L_Dn = (TorqueData(J_Upper) - TorqueData(J_Incr)) / RotationDirection
             TorCoeff_L_Up = TorqueData(J_Upper) - (J_Incr * TorCoeff_L_Dn * RotationDirection)
             TorQuad_DV = TorCoeff_L_Up + (TorCoeff_L_Dn * ThetaRad)
