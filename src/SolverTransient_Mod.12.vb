@@ -348,7 +348,10 @@ Partial Module SolverTransient_Mod
                             ' Both constants near zero means no lumped pipe or orifice resistance,
                             ' so the junction pressure equals the gas pressure.
                             If Constants_C0 < 0.0000000001 And Constants_C1 < 0.0000000001 Then
-                                FlowRateNew = (Jct_Pressure_Gas - PipeCM) / PipeBM - (PipeCP - Jct_Pressure_Gas) / PipeBP
+                                ' A side with no connected pipe keeps B at zero and adds no flow.
+                                FlowRateNew = 0
+                                If PipeBM <> 0 Then FlowRateNew = (Jct_Pressure_Gas - PipeCM) / PipeBM
+                                If PipeBP <> 0 Then FlowRateNew = FlowRateNew - (PipeCP - Jct_Pressure_Gas) / PipeBP
                                 Jct_Pressure_New = Jct_Pressure_Gas
                             Else
                                 FlowRateNew = (PipeBP * (Jct_Pressure_Gas - Constants_C0 - PipeCM) - PipeBM * (PipeCP - Jct_Pressure_Gas + Constants_C0)) / (PipeBP * (PipeBM + Constants_C1) + PipeBM * Constants_C1)
