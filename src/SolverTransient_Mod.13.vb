@@ -112,7 +112,7 @@ Partial Module SolverTransient_Mod
                     If StartFlow = 0 Then
                         sa = 0
                     Else
-                        sa = SolveMod.G * (Tank_Out - VolMin) * 0.0002158399718807119 / StartFlow
+                        sa = rho * SolveMod.G * (Tank_Out - VolMin) * 0.0002158399718807119 / (2.0# * StartFlow)
                     End If
                 End If
                 ' sb and sc form one linear equation in the flow: tank surface, link losses (C1,
@@ -128,11 +128,12 @@ ProcessNonCav:
                     ' Otherwise the first Q_Out is kept.
                     If Math.Abs(Cd_In - Cd_Out) > 0.005 Then
                         If Q_Out >= 0.0# Then
-                            ThisCd = Cd_In
-                        Else
                             ThisCd = Cd_Out
+                        Else
+                            ThisCd = Cd_In
                         End If
                         C2 = C2_1 + Math.Abs(StartFlow) / rho / (ThisCd * Area) ^ 2 * 0.0002158399718807119
+                        If Cv > 0.0# Then C2 = C2 + Math.Abs(StartFlow) * 4.964028560100001E-06 / (Cv ^ 2 * 62.375 * rho)
                         sc = -(C2 + sa + 1.0# / BP3)
                         Q_Out = sb / sc
                     End If
@@ -436,6 +437,7 @@ VaporDone:
         Dim maxErr As Double
         Dim ImpRatio As Single
         Dim msgtxt As String
+        Dim ValveHeld As Boolean = False
 
         SumC = cp1 / BP1 + (CM2 + SolveMod.DP_JctHydro(jct)) / BM2
         SumB = 1 / BP1 + 1 / BM2
@@ -584,12 +586,14 @@ VaporDone:
                     If Not .IntegralCheckValveClosed Then
                         If Flow < .CloseFlowrateSolver Then
                             Flow = 0
+                            ValveHeld = True
                             .IntegralCheckValveClosed = True
                             msgtxt = BuildEventMessage(jct, CurrentTime, "check valve closed")
                             GlobalDeclarations.JctObj(jct).AddTransientMessage(msgtxt, CurrentTime)
                         End If
                     Else
                         Flow = 0
+                        ValveHeld = True
                         If DP_Closed > .DeltaPressureSolver Then
                             .IntegralCheckValveClosed = False
                             msgtxt = BuildEventMessage(jct, CurrentTime, "check valve re-opened")
@@ -601,8 +605,8 @@ VaporDone:
         End If
 
         ' Outside DGCM, zero or negative flow, including the -1 marker, is recomputed from the
-        ' first curve value scaled by alf^2.
-        If Flow <= 0 And Not ActiveCavitationModel = GlobalDeclarations.cavitationModelEnum.cavitationModelDGCM Then
+        ' first curve value scaled by alf^2, unless the integral check valve held it at 0.
+        If Flow <= 0 And Not ActiveCavitationModel = GlobalDeclarations.cavitationModelEnum.cavitationModelDGCM And Not ValveHeld Then
             If BP1 + BM2 <> 0 Then
                 With GlobalDeclarations.JctObj(jct).JPump
                     Select Case .PumpConfig(.CurrentConfig).CurveFitType
