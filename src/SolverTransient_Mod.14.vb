@@ -216,9 +216,9 @@ Partial Module SolverTransient_Mod
                 End If  ' down pipe exists
 
                 VVTotal = 0
-                ' In the DGCM branch, pooling runs only when Cv is 0. The other two branches
-                ' require Cv to be nonzero.
-                If Down_Pipe <> 0 And Cv = 0 Then
+                ' In the DGCM branch, as in the other two branches, pooling requires Cv to
+                ' be nonzero.
+                If Down_Pipe <> 0 And Cv <> 0 Then
                     If VaporUp And VaporDn Then
                         ' Since both are cavitiating make the density and volume velocities the same
                         ' Need to take volume per unit mass and use the mass to get it right, but lets just do something right now
