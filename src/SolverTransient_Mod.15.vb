@@ -143,8 +143,8 @@ Partial Module SolverTransient_Mod
                             ' * (1 + Kaveinv).
                             If (FlowInfinity - .FlowUpSecOld(Section)) * .FlowUpSecOld(Section) > 0.0# Then
 
-                                ' Ktau and Ptau blend the extrapolated values with those saved at
-                                ' step 2, weighted by Kaveinv. With Kaveinv = 0 they equal
+                                ' Ktau and Ptau blend the extrapolated values with those saved on
+                                ' the previous step, weighted by Kaveinv. With Kaveinv = 0 they equal
                                 ' FlowInfinity and PressureInfinity.
                                 Dim Ktau = FlowInfinity - Kaveinv * (FlowInfinity - JctObj(jct).FlowLocalPrevious)
                                 Dim Ptau = PressureInfinity - Kaveinv * (PressureInfinity - JctObj(jct).PressureLocalPrevious)
@@ -246,6 +246,10 @@ Partial Module SolverTransient_Mod
 
                     End If
                 End With 'pipe_cls
+
+                ' Save this step's extrapolated conditions for the next step
+                .PressureLocalPrevious = PressureInfinity
+                .FlowLocalPrevious = FlowInfinity
 
             End If
 
