@@ -378,7 +378,7 @@ Partial Module SolverTransient_Mod
 						.PStagSecNew(kp) = JctPressureSolution
 					' These ends get no flow here. They are counted and given their share of the
 					' junction balance after this loop.
-					ElseIf .PartialPipeStatus = GlobalDeclarations.PartialPipeStatusEnum.AllButFirstRemoved_CavitationNowAtStart And jct = .JctIndexLowElevation Then 
+					ElseIf .PartialPipeStatus >= GlobalDeclarations.PartialPipeStatusEnum.AllButFirstRemoved_CavitationNowAtStart And jct = .JctIndexLowElevation Then 
 						PipeCount = PipeCount + 1
 					Else
 						If PipeIdx > 0 Then
@@ -580,8 +580,14 @@ Partial Module SolverTransient_Mod
 							
 							' A cavity volume cannot be negative, so a non-positive result is
 							' replaced by RTM over the excess of stagnation pressure above vapour
-							' pressure.
-							If MassFlowOld <= 0 Then MassFlowOld = .RTM(PEnd) / (.PStagSecNew(PEnd) - .vp(1))
+							' pressure, or by zero when there is no such excess.
+							If MassFlowOld <= 0 Then
+								If .PStagSecNew(PEnd) > .vp(1) Then
+									MassFlowOld = .RTM(PEnd) / (.PStagSecNew(PEnd) - .vp(1))
+								Else
+									MassFlowOld = 0
+								End If
+							End If
 							.VVSecNew(PEnd) = MassFlowOld
 						End If
 					End With

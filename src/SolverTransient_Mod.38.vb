@@ -361,8 +361,9 @@ Partial Module SolverTransient_Mod
                     .VVSecNew(Link2) = .VVSecOld(Link2) + (PSI * (.FlowDnSecNew(Link2) - .FlowUpSecNew(Link2)) _
                         + (1.0! - PSI) * (.FlowDnSecOld(Link2) - .FlowUpSecOld(Link2))) * DeltaTime / .rho
                 End If
-                ' A negative volume falls back to the gas relation at the new stagnation pressure.
-                If .VVSecNew(Link2) < 0 Then .VVSecNew(Link2) = .RTM(Link2) / (.PStagSecNew(Link2) - .vp(1))
+                ' A negative volume falls back to the gas relation at the new stagnation pressure,
+                ' or to zero when that pressure is not above vapour pressure.
+                If .VVSecNew(Link2) < 0 Then .VVSecNew(Link2) = If(.PStagSecNew(Link2) > .vp(1), .RTM(Link2) / (.PStagSecNew(Link2) - .vp(1)), 0)
             End With
         End If
         If Pipe <> 0 Then
@@ -382,7 +383,7 @@ Partial Module SolverTransient_Mod
                                                          ) * DeltaTime / .rho
                 End If
 
-                If .VVSecNew(nSec) < 0 Then .VVSecNew(nSec) = .RTM(nSec) / (.PStagSecNew(nSec) - .vp(1))
+                If .VVSecNew(nSec) < 0 Then .VVSecNew(nSec) = If(.PStagSecNew(nSec) > .vp(1), .RTM(nSec) / (.PStagSecNew(nSec) - .vp(1)), 0)
             End With
         End If
 
