@@ -57,6 +57,13 @@ Partial Module SolverTransient_Mod
                             'call a reduced function that will check for cavitation then set all adjacent pipe data
                             'called here for a closed junction - other situations will fall in the "else" statement
                             ClosedJctDGCMCalc(jct, Abs(PipeIndex))
+                            If .PartialPipeStatus >= 3 And PartiallyFullApplyAtInterface Then
+                                PipeEnd = .CurrentLiquidLevelStation
+                            ElseIf PipeIndex > 0 Then
+                                PipeEnd = .NSections
+                            Else
+                                PipeEnd = 0
+                            End If
 
                         Else
                             ' A positive signed index means this junction sits at the pipe's
@@ -217,7 +224,7 @@ Partial Module SolverTransient_Mod
 
             CTerm = VaporDiff * Pstar / PressDif
             ATerm = Sqrt(VaporDiff ^ 2.0# + CTerm ^ 2.0#)
-            If ATerm - Pstar ^ 2.0# <= 0.0# Then
+            If ATerm ^ 2.0# - Pstar ^ 2.0# <= 0.0# Then
                 'in order to reduce error correct with the vp diff at the beginning of the time step. - negative damage
                 BTerm = 0
             Else
@@ -257,6 +264,7 @@ Partial Module SolverTransient_Mod
         ' station of a partially full pipe, are set elsewhere.
         For Pipe = 1 To GlobalDeclarations.MaxPipeIndex
             With PipeObj(Pipe)
+                SectionStep = 1
 
                 '----- Solution for interior nodes-----
                 If .PartialPipeStatus <= 2 Then ' = 1 or 2
@@ -265,8 +273,7 @@ Partial Module SolverTransient_Mod
                     ToSection = .NSections - 1
                     ' Grid type 1 solves every other section per step, alternating. Even steps
                     ' cover sections 2, 4, … up to NSections - 2, and odd steps cover 1, 3, … up
-                    ' to NSections - 1. SectionStep is not reset per pipe, so once set it stays 2
-                    ' for the rest of the sweep.
+                    ' to NSections - 1. SectionStep is reset to 1 at the start of each pipe.
                     If ComponentData.SectioningData.SolutionGridType = 1 Then
                         SectionStep = 2
                         If IsEvenNumber(CurrentStep) Then
