@@ -17,8 +17,8 @@ Partial Friend Class ReliefValve
         TransientStartTime = 0
         SwitchRVToPressureControl = False
 
-        ' A special condition of 1 or more clears all three flags. Otherwise only the opening and
-        ' closing flags are set, and TransientExists keeps its earlier value.
+        ' A special condition of 1 or more clears all three flags. Otherwise the opening and
+        ' closing flags are set, and TransientExists is set when either of them is set.
         If TransientSpecialCondition >= 1 Then
             TransientExists = False
             TransientExistsOpening = False
@@ -26,6 +26,7 @@ Partial Friend Class ReliefValve
         Else
             TransientExistsOpening = mvarTransientData(RelativeTimeEnum.RT_Opening).YDataVaries(1)
             TransientExistsClosing = mvarTransientData(RelativeTimeEnum.RT_Closing).YDataVaries(1)
+            TransientExists = TransientExistsOpening Or TransientExistsClosing
         End If
         'Calculate the lossAreaMultiplier:
         'This loss area multiplier makes distinct relative loss properties
@@ -365,10 +366,10 @@ Partial Friend Class ReliefValve
             'Get the appropriate variables for the closing transients
             ValveFlowValueNoRelativeS = TransientData(RelativeTimeEnum.RT_Closing).YValue(1, 1)
             ClosingFlowValueRelativeS0 = TransientData(RelativeTimeEnum.RT_Closing).GetInterpolatedValue(UserVarValueRelativeS, 1, True, False, 0)
-            ClosingFlowValueRelativeS2 = TransientData(RelativeTimeEnum.RT_Closing).YValue(TransientData(RelativeTimeEnum.RT_Opening).NumDataPoints, 1)
+            ClosingFlowValueRelativeS2 = TransientData(RelativeTimeEnum.RT_Closing).YValue(TransientData(RelativeTimeEnum.RT_Closing).NumDataPoints, 1)
             UserVarValueNoRelativeS = TransientData(RelativeTimeEnum.RT_Closing).YValue(1, 2)
             ClosingUserVarValueRelativeS0 = TransientData(RelativeTimeEnum.RT_Closing).GetInterpolatedValue(UserVarValueRelativeS, 2, True, False, 0)
-            ClosingUserVarValueRelativeS2 = TransientData(RelativeTimeEnum.RT_Closing).YValue(TransientData(RelativeTimeEnum.RT_Opening).NumDataPoints, 2)
+            ClosingUserVarValueRelativeS2 = TransientData(RelativeTimeEnum.RT_Closing).YValue(TransientData(RelativeTimeEnum.RT_Closing).NumDataPoints, 2)
 
             ' Verify that cases where the special condition is Closed, the initial transient value is also closed..
             If localCvLoss = True Then
