@@ -413,16 +413,12 @@ Partial Friend Class Pump
                 mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_VALID
             End If
 
-            ' The depth and temperature checks below overwrite the status of the same "Submerged
-            ' Pump Data" row. A later valid check can therefore show the row as valid after an
-            ' earlier one failed. The return value still stays False, since nothing here sets it
-            ' back to True.
+            ' The depth and temperature checks below share the same "Submerged Pump Data" row. A
+            ' later valid check leaves the row invalid if an earlier one failed.
             If SubmergedPumpSurfaceType = GlobalDeclarations.SubmergedPumpSurfaceTypeEnum.SurfaceConditions Then
                 If SubmergedPumpDepthUnits = "" Then
                     JctPropertiesOK = False
                     mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_INVALID
-                Else
-                    mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_VALID
                 End If
             End If
 
@@ -430,8 +426,6 @@ Partial Friend Class Pump
                 If SubmergedPumpTemperatureUnits = "" Then
                     JctPropertiesOK = False
                     mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_INVALID
-                Else
-                    mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_VALID
                 End If
             End If
         End If
