@@ -288,7 +288,7 @@ Partial Friend Class Pump
                         Case 4
                             If FourQuadSource = 0 Then
                                 TemporaryData.Append(vbNewLine & vbTab & "Angle (deg)" & vbTab & "FB")
-                                For i = 1 To mvarTransientData(TransientDataCounter).NumDataPoints
+                                For i = 1 To NumAngleIncr
                                     TemporaryData.Append(vbNewLine & vbTab & FourQuadData.XValue(i) & vbTab & FourQuadData.YValue(i, 1))
                                 Next i
                             End If
