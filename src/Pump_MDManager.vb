@@ -651,7 +651,7 @@ Partial Friend Class Pump
                             Head = CalcHeadRiseSolverUnits(LocalConfig, Flowrate, 0)
 
 
-                            Eff = 100 * Head * Flowrate / (Power)
+                            If Power > 0 Then Eff = 100 * Head * Flowrate / (Power)
 
                     End Select
                 Else
@@ -722,7 +722,7 @@ Partial Friend Class Pump
                         If PressureType = PressureEnum.PressureType_Gauge Then _
                          Head = CSng(Head * Units_Mod.Convert_To_Feet(PressureUnits))
 
-                        CalcPower = CDbl(Head * WeightFlow / Eff)
+                        If Eff > 0 Then CalcPower = CDbl(Head * WeightFlow / (Eff / 100))
                     Case PumpPowerTypeENUM.pumpPowerTypePower
                         Select Case .EffCurveFitType
 
