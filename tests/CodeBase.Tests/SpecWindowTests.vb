@@ -171,6 +171,24 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' A pump as turbine given a rated turbine speed of 0 keeps 0: it took the pump speed box's.
+    <Fact>
+    Public Sub TurbineRatedSpeedOfZeroIsKept()
+        Dim Main = StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm = DirectCast(OpenJunction(New Pump_Form, 1), Pump_Form)
+                Frm.TXT_Inert_PumpSpeed.Text = "1800"
+                Frm.OPT_Category_PAT.Checked = True
+                Frm.TXT_PAT_RatedTurbineSpeed.Text = "0"
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Assert.Equal(0!, GlobalDeclarations.JctObj(1).JPump.RatedSpeed)
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
     ' A pump window, opened as the workspace opens it, takes a click on its Model Combined Check Valve
     ' and Pump tick, and the tick opens its close velocity for typing and Trip: the window's arrangement
     ' turned off all in the frame, the tick too, and left the boxes read-only under the tick.
