@@ -158,6 +158,25 @@ Public Class CurveFitAndForceTests
         Main.Dispose()
     End Sub
 
+    ' The slurry M fit of three velocities and head terms not on one line gives M as the slope of
+    ' the least-squares line drawn through them on log axes (it took the first and last points).
+    <Fact>
+    Public Sub SlurryMFitOfThreePointsIsTheDrawnLinesSlope()
+        Dim Main = StartMain()
+        Using Fit As New SSLMParamCurveFit_Form
+            Fit.ShowSlurryForm(Main)
+            Dim Points = {({"1", "1"}), ({"2", "0.2"}), ({"10", "0.05"})}
+            For i As Integer = 0 To 2
+                Fit.GRD_Data.TextMatrix(2 + i, 2) = Points(i)(0)
+                Fit.GRD_Data.TextMatrix(2 + i, 3) = Points(i)(1)
+            Next
+            GetType(SSLMParamCurveFit_Form).GetMethod("BTN_PerformCurveFit_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Fit, {Fit, EventArgs.Empty})
+            Assert.Equal(1.2236, Fit.SolidM, 3)
+        End Using
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
     ' A slurry whose solid has no bulk modulus data keeps its liquid's bulk modulus (it was 0).
     <Fact>
     Public Sub SlurryKeepsTheLiquidsBulkModulusWhenItsSolidHasNone()
