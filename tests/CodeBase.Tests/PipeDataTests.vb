@@ -41,6 +41,32 @@ Public Class PipeDataTests
         End Try
     End Sub
 
+    ' Notes ending in a line break (written trimmed) read back as typed, and so does the field after
+    ' them; the length written was the untrimmed one, so the read took in part of the next field.
+    <Fact>
+    Public Sub PipeNotesEndingInALineBreakReadBack()
+        ComponentData.Initialize()
+        ComponentData.AddLossMgr = New CAddLossMgr
+        ComponentData.RawDataManager = New RawDataSetMgr
+        Dim Pipe As New Pipe_Cls With {.Number = 12, .Notes = "Valve pit" & vbCrLf, .DesignFactorHeatTransfer = 1.5!}
+        Dim Copy As New Pipe_Cls
+        Copy.ParseData(Pipe.BuildData(False))
+        Assert.Equal("Valve pit", Copy.Notes)
+        Assert.Equal(1.5!, Copy.DesignFactorHeatTransfer)
+    End Sub
+
+    ' A specified loss raised by 1 through a model change (Add Value) becomes 3 from 2; the added 1
+    ' was stored as the loss.
+    <Fact>
+    Public Sub SpecifiedLossAddedToByAModelChangeKeepsItsSum()
+        ComponentData.Initialize()
+        ComponentData.AddLossMgr = New CAddLossMgr
+        Dim Pipe As New Pipe_Cls
+        Pipe.ChangePipeParams(ComponentData.ChangeParamsEnum.prmPipeSpecifiedLoss, ComponentData.ChangeCodeEnum.chngSetEqualTo, 2, 0, "")
+        Assert.Equal(ComponentData.ChangeObjErrorEnum.chngerrNone, Pipe.ChangePipeParams(ComponentData.ChangeParamsEnum.prmPipeSpecifiedLoss, ComponentData.ChangeCodeEnum.chngAddValue, 1, 0, ""))
+        Assert.Equal(3.0!, Pipe.Losses)
+    End Sub
+
     ' A relief valve sensing its pressure at a pipe (as its model file line gives it) senses the
     ' same pipe after the pipe is renumbered, as the Renumber Wizard renumbers it.
     <Fact>
