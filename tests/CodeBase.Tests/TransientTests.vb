@@ -1084,6 +1084,55 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' A 100 ft reservoir feeds a detailed tee (1000 ft pipes) that splits to two 0 ft reservoirs; the
+    ' pipe to one of them was drawn from that reservoir into the tee, so its flow is negative. The
+    ' transient keeps the tee's loss on that pipe (its reversed flow took the loss to 0).
+    <Fact>
+    Public Sub TeeKeepsItsLossOnAPipeDrawnAgainstTheFlow()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+            For Each J In {Tuple.Create(W.IMGToolbox02, 100, 150), Tuple.Create(W.IMGToolbox07, 300, 150), Tuple.Create(W.IMGToolbox02, 500, 150), Tuple.Create(W.IMGToolbox02, 300, 350)}
+                WorkspaceTests.Drop(J.Item1, New Drawing.Point(J.Item2, J.Item3))
+            Next
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 150))
+            WorkspaceTests.DrawPipe(New Drawing.Point(300, 150), New Drawing.Point(500, 150))
+            WorkspaceTests.DrawPipe(New Drawing.Point(300, 350), New Drawing.Point(300, 150))
+            For Each J In {1, 3, 4}
+                With CodeBase.GlobalDeclarations.JctObj(J).JTank
+                    .LiquidElevation = If(J = 1, 100, 0) : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+                    .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+                End With
+            Next
+            For P As Integer = 1 To 3
+                With CodeBase.GlobalDeclarations.PipeObj(P)
+                    .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0)
+                    .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+                End With
+            Next
+            With CodeBase.ComponentData.SystemData
+                .Density = 62.4 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+                .BulkModulus = 320000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.4 : .VaporPressureUnits = "psia"
+            End With
+            CodeBase.GlobalDeclarations.JctObj(2).JTeeWye.LossType = 1
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
+            End With
+            CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "TeeTransient.imp")
+            Assert.Contains("Calculations complete.", RunSectioned(Main))
+            Assert.True(CodeBase.GlobalDeclarations.PipeObj(3).OutputFlowPipe < 0)
+            With CodeBase.GlobalDeclarations.JctObj(2)
+                Dim Slot = Enumerable.Range(1, 3).Single(Function(I) Math.Abs(.PipeIndexSigned(I)) = 3)
+                Assert.NotEqual(0!, .JTeeWye.Resistance(Slot))
+            End With
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' A pressure sustaining valve (valve 1, 40 psia, full open Cv 50, typed into its window) between a
     ' 100 ft reservoir, its table raising it to 130 ft at 0.1 s, and a 50 ft one (1000 ft pipes) is
     ' opened by the steady run; in the transient its flow rises with the reservoir and it loses what
