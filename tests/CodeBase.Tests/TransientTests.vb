@@ -899,6 +899,49 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' A gas accumulator (1 ft3 of gas, polytropic 1.2, relief at 20 psig, typed into its window) at the
+    ' end of 1000 ft of pipe from a reservoir (100 ft) relieves in its transient with a finite flow at
+    ' the pipe's end (with no pipe leaving it, its relief flow was divided by that side's B of 0 and
+    ' the run ended in "Accumulator volume convergence problem").
+    <Fact>
+    Public Sub GasAccumulatorAtAPipeEndRelievesWithAFiniteFlow()
+        Dim Main = WorkspaceTests.StartBehindTheGate(), W = CodeBase.GlobalDeclarations.FORMWorkspace
+        Try
+            WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 150)) : WorkspaceTests.Drop(W.IMGToolbox22, New Drawing.Point(300, 150))
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 150))
+            With CodeBase.GlobalDeclarations.JctObj(1).JTank
+                .LiquidElevation = 100 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+                .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+            End With
+            With CodeBase.GlobalDeclarations.PipeObj(1)
+                .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0)
+                .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+            End With
+            Using Frm = CType(SpecWindowTests.OpenJunction(New CodeBase.GasAccumulator_Form, 2), CodeBase.GasAccumulator_Form)
+                Frm.TXT_Elevation.Text = "0" : Frm.TXT_Polytropic.Text = "1.2"
+                Frm.OPT_GasVolume_ActualInitial.Checked = True : Frm.TXT_InitialGasVolume.Text = "1" : Frm.CMB_InitialGasVolumeUnits.AFTListSetSelectedItem("feet3")
+                Frm.CHK_ReliefValve.Checked = True : Frm.TXT_ReliefPressure.Text = "20" : Frm.CMB_ReliefPressureUnits.AFTListSetSelectedItem("psig")
+                Frm.BTN_OK.PerformClick()
+            End Using
+            With CodeBase.ComponentData.SystemData
+                .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+            End With
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
+            End With
+            CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "GasAccumulator.imp")
+            Assert.Contains("Calculations complete.", RunSectioned(Main))
+            Dim Points As Long, Flows = OutletFlows(1, 1, Points)
+            Assert.DoesNotContain(Flows.Skip(1).Take(CInt(Points)), Function(F) Single.IsNaN(F) OrElse Single.IsInfinity(F))
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' An air valve between two pipes at 70 ft (vacuum breaker and gas release, CdA in 0.02, out 0.005
     ' ft2, liquid at 60 deg. F, typed into its window) runs its transient, its flow the same in both
     ' pipes (Run Model threw MissingMemberException: the steady/transient check passes three arguments).
