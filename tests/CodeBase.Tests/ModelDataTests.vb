@@ -154,6 +154,25 @@ Public Class ModelDataTests
         End Try
     End Sub
 
+    ' A pump's impeller trim ratio changed by a step, as the Excel change import sends it, takes
+    ' the step in percent: 90 % plus 5 is 95 % (the stored ratio 0.9 took the 5, then was divided
+    ' by 100: 0.059).
+    <Fact>
+    Public Sub PumpImpellerRatioChangesInPercent()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Dim Pump = GlobalDeclarations.JctObj(GlobalDeclarations.MaxJctIndex)
+            Pump.JPump.ImpellerData = 0.9F
+            Assert.Equal(ComponentData.ChangeObjErrorEnum.chngerrNone, ComponentData.ChangeObjectParams(ComponentData.objtypesEnum.objtypeJct, Pump.Number, ComponentData.ChangeParamsEnum.prmJctPumpImpellerRatioPct, ComponentData.ChangeCodeEnum.chngAddValue, 5, 0, ""))
+            Assert.Equal(0.95, Pump.JPump.ImpellerData, 4)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' With the pipe elevation table chosen for all pipes, a drawn pipe is listed in the Model Data
     ' window (its begin row and one row per segment); the table stayed empty outside the debugger.
     <Fact>
