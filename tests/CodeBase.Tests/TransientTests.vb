@@ -1263,4 +1263,58 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' Reservoir (100 ft) - 1000 ft - orifice (K 2, restricted area 20 in2) - 1000 ft - orifice (K 2,
+    ' restricted area 0.05 in2) - 1000 ft - reservoir (0 ft), run as a transient: only the second
+    ' orifice, whose vena contracta is far below vapor pressure, is warned of cavitation (before the
+    ' mend every junction was checked against the first orifice's pressure, and no warning was given).
+    <Fact>
+    Public Sub TransientWarnsOfCavitationAtTheSecondOrificeOnly()
+        Dim Main = WorkspaceTests.StartBehindTheGate(), W = CodeBase.GlobalDeclarations.FORMWorkspace
+        Try
+            Dim At = {New Drawing.Point(100, 150), New Drawing.Point(250, 150), New Drawing.Point(400, 150), New Drawing.Point(550, 150)}
+            For i = 0 To 3
+                WorkspaceTests.Drop(If(i = 0 OrElse i = 3, W.IMGToolbox02, W.IMGToolbox12), At(i))
+                If i > 0 Then WorkspaceTests.DrawPipe(At(i - 1), At(i))
+            Next
+            For Each J In {Tuple.Create(2, 20.0!), Tuple.Create(3, 0.05!)}
+                Using Frm As New CodeBase.JunctionSpec_Form(12) With {.CurrentJctIndex = J.Item1}
+                    Frm.SetupFormBeforeLoad()
+                    Frm.Show()
+                    Frm.Fields(0).TXT_Value.Text = "0" : Frm.Fields.Single(Function(F) F.Title = "Loss Coefficient (K)").TXT_Value.Text = "2"
+                    Frm.BTN_OK.PerformClick()
+                End Using
+                CodeBase.GlobalDeclarations.JctObj(J.Item1).JOrifice.RestrictedArea = J.Item2
+                CodeBase.GlobalDeclarations.JctObj(J.Item1).JOrifice.RestrictedAreaUnits = "inches2"
+            Next
+            For P = 1 To 3
+                With CodeBase.GlobalDeclarations.PipeObj(P)
+                    .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0) : .ID = 6.065 : .IDUnits = "inches"
+                    .Roughness = 0.0018 : .RoughnessUnits = "inches" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+                End With
+            Next
+            For Each J In {Tuple.Create(1, 100.0!), Tuple.Create(4, 0.0!)}
+                With CodeBase.GlobalDeclarations.JctObj(J.Item1).JTank
+                    .LiquidElevation = J.Item2 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+                    .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+                End With
+            Next
+            With CodeBase.ComponentData.SystemData
+                .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+            End With
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 0.1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 0.1
+            End With
+            CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "TransientTests_cavitation.imp")
+            Assert.Contains("Calculations complete.", RunSectioned(Main))
+            Assert.Equal({3}, CodeBase.GlobalDeclarations.MessageManager.GetAllMessages(CodeBase.MessageMgr.messageTypeEnum.JctPossibleCavitation).Select(Function(M) M.ObjectNumber))
+        Finally
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeSteady
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
