@@ -382,23 +382,18 @@ Partial Friend Class AS_ViscosityModelUC
         RemoveHandler OPT_Database_BayerLiquor.CheckedChanged, AddressOf OPT_Database_BayerLiquor_CheckedChanged
         RemoveHandler OPT_Database_RefProp.CheckedChanged, AddressOf OPT_Database_RefProp_CheckedChanged
         Try
+            Dim LastOption As System.Windows.Forms.RadioButton = Nothing
             Select Case LastDatabaseChoice
-                Case LookupListEnum.LookupList_RefProp
-                    OPT_Database_RefProp.Checked = True
-                    If OPT_Database_RefProp.Enabled And OPT_Database_RefProp.Visible Then OPT_Database_RefProp.Focus()
-                Case 1
-                    OPT_Database_RENVEVIAStandard.Checked = True
-                    If OPT_Database_RENVEVIAStandard.Enabled And OPT_Database_RENVEVIAStandard.Visible Then OPT_Database_RENVEVIAStandard.Focus()
-                Case 2
-                    OPT_Database_Chempak.Checked = True
-                    If OPT_Database_Chempak.Enabled And OPT_Database_Chempak.Visible Then OPT_Database_Chempak.Focus()
-                Case 4
-                    OPT_Database_ASMESteam.Checked = True
-                    If OPT_Database_ASMESteam.Enabled And OPT_Database_ASMESteam.Visible Then OPT_Database_ASMESteam.Focus()
-                Case 5
-                    OPT_Database_BayerLiquor.Checked = True
-                    If OPT_Database_BayerLiquor.Enabled And OPT_Database_BayerLiquor.Visible Then OPT_Database_BayerLiquor.Focus()
+                Case LookupListEnum.LookupList_RefProp : LastOption = OPT_Database_RefProp
+                Case 1 : LastOption = OPT_Database_RENVEVIAStandard
+                Case 2 : LastOption = OPT_Database_Chempak
+                Case 4 : LastOption = OPT_Database_ASMESteam
+                Case 5 : LastOption = OPT_Database_BayerLiquor
             End Select
+            If LastOption IsNot Nothing Then
+                LastOption.Checked = True
+                If LastOption.Enabled And LastOption.Visible Then LastOption.Focus()
+            End If
         Finally
             AddHandler OPT_Database_RENVEVIAStandard.CheckedChanged, AddressOf OPT_Database_RENVEVIAStandard_CheckedChanged
             AddHandler OPT_Database_Chempak.CheckedChanged, AddressOf OPT_Database_Chempak_CheckedChanged
