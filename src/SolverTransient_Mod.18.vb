@@ -180,8 +180,9 @@ Partial Module SolverTransient_Mod
                 .FlowUpSecNew(nSec) = Flow
                 .PStagSecNew(nSec) = PNew
             ElseIf MultiRoot <> 0 Then
-                .FlowDnSecNew(nSec) = Flow
-                .FlowUpSecNew(nSec) = Flow
+                PNew = PP(CDbl(MultiRoot), Pipe, nSec)
+                .FlowDnSecNew(nSec) = MultiRoot
+                .FlowUpSecNew(nSec) = MultiRoot
                 .PStagSecNew(nSec) = PNew
             Else
                 SolveMod.TransientSolverError = SolveMod.SolverErrorEnum.LOCAL_LOSS_ROOT_ERROR
