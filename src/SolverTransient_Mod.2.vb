@@ -115,7 +115,7 @@ Partial Module SolverTransient_Mod
                         End If
 
                     Case cvPSV  'Check if PSV should come off of override
-                        If (.OverrideStagnation = 1) Then
+                        If (.Stagnation = 1) Then
                             CVPressure = GetStaticPressure(JctUpPipe, JctUpPipeSection, 0, True)
                         Else
                             CVPressure = PipeObj(JctUpPipe).PstagSecNew(JctUpPipeSection)
@@ -537,9 +537,9 @@ Partial Module SolverTransient_Mod
                 Else    ' Calculate Junctions with vapor cavities.
                     Vp = JctObj(jct).VaporPressure
                     Call UpdateData_KnownPressure(jct, Vp, False, 0, True, False, False, 0, 0, 0, 0)
-                    ' In the cavity branch the pressure difference is taken as Pjt - Vp, and the
+                    ' In the cavity branch the pressure difference is taken as Vp - Pjt, and the
                     ' vapor volume update receives both flows negated.
-                    G = (Pjt - Vp) * CA - QOut
+                    G = (Vp - Pjt) * CA - QOut
                     Call UpdateData_JctVaporVolumes(jct, -QOut, -G, 0)
                     ' After the vapor volume update, the junction is checked again. If no vapor
                     ' remains, the pressure is solved normally, but it never drops below vapor
