@@ -231,9 +231,9 @@ Partial Module SolverTransient_Mod
             End With
         Next PipeIndx
 
-        ' A true result needs both a nonzero count and WSLabelDefaultLocation. The count is set in
+        ' A true result needs a nonzero count. The count is set in
         ' either case.
-        If NumArtificialTransient > 0 And AllJctTypeObj.WSLabelDefaultLocation Then
+        If NumArtificialTransient > 0 Then
             ArtificialTransientExists = True
         End If
 
