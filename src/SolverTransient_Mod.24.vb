@@ -13,7 +13,7 @@ Partial Module SolverTransient_Mod
         Dim ipBC, ipFC As Integer
         Dim jnBC, jnFC As Long
         Dim ControlledFlow As Double
-        Dim Kp As Single
+        Dim Kp As Double
         Dim ControlPressure As Double
         Dim ControlledCv As Double
         Dim CvState As cvStateEnum
