@@ -148,9 +148,13 @@ Partial Module SolverTransient_Mod
 					
 					PressureDrop = PipeObj(FromNodeNum).PStagSecNew((FromSecNum)) - PipeObj(ToNodeNum).PStagSecNew((ToSecNum)) + DP_JctHydro(jct)
 					' Example: rho 62.375 and a drop of 100 give a root of 10, and TempQ 1.3897
-					' divided by 0.13897 gives 10, so cv is 1. A zero drop divides by zero and a
-					' negative drop gives NaN.
-					cv = TempQ / (JctObj(jct).rho * 0.0022280100000000003) / (PressureDrop * 62.375 / JctObj(jct).rho) ^ 0.5
+					' divided by 0.13897 gives 10, so cv is 1. A drop of zero or less has no real
+					' root, so the valve is taken as fully open.
+					If PressureDrop > 0 Then
+						cv = TempQ / (JctObj(jct).rho * 0.0022280100000000003) / (PressureDrop * 62.375 / JctObj(jct).rho) ^ 0.5
+					Else
+						cv = .FullyOpenCV
+					End If
 					
 					' A negative FullyOpenCV disables the upper clamp. When cv is clamped, the
 					' flow is recomputed for the clamped cv so that flow and opening agree.
@@ -217,7 +221,11 @@ Partial Module SolverTransient_Mod
 									Call CalcLocalLosses(jct, ControlVariableValue, FromNodeNum)
 								End If
 								PressureDrop = PipeObj(FromNodeNum).PStagSecNew((FromSecNum)) - PipeObj(ToNodeNum).PStagSecNew((ToSecNum)) + DP_JctHydro(jct)
-								cv = PipeObj(FromNodeNum).FlowDnSecNew((FromSecNum)) / (JctObj(jct).rho * 0.0022280100000000003) / (PressureDrop * 62.375 / JctObj(jct).rho) ^ 0.5
+								If PressureDrop > 0 Then
+									cv = PipeObj(FromNodeNum).FlowDnSecNew((FromSecNum)) / (JctObj(jct).rho * 0.0022280100000000003) / (PressureDrop * 62.375 / JctObj(jct).rho) ^ 0.5
+								Else
+									cv = .FullyOpenCV
+								End If
 								Call ValveVaporCalculations(jct, cv, FromNodeNum, ToNodeNum, Kpl, Cvc, Kpb, SphPowerLoss)
 								If NearRealNumbers(PipeObj(FromNodeNum).PStagSecNew((FromSecNum)), p0, 0.999) Then Exit For
 							Next 
@@ -410,6 +418,7 @@ Partial Module SolverTransient_Mod
 								End If
 							Case cvFromToTypeEnum.cvFromToTypeKnownPressureToFrom
 								If PipeObj(FromNodeNum).PStagSecNew((FromSecNum)) > ControlVariableValue Then
+									vpOld = TransientState
 									If .TransientExistsOpening Then
 										TransientState = cvStateEnum.cvStateOpeningTowardsControl
 										ControlStateString = "started to regain control"
