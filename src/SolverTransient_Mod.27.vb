@@ -141,7 +141,7 @@ Partial Module SolverTransient_Mod
             'found error
             SpeedError_JT = NewSpeed_JT - UpdatedSpeed_JT
             'test if updated value is close enough
-            If Math.Abs(SpeedError_JT) < ErrorTol Then
+            If Math.Abs(SpeedError_JT) < ErrorTol OrElse (NewSpeed_JT = 0.0 AndAlso SpeedError_JT > 0.0) Then
                 bConverged = True
                 Exit For
             End If
