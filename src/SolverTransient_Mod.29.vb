@@ -86,6 +86,7 @@ Partial Module SolverTransient_Mod
                         message = BuildEventMessage(jct, CurrentTime, "check valve re-opened")
                         JctObj(jct).AddTransientMessage(message, CurrentTime)
                     End If
+                    If .IntegralCheckValveClosed Then Flowrate = 0.0# 'no flow through the pump while the check valve stays closed
                 End If
             End If
 
@@ -342,12 +343,12 @@ Partial Module SolverTransient_Mod
                     If .PipeIndex(i) <> PipeIdx Then
                         If .PipeIndexSigned(i) > 0 Then
                             'The pipe is to the right of the node
-                            With PipeObj(PipeIdx)
+                            With PipeObj(.PipeIndex(i))
                                 JctFlowRate = .FlowDnSecNew(.NSections)
                             End With
                         Else
                             'The pipe is to the left of the node
-                            With PipeObj(PipeIdx)
+                            With PipeObj(.PipeIndex(i))
                                 JctFlowRate = .FlowUpSecNew(0)
                             End With
                         End If
