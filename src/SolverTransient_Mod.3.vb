@@ -517,7 +517,7 @@ Partial Module SolverTransient_Mod
                         JctObj(jct).AddTransientMessage(BuildEventMessage(jct, CurrentTime, "started to reopen"), CurrentTime)
                     Else
                         CheckStatus = jctstatusEnum.jctstatusOpen
-                        cv = JctObj(jct).JCheckValve.SteadyCV 'back to the original cv
+                        cv = JctObj(jct).JCheckValve.SteadyCV / (JctObj(jct).DesignFactor ^ 0.5) 'back to the original cv
                         kv = Cv_To_Kv(cv)
                         'recalc the flowrate - need to use the bigger of P1 or P2 for this
 
