@@ -344,7 +344,7 @@ Partial Module SolverTransient_Mod
                                             Else
                                                 PRatioIntOrifice = -FlowOfDeviceOut / GasDensity
                                             End If
-                                            If .IntermediateOrificeTriggerCFS > PRatioIntOrifice Then .UseIntOrifice = True
+                                            If PRatioIntOrifice > .IntermediateOrificeTriggerCFS Then .UseIntOrifice = True
                                     End Select
 
                                     If .UseIntOrifice <> intermediateOrificeEngaged Then
