@@ -375,9 +375,9 @@ Partial Module SolverTransient_Mod
 
                                 'Calculate the polynomial term.
                                 'NOTE: Vterm is in units of (Feet**(2-e))/(Feet**e)*Seconds**2)
-                                Vterm(e) = CSng(alf ^ (2 - e) * 1.0# / .TransientPumpCQ ^ e * (.ConstantFullSpeed(e) / .TransientPumpCQ) * JctObj(jct).DesignFactor * .TransientPumpCH)
+                                Vterm(e) = CSng(alf ^ (2 - e) * 1.0# / .TransientPumpCQ ^ e * .ConstantFullSpeed(e) * JctObj(jct).DesignFactor * .TransientPumpCH)
 
-                                PumpHeadExit = PumpHeadExit + Vterm(e) * (mdotpump ^ e)
+                                PumpHeadExit = PumpHeadExit + Vterm(e) * ((mdotpump / .NumberParallelPumps) ^ e)
 
                             Next e
 
