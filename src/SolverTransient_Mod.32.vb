@@ -372,10 +372,9 @@ Partial Module SolverTransient_Mod
                 idelta_p = ComponentData.RawDataManager(.RDSetIndexCV).LastValidSolverXValue(1)
                 DeltaPNew = Cv
               End If
-              ' The Cv read here is taken from the table row whose index is the clamped pressure
-              ' drop converted with CInt, and is then scaled by the design factor like the other
-              ' Cv values.
-              CVAct = ComponentData.RawDataManager(.RDSetIndexCV).YValueSolverUnits(CInt(idelta_p), 1)
+              ' The Cv read here is interpolated from the table at the clamped pressure drop, and
+              ' is then scaled by the design factor like the other Cv values.
+              CVAct = ComponentData.RawDataManager(.RDSetIndexCV).GetInterpolatedValueSolverUnits(idelta_p, 1, False, 0, False, False, False)
               CVAct = CVAct / Math.Pow(JctObj(jct).DesignFactor, 0.5)
 
               If CVAct <> 0.0 Then
@@ -404,7 +403,7 @@ Partial Module SolverTransient_Mod
 
               ' Each pass moves the pressure estimate by ReliefValveRelax times its change from
               ' ReliefDP, the value this pass started from.
-              idelta_p = idelta_p + ReliefValveRelax * (idelta_p - ReliefDP)
+              idelta_p = ReliefDP + ReliefValveRelax * (idelta_p - ReliefDP)
 
             End If
 
