@@ -459,7 +459,7 @@ Partial Module SolverTransient_Mod
                 TempBool2 = True
                 rootpointer = FindRoot(coef, 2, temp_singlePC1UnknownValue, CSng(FlowExitOld), TempBool1, TempBool2, True, 0.00001F)
 
-                If rootpointer <= 5 Or (CSng((PB1 - temp_singlePC1UnknownValue) / Pc1) > ExitPressure And TempBool2) _
+                If rootpointer < 5 Or (CSng((PB1 - temp_singlePC1UnknownValue) / Pc1) > ExitPressure And TempBool2) _
                     Or (CSng((PB1 - temp_singlePC1UnknownValue) / Pc1) < ExitPressure And TempBool1) Then
                     TempBool1 = Not TempBool1
                     TempBool2 = Not TempBool2
