@@ -394,8 +394,8 @@ Partial Module SolverTransient_Mod
 
         mDotPrimeOne = ValveFlowCalc(Cp1, Cm2, Bp1, Bm2, Cv, Density, DpHydro)
 
-        PipeObj(Pipe1).PInteriorNew(Sec1) = Cp1 - Bp1 / mDotPrimeOne
-        PipeObj(Pipe2).PInteriorNew(Sec2) = Cm2 + Bm2 / mDotPrimeOne
+        PipeObj(Pipe1).PInteriorNew(Sec1) = Cp1 - Bp1 * mDotPrimeOne
+        PipeObj(Pipe2).PInteriorNew(Sec2) = Cm2 + Bm2 * mDotPrimeOne
 
         Call JctCalcLosslessDGCM(jct, True, mDotLossless)
 
@@ -486,7 +486,7 @@ Partial Module SolverTransient_Mod
 
                 With PipeObj(Pipe2)
                     Fb = c5 * (P1 - DP) - m5 * SignStar + e5 - .RTM(Sec2) / (P1 - DP - .vp(1))
-                    FPb = c5 + .RTM(Sec2) / (DP - P1 + .vp(1))
+                    FPb = c5 + .RTM(Sec2) / (DP - P1 + .vp(1)) ^ 2.0#
 
                     If SignStar <> 0 Then
                         FPbDP = -c5 - m5 / (2.0# * SignStar) - .RTM(Sec2) / (DP - P1 + .vp(1)) ^ 2.0#
