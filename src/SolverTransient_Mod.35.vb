@@ -196,7 +196,7 @@ Partial Module SolverTransient_Mod
                     'downstream residual and derivatives
                     With PipeObj(dn)
                         RHSdn = Q32 * (PoldUp - (deltaPModified + DpHydro)) - Q21 * deltaP + Q12 - .RTM(secDn) / (PoldUp - (deltaPModified + DpHydro) - .vp(1))
-                        dDn1 = Q32 + .RTM(secDn) / (deltaPModified + DpHydro - PoldUp + .vp(1))
+                        dDn1 = Q32 + .RTM(secDn) / (deltaPModified + DpHydro - PoldUp + .vp(1)) ^ 2
                         If deltaP <> 0 Then
                             dDn2 = -Q32 - Q21 / (2 * deltaP) - .RTM(secDn) / (deltaPModified + DpHydro - PoldUp + .vp(1)) ^ 2
                         Else
@@ -480,8 +480,8 @@ Partial Module SolverTransient_Mod
             bestRHS = 1000
 
             mDotQuasi = ValveFlowCalc(RTMup, vpUp, RTMdn, vpDn, Cv, rho, DpHydro)
-            PipeObj(up).PInteriorNew(secUp) = RTMup - RTMdn / mDotQuasi
-            PipeObj(dn).PInteriorNew(secDn) = vpUp + vpDn / mDotQuasi
+            PipeObj(up).PInteriorNew(secUp) = RTMup - RTMdn * mDotQuasi
+            PipeObj(dn).PInteriorNew(secDn) = vpUp + vpDn * mDotQuasi
 
             JctCalcLosslessDGCM(jct, True, mDotLossless)
 
@@ -558,7 +558,7 @@ Partial Module SolverTransient_Mod
                     stallCount += 1
                     ' The sign of the root is taken from dpFraction itself here, not from a
                     ' separate direction flag.
-                    deltaP = CommonNumbers.Sqrt(Math.Abs(dpFraction)) * Math.Abs(dpFraction) / dpFraction
+                    deltaP = CommonNumbers.Sqrt(Math.Abs(dpFraction)) * Math.Sign(dpFraction)
 
                     'upstream residual and derivatives
                     With PipeObj(up)
@@ -599,8 +599,13 @@ Partial Module SolverTransient_Mod
                     If stallCount > stallLimit Then iter = maxIter
 
                     'use Cramer's rule - a Newton-Raphson method of iteration for solving nonlinear equations
-                    dPcalc = (RHSdn * dUp2 - RHSup * dDn2) / (dUp1 * dDn2 - dUp2 * dDn1)
-                    dQcalc = (RHSdn * dUp1 - RHSup * dDn1) / (dUp2 * dDn1 - dUp1 * dDn2)
+                    If deltaP <> 0 Then
+                        dPcalc = (RHSdn * dUp2 - RHSup * dDn2) / (dUp1 * dDn2 - dUp2 * dDn1)
+                        dQcalc = (RHSdn * dUp1 - RHSup * dDn1) / (dUp2 * dDn1 - dUp1 * dDn2)
+                    Else
+                        dPcalc = 0
+                        dQcalc = 0
+                    End If
 
                     'check convergence
                     If (Math.Abs(dPcalc) / Math.Abs(PoldUp) < tol And Math.Abs(dQcalc) / Math.Abs(dpFraction) < tol) Or forceConvergeCheck > 0 Then
@@ -623,8 +628,12 @@ Partial Module SolverTransient_Mod
             Next pass
 
             ' The result always comes from the best recorded point, not the last iterate. If no
-            ' iterate ever had both sides above vapour pressure, bestPup and bestDp are still zero
-            ' here.
+            ' iterate ever had both sides above vapour pressure, the previous time step's
+            ' pressures are used instead.
+            If bestPup = 0 Then
+                bestPup = PipeObj(up).PStagSecOld(secUp)
+                bestDp = bestPup - PipeObj(dn).PStagSecOld(secDn)
+            End If
             PDn = bestPup - bestDp
 
             SubVpCheck(bestPup, PipeObj(up).PStagSecOld(secUp), PipeObj(up).vp(1), DeltaTime, jct, False)
@@ -634,7 +643,7 @@ Partial Module SolverTransient_Mod
             mDotUp = (RTMup - bestPup) / RTMdn
             mDotDn = (PDn - vpUp) / vpDn
 
-            deltaP = CommonNumbers.Sqrt(Math.Abs(bestDp)) * Math.Abs(bestDp) / bestDp
+            deltaP = CommonNumbers.Sqrt(Math.Abs(bestDp)) * Math.Sign(bestDp)
             mDotValve = 0.0022280100000000003 * Cv * CommonNumbers.Sqrt(JctObj(jct).rho * 62.375) * deltaP
 
             With PipeObj(up)
