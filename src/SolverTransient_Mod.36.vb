@@ -77,8 +77,8 @@ Partial Module SolverTransient_Mod
 
         ''START EU
         EU = ValveFlowCalc(E, G, F, H, Cv, rho, DpHydro)
-        PipeObj(pnum1).PInteriorNew(snum1) = E - F / EU
-        PipeObj(pnum2).PInteriorNew(snum2) = G + H / EU
+        PipeObj(pnum1).PInteriorNew(snum1) = E - F * EU
+        PipeObj(pnum2).PInteriorNew(snum2) = G + H * EU
 
         JctCalcLosslessDGCM(jct, True, TempV)
 
@@ -735,7 +735,7 @@ ExitCdq2:
             If Not outOfRange Then Exit Do
             If Not Abs(P1c2) > TolV_M Then Exit Do
             If BothPossibilities Then
-                If P1c2 > ErrorStored Then
+                If Abs(P1c2) > ErrorStored Then
                     dPGuess = dPStored
                     Toggle = -Toggle
                 End If
