@@ -241,7 +241,7 @@ Partial Module SolverTransient_Mod
                         If OldVpCheck Then              ' reverse direction check for vp, if this has already been done, exit procedure (may have failed this time)
                             ' When the reversed pass ends with a larger residual than the first,
                             ' the first pass's drop and direction are restored.
-                            If FuncLoop > FuncLoopSaved Then
+                            If Math.Abs(FuncLoop) > FuncLoopSaved Then
                                 OldFunc = SavedFunc
                                 sgn = -sgn
                             End If
@@ -548,13 +548,13 @@ Partial Module SolverTransient_Mod
             ' DeltaQnorm is the sign of the drop, so ExitFlowNew is negative when the back
             ' pressure is higher.
             DeltaQ = System.Math.Abs(InteriorP - BackPressure)            ' "Q" term equivalent to velocity^2 as indicated in Thorley, 2nd Ed. page 613
-            DeltaQnorm = DeltaQ / (InteriorP - BackPressure)
+            DeltaQnorm = CommonNumbers.Sign(InteriorP - BackPressure, True)
             ExitFlowNew = 0.0022280100000000003 * Cv * CommonNumbers.Sqrt(Density * 62.375) * CommonNumbers.Sqrt(DeltaQ) * DeltaQnorm
             ' interior pressure function and derivative
             FuncPressure = VvOld + DeltaTime / Density * (PSI * (ExitFlowNew + (InteriorP - Zo) / Zi - (Co - InteriorP) / Ci) + (1 - PSI) * _
                         (ExitFlowOld + FlowDnOld - FlowUpOld)) - Rtm / (InteriorP - Vp_i_Old)
             DfDp = Rtm / ((InteriorP - Vp_i_Old) ^ 2) + PSI * DeltaTime / Density * ((1 / Zi) + (1 / Ci) + _
-            (0.0022280100000000003 * Cv * CommonNumbers.Sqrt(Density * 62.375)) / (2 * CommonNumbers.Sqrt(DeltaQ) * DeltaQnorm))
+            If(DeltaQ > 0, (0.0022280100000000003 * Cv * CommonNumbers.Sqrt(Density * 62.375)) / (2 * CommonNumbers.Sqrt(DeltaQ)), 0))
             ' Newton-Raphson iteration & convergence check; return pressure if criteria met
             If DfDp < 0.0000000001 Then
                 SolveMod.TransientSolverError = SolveMod.SolverErrorEnum.DGCM_SPRAY_ERROR
