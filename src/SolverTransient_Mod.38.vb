@@ -185,7 +185,7 @@ Partial Module SolverTransient_Mod
 
             With PipeObj(Dn_Up_Pipe)
                 .PInteriorNew(Dn_Up_Pipe_MinLen) = aP2pi + Total_dH
-                .PStagSecNew(Dn_Up_Pipe_MinLen) = P
+                .PStagSecNew(Dn_Up_Pipe_MinLen) = P + Total_dH
                 .FlowDnSecNew(Dn_Up_Pipe_MinLen) = QmNew
                 If Up_Dn_MidFlow Then
                     .FlowUpSecNew(Dn_Up_Pipe_MinLen) = MidFlow
@@ -318,10 +318,10 @@ Partial Module SolverTransient_Mod
                             If Not k1 = 0.0 Then P = P - DP / k1
                         End If
                     Next
-                    ' After Exit For, i stays below maxItn. When the loop runs out, i ends at
+                    ' After Exit For, converged is True. When the loop runs out, i ends at
                     ' maxItn + 1 and P_New keeps its input value, while the flows below still use
                     ' the last iterate P.
-                    If i < maxItn Then P_New = P
+                    If converged Then P_New = P
                     VVSecNew = RTM / (P_New - .vp(1))
                     FlowUpNew = (Ap - P) / Bp
                     FlowDnNew = (P - Am) / Bm
@@ -508,6 +508,7 @@ Partial Module SolverTransient_Mod
         'Wait until all PipeCalcs have completed
         For Each handle As WaitHandle In threads
             handle.WaitOne()
+            handle.Dispose()
         Next
     End Sub
 
@@ -525,6 +526,7 @@ Partial Module SolverTransient_Mod
         'Wait until all PipeCalcs have completed
         For Each handle As WaitHandle In threads
             handle.WaitOne()
+            handle.Dispose()
         Next
     End Sub
 
