@@ -53,7 +53,8 @@ Partial Module SolverTransient_Mod
 
                 With JctObj(JIN).JSurgeTank
 
-                    If CheckArchive = False Then
+                    ' In either mode the levels are read from the open transient output file.
+                    If TransOutFile.FileIsOpen Then
 
                         If JctObj(JIN).TransientOutput <> 0 Then
 
@@ -90,8 +91,8 @@ Partial Module SolverTransient_Mod
                         End If
                     End If
 
-                    ' When CheckArchive is True the levels are not re-read, so only flags already
-                    ' set on the tank are reported here.
+                    ' Flags already set on the tank, such as a drain found by the solver, are
+                    ' reported too.
                     If .SurgeTankDrainedFlag Then
                         Dim MessageArray As New List(Of String)
                         MessageArray.Add(JctObj(JIN).NumberAndName(False, 1, True))
@@ -111,6 +112,7 @@ Partial Module SolverTransient_Mod
         Next J
 
         If CheckArchive = True And TransOpen = False Then
+            Call TransOutFile.CloseFile(False)
         End If
 
 
@@ -278,6 +280,7 @@ Partial Module SolverTransient_Mod
 
 
         If CheckArchive = True And TransOpen = False Then
+            Call TransOutFile.CloseFile(False)
         End If
 
 Routine_Exit:
@@ -480,6 +483,7 @@ Routine_Exit:
                 ' run.
                 If General_Info.DialogResult <> System.Windows.Forms.DialogResult.OK Then
                     If SNumb + ONumb > 0 Then SolverError = SolverErrorEnum.IMPROPER_PARTIAL_PIPE
+                    General_Info.Dispose()
                     Exit Sub
                 End If
             Else
@@ -487,8 +491,10 @@ Routine_Exit:
                 General_Info.PrintFormToBatchLog(True)  'batchlog written to
                 BatchFileError = True
             End If
+            General_Info.Dispose()
             General_Info = Nothing
         End If
+        If General_Info IsNot Nothing Then General_Info.Dispose()
 
     End Sub
 
