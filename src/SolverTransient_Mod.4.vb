@@ -614,7 +614,7 @@ Partial Module SolverTransient_Mod
                 ' torque balance on disk and lever
                 ValueAtFirstPoint = (G * Cos((Theta_B - OpeningAngle) * ThetaConvert) + LeverWeight * LeverCG * Cos((Theta_B - OpeningAngle - LeverAngle) * ThetaConvert) + SpringConstant * (ThetaS - Theta_B) + ValveG * Theta_B + ValveF) - H * (BackFlowQ * Abs(BackFlowQ)) / (KE + KL * Theta_B) ^ 2 - (DiskInertia + LeverI) / 32.17404 * (Theta_B * ThetaConvert) / TimeStepOne ^ 2 + K
                 ' derivative of the torque balance with respect to flow
-                DerivQ_at_First_Point = -1 * (2 * H * BackFlowQ / (KE + KL * Theta_B) ^ 2)
+                DerivQ_at_First_Point = -1 * (2 * H * Abs(BackFlowQ) / (KE + KL * Theta_B) ^ 2)
                 ' derivative of the torque balance with respect to theta
                 Deriv_at_First_Point = 2 * H * KL * (BackFlowQ * Abs(BackFlowQ)) / (KE + KL * Theta_B) ^ 3 - ThetaConvert * (DiskInertia + LeverI) / (32.17404 * TimeStepOne ^ 2) - G * ThetaConvert * Sin(ThetaConvert * (Theta_B - OpeningAngle)) - LeverWeight * LeverCG * ThetaConvert * Sin((Theta_B - OpeningAngle - LeverAngle) * ThetaConvert) - SpringConstant + ValveG
                 ' *********************************************************************
@@ -623,9 +623,9 @@ Partial Module SolverTransient_Mod
                 ValueAtSecondPoint = J * (BackFlowQ * Abs(BackFlowQ)) / (KE + KL * Theta_B) ^ 2 + W * BackFlowQ + Y
 
 
-                ' Q*|Q| keeps the flow's sign in both residuals. Its derivative is 2*|Q|, written
-                ' here as 2*Q, which is exact only for positive Q.
-                DerivQ_at_Second_Point = W + 2 * J * BackFlowQ / (KE + KL * Theta_B) ^ 2
+                ' Q*|Q| keeps the flow's sign in both residuals. Its derivative is 2*|Q|, for
+                ' either flow direction.
+                DerivQ_at_Second_Point = W + 2 * J * Abs(BackFlowQ) / (KE + KL * Theta_B) ^ 2
                 Deriv_at_Second_Point = -1 * (2 * J * KL * (BackFlowQ * Abs(BackFlowQ)) / (KE + KL * Theta_B) ^ 3)
                 ' Cramer's rule for the Newton step: J * [dTheta, dQ] = -[torque residual,
                 ' pressure residual]. A singular Jacobian gives no theta step.
