@@ -440,7 +440,7 @@ NextJct:
         If cnt > 0 Then
             With General_Info_Form1
                 .Text = "Incorrect or Missing Required Data"
-                .LBL_Header.Text = "These junctions have problems with input data:"
+                If cnt2 = 0 Then .LBL_Header.Text = "These junctions have problems with input data:"
                 ' In batch mode the list goes to the batch log and BatchFileError is set, in place
                 ' of a modal dialog.
                 If Not BatchMode Then
@@ -456,6 +456,7 @@ NextJct:
             End With
         End If
         'unload form
+        General_Info_Form1.Dispose()
         General_Info_Form1 = Nothing
 
     End Sub
