@@ -29,7 +29,7 @@ Partial Module SolverTransient_Mod
                 Next
                 If AddedToListAlready = False Then
                     ' The downstream junction is searched only when the upstream one gave no lower
-                    ' connector, so the upstream group wins when both ends touch one.
+                    ' connector; any other group met at either end is merged in afterwards.
                     For JctPipeNext As Integer = 1 To JctObj(PipeObj(PipeIndex).DownstreamJctIndex).NumberOfPipes
                         Dim PipeNextIndex As Integer = JctObj(PipeObj(PipeIndex).DownstreamJctIndex).PipeIndex(JctPipeNext)
                         If PipeNextIndex < PipeIndex Then
@@ -50,6 +50,14 @@ Partial Module SolverTransient_Mod
                     If LinkList(PipeObj(PipeWithIndexLessThanPipe).JctConnectorLinkGroup - 1).JctIndicies.Contains(PipeObj(PipeIndex).DownstreamJctIndex) = False Then
                         LinkList(PipeObj(PipeWithIndexLessThanPipe).JctConnectorLinkGroup - 1).JctIndicies.Add(PipeObj(PipeIndex).DownstreamJctIndex)
                     End If
+                    For Each EndJct As Integer In {PipeObj(PipeIndex).UpstreamJctIndex, PipeObj(PipeIndex).DownstreamJctIndex}
+                        For JctPipeNext As Integer = 1 To JctObj(EndJct).NumberOfPipes
+                            Dim PipeNextIndex As Integer = JctObj(EndJct).PipeIndex(JctPipeNext)
+                            If PipeNextIndex < PipeIndex AndAlso PipeObj(PipeNextIndex).isJctConnector AndAlso PipeObj(PipeNextIndex).JctConnectorLinkGroup <> PipeObj(PipeIndex).JctConnectorLinkGroup Then
+                                MergeConnectorLinks(LinkList, PipeObj(PipeIndex).JctConnectorLinkGroup, PipeObj(PipeNextIndex).JctConnectorLinkGroup)
+                            End If
+                        Next
+                    Next
                 Else
                     Dim NewLink As New ConnectorLink
                     NewLink.GroupNumber = LinkList.Count + 1
@@ -233,6 +241,23 @@ Partial Module SolverTransient_Mod
         Next
         Return LinkList
     End Function
+    Private Sub MergeConnectorLinks(LinkList As List(Of ConnectorLink), GroupA As Integer, GroupB As Integer)
+        Dim Keep As ConnectorLink = LinkList(Math.Min(GroupA, GroupB) - 1)
+        Dim DropIndex As Integer = Math.Max(GroupA, GroupB) - 1
+        For Each P As Integer In LinkList(DropIndex).PipeIndicies
+            Keep.PipeIndicies.Add(P)
+        Next
+        For Each J As Integer In LinkList(DropIndex).JctIndicies
+            If Keep.JctIndicies.Contains(J) = False Then Keep.JctIndicies.Add(J)
+        Next
+        LinkList.RemoveAt(DropIndex)
+        For LinkIndex As Integer = 0 To LinkList.Count - 1
+            LinkList(LinkIndex).GroupNumber = LinkIndex + 1
+            For Each P As Integer In LinkList(LinkIndex).PipeIndicies
+                PipeObj(P).JctConnectorLinkGroup = LinkIndex + 1
+            Next
+        Next
+    End Sub
     Private Function CheckAllowedConnectorLinks(Links As List(Of ConnectorLink)) As Boolean
         ' AllowAllLinks is fixed False, so the check always runs; an empty list returns True.
         Dim AllowAllLinks As Boolean = False
@@ -346,7 +371,7 @@ Partial Module SolverTransient_Mod
                             AugmentedMatrix(ROWCT, ConnectorLinks(LinkIndex).NumberOfVariables) = FlowerrorArray(ROWCT)
                         Next
                         Try
-                            SolveAugmentedMatrix(AugmentedMatrix)
+                            If Not SolveAugmentedMatrix(AugmentedMatrix) Then Exit Do
                         Catch ex As Exception
                             Stop
                             Throw ex
@@ -458,7 +483,7 @@ Partial Module SolverTransient_Mod
                     If M(t, i) <> 0 Then Exit While
                     t += 1
                 End While
-                If M(t, i) <> 0 Then
+                If t < Rows Then
                     'swap rows
                     Dim temp As Double()
                     ReDim temp(Rows)
