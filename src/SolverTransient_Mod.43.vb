@@ -151,8 +151,12 @@ Partial Module SolverTransient_Mod
 					endItem.SectionIndex = Item(endPipeSec).SectionIndex
 					PipeAndSectionEnds(I) = endItem
 
-					' The next block starts one past the previous end, so blocks never overlap.
+					' The next block starts one past the previous end, so blocks overlap only once the
+					' table has run out, and then only on its last item.
 					startPipeSec = endPipeSec + 1
+					If startPipeSec > Count - 1 Then
+						startPipeSec = Count - 1
+					End If
 					endPipeSec = endPipeSec + secPerThread
 					' Clamped so a block never reaches past the last item of the table.
 					If endPipeSec >= Count - 1 Then
@@ -161,10 +165,10 @@ Partial Module SolverTransient_Mod
 
 				Next
 			Catch ex As Exception
-				' With a single item, secPerThread is 0 and the second pass indexes past the list.
+				' With a single item, secPerThread is 0 and every thread starts on that item.
 				' The last thread is then given that one item as its start.
 				If Count = 1 Then
-					'when count equals 1 sec per thread is zero so an exception is thrown
+					'when count equals 1 sec per thread is zero
 					PipeAndSectionStarts(ComponentData.TransientControl.NumPipeCalcThreads - 1).PipeIndex = Item(Count - 1).PipeIndex
 					PipeAndSectionStarts(ComponentData.TransientControl.NumPipeCalcThreads - 1).SectionIndex = Item(Count - 1).SectionIndex
 				End If
