@@ -26,6 +26,8 @@ Partial Module SolverTransient_Mod
 
             For i = loopStartPipe To loopendPipe
 
+                incr = 1
+
                 With PipeObj(i)
 
                     If (.PartialPipeStatus > 2) Then
@@ -96,7 +98,7 @@ Partial Module SolverTransient_Mod
                                     ' found by linear interpolation. For example, with vp = 0.5,
                                     ' old pressure 2 and new pressure 0, it is (0.5 - 0) / (2 - 0)
                                     ' = 0.25 of DeltaTime.
-                                    VDELC1 = (.vp(1) - .PInteriorNew(n)) / (.PStagSecOld(n) - .PInteriorNew(n)) * DeltaTime
+                                    VDELC1 = (.vp(1) - .PInteriorNew(n)) / (.PInteriorOld(n) - .PInteriorNew(n)) * DeltaTime
                                     .VVSecNew(n) = .VVSecOld(n, True) + VDELC1 * PSI / .rho * (.FlowDnSecNew(n) - .FlowUpSecNew(n))
                                 Else
                                     ' PSI weights the new net flow against the old one. PSI = 1
