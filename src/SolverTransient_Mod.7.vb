@@ -273,7 +273,7 @@ Branch1:
                 .LiquidDownHeightFt = Ht0J + (NewDownTankMassFlowSum + LastDownTankMassFlowSum) * F_j
                 If .LiquidDownHeightFt < 0 Then
                     .LiquidDownHeightFt = 0.0#
-                    NewDownTankMassFlowSum = LastDownTankMassFlowSum - (Ht0J / F_j)
+                    NewDownTankMassFlowSum = -LastDownTankMassFlowSum - (Ht0J / F_j)
                 End If
                 .DownstreamTankMassAccRate = NewDownTankMassFlowSum
             End With
