@@ -434,7 +434,10 @@ Partial Module SolverTransient_Mod
                 End If
             Case spraySpecialLossTypeEnum.STEADY_KFIRE
                 If Not SpraySpecial.TransientExists Then
-                    Cda = SpraySpecial.SteadyCdA * SpraySpecial.SpargerHoles
+                    Cda = SpraySpecial.SteadyCdA
+                    If SpraySpecial.SpargerHoles > 0 Then
+                        Cda = Cda * SpraySpecial.SpargerHoles
+                    End If
                 Else
                     SprayK = GetControlParameterValue(Jct, CurrentTime, CSng(SpraySpecial.SteadyKFire), -1, -1, False, False, False, 1, 0)
                     ' KFireFactor and the fixed root convert the time-varying K-factor into a CdA.
