@@ -542,7 +542,7 @@ Partial Module SolverTransient_Mod
 
                                 'for transient, determines if we should open/close it or fail it
                                 .TransientStartTime = 0
-                                .StartIndexClosing = 0
+                                .StartIndexOpening = 0
 
                             Else
                                 ' FailureActionOutlet = 0 fails open. Any other value closes,
