@@ -457,8 +457,8 @@ Partial Module SolverTransient_Mod
                                                     CvHigh = CvHigh / GlobalDeclarations.JctObj(jct).DesignFactor ^ 0.5
                                                     CommonNumbers.GetStraightLineEqn(PressLow, CvLow, PressHigh, CvHigh, curvslope, yint)
                                                     KvCv = curvslope * GlobalDeclarations.PipeObj(PipeNumUp).PStagSecNew(pipesecUp) + yint
-                                                    If KvCv > GlobalDeclarations.JctObj(jct).JReliefValve.MaxCv Then
-                                                        KvCv = GlobalDeclarations.JctObj(jct).JReliefValve.MaxCv
+                                                    If KvCv > GlobalDeclarations.JctObj(jct).JReliefValve.MaxCv / GlobalDeclarations.JctObj(jct).DesignFactor ^ 0.5 Then
+                                                        KvCv = GlobalDeclarations.JctObj(jct).JReliefValve.MaxCv / GlobalDeclarations.JctObj(jct).DesignFactor ^ 0.5
                                                     ElseIf KvCv < 0.0# Then
                                                         KvCv = 0
                                                     End If
@@ -497,7 +497,7 @@ Partial Module SolverTransient_Mod
                                         ' limit or at MaxCv cannot do so, and the junction is
                                         ' then solved with the known Cv and back pressure
                                         ' instead.
-                                        If REV_FLOW_TO_ZERO Or TransCVChanged Or KvCv >= .MaxCv Then
+                                        If REV_FLOW_TO_ZERO Or TransCVChanged Or KvCv >= CSng(.MaxCv / GlobalDeclarations.JctObj(jct).DesignFactor ^ 0.5) Then
                                             UpdateData_KnownReliefValveCv(jct, KvCv, TrvValveFlow, Pup, Pdn, jVup, jVdn, BackPressureValue)
                                         Else
                                             'the valve holds the junction pressure
