@@ -275,6 +275,8 @@ Partial Friend Class SurgeTank
                         ClipSB.Append(vbTab & "Ignore Transient")
                     Case 2
                         ClipSB.Append(vbTab & "No Reflections")
+                    Case -1
+                        ClipSB.Append(vbTab & "N/A")
 
                 End Select
 
