@@ -2772,18 +2772,24 @@ Friend Class AssignedPressure
 
 
         If TypeFlag = 2 Or (Me.AbsoluteTime >= 1 And (mvarEventParameter(0) >= 0 Or mvarEventParameter(1) >= 0)) Then
-            i = i + 1
             If mvarEventParameter(0) < 0 Then
-                If TypeFlag = 2 Then JctTypePopUpArray(i) = "First Event = Unspecified"
+                If TypeFlag = 2 Then
+                    i = i + 1
+                    JctTypePopUpArray(i) = "First Event = Unspecified"
+                End If
             Else
+                i = i + 1
                 JctTypePopUpArray(i) = "First Event = " & FirstEvent
             End If
 
             If Me.AbsoluteTime >= 2 Or TypeFlag = 2 Then
-                i = i + 1
                 If mvarEventParameter(1) < 0 Then
-                    If TypeFlag = 2 Then JctTypePopUpArray(i) = "Second Event = Unspecified"
+                    If TypeFlag = 2 Then
+                        i = i + 1
+                        JctTypePopUpArray(i) = "Second Event = Unspecified"
+                    End If
                 Else
+                    i = i + 1
                     JctTypePopUpArray(i) = "Second Event = " & SecondEvent
                 End If
             End If

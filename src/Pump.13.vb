@@ -540,8 +540,10 @@ Partial Friend Class Pump
         ' Outside the dialog, event lines appear only for event-based initiation with at least one
         ' event set.
         If TypeFlag = 2 Or (AbsoluteTime >= 1 And (mvarEventParameter(0) >= 0 Or mvarEventParameter(1) >= 0)) Then
-            c = c + 1
-            iLoc(c) = 148
+            If mvarEventParameter(0) >= 0 Or TypeFlag = 2 Then
+                c = c + 1
+                iLoc(c) = 148
+            End If
             If mvarEventParameter(0) < 0 Then
                 If TypeFlag = 2 Then sLoc(c) = "First Event = Unspecified"
             Else
@@ -550,8 +552,10 @@ Partial Friend Class Pump
 
             'Add second transient event value if appropriate
             If AbsoluteTime >= 2 Or TypeFlag = 2 Then
-                c = c + 1
-                iLoc(c) = 149
+                If mvarEventParameter(1) >= 0 Or TypeFlag = 2 Then
+                    c = c + 1
+                    iLoc(c) = 149
+                End If
                 If mvarEventParameter(1) < 0 Then
                     If TypeFlag = 2 Then sLoc(c) = "Second Event = Unspecified"
                 Else

@@ -288,19 +288,25 @@ Partial Friend Class SurgeTank
         ' event lines appear only for event-triggered transients (AbsoluteTime 1 or more) with at
         ' least one event set.
         If (TypeFlag = 2) Or ((AbsoluteTime >= 1) And ((mvarEventParameter(0) >= 0) Or (mvarEventParameter(1) >= 0))) Then
-            Ndx = Ndx + 1
             If mvarEventParameter(0) < 0 Then
-                If TypeFlag = 2 Then PopUpInput(Ndx) = "First Event = Unspecified"
+                If TypeFlag = 2 Then
+                    Ndx = Ndx + 1
+                    PopUpInput(Ndx) = "First Event = Unspecified"
+                End If
             Else
+                Ndx = Ndx + 1
                 PopUpInput(Ndx) = "First Event = " & EvString1
             End If
 
             ' The second event applies only to dual-event initiation (AbsoluteTime 2 or 3).
             If (AbsoluteTime >= 2) Or (TypeFlag = 2) Then
-                Ndx = Ndx + 1
                 If mvarEventParameter(1) < 0 Then
-                    If TypeFlag = 2 Then PopUpInput(Ndx) = "Second Event = Unspecified"
+                    If TypeFlag = 2 Then
+                        Ndx = Ndx + 1
+                        PopUpInput(Ndx) = "Second Event = Unspecified"
+                    End If
                 Else
+                    Ndx = Ndx + 1
                     PopUpInput(Ndx) = "Second Event = " & EvString2
                 End If
             End If

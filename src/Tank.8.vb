@@ -307,8 +307,10 @@ Partial Friend Class Tank
         ' A negative event parameter means no event is set. Both event arrays are read at index 0
         ' and 1, so they need at least two elements.
         If TypeFlag = 2 Or (AbsoluteTime >= 1 And (mvarEventParameter(0) >= 0 Or mvarEventParameter(1) >= 0)) Then
-            Index = Index + 1
-            PipeOptionTag(Index) = 128
+            If mvarEventParameter(0) >= 0 Or TypeFlag = 2 Then
+                Index = Index + 1
+                PipeOptionTag(Index) = 128
+            End If
             If mvarEventParameter(0) < 0 Then
                 If TypeFlag = 2 Then PipeOption(Index) = "First Event = Unspecified"
             Else

@@ -1825,14 +1825,14 @@ Friend Class Weir
         ' Events are listed for the full pop-up, or when a triggered start has at least one
         ' defined event.
         If TypeFlag = 2 OrElse (AbsoluteTime >= 1 AndAlso (mvarEventParameter(0) >= 0 OrElse mvarEventParameter(1) >= 0)) Then
-            NumJctTypePopUpLines = NumJctTypePopUpLines + 1
+            If mvarEventParameter(0) >= 0 OrElse TypeFlag = 2 Then NumJctTypePopUpLines = NumJctTypePopUpLines + 1
             If mvarEventParameter(0) < 0 Then
                 If TypeFlag = 2 Then PopUpText(NumJctTypePopUpLines) = "First Event = Unspecified"
             Else
                 PopUpText(NumJctTypePopUpLines) = "First Event = " & EventDesc1
             End If
             If AbsoluteTime >= 2 OrElse TypeFlag = 2 Then
-                NumJctTypePopUpLines = NumJctTypePopUpLines + 1
+                If mvarEventParameter(1) >= 0 OrElse TypeFlag = 2 Then NumJctTypePopUpLines = NumJctTypePopUpLines + 1
                 If mvarEventParameter(1) < 0 Then
                     If TypeFlag = 2 Then PopUpText(NumJctTypePopUpLines) = "Second Event = Unspecified"
                 Else
