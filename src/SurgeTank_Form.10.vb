@@ -415,8 +415,12 @@ Partial Friend Class SurgeTank_Form
 				If .Visible And .Enabled Then .Focus()
 			End With
 
-			'Set elevation change to zero
-			TXT_ElevChange.Text = CStr(0)
+			'Set elevation change to zero, or equal to length when it is not specified
+			If CHK_SpecifyPipeElevChange.Checked Then
+				TXT_ElevChange.Text = CStr(0)
+			Else
+				TXT_ElevChange.Text = TXT_Length.Text
+			End If
 			CMB_ElevChangeUnits.SelectedIndex = CMB_LengthUnits.SelectedIndex
 		End If
 
