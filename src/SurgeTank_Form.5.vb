@@ -564,9 +564,9 @@ Partial Friend Class SurgeTank_Form
 
         If OPT_LiquidHeightKnown_PossibleFlow.Checked Or (OPT_LiquidHeightKnown_ZeroFlow.Checked And TXT_ReferencePressure.Text <> "") Then
 
-            ' A blank tank height skips this comparison, because CSng would fail on an empty
-            ' string.
-            If TXT_TankHeight.Text = "" Then
+            ' A blank tank height or initial liquid height skips this comparison, because CSng
+            ' would fail on an empty string.
+            If TXT_TankHeight.Text = "" Or TXT_ReferencePressure.Text = "" Then
                 'initial liquid height test checked in CheckParameterMagnitude test below.
             Else
                 ' Both heights are converted to feet before comparing, so mixed units compare
