@@ -371,7 +371,6 @@ Partial Friend Class SurgeTank_Form
                         If PN = 0 Then
                             .TextMatrix(RC, 2) = "0"
                             .TextMatrix(RC, 3) = "0"
-                            GRD_PipeData.Text = "0"
                         Else
                             If FormJctObj.JSurgeTank.K_In(RC) > 0! Then
                                 .TextMatrix(RC, 2) = FormJctObj.JSurgeTank.K_In(RC)
