@@ -118,8 +118,8 @@ Partial Friend Class SurgeTank_Form
         Call LoadVolumeGridHeaders()
 
         ' GRD_PipeData.Left is added to convert the grid column position into form coordinates, so
-        ' the combo lines up with the grid's column 4.
-        iCol = GRD_PipeData.Left + GRD_PipeData.ColPos(4)
+        ' the combo lines up with the right edge of the grid's last column (column 3).
+        iCol = GRD_PipeData.Left + GRD_PipeData.ColPos(3) + GRD_PipeData.ColWidth(3)
         CMB_ElevDeltaUnits.Left = iCol
 
         ' Review usages and read-only scenarios both make the form read-only. The jump button is
