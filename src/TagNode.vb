@@ -142,7 +142,7 @@ Friend Class TagNode
 
         ' With no unmarked entry for this scenario, a marked entry is added so the deletion is
         ' still recorded and counted.
-        If Not Result Then
+        If Not Result And Not mvarScenarioList.Contains("*!" & ScenarioPathName) Then
             NewScenarioPath = "*!" & ScenarioPathName
             AddScenario(NewScenarioPath)
             'Since the scenario has just been added, the "deleted" flag will not
