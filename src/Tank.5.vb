@@ -189,6 +189,10 @@ Partial Friend Class Tank
                             ClipSB.Append(vbTab & "None")
                         Case tscIgnoreTransient
                             ClipSB.Append(vbTab & "Ignore Transient")
+                        Case tscInfinitePipe
+                            ClipSB.Append(vbTab & "Infinite Pipe")
+                        Case tscNA
+                            ClipSB.Append(vbTab & "N/A")
                     End Select
                 End If
 
