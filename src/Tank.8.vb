@@ -318,7 +318,7 @@ Partial Friend Class Tank
             End If
             ' The second event applies only from AbsoluteTime 2 upward, the dual-event
             ' initiations.
-            If AbsoluteTime >= 2 Or TypeFlag = 2 Then
+            If (AbsoluteTime >= 2 And mvarEventParameter(1) >= 0) Or TypeFlag = 2 Then
                 Index = Index + 1
                 PipeOptionTag(Index) = 129
                 If mvarEventParameter(1) < 0 Then
