@@ -238,9 +238,9 @@ Partial Friend Class Tank
             Select Case GSCParameter
                 Case 1 'SurfPres
                     SolverValue = SurfacePressureSolver
-                    ' Ambient pressure is taken at the junction's first elevation and is passed to
+                    ' Ambient pressure is taken at the initial liquid elevation and is passed to
                     ' the conversion so that gauge units can be produced.
-                    Dim PAmbient As Single = SolveMod.GetPAmbientAt(GlobalDeclarations.PressureAmbientLocationEnum.UseElevation, 0, 0, GlobalDeclarations.JctObj(ParentJctIndex).JctElevation(1), 0)
+                    Dim PAmbient As Single = SolveMod.GetPAmbientAt(GlobalDeclarations.PressureAmbientLocationEnum.UseElevation, 0, 0, GlobalDeclarations.JctObj(ParentJctIndex).JTank.LiquidElevationFt(GlobalDeclarations.LiqLevelEnum.LiqLevelInitial), 0)
                     ConvertedValue = Units_Mod.ConvertPressure(SolverValue, "", SurfacePressureUnits, PAmbient)
                     ReturnUnits = SurfacePressureUnits
                 Case 2
