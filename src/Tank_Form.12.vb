@@ -686,6 +686,7 @@ Partial Friend Class Tank_Form
         DAManagerForm.HideObjectList = True
 
         DAManagerForm.ShowDialog(Me)
+        DAManagerForm.Dispose()
         ' Refilling the list loses the current check marks. The loop below puts back the ones the
         ' junction uses.
         ComponentData.DesignAlertMgr.FillDesignAlertCheckedList(LST_DesignAlerts, DesignAltype.ObjectData, True)
