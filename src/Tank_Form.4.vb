@@ -619,7 +619,7 @@ Partial Friend Class Tank_Form
     ''' <remarks></remarks>
     Private Function DataOnCloseOK() As Integer
         ' Returns -1 when every check passes and 0 when any check fails. An exception is reported
-        ' but leaves the result at -1.
+        ' and sets the result to 0.
         Dim DataError As New System.Text.StringBuilder
 
         'Flag is set to True if invalid entry is found and user hits OK button.
@@ -724,14 +724,6 @@ Partial Friend Class Tank_Form
                 End With
             End If
 
-            'Ensure  surface pressure entry is valid 
-            ChkSpecWinPress(TXT_SurfacePressure, CMB_SurfacePressureUnits, "surface pressure", InvalidFlag)
-            'Ensure liquid density is considered a positive number.
-            CheckParameterMagnitude(TXT_LiquidDensity, "Density", 0, magnitudeValueTypeEnum.GTvalue, 0, magnitudeValueTypeEnum.Novalue, InvalidFlag)
-            CheckParameterMagnitude(TXT_DesignFactorJct, "Design Factor", 0, magnitudeValueTypeEnum.GTvalue, 0, magnitudeValueTypeEnum.Novalue, InvalidFlag)
-
-            Call TXT_LiquidTemperature_Leave(TXT_LiquidTemperature, New System.EventArgs())
-
             'Display error if transient relief pressure data exists but no Limit Maximum Pressure flag exists.
             Dim LimitMaxPressureFlag As Boolean = OPT_ReservoirModel_FiniteClosed.Checked And String.IsNullOrEmpty(TXT_MaxPressure.Text) And (CMB_TransientModel.AFTListSelectedValue = 3)
             Dim TransientReliefDataExists As Boolean = GridHasData(GRD_TransientData_FirstTransient)
@@ -753,6 +745,7 @@ Partial Friend Class Tank_Form
 
         Catch ex As Exception
             ShowMessage(ex, Me)
+            DataOnCloseOK = 0
         End Try
 
     End Function
