@@ -191,10 +191,10 @@ Partial Friend Class Tank_Form
                 End If
             End If
 
-            ' Whichever branch ran, and whatever Known Initially choice is selected, these two
-            ' boxes end up with the preview colour.
-            TXT_LiquidElevation.BackColor = PreviewBackColor
-            TXT_SurfacePressure.BackColor = PreviewBackColor
+            ' Whichever branch ran, each of these two boxes ends up with the preview colour only
+            ' when the selected Known Initially choice uses it.
+            If CMB_Known_Initially.SelectedValue = TankKnownEnum.TankKnownLiquidLevelOnly Or CMB_Known_Initially.SelectedValue = TankKnownEnum.TankKnownLiquidLevelAndPressure Then TXT_LiquidElevation.BackColor = PreviewBackColor
+            If CMB_Known_Initially.SelectedValue = TankKnownEnum.TankKnownSurfacePressureOnly Or CMB_Known_Initially.SelectedValue = TankKnownEnum.TankKnownLiquidLevelAndPressure Then TXT_SurfacePressure.BackColor = PreviewBackColor
 
             LBL_NeededPipes.BackColor = BackgroundColor
 
