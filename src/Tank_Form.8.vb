@@ -241,6 +241,19 @@ Partial Friend Class Tank_Form
 
 		Dim iRow, TransNum As Integer
 		Dim TransientGrid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
+		Dim ValueName As String = "Surface Elev."
+		Dim ValueUnits As String = CMB_LiquidElevationUnits.AFTListSelectedNameDisplayText()
+
+		If CMB_TransientModel.SelectedItem IsNot Nothing Then
+			Select Case CMB_TransientModel.AFTListSelectedValue
+				Case 2
+					ValueName = "Surface Pressure"
+					ValueUnits = CMB_SurfacePressureUnits.AFTListSelectedNameDisplayText()
+				Case 3
+					ValueName = "Relief Pressure"
+					ValueUnits = CMB_MaxPressureUnits.AFTListSelectedNameDisplayText()
+			End Select
+		End If
 
 		For TransNum = 0 To 1
 			Select Case TransNum
@@ -254,12 +267,12 @@ Partial Friend Class Tank_Form
 				.Cols = 3
 				.set_TextMatrix(0, 0, "Data" & vbCrLf & "Point")
 				.set_TextMatrix(0, 1, "Time" & vbCrLf & "(" & GetCustomDisplayUnit(UnitsEnum.ut_Time, ParameterData.PreferredUnits(UnitsEnum.ut_Time)) & ")")
-				' Column 2 holds an absolute elevation in the chosen units or a percentage of
-				' steady state, depending on the option.
+				' Column 2 holds an absolute value of the transient model's quantity in the chosen
+				' units or a percentage of steady state, depending on the option.
 				If OPT_AbsoluteTransient_Absolute.Checked = True Then
-					.set_TextMatrix(0, 2, "Surface Elev." & vbCrLf & "(" & CMB_LiquidElevationUnits.AFTListSelectedNameDisplayText() & ")")
+					.set_TextMatrix(0, 2, ValueName & vbCrLf & "(" & ValueUnits & ")")
 				Else
-					.set_TextMatrix(0, 2, "% Surface Elev." & vbCrLf & "of Steady State")
+					.set_TextMatrix(0, 2, "% " & ValueName & vbCrLf & "of Steady State")
 				End If
 				' Column 0 numbers data rows from 1.
 				For iRow = 1 To .Rows - 1
