@@ -324,7 +324,7 @@ Partial Friend Class TransientOutputFile
                 Case transFilePipeEnum.transFilePipeMassFlowUp
                     Dum1 = MassFlowUp
                 Case transFilePipeEnum.transFilePipeMassFlowDown
-                    Dum1 = MassFlowDown
+                    Dum1 = MassFlow
                 Case transFilePipeEnum.transFilePipeVolFlow
                     ' Volume flow is mass flow over the pipe's input density, for example 10 /
                     ' 62.4 ≈ 0.16.
@@ -332,14 +332,14 @@ Partial Friend Class TransientOutputFile
                 Case transFilePipeEnum.transFilePipeVolFlowUp
                     Dum1 = MassFlowUp / GetPipeInputValue(PipeIndex, PipeInputDataEnum.pipeinputRho, 0)
                 Case transFilePipeEnum.transFilePipeVolFlowDown
-                    Dum1 = MassFlowDown / GetPipeInputValue(PipeIndex, PipeInputDataEnum.pipeinputRho, 0)
+                    Dum1 = MassFlow / GetPipeInputValue(PipeIndex, PipeInputDataEnum.pipeinputRho, 0)
                 Case transFilePipeEnum.transFilePipeVelocity
                     ' Velocity also divides by area, for example 10 / (62.4 × 0.5) ≈ 0.32.
                     Dum1 = MassFlow / (GetPipeInputValue(PipeIndex, PipeInputDataEnum.pipeinputRho, 0) * GetPipeInputValue(PipeIndex, PipeInputDataEnum.pipeinputArea, 0))
                 Case transFilePipeEnum.transFilePipeVelocityUp
                     Dum1 = MassFlowUp / (GetPipeInputValue(PipeIndex, PipeInputDataEnum.pipeinputRho, 0) * GetPipeInputValue(PipeIndex, PipeInputDataEnum.pipeinputArea, 0))
                 Case transFilePipeEnum.transFilePipeVelocityDown
-                    Dum1 = MassFlowDown / (GetPipeInputValue(PipeIndex, PipeInputDataEnum.pipeinputRho, 0) * GetPipeInputValue(PipeIndex, PipeInputDataEnum.pipeinputArea, 0))
+                    Dum1 = MassFlow / (GetPipeInputValue(PipeIndex, PipeInputDataEnum.pipeinputRho, 0) * GetPipeInputValue(PipeIndex, PipeInputDataEnum.pipeinputArea, 0))
                 Case transFilePipeEnum.transFilePipeVmVsm
                     ' SSLnRecPerPipe is positive only when SSLFlag = 2.
                     If SSLnRecPerPipe <= 0 Then
@@ -586,7 +586,7 @@ Partial Friend Class TransientOutputFile
             'handle special case of elevation 
             If Param = transFilePipeEnum.transFilePipeElevation Then
                 BaseValue = GetPipeZSecElev(PipeIndex, nSection)
-                If Not ReturnInBaseUnits Then ConvertValue(TransObjTypeEnum.TransObjTypePipe, BaseValue, Units, "None", -1)
+                If Not ReturnInBaseUnits Then BaseValue = ConvertValue(TransObjTypeEnum.TransObjTypePipe, BaseValue, Units, "None", -1)
                 GetMaxMinXStreamSummaryValue = BaseValue
                 Exit Function
             End If
