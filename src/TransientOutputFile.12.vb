@@ -98,7 +98,7 @@ Partial Friend Class TransientOutputFile
                     If CavitationModelUsed > 0 Then CavityVar = True Else FlowVar = True
 
                 Case transFilePipeEnum.transFilePipeLiquidHeight, transFilePipeEnum.transFilePipeLiquidElevation, transFilePipeEnum.transFilePctLiquidFull, transFilePipeEnum.transFileLiquidStation
-                    If PipeOutputSupportsPartiallyFull <> 0 Then PartialFullVar = True Else PartialFullVar = False
+                    If PipeOutputSupportsPartiallyFull <> 0 Then PartialFullVar = True Else PartialVal = 1
             End Select
             'Get the Record number
             TimeStep = AtTimeStep

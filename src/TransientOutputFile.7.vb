@@ -128,7 +128,7 @@ Partial Friend Class TransientOutputFile
                         recNum = GetTransWHRecord(PipeIndex, nSec, 0, useTimeStep, -1, True)
                         GetPctLiqFull = True
                     Else
-                        GetPctLiqFull = False
+                        GetLiqLevel = 1
                     End If
                 Case transFilePipeEnum.transFilePipeVmVsm
                     If SSLFlag = 2 Then
