@@ -158,6 +158,7 @@ Partial Class TransientOutputFile
                         PartiallyFullPresent = True
                     Else
                         PartiallyFullPresent = False
+                        PartFullValue = 1.0!
                     End If
 
             End Select
