@@ -406,7 +406,7 @@ Partial Friend Class TransientOutputFile
                     Case transJctOutEnum.transJctOutGasAccumPctGasVolToMinVol
                         Dim minVol As Single = GetJctSpecInputData(jctInd, jctspecinputdataEnum.jctspecdatainputGasAccumMinGasVol)
                         ' A minimum volume of 1.0E+29 or more returns 0 instead of a ratio.
-                        If minVol < 1.0E+29 Then
+                        If minVol <> 0 AndAlso minVol < 1.0E+29 Then
                             P1 = P1 / minVol
                         Else
                             P1 = 0
