@@ -372,6 +372,8 @@ Partial Friend Class TransientOutputFile
                 ' dividing by zero.
                 If pPipeObj.rho > 0 And pPipeObj.Area(GlobalDeclarations.diaChangeEnum.diaSolverReduced) > 0 Then
                     FricFactor = 0.0002158399718807119 / (2 * pPipeObj.rho * (pPipeObj.Area(GlobalDeclarations.diaChangeEnum.diaSolverReduced) ^ 2)) 'c9 correction factor
+                Else
+                    FricFactor = 0
                 End If
                 FilePut(OutFileNum, CSng(FricFactor))
                 FilePut(OutFileNum, CSng(pPipeObj.vp(1)))
