@@ -617,7 +617,7 @@ Partial Class TransientOutputFile
         Dim mu As Single = GetSingleValue(GlobalDeclarations.TransObjTypeEnum.TransObjTypePipe, FilePipeIndex, 61, 0, -1, "None", True, 0)
 
         'this assumes that everything here is in Fathom base units
-        Return (LocalMdot * Area / (DiamTimesNum * mu))
+        Return (LocalMdot * DiamTimesNum / (Area * mu))
     End Function
 
 
@@ -770,15 +770,15 @@ Partial Class TransientOutputFile
 
             ' A count of 0, as in older files, reads nothing more.
             If NumRunCompleteRecords >= 1 Then
-                ReadRecord(rec, TmpSingle)
+                ReadRecord(rec + 1, TmpSingle)
                 RunCompleteStatus = TmpSingle
                 SolveMod.RunCompleteFlag = RunCompleteStatus
 
                 'new this year. set the restart info into the globals
-                ReadRecord(rec, TmpSingle)
+                ReadRecord(rec + 2, TmpSingle)
                 SolveMod.RunTerminatedTimeStep = TmpSingle
 
-                ReadRecord(rec, TmpSingle)
+                ReadRecord(rec + 3, TmpSingle)
                 SolveMod.RunTerminatedTime = TmpSingle
             End If
 
