@@ -423,15 +423,16 @@ Friend Partial Class TransientOutputFile
             ' This stays 0 because entry 57 is always written as 0 here.
             FilePipeRadialTempMode = CInt(GenHeader(57))
         End If
-        ' The ambient pressure pairs follow entry 58: pair k holds X at 58+2k-1 and Y at 58+2k.
+        ' The ambient pressure pairs follow the last summary entry (58, or 53 for version 8 or
+        ' lower): with 58, pair k holds X at 58+2k-1 and Y at 58+2k.
         ' For example, 3 pairs fill entries 59 to 64 and a 58-line header grows to 64 lines.
         If NumPAmbientTablePairs > 0 Then
             NumGeneralHeaderLines = NumGeneralHeaderLines + (NumPAmbientTablePairs * 2)
             ' Preserve keeps the summary values already set in entries 1 to 58.
             ReDim Preserve GenHeader(NumGeneralHeaderLines) 'needed to find table info at end of header
             For Index = 1 To NumPAmbientTablePairs
-                GenHeader(58 + (Index * 2) - 1) = SystemData.AmbientPressureTable.XValueSolverUnits(Index)
-                GenHeader(58 + (Index * 2)) = SystemData.AmbientPressureTable.YValueSolverUnits(Index, 1)
+                GenHeader(NumGeneralHeaderLines - (NumPAmbientTablePairs * 2) + (Index * 2) - 1) = SystemData.AmbientPressureTable.XValueSolverUnits(Index)
+                GenHeader(NumGeneralHeaderLines - (NumPAmbientTablePairs * 2) + (Index * 2)) = SystemData.AmbientPressureTable.YValueSolverUnits(Index, 1)
             Next
         End If
 
