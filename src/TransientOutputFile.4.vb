@@ -289,6 +289,8 @@ Partial Friend Class TransientOutputFile
         Dim HTParamsGiven As Boolean
         Dim VarPropsParamsGiven As Boolean
         Dim C1 As Integer
+        VarPropsParamsGiven = (SystemData.VariableProperties >= 1 And SystemData.VariableProperties <= 3)
+        HTParamsGiven = (SystemData.VariableProperties = 2 Or SystemData.VariableProperties = 3)
 
 
 #Region "Pipe Line Output Data"
