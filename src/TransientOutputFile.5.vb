@@ -462,7 +462,7 @@ Partial Friend Class TransientOutputFile
 
 
         Catch ex As Exception
-
+            Throw
 
         End Try
     End Sub
