@@ -63,7 +63,7 @@ Partial Class TransientOutputFile
 
             ' Sampled points from NearTime to LastTime inclusive, every Frequency steps. For
             ' example, steps 10 to 50 with Frequency 5 give 9 points (10, 15, ... 50).
-            NumPoints = NearLong((LastTime - NearTime) / Frequency + 1, False)
+            NumPoints = Int((LastTime - NearTime) / Frequency) + 1
             ' Results are 1-based; element 0 is left unused.
             ReDim RangeValues(NumPoints)
             If ReturnXValues = True Then ReDim RangeX(NumPoints)

@@ -167,7 +167,7 @@ Partial Friend Class TransientOutputFile
         If TSt > TEnd Then Exit Sub
 
         'set NumPoints and redim RangeValues and RangeX
-        NumPoints = NearLong((TEnd - TSt) / Frequency + 1, False)
+        NumPoints = Int((TEnd - TSt) / Frequency) + 1
         ReDim RangeValues(NumPoints)
         If ReturnXValues Then ReDim RangeX(NumPoints)
 

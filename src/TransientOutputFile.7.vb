@@ -340,7 +340,7 @@ Partial Friend Class TransientOutputFile
         ' whatever the caller passed in.
         If startStep > endStep Then Exit Sub
         ' For example, steps 0 to 100 with Frequency 10 give 11 points, at steps 0, 10, ..., 100.
-        NumPoints = NearLong((endStep - startStep) / Frequency + 1, False)
+        NumPoints = CInt(Int((endStep - startStep) / Frequency)) + 1
         ReDim RangeValues(NumPoints)
         If ReturnXValues = True Then ReDim RangeX(NumPoints)
         For i = 1 To NumPoints
@@ -368,7 +368,7 @@ Partial Friend Class TransientOutputFile
             On Error Resume Next
         End If
         Dim CloseFlag As Boolean
-        If CommonFiles.FileExists(ScenarioMgr.ActiveScenario.TransientOutputFileNameFullPath) Then
+        If OutFileNum > 0 OrElse CommonFiles.FileExists(ScenarioMgr.ActiveScenario.TransientOutputFileNameFullPath) Then
             CloseFlag = False
             ' Releases the current handle before the file may be deleted below, but keeps the file
             ' info.
