@@ -468,8 +468,10 @@ Partial Friend Class TransientOutputFile
                 If ConvertToGage Then
                     ThisVal = GetMaxMinTransWHSummaryValue(Param, tempTag, curSec, MaxMin, "None", True)
                     ' Gauge conversion uses the ambient pressure at this section's elevation.
-                    pAmbient = GetPAmbientTransValue(GetPipeZSecElev(filePipe, curSec))
-                    ThisVal = ConvertPressure(ThisVal, UnitFamily(GlobalDeclarations.ePrimaryUnitsFamily.Pressure).BaseUnit, Units, pAmbient)
+                    If ThisVal > GetSpecialOutputFlags(0, True) Then
+                        pAmbient = GetPAmbientTransValue(GetPipeZSecElev(filePipe, curSec))
+                        ThisVal = ConvertPressure(ThisVal, UnitFamily(GlobalDeclarations.ePrimaryUnitsFamily.Pressure).BaseUnit, Units, pAmbient)
+                    End If
                 Else
                     ThisVal = GetMaxMinTransWHSummaryValue(Param, tempTag, curSec, MaxMin, Units, ReturnInBaseUnits)
                 End If
@@ -490,9 +492,10 @@ Partial Friend Class TransientOutputFile
         Dim outDict As New Dictionary(Of Integer, Integer)
         Try
             For Each tag In PipeTags
-                ' A duplicate tag makes Add throw. The exception is swallowed and only the tags
-                ' added before it are returned; a Nothing array returns an empty dictionary.
-                outDict.Add(tag, GetObjIndexFromTag(GlobalDeclarations.TransObjTypeEnum.TransObjTypePipe, tag, 0))
+                ' A duplicate tag is skipped; a Nothing array returns an empty dictionary.
+                If Not outDict.ContainsKey(tag) Then
+                    outDict.Add(tag, GetObjIndexFromTag(GlobalDeclarations.TransObjTypeEnum.TransObjTypePipe, tag, 0))
+                End If
             Next
             Return outDict
         Catch
