@@ -452,6 +452,7 @@ Partial Friend Class Turbine_Form
 
         ' The graph is modal, so the editing form waits until it is closed.
         JunctionGraph.ShowDialog()
+        JunctionGraph.Dispose()
 
     End Sub
 End Class
