@@ -91,6 +91,8 @@ Partial Friend Class Turbine_Form
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
             ' Cancelling stops the grid's own right-click handling, so the selection stays as it
             ' was while the edit menu is open.
+            mAddTime.Visible = True
+            ToolStripSeparator2.Visible = True
             mEditGrid.Show(CType(sender, System.Windows.Forms.Control), e.X, e.Y)
             e.Cancel = True
         Else
@@ -112,6 +114,8 @@ Partial Friend Class Turbine_Form
                         ByVal e As C1.Win.C1FlexGrid.BeforeMouseDownEventArgs
                       ) Handles GRD_TransientData_SecondTransient.BeforeMouseDown
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
+            mAddTime.Visible = True
+            ToolStripSeparator2.Visible = True
             mEditGrid.Show(CType(sender, System.Windows.Forms.Control), e.X, e.Y)
             e.Cancel = True
         Else
