@@ -315,8 +315,8 @@ Module Version
         DemoType = DT_NO_DEMO
         ChempakVersionRequired = "1.4"
 
-        ' Uses the current date at run time as eight digits, yyyyMMdd, not a fixed build date.
-        AppRD = Format(Today, "yyyyMMdd")   ' App release date for debug info, ErrorLog.csv, and PDF info
+        ' Uses the fixed edit date from GetAppVersionString as eight digits, yyyyMMdd.
+        AppRD = GetAppVersionString(9).Replace(".", "")   ' App release date for debug info, ErrorLog.csv, and PDF info
 
     End Sub
     Friend Function ConfirmDemoForm() As Integer
