@@ -4,6 +4,8 @@ Imports Northwoods.Go
 Partial Friend Class VisualReport_Form
     Inherits System.Windows.Forms.Form
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     Friend Sub ClearAnnotationIndex()
         AnnotationObject = 0
     End Sub
@@ -160,8 +162,14 @@ Partial Friend Class VisualReport_Form
         SetFonts(Me)
 
         ' The window icon is made from the image of the Visual Report menu button.
-        Dim Bmp As New Bitmap(FORMMenus.tb_Window_VisualReport.Image)
-        Me.Icon = Icon.FromHandle(Bmp.GetHicon())
+        Using Bmp As New Bitmap(FORMMenus.tb_Window_VisualReport.Image)
+            Dim hIcon As IntPtr = Bmp.GetHicon()
+            Using TmpIcon As Icon = Icon.FromHandle(hIcon)
+                Me.Icon = CType(TmpIcon.Clone(), Icon)
+            End Using
+            ' DestroyIcon is a Windows call; Mono has no user32 to take it.
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then DestroyIcon(hIcon)
+        End Using
 
         AddToolBar(Me.StandaloneBarDockControl1, FORMMenus.tsb_Visual_Report)
 
@@ -248,7 +256,7 @@ Partial Friend Class VisualReport_Form
             VisualReportMode = visualReportModeEnum.visualreportModeNone
         End If
 
-        If eventSender.Button = MouseButtons.Left Then
+        If eventArgs.Button = MouseButtons.Left Then
             ' Every AnnotationMgr call on this form passes 2 as the first argument.
             ComponentData.AnnotationMgr.HideHandles(2)
             Select Case VisualReportMode
@@ -426,6 +434,7 @@ Partial Friend Class VisualReport_Form
 
 
                         End With
+                        f.Dispose()
                         ' The Z order is recomputed after the dialog, because the annotation was
                         ' removed from the document and shown again.
                         ComponentData.AnnotationMgr.SetZorders()
