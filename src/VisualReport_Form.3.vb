@@ -191,7 +191,7 @@ Partial Friend Class VisualReport_Form
 
             ' When StartPoint.X is left of the pointer, any selectable object touching the rubber
             ' band is picked. Otherwise only objects fully inside it are picked.
-            If StartPoint.X < e.X Then
+            If StartPoint.X < X Then
                 DiagramVR.SelectInRectangleStyle = GoPickInRectangleStyle.SelectableOnlyIntersectsBounds
             Else
                 DiagramVR.SelectInRectangleStyle = GoPickInRectangleStyle.SelectableOnlyContained
@@ -592,7 +592,7 @@ Partial Friend Class VisualReport_Form
             If TBStepMousedown Then 'Comes from TB_Step.ValueChanged
                 TXT_Step.EditValue = value
                 TimeSec = value * TransientControl.TimeStepSeconds
-                TXT_Time.EditValue = TransientControl.StartTime + Format(TimeSec, "0.00")
+                TXT_Time.EditValue = Format(TransientControl.StartTimeSeconds + TimeSec, "0.0000")
             Else
                 ' Values past the last step are clamped. If the step is already the last one, the
                 ' update is skipped.
