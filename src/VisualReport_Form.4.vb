@@ -109,6 +109,9 @@ Partial Friend Class VisualReport_Form
         ' tick.
         If TBStepMousedown Then
             PipeAnimationCurrentStep = TB_Step.EditValue
+        ElseIf PipeAnimationMode = AnimationModeEnum.AnimationModeStop Or PipeAnimationMode = GlobalDeclarations.AnimationModeEnum.AnimationModePause Then
+            PipeAnimationCurrentStep = TB_Step.EditValue
+            CalculatePipeValuesAnimate(PipeAnimationCurrentStep)
         End If
     End Sub
 
@@ -162,8 +165,8 @@ Partial Friend Class VisualReport_Form
                 ' element is overwritten below by the summary value.
                 If Not TransOutFile.GetPipeWHValuesForEntirePipe( _
                     CType(-1, transFilePipeEnum), PipeObj(PI).Number, 0, NSec, PipeSSValues, -1) Then
-                    ' One failed pipe ends the whole loop. The exception is swallowed below, so
-                    ' later pipes keep their previous blends.
+                    ' One failed pipe ends the whole loop. The exception is passed on to the
+                    ' caller below, and later pipes keep their previous blends.
                     Throw New Exception("GetPipeWHValuesForEntirePipe Failed")
                 End If
 
@@ -200,7 +203,7 @@ Partial Friend Class VisualReport_Form
                 PipeObj(PI).VRObject.ColorBlend = DrawColorBlend
             Next
         Catch ex As Exception
-            'ignore
+            Throw
         Finally
             TransOutFile.CloseFile(False)
         End Try
@@ -517,7 +520,9 @@ Partial Friend Class VisualReport_Form
                     Dim sValue As Long = CLng(((TimeIn - TransientControl.StartTimeSeconds) / TransientControl.TimeStepSeconds) / TransientControl.Frequency)
                     SetStep(sValue)
                 Else
-                    TXT_Time.EditValue = TB_Step.EditValue
+                    ' Cleared first, so the time put back is not taken as a typed time.
+                    ManualEdit = False
+                    TXT_Time.EditValue = Format(PipeAnimationCurrentTime, "0.0000")
                 End If
                 ManualEdit = False
 
