@@ -38,11 +38,11 @@ Partial Friend Class Weir_Form
 
         With FormJctObj.JWeir
             'if upstream and downstream elevations + no area less defined then turn off this check. Bug #33238.
-            If LBL_ConnectedPipe_Upstream.Text = "None" And OPT_DownstreamArea_Infinite.Checked = 1 Then
+            If LBL_ConnectedPipe_Upstream.Text = "None" And OPT_DownstreamArea_Infinite.Checked = True Then
                 'don't worry about connected pipes if upstream and downstream areas are infinite
             ElseIf LBL_ConnectedPipe_Upstream.Text = "None" Or LBL_ConnectedPipe_Downstream.Text = "None" And OPT_DownstreamArea_Infinite.Checked = 0 Then
                 'still need custom junction
-            ElseIf OPT_DownstreamArea_Infinite.Checked = 1 Then
+            ElseIf OPT_DownstreamArea_Infinite.Checked = True Then
                 FormJctObj.SetConnectedPipes(True, False)
             End If
 
