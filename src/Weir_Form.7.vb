@@ -518,6 +518,7 @@ Partial Friend Class Weir_Form
         ' the selection or starting an edit under the menu. Other buttons keep the default
         ' handling.
         If e.Button = Windows.Forms.MouseButtons.Right Then
+            mAddTime.Visible = True
             mEditGrid.Show(CType(sender, Control), e.X, e.Y)
             e.Cancel = True
         Else
@@ -534,6 +535,7 @@ Partial Friend Class Weir_Form
 
     Private Sub GRD_TransientData_SecondTransient_BeforeMouseDown(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.BeforeMouseDownEventArgs) Handles GRD_TransientData_SecondTransient.BeforeMouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
+            mAddTime.Visible = True
             mEditGrid.Show(CType(sender, Control), e.X, e.Y)
             e.Cancel = True
         Else
