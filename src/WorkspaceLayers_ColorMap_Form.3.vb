@@ -308,7 +308,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
 
 	Private Sub GRD_ColorMap_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles GRD_ColorMap.AfterEdit
 		With GRD_ColorMap
-			If .Rows >= 1 Then
+			If .Rows > 2 Then
 				BTN_ReverseColorSpread.Enabled = True
 
 			Else
@@ -376,8 +376,9 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
 	Private Sub ButtonGenerateColorMap_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BTN_GenerateColorMap.Click
 		Dim nConditions As Integer
 
-		' CInt throws on text that is not a number, and it rounds. "160.4" becomes 160 and passes;
-		' "2.5" becomes 2.
+		' Text that is not a number leaves without generating. CInt rounds: "160.4" becomes 160 and
+		' passes; "2.5" becomes 2.
+		If Not IsNumeric(CMB_NumberOfConditions.Text) Then Exit Sub
 		nConditions = CInt(CMB_NumberOfConditions.Text)
 
 		' Only the upper limit is checked here. AutoColorMapRoutine returns without a message when
