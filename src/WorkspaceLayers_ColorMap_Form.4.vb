@@ -456,7 +456,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
                 TXT_MinValue.Text = FormattedNumber(DummyMin, DummyMax, DummyMin, GlobalLayerSettings.NumDigits)
             End If
         Else
-            If DummyMax > DummyMin Then
+            If DummyMin > DummyMax Then
             Else
                 LocalColorMapInfo.AnimSettings.ScaleMax = DummyMax
                 LocalColorMapInfo.AnimSettings.ScaleMin = DummyMin
