@@ -82,6 +82,7 @@ Partial Friend Class WorkspaceLayers_DisplayText_Form
         Dim Units = ParamCombo.Units
 
         If GroupEnum = OutputParamGroupEnum.paramGroupJctDR Or GroupEnum = OutputParamGroupEnum.paramGroupPipeDR Or GroupEnum = OutputParamGroupEnum.paramGroupPmpDR Or GroupEnum = OutputParamGroupEnum.paramGroupVlvDR Then
+            Exit Sub
 
         Else
             'Normal output params
@@ -217,8 +218,8 @@ Partial Friend Class WorkspaceLayers_DisplayText_Form
             TTMouseRow = e.Row
         End If
 
-        ' Tests the column from the previous cell, before it is updated below.
-        If MouseCol_AvailableParams < 1 Then
+        ' Tests the column of the cell being entered.
+        If e.Col < 1 Then
             TIM_Tooltip.Stop()
         End If
 
@@ -499,7 +500,7 @@ Partial Friend Class WorkspaceLayers_DisplayText_Form
                     ComboList &= UnitFamily(ut).UnitType(I).AlternateUnit
                     If I <> UnitFamily(ut).NumUnits Then ComboList &= "|"
                 Next
-                GRD.ComboList = ComboList
+                GRD.ComboList = ComboList.TrimEnd("|"c)
 
 
             Else
@@ -673,7 +674,7 @@ Partial Friend Class WorkspaceLayers_DisplayText_Form
 
         If e.Control = True Then
             CtrlPressed = True
-        ElseIf e.KeyCode = Keys.LShiftKey Or e.KeyCode = Keys.RShiftKey Then
+        ElseIf e.KeyCode = Keys.ShiftKey Then
             ShiftPressed = True
         End If
 
@@ -693,7 +694,7 @@ Partial Friend Class WorkspaceLayers_DisplayText_Form
 
     End Sub
     Private Sub GRD_PipeSelections_MouseEnterCell(sender As Object, e As RowColEventArgs)
-        If e.Row <> MouseRow_AvailableParams Then
+        If e.Row <> MouseRow_Selections Then
 
             TIM_Tooltip.Stop()
             TTController.HideHint()
