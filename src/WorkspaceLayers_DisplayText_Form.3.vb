@@ -193,7 +193,7 @@ Partial Friend Class WorkspaceLayers_DisplayText_Form
    End Sub
 
    Private Sub PreferredUnits()
-      Dim Optfrm As New ApplyUnits_Form
+      Using Optfrm As New ApplyUnits_Form
       With Optfrm
          .LoadPreferredUnits()
          .ShowDialog()
@@ -219,6 +219,7 @@ Partial Friend Class WorkspaceLayers_DisplayText_Form
             Next
          Next
       End With
+      End Using
 
       SelectedParametersChanged()
 
@@ -274,7 +275,7 @@ Partial Friend Class WorkspaceLayers_DisplayText_Form
          If Icons.ContainsKey(paramGroup) Then
             tooltipMsg.ImageOptions.Image = Icons(paramGroup)
          End If
-         tooltipMsg.AllowHtmlText = DevExpress.Utils.DefaultBoolean.False
+         tooltipMsg.AllowHtmlText = DevExpress.Utils.DefaultBoolean.True
 
          tooltipMsg.ToolTip = ParamGroupArray(paramIDSI).Description
 
