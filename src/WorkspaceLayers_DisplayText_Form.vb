@@ -159,12 +159,16 @@ Partial Class WorkspaceLayers_DisplayText_Form
                     ' Name parameters are never offered as display text.
                     If IsNameParam(GroupEnum, Index) Then Continue For
                     If outgrid.ContainsKey(.OutputCtrlName) Then
-                        ' A repeated display name gets a trailing space so the sorted list accepts
+                        ' A repeated display name gets trailing spaces so the sorted list accepts
                         ' it as a separate key. Both rows then show, and their row data
                         ' ("group|index") still tells them apart.
-                        outgrid.Add(.OutputCtrlName & " ", "" & CInt(GroupEnum).ToString & "|" & Index.ToString)
+                        Dim dupKey As String = .OutputCtrlName & " "
+                        While outgrid.ContainsKey(dupKey)
+                            dupKey &= " "
+                        End While
+                        outgrid.Add(dupKey, "" & CInt(GroupEnum).ToString & "|" & Index.ToString)
                         duplicateList.Add(.OutputCtrlName & "|" & CInt(GroupEnum).ToString & "|" & Index.ToString)
-                        outgridunits.Add(.OutputCtrlName & " ", .UnitType)
+                        outgridunits.Add(dupKey, .UnitType)
                     Else
                         outgrid.Add(.OutputCtrlName, "" & CInt(GroupEnum).ToString & "|" & Index.ToString)
                         outgridunits.Add(.OutputCtrlName, .UnitType)
@@ -215,13 +219,19 @@ Partial Class WorkspaceLayers_DisplayText_Form
                 ' Each qualifying parameter yields two rows, one Max and one Min, sharing the same
                 ' unit type.
                 If .DisplayStatus >= 0 And IsPipeParamMaxMin(.ID) Then
-                    outgrid.Add(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Max") & " " & .OutputCtrlName, "" & CInt(GroupEnum).ToString & "|" & Index.ToString)
+                    Dim maxKey As String = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Max") & " " & .OutputCtrlName
+                    Dim minKey As String = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Min") & " " & .OutputCtrlName
+                    While outgrid.ContainsKey(maxKey) OrElse outgrid.ContainsKey(minKey)
+                        maxKey &= " "
+                        minKey &= " "
+                    End While
+                    outgrid.Add(maxKey, "" & CInt(GroupEnum).ToString & "|" & Index.ToString)
                     ' Min rows store the negated index in their row data. For example, index 5
                     ' gives "group|5" for the Max row and "group|-5" for the Min row. The sign is
                     ' the only thing that separates the two.
-                    outgrid.Add(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Min") & " " & .OutputCtrlName, "" & CInt(GroupEnum).ToString & "|" & CStr(-CDbl(Index.ToString)))
-                    outgridunits.Add(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Max") & " " & .OutputCtrlName, .UnitType)
-                    outgridunits.Add(LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, "Min") & " " & .OutputCtrlName, .UnitType)
+                    outgrid.Add(minKey, "" & CInt(GroupEnum).ToString & "|" & CStr(-CDbl(Index.ToString)))
+                    outgridunits.Add(maxKey, .UnitType)
+                    outgridunits.Add(minKey, .UnitType)
                 End If
             End With
         Next
