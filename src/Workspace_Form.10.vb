@@ -73,6 +73,7 @@ Partial Friend Class Workspace_Form
             PipeSplitLength = frmsplit.GetNewLength
             CopyPipeProp = frmsplit.OPT_PipeA.Checked
         End If
+        frmsplit.Dispose()
 
 
         Dim VertCounter As Integer
@@ -218,7 +219,7 @@ Partial Friend Class Workspace_Form
                             If JctObj(PipeObj(OldPipeIndex).DownstreamJctIndex).JctType = eJuncType.eTankJunc Then
                                 NewPipeStartElevUnits = JctObj(PipeObj(OldPipeIndex).DownstreamJctIndex).JTank.DepthUnits
                                 OrigPipeStartElev = JctObj(PipeObj(OldPipeIndex).DownstreamJctIndex).JTank.PipeDepthElev(UseUpstrmJctInfo)
-                                If JctObj(PipeObj(OldPipeIndex).DownstreamJctIndex).JTank.UsePipeElevation And UnitsExist(UnitsExist(NewPipeStartElevUnits)) Then
+                                If JctObj(PipeObj(OldPipeIndex).DownstreamJctIndex).JTank.UsePipeElevation And UnitsExist(NewPipeStartElevUnits) Then
                                     NewPipeStartElev = OrigPipeStartElev * Convert_To_Feet(NewPipeStartElevUnits)
                                 ElseIf UnitsExist(NewPipeStartElevUnits) = True Then
                                     NewPipeStartElev = JctObj(PipeObj(OldPipeIndex).DownstreamJctIndex).JTank.LiquidElevationFt(LiqLevelEnum.LiqLevelInitial) - (OrigPipeStartElev * Convert_To_Feet(NewPipeStartElevUnits))
