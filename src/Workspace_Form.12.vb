@@ -314,9 +314,9 @@ Partial Friend Class Workspace_Form
         pickX = DiagramRenumber.LastInput.DocPoint.X
         pickY = DiagramRenumber.LastInput.DocPoint.Y
         PickPoint = New PointF(pickX, pickY)
-        ' The pick box reaches 4 units left of and above the click and 2 units right of and below
-        ' it. At most MAX_PICK_OBJECTS objects are collected.
-        PickRect = New RectangleF(New PointF(pickX - 4, pickY - 4), New SizeF(6, 6))
+        ' The pick box reaches 4 units on every side of the click. At most MAX_PICK_OBJECTS
+        ' objects are collected.
+        PickRect = New RectangleF(New PointF(pickX - 4, pickY - 4), New SizeF(8, 8))
         ObjectsFound = DiagramRenumber.Observed.PickObjectsInRectangle(True, True, PickRect, GoPickInRectangleStyle.IntersectsBounds, Nothing, MAX_PICK_OBJECTS)
 
         LabelSelect = False

@@ -229,7 +229,7 @@ Partial Friend Class Workspace_Form
 		Dim mydocpt As PointF = DiagramRenumber.ConvertViewToDoc(SnapPoint)
 		' The mouse position is used because the From location of a link
 		' can be empty when the observer is not observing the link
-		Dim myrect As RectangleF = New RectangleF(New PointF(mydocpt.X - 4, mydocpt.Y - 4), New SizeF(6, 6))
+		Dim myrect As RectangleF = New RectangleF(New PointF(mydocpt.X - 4, mydocpt.Y - 4), New SizeF(8, 8))
 
 		' Gather all objects in that rectangle
 		Dim PickColl As GoCollection = DiagramRenumber.Observed.PickObjectsInRectangle(True, True, myrect, CType(2, GoPickInRectangleStyle), Nothing, 1000)
