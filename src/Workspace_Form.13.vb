@@ -387,6 +387,14 @@ Partial Friend Class Workspace_Form
         Dim pointcounted As Integer = 0
         FormProgressBar.ChangeProgressBarMaxValue(NumberOfPoints)
 
+        ' Junctions take the scale and offsets of the last pipe layer placed, so they line up with
+        ' its pipes; before any pipe layer, this layer's own, worked out as GISPlacePipes does.
+        If WorkspaceScalingFactor = 0 Then
+            WorkspaceScalingFactor = EGISWrapperJunctions.WorkspaceScalingFactor
+            XOffset = EGISWrapperJunctions.XOffset * WorkspaceScalingFactor - 500
+            YOffset = EGISWrapperJunctions.YOffset * WorkspaceScalingFactor + 500
+        End If
+
         For Each shape As ShapeData In EGISWrapperJunctions.GetShapes
 
             If FormProgressBar.Cancelled Then
@@ -410,9 +418,6 @@ Partial Friend Class Workspace_Form
                     ' previous junction does not carry over.
                     JunctionWasMoved = False
 
-                    ' This method never sets WorkspaceScalingFactor, XOffset or YOffset. Junction
-                    ' positions use whatever those fields last held, for example values stored by
-                    ' GISPlacePipes for an earlier layer.
                     Dim WSPointF As New PointF((point.GetX * WorkspaceScalingFactor) - XOffset, YOffset - (point.GetY * WorkspaceScalingFactor))
 
                     ' Each junction is wrapped in its own transaction, so each one becomes a
