@@ -127,7 +127,7 @@ Partial Class Workspace_Form
                     Case TransferEPA_Form.EPA_JunctionTypes.Valve
                         Select Case CommonJcts(JCount).valve.ValveType
                             Case TransferEPA_Form.EPA_ValveTypes.PRV
-                                Jtype = JunctionTypeEnum.RELIEF_VALVE
+                                Jtype = JunctionTypeEnum.CONTROL_VALVE
                             Case TransferEPA_Form.EPA_ValveTypes.PSV
                                 Jtype = JunctionTypeEnum.CONTROL_VALVE
                             Case TransferEPA_Form.EPA_ValveTypes.PBV
@@ -191,6 +191,8 @@ Partial Class Workspace_Form
                                         NewJct.JFlowKnown.Flow *= 1000000.0
                                         NewJct.JFlowKnown.FlowUnits = "gal/day"
                                     Case "IMGD"
+                                        NewJct.JFlowKnown.Flow *= 4546.09
+                                        NewJct.JFlowKnown.FlowUnits = "m3/day"
                                     Case "AFD"
                                         NewJct.JFlowKnown.FlowUnits = "acre-ft/day"
                                     Case "LPS"
@@ -198,9 +200,10 @@ Partial Class Workspace_Form
                                     Case "LPM"
                                         NewJct.JFlowKnown.FlowUnits = "liter/min"
                                     Case "MLD"
-                                        NewJct.JFlowKnown.Flow *= 1000000.0
-                                    Case "CMH"
+                                        NewJct.JFlowKnown.Flow *= 1000.0
                                         NewJct.JFlowKnown.FlowUnits = "m3/day"
+                                    Case "CMH"
+                                        NewJct.JFlowKnown.FlowUnits = "m3/hr"
                                 End Select
                             End If
                         End If
@@ -367,6 +370,8 @@ Partial Class Workspace_Form
                                 NewJct.JSpray.LossValueUser *= 1000000.0
                                 NewJct.JSpray.FlowUnits = "gal/day"
                             Case "IMGD"
+                                NewJct.JSpray.LossValueUser *= 4546.09
+                                NewJct.JSpray.FlowUnits = "m3/day"
                             Case "AFD"
                                 NewJct.JSpray.FlowUnits = "acre-ft/day"
                             Case "LPS"
@@ -374,8 +379,10 @@ Partial Class Workspace_Form
                             Case "LPM"
                                 NewJct.JSpray.FlowUnits = "liter/min"
                             Case "MLD"
+                                NewJct.JSpray.LossValueUser *= 1000.0
+                                NewJct.JSpray.FlowUnits = "m3/day"
                             Case "CMH"
-                                NewJct.JSpray.FlowUnits = "cm3/hr"
+                                NewJct.JSpray.FlowUnits = "m3/hr"
                         End Select
 
                         If EPA_UnitType = EPA_UnitType.Imperial Then
