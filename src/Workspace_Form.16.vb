@@ -52,9 +52,9 @@ Partial Friend Class Workspace_Form
             ' Every listed kind has a dictionary entry, because both are filled together in
             ' LoadPrinterPageSettings.
             Dim displaystring = paperkind.ToString + "          (" + papersizes(paperkind) + ")"
-            Select Case e.State
-                Case DrawItemState.HotLight, DrawItemState.Selected
-                    e.Graphics.FillRectangle(New SolidBrush(SystemColors.Highlight), e.Bounds)
+            Select Case True
+                Case (e.State And DrawItemState.HotLight) = DrawItemState.HotLight, (e.State And DrawItemState.Selected) = DrawItemState.Selected
+                    e.Graphics.FillRectangle(SystemBrushes.Highlight, e.Bounds)
                     e.Graphics.DrawString(displaystring, cmb_PrinterPaperSize.Font, Brushes.White, e.Bounds.Location)
                 Case Else
                     e.Graphics.FillRectangle(Brushes.White, e.Bounds)
@@ -83,6 +83,7 @@ Partial Friend Class Workspace_Form
             If (DiagramWS.PrintDocumentSize.Width > 1 Or DiagramWS.PrintDocumentSize.Height > 1) Then
                 Dim PaperSize = AFTDiagram.GetPaperSize(DiagramWS.AFTPageConfiguration.PaperKind.ToString)
 
+                If DiagramWS.AFTPageConfiguration.Landscape Then PaperSize = New Size(PaperSize.Height, PaperSize.Width)
                 Dim ClientRect As New Rectangle(New Point(0, 0), PaperSize)
                 Dim Margin = New System.Drawing.Printing.Margins(
                                             CInt(DiagramWS.AFTPageConfiguration.marginLeft),
