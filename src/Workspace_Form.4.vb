@@ -146,6 +146,7 @@ Partial Class Workspace_Form
 
         ' The dialog is modal, so this call returns only after it is closed.
         helpForm.ShowDialog()
+        helpForm.Dispose()
 
     End Sub
 
@@ -483,7 +484,11 @@ Partial Class Workspace_Form
         Dim AFTBitmap As Bitmap
 
         AFTBitmap = New Bitmap(FORMMenus.tb_Window_Workspace.Image)
-        Me.Icon = System.Drawing.Icon.FromHandle(AFTBitmap.GetHicon)
+        Dim hIconWorkspace As IntPtr = AFTBitmap.GetHicon
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIconWorkspace).Clone(), System.Drawing.Icon)
+        ' user32 exists only on Windows; under Mono the handle is not a Windows icon.
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then DestroyIcon(hIconWorkspace)
+        AFTBitmap.Dispose()
 
         ' Set mouse cursors
         AFTBitmap = My.Resources.aft16_hand
