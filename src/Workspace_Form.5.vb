@@ -410,8 +410,8 @@ Partial Friend Class Workspace_Form
         ' Prefix is always False here, so the window is centred on the main form.
         Dim Prefix As Boolean = False 'centered on the main window so windows do not appear on a different screen than where the double click occurred.
         If Prefix = False Then
-            XInitial = (FORMMDI.Top + ((FORMMDI.Height / 2) - (H_Renamed / 2)))
-            YInitial = (FORMMDI.Left + ((FORMMDI.Width / 2) - (W_Renamed / 2)))
+            XInitial = (FORMMDI.Left + ((FORMMDI.Width / 2) - (W_Renamed / 2)))
+            YInitial = (FORMMDI.Top + ((FORMMDI.Height / 2) - (H_Renamed / 2)))
 
         Else
 
