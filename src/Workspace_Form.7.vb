@@ -232,7 +232,9 @@ Partial Friend Class Workspace_Form
                                 findNode.InvalidateViews()
                         End Select
 
-                        If DiagramWS.Selection.Contains(findParent) Then
+                        If TypeName(findNode) = "GoTemporaryPort" OrElse TypeName(findNode) = "GoRectangle" Then
+                            'keep selection while a vertex move or resize is under way
+                        ElseIf DiagramWS.Selection.Contains(findParent) Then
                             If My.Computer.Keyboard.ShiftKeyDown = True Or My.Computer.Keyboard.CtrlKeyDown = True Then
                                 'deselect item
                                 DiagramWS.Selection.Remove(findParent)
