@@ -483,6 +483,7 @@ Partial Friend Class Workspace_Form
             annotationform.StartPosition = FormStartPosition.CenterScreen
 
             annotationform.ShowDialog()
+            annotationform.Dispose()
         End If
 
     End Sub
