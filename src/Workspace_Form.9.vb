@@ -236,7 +236,7 @@ Partial Friend Class Workspace_Form
         DiagramWS.LastDocPosition = DiagramWS.DocPosition
 
         'also check for proper zoom (scaling) of workspace on a restored view
-        If DiagramWS.LastDocScale = DiagramWS.DocScale Then
+        If DiagramWS.LastDocScale <> DiagramWS.DocScale Then
             DiagramWS.LastDocScale = DiagramWS.DocScale
         End If
 
@@ -297,8 +297,8 @@ Partial Friend Class Workspace_Form
     ''' <remarks></remarks>
     Friend Sub GetWorkspaceViewParemeters(ByRef LastWorkspaceXValue As Single, ByRef LastWorkspaceYValue As Single,
                                           ByRef LastZoom As Single)
-        LastWorkspaceXValue = DiagramWS.DocumentTopLeft.X
-        LastWorkspaceYValue = DiagramWS.DocumentTopLeft.Y
+        LastWorkspaceXValue = DiagramWS.DocPosition.X
+        LastWorkspaceYValue = DiagramWS.DocPosition.Y
 
         ' DocScale is a factor, which matches the *100 conversion in
         ' SetLastWorkspaceViewParameters.
