@@ -312,7 +312,7 @@ layersDS_check:
                                 LayerJctObjectRow.Size = loc_sourceJctRow.Size
                                 LayerJctObjectRow.Visible = loc_sourceJctRow.Visible
                             Else
-                                LayerJctObjectRow.Color = LayerSettings.JunctionColor
+                                LayerJctObjectRow.Color = If(LayerSettings.JunctionColor = -1, ColorTranslator.ToOle(ToolboxData(JctObj(loc_JctIndex).JctType).UserDefaultColor), LayerSettings.JunctionColor)
                                 LayerJctObjectRow.Size = LayerSettings.JunctionSize
                                 LayerJctObjectRow.Visible = True
                             End If
