@@ -285,7 +285,7 @@ Partial Module Workspace_Layers_Module
 
         DisplayTextSpecByLayer(LayerID).AppliedJctTags.Clear()
         For Each lTag As Integer In CurrentDisplayTextApplyJctTags
-            DisplayTextSpecByLayer(LayerID).AppliedJctTags.Add(lTag, New ObjectDisplayText(True, lTag))
+            DisplayTextSpecByLayer(LayerID).AppliedJctTags.Add(lTag, New ObjectDisplayText(False, lTag))
         Next
 
         If Not SkipWorkspaceUpdate Then LayerApplySelectedTextParameters(ComponentData.objtypesEnum.objtypeBoth, -1)

@@ -76,7 +76,7 @@ Partial Module Workspace_Layers_Module
                     DisplayTextSpecByLayer(LayerID).JunctionParameterCombinations.Add(New ParameterCombination(oParam))
                     LayerUpdateSelectedTextParameters(LayerDisplayTextSyncType.CurrentAppliedObjects, LayerID, False, False)
                 End If
-                DisplayTextSpecByLayer(LayerID).AppliedJctTags.Add(objTag, New ObjectDisplayText(True, objTag))
+                DisplayTextSpecByLayer(LayerID).AppliedJctTags.Add(objTag, New ObjectDisplayText(False, objTag))
             End If
 
         End If
