@@ -43,7 +43,7 @@ Partial Module Workspace_Layers_Module
                 Dim snap As LayerSnapshot = CType(r.GetValue(FORMMDI.WorkspaceLayers.TreeList_LayerSet.Columns.ColumnByName("cl_LayerSnapshotObj")), LayerSnapshot)
                 Dim INT As Integer = LayerSnapshotList.IndexOf(snap)
                 snap.LayerStatesDict.Add(NEW_LayerRow.LayerID, Tuple.Create(False, False))
-                layerNode.SetValue(FORMMDI.WorkspaceLayers.TreeList_LayerSet.Columns.ColumnByName("cl_LayerSnapshotObj"), snap)
+                r.SetValue(FORMMDI.WorkspaceLayers.TreeList_LayerSet.Columns.ColumnByName("cl_LayerSnapshotObj"), snap)
                 LayerSnapshotList(INT) = snap
             Next
         End If
