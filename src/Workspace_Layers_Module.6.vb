@@ -344,13 +344,15 @@ Partial Module Workspace_Layers_Module
         GetInputLine(sKeyName, iCount, sLine, ErrLocation)
         If iCount > 0 Then
             iNum = CInteger(sLine, False)
+            TempCol = iCount
         Else
             iNum = 0
         End If
 
         For iLoop As Integer = 1 To iNum
-            ' Here iCount is carried over from the previous call rather than reset to the header's
-            ' value. Layer IDs are again taken by position, from ResultsLayers.
+            ' Here iCount is reset to the header's position before each search. Layer IDs are
+            ' again taken by position, from ResultsLayers.
+            iCount = TempCol
             Dim tempLayerID As Integer = ResultsLayers(iLoop - 1)
             DummyLine = CStr(tempLayerID)
             GetInputLine(DummyLine, iCount, sLine, ErrLocation)
