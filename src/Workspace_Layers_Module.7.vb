@@ -400,11 +400,11 @@ Partial Module Workspace_Layers_Module
                     Next
                 End If
 
-                ' This keeps at most totalTransSectionCount (maxSection - 1) entries by removing
+                ' This keeps at most totalTransSectionCount (maxSection - 1, not below 0) entries by removing
                 ' the entry enumerated last. The single-segment branch with maxSection 4 builds
                 ' keys 0-4 and ends with 3. The length-based branch with maxSection 6 builds keys
                 ' 0-5 and ends with 5.
-                Do Until sectioncoordinates.Count <= totalTransSectionCount
+                Do Until sectioncoordinates.Count <= Math.Max(totalTransSectionCount, 0)
                     sectioncoordinates.Remove(sectioncoordinates.Keys(sectioncoordinates.Keys.Count - 1))
                 Loop
 
