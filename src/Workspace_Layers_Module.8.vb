@@ -63,7 +63,7 @@ Partial Module Workspace_Layers_Module
 
             ' Param 6 - Title Location
             LocationSplit = spl1(5).Split(CChar(","))
-            TitleLocation = New PointF(CSng(LocationSplit(0)), CSng(LocationSplit(1)))
+            TitleLocation = New PointF(CSingle(LocationSplit(0), True, False), CSingle(LocationSplit(1), True, False))
 
             ' Param 7 - Legend Location
             LocationSplit = spl1(6).Split(CChar(","))
@@ -449,7 +449,7 @@ Partial Module Workspace_Layers_Module
                 LayerStates.Add(CInt(SnapSplit(SplitIndex)), Tuple.Create(CBool(SnapSplit(SplitIndex + 1)), CBool(SnapSplit(SplitIndex + 2))))
                 SplitIndex += 3
             Next
-            WorkspaceLocation = Tuple.Create(New PointF(CSng(SnapSplit(SplitIndex)), CSng(SnapSplit(SplitIndex + 1))), CSng(SnapSplit(SplitIndex + 2)))
+            WorkspaceLocation = Tuple.Create(New PointF(CSingle(SnapSplit(SplitIndex), True, False), CSingle(SnapSplit(SplitIndex + 1), True, False)), CSingle(SnapSplit(SplitIndex + 2), True, False))
             UseWorkspaceInfo = CBool(SnapSplit(SplitIndex + 3))
             PresetID = CInt(SnapSplit(SplitIndex + 4))
         End Sub
@@ -555,7 +555,7 @@ Partial Module Workspace_Layers_Module
                 ' The Booleans are written as True or False text, which CBool reads back.
                 sb.Append(LayerID & "," & LayerStates(LayerID).Item1 & "," & LayerStates(LayerID).Item2 & ",")
             Next
-            sb.Append(WorkspaceLocation.Item1.X & "," & WorkspaceLocation.Item1.Y & "," & WorkspaceLocation.Item2 & ",")
+            sb.Append(CDecimalWrite(CStr(WorkspaceLocation.Item1.X)) & "," & CDecimalWrite(CStr(WorkspaceLocation.Item1.Y)) & "," & CDecimalWrite(CStr(WorkspaceLocation.Item2)) & ",")
             sb.Append(UseWorkspaceLocation & ",")
             sb.Append(PresetID)
             Return sb.ToString
