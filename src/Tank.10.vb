@@ -499,7 +499,7 @@ Partial Friend Class Tank
                 End If
             Next i
             '** Tank Volume Data
-            Pos2 = 53
+            Pos2 = 29
             ScenarioData = ScenarioMgr.BuildRawDataScenarioData(ActionType, IPos, ScenarioString, ParentPos, ParentString, SepType, TempSource, JctTypeDataSource, ScenarioName)
             Temp = Temp & ScenarioData
             If ActionType = 4 And TempSource = datasourceEnum.datasourceScenario Then
