@@ -299,20 +299,20 @@ Partial Friend Class Tank
                         Select Case Pipe_Mod.EventParameterType(Me.mvarEventParameter(j))
                             Case -1
                                 TextData.Append(vbCrLf).Append(Chr(9)).Append("Event Location: Pipe ").Append(CommonStrings.ToSTR(Me.mvarEventFirstObject(j)))
-                                If Me.mvarEventFirstLocation(0) = 1 Then
+                                If Me.mvarEventFirstLocation(j) = 1 Then
                                     TextData.Append(" inlet")
                                 Else
                                     TextData.Append(" outlet")
                                 End If
                             Case -2
                                 TextData.Append(vbCrLf).Append(Chr(9)).Append("Event First Location: Pipe ").Append(CommonStrings.ToSTR(Me.mvarEventFirstObject(j)))
-                                If Me.mvarEventFirstLocation(0) = 1 Then
+                                If Me.mvarEventFirstLocation(j) = 1 Then
                                     TextData.Append(" inlet")
                                 Else
                                     TextData.Append(" outlet")
                                 End If
                                 TextData.Append(vbCrLf).Append(Chr(9)).Append("Event Second Location: Pipe ").Append(CommonStrings.ToSTR(Me.mvarEventSecondObject(j)))
-                                If Me.mvarEventSecondLocation(0) = 0 Then
+                                If Me.mvarEventSecondLocation(j) = 1 Then
                                     TextData.Append(" inlet")
                                 Else
                                     TextData.Append(" outlet")
