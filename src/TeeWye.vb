@@ -675,7 +675,7 @@ Friend Class TeeWye
     ''' <summary>
     ''' Field order must match BuildJctTypeData. It is type, angle, rotation and loss type. For full
     ''' data only, the optimize flag, cost description, transient K option and maximum K follow.
-    ''' Arrangement mode and the flipped flag come last.
+    ''' Arrangement mode and the flipped flag come last, for full data only.
     ''' </summary>
     Public Sub ParseJctTypeData(ByRef DataString As String, ByRef IPos As Integer, ByRef SepType As Integer, ByRef CustomJctDataOnly As Boolean, ByRef DataStringVersion As Integer, ByRef ErrFlag As Integer, Optional ByRef OrigFileAppNum As GlobalDeclarations.appNumbers = GlobalDeclarations.appNumbers.appNumberCurrent, Optional ByRef ConvertFromVer As Single = 0.0)
         'need to convert next item from junction index (inteh string) to pipe number data (in the local var) if CustomJctDataOnly>0
@@ -700,9 +700,10 @@ Friend Class TeeWye
             ModelFileRead_Mod.GetSingleData(DataString, IPos, SepType, MaxKValue, ErrFlag)
         End If
 
-        ' Arrangement mode and the flipped flag are read whether or not CustomJctDataOnly is set.
-        ' If this read fails, the mode falls back to UserArrange and ErrFlag is cleared, so a
-        ' string lacking the field still loads.
+        ' Custom data ends here: BuildJctTypeData leaves out the arrangement mode and the flipped
+        ' flag. If the mode's read fails, it falls back to UserArrange and ErrFlag is cleared, so
+        ' a string lacking the field still loads.
+        If CustomJctDataOnly Then Exit Sub
         ModelFileRead_Mod.GetIntegerData(DataString, IPos, SepType, DiagramArrangementMode, ErrFlag)
         If ErrFlag Then
             DiagramArrangementMode = arrangementMode.UserArrange
@@ -1470,7 +1471,7 @@ Friend Class TeeWye
     ''' </summary>
     Public Function BuildCheckpoint() As Checkpoint.CheckpointTeeWye
         Dim Chk As New CodeBase.Checkpoint.CheckpointTeeWye
-        Chk.mvarResistance = mvarResistance
+        Checkpoint.CopyArray(mvarResistance, Chk.mvarResistance)
         Chk.mvarNumSplitsStored = mvarNumSplitsStored
         Chk.MaxNumSplits = MaxNumSplits
         Chk.mvarSplitPointer = mvarSplitPointer
@@ -1489,7 +1490,7 @@ Friend Class TeeWye
     End Function
 
     Public Sub LoadCheckpoint(ByVal Chk As Checkpoint.CheckpointTeeWye)
-        mvarResistance = Chk.mvarResistance
+        Checkpoint.CopyArray(Chk.mvarResistance, mvarResistance)
         mvarNumSplitsStored = Chk.mvarNumSplitsStored
         MaxNumSplits = Chk.MaxNumSplits
         mvarSplitPointer = Chk.mvarSplitPointer
