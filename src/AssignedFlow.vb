@@ -1237,7 +1237,7 @@ Friend Class AssignedFlow
                                     main_string.Append(" outlet")
                                 End If
                                 main_string.Append(vbCrLf).Append(vbTab).Append("Event Second Location: Pipe ").Append(ToSTR(mvarEventSecondObject(SVarCounter)))
-                                If mvarEventSecondLocation(SVarCounter) = 0 Then
+                                If mvarEventSecondLocation(SVarCounter) = 1 Then
                                     main_string.Append(" inlet")
                                 Else
                                     main_string.Append(" outlet")

@@ -551,7 +551,7 @@ Friend Class AssignedPressure
                                     TransientTextString.Append(" outlet")
                                 End If
                                 TransientTextString.Append(ControlChars.NewLine).Append(ControlChars.Tab).Append("Event Second Location: Pipe ").Append(ToSTR(Me.EventSecondObject(TransCount)))
-                                If Me.EventSecondLocation(TransCount) = 0 Then
+                                If Me.EventSecondLocation(TransCount) = 1 Then
                                     TransientTextString.Append(" inlet")
                                 Else
                                     TransientTextString.Append(" outlet")

@@ -562,9 +562,7 @@ Partial Class ControlValve
 															   .Append(vbTab) _
 															   .Append("Event Second Location: Pipe ") _
 															   .Append(ToSTR(mvarEventSecondObject(OpType)))
-								' The second location treats 0 as inlet, whereas the first
-								' location treats 1 as inlet.
-								If mvarEventSecondLocation(OpType) = 0 Then
+								If mvarEventSecondLocation(OpType) = 1 Then
 									TotalTextData.Append(" inlet")
 								Else
 									TotalTextData.Append(" outlet")

@@ -170,7 +170,7 @@ Partial Friend Class Pump
                                 TemporaryData.Append(vbNewLine).Append(vbTab).Append("Event First Location: Pipe " & CommonStrings.ToSTR(mvarEventFirstObject(TransientDataCounter)))
                                 If mvarEventFirstLocation(TransientDataCounter) = 1 Then TemporaryData.Append(" inlet") Else TemporaryData.Append(" outlet")
                                 TemporaryData.Append(vbNewLine).Append(vbTab).Append("Event Second Location: Pipe " & CommonStrings.ToSTR(mvarEventSecondObject(TransientDataCounter)))
-                                If mvarEventSecondLocation(TransientDataCounter) = 0 Then TemporaryData.Append(" inlet") Else TemporaryData.Append(" outlet")
+                                If mvarEventSecondLocation(TransientDataCounter) = 1 Then TemporaryData.Append(" inlet") Else TemporaryData.Append(" outlet")
                             Case 1, 2, 3 'Junction requirements
                                 TemporaryData.Append(vbNewLine).Append(vbTab).Append("Event Location: Junction " & CommonStrings.ToSTR(mvarEventFirstObject(TransientDataCounter)))
                         End Select

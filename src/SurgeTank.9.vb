@@ -105,7 +105,7 @@ Partial Friend Class SurgeTank
                                     TransientDataString.Append(CStr(" outlet"))
                                 End If
                                 TransientDataString.Append(vbCrLf).Append(vbTab).Append("Event Second Location: Pipe ").Append(CStr(mvarEventSecondObject(i)))
-                                If mvarEventSecondLocation(i) = 0 Then
+                                If mvarEventSecondLocation(i) = 1 Then
                                     TransientDataString.Append(CStr(" inlet"))
                                 Else
                                     TransientDataString.Append(CStr(" outlet"))

@@ -917,7 +917,7 @@ Class Turbine
             Case ComponentData.PropertiesEnum.jctturbinelistRotatingInertia
                 'split into two cells
                 If Inertia > -1 Then
-                    ClipSB.Append(vbTab & CStr(Inertia) & vbTab & "RPM")
+                    ClipSB.Append(vbTab & CStr(Inertia) & vbTab & GetCustomDisplayUnit(UnitTypeEnum.unittypeROTATION_INERTIA, InertiaUnits))
                 Else
                     ClipSB.Append(vbTab & vbTab)
                 End If
@@ -979,6 +979,8 @@ Class Turbine
                             ClipSB.Append(vbTab & "None")
                         Case GlobalDeclarations.SpecCondEnum.SPECIAL_IGNORE_TRANSIENT
                             ClipSB.Append(vbTab & "Ignore Transient")
+                        Case Else
+                            ClipSB.Append(vbTab)
                     End Select
                 End If
 
@@ -1072,7 +1074,7 @@ Class Turbine
 
             Case ComponentData.PropertiesEnum.jctturbinelistRotatingInertia
                 If Inertia > -1 Then
-                    GetMDParameterValue = CStr(Inertia) & " " & "RPM"
+                    GetMDParameterValue = CStr(Inertia) & " " & GetCustomDisplayUnit(UnitTypeEnum.unittypeROTATION_INERTIA, InertiaUnits)
                 Else
                     GetMDParameterValue = "Undefined"
                 End If
@@ -1102,8 +1104,8 @@ Class Turbine
                 If ShowTransientFeatures() Then
                     If mvarTransientData(0).YDataVaries(1) Then
                         'For Optimization Study, return the linearized version of the RDS object 
-                        Dim LocalRDS As RawDataSet
-                        LocalRDS = mvarTransientData(0)
+                        Dim LocalRDS As New RawDataSet
+                        LocalRDS.CopyMeFrom(mvarTransientData(0))
                         LocalRDS.HeaderColumnNames.Clear()
                         LocalRDS.HeaderColumnNames.Add("Data" & vbCrLf & "Point")
                         LocalRDS.HeaderColumnNames.Add("Time")
@@ -1118,8 +1120,8 @@ Class Turbine
             Case ComponentData.PropertiesEnum.jctturbinelistSecondTransientData
                 If ShowTransientFeatures() Then
                     If mvarTransientData(1).YDataVaries(1) Then
-                        Dim LocalRDS As RawDataSet
-                        LocalRDS = mvarTransientData(1)
+                        Dim LocalRDS As New RawDataSet
+                        LocalRDS.CopyMeFrom(mvarTransientData(1))
                         LocalRDS.HeaderColumnNames.Clear()
                         LocalRDS.HeaderColumnNames.Add("Data" & vbCrLf & "Point")
                         LocalRDS.HeaderColumnNames.Add("Time")
@@ -1600,6 +1602,7 @@ Class Turbine
 
         Dim i As Integer
         For i = 0 To 1
+            mvarEventParameter(i) = -1
             ' Each table starts with one dependent column and the same preferred units that
             ' SteadyTransientConsistent uses as time units.
             mvarTransientData(i) = New RawDataSet
@@ -1750,8 +1753,10 @@ Class Turbine
                 InertiaUnits = .InertiaUnits
                 NumFourQuadAngleRows = .NumFourQuadAngleRows
                 NumFourQuadGateColumns = .NumFourQuadGateColumns
-                WH = .WH
-                WB = .WB
+                WH = New RawDataSet
+                WH.CopyMeFrom(.WH)
+                WB = New RawDataSet
+                WB.CopyMeFrom(.WB)
                 InitialGateOpenPercent = .InitialGateOpenPercent
                 CopyOptimizationData(OtherJct.JTurbine)
                 PctDependentValues = .PctDependentValues
@@ -2165,20 +2170,20 @@ Class Turbine
 
                             Case transientParamTypeEnums.eventtypePIPE_EVENT
                                 TextString.Append(vbCrLf + vbTab + "Event Location: Pipe " & ToSTR(mvarEventFirstObject(DependentIndex)))
-                                If mvarEventFirstLocation(0) = 1 Then
+                                If mvarEventFirstLocation(DependentIndex) = 1 Then
                                     TextString.Append(" inlet")
                                 Else
                                     TextString.Append(" outlet")
                                 End If
                             Case transientParamTypeEnums.eventtypePIPE_EVENT_TWO
                                 TextString.Append(vbCrLf + vbTab + "Event First Location: Pipe " & ToSTR(mvarEventFirstObject(DependentIndex)))
-                                If mvarEventFirstLocation(0) = 1 Then
+                                If mvarEventFirstLocation(DependentIndex) = 1 Then
                                     TextString.Append(" inlet")
                                 Else
                                     TextString.Append(" outlet")
                                 End If
                                 TextString.Append(vbCrLf + vbTab + "Event Second Location: Pipe " & ToSTR(mvarEventSecondObject(DependentIndex)))
-                                If mvarEventSecondLocation(0) = 0 Then
+                                If mvarEventSecondLocation(DependentIndex) = 1 Then
                                     TextString.Append(" inlet")
                                 Else
                                     TextString.Append(" outlet")
