@@ -478,7 +478,7 @@ Friend Class Weir
         If WeirType = WeirTypeEnum.RectangularSharp Then
             BooleanVar = CommonControls.AddCheckBoxGridRow(GEGrid, "Contractions", CStr(NumContractions), , jctweirlistItems.jctweirlistNumContractions)
         End If
-        If UnitsExist(NotchElevationUnits) Then
+        If UnitsExist(UpstreamBottomElevationUnits) Then
             BooleanVar = CommonControls.AddCheckBoxGridRow(GEGrid, "Upstream Bottom Elevation", UpstreamBottomElevation & " " & GetCustomDisplayUnit(ElevationUnitsGroup, UpstreamBottomElevationUnits), , jctweirlistItems.jctweirlistUpstreamBottomElev)
         Else
             BooleanVar = CommonControls.AddCheckBoxGridRow(GEGrid, "Upstream Bottom Elevation", Unspecified, , jctweirlistItems.jctweirlistUpstreamBottomElev)
@@ -502,7 +502,7 @@ Friend Class Weir
             End If
         End If
 
-        If UnitsExist(NotchElevationUnits) Then
+        If UnitsExist(DownstreamBottomElevationUnits) Then
             BooleanVar = CommonControls.AddCheckBoxGridRow(GEGrid, "Downstream Bottom Elevation", DownstreamBottomElevation & " " & GetCustomDisplayUnit(ElevationUnitsGroup, DownstreamBottomElevationUnits), , jctweirlistItems.jctweirlistDownstreamBottomElev)
         Else
             BooleanVar = CommonControls.AddCheckBoxGridRow(GEGrid, "Downstream Bottom Elevation", Unspecified, , jctweirlistItems.jctweirlistDownstreamBottomElev)
@@ -1231,6 +1231,8 @@ Friend Class Weir
                 Else
                     ClipSB.Append(vbTab & "None")
                 End If
+            Case jctweirlistItems.jctweirlistCostDBDesc
+                ClipSB.Append(vbTab & JctCostDBDesc)
         End Select
 
     End Sub
@@ -1762,14 +1764,6 @@ Friend Class Weir
             PopUpText(NumJctTypePopUpLines) = "Surface Pressure = None"
         End If
 
-        If UnitsExist(SurfacePressureUnits) Then
-            NumJctTypePopUpLines = NumJctTypePopUpLines + 1
-            PopUpText(NumJctTypePopUpLines) = "Surface Pressure= " & SurfacePressure & " " & GetCustomDisplayUnit(PressureUnitsGroup, SurfacePressureUnits)
-        ElseIf TypeFlag = 2 Then
-            NumJctTypePopUpLines = NumJctTypePopUpLines + 1
-            PopUpText(NumJctTypePopUpLines) = "Surface Pressure = None"
-        End If
-
 
         If UnitsExist(UpstreamWeirHeightUnits) Then
             NumJctTypePopUpLines = NumJctTypePopUpLines + 1
@@ -2272,6 +2266,7 @@ Friend Class Weir
         Next i
 
         'Set the default parameters
+        mvarMDParameters(NumBefore + 1) = jctweirlistItems.jctweirlistSpecialCondition
         mvarMDParameters(NumBefore + 2) = jctweirlistItems.jctweirlistWeirHeight
         mvarMDParameters(NumBefore + 3) = jctweirlistItems.jctweirlistSurfacePressure
         mvarMDParameters(NumBefore + 4) = jctweirlistItems.jctweirlistUseUpstreamAreaData
@@ -2545,12 +2540,12 @@ Friend Class Weir
                         Select Case EventParameterType(mvarEventParameter(jj))
                             Case -1
                                 RetStrSB.Append(vbCrLf).Append(vbTab).Append("Event Location: Pipe ").Append(CStr(mvarEventFirstObject(jj)))
-                                If mvarEventFirstLocation(0) = 1 Then RetStrSB.Append(" inlet") Else RetStrSB.Append(" outlet")
+                                If mvarEventFirstLocation(jj) = 1 Then RetStrSB.Append(" inlet") Else RetStrSB.Append(" outlet")
                             Case -2
                                 RetStrSB.Append(vbCrLf).Append(vbTab).Append("Event First Location: Pipe ").Append(CStr(mvarEventFirstObject(jj)))
-                                If mvarEventFirstLocation(0) = 1 Then RetStrSB.Append(" inlet") Else RetStrSB.Append(" outlet")
+                                If mvarEventFirstLocation(jj) = 1 Then RetStrSB.Append(" inlet") Else RetStrSB.Append(" outlet")
                                 RetStrSB.Append(vbCrLf).Append(vbTab).Append("Event Second Location: Pipe ").Append(CStr(mvarEventSecondObject(jj)))
-                                If mvarEventSecondLocation(0) = 0 Then RetStrSB.Append(" inlet") Else RetStrSB.Append(" outlet")
+                                If mvarEventSecondLocation(jj) = 1 Then RetStrSB.Append(" inlet") Else RetStrSB.Append(" outlet")
                             Case 1, 2, 3
                                 RetStrSB.Append(vbCrLf).Append(vbTab).Append("Event Location: Junction ").Append(CStr(mvarEventFirstObject(jj)))
                         End Select
