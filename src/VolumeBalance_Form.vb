@@ -1190,7 +1190,7 @@ Partial Friend Class VolumeBalance_Form
 			JctObj(0) = Nothing
 			JctObj(0) = New JunctionCommon
 			'INITIALIZE OBJECT FOR CORRECT TYPE
-			Call JctObj(0).InitializeJctType(18)
+			Call JctObj(0).InitializeJctType(19)
 		End If
 
 		' Current edits are pushed into the form object first so the copy dialog compares against
