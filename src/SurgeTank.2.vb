@@ -50,7 +50,7 @@ Partial Friend Class SurgeTank
         If UnitsExist(SurfacePressureUnits) Then
             HasChanged = AddCheckBoxGridRow(GEGrid, "Surface Pressure", SurfacePressure & " " & GetCustomDisplayUnit(6, SurfacePressureUnits), 0, 106, "", False, "")
         Else
-            HasChanged = AddCheckBoxGridRow(GEGrid, "Surface Pressure", CellText, 0, 109, "", False, "")
+            HasChanged = AddCheckBoxGridRow(GEGrid, "Surface Pressure", CellText, 0, 106, "", False, "")
         End If
 
         If UnitsExist(TankHeightUnits) Then
