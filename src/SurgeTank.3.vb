@@ -248,22 +248,20 @@ Friend Partial Class SurgeTank
         SurgeTankDrainedTime = 0.0# 'Re-use as a flag for when the surge tank is drained.
         SurgeTankOverflowFlag = False 'Assume the tank has not overflown to start.
         SurgeTankOverflowTime = 0.0#
+        ' Despite its name, this holds pressure per foot of liquid: density times gravity times a
+        ' conversion factor. Dividing a pressure difference by it gives a height.
+        If SystemData.VariableGExists = 0 Then
+            GravityFtPerSec2 = CSng(JctObj(ParentJctIndex).rho * SystemData.Gravity * 0.0069444438888889)
+        Else
+            GravityFtPerSec2 = CSng(JctObj(ParentJctIndex).rho * G * 0.0002158399718807119)
+        End If
         ' A one-way tank that starts with check valve state 1 starts at the reference liquid
-        ' height with no outflow. GravityFtPerSec2 is not computed on this path.
+        ' height with no outflow.
         If OneWaySurgeTank And (InitialCheckValveState = 1) Then
             LiquidHeightFt = ReferenceLiquidHeight * Convert_To_Feet(ReferenceLiquidHeightUnits)
             FlowRateOut = 0
         Else
             With JctObj(ParentJctIndex)
-                If SystemData.VariableGExists = 0 Then
-                    ' Despite its name, this holds pressure per foot of liquid: density times
-                    ' gravity times a conversion factor. Dividing a pressure difference by it
-                    ' gives a height.
-                    GravityFtPerSec2 = CSng(.rho * SystemData.Gravity * 0.0069444438888889)
-                Else
-                    GravityFtPerSec2 = CSng(.rho * G * 0.0002158399718807119)
-                End If
-
                 ' Initial level is the head between junction stagnation pressure and gas pressure,
                 ' less the connector pipe rise. The rise is 0 when no connector pipe is modelled.
                 LiquidHeightFt = (JctObj(ParentJctIndex).OutputPressureStag - SurfacePressureSolver) / GravityFtPerSec2 - ElevChangeFt
