@@ -2845,6 +2845,7 @@ Friend Class AssignedFlow
             ' Multi-condition entries are looked up by "M" plus the operator padded to three
             ' digits, so operator 7 reads "M007". Any simple condition in the entry that uses
             ' equal-to fails the whole check.
+            mvarPropDefStatus(mvarNumPropDefs) = 1
             If EventOperator(0) > 0 Then
                 'it's a multi-condition operator
                 If TransientEventMultiConditionList.ContainsKey("M" & Format(EventOperator(0), "000")) Then
@@ -2865,6 +2866,7 @@ Friend Class AssignedFlow
         If AbsoluteTime >= 2 And EventParameter(1) = 31 Then
             mvarNumPropDefs = mvarNumPropDefs + 1
             mvarPropDefString(mvarNumPropDefs) = "Second Event Multi-Condition Operator"
+            mvarPropDefStatus(mvarNumPropDefs) = 1
             If EventOperator(1) > 0 Then
                 If TransientEventMultiConditionList.ContainsKey("M" & Format(EventOperator(1), "000")) Then
                     multiCondition = TransientEventMultiConditionList("M" & Format(EventOperator(1), "000"))

@@ -3085,6 +3085,7 @@ Friend Class AssignedPressure
                 mvarNumPropDefs = mvarNumPropDefs + 1
                 mvarPropDefString(mvarNumPropDefs) = "First Event Multi-Condition Operator"
             End If
+            mvarPropDefStatus(mvarNumPropDefs) = 1
             If Me.EventOperator(0) > 0 Then
                 ' The same "M" plus three-digit key as in GetTransientTextData. Any member event
                 ' that uses an equal-to operator fails the check.
@@ -3107,6 +3108,7 @@ Friend Class AssignedPressure
         If Me.AbsoluteTime >= 2 And Me.EventParameter(1) = 31 Then
             mvarNumPropDefs = mvarNumPropDefs + 1
             mvarPropDefString(mvarNumPropDefs) = "Second Event Multi-Condition Operator"
+            mvarPropDefStatus(mvarNumPropDefs) = 1
             If Me.EventOperator(1) > 0 Then
                 If TransientEventMod.TransientEventMultiConditionList.ContainsKey("M" & Format(Me.EventOperator(1), "000")) Then
                     Dim thisMulti As TransientEventMultiCondition = TransientEventMod.TransientEventMultiConditionList("M" & Format(Me.EventOperator(1), "000"))

@@ -144,6 +144,7 @@ Partial Friend Class ControlValve
             ' The key is "M" plus the operator id padded to three digits, for example 5 gives
             ' "M005". OK becomes False if any simple event in the list uses the equal-to operator.
             ' An id of zero or less, or one with no list entry, does not change OK.
+            mvarPropDefStatus(mvarNumPropDefs) = 1
             If EventOperator(0) > 0 Then
                 If TransientEventMultiConditionList.ContainsKey("M" & Format(EventOperator(0), "000")) Then
                     With TransientEventMultiConditionList("M" & Format(EventOperator(0), "000"))
@@ -164,6 +165,7 @@ Partial Friend Class ControlValve
         If AbsoluteTime >= 2 And EventParameter(1) = 31 Then
             mvarNumPropDefs = mvarNumPropDefs + 1
             mvarPropDefString(mvarNumPropDefs) = "Second Event Multi-Condition Operator"
+            mvarPropDefStatus(mvarNumPropDefs) = 1
             If EventOperator(1) > 0 Then
                 If TransientEventMultiConditionList.ContainsKey("M" & Format(EventOperator(1), "000")) Then
                     With TransientEventMultiConditionList("M" & Format(EventOperator(1), "000"))

@@ -556,14 +556,14 @@ Partial Friend Class Pump
                         mvarPropDefString(mvarNumPropDefs) = "First Event Multi-Condition Operator"
                     End If
 
-                    ' A zero or negative operator skips the multi-condition lookup, and no status
-                    ' is written for this row.
+                    ' The row passes unless a sub-event below uses equal-to. A zero or negative
+                    ' operator skips the multi-condition lookup.
+                    mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_VALID
                     If Me.EventOperator(GlobalDeclarations.eventNumberEnumType.FirstEvent) > 0 Then
 
                         ' The lookup key is "M" followed by the operator number padded to three
                         ' digits. For example, operator 7 gives "M007" and operator 42 gives
-                        ' "M042". If the key is absent, the row keeps its label and gets no status
-                        ' from this block.
+                        ' "M042". If the key is absent, the row stays valid.
                         If TransientEventMod.TransientEventMultiConditionList.ContainsKey($"M{Format(Me.EventOperator(GlobalDeclarations.eventNumberEnumType.FirstEvent), "000")}") Then
 
                             Dim multiCondition As TransientEventMultiCondition = TransientEventMod.TransientEventMultiConditionList.Item($"M{Format(Me.EventOperator(GlobalDeclarations.eventNumberEnumType.FirstEvent), "000")}")
@@ -595,6 +595,7 @@ Partial Friend Class Pump
                     mvarNumPropDefs = mvarNumPropDefs + 1
                     mvarPropDefString(mvarNumPropDefs) = "Second Event Multi-Condition Operator"
 
+                    mvarPropDefStatus(mvarNumPropDefs) = PRPDEF_VALID
                     If Me.EventOperator(GlobalDeclarations.eventNumberEnumType.SecondEvent) > 0 Then
 
                         If TransientEventMod.TransientEventMultiConditionList.ContainsKey($"M{Format(Me.EventOperator(GlobalDeclarations.eventNumberEnumType.SecondEvent), "000")}") Then

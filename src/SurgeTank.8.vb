@@ -256,6 +256,7 @@ Partial Friend Class SurgeTank
                 mvarNumPropDefs = mvarNumPropDefs + 1
                 mvarPropDefString(mvarNumPropDefs) = "First Event Multi-Condition Operator"
             End If
+            mvarPropDefStatus(mvarNumPropDefs) = 1
             If EventOperator(0) > 0 Then
                 If TransientEventMod.TransientEventMultiConditionList.ContainsKey("M" & Format(EventOperator(0), "000")) Then
                     Dim MultiCondData As TransientEventMultiCondition
@@ -276,6 +277,7 @@ Partial Friend Class SurgeTank
         If AbsoluteTime >= 2 And EventParameter(1) = 31 Then
             mvarNumPropDefs = mvarNumPropDefs + 1
             mvarPropDefString(mvarNumPropDefs) = "Second Event Multi-Condition Operator"
+            mvarPropDefStatus(mvarNumPropDefs) = 1
             If EventOperator(1) > 0 Then
                 If TransientEventMod.TransientEventMultiConditionList.ContainsKey("M" & Format(EventOperator(1), "000")) Then
                     Dim MultiCondData As TransientEventMultiCondition

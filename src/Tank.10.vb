@@ -380,6 +380,7 @@ Partial Friend Class Tank
 				mvarNumPropDefs = mvarNumPropDefs + 1
 				mvarPropDefString(mvarNumPropDefs) = "First Event Multi-Condition Operator"
 			End If
+			mvarPropDefStatus(mvarNumPropDefs) = 1
 			If EventOperator(0) > 0 Then
 				If TransientEventMultiConditionList.ContainsKey("M" & Format(EventOperator(0), "000")) Then
 					Dim TEMC As TransientEventMultiCondition = TransientEventMultiConditionList("M" & Format(EventOperator(0), "000"))
@@ -399,6 +400,7 @@ Partial Friend Class Tank
 		If AbsoluteTime >= 2 And EventParameter(1) = 31 Then
 			mvarNumPropDefs = mvarNumPropDefs + 1
 			mvarPropDefString(mvarNumPropDefs) = "Second Event Multi-Condition Operator"
+			mvarPropDefStatus(mvarNumPropDefs) = 1
 			If EventOperator(1) > 0 Then
 				If TransientEventMultiConditionList.ContainsKey("M" & Format(EventOperator(1), "000")) Then
 					Dim TEMC As TransientEventMultiCondition = TransientEventMultiConditionList("M" & Format(EventOperator(1), "000"))

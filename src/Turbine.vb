@@ -1971,6 +1971,7 @@ Class Turbine
                 mvarNumPropDefs = mvarNumPropDefs + 1
                 mvarPropDefString(mvarNumPropDefs) = "First Event Multi-Condition Operator"
             End If
+            mvarPropDefStatus(mvarNumPropDefs) = 1
             'no equal conditions are allowed
             If Me.EventOperator(0) > 0 Then
                 ' Multi-condition keys are "M" followed by the operator number padded to three
@@ -1983,6 +1984,7 @@ Class Turbine
                             If TransientEventSimpleList(EventName).Data.EventOperator = operatorEnum.operatorEqualTo Then
                                 JctPropertiesOK = False
                                 mvarPropDefStatus(mvarNumPropDefs) = 0
+                                Exit For
                             Else
                                 mvarPropDefStatus(mvarNumPropDefs) = 1
                             End If
@@ -1997,6 +1999,7 @@ Class Turbine
         If AbsoluteTime >= 2 And Me.EventParameter(1) = TransientEventItemEnum.transEventMultiCondition Then
             mvarNumPropDefs = mvarNumPropDefs + 1
             mvarPropDefString(mvarNumPropDefs) = "Second Event Multi-Condition Operator"
+            mvarPropDefStatus(mvarNumPropDefs) = 1
             'no equal conditions are allowed
             If Me.EventOperator(1) > 0 Then
                 If TransientEventMultiConditionList.ContainsKey("M" & Format$(Me.EventOperator(1), "000")) Then
@@ -2005,6 +2008,7 @@ Class Turbine
                             If TransientEventSimpleList(EventName).Data.EventOperator = operatorEnum.operatorEqualTo Then
                                 JctPropertiesOK = False
                                 mvarPropDefStatus(mvarNumPropDefs) = 0
+                                Exit For
                             Else
                                 mvarPropDefStatus(mvarNumPropDefs) = 1
                             End If
