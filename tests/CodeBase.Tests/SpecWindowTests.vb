@@ -818,4 +818,30 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' A reservoir's OK with a design factor of 0 says so once and keeps the window open: the checks
+    ' of surface pressure, density and design factor ran twice, and each message came twice.
+    <Fact>
+    Public Sub ReservoirOKWithAZeroDesignFactorSaysSoOnce()
+        Dim Main = StartBehindTheGate()
+        Dim Messages As Integer, T As New Timer With {.Interval = 200}
+        AddHandler T.Tick, Sub()
+                               For Each F As Form In Application.OpenForms.Cast(Of Form).Where(Function(M) M.GetType().Name = "MessageBoxForm").ToList()
+                                   Messages += 1 : F.Close()
+                               Next
+                           End Sub
+        Try
+            T.Start()
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(2, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm = DirectCast(OpenJunction(New Tank_Form, 1), Tank_Form)
+                Frm.TXT_LiquidElevation.Text = "100" : Frm.TXT_DesignFactorJct.Text = "0"
+                Frm.BTN_OK.PerformClick()
+                Assert.Equal(DialogResult.None, Frm.DialogResult)
+            End Using
+            Assert.Equal(1, Messages)
+        Finally
+            T.Dispose()
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class
