@@ -50,4 +50,15 @@ Public Class TeeWyeTests
         Assert.Equal(TeeWye_Mod.KsDPrime(0.3! - Eps, 45.0!), TeeWye_Mod.KsDPrime(0.3! + Eps, 45.0!), 3)
     End Sub
 
+    ' A tee/wye's custom (library) data reads back as written: the read went on past its end for the
+    ' diagram arrangement and flipped flag, which custom data leaves out, and failed.
+    <Fact>
+    Public Sub CustomDataReadsBackAsWritten()
+        Dim Data = (New TeeWye With {.TYType = 3, .Angle = 45}).BuildJctTypeData(True)
+        Dim Back As New TeeWye, ErrFlag As Integer
+        Back.ParseJctTypeData(Data, 2, 0, True, 0, ErrFlag)
+        Assert.Equal(0, ErrFlag)
+        Assert.Equal(45, Back.Angle)
+    End Sub
+
 End Class
