@@ -661,6 +661,32 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' A turbine's four-quadrant head graph shown from its window, then Cancel, leaves the turbine
+    ' without head data (the window's copy shared the turbine's tables, so the graph kept the edit).
+    <Fact>
+    Public Sub TurbineFourQuadrantGraphThenCancelKeepsNothing()
+        Dim Main = StartBehindTheGate()
+        Dim Closer As New Timer With {.Interval = 200}
+        AddHandler Closer.Tick, Sub()
+                                    For Each Shown In Application.OpenForms.OfType(Of QuickGraph_Form).Where(Function(F) F.Visible).ToList()
+                                        Shown.BeginInvoke(Sub() Shown.Close())
+                                    Next
+                                End Sub
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(29, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm = DirectCast(OpenJunction(New Turbine_Form, 1), Turbine_Form)
+                Frm.GRD_FH_FourQuadData.TextMatrix(1, 1) = "0.9"
+                Closer.Start()
+                Frm.BTN_ShowGraph_FhData.PerformClick()
+                Frm.BTN_Cancel.PerformClick()
+            End Using
+            Assert.Equal(0, GlobalDeclarations.JctObj(1).JTurbine.WH.NumDataPoints)
+        Finally
+            Closer.Dispose()
+            Finish(Main)
+        End Try
+    End Sub
+
     ' With the filter option hidden (as a new install has it), the pulsation panel forces
     ' low-pass filtering on: a model stored with filtering off was kept off, with no box to
     ' turn it on.
