@@ -38,6 +38,22 @@ Public Class ModelFileTests
         End Try
     End Sub
 
+    ' A layer snapshot at a fractional place and zoom, written as the model file stores it, reads
+    ' back the same in a comma-decimal culture (the decimal commas shifted the fields).
+    <Fact>
+    Public Sub LayerSnapshotLineReadsBackEqualInAnyCulture()
+        Dim Saved As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Try
+            Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+            Dim Snap As New Workspace_Layers_Module.LayerSnapshot(True) With {.WorkspaceLocationInfo = Tuple.Create(New Drawing.PointF(1.5!, -2.25!), 125.5!)}
+            Dim Line As String = Snap.GetSnapshotFileWriteLine(1)
+            Dim Back As New Workspace_Layers_Module.LayerSnapshot(Line.Substring(Line.IndexOf("="c) + 1))
+            Assert.Equal(Snap.WorkspaceLocationInfo, Back.WorkspaceLocationInfo)
+        Finally
+            Thread.CurrentThread.CurrentCulture = Saved
+        End Try
+    End Sub
+
     ' A pump model with its Combined Check Valve, run and saved with its results (File > Save), opens
     ' again (File > 1) with its results and no new entry in the error log (the opened junctions had no
     ' pipe indexes, so setting up the results logged a NullReferenceException at the valve's close flow).
