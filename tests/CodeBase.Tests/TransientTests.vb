@@ -727,6 +727,47 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' An internal relief valve with Constant back pressure (crack 20 psia, its Cv curve from 0 at 20
+    ' psia to 28 at 60 psia typed into its curve window and read as XY interpolated, as a model file
+    ' may give it) between the reservoirs, which the steady run opens, runs its transient (its Cv was
+    ' read from the curve's row numbered by the pressure, which it has not, and the relaxation moved
+    ' away from the estimate: the run ended in "Relief valve convergence problem").
+    <Fact>
+    Public Sub InternalReliefValveOnItsCvCurveRunsItsTransient()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            ValveExitTests.RunBetweenReservoirs(Of CodeBase.ReliefValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox21,
+                Sub(RV)
+                    RV.TXT_CrackPressure.Text = "20" : RV.CMB_CrackPressureUnits.AFTListSetSelectedItem("psia") : RV.OPT_PressureControlType_Pressure.Checked = True
+                    RV.CHK_ConstantBackpressure.Checked = True : RV.TXT_BackPressure.Text = "0" : RV.CMB_BackPressureUnits.AFTListSetSelectedItem("psig")
+                    RV.OPT_Loss_CvVariable.Checked = True
+                    Using Curve As New Timer With {.Interval = 200}
+                        AddHandler Curve.Tick, Sub()
+                                                   Dim C = Application.OpenForms.OfType(Of CodeBase.CurveFit_Form)().FirstOrDefault(Function(F) F.Visible)
+                                                   If C Is Nothing Then Return
+                                                   Curve.Stop()
+                                                   C.BeginInvoke(Sub()
+                                                                     Dim Points = {"20", "0", "30", "4", "40", "10", "50", "18", "60", "28"}
+                                                                     For R = 0 To Points.Length - 1
+                                                                         C.GRD_Data.StartEditing(C.GRD_Data.FrozenRows + 1 + R \ 2, 1 + R Mod 2) : C.GRD_Data.Editor.Text = Points(R) : C.GRD_Data.FinishEditing()
+                                                                     Next
+                                                                     C.BTN_Select_All.PerformClick() : C.BTN_PerformCurveFit.PerformClick() : C.BTN_OK.PerformClick()
+                                                                 End Sub)
+                                               End Sub
+                        Curve.Start()
+                        RV.BTN_Constants.PerformClick()
+                    End Using
+                    RV.BTN_OK.PerformClick()
+                End Sub, 200)
+            CodeBase.GlobalDeclarations.JctObj(2).JReliefValve.CurveFitType = CodeBase.GlobalDeclarations.eCurveFitTypes.XYinterpolated
+            Assert.Contains("Calculations complete.", RunOneSecond(Main))
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' The model ValveExitTests.RunBetweenReservoirs built and ran steady, made transient for 1 s (pipes
     ' of 4000 ft/sec, the reservoirs' pipes at their surface, water of 319000 psia bulk modulus) and
     ' run from Run Model with sectioning searched; returns the run's messages.
