@@ -940,6 +940,36 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' The liquid accumulator's run above, its pipes full all through: the first pipe's percent liquid
+    ' full reads 1 over the run, along the pipe and at its inlet (the output file holds no partially
+    ' full data, and the fraction was left at 0, an empty pipe).
+    <Fact>
+    Public Sub FullPipeReadsAsFullFromTheOutputFile()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            ValveExitTests.RunBetweenReservoirs(Of CodeBase.LiquidAccumulator_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox23,
+                                                                                 Sub(F)
+                                                                                     F.TXT_Elevation.Text = "0" : F.TXT_InitialVolume.Text = "5" : F.TXT_Elasticity.Text = "1000" : F.TXT_InitialPressure.Text = "40"
+                                                                                     F.BTN_OK.PerformClick()
+                                                                                 End Sub, 100, 100, 50)
+            Assert.Contains("Calculations complete.", RunOneSecond(Main))
+            Dim Full = CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePctLiquidFull, Points As Long, OverTheRun() As Single = Nothing, AlongThePipe() As Single = Nothing
+            With CodeBase.GlobalDeclarations.TransOutFile
+                .OpenFile()
+                .GetRangePipeWHValues(Full, 1, 0, Points, OverTheRun, 0, 1, , , , True)
+                .GetPipeWHValuesForEntirePipe(Full, 1, 0, 0, AlongThePipe)
+                Assert.Equal(1.0!, .GetSinglePipeTransWHValue(Full, 1, 0, 0, 0, , True))
+                .CloseFile()
+            End With
+            Assert.True(Points > 1)
+            Assert.All(OverTheRun.Skip(1).Concat(AlongThePipe), Sub(V) Assert.Equal(1.0!, V))
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' A gas accumulator (1 ft3 of gas, polytropic 1.2, relief at 20 psig, typed into its window) at the
     ' end of 1000 ft of pipe from a reservoir (100 ft) relieves in its transient with a finite flow at
     ' the pipe's end (with no pipe leaving it, its relief flow was divided by that side's B of 0 and
