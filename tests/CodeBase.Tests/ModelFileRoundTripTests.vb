@@ -339,6 +339,29 @@ Public Class ModelFileRoundTripTests
         End Try
     End Sub
 
+    ' A surge tank's Connector Pipe, unticked and ticked again with its Elev Change left unspecified,
+    ' stays vertical: the elevation change is its 10 ft length (it was stored as 0).
+    <Fact>
+    Public Sub SurgeTankConnectorPipeTickedAgainStaysVertical()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(24, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm = CType(SpecWindowTests.OpenJunction(New SurgeTank_Form, 1), SurgeTank_Form)
+                Frm.TXT_TankArea.Text = "10" : Frm.TXT_TankHeight.Text = "20"
+                Frm.FRM_ShortPipe.AFTCheckBox.Checked = True
+                Frm.TXT_FrictionFactor.Text = "0.02" : Frm.TXT_PipeDiameter.Text = "1" : Frm.TXT_Length.Text = "10"
+                Frm.FRM_ShortPipe.AFTCheckBox.Checked = False
+                Frm.FRM_ShortPipe.AFTCheckBox.Checked = True
+                Frm.BTN_OK.PerformClick()
+            End Using
+            Assert.Equal(10.0!, GlobalDeclarations.JctObj(1).JSurgeTank.ElevChange)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' A pump's Trimmed Impeller, ticked, takes its Ratio (Percent) as typed and keeps the Actual
     ' Diameter box it does not pick read-only (the ratio box came up read-only at 100 and the
     ' diameter box took typing).
