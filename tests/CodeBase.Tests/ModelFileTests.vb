@@ -115,6 +115,38 @@ Public Class ModelFileTests
         Main.Dispose()
     End Sub
 
+    ' File > Import EPANET Model of a network in cubic metres per hour: its source junction keeps
+    ' its flow per hour (it was labelled per day) and its pressure reducing valve comes in as a
+    ' control valve (it became a relief valve)
+    <Fact>
+    Public Sub EpanetImportKeepsFlowPerHourAndThePressureReducingValve()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Inp As String = IO.Path.Combine(IO.Path.GetTempPath(), "ModelFileTestsCMH.inp")
+        IO.File.WriteAllLines(Inp, {"[JUNCTIONS]", "2 10 5", "3 8 0", "4 8 0", "[RESERVOIRS]", "1 100",
+                                    "[PIPES]", "1 2 3 100 300 100", "2 4 1 100 300 100", "[VALVES]", "V1 3 4 300 PRV 30 0",
+                                    "[OPTIONS]", "Units CMH", "Headloss H-W",
+                                    "[COORDINATES]", "1 300 0", "2 0 0", "3 100 0", "4 200 0", "[END]"})
+        Dim Typing As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler Typing.Tick, Sub()
+                                    For Each F In Windows.Forms.Application.OpenForms.OfType(Of TransferEPA_Form).Where(Function(T) T.Visible AndAlso T.TXT_FileName.Text = "").ToList
+                                        F.TXT_FileName.Text = Inp
+                                        F.BeginInvoke(Sub() F.BTN_Import.PerformClick())
+                                    Next
+                                    ' The IDs of the valve and its pipes are not numbers: their changes are listed
+                                    For Each Info In Windows.Forms.Application.OpenForms.OfType(Of General_Info_Form).Where(Function(T) T.Visible).ToList
+                                        Info.BeginInvoke(Sub() Info.Close())
+                                    Next
+                                End Sub
+        Typing.Start()
+        GetType(MDIMain).GetMethod("tb_File_Import_EPANET_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_Import_EPANET, Nothing)})
+        Typing.Dispose()
+        Dim Jct = Function(Name As String) Enumerable.Range(1, GlobalDeclarations.MaxJctIndex).Select(Function(i) GlobalDeclarations.JctObj(i)).Single(Function(J) J.Name = Name)
+        Assert.Equal("m3/hr", Jct("2").JFlowKnown.FlowUnits)
+        Assert.Equal(JunctionTypeEnum.CONTROL_VALVE, CType(Jct("V1").JctType, JunctionTypeEnum))
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
     ' A model saved again (File > Save) in a folder whose name holds ".imp" keeps its backup beside
     ' it, named after the model (the name was cut at the folder's ".imp", so it went to the folder above).
     <Fact>
