@@ -391,8 +391,8 @@ Partial Friend Class Scenario
 					sortString(mvarTransientMessageArchiveNumber(TNum)) = inputstring
 				Loop
 
-				ReDim Preserve mvarTransientMessageArchive(mvarNumArchiveSets, Math.Max(mvarTransientMessageArchive.GetUpperBound(1), mvarTransientMessageArchiveNumber(TNum)))
-				ReDim Preserve mvarTransientMessageArchiveJctTag(mvarNumArchiveSets, Math.Max(mvarTransientMessageArchiveJctTag.GetUpperBound(1), mvarTransientMessageArchiveNumber(TNum)))
+				mvarTransientMessageArchive = ResizeArchive2D(mvarTransientMessageArchive, mvarNumArchiveSets, mvarTransientMessageArchiveNumber(TNum))
+				mvarTransientMessageArchiveJctTag = ResizeArchive2D(mvarTransientMessageArchiveJctTag, mvarNumArchiveSets, mvarTransientMessageArchiveNumber(TNum))
 
 				'Sort information into messageArchive arrays
 				Call SortSingleArrayAscendingWithStringAndIntegerData(sortDble, sortString, sortInt, mvarTransientMessageArchiveNumber(TNum))
@@ -469,8 +469,8 @@ Partial Friend Class Scenario
 			If NumInScenario <> 0 Then GoTo CantReadInput
 
 			' The sets read from the archive info keep their messages.
-			ReDim Preserve mvarTransientMessageArchive(mvarNumArchiveSets, Math.Max(mvarTransientMessageArchive.GetUpperBound(1), mvarTransientMessageArchiveNumber(mvarNumArchiveSets)))
-			ReDim Preserve mvarTransientMessageArchiveJctTag(mvarNumArchiveSets, Math.Max(mvarTransientMessageArchiveJctTag.GetUpperBound(1), mvarTransientMessageArchiveNumber(mvarNumArchiveSets)))
+			mvarTransientMessageArchive = ResizeArchive2D(mvarTransientMessageArchive, mvarNumArchiveSets, mvarTransientMessageArchiveNumber(mvarNumArchiveSets))
+			mvarTransientMessageArchiveJctTag = ResizeArchive2D(mvarTransientMessageArchiveJctTag, mvarNumArchiveSets, mvarTransientMessageArchiveNumber(mvarNumArchiveSets))
 
 			' Only the last set's messages are written (WriteScenarioArchiveTransientMessage).
 			Dim i As Integer

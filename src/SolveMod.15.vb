@@ -116,23 +116,6 @@ Partial Module SolveMod
                                             MaxValueInData = CurrentValue
                                             MinValueInData = CurrentValue
                                         Case analysisTypeEnum.analysisTypeTransientWH
-                                            ' Only when SetupOutput is True is the whole time
-                                            ' series for this junction read, and its extreme
-                                            ' found. That extreme, not the value at TimeStep,
-                                            ' decides whether a message is raised, so a breach at
-                                            ' any step is reported.
-                                            If SetupOutput = True Then
-                                                Call GetJctOutputVarsTimeRangeSingleJunction(CrntValues, numTimeSteps, ID1, Units, JctIndex, True)
-                                                Select Case MaxMin
-                                                    Case MaxMinEnum.MinFlag
-                                                        ' The minimum over numTimeSteps steps goes into
-                                                        ' MinValueInData and its time label into
-                                                        ' TimeNameMin. The integer output is not used.
-                                                        CommonNumbers.FindMaxMinLimitInArrayD(CrntValues, numTimeSteps, 0, MaxMinEnum.MinFlag, MinValueInData, DummyInt, 1, TimeNameMin, True, .Value)
-                                                    Case MaxMinEnum.MaxFlag
-                                                        CommonNumbers.FindMaxMinLimitInArrayD(CrntValues, numTimeSteps, 0, MaxMinEnum.MaxFlag, MaxValueInData, DummyInt, 1, TimeName, True, .Value)
-                                                End Select
-                                            End If
                                             ' This reads the value at TimeStep from the opened
                                             ' output file. CurrentValue drives only the grid
                                             ' colouring.
@@ -143,16 +126,24 @@ Partial Module SolveMod
                                             CurrentValue = JctArray(JctIndex)
                                             MaxValueInData = CurrentValue
                                             MinValueInData = CurrentValue
-                                            If SetupOutput = True Then
-                                                Call GetJctOutputVarsTimeRangeSingleJunction(CrntValues, numTimeSteps, ID1, Units, JctIndex, True)
-                                                Select Case MaxMin
-                                                    Case MaxMinEnum.MinFlag
-                                                        CommonNumbers.FindMaxMinLimitInArrayD(CrntValues, numTimeSteps, 0, MaxMinEnum.MinFlag, MinValueInData, DummyInt, 1, TimeNameMin, True, .Value)
-                                                    Case MaxMinEnum.MaxFlag
-                                                        CommonNumbers.FindMaxMinLimitInArrayD(CrntValues, numTimeSteps, 0, MaxMinEnum.MaxFlag, MaxValueInData, DummyInt, 1, TimeName, True, .Value)
-                                                End Select
-                                            End If
                                     End Select
+                                    ' In a transient run, only when SetupOutput is True is the whole time
+                                    ' series for this junction read, and its extreme
+                                    ' found. That extreme, not the value at TimeStep,
+                                    ' decides whether a message is raised, so a breach at
+                                    ' any step is reported.
+                                    If SetupOutput = True And (FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeTransientWH Or FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeTransientXTS) Then
+                                        Call GetJctOutputVarsTimeRangeSingleJunction(CrntValues, numTimeSteps, ID1, Units, JctIndex, True)
+                                        Select Case MaxMin
+                                            Case MaxMinEnum.MinFlag
+                                                ' The minimum over numTimeSteps steps goes into
+                                                ' MinValueInData and its time label into
+                                                ' TimeNameMin. The integer output is not used.
+                                                CommonNumbers.FindMaxMinLimitInArrayD(CrntValues, numTimeSteps, 0, MaxMinEnum.MinFlag, MinValueInData, DummyInt, 1, TimeNameMin, True, .Value)
+                                            Case MaxMinEnum.MaxFlag
+                                                CommonNumbers.FindMaxMinLimitInArrayD(CrntValues, numTimeSteps, 0, MaxMinEnum.MaxFlag, MaxValueInData, DummyInt, 1, TimeName, True, .Value)
+                                        End Select
+                                    End If
 
                                     'if a regular limit exceeded, then prt data and add to DAList
                                     LimitExceeded = False

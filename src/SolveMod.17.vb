@@ -165,23 +165,6 @@ Partial Module SolveMod
                                         TransValMax = TempNum
                                         TransValMin = TempNum
                                     Case analysisTypeEnum.analysisTypeTransientWH
-                                        If SetupOutput Then
-                                            ' Only the extreme that matches the alert direction is
-                                            ' searched, together with the time it occurs. So for a
-                                            ' min alert only TransValMin and TransTimeMin get new
-                                            ' values on this pass.
-                                            GetPumpOutputVarsTimeRangeSinglePump(ExtTimeArray, LoopEnd, pindex, Units, J, , ViscousCorrectionsExist)
-
-                                            Select Case MaxMin
-
-                                                Case MaxMinEnum.MinFlag
-                                                    FindMaxMinLimitInArrayD(ExtTimeArray, LoopEnd, 0, MaxMinEnum.MinFlag, TransValMin, TempMaxMinTime, 1, TransTimeMin, , .Value)
-
-                                                Case MaxMinEnum.MaxFlag
-                                                    FindMaxMinLimitInArrayD(ExtTimeArray, LoopEnd, 0, MaxMinEnum.MaxFlag, TransValMax, TempMaxMinTime, 1, TransTimeMax, , .Value)
-
-                                            End Select
-                                        End If
                                         ' Passing True here always reads the time-step value from
                                         ' the output file, whatever UseOutputFileOnly holds. This
                                         ' value drives the grid colouring, not the message.
@@ -192,16 +175,24 @@ Partial Module SolveMod
                                         TempNum = tempValue(1)
                                         TransValMax = TempNum
                                         TransValMin = TempNum
-                                        If SetupOutput Then
-                                            GetPumpOutputVarsTimeRangeSinglePump(ExtTimeArray, LoopEnd, pindex, Units, J, , ViscousCorrectionsExist)
-                                            Select Case MaxMin
-                                                Case MaxMinEnum.MinFlag
-                                                    FindMaxMinLimitInArrayD(ExtTimeArray, LoopEnd, 0, MaxMinEnum.MinFlag, TransValMin, TempMaxMinTime, 1, TransTimeMin, , .Value)
-                                                Case MaxMinEnum.MaxFlag
-                                                    FindMaxMinLimitInArrayD(ExtTimeArray, LoopEnd, 0, MaxMinEnum.MaxFlag, TransValMax, TempMaxMinTime, 1, TransTimeMax, , .Value)
-                                            End Select
-                                        End If
                                 End Select
+                                If SetupOutput And (FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeTransientWH Or FORMMDI.AnalysisType = analysisTypeEnum.analysisTypeTransientXTS) Then
+                                    ' Only the extreme that matches the alert direction is
+                                    ' searched, together with the time it occurs. So for a
+                                    ' min alert only TransValMin and TransTimeMin get new
+                                    ' values on this pass.
+                                    GetPumpOutputVarsTimeRangeSinglePump(ExtTimeArray, LoopEnd, pindex, Units, J, , ViscousCorrectionsExist)
+
+                                    Select Case MaxMin
+
+                                        Case MaxMinEnum.MinFlag
+                                            FindMaxMinLimitInArrayD(ExtTimeArray, LoopEnd, 0, MaxMinEnum.MinFlag, TransValMin, TempMaxMinTime, 1, TransTimeMin, , .Value)
+
+                                        Case MaxMinEnum.MaxFlag
+                                            FindMaxMinLimitInArrayD(ExtTimeArray, LoopEnd, 0, MaxMinEnum.MaxFlag, TransValMax, TempMaxMinTime, 1, TransTimeMax, , .Value)
+
+                                    End Select
+                                End If
 
 
                                 ' FoundParam tests TempNum, the value at the requested time step,
