@@ -26,13 +26,13 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 
     ' Unit families of ParameterData.PreferredUnits.
     Private Enum eParameterId
-        Pressure = 6
-        Temperature = 7
+        Pressure = UnitFamilyEnum.Pressure
+        Temperature = UnitFamilyEnum.Temperature
     End Enum
     Private Enum eParmID
-        Temperature = 7
+        Temperature = UnitFamilyEnum.Temperature
     End Enum
-    Private Const ParamIndex_Temperature As Integer = 7
+    Private Const ParamIndex_Temperature As Integer = UnitFamilyEnum.Temperature
 
     ' Independent variable of a fluid's property table (Fluid.IndependentVariableType).
     Private Enum slurrytaskIndependentVariable
