@@ -444,8 +444,8 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 	End Sub
 	
 	Private Sub SystemPropertiesForm_Fathom_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.GotFocus
-		' Focus is set only while gx is 0; incrementing it stops this on later focus events.
-		If (gx = 0) Then
+		' Focus is set only while FocusSetCount is 0; incrementing it stops this on later focus events.
+		If (FocusSetCount = 0) Then
 			Select Case GetFluidTypeFromForm
 				Case FluidUsage_None
 					With TXT_Density
@@ -460,7 +460,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
 						If .Enabled And .Visible Then .Focus()
 					End With
 			End Select
-			gx = gx + 1
+			FocusSetCount = FocusSetCount + 1
 		End If
 	End Sub
 

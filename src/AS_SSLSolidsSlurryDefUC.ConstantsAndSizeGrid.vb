@@ -117,7 +117,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
     ' SetUpCustomFluidData mode: all of the fluid's data.
     Private Const DatabaseMode As Integer = 0
     Private Const cZero As Integer = 0
-    Private gx As Integer
+    Private FocusSetCount As Integer
     Private gw As Boolean
 
     ' d50, d85 and d100 from the size grid: sizes (microns) in column 1, the amount retained (per
