@@ -311,19 +311,19 @@ Private Sub ShowSteamCalcTempLimits()
 		SYSTEMDATA.InterpolationAccuracy = GetOption(FRM_PropertyAccuracy, -1)
 
 		If IsLDBFluid() Then
-			TempMaxTemperature = RENVEVIAGetChempakPropertyPT(1, PMPa_dbl, CDbl(0), 1, ObjError, eForceNoOption, True, 1)
+			TempMaxTemperature = RENVEVIAGetChempakPropertyPT(1, PMPa_dbl, 0, 1, ObjError, eForceNoOption, True, 1)
 		Else
 			If ForPhase = eForceNoOption Then
-				TempMaxTemperature = RENVEVIAGetChempakPropertyPT(1, PMPa_dbl, CDbl(0), -1, ObjError, ForPhase, True, 1)
+				TempMaxTemperature = RENVEVIAGetChempakPropertyPT(1, PMPa_dbl, 0, -1, ObjError, ForPhase, True, 1)
 			ElseIf ForPhase = eForceBoilingLiquid Then
-				TempMaxTemperature = RENVEVIAGetChempakPropertyPT(1, PMPa_dbl, CDbl(0), 1, ObjError, ForPhase, True, 1)
+				TempMaxTemperature = RENVEVIAGetChempakPropertyPT(1, PMPa_dbl, 0, 1, ObjError, ForPhase, True, 1)
 			End If
 		End If
 
 		If ForPhase = eForceNoOption Then
-			TempMinTemperature = RENVEVIAGetChempakPropertyPT(1, PMPa_dbl, CDbl(0), 2, ObjError, ForPhase, True, 1)
+			TempMinTemperature = RENVEVIAGetChempakPropertyPT(1, PMPa_dbl, 0, 2, ObjError, ForPhase, True, 1)
 		ElseIf ForPhase = eForceBoilingLiquid Then
-			TempMinTemperature = RENVEVIAGetChempakPropertyPT(1, PMPa_dbl, CDbl(0), -1, ObjError, ForPhase, True, 1)
+			TempMinTemperature = RENVEVIAGetChempakPropertyPT(1, PMPa_dbl, 0, -1, ObjError, ForPhase, True, 1)
 		End If
 
 		If ObjError > 0 Then
