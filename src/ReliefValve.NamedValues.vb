@@ -87,9 +87,9 @@ Partial Friend Class ReliefValve
     Private Const baseareaUserDefinedPerDP As Integer = 3, baseareaUpstreamReduced As Integer = 4, baseareaDownstreamReduce As Integer = 5
     'OptimizeFlag
     Private Const OptReportOnly As Integer = 2, OptIncludeInSizing As Integer = 3, OptSized As Integer = 5
-    Private Const basUnitLength As Integer = 0, basUnitArea As Integer = 1, basUnitVelocity As Integer = 3, basUnitVolumetricFlowrate As Integer = 4
-    Private Const basUnitMassFlowrate As Integer = 5, basUnitPressure As Integer = 6, basUnitTemperature As Integer = 7, basUnitDensity As Integer = 8
-    Private Const basUnitPressureLoss As Integer = 11, basunitCV As Integer = 22, basunitKv As Integer = 22
+    Private Const basUnitLength As Integer = UnitFamilyEnum.Length, basUnitArea As Integer = 1, basUnitVelocity As Integer = UnitFamilyEnum.Velocity, basUnitVolumetricFlowrate As Integer = UnitFamilyEnum.Flow
+    Private Const basUnitMassFlowrate As Integer = UnitFamilyEnum.MassFlow, basUnitPressure As Integer = UnitFamilyEnum.Pressure, basUnitTemperature As Integer = UnitFamilyEnum.Temperature, basUnitDensity As Integer = UnitFamilyEnum.Density
+    Private Const basUnitPressureLoss As Integer = UnitFamilyEnum.DeltaPressure, basunitCV As Integer = 22, basunitKv As Integer = 22
 
     'Text of the last error caught
     Private ExceptionHandlerPlaceHolder As String
