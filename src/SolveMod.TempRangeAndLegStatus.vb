@@ -436,7 +436,7 @@ Partial Module SolveMod
         Dim LegNum As Integer
         Dim JctIndex As Integer
         Dim ThisPipe As Integer
-        Dim LeoInd As Integer
+        Dim LegAtJct As Integer
         Dim ClosedLegTag As Integer         'we know a leg is closed
         Dim JctInNextLeg As Integer
         Dim pipeIndex As Integer, NumOtherLegs As Integer
@@ -556,11 +556,11 @@ Partial Module SolveMod
                     ' With fewer legs than pipes, the junction's SolutionStatus is left as it was.
                     For J = 1 To JctObj(JctIndex).NumLegsAtJct
                         'Get leg numbers and store
-                        LeoInd = JctObj(JctIndex).LegsAtJct(J)
-                        ' This test reads the type of LeoInd. Any other leg here that is not
+                        LegAtJct = JctObj(JctIndex).LegsAtJct(J)
+                        ' This test reads the type of LegAtJct. Any other leg here that is not
                         ' closed gives status 0. When all other legs are closed, the junction
                         ' gets ClosedLegTag.
-                        If LegNum <> LeoInd And Not SolverLegObj(LeoInd).LegType = SolverLegObject.legtypeEnum.legtypeClosed Then
+                        If LegNum <> LegAtJct And Not SolverLegObj(LegAtJct).LegType = SolverLegObject.legtypeEnum.legtypeClosed Then
                             TerminateLoop = 0
                             Exit For 'out of leg cycling loop, leg connected to open leg
                         End If
