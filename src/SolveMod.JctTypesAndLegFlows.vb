@@ -190,7 +190,7 @@ Partial Module SolveMod
 
         Dim I, J, K, PipeLeg, In_outleg As Integer
         Dim Direction As Integer
-        Dim FItjonClosed As Boolean
+        Dim JctClosesBalance As Boolean
         Dim [Continue] As Integer
         Dim NumberJetsOnDependentSide As Integer
         Dim NumberPumpsOnDependentSide As Integer
@@ -213,40 +213,40 @@ Partial Module SolveMod
                         ' Starts by assuming the junction at this end closes the balance; the
                         ' cases below rule out ends whose flow split is not fixed by the other
                         ' legs.
-                        FItjonClosed = True
+                        JctClosesBalance = True
                         With JctObj(PipeLeg)
                             If .JctType = jcttypeEnum.jcttypeSpray AndAlso SprayJctIsOpen(PipeLeg) Then
-                                FItjonClosed = False
+                                JctClosesBalance = False
                             ElseIf .JctType = jcttypeEnum.jcttypeActuator Then
                                 ' Exit For leaves the J loop, so an actuator at the first end also
                                 ' skips the second end of this leg.
                                 Exit For
                             ElseIf .JctType = jcttypeEnum.jcttypeFLO And .NumberOfPipes > 1 And .SystemCurveIsFixedFlow = False Then
-                                FItjonClosed = False  'do not apply to FLO with more than one pipe
+                                JctClosesBalance = False  'do not apply to FLO with more than one pipe
                             ElseIf .JctType = jcttypeEnum.jcttypeConstPressure And .NumberOfPipes > 1 Then
-                                FItjonClosed = False
+                                JctClosesBalance = False
                             ElseIf .JctType = jcttypeEnum.jcttypeConstGageCounterPress And .IsReferencePressure = True And JctObj(PipeLeg).NumberOfPipes > 1 Then
-                                FItjonClosed = False
+                                JctClosesBalance = False
                             ElseIf .JctType = jcttypeEnum.jcttypeGCVRef And .IsReferencePressure = True And JctObj(PipeLeg).NumberOfPipes > 1 Then
-                                FItjonClosed = False
+                                JctClosesBalance = False
                             ElseIf .JctType = jcttypeEnum.jcttypeCV And .IsReferencePressure = True And JctObj(PipeLeg).NumberOfPipes > 1 Then
-                                FItjonClosed = False
+                                JctClosesBalance = False
                             ElseIf .JctType = jcttypeEnum.jcttypeJetpump Then
                                 ' As with actuators, a jet pump at the first end skips the second
                                 ' end of this leg.
                                 Exit For
                             ElseIf JctIsControlDischargePressurePump(PipeLeg) Or JctIsControlSuctionPressurePump(PipeLeg) Then
-                                FItjonClosed = False
+                                JctClosesBalance = False
                             ElseIf .JctType = jcttypeEnum.jcttypeCheckValve And .SpecialConditionSolver = 0 Then
-                                FItjonClosed = False
+                                JctClosesBalance = False
                             ElseIf (.JctType = jcttypeEnum.jcttypeReliefValve And Is_Exit_Type(PipeLeg)) Or (.JctType = jcttypeEnum.jcttypeReliefValve AndAlso .JReliefValve.ValveType = RVPilotEnum.rvpilotBackPressureRelief AndAlso JctObj(PipeLeg).JReliefValve.Balanced AndAlso .JReliefValve.ValveState = RVPilotEnum.rvpilotClosed) Then 'Don't apply to exit-type RVs (no if open, closed if closed at all) Always want open for the problem even if closed now since pressure is still 0.0 (See Bug 22730 where this appeared to be a problem)
-                                FItjonClosed = False
+                                JctClosesBalance = False
                             ElseIf .JctType = jcttypeEnum.jcttypeVesselBurst Then
-                                FItjonClosed = False  'Do not apply to burst vessel either
+                                JctClosesBalance = False  'Do not apply to burst vessel either
                             End If
                         End With
 
-                        If FItjonClosed Then
+                        If JctClosesBalance Then
 
                             NumberJetsOnDependentSide = 0
                             NumberPumpsOnDependentSide = 0
