@@ -49,9 +49,9 @@ Partial Module SolveMod
         Dim TimeRecNum As Integer
         Dim TimeRng(1) As Double
         Dim DANumTimeSteps As Integer
-        Dim InutString As String
-        Dim OututString As String
-        Dim InleString As String
+        Dim NoSuffix As String
+        Dim OutletSuffix As String
+        Dim InletSuffix As String
         Dim SlurryOutputParam As SlurryOutputEnum
         Dim TimeRngSetup As Boolean
         Dim TransMinMaxFound As Boolean
@@ -63,9 +63,9 @@ Partial Module SolveMod
         Dim FoundPipeWithScreen As Boolean
 
         ' The leading space lets the suffix be appended directly to the pipe name.
-        InleString = " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Inlet", "", "", "", "", "", "")
-        OututString = " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Outlet", "", "", "", "", "", "")
-        InutString = ""
+        InletSuffix = " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Inlet", "", "", "", "", "", "")
+        OutletSuffix = " " & LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Outlet", "", "", "", "", "", "")
+        NoSuffix = ""
         TimeRngSetup = True
         FoundPipeWithScreen = False
         NumPipes = MaxPipeIndex
@@ -134,11 +134,11 @@ Partial Module SolveMod
                             ' Any other row gets no suffix.
                             Select Case TransMinMaxRow
                                 Case 1
-                                    DAMsgLine1 = InleString
+                                    DAMsgLine1 = InletSuffix
                                 Case 2
-                                    DAMsgLine1 = OututString
+                                    DAMsgLine1 = OutletSuffix
                                 Case Else
-                                    DAMsgLine1 = InutString
+                                    DAMsgLine1 = NoSuffix
                             End Select
                             ' NumParams 0 means this dimension has no output parameter. A negative
                             ' NumParams selects the slurry output whose ID is its absolute value.
