@@ -764,7 +764,7 @@ Partial Module SolveMod
         Dim VEL As Single
         Dim SL As Single
         Dim D As Single
-        Dim TargetOreis As Single = 0.0001
+        Dim ConvergenceTolerance As Single = 0.0001
 
         ' Zero flow returns 1 instead of dividing by zero velocity.
         If mdot = 0 Then
@@ -790,7 +790,7 @@ Partial Module SolveMod
             TempCleq = 0
             ' The iteration starts at 10 with the previous value 0, so at least one pass runs. It
             ' stops after a relative change below 1E-4 or after 100 passes.
-            Do Until (Math.Abs((TempD - TempCleq) / TempD) < TargetOreis) Or TempN > 100
+            Do Until (Math.Abs((TempD - TempCleq) / TempD) < ConvergenceTolerance) Or TempN > 100
                 TempCleq = TempD
                 MillerVariables = DEF5280 * D ^ 3 * TempD / GGC ^ 2
                 MillerVariables = CommonNumbers.log10(MillerVariables) + 4.35
