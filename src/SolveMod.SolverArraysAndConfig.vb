@@ -537,7 +537,7 @@ Err_Renamed:
         Call FindToppingJcts()
 
         Dim dwa, pa As Integer
-        Dim QQQ As Integer
+        Dim JctInLeg As Integer
         Dim pres_JContinuityConst As Double
         Dim PumpDPValue As Double
         For dwa = 1 To NumToppingJcts
@@ -587,18 +587,18 @@ Err_Renamed:
 
                 If SolverLegObj(LegIndex).IsAPumpInLeg Then
                     With SolverLegObj(LegIndex)
-                        For QQQ = 1 To .NumJcts - 1
+                        For JctInLeg = 1 To .NumJcts - 1
 
 
-                            If JctObj(.JctIndex(QQQ)).JctType = JunctionEnum.Pump Then
-                                If Not JctIsFlowPump(.JctIndex(QQQ)) Then
+                            If JctObj(.JctIndex(JctInLeg)).JctType = JunctionEnum.Pump Then
+                                If Not JctIsFlowPump(.JctIndex(JctInLeg)) Then
                                     'skip flow pumps
-                                    If JctObj(.JctIndex(QQQ)).JPump.PumpCategory = SolverMathLib.IdealPumpModels.PumpAsTurbine Then
+                                    If JctObj(.JctIndex(JctInLeg)).JPump.PumpCategory = SolverMathLib.IdealPumpModels.PumpAsTurbine Then
                                         ' Non-flow pumps contribute their pressure rise at zero
                                         ' flow; a pump used as a turbine uses its own DP function.
-                                        PumpDPValue = PumpAsTurbineDP(.JctIndex(QQQ), 0.0#, -1, False)
+                                        PumpDPValue = PumpAsTurbineDP(.JctIndex(JctInLeg), 0.0#, -1, False)
                                     Else
-                                        PumpDPValue = PumpDP(.JctIndex(QQQ), 0.0#, False, False, -1, False, False)
+                                        PumpDPValue = PumpDP(.JctIndex(JctInLeg), 0.0#, False, False, -1, False, False)
                                     End If
                                     pres_JContinuityConst += PumpDPValue
                                 End If
