@@ -228,8 +228,7 @@ Partial Module SolveMod
                                 If .LossType = Spray.LossTypeEnum.cgModified Then
                                     C_Orifice = .CdASolver
                                 ElseIf .LossType = Spray.LossTypeEnum.cgEvolvingClarks Then
-                                    Dim TheKFireSolver As Double = .KFireSolver
-                                    C_Orifice = CSng(TheKFireSolver * CommonNumbers.Sqrt(0.006731509123029702) * .KFireFactor)
+                                    C_Orifice = CSng(.KFireSolver * CommonNumbers.Sqrt(0.006731509123029702) * .KFireFactor)
                                 End If
                                 ' The orifice constant is scaled by SpargerHolesSolver after
                                 ' either loss type sets it.
