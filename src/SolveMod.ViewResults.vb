@@ -623,7 +623,7 @@ SetUpOutputFailed:
                                 AccHeadItem.PipeTag = -3
                                 ' For the -3 entry this slot holds the junction index rather than
                                 ' a head, for use in the message.
-                                AccHeadItem.PDAccHead = CInt(NextJctIndex)
+                                AccHeadItem.PDAccHead = NextJctIndex
                                 Pump.PDAccHeadPipeList.Add(PipeCount, AccHeadItem)
                                 ' The total becomes the error flag value, so earlier per-pipe
                                 ' heads are no longer summed in it.
