@@ -125,7 +125,7 @@ Partial Module SolveMod
                                     ' is set here, the remaining dimensions of this parameter add
                                     ' no message and no highlight, unless the downstream junction
                                     ' type is 2.
-                                    If Not (JctObj(PipeObj(i).DownstreamJctIndex).JctType = 2) Then
+                                    If Not (JctObj(PipeObj(i).DownstreamJctIndex).JctType = JunctionCommon.JctTypeEnum.jctTank) Then
                                         FoundDASetup = True
                                     End If
                             End Select
