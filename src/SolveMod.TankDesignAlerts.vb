@@ -347,7 +347,7 @@ Partial Module SolveMod
         Dim JctArea As Single
 
         ' Junctions of type 2 always return zero without looking at their pipes.
-        If JctObj(JctIndex).JctType = 2 Then
+        If JctObj(JctIndex).JctType = JunctionCommon.JctTypeEnum.jctTank Then
             AvgJctDynPress = 0.0!
             Exit Function
         End If
@@ -553,7 +553,7 @@ Partial Module SolveMod
 
                         Case Else
                             ' A type 9 junction in the inadequate state gets no equation.
-                            If .JctType = 9 And JctObj(jct).GetJctState = jctstatusEnum.jctstatusInadequate Then Continue For
+                            If .JctType = JunctionCommon.JctTypeEnum.jctControlValve And JctObj(jct).GetJctState = jctstatusEnum.jctstatusInadequate Then Continue For
 
                             Dim UseEqn As Boolean = False
                             ' Only a junction touching at least one variable leg gets an
