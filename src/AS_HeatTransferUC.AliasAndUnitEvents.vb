@@ -166,9 +166,9 @@ Partial Friend Class AS_HeatTransferUC
             RemoveFluid()
 
             'Remove button behavior
-            If TVW_ProjectFluids.Nodes.Count = 0 And (GetFluidTypeFromForm() = conMethod2 Or GetFluidTypeFromForm() = cnstFluidTypePipe) Then
+            If TVW_ProjectFluids.Nodes.Count = 0 And (GetFluidTypeFromForm() = FluidTypeChempak Or GetFluidTypeFromForm() = FluidTypeRefProp) Then
                 ' Creating a mixture is allowed only when no project fluids remain and the type is
-                ' conMethod2 or cnstFluidTypePipe.
+                ' Chempak or RefProp.
                 BTN_CreateMixture.Enabled = True
             Else
                 BTN_CreateMixture.Enabled = False
@@ -178,7 +178,7 @@ Partial Friend Class AS_HeatTransferUC
             ' Add is re-enabled only for these four types; other types keep their current Add
             ' state.
             Select Case GetFluidTypeFromForm()
-                Case cmbEquilibriumGas_AFT, cmbPureFluid_AFT, cmbMixture_AFT, cmbSlurry_AFT
+                Case FluidTypeASMESteam, FluidTypeChempak, FluidTypeChempakMixture, FluidTypeAFTStandard
                     BTN_Add.Enabled = True
             End Select
             CommonControls.EnableControlsInContainer(Nothing, FRM_Constant, Nothing, Nothing, True)
@@ -365,7 +365,7 @@ Partial Friend Class AS_HeatTransferUC
                         End If
                     End With
 
-                Case cmbSlurry_AFT
+                Case FluidTypeAFTStandard
                     With TXT_Temperature
                         If .Enabled And .Visible Then
                             .Focus()
@@ -457,9 +457,9 @@ Partial Friend Class AS_HeatTransferUC
 
 
                 Select Case GetFluidTypeFromForm()
-                    ' For a slurry only the temperature is an input; pressure is given the
-                    ' read-only look.
-                    Case cmbSlurry_AFT
+                    ' For an AFT standard fluid only the temperature is an input; pressure is
+                    ' given the read-only look.
+                    Case FluidTypeAFTStandard
                         TXT_Temperature.BackColor = highlightcolor
                         TXT_Pressure.BackColor = Me.BackColor
                     Case 2, 3, 4, 6, 7

@@ -5,10 +5,10 @@ Option Explicit On
 Partial Friend Class AS_HeatTransferUC
 
     ' Fluid types as GetFluidTypeFromForm returns them (FluidTypeEnum numbers).
-    Private Const cnstFluidTypeProjectDefault As Integer = FluidTypeEnum.Unspecified, cmbSlurry_AFT As Integer = FluidTypeEnum.AFTStandard
-    Private Const cmbPureFluid_AFT As Integer = FluidTypeEnum.FLUID_TYPE_CHEMPAK, cmbMixture_AFT As Integer = FluidTypeEnum.fluidtypeChempakMixture
-    Private Const cmbEquilibriumGas_AFT As Integer = FluidTypeEnum.FLUID_TYPE_ASME
-    Private Const conMethod2 As Integer = FluidTypeEnum.FLUID_TYPE_CHEMPAK, cnstFluidTypePipe As Integer = FluidTypeEnum.FLUID_TYPE_REFPROP_PURE
+    Private Const cnstFluidTypeProjectDefault As Integer = FluidTypeEnum.Unspecified, FluidTypeAFTStandard As Integer = FluidTypeEnum.AFTStandard
+    Private Const FluidTypeChempak As Integer = FluidTypeEnum.FLUID_TYPE_CHEMPAK, FluidTypeChempakMixture As Integer = FluidTypeEnum.fluidtypeChempakMixture
+    Private Const FluidTypeASMESteam As Integer = FluidTypeEnum.FLUID_TYPE_ASME
+    Private Const FluidTypeRefProp As Integer = FluidTypeEnum.FLUID_TYPE_REFPROP_PURE
     Private Enum FluidFormulationBasis
         fluidBasisHC = FluidTypeEnum.FLUID_TYPE_CHEMPAK
     End Enum
