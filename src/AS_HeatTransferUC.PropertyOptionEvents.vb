@@ -95,7 +95,7 @@ Partial Class AS_HeatTransferUC
             LBL_TempRange.Visible = False
             BTN_Search.Visible = False
 
-            FRM_MixFractionBasis.Left = CInt(165)
+            FRM_MixFractionBasis.Left = 165
             FRM_PropertyAccuracy.Visible = True
             FRM_PropertyAccuracy.Enabled = True
             FRM_MixFractionBasis.Visible = True
