@@ -26,7 +26,7 @@ Partial Friend Class Tank_Form
             Dim vs As String
             ' Late-bound Name lookup, allowed by Option Strict Off. When the button is the sender,
             ' the box is forced on first so the same confirmation path runs.
-            If CType(sender, Object).name = BTN_MakePipesSame.Name Then
+            If sender.Name = BTN_MakePipesSame.Name Then
                 CHK_SamePipeElev.Checked = True
             End If
             ' The warning only appears when values would actually be lost: the box is on and the
