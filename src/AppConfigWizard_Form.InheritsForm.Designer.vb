@@ -1,4 +1,0 @@
-Partial Class AppConfigWizard_Form
-    Inherits System.Windows.Forms.Form
-
-End Class
