@@ -41,10 +41,10 @@ Partial Friend Class Pipe_Cls
     End Class
     ' Roughness types whose friction is given outright (explicit friction factor, resistance): the
     ' transient keeps the steady friction for them.
-    Private Const frictionSolve As Integer = 4
-    Private Const frictionPlot As Integer = 10
+    Private Const frictionSolve As Integer = HydDataManager.RoughGrpEnum.FriFact
+    Private Const frictionPlot As Integer = HydDataManager.RoughGrpEnum.Resistance
     ' Roughness type 1, relative roughness, listed with the roughness units.
-    Private Const aftPrevLength As Integer = 1
+    Private Const aftPrevLength As Integer = HydDataManager.RoughGrpEnum.RelRough
 
     ' Pipe design-alert parameters (pipe output parameter numbers).
     Friend Class WH
@@ -136,7 +136,7 @@ Partial Friend Class Pipe_Cls
     Private Const Pipe_DP_FrictionTotalFeet As Double = 1
 
     ' The non-Newtonian scale-up viscosity model and the system fluid (ProjectFluid is 1-based).
-    Private Const ACCEL_SL As Integer = 6
+    Private Const ACCEL_SL As Integer = viscModelConsts.viscNonNewtonianSlurryModel
     Private Const Mod_HR As Integer = 1
     Private Const viscNonNewtonianSlurryModel As Integer = viscModelConsts.viscNonNewtonianSlurryModel
 
