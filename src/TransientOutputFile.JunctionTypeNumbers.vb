@@ -5,22 +5,22 @@ Option Explicit On
 Partial Friend Class TransientOutputFile
 
     Friend Enum ValueTypeEnum
-        TypeBranch = 1
-        TypeTank = 2
-        TypeTankVented = 2
-        TypeValve = 8
-        TypeControlValve = 9
-        TypeCheckValve = 10
-        TypeOrifice = 12
-        TypeSpray = 16
-        TypePump = 17
-        TypeRelief = 21
-        TypeGasAccumulator = 22
-        TypeLiquidAccumulator = 23
-        TypeSurgeTank = 24
-        TypeAirValve = 25
-        TypeWeir = 28
-        TypeTurbine = 29
+        TypeBranch = JunctionTypeEnum.BRANCH
+        TypeTank = JunctionTypeEnum.TANK
+        TypeTankVented = JunctionTypeEnum.TANK
+        TypeValve = JunctionTypeEnum.VALVE
+        TypeControlValve = JunctionTypeEnum.CONTROL_VALVE
+        TypeCheckValve = JunctionTypeEnum.CHECK_VALVE
+        TypeOrifice = JunctionTypeEnum.ORIFICE
+        TypeSpray = JunctionTypeEnum.SPRAY
+        TypePump = JunctionTypeEnum.PUMP
+        TypeRelief = JunctionTypeEnum.RELIEF_VALVE
+        TypeGasAccumulator = JunctionTypeEnum.GAS_ACCUMULATOR
+        TypeLiquidAccumulator = JunctionTypeEnum.LIQUID_ACCUMULATOR
+        TypeSurgeTank = JunctionTypeEnum.SURGE_TANK
+        TypeAirValve = JunctionTypeEnum.AIR_VALVE
+        TypeWeir = JunctionTypeEnum.WEIR
+        TypeTurbine = JunctionTypeEnum.TURBINE
     End Enum
 
     ''' <summary>The junction type number of a short type name ("Pump", "RV", "CO" ...); 0 for a name not known.</summary>
