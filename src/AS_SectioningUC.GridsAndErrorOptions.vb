@@ -173,7 +173,7 @@ Partial Friend Class AS_SectioningUC
                 ' Connector pipes keep a modified wavespeed of 0 here, but their row shows N/A
                 ' instead of B.
                 m(p) = ModifiedWavespeed(p) / PipeObj(p).Area(diaChangeEnum.diaSolverReduced)
-                Slug(p) = m(p) * 0.0002158399718807119
+                Slug(p) = m(p) * pCon
                 slugMassLbm(p) = (Slug(p) * ConvertPressure(1, "psia", ComponentData.ParameterData.PreferredUnits(12), -1) / GetConversionFactor(5, "lbm/sec", ComponentData.ParameterData.PreferredUnits(5)))
 
             Next p
