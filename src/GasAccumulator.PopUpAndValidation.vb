@@ -442,7 +442,7 @@ Partial Friend Class GasAccumulator
         ' Fields are copied only when the other junction's JctType is 22; for any other type this
         ' accumulator is left unchanged. The multi-run parameter list is not copied, so this
         ' accumulator keeps its own selections.
-        If OtherJct.JctType = 22 Then
+        If OtherJct.JctType = JunctionType.GasAccumulator Then
 
             With OtherJct.JGasAccumulator
 
