@@ -665,7 +665,7 @@ Partial Module SolverTransient_Mod
                         ' the surface pressure.
                         If Pctrl - ElevationOut + .JTank.PipeDepthFt(k, -1) > 0 Then
                             'beginning elevation - depth + head of water above = delta head or addition of pressure
-                            z = (Pctrl - ElevationOut + .JTank.PipeDepthFt(k, -1)) * .JTank.TankDensity * G * 0.0002158399718807119 + .JTank.SurfacePressureSolver
+                            z = (Pctrl - ElevationOut + .JTank.PipeDepthFt(k, -1)) * .JTank.TankDensity * G * pCon + .JTank.SurfacePressureSolver
                         Else
                             z = .JTank.SurfacePressureSolver
                         End If
