@@ -530,7 +530,7 @@ Partial Module SolverTransient_Mod
         With JctObj(JctIndex)
 
             ' Only junction type 10 is handled. Any other type returns with ValveCv unchanged.
-            If .JctType <> 10 Then
+            If .JctType <> ENumJuncTypes.CheckValve Then
                 Exit Sub
             End If
 
