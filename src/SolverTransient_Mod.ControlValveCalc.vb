@@ -34,7 +34,7 @@ Partial Module SolverTransient_Mod
                         ' With variable gravity, a pressure setpoint is converted using the
                         ' junction's density and elevation, plus the ambient pressure there.
                         ' Elevation index 2 is used for an inlet valve and 1 for an outlet valve.
-                        ControlPressure = (.PressureControlSolver - JctObj(jct).JctElevation(2)) * JctObj(jct).rho * G * 0.0002158399718807119 + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(2), 0)
+                        ControlPressure = (.PressureControlSolver - JctObj(jct).JctElevation(2)) * JctObj(jct).rho * G * pCon + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(2), 0)
                     Else
                         ' The setpoint is raised by StaticMultiplier times the square of the
                         ' previous step's flow. Example: multiplier 0.01 and LastFlow 20 add 4.
@@ -42,7 +42,7 @@ Partial Module SolverTransient_Mod
                     End If
                 Case ValveTypes.Outlet
                     If (SystemData.VariableGExists And .ControlType = cvControlTypes.cvControlPressure) Then
-                        ControlPressure = (.PressureControlSolver - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * G * 0.0002158399718807119 + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(1), 0)
+                        ControlPressure = (.PressureControlSolver - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * G * pCon + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(1), 0)
                     Else
                         ControlPressure = GetControlParameterValue(jct, CurrentTime, .PressureControlSolver, -1, .ControlType, False, False, False, 1, 0) + .StaticMultiplier * .LastFlow ^ 2
                     End If
