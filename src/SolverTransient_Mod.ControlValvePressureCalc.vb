@@ -78,18 +78,18 @@ Partial Module SolverTransient_Mod
 			If cv_control.OverrideState = cvoverrideStateEnum.cvoverrideStateOverrideActive Then
 				If cv_control.OverrideFunction = cvoverrideFunctionEnum.cvoverrideFunctionHighOutletPressure Then
 					'control variable is elevation. Calculate the new pressure.
-					ControlVariableValue = (cv_control.OverrideControlSolver - JctObj(jct).JctElevation(2)) * JctObj(jct).rho * G * 0.0002158399718807119 + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(2), 0)
+					ControlVariableValue = (cv_control.OverrideControlSolver - JctObj(jct).JctElevation(2)) * JctObj(jct).rho * G * pCon + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(2), 0)
 				ElseIf cv_control.OverrideFunction = cvoverrideFunctionEnum.cvoverrideFunctionLowInletPressure Then
 					'control variable is elevation. Calculate the new pressure.
-					ControlVariableValue = (cv_control.OverrideControlSolver - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * G * 0.0002158399718807119 + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(1), 0)
+					ControlVariableValue = (cv_control.OverrideControlSolver - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * G * pCon + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(1), 0)
 				End If
 			Else
 				If ValveType = 0 Then
 					'control variable is elevation
-					ControlVariableValue = (cv_control.PressureControlSolver - JctObj(jct).JctElevation(2)) * JctObj(jct).rho * G * 0.0002158399718807119 + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(2), 0)
+					ControlVariableValue = (cv_control.PressureControlSolver - JctObj(jct).JctElevation(2)) * JctObj(jct).rho * G * pCon + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(2), 0)
 				ElseIf ValveType = 1 Then
 					'control variable is elevation
-					ControlVariableValue = (cv_control.PressureControlSolver - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * G * 0.0002158399718807119 + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(1), 0)
+					ControlVariableValue = (cv_control.PressureControlSolver - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * G * pCon + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(1), 0)
 				End If
 			End If
 		End If
