@@ -420,7 +420,7 @@ Partial Module SolverTransient_Mod
             ' The orifice relation gives Q·|Q| = c1·(PB1 − Q − ExitPressure·Pc1), using
             ' JctPressure = (PB1 − Q)/Pc1. For forward flow this is Q² + c1·Q +
             ' c1·(ExitPressure·Pc1 − PB1) = 0. Reverse flow sets the Q² coefficient to −1.
-            c1 = 2 * Pow(CdA, 2) * JctObj(jct).rho / Pc1 / 0.0002158399718807119
+            c1 = 2 * Pow(CdA, 2) * JctObj(jct).rho / Pc1 / pCon
             coef(2) = 1
             coef(1) = c1
             coef(0) = c1 * (ExitPressure * Pc1 - PB1)
@@ -735,15 +735,15 @@ err_:
                         Case IntSecNum = 0
                             VelUp = 0
                             VelDn = .FlowDnSecNew(SectionNum) / .Area(diaChangeEnum.diaSolverReduced) / .rho
-                            TotalCurrentEnergy = TotalCurrentEnergy + .PStagSecNew(SectionNum) * temparea / 2.0 / 0.0002158399718807119
+                            TotalCurrentEnergy = TotalCurrentEnergy + .PStagSecNew(SectionNum) * temparea / 2.0 / pCon
                         Case IntSecNum = .NSections
                             VelUp = .FlowUpSecNew(SectionNum) / .Area(diaChangeEnum.diaSolverReduced) / .rho
                             VelDn = 0
-                            TotalCurrentEnergy = TotalCurrentEnergy + .PStagSecNew(SectionNum) * temparea / 2.0 / 0.0002158399718807119
+                            TotalCurrentEnergy = TotalCurrentEnergy + .PStagSecNew(SectionNum) * temparea / 2.0 / pCon
                         Case Else
                             VelUp = .FlowUpSecNew(SectionNum) / .Area(diaChangeEnum.diaSolverReduced) / .rho
                             VelDn = .FlowDnSecNew(SectionNum) / .Area(diaChangeEnum.diaSolverReduced) / .rho
-                            TotalCurrentEnergy = TotalCurrentEnergy + .PStagSecNew(SectionNum) * temparea / 0.0002158399718807119
+                            TotalCurrentEnergy = TotalCurrentEnergy + .PStagSecNew(SectionNum) * temparea / pCon
                     End Select
                     KineticEnergy = KineticEnergy + 0.5 * .rho * temparea / 2.0 * _
                         (VelUp ^ 2 + VelDn ^ 2)
@@ -762,15 +762,15 @@ err_:
                         Case 0
                             VelUp = 0
                             VelDn = .FlowDnSecNew(SectionNum) / .Area(diaChangeEnum.diaSolverReduced) / .rho
-                            TotalLiftzPressureEnergy = TotalLiftzPressureEnergy + .PStagSecNew(SectionNum) * temparea / 2.0 / 0.0002158399718807119
+                            TotalLiftzPressureEnergy = TotalLiftzPressureEnergy + .PStagSecNew(SectionNum) * temparea / 2.0 / pCon
                         Case .NSections
                             VelUp = .FlowUpSecNew(SectionNum) / .Area(diaChangeEnum.diaSolverReduced) / .rho
                             VelDn = 0
-                            TotalLiftzPressureEnergy = TotalLiftzPressureEnergy + .PStagSecNew(SectionNum) * temparea / 2.0 / 0.0002158399718807119
+                            TotalLiftzPressureEnergy = TotalLiftzPressureEnergy + .PStagSecNew(SectionNum) * temparea / 2.0 / pCon
                         Case Else
                             VelUp = .FlowUpSecNew(SectionNum) / .Area(diaChangeEnum.diaSolverReduced) / .rho
                             VelDn = .FlowDnSecNew(SectionNum) / .Area(diaChangeEnum.diaSolverReduced) / .rho
-                            TotalLiftzPressureEnergy = TotalLiftzPressureEnergy + .PStagSecNew(SectionNum) * temparea / 0.0002158399718807119
+                            TotalLiftzPressureEnergy = TotalLiftzPressureEnergy + .PStagSecNew(SectionNum) * temparea / pCon
                     End Select
                     LiftzEnergy = LiftzEnergy + 0.5 * .rho * temparea / 2.0 * _
                         (VelUp ^ 2 + VelDn ^ 2)
