@@ -50,7 +50,7 @@ Partial Module SolverTransient_Mod
             If JctObj(jct).JTank.UseTankVolumeData = False Then
                 ' Constant tank area, so the level change per unit flow over one step is a fixed
                 ' coefficient.
-                Cda = (G * DeltaTime) / (2 * a) * 0.0002158399718807119
+                Cda = (G * DeltaTime) / (2 * a) * pCon
             Else
                 ' With a volume table, Cda is the slope found by draining one step at the last
                 ' flow and reading back the level.
@@ -60,12 +60,12 @@ Partial Module SolverTransient_Mod
                 If LastQj = 0 Then
                     Cda = 0.0#
                 Else
-                    Cda = G * (Ht0 - Ht) * 0.0002158399718807119 / LastQj
+                    Cda = G * (Ht0 - Ht) * pCon / LastQj
                 End If
             End If
             ' Collects every known term of the tank equation: pipe intercept, surface pressure,
             ' hydrostatic head of the current level and the previous flow's share.
-            Cd2gA = Kj / Bj - JP - Rho_UR * G * Ht0 * 0.0002158399718807119 + LastQj * Cda
+            Cd2gA = Kj / Bj - JP - Rho_UR * G * Ht0 * pCon + LastQj * Cda
             DtHR = -(Cda + (1 / Bj))
             If VaporExistsAtJct(jct, 0, False) = False Then
 Branch1:
@@ -181,8 +181,8 @@ Branch1:
             ' A small floor keeps D_GJ and F_j finite when the table gives no area.
             If Area <= 0.0# Then Area = 0.0001
         End If
-        D_GJ = G * DeltaTime * 0.0002158399718807119 / Area
-        E_j = 2 * ObjJct.rho * G * 0.0002158399718807119 * Ht0J
+        D_GJ = G * DeltaTime * pCon / Area
+        E_j = 2 * ObjJct.rho * G * pCon * Ht0J
         F_j = DeltaTime / (2 * ObjJct.rho * Area)
         ''Solve weir flow equation
         IterMaxJC = 100
@@ -240,7 +240,7 @@ Branch1:
             .UpstreamTankMassAccRate = NewUpTankMassFlowSum
             .WeirMassFlow = QWeir
         End With
-        JctObj(jct).TransientJctPressure = JctObj(jct).JWeir.SurfacePressureSolver + JctObj(jct).rho * G * 0.0002158399718807119 * HtJ
+        JctObj(jct).TransientJctPressure = JctObj(jct).JWeir.SurfacePressureSolver + JctObj(jct).rho * G * pCon * HtJ
         UpdateData_KnownPressure(jct, JctObj(jct).TransientJctPressure, False, pj, False, False, False, 0, 0, 0, 0)
 
         '----------------------------------------    along downstream direction
@@ -263,8 +263,8 @@ Branch1:
                 Area = ObjJct.JWeir.DownstreamAreaData.GetInterpolatedValueSolverUnits(Ht0J, 1, AllowExtrapolation, 0, False, False, False)
                 If Area <= 0.0# Then Area = 0.0001
             End If
-            D_GJ = G * DeltaTime * 0.0002158399718807119 / (2.0# * Area)
-            E_j = ObjJct.rho * G * 0.0002158399718807119 * Ht0J
+            D_GJ = G * DeltaTime * pCon / (2.0# * Area)
+            E_j = ObjJct.rho * G * pCon * Ht0J
             F_j = DeltaTime / (2 * ObjJct.rho * Area)
             ' The weir flow is already fixed by the upstream solve, so the downstream tank
             ' equation is linear and is solved directly.
@@ -277,7 +277,7 @@ Branch1:
                 End If
                 .DownstreamTankMassAccRate = NewDownTankMassFlowSum
             End With
-            P0THtJ = JctObj(jct).JWeir.SurfacePressureSolver + JctObj(jct).rho * G * 0.0002158399718807119 * JctObj(jct).JWeir.LiquidDownHeightFt
+            P0THtJ = JctObj(jct).JWeir.SurfacePressureSolver + JctObj(jct).rho * G * pCon * JctObj(jct).JWeir.LiquidDownHeightFt
             UpdateData_KnownPressure(jct, P0THtJ, False, pj, False, False, False, 0, 0, 0, 0)
         End If
 
