@@ -68,7 +68,7 @@ Partial Module SolverTransient_Mod
 #End Region
 
         Select Case GlobalDeclarations.JctObj(jct).JctType
-            Case 22
+            Case ENumJuncTypes.GasAccumulator
                 With GlobalDeclarations.JctObj(jct).JGasAccumulator
                     OldGasVolume = .GasVolumeFt3
                     Jct_Pressure_Gas = .PressureGas
@@ -96,7 +96,7 @@ Partial Module SolverTransient_Mod
                     Cd_Out = .Cd_Out
                     OrificeArea = .OrificeAreaFt2
                 End With
-            Case 24
+            Case ENumJuncTypes.SurgeTank
                 With GlobalDeclarations.JctObj(jct).JSurgeTank
                     Jct_Pressure_Gas = .PressureGas
                     Polytropic = .Polytropic
@@ -135,7 +135,7 @@ Partial Module SolverTransient_Mod
         ' skips the iteration and forces the relief branch.
         MinimumGasVolume = 0.0F
 
-        If GlobalDeclarations.JctObj(jct).JctType = 22 Then
+        If GlobalDeclarations.JctObj(jct).JctType = ENumJuncTypes.GasAccumulator Then
             With GlobalDeclarations.JctObj(jct).JGasAccumulator
                 If .Acc_ReliefExists And .GAIsVenting Then
                     ' True when one full step of the old flow would drain the remaining gas.
@@ -147,9 +147,9 @@ Partial Module SolverTransient_Mod
                             ' With no gas left, the junction pressure is the last gas pressure
                             ' plus the liquid column term for the connection elevation, plus the
                             ' tank length when a geometry is set.
-                            Jct_Pressure_New = Jct_Pressure_Gas + Jct_rho * SolveMod.G * ElevChange * 0.0002158399718807119
+                            Jct_Pressure_New = Jct_Pressure_Gas + Jct_rho * SolveMod.G * ElevChange * pCon
                         Else
-                            Jct_Pressure_New = Jct_Pressure_Gas + Jct_rho * SolveMod.G * (TankLength + ElevChange) * 0.0002158399718807119
+                            Jct_Pressure_New = Jct_Pressure_Gas + Jct_rho * SolveMod.G * (TankLength + ElevChange) * pCon
                         End If
                         UpdateData_KnownPressure(jct, Jct_Pressure_New, False, 0, IsCavitating, False, False, 0, 0, 0, 0)
                         .GasVolumeFt3 = NewGasVolume
@@ -170,16 +170,16 @@ Partial Module SolverTransient_Mod
         Jct_Pressure_Old = GlobalDeclarations.JctObj(jct).TransientJctPressure
 
         Select Case GlobalDeclarations.JctObj(jct).JctType
-            Case 22
+            Case ENumJuncTypes.GasAccumulator
                 If GlobalDeclarations.JctObj(jct).JGasAccumulator.TankGeometry = GasAccumulator.tankGeometryType.unspecified Then
                     ' With no tank geometry there is no liquid-column term between gas and
                     ' connection.
                     OldPressureHead = Jct_Pressure_Gas
                 Else
-                    OldPressureHead = Jct_Pressure_Gas + Jct_rho * SolveMod.G * LiquidHeight * 0.0002158399718807119
+                    OldPressureHead = Jct_Pressure_Gas + Jct_rho * SolveMod.G * LiquidHeight * pCon
                 End If
-            Case 24
-                OldPressureHead = Jct_Pressure_Gas + Jct_rho * SolveMod.G * LiquidHeight * 0.0002158399718807119
+            Case ENumJuncTypes.SurgeTank
+                OldPressureHead = Jct_Pressure_Gas + Jct_rho * SolveMod.G * LiquidHeight * pCon
         End Select
 
         ' A value of -1 marks the lumped pipe or orifice as absent. With both absent the
@@ -188,22 +188,22 @@ Partial Module SolverTransient_Mod
             LumpedPipeWithOrifice(FlowRateOld, OldPressureHead, Jct_Pressure_Old, Cd_In, Cd_Out, OrificeArea, PipeDiameter, PipeLength, ElevChange, PipeArea, FrictionFac, Jct_rho, -1, Constants_C0, Constants_C1, Constants_C3)
         End If
 
-        If GlobalDeclarations.JctObj(jct).JctType = 24 Then
+        If GlobalDeclarations.JctObj(jct).JctType = ENumJuncTypes.SurgeTank Then
             If GlobalDeclarations.JctObj(jct).JSurgeTank.UseTankAccumulatedVolData = 0 Then
                 ' Uniform-area surge tank: adds the level change over half a step and removes the
                 ' current liquid column.
-                Constants_C0 = Constants_C0 + SolveMod.G * DeltaTime * FlowRateOld / (2 * XsectionTank) * 0.0002158399718807119 - LiquidHeight * SolveMod.G * Jct_rho * 0.0002158399718807119
-                Constants_C1 = Constants_C1 + SolveMod.G * DeltaTime / (2 * Jct_rho * XsectionTank) * 0.0002158399718807119
+                Constants_C0 = Constants_C0 + SolveMod.G * DeltaTime * FlowRateOld / (2 * XsectionTank) * pCon - LiquidHeight * SolveMod.G * Jct_rho * pCon
+                Constants_C1 = Constants_C1 + SolveMod.G * DeltaTime / (2 * Jct_rho * XsectionTank) * pCon
             Else
                 SubmergedVolume = OldUnkSubmergedVol - DeltaTime * FlowRateOld / Jct_rho
                 NewLiquidHeight = GlobalDeclarations.JctObj(jct).JSurgeTank.TankAccVolData.GetInterpolatedXValueFromY(SubmergedVolume, 1, SolveMod.AllowExtrapolation, 0, False)
-                Constants_C0 = Constants_C0 + SolveMod.G * (LiquidHeight - NewLiquidHeight) * 0.0002158399718807119 - LiquidHeight * SolveMod.G * Jct_rho * 0.0002158399718807119
+                Constants_C0 = Constants_C0 + SolveMod.G * (LiquidHeight - NewLiquidHeight) * pCon - LiquidHeight * SolveMod.G * Jct_rho * pCon
                 ' Guards the division. With zero old flow, C1 gets no level term.
                 If FlowRateOld <> 0 Then
-                    Constants_C1 = Constants_C1 + SolveMod.G * (LiquidHeight - NewLiquidHeight) / (FlowRateOld * Jct_rho) * 0.0002158399718807119
+                    Constants_C1 = Constants_C1 + SolveMod.G * (LiquidHeight - NewLiquidHeight) / (FlowRateOld * Jct_rho) * pCon
                 End If
             End If
-        ElseIf GlobalDeclarations.JctObj(jct).JctType = 22 AndAlso GlobalDeclarations.JctObj(jct).JGasAccumulator.TankGeometry <> GasAccumulator.tankGeometryType.unspecified Then
+        ElseIf GlobalDeclarations.JctObj(jct).JctType = ENumJuncTypes.GasAccumulator AndAlso GlobalDeclarations.JctObj(jct).JGasAccumulator.TankGeometry <> GasAccumulator.tankGeometryType.unspecified Then
             With GlobalDeclarations.JctObj(jct).JGasAccumulator
                 SubmergedVolume = OldUnkSubmergedVol - DeltaTime * FlowRateOld / Jct_rho
                 Select Case .TankGeometry
@@ -215,9 +215,9 @@ Partial Module SolverTransient_Mod
                         NewLiquidHeight = .TankVariableGeometryData.GetInterpolatedXValueFromY(SubmergedVolume, 1, SolveMod.AllowExtrapolation, 0, False)
                 End Select
             End With
-            Constants_C0 = Constants_C0 + SolveMod.G * (LiquidHeight - NewLiquidHeight) * 0.0002158399718807119 - LiquidHeight * SolveMod.G * Jct_rho * 0.0002158399718807119
+            Constants_C0 = Constants_C0 + SolveMod.G * (LiquidHeight - NewLiquidHeight) * pCon - LiquidHeight * SolveMod.G * Jct_rho * pCon
             If FlowRateOld <> 0 Then
-                Constants_C1 = Constants_C1 + SolveMod.G * (LiquidHeight - NewLiquidHeight) / (FlowRateOld * Jct_rho) * 0.0002158399718807119
+                Constants_C1 = Constants_C1 + SolveMod.G * (LiquidHeight - NewLiquidHeight) / (FlowRateOld * Jct_rho) * pCon
             End If
         End If
 
@@ -246,7 +246,7 @@ Partial Module SolverTransient_Mod
             End If
 
             If OldGasVolume <> MinimumGasVolume Then
-                If GlobalDeclarations.JctObj(jct).JctType = 22 Then
+                If GlobalDeclarations.JctObj(jct).JctType = ENumJuncTypes.GasAccumulator Then
                     With GlobalDeclarations.JctObj(jct).JGasAccumulator
                         If VaporExistsAtJct(jct, 0, False) AndAlso (CommonStrings.UnitsExist(.MaxMinGasVolumeUnits) Or .TankGeometry <> GasAccumulator.tankGeometryType.unspecified) Then
                             ' Checks run in order: maximum volume, then full tank volume, then
@@ -267,7 +267,7 @@ Partial Module SolverTransient_Mod
                             Jct_Pressure_New = GlobalDeclarations.JctObj(jct).TransientJctPressure
                             FlowRateNew = 0
                             If .TankGeometry = GasAccumulator.tankGeometryType.unspecified Then
-                                Jct_Pressure_Gas = Jct_Pressure_New - Jct_rho * SolveMod.G * ElevChange * 0.0002158399718807119
+                                Jct_Pressure_Gas = Jct_Pressure_New - Jct_rho * SolveMod.G * ElevChange * pCon
                             Else
                                 SubmergedVolume = .TankTotalVolumeFt3 - NewGasVolume
                                 Select Case .TankGeometry
@@ -276,7 +276,7 @@ Partial Module SolverTransient_Mod
                                     Case GasAccumulator.tankGeometryType.variableGeometry
                                         NewLiquidHeight = .TankVariableGeometryData.GetInterpolatedXValueFromY(SubmergedVolume, 1, SolveMod.AllowExtrapolation, 0, False)
                                 End Select
-                                Jct_Pressure_Gas = Jct_Pressure_New - Jct_rho * SolveMod.G * (NewLiquidHeight + ElevChange) * 0.0002158399718807119
+                                Jct_Pressure_Gas = Jct_Pressure_New - Jct_rho * SolveMod.G * (NewLiquidHeight + ElevChange) * pCon
                             End If
                             If Jct_Pressure_Gas < GlobalDeclarations.JctObj(jct).VaporPressure Then
                                 Jct_Pressure_Gas = GlobalDeclarations.JctObj(jct).VaporPressure
@@ -315,7 +315,7 @@ Partial Module SolverTransient_Mod
                 Jct_Pressure_Gas = C0 + C1 * FlowRateNew
             End If
 
-            If GlobalDeclarations.JctObj(jct).JctType = 22 Then
+            If GlobalDeclarations.JctObj(jct).JctType = ENumJuncTypes.GasAccumulator Then
                 With GlobalDeclarations.JctObj(jct)
                     If .JGasAccumulator.Acc_ReliefExists Then
                         ' Relief also engages when the gas volume is already at the fully vented
@@ -382,7 +382,7 @@ Partial Module SolverTransient_Mod
             ' This can be overridden below when a volume limit is hit.
             UpdateData_KnownPressure(jct, Jct_Pressure_New, False, 0, IsCavitating, False, False, 0, 0, 0, 0)
 
-            If GlobalDeclarations.JctObj(jct).JctType = 22 Then
+            If GlobalDeclarations.JctObj(jct).JctType = ENumJuncTypes.GasAccumulator Then
                 With GlobalDeclarations.JctObj(jct).JGasAccumulator
                     VolumeLimited = False
                     ' Maximum volume takes priority over full tank volume. The minimum check runs
@@ -427,7 +427,7 @@ Partial Module SolverTransient_Mod
                         ' A pinned gas volume means no flow into or out of the tank.
                         FlowRateNew = 0
                         If .TankGeometry = GasAccumulator.tankGeometryType.unspecified Then
-                            Jct_Pressure_New = Jct_Pressure_Gas + Jct_rho * SolveMod.G * ElevChange * 0.0002158399718807119
+                            Jct_Pressure_New = Jct_Pressure_Gas + Jct_rho * SolveMod.G * ElevChange * pCon
                         Else
                             SubmergedVolume = .TankTotalVolumeFt3 - NewGasVolume
                             Select Case .TankGeometry
@@ -436,7 +436,7 @@ Partial Module SolverTransient_Mod
                                 Case GasAccumulator.tankGeometryType.variableGeometry
                                     NewLiquidHeight = .TankVariableGeometryData.GetInterpolatedXValueFromY(SubmergedVolume, 1, SolveMod.AllowExtrapolation, 0, False)
                             End Select
-                            Jct_Pressure_New = Jct_Pressure_Gas + Jct_rho * SolveMod.G * (NewLiquidHeight + ElevChange) * 0.0002158399718807119
+                            Jct_Pressure_New = Jct_Pressure_Gas + Jct_rho * SolveMod.G * (NewLiquidHeight + ElevChange) * pCon
                         End If
                     End If
                 End With
@@ -445,7 +445,7 @@ Partial Module SolverTransient_Mod
 
 SaveResults:
         Select Case GlobalDeclarations.JctObj(jct).JctType
-            Case 22
+            Case ENumJuncTypes.GasAccumulator
                 With GlobalDeclarations.JctObj(jct).JGasAccumulator
                     .GasVolumeFt3 = NewGasVolume
                     .FlowRateOut = FlowRateNew
@@ -466,7 +466,7 @@ SaveResults:
                         End If
                     End If
                 End With
-            Case 24
+            Case ENumJuncTypes.SurgeTank
                 With GlobalDeclarations.JctObj(jct).JSurgeTank
                     If GlobalDeclarations.JctObj(jct).JSurgeTank.UseTankAccumulatedVolData = 0 Then
                         ' A gas volume increase lowers the liquid by ΔV/area. For example, ΔV=6
