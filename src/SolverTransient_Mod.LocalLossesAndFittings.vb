@@ -203,7 +203,7 @@ Partial Module SolverTransient_Mod
             ' With no loss coefficient given, a default is built from density and reduced area. It
             ' is negative on this upstream-end routine and positive on the downstream-end one, so
             ' the sign of RJ sets the direction of the computed flow.
-            If RJ <= 0 Then RJ = -1 / (2 * .rho * .Area(diaChangeEnum.diaSolverReduced) ^ 2) * 0.0002158399718807119
+            If RJ <= 0 Then RJ = -1 / (2 * .rho * .Area(diaChangeEnum.diaSolverReduced) ^ 2) * pCon
             FlowSq = (JctObj(jct).TransientJctPressure - PVapor) / RJ
             ' The signed square root keeps direction: FlowSq = -9 gives a flow of -3.
             .FlowDnSecNew(nSec) = Sign(FlowSq) * Abs(FlowSq) ^ 0.5
@@ -401,7 +401,7 @@ Partial Module SolverTransient_Mod
             PVapor = .vp(1)
             .FlowDnSecNew(nSec) = MM(PVapor, Pipe, nSec, True, 0)
             ' Same default as the upstream-end routine but with positive sign.
-            If RJ <= 0 Then RJ = 1 / (2 * .rho * .Area(diaChangeEnum.diaSolverReduced) ^ 2) * 0.0002158399718807119
+            If RJ <= 0 Then RJ = 1 / (2 * .rho * .Area(diaChangeEnum.diaSolverReduced) ^ 2) * pCon
             FlowSq = (JctObj(jct).TransientJctPressure - PVapor) / RJ
             .FlowUpSecNew(nSec) = Sign(FlowSq) * Abs(FlowSq) ^ 0.5
             .PStagSecNew(nSec) = GetStagnationPressure(PVapor, Pipe, nSec)
