@@ -168,7 +168,7 @@ Partial Module SolverTransient_Mod
             pipe1 = 0
             With JctObj(jct).JPump
                 If ComponentData.SystemData.VariableGExists And .SubmergedPumpSurfaceType = SubmergedPumpSurfaceTypeEnum.Head Then
-                    A = (.SubmergedPressureSolver - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * G * 0.0002158399718807119 + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(1), 0)
+                    A = (.SubmergedPressureSolver - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * G * pCon + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(1), 0)
                 Else
                     A = JctObj(jct).JPump.SubmergedPressureSolver
                 End If
@@ -316,7 +316,7 @@ Partial Module SolverTransient_Mod
                         ' Constant_Speed control. The discharge side uses elevation 2 and the
                         ' suction side uses elevation 1.
                         If ComponentData.SystemData.VariableGExists And .ControlType = PumpControlType.Constant_Speed Then
-                            HeadControlled = (HeadControlled - JctObj(jct).JctElevation(2)) * JctObj(jct).rho * G * 0.0002158399718807119 + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(2), 0)
+                            HeadControlled = (HeadControlled - JctObj(jct).JctElevation(2)) * JctObj(jct).rho * G * pCon + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(2), 0)
                         End If
                         ' Under DVCM the setpoint is raised to vapour pressure, so control never
                         ' targets a pressure below it.
@@ -331,7 +331,7 @@ Partial Module SolverTransient_Mod
 
                     ElseIf .IsControlSuctionPressurePump Then
                         If ComponentData.SystemData.VariableGExists And .ControlType = PumpControlType.Constant_Speed Then
-                            HeadControlled = (HeadControlled - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * G * 0.0002158399718807119 + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(1), 0)
+                            HeadControlled = (HeadControlled - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * G * pCon + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(1), 0)
                         End If
                         If ActiveCavitationModel = cavitationModelEnum.cavitationModelDVCM And HeadControlled < JctObj(jct).VaporPressure Then
                             HeadControlled = JctObj(jct).VaporPressure
