@@ -295,7 +295,7 @@ Partial Module SolverTransient_Mod
                 'Need to correct control head to account for front-to-back pressure rise
                 'If normal suction pump (case b) OR normal discharge pressure control
                 DPPump = (ControlParameter - JctObj(jct).JctElevation(SpecialValveControl)) _
-                      * JctObj(jct).rho * G * 0.0002158399718807119 _
+                      * JctObj(jct).rho * G * pCon _
                       + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(SpecialValveControl), 0)
             Else
                 DPPump = ControlParameter
