@@ -121,7 +121,7 @@ Partial Module SolverTransient_Mod
                         ' ambient at that elevation. Otherwise the stored value is used directly
                         ' as the pressure.
                         If ComponentData.SystemData.VariableGExists And .SubmergedPumpSurfaceType = GlobalDeclarations.SubmergedPumpSurfaceTypeEnum.Head Then
-                            PAmbientAtSuction = (.SubmergedPressureSolver - GlobalDeclarations.JctObj(Jct).JctElevation(1)) * GlobalDeclarations.JctObj(Jct).rho * G * 0.0002158399718807119 + GetPAmbientAt(GlobalDeclarations.PressureAmbientLocationEnum.UseElevation, 0, 0, GlobalDeclarations.JctObj(Jct).JctElevation(1), 0)
+                            PAmbientAtSuction = (.SubmergedPressureSolver - GlobalDeclarations.JctObj(Jct).JctElevation(1)) * GlobalDeclarations.JctObj(Jct).rho * G * pCon + GetPAmbientAt(GlobalDeclarations.PressureAmbientLocationEnum.UseElevation, 0, 0, GlobalDeclarations.JctObj(Jct).JctElevation(1), 0)
                         Else
                             PAmbientAtSuction = GlobalDeclarations.JctObj(Jct).JPump.SubmergedPressureSolver
                         End If
