@@ -34,7 +34,7 @@ Partial Module SolverTransient_Mod
                     ' When variable gravity exists and the surface is given as a head, the head
                     ' above the junction elevation is converted to a pressure and the ambient
                     ' pressure at that elevation is added.
-                    cp1 = (.SubmergedPressureSolver - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * G * 0.0002158399718807119 + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(1), 0)
+                    cp1 = (.SubmergedPressureSolver - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * G * pCon + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(1), 0)
                 Else
                     cp1 = JctObj(jct).JPump.SubmergedPressureSolver
                 End If
@@ -177,7 +177,7 @@ Partial Module SolverTransient_Mod
                         D = 0.0#
                         Up_Pipe = 0
                         If ComponentData.SystemData.VariableGExists And .SubmergedPumpSurfaceType = SubmergedPumpSurfaceTypeEnum.Head Then
-                            P = (.SubmergedPressureSolver - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * G * 0.0002158399718807119 + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(1), 0)
+                            P = (.SubmergedPressureSolver - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * G * pCon + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(1), 0)
                         Else
                             P = .SubmergedPressureSolver
                         End If
