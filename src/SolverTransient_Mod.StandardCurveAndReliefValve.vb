@@ -100,7 +100,7 @@ Partial Module SolverTransient_Mod
                 Dim Delta_VertGP As Double
                 ' Elevation difference to pressure through rho and G. It is added to the ambient
                 ' pressure at the junction elevation.
-                Delta_VertGP = (CurPump.SubmergedPressureSolver - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * SolveMod.G * 0.0002158399718807119
+                Delta_VertGP = (CurPump.SubmergedPressureSolver - JctObj(jct).JctElevation(1)) * JctObj(jct).rho * SolveMod.G * pCon
                 Jct_Pressure = Delta_VertGP + GetPAmbientAt(GlobalDeclarations.PressureAmbientLocationEnum.UseElevation, 0, 0, JctObj(jct).JctElevation(1), 0)
             Else
 
@@ -517,7 +517,7 @@ Partial Module SolverTransient_Mod
 
                     Else
                         ' Only this path scales Cv. DischargeCalcDGCM receives Cv unscaled.
-                        Dim ValveCv As Double = Cv * 0.00018279880617578758
+                        Dim ValveCv As Double = Cv * CV_TO_CdA
 
                         Call DischargeCalc(jct, ValveCv, ValveFlowrate, BackPressure, FlowExit, pcrit)
                     End If
