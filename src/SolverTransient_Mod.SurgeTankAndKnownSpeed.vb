@@ -71,7 +71,7 @@ Partial Module SolverTransient_Mod
             Q_Out = 0
             ' PresFt includes the link elevation change Zelev. The valve reopens only when it
             ' exceeds the junction pressure by more than DeltaPressureSolver.
-            PresFt = AccumPress + rho * SolveMod.G * (Tank_Out + Zelev) * 0.0002158399718807119
+            PresFt = AccumPress + rho * SolveMod.G * (Tank_Out + Zelev) * pCon
             If PresFt - Tank_Out2 > GlobalDeclarations.JctObj(jct).JSurgeTank.DeltaPressureSolver Then
                 'pressure difference is large enough to reopen the check valve
                 CheckStatus = GlobalDeclarations.jctstatusEnum.jctstatusOpen
@@ -91,7 +91,7 @@ Partial Module SolverTransient_Mod
             JctPress = GlobalDeclarations.JctObj(jct).TransientJctPressure
             ' SurfPress leaves out Zelev. The elevation term is added inside LumpedPipeWithOrifice
             ' through Elev_Pipe.
-            SurfPress = AccumPress + rho * SolveMod.G * Tank_Out * 0.0002158399718807119
+            SurfPress = AccumPress + rho * SolveMod.G * Tank_Out * pCon
             LumpedPipeWithOrifice(StartFlow, SurfPress, JctPress, Cd_In, Cd_Out, Area, Diam, L, Zelev, A, fric, rho, Cv, C1, C2, C2_1)
             If EmptyPipeConnectedToJct(jct, False, True) Then
                 JctCalcEmptyPipe(jct, False, 0)
@@ -102,7 +102,7 @@ Partial Module SolverTransient_Mod
                 ' sa is the coefficient tying the change in tank surface to the flow. For constant
                 ' area it is G * DeltaTime / (2 * PipeArea), times the unit factor.
                 If GlobalDeclarations.JctObj(jct).JSurgeTank.UseTankAccumulatedVolData = False Then
-                    sa = SolveMod.G * DeltaTime / (2.0! * PipeArea) * 0.0002158399718807119
+                    sa = SolveMod.G * DeltaTime / (2.0! * PipeArea) * pCon
                 Else
                     'If the accumulated volume data is used
                     LastLevel = accminL - DeltaTime * StartFlow / rho
@@ -112,12 +112,12 @@ Partial Module SolverTransient_Mod
                     If StartFlow = 0 Then
                         sa = 0
                     Else
-                        sa = rho * SolveMod.G * (Tank_Out - VolMin) * 0.0002158399718807119 / (2.0# * StartFlow)
+                        sa = rho * SolveMod.G * (Tank_Out - VolMin) * pCon / (2.0# * StartFlow)
                     End If
                 End If
                 ' sb and sc form one linear equation in the flow: tank surface, link losses (C1,
                 ' C2) and the junction relation (1/BP3). Q_Out = sb / sc.
-                sb = CM3 / BP3 - AccumPress - rho * SolveMod.G * Tank_Out * 0.0002158399718807119 + StartFlow * sa + C1
+                sb = CM3 / BP3 - AccumPress - rho * SolveMod.G * Tank_Out * pCon + StartFlow * sa + C1
                 sc = -(C2 + sa + 1.0# / BP3)
                 If VaporExistsAtJct(jct, 0, False) Then GoTo ProcessVapor
 ProcessNonCav:
@@ -132,7 +132,7 @@ ProcessNonCav:
                         Else
                             ThisCd = Cd_In
                         End If
-                        C2 = C2_1 + Math.Abs(StartFlow) / rho / (ThisCd * Area) ^ 2 * 0.0002158399718807119
+                        C2 = C2_1 + Math.Abs(StartFlow) / rho / (ThisCd * Area) ^ 2 * pCon
                         If Cv > 0.0# Then C2 = C2 + Math.Abs(StartFlow) * 4.964028560100001E-06 / (Cv ^ 2 * 62.375 * rho)
                         sc = -(C2 + sa + 1.0# / BP3)
                         Q_Out = sb / sc
@@ -238,8 +238,8 @@ VaporDone:
         ' With Area_Pipe of zero or less there is no inertia, friction or elevation term, so C1 is
         ' just the potential difference.
         If Area_Pipe > 0 Then
-            C1 = C1 - 2 / DeltaTime * Length_Pipe / Area_Pipe * MassFlowOut * 0.0002158399718807119 - 2 * rho * SolveMod.G * Elev_Pipe * 0.0002158399718807119
-            C2_1 = (2 / DeltaTime * Length_Pipe / Area_Pipe + FricFac_Pipe * Length_Pipe / Diam_Pipe * Math.Abs(MassFlowOut) / (rho * Area_Pipe ^ 2)) * 0.0002158399718807119
+            C1 = C1 - 2 / DeltaTime * Length_Pipe / Area_Pipe * MassFlowOut * pCon - 2 * rho * SolveMod.G * Elev_Pipe * pCon
+            C2_1 = (2 / DeltaTime * Length_Pipe / Area_Pipe + FricFac_Pipe * Length_Pipe / Diam_Pipe * Math.Abs(MassFlowOut) / (rho * Area_Pipe ^ 2)) * pCon
             'add H-L and inertial coefficient
         End If
         If Area_Orifice > 0.0! Then
@@ -249,7 +249,7 @@ VaporDone:
             Else
                 CDTank = CD_Out_Orifice
             End If
-            C2 = C2_1 + Math.Abs(MassFlowOut) / rho / (CDTank * Area_Orifice) ^ 2 * 0.0002158399718807119
+            C2 = C2_1 + Math.Abs(MassFlowOut) / rho / (CDTank * Area_Orifice) ^ 2 * pCon
         Else
             C2 = C2_1
         End If
