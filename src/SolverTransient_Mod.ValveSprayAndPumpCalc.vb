@@ -51,7 +51,7 @@ Partial Module SolverTransient_Mod
         If CvTransientAfterControl Then
             'Model Valve from Specified CV Transient Event
 
-            If JctObj(J).JctType <> 9 Then
+            If JctObj(J).JctType <> JunctionLocalType.CONTROLVALVE Then
                 ' Other junction types return here without touching LastCv or the vapor check.
                 Exit Sub
             End If
@@ -197,7 +197,7 @@ Partial Module SolverTransient_Mod
                         ' converted from a head relative to the upstream elevation, and ambient
                         ' pressure at that elevation is added.
                         If ComponentData.SystemData.VariableGExists And .BackPressureType = 0 Then
-                            BackPressure = (.BackPressureSolver - JctObj(J).JctElevation(JOP.UP_SUPPLY)) * JctObj(J).rho * G * 0.0002158399718807119 + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0.0, JctObj(J).JctElevation(JOP.UP_SUPPLY), 0)
+                            BackPressure = (.BackPressureSolver - JctObj(J).JctElevation(JOP.UP_SUPPLY)) * JctObj(J).rho * G * pCon + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0.0, JctObj(J).JctElevation(JOP.UP_SUPPLY), 0)
                         Else
                             BackPressure = .BackPressureSolver
                         End If
@@ -450,7 +450,7 @@ Partial Module SolverTransient_Mod
         End Select
 
         If ComponentData.SystemData.VariableGExists And SpraySpecial.ExitPressureType = 0 Then
-            Pext = (SpraySpecial.ExitPressureSolver - JctObj(Jct).JctElevation(1)) * JctObj(Jct).rho * G * 0.0002158399718807119 + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0.0, JctObj(Jct).JctElevation(1), 0)
+            Pext = (SpraySpecial.ExitPressureSolver - JctObj(Jct).JctElevation(1)) * JctObj(Jct).rho * G * pCon + GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0.0, JctObj(Jct).JctElevation(1), 0)
         Else
             Pext = SpraySpecial.ExitPressureSolver
         End If
@@ -482,7 +482,7 @@ Partial Module SolverTransient_Mod
                 Dim ValveKi As Single
                 ' ValveKi is zero only when CdA is zero. With two pipes, a closed sprinkler is
                 ' then solved as a lossless inline junction.
-                ValveKi = Cda / 0.00018279880617578758
+                ValveKi = Cda / CV_TO_CdA
                 If ValveKi = 0 AndAlso JctObj(Jct).NumberOfPipes = 2 Then
                     Call JctCalcLosslessDGCM(Jct, False, 1)
                     Call GetConnectingPipeSectionNums(Jct, PipeUpNum, PipeUpSect, PipeDnNum, PipeDnSect)
