@@ -380,7 +380,7 @@ Partial Module Graphics
           '   PipeResults is a list of the Max or Min values for transient run colormaps.
           '   The other two count on the diagram elements to update input data values.
           PipeResults(PipeIndex) = TransOutFile.GetMaxMinWHValueOverall(CType(Math.Abs(ParamID), transFilePipeEnum),
-                PipeObj(PipeIndex).Number, MaxMinTimeIndex, CType(If(ParamID > 0, MaxMinEnum.MaxFlag, MaxMinEnum.MinFlag), MaxMinEnum), Units, False)
+                PipeObj(PipeIndex).Number, MaxMinTimeIndex, If(ParamID > 0, MaxMinEnum.MaxFlag, MaxMinEnum.MinFlag), Units, False)
         End If
         '  We must check for the filler values for disconnected pipes in a time-step.
         If PipeResults(PipeIndex) > GetSpecialOutputFlags(0, False) Then
