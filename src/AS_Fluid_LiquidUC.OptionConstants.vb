@@ -23,7 +23,7 @@ Partial Class AS_Fluid_LiquidUC
     Private Const DB_FLUID_DIR_AFT_STANDARD As Integer = 1
 
     ' SystemData.VariableProperties choices.
-    Private Const PROPVAR_CONSTANT As Integer = 0, PROPVAR_VARIABLE As Integer = 1
+    Private Const PROPVAR_CONSTANT As Integer = fluidVariablePropertiesEnum.fluidVariablePropertiesConstant, PROPVAR_VARIABLE As Integer = fluidVariablePropertiesEnum.fluidVariablePropertiesVariable
     Private Enum VariablePropertyCalculationConstants
         CONSTANT_PROPERTIES = fluidVariablePropertiesEnum.fluidVariablePropertiesConstant
         VARIABLE_PROPERTIES = fluidVariablePropertiesEnum.fluidVariablePropertiesVariable
