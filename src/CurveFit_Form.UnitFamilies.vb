@@ -6,12 +6,12 @@ Partial Friend Class CurveFit_Form
 
     ' Unit families (Units_Mod.UnitFamily indexes) of the fluid property columns.
     Private Enum UnitsFamilyEnum
-        UnitsFamily_VaporPressure = 6
-        UnitsFamily_Temperature = 7
-        UnitsFamily_Density = 8
-        UnitsFamily_ThermalConductivity = 15
-        UnitsFamily_SpecificHeat = 16
-        UnitsFamily_Viscosity = 19
+        UnitsFamily_VaporPressure = UnitFamilyEnum.Pressure
+        UnitsFamily_Temperature = UnitFamilyEnum.Temperature
+        UnitsFamily_Density = UnitFamilyEnum.Density
+        UnitsFamily_ThermalConductivity = UnitFamilyEnum.pcThermalConductivity
+        UnitsFamily_SpecificHeat = UnitFamilyEnum.pcSpecificHeat
+        UnitsFamily_Viscosity = UnitFamilyEnum.ViscosityUnits
         UnitsFamily_ViscosityKin = 20
         UnitsFamily_Energy = 21
         UnitsFamily_SolidConcentration = 22
