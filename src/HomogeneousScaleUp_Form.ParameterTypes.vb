@@ -7,7 +7,7 @@ Partial Friend Class HomogeneousScaleUp_Form
     ' Unit family of the pipe inside diameter.
     Friend Class EnumStructs
         Friend Enum ParamType
-            pipe_ID = 10
+            pipe_ID = UnitFamilyEnum.Diameter
         End Enum
     End Class
 
