@@ -378,7 +378,7 @@ Partial Friend Class CheckValve_Form
 			
 			CMB_BaseAreaType.SelectedIndex = CMB_BaseAreaType.AFTListGetIndex(FormJctObj.JCheckValve.BaseAreaType)
 			' Only base area types 2 and 3 carry a user area, matching the highlight rule.
-			If FormJctObj.JCheckValve.BaseAreaType = 2 Or FormJctObj.JCheckValve.BaseAreaType = 3 Then
+			If FormJctObj.JCheckValve.BaseAreaType = BaseAreaTypeEnum.baseareaUserArea Or FormJctObj.JCheckValve.BaseAreaType = BaseAreaTypeEnum.baseareaUserDiameter Then
 				If UnitsExist(FormJctObj.JCheckValve.BaseAreaUnits) Then
 					CMB_UserBaseAreaUnits.SelectedIndex = CMB_UserBaseAreaUnits.AFTListGetIndex(FormJctObj.JCheckValve.BaseAreaUnits)
 					If CMB_UserBaseAreaUnits.SelectedIndex >= 0 Then
