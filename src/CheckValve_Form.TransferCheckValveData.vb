@@ -303,7 +303,7 @@ Partial Friend Class CheckValve_Form
 
             ' Only types 2 and 3 carry a user value. The selection handler gives type 2 area units
             ' and type 3 diameter units.
-            If .BaseAreaType = 2 Or .BaseAreaType = 3 Then
+            If .BaseAreaType = BaseAreaTypeEnum.baseareaUserArea Or .BaseAreaType = BaseAreaTypeEnum.baseareaUserDiameter Then
                 .BaseAreaValue = CSingle(TXT_UserBaseArea.Text, False, False)
                 .BaseAreaUnits = CMB_UserBaseAreaUnits.Text
             Else
