@@ -267,7 +267,7 @@ Partial Friend Class Pump
         End Select
 
         If TypeFlag = 2 Then
-            If SubmergedPump = CBool(True) Then
+            If SubmergedPump = True Then
                 c = c + 1
                 iLoc(c) = 156
                 sLoc(c) = "Submerged Pump= True"
