@@ -79,7 +79,7 @@ Partial Friend Class Pump_Form
 		' fixed-condition frame.
 		FRM_AssignedFlowPressure.Top = FRM_FixedCondition.Top + FRM_FixedCondition.Height + 10
 		FRM_CloseVelocity.Top = _FRM_TabFolder_0.Height - FRM_CloseVelocity.Height - 12
-		EnableControlsInContainer(CType(Me, System.Windows.Forms.Form), FRM_CloseVelocity, False, False, True)
+		EnableControlsInContainer(Me, FRM_CloseVelocity, False, False, True)
 
 
 		_FRM_TabFolder_0.Controls.Add(FRM_HydroModel)
