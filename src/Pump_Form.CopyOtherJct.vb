@@ -147,7 +147,7 @@ Partial Friend Class Pump_Form
         ' leaving, or later selections would be ignored.
         If CustCompIndex <= 0 Then
             ErrMsg = "Could not find specified custom junction type in user library."
-            Call Common_Mod.ShowMessage(ErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Me, CType(-1, HelpSource.HelpEnum), MessageBoxDefaultButton.Button1, Nothing, CType(0, MessageBoxOptions))
+            Call Common_Mod.ShowMessage(ErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, Me, HelpSource.HelpEnum.None, MessageBoxDefaultButton.Button1, Nothing, CType(0, MessageBoxOptions))
             LoadFlag = False
             Exit Sub
         End If
