@@ -417,7 +417,7 @@ Partial Friend Class SurgeTank_Form
 
 			'Set elevation change to zero, or equal to length when it is not specified
 			If CHK_SpecifyPipeElevChange.Checked Then
-				TXT_ElevChange.Text = CStr(0)
+				TXT_ElevChange.Text = "0"
 			Else
 				TXT_ElevChange.Text = TXT_Length.Text
 			End If
