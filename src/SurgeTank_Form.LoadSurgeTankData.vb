@@ -180,7 +180,7 @@ Partial Friend Class SurgeTank_Form
             'Load the dipping tube data
             TXT_DippingTubeHeight.Text = ""
             TXT_Polytropic.Text = ""
-            SetCheckBox(FRM_DippingTube.AFTCheckBox, CBool(.DippingTubeUsed <> 0))
+            SetCheckBox(FRM_DippingTube.AFTCheckBox, .DippingTubeUsed <> 0)
             ' Any nonzero value counts as a dipping tube in use. Otherwise every control in the
             ' frame is disabled.
             If .DippingTubeUsed <> 0 Then
