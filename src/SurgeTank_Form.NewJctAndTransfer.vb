@@ -325,7 +325,7 @@ Partial Friend Class SurgeTank_Form
                 .ElevChangeUnits = "None"
             End If
 
-            .OneWaySurgeTank = CBool(IsCheckBoxChecked(FRM_CheckValve.AFTCheckBox))
+            .OneWaySurgeTank = IsCheckBoxChecked(FRM_CheckValve.AFTCheckBox)
             If .OneWaySurgeTank Then
                 ' A Cv of zero or below is stored as -1, the same value used when there is no
                 ' check valve.
@@ -474,7 +474,7 @@ Partial Friend Class SurgeTank_Form
                             ' selections.
                             If .EventParameter(iTransient) = 31 Then
                                 .EventOperator(iTransient) = CInteger(CStr(CType(FRM_EventTab_FirstEvent.Tag, TransEventMultiCondition_UC).EventMultiConditionCurrentID.Substring(1)))
-                                .EventValueUnits(iTransient) = CStr("sec")
+                                .EventValueUnits(iTransient) = "sec"
                                 .EventFirstLocation(iTransient) = 0
                                 .EventFirstObject(iTransient) = 0
                                 .EventSecondLocation(iTransient) = -1
@@ -506,7 +506,7 @@ Partial Friend Class SurgeTank_Form
 
                             If .EventParameter(iTransient) = 31 Then
                                 .EventOperator(iTransient) = CInteger(CStr(CType(FRM_EventTab_SecondEvent.Tag, TransEventMultiCondition_UC).EventMultiConditionCurrentID.Substring(1)))
-                                .EventValueUnits(iTransient) = CStr("sec")
+                                .EventValueUnits(iTransient) = "sec"
                                 .EventFirstLocation(iTransient) = 0
                                 .EventFirstObject(iTransient) = 0
                                 .EventSecondLocation(iTransient) = -1
