@@ -176,11 +176,11 @@ Partial Friend Class Pump_Form
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal Disposing As Boolean)
-        ' ep and components are touched only when Disposing is True, meaning a call from code
-        ' rather than from finalization. After this block ep is always True.
+        ' fTerminateCalled and components are touched only when Disposing is True, meaning a call from code
+        ' rather than from finalization. After this block fTerminateCalled is always True.
         If Disposing Then
-            If Not ep Then
-                ep = True
+            If Not fTerminateCalled Then
+                fTerminateCalled = True
             End If
             If Not components Is Nothing Then
                 components.Dispose()

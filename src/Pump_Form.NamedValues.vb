@@ -133,6 +133,6 @@ Partial Friend Class Pump_Form
         None = 0
     End Enum
     'Set once the window's resources are released
-    Private ep As Boolean
+    Private fTerminateCalled As Boolean
 
 End Class
