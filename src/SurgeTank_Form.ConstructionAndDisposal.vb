@@ -46,8 +46,8 @@ Partial Friend Class SurgeTank_Form
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal Disposing As Boolean)
         If Disposing Then
-            Static fg As Boolean
-            If Not fg Then fg = True
+            Static fTerminateCalled As Boolean
+            If Not fTerminateCalled Then fTerminateCalled = True
             ' components can be Nothing, so it is checked before calling Dispose.
             If Not components Is Nothing Then
                 components.Dispose()
