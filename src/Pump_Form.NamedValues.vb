@@ -19,7 +19,7 @@ Partial Friend Class Pump_Form
     End Class
     'Transient data sets and their unit groups
     Private Const JPTransientFirstIndex As Integer = 0, JPTransientSecondIndex As Integer = 1
-    Private Const JP_TranYUnitsGroupIndex As Integer = 1, JPTransientXUnitsGroupIndex As Integer = 24
+    Private Const JP_TranYUnitsGroupIndex As Integer = 1, JPTransientXUnitsGroupIndex As Integer = UnitTypeEnum.unitsTime
     'The family the load compares a transient table's X units with: its time, as the save writes them
     Private Const FlowType As Integer = JPTransientXUnitsGroupIndex
     'PctDependentValues: absolute values (0) or percent of steady state (1)
@@ -127,7 +127,7 @@ Partial Friend Class Pump_Form
     'Set while the sizing list is being filled, so the custom list is not reloaded meanwhile
     Private SettingOptimizationList As Boolean
     'Unit families (Units_Mod) of the transient times and the impeller diameter
-    Private Const parameterTime As Integer = 24, parameterDiameterImpeller As Integer = UnitFamilyEnum.Diameter
+    Private Const parameterTime As Integer = UnitTypeEnum.unitsTime, parameterDiameterImpeller As Integer = UnitFamilyEnum.Diameter
     'FRM_ApplyTransient: no transient applied
     Friend Enum enumOptions
         None = 0
