@@ -10,7 +10,7 @@ Partial Friend Class AssignedFlow_Form
     Private Const C1AlignHCCC As AlignmentSettings = AlignmentSettings.flexAlignCenterCenter, C1AlignHRDD As AlignmentSettings = AlignmentSettings.flexAlignRightBottom
     Private Const MinGridRows As Integer = 10
     'Units_Mod family of the transient times
-    Private Const TimeUnits As Integer = 24, TransientTimeUnitsX As Integer = 24
+    Private Const TimeUnits As Integer = UnitTypeEnum.unitsTime, TransientTimeUnitsX As Integer = UnitTypeEnum.unitsTime
     'ParameterData.ElevationSpecified: each new junction takes the last elevation entered
     Friend Enum ElevSpecStyleEnum1
         elevspecRepeat = 2
@@ -25,7 +25,7 @@ Partial Friend Class AssignedFlow_Form
         colYvalue = TransientData_FlowCol
     End Enum
     Friend Enum ParameterCode
-        TimeUnits = 24
+        TimeUnits = UnitTypeEnum.unitsTime
     End Enum
     'Event operators past the comparisons (Junction_Mod.GetOperatorText): the value changes over
     Friend Enum eEventConditionCode
