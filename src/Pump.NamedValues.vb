@@ -97,7 +97,7 @@ Partial Friend Class Pump
         cus_SolidsFraction = UnitFamilyEnum.MassFlow
     End Enum
     Friend Enum TableIndex
-        Time = 24
+        Time = UnitTypeEnum.unitsTime
     End Enum
     'Variables a goal seek and control (GSC) can set on a pump
     Private Const gsVarSpeed As Integer = 1, gsVarControlValue As Integer = 2, gsVarPumpSpeedRPM As Integer = 3
