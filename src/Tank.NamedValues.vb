@@ -15,9 +15,9 @@ Partial Friend Class Tank
     'Unit families (Units_Mod)
     Private Const dimDepthLengthUnits As Integer = UnitFamilyEnum.Length, dimVolumeUnits As Integer = UnitFamilyEnum.Volume
     Private Const dimPressureUnits As Integer = UnitFamilyEnum.Pressure, dimTemperatureUnits As Integer = UnitFamilyEnum.Temperature
-    Private Const dimHeatExchangeRateUnits As Integer = 25
+    Private Const dimHeatExchangeRateUnits As Integer = UnitTypeEnum.unitsHeatRate
     Friend Enum enumParameter
-        Time = 24
+        Time = UnitTypeEnum.unitsTime
     End Enum
     'Programs whose tanks carry volume and heat data: the thermal one, and this one with XTS
     Friend Enum APPLICATIONS
