@@ -1,4 +1,4 @@
-' Keys of the pump junction's parameter lists (Pump.11), in the order the lists hold them.
+' Keys of the pump junction's parameter lists (Pump.ModelDataParams), in the order the lists hold them.
 
 Namespace Enums
 

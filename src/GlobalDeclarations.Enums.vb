@@ -2001,7 +2001,7 @@ Partial Module GlobalDeclarations
         ClosedAllPipesIn = 100
         ClosedbySysCurveJct = 101
         ControlValve = 9
-        'the control valve, as the leg status (SolveMod.61) reads it (JctIsPRV/PSV/FCV, JControlValve)
+        'the control valve, as the leg status (SolveMod.DetermineLegStatus) reads it (JctIsPRV/PSV/FCV, JControlValve)
         CVn = 9
         CVRV = 103
         CVs = 10

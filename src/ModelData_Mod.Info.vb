@@ -1,4 +1,4 @@
-' The names the model information lists (ModelData_Mod.7) give to junction types, pipe loss
+' The names the model information lists (ModelData_Mod.BillOfMaterialsData) give to junction types, pipe loss
 ' categories and pipe conditions.
 Partial Module ModelData_Mod
 

@@ -422,7 +422,7 @@ Partial Module SolveMod
         End Enum
     End Class
     Friend Class ComponentOutput
-        'A control valve's ControlType as SolveMod.43 reads it: 0 a head or volumetric flow setpoint,
+        'A control valve's ControlType as SolveMod.SetJctSpecificData reads it: 0 a head or volumetric flow setpoint,
         '1 a pressure or mass flow (ControlValve.SetupInitialSolverData)
         Friend Enum Control
             Pressure = 0

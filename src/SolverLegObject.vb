@@ -34,7 +34,7 @@ Friend Class SolverLegObject
     Public FlowLeg As Double
     Public RLeg As Double
     ' The pressure the leg adds along its way: its pumps, jet pumps, the losses taken as added
-    ' pressure and its hydrostatic term, as the leg flow routine (SolveMod.19) sums them
+    ' pressure and its hydrostatic term, as the leg flow routine (SolveMod.CalcFlow_Fathom) sums them
     Public ReadOnly Property dPAddLeg As Double
         Get
             Return PumpDPArray + JetPumpDPArray + AddedTYPressureInLeg + LegDP_Hydro

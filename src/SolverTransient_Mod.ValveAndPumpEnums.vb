@@ -125,7 +125,7 @@ Partial Module SolverTransient_Mod
         fRangeAlbertson = 1
     End Enum
     'A valve's PctDependentValues: 0 its values as they are, 1 a percent of steady; other, its open
-    'percent against time, read through its Cv table (as Solver3.2 reads the three)
+    'percent against time, read through its Cv table (as Solver3.GetEventStartTime reads the three)
     Friend Enum ValveEntryType
         PercentFunction = 1
         TimeFunction = 2
