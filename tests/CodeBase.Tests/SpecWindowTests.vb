@@ -445,7 +445,7 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
-    ' Issue 51: a second impeller configuration at the same speed, added in the pump's curve window,
+    ' A second impeller configuration at the same speed, added in the pump's curve window,
     ' is offered in the pump window's Impeller list, and picked there it runs its own curve
     <Fact>
     Public Sub SecondImpellerConfigurationPickedInTheImpellerListRunsItsCurve()
