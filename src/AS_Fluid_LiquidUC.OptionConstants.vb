@@ -71,7 +71,7 @@ Partial Class AS_Fluid_LiquidUC
         formUseColdShrink_FluidInBlob = 3
     End Enum
 
-    Private gq As Boolean
+    Private fTerminateCalled As Boolean
 
     Private Sub HandleException(ByVal E As ErrObject)
         If E IsNot Nothing AndAlso E.Number <> 0 Then CommonFiles.WriteLog(Name & ": " & E.Description)

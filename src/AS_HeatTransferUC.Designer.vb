@@ -13,8 +13,8 @@ Partial Class AS_HeatTransferUC
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal Disposing As Boolean)
         If Disposing Then
-            If Not gu Then
-                gu = True
+            If Not fTerminateCalled Then
+                fTerminateCalled = True
             End If
             If Not components Is Nothing Then
                 components.Dispose()

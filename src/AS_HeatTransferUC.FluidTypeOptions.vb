@@ -28,7 +28,7 @@ Partial Friend Class AS_HeatTransferUC
         htNA = 0
     End Enum
 
-    Private gu As Boolean
+    Private fTerminateCalled As Boolean
 
 
     ' The preferred units of a unit family (ParameterData.PreferredUnits).

@@ -118,7 +118,7 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
     Private Const DatabaseMode As Integer = 0
     Private Const cZero As Integer = 0
     Private FocusSetCount As Integer
-    Private gw As Boolean
+    Private fTerminateCalled As Boolean
 
     ' d50, d85 and d100 from the size grid: sizes (microns) in column 1, the amount retained (per
     ' cent, or fraction in the band) in column 2; the size below which that share of the solids lies.

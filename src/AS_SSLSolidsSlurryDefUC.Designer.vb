@@ -24,8 +24,8 @@ Partial Class AS_SSLSolidsSlurryDefUC
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
         If Disposing Then
-            If Not gw Then
-                gw = True
+            If Not fTerminateCalled Then
+                fTerminateCalled = True
             End If
             If Not (components Is Nothing) Then
                 components.Dispose()

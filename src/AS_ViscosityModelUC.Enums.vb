@@ -81,7 +81,7 @@ Partial Friend Class AS_ViscosityModelUC
     End Class
 
     Private Const QUOTE As String = """"
-    Private hj As Boolean
+    Private fTerminateCalled As Boolean
 
     ' The project fluid shown: the one selected in the fluid tree (1-based), else the first.
     Private ReadOnly Property CFS_CurrentFluidNum As Integer

@@ -19,8 +19,8 @@ Partial Class AS_ViscosityModelUC
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal Disposing As Boolean)
         If Disposing Then
-            If Not hj Then
-                hj = True
+            If Not fTerminateCalled Then
+                fTerminateCalled = True
             End If
             If Not components Is Nothing Then
                 components.Dispose()

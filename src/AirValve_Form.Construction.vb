@@ -48,9 +48,9 @@ Partial Friend Class AirValve_Form
     Protected Overrides Sub Dispose(ByVal Disposing As Boolean)
         ' Components are released only on an explicit Dispose; a finalizer call skips them.
         If Disposing Then
-            Static fw As Boolean
-            If Not fw Then
-                fw = True
+            Static fTerminateCalled As Boolean
+            If Not fTerminateCalled Then
+                fTerminateCalled = True
             End If
             ' Stays Nothing when the designer adds no components.
             If Not components Is Nothing Then

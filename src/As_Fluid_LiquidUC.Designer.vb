@@ -29,7 +29,7 @@ Partial Class AS_Fluid_LiquidUC
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal Disposing As Boolean)
         If Disposing Then
-            If Not gq Then gq = True
+            If Not fTerminateCalled Then fTerminateCalled = True
 
             If Not components Is Nothing Then
                 components.Dispose()

@@ -32,6 +32,6 @@ Partial Friend Class AssignedFlow_Form
         eventcondChanges_Over = 5
     End Enum
     'Set once the window's resources are released
-    Private dw As Boolean
+    Private fTerminateCalled As Boolean
 
 End Class

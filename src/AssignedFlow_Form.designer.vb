@@ -26,8 +26,8 @@ Partial Class AssignedFlow_Form
 	'Form overrides dispose to clean up the component list.
 	<System.Diagnostics.DebuggerNonUserCode()> Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
 		If Disposing Then
-			If Not dw Then
-				dw = True
+			If Not fTerminateCalled Then
+				fTerminateCalled = True
 			End If
 			If Not components Is Nothing Then
 				components.Dispose()

@@ -38,7 +38,7 @@ Partial Class CheckValve_Form
         ' so the component list is never touched from the finalizer thread.
         If Disposing Then
             ' Set on the explicit dispose path before the component list is released.
-            If Not ed Then ed = True
+            If Not fTerminateCalled Then fTerminateCalled = True
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If

@@ -1,4 +1,4 @@
 Partial Friend Class CheckValve_Form
     ' Set once the window is disposed.
-    Private ed As Boolean
+    Private fTerminateCalled As Boolean
 End Class

@@ -7,14 +7,14 @@ Partial Class CurveFit_Form
     End Sub
 
 #Region "MICORSOFT STUFF"
-    Private dd As Boolean ' set once the form has been disposed
+    Private fTerminateCalled As Boolean ' set once the form has been disposed
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()>
     Protected Overrides Sub Dispose(ByVal Disposing As Boolean)
         If Disposing Then
-            If dd Then
+            If fTerminateCalled Then
             Else
-                dd = True
+                fTerminateCalled = True
             End If
             If Not (components Is Nothing) Then
                 components.Dispose()

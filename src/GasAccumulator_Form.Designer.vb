@@ -19,7 +19,7 @@ Partial Class GasAccumulator_Form
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal Disposing As Boolean)
         If Disposing Then
-            If Not eh Then eh = True
+            If Not fTerminateCalled Then fTerminateCalled = True
             If Not components Is Nothing Then
                 components.Dispose()
             End If

@@ -62,7 +62,7 @@ Partial Class Tank_Form
     ''' </summary>
     Public ModelSavedStateAfterClose As GlobalDeclarations.ModelSaveFlagEnum = GlobalDeclarations.ModelSavedFlag
 
-    Private fj As Boolean
+    Private fTerminateCalled As Boolean
 
 #Region "Windows Form Designer generated code "
     'UserForm overrides dispose to clean up the component list.
@@ -70,8 +70,8 @@ Partial Class Tank_Form
         ' Managed members are released only on an explicit Dispose call, never when Disposing is
         ' False.
         If Disposing Then
-            If Not fj Then
-                fj = True
+            If Not fTerminateCalled Then
+                fTerminateCalled = True
             End If
             ' components stays Nothing when the designer adds no container-owned components, so it
             ' must be checked before disposing.

@@ -19,9 +19,9 @@ Partial Friend Class Weir_Form
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()>
     Protected Overrides Sub Dispose(ByVal Disposing As Boolean)
-        Static gl As Boolean
+        Static fTerminateCalled As Boolean
         If Disposing Then
-            If gl = False Then gl = True
+            If fTerminateCalled = False Then fTerminateCalled = True
             ' components stays Nothing when the designer adds no components, so it is checked
             ' first.
             If Not (components Is Nothing) Then
