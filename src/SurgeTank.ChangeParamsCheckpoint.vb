@@ -92,23 +92,23 @@ Partial Friend Class SurgeTank
                             Case GlobalDeclarations.LOCID_PIPE
                                 TransientDataString.Append(vbCrLf).Append(vbTab).Append("Event Location: Pipe ").Append(CStr(mvarEventFirstObject(i)))
                                 If mvarEventFirstLocation(i) = GlobalDeclarations.PIPE_INLET Then
-                                    TransientDataString.Append(CStr(" inlet"))
+                                    TransientDataString.Append(" inlet")
                                 Else
-                                    TransientDataString.Append(CStr(" outlet"))
+                                    TransientDataString.Append(" outlet")
                                 End If
 
                             Case GlobalDeclarations.LOCID_PIPEBETWEEN
                                 TransientDataString.Append(vbCrLf).Append(vbTab).Append("Event First Location: Pipe ").Append(CStr(mvarEventFirstObject(i)))
                                 If mvarEventFirstLocation(i) = GlobalDeclarations.PIPE_INLET Then
-                                    TransientDataString.Append(CStr(" inlet"))
+                                    TransientDataString.Append(" inlet")
                                 Else
-                                    TransientDataString.Append(CStr(" outlet"))
+                                    TransientDataString.Append(" outlet")
                                 End If
                                 TransientDataString.Append(vbCrLf).Append(vbTab).Append("Event Second Location: Pipe ").Append(CStr(mvarEventSecondObject(i)))
                                 If mvarEventSecondLocation(i) = 1 Then
-                                    TransientDataString.Append(CStr(" inlet"))
+                                    TransientDataString.Append(" inlet")
                                 Else
-                                    TransientDataString.Append(CStr(" outlet"))
+                                    TransientDataString.Append(" outlet")
                                 End If
 
                             Case GlobalDeclarations.LOCID_RESERVOIR, GlobalDeclarations.LOCID_TANK, GlobalDeclarations.LOCID_SURGETANK
@@ -123,7 +123,7 @@ Partial Friend Class SurgeTank
                         ' other parameter prints nothing after the label.
                         Select Case mvarEventParameter(i)
                             Case 0 To 7, 11 To 23
-                                TransientDataString.Append(GetOperatorText(mvarEventOperator(i))).Append(CStr(" ")).Append(CStr(mvarEventValue(i))).Append(CStr(" ")).Append(mvarEventValueUnits(i))
+                                TransientDataString.Append(GetOperatorText(mvarEventOperator(i))).Append(" ").Append(CStr(mvarEventValue(i))).Append(" ").Append(mvarEventValueUnits(i))
                             Case 8, 9
                                 TransientDataString.Append(GetValveStateText(mvarEventOperator(i), False))
                             Case 10
