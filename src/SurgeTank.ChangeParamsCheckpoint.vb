@@ -105,7 +105,7 @@ Partial Friend Class SurgeTank
                                     TransientDataString.Append(" outlet")
                                 End If
                                 TransientDataString.Append(vbCrLf).Append(vbTab).Append("Event Second Location: Pipe ").Append(CStr(mvarEventSecondObject(i)))
-                                If mvarEventSecondLocation(i) = 1 Then
+                                If mvarEventSecondLocation(i) = GlobalDeclarations.PIPE_INLET Then
                                     TransientDataString.Append(" inlet")
                                 Else
                                     TransientDataString.Append(" outlet")
