@@ -188,7 +188,7 @@ Partial Module FileIO_Mod
 
       Case ComponentData.objtypesEnum.objtypePumpSummary, ComponentData.objtypesEnum.objtypePumpTransient
         For i = 1 To GlobalDeclarations.MaxJctIndex
-          If GlobalDeclarations.JctObj(i).JctType = 17 And GlobalDeclarations.JctObj(i).ShowInOutput Then TagIndexList.Add(GlobalDeclarations.JctObj(i).Number, i)
+          If GlobalDeclarations.JctObj(i).JctType = GlobalDeclarations.JctTypeEnum.jctPump And GlobalDeclarations.JctObj(i).ShowInOutput Then TagIndexList.Add(GlobalDeclarations.JctObj(i).Number, i)
         Next
 
       Case ComponentData.objtypesEnum.objtypeValveSummary, ComponentData.objtypesEnum.objtypeValveTransient
@@ -201,12 +201,12 @@ Partial Module FileIO_Mod
 
       Case ComponentData.objtypesEnum.objtypeHexSummary, ComponentData.objtypesEnum.objtypeHexTransient
         For i = 1 To GlobalDeclarations.MaxJctIndex
-          If GlobalDeclarations.JctObj(i).JctType = 15 And GlobalDeclarations.JctObj(i).ShowInOutput Then TagIndexList.Add(GlobalDeclarations.JctObj(i).Number, i)
+          If GlobalDeclarations.JctObj(i).JctType = GlobalDeclarations.JctTypeEnum.jctHeatExchanger And GlobalDeclarations.JctObj(i).ShowInOutput Then TagIndexList.Add(GlobalDeclarations.JctObj(i).Number, i)
         Next
 
       Case ComponentData.objtypesEnum.objtypeTankSummary, ComponentData.objtypesEnum.objtypeTankTransient
         For i = 1 To GlobalDeclarations.MaxJctIndex
-          If GlobalDeclarations.JctObj(i).JctType = 2 And GlobalDeclarations.JctObj(i).ShowInOutput Then TagIndexList.Add(GlobalDeclarations.JctObj(i).Number, i)
+          If GlobalDeclarations.JctObj(i).JctType = GlobalDeclarations.JctTypeEnum.jctTank And GlobalDeclarations.JctObj(i).ShowInOutput Then TagIndexList.Add(GlobalDeclarations.JctObj(i).Number, i)
         Next
 
       Case ComponentData.objtypesEnum.objtypeForceSet
