@@ -250,7 +250,7 @@ Partial Friend Class JunctionCommon
             ' Types 7 and 27 allow indexes 1 to 3 whatever NumberOfPipes holds. All other types
             ' are limited to NumberOfPipes. An index out of range returns 0, and a valid index
             ' returns the signed stored value.
-            If JctType = 7 Or JctType = 27 Then
+            If JctType = JctTypeEnum.jctTeeWye Or JctType = JunctionTypeEnum.THREE_WAY_VALVE Then
                 If Index <= 0 Or Index > 3 Then
                     PipeNumber = 0
                 Else
@@ -367,14 +367,14 @@ Partial Friend Class JunctionCommon
                     End If
 
                     ' If this component is a SPR, update the sprDataFile dimension
-                    If JctType = 17 Then
+                    If JctType = JctTypeEnum.JctPump Then
                         Call mvarInternalType.UpdateRawDataLink(mvarNumber, Value)
                     End If
 
                     ' Only one takeoff partner is updated. If an upstream partner is set, that
                     ' junction's downstream reference becomes the new tag. The downstream partner
                     ' is updated only when no upstream partner is set.
-                    If JctType = 17 AndAlso JPump.PumpCategory = 2 Then
+                    If JctType = JctTypeEnum.JctPump AndAlso JPump.PumpCategory = 2 Then
                         If JPump.UpstreamJctForTakeoffCalcs > 0 Then
                             JctObj(Workspace_Mod.JctIndexFromTag(JPump.UpstreamJctForTakeoffCalcs)).JPump.DownstreamJctForTakeoffCalcs = Value
                         ElseIf JPump.DownstreamJctForTakeoffCalcs > 0 Then
@@ -693,7 +693,7 @@ Partial Friend Class JunctionCommon
         If mvarNumCostDBsUsed = 0 Then Call AddCostDB("%ALL%", False)
 
         'Do same for energy DBs
-        If JctType = 17 Then
+        If JctType = JctTypeEnum.JctPump Then
 
             Retrying = True
             While Retrying
