@@ -704,7 +704,7 @@ Partial Class GraphData_Form
                         Return vbTrue
                     Else
                         'Added this condition for Bleed
-                        If CheckForPAT AndAlso InputJctType = 17 Then
+                        If CheckForPAT AndAlso InputJctType = JctTypeEnum.jctPump Then
                             If JctObj(JctIndex).JPump.PumpCategory <> JctObj(JctIdx).JPump.PumpCategory Then
                                 Return vbTrue
                             End If
