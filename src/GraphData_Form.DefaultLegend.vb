@@ -632,7 +632,7 @@ Partial Friend Class GraphData_Form
 
                             If (YAxis = 1) Then
 
-                                ParameterCaption = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, CStr(cmb_ProfileParameters.AFTListSelectedNameText))
+                                ParameterCaption = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, cmb_ProfileParameters.AFTListSelectedNameText)
                             Else
 
                                 ParameterCaption = LanguageObj.GetLangString(LangGroupEnum.langgroupGRAPH_INFO, CStr(cmb_ProfileParametersY2.AFTListSelectedNameText))
