@@ -16,7 +16,7 @@ Partial Friend Class GraphData_Form
     End Function
 
     ' Set once the form is disposed.
-    Private hp As Boolean
+    Private fTerminateCalled As Boolean
     ' No graph guide window is shown by this program.
     Private ReadOnly FormGraphGuide As Object = Nothing
     ' Valve state changes are not offered for system curves.

@@ -42,7 +42,7 @@ Partial Class GraphData_Form
     ''' </summary>
     Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
         If Disposing Then
-            If Not hp Then hp = True
+            If Not fTerminateCalled Then fTerminateCalled = True
             ' components may be Nothing, so it is checked before being disposed.
             If components IsNot Nothing Then components.Dispose()
         End If
