@@ -178,7 +178,7 @@ Partial Friend Class AS_HeatTransferUC
             ' Add is re-enabled only for these four types; other types keep their current Add
             ' state.
             Select Case GetFluidTypeFromForm()
-                Case FluidTypeASMESteam, FluidTypeChempak, FluidTypeChempakMixture, FluidTypeAFTStandard
+                Case FluidTypeASMESteam, FluidTypeChempak, FluidTypeChempakMixture, FluidTypeStandard
                     BTN_Add.Enabled = True
             End Select
             CommonControls.EnableControlsInContainer(Nothing, FRM_Constant, Nothing, Nothing, True)
@@ -365,7 +365,7 @@ Partial Friend Class AS_HeatTransferUC
                         End If
                     End With
 
-                Case FluidTypeAFTStandard
+                Case FluidTypeStandard
                     With TXT_Temperature
                         If .Enabled And .Visible Then
                             .Focus()
@@ -457,9 +457,9 @@ Partial Friend Class AS_HeatTransferUC
 
 
                 Select Case GetFluidTypeFromForm()
-                    ' For an AFT standard fluid only the temperature is an input; pressure is
+                    ' For a standard fluid only the temperature is an input; pressure is
                     ' given the read-only look.
-                    Case FluidTypeAFTStandard
+                    Case FluidTypeStandard
                         TXT_Temperature.BackColor = highlightcolor
                         TXT_Pressure.BackColor = Me.BackColor
                     Case 2, 3, 4, 6, 7

@@ -5,7 +5,7 @@ Option Explicit On
 Partial Friend Class AS_HeatTransferUC
 
     ' Fluid types as GetFluidTypeFromForm returns them (FluidTypeEnum numbers).
-    Private Const cnstFluidTypeProjectDefault As Integer = FluidTypeEnum.Unspecified, FluidTypeAFTStandard As Integer = FluidTypeEnum.AFTStandard
+    Private Const cnstFluidTypeProjectDefault As Integer = FluidTypeEnum.Unspecified, FluidTypeStandard As Integer = FluidTypeEnum.AFTStandard
     Private Const FluidTypeChempak As Integer = FluidTypeEnum.FLUID_TYPE_CHEMPAK, FluidTypeChempakMixture As Integer = FluidTypeEnum.fluidtypeChempakMixture
     Private Const FluidTypeASMESteam As Integer = FluidTypeEnum.FLUID_TYPE_ASME
     Private Const FluidTypeRefProp As Integer = FluidTypeEnum.FLUID_TYPE_REFPROP_PURE
