@@ -62,17 +62,17 @@ Partial Module ComponentData
             Select Case JctType
                 Case eComponentType.cieAirtValve
                     If JctTypeIndex < CreatedJunctions0 Then
-                        JcAirtValve(JctTypeIndex) = JcAirtValve(CreatedJunctions0)
-                        JcAirtValve(JctTypeIndex).JctTypeIndex = JctTypeIndex
+                        JctAirValve(JctTypeIndex) = JctAirValve(CreatedJunctions0)
+                        JctAirValve(JctTypeIndex).JctTypeIndex = JctTypeIndex
                     End If
-                    JcAirtValve(CreatedJunctions0) = Nothing
+                    JctAirValve(CreatedJunctions0) = Nothing
                     CreatedJunctions0 = CreatedJunctions0 - 1
                     ' When the count reaches 0 the type array is set to Nothing, so any reader
                     ' must test for Nothing before using UBound or indexing.
                     If CreatedJunctions0 >= 1 Then
-                        ReDim Preserve JcAirtValve(CreatedJunctions0)
+                        ReDim Preserve JctAirValve(CreatedJunctions0)
                     Else
-                        JcAirtValve = Nothing
+                        JctAirValve = Nothing
                     End If
                 Case eComponentType.cieAreaChange
                     If JctTypeIndex < CreatedJunctions0 Then
@@ -520,9 +520,9 @@ Partial Module ComponentData
             Select Case JctType
                 Case eComponentType.cieAirtValve
                     For JctTypeIndex = CreatedComponents0 To 1 Step -1
-                        JcAirtValve(JctTypeIndex) = Nothing
+                        JctAirValve(JctTypeIndex) = Nothing
                     Next JctTypeIndex
-                    JcAirtValve = Nothing
+                    JctAirValve = Nothing
 
                 Case eComponentType.cieAreaChange
                     For JctTypeIndex = CreatedComponents0 To 1 Step -1

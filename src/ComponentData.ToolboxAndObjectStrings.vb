@@ -311,8 +311,8 @@ Partial Module ComponentData
             ThisJctTypeIndex = NumberOfComponentTypes(JctTypeFromString)
             Select Case JctTypeFromString
                 Case JunctionType.AirtValve
-                    ReDim Preserve JcAirtValve(ThisJctTypeIndex)
-                    JcAirtValve(ThisJctTypeIndex) = JctObj(JctIndex)
+                    ReDim Preserve JctAirValve(ThisJctTypeIndex)
+                    JctAirValve(ThisJctTypeIndex) = JctObj(JctIndex)
 
                 Case JunctionType.AreaChange
                     ReDim Preserve JctAreaChange(ThisJctTypeIndex)

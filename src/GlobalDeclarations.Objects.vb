@@ -5,7 +5,7 @@ Partial Module GlobalDeclarations
     Friend PipeObj() As Pipe_Cls
     Friend JctObj() As JunctionCommon
     'Junctions of one type, indexed by their JctTypeIndex
-    Friend JcAirtValve(), JctAreaChange(), JctBranch(), JctCheckValve(), JctControlValve(), JctDeadEnd(), JctElbow(),
+    Friend JctAirValve(), JctAreaChange(), JctBranch(), JctCheckValve(), JctControlValve(), JctDeadEnd(), JctElbow(),
         JctFlowKnown(), JctGasAccumulator(), JctGenComp(), JctLiquidAccumulator(), JctOrifice(), JctPressureKnown(), JctPump(),
         JctReliefValve(), JctScreen(), JctSpray(), JctSurgeTank(), JctTank(), JctTeeWye(), JctThreeWayValve(), JctTurbine(),
         JctValve(), JctVenturi(), JctVolBal(), JctWeir() As JunctionCommon

@@ -379,7 +379,7 @@ NextJct:
         For j = 1 To ComponentData.NumberOfComponentTypes(JunctionLocalType.AIRVALVE)
             ' This walks the air valve list by its count rather than scanning all junctions, so
             ' every entry must hold a valid JctIndex.
-            Jindex = JcAirtValve(j).JctIndex
+            Jindex = JctAirValve(j).JctIndex
 
             With JctObj(Jindex).JAirValve
                 ' The steady-state stagnation pressure and the crack pressure are compared in
