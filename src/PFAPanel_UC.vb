@@ -359,7 +359,7 @@ Public Class PFAPanel_UC
         Dim FreqBasedNames() As Single
         Dim PumpSpeedList() As Single
         Dim ForcingFuncData As RawDataSet = New RawDataSet
-        Dim PipeThetaDegs As Single
+        Dim OriginalFlowOrHead As Single
         Dim Key2Val As String
 
         Dim ConfirmationString As New StringBuilder
@@ -501,10 +501,10 @@ Public Class PFAPanel_UC
             ' back after the loop overwrites them.
             Case JunctionType.branch
                 ForcingFuncData.CopyMeFrom(JctObj(ModelJunctionIndex).JFlowKnown.TransientData(0))
-                PipeThetaDegs = JctObj(ModelJunctionIndex).JFlowKnown.Flow          ' Store the flowrate
+                OriginalFlowOrHead = JctObj(ModelJunctionIndex).JFlowKnown.Flow          ' Store the flowrate
             Case JunctionType.dynamic_flow
                 ForcingFuncData.CopyMeFrom(JctObj(ModelJunctionIndex).JPump.TransientData(0))
-                PipeThetaDegs = JctObj(ModelJunctionIndex).JPump.DesignFlowHead         ' Store the head
+                OriginalFlowOrHead = JctObj(ModelJunctionIndex).JPump.DesignFlowHead         ' Store the head
             ' Only branch and dynamic_flow junctions can carry the forcing function.
             Case Else
                 Cursor.Current = Cursors.Default
@@ -574,12 +574,12 @@ Public Class PFAPanel_UC
 
         ' Clean up the flow rate
         Select Case JctObj(ModelJunctionIndex).JctType
-            ' PipeThetaDegs holds a flow for branch junctions and a design flow head for
+            ' OriginalFlowOrHead holds a flow for branch junctions and a design flow head for
             ' dynamic_flow junctions.
             Case JunctionType.branch
-                JctObj(ModelJunctionIndex).JFlowKnown.Flow = PipeThetaDegs
+                JctObj(ModelJunctionIndex).JFlowKnown.Flow = OriginalFlowOrHead
             Case JunctionType.dynamic_flow
-                JctObj(ModelJunctionIndex).JPump.DesignFlowHead = PipeThetaDegs
+                JctObj(ModelJunctionIndex).JPump.DesignFlowHead = OriginalFlowOrHead
         End Select
 
         ' Tell the user the scenario has been created
