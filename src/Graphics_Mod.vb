@@ -134,7 +134,7 @@ Partial Module Graphics
         Dim ObjType As Integer
         Dim ObjNum As Integer
         Dim ElemLabel(12) As String
-        Dim YardNum As Integer
+        Dim JctNum As Integer
 
         If EXE_Mode = True Then On Error Resume Next
 
@@ -143,13 +143,13 @@ Partial Module Graphics
         If ObjIndex < 0 Then
             ObjType = 1
             ObjNum = -ObjIndex
-            YardNum = 0
+            JctNum = 0
             ObjImgCtrlIndex = PipeObj(ObjNum).VRIndex
         Else
             ObjType = 2
             ObjNum = 0
-            YardNum = ObjIndex
-            ObjImgCtrlIndex = JctObj(YardNum).VRIndex
+            JctNum = ObjIndex
+            ObjImgCtrlIndex = JctObj(JctNum).VRIndex
         End If
 
         ' A VRIndex below zero means the object has no label control on the Visual Report, so
