@@ -21,7 +21,7 @@ Partial Friend Class ExcelExportManager
         Dim DataArray As Double()
         Dim TimeArray As Double()
         Dim PipeIndex As Integer
-        Dim SocketIndex As Integer
+        Dim SectionIndex As Integer
         Dim Index As Integer
         Dim UnitsName As String
         Dim HdrStr As String
@@ -126,8 +126,8 @@ Partial Friend Class ExcelExportManager
             ' Write column header
             NumCols = 0
             For Each PipeIndex In ParamSortedList.Values
-                For SocketIndex = 0 To PipeObj(PipeIndex).NSections
-                    HdrStr = CStr(PipeObj(PipeIndex).Number) & " -- " & CStr(SocketIndex)
+                For SectionIndex = 0 To PipeObj(PipeIndex).NSections
+                    HdrStr = CStr(PipeObj(PipeIndex).Number) & " -- " & CStr(SectionIndex)
                     ' CheckForCellData gets the same coordinates as the write that follows it,
                     ' so change both together.
                     CheckForCellData(ExcelWorkbook.Name, ExcelWorksheet, WhatDataIsOverwritten.Header, ExportItemRow, Row + ColHdrRow + UnitsRowOffset + NumCols, Col)
@@ -135,7 +135,7 @@ Partial Friend Class ExcelExportManager
                     ' row offset Row + ColHdrRow + UnitsRowOffset + RowCount - 1.
                     ExcelWorksheet.Cells(Row + ColHdrRow + UnitsRowOffset + NumCols, Col).Value2 = HdrStr
                     NumCols = NumCols + 1
-                Next SocketIndex
+                Next SectionIndex
             Next PipeIndex
             ' Each station got one label row, so this count equals the station count used to
             ' size DataArray and TimeArray.
@@ -324,7 +324,7 @@ Partial Friend Class ExcelExportManager
                 Index = 0
                 For Each PipeIndex In ParamSortedList.Values
 
-                    For SocketIndex = 0 To PipeObj(PipeIndex).NSections
+                    For SectionIndex = 0 To PipeObj(PipeIndex).NSections
 
                         workingindex = PipeIndex
                         With PipeObj(workingindex)
@@ -333,9 +333,9 @@ Partial Friend Class ExcelExportManager
                             Index = Index + 1
                             If .ShowInOutput <> 0 Then
 
-                                DataArray(Index) = CDbl(GetMaxMinDetailedExcelValues(ParamTime, ParamIDList(p), workingindex, SocketIndex, MaxMinFlag))
+                                DataArray(Index) = CDbl(GetMaxMinDetailedExcelValues(ParamTime, ParamIDList(p), workingindex, SectionIndex, MaxMinFlag))
 
-                                TimeArray(Index) = CDbl(GetMaxMinDetailedExcelTime(ParamTime, ParamIDList(p), workingindex, SocketIndex, MaxMinFlag))
+                                TimeArray(Index) = CDbl(GetMaxMinDetailedExcelTime(ParamTime, ParamIDList(p), workingindex, SectionIndex, MaxMinFlag))
                                 ' Values at or below the special-output threshold are flags,
                                 ' not data. They skip conversion and are later written as text
                                 ' by GetSpecialOutputText.
@@ -349,7 +349,7 @@ Partial Friend Class ExcelExportManager
                                         Else
                                             ' Don't have an accurate conversion at this time, so need to determine differently
                                             ' Use absolute pressure at the pipe section
-                                            AmbPress = GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, .ZSec(SocketIndex), 0)
+                                            AmbPress = GetPAmbientAt(PressureAmbientLocationEnum.UseElevation, 0, 0, .ZSec(SectionIndex), 0)
 
                                             DataArray(Index) = CDbl(ConvertPressure(DataArray(Index), UnitFamily(UnitCategory).BaseUnit, UnitsName, AmbPress))
 
@@ -372,7 +372,7 @@ Partial Friend Class ExcelExportManager
                                     ' End stations own only half a section, so their
                                     ' percentage is doubled. In the example above, 50 at
                                     ' station 0 gives 50%.
-                                    If SocketIndex = 0 Or SocketIndex = .NSections Then
+                                    If SectionIndex = 0 Or SectionIndex = .NSections Then
                                         DataArray(Index) = CDbl(DataArray(Index)) * 2.0
                                     End If
 
@@ -387,7 +387,7 @@ Partial Friend Class ExcelExportManager
                                 TimeArray(Index) = 0
                             End If
                         End With
-                    Next SocketIndex
+                    Next SectionIndex
                 Next PipeIndex
 
 
@@ -402,7 +402,7 @@ Partial Friend Class ExcelExportManager
 
                 For Each PipeIndex In ParamSortedList.Values
 
-                    For SocketIndex = 0 To PipeObj(PipeIndex).NSections
+                    For SectionIndex = 0 To PipeObj(PipeIndex).NSections
 
                         For VUnitsLoop = 1 To 2
                             Dim FormatStr As String = ""
@@ -452,7 +452,7 @@ Partial Friend Class ExcelExportManager
 
                             If ExportItem.ExcelComments Then
 
-                                Dim CellStr1 As String = CStr(PipeObj(PipeIndex).Number) & " -- " & CStr(SocketIndex)
+                                Dim CellStr1 As String = CStr(PipeObj(PipeIndex).Number) & " -- " & CStr(SectionIndex)
 
                                 If MaxOrMin = 1 Then
                                     MaxOrMinStr = LanguageObj.GetLangString(LangGroupEnum.langgroupGENERAL, "Max.", "", "", "", "", "", "")
@@ -491,7 +491,7 @@ Partial Friend Class ExcelExportManager
                         ' 1 starts at column 4.
                         NumCols = NumCols - 2
 
-                    Next SocketIndex
+                    Next SectionIndex
 
                 Next PipeIndex
             Next MaxOrMin
