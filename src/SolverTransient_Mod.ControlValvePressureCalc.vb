@@ -18,9 +18,9 @@ Partial Module SolverTransient_Mod
 		'======================================================================
 		Dim cv, CvFromCoef As Single
 		Dim Kv As Single
-		Dim Cvc As Double
-		Dim Kpl As Double
-		Dim Kpb, SphPowerLoss As Double
+		Dim CMinus As Double
+		Dim CPlus As Double
+		Dim BPlus, BMinus As Double
 		Dim FromNodeNum As Integer
 		Dim FromSecNum As Long
 		Dim ToNodeNum As Integer
@@ -105,7 +105,7 @@ Partial Module SolverTransient_Mod
 		' Every state below, the vapor check and the LastCv step all use these sections and
 		' constants, so they are fetched up front.
 		Call GetConnectingPipeSectionNums(jct, FromNodeNum, FromSecNum, ToNodeNum, ToSecNum)
-		Call GetCharacteristicConstants(FromNodeNum, FromSecNum, ToNodeNum, ToSecNum, Kpl, Cvc, Kpb, SphPowerLoss)
+		Call GetCharacteristicConstants(FromNodeNum, FromSecNum, ToNodeNum, ToSecNum, CPlus, CMinus, BPlus, BMinus)
 		
 		Select Case TransientState
 			Case cvStateEnum.cvStateControlling, cvStateEnum.cvStateOverrideControl
@@ -144,7 +144,7 @@ Partial Module SolverTransient_Mod
 						End Select
 					End If
 					
-					Call CheckControlValveFailure(jct, CurrentTime, ValveType, ControlVariableValue, Stagnation, Kpl, Cvc, Kpb, SphPowerLoss, TempQ, FromNodeNum, FromSecNum, ToNodeNum, ToSecNum, TransientState, True)
+					Call CheckControlValveFailure(jct, CurrentTime, ValveType, ControlVariableValue, Stagnation, CPlus, CMinus, BPlus, BMinus, TempQ, FromNodeNum, FromSecNum, ToNodeNum, ToSecNum, TransientState, True)
 					
 					PressureDrop = PipeObj(FromNodeNum).PStagSecNew((FromSecNum)) - PipeObj(ToNodeNum).PStagSecNew((ToSecNum)) + DP_JctHydro(jct)
 					' Example: rho 62.375 and a drop of 100 give a root of 10, and TempQ 1.3897
@@ -160,10 +160,10 @@ Partial Module SolverTransient_Mod
 					' flow is recomputed for the clamped cv so that flow and opening agree.
 					If cv > .FullyOpenCV And .FullyOpenCV >= 0 Then
 						cv = .FullyOpenCV
-						TempQ = ValveFlowCalc(Kpl, Cvc, Kpb, SphPowerLoss, cv, JctObj(jct).rho, DP_JctHydro(jct))
+						TempQ = ValveFlowCalc(CPlus, CMinus, BPlus, BMinus, cv, JctObj(jct).rho, DP_JctHydro(jct))
 					ElseIf cv < 0 Then
 						cv = 0
-						TempQ = InteriorPipeFlow(Kpl, Cvc, Kpb, SphPowerLoss, DP_JctHydro(jct))
+						TempQ = InteriorPipeFlow(CPlus, CMinus, BPlus, BMinus, DP_JctHydro(jct))
 					ElseIf ActiveCavitationModel = cavitationModelEnum.cavitationModelDVCM And ValveType = cvFromToTypeEnum.cvFromToTypeKnownPressureToFrom And TransientState = cvStateEnum.cvStateControlling Then
 						
 						'' this code was added to avoid problems when the flow calculated choked flow caused a pressure in
@@ -206,7 +206,7 @@ Partial Module SolverTransient_Mod
 							'Pressure drop across the valve has reached 0
 							cv = .FullyOpenCV
 						End If
-						Call ValveVaporCalculations(jct, cv, FromNodeNum, ToNodeNum, Kpl, Cvc, Kpb, SphPowerLoss)
+						Call ValveVaporCalculations(jct, cv, FromNodeNum, ToNodeNum, CPlus, CMinus, BPlus, BMinus)
 						' NearRealNumbers with 0.999 tests whether the vapor calculations left the
 						' inlet pressure close to p0. The loop below runs at most 15 passes and
 						' stops as soon as that test holds. After 15 passes the last values stand
@@ -226,7 +226,7 @@ Partial Module SolverTransient_Mod
 								Else
 									cv = .FullyOpenCV
 								End If
-								Call ValveVaporCalculations(jct, cv, FromNodeNum, ToNodeNum, Kpl, Cvc, Kpb, SphPowerLoss)
+								Call ValveVaporCalculations(jct, cv, FromNodeNum, ToNodeNum, CPlus, CMinus, BPlus, BMinus)
 								If NearRealNumbers(PipeObj(FromNodeNum).PStagSecNew((FromSecNum)), p0, 0.999) Then Exit For
 							Next 
 						End If
@@ -248,16 +248,16 @@ Partial Module SolverTransient_Mod
 					Call JctCalcEmptyPipe(jct, True, TempQ)
 				Else
 					If cv > 0 Then
-						TempQ = ValveFlowCalc(Kpl, Cvc, Kpb, SphPowerLoss, cv, JctObj(jct).rho, DP_JctHydro(jct))
+						TempQ = ValveFlowCalc(CPlus, CMinus, BPlus, BMinus, cv, JctObj(jct).rho, DP_JctHydro(jct))
 					Else
-						TempQ = InteriorPipeFlow(Kpl, Cvc, Kpb, SphPowerLoss, DP_JctHydro(jct))
+						TempQ = InteriorPipeFlow(CPlus, CMinus, BPlus, BMinus, DP_JctHydro(jct))
 					End If
 					If ActiveCavitationModel = cavitationModelEnum.cavitationModelDGCM Then
 						Call ValveCalcDGCM(jct, cv, TempQ, 0, DP_JctHydro(jct), False)
 					End If
 					Call UpdateData_KnownFlow(jct, TempQ, False, 0, 0, False, False)
 					If ActiveCavitationModel = cavitationModelEnum.cavitationModelDVCM Then
-						Call ValveVaporCalculations(jct, cv, FromNodeNum, ToNodeNum, Kpl, Cvc, Kpb, SphPowerLoss)
+						Call ValveVaporCalculations(jct, cv, FromNodeNum, ToNodeNum, CPlus, CMinus, BPlus, BMinus)
 					End If
 				End If
 				' Only the non-permanent failed state can regain control. This routine never moves
@@ -312,7 +312,7 @@ Partial Module SolverTransient_Mod
 						If ActiveCavitationModel = cavitationModelEnum.cavitationModelDGCM Then
 							Call ValveCalcDGCM(jct, cv, TempQ, 0, DP_JctHydro(jct), False)
 						Else
-							TempQ = ValveFlowCalc(Kpl, Cvc, Kpb, SphPowerLoss, cv, JctObj(jct).rho, DP_JctHydro(jct))
+							TempQ = ValveFlowCalc(CPlus, CMinus, BPlus, BMinus, cv, JctObj(jct).rho, DP_JctHydro(jct))
 						End If
 					Else
 						cv = 0
@@ -321,7 +321,7 @@ Partial Module SolverTransient_Mod
 				End With
 				Call UpdateData_KnownFlow(jct, TempQ, False, 0, 0, False, False)
 				If ActiveCavitationModel = cavitationModelEnum.cavitationModelDVCM Then
-					Call ValveVaporCalculations(jct, cv, FromNodeNum, ToNodeNum, Kpl, Cvc, Kpb, SphPowerLoss)
+					Call ValveVaporCalculations(jct, cv, FromNodeNum, ToNodeNum, CPlus, CMinus, BPlus, BMinus)
 				End If
 				If TransientState = cvStateEnum.cvStateFailedClosed Then
 					With JctObj(jct).JControlValve
@@ -533,7 +533,7 @@ Partial Module SolverTransient_Mod
 						.TransientStartTime = Nothing
 						TempQ = 0
 					ElseIf cv > 0 Then
-						TempQ = ValveFlowCalc(Kpl, Cvc, Kpb, SphPowerLoss, cv, JctObj(jct).rho, DP_JctHydro(jct))
+						TempQ = ValveFlowCalc(CPlus, CMinus, BPlus, BMinus, cv, JctObj(jct).rho, DP_JctHydro(jct))
 					End If
 					If ActiveCavitationModel = cavitationModelEnum.cavitationModelDGCM Then
 						Call ValveCalcDGCM(jct, cv, TempQ, 0, DP_JctHydro(jct), False)
@@ -543,7 +543,7 @@ Partial Module SolverTransient_Mod
 					Else
 						Call UpdateData_KnownFlow(jct, TempQ, False, 0, 0, False, False)
 						If ActiveCavitationModel = cavitationModelEnum.cavitationModelDVCM Then
-							Call ValveVaporCalculations(jct, cv, FromNodeNum, ToNodeNum, Kpl, Cvc, Kpb, SphPowerLoss)
+							Call ValveVaporCalculations(jct, cv, FromNodeNum, ToNodeNum, CPlus, CMinus, BPlus, BMinus)
 						End If
 					End If
 				End With
@@ -700,7 +700,7 @@ Partial Module SolverTransient_Mod
 						If ActiveCavitationModel = cavitationModelEnum.cavitationModelDGCM Then
 							Call ValveCalcDGCM(jct, cv, TempQ, 0, DP_JctHydro(jct), False)
 						Else
-							TempQ = ValveFlowCalc(Kpl, Cvc, Kpb, SphPowerLoss, cv, JctObj(jct).rho, DP_JctHydro(jct))
+							TempQ = ValveFlowCalc(CPlus, CMinus, BPlus, BMinus, cv, JctObj(jct).rho, DP_JctHydro(jct))
 						End If
 					Else
 						TempQ = 0
@@ -710,7 +710,7 @@ Partial Module SolverTransient_Mod
 					Else
 						Call UpdateData_KnownFlow(jct, TempQ, False, 0, 0, False, False)
 						If ActiveCavitationModel = cavitationModelEnum.cavitationModelDVCM Then
-							Call ValveVaporCalculations(jct, cv, FromNodeNum, ToNodeNum, Kpl, Cvc, Kpb, SphPowerLoss)
+							Call ValveVaporCalculations(jct, cv, FromNodeNum, ToNodeNum, CPlus, CMinus, BPlus, BMinus)
 						End If
 					End If
 				End If
