@@ -65,14 +65,14 @@ Partial Friend Class ExcelExportManager
 
         Select Case ExportItem.ExportType
 
-            Case Is = ExcelExportType.VASTDetail.MaxMinDetailedExcelData
+            Case Is = ExcelExportType.MaxMinDetailed.MaxMinDetailedExcelData
                 PipeIndex = PipeIndexFromTag(ExportItem.ObjectTag)
                 ParamSortedList.Add(ExportItem.ObjectTag, PipeIndex)
                 ParamIDList.Add(ExportItem.ParameterID)
                 VUnitsList.Add(ExportItem.UnitFamily)
                 UnitsList.Add(ExportItem.Units)
 
-            Case Is = ExcelExportType.VASTDetail.MaxMinDetailedExcelGraph
+            Case Is = ExcelExportType.MaxMinDetailed.MaxMinDetailedExcelGraph
                 ' A SortedList orders by tag, so pipes come out in tag order in every loop
                 ' over its values. This keeps the labels and the data rows aligned.
                 ParamSortedList = FileIO_Mod.GetSortedTagIndexList(ExportItem.SourceObjectType)
@@ -80,12 +80,12 @@ Partial Friend Class ExcelExportManager
                 VUnitsList.Add(ExportItem.UnitFamily)
                 UnitsList.Add(ExportItem.Units)
 
-            Case Is = ExcelExportType.VASTDetail.MaxMinDetailedExcelAll
+            Case Is = ExcelExportType.MaxMinDetailed.MaxMinDetailedExcelAll
                 PipeIndex = PipeIndexFromTag(ExportItem.ObjectTag)
                 ParamSortedList.Add(ExportItem.ObjectTag, PipeIndex)
                 GetListOfOutputParams(ExportItem.SourceObjectType, ParamIDList, VUnitsList, UnitsList, 0)
 
-            Case Is = ExcelExportType.VASTDetail.MaxMinDetailedExcelGraphAll
+            Case Is = ExcelExportType.MaxMinDetailed.MaxMinDetailedExcelGraphAll
                 ParamSortedList = GetSortedTagIndexList(ExportItem.SourceObjectType)
                 GetListOfOutputParams(ExportItem.SourceObjectType, ParamIDList, VUnitsList, UnitsList, 0)
 

@@ -14,7 +14,7 @@ Partial Friend Class ExcelExportManager
 
     Friend NotInheritable Class ExcelExportType
         ' The detailed (every station) max/min export of pipes.
-        Friend Enum VASTDetail
+        Friend Enum MaxMinDetailed
             MaxMinDetailedExcelData = 0       ' one parameter of one pipe
             MaxMinDetailedExcelGraph = 1      ' one parameter of every pipe
             MaxMinDetailedExcelAll = 2        ' every parameter of one pipe
