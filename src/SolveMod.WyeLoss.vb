@@ -27,8 +27,8 @@ Partial Module SolveMod
         Dim Kappa As Double
         Dim KappaPrimeMground As Single
         Dim MinMassFlow As Integer = 0
-        Dim usedpsId As Single
-        Dim explicitUsedpsId As Single
+        Dim KIn As Single
+        Dim KStrght As Single
         Dim MinSplit As Single
 
         ' Only a user value from 0 to 0.1 is accepted; anything else falls back to 0.001.
@@ -195,16 +195,16 @@ Partial Module SolveMod
                                 ' The quartic term mixes both ratios, while the linear and square
                                 ' terms use only this leg's ratio. With both ratios at 0.5: 3.65 +
                                 ' 0.00875 - 0.925 - 2.64 = 0.09375.
-                                usedpsId = 7.3 * RatioMagnitudeIn + 0.07 * (RatioMagnitudeIn ^ 4 + RatioMagnitudeMground ^ 4) - 3.7 * RatioMagnitudeIn ^ 2 - 2.64
-                                explicitUsedpsId = 7.3 * RatioMagnitudeMground + 0.07 * (RatioMagnitudeIn ^ 4 + RatioMagnitudeMground ^ 4) - 3.7 * RatioMagnitudeMground ^ 2 - 2.64
+                                KIn = 7.3 * RatioMagnitudeIn + 0.07 * (RatioMagnitudeIn ^ 4 + RatioMagnitudeMground ^ 4) - 3.7 * RatioMagnitudeIn ^ 2 - 2.64
+                                KStrght = 7.3 * RatioMagnitudeMground + 0.07 * (RatioMagnitudeIn ^ 4 + RatioMagnitudeMground ^ 4) - 3.7 * RatioMagnitudeMground ^ 2 - 2.64
 
                             Case Is < 40
-                                usedpsId = 6.6 * RatioMagnitudeIn + 0.25 * (RatioMagnitudeIn ^ 4 + RatioMagnitudeMground ^ 4) - 3 * RatioMagnitudeIn ^ 2 - 2.3
-                                explicitUsedpsId = 6.6 * RatioMagnitudeMground + 0.25 * (RatioMagnitudeIn ^ 4 + RatioMagnitudeMground ^ 4) - 3 * RatioMagnitudeMground ^ 2 - 2.3
+                                KIn = 6.6 * RatioMagnitudeIn + 0.25 * (RatioMagnitudeIn ^ 4 + RatioMagnitudeMground ^ 4) - 3 * RatioMagnitudeIn ^ 2 - 2.3
+                                KStrght = 6.6 * RatioMagnitudeMground + 0.25 * (RatioMagnitudeIn ^ 4 + RatioMagnitudeMground ^ 4) - 3 * RatioMagnitudeMground ^ 2 - 2.3
 
                             Case Else
-                                usedpsId = 5.6 * RatioMagnitudeIn + 0.5 * (RatioMagnitudeIn ^ 4 + RatioMagnitudeMground ^ 4) - 2 * RatioMagnitudeIn ^ 2 - 1.8
-                                explicitUsedpsId = 5.6 * RatioMagnitudeMground + 0.5 * (RatioMagnitudeIn ^ 4 + RatioMagnitudeMground ^ 4) - 2 * RatioMagnitudeMground ^ 2 - 1.8
+                                KIn = 5.6 * RatioMagnitudeIn + 0.5 * (RatioMagnitudeIn ^ 4 + RatioMagnitudeMground ^ 4) - 2 * RatioMagnitudeIn ^ 2 - 1.8
+                                KStrght = 5.6 * RatioMagnitudeMground + 0.5 * (RatioMagnitudeIn ^ 4 + RatioMagnitudeMground ^ 4) - 2 * RatioMagnitudeMground ^ 2 - 1.8
                         End Select
 
                         If PipeIndex = Pipe1 Then
@@ -215,14 +215,14 @@ Partial Module SolveMod
                             Else
                                 ' Rescales the coefficient from the branch dynamic pressure to the
                                 ' inlet pipe's.
-                                WyeLoss = usedpsId * DynPressureInPipe_Fathom(FlowPipeTee(enumPipeJunction.Q3_junction), Pipe3) / DynPressureInPipe_Fathom(FlowPipeTee(enumPipeJunction.Q1_junction), Pipe1)
+                                WyeLoss = KIn * DynPressureInPipe_Fathom(FlowPipeTee(enumPipeJunction.Q3_junction), Pipe3) / DynPressureInPipe_Fathom(FlowPipeTee(enumPipeJunction.Q1_junction), Pipe1)
                             End If
 
                         ElseIf PipeIndex = Pipe2 Then
                             If FlowPipeTee(enumPipeJunction.Q2_junction) = 0 Then
                                 WyeLoss = 0
                             Else
-                                WyeLoss = explicitUsedpsId * DynPressureInPipe_Fathom(FlowPipeTee(enumPipeJunction.Q3_junction), Pipe3) / DynPressureInPipe_Fathom(FlowPipeTee(enumPipeJunction.Q2_junction), Pipe2)
+                                WyeLoss = KStrght * DynPressureInPipe_Fathom(FlowPipeTee(enumPipeJunction.Q3_junction), Pipe3) / DynPressureInPipe_Fathom(FlowPipeTee(enumPipeJunction.Q2_junction), Pipe2)
                             End If
 
                         End If
