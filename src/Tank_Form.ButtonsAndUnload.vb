@@ -551,7 +551,7 @@ Partial Friend Class Tank_Form
     ''' </summary>
     Private Sub CopyOtherJct(ByRef OtherJctIndex As Integer, ByRef OtherJctTag As Integer, ByRef CopyParentData As Boolean)
 
-        Dim RenumFrm As CopyDataFromPipeJct_Form
+        Dim OtherJctForm As CopyDataFromPipeJct_Form
 
         If EXE_Mode Then On Error Resume Next
 
@@ -576,8 +576,8 @@ Partial Friend Class Tank_Form
         JctObj(0).CopyMeFrom(FormJctObj, CopEnum.copyToParallelJct)
 
         ' Copy data from one junction to this one
-        RenumFrm = New CopyDataFromPipeJct_Form
-        With RenumFrm
+        OtherJctForm = New CopyDataFromPipeJct_Form
+        With OtherJctForm
             .OtherObjTag = OtherJctTag
             .OtherObjIndex = OtherJctIndex
             ' Parent copies pass the junction type so the dialog can offer the parent data for
@@ -591,12 +591,12 @@ Partial Friend Class Tank_Form
 
             If .Cancelled Then
                 If CurrentJctIndex > 0 Then JctObj(0) = Nothing
-                RenumFrm = Nothing
+                OtherJctForm = Nothing
                 Exit Sub
             End If
 
         End With
-        RenumFrm = Nothing
+        OtherJctForm = Nothing
 
         'Load the current data from the temp junction object to fthe form
         FormJctObj.CopyMeFrom(JctObj(0), CopEnum.copyFromTempJct)
