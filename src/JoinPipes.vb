@@ -296,7 +296,7 @@ Module JoinPipes
             ' Cv, Kv and area ratios use the upstream pipe. The diameter check makes the two pipes
             ' equivalent for this. Its solver area is taken from its diameter, as a run takes it
             ' (it is 0 until a run).
-            Dim IKOD As Int32 = Pipe1.PipeIndex
+            Dim Pipe1Index As Int32 = Pipe1.PipeIndex
             Pipe1.ResetPipeIDandArea()
             Select Case Junction.JctType
                 Case JunctionTypeEnum.BRANCH
@@ -309,9 +309,9 @@ Module JoinPipes
                         NewK = 0
                     Else
                         If Junction.JValve.LossType = ValveLossTypeEnum.Cv Then
-                            NewK = K_From_Cv_Fathom(IKOD, Junction.JValve.LossValue(diaChangeEnum.diaInput))
+                            NewK = K_From_Cv_Fathom(Pipe1Index, Junction.JValve.LossValue(diaChangeEnum.diaInput))
                         ElseIf Junction.JValve.LossType = ValveLossTypeEnum.Kv Then
-                            NewK = K_From_Kv_Fathom(IKOD, Junction.JValve.LossValue(diaChangeEnum.diaInput))
+                            NewK = K_From_Kv_Fathom(Pipe1Index, Junction.JValve.LossValue(diaChangeEnum.diaInput))
                         ElseIf Junction.JValve.LossType = ValveLossTypeEnum.K Then
                             NewK = Junction.JValve.LossValue(diaChangeEnum.diaInput)
                         Else
