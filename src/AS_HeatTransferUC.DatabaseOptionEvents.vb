@@ -82,7 +82,7 @@ Partial Friend Class AS_HeatTransferUC
         Dim priorUnits As String
         Dim ivarunitsNew As String 'used to hold unit variable
         Dim formMinTemp As Single
-        Dim formMaxDemp As Single
+        Dim formMaxTemp As Single
 
         ' Precondition: CurrentFluidObj must be set. And does not short-circuit, so
         ' IndependentVariableType is read even for non-project fluids. The Tag line at the end
