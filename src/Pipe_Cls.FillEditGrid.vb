@@ -233,11 +233,11 @@ Partial Friend Class Pipe_Cls
             ' The value is the total in feet times Convert_From_Feet for the chosen units. If that
             ' call returns 0.3048, a total of 100 feet shows as 30.48.
             If ShowEquivalentLengths Then
-                Dim EquivalArea As Single = Convert_From_Feet(EquivLengthUnits) * PipeTotalEquivLengthFeet
+                Dim EquivLength As Single = Convert_From_Feet(EquivLengthUnits) * PipeTotalEquivLengthFeet
                 ' The combo text is stored in the shared gePipeLossesComboText before the row is
                 ' added.
                 gePipeLossesComboText = GetGEPipeGridComboListText(PipeGridComboListEnum.pgclUndefinedEquipmentList)
-                blnChecked = AddCheckBoxGridRow(GEGrid, "Equivalent Length", ToSTR(EquivalArea) & " " & EquivLengthUnits, 0, 13)
+                blnChecked = AddCheckBoxGridRow(GEGrid, "Equivalent Length", ToSTR(EquivLength) & " " & EquivLengthUnits, 0, 13)
             Else
                 ' A negative loss value adds no Fittings & Losses row at all.
                 If mvarLosses >= 0 Then
