@@ -93,7 +93,7 @@ Partial Module SolveMod
             ' junction type.
             ElseIf .JctType = JunctionCommon.JctTypeEnum.jctpump And IsSubmergedPump(JctIndex) Then
                 JctisPressureTypeBoundary = True
-            ElseIf (.JctType = JunctionCommon.JctTypeEnum.jctofe Or .JctType = JunctionCommon.JctTypeEnum.jctvalve) And Is_Exit_Type(JctIndex) Then
+            ElseIf (.JctType = JunctionCommon.JctTypeEnum.jctOrifice Or .JctType = JunctionCommon.JctTypeEnum.jctvalve) And Is_Exit_Type(JctIndex) Then
                 'open end and regular valve gives pressure boundary
                 JctisPressureTypeBoundary = True
             ' A relief valve is a pressure boundary only when it is an exit type, is not closed,
