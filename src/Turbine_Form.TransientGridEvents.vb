@@ -388,7 +388,7 @@ cleanup:
     ' CheckedChanged is raised for the button losing its check as well as the one gaining it, and
     ' Checked is not tested here. PreviousType holds the last mode set by these handlers (0 time,
     ' 1 single, 2 dual cyclic, 3 dual sequential). Re-entering the same mode skips the rebuild.
-    If PreviousType = 2 Then GoTo TierReset
+    If PreviousType = 2 Then GoTo SetPreviousType
     ' The first event frame is rebuilt only when coming from time mode, where it was not in use.
     ' Moving between single and dual modes keeps the fields already entered for the first event.
     If PreviousType = 0 Then
@@ -417,13 +417,13 @@ cleanup:
     TAB_TransientData.SelectedTab = TAB_TransientData_FirstTransient
     TAB_Event.Visible = True
     TAB_Event.SelectedTab = TAB_Event_FirstEvent
-TierReset:
+SetPreviousType:
     PreviousType = 2
     ' Highlighting is reapplied after the tab visibility changes above.
     If HighlightOn Then ToggleHighlightTwice()
   End Sub
   Private Sub OPT_StartTransient_DualSequential_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OPT_StartTransient_DualSequential.CheckedChanged
-    If PreviousType = 3 Then GoTo TierReset
+    If PreviousType = 3 Then GoTo SetPreviousType
     If PreviousType = 0 Then
       HideAllControlsinFrame(Me, FRM_EventTab_FirstEvent)
       LoadEventsinCombo(CMB_EventParameter_FirstEvent)
@@ -448,12 +448,12 @@ TierReset:
     TAB_Event_SecondEvent.Text = "Second Event"
     TAB_TransientData.SelectedTab = TAB_TransientData_FirstTransient
     TAB_Event.Visible = True
-TierReset:
+SetPreviousType:
     PreviousType = 3
     If HighlightOn Then ToggleHighlightTwice()
   End Sub
   Private Sub OPT_StartTransient_Single_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OPT_StartTransient_Single.CheckedChanged
-    If PreviousType = 1 Then GoTo TierReset
+    If PreviousType = 1 Then GoTo SetPreviousType
     If PreviousType = 0 Then
       HideAllControlsinFrame(Me, FRM_EventTab_FirstEvent)
       LoadEventsinCombo(CMB_EventParameter_FirstEvent)
@@ -470,7 +470,7 @@ TierReset:
     TAB_TransientData_FirstTransient.Text = "Transient"
     TAB_Event_FirstEvent.Text = "Event"
     TAB_Event.Visible = True
-TierReset:
+SetPreviousType:
     PreviousType = 1
     If HighlightOn Then ToggleHighlightTwice()
   End Sub
