@@ -303,12 +303,12 @@ Partial Friend Class AssignedFlow_Form
                 Next  'i
 
                 'set alignments of all data cells
-                .FixedAlignment(TransientData_PointCol) = C1AlignHCCC
-                .FixedAlignment(TransientData_TimeCol) = C1AlignHCCC
-                .FixedAlignment(TransientData_FlowCol) = C1AlignHCCC
-                .ColAlignment(TransientData_PointCol) = C1AlignHCCC
-                .ColAlignment(TransientData_TimeCol) = C1AlignHRDD
-                .ColAlignment(TransientData_FlowCol) = C1AlignHRDD
+                .FixedAlignment(TransientData_PointCol) = AlignmentSettings.flexAlignCenterCenter
+                .FixedAlignment(TransientData_TimeCol) = AlignmentSettings.flexAlignCenterCenter
+                .FixedAlignment(TransientData_FlowCol) = AlignmentSettings.flexAlignCenterCenter
+                .ColAlignment(TransientData_PointCol) = AlignmentSettings.flexAlignCenterCenter
+                .ColAlignment(TransientData_TimeCol) = AlignmentSettings.flexAlignRightBottom
+                .ColAlignment(TransientData_FlowCol) = AlignmentSettings.flexAlignRightBottom
             End With  'GRD
         Next  'j
         ' Grid heights are set after the headers, with at least MinGridRows rows.

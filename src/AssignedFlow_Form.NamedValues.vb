@@ -2,12 +2,11 @@ Option Strict Off
 Option Explicit On
 Imports C1.Win.C1FlexGrid.Classic
 
-' The assigned flow window's named values: the columns of its transient grids and their
-' alignment, the time unit family, and the states of its options.
+' The assigned flow window's named values: the columns of its transient grids, the time unit
+' family, and the states of its options.
 Partial Friend Class AssignedFlow_Form
 
     Private Const TransientData_PointCol As Integer = 0, TransientData_TimeCol As Integer = 1, TransientData_FlowCol As Integer = 2
-    Private Const C1AlignHCCC As AlignmentSettings = AlignmentSettings.flexAlignCenterCenter, C1AlignHRDD As AlignmentSettings = AlignmentSettings.flexAlignRightBottom
     Private Const MinGridRows As Integer = 10
     'Units_Mod family of the transient times
     Private Const TimeUnits As Integer = UnitTypeEnum.unitsTime, TransientTimeUnitsX As Integer = UnitTypeEnum.unitsTime
