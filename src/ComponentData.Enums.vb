@@ -107,7 +107,7 @@ Partial Module ComponentData
 
     ' Junction type numbers as kept in model files (1 to 29); the rest are other kinds
     Friend Enum JunctionType
-        AirtValve = 25
+        AirValve = 25
         AreaChange = 5
         ATeeBullheadCombining = 100
         ATeeBullheadDividing = 101

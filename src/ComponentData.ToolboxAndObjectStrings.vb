@@ -27,7 +27,7 @@ Partial Module ComponentData
                 ' leaves AFTDefaultColor as it was before this call.
                 .AFTDefaultIcon = ToolboxIcon.HorizontalPipet
                 Select Case ToolIind
-                    Case JunctionType.AirtValve
+                    Case JunctionType.AirValve
                         .AFTPosition = ToolboxPosition.AirValve
                         .AFTDefaultIcon = ToolboxIcon.Circlet
                         ' A non-empty defaultcolor overrides the built-in colour of every type.
@@ -310,7 +310,7 @@ Partial Module ComponentData
             NumberOfComponentTypes(JctTypeFromString) += 1
             ThisJctTypeIndex = NumberOfComponentTypes(JctTypeFromString)
             Select Case JctTypeFromString
-                Case JunctionType.AirtValve
+                Case JunctionType.AirValve
                     ReDim Preserve JctAirValve(ThisJctTypeIndex)
                     JctAirValve(ThisJctTypeIndex) = JctObj(JctIndex)
 
