@@ -1035,7 +1035,7 @@ Partial Module GlobalDeclarations
         PressureKnown = 4
         ReliefValve = 21
         TankLevel = 2
-        SprinkerValve = 16
+        SprayDischarge = 16
         SurgeTank = 24
         Afd = 100
         Area = 101

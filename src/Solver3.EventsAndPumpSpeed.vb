@@ -323,7 +323,7 @@ Partial Module Solver3
                         ' Tank percent is taken against the junction's first elevation.
                         DependAdd = .JTank.LastElevation / .JctElevation(1)
                     End If
-                Case GlobalDeclarations.eJunctionTypes.SprinkerValve
+                Case GlobalDeclarations.eJunctionTypes.SprayDischarge
                     If .JSpray.PctDependentValues = False Then
                         DependAdd = .JSpray.LastCdA
                     Else
