@@ -192,7 +192,7 @@ Partial Module SolveMod
         Dim Direction As Integer
         Dim JctClosesBalance As Boolean
         Dim [Continue] As Integer
-        Dim NumberJetsOnDependentSide As Integer
+        Dim NumberSetsOnDependentSide As Integer
         Dim NumberPumpsOnDependentSide As Integer
         Dim SumFlow As Double
         Dim SumMDot As Double
@@ -248,7 +248,7 @@ Partial Module SolveMod
 
                         If JctClosesBalance Then
 
-                            NumberJetsOnDependentSide = 0
+                            NumberSetsOnDependentSide = 0
                             NumberPumpsOnDependentSide = 0
                             ' A branch-flow junction with nonzero flow seeds the sum with that
                             ' flow, so the external draw is part of the balance.
@@ -276,13 +276,13 @@ Partial Module SolveMod
                                     If I = In_outleg Then  '(Cycled around to original leg to be mapped)
                                         Direction = System.Math.Sign(.LegsAtJctSigned(K))
                                     ElseIf SolverLegObj(In_outleg).LegType >= 4 And SolverLegObj(In_outleg).LegType <> SolverLegObject.legtypeEnum.legtypeTopping Then
-                                        NumberJetsOnDependentSide = NumberJetsOnDependentSide + 1
+                                        NumberSetsOnDependentSide = NumberSetsOnDependentSide + 1
                                         SumFlow = SumFlow + (SolverLegObj(In_outleg).FlowLeg * System.Math.Sign(.LegsAtJctSigned(K)))
                                     ElseIf SolverLegObj(In_outleg).LegType >= 1 And SolverLegObj(In_outleg).LegType <> SolverLegObject.legtypeEnum.legtypeTopping And Not JctIsPRV(PipeLeg) And Not JctIsPSV(PipeLeg) And PumpCtrlState(PipeLeg) <= 4 Then
                                         NumberPumpsOnDependentSide = NumberPumpsOnDependentSide + 1
                                         SumFlow = SumFlow + (SolverLegObj(In_outleg).FlowLeg * System.Math.Sign(.LegsAtJctSigned(K)))
                                     Else
-                                        NumberJetsOnDependentSide = 0
+                                        NumberSetsOnDependentSide = 0
                                         NumberPumpsOnDependentSide = 0
                                         Exit For
                                     End If
@@ -290,7 +290,7 @@ Partial Module SolveMod
                             End With
 
                             With SolverLegObj(I)
-                                If NumberJetsOnDependentSide > 0 And NumberPumpsOnDependentSide = 0 And .LegType < 4 Then
+                                If NumberSetsOnDependentSide > 0 And NumberPumpsOnDependentSide = 0 And .LegType < 4 Then
 
                                     .LegType = SolverLegObject.legtypeEnum.legtypeSummed
                                     ' Mass balance. If the other legs carry signed flows +3 and +2
