@@ -838,19 +838,19 @@ Friend Class AssignedPressure
         ' second data set is never checked on its own.
         If Me.TransientSpecialCondition = 0 And tdd0 Then
             Dim IsRelativeTransient As Boolean = PctDependentValues = 1
-            Dim stoneCheck As Boolean
+            Dim CheckTemp As Boolean
             Dim ExtrapolationNote As String = Nothing
 
-            stoneCheck = False
+            CheckTemp = False
             ' Temperature columns are checked only for the application numbers tested here.
             ' Otherwise only the pressure column (Y group 1) is checked.
             If GetAppNumber("") = 20 Then
-                stoneCheck = True
+                CheckTemp = True
             ElseIf GetAppNumber("") = 6 AndAlso XTSEnabled Then
-                stoneCheck = True
+                CheckTemp = True
             End If
             Dim IsTransientTemp As Boolean
-            If stoneCheck Then
+            If CheckTemp Then
                 IsTransientTemp = True
             Else
                 IsTransientTemp = False
