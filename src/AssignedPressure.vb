@@ -860,7 +860,7 @@ Friend Class AssignedPressure
             Dim sPressureUnits As String = Me.PressureUnits
             Dim sPressureName As String = "pressure"
             Dim sTemperaturePoint As Single = Me.Temperature
-            Dim sTemperatureUnels As String = Me.TemperatureUnits
+            Dim sTemperatureUnits As String = Me.TemperatureUnits
             Dim sTemperatureName As String = "temperature"
             Dim sPressureYUnits_0 As String = Me.TransientData(0).YUnits(1)
             Dim sPressureYUnits_1 As String = Me.TransientData(0).YUnits(2)
@@ -923,7 +923,7 @@ Friend Class AssignedPressure
                 End If
                 If (IsTransientTemp = True) Then
                     If Not NearRealNumbers(tTemperatureValueLast_1, sTemperaturePoint, 0.999) Then
-                        ErrorDict.Add("The initial transient " & sTemperatureName & " (" & FormatStandard(tTemperatureValueLast_1, True) & " " & sPressureYUnits_1 & ") must equal the steady " & sTemperatureName & " (" & FormatStandard(sTemperaturePoint, True) & " " & sTemperatureUnels & ")." & ExtrapolationNote)
+                        ErrorDict.Add("The initial transient " & sTemperatureName & " (" & FormatStandard(tTemperatureValueLast_1, True) & " " & sPressureYUnits_1 & ") must equal the steady " & sTemperatureName & " (" & FormatStandard(sTemperaturePoint, True) & " " & sTemperatureUnits & ")." & ExtrapolationNote)
                     End If
                 End If
             End If
@@ -934,8 +934,8 @@ Friend Class AssignedPressure
                     ErrorDict.Add("The transient " & sPressureName & " units (" & sPressureYUnits_0 & ") are not the same as the steady " & sPressureName & " units (" & sPressureUnits & ").")
                 End If
                 If (IsTransientTemp = True) Then
-                    If sTemperatureUnels <> sPressureYUnits_1 Then
-                        ErrorDict.Add("The transient " & sTemperatureName & " units (" & sPressureYUnits_1 & ") are not the same as the steady " & sTemperatureName & " units (" & sTemperatureUnels & ").")
+                    If sTemperatureUnits <> sPressureYUnits_1 Then
+                        ErrorDict.Add("The transient " & sTemperatureName & " units (" & sPressureYUnits_1 & ") are not the same as the steady " & sTemperatureName & " units (" & sTemperatureUnits & ").")
                     End If
                 End If
             End If
