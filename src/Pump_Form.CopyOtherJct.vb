@@ -66,7 +66,7 @@ Partial Friend Class Pump_Form
                 ' A saved type of -1 maps to Warman derating (index 9). Any type not listed leaves
                 ' DefaultIndex at 0.
                 Select Case FormJctObj.JPump.MaxEfficiencyType
-                    Case JunctionPump.PumpTypeEnum.AssumentFlowAtBEP
+                    Case JunctionPump.PumpTypeEnum.AssumeFlowAtBEP
                         DefaultIndex = 0
                     Case JunctionPump.PumpTypeEnum.UserDefinedFlowAtBEP, JunctionPump.PumpTypeEnum.SpecifiedMaxEffFlow
                         'Base correction on effciency and flow at best efficiency point

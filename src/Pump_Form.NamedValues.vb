@@ -50,7 +50,7 @@ Partial Friend Class Pump_Form
     'MaxEfficiencyType
     Friend NotInheritable Class JunctionPump
         Friend Enum PumpTypeEnum
-            AssumentFlowAtBEP = 0
+            AssumeFlowAtBEP = 0
             UserDefinedFlowAtBEP = 1
             SpecifiedMaxEffFlow = 2
         End Enum
