@@ -24,7 +24,7 @@ Partial Module SolverTransient_Mod
             Dim CoeffOfPressure As Double, DsCoeff As Double, UsCoeff As Double, GasCoeff As Double
             Dim FlowThruAirValve As Double, SumCdAQs As Double, SumFlowQ As Double
             Dim LastGasVolume As Double, LastGasPressure As Double, LastFlowOut As Double, GasRho As Single
-            Dim GasExponent As Single, PlusFlowOldInvC2 As Single
+            Dim GasExponent As Single, PV_N As Single
             Dim C1 As Double, C2 As Double, Cp As Double, HalfDtOverRho As Double, Cm As Double
             Dim ValveIterOK As Boolean, FirstAndOnlyIter As Boolean
             Dim LastPressure As Double, NewGasVolume As Double
@@ -87,7 +87,7 @@ Partial Module SolverTransient_Mod
                             GasExponent = 1.0!
                             ' With GasExponent 1 this is the isothermal product p*V, for example
                             ' 20 * 0.5 = 10.
-                            PlusFlowOldInvC2 = LastGasPressure * (LastGasVolume ^ GasExponent)
+                            PV_N = LastGasPressure * (LastGasVolume ^ GasExponent)
                             Call SumJct(jct, SumCdAQs, SumFlowQ)
                             C1 = SumFlowQ / SumCdAQs
                             C2 = 1 / SumCdAQs
@@ -116,7 +116,7 @@ Partial Module SolverTransient_Mod
                             End If
                             ' On failure no valve state has been written yet, so the previous
                             ' step's pocket values stay in place.
-                            ValveIterOK = GasAccumulatorIteration(C1, C2, Cp, HalfDtOverRho, PlusFlowOldInvC2, GasExponent, Cm)
+                            ValveIterOK = GasAccumulatorIteration(C1, C2, Cp, HalfDtOverRho, PV_N, GasExponent, Cm)
                             If Not ValveIterOK Then
                                 TransientSolverError = SolverErrorEnum.AIR_VALVE_ITERATION_ERROR
                                 Exit Sub
