@@ -273,7 +273,7 @@ Partial Module SolverTransient_Mod
     ''' </summary>
     Private Sub FlowKnownCalc(ByRef jct As Integer, ByRef CurrentTime As Single)
 
-        Dim JctFlow, ManipulatedHedge, deltaFlow, Coeff As Double
+        Dim JctFlow, JctFlowSolver, deltaFlow, Coeff As Double
         Dim CoefB As Double, CoefC As Double
         Dim Ca As Double, Cb As Double, Cc As Double, Cp As Double
         Dim result As Double
@@ -292,7 +292,7 @@ Partial Module SolverTransient_Mod
             End If
             ' This holds the previous step's flow, because FlowSolver is overwritten at the end of
             ' this routine.
-            ManipulatedHedge = .FlowSolver
+            JctFlowSolver = .FlowSolver
         End With
 
         If EmptyPipeConnectedToJct(jct, False, True) Then
@@ -370,13 +370,13 @@ Partial Module SolverTransient_Mod
                             UpdateFlowsAtKnownFlowJct(jct, JctFlow, 0)
                             If JctObj(jct).JFlowKnown.Position = 0 Then
 
-                                UpdateData_JctVaporVolumes(jct, ManipulatedHedge, JctFlow, 0)
+                                UpdateData_JctVaporVolumes(jct, JctFlowSolver, JctFlow, 0)
 
                             Else
 
                                 ' When Position is not 0 the flows enter the cavity volume update
                                 ' with opposite sign.
-                                UpdateData_JctVaporVolumes(jct, -ManipulatedHedge, -JctFlow, 0)
+                                UpdateData_JctVaporVolumes(jct, -JctFlowSolver, -JctFlow, 0)
 
                             End If
                         End If
@@ -389,11 +389,11 @@ Partial Module SolverTransient_Mod
                         UpdateFlowsAtKnownFlowJct(jct, JctFlow, 0)
                         If JctObj(jct).JFlowKnown.Position = 0 Then
 
-                            UpdateData_JctVaporVolumes(jct, ManipulatedHedge, JctFlow, 0)
+                            UpdateData_JctVaporVolumes(jct, JctFlowSolver, JctFlow, 0)
 
                         Else
 
-                            UpdateData_JctVaporVolumes(jct, -ManipulatedHedge, -JctFlow, 0)
+                            UpdateData_JctVaporVolumes(jct, -JctFlowSolver, -JctFlow, 0)
 
                         End If
 
