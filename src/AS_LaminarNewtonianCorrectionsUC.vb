@@ -210,8 +210,8 @@ Public Class AS_LaminarNewtonianCorrectionsUC
         Dim OldValue As Integer
         Dim OldMethod As Integer
         Dim OldBandsUsed As Integer
-        Dim OldATRF As Boolean
-        Dim OldATRFMethod As Integer
+        Dim OldATKF As Boolean
+        Dim OldATKFMethod As Integer
         Dim OldApplied As Boolean
 
         Try
@@ -228,8 +228,8 @@ Public Class AS_LaminarNewtonianCorrectionsUC
                     OldValue = .KCorrectForNonnewtonian
                     OldMethod = .KCorrectForNonnewtonianMethod
                     OldBandsUsed = .KCorrectForNonnewtonianJctsUsed
-                    OldATRF = .UseATKFInTurbulent
-                    OldATRFMethod = .ATKFMethod
+                    OldATKF = .UseATKFInTurbulent
+                    OldATKFMethod = .ATKFMethod
                     OldApplied = .KCorrectForNonnewtonianApplied
                 End With
 
@@ -240,8 +240,8 @@ Public Class AS_LaminarNewtonianCorrectionsUC
                     .KCorrectForNonnewtonian = OldValue
                     .KCorrectForNonnewtonianMethod = OldMethod
                     .KCorrectForNonnewtonianJctsUsed = OldBandsUsed
-                    .UseATKFInTurbulent = OldATRF
-                    .ATKFMethod = OldATRFMethod
+                    .UseATKFInTurbulent = OldATKF
+                    .ATKFMethod = OldATKFMethod
                     .KCorrectForNonnewtonianApplied = OldApplied
                 End With
 
@@ -260,8 +260,8 @@ Public Class AS_LaminarNewtonianCorrectionsUC
         Dim OldMethod As Integer
         Dim OldTurbulent As Integer
         Dim OldBandsUsed As Integer
-        Dim OldATRF As Boolean
-        Dim OldATRFMethod As Integer
+        Dim OldATKF As Boolean
+        Dim OldATKFMethod As Integer
         Dim FileValue As Integer
 
         CheckINIFile(FileValue)
@@ -274,8 +274,8 @@ Public Class AS_LaminarNewtonianCorrectionsUC
             OldValue = .KCorrectForNonnewtonian
             OldMethod = .KCorrectForNonnewtonianMethod
             OldBandsUsed = .KCorrectForNonnewtonianJctsUsed
-            OldATRF = .UseATKFInTurbulent
-            OldATRFMethod = .ATKFMethod
+            OldATKF = .UseATKFInTurbulent
+            OldATKFMethod = .ATKFMethod
         End With
 
         ' The INI values are read into SystemData just long enough to fill the panel. The saved
@@ -287,8 +287,8 @@ Public Class AS_LaminarNewtonianCorrectionsUC
             .KCorrectForNonnewtonian = OldValue
             .KCorrectForNonnewtonianMethod = OldMethod
             .KCorrectForNonnewtonianJctsUsed = OldBandsUsed
-            .UseATKFInTurbulent = OldATRF
-            .ATKFMethod = OldATRFMethod
+            .UseATKFInTurbulent = OldATKF
+            .ATKFMethod = OldATKFMethod
         End With
 
         Cursor.Current = Cursors.Default
