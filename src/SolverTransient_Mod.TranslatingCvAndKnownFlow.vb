@@ -41,7 +41,7 @@ Partial Module SolverTransient_Mod
         Dim NIter As Integer
         Dim Al As Double, Bl As Double, Cdiff As Double
         Dim CvB As Double, CvA As Double
-        Dim DelV As Double, DelX As Double, StartKp As Double, svCharEleva As Double, ChVlvOrient As Double, FluidMasU As Double
+        Dim DelV As Double, DelX As Double, StartKp As Double, ZeroForceLengthFt As Double, ChVlvOrient As Double, FluidMasU As Double
         Dim CalcMass As Double
         Dim ChkValve As CheckValve
         Dim DelXold As Double, Lds As Double, Constant As Double, errxacc As Double, discon As Boolean, converg As Boolean
@@ -64,7 +64,7 @@ Partial Module SolverTransient_Mod
         Ast = ChkValve.DiskAreaFt2
         Lds = ChkValve.FullCloseLengthFt
         Kspr = ChkValve.SpringConstant
-        svCharEleva = ChkValve.ZeroForceLengthFt
+        ZeroForceLengthFt = ChkValve.ZeroForceLengthFt
         CvA = 0.0#
         CvB = ChkValve.MaxTravelLengthFt
         ChVlvOrient = ChkValve.ValveOrientationAngle
@@ -113,7 +113,7 @@ Partial Module SolverTransient_Mod
             ' The terms are disk weight along the valve axis, spring force about the zero-force
             ' length, flow force on the disk, and inertia. Inertia uses the second difference of
             ' position over three steps divided by dt²; 32.17404 converts pound-mass to slugs.
-            ae = DiskW * Math.Sin(ChVlvOrient * DegToRad) + Kspr * (svCharEleva - ab) _
+            ae = DiskW * Math.Sin(ChVlvOrient * DegToRad) + Kspr * (ZeroForceLengthFt - ab) _
                  - (Ri * (DelX * Math.Abs(DelX))) / ((Conv1 + Conv2 * ab) ^ 2) _
                  - (M + FluidMasU + CalcMass * ResRho * Ast * Math.Abs(ab - DelXold)) * (ab - 2 * DelXold + DelXp) / (32.17404 * (DeltaTime ^ 2))
             ad = (-1.0#) * ((2.0# * Ri * DelX) / ((Conv1 + Conv2 * ab) ^ 2))
@@ -196,7 +196,7 @@ Partial Module SolverTransient_Mod
                     ' In bisection the flow is recomputed from the trial position instead of being
                     ' carried as a second unknown.
                     DelX = ValveFlowCalc(Ca, Cb, Cc, Cp, Conv1 + Conv2 * ab, ResRho, 0.0#) 'calc the delX for b
-                    ae = DiskW * Math.Sin(ChVlvOrient * DegToRad) + Kspr * (svCharEleva - ab) _
+                    ae = DiskW * Math.Sin(ChVlvOrient * DegToRad) + Kspr * (ZeroForceLengthFt - ab) _
                     - (Ri * (DelX * Math.Abs(DelX))) / ((Conv1 + Conv2 * ab) ^ 2) _
                     - (M + FluidMasU + CalcMass * ResRho * Ast * Math.Abs(ab - DelXold)) * (ab - 2 * DelXold + DelXp) / (32.17404 * (DeltaTime ^ 2))
 
