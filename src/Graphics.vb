@@ -278,7 +278,7 @@ ErrHandler:
     Friend Function CopyGraphDataToStr(Optional graphData As DevExpress.XtraCharts.ChartControl = Nothing, Optional Series As DevExpress.XtraCharts.Series = Nothing, Optional Separator As String = vbTab)
 
         Dim IncludeHeaders As Boolean = False
-        Dim ExpertGraphs As List(Of Graph_UC) = New List(Of Graph_UC)
+        Dim ExportGraphs As List(Of Graph_UC) = New List(Of Graph_UC)
         Dim AfterFirstGraph As Boolean = False
         Dim datalines As List(Of System.Text.StringBuilder) = New List(Of System.Text.StringBuilder)
         Dim AllLines As System.Text.StringBuilder = New System.Text.StringBuilder
@@ -300,9 +300,9 @@ ErrHandler:
             Cursor.Current = Cursors.WaitCursor
             If graphData Is Nothing Then
 
-                ' With no chart given, every graph on FORMGraph is copied. ExpertGraphs(0) below
+                ' With no chart given, every graph on FORMGraph is copied. ExportGraphs(0) below
                 ' needs at least one graph.
-                ExpertGraphs = FORMGraph.GetGraphs()
+                ExportGraphs = FORMGraph.GetGraphs()
 
                 If (FORMGraph.GraphGraphset.GraphType = GraphData_Form.formusageEnum.formusageTransientWHJctData _
                     Or FORMGraph.GraphGraphset.GraphType = GraphData_Form.formusageEnum.formusageTransientWHPipeData) Then
@@ -310,12 +310,12 @@ ErrHandler:
                 End If
 
                 ' These flags only choose which suggestions the out-of-memory message offers.
-                If ExpertGraphs(0).GRA_Data.Series.Count > 1 Then StackedPlot = True
-                If ExpertGraphs.Count > 1 Then IncludeHeaders = True : StackedGraph = True
+                If ExportGraphs(0).GRA_Data.Series.Count > 1 Then StackedPlot = True
+                If ExportGraphs.Count > 1 Then IncludeHeaders = True : StackedGraph = True
 
                 If UseNewGraphCopyMethod Then
                     StackedGraphData = New GraphData_AllData
-                    For Each GraphForm In ExpertGraphs
+                    For Each GraphForm In ExportGraphs
                         EachSingleGraph = New GraphData_SingleGraph
 
                         For Each chartseries As DevExpress.XtraCharts.Series In GraphForm.GRA_Data.Series
@@ -360,8 +360,8 @@ ErrHandler:
                 ' Graphs are walked from last to first. The first one processed creates the rows
                 ' and each later one is appended to their right, so the last graph in the list
                 ' ends up in the leftmost columns.
-                For N = ExpertGraphs.Count - 1 To 0 Step -1
-                    BuildGraphDataStr(ExpertGraphs(N).GRA_Data, Series, datalines, AfterFirstGraph, Separator, IncludeHeaders)
+                For N = ExportGraphs.Count - 1 To 0 Step -1
+                    BuildGraphDataStr(ExportGraphs(N).GRA_Data, Series, datalines, AfterFirstGraph, Separator, IncludeHeaders)
                     AfterFirstGraph = True
                 Next N
             Else 'copy data for specific graph
