@@ -23,7 +23,7 @@ Partial Module SolveMod
         '
 
         Dim k As Integer
-        Dim Frict As Single
+        Dim PipeFlow As Single
         Dim LegIndex As Integer
         Dim NumPTJcts As Integer
 
@@ -408,15 +408,15 @@ Partial Module SolveMod
                             With PipeObj(PIndex)
                                 If UnitsExist(.InitialFlowUnits) Then
                                     If .InitialFlowType = FlowTypeVol Then
-                                        Frict = .rho * Convert_To_CFS(.InitialFlowUnits) * .InitialFlow
-                                        If Abs(Frict) > SysFlow Then SysFlow = Frict
+                                        PipeFlow = .rho * Convert_To_CFS(.InitialFlowUnits) * .InitialFlow
+                                        If Abs(PipeFlow) > SysFlow Then SysFlow = PipeFlow
                                     ElseIf .InitialFlowType = FlowTypeMass Then
-                                        Frict = Convert_To_lbm_s(.InitialFlowUnits, -1, -1) * .InitialFlow
-                                        If Abs(Frict) > SysFlow Then SysFlow = Frict
+                                        PipeFlow = Convert_To_lbm_s(.InitialFlowUnits, -1, -1) * .InitialFlow
+                                        If Abs(PipeFlow) > SysFlow Then SysFlow = PipeFlow
                                     ElseIf .InitialFlowType = FlowTypeVelocity Then
-                                        Frict = .rho * Convert_to_FPS(.InitialFlowUnits) * .InitialFlow * .Area(diaChangeEnum.diaSolverReduced)
-                                        If Frict > SysFlow Then
-                                            SysFlow = Frict
+                                        PipeFlow = .rho * Convert_to_FPS(.InitialFlowUnits) * .InitialFlow * .Area(diaChangeEnum.diaSolverReduced)
+                                        If PipeFlow > SysFlow Then
+                                            SysFlow = PipeFlow
                                         End If
                                     End If
                                 Else
@@ -424,11 +424,11 @@ Partial Module SolveMod
                                     ' velocity estimate, scaled by the solution's VsmMultiplier,
                                     ' is turned into a mass flow.
                                     If SlurryMode() = slurrymodeEnum.slurrymodeSettling Then
-                                        Frict = SSLVsmEstimate(PIndex)
-                                        If Frict > 0 Then
-                                            Frict = Frict * ComponentData.SolutionData.VsmMultiplier * .rho * .Area(diaChangeEnum.diaSolverReduced)
-                                            If Frict > SysFlow Then
-                                                SysFlow = Frict
+                                        PipeFlow = SSLVsmEstimate(PIndex)
+                                        If PipeFlow > 0 Then
+                                            PipeFlow = PipeFlow * ComponentData.SolutionData.VsmMultiplier * .rho * .Area(diaChangeEnum.diaSolverReduced)
+                                            If PipeFlow > SysFlow Then
+                                                SysFlow = PipeFlow
                                             End If
                                         End If
                                     End If
