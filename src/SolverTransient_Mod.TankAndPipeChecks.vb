@@ -304,7 +304,7 @@ Routine_Exit:
     '********************************************************************************
     Friend Sub CheckInfinitePipeCavitation()
 
-        Dim PitIN As Integer, PipeIN As Integer, PStep As Long, ErrMsg As List(Of String)
+        Dim JctIN As Integer, PipeIN As Integer, PStep As Long, ErrMsg As List(Of String)
         Dim MinPress As Double
         Dim CavitatedJct As Boolean
 
@@ -324,20 +324,20 @@ Routine_Exit:
             Exit Sub
         End If
 
-        For PitIN = 1 To MaxJctIndex
+        For JctIN = 1 To MaxJctIndex
             CavitatedJct = False
-            Select Case JctObj(PitIN).JctType
+            Select Case JctObj(JctIN).JctType
                 Case modJunctionTypeEnum.FLOW, modJunctionTypeEnum.PRESSURE
-                    If JctObj(PitIN).SpecificJunctionType.TransientSpecialCondition = transientSpecConEnums.transientSpecConInfinitePipe Then
+                    If JctObj(JctIN).SpecificJunctionType.TransientSpecialCondition = transientSpecConEnums.transientSpecConInfinitePipe Then
                         ' A cavitation flag already set on the junction is accepted as is.
                         ' Otherwise only the connecting pipe section decides, because a
                         ' below-vapor value at the junction alone does not reach the pipe node.
-                        If JctObj(PitIN).SpecificJunctionType.InfinitePipeCavitationReached Then
+                        If JctObj(JctIN).SpecificJunctionType.InfinitePipeCavitationReached Then
                             CavitatedJct = True
                         Else
                             ' This fills PipeIN and PStep with the pipe and section that connect
                             ' to this junction.
-                            Call GetConnectingPipeSectionNums(PitIN, PipeIN, PStep, 0, -1)
+                            Call GetConnectingPipeSectionNums(JctIN, PipeIN, PStep, 0, -1)
                             MinPress = TransOutFile.GetMaxMinTransWHSummaryValue(transFilePipeEnum.transFilePipePressureStatic, PipeObj(PipeIN).Number, PStep,
                         MaxMinEnum.MinFlag, "None", True)
                             ' Only the first vapor pressure entry of the pipe is compared with the
@@ -346,13 +346,13 @@ Routine_Exit:
                         End If
                         If CavitatedJct Then
                             ErrMsg = New List(Of String)
-                            ErrMsg.Add(JctObj(PitIN).NumberAndName(False, 1, True))
-                            MessageManager.addMessage(MessageMgr.messageTypeEnum.JctCavitatesInfinitePipeUnsupporded, ErrMsg, JctObj(PitIN).Number, False)
+                            ErrMsg.Add(JctObj(JctIN).NumberAndName(False, 1, True))
+                            MessageManager.addMessage(MessageMgr.messageTypeEnum.JctCavitatesInfinitePipeUnsupporded, ErrMsg, JctObj(JctIN).Number, False)
                         End If
                     End If
                 Case Else
             End Select
-        Next PitIN
+        Next JctIN
 
         ' With UseOutputFileOnly the file is left open for later reads.
         If Not UseOutputFileOnly Then
