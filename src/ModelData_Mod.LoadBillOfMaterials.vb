@@ -476,7 +476,7 @@ Partial Module ModelData_Mod
         Dim QuanTotal As Integer
         ' Indexed by FittingsEnum values, so every value used here must lie in 0 to 7. It goes to
         ' CreatePipeInfo and is then read to decide which fitting sections to show.
-        Dim BordersHavePumpsAndInlines(7) As Boolean
+        Dim AddLossCatUsed(7) As Boolean
 
 
         If ClearList = True Then
@@ -494,7 +494,7 @@ Partial Module ModelData_Mod
 
         '*** Get data for a list of all the Pipes ****
         '----------------------------------------------
-        CreatePipeInfo(ItemString, NumItems, BordersHavePumpsAndInlines)
+        CreatePipeInfo(ItemString, NumItems, AddLossCatUsed)
 
         'Compressed list
         '-------------------
@@ -543,7 +543,7 @@ Partial Module ModelData_Mod
 
             'Elbows
             '--------
-            If NumberOfComponentTypes(ComponentEnum.JctBend) > 0 Or BordersHavePumpsAndInlines(FittingsEnum.elbow) = True Then
+            If NumberOfComponentTypes(ComponentEnum.JctBend) > 0 Or AddLossCatUsed(FittingsEnum.elbow) = True Then
                 .Items.Add(" ")
                 .Items.Add("-- Elbows --")
                 'Outer Loop to cycle through the different types of user defined components
@@ -592,7 +592,7 @@ Partial Module ModelData_Mod
 
             'Tees
             '-------
-            If NumberOfComponentTypes(ComponentEnum.JctTeeWye) > 0 Or BordersHavePumpsAndInlines(FittingsEnum.GenComp) = True Then
+            If NumberOfComponentTypes(ComponentEnum.JctTeeWye) > 0 Or AddLossCatUsed(FittingsEnum.GenComp) = True Then
                 .Items.Add(" ")
                 .Items.Add("-- Tees --")
                 ReDim ItemString(10000)
@@ -645,7 +645,7 @@ Partial Module ModelData_Mod
             'Valves
             '---------
             '	Pipe With AddLoss
-            If NumberOfComponentTypes(ComponentEnum.JctValve) > 0 Or BordersHavePumpsAndInlines(FittingsEnum.valve) = True Then
+            If NumberOfComponentTypes(ComponentEnum.JctValve) > 0 Or AddLossCatUsed(FittingsEnum.valve) = True Then
                 .Items.Add(" ")
                 .Items.Add("-- Valves --")
 
@@ -736,7 +736,7 @@ Partial Module ModelData_Mod
             'Check Valves
             '---------------
             '	Pipe With AddLoss
-            If NumberOfComponentTypes(ComponentEnum.JctCheckValve) > 0 Or BordersHavePumpsAndInlines(FittingsEnum.CheckValve) = True Then
+            If NumberOfComponentTypes(ComponentEnum.JctCheckValve) > 0 Or AddLossCatUsed(FittingsEnum.CheckValve) = True Then
                 .Items.Add(" ")
                 .Items.Add("-- Check Valves --")
 
@@ -810,7 +810,7 @@ Partial Module ModelData_Mod
             'Orifices
             '------------
             '	Pipe with orifice add loss
-            If NumberOfComponentTypes(ComponentEnum.JctOrifice) > 0 Or BordersHavePumpsAndInlines(FittingsEnum.Orifice) = True Then
+            If NumberOfComponentTypes(ComponentEnum.JctOrifice) > 0 Or AddLossCatUsed(FittingsEnum.Orifice) = True Then
                 .Items.Add(" ")
                 .Items.Add("-- Orifices --")
                 ReDim ItemString(10000)
@@ -823,7 +823,7 @@ Partial Module ModelData_Mod
 
             'Screens
             '------------
-            If NumberOfComponentTypes(ComponentEnum.JctScreen) > 0 Or BordersHavePumpsAndInlines(FittingsEnum.GenComp) = True Then
+            If NumberOfComponentTypes(ComponentEnum.JctScreen) > 0 Or AddLossCatUsed(FittingsEnum.GenComp) = True Then
                 ReDim ItemString(10000)
                 CreateScreenData(ItemString, NumItems)
                 If NumItems > 0 Then
@@ -849,7 +849,7 @@ Partial Module ModelData_Mod
 
             'Area Changes
             '---------------
-            If NumberOfComponentTypes(ComponentEnum.JctAreaChange) > 0 Or BordersHavePumpsAndInlines(FittingsEnum.Contraction) = True Then
+            If NumberOfComponentTypes(ComponentEnum.JctAreaChange) > 0 Or AddLossCatUsed(FittingsEnum.Contraction) = True Then
                 '	Create a local flag to determine when to show the area change header
                 '		so it isn't shown prior to any area changes being shown
                 '---------------------------------------------------------
@@ -905,7 +905,7 @@ Partial Module ModelData_Mod
 
             '*** General Components ***
             '-----------------------------
-            If NumberOfComponentTypes(ComponentEnum.JctGenComp) > 0 Or BordersHavePumpsAndInlines(FittingsEnum.GenComp) = True Then
+            If NumberOfComponentTypes(ComponentEnum.JctGenComp) > 0 Or AddLossCatUsed(FittingsEnum.GenComp) = True Then
 
                 'Cycle through each of the addloss types of the general components
                 '-----------------
