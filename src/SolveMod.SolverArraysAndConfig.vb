@@ -276,7 +276,7 @@ Err_Renamed:
 
         Dim DownJctIndex As Integer
         Dim UpJctIndex As Integer
-        Dim sslVsit As Integer
+        Dim sslViscModel As Integer
         Dim hydroForce As Single
 
 
@@ -368,11 +368,11 @@ Err_Renamed:
                     End If
                     If SSLEnabled Then
                         If SystemData.VariableProperties = 0 Then
-                            sslVsit = SystemData.ViscosityData.aes
+                            sslViscModel = SystemData.ViscosityData.aes
                         Else
-                            sslVsit = PipeObj(PipeIndex).ViscosityData.aes
+                            sslViscModel = PipeObj(PipeIndex).ViscosityData.aes
                         End If
-                        Select Case sslVsit
+                        Select Case sslViscModel
                             ' For these viscosity model codes the weight comes from SLROutput_Sm
                             ' times a constant instead of the pipe density.
                             Case 5, 7, 9, 10
