@@ -125,17 +125,17 @@ Partial Module Solver3
         Select Case SedimentationModel
 
             Case Fluid_Mod.WaspSedimentationVelocityModel.LiuDezhong
-                ' Dstar·VcurrerSu equals the kinematic viscosity, so multiplying wsstar by
-                ' VcurrerSu turns the dimensionless velocity back into m/s.
+                ' Dstar·Vstar equals the kinematic viscosity, so multiplying wsstar by
+                ' Vstar turns the dimensionless velocity back into m/s.
                 Dim Dstar As Double = Pow(HomogeneousDynamicViscosity / HomogeneousDensity, 2 / 3) /
             Pow(9.81 * (SolidDensity / HomogeneousDensity - 1), 1 / 3)
-                Dim VcurrerSu As Double = Pow(9.81 * (SolidDensity / HomogeneousDensity - 1) * (HomogeneousDynamicViscosity / HomogeneousDensity), 1 / 3)
+                Dim Vstar As Double = Pow(9.81 * (SolidDensity / HomogeneousDensity - 1) * (HomogeneousDynamicViscosity / HomogeneousDensity), 1 / 3)
 
                 Dim dimensionlessD As Double = YY / Dstar
                 ' For example, dimensionlessD = 10 gives wsstar ≈ 2.41.
                 Dim wsstar As Double = 20.5209 / dimensionlessD * (Pow(1 + 0.105587812 * dimensionlessD ^ 1.5, 0.5) - 1) ^ 2
 
-                Ws = wsstar * VcurrerSu
+                Ws = wsstar * Vstar
 
             Case Fluid_Mod.WaspSedimentationVelocityModel.RubyZanke
                 ' Calculate the fall velocity for the d95 (based on raw data interpolation)
