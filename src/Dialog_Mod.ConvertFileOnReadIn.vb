@@ -40,7 +40,7 @@ Partial Module Dialog_Mod
         Dim LineLen As Long
         Dim ModelFileVersion As String
         Dim DialogMessage As String
-        Dim IronhobDA As Boolean
+        Dim CSTDA As Boolean
         Dim GSCDA As Boolean
         Dim XTSCriteriaCheckDA As Boolean
         Dim VaporDA As Boolean
@@ -96,9 +96,9 @@ Partial Module Dialog_Mod
             Line = "CST Use"
             GetInputLine(Line, LineLen, ModelFileVersion, ErrorString)
             If LineLen > 0 Then
-                IronhobDA = CommonNumbers.CBoolean(ModelFileVersion)
+                CSTDA = CommonNumbers.CBoolean(ModelFileVersion)
             Else
-                IronhobDA = 0
+                CSTDA = 0
             End If
 
         End If
