@@ -287,7 +287,7 @@ Friend Class DBManage_Solids_Form
         ' NumCurveFitConsts must not exceed 5.
         Dim CurveFitConsts(4) As Single
         Dim XLabel As String
-        Dim Story_RawData_Set As RawDataSet
+        Dim Solid_RawData_Set As RawDataSet
 
         If LST_Solids.SelectedIndex < 0 Then
             Exit Sub
@@ -360,7 +360,7 @@ Friend Class DBManage_Solids_Form
 
                 Case AFTCurveFitTypeEnum.Interpolated
                     .LBL_Text_1.Text = "X-Y Interpolated Data, " & GetSolidPropertyText(thisPropNum, True) & " (" & CurrentSolidObj(thisPropNum) & ") vs. " & XLabel
-                    Story_RawData_Set = CurrentSolidObj.RawDataSet
+                    Solid_RawData_Set = CurrentSolidObj.RawDataSet
 
                     InterpCol = CurrentSolidObj.InterpolatedColumn(thisPropNum)
             End Select
@@ -380,7 +380,7 @@ Friend Class DBManage_Solids_Form
                         YValue = GetCstmFluidProp(CurveFitType, XValue, CurveFitConsts)
 
                     Else
-                        YValue = Story_RawData_Set.GetInterpolatedValue(XValue, InterpCol, True, False, 0)
+                        YValue = Solid_RawData_Set.GetInterpolatedValue(XValue, InterpCol, True, False, 0)
                     End If
 
                     ' A value below -9999 is taken as "no value", and the series stops at the
@@ -408,7 +408,7 @@ Friend Class DBManage_Solids_Form
             End With
         End With
 
-        Story_RawData_Set = Nothing
+        Solid_RawData_Set = Nothing
 
     End Sub
 
