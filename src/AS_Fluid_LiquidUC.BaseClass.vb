@@ -1,4 +1,0 @@
-Partial Friend Class AS_Fluid_LiquidUC
-    Inherits UserControl
-
-End Class
