@@ -6,7 +6,7 @@ Partial Friend Class Turbine_Form
     Implements Junction_Mod.iCommonJunctionForm
     Implements Junction_Mod.iCommonJunctionTransientform
 
-    Private FormDisposed As Boolean ' set once the form has been disposed
+    Private fTerminateCalled As Boolean ' set once the form has been disposed
     Dim AFTComboBoxesInitialized As Boolean = False
     Dim AFTListBoxesInitialized As Boolean = False
     ''' <summary>
@@ -34,8 +34,8 @@ Partial Friend Class Turbine_Form
         ' True only for an explicit Dispose call; from the finalizer this branch is skipped, so
         ' other managed objects are touched only here.
         If Disposing Then
-            If Not FormDisposed Then
-                FormDisposed = True
+            If Not fTerminateCalled Then
+                fTerminateCalled = True
             End If
             ' components stays Nothing when the designer created no components needing disposal.
             If Not (components Is Nothing) Then
