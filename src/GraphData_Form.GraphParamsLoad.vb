@@ -799,8 +799,8 @@ Partial Friend Class GraphData_Form
                     Else
                         opt_XTSTimeRange_UserSpecified.Checked = True
                     End If
-                    txt_PvSFlowStart.Text = DataGraphSet.FlowRateStart
-                    txt_PvSFlowEnd.Text = DataGraphSet.FlowRateEnd
+                    txt_XTSTimeRangeStart.Text = DataGraphSet.FlowRateStart
+                    txt_XTSTimeRangeStop.Text = DataGraphSet.FlowRateEnd
                     cmb_XTSParameterFilter.SelectedIndex = DataGraphSet.ParameterFilter
                     ' Run directly so the Y parameter list is filtered before the saved parameter
                     ' is picked.

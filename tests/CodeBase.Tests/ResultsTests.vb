@@ -501,4 +501,27 @@ Public Class ResultsTests
             End Sub, False)
     End Sub
 
+    ' A transient XTS graph saved with user-specified start and stop times comes back with those
+    ' times in its time range boxes (they went into the Pump vs. System flow range boxes).
+    <Fact>
+    Public Sub SavedXTSGraphRestoresItsTimeRange()
+        Dim app As New CodeBase.My.MyApplication
+        GetType(CodeBase.My.MyApplication).GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing)
+        Dim Main = CodeBase.GlobalDeclarations.FORMMDI
+        Main.Show()
+        GetType(CodeBase.MDIMain).GetMethod("tb_View_SelectGraphData_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_View_SelectGraphData, Nothing)})
+        Dim GraphData = CodeBase.GlobalDeclarations.FORMGraphData
+        GraphData.FormUsageType = CodeBase.GraphData_Form.formusageEnum.formusageTransientXTSData
+        GraphData.opt_XTSTimeRange_UserSpecified.Checked = True
+        GraphData.txt_XTSTimeRangeStart.Text = "1.5"
+        GraphData.txt_XTSTimeRangeStop.Text = "4"
+        Dim Saved = GraphData.GraphParamsSave()
+        GraphData.txt_XTSTimeRangeStart.Text = "9"
+        GraphData.GraphParamsLoad(Saved)
+        Assert.Equal({"1.5", "4"}, {GraphData.txt_XTSTimeRangeStart.Text, GraphData.txt_XTSTimeRangeStop.Text})
+        GraphData.Hide()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
