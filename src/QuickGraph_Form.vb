@@ -235,7 +235,7 @@ Friend Class QuickGraph_Form
         If XMin = XMax Then
             Dim Val As Single = 0
             If XMax >= 1 Then
-                Val = CInt(Math.Log10(XMax)) - 1
+                Val = Math.Max(CInt(Math.Log10(XMax)) - 1, 1)
             ElseIf XMax > 0 Then
                 Dim ValStr As String = XMax.ToString
                 Dim Digits As Integer = ValStr.Length - ValStr.IndexOf(".") - 1
@@ -257,7 +257,7 @@ Friend Class QuickGraph_Form
         If YMin = YMax Then
             Dim Val As Single = 0
             If YMax >= 1 Then
-                Val = CInt(Math.Log10(YMax)) - 1
+                Val = Math.Max(CInt(Math.Log10(YMax)) - 1, 1)
             ElseIf YMax > 0 Then
                 Dim ValStr As String = YMax.ToString
                 Dim Digits As Integer = ValStr.Length - ValStr.IndexOf(".") - 1
@@ -441,10 +441,10 @@ Friend Class QuickGraph_Form
         'Make sure for best fit function we have a min of at least 1 unit in the axis otherwise singularity occures.
         If XMinTrue = XMaxTrue Then
             ' Stations are integers, so the pad is integer. 1000 gives Log10 3 - 1 = 2, so 998 to
-            ' 1002. A station of 0 or less gets no pad.
+            ' 1002; the pad is never less than 1. A station of 0 or less gets no pad.
             Dim Val As Integer = 0
             If XMaxTrue > 0 Then
-                Val = CInt(Math.Log10(XMaxTrue) - 1)
+                Val = Math.Max(CInt(Math.Log10(XMaxTrue) - 1), 1)
             End If
             XMaxTrue += Val
             If XMinTrue <> 0 Then
@@ -454,7 +454,7 @@ Friend Class QuickGraph_Form
         If YMinTrue = YMaxTrue Then
             Dim Val As Single = 0
             If YMaxTrue >= 1 Then
-                Val = CInt(Math.Log10(YMaxTrue)) - 1
+                Val = Math.Max(CInt(Math.Log10(YMaxTrue)) - 1, 1)
             ElseIf YMaxTrue > 0 Then
                 Dim ValStr As String = YMaxTrue.ToString
                 Dim Digits As Integer = ValStr.Length - ValStr.IndexOf(".") - 1

@@ -870,4 +870,24 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' A quick graph of grid rows that all read 2 pads its axes around the 2 (the pad came out as -1,
+    ' and each axis ran from 3 to 3.3, past the points).
+    <Fact>
+    Public Sub QuickGraphOfConstantValuesKeepsThemOnItsAxes()
+        Dim Main = StartBehindTheGate()
+        Dim Grid As New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Cols = 3, .Rows = 3, .FixedRows = 1}
+        For R = 1 To 2 : Grid.TextMatrix(R, 1) = "2" : Grid.TextMatrix(R, 2) = "2" : Next
+        Try
+            Using Graph As New QuickGraph_Form
+                AddHandler Graph.Shown, Sub() Graph.BeginInvoke(Sub() Graph.Close())
+                Graph.ShowGridData(Grid, 1, 2, 1, 2, "", False)
+                For Each Axis In {Graph.GRA_Curve.AxisX, Graph.GRA_Curve.AxisY}
+                    Assert.InRange(2.0, CDbl(Axis.WholeRange.MinValue), CDbl(Axis.WholeRange.MaxValue))
+                Next
+            End Using
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class
