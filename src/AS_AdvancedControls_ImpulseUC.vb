@@ -748,6 +748,9 @@ Public Class AS_AdvancedControls_ImpulseUC
 
         ' Load up data into Advanced Solution Parameters dialog
         Call Read_INI_AdvancedSolutionParameters_Impulse(ComponentData.TransientControl)
+        ' The grid is filled from AdvancedControlsData, so the values read go there; the INI file
+        ' holds no Include Pipe or Vsm setting, and those keep the window's values.
+        AdvancedControlsData.CopyMeFrom(New AnalysisSetup.MiscData With {.ShowIncludePipe = AdvancedControlsData.ShowIncludePipe, .VsmMultiplier = AdvancedControlsData.VsmMultiplier}, AnalysisSetup.Section.AdvancedParameters)
 
         LoadData()
 

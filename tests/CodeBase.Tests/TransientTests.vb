@@ -1388,4 +1388,28 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' With a pump startup relaxation of 0.5 saved as the user default, User Defaults in the Advanced
+    ' Parameters panel shows it in the panel's grid, which the panel then hands back.
+    <Fact>
+    Public Sub AdvancedParametersUserDefaultsShowTheSavedValue()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            CodeBase.ComponentData.TransientControl.PumpStartRelax = 0.5!
+            CodeBase.FileIO_Mod.Write_INI_AdvancedSolutionParameters()
+            CodeBase.ComponentData.TransientControl.PumpStartRelax = -1
+            Using Host As New Form, UC As New CodeBase.AS_AdvancedControls_ImpulseUC(New CodeBase.AnalysisSetup.MiscData)
+                Host.Controls.Add(UC)
+                Host.Show()
+                UC.BTN_UserDefault.PerformClick()
+                UC.TransferData()
+                Assert.Equal(0.5!, UC.AdvancedControlsData.PumpStartRelax)
+                Assert.Equal(-1.0!, CodeBase.ComponentData.TransientControl.PumpStartRelax)
+            End Using
+        Finally
+            CodeBase.FileIO_Mod.Write_INI_AdvancedSolutionParameters()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
