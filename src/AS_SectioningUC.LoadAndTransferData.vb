@@ -433,7 +433,7 @@ Partial Friend Class AS_SectioningUC
 
             'Transfer properties to transient
 
-            If TransientData_.Status(AnalysisSetup.Section.HeatTransfer) = CodeBase.AnalysisSetup.Status.Defined Then
+            If TransientData_.Status(AnalysisSetup.Section.ALL_SECTIONS_IN_GROUP) = CodeBase.AnalysisSetup.Status.Defined Then
 
                 With TransientControl
                     If SectioningData.TimeStep > 0 Then

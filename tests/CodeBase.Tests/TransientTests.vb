@@ -1412,4 +1412,40 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' With a 0.01 s time step found by the sectioning and a 2 s run, the Pipe Sectioning panel's
+    ' transfer, as the Analysis Setup's auto-transfer makes it, counts the run's 200 time steps anew.
+    <Fact>
+    Public Sub SectioningTransferCountsTheRunsTimeSteps()
+        Dim Main = WorkspaceTests.StartBehindTheGate(), W = CodeBase.GlobalDeclarations.FORMWorkspace
+        Try
+            WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 150))
+            WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(300, 150))
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 150))
+            With CodeBase.GlobalDeclarations.PipeObj(1)
+                .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(400, 0) : .ID = 6.065 : .IDUnits = "inches"
+                .Roughness = 0.0018 : .RoughnessUnits = "inches" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec" : .NSections = 10 : .Defined = True
+            End With
+            With CodeBase.ComponentData.SystemData
+                .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+            End With
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            CodeBase.ComponentData.SectioningData.TimeStep = 0.01!
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 2 : .StartTimeSeconds = 0 : .StopTimeSeconds = 2 : .TimeStep = 0.01! : .TotalTimeSteps = 0
+            End With
+            Using Host As New Form, UC As New CodeBase.AS_SectioningUC(New CodeBase.AnalysisSetup.PipeSectioningData, New CodeBase.AnalysisSetup.TransientData)
+                Host.Controls.Add(UC)
+                Host.Show()
+                UC.Transfer_Sectioning_Data(True)
+                Assert.Equal(200, CodeBase.ComponentData.TransientControl.TotalTimeSteps)
+            End Using
+        Finally
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeSteady
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
