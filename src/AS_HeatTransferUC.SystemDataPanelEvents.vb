@@ -164,9 +164,12 @@ Partial Friend Class AS_HeatTransferUC
         ElseIf RightClickMenuName = mSystemData.Name Then
             ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(CopySection.LaminarNonNewtonianCorrections) 'laminar and non-newtonian corrections
         ElseIf RightClickMenuName = mSlurryData.Name Then
-            ' Slurry copies every section like All does. Unlike Fluid and All, it leaves
-            ' CurrentFluidObj as it was.
+            ' Slurry copies every section like All does, and takes the current fluid again the same
+            ' way.
             ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(CopySection.ALL) 'copy all sections
+            CurrentFluidObj = Nothing
+
+            CurrentFluidObj = SystemData.ProjectFluid(1)
         ElseIf RightClickMenuName = mAllData.Name Then
             ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(CopySection.ALL) 'copy all sections
             CurrentFluidObj = Nothing

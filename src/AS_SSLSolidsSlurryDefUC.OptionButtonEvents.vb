@@ -403,6 +403,9 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
                 ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(Scenario.SysPropSameAsParentSection.LaminarNonNewtonianCorrections)
             Case mSlurryData.Name
                 ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(Scenario.SysPropSameAsParentSection.ALL) 'Slurry data is not pooled to fathom
+                'Re-setup the control we just set to the system setting.
+                CurrentFluidObj = Nothing
+                CurrentFluidObj = SystemData.ProjectFluid(1)
             Case mAllData.Name
                 ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(Scenario.SysPropSameAsParentSection.ALL)
                 'Re-setup the control we just set to the system setting.

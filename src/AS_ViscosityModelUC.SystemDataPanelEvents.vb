@@ -27,8 +27,12 @@ Partial Friend Class AS_ViscosityModelUC
         ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(Scenario.SysPropSameAsParentSection.Viscosity)
       Case mSystemData.Name
         ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(Scenario.SysPropSameAsParentSection.LaminarNonNewtonianCorrections)
+      ' The slurry data has no section of its own and is reset with all the others, the fluid
+      ' among them, so the fluid object is fetched again just as for the fluid-only case.
       Case mSlurryData.Name
         ScenarioMgr.Scenario(ScenarioMgr.CurrentNumber).SetSysPropsSameAsParent_Fathom(Scenario.SysPropSameAsParentSection.ALL)
+        CurrentFluidObj = Nothing
+        CurrentFluidObj = SystemData.ProjectFluid(CFS_CurrentFluidNum)
       ' Besides the fluid, this resets the other sections too, so the fluid object is fetched
       ' again just as for the fluid-only case.
       Case mAllData.Name

@@ -1,5 +1,6 @@
 Imports System.Drawing
 Imports System.Reflection
+Imports System.Windows.Forms
 Imports Xunit
 Imports CodeBase
 Imports CodeBase.GlobalDeclarations
@@ -122,6 +123,32 @@ Public Class ScenarioTests
         Dim PipeLine As String = "3,Pipe A,100"
         ComponentData.ChangeObjTagOnString(ObjectType.PipeObj, PipeLine, 4)
         Assert.Equal("4,Pipe A,100", PipeLine)
+    End Sub
+
+    ' A child's fluid panels set back to the parent's slurry data show the parent's fluid: the
+    ' reset puts in a new fluid, and each panel kept the one it had before.
+    <Fact>
+    Public Sub SlurrySameAsParentShowsTheParentsFluid()
+        Dim Main = StartBehindTheGate()
+        Dim Flags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+        Try
+            Using F As New ScenarioMgr_Form
+                F.Show(Main)
+                F.MakeChild("Child A")
+            End Using
+            For Each Panel As Control In {New AS_ViscosityModelUC(New AnalysisSetup.FluidPropertiesData), New AS_HeatTransferUC(New AnalysisSetup.FluidPropertiesData),
+                                          New AS_SSLSolidsSlurryDefUC(New AnalysisSetup.FluidPropertiesData, AS_SSLSolidsSlurryDefUC.SlurryFormUsageEnum.SlurryDef)}
+                Using Panel
+                    Dim T = Panel.GetType
+                    T.GetMethod("ShowSystemData", Flags).Invoke(Panel, Nothing)
+                    T.GetMethod("cmData_ItemClicked", Flags).Invoke(Panel, {Nothing, New ToolStripItemClickedEventArgs(T.GetProperty("mSlurryData", Flags).GetValue(Panel))})
+                    Assert.Same(ComponentData.SystemData.ProjectFluid(1), T.GetField("CurrentFluidObj", Flags).GetValue(Panel))
+                End Using
+            Next
+        Finally
+            Main.Close()
+            Main.Dispose()
+        End Try
     End Sub
 
 End Class
