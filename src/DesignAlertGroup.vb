@@ -616,6 +616,7 @@ Friend Class DesignAlertGroup
                         Select Case DesignAlertParam(ln).Parameter
                             Case 3, 4
                                 If Is_Exit_Type(lInd) OrElse PipeIndex = 0 Then
+                                    GetJctBackOrExitPressure(lInd, ParamVal, ubound)
                                     ParamVal = PipeObj(JctIndex).PStagSecNew(0) - ParamVal
                                 Else
                                     ParamVal = PipeObj(JctIndex).PStagSecNew(0) - PipeObj(PipeIndex).PStagSecNew(PipeObj(PipeIndex).NSections)

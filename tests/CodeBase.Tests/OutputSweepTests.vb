@@ -72,4 +72,28 @@ Public Class OutputSweepTests
         Main.Dispose()
     End Sub
 
+    ' A pump summary alert on the pressure rise (max 30) of a submerged pump giving 50 at its
+    ' outlet with 40 on its suction side: the rise checked is 10, so no hit.
+    <Fact>
+    Public Sub SubmergedPumpRiseAlertTakesItsSubmergencePressure()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            CodeBase.GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, CodeBase.GlobalDeclarations.JunctionTypeEnum), 100, 100, 0, False, Nothing, "")
+            WorkspaceTests.Drop(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(300, 100))
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 100), New Drawing.Point(300, 100))
+            Dim Pump = CodeBase.GlobalDeclarations.JctObj(1)
+            Pump.JPump.SubmergedPump = -1 : Pump.JPump.SubmergedPressureSolver = 40
+            GetType(CodeBase.Pipe_Cls).GetField("mvarPStagSecNew", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(CodeBase.GlobalDeclarations.PipeObj(Pump.PipeIndex(1)), New Double() {50, 50})
+            Dim Alert As New CodeBase.DesignAlertGroup With {.DASetObjType = CodeBase.ComponentData.objtypesEnum.objtypePumpSummary}
+            Alert.AddDAParameter(3, 1, 30, "")
+            Alert.AddObjectIndex(1)
+            Alert.CheckDAHitStatus(1)
+            Assert.False(Alert.DesignAlertParam(1).HasObjectDAHitAlready(Pump.Number))
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
