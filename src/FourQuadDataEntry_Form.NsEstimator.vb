@@ -304,11 +304,11 @@ Partial Public Class FourQuadDataEntry_Form
             speedncyc = rho ' Conversion between liquid density and specific weight
 
             ' In this routine the flow and head option buttons decide the unit conversion in both
-            ' modes, and the head is used as entered without dividing by the stage count.
+            ' modes.
             If OPT_Est_MC.Checked Then ' Estimating from Manufacturer's Convention (standard case)
                 ' BEP flow and head in pump window are in gpm and feet
                 BEPflowInPumpWindow = CSng(BEPFlow)   ' get BEP flow
-                BEPheadInPumpWindow = CSng(BEPHead)   ' get BEP head
+                BEPheadInPumpWindow = CSng(BEPHead / CommonNumbers.CSingle(CMB_Est_NumStages.Text))   ' get BEP head per stage
                 flowUnits = "gal/min"
                 headUnits = "feet"
             ElseIf OPT_Est_Custom.Checked Then
