@@ -303,8 +303,8 @@ Partial Public Class FourQuadDataEntry_Form
 
             speedncyc = rho ' Conversion between liquid density and specific weight
 
-            ' In this routine the flow and head option buttons decide the unit conversion in both
-            ' modes.
+            ' The flow and head option buttons decide the unit conversion of custom entries; the
+            ' pump curve's BEP is in gal/min and feet, as Calculate takes it.
             If OPT_Est_MC.Checked Then ' Estimating from Manufacturer's Convention (standard case)
                 ' BEP flow and head in pump window are in gpm and feet
                 BEPflowInPumpWindow = CSng(BEPFlow)   ' get BEP flow
@@ -318,7 +318,7 @@ Partial Public Class FourQuadDataEntry_Form
                 headUnits = CMB_Est_HeadUnits.Text
             End If
 
-            If OPT_Est_FlowVol.Checked Then ' Volumetric flow
+            If OPT_Est_FlowVol.Checked Or OPT_Est_MC.Checked Then ' Volumetric flow
                 BEPflowInPumpWindow = BEPflowInPumpWindow * Convert_To_CFS(flowUnits) * Convert_From_CFS("m3/sec")
             ElseIf OPT_Est_FlowMass.Checked Then ' Mass flow (convert to volumetric)
                 BEPflowInPumpWindow = BEPflowInPumpWindow * GetConversionFactor(UnitsType.MassFlowRate, flowUnits, "lbm/sec")
@@ -327,7 +327,7 @@ Partial Public Class FourQuadDataEntry_Form
             End If
 
             ' Set head units
-            If OPT_Est_HeadHGL.Checked Then ' HGL Head
+            If OPT_Est_HeadHGL.Checked Or OPT_Est_MC.Checked Then ' HGL Head
                 BEPheadInPumpWindow = BEPheadInPumpWindow * Convert_To_Feet(headUnits) * Convert_From_Feet("meters")
             ElseIf OPT_Est_HeadPress.Checked Then ' Pressure head
                 BEPheadInPumpWindow = BEPheadInPumpWindow * GetConversionFactor(UnitsType.Pressure, headUnits, "psid")

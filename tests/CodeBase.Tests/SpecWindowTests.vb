@@ -890,14 +890,15 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
-    ' A two-stage pump's specific speed estimate, taken from its best efficiency point, comes back
-    ' on opening the four quadrant window as Calculate works it out: from the head of one stage.
+    ' A two-stage pump's specific speed estimate, taken from its best efficiency point (gal/min and
+    ' feet, on a mass flow curve too), comes back on opening the four quadrant window as Calculate
+    ' works it out: from the head of one stage.
     <Fact>
     Public Sub FourQuadrantEstimateComesBackPerStageAsCalculated()
         Dim Main = StartBehindTheGate()
         Try
             GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
-            Using Q As New FourQuadDataEntry_Form(New FourQuadEntryInfo With {.ns_numStages = 2, .ns_PumpSpeed = 1800}, GlobalDeclarations.JctObj(1))
+            Using Q As New FourQuadDataEntry_Form(New FourQuadEntryInfo With {.ns_numStages = 2, .ns_PumpSpeed = 1800, .ns_FlowType = GlobalDeclarations.FlowTypeEnum.TYPE_MASSFLOW}, GlobalDeclarations.JctObj(1))
                 Q.SetBEPs(500, 90, 75, 62.4!, 0, 1)
                 Q.Show()
                 Dim Restored = Q.LBL_NsMetricActual.Text
