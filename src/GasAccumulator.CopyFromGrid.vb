@@ -154,7 +154,7 @@ ReSetFunction:
                                 Me.TankGeometry = .TankGeometry
                             End If
                             Me.TankCaps = .TankCaps
-                        Case jctgasaccumlistItems.jctgasaccumlistGasVolumeCalculationType
+                        Case jctgasaccumlistItems.jctgasaccumlistCalculatedDimension
                             If Me.TankGeometry = tankGeometryType.unspecified Or Me.TankGeometry = tankGeometryType.variableGeometry Then
                                 Me.TankGeometry = .TankGeometry
                                 Me.TankCaps = .TankCaps

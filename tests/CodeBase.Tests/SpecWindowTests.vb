@@ -911,4 +911,19 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' A gas accumulator's global edit with only the calculated tank dimension row ticked takes that
+    ' dimension from the source accumulator (the row fell to the gas volume calculation type's case).
+    <Fact>
+    Public Sub GasAccumulatorGlobalEditCopiesTheCalculatedDimension()
+        Dim Source As New JunctionCommon
+        Source.SetInternalToJctType(GlobalDeclarations.JctTypeEnum.jctGasAccumulator, True)
+        Source.JGasAccumulator.CalculatedTankDimension = GasAccumulator.tankDimension.height
+        Dim Grid As New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Cols = 2, .Rows = 1}
+        Grid.RowData(0) = 122 ' the calculated dimension row
+        Grid.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpChecked, 0, 1) = C1.Win.C1FlexGrid.Classic.CellCheckedSettings.flexChecked
+        Dim Target As New GasAccumulator
+        Assert.True(Target.CopyJctTypeDataFromGrid(Source, Grid))
+        Assert.Equal(GasAccumulator.tankDimension.height, Target.CalculatedTankDimension)
+    End Sub
+
 End Class
