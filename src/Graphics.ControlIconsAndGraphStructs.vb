@@ -306,9 +306,11 @@ Partial Module Graphics
             ReDim NumValveParams(2)
             ReDim NumReservoirParams(2)
             ' The column bounds here are repeated in the copy loops of CopyMeFrom and must change
-            ' together.
+            ' together; the heat transfer arrays are copied there whole.
             ReDim PipeParameters(2, 196)
             ReDim PipeUnits(2, 196)
+            ReDim HTParameters(2, 196)
+            ReDim HTUnits(2, 196)
             ReDim PipeSlurryParameters(2, 88)
             ReDim PipeSlurryUnits(2, 88)
             ReDim PipeSizingParameters(2, 19)

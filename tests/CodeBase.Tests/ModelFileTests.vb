@@ -172,4 +172,23 @@ Public Class ModelFileTests
         End Try
     End Sub
 
+    ' The Visual Report's pipe heat transfer parameters are kept like the pipe ones and written to
+    ' the file as their line (the group had no arrays, and the writers threw).
+    <Fact>
+    Public Sub VisualReportHeatTransferParametersAreWritten()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            CodeBase.Graphics.VisualOutput.Initialize()
+            Dim HT = CodeBase.ComponentData.OutputParamGroupEnum.paramGroupPipeHT
+            CodeBase.Graphics.VisualOutput.GetVRNumGroupArray(HT)(1) = 1
+            CodeBase.Graphics.VisualOutput.GetVRParamIDGroupArray(HT)(1, 1) = 1
+            CodeBase.Graphics.VisualOutput.GetVRUnitsGroupArray(HT)(1, 1) = "seconds"
+            Assert.Equal("VRPipeHeatTransferOutput= 1,1 ", CodeBase.Graphics.VisualOutput.GetVRGroupParamStringForFileWrite(HT, "PipeHeatTransfer", CodeBase.Graphics.VRModeEnum.ModeSteadyOutput))
+            Assert.Equal("VRPipeHeatTransferOutputUnits= 1,seconds ", CodeBase.Graphics.VisualOutput.GetVRGroupUnitStringForFileWrite(HT, "PipeHeatTransfer", CodeBase.Graphics.VRModeEnum.ModeSteadyOutput))
+        Finally
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
