@@ -16,6 +16,7 @@ Partial Friend Class CheckValve
 		Dim OpeningInitialTime As Single
 		Dim OpeningInitialValue As Single
 		Dim NotConsistent As Boolean
+		Dim ClosingNotConsistent As Boolean
 		Dim OpeningFinalValue As Single
 		
 		SteadyTransientConsistent = True
@@ -118,6 +119,8 @@ Partial Friend Class CheckValve
 			
 			If mvarTransientData(0).NumDataPoints > 0 Then
 				'Opening transient has been defined
+				' A closing failure found above is kept for the result.
+				ClosingNotConsistent = NotConsistent
 				NotConsistent = False
 				' For LossType values other than 0, 7 and 1, LocalSteadyValue keeps the value set
 				' above, and no message text is added below.
@@ -178,9 +181,8 @@ Partial Friend Class CheckValve
 					End If
 				End If
 			End If
-			' This parses as a comparison, so the result is True exactly when NotConsistent is
-			' False.
-			SteadyTransientConsistent = NotConsistent = False
+			' True exactly when neither the closing nor the opening check failed.
+			SteadyTransientConsistent = NotConsistent = False And ClosingNotConsistent = False
 		End If
 	End Function
 End Class

@@ -1334,6 +1334,31 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' A check valve (K 1) whose closing transient starts at K 5 and whose opening transient starts
+    ' at -1 fails the steady/transient check (the opening check cleared the closing failure, and the
+    ' valve passed with the closing message in hand).
+    <Fact>
+    Public Sub CheckValveClosingTransientOffItsSteadyKFailsBesideAGoodOpening()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            WorkspaceTests.Drop(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10, New Drawing.Point(100, 100))
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            With CodeBase.GlobalDeclarations.JctObj(1).JCheckValve
+                .LossType = 1 : .LossValueUser = 1
+                .TransientData(1).AddXYData(0, 5) : .TransientData(1).AddXYData(1, 1)
+                .TransientData(0).AddXYData(0, -1) : .TransientData(0).AddXYData(1, 1)
+                Dim Message As String = ""
+                Assert.False(.SteadyTransientConsistent(CodeBase.GlobalDeclarations.JctObj(1), Message))
+                Assert.Contains("Initial closing transient K Factor is 5", Message)
+            End With
+        Finally
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeSteady
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' Reservoir (100 ft) - 1000 ft - orifice (K 2, restricted area 20 in2) - 1000 ft - orifice (K 2,
     ' restricted area 0.05 in2) - 1000 ft - reservoir (0 ft), run as a transient: only the second
     ' orifice, whose vena contracta is far below vapor pressure, is warned of cavitation (before the
