@@ -192,9 +192,11 @@ Public Module Tools
             ExportLog.Add($"Graph Process Start.")
             FORMMDI.GraphList.GraphProcessStart(True)
 
-            ' With no graph sets, an empty dictionary is returned and the folder loop never runs.
+            ' With no graph sets, the graph process is ended and an empty dictionary is returned;
+            ' the folder loop never runs.
             If CurrentGraphSets.Count = 0 Then
                 ExportLog.Add($"There are no graph list items. Stop export.")
+                FORMMDI.GraphList.GraphProcessEnd(True, False)
                 Return New Dictionary(Of String, Compare_Export.Model.Graph)
             End If
 

@@ -99,4 +99,17 @@ Public Class BatchCompareTests
         IO.Directory.Delete(Folder, True)
     End Sub
 
+    ' A compare export with no graphs in the graph list ends the graph process it started, so the
+    ' Graph Results list is usable again afterwards.
+    <Fact>
+    Public Sub CompareExportWithNoGraphsLeavesTheGraphListUsable()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Log As New List(Of String)
+        Assert.Empty(CodeBase.CompareTools.Tools.GetGraphs(New CodeBase.CompareTools.Compare_Export, Log))
+        Assert.True(Main.GraphList.lst_Current.Enabled, String.Join(vbLf, Log))
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
