@@ -776,9 +776,14 @@ Public Class AS_AdvancedControls_ImpulseUC
                 Cursor.Current = Cursors.WaitCursor
 
                 TempTC = ComponentData.TransientControl
+                ' The grid goes into AdvancedControlsData, and the INI file is written from the
+                ' global data, so the window's values pass through it; the model's are put back.
+                Dim ModelData As New AnalysisSetup.MiscData
                 Call TransferData()
+                AdvancedControlsData.TransferDataToExternalObjects(AnalysisSetup.Section.AdvancedParameters)
                 Write_INI_AdvancedSolutionParameters()
                 ComponentData.TransientControl = TempTC
+                ModelData.TransferDataToExternalObjects(AnalysisSetup.Section.AdvancedParameters)
 
                 Cursor.Current = Cursors.Default
             End If

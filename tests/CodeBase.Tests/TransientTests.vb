@@ -1429,8 +1429,22 @@ Public Class TransientTests
                 UC.TransferData()
                 Assert.Equal(0.5!, UC.AdvancedControlsData.PumpStartRelax)
                 Assert.Equal(-1.0!, CodeBase.ComponentData.TransientControl.PumpStartRelax)
+                ' Set As Default, answered Yes, saves the grid's 0.5 and not the model's -1.
+                CodeBase.FileIO_Mod.Write_INI_AdvancedSolutionParameters()
+                Dim Answer As New Timer With {.Interval = 200}
+                AddHandler Answer.Tick, Sub()
+                                            For Each Box As Form In Application.OpenForms
+                                                If Box.Modal Then Box.DialogResult = DialogResult.Yes : Box.Close() : Answer.Stop() : Exit For
+                                            Next
+                                        End Sub
+                Answer.Start()
+                UC.BTN_SetAsDefault.PerformClick()
+                Answer.Dispose()
+                CodeBase.FileIO_Mod.Read_INI_AdvancedSolutionParameters_Impulse(CodeBase.ComponentData.TransientControl)
+                Assert.Equal(0.5!, CodeBase.ComponentData.TransientControl.PumpStartRelax)
             End Using
         Finally
+            CodeBase.ComponentData.TransientControl.PumpStartRelax = -1
             CodeBase.FileIO_Mod.Write_INI_AdvancedSolutionParameters()
             Main.Close()
             Main.Dispose()
