@@ -530,15 +530,19 @@ Partial Friend Class AS_Fluid_LiquidUC
 
         'Get system properties information
         With SystemData
-            ' Values above PROPVAR_VARIABLE are reset to constant, so one of the two variation
-            ' options is checked.
-            If (.VariableProperties > PROPVAR_VARIABLE) Then .VariableProperties = PROPVAR_CONSTANT
+            ' Values above the two heat-transfer choices are reset to constant, so one of the four
+            ' variation options is checked.
+            If (.VariableProperties > VariablePropertyCalculationConstants.MULTIFLUID_HEAT_TRANSFER_PROPERTIES) Then .VariableProperties = PROPVAR_CONSTANT
 
             Select Case .VariableProperties
                 Case PROPVAR_CONSTANT
                     OPT_PropertyVariation_Constant.Checked = True
                 Case PROPVAR_VARIABLE
                     OPT_PropertyVariation_Variable.Checked = True
+                Case VariablePropertyCalculationConstants.HEAT_TRANSFER_PROPERTIES
+                    OPT_PropertyVariation_HT.Checked = True
+                Case VariablePropertyCalculationConstants.MULTIFLUID_HEAT_TRANSFER_PROPERTIES
+                    OPT_PropertyVariation_HTMultFluid.Checked = True
             End Select
 
             Select Case .FractionUnitsType

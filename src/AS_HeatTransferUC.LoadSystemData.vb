@@ -395,9 +395,10 @@ Partial Friend Class AS_HeatTransferUC
 
         LoadEnvironmentInfo()
         With SystemData
-            ' Only constant and variable have option buttons here. A saved value above 1 is reset
-            ' to constant so that one of them is checked, and this changes the saved data.
-            If .VariableProperties > 1 Then .VariableProperties = HTPropertyVariationEnum.propertyVariationConstant
+            ' Constant, variable and the two heat-transfer choices each have an option button. A
+            ' saved value above these is reset to constant so that one of them is checked, and
+            ' this changes the saved data.
+            If .VariableProperties > fluidVariablePropertiesEnum.fluidVariablePropertiesHeatTransferMultiFluid Then .VariableProperties = HTPropertyVariationEnum.propertyVariationConstant
 
             Select Case .VariableProperties
                 Case HTPropertyVariationEnum.propertyVariationConstant
@@ -405,6 +406,12 @@ Partial Friend Class AS_HeatTransferUC
 
                 Case HTPropertyVariationEnum.propertyVariationVariable
                     OPT_PropertyVariation_Variable.Checked = True
+
+                Case fluidVariablePropertiesEnum.fluidVariablePropertiesHeatTransfer
+                    OPT_PropertyVariation_HT.Checked = True
+
+                Case fluidVariablePropertiesEnum.fluidVariablePropertiesHeatTransferMultiFluid
+                    OPT_PropertyVariation_HTMultFluid.Checked = True
             End Select
 
             Select Case .FractionUnitsType

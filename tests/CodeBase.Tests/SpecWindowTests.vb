@@ -926,4 +926,21 @@ Public Class SpecWindowTests
         Assert.Equal(GasAccumulator.tankDimension.height, Target.CalculatedTankDimension)
     End Sub
 
+    ' Analysis Setup's Variable Fluids panel shows a model's heat transfer choice and leaves it as
+    ' stored: loading the panel set any choice above Variable to Constant in the model's data.
+    <Fact>
+    Public Sub VariableFluidsPanelKeepsTheHeatTransferChoice()
+        Dim Main = StartBehindTheGate()
+        Try
+            ComponentData.SystemData.VariableProperties = 2
+            Using Panel As New AS_HeatTransferUC(New AnalysisSetup.FluidPropertiesData)
+                Panel.ShowSystemData()
+                Assert.True(Panel.OPT_PropertyVariation_HT.Checked)
+            End Using
+            Assert.Equal(2, ComponentData.SystemData.VariableProperties)
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class
