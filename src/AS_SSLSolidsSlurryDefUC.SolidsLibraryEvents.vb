@@ -72,7 +72,8 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
                 End If
             End If
 
-            ' Concentration and solids checks are skipped while LoadFlag is set.
+            ' Concentration and solids checks are skipped while LoadFlag is set; the properties are
+            ' calculated in either usage.
             If SlurryFormUsage = SlurryFormUsageEnum.SlurryDef And Not LoadFlag Then
                 If Not IsConcentrationOK() Then Exit Sub
             End If
@@ -84,6 +85,8 @@ Partial Friend Class AS_SSLSolidsSlurryDefUC
                 Else
                     Exit Sub
                 End If
+            Else
+                TransferSimpleSlurryPropertyData()
             End If
 
 

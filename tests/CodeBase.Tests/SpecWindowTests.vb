@@ -943,4 +943,30 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' The Slurry Definition panel's Calculate button works out the slurry's properties at the
+    ' temperature entered, the out-of-range question answered Yes: it ran its checks and stopped,
+    ' leaving the property boxes empty.
+    <Fact>
+    Public Sub SlurryDefinitionCalculateShowsTheSlurryProperties()
+        Dim Main = StartBehindTheGate()
+        Dim T As New Timer With {.Interval = 200}
+        AddHandler T.Tick, Sub()
+                               For Each F As Form In Application.OpenForms.Cast(Of Form).Where(Function(M) M.GetType().Name = "MessageBoxForm").ToList()
+                                   F.DialogResult = DialogResult.Yes : F.Close()
+                               Next
+                           End Sub
+        Try
+            T.Start()
+            Using Panel As New AS_SSLSolidsSlurryDefUC(New AnalysisSetup.FluidPropertiesData, AS_SSLSolidsSlurryDefUC.SlurryFormUsageEnum.SlurryDef)
+                Panel.ShowSystemData()
+                Panel.TXT_SimpleTemperature.Text = "60"
+                GetType(AS_SSLSolidsSlurryDefUC).GetMethod("BTN_CalcSlurryProps_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Panel, {Panel.BTN_CalcSlurryProps, EventArgs.Empty})
+                Assert.NotEqual("", Panel.TXT_PureFluidDensity.Text)
+            End Using
+        Finally
+            T.Dispose()
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class
