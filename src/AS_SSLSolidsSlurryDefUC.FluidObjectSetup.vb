@@ -58,8 +58,8 @@ Partial Class AS_SSLSolidsSlurryDefUC
 
     End Sub
     Private Sub SaveBayerUserSpecifiedFluid()
-        ' The handler is only armed in EXE_Mode. There, a failing CSng exits quietly, and the
-        ' name, type, cleared mixtures and any Bayer values assigned before the failure are kept.
+        ' The handler is only armed in EXE_Mode. CSingle reads a blank or non-numeric box as 0
+        ' without raising, so every Bayer value is written.
         If EXE_Mode Then On Error GoTo ErrHandler
 
         With CurrentFluidObj
@@ -72,12 +72,12 @@ Partial Class AS_SSLSolidsSlurryDefUC
             .FluidReadOnly = False
             .ClearAllMixtures
 
-            .BayerTA = CSng(Me.TXT_BayerTA.Text)
-            .BayerTC = CSng(Me.TXT_BayerTC.Text)
-            .BayerA = CSng(Me.TXT_BayerA.Text)
-            .BayerCl = CSng(Me.TXT_BayerCl.Text)
-            .BayerSO4 = CSng(Me.TXT_BayerSO4.Text)
-            .BayerTOC = CSng(Me.TXT_BayerTOC.Text)
+            .BayerTA = CSingle(Me.TXT_BayerTA.Text)
+            .BayerTC = CSingle(Me.TXT_BayerTC.Text)
+            .BayerA = CSingle(Me.TXT_BayerA.Text)
+            .BayerCl = CSingle(Me.TXT_BayerCl.Text)
+            .BayerSO4 = CSingle(Me.TXT_BayerSO4.Text)
+            .BayerTOC = CSingle(Me.TXT_BayerTOC.Text)
 
         End With
 

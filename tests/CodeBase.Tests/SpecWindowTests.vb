@@ -969,4 +969,23 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' The Slurry panel's user specified Bayer liquor takes every Bayer box when it is saved for the
+    ' library: a blank box raised in the conversion and the boxes after it were left unread.
+    <Fact>
+    Public Sub BayerLiquorSaveTakesTheBoxesAfterABlankOne()
+        Dim Main = StartBehindTheGate()
+        Try
+            Using Panel As New AS_SSLSolidsSlurryDefUC(New AnalysisSetup.FluidPropertiesData, AS_SSLSolidsSlurryDefUC.SlurryFormUsageEnum.SlurryDef)
+                Panel.ShowSystemData()
+                Panel.TVW_ProjectFluids.Nodes.Add("User Specified Bayer Liquor")
+                Panel.TXT_BayerTA.Text = "150" : Panel.TXT_BayerTC.Text = "" : Panel.TXT_BayerTOC.Text = "20"
+                GetType(AS_SSLSolidsSlurryDefUC).GetMethod("SaveBayerUserSpecifiedFluid", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Panel, Nothing)
+                Dim Fluid = GetType(AS_SSLSolidsSlurryDefUC).GetField("CurrentFluidObj", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Panel)
+                Assert.Equal(20.0!, CType(Fluid, Fluid).BayerTOC)
+            End Using
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
 End Class
