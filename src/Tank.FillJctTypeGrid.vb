@@ -113,7 +113,7 @@ Partial Friend Class Tank
                 Else
                     Dummy1 = CommonControls.AddCheckBoxGridRow(GEGrid, "Heat Units", NoneExists, 0, 135)
                 End If
-                Dummy1 = CommonControls.AddCheckBoxGridRow(GEGrid, "Initial Conditions", IIf(KnownInitialConditions = True, "Known", "Calculated"), 0, 135)
+                Dummy1 = CommonControls.AddCheckBoxGridRow(GEGrid, "Initial Conditions", IIf(KnownInitialConditions = True, "Known", "Calculated"), 0, 136)
             End If
         End If
 
