@@ -67,7 +67,7 @@ Partial Friend Class Tank
                   (GetAppNumber("") = APPLICATIONS.XTS AndAlso XTSEnabled) Then 'APP ID = TPS or XTS
                     If UnitsExist(FiniteTankHeat_Units) Then
                         sUnits = GetCustomDisplayUnit(dimHeatExchangeRateUnits, FiniteTankHeat_Units).Trim
-                        ClipSB.Append(vbTab & sUnits)
+                        ClipSB.Append(vbTab & vbTab & sUnits)
                     Else
                         ClipSB.Append(vbTab & vbTab)
                     End If
