@@ -251,9 +251,9 @@ Partial Friend Class Tank
 
             Case 134
                 If UpdateDensityWithTemperature = True Then
-                    ClipSB.Append(vbTab & vbTab & "Yes")
+                    ClipSB.Append(vbTab & "Yes")
                 Else
-                    ClipSB.Append(vbTab & vbTab & "No")
+                    ClipSB.Append(vbTab & "No")
                 End If
 
             Case Else

@@ -218,4 +218,24 @@ Public Class ModelDataTests
         End Try
     End Sub
 
+    ' A tank's Update Density With Temperature, once a model's Model Data preferences show it, reads
+    ' under its own heading (an empty cell put it under the next one).
+    <Fact>
+    Public Sub TankTableShowsUpdateDensityUnderItsHeading()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(2, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            GlobalDeclarations.AllJctTypeObj.SetMDParam(2, 134, True)
+            GetType(MDIMain).GetMethod("tb_Window_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_ModelData, Nothing)})
+            Dim Grid = GlobalDeclarations.FORMInput.GRDLST_JunctionInput(2)
+            Dim Col = Enumerable.Range(0, Grid.Cols).First(Function(C) Grid.TextMatrix(0, C) = "Update Dens. With Temp.")
+            Assert.Equal(If(GlobalDeclarations.JctObj(1).JTank.UpdateDensityWithTemperature, "Yes", "No"), Grid.TextMatrix(1, Col))
+        Finally
+            GlobalDeclarations.AllJctTypeObj.SetMDParam(2, 134, False)
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
