@@ -232,10 +232,10 @@ Partial Class Workspace_Form
                             JctObj(MaxJctIndex).JPump.PressureType = PumpConfiguration.PUMP_TYPE
                             If EPA_UnitType = EPA_UnitType.Imperial Then
                                 JctObj(MaxJctIndex).JPump.FlowUnits = "gal/min"
-                                JctObj(MaxJctIndex).JPump.FlowUnits = "feet"
+                                JctObj(MaxJctIndex).JPump.PressureUnits = "feet"
                             Else
                                 JctObj(MaxJctIndex).JPump.FlowUnits = "m3/hr"
-                                JctObj(MaxJctIndex).JPump.FlowUnits = "meters"
+                                JctObj(MaxJctIndex).JPump.PressureUnits = "meters"
                             End If
                             'create raw data set
                             Dim nextRawAddress As String = ComponentData.RawDataManager.GetNextRawDataRef()
