@@ -253,7 +253,7 @@ Partial Class Workspace_Form
         Dim doc As Northwoods.Go.GoLayerCollectionObjectEnumerator = DiagramWS.Document.GetEnumerator()
         While doc.MoveNext()
             If TypeOf doc.Current() Is AFTView_Pipe Then
-                Dim newPipe As AFTView_Pipe = CType(CType(doc.Current(), GoObject).Copy(), AFTView_Pipe)
+                Dim newPipe As AFTView_Pipe = CType(doc.Current(), AFTView_Pipe)
                 Dim linkColor As Color = CType(doc.Current(), AFTView_Pipe).AFTPipe.WkspLinkPipeColor
                 ' Set default color for all pipes that don't have color maps
                 Dim VRColorMapOptions As Integer = 1 'VR color mapping is option set bit 1
