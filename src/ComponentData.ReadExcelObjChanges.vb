@@ -42,6 +42,7 @@ Partial Module ComponentData
         Dim badchangestring() As String
         Dim nopipes As Integer
         Dim PipeArray As DynamicArray
+        Dim PipeScenarioArray As DynamicArray
         Dim NodeIDTemp As Integer
         Dim mstnum As Integer
         Dim PipeErrString As String
@@ -634,8 +635,10 @@ Partial Module ComponentData
                             nopipes = nopipes + 1
                             If nopipes = 1 Then
                                 PipeArray = New DynamicArray
+                                PipeScenarioArray = New DynamicArray
                             End If
                             PipeArray.AddElement(jj)
+                            PipeScenarioArray.AddElement(scenarioCurrentnum)
                     End Select
                 End If
             Else
@@ -681,24 +684,22 @@ Partial Module ComponentData
         workbook = Nothing
         XLapp = Nothing
 
-        ' this section of code is to insure that the scenario is left in the same state it was at the beginning of this code
-        If Not scenarioCurrentnum = scenarioOrgNum Then
-            ScenarioMgr.UpdateCurrentScenario(True, True, False)
-            scenarioCurrentnum = scenarioOrgNum
-            TempStr = ScenarioMgr.Scenario(scenarioCurrentnum).FullPath  'next load the new scenario.
-            ScenarioMgr.CurrentPathName = TempStr
-            ScenarioMgr.LoadNewScenario(TempStr, False, False)
-        End If
-
-        ' Pipes whose material, size or type may have changed are checked only after the original
-        ' scenario is restored. A nonzero mstnum means the combination is inconsistent, and it is
-        ' reported instead of applied. The same pipe can appear more than once if several rows
-        ' changed it.
+        ' Pipes whose material, size or type may have changed are checked in the scenario they were
+        ' changed in, before the original scenario is restored. A nonzero mstnum means the
+        ' combination is inconsistent, and it is reported instead of applied. The same pipe can
+        ' appear more than once if several rows changed it.
         If nopipes > 0 Then
             FORMMDI.displayStatus("Updating the Pipes That Have Changes.")
             numpipeerrs = 0
             For ii = 1 To nopipes
                 jj = PipeArray(ii)
+                If Not scenarioCurrentnum = PipeScenarioArray(ii) Then
+                    ScenarioMgr.UpdateCurrentScenario(True, True, False)
+                    scenarioCurrentnum = PipeScenarioArray(ii)
+                    TempStr = ScenarioMgr.Scenario(scenarioCurrentnum).FullPath
+                    ScenarioMgr.CurrentPathName = TempStr
+                    ScenarioMgr.LoadNewScenario(TempStr, False, False)
+                End If
                 If jj > 0 Then
                     PipeObj(jj).ChkPipeMSTConsistency(0, 0, mstnum, PipeErrString)
                     ' mstnum 0 means material, size and type are consistent, and the pipe is
@@ -723,6 +724,15 @@ Partial Module ComponentData
                     End If
                 End If
             Next
+        End If
+
+        ' this section of code is to insure that the scenario is left in the same state it was at the beginning of this code
+        If Not scenarioCurrentnum = scenarioOrgNum Then
+            ScenarioMgr.UpdateCurrentScenario(True, True, False)
+            scenarioCurrentnum = scenarioOrgNum
+            TempStr = ScenarioMgr.Scenario(scenarioCurrentnum).FullPath  'next load the new scenario.
+            ScenarioMgr.CurrentPathName = TempStr
+            ScenarioMgr.LoadNewScenario(TempStr, False, False)
         End If
 
         PipeArray = Nothing
