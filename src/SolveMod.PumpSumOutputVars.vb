@@ -1216,12 +1216,12 @@ Partial Module SolveMod
 
                                     If PATRow = 1 Then  'PIn
                                         ' Besides filling PressureAmbient from the junction's
-                                        ' stored inlet or outlet pressure, this call also
+                                        ' stored inlet or outlet ambient pressure, this call also
                                         ' overwrites Jct. Jct is set again at the top of the next
                                         ' row.
-                                        GetJctIndexOrValueFromOutFile(Index, JctRow, CJOutputEnum.pIn, TimeStep, ReadFromFile, Jct, PressureAmbient)
+                                        GetJctIndexOrValueFromOutFile(Index, JctRow, OutputParameters.pParameterJunctionFirstPressureAmbient, TimeStep, ReadFromFile, Jct, PressureAmbient)
                                     Else   'POut
-                                        GetJctIndexOrValueFromOutFile(Index, JctRow, CJOutputEnum.pOut, TimeStep, ReadFromFile, Jct, PressureAmbient)
+                                        GetJctIndexOrValueFromOutFile(Index, JctRow, OutputParameters.pParameterJunctionSecondPressureAmbient, TimeStep, ReadFromFile, Jct, PressureAmbient)
                                     End If
                                 Else
                                     PressureAmbient = 0

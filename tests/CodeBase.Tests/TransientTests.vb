@@ -1487,4 +1487,23 @@ Public Class TransientTests
         End Try
     End Sub
 
+    ' The pump of RunPumpTransient, with no transient of its own, read back from the run's output
+    ' file: its outlet static pressure in psig is the model's, the pressure less the atmosphere (a
+    ' junction output other than its ambient pressure was taken for the atmosphere, 4 psi off).
+    <Fact>
+    Public Sub PumpOutletPressureFromTheOutputFileInPsigIsLessTheAtmosphere()
+        RunPumpTransient(Nothing, Sub(Pump)
+                                  End Sub, 0.5,
+                         Sub(Messages)
+                             Assert.Contains("Calculations complete.", Messages)
+                             Dim Rows() As Integer = {0, 2}, FromModel(1), FromFile(1) As Double
+                             CodeBase.SolveMod.GetPumpSumOutputVars(1, Rows, FromModel, CodeBase.GlobalDeclarations.pumpsumOutputEnum.pumpsumPStaticOut, "psig", 0, False, True, -1, False)
+                             CodeBase.GlobalDeclarations.TransOutFile.OpenFile()
+                             CodeBase.SolveMod.GetPumpSumOutputVars(1, Rows, FromFile, CodeBase.GlobalDeclarations.pumpsumOutputEnum.pumpsumPStaticOut, "psig", 0, False, True, -1, True)
+                             CodeBase.GlobalDeclarations.TransOutFile.CloseFile()
+                             Assert.True(FromModel(1) > 10, FromModel(1).ToString)
+                             Assert.InRange(FromFile(1), FromModel(1) - 1, FromModel(1) + 1)
+                         End Sub)
+    End Sub
+
 End Class
