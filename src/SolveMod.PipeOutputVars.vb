@@ -867,7 +867,7 @@ Partial Module SolveMod
                     If PipeIndex > 0 Then
                         If IsHeatTransferModeled() Then
                             With GlobalDeclarations.PipeObj(PipeIndex)
-                                TempArray(PipeNumber) = ConvFactor * hc
+                                TempArray(PipeNumber) = ConvFactor * .PipeHeatFlux
                             End With
                         Else
                             TempArray(PipeNumber) = GetSpecialOutputFlags(3, False)
