@@ -293,6 +293,8 @@ Partial Module SolveMod
                     If JctIndex > 0 Then
                         If JctObj(JctIndex).JTank.TankType = 0 Then
                             TempArray(i) = GetSpecialOutputFlags(3, False)
+                        Else
+                            TempArray(i) = Multiplier * JctObj(JctIndex).JTank.TransientTankMass
                         End If
                     Else
                         If TransValue > GetSpecialOutputFlags(0, True) Then
