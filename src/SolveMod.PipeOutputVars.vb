@@ -848,7 +848,7 @@ Partial Module SolveMod
                     GetPipeIndexOrValueFromOutFile(Index, PipeNumber, OutType, TimeStep, UseOutputFileTemp, PipeIndex, ValueFromOutputFile)
                     If PipeIndex > 0 Then
                         If IsHeatTransferModeled() Then
-                            TempArray(PipeNumber) = ConvFactor * hc
+                            TempArray(PipeNumber) = ConvFactor * GlobalDeclarations.PipeObj(PipeIndex).PipeHeatRate
                         Else
                             TempArray(PipeNumber) = GetSpecialOutputFlags(3, False)
                         End If
