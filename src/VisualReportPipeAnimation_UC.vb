@@ -533,10 +533,10 @@ Friend Class VisualReportPipeAnimation_UC
     Private Sub CMB_ParameterUnits_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles CMB_ParameterUnits.SelectionChangeCommitted
         Dim OldParamUnits As String = VisualOutput.AnimateParameterUnits
         Dim NewParamUnits = CMB_ParameterUnits.AFTListSelectedNameText
-        ' Outside relative mode the scale boxes are converted to the new units before they are
-        ' stored again.
-        If VisualOutput.AnimateDataType <> PipeAnimationTypeEnum.Relative Then TXT_MaxValue.Text = ConvertValue(TransObjTypeEnum.TransObjTypePipe, VisualOutput.AnimateScaleMax, NewParamUnits, OldParamUnits, -1).ToString
-        If VisualOutput.AnimateDataType <> PipeAnimationTypeEnum.Relative Then TXT_MinValue.Text = ConvertValue(TransObjTypeEnum.TransObjTypePipe, VisualOutput.AnimateScaleMin, NewParamUnits, OldParamUnits, -1).ToString
+        ' Outside relative mode the stored scale ends are converted to the new units; the refresh
+        ' shows them in the boxes when auto scale is off.
+        If VisualOutput.AnimateDataType <> PipeAnimationTypeEnum.Relative Then VisualOutput.AnimateScaleMax = ConvertValue(TransObjTypeEnum.TransObjTypePipe, VisualOutput.AnimateScaleMax, NewParamUnits, OldParamUnits, -1)
+        If VisualOutput.AnimateDataType <> PipeAnimationTypeEnum.Relative Then VisualOutput.AnimateScaleMin = ConvertValue(TransObjTypeEnum.TransObjTypePipe, VisualOutput.AnimateScaleMin, NewParamUnits, OldParamUnits, -1)
         VisualOutput.AnimateParameterUnits = NewParamUnits
         RefreshVisual(CType(sender, Control).Tag)
     End Sub

@@ -524,4 +524,57 @@ Public Class ResultsTests
         Main.Dispose()
     End Sub
 
+    ' The check valve run of VisualReportAnimationStepsWithItsTrackBar in the Visual Report's pipe
+    ' animation, auto scale off with 100 and 50 typed as the scale ends, then its units changed from
+    ' psia to psig: the ends become about 85.3 and 35.3 psig (they stayed 100 and 50, now in psig).
+    <Fact>
+    Public Sub VisualReportScaleEndsFollowAUnitsChange()
+        Dim Main = WorkspaceTests.StartBehindTheGate(), Flags = BindingFlags.Instance Or BindingFlags.NonPublic
+        Try
+            ValveExitTests.RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10,
+                                                                           Sub(CV)
+                                                                               CV.TXT_Elevation.Text = "0" : CV.OPT_Loss_KConstant.Checked = True : CV.TXT_Loss.Text = "1"
+                                                                               CV.TXT_CloseVelocity.Text = "0" : CV.TXT_DeltaPressure.Text = "1"
+                                                                               CV.BTN_OK.PerformClick()
+                                                                           End Sub, 200, 100, 0)
+            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+            For Each P In {1, 2}
+                CodeBase.GlobalDeclarations.PipeObj(P).Wavespeed = 4000 : CodeBase.GlobalDeclarations.PipeObj(P).WavespeedUnits = "feet/sec"
+            Next
+            For Each J In {1, 3}
+                With CodeBase.GlobalDeclarations.JctObj(J).JTank
+                    .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+                End With
+            Next
+            With CodeBase.ComponentData.SystemData
+                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+            End With
+            With CodeBase.ComponentData.TransientControl
+                .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
+            End With
+            Assert.Contains("Calculations complete.", TransientTests.RunSectioned(Main))
+            GetType(CodeBase.MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_VisualReport, Nothing)})
+            CodeBase.Graphics.VisualOutput.AnimateOn = True
+            CodeBase.Graphics.DisplayVisualReport()
+            Dim U = CodeBase.GlobalDeclarations.FORMVisual.PipeAnimationControl
+            U.CMB_ParameterUnits.Change_ComboBox_ListIndex("psia")
+            GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Flags).Invoke(U.CMB_ParameterUnits, {EventArgs.Empty})
+            U.CHK_AutoScale.Checked = False
+            For Each Box In {Tuple.Create(U.TXT_MaxValue, "100", "TXT_MaxValue_Leave"), Tuple.Create(U.TXT_MinValue, "50", "TXT_MinValue_Leave")}
+                Box.Item1.Text = Box.Item2
+                U.GetType().GetMethod(Box.Item3, Flags).Invoke(U, {Box.Item1, EventArgs.Empty})
+            Next
+            U.CMB_ParameterUnits.Change_ComboBox_ListIndex("psig")
+            GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Flags).Invoke(U.CMB_ParameterUnits, {EventArgs.Empty})
+            Assert.Equal("psig", CodeBase.Graphics.VisualOutput.AnimateParameterUnits)
+            Assert.InRange(CodeBase.Graphics.VisualOutput.AnimateScaleMax, 85.2!, 85.4!)
+            Assert.InRange(CodeBase.Graphics.VisualOutput.AnimateScaleMin, 35.2!, 35.4!)
+            Assert.InRange(Val(U.TXT_MaxValue.Text), 85.2, 85.4)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
