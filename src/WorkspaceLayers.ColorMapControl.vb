@@ -208,11 +208,16 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
 
         SetupColorMapGrid()
         ' The parameter is matched on both group and ID because the same ID value can appear under
-        ' more than one group. Units are matched on the internal name.
+        ' more than one group. Under transient XTS analysis a pipe entry is stored in the transient
+        ' group (CMB_Parameter_SelectedIndexChanged), so it matches that group too; the list is
+        ' searched from its end so a transient entry of the same ID, listed later, still comes
+        ' first. Units are matched on the internal name.
         If LocalColorMapInfo.ColorMap.Count > 0 Then
             'There is data in the current color map. Load it up.
-            For i As Integer = 0 To CMB_Parameter.AFTList.Count - 1
-                If GroupEnumByParameterName(CMB_Parameter.AFTList(i).Name) = LocalColorMapInfo.Group AndAlso
+            For i As Integer = CMB_Parameter.AFTList.Count - 1 To 0 Step -1
+                If (GroupEnumByParameterName(CMB_Parameter.AFTList(i).Name) = LocalColorMapInfo.Group OrElse
+                    XTSEnabled AndAlso FORMMDI.AnalysisType = GlobalDeclarations.analysisTypeEnum.analysisTypeTransientXTS AndAlso
+                    GroupEnumByParameterName(CMB_Parameter.AFTList(i).Name) = ComponentData.OutputParamGroupEnum.paramGroupPipe) AndAlso
                     CMB_Parameter.AFTList(i).Value = LocalColorMapInfo.ParamID Then
                     CMB_Parameter.SelectedItem = CMB_Parameter.AFTList(i)
                     Exit For
