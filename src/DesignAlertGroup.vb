@@ -591,11 +591,9 @@ Friend Class DesignAlertGroup
                         End Select
                         If lChkState Then
                             DesignAlertParam(ln).UpdateHitListTimeLoc(lIDTag, ComponentData.objtypesEnum.objtypeJct, lInd, TimeStep)
-                            ' This Exit For leaves the loop over junctions, not just this
-                            ' junction. So at most one junction is recorded per parameter per
-                            ' time step, and the junctions after it in tag order are checked
-                            ' again on the next step.
-                            Exit For
+                            ' The next junction is still checked, so every junction past
+                            ' the limit in this time step is recorded at it.
+                            Continue For
                         End If
                     Next
                 Case ComponentData.objtypesEnum.objtypePumpSummary
@@ -681,9 +679,8 @@ Friend Class DesignAlertGroup
                         End Select
                         If lChkState Then
                             DesignAlertParam(ln).UpdateHitListTimeLoc(lIDTag, ComponentData.objtypesEnum.objtypePumpSummary, lInd, TimeStep)
-                            ' As with junctions, this Exit For ends the pump loop, so at most
-                            ' one pump is recorded per parameter per time step.
-                            Exit For
+                            ' As with junctions, the next pump is still checked.
+                            Continue For
                         End If
                     Next
                 Case ComponentData.objtypesEnum.objtypeValveSummary
@@ -858,9 +855,8 @@ Friend Class DesignAlertGroup
                         End If
                         If lChkState Then
                             DesignAlertParam(ln).UpdateHitListTimeLoc(lIDTag, ComponentData.objtypesEnum.objtypeValveSummary, lInd, TimeStep)
-                            ' This Exit For ends the valve loop, so at most one valve is
-                            ' recorded per parameter per time step.
-                            Exit For
+                            ' As with junctions, the next valve is still checked.
+                            Continue For
                         End If
                     Next
                 ' Force sets are checked by CheckDAHitStatusForceSets, which receives each

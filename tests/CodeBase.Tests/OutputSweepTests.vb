@@ -96,4 +96,27 @@ Public Class OutputSweepTests
         End Try
     End Sub
 
+    ' A junction alert on the up/left HGL (max 30) of both reservoirs of one pipe giving 50: both
+    ' pass the limit in the same step, so both are hit at it.
+    <Fact>
+    Public Sub JunctionAlertHitsEveryJunctionPastItsLimitInAStep()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            WorkspaceTests.Drop(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(100, 100))
+            WorkspaceTests.Drop(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(300, 100))
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 100), New Drawing.Point(300, 100))
+            GetType(CodeBase.Pipe_Cls).GetField("mvarPStagSecNew", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(CodeBase.GlobalDeclarations.PipeObj(1), New Double() {50, 50})
+            Dim Alert As New CodeBase.DesignAlertGroup With {.DASetObjType = CodeBase.ComponentData.objtypesEnum.objtypeJct}
+            Alert.AddDAParameter(3, 1, 30, "")
+            Alert.AddObjectIndex(1) : Alert.AddObjectIndex(2)
+            Alert.CheckDAHitStatus(1)
+            Assert.True(Alert.DesignAlertParam(1).HasObjectDAHitAlready(CodeBase.GlobalDeclarations.JctObj(1).Number))
+            Assert.True(Alert.DesignAlertParam(1).HasObjectDAHitAlready(CodeBase.GlobalDeclarations.JctObj(2).Number))
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
