@@ -471,7 +471,7 @@ Partial Module SolveMod
                             'apply hydro pressure on negative side
                             PipeObj(PipeIndex).OutputPressureStag(SubtractJunctNum) = tDbl + DP_FrictionPumpTP_Loss - DP_JctHydro(PrevJctIndex)
                         Else
-                            PipeObj(PipeIndex).OutputPressureStag(SubtractJunctNum) = tDbl - DP_FrictionPumpTP_Loss
+                            PipeObj(PipeIndex).OutputPressureStag(SubtractJunctNum) = tDbl + DP_FrictionPumpTP_Loss
                         End If
                 End Select
 
