@@ -212,8 +212,7 @@ Partial Module Solver3
                     Case WeirTypeEnum.RectangularSharp
 
                         Select Case .JWeir.WeirEquation
-                            Case WeirEquationEnum.KindsvaterCarter
-                            Case WeirEquationEnum.Francis
+                            Case WeirEquationEnum.KindsvaterCarter, WeirEquationEnum.Francis
                                 If .JWeir.NumContractions = 0 Then
                                     DischargeHeadM = (VelMPerMS / .JWeir.DischargeCoeff / .JWeir.NotchWidthFt) ^ (2 / 3)
                                 Else

@@ -203,8 +203,7 @@ Branch1:
                 Select Case ObjJct.JWeir.WeirType
                     Case WeirTypeEnum.RectangularSharp
                         Select Case ObjJct.JWeir.WeirEquation
-                            Case WeirEquationEnum.KindsvaterCarter
-                            Case WeirEquationEnum.Francis
+                            Case WeirEquationEnum.KindsvaterCarter, WeirEquationEnum.Francis
                                 QWeir = ObjJct.JWeir.DischargeCoeff * ((ObjJct.JWeir.NotchWidthFt) - (0.1 * ObjJct.JWeir.NumContractions * DistToNotchUpstream)) * DistToNotchUpstream ^ (3 / 2) 'ft3/s
                                 QWeir = ObjJct.rho * QWeir 'lb/s
                                 ' This holds the negated derivative of weir flow with respect to

@@ -621,4 +621,32 @@ Public Class SolverTests
         End Try
     End Sub
 
+    ' The weir of WeirDownstreamPipeCarriesTheWeirsFlowInTheSteadyRun with the Kindsvater-Carter
+    ' equation and no downstream area: its upstream level rises above the notch with the flow, as
+    ' with Francis (the equation's case was empty, so the level sat at the notch for any flow).
+    <Fact>
+    Public Sub KindsvaterCarterWeirLevelRisesWithItsFlow()
+        Dim Main = StartMain()
+        Try
+            Assert.Contains("Calculations complete.", ValveExitTests.RunBetweenReservoirs(Of CodeBase.Weir_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox28,
+                                                                    Sub(F)
+                                                                        F.TXT_Elevation.Text = "60" : F.TXT_SurfacePressure.Text = "0" : F.CMB_SurfacePressureUnits.AFTListSetSelectedItem("psig")
+                                                                        F.TXT_UpstreamBottomElevation.Text = "60" : F.TXT_UpstreamWeirHeight.Text = "25" : F.TXT_NotchElevation.Text = "78"
+                                                                        F.TXT_NotchWidth.Text = "2" : F.TXT_ChannelWidth.Text = "4"
+                                                                        F.OPT_UpstreamArea_Constant.Checked = True : F.TXT_UpstreamArea.Text = "20" : F.CMB_UpstreamAreaUnits.AFTListSetSelectedItem("feet2")
+                                                                        F.OPT_DownstreamArea_Infinite.Checked = True
+                                                                        F.BTN_OK.PerformClick()
+                                                                        CodeBase.GlobalDeclarations.JctObj(2).JWeir.WeirEquation = CodeBase.WeirEquationEnum.KindsvaterCarter
+                                                                    End Sub, 1000, 100, 0))
+            With CodeBase.GlobalDeclarations.JctObj(2).JWeir
+                Assert.True(CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe > 0)
+                Assert.Equal(CDbl((CodeBase.GlobalDeclarations.PipeObj(1).OutputFlowPipe / 62.3 / 3.33 / 2) ^ (2 / 3) + .DistToNotchUpstreamFt), .LiquidUpHeightFt, 2)
+            End With
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
