@@ -4317,10 +4317,10 @@ Partial Module GlobalDeclarations
     End Enum
 
     Friend Enum TemperatureType
-        Celsius = 0
-        Fahrenheit = 1
-        Kelvin = 2
-        Rankine = 3
+        Celsius = 1
+        Fahrenheit = 2
+        Kelvin = 3
+        Rankine = 4
     End Enum
 
     Friend Enum textoptEnum

@@ -195,9 +195,9 @@ Partial Module SolveMod
     End Enum
 
     Friend Enum Temperature
-        tDegF = 0
-        tDegR = 1
-        tDegC = 2
+        tDegF = 2
+        tDegR = 4
+        tDegC = 1
         tDegK = 3
     End Enum
 

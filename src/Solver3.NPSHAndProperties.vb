@@ -527,18 +527,18 @@ Partial Module Solver3
 
     End Sub
     ''' <summary>
-    ''' The Fahrenheit and Celsius branches treat the input as Rankine: 527.67 gives 68 for
-    ''' Fahrenheit and 20 for Celsius. An unlisted TempType returns 0.
+    ''' Every branch treats the input as Rankine: 527.67 gives 68 for Fahrenheit, 20 for Celsius
+    ''' and 293.15 for Kelvin. An unlisted TempType returns 0.
     ''' </summary>
     Friend Function GetPropTemp(ByVal Temperature As Single, ByVal TempType As Integer) As Single
         If TempType = TemperatureType.Kelvin Then
-            GetPropTemp = Temperature
+            GetPropTemp = Temperature / (9 / 5)
         ElseIf TempType = TemperatureType.Fahrenheit Then
             GetPropTemp = Temperature - 459.67
         ElseIf TempType = TemperatureType.Celsius Then
             GetPropTemp = (Temperature / (9 / 5)) - 273.15
         ElseIf TempType = TemperatureType.Rankine Then
-            GetPropTemp = Temperature / (9 / 5)
+            GetPropTemp = Temperature
         End If
 
     End Function

@@ -649,4 +649,13 @@ Public Class SolverTests
         End Try
     End Sub
 
+    ' 527.67 deg. R put into a slurry fluid's own temperature units by the index its units give, as the
+    ' settling slurry properties do (deg. R gave 68 and Kelvin and Rankine were swapped).
+    <Fact>
+    Public Sub PropertyTemperatureIsInTheFluidsOwnUnits()
+        For Each Entry In {Tuple.Create("deg. R", 527.67), Tuple.Create("deg. F", 68.0), Tuple.Create("deg. C", 20.0), Tuple.Create(CodeBase.SolveMod.CP_TEMPERATURE_UNITS, 293.15)}
+            Assert.Equal(Entry.Item2, CodeBase.Solver3.GetPropTemp(527.67!, CodeBase.SolveMod.GetTemperatureUnitsIndex(Entry.Item1)), 2)
+        Next
+    End Sub
+
 End Class
