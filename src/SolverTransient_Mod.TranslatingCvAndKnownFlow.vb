@@ -217,12 +217,12 @@ Partial Module SolverTransient_Mod
                         Exit Do
                     End If
 
-                    ' A positive force residual moves the upper bound down to ab, otherwise the
-                    ' lower bound moves up.
+                    ' A positive force residual moves the lower bound up to ab, otherwise the
+                    ' upper bound moves down.
                     If ae > 0.0# Then
-                        Gset = ab
-                    Else
                         Gsetold = ab
+                    Else
+                        Gset = ab
                     End If
 
                     iter1 = iter1 + 1
