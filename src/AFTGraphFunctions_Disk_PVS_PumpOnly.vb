@@ -71,6 +71,8 @@ Partial Module AFTGraphFunctions
         ' with 11 points gives an increment of 10, so the first point is at 10.
         If FlowLowLocal = 0 And Not EnableMisaVoFeatures Then FlowLowLocal = FlowIncrementLocal
 
+        ' The fluid at the pump's inlet pipe, which the flow kinds below are converted through
+        DensityLocal = PipeObj(JctObj(JctIndex).PipeIndex(1)).rho
         With JctObj(JctIndex).JPump
             If .FlowUnits = "none" Then
                 FlowConvFactorPump = 0
@@ -96,9 +98,7 @@ Partial Module AFTGraphFunctions
             End If
         End With
 
-        ' The fluid at the pump's inlet pipe, and the factor from the pump's psid to the graph's
-        ' pressure or head units
-        DensityLocal = PipeObj(JctObj(JctIndex).PipeIndex(1)).rho
+        ' The factor from the pump's psid to the graph's pressure or head units
         PressureConvFactor = If(Instruction.PressureType = PressureTypeEnum.TYPE_HGL, PToH(JctObj(JctIndex).PipeIndex(1), 32.17404F) * Convert_From_Feet(Instruction.PressureUnits), Convert_From_psid(Instruction.PressureUnits))
 
         ' This factor takes graph flow units to lbm/s, which is the unit the station piping loss
@@ -378,7 +378,7 @@ Partial Module AFTGraphFunctions
         If FlowLow = 0 And Not EnableMisaVoFeatures Then FlowLow = FlowIncrement
 
         Dim FlowConvFactorAll As Single
-        Dim Density As Single
+        Dim Density As Single = PipeObj(JctObj(JctIndex).PipeIndex(1)).rho
 
         Select Case Instruction.FlowType
 

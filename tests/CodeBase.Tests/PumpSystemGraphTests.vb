@@ -333,4 +333,33 @@ Public Class PumpSystemGraphTests
         End Try
     End Sub
 
+    ' The pump model's Pump vs. System Curve in gal/min with its efficiency curve: each point
+    ' lies on the efficiencies typed in, 5 + 0.17 Q - 0.0001 Q² % (every point read the
+    ' efficiency at zero flow, 5 %, the flow having gone through a density of zero).
+    <Fact>
+    Public Sub PumpEfficiencyCurveFollowsTheFlowInVolumeUnits()
+        Dim Answer As New Timer With {.Interval = 200}
+        Dim Main = RunPumpModel(Answer, Nothing)
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Try
+            GetType(MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_GraphResults, Nothing)})
+            GetType(MDIMain).GetMethod("tb_gr_PumpSystem_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_gr_PumpSystem, Nothing)})
+            Dim GraphData = GlobalDeclarations.FORMGraphData
+            GraphData.cmb_PvSXUnits.AFTListSetSelectedItem("gal/min")
+            GraphData.chk_PvSShowCompositeEfficiencyCurve.Checked = True
+            GetType(GraphData_Form).GetMethod("mnuGenerate_Click", Flags).Invoke(GraphData, {Nothing, EventArgs.Empty})
+            Dim Efficiency = GlobalDeclarations.FORMGraph.GRA_Data.Series.Cast(Of DevExpress.XtraCharts.Series)().First(Function(S) S.Name.StartsWith("Efficiency")).Points.Cast(Of DevExpress.XtraCharts.SeriesPoint)()
+            For Each Pt In {Efficiency.First(), Efficiency.Last()}
+                Dim Q = CDbl(Pt.Argument)
+                Assert.InRange(Pt.Values(0), 5 + 0.17 * Q - 0.0001 * Q * Q - 0.2, 5 + 0.17 * Q - 0.0001 * Q * Q + 0.2)
+            Next
+            GraphData.Hide()
+        Finally
+            Answer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
