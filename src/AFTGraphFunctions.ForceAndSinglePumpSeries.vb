@@ -193,9 +193,9 @@ Partial Module AFTGraphFunctions
          '   Get the Flow and Pressure for the pump/system curve operating point
          Dim PumpSpeedFactor As Single
          Dim OpPtFlow As Single
-         Select Case Instruction.FlowType 'to get Flow in CFS
+         Select Case Instruction.FlowType 'to get Flow in lbm/s, as the station piping table is read
             Case GlobalDeclarations.FlowTypeEnum.TYPE_VOLFLOW
-               OpPtFlow = Units_Mod.Convert_To_CFS(Instruction.FlowUnits) * PumpSpeedFactor
+               OpPtFlow = Units_Mod.Convert_To_CFS(Instruction.FlowUnits) * PipeObj(JctObj(SelUnit).PipeIndex(1)).rho
             Case GlobalDeclarations.FlowTypeEnum.TYPE_MASSFLOW
                OpPtFlow = Units_Mod.Convert_To_lbm_s(Instruction.FlowUnits, -1, -1)
          End Select
