@@ -139,16 +139,17 @@ Partial Module AFTGraphFunctions
                             PipeNum = PipeObj(ObjIndex).Number
                         End If
                         Dim PipeTransObjIndex As Integer = TransOutFile.GetObjIndexFromTag(TransObjTypeEnum.TransObjTypePipe, PipeNum, 0)
+                        Dim StdFactor As Single 'this object's alone; OffFactor stays for the next alert
 
                         'Now get the StdFlow (or StdMassFlow) as a single value
                         If IsStdNormFlow(ParamInfo.YUnits) Then
                             Dim StdMFlow As Single = TransOutFile.GetSingleValue(TransObjTypeEnum.TransObjTypePipe, PipeTransObjIndex, 177, 0, -1, "None", True, 0)
-                            OffFactor = Convert_from_lbm_s(YUnits, -1, StdMFlow, StdMFlow)
+                            StdFactor = Convert_from_lbm_s(YUnits, -1, StdMFlow, StdMFlow)
                         Else
                             Dim StdFlow As Single = TransOutFile.GetSingleValue(TransObjTypeEnum.TransObjTypePipe, PipeTransObjIndex, 178, 0, -1, "None", True, 0)
-                            OffFactor = Convert_from_lbm_s(YUnits, -1, StdFlow, StdFlow)
+                            StdFactor = Convert_from_lbm_s(YUnits, -1, StdFlow, StdFlow)
                         End If
-                        ValueYConv = OffFactor * ValueYConv
+                        ValueYConv = StdFactor * ValueYConv
                     End If
 
                     If IsProfile Then
