@@ -237,6 +237,30 @@ Partial Class Workspace_Form
                                 JctObj(MaxJctIndex).JPump.FlowUnits = "m3/hr"
                                 JctObj(MaxJctIndex).JPump.PressureUnits = "meters"
                             End If
+                            ' The curve's flows are in the file's flow units, as the known flows
+                            ' above are, so the pump takes that unit; IMGD and MLD are scaled to
+                            ' m3/day.
+                            Dim CurveFlowScale As Single = 1
+                            Select Case import.options.Units
+                                Case "CFS"
+                                    JctObj(MaxJctIndex).JPump.FlowUnits = "ft3/sec"
+                                Case "MGD"
+                                    JctObj(MaxJctIndex).JPump.FlowUnits = "Mgal/day"
+                                Case "IMGD"
+                                    CurveFlowScale = 4546.09
+                                    JctObj(MaxJctIndex).JPump.FlowUnits = "m3/day"
+                                Case "AFD"
+                                    JctObj(MaxJctIndex).JPump.FlowUnits = "acre-ft/day"
+                                Case "LPS"
+                                    JctObj(MaxJctIndex).JPump.FlowUnits = "liter/sec"
+                                Case "LPM"
+                                    JctObj(MaxJctIndex).JPump.FlowUnits = "liter/min"
+                                Case "MLD"
+                                    CurveFlowScale = 1000.0
+                                    JctObj(MaxJctIndex).JPump.FlowUnits = "m3/day"
+                                Case "CMD"
+                                    JctObj(MaxJctIndex).JPump.FlowUnits = "m3/day"
+                            End Select
                             'create raw data set
                             Dim nextRawAddress As String = ComponentData.RawDataManager.GetNextRawDataRef()
                             Dim newRawSetIndex As Integer = ComponentData.RawDataManager.CreateRawDataSet(nextRawAddress)
@@ -247,7 +271,7 @@ Partial Class Workspace_Form
                             ' Curve points start at index 1, and YValues must be at least as long
                             ' as XValues.
                             For PCount As Integer = 1 To Curve.XValues.Length - 1
-                                Dim PcountX As Single = CSng(Curve.XValues(PCount))
+                                Dim PcountX As Single = CSng(Curve.XValues(PCount)) * CurveFlowScale
                                 Dim PcountY As Single = CSng(Curve.YValues(PCount))
                                 ComponentData.RawDataManager.Item(newRawSetIndex).AddXYData(PcountX, PcountY, 1, 0, False)
                             Next

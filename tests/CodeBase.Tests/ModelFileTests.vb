@@ -191,14 +191,15 @@ Public Class ModelFileTests
         End Try
     End Sub
 
-    ' File > Import EPANET Model of a metric network with a pump on a head curve: the pump's flow
-    ' is in m3/hr and its head in meters (the flow took the length unit and the head kept feet)
+    ' File > Import EPANET Model of a network in L/s with a pump on a head curve: the pump's flow
+    ' is in the file's liter/sec and its head in meters (the flow took the length unit, or m3/hr,
+    ' and the head kept feet)
     <Fact>
     Public Sub EpanetImportLabelsThePumpFlowAndHead()
         Dim Main = WorkspaceTests.StartBehindTheGate()
         Dim Inp As String = IO.Path.Combine(IO.Path.GetTempPath(), "ModelFileTestsPump.inp")
         IO.File.WriteAllLines(Inp, {"[JUNCTIONS]", "2 10 5", "3 10 5", "[RESERVOIRS]", "1 100", "4 150", "[PIPES]", "1 1 2 100 300 100", "2 3 4 100 300 100",
-                                    "[PUMPS]", "P1 2 3 HEAD C1", "[CURVES]", "C1 0 60", "C1 100 50", "C1 200 30", "[OPTIONS]", "Units CMH", "Headloss H-W",
+                                    "[PUMPS]", "P1 2 3 HEAD C1", "[CURVES]", "C1 0 60", "C1 100 50", "C1 200 30", "[OPTIONS]", "Units LPS", "Headloss H-W",
                                     "[COORDINATES]", "1 0 0", "2 100 0", "3 200 0", "4 300 0", "[END]"})
         Dim Typing As New Windows.Forms.Timer With {.Interval = 100}
         AddHandler Typing.Tick, Sub()
@@ -214,7 +215,7 @@ Public Class ModelFileTests
         GetType(MDIMain).GetMethod("tb_File_Import_EPANET_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_File_Import_EPANET, Nothing)})
         Typing.Dispose()
         Dim Pump = Enumerable.Range(1, GlobalDeclarations.MaxJctIndex).Select(Function(i) GlobalDeclarations.JctObj(i)).Single(Function(J) J.Name = "P1").JPump
-        Assert.Equal(Tuple.Create("m3/hr", "meters"), Tuple.Create(Pump.FlowUnits, Pump.PressureUnits))
+        Assert.Equal(Tuple.Create("liter/sec", "meters"), Tuple.Create(Pump.FlowUnits, Pump.PressureUnits))
         Main.Close()
         Main.Dispose()
     End Sub
