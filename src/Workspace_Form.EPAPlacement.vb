@@ -237,15 +237,15 @@ Partial Class Workspace_Form
                                 JctObj(MaxJctIndex).JPump.FlowUnits = "m3/hr"
                                 JctObj(MaxJctIndex).JPump.PressureUnits = "meters"
                             End If
-                            ' The curve's flows are in the file's flow units, as the known flows
-                            ' above are, so the pump takes that unit; IMGD and MLD are scaled to
-                            ' m3/day.
+                            ' The curve's flows are in the file's flow units, so the pump takes
+                            ' that unit, scaled as the known flows above are for MGD, IMGD and MLD.
                             Dim CurveFlowScale As Single = 1
                             Select Case import.options.Units
                                 Case "CFS"
                                     JctObj(MaxJctIndex).JPump.FlowUnits = "ft3/sec"
                                 Case "MGD"
-                                    JctObj(MaxJctIndex).JPump.FlowUnits = "Mgal/day"
+                                    CurveFlowScale = 1000000.0
+                                    JctObj(MaxJctIndex).JPump.FlowUnits = "gal/day"
                                 Case "IMGD"
                                     CurveFlowScale = 4546.09
                                     JctObj(MaxJctIndex).JPump.FlowUnits = "m3/day"
