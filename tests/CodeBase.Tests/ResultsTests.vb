@@ -373,33 +373,7 @@ Public Class ResultsTests
     Public Sub VisualReportAnimationStepsWithItsTrackBar()
         Dim Main = WorkspaceTests.StartBehindTheGate(), Flags = BindingFlags.Instance Or BindingFlags.NonPublic
         Try
-            ValveExitTests.RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10,
-                                                                           Sub(CV)
-                                                                               CV.TXT_Elevation.Text = "0" : CV.OPT_Loss_KConstant.Checked = True : CV.TXT_Loss.Text = "1"
-                                                                               CV.TXT_CloseVelocity.Text = "0" : CV.TXT_DeltaPressure.Text = "1"
-                                                                               CV.BTN_OK.PerformClick()
-                                                                           End Sub, 200, 100, 0)
-            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
-            For Each P In {1, 2}
-                With CodeBase.GlobalDeclarations.PipeObj(P)
-                    .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
-                End With
-            Next
-            For Each J In {1, 3}
-                With CodeBase.GlobalDeclarations.JctObj(J).JTank
-                    .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
-                End With
-            Next
-            With CodeBase.ComponentData.SystemData
-                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
-            End With
-            With CodeBase.ComponentData.TransientControl
-                .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
-            End With
-            Assert.Contains("Calculations complete.", TransientTests.RunSectioned(Main))
-            GetType(CodeBase.MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_VisualReport, Nothing)})
-            CodeBase.Graphics.VisualOutput.AnimateOn = True
-            CodeBase.Graphics.DisplayVisualReport()
+            RunCheckValveTransientIntoVisualReport(Main)
             Dim V = CodeBase.GlobalDeclarations.FORMVisual
             Assert.True(V.barAnimate.Visible)
             Assert.True(CodeBase.ComponentData.TransientControl.TotalTimeSteps >= 4)
@@ -416,6 +390,39 @@ Public Class ResultsTests
             Main.Close()
             Main.Dispose()
         End Try
+    End Sub
+
+    ' The run of VisualReportAnimationStepsWithItsTrackBar: the check valve between reservoirs of 100 ft
+    ' and 0 ft run as a transient, and the Visual Report window opened with its pipe animation.
+    Private Shared Sub RunCheckValveTransientIntoVisualReport(ByVal Main As CodeBase.MDIMain)
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic
+        ValveExitTests.RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10,
+                                                                       Sub(CV)
+                                                                           CV.TXT_Elevation.Text = "0" : CV.OPT_Loss_KConstant.Checked = True : CV.TXT_Loss.Text = "1"
+                                                                           CV.TXT_CloseVelocity.Text = "0" : CV.TXT_DeltaPressure.Text = "1"
+                                                                           CV.BTN_OK.PerformClick()
+                                                                       End Sub, 200, 100, 0)
+        Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+        For Each P In {1, 2}
+            With CodeBase.GlobalDeclarations.PipeObj(P)
+                .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+            End With
+        Next
+        For Each J In {1, 3}
+            With CodeBase.GlobalDeclarations.JctObj(J).JTank
+                .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+            End With
+        Next
+        With CodeBase.ComponentData.SystemData
+            .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+        End With
+        With CodeBase.ComponentData.TransientControl
+            .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
+        End With
+        Assert.Contains("Calculations complete.", TransientTests.RunSectioned(Main))
+        GetType(CodeBase.MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_VisualReport, Nothing)})
+        CodeBase.Graphics.VisualOutput.AnimateOn = True
+        CodeBase.Graphics.DisplayVisualReport()
     End Sub
 
     ' Two 1000 ft pipes drawn outward from a branch to reservoirs of 50 ft each, run steady (no
@@ -531,31 +538,7 @@ Public Class ResultsTests
     Public Sub VisualReportScaleEndsFollowAUnitsChange()
         Dim Main = WorkspaceTests.StartBehindTheGate(), Flags = BindingFlags.Instance Or BindingFlags.NonPublic
         Try
-            ValveExitTests.RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10,
-                                                                           Sub(CV)
-                                                                               CV.TXT_Elevation.Text = "0" : CV.OPT_Loss_KConstant.Checked = True : CV.TXT_Loss.Text = "1"
-                                                                               CV.TXT_CloseVelocity.Text = "0" : CV.TXT_DeltaPressure.Text = "1"
-                                                                               CV.BTN_OK.PerformClick()
-                                                                           End Sub, 200, 100, 0)
-            Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
-            For Each P In {1, 2}
-                CodeBase.GlobalDeclarations.PipeObj(P).Wavespeed = 4000 : CodeBase.GlobalDeclarations.PipeObj(P).WavespeedUnits = "feet/sec"
-            Next
-            For Each J In {1, 3}
-                With CodeBase.GlobalDeclarations.JctObj(J).JTank
-                    .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
-                End With
-            Next
-            With CodeBase.ComponentData.SystemData
-                .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
-            End With
-            With CodeBase.ComponentData.TransientControl
-                .StartTime = 0 : .StopTime = 1 : .TimeUnits = "seconds" : .StartTimeSeconds = 0 : .StopTimeSeconds = 1
-            End With
-            Assert.Contains("Calculations complete.", TransientTests.RunSectioned(Main))
-            GetType(CodeBase.MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_VisualReport, Nothing)})
-            CodeBase.Graphics.VisualOutput.AnimateOn = True
-            CodeBase.Graphics.DisplayVisualReport()
+            RunCheckValveTransientIntoVisualReport(Main)
             Dim U = CodeBase.GlobalDeclarations.FORMVisual.PipeAnimationControl
             U.CMB_ParameterUnits.Change_ComboBox_ListIndex("psia")
             GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Flags).Invoke(U.CMB_ParameterUnits, {EventArgs.Empty})
