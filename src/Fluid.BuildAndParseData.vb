@@ -252,9 +252,12 @@ Partial Friend Class Fluid
         '........................................  Add Solids Data
         NewString.Append("," & CDecimalWrite(ToSTR(Me.RPDataVersion)))
         ' The version number is written even when solids are excluded. The reader treats it as the
-        ' solids count, so a value of 1 or more makes it expect a solids block next.
+        ' solids count, so a value of 1 or more makes it expect a solids block next; an excluded
+        ' block is written as one with no solids.
         If ExcludeSolidData = False Then
             NewString.Append(Me.BuildSolidInfoString)
+        Else
+            NewString.Append("," & CDecimalWrite(ToSTR(0)))
         End If
 
         Return NewString.ToString
@@ -370,10 +373,13 @@ Partial Friend Class Fluid
                 NewString.Append("," & CDecimalWrite(ToSTR(FluidType)))
                 NewString.Append("," & FluidNameAlias)
                 ' ParseData reads this steam version slot as the solids count, so a value of 1 or
-                ' more means a solids block follows.
+                ' more means a solids block follows; an excluded block is written as one with no
+                ' solids.
                 NewString.Append("," & CDecimalWrite(ToSTR(StmCalcDataVersion)))
                 If ExcludeSolidData = False Then
                     NewString.Append(BuildSolidInfoString)
+                Else
+                    NewString.Append("," & CDecimalWrite(ToSTR(0)))
                 End If
             Case 6, 7
                 NewString.Append(BuildRPFluidString(ExcludeSolidData))

@@ -218,6 +218,17 @@ Public Class ModelDataTests
         End Try
     End Sub
 
+    ' A steam or reservoir pipeline fluid copied without its solids keeps the NSL scale data after
+    ' them (the solids version was written with no block after it, so the NSL fields were read as one).
+    <Fact>
+    Public Sub FluidCopiedWithoutSolidsKeepsItsScaleData()
+        For Each Type As Integer In {4, 6}
+            Dim Copy As New Fluid
+            Copy.CopyMeFromFluidData(New Fluid With {.FluidName = "Oil", .FluidType = Type, .NSLScaleDataUsed = 1, .NSLScaleMaterial = "Barite", .NSLScaleSize = "Fine"}, True)
+            Assert.Equal({"Barite", "Fine"}, {Copy.NSLScaleMaterial, Copy.NSLScaleSize})
+        Next
+    End Sub
+
     ' A tank's Update Density With Temperature, once a model's Model Data preferences show it, reads
     ' under its own heading (an empty cell put it under the next one).
     <Fact>
