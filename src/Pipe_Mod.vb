@@ -614,7 +614,7 @@ Module Pipe_Mod
     ''' <summary>
     ''' An empty string gives 0, and a string with no "Angle=" gives 180, which
     ''' Calc_PipeAreaChange_K treats as a straight run. Example: "Angle=45 AR=0.5" gives 45. The
-    ''' value ends at the first space, or else at a tab.
+    ''' value ends at the first space, or else at a tab, or at the end of the string.
     ''' </summary>
     Public Function GetAngleInStr(ByVal InString As String) As Integer
         Dim StartLoc As Integer
@@ -634,6 +634,7 @@ Module Pipe_Mod
         StartLoc = InString.IndexOf(" ")
         If StartLoc = -1 Then
             StartLoc = InString.IndexOf(vbTab)
+            If StartLoc = -1 Then StartLoc = InString.Length
         End If
 
         InString = InString.Substring(0, StartLoc).Trim()

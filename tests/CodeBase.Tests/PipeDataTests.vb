@@ -94,4 +94,11 @@ Public Class PipeDataTests
         End Try
     End Sub
 
+    ' An angle that ends the string, with no space or tab after it, is read; the search for its end
+    ' found none and the value was cut at -1.
+    <Fact>
+    Public Sub AngleAtTheEndOfTheStringIsRead()
+        Assert.Equal(45, Pipe_Mod.GetAngleInStr("AR=0.5 Angle=45"))
+    End Sub
+
 End Class
