@@ -89,11 +89,11 @@ Partial Class Workspace_Form
         ' gives 0.1.
         If scale < 31 Then
             Return 1
-        ElseIf scale > 31 And scale < 249 Then
+        ElseIf scale > 30 And scale < 249 Then
             Return 0.5
-        ElseIf scale > 249 And scale < 499 Then
+        ElseIf scale > 248 And scale < 499 Then
             Return 0.35
-        ElseIf scale > 499 And scale < 1500 Then
+        ElseIf scale > 498 And scale < 1500 Then
             Return 0.25
         ElseIf scale > 1499 And scale < 3000 Then
             Return 0.1

@@ -386,4 +386,15 @@ Public Class WorkspaceTests
         End Try
     End Sub
 
+    ' The workspace shrink coefficient at the scales where one band meets the next (31, 249, 499)
+    ' is the upper band's; those three scales matched no band and gave 0.
+    <Fact>
+    Public Sub ShrinkCoefficientAtABandsEdgeIsTheNextBands()
+        Dim Main = StartBehindTheGate()
+        Dim W = GlobalDeclarations.FORMWorkspace
+        Assert.Equal({0.5, 0.35, 0.25}, {W.GetShrinkCoefficent(31), W.GetShrinkCoefficent(249), W.GetShrinkCoefficent(499)})
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
