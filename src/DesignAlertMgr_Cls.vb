@@ -1960,13 +1960,20 @@ Friend Class DesignAlertMgr_Cls
                 LocalNumOutFileRecsPerObj = OutFileRecs(OutFileRecIndex)
 
                 ' Each set's records start with its DASetID, so sets are found by ID and the saved
-                ' order need not match the current order.
+                ' order need not match the current order. A set no longer here has its records
+                ' (parameter count, then per parameter its two records, hit count and hits) passed over.
                 For DAIndex = 1 To LocalNumDesignAlertSets
                     OutFileRecIndex = OutFileRecIndex + 1
                     LocalDASetID = OutFileRecs(OutFileRecIndex)
                     LocalDAIndex = GetDAIndexFromSetID(LocalDASetID)
                     If LocalDAIndex > 0 Then
                         DesignAlertSet(LocalDAIndex).SetOutFileRecArray(NumRecords, OutFileRecs, LocalNumOutFileRecsPerObj, OutFileRecIndex)
+                    Else
+                        OutFileRecIndex = OutFileRecIndex + 1
+                        For ParamIndex As Integer = 1 To OutFileRecs(OutFileRecIndex)
+                            OutFileRecIndex = OutFileRecIndex + 3
+                            OutFileRecIndex = OutFileRecIndex + OutFileRecs(OutFileRecIndex) * LocalNumOutFileRecsPerObj
+                        Next
                     End If
                 Next DAIndex
 

@@ -119,4 +119,33 @@ Public Class OutputSweepTests
         End Try
     End Sub
 
+    ' Two pipe alert sets, the second hit on pipe 1 at step 7, kept in the output file's records;
+    ' the first set deleted before they are read back: the second set keeps its hit (the deleted
+    ' set's records were not passed over, so the second's were read from the wrong place).
+    <Fact>
+    Public Sub DeletedAlertSetsRecordsArePassedOverWhenTheOutputIsRead()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Manager = CodeBase.ComponentData.DesignAlertMgr
+        Try
+            Dim Sets = {"First", "Second"}.Select(Function(N) Manager.CreateNewDASet(N, CodeBase.ComponentData.objtypesEnum.objtypePipe, 0)).ToArray()
+            For Each S In Sets
+                Manager.DesignAlertSet(S).AddDAParameter(1, 1, 5, "feet/sec")
+            Next
+            Dim SecondID = Manager.DesignAlertSet(Sets(1)).DASetID
+            Manager.DesignAlertSet(Sets(1)).DesignAlertParam(1).UpdateHitListTimeLoc(1, CodeBase.ComponentData.objtypesEnum.objtypePipe, 1, 7)
+            Dim Records(Manager.GetTotalDAOutputRecords()) As Integer
+            Manager.GetOutFileRecArray(Records.Length - 1, Records)
+            Manager.DeleteDesignAlert(Sets(0))
+            Manager.SetOutFileRecArray(Records.Length - 1, Records)
+            Assert.True(Manager.DesignAlertSet(Manager.GetDAIndexFromSetID(SecondID)).DesignAlertParam(1).HasObjectDAHitAlready(1))
+        Finally
+            While Manager.NumDesignAlertSets > 0
+                Manager.DeleteDesignAlert(Manager.NumDesignAlertSets)
+            End While
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
