@@ -483,13 +483,13 @@ Partial Friend Class ExcelExportManager
     Friend Sub ForExistingItemsAsk(ByRef FormExcelExportManager As ExcelExportManager_Form _
                                    , ByRef QuickGrid As AFTGrid _
                                    , ByRef LocalExportItemID As List(Of Integer))
-        ' AddNewItem takes OpenWhenAdding from ExcelExportMgr. With it off, the form is only
-        ' loaded here and nothing is saved in this branch.
+        ' AddNewItem takes OpenWhenAdding from ExcelExportMgr. With it off, the new item is saved
+        ' without showing the manager, as the Ask branch's Add New Item does.
         Select Case ExcelExportMgr.ForExistingItems
             Case ExcelExportExistingItemEnum.AddNewItem
                 'LOADS FORM WITH REGULAR INFORMATION FROM GRID
                 FormExcelExportManager.SetInitialInfo(QuickGrid)
-                If ExcelExportMgr.OpenWhenAdding = True Then FormExcelExportManager.ShowDialog(FORMOutput)
+                If ExcelExportMgr.OpenWhenAdding = True Then FormExcelExportManager.ShowDialog(FORMOutput) Else FormExcelExportManager.SaveExportItems()
             Case ExcelExportExistingItemEnum.SelectExisting
                 If OpenWhenAdding = True Then
                     'LOADS FORM WITH ITEMS ALREADY THERE

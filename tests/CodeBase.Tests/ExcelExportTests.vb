@@ -125,4 +125,34 @@ Public Class ExcelExportTests
         Main.Dispose()
     End Sub
 
+    ' The pipe table of a steady run between reservoirs of 10 ft and 50 ft added twice from its
+    ' right-click menu, with existing items set to Add New Item and the manager set not to open
+    ' when adding: the second add is listed as a new item (it was loaded into the unshown manager
+    ' and never saved).
+    <Fact>
+    Public Sub AddNewItemWithoutTheManagerListsTheSecondItem()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        ValveExitTests.RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10,
+                                                                       Sub(CV)
+                                                                           CV.TXT_Elevation.Text = "0" : CV.OPT_Loss_KConstant.Checked = True : CV.TXT_Loss.Text = "1"
+                                                                           CV.TXT_CloseVelocity.Text = "0" : CV.TXT_DeltaPressure.Text = "1"
+                                                                           CV.BTN_OK.PerformClick()
+                                                                       End Sub, 200, 10, 50)
+        Dim Grid = CodeBase.GlobalDeclarations.FORMOutput.GRD_PipeOutput, Flags = BindingFlags.Instance Or BindingFlags.NonPublic
+        Dim Manager = CodeBase.GlobalDeclarations.ExcelExportMgr
+        Manager.OpenWhenAdding = False : Manager.ForExistingItems = CodeBase.ExcelExportManager.ExcelExportExistingItemEnum.AddNewItem
+        For Each Add In {1, 2}
+            Dim Corner = Grid.PointToScreen(New Drawing.Point(Grid.GetCellRect(0, 0).Left + 2, Grid.GetCellRect(0, 0).Top + 2))
+            GetType(Control).GetMethod("OnMouseDown", Flags).Invoke(Grid, {New MouseEventArgs(MouseButtons.Right, 1, Grid.PointToClient(Corner).X, Grid.PointToClient(Corner).Y, 0)})
+            GetType(Control).GetMethod("WndProc", Flags).Invoke(Grid, {Message.Create(Grid.Handle, &H7B, Grid.Handle, New IntPtr((Corner.Y << 16) Or (Corner.X And &HFFFF)))})
+            Grid.ContextMenuStrip.Items(0).PerformClick()
+            Grid.ContextMenuStrip.Close()
+        Next
+        Assert.Equal(2, Manager.GetExcelExportItemList.Count)
+        CodeBase.GlobalDeclarations.ExcelExportMgr = New CodeBase.ExcelExportManager
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
