@@ -315,8 +315,9 @@ Public Module Tools
                         graphTabPageIndex += 1
                     Next
 
-                    ' dump current graph export to the graph list
-                    listOfGraphs.Add(graph.GraphListItemName.Replace(".", ""), graph)
+                    ' dump current graph export to the graph list; a name already listed (the same
+                    ' name in another folder) takes the graph number, as a trace takes its series number
+                    listOfGraphs.Add(graph.GraphListItemName.Replace(".", "") & If(listOfGraphs.ContainsKey(graph.GraphListItemName.Replace(".", "")), graphIndex.ToString(), ""), graph)
 
                     ' increment index
                     graphIndex += 1

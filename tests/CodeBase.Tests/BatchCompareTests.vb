@@ -112,4 +112,21 @@ Public Class BatchCompareTests
         Main.Dispose()
     End Sub
 
+    ' Two listed graphs of the same name, one in My Graphs and one in another folder: the compare
+    ' export keeps both (the second's key was the first's, so Add threw and the export ended with
+    ' one graph and the graph list left disabled).
+    <Fact>
+    Public Sub CompareExportKeepsGraphsOfOneNameInTwoFolders()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim Log As New List(Of String)
+        CodeBase.GlobalDeclarations.CurrentGraphSets.Add(New CodeBase.Graph_Cls With {.Name = "Flow"})
+        CodeBase.GlobalDeclarations.CurrentGraphSets.Add(New CodeBase.Graph_Cls With {.Name = "Flow", .GroupKey = "Other"})
+        CodeBase.Graph_Cls.FillGraphList()
+        Assert.Equal(2, CodeBase.CompareTools.Tools.GetGraphs(New CodeBase.CompareTools.Compare_Export With {.OriginalResultDirectory = IO.Path.GetTempPath()}, Log).Count)
+        Assert.True(Main.GraphList.lst_Current.Enabled, String.Join(vbLf, Log))
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
