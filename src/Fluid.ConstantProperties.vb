@@ -892,9 +892,12 @@ Partial Friend Class Fluid
 		sb.Append("," & CDecimalWrite(ToSTR(CPDataVersion)))
 
 		' When solid data is included, it is appended directly after the version, and any
-		' separator it needs must come from BuildSolidInfoString.
+		' separator it needs must come from BuildSolidInfoString. The reader takes the version as
+		' a solids block to follow, so an excluded block is written as one with no solids.
 		If ExcludeSolidData = False Then
 			sb.Append(BuildSolidInfoString())
+		Else
+			sb.Append("," & CDecimalWrite(ToSTR(0)))
 		End If
 
 		BuildCPFluidString = sb.ToString

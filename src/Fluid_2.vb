@@ -196,8 +196,9 @@ Partial Friend Class Fluid
         End If
 
 
-        'write out solid info after data for all other rows
-        If ExcludeSolidData = False Then LS.Append(BuildSolidInfoString())
+        'write out solid info after data for all other rows; the reader takes the version as a
+        'solids block to follow, so an excluded block is written as one with no solids
+        If ExcludeSolidData = False Then LS.Append(BuildSolidInfoString()) Else LS.Append("," & CommonNumbers.CDecimalWrite(CommonStrings.ToSTR(0)))
 
         Return LS.ToString
 

@@ -218,11 +218,11 @@ Public Class ModelDataTests
         End Try
     End Sub
 
-    ' A steam or reservoir pipeline fluid copied without its solids keeps the NSL scale data after
+    ' A standard, constant-property, steam or reservoir pipeline fluid copied without its solids keeps the NSL scale data after
     ' them (the solids version was written with no block after it, so the NSL fields were read as one).
     <Fact>
     Public Sub FluidCopiedWithoutSolidsKeepsItsScaleData()
-        For Each Type As Integer In {4, 6}
+        For Each Type As Integer In {1, 2, 4, 6}
             Dim Copy As New Fluid
             Copy.CopyMeFromFluidData(New Fluid With {.FluidName = "Oil", .FluidType = Type, .NSLScaleDataUsed = 1, .NSLScaleMaterial = "Barite", .NSLScaleSize = "Fine"}, True)
             Assert.Equal({"Barite", "Fine"}, {Copy.NSLScaleMaterial, Copy.NSLScaleSize})
