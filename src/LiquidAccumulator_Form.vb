@@ -893,9 +893,6 @@ Friend Class LiquidAccumulator_Form
         ' FormJctObj must be a fresh temporary object before New_JctLoad copies the junction into
         ' it.
         Call SetFormObj()
-        ' FormUsage is reset to Normal on every setup, which also resets the read-only checks in
-        ' New_JctLoad.
-        FormUsage = specwinUsageEnum.specwinUsageNormal
         Call SetTabIconImages()
         TAB_Specs.ImageList = TabIcons
         Call SetFormStyles(Me, 0)

@@ -844,6 +844,26 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' A liquid accumulator's window opened for data review, as OpenSpecWindow opens it in the viewer, is
+    ' read only: its setup set it back to normal use, and Jump saved what was typed into the model.
+    <Fact>
+    Public Sub LiquidAccumulatorDataReviewIsReadOnly()
+        Dim Main = StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(23, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Frm As New LiquidAccumulator_Form
+                Frm.cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageDataReview
+                Frm.cCurrentJctIndex = 1
+                Frm.cSetupFormBeforeLoad()
+                Frm.Show()
+                Assert.False(Frm.BTN_Jump.Enabled)
+                Assert.Equal(GlobalDeclarations.specwinUsageEnum.specwinUsageDataReview, Frm.FormUsage)
+            End Using
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
     ' A reservoir's OK with a design factor of 0 says so once and keeps the window open: the checks
     ' of surface pressure, density and design factor ran twice, and each message came twice.
     <Fact>
