@@ -568,7 +568,7 @@ Partial Friend Class ReliefValve
 				End If
 			Case JunctionParamEnum.jprvExitTemperature 'exit temperature
 				If UnitsExist(ExitTemperatureUnits) Then
-					ClipSB.Append(vbTab & ToSTR(ExitTemperature) & vbTab & GetCustomDisplayUnit(GetPressureUnitFamily(), ExitTemperatureUnits).Trim)
+					ClipSB.Append(vbTab & ToSTR(ExitTemperature) & vbTab & GetCustomDisplayUnit(basUnitTemperature, ExitTemperatureUnits).Trim)
 				Else
 					ClipSB.Append(vbTab & vbTab)
 				End If
