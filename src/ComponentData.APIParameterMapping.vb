@@ -2324,9 +2324,11 @@ Partial Module ComponentData
                 ParamInfo.Name = "Max Trans Stag Pressure"
                 ' Looks up the overall maximum stagnation pressure over the transient, keyed by
                 ' PipeObj(ObjInfo.Index).Number. The value is requested in psia, which is why
-                ' Units is fixed to "psia" on the next line.
-                ParamInfo.Value = TransOutFile.GetMaxMinWHValueOverall(transFilePipeEnum.transFilePipePressureStag, PipeObj(ObjInfo.Index).Number, 0, MaxMinEnum.MaxFlag, "psia", False)
-                ParamInfo.Units = "psia"
+                ' Units is fixed to "psia" below.
+                If ValidObject = True Then
+                    ParamInfo.Value = TransOutFile.GetMaxMinWHValueOverall(transFilePipeEnum.transFilePipePressureStag, PipeObj(ObjInfo.Index).Number, 0, MaxMinEnum.MaxFlag, "psia", False)
+                    ParamInfo.Units = "psia"
+                End If
                 TransOutFile.CloseFile(False)
 
             Case Else

@@ -1506,4 +1506,18 @@ Public Class TransientTests
                          End Sub)
     End Sub
 
+    ' The run above, asked through the API mapping for its maximum transient pressure (ID 15) on
+    ' junction 1, an object not valid for it: the value stays ERR (pipe 1's maximum was read).
+    <Fact>
+    Public Sub MaxTransientPressureAskedOfAnInvalidObjectStaysERR()
+        RunPumpTransient(Nothing, Sub(Pump)
+                                  End Sub, 0.5,
+                         Sub(Messages)
+                             Assert.Contains("Calculations complete.", Messages)
+                             Dim Param As New CodeBase.FileIO_Mod.APIParameterInfo(15)
+                             CodeBase.ComponentData.APIMapAndGetParameterData(Param, New CodeBase.FileIO_Mod.APIObjectInfo(CodeBase.AFTAPI.ObjectType.Junction, 1) With {.Index = 1}, False)
+                             Assert.Equal("ERR", Param.Value)
+                         End Sub)
+    End Sub
+
 End Class
