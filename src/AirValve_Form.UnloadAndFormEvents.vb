@@ -421,7 +421,6 @@ Partial Friend Class AirValve_Form
         JumpToPipeIndex = 0
         Me.ForeColor = System.Drawing.SystemColors.WindowText
         SetFormObj()
-        FormUsage = specwinUsageEnum.specwinUsageNormal
         SetTabIconImages()
         TAB_Specs.ImageList = TabIcons
         SetFormStyles(Me, 0)

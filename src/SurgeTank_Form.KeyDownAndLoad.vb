@@ -168,7 +168,6 @@ Partial Friend Class SurgeTank_Form
         JumpToPipeIndex = 0
 
         SetFormObj()
-        FormUsage = specwinUsageEnum.specwinUsageNormal
         SetTabIconImages()
         Me.TAB_Specs.ImageList = TabIcons
         SetFormStyles(Me, 0)

@@ -510,8 +510,6 @@ Partial Friend Class Weir_Form
       LBL_ConnectedPipe_Upstream.Text = "None"
       LBL_ConnectedPipe_Downstream.Text = "None"
 
-      FormUsage = specwinUsageEnum.specwinUsageNormal
-
       SetTabIconImages()
       TAB_Specs.ImageList = TabIcons
 

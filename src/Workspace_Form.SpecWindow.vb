@@ -39,7 +39,7 @@ Partial Friend Class Workspace_Form
             Window.cFormUsage = Usage
             Window.cCurrentJctIndex = JctIndex
             Window.cSetupFormBeforeLoad()
-            ' Data review takes nothing back: some windows set themselves to normal use as they load.
+            ' Data review takes nothing back.
             If Usage = specwinUsageEnum.specwinUsageDataReview Then
                 Window.cFormUsage = Usage
                 For Each OK As Control In Frm.Controls.Find("BTN_OK", True)

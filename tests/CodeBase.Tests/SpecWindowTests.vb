@@ -844,21 +844,25 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
-    ' A liquid accumulator's window opened for data review, as OpenSpecWindow opens it in the viewer, is
-    ' read only: its setup set it back to normal use, and Jump saved what was typed into the model.
+    ' A liquid accumulator's, surge tank's, air valve's or weir's window opened for data review, as
+    ' OpenSpecWindow opens it in the viewer, is read only: its setup set it back to normal use, and
+    ' Jump saved what was typed into the model.
     <Fact>
-    Public Sub LiquidAccumulatorDataReviewIsReadOnly()
+    Public Sub JunctionDataReviewIsReadOnly()
         Dim Main = StartBehindTheGate()
         Try
-            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(23, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
-            Using Frm As New LiquidAccumulator_Form
-                Frm.cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageDataReview
-                Frm.cCurrentJctIndex = 1
-                Frm.cSetupFormBeforeLoad()
-                Frm.Show()
-                Assert.False(Frm.BTN_Jump.Enabled)
-                Assert.Equal(GlobalDeclarations.specwinUsageEnum.specwinUsageDataReview, Frm.FormUsage)
-            End Using
+            Dim Types = {23, 24, 25, 28}
+            Dim Windows As Junction_Mod.iCommonJunctionForm() = {New LiquidAccumulator_Form, New SurgeTank_Form, New AirValve_Form, New Weir_Form}
+            For n = 0 To 3
+                GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(Types(n), GlobalDeclarations.JunctionTypeEnum), 200 + 100 * n, 200, 0, False, Nothing, "")
+                Windows(n).cFormUsage = GlobalDeclarations.specwinUsageEnum.specwinUsageDataReview
+                Windows(n).cCurrentJctIndex = GlobalDeclarations.MaxJctIndex
+                Windows(n).cSetupFormBeforeLoad()
+                Using Frm = DirectCast(Windows(n), Form)
+                    Frm.Show()
+                    Assert.False(Frm.Controls.Find("BTN_Jump", True)(0).Enabled, Frm.Name)
+                End Using
+            Next
         Finally
             Finish(Main)
         End Try
