@@ -362,4 +362,34 @@ Public Class PumpSystemGraphTests
         End Try
     End Sub
 
+    ' The pump model's Pump vs. System Curve with the pump's station (J1 to the pump) and its
+    ' correction shown: the correction curve is the station piping's head at each flow, in the
+    ' graph's feet (it was 0 at every flow).
+    <Fact>
+    Public Sub PumpStationCorrectionCurveIsTheStationPipingsHead()
+        Dim Answer As New Timer With {.Interval = 200}
+        Dim Main = RunPumpModel(Answer, Nothing)
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Try
+            GetType(MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_GraphResults, Nothing)})
+            GetType(MDIMain).GetMethod("tb_gr_PumpSystem_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_gr_PumpSystem, Nothing)})
+            GlobalDeclarations.EnableMisaVoFeatures = True
+            Dim Instruction = DirectCast(GlobalDeclarations.FORMGraphData.BuildPumpSystemInstruction(), AFTGraphFunctions.AFTGraphInstruction_PumpvSystem)
+            Dim Tag = Instruction.GetFirstCurveSetPumpTag()
+            Instruction.PumpCurveSetByTag(Tag).ShowCorrection = True
+            Dim Station As New GlobalDeclarations.PumpStationClass With {.PumpJctIndex = 2, .InletJctIndex = 1, .OutletJctIndex = 2}
+            Instruction.PumpStationInfo = New List(Of GlobalDeclarations.PumpStationClass) From {Station}
+            Dim Correction = AFTGraphFunctions.BuildPvSSeries_SinglePump_SystemCurve(Instruction, Tag).First(Function(S) S.Name.StartsWith("Pump Correction"))
+            Assert.True(Station.PipingdH(2) > 0.01)
+            Assert.InRange(Correction.YData(1), Station.PipingdH(2) * 0.999, Station.PipingdH(2) * 1.001)
+            GlobalDeclarations.FORMGraphData.Hide()
+        Finally
+            GlobalDeclarations.EnableMisaVoFeatures = False
+            Answer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
