@@ -137,12 +137,12 @@ Partial Friend Class ControlValve
 				End If
 			Case 136 'Valve rates
 				If Me.ValveType = CVEnums.jctPDCV Then
-					ClipSB.Append(vbTab & "N/A" & vbTab & "N/A")
+					ClipSB.Append(vbTab & "N/A")
 				Else
-					' LossType 0 and 7 write one cell, and -1 and 1 write two. Any other value
+					' LossType -1, 0, 1 and 7 write the one cell of the heading. Any other value
 					' writes none.
 					If Me.LossType = -1 Then
-						ClipSB.Append(vbTab & "N/A" & vbTab & "N/A")
+						ClipSB.Append(vbTab & "N/A")
 					ElseIf Me.LossType = 0 Then
 						If Me.ApplyClosingRate Or Me.ApplyOpeningRate Then
 							ClipSB.Append(vbTab & "Yes")
@@ -156,7 +156,7 @@ Partial Friend Class ControlValve
 							ClipSB.Append(vbTab & "No")
 						End If
 					ElseIf Me.LossType = 1 Then
-						ClipSB.Append(vbTab & "N/A" & vbTab & "N/A")
+						ClipSB.Append(vbTab & "N/A")
 					End If
 				End If
 			Case 121

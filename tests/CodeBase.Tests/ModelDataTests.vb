@@ -249,4 +249,32 @@ Public Class ModelDataTests
         End Try
     End Sub
 
+    ' A new control valve (a PRV with no full open loss) with Apply Rate Limits and then its Valve
+    ' Type shown in the control valve table (the transient coefficient columns, which have no
+    ' heading, taken off): its N/A fills the one Apply Rate Limits column and PRV reads under Valve
+    ' Type (two N/A cells pushed it one column on).
+    <Fact>
+    Public Sub ControlValveTableShowsTheValveTypeAfterRateLimits()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(9, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            For Each Param In {124, 125, 136, 102}
+                GlobalDeclarations.AllJctTypeObj.SetMDParam(9, Param, False)
+                GlobalDeclarations.AllJctTypeObj.SetMDParam(9, Param, Param > 125 Or Param = 102)
+            Next
+            GetType(MDIMain).GetMethod("tb_Window_ItemClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_ModelData, Nothing)})
+            Dim Grid = GlobalDeclarations.FORMInput.GRDLST_JunctionInput(9)
+            Dim Col = Enumerable.Range(0, Grid.Cols).First(Function(C) Grid.TextMatrix(0, C) = "Apply" & vbCrLf & "Rate Limits")
+            Assert.Equal("N/A", Grid.TextMatrix(1, Col))
+            Assert.Equal("PRV", Grid.TextMatrix(1, Col + 1))
+        Finally
+            For Each Param In {136, 102, 124, 125}
+                GlobalDeclarations.AllJctTypeObj.SetMDParam(9, Param, Param = 124 Or Param = 125)
+            Next
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
