@@ -144,9 +144,9 @@ Partial Module SolveMod
                         .SolutionStatus = 0
                         AtEnd = -1
                     End If
-                    If SubtractJunctNum = 2 Then
-                        ' End 2 takes the junction pressure less that junction's DP_JctHydro; end
-                        ' 1 takes it unchanged.
+                    If SubtractJunctNum = 1 Then
+                        ' End 1 takes the junction pressure less that junction's DP_JctHydro; end
+                        ' 2 takes it unchanged.
                         .OutputPressureStag(SubtractJunctNum) = JctObj(PrevJctIndex).OutputPressureStag - DP_JctHydro(PrevJctIndex)
                     Else
                         .OutputPressureStag(SubtractJunctNum) = JctObj(PrevJctIndex).OutputPressureStag

@@ -294,6 +294,26 @@ Public Class ValveExitTests
         Main.Dispose()
     End Sub
 
+    ' The check valve's outlet 10 ft above its inlet (the flag -1, as a model file holds it), the pipe
+    ' after it closed: that pipe's end at the valve takes the valve's pressure less the 10 ft of
+    ' liquid, as an open pipe's outlet end does.
+    <Fact>
+    Public Sub ClosedPipeAfterARaisedValveOutletTakesTheOutletsPressure()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        RunBetweenReservoirs(Of CodeBase.CheckValve_Form)(CodeBase.GlobalDeclarations.FORMWorkspace.IMGToolbox10,
+                                                          Sub(CV)
+                                                              CV.TXT_Elevation.Text = "0" : CV.CHK_ElevationSame.Checked = False : CV.TXT_ElevationOut.Text = "10"
+                                                              CodeBase.GlobalDeclarations.PipeObj(2).SpecialCondition = 1
+                                                              CheckValveClosingAt("0")(CV)
+                                                              CodeBase.GlobalDeclarations.JctObj(2).SecondElevationUsed = -1
+                                                          End Sub, 200, 100, 50)
+        ' 100 ft of water over the valve's inlet, 90 ft over its outlet (57.96 psia before the mend)
+        Assert.Equal(53.634, CodeBase.GlobalDeclarations.PipeObj(2).OutputPressureStag(1), 2)
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
     ' A check valve's window given K 1, the close velocity (ft/sec) and 1 to reopen, then OK
     Private Shared Function CheckValveClosingAt(ByVal CloseVelocity As String) As Action(Of CodeBase.CheckValve_Form)
         Return Sub(CV)
