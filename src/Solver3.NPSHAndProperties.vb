@@ -298,7 +298,8 @@ Partial Module Solver3
 
 
             Case 2    'counterflow exchanger
-                CalcHexEffectiveness = (1 - Exp(-NTU * (1 - CStar))) / (1 - CStar * Exp(-NTU * (1 - CStar)))
+                ' Equal rates (CStar 1) make the general form 0/0; its limit is NTU/(1 + NTU).
+                CalcHexEffectiveness = If(CStar = 1, NTU / (1 + NTU), (1 - Exp(-NTU * (1 - CStar))) / (1 - CStar * Exp(-NTU * (1 - CStar))))
 
 
             Case 3    'crossflow (both fluids unmixed)
@@ -345,6 +346,8 @@ Partial Module Solver3
                 ' Combines two identical shell passes: the square of (1 - Eps1*CStar)/(1 - Eps1),
                 ' less 1, over the same square less CStar.
                 Eps2 = (((1 - Eps1 * CStar) / (1 - Eps1)) ^ 2 - 1) / (((1 - Eps1 * CStar) / (1 - Eps1)) ^ 2 - CStar)
+                ' With CStar 1 that form is 0/0; its limit for two passes is 2*Eps1/(1 + Eps1).
+                If CStar = 1 Then Eps2 = 2 * Eps1 / (1 + Eps1)
                 CalcHexEffectiveness = Eps2
 
         End Select

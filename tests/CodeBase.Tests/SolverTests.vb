@@ -649,6 +649,15 @@ Public Class SolverTests
         End Try
     End Sub
 
+    ' A counterflow exchanger (type 2) and a two-shell one (type 9) with equal capacity rates and NTU 1
+    ' give 0.5 and 0.633, the limits of their forms at CStar 1 (both were 0/0, NaN).
+    <Fact>
+    Public Sub HeatExchangerWithEqualCapacityRatesHasAnEffectiveness()
+        For Each Entry In {Tuple.Create(2, 0.5), Tuple.Create(9, 0.6326)}
+            Assert.Equal(Entry.Item2, CodeBase.Solver3.CalcHexEffectiveness(Entry.Item1, 1, 5, 5, 0, 0), 3)
+        Next
+    End Sub
+
     ' 527.67 deg. R put into a slurry fluid's own temperature units by the index its units give, as the
     ' settling slurry properties do (deg. R gave 68 and Kelvin and Rankine were swapped).
     <Fact>
