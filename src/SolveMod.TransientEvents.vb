@@ -74,6 +74,8 @@ Partial Module SolveMod
                                 CurrentOperator = .EventOperator
 
                             Case eventEnum.eventTimeDiff
+                                ' The current value is the time since the junction's last event began, as in StartNewEvents
+                                CurrentValue = CurrentTime - JctObj(JctIndex).TimeLastEvent
                                 ThresholdValue = .EventValueSolver
                                 CurrentOperator = .EventOperator
 

@@ -26,6 +26,24 @@ Public Class TransientTests
         Next
     End Sub
 
+    ' A multi-condition event whose one entry is "2 s or more since the junction's last event" is met
+    ' at 5 s when that event began at 1 s (the time since it was never computed and read 0).
+    <Fact>
+    Public Sub MultiConditionOnTimeSinceTheLastEventIsMetOnceThatTimeHasPassed()
+        Dim Jcts = CodeBase.GlobalDeclarations.JctObj
+        Try
+            CodeBase.GlobalDeclarations.JctObj = {Nothing, New CodeBase.JunctionCommon With {.TimeLastEvent = 1}}
+            CodeBase.TransientEventMod.TransientEventSimpleList("T901") = New CodeBase.TransientEventSimple("T901|23|1|2||0|0|0|0")
+            CodeBase.TransientEventMod.TransientEventSimpleList("T901").Data.EventValueSolver = 2
+            CodeBase.TransientEventMod.TransientEventMultiConditionList("M901") = New CodeBase.TransientEventMultiCondition("M901|0|T901")
+            Assert.True(CodeBase.SolveMod.StartNewEventsMulti(1, 1, 901, 5, 0))
+        Finally
+            CodeBase.GlobalDeclarations.JctObj = Jcts
+            CodeBase.TransientEventMod.TransientEventSimpleList.Remove("T901")
+            CodeBase.TransientEventMod.TransientEventMultiConditionList.Remove("M901")
+        End Try
+    End Sub
+
     ' A reservoir (100 ft) feeds 2000 ft of 6.065 in pipe to an assigned flow of 100 lbm/s that stops
     ' in 0.5 s, less than 2L/a. Sectioned by the Pipe Sectioning panel and run from Run Model, the
     ' transient runs to its stop time and the pressure at the closed end rises by about a·ΔV/g; the
