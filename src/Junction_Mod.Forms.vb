@@ -154,7 +154,7 @@ Partial Friend Module Junction_Mod
                 LastElevation = .cTXT_Elevation.Text : LastElevationUnits = Jct.ElevationUnits
             End If
             If .cTXT_ElevationOut IsNot Nothing Then
-                Jct.SecondElevationUsed = If(.cCHK_ElevationSame.Checked, 0, 1)
+                Jct.SecondElevationUsed = If(.cCHK_ElevationSame.Checked, 0, -1)
                 Jct.ElevationOut = If(Jct.SecondElevationUsed <> 0 And Not String.IsNullOrWhiteSpace(.cTXT_ElevationOut.Text), CSingle(.cTXT_ElevationOut.Text, False, False), Jct.Elevation)
             End If
             If .cTXT_InitialPressure IsNot Nothing Then

@@ -294,9 +294,9 @@ Public Class ValveExitTests
         Main.Dispose()
     End Sub
 
-    ' The check valve's outlet 10 ft above its inlet (the flag -1, as a model file holds it), the pipe
-    ' after it closed: that pipe's end at the valve takes the valve's pressure less the 10 ft of
-    ' liquid, as an open pipe's outlet end does.
+    ' The check valve's outlet 10 ft above its inlet, typed into its window, the pipe after it
+    ' closed: that pipe's end at the valve takes the valve's pressure less the 10 ft of liquid, as an
+    ' open pipe's outlet end does.
     <Fact>
     Public Sub ClosedPipeAfterARaisedValveOutletTakesTheOutletsPressure()
         Dim Main = WorkspaceTests.StartBehindTheGate()
@@ -305,7 +305,6 @@ Public Class ValveExitTests
                                                               CV.TXT_Elevation.Text = "0" : CV.CHK_ElevationSame.Checked = False : CV.TXT_ElevationOut.Text = "10"
                                                               CodeBase.GlobalDeclarations.PipeObj(2).SpecialCondition = 1
                                                               CheckValveClosingAt("0")(CV)
-                                                              CodeBase.GlobalDeclarations.JctObj(2).SecondElevationUsed = -1
                                                           End Sub, 200, 100, 50)
         ' 100 ft of water over the valve's inlet, 90 ft over its outlet (57.96 psia before the mend)
         Assert.Equal(53.634, CodeBase.GlobalDeclarations.PipeObj(2).OutputPressureStag(1), 2)
