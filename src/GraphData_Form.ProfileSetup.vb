@@ -241,10 +241,10 @@ Partial Friend Class GraphData_Form
                 With chklst_ProfilePipes
                     For i = 0 To .Items.Count - 1
                         Try
-                            ' Here the item Value is used directly as the array index, with a
-                            ' length check. A Value of MaxPipeIndex + 1 or more is skipped.
-                            If PipeList.Length > chklst_ProfilePipes.Items(i).Value Then
-                                PipeList(chklst_ProfilePipes.Items(i).Value) = .GetItemChecked(i)
+                            ' The item Value is the pipe number, kept by the pipe's index as in the
+                            ' output branch.
+                            If PipeList.Length > PipeIndexFromTag(chklst_ProfilePipes.Items(i).Value) Then
+                                PipeList(PipeIndexFromTag(chklst_ProfilePipes.Items(i).Value)) = .GetItemChecked(i)
                             End If
                         Catch ex As Exception
 
@@ -290,9 +290,9 @@ Partial Friend Class GraphData_Form
                 With chklst_ProfilePipes
                     For i = 1 To MaxPipeIndex
                         If PipeList(i) = True Then
-                            ' This restore looks up the list by pipe index i. The output branch
-                            ' looks up by PipeObj(i).Number.
-                            j = chklst_ProfilePipes.AFTListGetIndex(i)
+                            ' Like the output branch, this restore looks up the list by
+                            ' PipeObj(i).Number.
+                            j = chklst_ProfilePipes.AFTListGetIndex(PipeObj(i).Number)
                             If j >= 0 Then
                                 .SetItemChecked(j, True)
                             End If
@@ -327,8 +327,8 @@ Partial Friend Class GraphData_Form
                 With chklst_ProfilePipes
                     For i = 0 To .Items.Count - 1
                         Try
-                            If PipeList.Length > chklst_ProfilePipes.Items(i).Value Then
-                                PipeList(chklst_ProfilePipes.Items(i).Value) = .GetItemChecked(i)
+                            If PipeList.Length > PipeIndexFromTag(chklst_ProfilePipes.Items(i).Value) Then
+                                PipeList(PipeIndexFromTag(chklst_ProfilePipes.Items(i).Value)) = .GetItemChecked(i)
                             End If
                         Catch ex As Exception
 
@@ -372,7 +372,7 @@ Partial Friend Class GraphData_Form
                 With chklst_ProfilePipes
                     For i = 1 To MaxPipeIndex
                         If PipeList(i) = True Then
-                            j = chklst_ProfilePipes.AFTListGetIndex(i)
+                            j = chklst_ProfilePipes.AFTListGetIndex(PipeObj(i).Number)
                             If j >= 0 Then
                                 .SetItemChecked(j, True)
                             End If
@@ -455,7 +455,7 @@ Partial Friend Class GraphData_Form
                 With chklst_ProfilePipes
                     For i = 1 To MaxPipeIndex
                         If PipeList(i) = True Then
-                            j = chklst_ProfilePipes.AFTListGetIndex(i)
+                            j = chklst_ProfilePipes.AFTListGetIndex(PipeObj(i).Number)
                             If j >= 0 Then
                                 .SetItemChecked(j, True)
                             End If
@@ -502,9 +502,9 @@ Partial Friend Class GraphData_Form
             With chklst_ProfilePipes
                 For i = 0 To .Items.Count - 1
                     Try
-                        ' There is no length check here. A Value outside 0 to MaxPipeIndex throws
-                        ' and that item is skipped.
-                        PipeList(chklst_ProfilePipes.Items(i).Value) = .GetItemChecked(i)
+                        ' The item Value is the pipe number, kept by the pipe's index as in the
+                        ' output branch.
+                        PipeList(PipeIndexFromTag(chklst_ProfilePipes.Items(i).Value)) = .GetItemChecked(i)
                     Catch ex As Exception
 
                     End Try
@@ -548,7 +548,7 @@ Partial Friend Class GraphData_Form
             With chklst_ProfilePipes
                 For i = 1 To MaxPipeIndex
                     If PipeList(i) = True Then
-                        j = chklst_ProfilePipes.AFTListGetIndex(i)
+                        j = chklst_ProfilePipes.AFTListGetIndex(PipeObj(i).Number)
                         If j >= 0 Then
                             .SetItemChecked(j, True)
                         End If

@@ -560,4 +560,34 @@ Public Class ResultsTests
         End Try
     End Sub
 
+    ' Three pipes drawn and the first deleted, so pipe 3 takes the first place in the model: in
+    ' Select Graph Data's profile animating the output, pipe 3 checked stays checked when Minimum,
+    ' then Maximum and Minimum, then the steady state are picked (the list was searched for a pipe
+    ' numbered 1, or pipe 3 was kept past the end of an array of two, and the check was lost).
+    <Fact>
+    Public Sub ProfileKeepsAPipesCheckWhenMinimumIsPicked()
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            For Y = 100 To 300 Step 100 : WorkspaceTests.DrawPipe(New Drawing.Point(100, Y), New Drawing.Point(300, Y)) : Next
+            CodeBase.Workspace_Mod.SwitchAndDelPipe(1, 0, True)
+            GetType(CodeBase.MDIMain).GetMethod("tb_View_SelectGraphData_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_View_SelectGraphData, Nothing)})
+            Dim GraphData = CodeBase.GlobalDeclarations.FORMGraphData
+            GraphData.tab_Specs.SelectedTabPage = GraphData.tab_Profile
+            GraphData.cmb_ProfilePathType.SelectedIndex = 0
+            GraphData.Opt_ProfileAnimateOutput.Checked = True
+            GraphData.chklst_ProfilePipes.SetItemChecked(CodeBase.AFTListControlMembers.AFTListGetIndex(GraphData.chklst_ProfilePipes, 3), True)
+            For Each Pick In {3, 1, -1}
+                If Pick > 0 Then GraphData.cmb_ProfileMaxMin.SelectedIndex = Pick Else GraphData.chk_ProfileSteadyState.Checked = True
+                GetType(CodeBase.GraphData_Form).GetMethod(If(Pick > 0, "cmb_ProfieMaxMin_SelectedIndexChanged", "OPT_ParameterProfile_SteadyState_CheckedChanged"), Flags).Invoke(GraphData, {Nothing, EventArgs.Empty})
+                Assert.Equal({"3"}, GraphData.chklst_ProfilePipes.CheckedIndices.Cast(Of Integer).Select(Function(I) CStr(GraphData.chklst_ProfilePipes.AFTList(I).Value)).ToArray())
+            Next
+            GraphData.Hide()
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
