@@ -691,22 +691,23 @@ Friend Class VisualReportPipeAnimation_UC
     Private Sub BTN_SelectWorkspace_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BTN_SelectWorkspace.Click
         LstPipesRefreshPaused = True
         For Each lvi As ListViewItem In LST_SelectedPipes.Items
-            lvi.Checked = IsPipeSelected(lvi.Index + 1)
+            lvi.Checked = IsPipeSelected(CInt(lvi.SubItems(3).Text))
         Next
         LstPipesRefreshPaused = False
         RefreshVisual(CType(sender, Control).Tag)
     End Sub
     Private Sub BTN_SelectSpecial_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BTN_SelectSpecial.Click
         LstPipesRefreshPaused = True
-        ' Check states pass to the dialog and back by row position.
+        ' Check states pass to the dialog and back by each row's PipeObj index (column 3), as the
+        ' dialog lists the pipes in index order.
         Dim SelectFrm As New SelectSpecial_Form(False)
         SelectFrm.AllowOnlyObjType = 2
         For ctr As Integer = 0 To LST_SelectedPipes.Items.Count - 1
-            SelectFrm.LST_ShowPipes.SetItemChecked(ctr, LST_SelectedPipes.Items(ctr).Checked)
+            SelectFrm.LST_ShowPipes.SetItemChecked(CInt(LST_SelectedPipes.Items(ctr).SubItems(3).Text) - 1, LST_SelectedPipes.Items(ctr).Checked)
         Next
         If SelectFrm.ShowDialog = Windows.Forms.DialogResult.OK Then
             For ctr As Integer = 0 To LST_SelectedPipes.Items.Count - 1
-                LST_SelectedPipes.Items(ctr).Checked = SelectFrm.LST_ShowPipes.GetItemCheckState(ctr) = CheckState.Checked
+                LST_SelectedPipes.Items(ctr).Checked = SelectFrm.LST_ShowPipes.GetItemCheckState(CInt(LST_SelectedPipes.Items(ctr).SubItems(3).Text) - 1) = CheckState.Checked
             Next
         End If
         LstPipesRefreshPaused = False

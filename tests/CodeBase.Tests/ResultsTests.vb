@@ -590,4 +590,40 @@ Public Class ResultsTests
         End Try
     End Sub
 
+    ' The three pipes of ProfileKeepsAPipesCheckWhenMinimumIsPicked with pipe 3 selected on the
+    ' Workspace: the Visual Report pipe animation's Workspace selection button checks pipe 3 alone,
+    ' and so does Select Special with None and then pipe 3 ticked, first in its list in model
+    ' order (each checked pipe 2, first in the animation's list sorted by number). With no run, the
+    ' scale's message that there is no output is answered.
+    <Fact>
+    Public Sub VisualReportAnimationChecksTheWorkspaceSelectedPipe()
+        Dim Main = WorkspaceTests.StartBehindTheGate(), Flags = BindingFlags.Instance Or BindingFlags.NonPublic
+        Dim Closer As New Timer With {.Interval = 200}
+        AddHandler Closer.Tick, Sub()
+                                    For Each Box As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                                        If TypeOf Box Is CodeBase.SelectSpecial_Form Then CType(Box, CodeBase.SelectSpecial_Form).BTN_None.PerformClick() : CType(Box, CodeBase.SelectSpecial_Form).LST_ShowPipes.SetItemChecked(0, True)
+                                        If Box.Modal AndAlso Box.Visible Then Box.DialogResult = DialogResult.OK
+                                    Next
+                                End Sub
+        Closer.Start()
+        Try
+            For Y = 100 To 300 Step 100 : WorkspaceTests.DrawPipe(New Drawing.Point(100, Y), New Drawing.Point(300, Y)) : Next
+            CodeBase.Workspace_Mod.SwitchAndDelPipe(1, 0, True)
+            CodeBase.GlobalDeclarations.FORMWorkspace.DiagramWS.Selection.Select(CodeBase.GlobalDeclarations.PipeObj(1).GoPipe)
+            Using Host As New Form, U As New CodeBase.VisualReportPipeAnimation_UC
+                Host.Controls.Add(U) : Host.Show()
+                U.Initialize(CodeBase.VisualReportPipeAnimation_UC.FormUsageEnum.FormUsageVisualOption)
+                For Each Button In {U.BTN_SelectWorkspace, U.BTN_SelectSpecial}
+                    U.GetType().GetMethod(Button.Name & "_Click", Flags).Invoke(U, {Button, EventArgs.Empty})
+                    Assert.Equal({3}, U.SelectedVRAnnimtionPipeTags())
+                Next
+            End Using
+        Finally
+            Closer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
