@@ -218,8 +218,9 @@ Public Class ModelDataTests
         End Try
     End Sub
 
-    ' A standard, constant-property, steam or reservoir pipeline fluid copied without its solids keeps the NSL scale data after
-    ' them (the solids version was written with no block after it, so the NSL fields were read as one).
+    ' A standard, constant-property, steam or reservoir pipeline fluid copied without its solids
+    ' keeps the NSL scale data after them (the solids version was written with no block after it,
+    ' so the NSL fields were read as one).
     <Fact>
     Public Sub FluidCopiedWithoutSolidsKeepsItsScaleData()
         For Each Type As Integer In {1, 2, 4, 6}
