@@ -317,7 +317,9 @@ Public Module Tools
 
                     ' dump current graph export to the graph list; a name already listed (the same
                     ' name in another folder) takes the graph number, as a trace takes its series number
-                    listOfGraphs.Add(graph.GraphListItemName.Replace(".", "") & If(listOfGraphs.ContainsKey(graph.GraphListItemName.Replace(".", "")), graphIndex.ToString(), ""), graph)
+                    Dim graphKey As String = graph.GraphListItemName.Replace(".", "")
+                    If listOfGraphs.ContainsKey(graphKey) Then graphKey &= graphIndex.ToString()
+                    listOfGraphs.Add(graphKey, graph)
 
                     ' increment index
                     graphIndex += 1
