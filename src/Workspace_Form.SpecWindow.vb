@@ -41,7 +41,6 @@ Partial Friend Class Workspace_Form
             Window.cSetupFormBeforeLoad()
             ' Data review takes nothing back.
             If Usage = specwinUsageEnum.specwinUsageDataReview Then
-                Window.cFormUsage = Usage
                 For Each OK As Control In Frm.Controls.Find("BTN_OK", True)
                     OK.Visible = False
                 Next
