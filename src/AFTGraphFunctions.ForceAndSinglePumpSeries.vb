@@ -297,7 +297,7 @@ Partial Module AFTGraphFunctions
             If PlotCorrectedCurve Then calculationSeries = New AFTSeries
             If PlotUncorrectedCurve Then differenceseries = New AFTSeries
          End If
-         ' The station's grade lines are in feet of head, taken here to the graph's pressure or head units
+         ' The station's grade lines are in feet of head; this takes them to the graph's units
          Dim APCompWeightFactor As Single = If(Instruction.PressureType = GlobalDeclarations.PressureTypeEnum.TYPE_HGL, Convert_From_Feet(Instruction.PressureUnits), Convert_From_psid(Instruction.PressureUnits) / PToH(JctObj(SelUnit).PipeIndex(1), 32.17404F))
          For NSteps As Integer = 1 To NumPipingFlowPts + 1
             Dim PipingFlow As Single = (NSteps - 1) * FlowStep + MinFlow
