@@ -189,9 +189,9 @@ Partial Public Class FourQuadDataEntry_Form
                     BEPheadInPumpWindow = BEPheadInPumpWindow * Convert_To_Feet(CMB_Est_HeadUnits.Text) * Convert_From_Feet("meters")
                 ElseIf OPT_Est_HeadPress.Checked Then ' Pressure head
                     BEPheadInPumpWindow = BEPheadInPumpWindow * GetConversionFactor(UnitsType.Pressure, CMB_Est_HeadUnits.SelectedItem.ToString(), "psid")
-                    ' The factor 2.306 turns psid into feet of water, which is why the pressure is
-                    ' first converted to psid. A pressure head does not use rho here.
-                    BEPheadInPumpWindow = BEPheadInPumpWindow * 2.306 * Convert_From_Feet("meters")
+                    ' 144 / rho turns psid into feet of the liquid (rho in lbm/ft3), which is why the
+                    ' pressure is first converted to psid. Without a density, 2.306 (water) is used.
+                    BEPheadInPumpWindow = BEPheadInPumpWindow * If(rho > 0, 144 / rho, 2.306) * Convert_From_Feet("meters")
                 End If
 
             End If
@@ -331,7 +331,7 @@ Partial Public Class FourQuadDataEntry_Form
                 BEPheadInPumpWindow = BEPheadInPumpWindow * Convert_To_Feet(headUnits) * Convert_From_Feet("meters")
             ElseIf OPT_Est_HeadPress.Checked Then ' Pressure head
                 BEPheadInPumpWindow = BEPheadInPumpWindow * GetConversionFactor(UnitsType.Pressure, headUnits, "psid")
-                BEPheadInPumpWindow = BEPheadInPumpWindow * 2.306 * Convert_From_Feet("meters")
+                BEPheadInPumpWindow = BEPheadInPumpWindow * If(rho > 0, 144 / rho, 2.306) * Convert_From_Feet("meters")
             End If
 
             ' Scale the flow and head from the manufacturer's

@@ -935,6 +935,29 @@ Public Class SpecWindowTests
         End Try
     End Sub
 
+    ' A custom estimate from a pressure rise, 1000 gal/min and 50 psid at 1800 rpm, for a liquid of
+    ' 46.8 lbm/ft3 takes 50 * 144 / 46.8 ft of head: Ns 25.2 in m3/s units (water's 2.306 gave 31.3).
+    <Fact>
+    Public Sub FourQuadrantEstimateTakesAPressureAtTheLiquidsDensity()
+        Dim Main = StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(17, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Using Q As New FourQuadDataEntry_Form(New FourQuadEntryInfo, GlobalDeclarations.JctObj(1))
+                Q.SetBEPs(500, 90, 75, 46.8!, 0, 1)
+                Q.Show()
+                Q.BTN_EstNs.PerformClick()
+                Q.OPT_Est_Custom.Checked = True : Q.OPT_Est_FlowVol.Checked = True : Q.OPT_Est_HeadPress.Checked = True
+                Q.CMB_Est_FlowUnits.SelectedIndex = Q.CMB_Est_FlowUnits.AFTListGetIndex("gal/min")
+                Q.CMB_Est_HeadUnits.SelectedIndex = Q.CMB_Est_HeadUnits.AFTListGetIndex("psid")
+                Q.TXT_Est_Flow.Text = "1000" : Q.TXT_Est_Head.Text = "50" : Q.TXT_Est_Speed.Text = "1800"
+                Q.BTN_Est_Calc.PerformClick()
+                Assert.Equal("25.2", Q.LBL_NsMetricActual.Text)
+            End Using
+        Finally
+            Finish(Main)
+        End Try
+    End Sub
+
     ' A gas accumulator's global edit with only the calculated tank dimension row ticked takes that
     ' dimension from the source accumulator (the row fell to the gas volume calculation type's case).
     <Fact>
