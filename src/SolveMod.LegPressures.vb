@@ -219,10 +219,10 @@ Partial Module SolveMod
                     ' the pipe. If the start end sits 10 ft above the far end, the far end gets 10
                     ' times HToP more pressure. No friction term appears here.
                     PipeObj(PipeIndex).OutputPressureStag(SubtractPipeNum) = PipeObj(PipeIndex).OutputPressureStag(SubtractJunctNum) + HToP(PipeIndex, G, True, True) * (PipeObj(PipeIndex).PipeElevationFeet(SubtractJunctNum) - PipeObj(PipeIndex).PipeElevationFeet(SubtractPipeNum))
-                    If SubtractJunctNum = 2 Then
-                        ' The dead-end junction takes the pipe-end pressure unchanged when the
-                        ' pipe was entered at its end 2 from PrevJctIndex. Otherwise DP_JctHydro
-                        ' of JIndex is subtracted.
+                    If SubtractPipeNum = 2 Then
+                        ' The dead-end junction takes the pipe-end pressure unchanged when it
+                        ' sits at end 2 of the pipe, as in the LegEnd 1 branch. Otherwise
+                        ' DP_JctHydro of JIndex is subtracted.
                         JctObj(JIndex).OutputPressureStag = PipeObj(PipeIndex).OutputPressureStag(SubtractPipeNum)
                     Else
                         JctObj(JIndex).OutputPressureStag = PipeObj(PipeIndex).OutputPressureStag(SubtractPipeNum) - DP_JctHydro(JIndex)

@@ -313,6 +313,48 @@ Public Class ValveExitTests
         Main.Dispose()
     End Sub
 
+    ' A reservoir 100 ft deep feeds 1000 ft of pipe to an exit valve (exit 10 psig) closed, its outlet
+    ' 10 ft above its inlet: in the steady run the valve takes the pressure at its inlet pipe's end
+    ' (57.96 psia; before the mend 10 ft of liquid less, 53.63, as if entered by its outlet).
+    <Fact>
+    Public Sub ClosedExitValveWithARaisedOutletTakesItsInletPipesPressure()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+        WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 150))
+        WorkspaceTests.Drop(W.IMGToolbox08, New Drawing.Point(300, 150))
+        WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 150))
+        Using Frm As New CodeBase.JunctionSpec_Form(8) With {.CurrentJctIndex = 2}
+            Frm.SetupFormBeforeLoad()
+            Frm.Show()
+            Frm.Fields(0).TXT_Value.Text = "0" : Frm.Fields(1).TXT_Value.Text = "400"
+            Frm.Fields(2).TXT_Value.Text = "10" : Frm.Fields(2).CMB_Units.Text = "psig"
+            Frm.BTN_OK.PerformClick()
+        End Using
+        With CodeBase.GlobalDeclarations.JctObj(2)
+            .SecondElevationUsed = -1 : .ElevationOut = 10 : .SpecialCondition = 1
+        End With
+        With CodeBase.GlobalDeclarations.JctObj(1).JTank
+            .LiquidElevation = 100 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+        End With
+        With CodeBase.GlobalDeclarations.PipeObj(1)
+            .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(1000, 0)
+            .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet"
+        End With
+        With CodeBase.ComponentData.SystemData
+            .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+        End With
+        CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "ValveExitTests.imp")
+        Using Closer As New Timer With {.Interval = 200}
+            AddHandler Closer.Tick, Sub() Answer(New List(Of String))
+            Closer.Start()
+            GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
+        End Using
+        Assert.Equal(CodeBase.GlobalDeclarations.PipeObj(1).OutputPressureStag(2), CodeBase.GlobalDeclarations.JctObj(2).OutputPressureStag, 3)
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
     ' A check valve's window given K 1, the close velocity (ft/sec) and 1 to reopen, then OK
     Private Shared Function CheckValveClosingAt(ByVal CloseVelocity As String) As Action(Of CodeBase.CheckValve_Form)
         Return Sub(CV)
