@@ -154,11 +154,11 @@ Partial Friend Class Pump
                         HeadSecondImp = mvarRawDataAdjusted(iRight).GetInterpolatedValueSolverUnits(mdotPerPump, 3, True, 0, False, False, False)
                     End If
                     HeadAvg = Avg_S(HeadSecondImp, HeadFirstImp)
-                    ' SingleImpellerHead holds a third diameter here, one eighth of the way from
-                    ' iLeft to iRight, so the quadratic has three distinct abscissas. For example,
-                    ' 10 and 12 give 10.25. HeadAvg, the mean of the two curve values, is the
-                    ' ordinate used at that point.
-                    SingleImpellerHead = mvarPumpConfigAdjusted(iLeft).ImpellerDiaSolver + 0.125 * (mvarPumpConfigAdjusted(iRight).ImpellerDiaSolver - mvarPumpConfigAdjusted(iLeft).ImpellerDiaSolver)
+                    ' SingleImpellerHead holds a third diameter here, one quarter of the way from
+                    ' iLeft to iRight as in GetPumpDP and GetNPSHR, so the quadratic has three
+                    ' distinct abscissas. For example, 10 and 12 give 10.5. HeadAvg, the mean of
+                    ' the two curve values, is the ordinate used at that point.
+                    SingleImpellerHead = mvarPumpConfigAdjusted(iLeft).ImpellerDiaSolver + 0.25 * (mvarPumpConfigAdjusted(iRight).ImpellerDiaSolver - mvarPumpConfigAdjusted(iLeft).ImpellerDiaSolver)
 
                     'For imp dias to the L and R of the current imp dia
                     Head = Interpolate_Quadratic(ImpellerSizeSolver, mvarPumpConfigAdjusted(iLeft).ImpellerDiaSolver, SingleImpellerHead, mvarPumpConfigAdjusted(iRight).ImpellerDiaSolver, HeadFirstImp, HeadAvg, HeadSecondImp)

@@ -658,6 +658,21 @@ Public Class SolverTests
         Next
     End Sub
 
+    ' A variable impeller's power curves, 10 hp at 10 in and 20 hp at 12 in, at 11 in give the
+    ' quadratic through the two with their mean at the quarter point, as its head and NPSH do:
+    ' 18.33 hp (with the mean at the eighth point, 23.57 hp, above both).
+    <Fact>
+    Public Sub PumpPowerBetweenTwoImpellersLiesBetweenTheirPowers()
+        Dim P As New CodeBase.Pump With {.PowerType = 1, .ImpellerData = -11, .ImpellerSizeSolver = 11 / 12.0!, .NumImpellersAtRPM = 2}
+        Dim Configs(2) As CodeBase.PumpConfig
+        For i = 1 To 2
+            Configs(i) = New CodeBase.PumpConfig With {.CurveFitType = 1, .ImpellerDiaSolver = (8 + 2 * i) / 12.0!}
+            Configs(i).EffCurveFitConstantSolver(0) = 10 * i
+        Next
+        GetType(CodeBase.Pump).GetField("mvarPumpConfigAdjusted", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(P, Configs)
+        Assert.Equal(18.333, P.GetPumpPower(1), 2)
+    End Sub
+
     ' 527.67 deg. R put into a slurry fluid's own temperature units by the index its units give, as the
     ' settling slurry properties do (deg. R gave 68 and Kelvin and Rankine were swapped).
     <Fact>
