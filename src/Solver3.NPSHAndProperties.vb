@@ -339,9 +339,10 @@ Partial Module Solver3
             Case 9
                 'shell and tube heat exchanger with two shell pass  and four tube passes
                 Dim B As Single
-                B = Exp(-NTU * (1 + CStar ^ 2) ^ 0.5)
+                B = Exp(-NTU / 2 * (1 + CStar ^ 2) ^ 0.5)
                 Dim Eps1, Eps2 As Single
-                ' Eps1 is the one-shell-pass result, computed with the NTU as passed.
+                ' Eps1 is the one-shell-pass result, computed with the NTU of one shell pass,
+                ' half the NTU passed.
                 Eps1 = 2 / (1 + CStar + (1 + CStar ^ 2) ^ 0.5 * ((1 + B) / (1 - B)))
                 ' Combines two identical shell passes: the square of (1 - Eps1*CStar)/(1 - Eps1),
                 ' less 1, over the same square less CStar.

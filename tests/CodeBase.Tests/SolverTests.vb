@@ -650,10 +650,11 @@ Public Class SolverTests
     End Sub
 
     ' A counterflow exchanger (type 2) and a two-shell one (type 9) with equal capacity rates and NTU 1
-    ' give 0.5 and 0.633, the limits of their forms at CStar 1 (both were 0/0, NaN).
+    ' give 0.5 and 0.490, the limits of their forms at CStar 1 (both were 0/0, NaN); each shell pass
+    ' of the two-shell one takes NTU 1/2.
     <Fact>
     Public Sub HeatExchangerWithEqualCapacityRatesHasAnEffectiveness()
-        For Each Entry In {Tuple.Create(2, 0.5), Tuple.Create(9, 0.6326)}
+        For Each Entry In {Tuple.Create(2, 0.5), Tuple.Create(9, 0.4899)}
             Assert.Equal(Entry.Item2, CodeBase.Solver3.CalcHexEffectiveness(Entry.Item1, 1, 5, 5, 0, 0), 3)
         Next
     End Sub
