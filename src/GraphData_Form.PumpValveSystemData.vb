@@ -220,8 +220,12 @@ Partial Class GraphData_Form
                             Case 0 'VolFlowType
                                 PumpData(PumpIdx).FlowEndOfCurve *= GetConversionFactor(4, .PumpConfig(.CurrentConfig).RunoutFlowUnits, "ft3/sec")
                                 PipeIndex = JctObj(JctIdx).PipeIndex(1)
-                                PumpData(PumpIdx).FlowEndOfCurve *= PipeArea
-                                PumpData(PumpIdx).FlowEndOfCurve *= GetConversionFactor(5, "lbm/sec", UnitLabel)
+                                If cmb_PvSXUnits.SelectedIndex >= 0 And cmb_PVSFlowType.SelectedIndex = 0 Then
+                                    PumpData(PumpIdx).FlowEndOfCurve *= GetConversionFactor(4, "ft3/sec", UnitLabel)
+                                Else
+                                    PumpData(PumpIdx).FlowEndOfCurve *= PipeObj(PipeIndex).rho
+                                    PumpData(PumpIdx).FlowEndOfCurve *= GetConversionFactor(5, "lbm/sec", UnitLabel)
+                                End If
                             Case 1 'MassFlowType
                                 ' Mass-flow runout values convert straight from their own units to
                                 ' UnitLabel.

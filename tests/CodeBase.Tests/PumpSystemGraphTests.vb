@@ -115,6 +115,32 @@ Public Class PumpSystemGraphTests
         End Try
     End Sub
 
+    ' The pump model with an end of curve of 1100 gal/min typed in its curve fit window: the Pump
+    ' vs. System page's Automatic flow range runs to it in the units picked, 66000 gal/hr and
+    ' 153 lbm/sec (it ran to 0).
+    <Fact>
+    Public Sub PumpVsSystemFlowRangeEndsAtTheEndOfCurveInTheGraphsUnits()
+        Dim Answer As New Timer With {.Interval = 200}
+        Dim Main = RunPumpModel(Answer, Sub(C) C.TXT_RunoutFlowRate.Text = "1100")
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Try
+            GetType(MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_GraphResults, Nothing)})
+            GetType(MDIMain).GetMethod("tb_gr_PumpSystem_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_gr_PumpSystem, Nothing)})
+            Dim GraphData = GlobalDeclarations.FORMGraphData
+            GraphData.cmb_PvSXUnits.AFTListSetSelectedItem("gal/hr")
+            Assert.InRange(Val(GraphData.txt_PvSFlowEnd.Text), 65990, 66010)
+            GraphData.cmb_PVSFlowType.SelectedIndex = 1
+            GraphData.cmb_PvSXUnits.AFTListSetSelectedItem("lbm/sec")
+            Assert.InRange(Val(GraphData.txt_PvSFlowEnd.Text), 152.5, 153.5)
+            GraphData.Hide()
+        Finally
+            Answer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' Starts the program behind the gate and runs steady a reservoir (10 ft), 100 ft of pipe, a pump
     ' (100/90/70 at 0/500/1000 gal/min typed into its curve fit window after Pick, if given, has set
     ' the window: defined by its OK), 1000 ft of pipe and a reservoir (50 ft); Answer answers the
