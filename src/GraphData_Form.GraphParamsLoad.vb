@@ -35,9 +35,9 @@ Partial Friend Class GraphData_Form
 	
     ''' <summary>
     ''' Restores the whole graph setup form from one saved parameter string. A failure partway
-    ''' through a branch is swallowed, so controls set before it keep their new values and those
-    ''' after it keep their old ones. Only the "-1" case and the analysis mismatch put a message in
-    ''' GraphParamsLoadError.
+    ''' through a branch ends the restore, so controls set before it keep their new values and those
+    ''' after it keep their old ones. The "-1" case, such a failure and the analysis mismatch put a
+    ''' message in GraphParamsLoadError.
     ''' </summary>
     Public Sub GraphParamsLoad(ByVal s As String)
         ' Cleared first because the mismatch warning below is built by appending to it.
@@ -47,8 +47,8 @@ Partial Friend Class GraphData_Form
             ' values are kept.
             If s = "" Then Exit Sub
             ' A "-1" prefix sets the message and exits before any control is touched. A
-            ' one-character string makes Substring throw, and the empty Catch swallows that with
-            ' no message.
+            ' one-character string makes Substring throw, and the Catch gives that the same
+            ' message.
             If s.Substring(0, 2) = "-1" Then
                 GraphParamsLoadError = "There was an error loading the parameters for this graph. Please check your parameters and re-generate."
                 Exit Sub
@@ -972,9 +972,10 @@ Partial Friend Class GraphData_Form
 
             End Select
         Catch ex As Exception
+            GraphParamsLoadError = "There was an error loading the parameters for this graph. Please check your parameters and re-generate."
         Finally
             ' Finally runs on every exit, including the early Exit Sub for an empty or "-1" string
-            ' and any exception swallowed by the empty Catch above. Converted and LoadingParams
+            ' and any exception caught by the Catch above. Converted and LoadingParams
             ' are therefore always reset, and the form is always revalidated, even when nothing
             ' was restored.
             DataGraphSet.Converted = False

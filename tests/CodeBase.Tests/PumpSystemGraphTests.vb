@@ -336,6 +336,33 @@ Public Class PumpSystemGraphTests
         End Try
     End Sub
 
+    ' A saved Pump vs. System Curve whose single-pump list names a pump by a tag that is not a
+    ' number (P2^1) fails to restore: built as the graph list builds it, no graph is drawn (the
+    ' error was dropped and the half-restored page drawn as if restored).
+    <Fact>
+    Public Sub SavedGraphThatFailsToRestoreIsNotDrawn()
+        Dim Answer As New Timer With {.Interval = 200}
+        Dim Main = RunPumpModel(Answer, Nothing)
+        Dim Flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Try
+            GetType(MDIMain).GetMethod("tb_Window_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Window_GraphResults, Nothing)})
+            GetType(MDIMain).GetMethod("tb_gr_PumpSystem_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_gr_PumpSystem, Nothing)})
+            Dim GraphData = GlobalDeclarations.FORMGraphData
+            Dim Saved As New Graph_Cls
+            Saved.SetProperties(GraphData.GraphParamsSave())
+            Saved.List1.Add("P2^1")
+            GraphData.GraphParamsLoad(Saved.GetProperties())
+            GraphData.BuildGraph("Saved")
+            Assert.Equal(0, GlobalDeclarations.FORMGraph.GRA_Data.Series.Count)
+            GraphData.Hide()
+        Finally
+            Answer.Dispose()
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
     ' The pump model's Pump vs. System Curve data taken for a CSV file has its columns separated
     ' by commas (they came separated by tabs).
     <Fact>
