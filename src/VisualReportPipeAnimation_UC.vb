@@ -546,7 +546,7 @@ Friend Class VisualReportPipeAnimation_UC
     ''' </summary>
     Public Sub CheckUseInvertedScale()
         initializing = True
-        If Val(TXT_MaxValue.Text) > Val(TXT_MinValue.Text) Then
+        If Val(StripThousandSep(TXT_MaxValue.Text)) > Val(StripThousandSep(TXT_MinValue.Text)) Then
             chk_UseInvertedScale.Checked = False
         Else
             chk_UseInvertedScale.Checked = True
@@ -560,9 +560,10 @@ Friend Class VisualReportPipeAnimation_UC
             ValidateMinValue()
             CheckUseInvertedScale()
             CalculateIntermediateValues()
-            ' This overwrites what ValidateMaxValue stored with Val of the text. Text that
-            ' TryParse rejected still yields its leading number, so "12abc" gives 12.
-            VisualOutput.AnimateScaleMax = CSng(Val(TXT_MaxValue.Text))
+            ' This overwrites what ValidateMaxValue stored with Val of the text without its
+            ' thousands separators. Text that TryParse rejected still yields its leading number,
+            ' so "12abc" gives 12.
+            VisualOutput.AnimateScaleMax = CSng(Val(StripThousandSep(TXT_MaxValue.Text)))
             RefreshVisual(CType(sender, Control).Tag)
         End If
     End Sub
@@ -573,7 +574,7 @@ Friend Class VisualReportPipeAnimation_UC
 
         CheckUseInvertedScale()
         CalculateIntermediateValues()
-        VisualOutput.AnimateScaleMax = CSng(Val(TXT_MaxValue.Text))
+        VisualOutput.AnimateScaleMax = CSng(Val(StripThousandSep(TXT_MaxValue.Text)))
         RefreshVisual(CType(sender, Control).Tag)
     End Sub
 
@@ -585,7 +586,7 @@ Friend Class VisualReportPipeAnimation_UC
             ValidateMaxValue()
             CheckUseInvertedScale()
             CalculateIntermediateValues()
-            VisualOutput.AnimateScaleMin = CSng(Val(TXT_MinValue.Text))
+            VisualOutput.AnimateScaleMin = CSng(Val(StripThousandSep(TXT_MinValue.Text)))
             RefreshVisual(CType(sender, Control).Tag)
         End If
     End Sub
@@ -596,7 +597,7 @@ Friend Class VisualReportPipeAnimation_UC
 
         CheckUseInvertedScale()
         CalculateIntermediateValues()
-        VisualOutput.AnimateScaleMin = CSng(Val(TXT_MinValue.Text))
+        VisualOutput.AnimateScaleMin = CSng(Val(StripThousandSep(TXT_MinValue.Text)))
         RefreshVisual(CType(sender, Control).Tag)
     End Sub
 

@@ -626,4 +626,25 @@ Public Class ResultsTests
         End Try
     End Sub
 
+    ' In the Visual Report pipe animation's scale, a maximum typed as 1,000 over a minimum of 500
+    ' and entered is kept as 1000, and the scale is not taken as inverted.
+    <Fact>
+    Public Sub VisualReportScaleMaximumKeepsItsThousandsSeparator()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            Using U As New CodeBase.VisualReportPipeAnimation_UC
+                U.Initialize(CodeBase.VisualReportPipeAnimation_UC.FormUsageEnum.FormUsageVisualOption)
+                U.CHK_AutoScale.Checked = False
+                U.TXT_MinValue.Text = "500"
+                U.TXT_MaxValue.Text = "1,000"
+                U.GetType().GetMethod("TXT_MaxValue_KeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(U, {U.TXT_MaxValue, New KeyEventArgs(Keys.Enter)})
+                Assert.Equal(1000.0!, CodeBase.Graphics.VisualOutput.AnimateScaleMax)
+            End Using
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
