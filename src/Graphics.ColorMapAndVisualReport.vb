@@ -285,6 +285,7 @@ Partial Module Graphics
             ' needs its stream to stay open while the image is in use.
             Using MyStream As New System.IO.MemoryStream
                 LocalGraph.ExportToImage(MyStream, ImageFormat.Bmp)
+                MyStream.Position = 0
                 Using ClipImage As System.Drawing.Image = System.Drawing.Image.FromStream(MyStream)
                     Clipboard.SetImage(ClipImage)
                 End Using

@@ -86,6 +86,7 @@ Friend Class QuickGraph_Form
         ' The chart goes through an in-memory BMP and is then read back as a Bitmap for the
         ' clipboard.
         Tmp.ExportToImage(ms, ImageFormat.Bmp)
+        ms.Position = 0
         Dim bm As Bitmap = Image.FromStream(ms)
         Clipboard.SetImage(bm)
         bm.Dispose()
