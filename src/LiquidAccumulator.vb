@@ -945,8 +945,16 @@ Friend Class LiquidAccumulator
                     End If
                 End If
 
-            ' Elasticity units are not changed by this path.
+            ' Elasticity units are settled as the initial volume's are, with SolverUnits(12) if
+            ' none exist.
             Case ChangeParamsEnum.prmJctLiquidAccElasticity
+                If NewUnitsParam Is Nothing Or NewUnitsParam = "None" Then
+                    If Not UnitsExist(ElasticityUnits) Then
+                        ElasticityUnits = SolverUnits(12)
+                    End If
+                Else
+                    ElasticityUnits = NewUnitsParam
+                End If
                 tSingleParam = Elasticity
                 ChangeSingleValue(ChangeCode, NewSingleParam, tSingleParam,
                                   ChangeJctSpecificParams)

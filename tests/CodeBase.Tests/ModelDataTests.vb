@@ -278,4 +278,22 @@ Public Class ModelDataTests
         End Try
     End Sub
 
+    ' A liquid accumulator's elasticity set by a model change, as the Excel change import sends it
+    ' (no units given), takes the solver's pressure units, as its initial volume does; its units
+    ' stayed None, so it read as undefined.
+    <Fact>
+    Public Sub LiquidAccumulatorElasticityChangeTakesUnits()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            GlobalDeclarations.FORMWorkspace.JunctionDragEnd(CType(23, GlobalDeclarations.JunctionTypeEnum), 200, 200, 0, False, Nothing, "")
+            Dim Accumulator = GlobalDeclarations.JctObj(GlobalDeclarations.MaxJctIndex)
+            Assert.Equal(ComponentData.ChangeObjErrorEnum.chngerrNone, ComponentData.ChangeObjectParams(ComponentData.objtypesEnum.objtypeJct, Accumulator.Number, ComponentData.ChangeParamsEnum.prmJctLiquidAccElasticity, ComponentData.ChangeCodeEnum.chngSetEqualTo, 1000, 0, ""))
+            Assert.Equal("psia", Accumulator.JLiquidAccumulator.ElasticityUnits)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
