@@ -155,7 +155,7 @@ Partial Module ModelData_Mod
 
 		If (PipeType > 0) Then
 
-			PreferredConversion = Convert_From_Feet(ComponentData.ParameterData.PreferredUnits(UnitType.PipeDia))
+			PreferredConversion = Convert_From_Feet(ComponentData.ParameterData.PreferredUnits(UnitType.Length))
 
 			For j = 1 To PipeType
 				' A fresh buffer for each group, so lines from an earlier group are not
@@ -191,7 +191,7 @@ Partial Module ModelData_Mod
 
 				'Total length
 				PipeInfoIndex = PipeInfoIndex + 1
-				PipeStr(PipeInfoIndex) = "Total Length of Pipe= " & ToSTR(PipeLength * PreferredConversion) & " " & ComponentData.ParameterData.PreferredUnits(UnitType.PipeDia)
+				PipeStr(PipeInfoIndex) = "Total Length of Pipe= " & ToSTR(PipeLength * PreferredConversion) & " " & ComponentData.ParameterData.PreferredUnits(UnitType.Length)
 
 				'List of pipes
 				For i = 1 To k
@@ -208,7 +208,7 @@ Partial Module ModelData_Mod
 
 		If (ChangePipeID > 0) Then
 
-			PreferredConversion = Convert_From_Feet(ComponentData.ParameterData.PreferredUnits(UnitType.PipeDia))
+			PreferredConversion = Convert_From_Feet(ComponentData.ParameterData.PreferredUnits(UnitType.Length))
 
 			For j = 1 To ChangePipeID
 				ReDim SortedPipeStr(MaxPipeIndex)
@@ -238,7 +238,7 @@ Partial Module ModelData_Mod
 
 				'Total length
 				PipeInfoIndex = PipeInfoIndex + 1
-				PipeStr(PipeInfoIndex) = "Total Length of Pipe= " & ToSTR(PipeLength * PreferredConversion) & " " & ComponentData.ParameterData.PreferredUnits(UnitType.PipeDia)
+				PipeStr(PipeInfoIndex) = "Total Length of Pipe= " & ToSTR(PipeLength * PreferredConversion) & " " & ComponentData.ParameterData.PreferredUnits(UnitType.Length)
 
 				'List of pipes
 				For i = 1 To k

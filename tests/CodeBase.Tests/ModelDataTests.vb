@@ -296,4 +296,32 @@ Public Class ModelDataTests
         End Try
     End Sub
 
+    ' The bill of materials totals each group's pipe length in the length unit: a 1000 ft pipe of a
+    ' material and one with none each total "1000 feet" (both read in the diameter unit, 12000
+    ' inches).
+    <Fact>
+    Public Sub BillOfMaterialsTotalsThePipeLengthInLengthUnits()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Try
+            For X = 100 To 500 Step 200
+                WorkspaceTests.Drop(GlobalDeclarations.FORMWorkspace.IMGToolbox02, New Drawing.Point(X, 150))
+            Next
+            WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 150))
+            WorkspaceTests.DrawPipe(New Drawing.Point(300, 150), New Drawing.Point(500, 150))
+            For P = 1 To 2
+                GlobalDeclarations.PipeObj(P).AddLengthSegment(1000, 0)
+                GlobalDeclarations.PipeObj(P).LengthUnits = "feet"
+            Next
+            GlobalDeclarations.PipeObj(1).Material = "Steel"
+            Dim List As New ListBox
+            ModelData_Mod.LoadBillOfMaterials(List, True, False)
+            Dim Totals = List.Items.Cast(Of Object).Select(Function(L) L.ToString).Where(Function(L) L.StartsWith("Total Length"))
+            Assert.Equal({"Total Length of Pipe= 1000 feet", "Total Length of Pipe= 1000 feet"}, Totals)
+        Finally
+            Main.MNU_FileNew()
+            Main.Close()
+            Main.Dispose()
+        End Try
+    End Sub
+
 End Class
