@@ -451,6 +451,8 @@ Partial Friend Class TransientOutputFile
         '---- Get the record number Offset ----
         RecOffset = GetParamRecordNumberOffset_PipeMaxMin_XStream(Param, MaxMin, isTime)
         RecordNum = RecordNum + RecOffset
+        ' A parameter with no slot (-1) gets record 0, which ReadRecord reads as 0.
+        If RecOffset = -1 Then RecordNum = 0
 
         GetParamRecordNumber_PipeMaxMin_XStream = RecordNum
 
@@ -533,6 +535,11 @@ Partial Friend Class TransientOutputFile
         If Not EXE_Mode And RecOffset = -1 Then
             Console.WriteLine("Given parameter is not a max/min variable for xStream: " & Param.ToString)
             GetParamRecordNumberOffset_PipeMaxMin_XStream = 0
+            Exit Function
+        End If
+        ' In EXE_Mode it returns -1 instead.
+        If RecOffset = -1 Then
+            GetParamRecordNumberOffset_PipeMaxMin_XStream = -1
             Exit Function
         End If
 

@@ -1538,4 +1538,22 @@ Public Class TransientTests
                          End Sub)
     End Sub
 
+    ' The run above, its first pipe's upstream mass flow asked of the max/min summary, which keeps no
+    ' slot for upstream or downstream values: it reads 0 (words before the section's own were read,
+    ' another section's value).
+    <Fact>
+    Public Sub MaxMinSummaryOfAParameterWithNoSlotReadsZero()
+        RunPumpTransient(Nothing, Sub(Pump)
+                                  End Sub, 0.5,
+                         Sub(Messages)
+                             Assert.Contains("Calculations complete.", Messages)
+                             With CodeBase.GlobalDeclarations.TransOutFile
+                                 .OpenFile()
+                                 Dim Value = .GetMaxMinXStreamSummaryValue(CodeBase.GlobalDeclarations.transFilePipeEnum.transFilePipeMassFlowUp, 1, 1, CodeBase.GlobalDeclarations.MaxMinEnum.MaxFlag, , True)
+                                 .CloseFile()
+                                 Assert.Equal(0!, Value)
+                             End With
+                         End Sub)
+    End Sub
+
 End Class
