@@ -42,13 +42,14 @@ Partial Module Graphics
       'This function takes a number and formats it in a way that makes sense based the the value (i.e. no more than the number of significant digits allowd).
       '
       Dim WorkNumber As Single = CType(NumberIn, Single)
+      Dim WorkText As String = WorkNumber.ToString("0." & New String("#"c, 45))
       ' When the text has no decimal symbol, the whole length counts as the integer part, so
       ' 12345 gives a position of 5.
-      Dim DecimalPosition As Integer = WorkNumber.ToString.IndexOf(DecimalSymbol)
+      Dim DecimalPosition As Integer = WorkText.IndexOf(DecimalSymbol)
       If DecimalPosition = -1 Then
-        DecimalPosition = WorkNumber.ToString.Length
+        DecimalPosition = WorkText.Length
       End If
-      Dim SigDigitsAfterDecimal As Integer = WorkNumber.ToString.Length - DecimalPosition
+      Dim SigDigitsAfterDecimal As Integer = WorkText.Length - DecimalPosition
 
       ' Negative values also take this branch, so they keep digits counted after the decimal
       ' point rather than being clipped by integer digits.
@@ -59,8 +60,8 @@ Partial Module Graphics
         Dim DecimalCount As Integer
         Dim MyString As String
         Dim LetterCount As Integer
-        If WorkNumber.ToString.IndexOf(DecimalSymbol) >= 0 Then
-          MyString = WorkNumber.ToString.Substring(WorkNumber.ToString.IndexOf(DecimalSymbol) + 1)
+        If WorkText.IndexOf(DecimalSymbol) >= 0 Then
+          MyString = WorkText.Substring(WorkText.IndexOf(DecimalSymbol) + 1)
           For LetterCount = 0 To MyString.Length - 1
             ' The scan stops at the first nonzero digit after the decimal point. ZeroDigitCount
             ' is how many leading zeros come before it, for example 2 for 0.004567.

@@ -23,6 +23,16 @@ Public Class LayersResultsTests
         Next
     End Sub
 
+    ' A colour map layer added from the Layers panel, its settings opened: its colour map window
+    Private Shared Function ColourMapLayerWindow(ByVal Main As CodeBase.MDIMain) As CodeBase.WorkspaceLayers_ColorMap_Form
+        Dim Layers = Main.WorkspaceLayers
+        CType(GetType(CodeBase.WorkspaceLayers_UC).GetProperty("mnuAddColorMapLayer", Flags).GetValue(Layers), ToolStripMenuItem).PerformClick()
+        Layers.TreeList_Layer.FocusedNode = Layers.TreeList_Layer.Nodes(Layers.TreeList_Layer.Nodes.Count - 1)
+        CType(GetType(CodeBase.WorkspaceLayers_UC).GetProperty("mnuLayerSettings", Flags).GetValue(Layers), ToolStripMenuItem).PerformClick()
+        Dim Under As Func(Of Control, IEnumerable(Of Control)) = Function(C) C.Controls.Cast(Of Control)().SelectMany(Function(K) Under(K).Concat({K}))
+        Return Under(Layers.frmWorkspaceLayersSetup).OfType(Of CodeBase.WorkspaceLayers_ColorMap_Form)().First()
+    End Function
+
     ' The transient of TransientTests (a reservoir, 2000 ft of pipe, a flow stopping in 0.5 s) run
     ' from Run Model; a colour map layer added from the Layers panel colours the pipe by its max
     ' static pressure (Generate), its Units list holding the pressure units, and Reverse Colors
@@ -116,6 +126,28 @@ Public Class LayersResultsTests
         W.TXT_Step.EditValue = 5 ' the closed end under the closure's pressure rise
         Assert.NotEqual(Start, P.GoPipe.ColorBlend.Colors.Last)
         Layers.frmWorkspaceLayersSetup.Close()
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
+    ' A colour map layer of the pipes' Length in miles, on a pipe of half a foot (9.47E-05 miles),
+    ' keeps its digits: its maximum reads 0.000095 (0.010, the digits counted in the exponent text).
+    <Fact>
+    Public Sub ColourMapOfAShortPipeInMilesKeepsItsDigits()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+        WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 150))
+        WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(300, 150))
+        WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(300, 150))
+        With CodeBase.GlobalDeclarations.PipeObj(1)
+            .LengthUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(0.5, 0)
+        End With
+        Dim Form = ColourMapLayerWindow(Main)
+        Form.CMB_Parameter.SelectedIndex = Form.CMB_Parameter.FindStringExact("Length")
+        Form.CMB_Units.SelectedIndex = Form.CMB_Units.FindStringExact("miles")
+        Assert.Equal("0.000095", Form.LabelColorMapMaxValue.Text)
+        Main.WorkspaceLayers.frmWorkspaceLayersSetup.Close()
         Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()
