@@ -458,7 +458,7 @@ Partial Friend Class WorkspaceLayers_ColorMap_Form
             ' re-enter this handler. For "200" the text becomes "160", and 160 is stored, because
             ' the stored value is read back from the corrected text.
             If IsNumeric(CMB_NumberOfConditions.Text) = True Then
-                Dim numCond As Integer = CInt(CMB_NumberOfConditions.Text)
+                Dim numCond As Double = CDbl(CMB_NumberOfConditions.Text)
                 LoadFlag = True
                 If numCond > 160 Then CMB_NumberOfConditions.Text = "160"
                 If numCond < 2 Then CMB_NumberOfConditions.Text = "2"

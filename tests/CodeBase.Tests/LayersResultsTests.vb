@@ -37,6 +37,7 @@ Public Class LayersResultsTests
     ' from Run Model; a colour map layer added from the Layers panel colours the pipe by its max
     ' static pressure (Generate), its Units list holding the pressure units, and Reverse Colors
     ' turns its colours end for end; as an animation layer the pipe's colours follow the time step.
+    ' A number of conditions typed past the integer range is held at 160 (it threw an overflow).
     <Fact>
     Public Sub ColourMapLayerShowsTheTransientAndAnimatesIt()
         Dim App As New CodeBase.My.MyApplication
@@ -111,6 +112,8 @@ Public Class LayersResultsTests
         Find(Layers.frmWorkspaceLayersSetup)
         Form.CMB_Parameter.SelectedIndex = Form.CMB_Parameter.FindStringExact("Max Pressure Static")
         Assert.Contains("psig", Form.CMB_Units.Items.Cast(Of Object).Select(Function(I) Form.CMB_Units.GetItemText(I)))
+        Form.CMB_NumberOfConditions.Text = "99999999999"
+        Assert.Equal("160", Form.CMB_NumberOfConditions.Text)
         Form.CMB_NumberOfConditions.Text = "5"
         Form.BTN_GenerateColorMap.PerformClick()
         Assert.True(P.GoPipe.VisibleInLayer)
