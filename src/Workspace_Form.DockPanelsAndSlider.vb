@@ -343,9 +343,9 @@ Partial Class Workspace_Form
             PreventTextUpdate = True
             TB_Step.EditValue = 0
             CurrentAnimStep = 0
-            CurrentAnimTime = 0.0
+            CurrentAnimTime = TransientControl.StartTimeSeconds
             TXT_Step.EditValue = CurrentAnimStep
-            TXT_Time.EditValue = "0.0000"
+            TXT_Time.EditValue = Format(CurrentAnimTime, "0.0000")
             PreventTextUpdate = False
         End If
 
@@ -391,7 +391,7 @@ Partial Class Workspace_Form
         CurrentAnimTime = CSingle(TXT_Time.EditValue)
 
         'determine and set the timestep, then update slider
-        CurrentAnimStep = CurrentAnimTime / TransientControl.TimeStepSeconds
+        CurrentAnimStep = (CurrentAnimTime - TransientControl.StartTimeSeconds) / TransientControl.TimeStepSeconds
         ' PreventTextUpdate stops the TXT_Step handler from working the time back out of this
         ' step.
         PreventTextUpdate = True
@@ -447,9 +447,9 @@ Partial Class Workspace_Form
 
         TB_Step.EditValue = 0
         CurrentAnimStep = 0
-        CurrentAnimTime = 0.0
+        CurrentAnimTime = TransientControl.StartTimeSeconds
         TXT_Step.EditValue = CurrentAnimStep
-        TXT_Time.EditValue = "0.0000"
+        TXT_Time.EditValue = Format(CurrentAnimTime, "0.0000")
         PreventTextUpdate = False
         currentmapinfo.ApplyAnimationToWorkspace(0)
         UpdateAnimTimeLegend()
@@ -532,9 +532,9 @@ Partial Class Workspace_Form
         If FullAnimPlayed Then
             TB_Step.EditValue = 0
             CurrentAnimStep = 0
-            CurrentAnimTime = 0.0
+            CurrentAnimTime = TransientControl.StartTimeSeconds
             TXT_Step.EditValue = CurrentAnimStep
-            TXT_Time.EditValue = "0.0000"
+            TXT_Time.EditValue = Format(CurrentAnimTime, "0.0000")
             currentmapinfo.ApplyAnimationToWorkspace(0)
             UpdateAnimTimeLegend()
         End If

@@ -156,4 +156,47 @@ Public Class LayersResultsTests
         Main.Dispose()
     End Sub
 
+    ' A reservoir, 2000 ft of pipe and an assigned flow run from 1 s to 2 s: a time typed into the
+    ' Workspace's animation box goes to its step counted from the start, 1.5 s to the step of 0.5 s
+    ' (it counted from 0 s), and Stop shows step 0 at 1.0000 s (at 0.0000).
+    <Fact>
+    Public Sub AnimationTimeTypedCountsStepsFromTheStartTime()
+        Dim Main = WorkspaceTests.StartBehindTheGate()
+        Dim W = CodeBase.GlobalDeclarations.FORMWorkspace
+        WorkspaceTests.Drop(W.IMGToolbox02, New Drawing.Point(100, 150))
+        WorkspaceTests.Drop(W.IMGToolbox03, New Drawing.Point(400, 150))
+        WorkspaceTests.DrawPipe(New Drawing.Point(100, 150), New Drawing.Point(400, 150))
+        With CodeBase.GlobalDeclarations.JctObj(1).JTank
+            .LiquidElevation = 100 : .LiquidElevationUnits = "feet" : .SurfacePressure = 0 : .SurfacePressureUnits = "psig"
+            .DepthUnits = "feet" : .UsePipeElevation = -1 : .PipeDepthElev(1) = 0
+        End With
+        With CodeBase.GlobalDeclarations.JctObj(2).JFlowKnown
+            .FlowType = 1 : .Flow = 100 : .FlowUnits = "lbm/sec" : .Position = 1 : .PctDependentValues = 1
+        End With
+        With CodeBase.GlobalDeclarations.PipeObj(1)
+            .LengthUnits = "feet" : .ElevationUnits = "feet" : .ClearAllLengthSegments() : .AddLengthSegment(2000, 0)
+            .ID = 6.065 : .IDUnits = "inches" : .Roughness = 0.00015 : .RoughnessUnits = "feet" : .Wavespeed = 4000 : .WavespeedUnits = "feet/sec"
+        End With
+        With CodeBase.ComponentData.SystemData
+            .Density = 62.3 : .DensityUnits = "lbm/ft3" : .Viscosity = 1.1 : .ViscosityUnits = "centipoise"
+            .BulkModulus = 319000 : .BulkModulusUnits = "psia" : .VaporPressure = 0.36 : .VaporPressureUnits = "psia"
+        End With
+        Main.AnalysisType = CodeBase.GlobalDeclarations.analysisTypeEnum.analysisTypeTransientWH
+        With CodeBase.ComponentData.TransientControl
+            .StartTime = 1 : .StopTime = 2 : .TimeUnits = "seconds" : .StartTimeSeconds = 1 : .StopTimeSeconds = 2
+        End With
+        CodeBase.GlobalDeclarations.ProjectName = IO.Path.Combine(IO.Path.GetTempPath(), "LayersResultsTests.imp")
+        TransientTests.RunSectioned(Main)
+        ColourMapLayerWindow(Main).OPT_Animation.Checked = True
+        W.TXT_Time.EditValue = "1.5"
+        Assert.Equal(CLng(0.5 / CodeBase.ComponentData.TransientControl.TimeStepSeconds), W.CurrentAnimStep)
+        GetType(CodeBase.Workspace_Form).GetMethod("BTN_Stop_ItemClick", Flags).Invoke(W, {W, New DevExpress.XtraBars.ItemClickEventArgs(W.BTN_Stop, Nothing)})
+        Assert.Equal(0L, W.CurrentAnimStep)
+        Assert.Equal("1.0000", W.TXT_Time.EditValue)
+        Main.WorkspaceLayers.frmWorkspaceLayersSetup.Close()
+        Main.MNU_FileNew()
+        Main.Close()
+        Main.Dispose()
+    End Sub
+
 End Class
