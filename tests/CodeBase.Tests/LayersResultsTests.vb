@@ -100,16 +100,7 @@ Public Class LayersResultsTests
         Assert.True(CodeBase.ComponentData.SectioningData.TimeStep > 0)
         GetType(CodeBase.MDIMain).GetMethod("tb_Common_Run_ItemClick", Flags).Invoke(Main, {Main, New DevExpress.XtraBars.ItemClickEventArgs(Main.tb_Common_Run, Nothing)})
         Closer.Stop()
-        Dim Layers = Main.WorkspaceLayers
-        CType(GetType(CodeBase.WorkspaceLayers_UC).GetProperty("mnuAddColorMapLayer", Flags).GetValue(Layers), ToolStripMenuItem).PerformClick()
-        Layers.TreeList_Layer.FocusedNode = Layers.TreeList_Layer.Nodes(Layers.TreeList_Layer.Nodes.Count - 1)
-        CType(GetType(CodeBase.WorkspaceLayers_UC).GetProperty("mnuLayerSettings", Flags).GetValue(Layers), ToolStripMenuItem).PerformClick()
-        Dim Form As CodeBase.WorkspaceLayers_ColorMap_Form = Nothing
-        Dim Find As Action(Of Control) = Sub(C)
-                                             If TypeOf C Is CodeBase.WorkspaceLayers_ColorMap_Form Then Form = C
-                                             For Each K As Control In C.Controls : Find(K) : Next
-                                         End Sub
-        Find(Layers.frmWorkspaceLayersSetup)
+        Dim Form = ColourMapLayerWindow(Main)
         Form.CMB_Parameter.SelectedIndex = Form.CMB_Parameter.FindStringExact("Max Pressure Static")
         Assert.Contains("psig", Form.CMB_Units.Items.Cast(Of Object).Select(Function(I) Form.CMB_Units.GetItemText(I)))
         Form.CMB_NumberOfConditions.Text = "99999999999"
@@ -128,7 +119,7 @@ Public Class LayersResultsTests
         Dim Start = P.GoPipe.ColorBlend.Colors.Last
         W.TXT_Step.EditValue = 5 ' the closed end under the closure's pressure rise
         Assert.NotEqual(Start, P.GoPipe.ColorBlend.Colors.Last)
-        Layers.frmWorkspaceLayersSetup.Close()
+        Main.WorkspaceLayers.frmWorkspaceLayersSetup.Close()
         Main.MNU_FileNew()
         Main.Close()
         Main.Dispose()
